@@ -1,0 +1,119 @@
+using System;
+using System.Linq;
+using System.Text;
+using System.Security.Cryptography;
+using System.IO;
+using System.Runtime.CompilerServices;
+
+namespace velleno
+{
+    public class CryptoService
+    {
+        static SymmetricAlgorithm mCSP = new RijndaelManaged();
+        static string strKey = "CRYPTO_KEY_PLACEHOLDER";
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static byte[] getKey()
+        {
+            string sTemp = strKey;
+
+            mCSP.GenerateKey();
+            int iLen = mCSP.Key.Length;
+
+            if (sTemp.Length > iLen)
+            {
+                sTemp = sTemp.Substring(0, iLen);
+            }
+            else if (sTemp.Length < iLen)
+            {
+                sTemp = sTemp.PadRight(iLen, ' ');
+            }
+
+            return System.Text.Encoding.ASCII.GetBytes(sTemp);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static byte[] getIV()
+        {
+            string sTemp = "CRYPTO_IV_PLACEHOLDER";
+
+            mCSP.GenerateIV();
+
+            int iLen = mCSP.IV.Length;
+
+            if (sTemp.Length > iLen)
+            {
+                sTemp = sTemp.Substring(0, iLen);
+            }
+            else if (sTemp.Length < iLen)
+            {
+                sTemp = sTemp.PadRight(iLen, ' ');
+            }
+
+            return System.Text.Encoding.ASCII.GetBytes(sTemp);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static string Encrypto(string Source)
+        {
+            Byte[] bIn = System.Text.Encoding.UTF8.GetBytes(Source);
+            MemoryStream ms = new MemoryStream();
+
+            mCSP.Key = getKey();
+            mCSP.IV = getIV();
+
+            ICryptoTransform encrypto = mCSP.CreateEncryptor();
+            CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Write);
+            cs.Write(bIn, 0, bIn.Length);
+            cs.FlushFinalBlock();
+            ms.Close();
+
+            return Convert.ToBase64String(ms.ToArray());
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static string Decrypto(string Source)
+        {
+            Byte[] bOut = Convert.FromBase64String(Source);
+            MemoryStream ms = new MemoryStream(bOut, 0, bOut.Length);
+
+            mCSP.Key = getKey();
+            mCSP.IV = getIV();
+
+            ICryptoTransform encrypto = mCSP.CreateDecryptor();
+            CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Read);
+            StreamReader sr = new StreamReader(cs);
+
+            return sr.ReadToEnd();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static string TimedEncrypto(string text)
+        {
+            return Encrypto(text + "," + Time.getTimestamp().ToString());
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public static bool TimedDecrypto(string code, out string src, double indate = 12 * 3600)
+        {
+            src = null;
+
+            try
+            {
+                code = Decrypto(code);
+
+                int index = code.LastIndexOf(',');
+                DateTime time = Time.FromTimestamp(double.Parse(code.Substring(index + 1)));
+                if (time.AddSeconds(indate) > DateTime.Now)
+                {
+                    src = code.Substring(0, index);
+                    return true;
+                }
+            }
+            catch
+            {
+            }
+            return false;
+        }
+    }
+}

@@ -1,0 +1,588 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data.Common;
+using System.Runtime.CompilerServices;
+using velleno.Model;
+using velleno.Utility;
+
+namespace velleno
+{
+	public static partial class ExcelHelper
+	{
+		private sealed partial class FieldHelpers
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static DataType GetDataType(object field)
+			{
+				return ((Field)field).DataType;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool IsFilePhoto(object field)
+			{
+				return ((Field)field).IsFilePhoto;
+			}
+		}
+
+		private sealed class ColumnNameMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnNameMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool ColumnMissing(string col)
+			{
+				ExcelHelper.ColumnMatcher matcher = new ExcelHelper.ColumnMatcher();
+				matcher.col = col;
+				// Returns true when no field name equals col ignoring case. An empty field list
+				// therefore reports every column as missing.
+				return !this.fields.Exists(new Predicate<Field>(matcher.MatchesTargetColumn));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesColumnName(Field item)
+			{
+				// The field name is lowered but colName is not, and the comparison is ordinal, so
+				// a colName with any uppercase letter never matches. A null Name throws.
+				return ExcelHelper.ColumnNameMatcher.StringsEqual(item.Name.ToLower(), this.colName);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool EqualsColumnName(Field item)
+			{
+				return string.Equals((string)ExcelHelper.ColumnNameMatcher.GetFieldName(item), this.colName, StringComparison.OrdinalIgnoreCase);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool StringsEqual(object left, object right)
+			{
+				return (string)left == (string)right;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public string colName;
+
+			public List<Field> fields;
+
+			public Predicate<Field> NameMatcher;
+
+			public Predicate<Field> ValueMatcher;
+		}
+
+		private sealed class ColumnFinder
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnFinder()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesName(Field f)
+			{
+				return string.Equals(f.Name, this.col, StringComparison.OrdinalIgnoreCase);
+			}
+
+			public string col;
+		}
+
+		private sealed class ColumnMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesTargetColumn(Field f)
+			{
+				return ExcelHelper.ColumnMatcher.CompareNames(ExcelHelper.ColumnMatcher.GetFieldName(f), this.col, StringComparison.OrdinalIgnoreCase);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool CompareNames(object left, object right, StringComparison comparison)
+			{
+				// The static string.Equals accepts nulls, so a null name matches only a null col.
+				return string.Equals((string)left, (string)right, comparison);
+			}
+
+			public string col;
+		}
+
+		private sealed class TempColumnMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public TempColumnMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesTargetName(Field f)
+			{
+				return string.Equals((string)ExcelHelper.TempColumnMatcher.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public string temp;
+		}
+
+		private sealed class ColAttrMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColAttrMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool NameContains(string key)
+			{
+				// Ordinal, case-sensitive substring test on the attribute name. A null Name
+				// throws.
+				return this.colAttr.Name.Contains(key);
+			}
+
+			public ColAttr colAttr;
+
+			public Predicate<string> KeyMatcher;
+		}
+
+		private sealed class FieldPermissionFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public FieldPermissionFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsFieldEditable(Field f)
+			{
+				// Dynamic fields and secretText fields always pass. Any other field passes only in
+				// update mode, and then only when Power.FieldEditable returns false, because the
+				// result is negated. Outside update mode every other field is rejected.
+				if (f.IsDynamicType)
+				{
+					return true;
+				}
+				if (f.DataType == DataType.secretText)
+				{
+					return true;
+				}
+				if (this.updateMode)
+				{
+					return !Power.FieldEditable(f, this.TempletPower, null);
+				}
+				return false;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesFilterValue(Filter ft)
+			{
+				// Filter names are compared ordinally and case-sensitively with the auto-complete
+				// filter. Null equals null.
+				return ExcelHelper.FieldPermissionFilter.StringsEqual(ExcelHelper.FieldPermissionFilter.GetFilterName(ft), this.AutoComplete.Filter);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesFilterName(Filter ft)
+			{
+				return ExcelHelper.FieldPermissionFilter.StringsEqual(ft.Name, this.AutoComplete.Filter);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool EqualsFilterValue(Filter ft)
+			{
+				return (string)ExcelHelper.FieldPermissionFilter.GetFilterName(ft) == this.AutoComplete.Filter;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFilterName(object filter)
+			{
+				return ((Filter)filter).Name;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool StringsEqual(object left, object right)
+			{
+				return (string)left == (string)right;
+			}
+
+			public bool updateMode;
+
+			public TempletPower TempletPower;
+
+			public AutoComplete AutoComplete;
+
+			public List<Field> fields;
+
+			public Predicate<Filter> NameFilter;
+
+			public Predicate<Filter> ExactFilter;
+
+			public Predicate<Filter> ValueFilter;
+		}
+
+		private sealed class ColumnRuleFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnRuleFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsRequiredColumn(Field f)
+			{
+				// A column counts only when the field allows neither repeats nor nulls and its
+				// name is in cols exactly as stored, since List.Contains is case-sensitive.
+				return !ExcelHelper.ColumnRuleFilter.GetAllowRepeat(f) && !f.AllowNull && this.cols.Contains(f.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNonRepeatingColumn(Field f)
+			{
+				return !f.AllowRepeat && this.cols.Contains(f.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal int CompareColumnOrder(Field x, Field y)
+			{
+				// IndexOf returns -1 for a name not in cols, so such a field sorts ahead of every
+				// listed one. With cols ["a","b"], a field "c" gets -1 and comes before "a" at 0.
+				return this.cols.IndexOf((string)ExcelHelper.ColumnRuleFilter.GetFieldName(x)).CompareTo(this.cols.IndexOf((string)ExcelHelper.ColumnRuleFilter.GetFieldName(y)));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool HasMatchingField(string fn)
+			{
+				// The search runs over the permission filter's field list, with this object's cols
+				// used for the column check.
+				ExcelHelper.ColumnReferenceFilter reference = new ExcelHelper.ColumnReferenceFilter();
+				reference.Parent = this;
+				reference.ReferenceName = fn;
+				return this.Filter.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNotInColumns(KeyValuePair<Field, DbCommand> kvp)
+			{
+				return !this.cols.Contains(kvp.Key.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool GetAllowRepeat(object field)
+			{
+				return ((Field)field).AllowRepeat;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public List<string> cols;
+
+			public ExcelHelper.FieldPermissionFilter Filter;
+
+			public Predicate<string> ColumnNameMatcher;
+		}
+
+		private sealed class ColumnReferenceFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnReferenceFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesReference(Field f1)
+			{
+				// Both conditions must hold: the field's FieldName equals the reference, and its
+				// Name is one of the parent's columns.
+				return f1.FieldName == this.ReferenceName && this.Parent.cols.Contains(f1.Name);
+			}
+
+			public string ReferenceName;
+
+			public ExcelHelper.ColumnRuleFilter Parent;
+		}
+
+		private sealed class ColumnUniqueFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnUniqueFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsUniqueColumn(Field f)
+			{
+				// The field name is lowered before the lookup, so only lowercase entries in cols
+				// can ever match here. ToLower follows the current culture.
+				return !f.AllowRepeat && !f.AllowNull && this.cols.Contains(((string)ExcelHelper.ColumnUniqueFilter.GetFieldName(f)).ToLower());
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNonRepeatingColumn(Field f)
+			{
+				return !ExcelHelper.ColumnUniqueFilter.GetAllowRepeat(f) && this.cols.Contains((string)ExcelHelper.ColumnUniqueFilter.ToLowerString(ExcelHelper.ColumnUniqueFilter.GetFieldName(f)));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal int CompareColumnOrder(Field x, Field y)
+			{
+				return this.cols.IndexOf(((string)ExcelHelper.ColumnUniqueFilter.GetFieldName(x)).ToLower()).CompareTo(this.cols.IndexOf((string)ExcelHelper.ColumnUniqueFilter.ToLowerString(y.Name)));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool HasMatchingField(string fn)
+			{
+				ExcelHelper.FieldReferenceFilter reference = new ExcelHelper.FieldReferenceFilter();
+				reference.Parent = this;
+				reference.ReferenceName = fn;
+				return this.Fields.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNotInColumns(KeyValuePair<Field, DbCommand> kvp)
+			{
+				// The key's name is looked up exactly as stored, without lowering.
+				return !this.cols.Contains(kvp.Key.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool GetAllowRepeat(object field)
+			{
+				return ((Field)field).AllowRepeat;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object ToLowerString(object value)
+			{
+				return ((string)value).ToLower();
+			}
+
+			public List<string> cols;
+
+			public ExcelHelper.FieldPermissionFilter Fields;
+
+			public Predicate<string> NameMatcher;
+		}
+
+		private sealed class TempNameMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public TempNameMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesTargetName(Field f)
+			{
+				return string.Equals((string)ExcelHelper.TempNameMatcher.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public string temp;
+		}
+
+		private sealed class FieldReferenceFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public FieldReferenceFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesReference(Field f1)
+			{
+				// Same rule as the column-list version, except the Name is lowered before checking
+				// the parent's cols.
+				return f1.FieldName == this.ReferenceName && this.Parent.cols.Contains(((string)ExcelHelper.FieldReferenceFilter.GetFieldName(f1)).ToLower());
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public string ReferenceName;
+
+			public ExcelHelper.ColumnUniqueFilter Parent;
+		}
+
+		private sealed class ColumnIndexFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnIndexFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsRequiredUniqueColumn(Field f)
+			{
+				// A field qualifies only when it allows neither repeats nor nulls and has an entry
+				// in colIndexes.
+				return !f.AllowRepeat && !f.AllowNull && this.colIndexes.ContainsKey((string)ExcelHelper.ColumnIndexFilter.GetFieldName(f));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNonRepeatingColumn(Field f)
+			{
+				return !f.AllowRepeat && this.colIndexes.ContainsKey(f.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal int CompareColumnIndex(Field x, Field y)
+			{
+				// Both names must be keys of colIndexes, or the indexer throws
+				// KeyNotFoundException, so only fields that passed one of the ContainsKey checks
+				// can be sorted. The order follows the stored column positions, e.g. 3 vs 1 puts y
+				// first.
+				return this.colIndexes[(string)ExcelHelper.ColumnIndexFilter.GetFieldName(x)].CompareTo(this.colIndexes[y.Name]);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool HasMatchingField(string fn)
+			{
+				ExcelHelper.ColumnIndexReferenceFilter reference = new ExcelHelper.ColumnIndexReferenceFilter();
+				reference.Parent = this;
+				reference.ReferenceName = fn;
+				return this.PermissionFilter.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsNotInIndexes(KeyValuePair<Field, DbCommand> kvp)
+			{
+				return !this.colIndexes.ContainsKey(kvp.Key.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetFieldName(object field)
+			{
+				return ((Field)field).Name;
+			}
+
+			public Dictionary<string, int> colIndexes;
+
+			public ExcelHelper.FieldPermissionFilter PermissionFilter;
+
+			public Predicate<string> NameMatcher;
+		}
+
+		private sealed class ColumnIndexReferenceFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public ColumnIndexReferenceFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesReference(Field f1)
+			{
+				// Key lookup in colIndexes uses whatever comparer that dictionary was built with.
+				return ExcelHelper.ColumnIndexReferenceFilter.StringsEqual(f1.FieldName, this.ReferenceName) && this.Parent.colIndexes.ContainsKey(f1.Name);
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static bool StringsEqual(object left, object right)
+			{
+				return (string)left == (string)right;
+			}
+
+			public string ReferenceName;
+
+			public ExcelHelper.ColumnIndexFilter Parent;
+		}
+
+		private sealed class FileMoveMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public FileMoveMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsMoveOfFile(FileOperation fo)
+			{
+				// Action must be exactly "M", compared case-sensitively. Every move whose original
+				// name equals fileName matches, not just the first.
+				return fo.Action == "M" && fo.OriFileName == this.fileName;
+			}
+
+			public string fileName;
+
+			public Predicate<FileOperation> OperationMatcher;
+		}
+
+		private sealed class HiddenColumnFilter
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public HiddenColumnFilter()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool IsHiddenColumn(Field f)
+			{
+				// Hidden columns are matched by FieldName, not Name. StringCollection.Contains
+				// compares case-sensitively.
+				return this.hiddenCols.Contains(f.FieldName);
+			}
+
+			public StringCollection hiddenCols;
+		}
+
+		private sealed class RelatedQueryMatcher
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			public RelatedQueryMatcher()
+			{
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal bool MatchesRefName(RelatedQuery x)
+			{
+				// Ordinal, case-sensitive comparison. Two null names count as equal.
+				return (string)ExcelHelper.RelatedQueryMatcher.GetRefName(x) == this.QueryName;
+			}
+
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			internal static object GetRefName(object query)
+			{
+				return ((RelatedQuery)query).RefName;
+			}
+
+			public string QueryName;
+		}
+	}
+}

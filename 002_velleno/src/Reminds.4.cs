@@ -1,0 +1,157 @@
+using System;
+using System.Data.Common;
+using System.Text.RegularExpressions;
+using velleno.Model;
+using System.Web;
+using System.IO;
+using Microsoft.Practices.EnterpriseLibrary.Data;
+using HtmlAgilityPack;
+
+namespace velleno
+{
+    /// <summary>
+    /// 发文信会提醒
+    /// </summary>
+    public static partial class Reminds
+    {
+
+        #region 消息--正文等
+
+        /// <summary>
+        /// 正文去格式
+        /// 包括 <>, </>, <.. />, <... ></...>
+        /// </summary>
+        /// <param name="html"></param>
+        /// <returns></returns>
+        public static string RemoveTags(this string html)
+        {
+            // Matches an opening tag through its closing tag, a self-closing tag, or a bare tag.
+            // The lazy body match means nested elements of the same kind end at the first closing
+            // tag.
+            return Regex.Replace(html, "<[^<>]+?(>[\\s\\S]*?<\\/.+?>|\\/>|>)", delegate (Match m)
+            {
+                // Strips angle brackets and spaces from both ends, so "<br />" becomes "br /" and
+                // "</p>" becomes "/p" for the checks below.
+                var tagCode = m.Value.Trim("<> ".ToCharArray());
+                if (Regex.IsMatch(tagCode, "^\\/?a\\b", RegexOptions.IgnoreCase))
+                {
+                    // Link tags are kept, with only their target attribute removed.
+                    return Regex.Replace(m.Value, "\\s+target=[^\\s\\>]+", "", RegexOptions.IgnoreCase);
+                }
+                else if (Util.Is<string>(tagCode.ToLower(), new string[] { "br /", "hr /", "/p", "/div" }))
+                    return "\n";
+
+                // Any tag not handled above is dropped, including everything its match spans.
+                return "";
+            });
+
+        }
+
+
+        /// <summary>
+        /// 更新内容图片URL链接为绝对路径
+        ///</summary>
+        /// <param name="html"></param>
+        /// <param name="app">不为空时，会检测图片是否已经上传到企业号服务器，否则需要上传最到服务器。
+        /// 如果为null, 则不检测
+        /// </param>
+        /// <param name="tagCode">如果为 img开头，则图片标签必须有值</param>
+        /// <returns></returns>
+        public static string FixImgLocalUrl(this string html, QyApp app, string tagCode = null)
+        {
+            // Stays null when app is null, so the upload calls below receive no token in that
+            // case.
+            string accessToken = null;
+            if (app != null)
+            {
+                if (app.Type == WeixinAppType.WxWork)
+                    accessToken = Senparc.Weixin.Work.AdvancedAPIs.Qy_AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
+                else
+                    accessToken = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
+            }
+            // These locals are shared by every match, so values carry over from one tag to the
+            // next.
+            bool asNews = false;
+            string oriUrl = null;
+            string urlNew = null;
+            bool isImg = false;
+            string mediaid = null;
+            string imgPath = null;
+            bool isBase64Img = false;
+            return Regex.Replace(html, "<[^<>]+?(>[\\s\\S]*?<\\/.+?>|\\/>|>)", delegate (Match m)
+            {
+                oriUrl = m.Groups["url"].Value;
+                // Decided by the tagCode argument, not by the matched tag, so it is the same for
+                // every match.
+                isImg = Regex.IsMatch(tagCode, "^img\\b", RegexOptions.IgnoreCase);
+                if (isImg)
+                {
+                    asNews = true;
+                    //图片，上传到微信服务器
+                    if (app.Type == WeixinAppType.WxWork)
+                    {
+                        // Once one upload has set mediaid, later image matches on the work app
+                        // skip the upload entirely.
+                        if (string.IsNullOrEmpty(mediaid))
+                        {
+                            imgPath = GetPhotoFileByUrl(oriUrl, out isBase64Img);
+                            if (!string.IsNullOrEmpty(imgPath))
+                            {
+                                imgPath = HttpUtility.UrlDecode(imgPath);
+                                if (File.Exists(imgPath))
+                                {
+                                    var r = Senparc.Weixin.Work.AdvancedAPIs.MediaApi.Upload(accessToken, Senparc.Weixin.Work.UploadMediaFileType.image, imgPath);
+                                    if (r.errcode == Senparc.Weixin.ReturnCode_Work.请求成功) mediaid = r.media_id;
+                                }
+                                // An inline image is written to a temp file, so the tag is pointed
+                                // at that file's full URL.
+                                if (isBase64Img)
+                                    return m.Value.Replace(oriUrl, Comm.getFullUrl("temp/" + System.IO.Path.GetFileName(imgPath), true));
+                            }
+                        }
+                    }
+                    else
+                    {
+                        imgPath = GetPhotoFileByUrl(oriUrl, out isBase64Img);
+                        if (!string.IsNullOrEmpty(imgPath))
+                        {
+                            imgPath = HttpUtility.UrlDecode(imgPath);
+                            if (File.Exists(imgPath))
+                            {
+                                // Only the first successful temporary upload sets mediaid; later
+                                // ones are skipped.
+                                if (string.IsNullOrEmpty(mediaid))
+                                {
+                                    var r = Senparc.Weixin.MP.AdvancedAPIs.MediaApi.UploadTemporaryMedia(accessToken, Senparc.Weixin.MP.UploadMediaFileType.image, imgPath);
+                                    if (r.errcode == Senparc.Weixin.ReturnCode.请求成功) mediaid = r.media_id;
+                                }
+
+                                // Sent every time, because this upload returns a URL that can
+                                // replace the image address in the message body.
+                                var r1 = Senparc.Weixin.MP.AdvancedAPIs.MediaApi.UploadImg(accessToken, imgPath);
+                                if (r1.errcode == Senparc.Weixin.ReturnCode.请求成功)
+                                    return m.Value.Replace(oriUrl, r1.url);
+                            }
+                        }
+                    }
+                }
+
+                // Absolute URLs are left unchanged; only relative ones are rewritten.
+                if (Util.IsFullUrl(oriUrl)) return m.Value;
+
+                urlNew = Comm.getFullUrl(oriUrl, true);
+                if (!isImg)
+                {
+                    if (app.Type == WeixinAppType.WxWork)
+                    {
+                        // Wraps work-app links in a login redirect, so opening the link passes
+                        // through sign-in first.
+                        urlNew = Senparc.Weixin.Work.AdvancedAPIs.OAuth2Api.GetCode(app.CorpID, urlNew, (string)app.ID, app.AgentID.ToString());
+                    }
+                }
+                return m.Value.Replace(oriUrl, urlNew);
+            });
+        }
+        #endregion
+    }
+}

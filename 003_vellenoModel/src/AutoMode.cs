@@ -1,0 +1,15 @@
+using System;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// Serializable, so renumbering would change the meaning of stored values.
+    /// </summary>
+    [Serializable]
+    public enum AutoMode : int
+    {
+        ByTime = 0,
+        ByCondition = 1,
+        OnRepeat = 2,
+    }
+}

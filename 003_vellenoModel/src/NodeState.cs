@@ -1,0 +1,41 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// Values are stored as numbers; the comments below give each state.
+    /// </summary>
+    public enum NodeState : int
+    {
+        /// <summary>
+        /// 已到达状态
+        /// </summary>
+        Received = 0,
+        /// <summary>
+        /// 部分完成状态
+        /// </summary>
+        Partially = 1,
+        /// <summary>
+        /// 通过状态
+        /// </summary>
+        Passed = 2,
+        /// <summary>
+        /// 驳回状态
+        /// </summary>
+        Rejected = 3,
+        /// <summary>
+        /// 通常的完成状态
+        /// </summary>
+        Completed = 4,
+        /// <summary>
+        /// 返回状态
+        /// </summary>
+        Back = 5,
+        /// <summary>
+        /// 否决状态
+        /// </summary>
+        Veto = 6,
+        /// <summary>
+        /// 中止状态
+        /// </summary>
+        Abort = 7
+    }
+}

@@ -1,0 +1,15 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 短信平台
+    /// </summary>
+    public enum SmsPlatform
+    {
+        /// <summary> 短信沟通 http://www.smsbao.com/ </summary>
+        A,
+        /// <summary> 不知 </summary>
+        B,
+        /// <summary> 不知 </summary>
+        C,
+    }
+}

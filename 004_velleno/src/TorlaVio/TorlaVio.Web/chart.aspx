@@ -1,0 +1,1 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="velleno.web.chart" EnableViewStateMac="true" EnableEventValidation="false" %>

@@ -1,0 +1,62 @@
+using System;
+using System.Collections.Concurrent;
+using System.Collections.Generic;
+using System.Net;
+using System.Web;
+using System.Web.Http.Controllers;
+using System.Web.Http.Filters;
+using velleno.DAL;
+
+namespace velleno.api
+{
+    /// <summary>
+    /// Blocks replay for non-cookie callers: each request must carry timestamp, a nonce of at least
+    /// 8 characters and sign = MD5 of timestamp+nonce+Api.Key, compared uppercase.
+    /// </summary>
+    public class PreventReplay : ActionFilterAttribute
+    {
+        public override void OnActionExecuting(HttpActionContext actionContext)
+        {
+            if (!Sys.Api.Enabled || HttpContext.Current.Request.IsAuthenticated) return;
+
+            var headers = HttpContext.Current.Request.Headers;
+            var tsStr = headers["timestamp"];
+            var nonce = headers["nonce"];
+            var sign = headers["sign"];
+            var valid = false;
+
+            if (!string.IsNullOrWhiteSpace(tsStr) && !string.IsNullOrWhiteSpace(nonce) && !string.IsNullOrWhiteSpace(sign) && nonce.Length >= 8
+                && Util.MD5(tsStr + nonce + Sys.Api.Key, false) == sign.ToUpper())
+            {
+                // Seen nonces live in one app-wide cache entry, created on first use.
+                ConcurrentDictionary<string, DateTime> nonceCache = (ConcurrentDictionary<string, DateTime>)HttpRuntime.Cache["nonce"];
+                if (nonceCache == null)
+                {
+                    nonceCache = new ConcurrentDictionary<string, DateTime>();
+                    HttpRuntime.Cache["nonce"] = nonceCache;
+                }
+                else if (nonceCache.Count > 200)
+                {
+                    var now = DateTime.Now;
+                    var border = now.AddMinutes(Jwt.expireMinutes * -1);
+                    var keyArr = new List<string>(nonceCache.Keys);
+                    foreach (string key in keyArr)
+                    {
+                        DateTime value;
+                        if (nonceCache.TryGetValue(key, out value) && value < border) nonceCache.TryRemove(key, out value);
+                    }
+                }
+
+                DateTime loginDate;
+                // A nonce already present is rejected; the timestamp itself is only part of the
+                // signature, not checked for age.
+                if (!nonceCache.TryGetValue(nonce, out loginDate))
+                {
+                    valid = true;
+                    nonceCache.AddOrUpdate(nonce, DateTime.Now, (key, value) => DateTime.Now);
+                }
+            }
+            if (!valid) actionContext.Response = new System.Net.Http.HttpResponseMessage(HttpStatusCode.Forbidden);
+        }
+    }
+}

@@ -1,0 +1,25 @@
+namespace velleno
+{
+	public partial class infoEdit
+	{
+		protected global::System.Web.UI.ScriptManager sm;
+		protected global::System.Web.UI.WebControls.TextBox tbTitle;
+		protected global::System.Web.UI.WebControls.TextBox ckContent;
+		protected global::System.Web.UI.WebControls.DropDownList ddlTypes;
+		protected global::System.Web.UI.WebControls.DropDownList ddlSeclevel;
+		protected global::System.Web.UI.HtmlControls.HtmlGenericControl trCat;
+		protected global::System.Web.UI.WebControls.TextBox tbOverview;
+		protected global::System.Web.UI.HtmlControls.HtmlTableRow ovTitle;
+		protected global::System.Web.UI.HtmlControls.HtmlGenericControl uploader;
+		protected global::System.Web.UI.HtmlControls.HtmlTableCell files;
+		protected global::System.Web.UI.HtmlControls.HtmlTableRow trAttach;
+		protected global::System.Web.UI.WebControls.TextBox tbTags;
+		protected global::System.Web.UI.HtmlControls.HtmlTableCell tdTags;
+		protected global::System.Web.UI.HtmlControls.HtmlTableRow trTag;
+		protected global::System.Web.UI.WebControls.CheckBox cbComment;
+		protected global::System.Web.UI.WebControls.CheckBox cbTop;
+		protected global::System.Web.UI.WebControls.CheckBox cbWx;
+		protected global::System.Web.UI.WebControls.Button btnSubmit;
+		protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+	}
+}

@@ -1,0 +1,178 @@
+<%@ Page Language="c#" CodeFile="Admin.aspx.cs" AutoEventWireup="True" Inherits="velleno.web.Admin" EnableViewStateMac="true" EnableEventValidation="false" %>
+
+<!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
+
+<html xmlns="http://www.w3.org/1999/xhtml" id="Admin">
+<head runat="server">
+    <title>系统设置</title>
+    <meta http-equiv="Content-Type" content="text/html; charset=gb2312" />
+    <meta http-equiv="X-UA-Compatible" content="IE=EmulateIE7" />
+</head>
+<body>
+    <form id="form1" runat="server">
+        <asp:ScriptManager runat="server" ID="s1">
+        <Scripts>
+            <asp:ScriptReference  Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
+        </Scripts>
+        </asp:ScriptManager>
+        <atk:TabContainer ID="tabs" runat="server">
+            <atk:TabPanel ID="tab1" runat="server" HeaderText="常规选项">
+                <ContentTemplate>
+                    <div class="zone">☉ 系统</div>
+                    <ul>
+                        <li title="本公司或单位的全称或简称">单位简称：<asp:TextBox ID="orgName" runat="server" MaxLength="255" Width="200px" /></li>
+                        <li title="本软件系统的自定义名称">系统名称：<asp:TextBox runat="server" ID="sysName" MaxLength="255" Width="200px" /></li>
+                        <li>数据中心自定义名称：<asp:TextBox runat="server" ID="dataCenter" Width="140px" /></li>
+                        <li>根目录的自定义名称：<asp:TextBox runat="server" ID="rootDir" Width="140px" /></li>
+                    </ul>
+                    
+                    <div class="zone">☉ 用户 & 登录</div>
+                    <ul>
+                        <li title="设置是否必须要求登录后才能访问"><asp:CheckBox ID="cbDenyAnons" runat="server" Text="禁止匿名用户访问" /></li>
+                        <li><asp:CheckBox ID="cbVcode" Text="登录时要求输入验证码" runat="server" /></li>
+                        <li title="设置用户登录时是从用户列表中选择用户名登录还是直接输入用户名登录">用户登录方式：<asp:RadioButtonList ID="rblLoginMode" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+                    <asp:ListItem Value="SelectName" Text="选择用户名登录"></asp:ListItem>
+                    <asp:ListItem Value="InputName" Text="输入用户名登录"></asp:ListItem>
+                </asp:RadioButtonList></li>
+                        <li title="设置新注册的用户或管理员直接添加的用户所属的默认角色">新用户默认角色：<asp:DropDownList ID="ddlRoles" runat="server"/></li>
+                    </ul>
+                    
+                    <div class="zone">☉ 信息中心</div>
+                    <ul>
+                        <li>信息中心自定义名称：<asp:TextBox runat="server" ID="infoCenter" Width="140px" /></li>
+                        <li>信息类型：<asp:DropDownList ID="ddlInfoType" runat="server">
+                <asp:ListItem Value="信息" Text="信息"></asp:ListItem>
+                    <asp:ListItem Value="通知/公告" Text="通知/公告"></asp:ListItem>
+                    <asp:ListItem Value="文档" Text="文档"></asp:ListItem>
+                    <asp:ListItem Value="新闻" Text="新闻"></asp:ListItem>
+                    <asp:ListItem Value="工作日志" Text="工作日志"></asp:ListItem>
+                    <asp:ListItem Value="帖子" Text="帖子"></asp:ListItem>
+                </asp:DropDownList></li>
+                        <li><asp:CheckBox ID="cbAdminCommentOwn" runat="server" Text="允许编辑或删除自己发表的评论" /></li>
+                        <li><asp:CheckBox ID="cbAuthorDelComment" Text="允许信息发布者删除评论" runat="server" /></li>
+                    </ul>
+
+                    <div class="zone">☉ 杂项</div>
+                    <ul>
+                        <li title="设置是否对所有用户禁用气泡式弹出帮助"><asp:CheckBox ID="cbDisPophelp" runat="server" Text="禁止自动弹出气泡式帮助" /></li>
+                        <li title="限制数据录入时上传的图片的尺寸，对宽度或高度超过该限制的图片自动按比例缩小"><asp:CheckBox ID="cbPhotoLimit" runat="server" Text="限制上传的图片宽或高不超过：" /><asp:TextBox ID="tbPhotoLimit" runat="server" Width="80px" />像素</li>
+                        <li title="设置允许上传哪些类型的文件（以逗号分隔的文件扩展名列表，不分大小写）。留空表示允许所有类型。">允许上传的文件类型：<br /><asp:TextBox runat="server" ID="tbAllowExts" Width="80%" TextMode="MultiLine" Rows="3" Height="52px" /></li>
+                        <li title="为启用了编辑器的字段选择编辑器的工作模式">文本编辑器模式：<asp:RadioButtonList ID="editorMode" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+            <asp:ListItem Value="Compact" Text="精简"></asp:ListItem>
+            <asp:ListItem Value="Normal" Text="常规"></asp:ListItem>
+            <asp:ListItem Value="Advanced" Text="高级"></asp:ListItem>
+        </asp:RadioButtonList>
+                        </li>
+                    </ul>
+                    
+                    <div class="zone" title="设置常用的链接，这些链接将会显示在系统主界面的右上方。">☉ 常用链接</div>
+                            <asp:UpdatePanel ID="upLinks" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+                            <ContentTemplate>
+                            <table class="normal" cellspacing="1" id="linksTable">
+                            <tr class="header">
+                                <td align="center">链接文字</td>
+                                <td align="center">URL地址</td>
+                                <td align="center">操作</td>
+                            </tr>
+                    <asp:Repeater runat="server" ID="rptLinks" onitemcommand="rptLinks_cmd" onitemdatabound="rptLinks_Bound">
+                            <ItemTemplate>
+                            <tr>
+                                <td><%#Eval("Key")%></td>
+                                <td align="left" id="linkUrl" runat="server"></td>
+                                <td align="center"><asp:LinkButton ID="lbDel" runat="server" CommandName="del">删除</asp:LinkButton></td>
+                            </tr>
+                            </ItemTemplate>
+                    </asp:Repeater>
+                            <tr id="linksFooter" runat="server">
+                            <td><asp:TextBox runat="server" ID="tbText" Width="97%" MaxLength="100" ToolTip="输入链接文字" /></td>
+                            <td><asp:TextBox runat="server" ID="tbUrl" Width="97%" ToolTip="输入链接地址" /></td>
+                            <td align="center"><asp:LinkButton ID="lbAddLink" runat="server" OnClick="AddLink">添加</asp:LinkButton></td>
+                            </tr>
+                            </table>
+                         </ContentTemplate>
+                            </asp:UpdatePanel>
+               </ContentTemplate>
+            </atk:TabPanel>
+            
+            <atk:TabPanel ID="tab4" runat="server" HeaderText="功能选项">
+                <ContentTemplate>
+                    <ul id="funs" style="margin-top:1em">
+                        <li title="勾选后，将可以控制用户的目录操作权限（创建、删除等）"><asp:CheckBox ID="cbEnDirPower" runat="server" Text="启用目录权限控制" /></li>
+                        <li title="勾选以启用电子商务功能，从而允许用户选购商品并提交订单">
+                        <asp:CheckBox ID="eShop" runat="server" Text="启用电子商务功能" />
+                            <asp:HyperLink ID="toEShopSetting" runat="server" NavigateUrl="~/eshopsetting.aspx">电子商务选项设置</asp:HyperLink>
+                        </li>
+                        <!--<li><asp:CheckBox ID="innersms" runat="server" Text="启用系统内部短信功能" /></li>-->
+                        <li><asp:CheckBox ID="sms" runat="server" Text="启用短信收发功能" />
+                            <asp:HyperLink ID="hlsms" runat="server" Text="短信收发功能设置" NavigateUrl="smsadmin.aspx" />
+                        </li>
+                        <li title="勾选以启用新用户注册功能"><asp:CheckBox ID="UserReg" runat="server" Text="启用用户注册功能" /></li>
+                        <li title="设置当用户忘记密码时，系统是否自动将其重置为新的随机密码并通知用户。&#13;在通知邮件的内容模板中，以$UserName$代表用户名，$PassWord$代表新生成的用户密码">
+                        <asp:CheckBox ID="cbEnPwdRecovery" runat="server" Text="启用找回密码功能" />
+                          <span id="prMailTemplet">
+                              <a href="javascript:void(0);" onclick="$('#prTemplet').toggle('fast');">找回密码邮件模板</a><br />
+                              <div id="prTemplet" style="display:none"><asp:TextBox ID="ckPrMailTemplet" runat="server" TextMode="MultiLine" CssClass="ckeditor" /></div>
+                          </span>
+                        </li>
+                        <li><asp:CheckBox ID="cbFavorites" runat="server" Text="启用收藏功能" /></li>
+                    </ul>
+                </ContentTemplate>
+            </atk:TabPanel>
+
+            <atk:TabPanel ID="tab2" runat="server" HeaderText="用户信息">
+               <ContentTemplate>
+                    <asp:UpdatePanel ID="up2" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+                <ContentTemplate>
+                    <table cellspacing="1" class="normal" style="margin-top:1em">
+                        <tr>
+                            <td><span class="bold">密码问题：</span><asp:CheckBox ID="cbPasswordQuestion" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbPasswordQuestion_r" runat="server" Text="必填" />)</td>
+                            <td><span class="bold">地址：</span><asp:CheckBox ID="cbAddress" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbAddress_r" runat="server" Text="必填" />)</td>
+                            <td><span class="bold">性别：</span><asp:CheckBox ID="cbSex" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbSex_r" runat="server" Text="必填" />)</td>
+                        </tr>
+                        <tr>
+                            <td><span class="bold">密码答案：</span><asp:CheckBox ID="cbPasswordAnswer" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbPasswordAnswer_r" runat="server" Text="必填" />)</td>
+                            <td><span class="bold">邮编：</span><asp:CheckBox ID="cbZip" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbZip_r" runat="server" Text="必填" />)</td>
+                            <td><span class="bold">邮箱：</span><asp:CheckBox ID="cbEmail" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbEmail_r" runat="server" Text="必填" />)</td>
+                        </tr>
+                         <tr>
+                            <td><span class="bold">电话号码：</span><asp:CheckBox ID="cbPhone" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbPhone_r" runat="server" Text="必填" />)</td>
+                            <td><span class="bold">真实姓名：</span><asp:CheckBox ID="cbRealName" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbRealName_r" runat="server" Text="必填" />)</td>
+                            <td>&nbsp;</td>
+                        </tr>
+                   </table>
+               </ContentTemplate>
+            </asp:UpdatePanel>
+                </ContentTemplate>
+            </atk:TabPanel>
+            
+            <atk:TabPanel ID="tab3" runat="server" HeaderText="邮件发送设置">
+                <ContentTemplate>
+                <asp:UpdatePanel ID="up3" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+                <ContentTemplate>
+                    <ul style="margin-top:1em">
+                        <li>发件邮箱地址：<asp:TextBox ID="tbFromEamil" runat="server" Width="160px" /></li>
+                        <li>发送者的名称：<asp:TextBox ID="tbDisplayName" runat="server" Width="160px" /></li>
+                        <li>SMTP&nbsp;服务器：<asp:TextBox ID="tbSmtpHost" runat="server" Width="160px" /></li>
+                        <li>SMTP&nbsp;端口号：<asp:TextBox ID="tbSmtpPort" Width="45px" runat="server" /></li>
+                        <li><asp:CheckBox ID="cbSSL" runat="server" Text="使用SSL安全连接" /></li>
+                        <li><asp:CheckBox ID="cbNeedAuth" runat="server" oncheckedchanged="cbNeedAuth_changed" AutoPostBack="true" Text="SMTP服务器需要身份验证" Checked="true" /><span id="authInfo" runat="server">　帐号：<asp:TextBox ID="tbUserName" runat="server" Width="100px" /> 密码：<asp:TextBox ID="tbPassWord" TextMode="Password" runat="server" Width="100px" /></span>
+                            <asp:Button ID="smtpTest" runat="server" Text="测试" OnClick="SmtpTest" CssClass="btn" />
+                        </li>
+                    </ul>
+                </ContentTemplate>
+                </asp:UpdatePanel>
+                </ContentTemplate>
+            </atk:TabPanel>
+        </atk:TabContainer>
+        <asp:UpdatePanel ID="up4" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+        <ContentTemplate>
+            <div class="footBtnArea"><asp:Button ID="btnSave" runat="server" Width="66px" Text="保存设置" 
+                    onclick="saveOption" OnClientClick="UpdateEditorElement()" CssClass="btn" /></div>
+        </ContentTemplate>
+        </asp:UpdatePanel>
+        <asp:Image runat="server" ID="loading" ImageUrl="images/loading.gif" />
+        <atk:AlwaysVisibleControlExtender runat="server" ID="avce" TargetControlID="loading"
+            HorizontalSide="Center" VerticalSide="Middle" />
+    </form>
+</body>
+</html>

@@ -1,0 +1,120 @@
+using System;
+using System.Web;
+using System.Web.UI;
+using System.Web.SessionState;
+using velleno.Model;
+
+namespace velleno.web
+{
+    /// <summary>
+    /// 该页面用于响应加入购物车请求。该页面的请求来源于客户端AJAX请求。
+    /// URL请求格式：addToCart.aspx?tid=【商品ID】&rid=【根节点ID】
+    /// </summary>
+    public class addToCart : Page, IRequiresSessionState
+    {
+        protected new global::ProfileCommon Profile
+        {
+            get
+            {
+                return ((global::ProfileCommon)(Context.Profile));
+            }
+        }
+
+        protected new ASP.global_asax ApplicationInstance
+        {
+            get
+            {
+                return ((ASP.global_asax)(Context.ApplicationInstance));
+            }
+        }
+
+        protected void Page_Load(object sender, EventArgs e)
+        {
+            Context.Response.Cache.SetCacheability(HttpCacheability.NoCache); //禁止浏览器缓存
+            Response.Cache.SetNoStore(); //禁止缓存
+            Response.ContentType = "html"; //请求的响应内容为html代码
+
+            int tid = 0; //检索用户选择的商品ID，行项目ID
+            int rid = 0;
+            try
+            {
+                tid = int.Parse(Request.QueryString["tid"]);
+                rid = int.Parse(Request.QueryString["rid"]);
+            }
+            catch
+            {
+                Response.Write("添加到购物车时，页面调用参数错误！");
+                Response.Flush();
+                Response.End();
+                return;
+            }
+
+            if (Profile.ShoppingCart == null) { Profile.ShoppingCart = new Cart(); }
+            Cart cart = Profile.ShoppingCart; //获取用户的购物车
+
+            try
+            {
+                if (cart.Exist(tid, rid))
+                {
+                    cart.Add(tid, rid);
+                    Response.Write("已添加到购物车！ <a href='cart.aspx'>查看购物车</a>");
+                }
+                else
+                {
+                    string sPriceUnit = "";
+                    double sPrice = 0;
+                    velleno.Model.ObjItem item = velleno.DAL.ObjItem.getObjItem(tid, rid, false); //获取商品全息信息
+                    if (item != null)
+                    {
+                        string sIden = velleno.BLL.ObjItem.getIdenString(item, true, false);
+                        velleno.Model.Templet temp = velleno.DAL.Templet.getTempletById(item.TempletId); //获取模板
+                        velleno.Model.Field field = velleno.DAL.Field.getField(item.TempletId, temp.PriceField); //获取模板中设定的价格字段
+                        if (field != null)
+                        {
+                            sPriceUnit = velleno.DAL.Field.getUnit(field);
+                            if (item.Data.ContainsKey(field)) 
+                            {
+                                if(!velleno.Common.funcs.IsDbNullOrNull(item.Data[field]))
+                                    sPrice = Convert.ToDouble(item.Data[field]);
+                            }
+                            else
+                            {
+                                if (comm.Vars.EmailNotifyOnError)
+                                {
+                                    comm.ErrorNotify("用户“" + velleno.Common.funcs.getCurrentUserName() + "”对商品“" + sIden + "”的价格没有查看权限，因此无法订购！");
+                                    throw new Exception("你的权限不足以查看该商品的价格，无法添加到购物车！系统已用邮件通知了管理员。");
+                                }
+                                else
+                                    throw new Exception("你的权限不足以查看该商品的价格，无法添加到购物车！请与系统管理员联系。");
+                            }
+                        }
+                        else
+                        {
+                            if (comm.Vars.EmailNotifyOnError)
+                            {
+                                comm.ErrorNotify("商品“" + sIden + "”所属的模板未设置有效的价格字段，客户无法订购！");
+                                throw new Exception("无法获取商品价格信息，因此未能将其加入到购物车！系统已用邮件通知了管理员。");
+                            }
+                            else
+                                throw new Exception("无法获取商品价格信息，因此未能将其加入到购物车！请与系统管理员联系。");
+                        }
+
+                        cart.Add(tid, rid, sIden, sPrice, sPriceUnit);
+                        Response.Write("已添加到购物车！ <a href='cart.aspx'>查看购物车</a>");
+                    }
+                    else
+                    {
+                        throw new Exception("该商品可能已被删除，或者你无权查看！");
+                    }
+                }
+            }
+            catch (Exception ex)
+            {
+                Response.Write(ex.Message);
+            }
+
+            Response.Flush();
+            Response.End();
+        }
+    }
+}

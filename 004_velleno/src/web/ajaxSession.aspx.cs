@@ -1,0 +1,45 @@
+using System;
+using System.Collections.Generic;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using velleno.Model;
+using velleno.Common;
+
+namespace velleno.web
+{
+    public partial class ajaxSession : System.Web.UI.Page, System.Web.SessionState.IRequiresSessionState
+    {
+        protected void Page_Load(object sender, EventArgs e)
+        {
+            Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache);
+            Response.Cache.SetNoStore();
+            Response.ContentType = "html";
+
+            if (Request["action"] == "getProgress")
+            {
+                ExcelImportDetail detail;
+                if (Session["Progress"] != null)
+                {
+                    detail = (ExcelImportDetail)Session["Progress"];
+                    if (detail.Status == "Completed") Session.Remove("Progress");
+                }
+                else
+                {
+                    detail = new ExcelImportDetail();
+                    detail.Status = "Completed";
+                }
+                Response.Write(funcs.JsonSerialiaze(detail));
+                Response.Flush();
+                Response.End();
+                return;
+            }
+
+
+            foreach (string key in Request.QueryString.Keys)
+            {
+                Session[key] = Request[key];
+            }
+        }
+    }
+}

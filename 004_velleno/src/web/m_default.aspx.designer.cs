@@ -1,0 +1,11 @@
+using velleno.web.screen.user_ascx;
+
+namespace velleno.web
+{
+    public partial class m_page
+    {
+        protected header nav;
+
+        protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+    }
+}

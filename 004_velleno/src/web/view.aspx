@@ -1,0 +1,13 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="velleno.web.View" CodeFile="View.aspx.cs" %>
+
+<!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
+<html xmlns="http://www.w3.org/1999/xhtml" id="View">
+
+<head id="Head1" runat="server">
+    <title></title>
+
+</head>
+<body>
+    <form id="form1" runat="server"></form>
+</body>
+</html>

@@ -1,0 +1,6 @@
+namespace velleno.web
+{
+    public partial class View : System.Web.UI.Page
+    {
+    }
+}

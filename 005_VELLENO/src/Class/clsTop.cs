@@ -1,0 +1,8 @@
+using System.Windows.Forms;
+
+namespace VELLENO.Class
+{
+    class clsTop
+    {
+    }
+}

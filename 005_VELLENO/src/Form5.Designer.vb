@@ -1,0 +1,778 @@
+Namespace VELLENO
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form5
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form5))
+        Me.ItemIssuedBindingNavigator = New System.Windows.Forms.BindingNavigator(Me.components)
+        Me.BindingNavigatorAddNewItem = New System.Windows.Forms.ToolStripButton()
+        Me.ItemIssuedBindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.HsDataSet = New VELLENO.hsDataSet()
+        Me.BindingNavigatorCountItem = New System.Windows.Forms.ToolStripLabel()
+        Me.BindingNavigatorDeleteItem = New System.Windows.Forms.ToolStripButton()
+        Me.BindingNavigatorMoveFirstItem = New System.Windows.Forms.ToolStripButton()
+        Me.BindingNavigatorMovePreviousItem = New System.Windows.Forms.ToolStripButton()
+        Me.BindingNavigatorSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.BindingNavigatorPositionItem = New System.Windows.Forms.ToolStripTextBox()
+        Me.BindingNavigatorSeparator1 = New System.Windows.Forms.ToolStripSeparator()
+        Me.BindingNavigatorMoveNextItem = New System.Windows.Forms.ToolStripButton()
+        Me.BindingNavigatorMoveLastItem = New System.Windows.Forms.ToolStripButton()
+        Me.BindingNavigatorSeparator2 = New System.Windows.Forms.ToolStripSeparator()
+        Me.ItemIssuedBindingNavigatorSaveItem = New System.Windows.Forms.ToolStripButton()
+        Me.ItemIssuedDataGridView = New System.Windows.Forms.DataGridView()
+        Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn3 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.DataGridViewTextBoxColumn4 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.DataGridViewTextBoxColumn5 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.DataGridViewTextBoxColumn6 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn7 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn8 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.CurrentDistrict1BindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.DataGridViewTextBoxColumn9 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.HealthFacilityTypeBindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.DataGridViewTextBoxColumn10 = New System.Windows.Forms.DataGridViewComboBoxColumn()
+        Me.HealthFacilityDetails3BindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.savebtn = New System.Windows.Forms.DataGridViewButtonColumn()
+        Me.details = New System.Windows.Forms.DataGridViewButtonColumn()
+        Me.fiscalyear = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.OfficeNameBindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button3 = New System.Windows.Forms.Button()
+        Me.DistrictBindingSource1 = New System.Windows.Forms.BindingSource(Me.components)
+        Me.HealthFacilityDetails2BindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.ItemIssuedTableAdapter = New VELLENO.hsDataSetTableAdapters.itemIssuedTableAdapter()
+        Me.TableAdapterManager = New VELLENO.hsDataSetTableAdapters.TableAdapterManager()
+        Me.CurrentDistrict1TableAdapter = New VELLENO.hsDataSetTableAdapters.currentDistrict1TableAdapter()
+        Me.DistrictTableAdapter = New VELLENO.hsDataSetTableAdapters.districtTableAdapter()
+        Me.HealthFacilityDetails2TableAdapter = New VELLENO.hsDataSetTableAdapters.healthFacilityDetails2TableAdapter()
+        Me.HealthFacilityDetails3TableAdapter = New VELLENO.hsDataSetTableAdapters.healthFacilityDetails3TableAdapter()
+        Me.HealthFacilityTypeTableAdapter = New VELLENO.hsDataSetTableAdapters.healthFacilityTypeTableAdapter()
+        Me.OfficeNameTableAdapter = New VELLENO.hsDataSetTableAdapters.officeNameTableAdapter()
+        Me.DistrictBindingSource = New System.Windows.Forms.BindingSource(Me.components)
+        Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel()
+        CType(Me.ItemIssuedBindingNavigator, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.ItemIssuedBindingNavigator.SuspendLayout()
+        CType(Me.ItemIssuedBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.HsDataSet, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.ItemIssuedDataGridView, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CurrentDistrict1BindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.HealthFacilityTypeBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.HealthFacilityDetails3BindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.OfficeNameBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DistrictBindingSource1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.HealthFacilityDetails2BindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DistrictBindingSource, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'ItemIssuedBindingNavigator
+        '
+        Me.ItemIssuedBindingNavigator.AddNewItem = Me.BindingNavigatorAddNewItem
+        Me.ItemIssuedBindingNavigator.BindingSource = Me.ItemIssuedBindingSource
+        Me.ItemIssuedBindingNavigator.CountItem = Me.BindingNavigatorCountItem
+        Me.ItemIssuedBindingNavigator.DeleteItem = Me.BindingNavigatorDeleteItem
+        Me.ItemIssuedBindingNavigator.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.ItemIssuedBindingNavigator.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BindingNavigatorMoveFirstItem, Me.BindingNavigatorMovePreviousItem, Me.BindingNavigatorSeparator, Me.BindingNavigatorPositionItem, Me.BindingNavigatorCountItem, Me.BindingNavigatorSeparator1, Me.BindingNavigatorMoveNextItem, Me.BindingNavigatorMoveLastItem, Me.BindingNavigatorSeparator2, Me.BindingNavigatorAddNewItem, Me.BindingNavigatorDeleteItem, Me.ItemIssuedBindingNavigatorSaveItem, Me.ToolStripLabel1})
+        Me.ItemIssuedBindingNavigator.Location = New System.Drawing.Point(0, 537)
+        Me.ItemIssuedBindingNavigator.MoveFirstItem = Me.BindingNavigatorMoveFirstItem
+        Me.ItemIssuedBindingNavigator.MoveLastItem = Me.BindingNavigatorMoveLastItem
+        Me.ItemIssuedBindingNavigator.MoveNextItem = Me.BindingNavigatorMoveNextItem
+        Me.ItemIssuedBindingNavigator.MovePreviousItem = Me.BindingNavigatorMovePreviousItem
+        Me.ItemIssuedBindingNavigator.Name = "ItemIssuedBindingNavigator"
+        Me.ItemIssuedBindingNavigator.PositionItem = Me.BindingNavigatorPositionItem
+        Me.ItemIssuedBindingNavigator.Size = New System.Drawing.Size(784, 25)
+        Me.ItemIssuedBindingNavigator.TabIndex = 0
+        Me.ItemIssuedBindingNavigator.Text = "BindingNavigator1"
+        '
+        'BindingNavigatorAddNewItem
+        '
+        Me.BindingNavigatorAddNewItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorAddNewItem.Image = CType(resources.GetObject("BindingNavigatorAddNewItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorAddNewItem.Name = "BindingNavigatorAddNewItem"
+        Me.BindingNavigatorAddNewItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorAddNewItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorAddNewItem.Text = "Add new"
+        '
+        'ItemIssuedBindingSource
+        '
+        Me.ItemIssuedBindingSource.DataMember = "itemIssued"
+        Me.ItemIssuedBindingSource.DataSource = Me.HsDataSet
+        '
+        'HsDataSet
+        '
+        Me.HsDataSet.DataSetName = "hsDataSet"
+        Me.HsDataSet.SchemaSerializationMode = System.Data.SchemaSerializationMode.IncludeSchema
+        '
+        'BindingNavigatorCountItem
+        '
+        Me.BindingNavigatorCountItem.Name = "BindingNavigatorCountItem"
+        Me.BindingNavigatorCountItem.Size = New System.Drawing.Size(35, 22)
+        Me.BindingNavigatorCountItem.Text = "of {0}"
+        Me.BindingNavigatorCountItem.ToolTipText = "Total number of items"
+        '
+        'BindingNavigatorDeleteItem
+        '
+        Me.BindingNavigatorDeleteItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorDeleteItem.Image = CType(resources.GetObject("BindingNavigatorDeleteItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorDeleteItem.Name = "BindingNavigatorDeleteItem"
+        Me.BindingNavigatorDeleteItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorDeleteItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorDeleteItem.Text = "Delete"
+        '
+        'BindingNavigatorMoveFirstItem
+        '
+        Me.BindingNavigatorMoveFirstItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorMoveFirstItem.Image = CType(resources.GetObject("BindingNavigatorMoveFirstItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorMoveFirstItem.Name = "BindingNavigatorMoveFirstItem"
+        Me.BindingNavigatorMoveFirstItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorMoveFirstItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorMoveFirstItem.Text = "Move first"
+        '
+        'BindingNavigatorMovePreviousItem
+        '
+        Me.BindingNavigatorMovePreviousItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorMovePreviousItem.Image = CType(resources.GetObject("BindingNavigatorMovePreviousItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorMovePreviousItem.Name = "BindingNavigatorMovePreviousItem"
+        Me.BindingNavigatorMovePreviousItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorMovePreviousItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorMovePreviousItem.Text = "Move previous"
+        '
+        'BindingNavigatorSeparator
+        '
+        Me.BindingNavigatorSeparator.Name = "BindingNavigatorSeparator"
+        Me.BindingNavigatorSeparator.Size = New System.Drawing.Size(6, 25)
+        '
+        'BindingNavigatorPositionItem
+        '
+        Me.BindingNavigatorPositionItem.AccessibleName = "Position"
+        Me.BindingNavigatorPositionItem.AutoSize = False
+        Me.BindingNavigatorPositionItem.Name = "BindingNavigatorPositionItem"
+        Me.BindingNavigatorPositionItem.Size = New System.Drawing.Size(50, 21)
+        Me.BindingNavigatorPositionItem.Text = "0"
+        Me.BindingNavigatorPositionItem.ToolTipText = "Current position"
+        '
+        'BindingNavigatorSeparator1
+        '
+        Me.BindingNavigatorSeparator1.Name = "BindingNavigatorSeparator1"
+        Me.BindingNavigatorSeparator1.Size = New System.Drawing.Size(6, 25)
+        '
+        'BindingNavigatorMoveNextItem
+        '
+        Me.BindingNavigatorMoveNextItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorMoveNextItem.Image = CType(resources.GetObject("BindingNavigatorMoveNextItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorMoveNextItem.Name = "BindingNavigatorMoveNextItem"
+        Me.BindingNavigatorMoveNextItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorMoveNextItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorMoveNextItem.Text = "Move next"
+        '
+        'BindingNavigatorMoveLastItem
+        '
+        Me.BindingNavigatorMoveLastItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.BindingNavigatorMoveLastItem.Image = CType(resources.GetObject("BindingNavigatorMoveLastItem.Image"), System.Drawing.Image)
+        Me.BindingNavigatorMoveLastItem.Name = "BindingNavigatorMoveLastItem"
+        Me.BindingNavigatorMoveLastItem.RightToLeftAutoMirrorImage = True
+        Me.BindingNavigatorMoveLastItem.Size = New System.Drawing.Size(23, 22)
+        Me.BindingNavigatorMoveLastItem.Text = "Move last"
+        '
+        'BindingNavigatorSeparator2
+        '
+        Me.BindingNavigatorSeparator2.Name = "BindingNavigatorSeparator2"
+        Me.BindingNavigatorSeparator2.Size = New System.Drawing.Size(6, 25)
+        '
+        'ItemIssuedBindingNavigatorSaveItem
+        '
+        Me.ItemIssuedBindingNavigatorSaveItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.ItemIssuedBindingNavigatorSaveItem.Image = CType(resources.GetObject("ItemIssuedBindingNavigatorSaveItem.Image"), System.Drawing.Image)
+        Me.ItemIssuedBindingNavigatorSaveItem.Name = "ItemIssuedBindingNavigatorSaveItem"
+        Me.ItemIssuedBindingNavigatorSaveItem.Size = New System.Drawing.Size(23, 22)
+        Me.ItemIssuedBindingNavigatorSaveItem.Text = "Save Data"
+        '
+        'ItemIssuedDataGridView
+        '
+        Me.ItemIssuedDataGridView.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+                    Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ItemIssuedDataGridView.AutoGenerateColumns = False
+        Me.ItemIssuedDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.ItemIssuedDataGridView.ColumnHeadersVisible = False
+        Me.ItemIssuedDataGridView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.DataGridViewTextBoxColumn5, Me.DataGridViewTextBoxColumn6, Me.DataGridViewTextBoxColumn7, Me.DataGridViewTextBoxColumn8, Me.DataGridViewTextBoxColumn9, Me.DataGridViewTextBoxColumn10, Me.savebtn, Me.details, Me.fiscalyear})
+        Me.ItemIssuedDataGridView.DataSource = Me.ItemIssuedBindingSource
+        Me.ItemIssuedDataGridView.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.ItemIssuedDataGridView.Location = New System.Drawing.Point(1, 156)
+        Me.ItemIssuedDataGridView.Name = "ItemIssuedDataGridView"
+        Me.ItemIssuedDataGridView.RowHeadersWidth = 25
+        Me.ItemIssuedDataGridView.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.ItemIssuedDataGridView.Size = New System.Drawing.Size(757, 316)
+        Me.ItemIssuedDataGridView.TabIndex = 1
+        '
+        'DataGridViewTextBoxColumn1
+        '
+        Me.DataGridViewTextBoxColumn1.DataPropertyName = "id"
+        Me.DataGridViewTextBoxColumn1.HeaderText = "id"
+        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
+        Me.DataGridViewTextBoxColumn1.ReadOnly = True
+        Me.DataGridViewTextBoxColumn1.Visible = False
+        '
+        'DataGridViewTextBoxColumn2
+        '
+        Me.DataGridViewTextBoxColumn2.DataPropertyName = "hfNo"
+        Me.DataGridViewTextBoxColumn2.HeaderText = "hfNo"
+        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
+        Me.DataGridViewTextBoxColumn2.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn2.Width = 60
+        '
+        'DataGridViewTextBoxColumn3
+        '
+        Me.DataGridViewTextBoxColumn3.DataPropertyName = "year"
+        Me.DataGridViewTextBoxColumn3.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn3.HeaderText = "year"
+        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
+        Me.DataGridViewTextBoxColumn3.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn3.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn3.Width = 60
+        '
+        'DataGridViewTextBoxColumn4
+        '
+        Me.DataGridViewTextBoxColumn4.DataPropertyName = "month"
+        Me.DataGridViewTextBoxColumn4.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn4.HeaderText = "month"
+        Me.DataGridViewTextBoxColumn4.Items.AddRange(New Object() {"01", "02", "03", "04", "05", "06", "07", "08", "09", "10", "11", "12"})
+        Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
+        Me.DataGridViewTextBoxColumn4.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn4.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn4.Width = 60
+        '
+        'DataGridViewTextBoxColumn5
+        '
+        Me.DataGridViewTextBoxColumn5.DataPropertyName = "day"
+        Me.DataGridViewTextBoxColumn5.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn5.HeaderText = "day"
+        Me.DataGridViewTextBoxColumn5.Items.AddRange(New Object() {"01", "02", "03", "04", "05", "06", "07", "08", "09", "10", "11", "12", "13", "14", "15", "16", "17", "18", "19", "20", "21", "22", "23", "24", "25", "26", "27", "28", "29", "30", "31", "32"})
+        Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
+        Me.DataGridViewTextBoxColumn5.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn5.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn5.Width = 60
+        '
+        'DataGridViewTextBoxColumn6
+        '
+        Me.DataGridViewTextBoxColumn6.DataPropertyName = "donor"
+        Me.DataGridViewTextBoxColumn6.HeaderText = "donor"
+        Me.DataGridViewTextBoxColumn6.Name = "DataGridViewTextBoxColumn6"
+        Me.DataGridViewTextBoxColumn6.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn6.Visible = False
+        '
+        'DataGridViewTextBoxColumn7
+        '
+        Me.DataGridViewTextBoxColumn7.DataPropertyName = "purchaseNo"
+        Me.DataGridViewTextBoxColumn7.HeaderText = "purchaseNo"
+        Me.DataGridViewTextBoxColumn7.Name = "DataGridViewTextBoxColumn7"
+        Me.DataGridViewTextBoxColumn7.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn7.Visible = False
+        '
+        'DataGridViewTextBoxColumn8
+        '
+        Me.DataGridViewTextBoxColumn8.DataPropertyName = "distirct"
+        Me.DataGridViewTextBoxColumn8.DataSource = Me.CurrentDistrict1BindingSource
+        Me.DataGridViewTextBoxColumn8.DisplayMember = "districtname"
+        Me.DataGridViewTextBoxColumn8.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn8.HeaderText = "distirct"
+        Me.DataGridViewTextBoxColumn8.Name = "DataGridViewTextBoxColumn8"
+        Me.DataGridViewTextBoxColumn8.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn8.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn8.ValueMember = "id"
+        '
+        'CurrentDistrict1BindingSource
+        '
+        Me.CurrentDistrict1BindingSource.DataMember = "currentDistrict1"
+        Me.CurrentDistrict1BindingSource.DataSource = Me.HsDataSet
+        '
+        'DataGridViewTextBoxColumn9
+        '
+        Me.DataGridViewTextBoxColumn9.DataPropertyName = "healthFacilityType"
+        Me.DataGridViewTextBoxColumn9.DataSource = Me.HealthFacilityTypeBindingSource
+        Me.DataGridViewTextBoxColumn9.DisplayMember = "type"
+        Me.DataGridViewTextBoxColumn9.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn9.HeaderText = "healthFacilityType"
+        Me.DataGridViewTextBoxColumn9.Name = "DataGridViewTextBoxColumn9"
+        Me.DataGridViewTextBoxColumn9.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn9.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn9.ValueMember = "id"
+        '
+        'HealthFacilityTypeBindingSource
+        '
+        Me.HealthFacilityTypeBindingSource.DataMember = "healthFacilityType"
+        Me.HealthFacilityTypeBindingSource.DataSource = Me.HsDataSet
+        '
+        'DataGridViewTextBoxColumn10
+        '
+        Me.DataGridViewTextBoxColumn10.DataPropertyName = "healthFacilityName"
+        Me.DataGridViewTextBoxColumn10.DataSource = Me.HealthFacilityDetails3BindingSource
+        Me.DataGridViewTextBoxColumn10.DisplayMember = "healthFacilityName"
+        Me.DataGridViewTextBoxColumn10.DisplayStyle = System.Windows.Forms.DataGridViewComboBoxDisplayStyle.ComboBox
+        Me.DataGridViewTextBoxColumn10.HeaderText = "healthFacilityName"
+        Me.DataGridViewTextBoxColumn10.Name = "DataGridViewTextBoxColumn10"
+        Me.DataGridViewTextBoxColumn10.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridViewTextBoxColumn10.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.Automatic
+        Me.DataGridViewTextBoxColumn10.ValueMember = "id"
+        '
+        'HealthFacilityDetails3BindingSource
+        '
+        Me.HealthFacilityDetails3BindingSource.DataMember = "healthFacilityDetails3"
+        Me.HealthFacilityDetails3BindingSource.DataSource = Me.HsDataSet
+        '
+        'savebtn
+        '
+        Me.savebtn.HeaderText = "Save"
+        Me.savebtn.Name = "savebtn"
+        Me.savebtn.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.savebtn.Text = "Save"
+        Me.savebtn.UseColumnTextForButtonValue = True
+        Me.savebtn.Width = 60
+        '
+        'details
+        '
+        Me.details.HeaderText = "Details"
+        Me.details.Name = "details"
+        Me.details.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.details.Text = "Details"
+        Me.details.UseColumnTextForButtonValue = True
+        Me.details.Width = 60
+        '
+        'fiscalyear
+        '
+        Me.fiscalyear.DataPropertyName = "fiscalyear"
+        Me.fiscalyear.HeaderText = "fiscalyear"
+        Me.fiscalyear.Name = "fiscalyear"
+        Me.fiscalyear.Visible = False
+        '
+        'Label8
+        '
+        Me.Label8.BackColor = System.Drawing.Color.FromArgb(CType(CType(140, Byte), Integer), CType(CType(140, Byte), Integer), CType(CType(140, Byte), Integer))
+        Me.Label8.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.OfficeNameBindingSource, "address", True))
+        Me.Label8.Font = New System.Drawing.Font("Preeti", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label8.ForeColor = System.Drawing.Color.White
+        Me.Label8.Location = New System.Drawing.Point(238, 33)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(400, 25)
+        Me.Label8.TabIndex = 27
+        Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'OfficeNameBindingSource
+        '
+        Me.OfficeNameBindingSource.DataMember = "officeName"
+        Me.OfficeNameBindingSource.DataSource = Me.HsDataSet
+        '
+        'Label6
+        '
+        Me.Label6.BackColor = System.Drawing.Color.FromArgb(CType(CType(203, Byte), Integer), CType(CType(209, Byte), Integer), CType(CType(182, Byte), Integer))
+        Me.Label6.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.ForeColor = System.Drawing.Color.FromArgb(CType(CType(72, Byte), Integer), CType(CType(79, Byte), Integer), CType(CType(49, Byte), Integer))
+        Me.Label6.Location = New System.Drawing.Point(337, 91)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(200, 25)
+        Me.Label6.TabIndex = 26
+        Me.Label6.Text = "Commodities Issued" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        Me.Label6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label7
+        '
+        Me.Label7.BackColor = System.Drawing.Color.FromArgb(CType(CType(72, Byte), Integer), CType(CType(79, Byte), Integer), CType(CType(49, Byte), Integer))
+        Me.Label7.Font = New System.Drawing.Font("Preeti", 14.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label7.ForeColor = System.Drawing.Color.White
+        Me.Label7.Location = New System.Drawing.Point(337, 66)
+        Me.Label7.Name = "Label7"
+        Me.Label7.Size = New System.Drawing.Size(200, 25)
+        Me.Label7.TabIndex = 25
+        Me.Label7.Text = "x:tfGt/0f kmf/fd"
+        Me.Label7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label4
+        '
+        Me.Label4.BackColor = System.Drawing.Color.White
+        Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label4.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(105, 11)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(60, 20)
+        Me.Label4.TabIndex = 24
+        Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label3
+        '
+        Me.Label3.BackColor = System.Drawing.Color.Gray
+        Me.Label3.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.ForeColor = System.Drawing.Color.White
+        Me.Label3.Location = New System.Drawing.Point(7, 11)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(100, 20)
+        Me.Label3.TabIndex = 23
+        Me.Label3.Text = "Fiscal Year:"
+        '
+        'Label1
+        '
+        Me.Label1.BackColor = System.Drawing.Color.FromArgb(CType(CType(140, Byte), Integer), CType(CType(140, Byte), Integer), CType(CType(140, Byte), Integer))
+        Me.Label1.DataBindings.Add(New System.Windows.Forms.Binding("Text", Me.OfficeNameBindingSource, "officename", True))
+        Me.Label1.Font = New System.Drawing.Font("Preeti", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.ForeColor = System.Drawing.Color.White
+        Me.Label1.Location = New System.Drawing.Point(238, 8)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(400, 25)
+        Me.Label1.TabIndex = 22
+        Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Button1
+        '
+        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.Button1.Image = My.Resources.Resources.exitform
+        Me.Button1.Location = New System.Drawing.Point(707, 478)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(50, 25)
+        Me.Button1.TabIndex = 28
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'Label2
+        '
+        Me.Label2.BackColor = System.Drawing.Color.Gray
+        Me.Label2.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.ForeColor = System.Drawing.Color.White
+        Me.Label2.Location = New System.Drawing.Point(27, 132)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(60, 25)
+        Me.Label2.TabIndex = 29
+        Me.Label2.Text = "HF No."
+        Me.Label2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label5
+        '
+        Me.Label5.BackColor = System.Drawing.Color.Gray
+        Me.Label5.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.ForeColor = System.Drawing.Color.White
+        Me.Label5.Location = New System.Drawing.Point(87, 132)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(60, 25)
+        Me.Label5.TabIndex = 30
+        Me.Label5.Text = "Year"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label9
+        '
+        Me.Label9.BackColor = System.Drawing.Color.Gray
+        Me.Label9.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label9.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label9.ForeColor = System.Drawing.Color.White
+        Me.Label9.Location = New System.Drawing.Point(147, 132)
+        Me.Label9.Name = "Label9"
+        Me.Label9.Size = New System.Drawing.Size(60, 25)
+        Me.Label9.TabIndex = 31
+        Me.Label9.Text = "Month"
+        Me.Label9.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label10
+        '
+        Me.Label10.BackColor = System.Drawing.Color.Gray
+        Me.Label10.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label10.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label10.ForeColor = System.Drawing.Color.White
+        Me.Label10.Location = New System.Drawing.Point(207, 132)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(60, 25)
+        Me.Label10.TabIndex = 32
+        Me.Label10.Text = "Day"
+        Me.Label10.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label11
+        '
+        Me.Label11.BackColor = System.Drawing.Color.Gray
+        Me.Label11.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label11.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label11.ForeColor = System.Drawing.Color.White
+        Me.Label11.Location = New System.Drawing.Point(267, 132)
+        Me.Label11.Name = "Label11"
+        Me.Label11.Size = New System.Drawing.Size(100, 25)
+        Me.Label11.TabIndex = 33
+        Me.Label11.Text = "District"
+        Me.Label11.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label12
+        '
+        Me.Label12.BackColor = System.Drawing.Color.Gray
+        Me.Label12.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label12.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label12.ForeColor = System.Drawing.Color.White
+        Me.Label12.Location = New System.Drawing.Point(367, 132)
+        Me.Label12.Name = "Label12"
+        Me.Label12.Size = New System.Drawing.Size(100, 25)
+        Me.Label12.TabIndex = 34
+        Me.Label12.Text = "HF Type"
+        Me.Label12.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Label13
+        '
+        Me.Label13.BackColor = System.Drawing.Color.Gray
+        Me.Label13.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.Label13.Font = New System.Drawing.Font("Microsoft Sans Serif", 10.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label13.ForeColor = System.Drawing.Color.White
+        Me.Label13.Location = New System.Drawing.Point(467, 132)
+        Me.Label13.Name = "Label13"
+        Me.Label13.Size = New System.Drawing.Size(100, 25)
+        Me.Label13.TabIndex = 35
+        Me.Label13.Text = "HF Name"
+        Me.Label13.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(568, 131)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(58, 22)
+        Me.Button2.TabIndex = 36
+        Me.Button2.Text = "Copy"
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'Button3
+        '
+        Me.Button3.Location = New System.Drawing.Point(628, 131)
+        Me.Button3.Name = "Button3"
+        Me.Button3.Size = New System.Drawing.Size(57, 22)
+        Me.Button3.TabIndex = 37
+        Me.Button3.Text = "Paste"
+        Me.Button3.UseVisualStyleBackColor = True
+        '
+        'DistrictBindingSource1
+        '
+        Me.DistrictBindingSource1.DataMember = "district"
+        Me.DistrictBindingSource1.DataSource = Me.HsDataSet
+        '
+        'HealthFacilityDetails2BindingSource
+        '
+        Me.HealthFacilityDetails2BindingSource.DataMember = "healthFacilityDetails2"
+        Me.HealthFacilityDetails2BindingSource.DataSource = Me.HsDataSet
+        '
+        'ItemIssuedTableAdapter
+        '
+        Me.ItemIssuedTableAdapter.ClearBeforeFill = True
+        '
+        'TableAdapterManager
+        '
+        Me.TableAdapterManager.BackupDataSetBeforeUpdate = False
+        Me.TableAdapterManager.backupstatusTableAdapter = Nothing
+        Me.TableAdapterManager.currentDistrict1TableAdapter = Me.CurrentDistrict1TableAdapter
+        Me.TableAdapterManager.currentDistrictTableAdapter = Nothing
+        Me.TableAdapterManager.districtTableAdapter = Me.DistrictTableAdapter
+        Me.TableAdapterManager.donorsTableAdapter = Nothing
+        Me.TableAdapterManager.fiscalYearTableAdapter = Nothing
+        Me.TableAdapterManager.groupDetails1TableAdapter = Nothing
+        Me.TableAdapterManager.groupDetails3TableAdapter = Nothing
+        Me.TableAdapterManager.groupDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.groupNameTableAdapter = Nothing
+        Me.TableAdapterManager.healthFacilityDetails1TableAdapter = Nothing
+        Me.TableAdapterManager.healthFacilityDetails2TableAdapter = Me.HealthFacilityDetails2TableAdapter
+        Me.TableAdapterManager.healthFacilityDetails3TableAdapter = Me.HealthFacilityDetails3TableAdapter
+        Me.TableAdapterManager.healthFacilityDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.healthFacilityTableAdapter = Nothing
+        Me.TableAdapterManager.healthFacilityTypeTableAdapter = Me.HealthFacilityTypeTableAdapter
+        Me.TableAdapterManager.itemDisposed1TableAdapter = Nothing
+        Me.TableAdapterManager.itemDisposeDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemDisposedTableAdapter = Nothing
+        Me.TableAdapterManager.itemExpireDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemExpireTableAdapter = Nothing
+        Me.TableAdapterManager.itemIssuedDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemIssuedPositionDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemIssuedTableAdapter = Me.ItemIssuedTableAdapter
+        Me.TableAdapterManager.itemPurchaseDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemPurchaseTableAdapter = Nothing
+        Me.TableAdapterManager.itemReceivedDetails1TableAdapter = Nothing
+        Me.TableAdapterManager.itemReceivedDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemReceivedPersonDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.itemReceivedTableAdapter = Nothing
+        Me.TableAdapterManager.magfaramdetailsTableAdapter = Nothing
+        Me.TableAdapterManager.magfaramPersonalDetailsTableAdapter = Nothing
+        Me.TableAdapterManager.magfaramTableAdapter = Nothing
+        Me.TableAdapterManager.month1TableAdapter = Nothing
+        Me.TableAdapterManager.monthTableAdapter = Nothing
+        Me.TableAdapterManager.officeNameTableAdapter = Me.OfficeNameTableAdapter
+        Me.TableAdapterManager.openingBalance1TableAdapter = Nothing
+        Me.TableAdapterManager.openingBalanceTableAdapter = Nothing
+        Me.TableAdapterManager.personaldetailsTableAdapter = Nothing
+        Me.TableAdapterManager.Table_1TableAdapter = Nothing
+        Me.TableAdapterManager.UpdateOrder = VELLENO.hsDataSetTableAdapters.TableAdapterManager.UpdateOrderOption.InsertUpdateDelete
+        '
+        'CurrentDistrict1TableAdapter
+        '
+        Me.CurrentDistrict1TableAdapter.ClearBeforeFill = True
+        '
+        'DistrictTableAdapter
+        '
+        Me.DistrictTableAdapter.ClearBeforeFill = True
+        '
+        'HealthFacilityDetails2TableAdapter
+        '
+        Me.HealthFacilityDetails2TableAdapter.ClearBeforeFill = True
+        '
+        'HealthFacilityDetails3TableAdapter
+        '
+        Me.HealthFacilityDetails3TableAdapter.ClearBeforeFill = True
+        '
+        'HealthFacilityTypeTableAdapter
+        '
+        Me.HealthFacilityTypeTableAdapter.ClearBeforeFill = True
+        '
+        'OfficeNameTableAdapter
+        '
+        Me.OfficeNameTableAdapter.ClearBeforeFill = True
+        '
+        'DistrictBindingSource
+        '
+        Me.DistrictBindingSource.DataMember = "district"
+        Me.DistrictBindingSource.DataSource = Me.HsDataSet
+        '
+        'ToolStripLabel1
+        '
+        Me.ToolStripLabel1.Name = "ToolStripLabel1"
+        Me.ToolStripLabel1.Size = New System.Drawing.Size(40, 22)
+        Me.ToolStripLabel1.Text = "Delete"
+        '
+        'Form5
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(784, 562)
+        Me.Controls.Add(Me.Button3)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.ItemIssuedDataGridView)
+        Me.Controls.Add(Me.ItemIssuedBindingNavigator)
+        Me.Name = "Form5"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Commodities Issued"
+        CType(Me.ItemIssuedBindingNavigator, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ItemIssuedBindingNavigator.ResumeLayout(False)
+        Me.ItemIssuedBindingNavigator.PerformLayout()
+        CType(Me.ItemIssuedBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.HsDataSet, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.ItemIssuedDataGridView, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CurrentDistrict1BindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.HealthFacilityTypeBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.HealthFacilityDetails3BindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.OfficeNameBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DistrictBindingSource1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.HealthFacilityDetails2BindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DistrictBindingSource, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents HsDataSet As VELLENO.hsDataSet
+    Friend WithEvents ItemIssuedBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents ItemIssuedTableAdapter As VELLENO.hsDataSetTableAdapters.itemIssuedTableAdapter
+    Friend WithEvents TableAdapterManager As VELLENO.hsDataSetTableAdapters.TableAdapterManager
+    Friend WithEvents ItemIssuedBindingNavigator As System.Windows.Forms.BindingNavigator
+    Friend WithEvents BindingNavigatorAddNewItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorCountItem As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents BindingNavigatorDeleteItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveFirstItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMovePreviousItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorPositionItem As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents BindingNavigatorSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorMoveNextItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveLastItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ItemIssuedBindingNavigatorSaveItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ItemIssuedDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents OfficeNameTableAdapter As VELLENO.hsDataSetTableAdapters.officeNameTableAdapter
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents OfficeNameBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents DistrictTableAdapter As VELLENO.hsDataSetTableAdapters.districtTableAdapter
+    Friend WithEvents DistrictBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents DistrictBindingSource1 As System.Windows.Forms.BindingSource
+    Friend WithEvents HealthFacilityTypeTableAdapter As VELLENO.hsDataSetTableAdapters.healthFacilityTypeTableAdapter
+    Friend WithEvents HealthFacilityTypeBindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents HealthFacilityDetails2BindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents HealthFacilityDetails2TableAdapter As VELLENO.hsDataSetTableAdapters.healthFacilityDetails2TableAdapter
+    Friend WithEvents HealthFacilityDetails3TableAdapter As VELLENO.hsDataSetTableAdapters.healthFacilityDetails3TableAdapter
+    Friend WithEvents HealthFacilityDetails3BindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents CurrentDistrict1TableAdapter As VELLENO.hsDataSetTableAdapters.currentDistrict1TableAdapter
+    Friend WithEvents CurrentDistrict1BindingSource As System.Windows.Forms.BindingSource
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn8 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn9 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn10 As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents savebtn As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents details As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents fiscalyear As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+
+End Class
+End Namespace

@@ -1,0 +1,197 @@
+namespace VELLENO.Forms
+{
+    using VELLENO.UserComponents;
+    using System;
+    using System.ComponentModel;
+    using System.Drawing;
+    using System.Windows.Forms;
+
+    public partial class frmCourseSearch
+    {
+        private ComButton btnClear;
+        private ComButton btnClose;
+        private ComButton btnGo;
+        private IContainer components = null;
+        private ClsComboBox cmbTrainerList;
+        private ClsGridControl dgvSearchCourse;
+        private GroupBox groupBox1;
+        private Label label1;
+        private Label label2;
+        private Label lblCourseFees;
+        private Label lblCourseName;
+        private Label lblDuration;
+        private Label lblTotalCount;
+        private Panel panel1;
+        private clsAlphaNumTbx txtCourseName;
+        private clsAlphaNumTbx txtDuration;
+        private ClsNumbers txtFees;
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing && (this.components != null))
+            {
+                this.components.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+
+        private void InitializeComponent()
+        {
+            this.components = new Container();
+            this.panel1 = new Panel();
+            this.lblTotalCount = new Label();
+            this.label1 = new Label();
+            this.dgvSearchCourse = new ClsGridControl(this.components);
+            this.groupBox1 = new GroupBox();
+            this.txtCourseName = new clsAlphaNumTbx(this.components);
+            this.label2 = new Label();
+            this.btnClose = new ComButton(this.components);
+            this.btnClear = new ComButton(this.components);
+            this.btnGo = new ComButton(this.components);
+            this.cmbTrainerList = new ClsComboBox(this.components);
+            this.txtDuration = new clsAlphaNumTbx(this.components);
+            this.txtFees = new ClsNumbers(this.components);
+            this.lblDuration = new Label();
+            this.lblCourseFees = new Label();
+            this.lblCourseName = new Label();
+            this.panel1.SuspendLayout();
+            ((ISupportInitialize) this.dgvSearchCourse).BeginInit();
+            this.groupBox1.SuspendLayout();
+            base.SuspendLayout();
+            this.panel1.BackColor = Color.Transparent;
+            this.panel1.Controls.Add(this.lblTotalCount);
+            this.panel1.Controls.Add(this.label1);
+            this.panel1.Controls.Add(this.dgvSearchCourse);
+            this.panel1.Controls.Add(this.groupBox1);
+            this.panel1.Dock = DockStyle.Fill;
+            this.panel1.Location = new Point(0, 0);
+            this.panel1.Name = "panel1";
+            this.panel1.Size = new Size(0x276, 540);
+            this.panel1.TabIndex = 0;
+            this.lblTotalCount.AutoSize = true;
+            this.lblTotalCount.Location = new Point(0x10, 0xd7);
+            this.lblTotalCount.Name = "lblTotalCount";
+            this.lblTotalCount.Size = new Size(0, 13);
+            this.lblTotalCount.TabIndex = 0x56;
+            this.label1.AutoSize = true;
+            this.label1.Font = new Font("Microsoft Sans Serif", 12f, FontStyle.Bold | FontStyle.Underline, GraphicsUnit.Point, 0);
+            this.label1.Location = new Point(0xb9, 8);
+            this.label1.Name = "label1";
+            this.label1.Size = new Size(0x84, 20);
+            this.label1.TabIndex = 0;
+            this.label1.Text = "Subject Search";
+            this.dgvSearchCourse.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells;
+            this.dgvSearchCourse.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
+            this.dgvSearchCourse.Location = new Point(12, 0xe8);
+            this.dgvSearchCourse.Location1 = new Point(0, 0);
+            this.dgvSearchCourse.Name = "dgvSearchCourse";
+            this.dgvSearchCourse.Size = new Size(0x1ce, 0xa6);
+            this.dgvSearchCourse.Size1 = new Size(0, 0);
+            this.dgvSearchCourse.TabIndex = 1;
+            this.dgvSearchCourse.TabIndex1 = 0;
+            this.dgvSearchCourse.CellDoubleClick += new DataGridViewCellEventHandler(this.dgvSearchCourse_CellDoubleClick);
+            this.groupBox1.BackColor = Color.Transparent;
+            this.groupBox1.Controls.Add(this.txtCourseName);
+            this.groupBox1.Controls.Add(this.label2);
+            this.groupBox1.Controls.Add(this.btnClose);
+            this.groupBox1.Controls.Add(this.btnClear);
+            this.groupBox1.Controls.Add(this.btnGo);
+            this.groupBox1.Controls.Add(this.cmbTrainerList);
+            this.groupBox1.Controls.Add(this.txtDuration);
+            this.groupBox1.Controls.Add(this.txtFees);
+            this.groupBox1.Controls.Add(this.lblDuration);
+            this.groupBox1.Controls.Add(this.lblCourseFees);
+            this.groupBox1.Controls.Add(this.lblCourseName);
+            this.groupBox1.Location = new Point(12, 0x29);
+            this.groupBox1.Name = "groupBox1";
+            this.groupBox1.Size = new Size(0x1ce, 0xad);
+            this.groupBox1.TabIndex = 0;
+            this.groupBox1.TabStop = false;
+            this.groupBox1.Text = "Search By";
+            this.txtCourseName.Location = new Point(0x7e, 0x1c);
+            this.txtCourseName.Name = "txtCourseName";
+            this.txtCourseName.Size = new Size(0xbd, 20);
+            this.txtCourseName.TabIndex = 0;
+            this.label2.Location = new Point(0x2a, 0x6f);
+            this.label2.Name = "label2";
+            this.label2.Size = new Size(0x42, 13);
+            this.label2.TabIndex = 0x62;
+            this.label2.Text = "Staff Name :";
+            this.btnClose.BackColor = Color.Transparent;
+            this.btnClose.Location = new Point(0x107, 0x91);
+            this.btnClose.Name = "btnClose";
+            this.btnClose.Size = new Size(0x34, 0x13);
+            this.btnClose.TabIndex = 6;
+            this.btnClose.Text = "Close";
+            this.btnClose.UseVisualStyleBackColor = false;
+            this.btnClose.Click += new EventHandler(this.btnClose_Click);
+            this.btnClear.BackColor = Color.Transparent;
+            this.btnClear.Location = new Point(0xcd, 0x91);
+            this.btnClear.Name = "btnClear";
+            this.btnClear.Size = new Size(0x34, 0x13);
+            this.btnClear.TabIndex = 5;
+            this.btnClear.Text = "Clear";
+            this.btnClear.UseVisualStyleBackColor = false;
+            this.btnClear.Click += new EventHandler(this.btnClear_Click);
+            this.btnGo.BackColor = Color.Transparent;
+            this.btnGo.ForeColor = Color.Black;
+            this.btnGo.Location = new Point(0x93, 0x91);
+            this.btnGo.Name = "btnGo";
+            this.btnGo.Size = new Size(0x34, 0x13);
+            this.btnGo.TabIndex = 4;
+            this.btnGo.Text = "Go";
+            this.btnGo.UseVisualStyleBackColor = false;
+            this.btnGo.Click += new EventHandler(this.btnGo_Click);
+            this.cmbTrainerList.FormattingEnabled = true;
+            this.cmbTrainerList.Location = new Point(0x7e, 0x6f);
+            this.cmbTrainerList.Name = "cmbTrainerList";
+            this.cmbTrainerList.Size = new Size(0xbd, 0x15);
+            this.cmbTrainerList.TabIndex = 3;
+            this.txtDuration.Location = new Point(0x7e, 0x56);
+            this.txtDuration.MaxLength = 0x19;
+            this.txtDuration.Name = "txtDuration";
+            this.txtDuration.Size = new Size(100, 20);
+            this.txtDuration.TabIndex = 2;
+            this.txtFees.Font = new Font("Microsoft Sans Serif", 9.75f, FontStyle.Regular, GraphicsUnit.Point, 0);
+            this.txtFees.Location = new Point(0x7e, 0x3b);
+            this.txtFees.MaxLength = 6;
+            this.txtFees.Name = "txtFees";
+            this.txtFees.Size = new Size(100, 0x16);
+            this.txtFees.TabIndex = 1;
+            this.lblDuration.Location = new Point(0x2a, 0x56);
+            this.lblDuration.Name = "lblDuration";
+            this.lblDuration.Size = new Size(0x35, 13);
+            this.lblDuration.TabIndex = 0x59;
+            this.lblDuration.Text = "Duration :";
+            this.lblCourseFees.Location = new Point(0x2a, 0x3b);
+            this.lblCourseFees.Name = "lblCourseFees";
+            this.lblCourseFees.Size = new Size(0x24, 13);
+            this.lblCourseFees.TabIndex = 0x58;
+            this.lblCourseFees.Text = "Fees :";
+            this.lblCourseName.Location = new Point(0x2a, 0x1f);
+            this.lblCourseName.Name = "lblCourseName";
+            this.lblCourseName.Size = new Size(80, 13);
+            this.lblCourseName.TabIndex = 0x57;
+            this.lblCourseName.Text = "Subject Name :";
+            base.AcceptButton = this.btnGo;
+            base.AutoScaleDimensions = new SizeF(6f, 13f);
+            base.AutoScaleMode = AutoScaleMode.Font;
+            this.BackColor = Color.White;
+            base.ClientSize = new Size(0x276, 540);
+            base.Controls.Add(this.panel1);
+            base.FormBorderStyle = FormBorderStyle.None;
+            base.Location = new Point(0x8f, 0);
+            base.Name = "frmCourseSearch";
+            base.StartPosition = FormStartPosition.Manual;
+            this.Text = "Course Search";
+            base.Load += new EventHandler(this.frmCourseSearch_Load);
+            base.Resize += new EventHandler(this.frmCourseSearch_Resize);
+            this.panel1.ResumeLayout(false);
+            this.panel1.PerformLayout();
+            ((ISupportInitialize) this.dgvSearchCourse).EndInit();
+            this.groupBox1.ResumeLayout(false);
+            this.groupBox1.PerformLayout();
+            base.ResumeLayout(false);
+        }
+    }
+}

@@ -1,0 +1,183 @@
+Imports System.Windows.Forms
+Namespace VELLENO
+Public Class ItemExpire
+
+    Private Sub ItemExpireBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemExpireBindingNavigatorSaveItem.Click
+        ' Validate and EndEdit push the pending cell edit into the dataset before UpdateAll, so
+        ' the edit is saved too.
+        Me.Validate()
+        Me.ItemExpireBindingSource.EndEdit()
+        Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+
+    End Sub
+
+    Private Sub ItemExpire_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        ' This re-enables the controls that Load disabled on the HS child.
+        Dim f As HS = LIMS.MdiChildren(0)
+        For i = 0 To f.Controls.Count - 1
+            f.Controls.Item(i).Enabled = True
+        Next
+    End Sub
+
+    Private Sub ItemExpire_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.OfficeNameTableAdapter.Fill(Me.HsDataSet.officeName)
+
+
+        Dim bllfy As New fiscalyearBLL
+        Dim fydtable As New hsDataSet.fiscalYear3DataTable
+        Dim fyrow = fydtable.NewfiscalYear3Row
+        fydtable = bllfy.currentfiscalyear()
+        ' Only the first row returned by currentfiscalyear is used.
+        Dim allifc As String = fydtable.Rows(0).Item("year")
+        Label4.Text = (allifc.ToString)
+
+        Try
+            Me.ItemExpireTableAdapter.Fill(Me.HsDataSet.itemExpire, allifc)
+
+
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+        ' The fiscal year text is split by position, so it must hold at least five characters with
+        ' the second pair starting at index 3. For example, "74/75" gives "2074" and "2075".
+        Dim majorifc As String = "20" + allifc.Substring(0, 2)
+        Dim minorifc As String = "20" + allifc.Substring(3, 2)
+
+        ' The year combo only offers the two calendar years that make up the current fiscal year.
+        DataGridViewTextBoxColumn2.Items.Add(majorifc)
+        DataGridViewTextBoxColumn2.Items.Add(minorifc)
+
+        Try
+            Dim f As HS = LIMS.ActiveMdiChild
+            For i = 0 To f.Controls.Count - 1
+                ' Load fails silently here if the active child is not an HS form.
+                f.Controls.Item(i).Enabled = False
+            Next
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    Private Sub ItemExpireDataGridView_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemExpireDataGridView.CellContentClick
+        ' These values are copied before the column is checked, so any cell click overwrites them.
+        ' ItemExpireDetails reads them after Show.
+        form4_id = ItemExpireDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString
+        form4_year = ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
+        form4_month = ItemExpireDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
+        form4_day = ItemExpireDataGridView.Rows(e.RowIndex).Cells(3).Value.ToString
+
+        Dim selectedGrid As DataGridView = CType(sender, DataGridView)
+        If selectedGrid.Columns(e.ColumnIndex).Name = "Details" Then
+            ' An unsaved row has no id, so Details is refused until the row has been saved.
+            If form4_id = "" Then
+                MessageBox.Show("Please Save The Received Items")
+            ElseIf form4_year = "" Then
+                MessageBox.Show("Please select the year")
+            ElseIf form4_month = "" Then
+                MessageBox.Show("Please select the month")
+
+            ElseIf form4_day = "" Then
+                MessageBox.Show("Please select the day")
+            Else
+                Dim disposedetails As New ItemExpireDetails
+                disposedetails.MdiParent = LIMS
+                disposedetails.Show()
+            End If
+        End If
+
+        If selectedGrid.Columns(e.ColumnIndex).Name = "Save" Then
+            If form4_year = "" Then
+                MessageBox.Show("Please select the year")
+            ElseIf form4_month = "" Then
+                MessageBox.Show("Please select the month")
+
+            ElseIf form4_day = "" Then
+                MessageBox.Show("Please select the day")
+            Else
+                Try
+                    Me.Validate()
+                    Me.ItemExpireBindingSource.EndEdit()
+                    Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+
+                Catch ex As Exception
+                    MessageBox.Show(ex.ToString)
+                End Try
+            End If
+
+
+        End If
+
+    End Sub
+
+    Private Sub ItemExpireDataGridView_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles ItemExpireDataGridView.CellValidating
+        form4_year = ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
+        form4_month = ItemExpireDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
+        form4_day = ItemExpireDataGridView.Rows(e.RowIndex).Cells(3).Value.ToString
+
+        Dim selectedGrid As DataGridView = CType(sender, DataGridView)
+        If selectedGrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
+            Dim bllfy As New fiscalyearBLL
+            Dim fydtable As New hsDataSet.fiscalYear3DataTable
+            Dim fyrow = fydtable.NewfiscalYear3Row
+            fydtable = bllfy.currentfiscalyear()
+            Dim allifc As String = fydtable.Rows(0).Item("year")
+            Dim majorifc As String = "20" + allifc.Substring(0, 2)
+            Dim minorifc As String = "20" + allifc.Substring(3, 2)
+            Dim m As String
+            Dim monthvalue As Integer
+            m = ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
+            monthvalue = m
+            ' The first calendar year of the fiscal year only accepts months 04 to 12. The year
+            ' cell text and the month text are compared as numbers through Visual Basic's implicit
+            ' conversion.
+            If majorifc = monthvalue Then
+
+                If ItemExpireDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
+                    If e.FormattedValue.ToString < 4 Then
+                        MessageBox.Show("The month must be greater then 03 (Ashad)")
+                        e.Cancel = True
+                    End If
+                End If
+            End If
+            ' The second calendar year only accepts months 01 to 03. Setting e.Cancel keeps focus
+            ' in the month cell until the value fits.
+            If minorifc = monthvalue Then
+                If ItemExpireDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
+                    If e.FormattedValue.ToString > 3 Then
+                        MessageBox.Show("The month must be less then 04 (Shrawan)")
+                        e.Cancel = True
+                    End If
+                End If
+            End If
+
+        End If
+
+
+    End Sub
+
+    Private Sub ItemExpireDataGridView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles ItemExpireDataGridView.DataError
+        ' Handling DataError stops the grid's default error dialog. Only commit errors with no
+        ' exception are reported.
+        If e.Exception Is Nothing AndAlso e.Context = DataGridViewDataErrorContexts.Commit Then
+            MessageBox.Show("Error:")
+        End If
+
+    End Sub
+
+
+    Private Sub ItemExpireDataGridView_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemExpireDataGridView.DefaultValuesNeeded
+        Dim bllfy As New fiscalyearBLL
+        Dim fydtable As New hsDataSet.fiscalYear3DataTable
+        Dim fyrow = fydtable.NewfiscalYear3Row
+        fydtable = bllfy.currentfiscalyear()
+        Dim allifc As String = fydtable.Rows(0).Item("year")
+        ' New rows get the same fiscal year value that Load passes to Fill.
+        e.Row.Cells("DataGridViewTextBoxColumn5").Value = allifc
+
+
+    End Sub
+
+
+End Class
+End Namespace

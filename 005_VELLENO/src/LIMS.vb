@@ -1,0 +1,160 @@
+Imports VELLENO.hsDataSetTableAdapters
+Imports System.Data.SqlClient
+
+Namespace VELLENO
+Public Class LIMS
+
+  Private Sub LIMS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+
+    ' The main screen is shown before the backup and stock checks run.
+    Dim h As New HS
+    h.MaximizeBox = False
+    h.MinimizeBox = False
+    h.MdiParent = Me
+    h.Show()
+
+    Dim con As New SqlConnection("Data Source=.\SQLEXPRESS;Initial Catalog=hs;Integrated Security=True")
+
+    Dim str As String = "select backupdate from backupstatus "
+    Dim cmd As New SqlCommand(str, con)
+    Dim reader As SqlDataReader
+
+
+    Dim date1 As String = ""
+    Dim compare As Integer
+    Dim days As Integer
+    Dim b As TimeSpan
+
+    Try
+      con.Open()
+      reader = cmd.ExecuteReader()
+
+      If reader.HasRows = False Then
+        MsgBox("No backup was found previously")
+      End If
+
+      ' Only the last row's backupdate survives the loop.
+      Do While (reader.Read())
+
+        date1 = reader.GetValue(0)
+
+      Loop
+
+      ' date1 stays empty when there are no rows, so the age check is skipped.
+      If date1 <> "" Then
+
+        b = Now.Subtract(date1)
+
+
+        ' Whole days only: a backup 7 days 23 hours old gives 7 and no warning, while 8 days
+        ' warns.
+        days = b.Days
+
+        If days > 7 Then
+
+          MsgBox("Please Make Sure to Backup Your Database", MsgBoxStyle.Information, "Backup Status")
+
+        End If
+
+      End If
+
+
+    Catch ex As SqlException
+      MessageBox.Show(ex.ToString)
+
+    Finally
+      ' Closing the connection also closes the open reader.
+      con.Close()
+
+    End Try
+
+
+
+    Dim ab As New fiscalyearBLL
+    Dim ac As New hsDataSet.fiscalYear3DataTable
+    Dim ad As hsDataSet.fiscalYear3Row
+
+    ad = ac.NewfiscalYear3Row
+
+    ac = ab.currentfiscalyear()
+
+    Dim fisyear As String
+
+    ' Requires currentfiscalyear to return at least one row.
+    fisyear = ac.Rows(0).Item("year")
+
+    Dim c As New openingbalanceBLL
+    Dim d As New hsDataSet.openingBalance1DataTable
+    Dim obrow As hsDataSet.openingBalance1Row
+    obrow = d.NewopeningBalance1Row
+
+
+    Dim totalavailable As Integer
+
+    Dim stockin As Integer
+
+    Dim stockout As Integer
+
+    d = c.findall(fisyear)
+
+
+    Dim p As Integer
+
+    ' Any exception here, including a failed CInt on an empty sum, ends the check with no message.
+    Try
+      For Each i In d.Rows
+
+        p = i("id")
+
+        d = c.findbyId(p)
+
+        Dim openingbal As String = d.Rows(0).Item("openingBal")
+
+        Dim receivedobj As New itemreceiveddetailsBLL
+
+        Dim itemreceived As String = receivedobj.sumbyid(p)
+
+        Dim disposedobj As New itemdisposeddetailsBLL
+
+        Dim itemdisposed As String = disposedobj.sumbyid(p)
+
+
+        Dim issuedobj As New itemissueddetailsBLL
+
+        Dim itemissued As String = issuedobj.sumbyid(p)
+
+
+        Dim magfaramobj As New magfaramBLL
+
+        Dim magfaram As String = magfaramobj.sumbyid(p)
+
+
+        totalavailable = CInt(openingbal) + CInt(itemreceived)
+        stockout = CInt(itemdisposed) + CInt(itemissued) + CInt(magfaram)
+        ' Example: opening 10 plus received 5, minus disposed 2, issued 8 and magfaram 6, gives -1
+        ' and raises the warning.
+        stockin = totalavailable - stockout
+
+        If stockin < 0 Then
+
+          Dim f As New NegativeItemsValue
+          f.MaximizeBox = False
+          f.MinimizeBox = False
+          f.MdiParent = Me
+          f.Show()
+          ' Stops at the first negative item, so the warning screen opens at most once.
+          Exit Try
+
+        End If
+
+      Next
+    Catch ex As Exception
+
+    End Try
+
+
+    
+  End Sub
+End Class
+End Namespace

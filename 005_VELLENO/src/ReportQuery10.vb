@@ -1,0 +1,162 @@
+Namespace VELLENO
+Public Class ReportQuery10
+    ''' <summary>
+    ''' Re-enables every control on the first MDI child, undoing what Load disabled. Load acted on
+    ''' the active child, so both must be the same HS form. CType throws if that child is not an HS,
+    ''' and indexing throws when there are no MDI children.
+    ''' </summary>
+    Private Sub ReportQuery10_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Dim FScontrols As Windows.Forms.Form
+        Dim x As Integer
+
+        FScontrols = CType(LIMS.MdiChildren(0), HS)
+        For x = 0 To FScontrols.Controls.Count - 1
+            FScontrols.Controls(x).Enabled = True
+        Next
+
+    End Sub
+
+    Private Sub ReportQuery10_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' ClearBeforeFill is set, so the fiscal years are reloaded rather than appended each time
+        ' this window opens.
+        Me.FiscalYearTableAdapter.Fill(Me.HsDataSet.fiscalYear)
+
+        Dim FScontrols As Windows.Forms.Form
+        Dim x As Integer
+        ' The active MDI child must be an HS form; with none active CType yields Nothing and the
+        ' loop throws.
+        FScontrols = CType(LIMS.ActiveMdiChild, HS)
+        For x = 0 To FScontrols.Controls.Count - 1
+            FScontrols.Controls(x).Enabled = False
+        Next
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Index follows the list order: 0 to 6 open ReportQuery1 to ReportQuery7, 7 opens ReportQuery9
+    ''' and 8 opens ReportQuery8. A SelectedIndex of -1 matches no branch.
+    ''' </summary>
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
+        If (ListBox1.SelectedIndex = 0) Then
+            Dim year1 As String
+            ' SelectedValue is Nothing when the fiscal year list is empty, so ToString throws
+            ' here.
+            year1 = ComboBox1.SelectedValue.ToString
+            ' The year is stored before Me.Close, whose FormClosed handler re-enables the child's
+            ' controls before the report is shown.
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery1
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+
+        End If
+        If (ListBox1.SelectedIndex = 1) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery2
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 2) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery3
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 3) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery4
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 4) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery5
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 5) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery6
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 6) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            ' Only the stock balance entry calls bal_del, passing the chosen year before the
+            ' report opens.
+            VELLENO.balance.bal_del(year1)
+            myfiscalyear = year1
+            Me.Close()
+            Dim balanceForm = New ReportQuery7
+            balanceForm.MaximizeBox = False
+            balanceForm.MinimizeBox = False
+            balanceForm.MdiParent = LIMS
+            balanceForm.Show()
+        End If
+
+
+        If (ListBox1.SelectedIndex = 7) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery9
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+        If (ListBox1.SelectedIndex = 8) Then
+            Dim year1 As String
+            year1 = ComboBox1.SelectedValue.ToString
+            myfiscalyear = year1
+            Me.Close()
+            Dim balance = New ReportQuery8
+            balance.MaximizeBox = False
+            balance.MinimizeBox = False
+            balance.MdiParent = LIMS
+            balance.Show()
+        End If
+
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,71 @@
+namespace VELLENO.Reports.RptReports {
+    public class TopRankTestResultsNew : global::CrystalDecisions.CrystalReports.Engine.ReportClass {
+        
+        public TopRankTestResultsNew() {
+        }
+        
+        public override string ResourceName {
+            get {
+                return "TopRankTestResultsNew.rpt";
+            }
+            set {
+            }
+        }
+
+        public override bool NewGenerator {
+            get {
+                return true;
+            }
+            set {
+            }
+        }
+
+        public override string FullResourceName {
+            get {
+                return "VELLENO.Reports.RptReports.TopRankTestResultsNew.rpt";
+            }
+            set {
+            }
+        }
+
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        [System.ComponentModel.Browsable(false)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section1 {
+            get {
+                return base.ReportDefinition.Sections[0];
+            }
+        }
+
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        [System.ComponentModel.Browsable(false)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section2 {
+            get {
+                return base.ReportDefinition.Sections[1];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section3 {
+            get {
+                return base.ReportDefinition.Sections[2];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section4 {
+            get {
+                return base.ReportDefinition.Sections[3];
+            }
+        }
+
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        [System.ComponentModel.Browsable(false)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section5 {
+            get {
+                return base.ReportDefinition.Sections[4];
+            }
+        }
+    }
+}

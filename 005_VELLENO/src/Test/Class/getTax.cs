@@ -1,0 +1,9 @@
+namespace Test.Class
+{
+    /// <summary>
+    /// This class has no members.
+    /// </summary>
+    class getTax
+    {
+    }
+}

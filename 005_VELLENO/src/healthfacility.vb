@@ -1,0 +1,62 @@
+Namespace VELLENO
+Public Class healthfacility
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Me.Close()
+
+    End Sub
+
+    Private Sub healthfacility_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Dim i As Integer
+        Dim f As System.Windows.Forms.Form
+        ' Undoes the lock set in Load, but on the first MDI child; this throws if there is none or
+        ' it is not an HS.
+        f = CType(LIMS.MdiChildren(0), HS)
+        For i = 0 To f.Controls.Count - 1
+            f.Controls(i).Enabled = True
+        Next
+
+    End Sub
+
+    Private Sub healthfacility_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.CurrentDistrict1TableAdapter.Fill(Me.HsDataSet.currentDistrict1)
+        Me.HealthFacilityTypeTableAdapter.Fill(Me.HsDataSet.healthFacilityType)
+        Me.DistrictTableAdapter.Fill(Me.HsDataSet.district)
+        Me.OfficeNameTableAdapter.Fill(Me.HsDataSet.officeName)
+        Dim ofy As New fiscalyearBLL
+        Dim fy As New hsDataSet.fiscalYear3DataTable
+        Dim fyr As hsDataSet.fiscalYear3Row
+        fyr = fy.NewfiscalYear3Row
+        fy = ofy.currentfiscalyear
+        Dim ff As String
+        ' Needs at least one current fiscal year row; CStr throws if "year" is DBNull.
+        ff = CStr(fy.Rows(0).Item("year"))
+        Label4.Text = ff.ToString
+        Dim h As Integer
+        Dim mdi As System.Windows.Forms.Form
+        ' Every control on the active HS child stays disabled until this dialog's FormClosed
+        ' handler runs.
+        mdi = CType(LIMS.ActiveMdiChild, HS)
+        For h = 0 To mdi.Controls.Count - 1
+            mdi.Controls(h).Enabled = False
+        Next
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        healthfacility_a = ComboBox1.Text()
+        healthfacility_b = ComboBox2.Text()
+        ' With an empty list, SelectedValue is Nothing and CInt gives 0.
+        healthfacility_districtid = CInt(ComboBox1.SelectedValue)
+        healthfacility_hft = CInt(ComboBox2.SelectedValue)
+        Dim y As New Form3
+        y.MdiParent = LIMS
+        y.Show()
+
+
+    End Sub
+
+    Private Sub Label6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label6.Click
+
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,33 @@
+Imports System.Data.SqlClient
+Imports System.ComponentModel
+Imports VELLENO.hsDataSetTableAdapters
+
+Namespace VELLENO
+  ''' <summary>
+  ''' Exposes the issued-item sum to data-bound designers through the component model data-object
+  ''' attributes.
+  ''' </summary>
+  <System.ComponentModel.DataObject()> _
+  Public Class itemissueddetails
+    
+    Private _itemdissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
+    Protected ReadOnly Property adapter() As itemIssuedDetailsTableAdapter
+      Get
+        ' The adapter is created on first use and then reused by this instance.
+        If (_itemdissueddetailstableadapter Is Nothing) Then
+          _itemdissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
+        End If
+        Return _itemdissueddetailstableadapter
+      End Get
+    End Property
+
+    <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
+    Public Function sumbyid(ByVal id As Integer) As Object
+      Dim s As Object
+      ' Returns whatever the sums query yields for id, unconverted, as Object.
+      s = adapter.sums(id)
+      Return s
+    End Function
+
+  End Class
+End Namespace
