@@ -1,0 +1,86 @@
+// Stand-in for Crystal Reports' Windows Forms viewer (CrystalDecisions.Windows.Forms): a plain replacement that lets
+// the programs' code run. It renders no layout: it shows the report's name, says when its .rpt layout is not in this
+// build, lists the parameter values and shows the rows of each data table the report was given in a grid.
+using System.Collections.Generic;
+using System.Windows.Forms;
+using CrystalDecisions.CrystalReports.Engine;
+using CrystalDecisions.ReportSource;
+using CrystalDecisions.Shared;
+
+namespace CrystalDecisions.Windows.Forms
+{
+    public class CrystalReportViewer : UserControl
+    {
+        readonly Label header = new Label { Dock = DockStyle.Top, AutoSize = true, Padding = new Padding(4) };
+        readonly TabControl tables = new TabControl { Dock = DockStyle.Fill };
+        object reportSource;
+
+        public CrystalReportViewer()
+        {
+            Controls.Add(tables);
+            Controls.Add(header);
+        }
+
+        public int ActiveViewIndex { get; set; }
+        public bool DisplayGroupTree { get; set; }
+        public bool ShowRefreshButton { get; set; } = true;
+        public string SelectionFormula { get; set; } = "";
+        public string ViewTimeSelectionFormula { get; set; } = "";
+        public ParameterFields ParameterFieldInfo { get; set; } = new ParameterFields();
+
+        /// <summary>A ReportDocument, a cached report (ICachedReport) or the path of an .rpt file.</summary>
+        public object ReportSource
+        {
+            get => reportSource;
+            set { reportSource = value; ShowReport(); }
+        }
+
+        public override void Refresh()
+        {
+            ShowReport();
+            base.Refresh();
+        }
+
+        ReportDocument Document()
+        {
+            switch (reportSource)
+            {
+                case ReportDocument document: return document;
+                case ICachedReport cached: return cached.CreateReport();
+                case string path: var loaded = new ReportDocument(); loaded.Load(path); return loaded;
+                default: return null;
+            }
+        }
+
+        void ShowReport()
+        {
+            var report = Document();
+            if (reportSource is ICachedReport) reportSource = report;
+            tables.TabPages.Clear();
+            if (report == null) { header.Text = ""; return; }
+
+            var lines = new List<string> { "Report: " + (report.LayoutName ?? report.GetType().Name) };
+            if (!report.LayoutFound)
+                lines.Add("Its layout (.rpt) is not in this build: the data and parameter values it was given are shown.");
+            foreach (ParameterFieldDefinition field in report.DataDefinition.ParameterFields)
+                lines.Add(field.Name + " = " + string.Join(", ", field.CurrentValues));
+            foreach (var field in ParameterFieldInfo)
+                lines.Add(field.Name + " = " + string.Join(", ", field.CurrentValues));
+            header.Text = string.Join("\n", lines);
+
+            int most = -1;
+            foreach (Table table in report.Database.Tables)
+            {
+                if (table.Source == null) continue;
+                int rows = table.Source is System.Data.DataTable data ? data.Rows.Count : ((System.Collections.IList)table.Source).Count;
+                var grid = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, DataSource = table.Source };
+                grid.DataError += (s, e) => e.ThrowException = false;
+                var page = new TabPage(table.Name);
+                page.Controls.Add(grid);
+                tables.TabPages.Add(page);
+                // The tab with the most rows comes to the front (a logo table is usually handed in first).
+                if (rows > most) { most = rows; tables.SelectedTab = page; }
+            }
+        }
+    }
+}
