@@ -142,7 +142,7 @@ namespace velleno.Utility
             { "NormalShort", NormalShort }, { "DateHour", "yyyy-MM-dd HH" },
             { "Year", "yyyy" }, { "Y", "yyyy" }, { "YearMonth", "yyyy-MM" }, { "YM", "yyyy-MM" }, { "yyyyM", "yyyy-M" }, { "Quarter", "yyyy-MM" }, { "HalfYear", "yyyy-MM" },
             { "MD", "MM-dd" }, { "YD", Date }, { "MDAndHMS", "MM-dd HH:mm:ss" },
-            { "Time", "HH:mm:ss" }, { "ly_Time", "HH:mm:ss" }, { "HH", "HH" }, { "MM", "MM" },
+            { "Time", "HH:mm:ss" }, { "TimeOnly", "HH:mm:ss" }, { "ly_Time", "HH:mm:ss" }, { "HH", "HH" }, { "MM", "MM" },
         };
 
         /// <summary>
@@ -169,6 +169,8 @@ namespace velleno.Utility
         public static string getTimeText(DateTime? dt, string format = null) => dt.HasValue ? getTimeText(dt.Value, format) : "";
 
         public static string getTimeText<T>(DateTime dt, T type) where T : struct, Enum => dt.ToString(getFormat(type));
+
+        public static string getTimeText<T>(DateTime? dt, T type) where T : struct, Enum => dt.HasValue ? getTimeText(dt.Value, type) : "";
 
         /// <summary>
         /// 简短的时间文本：今天、昨天只写时刻，今年省去年份；withTime 为 false 时不写时刻（今天、昨天除外）。

@@ -125,7 +125,7 @@ namespace velleno.Utility
         /// <summary>
         /// 取 JSON 对象中第一个存在且不为 null 的键的值；都没有时为默认值。
         /// </summary>
-        public static T Get<T>(JObject o, params string[] keys)
+        public static T Get<T>(this JObject o, params string[] keys)
         {
             if (o == null || keys == null) return default(T);
             foreach (string key in keys)

@@ -127,7 +127,7 @@ namespace velleno.Utility
 
         public static bool ArrayContains<T>(T[] array, T item, IEqualityComparer<T> comparer) => array != null && array.Contains(item, comparer);
 
-        public static bool Contains(string[] array, string item) => ContainsItem(array, item);
+        public static bool Contains(this string[] array, string item) => array != null && Array.IndexOf(array, item) >= 0;
 
         /// <summary>
         /// 集合中是否有与 item 相同（不分大小写）的项。
