@@ -207,9 +207,9 @@ namespace velleno.Utility
         /// <summary>
         /// 选中值为 value 的项；没有这一项时返回 false。
         /// </summary>
-        public static bool TrySetListValue(ListControl list, string value)
+        public static bool TrySetListValue(ListControl list, object value)
         {
-            ListItem item = list?.Items.FindByValue(value ?? "");
+            ListItem item = list?.Items.FindByValue(AsText(value));
             if (item == null) return false;
             list.ClearSelection();
             item.Selected = true;
