@@ -4,9 +4,8 @@ Public Class healthfacilitydetails
     Private Sub healthfacilitydetails_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim frm As Form
         Dim i As Integer
-        ' Re-enables every top-level control of the second MDI child. The cast throws unless that
-        ' child is a Form4.
-        frm = CType(LIMS.MdiChildren(1), Form4)
+        ' Re-enables every top-level control of the HS menu that opened this form.
+        frm = CType(LIMS.MdiChildren(0), HS)
         For i = 0 To frm.Controls.Count - 1
             frm.Controls(i).Enabled = True
         Next
@@ -19,15 +18,15 @@ Public Class healthfacilitydetails
         Dim tmpDistrictCode As Integer
         Dim tmphealthCode As Integer
         ' CInt turns a missing selection into 0 and throws on a non-numeric value, which would
-        ' stop Load before the Form4 controls are disabled.
+        ' stop Load before the HS controls are disabled.
         tmpDistrictCode = CInt(healthfacility.ComboBox1.SelectedValue)
         tmphealthCode = CInt(healthfacility.ComboBox2.SelectedValue)
 
         Dim frm As Form
         Dim i As Integer
-        ' The active MDI child must be a Form4 when this opens, or the cast throws. Its controls
-        ' stay disabled until FormClosed runs.
-        frm = CType(LIMS.ActiveMdiChild, Form4)
+        ' The active MDI child is the HS menu that opened this form. Its controls stay disabled
+        ' until FormClosed runs.
+        frm = CType(LIMS.ActiveMdiChild, HS)
         For i = 0 To frm.Controls.Count - 1
             frm.Controls(i).Enabled = False
         Next

@@ -3,7 +3,7 @@ Partial Public Class hsDataSet
     Inherits Global.System.Data.DataSet
     
     <Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-    Friend Sub InitVars(ByVal initTable As Boolean)
+    Friend Overloads Sub InitVars(ByVal initTable As Boolean)
         Me.tablehealthFacility = CType(MyBase.Tables("healthFacility"),healthFacilityDataTable)
         If (initTable = true) Then
             If (Me.tablehealthFacility Is Nothing) = false Then

@@ -1233,5 +1233,30 @@ Partial Public Class hsDataSet
     '''</summary>
     Public Delegate Sub monthRowChangeEventHandler(ByVal sender As Object, ByVal e As monthRowChangeEvent)
     
+    '''<summary>
+    '''Represents the method that will handle the officeNameRowChanging, officeNameRowChanged, officeNameRowDeleting, and officeNameRowDeleted events.
+    '''</summary>
+    Public Delegate Sub officeNameRowChangeEventHandler(ByVal sender As Object, ByVal e As officeNameRowChangeEvent)
+    
+    '''<summary>
+    '''Represents the method that will handle the openingBalanceRowChanging, openingBalanceRowChanged, openingBalanceRowDeleting, and openingBalanceRowDeleted events.
+    '''</summary>
+    Public Delegate Sub openingBalanceRowChangeEventHandler(ByVal sender As Object, ByVal e As openingBalanceRowChangeEvent)
+    
+    '''<summary>
+    '''Represents the method that will handle the openingBalance1RowChanging, openingBalance1RowChanged, openingBalance1RowDeleting, and openingBalance1RowDeleted events.
+    '''</summary>
+    Public Delegate Sub openingBalance1RowChangeEventHandler(ByVal sender As Object, ByVal e As openingBalance1RowChangeEvent)
+    
+    '''<summary>
+    '''Represents the method that will handle the personaldetailsRowChanging, personaldetailsRowChanged, personaldetailsRowDeleting, and personaldetailsRowDeleted events.
+    '''</summary>
+    Public Delegate Sub personaldetailsRowChangeEventHandler(ByVal sender As Object, ByVal e As personaldetailsRowChangeEvent)
+    
+    '''<summary>
+    '''Represents the method that will handle the unitrateRowChanging, unitrateRowChanged, unitrateRowDeleting, and unitrateRowDeleted events.
+    '''</summary>
+    Public Delegate Sub unitrateRowChangeEventHandler(ByVal sender As Object, ByVal e As unitrateRowChangeEvent)
+    
 End Class
 End Namespace

@@ -1,0 +1,40 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+
+
+Namespace VELLENO
+''' <summary>
+''' Preview of the opening balances of the current fiscal year (the openingbalance report), opened
+''' from Form7.
+''' </summary>
+Public Class Form8
+
+    Private Sub Form8_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim fiscalyear As fiscalyearBLL = New fiscalyearBLL()
+        Dim currentyear As hsDataSet.fiscalYear3DataTable = New hsDataSet.fiscalYear3DataTable
+        currentyear = fiscalyear.currentfiscalyear()
+        Dim fyear As String = CStr(currentyear.Rows(0).Item("year"))
+        Dim report As New openingbalance
+
+        'fiscalyear
+        Dim ParameterDiscreteValue As New ParameterDiscreteValue()
+        ParameterDiscreteValue.Value = fyear
+        Dim ParameterFields As ParameterFieldDefinitions
+        ParameterFields = report.DataDefinition.ParameterFields
+        Dim ParameterField As ParameterFieldDefinition
+        ParameterField = ParameterFields("fiscalyear")
+        Dim ParameterValues As ParameterValues = New ParameterValues()
+        ParameterValues = ParameterField.CurrentValues
+        ParameterValues.Clear()
+        ParameterValues.Add(ParameterDiscreteValue)
+        ParameterField.ApplyCurrentValues(ParameterValues)
+
+        CrystalReportViewer1.ReportSource = report
+        Me.CrystalReportViewer1.Refresh()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,55 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+
+
+Namespace VELLENO
+''' <summary>
+''' Preview of the issue document (CrystalReport16.rpt) of the issue whose number issueddetails set in issueddetails_hfno.
+''' </summary>
+Public Class Report16
+
+    Private Sub Report16_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim fiscalyear As fiscalyearBLL = New fiscalyearBLL()
+        Dim currentyear As hsDataSet.fiscalYear3DataTable = New hsDataSet.fiscalYear3DataTable
+        currentyear = fiscalyear.currentfiscalyear()
+        Dim fyear As String = CStr(currentyear.Rows(0).Item("year"))
+        Dim report = New ReportDocument
+        report.Load("CrystalReport16.rpt")
+
+        'Parameter values
+
+        'hfno
+        Dim ParameterDiscreteValue As New ParameterDiscreteValue()
+        ParameterDiscreteValue.Value = issueddetails_hfno
+        Dim ParameterFields As ParameterFieldDefinitions
+        ParameterFields = report.DataDefinition.ParameterFields
+        Dim ParameterField As ParameterFieldDefinition
+        ParameterField = ParameterFields("hfno")
+        Dim ParameterValues As ParameterValues = New ParameterValues()
+        ParameterValues = ParameterField.CurrentValues
+        ParameterValues.Clear()
+        ParameterValues.Add(ParameterDiscreteValue)
+        ParameterField.ApplyCurrentValues(ParameterValues)
+
+        'fy'
+        Dim ParameterDiscreteValue1 As New ParameterDiscreteValue()
+        ParameterDiscreteValue1.Value = fyear
+        Dim ParameterFields1 As ParameterFieldDefinitions
+        ParameterFields1 = report.DataDefinition.ParameterFields
+        Dim ParameterField1 As ParameterFieldDefinition
+        ParameterField1 = ParameterFields1("fy")
+        Dim ParameterValues1 As ParameterValues = New ParameterValues()
+        ParameterValues1 = ParameterField1.CurrentValues
+        ParameterValues1.Clear()
+        ParameterValues1.Add(ParameterDiscreteValue1)
+        ParameterField1.ApplyCurrentValues(ParameterValues1)
+
+        CrystalReportViewer1.ReportSource = report
+        Me.CrystalReportViewer1.Refresh()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,55 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+
+
+Namespace VELLENO
+''' <summary>
+''' Preview of the purchase order (CrystalReport31.rpt) whose number purchaseDetails set in form5_dano.
+''' </summary>
+Public Class Report31
+
+    Private Sub Report31_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim fiscalyear As fiscalyearBLL = New fiscalyearBLL()
+        Dim currentyear As hsDataSet.fiscalYear3DataTable = New hsDataSet.fiscalYear3DataTable
+        currentyear = fiscalyear.currentfiscalyear()
+        Dim fyear As String = CStr(currentyear.Rows(0).Item("year"))
+        Dim report = New ReportDocument
+        report.Load("CrystalReport31.rpt")
+
+        'Parameter values
+
+        'dano
+        Dim ParameterDiscreteValue As New ParameterDiscreteValue()
+        ParameterDiscreteValue.Value = form5_dano
+        Dim ParameterFields As ParameterFieldDefinitions
+        ParameterFields = report.DataDefinition.ParameterFields
+        Dim ParameterField As ParameterFieldDefinition
+        ParameterField = ParameterFields("dano")
+        Dim ParameterValues As ParameterValues = New ParameterValues()
+        ParameterValues = ParameterField.CurrentValues
+        ParameterValues.Clear()
+        ParameterValues.Add(ParameterDiscreteValue)
+        ParameterField.ApplyCurrentValues(ParameterValues)
+
+        'fy'
+        Dim ParameterDiscreteValue1 As New ParameterDiscreteValue()
+        ParameterDiscreteValue1.Value = fyear
+        Dim ParameterFields1 As ParameterFieldDefinitions
+        ParameterFields1 = report.DataDefinition.ParameterFields
+        Dim ParameterField1 As ParameterFieldDefinition
+        ParameterField1 = ParameterFields1("fy")
+        Dim ParameterValues1 As ParameterValues = New ParameterValues()
+        ParameterValues1 = ParameterField1.CurrentValues
+        ParameterValues1.Clear()
+        ParameterValues1.Add(ParameterDiscreteValue1)
+        ParameterField1.ApplyCurrentValues(ParameterValues1)
+
+        CrystalReportViewer1.ReportSource = report
+        Me.CrystalReportViewer1.Refresh()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,38 @@
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+
+
+Namespace VELLENO
+''' <summary>
+''' Total Commodity Received of the archived fiscal year that ReportQuery10 set in myfiscalyear.
+''' </summary>
+Public Class ReportQuery1
+
+    Private Sub ReportQuery1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim report = New ReportDocument
+        report.Load("CrystalReportQuery1.rpt")
+
+        'Parameter values
+
+        'fy: the archived fiscal year chosen in ReportQuery10
+        Dim ParameterDiscreteValue As New ParameterDiscreteValue()
+        ParameterDiscreteValue.Value = myfiscalyear
+        Dim ParameterFields As ParameterFieldDefinitions
+        ParameterFields = report.DataDefinition.ParameterFields
+        Dim ParameterField As ParameterFieldDefinition
+        ParameterField = ParameterFields("fy")
+        Dim ParameterValues As ParameterValues = New ParameterValues()
+        ParameterValues = ParameterField.CurrentValues
+        ParameterValues.Clear()
+        ParameterValues.Add(ParameterDiscreteValue)
+        ParameterField.ApplyCurrentValues(ParameterValues)
+
+        CrystalReportViewer1.ReportSource = report
+        Me.CrystalReportViewer1.Refresh()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.Close()
+    End Sub
+End Class
+End Namespace
