@@ -237,7 +237,7 @@ namespace VELLENO.Forms
             this.ddlBatch = new ClsComboBox(this.components);
             this.dgvTestgrid = new ClsGridControl(this.components);
             this.btndel = new ComButton(this.components);
-            this.dgvTestgrid.BeginInit();
+            ((ISupportInitialize)this.dgvTestgrid).BeginInit();
             base.SuspendLayout();
             this.label1.AutoSize = true;
             this.label1.Location = new Point(0x66, 0x68);
@@ -344,7 +344,7 @@ namespace VELLENO.Forms
             this.Text = "CreateTest";
             base.Load += new EventHandler(this.CreateTest_Load);
             base.Resize += new EventHandler(this.CreateTest_Resize);
-            this.dgvTestgrid.EndInit();
+            ((ISupportInitialize)this.dgvTestgrid).EndInit();
             base.ResumeLayout(false);
             base.PerformLayout();
         }

@@ -639,7 +639,7 @@ namespace VELLENO.Forms
             {
                 studentEnquiry reg = new studentEnquiry();
                 reg.isupdate = true;
-                studentEnquiry.ID = Convert.ToInt32(grdStudent.Rows[e.RowIndex].Cells[0].Value);
+                reg.ID = Convert.ToInt32(grdStudent.Rows[e.RowIndex].Cells[0].Value);
                 reg.MdiParent = this.MdiParent;
                 reg.Show();
                 Close();

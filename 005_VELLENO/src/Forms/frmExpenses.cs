@@ -157,7 +157,7 @@ namespace VELLENO.Forms
         private void btnReports_Click(object sender, EventArgs e)
         {
             if (!Class.getSettings.bIsPrint_UP) { Class.getSettings.Message_UserPermission("Print"); return; }
-            VELLENO.Class.ObjectClass clsobj = new Class.ObjectClass();
+            ObjectClass clsobj = new ObjectClass();
             ExpenseReports ExpReport = new ExpenseReports();
             ExpReport.MdiParent = this.MdiParent;
             ExpReport.Show();

@@ -790,7 +790,7 @@ namespace VELLENO.Forms
                         // only one course is paid for, the sum is limited to this payment.
                         dsDiscount = GetData.getInfo("SELECT IIF(ISNULL(SUM(Discount) ),0,SUM(Discount)) " +
                              "AS Discount FROM InstallmentDetails " +
-                             " WHERE StudId=" + this.m_Studid + strpayID + " AND StudPay=0 AND InstallmentAmount<>0"
+                             " WHERE StudId=" + m_Studid + strpayID + " AND StudPay=0 AND InstallmentAmount<>0"
                              , "Discount");
                         iPrevDiscount = Convert.ToInt32(dsDiscount.Tables[0].Rows[0][0]);
                         if (!isallreadysave)
@@ -884,8 +884,6 @@ namespace VELLENO.Forms
             }
         }
 
-        string CourseIds;
-        bool isNewCourse, multicoursealreadysaved;
         private void lstCourses_ItemChecked(object sender, ItemCheckedEventArgs e)
         {
 

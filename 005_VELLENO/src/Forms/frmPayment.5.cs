@@ -171,7 +171,7 @@ namespace VELLENO.Forms
                     columnnames[9] = "MultipleCourseIds";
                     this.m_PaymentID = this.maxID.MaxID("PaymentDetails", "PayID");
                     columnvalues[0] = this.m_PaymentID;
-                    columnvalues[1] = this.m_Studid;
+                    columnvalues[1] = m_Studid;
                     columnvalues[2] = newc;
                     DataSet tempds = new DataSet();
                     tempds = GetData.getInfo("select Fees from SubjectCourse where CourseID=" + newc, "SubjectCourse");
@@ -197,7 +197,7 @@ namespace VELLENO.Forms
             // Course fee and instalment count are written to every PaymentDetails row of the
             // student, so all courses of a multi-course payment stay equal. The fee is parsed and
             // written with the invariant culture so the SQL always gets a '.' decimal point.
-            y = this.dbsync.Myquery("update PaymentDetails set CourseFee=" + courseFee + " where StudID=" + this.m_Studid);
+            y = this.dbsync.Myquery("update PaymentDetails set CourseFee=" + courseFee + " where StudID=" + m_Studid);
             y = this.dbsync.Myquery("update PaymentDetails set NoOfInst=" + Convert.ToInt16(this.txtNoOfInstallment.Text.Trim()).ToString(CultureInfo.InvariantCulture) + "  where StudID=" + StudentId);
             // Old rows from instno onward must be deleted before the loop reinserts them with the
             // same instalment numbers. Otherwise each number would appear twice.
@@ -238,7 +238,7 @@ namespace VELLENO.Forms
                     nextInstallment = this.instPayid.ToString();
                 colvalsforips[0] = this.instPayid;
                 colvalsforips[1] = this.m_PaymentID;
-                colvalsforips[2] = this.m_Studid;
+                colvalsforips[2] = m_Studid;
 
                 colvalsforips[3] = this.dsAddedInstallments.Tables[0].Rows[x - 1]["StudPay"];
 
@@ -331,7 +331,7 @@ namespace VELLENO.Forms
                     nextInstallment = this.instPayid.ToString();
                 colvalsforips[0] = this.instPayid;
                 colvalsforips[1] = this.m_PaymentID;
-                colvalsforips[2] = this.m_Studid;
+                colvalsforips[2] = m_Studid;
                 colvalsforips[3] = this.dsAddedInstallments.Tables[0].Rows[x - 1]["StudPay"];
                 colvalsforips[4] = this.dsAddedInstallments.Tables[0].Rows[x - 1]["InstallmentAmount"];
                 colvalsforips[5] = x;

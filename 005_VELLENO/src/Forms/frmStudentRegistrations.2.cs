@@ -11,10 +11,6 @@ namespace VELLENO.Forms
 {
     public partial class frmStudentRegistrations : Form
     {
-        public static int ID;
-        public static float totalamt;
-        public static int fees;
-        public static float tax;
         public static float totalamt_M;
         public static int fees_M;
         public static float tax_M;

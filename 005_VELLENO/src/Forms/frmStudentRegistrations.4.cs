@@ -14,7 +14,6 @@ namespace VELLENO.Forms
 {
     public partial class frmStudentRegistrations : Form
     {
-        private System.DateTime dtRestrictDate;
 
         #region Button Events
         /// <summary>
@@ -238,7 +237,7 @@ namespace VELLENO.Forms
                             {
                                 // The cell click handler runs first so its per-row work happens,
                                 // then the checkbox is set explicitly to match chkAll.
-                                dgCourse_CellClick_1(dgSubject, new DataGridViewCellEventArgs(0, i));
+                                dgCourse_CellClick(dgSubject, new DataGridViewCellEventArgs(0, i));
                                 if (chkAll.Checked)
                                     dgSubject.Rows[i].Cells[0].Value = true;
                                 else if (!chkAll.Checked)

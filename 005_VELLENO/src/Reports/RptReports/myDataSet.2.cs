@@ -886,14 +886,8 @@ namespace VELLENO.Reports.RptReports {
         /// <summary>
         ///Represents strongly named DataRow class.
         ///</summary>
-        [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "2.0.0.0")]
         public partial class StudentPaymentRow : global::System.Data.DataRow {
             
-            /// <summary>
-            /// Cached typed table for StudentPaymentRow. Every accessor and null check in this row
-            /// reads its column through this field.
-            /// </summary>
-            private StudentPaymentDataTable tableStudentPayment;
             
             /// <summary>
             /// TaxAmount is an int, so tax is a whole number. A DBNull TaxAmount throws rather than

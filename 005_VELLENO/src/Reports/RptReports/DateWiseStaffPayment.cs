@@ -1,0 +1,72 @@
+namespace VELLENO.Reports.RptReports {
+    // A typed report over its layout DateWiseStaffPayment.rpt, as the report classes beside it; its data comes from SetDataSource.
+    public class DateWiseStaffPayment : global::CrystalDecisions.CrystalReports.Engine.ReportClass {
+        
+        public DateWiseStaffPayment() {
+        }
+        
+        public override string ResourceName {
+            get {
+                return "DateWiseStaffPayment.rpt";
+            }
+            set {
+            }
+        }
+        
+        public override bool NewGenerator {
+            get {
+                return true;
+            }
+            set {
+            }
+        }
+        
+        public override string FullResourceName {
+            get {
+                return "VELLENO.Reports.RptReports.DateWiseStaffPayment.rpt";
+            }
+            set {
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section1 {
+            get {
+                return base.ReportDefinition.Sections[0];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section2 {
+            get {
+                return base.ReportDefinition.Sections[1];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section3 {
+            get {
+                return base.ReportDefinition.Sections[2];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section4 {
+            get {
+                return base.ReportDefinition.Sections[3];
+            }
+        }
+
+        [System.ComponentModel.Browsable(false)]
+        [System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)]
+        public global::CrystalDecisions.CrystalReports.Engine.Section Section5 {
+            get {
+                return base.ReportDefinition.Sections[4];
+            }
+        }
+    }
+}
