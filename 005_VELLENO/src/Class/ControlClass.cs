@@ -88,10 +88,12 @@ namespace VELLENO.Class
             }
             else if (bIsRelease == true)
             {
-                getImagesPath = Application.StartupPath + @"\Images\";
-                // The database folder sits at the root of the system drive, and its name ends with
-                // the first two parts of getSettings.ver.
-                s_getDBPath = Path.GetPathRoot(Environment.SystemDirectory) + "BELLARO SOLUTIONS\\CIMS " + getSettings.ver[0] + "." + getSettings.ver[1];
+                getImagesPath = Path.Combine(Application.StartupPath, "Images") + Path.DirectorySeparatorChar;
+                // The database folder sits at the root of the system drive (on a system without
+                // drives, in the user's home folder), and its name ends with the first two parts
+                // of getSettings.ver.
+                string root = Environment.SystemDirectory != "" ? Path.GetPathRoot(Environment.SystemDirectory) : Environment.GetFolderPath(Environment.SpecialFolder.UserProfile);
+                s_getDBPath = Path.Combine(Path.Combine(root, "BELLARO SOLUTIONS"), "CIMS " + getSettings.ver[0] + "." + getSettings.ver[1]);
                 s_Version = 1;
             }
 

@@ -853,8 +853,38 @@ namespace Volume
 
             System.Text.StringBuilder FSName = new System.Text.StringBuilder(256); // File System Name
             strDriveLetter += ":\\";
-            GetVolumeInformation(strDriveLetter, VolLabel, (UInt32)VolLabel.Capacity, ref serNum, ref maxCompLen, ref VolFlags, FSName, (UInt32)FSName.Capacity);
+            try
+            {
+                GetVolumeInformation(strDriveLetter, VolLabel, (UInt32)VolLabel.Capacity, ref serNum, ref maxCompLen, ref VolFlags, FSName, (UInt32)FSName.Capacity);
+            }
+            catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException)
+            {
+                // No kernel32 (Linux): the serial comes from the board's serial number, or else
+                // from the machine's id.
+                serNum = SerialOfMachine();
+            }
             return Convert.ToString(serNum);
+        }
+
+        private static uint SerialOfMachine()
+        {
+            foreach (string file in new string[] { "/sys/class/dmi/id/board_serial", "/etc/machine-id", "/var/lib/dbus/machine-id" })
+            {
+                try
+                {
+                    string text = System.IO.File.ReadAllText(file).Trim();
+                    if (text == "")
+                        continue;
+                    uint hash = 2166136261;
+                    foreach (char c in text)
+                        hash = (hash ^ c) * 16777619;
+                    return hash;
+                }
+                catch (Exception)
+                {
+                }
+            }
+            return 0;
         }
     }
 }

@@ -304,7 +304,7 @@ namespace VELLENO.Forms
                 {
                     try
                     {
-                        this.newCon.insertImage(studID, Class.ControlClass.getImagesPath + "\\" + "DefaultPhoto.jpg");
+                        this.newCon.insertImage(studID, Class.ControlClass.getImagesPath + "DefaultPhoto.jpg");
                     }
                     catch (Exception exp)
                     {

@@ -146,7 +146,7 @@ namespace VELLENO.Forms
       
                
 
-        Bitmap bm = new Bitmap(System.Windows.Forms.Application.StartupPath + "\\DefaultPhoto.jpg");
+        Bitmap bm = new Bitmap(System.Windows.Forms.Application.StartupPath + "/DefaultPhoto.jpg");
 
         string strClearPhoto = "";
         string strRegNo = "";

@@ -1388,7 +1388,7 @@ namespace VELLENO.Forms
             {
                 item.Checked = false;
             }
-            pb_snap.Image = new Bitmap(Application.StartupPath + "\\DefaultPhoto.jpg");
+            pb_snap.Image = new Bitmap(Application.StartupPath + "/DefaultPhoto.jpg");
             label33.Text = "Add Photo";
             DateTime now = DateTime.Parse("1-1-1953");
             dtpDOB.Value = now;
@@ -1449,7 +1449,7 @@ namespace VELLENO.Forms
         {
             if (ClearTrainerImage == "ClearTImage")
             {
-                insRetrvImage.insertTrainerImage(ID, ControlClass.getImagesPath + @"\DefaultPhoto.jpg");
+                insRetrvImage.insertTrainerImage(ID, ControlClass.getImagesPath + "DefaultPhoto.jpg");
             }
             if (imgSource == "Browse")
             {
@@ -1514,7 +1514,7 @@ namespace VELLENO.Forms
             else
             {
                 pb_snap.Image = null;
-                pb_snap.Image = Image.FromFile(Application.StartupPath + "\\DefaultPhoto.jpg");
+                pb_snap.Image = Image.FromFile(Application.StartupPath + "/DefaultPhoto.jpg");
                 label33.Text = "Add Photo";
                 openStudPhoto.FileName = "";
                 ClearTrainerImage = "ClearTImage";

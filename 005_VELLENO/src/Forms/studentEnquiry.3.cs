@@ -63,7 +63,7 @@ namespace VELLENO.Forms
 			btnSave.Text="Save";
 			ID=0;
 			btnDelete.Enabled=false;
-			pb_snap.Image = new Bitmap(Application.StartupPath +"\\DefaultPhoto.jpg");
+			pb_snap.Image = new Bitmap(Application.StartupPath +"/DefaultPhoto.jpg");
 			label33.Text="Add Photo";
 			bCourseByClick=true;
 			chkAllCourse.Checked=false;
@@ -306,7 +306,7 @@ namespace VELLENO.Forms
 			}
 			else
 			{
-				pb_snap.Image =Image.FromFile(Application.StartupPath +"\\DefaultPhoto.jpg");
+				pb_snap.Image =Image.FromFile(Application.StartupPath +"/DefaultPhoto.jpg");
 				defaltImage=true;
 				label33.Text="Add Photo";
 			}
