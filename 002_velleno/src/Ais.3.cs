@@ -9,6 +9,8 @@ using Newtonsoft.Json.Linq;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Model;
 using velleno.Dto;
+using Field = velleno.Model.Field;
+using Templet = velleno.Model.Templet;
 using static velleno.Sys;
 
 namespace velleno

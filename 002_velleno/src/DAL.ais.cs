@@ -3,6 +3,8 @@ using Markdig;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using velleno.Dto;
+using Field = velleno.Model.Field;
+using Templet = velleno.Model.Templet;
 using velleno.Model;
 using System;
 using System.Collections.Generic;

@@ -13,7 +13,6 @@ using Microsoft.Practices.EnterpriseLibrary.Data;
 using System.Data.Common;
 using velleno.Model;
 using System.Data.SqlClient;
-using velleno.DAL;
 
 namespace velleno
 {

@@ -19,7 +19,6 @@ using ICSharpCode.SharpZipLib.Core;
 using AegisImplicitMail;
 using System.Net.Mail;
 using Senparc.Weixin.Work.Containers;
-using docHelper;
 
 
 namespace velleno

@@ -7,7 +7,6 @@ using System.Security.Cryptography;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using System.Web;
 using velleno.Model;
-using Utility;
 using System.Management;
 
 namespace velleno
@@ -268,7 +267,7 @@ namespace velleno
                 // Rows are passed to GetUnitDeep while other rows are still being rewritten, so
                 // its result must not depend on the Deep values of other rows.
                 foreach (DataRow unit in units.Rows)
-                    unit["Deep"] = GetUnitDeep(units, unit);
+                    unit["Deep"] = getNodeLevel(units, unit);
                 updateCmd = dbc.GetSqlStringCommand("update Units set Deep = @Deep where ID = @ID");
                 dbc.AddInParameter(updateCmd, "Deep", DbType.Int32, "Deep", DataRowVersion.Current);
                 dbc.AddInParameter(updateCmd, "ID", DbType.Int32, "ID", DataRowVersion.Original);

@@ -10,7 +10,6 @@ using System.Web;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using velleno.Model;
-using hc;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 
 namespace velleno
@@ -261,7 +260,7 @@ namespace velleno
         /// 克隆
         /// </summary>
         [MethodImplAttribute(MethodImplOptions.NoInlining)]
-        public static DbCommand CloneCommand(Database db, DbCommand cmd)
+        public static DbCommand CloneCommand(this Database db, DbCommand cmd)
         {
             DbCommand newCmd = db.GetSqlStringCommand(cmd.CommandText);
             // Every parameter is re-added as an input parameter. Only the command text, parameter

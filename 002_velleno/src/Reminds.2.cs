@@ -4,7 +4,7 @@ using System.Text.RegularExpressions;
 
 namespace velleno
 {
-	public static class Reminds
+	public static partial class Reminds
     {
         /// <summary>
         /// 解析富文本 img src URL 到照片文件

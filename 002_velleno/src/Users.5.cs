@@ -10,7 +10,6 @@ using System.Web.Security;
 
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Utility;
-using Utility;
 using velleno.Model;
 
 namespace velleno

@@ -7,7 +7,7 @@ using System.Linq;
 
 namespace velleno
 {
-    public static class wf
+    public static partial class wf
     {
         /// <summary>
         /// 计算工作流时间

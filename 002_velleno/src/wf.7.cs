@@ -4,7 +4,6 @@ using System.Data.Common;
 using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
-using myUtility;
 using velleno.Model;
 
 namespace velleno

@@ -12,7 +12,7 @@ namespace velleno
     /// <summary>
     /// 现在没再使用自定义的流程引擎了，该类中一些仅与原引擎相关的方法不再维护
     /// </summary>
-    public static class wf
+    public static partial class wf
     {
         /// <summary>
         /// 根据工作任务的记录编号获取其细节信息，特别是创建者、办理者等的具体身份信息

@@ -2,14 +2,12 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Text;
-using Util;
 using System.Linq;
 using System.Web;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using System.Data.Common;
 
 using velleno.Model;
-using Dg;
 using Newtonsoft.Json;
 
 namespace velleno
@@ -89,11 +87,11 @@ namespace velleno
                 using (DbCommand cmd = db.GetSqlStringCommand(sqlString))
                 {
                     db.AddInParameter(cmd, "TempletID", DbType.Int32, flow.TempletID);
-                    db.AddInParameter(cmd, "Nodes", DbType.String, Util.Util.XmlSerialiaze(flow.FlowNodes));
+                    db.AddInParameter(cmd, "Nodes", DbType.String, Util.XmlSerialiaze(flow.FlowNodes));
                     db.AddInParameter(cmd, "DataOpera", DbType.Byte, flow.DataOpera);
                     db.AddInParameter(cmd, "LastMender", DbType.String, flow.LastMender);
                     db.AddInParameter(cmd, "LastModified", DbType.DateTime, lastModified);
-                    db.AddInParameter(cmd, "Options", DbType.String, Util.Util.XmlSerialiaze(flow.Options));
+                    db.AddInParameter(cmd, "Options", DbType.String, Util.XmlSerialiaze(flow.Options));
 
                     ret = db.ExecuteNonQuery(cmd);
                 }
@@ -113,11 +111,11 @@ namespace velleno
                 using (DbCommand cmd = db.GetSqlStringCommand(sqlString))
                 {
                     db.AddInParameter(cmd, "TempletID", DbType.Int32, flow.TempletID);
-                    db.AddInParameter(cmd, "Nodes", DbType.String, Util.Util.XmlSerialiaze(flow.FlowNodes));
+                    db.AddInParameter(cmd, "Nodes", DbType.String, Util.XmlSerialiaze(flow.FlowNodes));
                     db.AddInParameter(cmd, "Builder", DbType.String, mender);
                     db.AddInParameter(cmd, "LastMender", DbType.String, mender);
                     db.AddInParameter(cmd, "LastModified", DbType.DateTime, lastModified);
-                    db.AddInParameter(cmd, "Options", DbType.String, Util.Util.XmlSerialiaze(flow.Options));
+                    db.AddInParameter(cmd, "Options", DbType.String, Util.XmlSerialiaze(flow.Options));
                     db.AddInParameter(cmd, "DataOpera", DbType.Byte, flow.DataOpera);
 
                     ret = db.ExecuteNonQuery(cmd);
@@ -126,7 +124,7 @@ namespace velleno
                     // only while no other insert for the same TempletID runs between the insert
                     // and this query.
                     object newId = db.ExecuteScalar(CommandType.Text, "select max(ID) from WorkFlow where TempletID = " + flow.TempletID);
-                    if (Util.Util.IsDbNullOrNull(newId))
+                    if (Util.IsDbNullOrNull(newId))
                         throw new Exception("操作失败：意外错误！");
                     flow.ID = (int)newId;
 
@@ -192,7 +190,7 @@ namespace velleno
                     string xml = reader[2] as string;
                     if (!string.IsNullOrEmpty(xml))
                     {
-                        flow.FlowNodes = Util.Util.XmlDeserialize<List<FlowNode>>(xml);
+                        flow.FlowNodes = Util.XmlDeserialize<List<FlowNode>>(xml);
                         foreach (FlowNode node in flow.FlowNodes)
                             node.FlowID = flow.ID;
                     }
@@ -208,7 +206,7 @@ namespace velleno
                     // WorkFlow's constructor assigns.
                     xml = reader[6] as string;
                     if (!string.IsNullOrEmpty(xml))
-                        flow.Options = Util.Util.XmlDeserialize<FlowOptions>(xml);
+                        flow.Options = Util.XmlDeserialize<FlowOptions>(xml);
 
                     // Add throws on a duplicate ID, which the primary key of WorkFlow rules out.
                     flows.Add(flow.ID, flow);
