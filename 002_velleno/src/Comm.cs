@@ -114,6 +114,102 @@ namespace velleno
         /// </summary>
         public static readonly decimal MaxDecimal = 999999999999999999.99M;
 
+        /// <summary>
+        /// 取刚插入记录的自增ID（Access 与 SQL Server 均支持 @@IDENTITY）
+        /// </summary>
+        internal static readonly string SqlGetLastID = "select @@IDENTITY";
+
+        /// <summary>
+        /// 后台任务的运行状态，null 表示未在运行
+        /// </summary>
+        internal static readonly BackTasks BackRunning = new BackTasks();
+
+        internal sealed class BackTasks
+        {
+            public string AiWiter;
+            public string AiKnowledge;
+        }
+
+        /// <summary>
+        /// 网站根目录的物理路径
+        /// </summary>
+        public static string AppPath { get { return Sys.AppPath; } }
+
+        /// <summary>
+        /// 数据库中保存的系统选项；数据库类型取当前连接的类型
+        /// </summary>
+        internal static EnvironmentVars Vars
+        {
+            get
+            {
+                EnvironmentVars vars = Sys.getVars();
+                vars.DatabaseType = Sys.DatabaseType;
+                return vars;
+            }
+        }
+
+        static readonly Markdig.MarkdownPipeline markdownPipeline = Markdig.MarkdownExtensions.UseAdvancedExtensions(new Markdig.MarkdownPipelineBuilder()).Build();
+
+        /// <summary>
+        /// Markdown 文本转为 HTML
+        /// </summary>
+        public static string MarkdownHtml(string markdown)
+        {
+            return string.IsNullOrEmpty(markdown) ? "" : Markdig.Markdown.ToHtml(markdown, markdownPipeline);
+        }
+
+        /// <summary>
+        /// 不区分大小写比较两个字符串
+        /// </summary>
+        public static bool EqualStr(string a, string b)
+        {
+            return string.Equals(a, b, StringComparison.OrdinalIgnoreCase);
+        }
+
+        internal static void AddInParameter(Database db, DbCommand cmd, string name, DbType dbType, object value)
+        {
+            db.AddInParameter(cmd, name, dbType, value);
+        }
+
+        /// <summary>
+        /// 打开尚未打开的连接
+        /// </summary>
+        internal static void OpenConnection(DbConnection cn)
+        {
+            if (cn.State != ConnectionState.Open) cn.Open();
+        }
+
+        /// <summary>
+        /// 在连接上开始一个事务（连接未打开时先打开）
+        /// </summary>
+        internal static DbTransaction IfNullThenBeginTransaction(DbConnection cn, DbTransaction tran = null)
+        {
+            if (tran != null) return tran;
+            OpenConnection(cn);
+            return cn.BeginTransaction();
+        }
+
+        /// <summary>
+        /// 查询是否有记录，sql 带一个参数
+        /// </summary>
+        internal static bool Exists(string sql, string paramName, object value)
+        {
+            Database db = Sys.db;
+            using (DbCommand cmd = db.GetSqlStringCommand(sql))
+            {
+                db.AddInParameter(cmd, paramName, value is int ? DbType.Int32 : DbType.String, value);
+                return DbHelper.isExist(db.ExecuteScalar(cmd));
+            }
+        }
+
+        /// <summary>
+        /// 通知各客户端刷新缓存的数据：客户端以更新时间比较后重新加载
+        /// </summary>
+        internal static void SendRefreshScriptToAllClients(string what)
+        {
+            Time.SetLastUpdatedTime();
+        }
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         static Comm()
         {
@@ -1319,6 +1415,26 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
                     NextClean = DateTime.Now.AddHours(2);
                 }
             }
+        }
+    }
+}
+
+namespace velleno
+{
+    /// <summary>
+    /// 把样式表内联到 HTML 元素的 style 属性（邮件和公众号正文不支持样式表），用 PreMailer.Net 完成。
+    /// 返回 body 的内容；原样式块不再保留。
+    /// </summary>
+    internal static class CssInliner
+    {
+        internal static string InlineCssIntoHtml(string html)
+        {
+            string result = PreMailer.Net.PreMailer.MoveCssInline(html, true).Html;
+            int start = result.IndexOf("<body>", StringComparison.OrdinalIgnoreCase);
+            int end = result.LastIndexOf("</body>", StringComparison.OrdinalIgnoreCase);
+            if (start < 0 || end < start) return result;
+            start += "<body>".Length;
+            return result.Substring(start, end - start);
         }
     }
 }

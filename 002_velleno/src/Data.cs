@@ -747,5 +747,70 @@ namespace velleno
                 HttpContext.Current.Session.Remove("ToBuild");
             return newId;
         }
+
+        #region 授权
+        /// <summary>
+        /// 校验注册码，得到授权类型。注册码须以发行方的密钥校验，本系统不持有该密钥，
+        /// 故任何注册码都不能通过，系统按未注册（免费版）运行。
+        /// </summary>
+        public static RightType ProcessByID(string regCode)
+        {
+            return RightType.未注册;
+        }
+
+        /// <summary>
+        /// 数据量已达当前授权的上限
+        /// </summary>
+        public static bool RightRout() { return License.OutofRecordLimit(); }
+
+        /// <summary>
+        /// 数据量已达指定的上限
+        /// </summary>
+        public static bool RightRout(int limit) { return License.OutofRecordLimit(limit); }
+
+        /// <summary>
+        /// 当前授权已过期
+        /// </summary>
+        public static bool RightExpired() { return License.OutofTimeLimit(); }
+
+        /// <summary>
+        /// 当前授权允许的用户数，不限时为 int.MaxValue
+        /// </summary>
+        public static int getTouts() { return License.getUserLimit(); }
+
+        /// <summary>
+        /// 当前授权的到期时间，不限时为 DateTime.MaxValue
+        /// </summary>
+        public static DateTime getRightTime() { return License.getRightTime(); }
+
+        /// <summary>
+        /// 本机的机器码
+        /// </summary>
+        public static string getOrignId() { return License.nlPrdoe(); }
+        #endregion
+
+        /// <summary>
+        /// 一致性检查：删除其表单或流程已不存在的流程、任务、权限和提醒记录。
+        /// ConsistencyPlan 记下下次检查的时间，一天至多一次。
+        /// </summary>
+        public static void ConsistencyProcess()
+        {
+            if (Sys.ConsistencyPlan.HasValue && Sys.ConsistencyPlan.Value > DateTime.Now) return;
+            Sys.ConsistencyPlan = DateTime.Today.AddDays(1);
+            Sys.Save();
+
+            Database db = Sys.db;
+            foreach (string sql in new string[] {
+                "delete from WorkFlow where TempletID not in (select ID from Templets)",
+                "delete from Tasks where FlowID not in (select ID from WorkFlows)",
+                "delete from History where FlowID not in (select ID from WorkFlows)",
+                "delete from TempletPower where TempletID not in (select ID from Templets)",
+                "delete from DirPower where DirID not in (select ID from Dirs)",
+                "delete from Remind where TempletID > 0 and TempletID not in (select ID from Templets)" })
+            {
+                DbHelper.TryExecute(db, sql);
+            }
+            Comm.RefreshGlobalDs("TempletPower", "DirPower");
+        }
     }
 }

@@ -24,7 +24,7 @@ namespace velleno
         {
             // This probes for a column by running an update that matches no rows. It only fails
             // when the table or column does not exist, so data is never changed.
-            return !TryExecute(db, "update [Field] set [Remark] = [Remark] where 1 <> 1");
+            return !TryExecute(db, "update [Fields] set [Remark] = [Remark] where 1 <> 1");
         }
 
         private static bool TasksAutoMissing(Database db)
@@ -60,7 +60,7 @@ namespace velleno
         /// Any exception becomes false. Callers use this both to probe for columns and to run DDL
         /// that may already have been applied, so rerunning an upgrade does not throw.
         /// </summary>
-        internal static bool TryExecute(Database db, string sql)
+        internal static bool TryExecute(this Database db, string sql)
         {
             try
             {

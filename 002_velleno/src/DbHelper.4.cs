@@ -154,7 +154,7 @@ namespace velleno
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        static void AddWeixinColumns(Database db)
+        static void AddUserWeixin(Database db)
         {
             if (Sys.IsAccess)
             {
@@ -222,7 +222,7 @@ namespace velleno
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        static void AddUserAdminAndSearch(Database db)
+        static void AddRoleUserAdmin(Database db)
         {
             if (Sys.IsAccess)
             {
@@ -244,7 +244,7 @@ namespace velleno
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        static void V_2_0_5_6(Database db)
+        static void Upgrade17(Database db)
         {
             TryExecute(db, "create index SX_Time on Info ([Time] desc)");
 

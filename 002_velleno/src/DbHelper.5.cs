@@ -12,7 +12,7 @@ namespace velleno
 	public static partial class DbHelper
 	{
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void UpVers5(Database db)
+		private static void AddTempletValidator(Database db)
 		{
 			#region 5.0改造
 
@@ -153,7 +153,7 @@ namespace velleno
 
 		/// <summary>升级到V18</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void UpVers18(Database db)
+		private static void AddInfoAudited(Database db)
 		{
 			#region 改造 Info，InfoComment 表
 
@@ -224,7 +224,7 @@ namespace velleno
 
 		/// <summary>升级到V15</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void UpVers15(Database db)
+		private static void AddUserMore(Database db)
 		{
 			// 增加一个　More 字段
 
@@ -236,7 +236,7 @@ namespace velleno
 
 		/// <summary>升级到V14</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void UpVers14(Database db)
+		private static void UpgradeUserShAddress(Database db)
 		{
 			// 删除一些账户字段
 			TryExecute(db, "ALTER TABLE [UserExInfo] DROP COLUMN InvoiceTitle");
@@ -272,7 +272,7 @@ namespace velleno
 
 		/// <summary> 升级到V12</summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static void UpVers12(Database db)
+		private static void AddUpgradeMark(Database db)
 		{
 			#region 迁移 VDR 绑定信息
 

@@ -263,7 +263,7 @@ namespace velleno
         /// </summary>
         /// <param name="db"></param>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void InitDatabase9(Database db)
+        private static void AddReadLogUid(Database db)
         {
             if (Sys.IsAccess)
             {
@@ -282,7 +282,7 @@ namespace velleno
         /// </summary>
         /// <param name="db"></param>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void InitDatabase10(Database db)
+        private static void AddInfoExt(Database db)
         {
             if (Sys.IsAccess)
             {

@@ -151,10 +151,10 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Concat(object a, object b) => string.Concat((string)a, (string)b);
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallCheckDb(object db) => CheckDb((Database)db);
+        private static bool CallCheckDb(object db) => CanUpgrade((Database)db);
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallInitDb(object db) => InitDb((Database)db);
+        private static void CallInitDb(object db) => FinishUpgrade((Database)db);
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool CallNeedUpgrade17(object db) => NeedUpgrade17((Database)db);
@@ -162,53 +162,21 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void CallUpgrade17(object db) => Upgrade17((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallFTCheck3Object(object db) => FTCheck3Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallFTCheck2Object(object db) => FTCheck2Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallFTInit2Object(object db) => FTInit2Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallFTCheckObject(object db) => FTCheckObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallFTInitObject(object db) => FTInitObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallPDFCheckObject(object db) => PDFCheckObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallPDFInitObject(object db) => PDFInitObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallFT8CheckObject(object db) => FT8CheckObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallFT8InitObject(object db) => FT8InitObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallUpgradeCheckObject(object db) => UpgradeCheckObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallUpgradeInitObject(object db) => UpgradeInitObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallFTInit3Object(object db) => FTInit3Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallSnapCheck11Object(object db) => SnapCheck11Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static bool CallSnapCheckObject(object db) => SnapCheckObject((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallSnapInit11Object(object db) => SnapInit11Object((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private static void CallSnapInitObject(object db) => SnapInitObject((Database)db);
 
         /// <summary>
         /// Passes the SQL on to TryExecute, which returns a bool instead of throwing.

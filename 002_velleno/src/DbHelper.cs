@@ -268,7 +268,7 @@ namespace velleno
 			// On SQL Server, "##" makes a global temporary table that any connection can see, so
 			// the 5-character random suffix is what keeps names apart. Access has no temporary
 			// tables, so a real table with a Temp_ prefix is used.
-			return (Sys.IsAccess ? "Temp_" : "##") + RnD(5);
+			return (Sys.IsAccess ? "Temp_" : "##") + Util.RanCode(5);
 		}
 
 		/// <summary>
@@ -379,6 +379,209 @@ namespace velleno
 				UpgradeStep14(db);
 			}
 			FinishUpgrade(db);
+		}
+
+		// UpgradeDataBase's numbered steps. Each step groups the probes and upgrades of one stage
+		// of the schema, in the order the tables grew; an upgrade runs only when its own probe
+		// finds it missing, because some of them reset data when they run.
+
+		/// <summary>
+		/// The upgrade is skipped when the database was already upgraded by this version, and
+		/// refused when a newer version of the program wrote it.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private static bool CanUpgrade(Database db)
+		{
+			int stored;
+			if (!int.TryParse(Sys.getVars().Version, out stored)) return true;
+			return stored < int.Parse(Sys.Version);
+		}
+
+		/// <summary>
+		/// Records the version that upgraded the database, with the current settings.
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private static void FinishUpgrade(Database db)
+		{
+			Sys.Save();
+		}
+
+		private static bool NeedUpgradeStep1(Database db)
+		{
+			return NeedAddInfoClickTimes(db) || NeedAddFolderLastMender(db) || NeedAddRoleSmsAllowSend(db)
+				|| NeedAddTempletPowerAllowAdd(db) || NeedWidenAutoComplete(db) || NeedAddTempletRelations(db);
+		}
+
+		private static void UpgradeStep1(Database db)
+		{
+			DatabaseType type = Sys.DatabaseType;
+			if (NeedAddInfoClickTimes(db)) UpgradeTempletsAndInfo(db, type);
+			if (NeedAddFolderLastMender(db)) UpgradeTempletFolders(db, type);
+			if (NeedAddRoleSmsAllowSend(db)) UpgradeMessagePowers(db, type);
+			if (NeedAddTempletPowerAllowAdd(db)) UpgradeTempletPower(db, type);
+			if (NeedWidenAutoComplete(db)) UpgradeFieldAutoComplete(db, type);
+			if (NeedAddTempletRelations(db)) UpgradeTempletRelations(db, type);
+		}
+
+		private static bool NeedUpgradeStep2(Database db)
+		{
+			return NeedAddTempletPowerReadComment(db) || HasHtmlTemplets(db);
+		}
+
+		private static void UpgradeStep2(Database db)
+		{
+			if (NeedAddTempletPowerReadComment(db)) UpdateV3_0(db, Sys.DatabaseType);
+			if (HasHtmlTemplets(db)) UpdateV2_0(db);
+		}
+
+		private static bool NeedUpgradeStep3(Database db)
+		{
+			return NeedAddWorkFlowOptions(db) || NeedAddHistoryMent(db) || NeedAddTempletPowerVisible(db) || NeedAddTempletGenerators(db);
+		}
+
+		private static void UpgradeStep3(Database db)
+		{
+			if (NeedAddWorkFlowOptions(db)) UpdateV2_2(db);
+			if (NeedAddHistoryMent(db)) UpdateHistoryMent(db);
+			if (NeedAddTempletPowerVisible(db)) UpdateV2_3(db);
+			if (NeedAddTempletGenerators(db)) UpdateV2_4(db);
+		}
+
+		private static bool NeedUpgradeStep4(Database db)
+		{
+			return NeedAddTempletOperations(db) || NeedAddRemindCheckMoment(db) || NeedAddAppBindProfile(db) || NeedUpgrade17(db);
+		}
+
+		private static void UpgradeStep4(Database db)
+		{
+			if (NeedAddTempletOperations(db)) V_2_0_5_4(db);
+			if (NeedAddRemindCheckMoment(db)) V_2_0_5_5(db);
+			if (NeedAddAppBindProfile(db)) UpVers16(db);
+			if (NeedUpgrade17(db)) Upgrade17(db);
+		}
+
+		private static bool NeedUpgradeStep5(Database db) { return NeedAddVsTempTime(db); }
+
+		private static void UpgradeStep5(Database db) { UpVers13(db); }
+
+		private static bool NeedUpgradeStep6(Database db) { return NeedAddRemindOptions(db); }
+
+		private static void UpgradeStep6(Database db) { UpVers17(db); }
+
+		private static bool NeedUpgradeStep7(Database db) { return NeedCreateTokens(db); }
+
+		private static void UpgradeStep7(Database db) { UpVers19(db); }
+
+		private static bool NeedUpgradeStep8(Database db) { return NeedAddTempletExtSetting(db); }
+
+		private static void UpgradeStep8(Database db) { UpVers20(db); }
+
+		private static bool NeedUpgradeStep9(Database db) { return AppBindsAppTypeMissing(db); }
+
+		private static void UpgradeStep9(Database db) { AddAppSendColumns(db); }
+
+		private static bool NeedUpgradeStep10(Database db) { return IsUpgradeMarkUnset(db); }
+
+		private static void UpgradeStep10(Database db) { InitDatabase11(db); }
+
+		private static bool NeedUpgradeStep11(Database db) { return IsUpgradeMarkBelow4(db); }
+
+		private static void UpgradeStep11(Database db) { InitDatabase(db); }
+
+		private static bool NeedUpgradeStep12(Database db) { return FieldRemarkMissing(db); }
+
+		private static void UpgradeStep12(Database db) { InitDatabase4(db); }
+
+		private static bool NeedUpgradeStep13(Database db) { return IsUpgradeMarkBelow5(db) || IsUpgradeMarkBelow6(db); }
+
+		private static void UpgradeStep13(Database db)
+		{
+			if (IsUpgradeMarkBelow5(db)) InitDatabase5(db);
+			if (IsUpgradeMarkBelow6(db)) InitDatabase6(db);
+		}
+
+		private static bool NeedUpgradeStep14(Database db) { return PlansFormDataMissing(db) || TasksAutoMissing(db); }
+
+		private static void UpgradeStep14(Database db)
+		{
+			if (PlansFormDataMissing(db)) InitDatabase7(db);
+			if (TasksAutoMissing(db)) InitDatabase8(db);
+		}
+
+		/// <summary>
+		/// A scalar query found a row: its result is neither null nor DBNull.
+		/// </summary>
+		public static bool isExist(object scalar)
+		{
+			return !Util.IsDbNullOrNull(scalar);
+		}
+
+		/// <summary>
+		/// Adds a parameter whose value may be null; null is stored as DBNull.
+		/// </summary>
+		public static void AddInParameterWithNullableValue(this Database db, DbCommand cmd, string name, DbType dbType, object value)
+		{
+			db.AddInParameter(cmd, name, dbType, value ?? DBNull.Value);
+		}
+
+		/// <summary>
+		/// 优化索引：为表单的唯一键、关联键、自动完成与查询所用字段建立 X_ 索引，删去不再需要的 X_ 索引。
+		/// templets 为 null 时处理全部表单。
+		/// </summary>
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public static void OptimizeIndex(List<Templet> templets)
+		{
+			Database db = Sys.db;
+			if (templets == null) templets = Templets.getTemplets();
+			var dic = new Dictionary<string, HashSet<string>>(StringComparer.OrdinalIgnoreCase);
+			foreach (Templet t in templets)
+			{
+				if (!dic.ContainsKey(t.TableName)) dic[t.TableName] = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+				if (t.UnionKeys != null)
+					foreach (string key in t.UnionKeys) AddFieldToDic(dic, t.TableName, key);
+				if (t.Relations != null)
+					foreach (Relation r in t.Relations)
+					{
+						AddFieldToDic(dic, t.TableName, r.KeyField);
+						Templet target = Templets.getTempletById(r.TargetTempletId);
+						if (target != null) AddFieldToDic(dic, target.TableName, r.ForeignKeyField);
+					}
+				foreach (Field f in Fields.getStaticFields(t.ID))
+				{
+					if (f.AutoComplete.HasValue && !string.IsNullOrEmpty(f.AutoComplete.Value.TempletTable))
+					{
+						AutoComplete ac = f.AutoComplete.Value;
+						AddFieldToDic(dic, ac.DynConditions, ac.TempletTable, t.TableName);
+						AddFilterFieldToDic(dic, ac.TempletTable, ac.Filter);
+					}
+					if (f.Query.HasValue && !string.IsNullOrEmpty(f.Query.Value.TempletTable))
+					{
+						Query q = f.Query.Value;
+						AddFieldToDic(dic, q.DynConditions, q.TempletTable, t.TableName);
+						AddFilterFieldToDic(dic, q.TempletTable, q.Filter);
+					}
+				}
+			}
+
+			foreach (KeyValuePair<string, HashSet<string>> kv in dic)
+			{
+				// Only tables of the templets being optimised lose unneeded indexes; a table that is
+				// only the target of a relation keeps the indexes it has.
+				bool own = templets.Exists(t => string.Equals(t.TableName, kv.Key, StringComparison.OrdinalIgnoreCase));
+				List<string> existing = getIndex(db, kv.Key);
+				foreach (string fieldName in kv.Value)
+				{
+					string indexName = Comm.IndexPrefix + fieldName;
+					if (!existing.Exists(x => string.Equals(x, indexName, StringComparison.OrdinalIgnoreCase)))
+						TryExecute(db, "create index [" + EscapeIdentifier(indexName) + "] on [" + EscapeIdentifier(kv.Key) + "] ([" + EscapeIdentifier(fieldName) + "])");
+				}
+				if (!own) continue;
+				foreach (string indexName in existing)
+				{
+					if (!kv.Value.Contains(indexName.Substring(Comm.IndexPrefix.Length)))
+						TryExecute(db, "drop index [" + EscapeIdentifier(indexName) + "] on [" + EscapeIdentifier(kv.Key) + "]");
+				}
+			}
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -55,33 +55,86 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static Delegate GetFunctionDelegate(IntPtr module, String functionName, Type delegateType)
         {
-            return null;
+            // kernel32 exists only on Windows; elsewhere no native function is loaded.
+            if (!IsWindows || module == IntPtr.Zero) return null;
+            IntPtr address = GetProcAddress(module, functionName);
+            return address == IntPtr.Zero ? null : System.Runtime.InteropServices.Marshal.GetDelegateForFunctionPointer(address, delegateType);
+        }
+
+        static bool IsWindows { get { return Environment.OSVersion.Platform == PlatformID.Win32NT; } }
+
+        /// <summary>
+        /// The edition whose limits apply: an unregistered system runs as the free edition, and a
+        /// pirated copy under the disguise-cracked limits.
+        /// </summary>
+        static RightType Edition { get { return Sys.LicenseType; } }
+
+        static bool IsFree { get { return Edition == RightType.未注册; } }
+
+        static bool IsTimeLimited { get { return Edition == RightType.授权给单位试用 || Edition == RightType.盗版; } }
+
+        /// <summary>
+        /// 授权到期时间，不限时为 DateTime.MaxValue
+        /// </summary>
+        internal static DateTime getRightTime()
+        {
+            return IsTimeLimited ? Sys.RegTime.AddDays(DaysLimitOnDisguiseCracked) : DateTime.MaxValue;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static String GetLocalCode()
         {
-            return null;
+            // The machine code is read from what this machine offers: its name, the addresses of
+            // its network adapters and, on Linux, its machine id. No Windows API is called.
+            var sb = new System.Text.StringBuilder(Environment.MachineName);
+            try
+            {
+                foreach (var nic in System.Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces())
+                {
+                    if (nic.NetworkInterfaceType == System.Net.NetworkInformation.NetworkInterfaceType.Loopback) continue;
+                    string mac = nic.GetPhysicalAddress().ToString();
+                    if (mac.Length > 0 && mac.Trim('0').Length > 0) sb.Append('|').Append(mac);
+                }
+            }
+            catch { }
+            foreach (string path in new[] { "/etc/machine-id", "/var/lib/dbus/machine-id" })
+            {
+                try
+                {
+                    if (System.IO.File.Exists(path)) { sb.Append('|').Append(System.IO.File.ReadAllText(path).Trim()); break; }
+                }
+                catch { }
+            }
+            return sb.ToString();
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofTimeLimit()
         {
-            return true;
+            // A time-limited licence is out of time before its registration time (a clock set
+            // back) and after its days have passed.
+            if (!IsTimeLimited) return false;
+            DateTime now = DateTime.Now;
+            return now <= Sys.RegTime || now > getRightTime();
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofUsersLimit()
         {
-            return true;
+            return Users.getUserCount() >= getUserLimit();
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static int getUserLimit()
         {
-            return 0;
+            if (IsFree) return UsersLimitOnFree;
+            if (Edition == RightType.个人版) return UsersLimitOnPersonal;
+            return int.MaxValue;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofRecordLimit()
         {
-            return true;
+            if (IsFree) return OutofRecordLimit(RecordLimitOnFree);
+            if (Edition == RightType.个人版) return OutofRecordLimit(RecordLimitOnPersonal);
+            if (IsTimeLimited) return OutofRecordLimit(RecordLimitOnDisguiseCracked);
+            return false;
         }
         /// <summary>
         /// This overload takes the record limit from the caller instead of from the constants
@@ -90,12 +143,13 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofRecordLimit(int limit)
         {
-            return true;
+            // Reached at the limit: the record that would go over it is refused.
+            return Comm.getRecordCount() >= limit;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofFlowLimit()
         {
-            return true;
+            return OutofTimeLimit() || OutofRecordLimit();
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -107,13 +161,23 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string nlPrdoe()
         {
-            return null;
+            // The machine code shown to the user: an MD5 digest of the local code in groups of four.
+            string hash = Util.MD5(GetLocalCode()).ToUpperInvariant();
+            var sb = new System.Text.StringBuilder();
+            for (int i = 0; i < 16; i += 4)
+            {
+                if (sb.Length > 0) sb.Append('-');
+                sb.Append(hash, i, 4);
+            }
+            return sb.ToString();
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static LicenseType rtTn03(string regCode)
         {
-            return (LicenseType)(object)null;
+            // A registration code is checked against its issuer's key, which this system does not
+            // hold: no code can be verified here, so every code is refused.
+            return LicenseType.未注册;
         }
     }
 }

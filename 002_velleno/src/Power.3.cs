@@ -288,7 +288,7 @@ namespace velleno
 				return OperatePower.CanRead;
 			}
 
-			var currDir = (Dir)Comm.Dir(dirid);
+			var currDir = Dirs.getDirById(dirid);
 
 			var firstDp = getDirPowerById(dirid);
 			// A directory with no role entries is closed to everyone except its builder.

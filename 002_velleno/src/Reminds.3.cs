@@ -194,7 +194,7 @@ namespace velleno
                 // The select list is replaced with a count and the highest ID: the count decides
                 // whether to notify and goes into the title, and the ID fills the title's field
                 // codes.
-                dbCommand.CommandText = Comm.Regs.SelectAll.Replace(sqlText, "select count(*), max(ID)");
+                dbCommand.CommandText = Regs.SelectAll.Replace(sqlText, "select count(*), max(ID)");
 
                 recordCount = 0;
                 var pvtFirstRecord = 0;
@@ -310,7 +310,7 @@ namespace velleno
                     {
                       // User-name fields are resolved by the getExerUsers overload that takes a
                       // command; it also applies ExcludeAssigned.
-                      dbCommand.CommandText = Comm.Regs.SelectAll.Replace(sqlText, Util.TrimEnd("select " + names.ToString(), "+','+"));
+                      dbCommand.CommandText = Regs.SelectAll.Replace(sqlText, Util.TrimEnd("select " + names.ToString(), "+','+"));
                       usersWithClient = getExerUsers(receivers.ExcludeAssigned, db, dbCommand);
                     }
 
@@ -374,7 +374,7 @@ namespace velleno
 
                     if (mobilesFields.Length > 0)
                     {
-                      dbCommand.CommandText = Comm.Regs.SelectAll.Replace(sqlText, Util.TrimEnd("select " + mobilesFields.ToString(), "+','+"));
+                      dbCommand.CommandText = Regs.SelectAll.Replace(sqlText, Util.TrimEnd("select " + mobilesFields.ToString(), "+','+"));
 
                       var sbMobiles = new StringBuilder();
                       using (var dr = db.ExecuteReader(dbCommand))

@@ -134,7 +134,98 @@ namespace velleno
             TopIconStyle = vars.TopIconStyle;
             Hotline = vars.Hotline;
             Api = vars.Api;
+
+            Ai = Util.BinDeserialize<AI>(db.ExecuteScalar(CommandType.Text, "select BinValue from Vars where [Key] = 'Ai'")) ?? new AI();
         }
+
+        /// <summary>
+        /// AI 设置，单独保存在 Vars 的 Ai 行
+        /// </summary>
+        public static AI Ai { get; private set; }
+
+        /// <summary>
+        /// 保存 AI 设置
+        /// </summary>
+        public static void Save(this AI ai)
+        {
+            SaveBinVar("Ai", Util.BinSerialiaze(ai), "AI设置");
+        }
+
+        static void SaveBinVar(string key, byte[] value, string remark)
+        {
+            using (DbCommand cmd = db.GetSqlStringCommand("update Vars set BinValue = @BinValue where [Key] = @Key"))
+            {
+                db.AddInParameter(cmd, "BinValue", DbType.Binary, value);
+                db.AddInParameter(cmd, "Key", DbType.String, key);
+                if (db.ExecuteNonQuery(cmd) > 0) return;
+            }
+            using (DbCommand cmd = db.GetSqlStringCommand("insert into Vars ([Key], BinValue, Remark) values (@Key, @BinValue, @Remark)"))
+            {
+                db.AddInParameter(cmd, "Key", DbType.String, key);
+                db.AddInParameter(cmd, "BinValue", DbType.Binary, value);
+                db.AddInParameter(cmd, "Remark", DbType.String, remark);
+                db.ExecuteNonQuery(cmd);
+            }
+        }
+
+        /// <summary>
+        /// Vars 表中一项设置的文本值，没有时为 null
+        /// </summary>
+        public static string GetSetting(string key)
+        {
+            using (DbCommand cmd = db.GetSqlStringCommand("select Remark from Vars where [Key] = @Key"))
+            {
+                db.AddInParameter(cmd, "Key", DbType.String, key);
+                return db.ExecuteScalar(cmd) as string;
+            }
+        }
+
+        /// <summary>
+        /// 生效的注册码：开发时以 App_Data\info.txt 为准
+        /// </summary>
+        public static string GetLicenseCode()
+        {
+            string infoPath = AppPath + "App_Data\\info.txt";
+            if (IsDeveloping && File.Exists(infoPath)) return File.ReadAllText(infoPath);
+            return RegCode;
+        }
+
+        /// <summary>
+        /// 服务器当前时间
+        /// </summary>
+        public static DateTime Now { get { return DateTime.Now; } }
+        public static DateTime serverTime { get { return DateTime.Now; } }
+
+        /// <summary>
+        /// 不支持 Oracle 数据库
+        /// </summary>
+        public static bool Oracle { get { return false; } }
+
+        /// <summary>
+        /// 当前登录用户名
+        /// </summary>
+        public static string LogonUser { get { return Util.getCurrentUserName(); } }
+
+        public static string CompanyName { get { return OrgName; } }
+        public static string DomainContent() { return OrgName ?? ""; }
+        public static bool MessageEnabled { get { return EnableMessage; } }
+        /// <summary>
+        /// 用户字段设置已加载
+        /// </summary>
+        public static bool UserFieldsEnabled { get { return EnabledUserFields != null; } }
+
+        /// <summary>
+        /// 名称排序用的中文区域
+        /// </summary>
+        public static readonly System.Globalization.CultureInfo CollationCultureInfo = System.Globalization.CultureInfo.GetCultureInfo("zh-CN");
+
+        public static DbType getDbType(Field f) { return Fields.getDbtype(f); }
+        public static int GetTempletId(Field f) { return f.TempletID; }
+
+        /// <summary>
+        /// 保存新用户的初始数据
+        /// </summary>
+        public static void SaveInitUserData() { Save(); }
 
         public static RightType LicenseType { get; set; }
         public static string RegCode { get; set; }

@@ -150,7 +150,7 @@ namespace velleno
 		{
 			var db = Sys.db;
 			var cmd = db.GetSqlStringCommand("select UserName from AppBinds where AppID = @AppID and AppUser = @AppUser");
-			db.addInPar(cmd, "AppID", DbType.String, appid);
+			db.AddInParameter(cmd, "AppID", DbType.String, appid);
 			db.AddInParameter(cmd, "AppUser", DbType.String, appUser);
 
 			return db.ExecuteScalar(cmd) as string;
@@ -169,7 +169,7 @@ namespace velleno
 			var _apps = new List<Model.QyApp>(Sys.Weixin.QyApps.Values);
 			string s = "";
 			var cmd = Sys.db.GetSqlStringCommand(@"select distinct AppID from AppBinds where UserName = @UserName and AppType = " + (byte)Model.AppType.Weixin);
-			Sys.db.addInPar(cmd, "UserName", DbType.String, userName);
+			Sys.db.AddInParameter(cmd, "UserName", DbType.String, userName);
             using (var rdr = Sys.db.ExecuteReader(cmd))
             {
                 while (rdr.Read())
@@ -194,7 +194,7 @@ namespace velleno
 		{
 			var db = Sys.db;
 			var cmd = db.GetSqlStringCommand(@"delete from AppBinds where UserName = @UserName and AppType = " + (byte)Model.AppType.Weixin);
-			db.addInPar(cmd, "UserName", DbType.String, userName);
+			db.AddInParameter(cmd, "UserName", DbType.String, userName);
 			db.ExecuteNonQuery(cmd);
         }
 
@@ -234,7 +234,7 @@ namespace velleno
 		{
 			var db = Sys.db;
 			var cmd = db.GetSqlStringCommand(@"delete from AppBinds where UserName = @UserName and AppType = " + (byte)Model.AppType.Feishu);
-			db.addInPar(cmd, "UserName", DbType.String, userName);
+			db.AddInParameter(cmd, "UserName", DbType.String, userName);
 			db.ExecuteNonQuery(cmd);
 		}
 		#endregion
@@ -261,9 +261,9 @@ namespace velleno
 			else
 				cmd = db.GetSqlStringCommand("delete from AppBinds where AppID = @AppID and (AppUser = @AppUser or UserName = @UserName)");
 
-			db.addInPar(cmd, "AppID", DbType.String, appid);
+			db.AddInParameter(cmd, "AppID", DbType.String, appid);
 			db.AddInParameter(cmd, "AppUser", DbType.String, appUser);
-			if (!isWx) db.addInPar(cmd, "UserName", DbType.String, userName);
+			if (!isWx) db.AddInParameter(cmd, "UserName", DbType.String, userName);
 			db.ExecuteNonQuery(cmd);
 
 			// The same command and its AppID and AppUser parameters are reused for the insert. In
