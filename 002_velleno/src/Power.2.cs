@@ -158,7 +158,7 @@ namespace velleno
             if (HttpContext.Current != null && HttpContext.Current.User.Identity.Name == userName)
                 rp = getRolePower();
             else
-                rp = isAnonymous ? PowerOfRole("匿名用户") : PowerOfUser(userName);
+                rp = isAnonymous ? getRolePower("匿名用户") : getRolePowerForUser(userName);
 
             if (rp.IsSysAdmin()) return getMaxTempletPower();
 
@@ -339,7 +339,7 @@ namespace velleno
             lock (Comm.objLock)
             {
                 // tid is an int, so building the select string from it stays a valid expression.
-                foreach (DataRow r in NKUH4CE0hv.Select("TempletID=" + tid))
+                foreach (DataRow r in powerTb.Select("TempletID=" + tid))
                 {
                     r.Delete();
                 }
@@ -348,7 +348,7 @@ namespace velleno
                 {
                     // Deny is never stored; a missing row for a role means Deny.
                     if (kvp.Value.MainPower != OperatePower.Deny)
-                        addTempletPowerRow(NKUH4CE0hv, tid, kvp.Key, kvp.Value);
+                        SetDataRow(powerTb, tid, kvp.Key, kvp.Value);
                 }
             }
             refreshPowers("TempletPower");
@@ -361,7 +361,7 @@ namespace velleno
             try
             {
                 System.Threading.Monitor.Enter(objLock, ref lockTaken);
-                foreach (DataRow r in NKUH4CE0hv.Select("TempletID=" + tid))
+                foreach (DataRow r in powerTb.Select("TempletID=" + tid))
                 {
                     r.Delete();
                 }
@@ -372,9 +372,9 @@ namespace velleno
                     for (int i = 0; i < roles.Length; i++)
                     {
                         string role = roles[i];
-                        addTempletPowerRow(NKUH4CE0hv, tid, role, tp);
+                        SetDataRow(powerTb, tid, role, tp);
                     }
-                    addTempletPowerRow(NKUH4CE0hv, tid, "匿名用户", tp);
+                    SetDataRow(powerTb, tid, "匿名用户", tp);
                 }
             }
             finally { if (lockTaken) System.Threading.Monitor.Exit(objLock); }
@@ -390,14 +390,14 @@ namespace velleno
             {
                 // Single quotes are doubled so that a role name containing one still forms a valid
                 // select expression.
-                foreach (DataRow r in NKUH4CE0hv.Select("Role='" + role?.Replace("'", "''") + "'"))
+                foreach (DataRow r in powerTb.Select("Role='" + role?.Replace("'", "''") + "'"))
                 {
                     r.Delete();
                 }
                 foreach (KeyValuePair<int, TempletPower> kvp in tps)
                 {
                     if (kvp.Value.MainPower != OperatePower.Deny)
-                        addTempletPowerRow(NKUH4CE0hv, kvp.Key, role, kvp.Value);
+                        SetDataRow(powerTb, kvp.Key, role, kvp.Value);
                 }
             }
             refreshPowers("TempletPower");
@@ -410,7 +410,7 @@ namespace velleno
             try
             {
                 System.Threading.Monitor.Enter(objLock, ref lockTaken);
-                foreach (DataRow r in NKUH4CE0hv.Select("Role='" + role?.Replace("'", "''") + "'"))
+                foreach (DataRow r in powerTb.Select("Role='" + role?.Replace("'", "''") + "'"))
                 {
                     r.Delete();
                 }
@@ -419,7 +419,7 @@ namespace velleno
                     // The role gets the same power on every template in the table.
                     foreach (DataRow r in Templets.Table.Rows)
                     {
-                        addTempletPowerRow(NKUH4CE0hv, (int)r["ID"], role, tp);
+                        SetDataRow(powerTb, (int)r["ID"], role, tp);
                     }
                 }
             }

@@ -60,7 +60,7 @@ namespace velleno
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Addable(int tid, TempletPower tp, bool ignoreProtect)
 		{
-			return Addable(tid, tp, ignoreProtect, Templets.GetWorkFlow(tid));
+			return Addable(tid, tp, ignoreProtect, wf.getTempletWorkFlow(tid));
 		}
 		/// <summary>
 		/// 获取表单<see cref="WorkFlow"/>的新增权限
@@ -81,7 +81,7 @@ namespace velleno
 			{
 				// When data comes over from another form, that form's workflow must also allow
 				// single-record add or update.
-				var rt = (Templet)Templets.Templet(refFrom.Value);
+				var rt = Templets.getTempletById(refFrom.Value);
 				if (rt != null && rt.WorkFlow != null)
 				{
 					if (rt.WorkFlow.DataOpera != DataOpera.ProcessOneDataAddOrUpdate) return false;
@@ -98,7 +98,7 @@ namespace velleno
 			{
 				return true;
 			}
-			return !IsOperateProtected(tid, Operate.Add);
+			return !Protected(tid, Operate.Add);
 		}
 
 
@@ -124,7 +124,7 @@ namespace velleno
 				p = curNode.Power;
 				if (p.SubTempletWritable(subTemplet.TableName))
 				{
-					return !IsOperateProtected(subTemplet.ID, Operate.Add);
+					return !Protected(subTemplet.ID, Operate.Add);
 				}
 				return false;
 			}
@@ -183,7 +183,7 @@ namespace velleno
 			}
 			// Runs outside the lock, after all rows of the whole directory subtree have been
 			// replaced.
-			CommitTable("DirPower");
+			refreshPowers("DirPower");
 		}
 
 
@@ -306,7 +306,7 @@ namespace velleno
 
 			//从角色中读取权限
 			OperatePower resultOp = OperatePower.UserNotLogon;
-			foreach (string roleName in getRolesForUser(userName))
+			foreach (string roleName in System.Web.Security.Roles.GetRolesForUser(userName))
 			{
 				// Keeps the highest power across all of the user's roles and stops early at
 				// CanEdit, the top level.
@@ -365,7 +365,7 @@ namespace velleno
 				if (tp.Visible) return tp.AdminMadeByOther;
 				return false;
 			}
-			OperatePower thisPower = getOperatePower(objItem, tp);
+			OperatePower thisPower = getActualMDPower(objItem, tp);
 			switch (om)
 			{
 				case Operate.Transfer:

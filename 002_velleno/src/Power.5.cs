@@ -28,7 +28,7 @@ namespace velleno
                 if (flowContext.NodeProcessing != null)
                     return flowContext.NodeProcessing.Power.SubTempletReadable(subTempletTable);
 
-                var nodes = wf.getParticipantNodeIds(Users.Id, flowContext.FlowInstance);
+                var nodes = wf.getParticipantNodeIds(Users.getCurrentUser(), flowContext.FlowInstance);
                 //找到一个对当前子模板有可读权限的节点，则有权限
                 bool b = false;
                 foreach (string nid in nodes)

@@ -219,6 +219,55 @@ namespace velleno
             }
         }
 
+        /// <summary>
+        /// 清除所有用户的权限缓存
+        /// </summary>
+        public static void ClearPowerCache()
+        {
+            HttpRuntime.Cache.Remove("UserPowers");
+        }
+
+        /// <summary>
+        /// 权限已变化：各用户的权限上下文在下次使用时重新读取
+        /// </summary>
+        public static void RefreshCachePower()
+        {
+            Time.SetLastPowerChanged();
+            ClearPowerCache();
+        }
+
+        /// <summary>
+        /// 当前用户最新的模板权限
+        /// </summary>
+        public static TempletPower getFreshTempletPower(int tid)
+        {
+            return getFreshTempletPower(tid, Util.getUserName());
+        }
+
+        /// <summary>
+        /// 当前用户能否删除表单中的记录：有编辑权，或可见且可管理他人的记录
+        /// </summary>
+        public static bool Deletable(int tid)
+        {
+            TempletPower tp = getTempletPower(tid);
+            if (tp.MainPower == OperatePower.CanEdit) return true;
+            return tp.Visible && tp.AdminMadeByOther;
+        }
+
+        /// <summary>
+        /// 当前用户对表单有任何权限（fresh 时不用缓存）
+        /// </summary>
+        static bool HasTempletPower(int tid, bool fresh)
+        {
+            TempletPower tp = fresh ? getFreshTempletPower(tid) : getTempletPower(tid);
+            return tp.MainPower != OperatePower.Denied;
+        }
+
+        static bool IsTableEmptyOrNull(System.Collections.ICollection items)
+        {
+            return items == null || items.Count == 0;
+        }
+
         #region 从数据表权限
 
         /// <summary>

@@ -228,7 +228,7 @@ namespace velleno
 
         internal static void WritePowerToTable(object table, int id, object name, object power)
         {
-        rHHH1vXlgg((DataTable)table, id, (string)name, (TempletPower)power);
+        SetDataRow((DataTable)table, id, (string)name, (TempletPower)power);
         }
 
         /// <summary>
@@ -248,7 +248,7 @@ namespace velleno
 
         internal static void InvokeNameHandler(object name)
         {
-            RCTHpGxMEL((string)name);
+            refreshPowers((string)name);
         }
 
         internal static void SetLastUpdatedTime()

@@ -227,7 +227,7 @@ namespace velleno
                     RoleTb.Rows.Add(dr);
             }
             // Saving happens after the lock is released and writes the whole RolePower table.
-            saveTable("RolePower");
+            refreshPowers("RolePower");
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static RolePower getRolePowerForUser(string userName)

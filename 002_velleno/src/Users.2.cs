@@ -56,7 +56,7 @@ namespace velleno
 				// against concurrent readers.
 				DataRow dr1 = UsersTable.Rows.Find(userName);
 				if (dr1 != null)
-					lock (gl)
+					lock (Comm.objLock)
 					{
 						dr1.Delete();
 						UsersTable.AcceptChanges();
@@ -113,7 +113,7 @@ namespace velleno
 			RolePower srcrp = Power.getRolePower(srcRole);
 			// Permissions from SavePower are written outside the transaction below, so a rollback
 			// there does not undo them.
-			SavePower(roleName, srcrp);
+			Power.setPower(roleName, srcrp);
 
 			Database db = Sys.db;
 			using (DbConnection cn = db.CreateConnection())

@@ -139,10 +139,9 @@ namespace velleno
 								}
 								if (changed)
 								{
-									// Instances are serialized through XmlDom.GetXmlString, while
-									// WorkFlow and Remind rows use OuterXml; keep each table's
-									// format as it is.
-									pFlow.Value = XmlDom.GetXmlString(doc);
+									// The loaded document keeps its XML declaration, so OuterXml
+									// writes the instance back in the form it was read.
+									pFlow.Value = doc.OuterXml;
 									pID.Value = dr[0];
 									db.ExecuteNonQuery(cmd, tr);
 								}
@@ -390,7 +389,7 @@ namespace velleno
 			bool allow = rp.SysAdmin || rp.ChangeRealName || Sys.AllowChangeRealNameBySelf;
 			if (allow)
 			{
-				CheckRealName(RealName, userName);
+				chkRealName(RealName, userName);
 			}
 			MembershipUser user = Membership.GetUser(false);
 			// The question and answer are changed only when both are given and the question field
@@ -409,7 +408,7 @@ namespace velleno
 					// On SQL Server the answer is hashed with the user's password salt and the
 					// membership hash algorithm, so it can be compared the way the provider stores
 					// it; on Access it is written as given.
-					Answer = EncodeAnswer(Answer, salt, Membership.HashAlgorithmType);
+					Answer = EncodePassword(Answer, salt, Membership.HashAlgorithmType);
 				}
 				cmd = db.GetSqlStringCommand("UPDATE aspnet_Membership SET [PasswordQuestion] = @Question, PasswordAnswer = @Answer WHERE @UserId = UserId");
 				Comm.AddInParameter(db, cmd, "Question", DbType.String, Question);
@@ -427,7 +426,7 @@ namespace velleno
 				user.Email = Email;
 				Membership.UpdateUser(user);
 			}
-			UpdateUserProfile(userName, Sex, Phone, Address, Zip, RealName, allow);
+			UpdateUserExInfo(userName, Sex, Phone, Address, Zip, RealName, allow);
 		}
 	}
 }

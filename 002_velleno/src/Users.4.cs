@@ -240,7 +240,7 @@ namespace velleno
 				{
 					// Cached rows are changed under the shared lock, and AcceptChanges keeps the
 					// edit from showing up as a pending change.
-					lock (ga3AirAk2B)
+					lock (Comm.objLock)
 					{
 						res["RealName"] = realName;
 						UsersTable.AcceptChanges();
@@ -288,7 +288,7 @@ namespace velleno
 				return;
 			}
 
-			lock (ga3AirAk2B)
+			lock (Comm.objLock)
 			{
 				row["IsRector"] = isRector;
 				row["RealName"] = realName;

@@ -39,7 +39,7 @@ namespace velleno
             bool locked = false;
             try
             {
-                System.Threading.Monitor.Enter(ga3AirAk2B, ref locked);
+                System.Threading.Monitor.Enter(Comm.objLock, ref locked);
                 if (r != null)
                 {
                     r["UnitID"] = tarUnitId;
@@ -50,7 +50,7 @@ namespace velleno
             }
             finally
             {
-                if (locked) System.Threading.Monitor.Exit(ga3AirAk2B);
+                if (locked) System.Threading.Monitor.Exit(Comm.objLock);
             }
 
             Comm.RefreshGlobalDs("Users");//个人数据修改没有大的动作，不至于清空再重建数据，只需要业务办理人刷新就可以
@@ -113,7 +113,7 @@ namespace velleno
                     "LastPasswordChangedDate = @CurrentTimeUtc WHERE @UserId = UserId");
             db.AddInParameter(dbc, "NewPassword", DbType.String, encodedPassword);
             // Writes the integer value of PasswordFormat.Hashed.
-            db.AddInParameter(dbc, "PasswordFormat", DbType.Int32, PasswordFormat.Hashed.GetHashCode());
+            db.AddInParameter(dbc, "PasswordFormat", DbType.Int32, MembershipPasswordFormat.Hashed.GetHashCode());
             db.AddInParameter(dbc, "PasswordSalt", DbType.String, salt);
             // Access takes local time, while SQL Server takes UTC. Both are sent as a string in
             // the Time.Default format.
@@ -159,6 +159,35 @@ namespace velleno
             Logout(user, password);
             KickOffIndentityCache(user);
             return password;
+        }
+
+        /// <summary>
+        /// The provider checks the password answer before a reset.
+        /// </summary>
+        static bool EnsureResetPassword()
+        {
+            return Membership.EnablePasswordReset && Membership.RequiresQuestionAndAnswer;
+        }
+
+        /// <summary>
+        /// Ends the user's sign-in on this request when it is that user, and logs the reset.
+        /// </summary>
+        static void Logout(MembershipUser user, string newPassword)
+        {
+            HttpContext context = HttpContext.Current;
+            if (context != null && context.User != null && string.Equals(context.User.Identity.Name, user.UserName, StringComparison.OrdinalIgnoreCase))
+                FormsAuthentication.SignOut();
+            OperaLog(user.UserName, "密码已重置");
+        }
+
+        /// <summary>
+        /// Drops the user's cached rights and marks a new sign-in time, so that the sessions signed
+        /// in before it are signed out where repeated sign-in is not allowed.
+        /// </summary>
+        static void KickOffIndentityCache(MembershipUser user)
+        {
+            HttpRuntime.Cache["u_" + user.UserName] = DateTime.Now;
+            Power.ClearPowerCache(user.UserName);
         }
 
         static string GenerateSalt()
@@ -404,7 +433,7 @@ namespace velleno
                 bool locked = false;
                 try
                 {
-                    System.Threading.Monitor.Enter(ga3AirAk2B, ref locked);
+                    System.Threading.Monitor.Enter(Comm.objLock, ref locked);
                     DataRow r = UnitsTable.Rows.Find(unitid);
                     if (r != null)
                     {
@@ -414,7 +443,7 @@ namespace velleno
                 }
                 finally
                 {
-                    if (locked) System.Threading.Monitor.Exit(ga3AirAk2B);
+                    if (locked) System.Threading.Monitor.Exit(Comm.objLock);
                 }
                 Comm.RefreshGlobalDs("Units");//机构数据不轻易修改
             }
@@ -501,7 +530,7 @@ namespace velleno
         /// </summary>
         public static UserInfo getCurrentUser()
         {
-            string haveUser = LoginBox.GetLoginUser();
+            string haveUser = Util.getUserName();
             if (IsAnonymous(haveUser))
             {
                 return new UserInfo(-1, -1, "匿名", "匿名");
@@ -537,7 +566,7 @@ namespace velleno
             log = DateTime.Now.ToString("yy/MM/dd HH:mm ") + log + "\r\n";
             try
             {
-                uc8AtUM9kA.EnterWriteLock();
+                rwlSync.EnterWriteLock();
                 File.AppendAllText(path, log, Encoding.GetEncoding("utf-8"));
             }
             catch //系统日志记录失败，会引起递归死循环，这里要避免。最容易发生的情况是文件正在被QC等日志查看工具打开。
@@ -545,7 +574,7 @@ namespace velleno
             }
             finally
             {
-                uc8AtUM9kA.ExitWriteLock();
+                rwlSync.ExitWriteLock();
             }
         }
 
@@ -555,11 +584,11 @@ namespace velleno
         /// </summary>
         public static void OperaLog(string log)
         {
-            // Logs only when IsWindows is true, and does nothing otherwise.
-            if (IsWindows)
+            // Logs only when the operation log is switched on, and does nothing otherwise.
+            if (Sys.EnOperaLog)
             {
-                string user = LoginBox.GetLoginUser();
-                velleno.System.Log(user, log);
+                string user = Util.getUserName();
+                OperaLog(user, log);
             }
         }
         #endregion

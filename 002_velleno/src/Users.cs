@@ -81,7 +81,7 @@ namespace velleno
 			{
 				try
 				{
-					SetUser(UserName, unitid, Sex, Phone, Address, Zip, RealName);
+					SaveUserExInfo(UserName, unitid, Sex, Phone, Address, Zip, RealName);
 				}
 				catch
 				{
@@ -395,6 +395,20 @@ namespace velleno
 
 		}
 		#endregion
+
+		/// <summary>
+		/// 当前授权允许的用户数
+		/// </summary>
+		static int Max { get { return License.getUserLimit(); } }
+
+		/// <summary>
+		/// 当前时刻 Ticks 的末 n 位数字，用于生成不重复的名称
+		/// </summary>
+		static string ticks(int n)
+		{
+			string s = DateTime.Now.Ticks.ToString();
+			return s.Substring(s.Length - n);
+		}
 
 		#region chkUserName(string UserName)
 		/// <summary>
