@@ -11,6 +11,7 @@ using System.Web;
 
 using AegisImplicitMail;
 using velleno.Model;
+using Task = System.Threading.Tasks.Task;
 using velleno.Utility;
 
 namespace velleno

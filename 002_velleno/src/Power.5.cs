@@ -274,10 +274,10 @@ namespace velleno
                 if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
 
                 //保证当前用户是流程的当前参与者：
-                string[] nodeIds = wf.getCurrentNodeIds(flow.GetStatus());
+                var nodeIds = wf.getCurrentNodeIds(flow.GetStatus());
                 // Only nodes that are current in the instance status count, so having executed
                 // earlier nodes does not allow editing.
-                var nodes = wflow.FlowNodes.FindAll(n => DataHelper.IsIn(n.NodeId, nodeIds));
+                var nodes = wflow.FlowNodes.FindAll(n => nodeIds.Contains(n.NodeId));
 
                 return wf.IsRealExecutor(flow, user, nodes);
             }

@@ -133,7 +133,7 @@ namespace velleno
                 // forever.
                 while (nextTime < sixMin)
                 {
-                  nextTime = nextTime.Plus(loopCycle.Quantity, loopCycle.TimeUnit);
+                  nextTime = Time.addTimeSpan(nextTime, loopCycle.Quantity, loopCycle.TimeUnit);
                 }
                 // Day cycles keep the original time of day, so adding days cannot drift the hour,
                 // minute or second.
@@ -155,7 +155,7 @@ namespace velleno
                 // those updated after LastCheck. This is skipped when any filter value is a
                 // variable, a code or starts with "{", because those conditions already depend on
                 // time.
-                if (CheckRemindCondIfLastCheck(loopCycle) && lastCheck.HasValue)
+                if (loopCycle.IgnoreUnchanged && lastCheck.HasValue)
                 {
                   if (!condition.Filters.Exists(fc =>
                   {
@@ -618,7 +618,7 @@ namespace velleno
                 var way = (NotifyWay)(byte)row[2];
 
                 var exers = row[3] as string;
-                var checkExers = !exers.isEmpty();
+                var checkExers = !string.IsNullOrEmpty(exers);
 
                 if (checkExers)
                 {
@@ -656,7 +656,7 @@ namespace velleno
                 // NotExer lists people to notify who are not executors; they get the flow's name
                 // and who started it, and a link without the task.
                 exers = row[4] as string;
-                checkExers = !exers.isEmpty();
+                checkExers = !string.IsNullOrEmpty(exers);
 
                 if (checkExers)
                 {

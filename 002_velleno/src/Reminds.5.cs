@@ -218,7 +218,7 @@ namespace velleno
                                         // Users from units are merged into any users found from
                                         // user fields. For the same key, the unit result
                                         // overwrites the earlier value.
-                                        var dest = getExerUsers(unitExecutor, null);
+                                        var dest = unitExecutor.getExerUsers(null);
                                         if (users == null) users = dest;
                                         else
                                         {
@@ -317,7 +317,7 @@ namespace velleno
                                                 unitExecutor.Users = new StringCollection();
                                                 unitExecutor.Users.AddRange(userNames.ToArray());
                                             }
-                                            var m = getExerUsers(unitExecutor, null);
+                                            var m = unitExecutor.getExerUsers(null);
                                             // This merge follows the same rule as the unit merge
                                             // above: keys already present take the newer value.
                                             if (users == null)
@@ -348,7 +348,7 @@ namespace velleno
                                     }
                                 }
                                 else//非手动收件人时的简单处理
-                                    users = getExerUsers(executor, null);
+                                    users = executor.getExerUsers(null);
 
                                 remindTo.Users = users;
                                 bool withCount;
@@ -450,7 +450,7 @@ namespace velleno
                                 RemindOption option = Util.XmlDeserialize<RemindOption>(reader[8] as string);
                                 if (option.Incident != Incident.None)
                                 {
-                                    string content2 = generateReport(templet, filter, option.Incident, option.Incidented);
+                                    string content2 = Data.getSnapshot(templet, filter, option.Incident, option.Incidented);
                                     if (!String.IsNullOrEmpty(content2))
                                     {
                                         // A generated report that comes back as a data: URI is

@@ -12,6 +12,8 @@ using MiniExcelLibs;
 using MiniSoftware;
 
 using velleno.Model;
+using Task = System.Threading.Tasks.Task;
+using Action = System.Action;
 
 namespace velleno
 {
@@ -179,7 +181,7 @@ namespace velleno
                         try
                         {
                             string token = Senparc.Weixin.Work.Containers.AccessTokenContainer.TryGetToken(app.CorpID, app.Secret, false);
-                            object wxMsg = ProcessWeixinContent(token, content, subject, app, Users.getDisplayName(Users.getCurrentUserName()), null, null);
+                            object wxMsg = ProcessWeixinContent(token, content, subject, app, Users.getDisplayName(Util.getCurrentUserName()), null, null);
                             string text = wxMsg as string;
                             Senparc.Weixin.Work.AdvancedAPIs.Mass.MassResult massResult;
                             if (text != null)
@@ -241,7 +243,7 @@ namespace velleno
                         try
                         {
                             string token = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, app.Secret, false);
-                            object wxMsg = ProcessWeixinContent(token, content, subject, app, Users.getDisplayName(Users.getCurrentUserName()), null, null);
+                            object wxMsg = ProcessWeixinContent(token, content, subject, app, Users.getDisplayName(Util.getCurrentUserName()), null, null);
                             string text = wxMsg as string;
                             Senparc.Weixin.ReturnCode code;
                             if (text != null)

@@ -429,12 +429,95 @@ namespace velleno
 
             RemindContent con = new RemindContent { MailContent = content };
             if ((way & NotifyWay.SMS) > 0)
-                con.SmsContent = HtmlAnalyze(content, false);
+                con.SmsContent = Util.ClearHtmlTags(content, false);
             con.MsgContent = content;
             con.WeixinContent = content;
             // RemindId is null, so internal messages go out through SendMsg.
             Notify(way, new RemindTo(exers), subject, con, null, user);
         }
         #endregion
+
+        /// <summary>
+        /// 定时检查正在进行中：下一次触发遇到时直接返回
+        /// </summary>
+        static bool AutoChecking;
+
+        /// <summary>
+        /// 提醒内容：标题，以及站内消息、短信、邮件、微信各自的正文
+        /// </summary>
+        public static RemindContent MakeRemindInfo(string title, string message, string sms, string mail, string weixin)
+        {
+            return new RemindContent(title, message, sms, mail, weixin);
+        }
+
+        /// <summary>
+        /// 记录新增或修改后检查表单的提醒：在后台执行，不等待
+        /// </summary>
+        /// <param name="templets">一个表单（Templet）或多个表单（List&lt;Templet&gt;）</param>
+        /// <param name="moment">触发的时机，与提醒的检查时机相与</param>
+        /// <param name="updateTime">只检查此时间之后更新的记录</param>
+        /// <param name="delay">开始前等待的毫秒数</param>
+        public static void CheckRemind(object templets, CheckMoment moment, DateTime updateTime, int delay)
+        {
+            var task = new CheckTask(templets, moment, updateTime, delay);
+            System.Threading.ThreadPool.QueueUserWorkItem(state => ((CheckTask)state).Run(), task);
+        }
+
+        /// <summary>
+        /// 记录新增或修改后检查表单的提醒，检查刚才一分钟内更新的记录
+        /// </summary>
+        public static void CheckRemind(Templet templet)
+        {
+            CheckRemind(templet, CheckMoment.AddOrUpdate, DateTime.Now.AddMinutes(-1), 0);
+        }
+
+        /// <summary>
+        /// 收件人字段中的用户名（多个以分隔符分开）对应的用户及其ID，排除已指定的用户
+        /// </summary>
+        static Dictionary<string, int> getExerUsers(System.Collections.Specialized.StringCollection excludeAssigned, Database db, DbCommand cmd)
+        {
+            var users = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
+            using (IDataReader reader = db.ExecuteReader(cmd))
+            {
+                while (reader.Read())
+                {
+                    for (int i = 0; i < reader.FieldCount; i++)
+                        foreach (string name in Util.AsText(reader.GetValue(i)).Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries))
+                        {
+                            string userName = name.Trim();
+                            if (users.ContainsKey(userName) || excludeAssigned != null && Util.ContainsItem(excludeAssigned, userName)) continue;
+                            int id = Users.getUserID(userName, true);
+                            if (id > 0) users[userName] = id;
+                        }
+                }
+            }
+            return users;
+        }
+
+        static void addItems(HashSet<string> items, string value)
+        {
+            foreach (string item in value.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries))
+            {
+                string s = item.Trim();
+                if (s.Length > 0) items.Add(s);
+            }
+        }
+
+        private sealed partial class CheckTask
+        {
+            readonly object templets;
+            readonly CheckMoment moment;
+            readonly DateTime updateTime;
+            readonly int delay;
+
+            internal CheckTask(object templets, CheckMoment moment, DateTime updateTime, int delay)
+            {
+                this.templets = templets;
+                this.moment = moment;
+                this.updateTime = updateTime;
+                this.delay = delay;
+            }
+
+        }
     }
 }
