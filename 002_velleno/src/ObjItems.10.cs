@@ -11,7 +11,7 @@ using Microsoft.Practices.EnterpriseLibrary.Data;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         //取回记录索引
         public static List<ObjIndex> GetObjIndexes(getData_setting setting, bool cache)
@@ -289,6 +289,7 @@ namespace velleno
             }
         }
 
+#if false // an older copy of Data.AddObjIndex (Data.3.cs), which is the one built
         //新建记录后由过程更新
         public static void AddObjIndex(int tid, int rid, int pageIndex, int pageSize)
         {
@@ -308,6 +309,7 @@ namespace velleno
                 list.Insert(index, item);
             }
         }
+#endif
 
         //获取记录总数
         public static int getObjItemsCount(getData_setting setting, int? readerHash)

@@ -11,7 +11,7 @@ using velleno.Utility;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         #region 删/清空
         /// <summary>

@@ -9,7 +9,7 @@ using System.Data.Common;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         /// <summary>
         /// Copies the selected source records into the target form by means of a single

@@ -13,8 +13,9 @@ namespace velleno
     /// <summary>
     /// 数据项处理类
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
+#if false // an older copy of Data.Update (Data.5.cs), which is the one built
         /// <summary>
         /// 仅仅将数据更新到数据库，与特定业务无关
         /// </summary>
@@ -227,6 +228,7 @@ namespace velleno
             Time.SetLastUpdatedTime();
             Reminds.CheckRemind(temp);
         }
+#endif
 
         #region public static List<ObjIndex> FilterIndexes(List<ObjIndex> indexes, List<Filter> filters, SortSetting sort, bool ignorePower)
         /// <summary>

@@ -16,7 +16,7 @@ namespace velleno
     /// <summary>
     /// 实体相关的数据库操作类。
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
         /// <summary>
         /// 获取指定时间区间的开始和结束点。

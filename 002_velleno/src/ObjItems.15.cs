@@ -10,7 +10,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         // 根据 srcId 得到 keyText 的候选项
         public static string[] GetCompletionList(string keyText, int count, string srcId, string context)

@@ -12,7 +12,7 @@ namespace velleno
     /// <summary>
     /// 对实体项进行操作
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
         private static Dictionary<int, string> LockingFields = new Dictionary<int, string>();
 

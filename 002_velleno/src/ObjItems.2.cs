@@ -10,7 +10,7 @@ using Microsoft.Practices.EnterpriseLibrary.Data;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         private static KeyValuePair<string, List<DbParameter>> getQuerySql(Field field, string mainTabAlias)
         {

@@ -15,7 +15,7 @@ namespace velleno
     /// <summary>
     /// 与对象项记录存取操作相关的工具类
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
         /// <summary>
         /// 获取目录中的对象项记录

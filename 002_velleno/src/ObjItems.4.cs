@@ -10,7 +10,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         public static string[] getFieldValues(Filter filter, string fieldName, SortSetting sort, int count, bool ignorePower, bool removeEmptyEntries)
         {

@@ -14,7 +14,7 @@ using System.Web;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         public static int saveObjItem(ObjItem objItem, WorkFlow flow, FormFlowAttrs flowAttrs, DateTime now, int? buildTo)
         {

@@ -18,7 +18,7 @@ namespace velleno
     /// <summary>
     /// 对象实例业务类。
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
         #region 保存对象实例
         /// <summary>

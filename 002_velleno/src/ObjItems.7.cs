@@ -10,7 +10,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    static public partial class ObjItems
+    static public partial class Data
     {
         #region GenerateCommand
         /// <summary>

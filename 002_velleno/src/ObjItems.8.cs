@@ -13,7 +13,7 @@ namespace velleno
     /// <summary>
     /// 表示模板数据的类
     /// </summary>
-    public static partial class ObjItems
+    public static partial class Data
     {
         /// <summary>
         /// 为列表展示服务：搜索对象

@@ -9,7 +9,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         /// <param name="strFields">逗号分隔的字段名</param>
         /// <param name="protectProcess">是否进行保护过滤</param>

@@ -11,7 +11,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         #region 获取ObjItem对象
 

@@ -12,7 +12,7 @@ using velleno.Model;
 
 namespace velleno
 {
-    public static partial class ObjItems
+    public static partial class Data
     {
         #region 搜索/排序相关
         private static DbCommand getSearchCmd(SearchSetting setting, Templet t, SortSetting sort, List<Filter> filters, string strFields)

@@ -197,6 +197,11 @@ namespace velleno
         public static DateTime serverTime { get { return DateTime.Now; } }
 
         /// <summary>
+        /// 未知的值：数据尚不能确定时写入，存为空
+        /// </summary>
+        public static readonly object Unknown = DBNull.Value;
+
+        /// <summary>
         /// 不支持 Oracle 数据库
         /// </summary>
         public static bool Oracle { get { return false; } }

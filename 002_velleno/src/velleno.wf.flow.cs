@@ -53,7 +53,7 @@ namespace velleno
 			FlowInstance flow = wf.getFlowInstance(tid, rid);
             if (flow == null)
                 throw new Exception("未找到指定流程，可能已被删除。");
-            if (!string.IsNullOrEmpty(opinion) && opinion.TextLength() > 4000)
+            if (!string.IsNullOrEmpty(opinion) && opinion.Length > 4000)
                 throw new Exception("处理意见内容过长！");
             Task? task = getTask(taskid);
             if (!task.HasValue)
@@ -145,7 +145,7 @@ namespace velleno
                 // When no subject is given, one is built from the flow subject and the node name.
                 if (string.IsNullOrEmpty(subject))
                     subject = flowName + "【" + node.Name + "】发起沟通";
-                Reminds.Notify(node.Notify.NotifyWays, new RemindTo(exers), subject, msg, executing: Sys.Identity.UserName);
+                Reminds.Notify(node.Notify.NotifyWays, new RemindTo(exers), subject, msg, null, Sys.Identity.UserName);
 			}
 			return commId;
 		}

@@ -66,7 +66,7 @@ namespace velleno
             var sql = @"select top 1 1 from Tasks where FlowID = " + flow.ID
                 + @" and (((NodeID not like '[_]%' or State <> " + (byte)NodeState.Sended + @") and Exers like '%|" + user.ID + @"|%')"
                 + @" or Handover like '" + EscapeSql(user.UserName) + @"|%')";
-            return Sys.db.ExecuteScalar(CommandType.Text, sql).NotNull();
+            return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -200,7 +200,7 @@ namespace velleno
         internal static bool InEditableNodes(int flowid, UserInfo user)
         {
             var sql = "select top 1 1 from Tasks where FlowID = " + flowid + " and State in (" + IngStates + @") and Exers like '%|" + user.ID + "|%'";
-            return Sys.db.ExecuteScalar(CommandType.Text, sql).NotNull();
+            return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
 
         //flow
@@ -218,7 +218,7 @@ namespace velleno
                 + @" and Exers like '%|" + userBase.ID + @"|%'"
                 + @" and (NodeID like '[_]%' or not exists"
                 + @" (select ID from History where TaskID = b.ID and Exer = '" + EscapeSql(userBase.UserName) + @"' and State <> " + (byte)NodeState.Working + "))";
-            return Sys.db.ExecuteScalar(CommandType.Text, sql).NotNull();
+            return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
 
         //transition
@@ -292,7 +292,7 @@ namespace velleno
             var nextList = new List<FlowNode>();
             // When the user chooses the next node manually from several branches, no automatic
             // list is built and an empty list is returned.
-            if (curNode.ChoiceNextManually == true && curNode.Nexts.NotNull() && curNode.Nexts.Count > 1)
+            if (curNode.ChoiceNextManually == true && curNode.Nexts != null && curNode.Nexts.Count > 1)
                 return nextList;
 
             FlowNode node;
@@ -530,6 +530,20 @@ namespace velleno
                     throw new Exception("意外的ProcessAction枚举值：" + action);
             }
         }
-    }
+    
+        /// <summary>
+        /// 按节点执行者筛选身份
+        /// </summary>
+        sealed class gn
+        {
+            public Executor exer;
+            public NodeContext context;
+
+            public bool xp(Identity identity)
+            {
+                return IsExecutor(identity, exer, context);
+            }
+        }
+}
     /* end of class */
 }

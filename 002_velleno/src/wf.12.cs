@@ -94,7 +94,7 @@ namespace velleno
 
             // Participants are read before the transaction, while the History and Task rows that
             // will be deleted still exist.
-            creator = getFlowParticipator(flow.ID, flow.FlowDefine);
+            creator = getFlowParticipator(flow.ID, flow.Creator);
 
             DbConnection conn = db.CreateConnection();
             try
@@ -132,10 +132,10 @@ namespace velleno
                         sql = "update [" + templet.TableName + "] set DirID=@DirID,SecLevel=@SecLevel,LastMender=@LastMender,LastModified=@LastModified,";
                         DbCommand cmd = db.GetSqlStringCommand(sql);
 
-                        db.AddInParameter(cmd, "DirID", DbType.Int32, c.DirID());
-                        db.AddInParameter(cmd, "SecLevel", DbType.Byte, c.SecLevel());
+                        db.AddInParameter(cmd, "DirID", DbType.Int32, c.DirID);
+                        db.AddInParameter(cmd, "SecLevel", DbType.Byte, c.SecLevel);
                         db.AddInParameterWithNullableValue(cmd, "LastMender", DbType.String, Util.getUserName());
-                        db.AddInParameterWithNullableValue(cmd, "LastModified", DbType.DateTime, c.LastModified());
+                        db.AddInParameterWithNullableValue(cmd, "LastModified", DbType.DateTime, c.LastModified);
 
                         foreach (KeyValuePair<Field, object> pair in c.Data)
                         {
@@ -261,7 +261,7 @@ namespace velleno
                         throw new Exception("意外错误：找不到回退的目标节点！");
 
                     HashSet<string> nodeIDs = new HashSet<string>();
-                    getDownwardNodeIDs(flow.FlowDefine, startNode, nodeIDs);
+                    collectNextNodes(flow.FlowDefine, startNode, nodeIDs);
                     // The end node is excluded so it never appears in the NodeID list.
                     nodeIDs.Remove(velleno.wf.EndNodeID);
 
@@ -381,7 +381,7 @@ namespace velleno
                 if (Other.Count > 0)
                 {
                     title = "流程《" + flow.Subject + "》已被退回" + startNode.Name;
-                    message = Users.getDisplayName(flow.Creator) + "于 " + velleno.Time.getShortTimeText(flow.StartTime.Value, false) + "发起的《" + flow.Subject + "》已被退回“" + startNode.Name + "”";
+                    message = Users.getDisplayName(flow.Creator) + "于 " + Time.getShortTimeText(flow.StartTime.Value, false) + "发起的《" + flow.Subject + "》已被退回“" + startNode.Name + "”";
 
                     summary = message + "，请登录系统查看详情。";
                     message += "。";

@@ -234,7 +234,7 @@ namespace velleno
 			// withdrawal.
 			if (writeBackHistory && notify.Count > 0)
 			{
-				string name = Users.getRealName(userName);
+				string name = Users.getDisplayName(userName);
 				string title = name + "撤回了\"" + flow.Subject + "\"";
 				string body = name + " " + now.ToString(Time.CN_Short) + " 撤回了" + t.Name + "流程\"" + flow.Subject + "\"：" + content;
 				// A full stop is added unless the reason already ends in sentence punctuation.
@@ -407,5 +407,13 @@ namespace velleno
 			Sys.db.AddInParameter(cmd, "Builder", DbType.String, userName);
 			return Util.NotNull(Sys.db.ExecuteScalar(cmd));
 		}
-	}
+	
+		/// <summary>
+		/// 字段在命令中的参数名：字段名可能含有参数名中不允许的字符，用字段ID
+		/// </summary>
+		private static string fdTempP(Field f)
+		{
+			return "f" + f.ID;
+		}
+}
 }

@@ -185,13 +185,13 @@ namespace velleno
         {
             // Re-entrancy guard: if a previous pass is still running, this call returns at once;
             // the flag is cleared only in the outer finally.
-            if (qKoAMNZuNR)
+            if (autoFlowRunning)
             {
                 return;
             }
             try
             {
-                qKoAMNZuNR = true;
+                autoFlowRunning = true;
                 // Start under the system identity; each plan below switches the principal to its
                 // own builder.
                 Util.SetPrincipal(Sys.Identity.UserName);
@@ -223,7 +223,7 @@ namespace velleno
                         DataTable dt = Sys.db.ExecuteDataSet(CommandType.Text, "select NodeID, Exers, EndTime from Tasks" + Comm.Nolock + " where FlowID = " + flowid + " and PrevNodeID = 'start'").Tables[0];
                         flow = Util.XmlDeserialize<WorkFlow>((string)r["Flow"]);
                         int formid = (int)r["FormID"];
-                        Identity starter = Users.GetIdentityFromName((string)r["Starter"]);
+                        Identity starter = getIdentity((string)r["Starter"]);
                         startTime = (DateTime)r["StartTime"];
                         endTime = (DateTime)r["EndTime"];
                         limit = null;
@@ -277,12 +277,12 @@ namespace velleno
                         // The record is reset to state 0 and saved as a new row, then read back so
                         // node routing sees the saved values.
                         objItem.SetState(0);
-                        int tuid = Data.saveObjItem(objItem, flow, attrs, now);
+                        int tuid = Data.saveObjItem(objItem, flow, attrs, now, null, null);
                         objItem = Data.getObjItem(templetid, tuid, true);
 
                         //表单数据加载完毕
                         //开始提交表单入流程
-                        var nodes = GetNextNodes(flow, flow.FindNode("start"), objItem, starter, dt);
+                        var nodes = GetNextID(flow, flow.FindNode("start"), objItem, starter, dt);
                         var exers = new Dictionary<string, Executor>();
                         var limits = new Dictionary<string, DateTime>();
                         foreach (var n in nodes)
@@ -306,7 +306,7 @@ namespace velleno
                                 if (ids.Length > 0)
                                 {
                                     var names = new StringCollection();
-                                    var rs = zqYATAkUv1.Select("ID in (" + ids + ")");
+                                    var rs = _Roles.Select("ID in (" + ids + ")");
                                     for (int i = 0; i < rs.Length; i++)
                                     {
                                         var r1 = rs[i];
@@ -477,19 +477,24 @@ namespace velleno
                         // On any error the task's Auto setting is cleared so it is not retried on
                         // every pass.
                         Sys.db.ExecuteNonQuery(CommandType.Text, "update Tasks set Auto = null where ID = " + taskid);
-                        LogServer.SystemLog("自动处理\"" + node.Name + "\"出错：" + ex.Message);
+                        Users.SystemLog("自动处理\"" + node.Name + "\"出错：" + ex.Message);
                     }
                 }
             }
             catch (Exception ex)
             {
-                LogServer.SystemLog("流程自动化处理出错：" + ex.Message);
+                Users.SystemLog("流程自动化处理出错：" + ex.Message);
             }
             finally
             {
-                qKoAMNZuNR = false;
+                autoFlowRunning = false;
             }
         }
         #endregion
-    }
+    
+        /// <summary>
+        /// 自动处理正在进行中
+        /// </summary>
+        static bool autoFlowRunning;
+}
 }

@@ -37,11 +37,6 @@ namespace velleno
             return Util.AsText(value);
         }
 
-        internal static object ResolveValue(object source, string name)
-        {
-            return getValue(source, name);
-        }
-
         internal static bool MoveNextString(StringEnumerator enumerator)
         {
             // MoveNext must return true before Current is read. Once it returns false, the
@@ -162,11 +157,6 @@ namespace velleno
         internal static int GetPassed(TaskInstance task)
         {
             return task.Passed;
-        }
-
-        internal static object QueryTasks(UserInfo user, bool supportRealName, string state, TaskFinder finder, TransType pageType, string sortExp)
-        {
-            return GetTasks(user, supportRealName, state, finder, pageType, sortExp);
         }
 
         internal static string GetCommandText(DbCommand command)
@@ -375,11 +365,6 @@ namespace velleno
         internal static void SetBuildTime(FlowInstance instance, DateTime time)
         {
             instance.BuildTime = time;
-        }
-
-        internal static object Evaluate(string text)
-        {
-            return evaluate(text);
         }
 
         internal static Match MatchText(string input, string pattern)

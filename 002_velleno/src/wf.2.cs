@@ -111,7 +111,7 @@ namespace velleno
                     }
                 }
 
-                endTime = getTimeSetting(node, dictTime, planEndTime, now, new ObjIndex(iTempletId, rid));
+                endTime = GetEndTime(node, dictTime, planEndTime, now, new ObjIndex(iTempletId, rid));
                 // Only deadlines passed in by the caller for this node are checked against now and
                 // the plan end; deadlines from the node's own settings are taken as they are.
                 if (dictTime != null && dictTime.ContainsKey(node.ID))
@@ -313,7 +313,7 @@ namespace velleno
                 }
 
                 // 记录流程历史；至此，actions完成了对流程的初始化工作（比如：避免草稿，开始步骤如果提交，就可以变为正式的流程）；
-                recordHistory(trans, flow, objItem, dictFieldsValues, uid, flowId, 0, StartNodeID, "开始", now);
+                insertSnapshot(trans, flow, objItem, dictFieldsValues, uid, flowId, 0, StartNodeID, "开始", now);
 
                 //6 提交trans
                 trans.Commit();
@@ -457,7 +457,7 @@ namespace velleno
                         {
                             // dictNotify is passed by ref, so a participant list built here is
                             // reused by the timeout reminder and by later steps.
-                            excluded = processNotifyTarget(fn.OnBefore, ref dictNotify, lstTaskAttrs, attrs.DictExers.Values, uid, uid);
+                            excluded = calcNotifyExers(fn.OnBefore, ref dictNotify, lstTaskAttrs, attrs.DictExers.Values, uid, uid);
 
                             //记录流程环节到期前提醒；
                             Reminds.AddTimedNotify(new Notifier
@@ -473,7 +473,7 @@ namespace velleno
 
                         if (fn.OnTimeout != NotifyTarget.noone)
                         {
-                            excluded = processNotifyTarget(fn.OnTimeout, ref dictNotify, lstTaskAttrs, attrs.DictExers.Values, uid, uid);
+                            excluded = calcNotifyExers(fn.OnTimeout, ref dictNotify, lstTaskAttrs, attrs.DictExers.Values, uid, uid);
 
                             //记录流程环节到期提醒；
                             Reminds.AddTimedNotify(new Notifier
@@ -576,7 +576,7 @@ namespace velleno
                             }
                             break;
                         case DbType.Decimal:
-                            val = System.Convert.ToDecimal(objVal).ToExpressString(Fields.getNumFormat(field));
+                            val = Comm.getDoubleTxt(System.Convert.ToDecimal(objVal), Fields.getNumFormat(field), true);
                             break;
                         case DbType.Boolean:
                             bool b;
@@ -609,5 +609,61 @@ namespace velleno
 
             return Util.NoneAs(subjectTemplate, templetName + "｜" + Users.getDisplayName(Util.getUserName()) + Time.getTimeText(DateTime.Now, ",M月d日"));
         }
-    }
+    
+        /// <summary>
+        /// 把 $变量$ 换成系统变量的值（操作时间、操作者等）；不是系统变量时返回 defaultValue。
+        /// </summary>
+        private static string word2var(string word, string defaultValue)
+        {
+            string value = Data.ReplaceVarValue(word);
+            return value == word ? defaultValue : value;
+        }
+
+        /// <summary>
+        /// 按步骤对表单字段的设置（FlowNode.FieldMaps）生成更新记录的命令，没有设置时返回 null。
+        /// 设置的值为“$NextNode$”时写入后续步骤的名称，为“$Exers$”时写入后续步骤处理者的姓名（参数值先放字段对象，
+        /// 由调用者替换），为“$Signers$”时写入本任务已签批的人，为“$Opinion$”时按 MentFormat 在原值后追加处理意见；
+        /// 其他文本替换其中的系统变量后写入。参数名为字段名，调用者据此记录步骤历史。
+        /// </summary>
+        /// <param name="unpassed">步骤未向后流转（开始、回退、转交）：不写处理意见</param>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private static DbCommand makeAction(Templet templet, FlowNode node, ObjItem objItem, bool unpassed, Task? task, DateTime now, string opinion, Identity uid)
+        {
+            if (node == null || node.FieldMaps == null || node.FieldMaps.Count == 0) return null;
+            Database db = Sys.db;
+            DbCommand cmd = db.GetSqlStringCommand("update [" + templet.TableName + "] set ");
+            var sets = new StringBuilder();
+            foreach (FieldMap map in node.FieldMaps)
+            {
+                Field field = Fields.getField(templet.ID, map.FieldName);
+                if (field == null || field.IsDynamicType) continue;
+                object value;
+                switch (map.Value)
+                {
+                    case "$NextNode$":
+                        value = "$NextNode$";
+                        break;
+                    case "$Exers$":
+                        value = field;
+                        break;
+                    case "$Signers$":
+                        value = task.HasValue ? GetExersText(task.Value.ID, uid) : Users.getDisplayName(uid);
+                        break;
+                    case "$Opinion$":
+                        if (unpassed || string.IsNullOrEmpty(opinion)) continue;
+                        value = Util.AsText(Data.getFieldValue(objItem, field)) + ComposeValue(map, uid, now) + opinion;
+                        break;
+                    default:
+                        value = Data.ReplaceVarValue(map.Value);
+                        break;
+                }
+                if (sets.Length > 0) sets.Append(",");
+                sets.Append("[" + field.FieldName + "] = @" + field.FieldName);
+                db.AddInParameter(cmd, field.FieldName, value is Field ? DbType.String : Fields.getDbtype(field), value);
+            }
+            if (sets.Length == 0) return null;
+            cmd.CommandText += sets + " where ID = " + objItem.ID;
+            return cmd;
+        }
+}
 }

@@ -67,7 +67,7 @@ namespace velleno
                 if (node.Type == NodeType.Task && node.ID != curNode.ID)
                 {
                     hPassedNodes = new HashSet<string>();
-                    sFlowPassedNode(flowDefine, node, hPassedNodes);
+                    collectNextNodes(flowDefine, node, hPassedNodes);
                     if (hPassedNodes.Contains(curNode.ID))
                         hCorrectNodes.Add(node.ID);
                 }
@@ -214,7 +214,7 @@ namespace velleno
         //取得身份人员名称
         public static string getIdentityText(Identity iden)
         {
-            return Units.getUnitName(iden.UnitID) + "-" + (iden.IsRector ? "负责人" : "直属成员");
+            return Users.getUnitName(iden.UnitID) + "-" + (iden.IsRector ? "负责人" : "直属成员");
         }
     }
 }

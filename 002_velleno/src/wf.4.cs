@@ -226,7 +226,7 @@ namespace velleno
                     }
 
                     #region 处理时限
-                    DateTime endTime = evaluateTimeout(node, dictTime, flow.EndTime, now, objItem);
+                    DateTime endTime = GetEndTime(node, dictTime, flow.EndTime, now, objItem);
 
                     if (dictTime != null)
                     {
@@ -253,7 +253,7 @@ namespace velleno
             }
             #endregion
 
-            var insertCmd = updTask(template, curNode, objItem, action == ProcessAction.回退 || action == ProcessAction.转交,
+            var insertCmd = makeAction(template, curNode, objItem, action == ProcessAction.回退 || action == ProcessAction.转交,
                 task, now, opinion, uid);
             DbCommand transferTaskCmd = null;
 
@@ -405,7 +405,7 @@ namespace velleno
                         string sql = "select top 1 1 from Tasks where FlowID = " + formID
                             + " and State in (" + IngStates + ") and ID <> " + taskId
                             + getExcludedNodesSql(flow.FlowDefine);
-                        if (!tasks.Exists(item => TaskChecks.IsTransfered(item))
+                        if (!tasks.Exists(item => item.Transfered)
                             && Util.IsDbNullOrNull(db.ExecuteScalar(tran, CommandType.Text, sql)))
                         {
                             throw new Exception("当前状态下，流程无法继续流转。请满足流转条件后再试，或修改流程设计后重新发起流程。");
@@ -424,7 +424,7 @@ namespace velleno
                         nextText += "结束";
                     }
 
-                    if (remindContent(insertCmd.Parameters))
+                    if (InputHasExName(insertCmd.Parameters))
                     {
                         nextExer = Regex.Replace(nextExer.Trim('|'), "\\|+", ",");
 
@@ -505,7 +505,7 @@ namespace velleno
                 #region 结束流程或记录步骤
                 if (endFlow)
                 {
-                    insertCmd = updTask(template, endStep, objItem, action == ProcessAction.回退 || action == ProcessAction.转交, null, now, null, uid);
+                    insertCmd = makeAction(template, endStep, objItem, action == ProcessAction.回退 || action == ProcessAction.转交, null, now, null, uid);
                     if (insertCmd != null && db.ExecuteNonQuery(insertCmd, tran) > 0) // 需要给结束步骤重新插入一条
                         constraintMatched = true;
 
@@ -524,7 +524,7 @@ namespace velleno
                             fields.Add(para.ParameterName.TrimStart('@'), para.Value);
                         }
                     }
-                    recordStep(tran, flow.FlowDefine, objItem, fields, uid, flow.ID, taskId, curNode.ID, curNode.Name, now);
+                    insertSnapshot(tran, flow.FlowDefine, objItem, fields, uid, flow.ID, taskId, curNode.ID, curNode.Name, now);
                 }
                 #endregion
                 tran.Commit();
@@ -702,7 +702,7 @@ namespace velleno
                                 int nextTaskId = (int)nextTask;
                                 if (notify.OnBefore != NotifyTarget.无)
                                 {
-                                    var x = Simulacre(notify.OnBefore, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
+                                    var x = calcNotifyExers(notify.OnBefore, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
                                     Reminds.AddTimedNotify(new Notifier
                                     {
                                         TaskID = nextTaskId,
@@ -715,7 +715,7 @@ namespace velleno
                                 }
                                 if (notify.OnTimeout != NotifyTarget.无)
                                 {
-                                    var x = Simulacre(notify.OnTimeout, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
+                                    var x = calcNotifyExers(notify.OnTimeout, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
                                     Reminds.AddTimedNotify(new Notifier
                                     {
                                         TaskID = nextTaskId,
@@ -784,5 +784,16 @@ namespace velleno
 
             return res;
         }
-    }
+    
+        /// <summary>
+        /// 只计流程定义中的任务步骤，沟通等附加任务（不在流程定义中）不参与流转判断
+        /// </summary>
+        private static string getExcludedNodesSql(WorkFlow flowDefine)
+        {
+            var ids = new List<string>();
+            foreach (FlowNode node in flowDefine.FlowNodes)
+                if (node.Type == NodeType.Task) ids.Add(node.ID.Replace("'", "''"));
+            return " and NodeID in ('" + string.Join("','", ids) + "')";
+        }
+}
 }

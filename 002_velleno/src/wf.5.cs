@@ -380,13 +380,13 @@ namespace velleno
                 case MentFormat.Plain:
                     return "";
                 case MentFormat.Time:
-                    return "<span class='strongBar'>" + now.ToString(Time.CN) + "，" + Users.GetExtendedDisplayName(identity) + "</span>： ";
+                    return "<span class='strongBar'>" + now.ToString(Time.CN) + "，" + Users.getDisplayName(identity) + "</span>： ";
                 case MentFormat.Member:
                 case MentFormat.QuotedMember:
                     return "<span class='strongBar'>" + Users.getDisplayName(identity) + "</span>： ";
                 case MentFormat.MemberUnit:
                 case MentFormat.QuotedMemberUnit:
-                    return "<span class='strongBar'>" + Users.getUnitName(identity.UnitID) + " - " + Users.GetExtendedDisplayName(identity) + "</span>： ";
+                    return "<span class='strongBar'>" + Users.getUnitName(identity.UnitID) + " - " + Users.getDisplayName(identity) + "</span>： ";
                 case MentFormat.UnitMemberTime:
                 case MentFormat.QuotedUnitMemberTime:
                     unitname = Users.getUnitName(identity.UnitID);
@@ -395,7 +395,7 @@ namespace velleno
                     {
                         decs += unitname + " - ";
                     }
-                    return decs + Users.GetExtendedDisplayName(identity) + "，" + now.ToString(Time.CN) + "</span>： ";
+                    return decs + Users.getDisplayName(identity) + "，" + now.ToString(Time.CN) + "</span>： ";
             }
             throw new Exception("意外的MentFormat枚举值：" + member.MentFormat.ToString());
         }
@@ -611,8 +611,7 @@ namespace velleno
             ObjItem item = athment as ObjItem;
             if (item == null)
             {
-                ObjIndex index = athment as ObjIndex;
-                if (index != null)
+                if (athment is ObjIndex index)
                 {
                     Field field = Fields.getField(index.TempletID, fieldName);
                     if (field != null && Fields.IsUserField(field))
@@ -638,5 +637,14 @@ namespace velleno
             return null;
         }
         #endregion
-    }
+    
+        /// <summary>
+        /// 身份是否在执行者定义的人员范围内（不计排除项）
+        /// </summary>
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        static bool MatchExecutor(Identity identity, Executor executor, NodeContext context)
+        {
+            return getExerUsers(executor, context).ContainsKey(identity.UserName);
+        }
+}
 }

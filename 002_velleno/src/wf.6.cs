@@ -30,7 +30,7 @@ namespace velleno
                         // Each name may be a login name or a real name; only the first matching
                         // row is taken, so a real name shared by several users adds just one of
                         // them.
-                        DataRow[] rows = zqYATAkUv1.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
+                        DataRow[] rows = _Roles.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
                         if (rows.Length > 0)
                         {
                             DataRow row = rows[0];
@@ -45,12 +45,12 @@ namespace velleno
             // users are skipped.
             if (context != null && string.IsNullOrEmpty(exer.UserField) == false)
             {
-                var users = XOxAUAHE0t(context.Record, exer.UserField);
+                var users = GetUserValues(context.Record, exer.UserField);
                 if (users != null)
                 {
                     foreach (string name in users)
                     {
-                        DataRow[] rows = zqYATAkUv1.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
+                        DataRow[] rows = _Roles.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
                         if (rows.Length > 0)
                         {
                             DataRow row = rows[0];
@@ -69,7 +69,7 @@ namespace velleno
                         {
                             // Rows.Find searches the table's primary key with the role member's
                             // login name; members with no row in the user table are dropped.
-                            var rows = zqYATAkUv1.Rows.Find(userName);
+                            var rows = _Roles.Rows.Find(userName);
                             if (rows != null)
                             {
                                 results[userName] = (int)rows["ID"];
@@ -90,7 +90,7 @@ namespace velleno
                 {
                     // Units is joined with commas into an IN list; it is non-empty here because of
                     // the Count check above, so the list is never "in ()".
-                    DataRow[] rows = zqYATAkUv1.Select("IsRector = false and UnitID in (" + Util.IntsToString(exer.Units, ",", false) + ")");
+                    DataRow[] rows = _Roles.Select("IsRector = false and UnitID in (" + Util.IntsToString(exer.Units, ",", false) + ")");
                     foreach (var row in rows)
                     {
                         results[(string)row["UserName"]] = (int)row["ID"];
@@ -151,7 +151,7 @@ namespace velleno
                     // in brackets; otherwise it is a separated list of user names.
                     if (Regs.FieldCode.IsMatch(exer.RelateAssigned))
                     {
-                        users = XOxAUAHE0t(context.Record, exer.RelateAssigned.Trim("[]".ToCharArray()));
+                        users = GetUserValues(context.Record, exer.RelateAssigned.Trim("[]".ToCharArray()));
                     }
                     else
                     {
@@ -177,7 +177,7 @@ namespace velleno
             if (exer.ExecutorMode == ExecutorMode.Finish)
             {
                 Dictionary<string, int> ned = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                foreach (DataRow user in zqYATAkUv1.Rows)
+                foreach (DataRow user in _Roles.Rows)
                 {
                     string name = user["UserName"] as string;
                     if (results.ContainsKey(name) == false)
@@ -205,7 +205,7 @@ namespace velleno
                 {
                     if (string.IsNullOrEmpty(name) == false)
                     {
-                        DataRow[] rows = zqYATAkUv1.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
+                        DataRow[] rows = _Roles.Select("UserName = '" + EscapeFilterValue(name) + "' or RealName = '" + EscapeFilterValue(name) + "'");
                         if (rows.Length > 0)
                         {
                             results.Remove((string)rows[0]["UserName"]);
@@ -237,7 +237,7 @@ namespace velleno
                 Identity relatedUser = idt.Value;
                 if (exer.RelatedColleague.HasFlag(Colleague.User))
                 {
-                    DataRow row = zqYATAkUv1.Rows.Find(relatedUser.UserName);
+                    DataRow row = _Roles.Rows.Find(relatedUser.UserName);
                     if (row != null)
                     {
                         result[relatedUser.UserName] = (int)row["ID"];
@@ -250,7 +250,7 @@ namespace velleno
                         // A rector's superiors are non-rector members of the parent unit whose
                         // ManagedUnits holds this unit, stored as pipe-delimited IDs, e.g. "|12|"
                         // in "|3|12|".
-                        DataRow[] rows = zqYATAkUv1.Select("IsRector = false and UnitID = " + Users.getParentUnit(relatedUser.UnitID) + " and ManagedUnits like '%|" + relatedUser.UnitID + "|%'");
+                        DataRow[] rows = _Roles.Select("IsRector = false and UnitID = " + Users.getParentUnit(relatedUser.UnitID) + " and ManagedUnits like '%|" + relatedUser.UnitID + "|%'");
                         if (rows.Length > 0)
                         {
                             foreach (DataRow row in rows)
@@ -286,7 +286,7 @@ namespace velleno
                         {
                             // Direct-reporting case: the parent unit's non-rector members who do
                             // not manage this unit count as the rector's colleagues.
-                            DataRow[] rows = zqYATAkUv1.Select("IsRector = false and UnitID = " + Users.getParentUnit(relatedUser.UnitID) + " and ManagedUnits not like '%|" + relatedUser.UnitID + "|%'");
+                            DataRow[] rows = _Roles.Select("IsRector = false and UnitID = " + Users.getParentUnit(relatedUser.UnitID) + " and ManagedUnits not like '%|" + relatedUser.UnitID + "|%'");
                             foreach (DataRow row in rows)
                             {
                                 result[(string)row["UserName"]] = (int)row["ID"];
@@ -408,11 +408,11 @@ namespace velleno
             DataRow[] rows;
             if (containsRectors)
             {
-                rows = zqYATAkUv1.Select("UnitID = " + unitID + " or RectedUnits like '%|" + unitID + "|%'");
+                rows = _Roles.Select("UnitID = " + unitID + " or RectedUnits like '%|" + unitID + "|%'");
             }
             else
             {
-                rows = zqYATAkUv1.Select("IsRector = false and UnitID = " + unitID);
+                rows = _Roles.Select("IsRector = false and UnitID = " + unitID);
             }
             foreach (DataRow row in rows)
             {
@@ -425,7 +425,7 @@ namespace velleno
         {
             // Managers of a unit are its own rectors plus anyone listing the unit in RectedUnits,
             // so a rector assigned from elsewhere is still found.
-            DataRow[] rows = zqYATAkUv1.Select("(UnitID = " + unitID + " and IsRector = true) or RectedUnits like '%|" + unitID + "|%'");
+            DataRow[] rows = _Roles.Select("(UnitID = " + unitID + " and IsRector = true) or RectedUnits like '%|" + unitID + "|%'");
             foreach (DataRow row in rows)
             {
                 list[(string)row["UserName"]] = (int)row["ID"];
@@ -441,7 +441,7 @@ namespace velleno
         {
             foreach (int unitID in unitIDs)
             {
-                DataRow[] rows = zqYATAkUv1.Select("(UnitID = " + unitID + " and IsRector = true) or RectedUnits like '%|" + unitID + "|%'");
+                DataRow[] rows = _Roles.Select("(UnitID = " + unitID + " and IsRector = true) or RectedUnits like '%|" + unitID + "|%'");
                 foreach (DataRow row in rows)
                 {
                     list[(string)row["UserName"]] = (int)row["ID"];

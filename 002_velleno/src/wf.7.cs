@@ -94,7 +94,7 @@ namespace velleno
                         stringBuilder.Append(" and a.TempletID = " + templetID.ToString());
                         if (filter.Filter != null)
                         {
-                            var command = Data.getCommand(Flow.getTemplet(templetID), null, filter.Filter, true, false, null, null);
+                            var command = Data.getCommand(Templets.getTempletById(templetID), null, filter.Filter, true, false, null, null);
                             dbCommand = command.DbCommand;
                             Data.ProcessDynamicField(dbCommand, command.DynFields, command.DynFields.Count > 0, true);
                             // Turns the form query's "select * from ..." into "select ID from ..."
@@ -212,7 +212,7 @@ namespace velleno
                         stringBuilder.Append(" and aa.TempletID = " + templetID.ToString());
                         if (filter.Filter != null)
                         {
-                            var command = Data.getCommand(Flow.getTemplet(templetID), null, filter.Filter, true, false, null, null);
+                            var command = Data.getCommand(Templets.getTempletById(templetID), null, filter.Filter, true, false, null, null);
                             dbCommand = command.DbCommand;
                             Data.ProcessDynamicField(dbCommand, command.DynFields, command.DynFields.Count > 0, true);
                             stringBuilder.Append(" and aa.FormID in (" + new Regex(@"\*").Replace(dbCommand.CommandText, "ID", 1) + ")");

@@ -21,7 +21,7 @@ namespace velleno
             pageCount = 0;
             recCount = 0;
             List<TaskInstance> tasks = new List<TaskInstance>();
-            DbCommand cmd = buildGetTasksCommand(user, isAdmin, userNames, finder, transType, "count(*)");
+            DbCommand cmd = getTaskCommand(user, isAdmin, userNames, finder, transType, "count(*)");
             if (cmd == null)
             {
                 return tasks;

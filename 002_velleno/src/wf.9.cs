@@ -37,16 +37,16 @@ namespace velleno
         {
             string userName;
             bool isRector;
-            Guid unitId;
+            int unitId;
             try
             {
                 string[] items = strIdentity.Split('|');
                 userName = items[0];
-                unitId = new Guid(items[1]);
+                unitId = int.Parse(items[1]);
                 isRector = bool.Parse(items[2]);
                 Model.UserInfo u = Users.getUserInfo(userName, false);
                 List<Model.Identity> l = u.Identities;
-                int i = l.FindIndex(x => x.Unit.ID == unitId && x.IsRector == isRector);
+                int i = l.FindIndex(x => x.UnitID == unitId && x.IsRector == isRector);
                 if (i > -1) return l[i];
                 return new Model.Identity(u.ID, userName, u.RealName, unitId, isRector, null);
             }
@@ -67,7 +67,7 @@ namespace velleno
             string execs = db.ExecuteScalar(CommandType.Text, "select Exers from Tasks where ID = " + taskid.ToString()) as string;
             if (string.IsNullOrEmpty(execs)) return null;
             StringCollection sc = new StringCollection();
-            execs = execs.Split('|').ToStr();
+            execs = execs.Trim('|').Replace('|', ',');
             if (string.IsNullOrEmpty(key))
             {
                 if (Sys.IsAccess)
@@ -95,7 +95,7 @@ namespace velleno
             {
                 while (reader.Read()) sc.Add(reader.GetString(0));
             }
-            return sc.ToArray();
+            return sc.Cast<string>().ToArray();
         }
 
         /// <summary>
@@ -168,7 +168,7 @@ namespace velleno
                     break;
 
                 case Model.FlowOperate.Delete:
-                    if (!CheckFlowAction(flow, userBase, Model.FlowOperate.Delete))
+                    if (!Power.FlowOperable(flow, userBase, Model.FlowOperate.Delete))
                         throw new Exception("没有权限！");
                     int tempID = 0, formID = 0;
                     using (IDataReader reader = db.ExecuteReader(CommandType.Text, "select TempletID, FormID from WorkFlows where ID = " + flowid.ToString()))

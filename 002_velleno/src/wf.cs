@@ -96,13 +96,13 @@ namespace velleno
                     ret = db.ExecuteNonQuery(cmd);
                 }
 
-                _ = Users.OperaLog("修改《" + tmpl.Name + "》的流程设计");
+                Users.OperaLog("修改《" + tmpl.Name + "》的流程设计");
             }
             else
             {
                 // The limit check applies only to new designs; updates of an existing ID pass
                 // without it.
-                if (IsFlowLimitReached())
+                if (License.OutofFlowLimit())
                     throw new Exception("软件当前的授权状态不允许创建更多的流程！");
 
                 sqlString = "insert into [WorkFlow] (TempletID,Nodes,Builder,LastMender,LastModified,Options,DataOpera) values (@TempletID,@Nodes,@Builder,@LastMender,@LastModified,@Options,@DataOpera)";
@@ -137,7 +137,7 @@ namespace velleno
                 }
 
                 Templets.ClearUserTempletCache(mender);
-                _ = Users.OperaLog("为《" + tmpl.Name + "》添加流程");
+                Users.OperaLog("为《" + tmpl.Name + "》添加流程");
             }
 
             // The shared cache is patched in place, not dropped; when it is not loaded yet, the
@@ -148,12 +148,12 @@ namespace velleno
 
             if (tmpl != null)
             {
-                if (IsDesignLoggingEnabled())
+                if (Sys.EnOperaLog)
                 {
                     if (tmpl.WorkFlow != null)
-                        _ = Users.OperaLog("修改《" + tmpl.Name + "》的流程设计");
+                        Users.OperaLog("修改《" + tmpl.Name + "》的流程设计");
                     else
-                        _ = Users.OperaLog("为《" + tmpl.Name + "》添加流程");
+                        Users.OperaLog("为《" + tmpl.Name + "》添加流程");
                 }
                 Templets.ModifyWorkflow(tmpl, flow);
             }
@@ -282,13 +282,13 @@ namespace velleno
                 // The template's cached workflow reference is cleared only when the template still
                 // exists.
                 Templets.ModifyWorkflow(templet, null);
-                _ = Users.OperaLog("删除《" + templet.Name + "》的流程");
+                Users.OperaLog("删除《" + templet.Name + "》的流程");
             }
 
             Time.SetLastTaskChanged();
             Templets.TempletChanged(new int[] { tid });
 
-            Templets.ClearUserTempletCache(CurrentUserName());
+            Templets.ClearUserTempletCache(Util.getUserName());
             Dictionary<int, WorkFlow> cache = HttpRuntime.Cache["AllWorkFlows"] as Dictionary<int, WorkFlow>;
             if (cache == null)
                 return;
@@ -343,9 +343,9 @@ namespace velleno
         /// <returns></returns>
         public static bool Startable(WorkFlow flow, UserInfo user)
         {
-            // A flow is startable only when it has a start node and the user passes Roles.IsInFlow
-            // for that node's FromID.
-            return flow != null && (flow.StartNode != null && Roles.IsInFlow(user, flow.StartNode.FromID, null));
+            // A flow is startable only when it has a start node and the user is one of that node's
+            // executors.
+            return flow != null && (flow.StartNode != null && IsExecutor(user, flow.StartNode.Executor, null));
         }
         #endregion
     }

@@ -175,7 +175,7 @@ namespace velleno
                     // column with GetByte.
                     inst.State = (velleno.Model.NodeState)(int)rd[12];
 
-                    inst.FinishTime = getDateTime(rd[13]);
+                    inst.FinishTime = toDateTime(rd[13]);
                     DateTime? finishTime = inst.FinishTime;
 
                     // The overdue check uses the raw end time, so a max-value "no deadline" end
@@ -202,14 +202,14 @@ namespace velleno
                     }
                     inst.FlowState = (velleno.Model.FlowState)(int)rd[17];
 
-                    DateTime? flowEndTime = getDateTime(rd[18]);
+                    DateTime? flowEndTime = toDateTime(rd[18]);
                     // A flow end time equal to the max value is treated as no deadline before the
                     // flow overdue check.
                     if (flowEndTime.HasValue && flowEndTime.Value == Time.MaxTime)
                         flowEndTime = null;
 
-                    DateTime? flowFinishTime = getDateTime(rd[19]);
-                    inst.FlowExceed = checkTime(inst.FlowState, flowEndTime, flowFinishTime);
+                    DateTime? flowFinishTime = toDateTime(rd[19]);
+                    inst.FlowExceed = isFlowExceed(inst.FlowState, flowEndTime, flowFinishTime);
                     return inst;
                 }
             }
@@ -237,7 +237,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static bool inTaskTransList(UserInfo userinfo, bool isadmin, string whose, TaskFinder tf, TransType tt, int tid, int rid)
         {
-            System.Data.Common.DbCommand cmd = sqlByTaskFinder(userinfo, isadmin, whose, tf, tt, "top 1 1");
+            System.Data.Common.DbCommand cmd = getTaskCommand(userinfo, isadmin, whose, tf, tt, "top 1 1");
             if (cmd == null)
                 return false;
 
@@ -272,7 +272,7 @@ namespace velleno
             if (ps != null) {
                 // The finder may not be a TaskFinder. In that case null is passed on, and a null
                 // command gives back an empty pair.
-                cmd = sqlByTaskFinder(user, isAdmin, ps.Whose, ps.Finder as TaskFinder, ps.TransType, "b.ID, a.TempletID, a.FormID");
+                cmd = getTaskCommand(user, isAdmin, ps.Whose, ps.Finder as TaskFinder, ps.TransType, "b.ID, a.TempletID, a.FormID");
                 if (cmd == null)
                     return new KeyValuePair<TaskIndex?, TaskIndex?>(null, null);
 
@@ -356,5 +356,16 @@ namespace velleno
 
             return new KeyValuePair<TaskIndex?, TaskIndex?>(preTask, nextTask);
         }
-    }
+    
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        static bool inFlowTransList(UserInfo userinfo, bool isadmin, string whose, FlowFinder ff, int tid, int rid)
+        {
+            // The flow list's count query, narrowed to the one record's flow.
+            System.Data.Common.DbCommand cmd = buildGetUserFlowsCommand(userinfo, isadmin, whose, ff);
+            if (cmd == null)
+                return false;
+            cmd.CommandText += " and TempletID = " + tid + " and FormID = " + rid;
+            return Convert.ToInt32(Sys.db.ExecuteScalar(cmd)) > 0;
+        }
+}
 }
