@@ -790,6 +790,89 @@ namespace velleno
         #endregion
 
         /// <summary>
+        /// 定时自动结转（Comm 的定时器每 42 秒调用）：启用了结转时机、设为自动执行的结转，到了本周期的结转时段
+        /// 且本周期尚未结转时，在后台执行。
+        /// </summary>
+        public static void AutoCarryover(object sender, System.Timers.ElapsedEventArgs e)
+        {
+            DateTime now = DateTime.Now;
+            var due = new Dictionary<string, KeyValuePair<Templet, Carryover>>();
+            foreach (Templet t in Templets.getTemplets())
+            {
+                if (t.Carryovers == null) continue;
+                foreach (Carryover c in t.Carryovers)
+                {
+                    if (c.Enabled && c.AutoRun && c.CarryMoment.Enabled && !c.CarryMoment.OnChange && CarryoverDue(c.CarryMoment, c.LastRun, now))
+                        due[c.UniqueKey(t.ID)] = new KeyValuePair<Templet, Carryover>(t, c);
+                }
+            }
+            if (due.Count == 0) return;
+            System.Threading.Tasks.Task.Run(() =>
+            {
+                foreach (KeyValuePair<string, KeyValuePair<Templet, Carryover>> item in due)
+                {
+                    Templet t = item.Value.Key;
+                    Carryover c = item.Value.Value;
+                    try
+                    {
+                        Util.SetPrincipal(Sys.Identity.UserName);
+                        var setting = c.Condition != null ? new getData_setting(GettingDataWay.Filter, c.Condition) : new getData_setting(GettingDataWay.Path, t.ID);
+                        var s = Carryover(t, c, setting, Sys.Identity.UserName);
+                        Users.SystemLog("定时结转|" + t.Name + (string.IsNullOrEmpty(s) ? "" : "：" + Util.TrimStart(s, "结转：")));
+                    }
+                    catch (Exception ex)
+                    {
+                        var ss = $"定时结转|{t.Name}【{c.ButtonText}】出错：{ex.Message}";
+                        Users.SystemLog(ss);
+                        if (CarryoverErrors.TryAdd(item.Key, DateTime.Now))
+                            Reminds.ErrorNotify(ss);
+                    }
+                    finally
+                    {
+                        c.LastRun = now;
+                        Templets.UpdateExtSetting(t);
+                    }
+                }
+            });
+        }
+
+        /// <summary>
+        /// 结转时机已到且本周期尚未结转：按周、月、季、年时，时段是周期的前（Front）或后（Back）Days 天；
+        /// 按天、小时时，是每天、每小时的前或后 Days 分钟；按分钟时，每隔 Days 分钟。
+        /// </summary>
+        static bool CarryoverDue(CarryMoment moment, DateTime lastRun, DateTime now)
+        {
+            DateTime start, end;
+            switch (moment.Period)
+            {
+                case Period.Minute:
+                    return lastRun.AddMinutes(Math.Max(moment.Days, 1)) <= now;
+                case Period.Hour:
+                    start = now.Date.AddHours(now.Hour); end = start.AddHours(1);
+                    break;
+                case Period.Day:
+                    start = now.Date; end = start.AddDays(1);
+                    break;
+                case Period.Week:
+                    start = now.Date.AddDays(-(((int)now.DayOfWeek + 6) % 7)); end = start.AddDays(7);
+                    break;
+                case Period.Month:
+                    start = new DateTime(now.Year, now.Month, 1); end = start.AddMonths(1);
+                    break;
+                case Period.Quarter:
+                    start = new DateTime(now.Year, (now.Month - 1) / 3 * 3 + 1, 1); end = start.AddMonths(3);
+                    break;
+                default:
+                    start = new DateTime(now.Year, 1, 1); end = start.AddYears(1);
+                    break;
+            }
+            if (lastRun >= start) return false;
+            bool minutes = moment.Period == Period.Day || moment.Period == Period.Hour;
+            TimeSpan span = minutes ? TimeSpan.FromMinutes(moment.Days) : TimeSpan.FromDays(moment.Days);
+            return moment.Location == PeriodLocation.Front ? now < start + span : now >= end - span;
+        }
+
+        /// <summary>
         /// 一致性检查：删除其表单或流程已不存在的流程、任务、权限和提醒记录。
         /// ConsistencyPlan 记下下次检查的时间，一天至多一次。
         /// </summary>
