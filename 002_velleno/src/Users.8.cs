@@ -27,7 +27,7 @@ namespace velleno
         {
             // The GUID keeps file names unique when several exports run on the same date, so one
             // export does not overwrite another's file.
-            string fileName = "用户表".ConcatDate() + Guid.NewGuid().ToString();
+            string fileName = "用户表" + DateTime.Now.ToString("yyyyMMdd") + Guid.NewGuid().ToString();
             string path = HttpContext.Current.Server.MapPath("~/App_Data/Temp/" + fileName + ".xlsx");
 
             Dictionary<UserFields, bool> enabledFields = Sys.EnabledUserFields;
@@ -86,9 +86,7 @@ namespace velleno
             {
                 AutoFilter = false
             };
-            configuration.AddFitToPage(true);
             configuration.TableStyles = TableStyles.None;
-            configuration.OnlyHeader = !withData;// 仅导出表头
             configuration.DynamicColumns = columns.ToArray();
 
             if (withData)
@@ -107,7 +105,7 @@ namespace velleno
 
                     // Each row's keys must match the header texts exactly. Cells are matched to
                     // columns by key, not by the order they are added.
-                    value.Add("用户名", GetUserNameForDisplay(user));
+                    value.Add("用户名", user.UserName);
 
                     if (enabledRealName) value.Add("真实姓名", info.RealName);
                     // Passwords and password answers are always written masked, never as the
@@ -118,12 +116,12 @@ namespace velleno
                     if (enabledPhone) value.Add("电话", info.Phone);
                     if (enabledAddress) value.Add("地址", info.Address);
                     if (enabledZip) value.Add("邮编", info.Zip);
-                    if (enabledQA) value.Add("密码问题", (string)getPasswordQuestion(user));
+                    if (enabledQA) value.Add("密码问题", user.PasswordQuestion);
                     if (enabledAA) value.Add("密码答案", "******");
 
                     value.Add("机构", getUnitName(info.UnitID));
                     value.Add("是否负责人", info.IsRector ? "是" : "否");
-                    value.Add("角色", getRoleString(user.UserName).ListToString("、"));
+                    value.Add("角色", Util.ListToString(Roles.GetRolesForUser(user.UserName), "、"));
 
                     var userMore = info.UserMore;
                     // When a user has no extra attributes, the attribute columns stay blank for
@@ -146,7 +144,7 @@ namespace velleno
             {
                 Dictionary<string, object> value = new Dictionary<string, object>();
                 // The template row has one null cell per column key, so only the header row
-                // carries text. OnlyHeader is also set for this case.
+                // carries text.
                 foreach (DynamicExcelColumn column in columns) value.Add(column.Key, null);
 
                 MiniExcelLibs.MiniExcel.SaveAs(path, new[] { value }, sheetName: "Sheet1", configuration: configuration, overwriteFile: true);

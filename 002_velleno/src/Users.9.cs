@@ -734,7 +734,7 @@ namespace velleno
                         // Empty cells still advance the position above before they are skipped, so
                         // later headers keep their true column.
                         if (!cell.HasChildNodes) { continue; }
-                        notUsed = Util.AsText(ExcelHelper.getCellText(cell)).Trim();
+                        notUsed = cell.InnerText.Trim();
                         // Blank header texts are ignored. When a header repeats, the first
                         // occurrence wins, and matching ignores case.
                         if (string.IsNullOrEmpty(notUsed) || cols.ContainsKey(notUsed)) { continue; }
@@ -748,17 +748,17 @@ namespace velleno
                     throw new Exception("无效的Excel文件！在读取XML内容时出错：" + exp.Message);
                 }
 
-                int i_username = getColIndexFromColName(cols, "用户名");
+                int i_username = GetValue(cols, "用户名");
                 if (i_username < 0) { throw new Exception("用于导入的Excel表中至少要有“用户名”列！"); }
-                int i_realname = getColIndexFromColName(cols, "真实姓名");
-                int i_password = getColIndexFromColName(cols, "密码");
-                int i_sex = getColIndexFromColName(cols, "性别");
-                int i_email = getColIndexFromColName(cols, "邮箱");
-                int i_phone = getColIndexFromColName(cols, "电话");
-                int i_address = getColIndexFromColName(cols, "地址");
-                int i_zip = getColIndexFromColName(cols, "邮编");
-                int i_pwdq = getColIndexFromColName(cols, "密码问题");
-                int i_pwda = getColIndexFromColName(cols, "密码答案");
+                int i_realname = GetValue(cols, "真实姓名");
+                int i_password = GetValue(cols, "密码");
+                int i_sex = GetValue(cols, "性别");
+                int i_email = GetValue(cols, "邮箱");
+                int i_phone = GetValue(cols, "电话");
+                int i_address = GetValue(cols, "地址");
+                int i_zip = GetValue(cols, "邮编");
+                int i_pwdq = GetValue(cols, "密码问题");
+                int i_pwda = GetValue(cols, "密码答案");
                 hasPwda = i_pwdq >= 0 && !(i_pwda < 0);
                 if (!hasPwda)
                 {
@@ -767,13 +767,13 @@ namespace velleno
                         throw new Exception("密码问题和答案必须都有或都没有！");
                     }
                 }
-                int i_unit = getColIndexFromColName(cols, "机构");
-                int i_rector = getColIndexFromColName(cols, "是否负责人");
-                int i_role = getColIndexFromColName(cols, "角色");
+                int i_unit = GetValue(cols, "机构");
+                int i_rector = GetValue(cols, "是否负责人");
+                int i_role = GetValue(cols, "角色");
 
-                int i_attr1 = string.IsNullOrEmpty(Sys.UserAttrs.Attr1) ? -1 : getColIndexFromColName(cols, Sys.UserAttrs.Attr1);
-                int i_attr2 = string.IsNullOrEmpty(Sys.UserAttrs.Attr2) ? -1 : getColIndexFromColName(cols, Sys.UserAttrs.Attr2);
-                int i_attr3 = string.IsNullOrEmpty(Sys.UserAttrs.Attr3) ? -1 : getColIndexFromColName(cols, Sys.UserAttrs.Attr3);
+                int i_attr1 = string.IsNullOrEmpty(Sys.UserAttrs.Attr1) ? -1 : GetValue(cols, Sys.UserAttrs.Attr1);
+                int i_attr2 = string.IsNullOrEmpty(Sys.UserAttrs.Attr2) ? -1 : GetValue(cols, Sys.UserAttrs.Attr2);
+                int i_attr3 = string.IsNullOrEmpty(Sys.UserAttrs.Attr3) ? -1 : GetValue(cols, Sys.UserAttrs.Attr3);
 
                 // This starts at 1 to skip the header row in nodes[0].
                 for (int i = 1; i < nodes.Count; i++)
