@@ -1,0 +1,33 @@
+using System;
+using System.IO;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// The site folder that the platform's classes start in: the application path and virtual path that ASP.NET would
+    /// give (HttpRuntime reads them from the AppDomain), bin/velleno.Utility.dll.config that Comm requires, and
+    /// App_Data/velleno.mdb made from the Access schema. Made once: the platform keeps its state in static classes.
+    /// </summary>
+    public static class Site
+    {
+        public static readonly string Root;
+
+        static Site()
+        {
+            Root = Path.Combine(Path.GetTempPath(), "velleno-site-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            string bin = Path.Combine(Root, "bin"), appData = Path.Combine(Root, "App_Data");
+            Directory.CreateDirectory(bin);
+            Directory.CreateDirectory(appData);
+            string here = AppDomain.CurrentDomain.BaseDirectory;
+            File.Copy(Path.Combine(here, "velleno.Utility.dll.config"), Path.Combine(bin, "velleno.Utility.dll.config"));
+            if (Jet.Program.Main(new[] { Path.Combine(appData, "velleno.mdb"), Path.Combine(here, "velleno.access.sql") }) != 0)
+                throw new InvalidOperationException("the database could not be made from velleno.access.sql");
+            AppDomain.CurrentDomain.SetData(".appPath", Root);
+            AppDomain.CurrentDomain.SetData(".appVPath", "/");
+            AppDomain.CurrentDomain.SetData("DataDirectory", appData);
+        }
+
+        /// <summary>Makes the site before the first use of the platform's classes.</summary>
+        public static void Ready() { }
+    }
+}
