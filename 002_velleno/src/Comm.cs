@@ -324,10 +324,10 @@ namespace velleno
                 // 10th, 15th, 20th, 25th and 30th), and only during startup.
                 if (Sys.IsAccess)
                 {
-                    using (System.Data.OleDb.OleDbConnection conn = (System.Data.OleDb.OleDbConnection)db.CreateConnection())
+                    using (OleDbConnection conn = (OleDbConnection)db.CreateConnection())
                     {
                         conn.Open();
-                        foreach (DataRow row in conn.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Tables, new object[] { null, null, null, "TABLE" }).Rows)
+                        foreach (DataRow row in conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, new object[] { null, null, null, "TABLE" }).Rows)
                         {
                             string tableName = (string)row["TABLE_NAME"];
                             // Same rule as the SQL Server branch: only tables named with the Temp_
