@@ -203,6 +203,14 @@ namespace velleno
         }
 
         /// <summary>
+        /// 该身份发布的信息需要审核：没有信息管理权
+        /// </summary>
+        internal static bool IsWriter(Identity identity)
+        {
+            return !Power.getRolePowerForUser(identity.UserName).InfoPower.AllowAdmin;
+        }
+
+        /// <summary>
         /// 通知各客户端刷新缓存的数据：客户端以更新时间比较后重新加载
         /// </summary>
         internal static void SendRefreshScriptToAllClients(string what)
