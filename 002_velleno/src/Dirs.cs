@@ -323,7 +323,7 @@ namespace velleno
             }
             Comm.UpdateGlobalDs("Dirs");
             Comm.UpdateGlobalDs("DirPower");
-            velleno.Time.SetLastUpdatedTime();
+            Time.SetLastUpdatedTime();
         }
 
         /// <summary>

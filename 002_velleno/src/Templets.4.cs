@@ -418,7 +418,7 @@ namespace velleno
             Sys.db.ExecuteNonQuery(System.Data.CommandType.Text, sql);
 
             Comm.RefreshGlobalDs(new string[] { "Templets" });
-            Templets.TempletChanged(velleno.Util.getInts(tids, ','), false);
+            Templets.TempletChanged(Util.getInts(tids, ','), false);
         }
     }
 }
