@@ -888,7 +888,7 @@ namespace velleno
                 "delete from Tasks where FlowID not in (select ID from WorkFlows)",
                 "delete from History where FlowID not in (select ID from WorkFlows)",
                 "delete from TempletPower where TempletID not in (select ID from Templets)",
-                "delete from DirPower where DirID not in (select ID from Dirs)",
+                "delete from DirPower where DirID > 0 and DirID not in (select ID from Dirs)",
                 "delete from Remind where TempletID > 0 and TempletID not in (select ID from Templets)" })
             {
                 DbHelper.TryExecute(db, sql);
