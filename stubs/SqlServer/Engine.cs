@@ -1,0 +1,718 @@
+// Stand-in for SQL Server: the databases (one SQLite file each) and the running of T-SQL batches against them.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Text.RegularExpressions;
+using Mono.Data.Sqlite;
+
+namespace SqlServerStandIn
+{
+    sealed class Column
+    {
+        public string Name;
+        public string Type;   // the SQL Server type: int, nvarchar(50), decimal(18,2), datetime...
+    }
+
+    sealed class ResultSet
+    {
+        public readonly List<Column> Columns = new List<Column>();
+        public readonly List<object[]> Rows = new List<object[]>();
+    }
+
+    /// <summary>Where the answer of a batch goes (the TDS token stream).</summary>
+    interface ISink
+    {
+        void Result(ResultSet rs);
+        void Done(ushort curCmd, long count, bool counted);
+        void Info(int number, string message);
+        void Database(string newDb, string oldDb);
+        void Transaction(byte envType, long id);
+    }
+
+    /// <summary>The databases of the data folder: name.db files, plus master.</summary>
+    sealed class Catalog
+    {
+        public readonly string Dir;
+        readonly object gate = new object();
+        readonly Dictionary<string, Dictionary<string, Dictionary<string, string>>> schemas = new Dictionary<string, Dictionary<string, Dictionary<string, string>>>(StringComparer.OrdinalIgnoreCase);
+
+        public Catalog(string dir)
+        {
+            Dir = Path.GetFullPath(dir);
+            Directory.CreateDirectory(Dir);
+            if (Find("master") == null) Create("master");
+        }
+
+        public string PathOf(string name) => Path.Combine(Dir, name + ".db");
+
+        public List<string> Names()
+        {
+            var names = Directory.GetFiles(Dir, "*.db").Select(Path.GetFileNameWithoutExtension).OrderBy(n => n.Equals("master", StringComparison.OrdinalIgnoreCase) ? "" : n, StringComparer.OrdinalIgnoreCase).ToList();
+            return names;
+        }
+
+        /// <summary>The database's name as its file spells it, or null.</summary>
+        public string Find(string name) => Names().FirstOrDefault(n => n.Equals(name, StringComparison.OrdinalIgnoreCase));
+
+        public void Create(string name)
+        {
+            if (Find(name) != null) throw new SqlError(1801, "Database '" + name + "' already exists. Choose a different database name.");
+            using (var c = new SqliteConnection("Data Source=" + PathOf(name) + ";Version=3;"))
+            {
+                c.Open();
+                using (var cmd = new SqliteCommand("PRAGMA journal_mode=WAL", c)) cmd.ExecuteNonQuery();
+            }
+        }
+
+        public void Drop(string name)
+        {
+            var found = Find(name);
+            if (found == null) throw new SqlError(3701, "Cannot drop the database '" + name + "', because it does not exist or you do not have permission.");
+            SqliteConnection.ClearAllPools();
+            foreach (var suffix in new[] { "", "-wal", "-shm" }) File.Delete(PathOf(found) + suffix);
+            Changed(found);
+        }
+
+        public void Changed(string db) { lock (gate) schemas.Remove(db); }
+
+        /// <summary>table -> column -> SQL Server type, read from the file and kept until a DDL statement runs.</summary>
+        public Dictionary<string, Dictionary<string, string>> Schema(string db, SqliteConnection conn)
+        {
+            lock (gate)
+            {
+                if (schemas.TryGetValue(db, out var s)) return s;
+            }
+            var tables = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
+            var names = new List<string>();
+            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var r = cmd.ExecuteReader()) while (r.Read()) names.Add(r.GetString(0));
+            foreach (var t in names)
+            {
+                var cols = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+                using (var cmd = new SqliteCommand("PRAGMA table_info(\"" + t.Replace("\"", "\"\"") + "\")", conn))
+                using (var r = cmd.ExecuteReader())
+                    while (r.Read()) cols[r.GetString(1)] = SqlType(Convert.ToString(r.GetValue(2)));
+                tables[t] = cols;
+            }
+            lock (gate) schemas[db] = tables;
+            return tables;
+        }
+
+        /// <summary>The SQL Server type behind a SQLite declared type (see Translator.StorageType).</summary>
+        public static string SqlType(string decl)
+        {
+            if (string.IsNullOrEmpty(decl)) return null;
+            if (decl.StartsWith("mssql:", StringComparison.Ordinal))
+            {
+                string s = decl.Substring(6);
+                return s.EndsWith(" text", StringComparison.Ordinal) ? s.Substring(0, s.Length - 5) : s;
+            }
+            string d = decl.ToLowerInvariant();
+            if (d == "integer") return "int";
+            return d;
+        }
+    }
+
+    /// <summary>One client session: its current database, its SQLite connections and its transaction.</summary>
+    sealed class SqlSession : ISqlContext, IDisposable
+    {
+        readonly Catalog cat;
+        readonly bool verbose;
+        public readonly int Spid;
+        public string Db;
+        public string LoginDb;
+        public string User = "dbo";
+        public string App = "";
+        readonly Dictionary<string, SqliteConnection> conns = new Dictionary<string, SqliteConnection>(StringComparer.OrdinalIgnoreCase);
+        readonly Dictionary<SqliteConnection, HashSet<string>> attached = new Dictionary<SqliteConnection, HashSet<string>>();
+        SqliteConnection tranConn;
+        public long TranId;
+        static long tranCounter;
+        Dictionary<string, object> ps = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        ISink sink;
+
+        public SqlSession(Catalog cat, int spid, bool verbose) { this.cat = cat; Spid = spid; this.verbose = verbose; Db = LoginDb = "master"; }
+
+        public bool InTransaction => tranConn != null;
+
+        SqliteConnection Conn(string db)
+        {
+            if (conns.TryGetValue(db, out var c)) return c;
+            c = new SqliteConnection("Data Source=" + cat.PathOf(db) + ";Version=3;Pooling=False;");
+            c.Open();
+            using (var cmd = new SqliteCommand("PRAGMA busy_timeout=15000", c)) cmd.ExecuteNonQuery();
+            conns[db] = c;
+            attached[c] = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            return c;
+        }
+
+        public void Use(string name, ISink sink)
+        {
+            var found = cat.Find(name);
+            if (found == null) throw new SqlError(911, "Database '" + name + "' does not exist. Make sure that the name is entered correctly.");
+            string old = Db;
+            Db = found;
+            sink.Database(found, old);
+            sink.Info(5701, "Changed database context to '" + found + "'.");
+        }
+
+        /// <summary>sp_reset_connection: a pooled connection starts again as it logged in.</summary>
+        public void Reset()
+        {
+            if (tranConn != null) { Exec(tranConn, "ROLLBACK"); tranConn = null; }
+            Db = cat.Find(LoginDb) ?? "master";
+        }
+
+        public void Dispose()
+        {
+            foreach (var c in conns.Values) { try { c.Close(); } catch { } }
+            conns.Clear();
+        }
+
+        static void Exec(SqliteConnection c, string sql)
+        {
+            using (var cmd = new SqliteCommand(sql, c)) cmd.ExecuteNonQuery();
+        }
+
+        // ---------------------------------------------------------------- transactions (TDS requests and T-SQL)
+
+        public void Begin(ISink sink)
+        {
+            if (tranConn != null) return;
+            tranConn = Conn(Db);
+            try { Exec(tranConn, "BEGIN IMMEDIATE"); }
+            catch (SqliteException e) { tranConn = null; throw Map(e); }
+            TranId = ++tranCounter;
+            sink.Transaction(8, TranId);
+        }
+
+        public void Commit(ISink sink)
+        {
+            if (tranConn == null) throw new SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.");
+            var c = tranConn;
+            tranConn = null;
+            try { Exec(c, "COMMIT"); }
+            catch (SqliteException e) { try { Exec(c, "ROLLBACK"); } catch { } sink.Transaction(10, TranId); throw Map(e); }
+            sink.Transaction(9, TranId);
+        }
+
+        public void Rollback(ISink sink)
+        {
+            if (tranConn == null) throw new SqlError(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.");
+            var c = tranConn;
+            tranConn = null;
+            Exec(c, "ROLLBACK");
+            sink.Transaction(10, TranId);
+        }
+
+        // ---------------------------------------------------------------- batches
+
+        sealed class Node
+        {
+            public List<Tok> Stmt;               // a simple statement
+            public List<Tok> Cond;               // IF condition
+            public List<Node> Then, Else, Block;
+        }
+
+        sealed class ReturnSignal : Exception { }
+
+        /// <summary>Runs a batch (statements separated by ';' or by the start of the next statement) with its parameters.</summary>
+        public void Execute(string sql, Dictionary<string, object> parameters, ISink sink)
+        {
+            this.sink = sink;
+            ps = parameters ?? new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+            if (verbose) Console.WriteLine("[" + Spid + "] " + Db + "> " + sql.Replace("\r", " ").Replace("\n", " ") + (ps.Count > 0 ? "  {" + string.Join(", ", ps.Select(p => p.Key + "=" + Values.ToText(p.Value))) + "}" : ""));
+            var toks = Lexer.Lex(sql);
+            int i = 0;
+            var nodes = ParseList(toks, ref i, false);
+            try { Run(nodes); }
+            catch (ReturnSignal) { }
+        }
+
+        static readonly HashSet<string> AlwaysNew = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
+        {
+            "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "DECLARE", "PRINT", "IF", "EXEC", "EXECUTE", "GO", "COMMIT", "ROLLBACK", "RAISERROR", "RETURN", "BEGIN", "SAVE",
+        };
+        static readonly HashSet<string> Starts = new HashSet<string>(AlwaysNew, StringComparer.OrdinalIgnoreCase) { "INSERT", "UPDATE", "DELETE", "SELECT", "SET" };
+
+        List<Node> ParseList(List<Tok> t, ref int i, bool untilEnd)
+        {
+            var nodes = new List<Node>();
+            while (i < t.Count)
+            {
+                if (t[i].IsSym(";")) { i++; continue; }
+                if (untilEnd && t[i].Is("END")) return nodes;
+                if (t[i].Is("GO")) { i++; continue; }
+                nodes.Add(ParseOne(t, ref i));
+            }
+            if (untilEnd) throw new SqlError(102, "Incorrect syntax near 'BEGIN'.", 15);
+            return nodes;
+        }
+
+        Node ParseOne(List<Tok> t, ref int i)
+        {
+            if (t[i].Is("IF"))
+            {
+                int j = i + 1, depth = 0;
+                for (; j < t.Count; j++)
+                {
+                    if (t[j].IsSym("(")) depth++;
+                    else if (t[j].IsSym(")")) depth--;
+                    else if (depth == 0 && t[j].Kind == K.Word && Starts.Contains(t[j].Text) && j > i + 1) break;
+                }
+                var node = new Node { Cond = t.Skip(i + 1).Take(j - i - 1).ToList() };
+                i = j;
+                if (i >= t.Count) throw new SqlError(102, "Incorrect syntax near the end of the batch.", 15);
+                node.Then = new List<Node> { ParseOne(t, ref i) };
+                int k = i;
+                while (k < t.Count && t[k].IsSym(";")) k++;
+                if (k < t.Count && t[k].Is("ELSE")) { i = k + 1; node.Else = new List<Node> { ParseOne(t, ref i) }; }
+                return node;
+            }
+            if (t[i].Is("BEGIN") && !(i + 1 < t.Count && (t[i + 1].Is("TRAN") || t[i + 1].Is("TRANSACTION") || t[i + 1].Is("DISTRIBUTED"))))
+            {
+                i++;
+                if (i < t.Count && t[i].Is("TRY")) i++;
+                var block = ParseList(t, ref i, true);
+                i++;   // END
+                if (i < t.Count && t[i].Is("TRY")) i++;
+                return new Node { Block = block };
+            }
+            var stmt = new List<Tok>();
+            int d = 0, cases = 0;
+            bool selectSeen = false;
+            for (; i < t.Count; i++)
+            {
+                var x = t[i];
+                if (d == 0 && x.IsSym(";")) { i++; break; }
+                if (d == 0 && cases == 0 && stmt.Count > 0 && (x.Is("END") || x.Is("ELSE"))) break;
+                if (d == 0 && cases == 0 && stmt.Count > 0 && x.Kind == K.Word && StartsNew(stmt, x, selectSeen)) break;
+                if (x.IsSym("(")) d++;
+                else if (x.IsSym(")")) d--;
+                else if (x.Is("CASE")) cases++;
+                else if (x.Is("END") && cases > 0) cases--;
+                if (d == 0 && (x.Is("SELECT") || x.Is("VALUES"))) selectSeen = true;
+                stmt.Add(x);
+            }
+            return new Node { Stmt = stmt };
+        }
+
+        static bool StartsNew(List<Tok> cur, Tok x, bool selectSeen)
+        {
+            var prev = cur[cur.Count - 1];
+            var first = cur[0];
+            if (x.Is("BEGIN") || x.Is("COMMIT") || x.Is("ROLLBACK") || x.Is("SAVE")) return !(first.Is("BEGIN") || first.Is("COMMIT") || first.Is("ROLLBACK") || first.Is("SAVE")) || prev.IsName && !(prev.Is("TRAN") || prev.Is("TRANSACTION") || prev.Is("WORK") || prev.Is("BEGIN") || prev.Is("COMMIT") || prev.Is("ROLLBACK"));
+            if (AlwaysNew.Contains(x.Text)) return true;
+            if (x.Is("INSERT") || x.Is("UPDATE") || x.Is("DELETE")) return !(prev.Is("ON") || prev.Is("OF") || prev.Is("FOR") || prev.Is("AFTER") || prev.Is("INSTEAD") || prev.IsSym(","));
+            if (x.Is("SET")) return !(first.Is("UPDATE") || prev.Is("DELETE") || prev.Is("UPDATE") || prev.Is("ON"));
+            if (x.Is("SELECT"))
+            {
+                if (prev.Is("UNION") || prev.Is("ALL") || prev.Is("EXCEPT") || prev.Is("INTERSECT") || prev.Is("AS")) return false;
+                if (first.Is("INSERT")) return selectSeen;
+                return !(first.Is("WITH") || first.Is("CREATE") || first.Is("ALTER") || first.Is("IF"));
+            }
+            return false;
+        }
+
+        void Run(List<Node> nodes)
+        {
+            foreach (var n in nodes)
+            {
+                if (n.Block != null) Run(n.Block);
+                else if (n.Cond != null)
+                {
+                    var q = Lexer.Lex("SELECT CASE WHEN");
+                    q.AddRange(n.Cond);
+                    q.AddRange(Lexer.Lex("THEN 1 ELSE 0 END"));
+                    var rs = Query(q);
+                    bool yes = rs.Rows.Count > 0 && Convert.ToInt64(rs.Rows[0][0]) == 1;
+                    if (yes) Run(n.Then);
+                    else if (n.Else != null) Run(n.Else);
+                }
+                else if (n.Stmt.Count > 0) Statement(n.Stmt);
+            }
+        }
+
+        ResultSet Query(List<Tok> q)
+        {
+            var tr = Translator.Translate(q, this);
+            using (var cmd = Command(tr))
+            using (var r = Reader(cmd))
+                return Read(r, tr);
+        }
+
+        void Statement(List<Tok> t)
+        {
+            var first = t[0];
+            string verb = first.Kind == K.Word ? first.Text.ToUpperInvariant() : "";
+            switch (verb)
+            {
+                case "USE":
+                    if (t.Count < 2) throw new SqlError(102, "Incorrect syntax near 'USE'.", 15);
+                    Use(t[1].Text, sink);
+                    sink.Done(0, 0, false);
+                    return;
+                case "SET":
+                    if (t.Count > 1 && t[1].Kind == K.Var) throw new SqlError(137, "Must declare the scalar variable \"" + t[1].Text + "\".", 15);
+                    sink.Done(0, 0, false);   // SET options are ignored
+                    return;
+                case "BEGIN":
+                    Begin(sink);
+                    sink.Done(0, 0, false);
+                    return;
+                case "COMMIT":
+                    Commit(sink);
+                    sink.Done(0, 0, false);
+                    return;
+                case "ROLLBACK":
+                    Rollback(sink);
+                    sink.Done(0, 0, false);
+                    return;
+                case "SAVE":
+                    sink.Done(0, 0, false);
+                    return;
+                case "RETURN":
+                    throw new ReturnSignal();
+                case "PRINT":
+                    sink.Info(0, t.Count > 1 ? string.Concat(t.Skip(1).Select(x => x.Text)) : "");
+                    sink.Done(0, 0, false);
+                    return;
+                case "RAISERROR":
+                {
+                    var args = t.Count > 1 && t[1].IsSym("(") ? Lexer.Args(t, 1, out _) : new List<List<Tok>>();
+                    string msg = args.Count > 0 && args[0].Count == 1 ? args[0][0].Text : "";
+                    int severity = args.Count > 1 && args[1].Count == 1 && args[1][0].Kind == K.Num ? int.Parse(args[1][0].Text, CultureInfo.InvariantCulture) : 16;
+                    if (severity <= 10) { sink.Info(50000, msg); sink.Done(0, 0, false); return; }
+                    throw new SqlError(50000, msg, (byte)severity);
+                }
+                case "DECLARE":
+                    throw new SqlError(50000, "DECLARE is not supported by the SQL Server stand-in.");
+                case "EXEC":
+                case "EXECUTE":
+                    throw new SqlError(2812, "Could not find stored procedure '" + (t.Count > 1 ? t[1].Text : "") + "'.");
+            }
+            if (verb == "CREATE" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Create(t[2].Text); sink.Done(0, 0, false); return; }
+            if (verb == "DROP" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Drop(t[t.Count - 1].Text); sink.Done(0, 0, false); return; }
+            if (verb == "CREATE" && t.Count > 1 && (t[1].Is("PROCEDURE") || t[1].Is("PROC") || t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
+                throw new SqlError(50000, "CREATE " + t[1].Text.ToUpperInvariant() + " is not supported by the SQL Server stand-in.");
+            if (verb == "CREATE" && t.Count > 3 && t[1].Is("VIEW")) { CreateView(t); return; }
+            if (verb == "DROP" && t.Count > 2 && (t[1].Is("TABLE") || t[1].Is("VIEW") || t[1].Is("INDEX"))) { Drop(t); return; }
+            var tr = Translator.Translate(t, this);
+            if (tr == null) { sink.Done(0, 0, false); return; }
+            Run(tr);
+        }
+
+        void CreateView(List<Tok> t)
+        {
+            int at = t.FindIndex(x => x.Is("AS"));
+            if (at < 0) throw new SqlError(102, "Incorrect syntax near 'VIEW'.", 15);
+            var select = Translator.Translate(t.Skip(at + 1).ToList(), this);
+            var name = t.Take(at).Last(x => x.IsName).Text;
+            var head = new List<Tok> { new Tok(K.Word, "CREATE"), new Tok(K.Word, "VIEW"), new Tok(K.Name, name), new Tok(K.Word, "AS") };
+            Ddl(Lexer.Render(head) + " " + select.Sql);
+        }
+
+        void Drop(List<Tok> t)
+        {
+            string kind = t[1].Text.ToUpperInvariant();
+            int at = 2;
+            bool ifExists = t.Count > 4 && t[2].Is("IF") && t[3].Is("EXISTS");
+            if (ifExists) at = 4;
+            var conn = Conn(Db);
+            var schema = cat.Schema(Db, conn);
+            foreach (var part in Lexer.SplitTop(t.Skip(at).ToList(), ","))
+            {
+                var names = part.Where(x => x.IsName && !x.Is("ON")).Select(x => x.Text).ToList();
+                if (names.Count == 0) continue;
+                string name = names[names.Count - 1];
+                if (kind == "INDEX")
+                {
+                    string table = part.Any(x => x.Is("ON")) ? names[names.Count - 1] : names[names.Count - 2];
+                    string index = part.Any(x => x.Is("ON")) ? names[names.Count - 2] : names[names.Count - 1];
+                    Ddl("DROP INDEX IF EXISTS \"" + (table + "_" + index).Replace("\"", "\"\"") + "\"");
+                    continue;
+                }
+                if (!schema.ContainsKey(name))
+                {
+                    if (ifExists) continue;
+                    throw new SqlError(3701, "Cannot drop the " + kind.ToLowerInvariant() + " '" + name + "', because it does not exist or you do not have permission.");
+                }
+                Ddl("DROP " + kind + " \"" + schema.Keys.First(k => k.Equals(name, StringComparison.OrdinalIgnoreCase)).Replace("\"", "\"\"") + "\"");
+            }
+            sink.Done(0, 0, false);
+        }
+
+        void Ddl(string sql)
+        {
+            if (verbose) Console.WriteLine("[" + Spid + "]   sqlite: " + sql);
+            try { Exec(Conn(Db), sql); }
+            catch (SqliteException e) { throw Map(e); }
+            finally { cat.Changed(Db); }
+        }
+
+        static readonly Dictionary<string, ushort> Verbs = new Dictionary<string, ushort> { { "SELECT", 0xC1 }, { "WITH", 0xC1 }, { "INSERT", 0xC3 }, { "DELETE", 0xC4 }, { "UPDATE", 0xC5 }, { "TRUNCATE", 0xC4 } };
+
+        void Run(Translated tr)
+        {
+            if (tr.Verb == "CREATE" || tr.Verb == "ALTER" || tr.Verb == "DROP")
+            {
+                Ddl(tr.Sql);
+                sink.Done(0, 0, false);
+                return;
+            }
+            using (var cmd = Command(tr))
+            using (var r = Reader(cmd))
+            {
+                if (r.FieldCount > 0)
+                {
+                    var rs = Read(r, tr);
+                    sink.Result(rs);
+                    sink.Done(0xC1, rs.Rows.Count, true);
+                }
+                else
+                {
+                    var pending = TsqlFn.Pending;
+                    if (pending != null) { TsqlFn.Pending = null; throw pending; }
+                    Verbs.TryGetValue(tr.Verb, out ushort cmdCode);
+                    sink.Done(cmdCode, Math.Max(0, r.RecordsAffected), cmdCode != 0);
+                }
+            }
+        }
+
+        SqliteCommand Command(Translated tr)
+        {
+            if (verbose) Console.WriteLine("[" + Spid + "]   sqlite: " + tr.Sql);
+            var conn = Conn(Db);
+            if (tr.SysTables.Count > 0) SysTables(conn, tr.SysTables);
+            var cmd = new SqliteCommand(tr.Sql, conn);
+            foreach (var v in tr.Vars)
+            {
+                if (!ps.TryGetValue(v, out var value)) throw new SqlError(137, "Must declare the scalar variable \"" + v + "\".", 15);
+                cmd.Parameters.Add(new SqliteParameter(v, Values.ToStorage(value)));
+            }
+            return cmd;
+        }
+
+        static SqliteDataReader Reader(SqliteCommand cmd)
+        {
+            TsqlFn.Pending = null;
+            try { return cmd.ExecuteReader(); }
+            catch (SqliteException e) { cmd.Dispose(); throw Map(e); }
+        }
+
+        ResultSet Read(SqliteDataReader r, Translated tr)
+        {
+            var rs = new ResultSet();
+            int n = r.FieldCount;
+            for (int i = 0; i < n; i++)
+            {
+                string name = r.GetName(i);
+                string type = Catalog.SqlType(r.GetDataTypeName(i));
+                if (type == null && tr != null) tr.Hints.TryGetValue(name, out type);
+                rs.Columns.Add(new Column { Name = name.StartsWith(Translator.NoName, StringComparison.Ordinal) ? "" : name, Type = type });
+            }
+            try
+            {
+                while (r.Read())
+                {
+                    var row = new object[n];
+                    for (int i = 0; i < n; i++) row[i] = r.GetValue(i);
+                    rs.Rows.Add(row);
+                }
+            }
+            catch (SqliteException e) { throw Map(e); }
+            var pending = TsqlFn.Pending;
+            if (pending != null) { TsqlFn.Pending = null; throw pending; }
+            for (int i = 0; i < n; i++)
+            {
+                var col = rs.Columns[i];
+                if (col.Type == null) col.Type = Infer(rs.Rows.Select(row => row[i]));
+                foreach (var row in rs.Rows) row[i] = Wire.Coerce(col.Type, row[i]);
+            }
+            return rs;
+        }
+
+        static string Infer(IEnumerable<object> values)
+        {
+            bool any = false, real = false, text = false, blob = false, big = false;
+            foreach (var v in values)
+            {
+                if (v == null || v is DBNull) continue;
+                any = true;
+                if (v is string) text = true;
+                else if (v is double) real = true;
+                else if (v is byte[]) blob = true;
+                else if (v is long l && (l > int.MaxValue || l < int.MinValue)) big = true;
+            }
+            if (!any) return "int";
+            if (text) return "nvarchar(4000)";
+            if (blob) return "varbinary(max)";
+            if (real) return "float";
+            return big ? "bigint" : "int";
+        }
+
+        static readonly Regex NoTable = new Regex(@"no such table: (?:\w+\.)?(\S+)"), NoColumn = new Regex(@"no such column: (\S+)"), Near = new Regex("near \"(.*?)\": syntax error"),
+            Unique = new Regex(@"UNIQUE constraint failed: (\w+)\.(\w+)"), NotNull = new Regex(@"NOT NULL constraint failed: (\w+)\.(\w+)"), Exists = new Regex(@"(?:table|index|view) ""?(\S+?)""? already exists"),
+            Ambiguous = new Regex(@"ambiguous column name: (\S+)"), NoFunction = new Regex(@"no such function: (\S+)");
+
+        /// <summary>A SQLite error as the SQL Server error a client would see for the same fault.</summary>
+        static SqlError Map(SqliteException e)
+        {
+            string m = e.Message;
+            Match x;
+            if ((x = NoTable.Match(m)).Success) return new SqlError(208, "Invalid object name '" + x.Groups[1].Value + "'.");
+            if ((x = NoColumn.Match(m)).Success) return new SqlError(207, "Invalid column name '" + x.Groups[1].Value.Split('.').Last() + "'.");
+            if ((x = Near.Match(m)).Success) return new SqlError(102, "Incorrect syntax near '" + x.Groups[1].Value + "'.", 15);
+            if ((x = Unique.Match(m)).Success) return new SqlError(2627, "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key in object 'dbo." + x.Groups[1].Value + "'. The statement has been terminated.", 14);
+            if ((x = NotNull.Match(m)).Success) return new SqlError(515, "Cannot insert the value NULL into column '" + x.Groups[2].Value + "', table 'dbo." + x.Groups[1].Value + "'; column does not allow nulls. The statement has been terminated.");
+            if ((x = Exists.Match(m)).Success) return new SqlError(2714, "There is already an object named '" + x.Groups[1].Value + "' in the database.");
+            if ((x = Ambiguous.Match(m)).Success) return new SqlError(209, "Ambiguous column name '" + x.Groups[1].Value.Split('.').Last() + "'.");
+            if ((x = NoFunction.Match(m)).Success) return new SqlError(195, "'" + x.Groups[1].Value + "' is not a recognized built-in function name.", 15);
+            if (m.Contains("database is locked")) return new SqlError(1222, "Lock request time out period exceeded.");
+            if (m.Contains("incomplete input")) return new SqlError(102, "Incorrect syntax near the end of the batch.", 15);
+            return new SqlError(50000, m.Replace("SQLite error", "").Trim());
+        }
+
+        // ---------------------------------------------------------------- catalogue views
+
+        void SysTables(SqliteConnection conn, IEnumerable<string> names)
+        {
+            var schema = cat.Schema(Db, conn);
+            var objects = new List<object[]>();
+            using (var cmd = new SqliteCommand("SELECT rowid, name, type FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var r = cmd.ExecuteReader()) while (r.Read()) objects.Add(new object[] { r.GetInt64(0), r.GetString(1), r.GetString(2) == "table" ? "U" : "V" });
+            foreach (var name in names)
+            {
+                var rows = new List<object[]>();
+                string cols;
+                switch (name)
+                {
+                    case "sys_databases":
+                        cols = "name, database_id, dbid, state, compatibility_level";
+                        var dbs = cat.Names();
+                        for (int i = 0; i < dbs.Count; i++) rows.Add(new object[] { dbs[i], i + 1, i + 1, 0, 110 });
+                        break;
+                    case "sys_objects":
+                        cols = "name, object_id, id, type, xtype, type_desc, schema_id, uid, parent_obj, parent_object_id";
+                        foreach (var o in objects) rows.Add(new object[] { o[1], o[0], o[0], o[2], o[2], (string)o[2] == "U" ? "USER_TABLE" : "VIEW", 1, 1, 0, 0 });
+                        break;
+                    case "sys_tables":
+                    case "sys_views":
+                        cols = "name, object_id, schema_id, type, type_desc";
+                        foreach (var o in objects.Where(o => (string)o[2] == (name == "sys_tables" ? "U" : "V"))) rows.Add(new object[] { o[1], o[0], 1, o[2], (string)o[2] == "U" ? "USER_TABLE" : "VIEW" });
+                        break;
+                    case "information_schema_tables":
+                        cols = "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE";
+                        foreach (var o in objects) rows.Add(new object[] { Db, "dbo", o[1], (string)o[2] == "U" ? "BASE TABLE" : "VIEW" });
+                        break;
+                    default:   // sys_columns, information_schema_columns
+                        bool info = name == "information_schema_columns";
+                        cols = info ? "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE"
+                                    : "object_id, id, name, column_id, colid, max_length, is_nullable";
+                        foreach (var o in objects)
+                        {
+                            if (!schema.TryGetValue((string)o[1], out var tc)) continue;
+                            int pos = 0;
+                            foreach (var c in tc)
+                            {
+                                pos++;
+                                string type = c.Value ?? "sql_variant";
+                                int paren = type.IndexOf('(');
+                                string baseType = paren < 0 ? type : type.Substring(0, paren);
+                                string args = paren < 0 ? null : type.Substring(paren + 1).TrimEnd(')');
+                                object len = args != null && !baseType.StartsWith("dec") && !baseType.StartsWith("num") ? (object)(args == "max" ? -1 : int.Parse(args.Split(',')[0], CultureInfo.InvariantCulture)) : DBNull.Value;
+                                if (info) rows.Add(new object[] { Db, "dbo", o[1], c.Key, pos, "YES", baseType, len, baseType.StartsWith("dec") || baseType.StartsWith("num") ? (object)int.Parse(args?.Split(',')[0] ?? "18", CultureInfo.InvariantCulture) : DBNull.Value, DBNull.Value });
+                                else rows.Add(new object[] { o[0], o[0], c.Key, pos, pos, len, 1 });
+                            }
+                        }
+                        break;
+                }
+                Exec(conn, "CREATE TEMP TABLE IF NOT EXISTS \"" + name + "\" (" + cols + ")");
+                Exec(conn, "DELETE FROM temp.\"" + name + "\"");
+                int count = cols.Split(',').Length;
+                foreach (var row in rows)
+                    using (var cmd = new SqliteCommand("INSERT INTO temp.\"" + name + "\" VALUES (" + string.Join(",", Enumerable.Range(0, count).Select(k => "@p" + k)) + ")", conn))
+                    {
+                        for (int k = 0; k < count; k++) cmd.Parameters.Add(new SqliteParameter("@p" + k, row[k]));
+                        cmd.ExecuteNonQuery();
+                    }
+            }
+        }
+
+        // ---------------------------------------------------------------- ISqlContext
+
+        public string ColumnType(string table, string column)
+        {
+            var schema = cat.Schema(Db, Conn(Db));
+            return schema.TryGetValue(table, out var cols) && cols.TryGetValue(column, out var type) ? type : null;
+        }
+
+        public bool IsTable(string name) => cat.Schema(Db, Conn(Db)).ContainsKey(name);
+
+        public string Database(string name)
+        {
+            if (name.Equals(Db, StringComparison.OrdinalIgnoreCase)) return "";
+            var found = cat.Find(name);
+            if (found == null) throw new SqlError(911, "Database '" + name + "' does not exist. Make sure that the name is entered correctly.");
+            var conn = Conn(Db);
+            if (attached[conn].Add(found))
+            {
+                using (var cmd = new SqliteCommand("ATTACH DATABASE @path AS \"" + found.Replace("\"", "\"\"") + "\"", conn))
+                {
+                    cmd.Parameters.Add(new SqliteParameter("@path", cat.PathOf(found)));
+                    try { cmd.ExecuteNonQuery(); }
+                    catch (SqliteException e) { attached[conn].Remove(found); throw Map(e); }
+                }
+            }
+            return found;
+        }
+
+        public object Param(string name) => ps.TryGetValue(name, out var v) ? v : null;
+
+        public object Builtin(string name)
+        {
+            if (name.StartsWith("DB_ID:"))
+            {
+                var dbs = cat.Names();
+                string db = name.Length > 6 ? name.Substring(6) : Db;
+                int i = dbs.FindIndex(d => d.Equals(db, StringComparison.OrdinalIgnoreCase));
+                return i < 0 ? null : (object)(i + 1);
+            }
+            if (name.StartsWith("PROP:"))
+            {
+                switch (name.Substring(5).ToLowerInvariant())
+                {
+                    case "productversion": return Program.ProductVersion;
+                    case "productlevel": return "RTM";
+                    case "edition": return "Express Edition";
+                    case "engineedition": return 4;
+                    case "machinename": return Environment.MachineName;
+                    case "servername": return Program.ServerName;
+                    case "instancename": return Program.Instances.FirstOrDefault();
+                    case "collation": return "SQL_Latin1_General_CP1_CI_AS";
+                    case "isintegratedsecurityonly": return 0;
+                    default: return null;
+                }
+            }
+            switch (name)
+            {
+                case "VERSION": return "Microsoft SQL Server " + Program.ProductVersion + " (stand-in over SQLite)";
+                case "SERVERNAME": return Program.ServerName;
+                case "SERVICENAME": return Program.Instances.FirstOrDefault() ?? "MSSQLSERVER";
+                case "SPID": return Spid;
+                case "TRANCOUNT": return InTransaction ? 1 : 0;
+                case "ERROR": return 0;
+                case "LANGUAGE": return "us_english";
+                case "LANGID": return 0;
+                case "MAX_PRECISION": return 38;
+                case "DATEFIRST": return 7;
+                case "DB_NAME": return Db;
+                case "USER": return User;
+                case "APP": return App;
+                default: return null;
+            }
+        }
+    }
+}
