@@ -273,10 +273,54 @@ namespace SqlServerStandIn
         {
             foreach (var t in typeof(TsqlFunctions).Assembly.GetTypes())
                 if (t.IsSubclassOf(typeof(TsqlFn)) && !t.IsAbstract) SqliteFunction.RegisterFunction(t);
+            SqliteFunction.RegisterFunction(typeof(CaseInsensitive));
         }
 
         internal static string Part(object o) => Convert.ToString(o, CultureInfo.InvariantCulture).ToLowerInvariant();
         internal static bool Null(object[] a) { foreach (var x in a) if (x == null || x is DBNull) return true; return false; }
+    }
+
+    /// <summary>SQL_Latin1_General_CP1_CI_AS: case-insensitive (not only for ASCII), trailing spaces ignored.</summary>
+    [SqliteFunction(Name = "TSQL_CI", FuncType = FunctionType.Collation)]
+    sealed class CaseInsensitive : SqliteFunction
+    {
+        public override int Compare(string a, string b) => CultureInfo.InvariantCulture.CompareInfo.Compare(a.TrimEnd(' '), b.TrimEnd(' '), CompareOptions.IgnoreCase);
+    }
+
+    /// <summary>T-SQL LIKE: % _ and [ ] classes, case-insensitive as the collation (SQLite calls like(pattern, value[, escape])).</summary>
+    [SqliteFunction(Name = "like", Arguments = -1, FuncType = FunctionType.Scalar)]
+    sealed class FnLike : TsqlFn
+    {
+        static readonly System.Collections.Concurrent.ConcurrentDictionary<string, System.Text.RegularExpressions.Regex> cache = new System.Collections.Concurrent.ConcurrentDictionary<string, System.Text.RegularExpressions.Regex>();
+
+        protected override object Call(object[] a)
+        {
+            if (a[0] == null || a[0] is DBNull || a[1] == null || a[1] is DBNull) return DBNull.Value;
+            string pattern = Values.ToText(a[0]), escape = a.Length > 2 ? Values.ToText(a[2]) : null;
+            var re = cache.GetOrAdd(pattern + "\0" + escape, _ => Build(pattern, escape));
+            return re.IsMatch(Values.ToText(a[1]).TrimEnd(' ')) || re.IsMatch(Values.ToText(a[1])) ? 1L : 0L;
+        }
+
+        static System.Text.RegularExpressions.Regex Build(string p, string escape)
+        {
+            var sb = new System.Text.StringBuilder("^");
+            for (int i = 0; i < p.Length; i++)
+            {
+                char c = p[i];
+                if (escape != null && escape.Length > 0 && c == escape[0] && i + 1 < p.Length) { sb.Append(System.Text.RegularExpressions.Regex.Escape(p[++i].ToString())); continue; }
+                if (c == '%') sb.Append(".*");
+                else if (c == '_') sb.Append('.');
+                else if (c == '[' && p.IndexOf(']', i + 1) > i + 1)
+                {
+                    int end = p.IndexOf(']', i + 1);
+                    string set = p.Substring(i + 1, end - i - 1);
+                    sb.Append('[').Append(set.StartsWith("^") ? "^" + set.Substring(1).Replace("\\", "\\\\") : set.Replace("\\", "\\\\")).Append(']');
+                    i = end;
+                }
+                else sb.Append(System.Text.RegularExpressions.Regex.Escape(c.ToString()));
+            }
+            return new System.Text.RegularExpressions.Regex(sb.Append('$').ToString(), System.Text.RegularExpressions.RegexOptions.IgnoreCase | System.Text.RegularExpressions.RegexOptions.Singleline | System.Text.RegularExpressions.RegexOptions.CultureInvariant);
+        }
     }
 
     [SqliteFunction(Name = "getdate", Arguments = 0, FuncType = FunctionType.Scalar)]

@@ -828,6 +828,7 @@ namespace SqlServerStandIn
         {
             if (e.Count >= 4 && e[0].Is("tsql_convert") && e[2].Kind == K.Str && e[e.Count - 1].IsSym(")") && Lexer.Close(e, 1) == e.Count - 1) return e[2].Text;
             if (e.Count == 3 && e[0].Is("last_insert_rowid")) return "numeric(38,0)";
+            if (e.Count >= 3 && (e[0].Is("dateadd") || e[0].Is("getdate") || e[0].Is("getutcdate")) && Lexer.Close(e, 1) == e.Count - 1) return "datetime";
             if (e.Count >= 3 && e[0].Is("count") && Lexer.Close(e, 1) == e.Count - 1) return "int";
             if (e.Count >= 6 && (e[0].Is("ifnull") || e[0].Is("coalesce")) && Lexer.Close(e, 1) == e.Count - 1) return Hint(Lexer.Args(e, 1, out _)[0]);
             if (e.Count >= 4 && e[1].IsSym("(") && Lexer.Close(e, 1) == e.Count - 1 && (e[0].Is("sum") || e[0].Is("min") || e[0].Is("max") || e[0].Is("avg")))
@@ -930,7 +931,7 @@ namespace SqlServerStandIn
                     if (notNull) col.AddRange(Lexer.Lex("NOT NULL"));
                     if (pk) col.AddRange(Lexer.Lex("PRIMARY KEY"));
                     if (unique) col.Add(new Tok(K.Word, "UNIQUE"));
-                    if (TypeOf(typeText) == Ty.Text) col.AddRange(Lexer.Lex("COLLATE NOCASE"));
+                    if (TypeOf(typeText) == Ty.Text) col.AddRange(Lexer.Lex("COLLATE TSQL_CI"));
                 }
                 if (def != null)
                 {

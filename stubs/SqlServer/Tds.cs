@@ -396,6 +396,7 @@ namespace SqlServerStandIn
                 bool more = r.Pos < r.Length;
                 if (more) r.Pos++;
                 inProc = true;
+                if (verbose) Console.WriteLine("[" + sql.Spid + "] rpc " + proc);
                 try { Call(proc.ToLowerInvariant(), ps); }
                 catch (SqlError e) { Fail(e); inProc = false; return; }
                 inProc = false;
