@@ -305,8 +305,9 @@ namespace SqlServerStandIn
             var first = cur[0];
             if (x.Is("BEGIN") || x.Is("COMMIT") || x.Is("ROLLBACK") || x.Is("SAVE")) return !(first.Is("BEGIN") || first.Is("COMMIT") || first.Is("ROLLBACK") || first.Is("SAVE")) || prev.IsName && !(prev.Is("TRAN") || prev.Is("TRANSACTION") || prev.Is("WORK") || prev.Is("BEGIN") || prev.Is("COMMIT") || prev.Is("ROLLBACK"));
             if (AlwaysNew.Contains(x.Text)) return true;
-            if (x.Is("INSERT") || x.Is("UPDATE") || x.Is("DELETE")) return !(prev.Is("ON") || prev.Is("OF") || prev.Is("FOR") || prev.Is("AFTER") || prev.Is("INSTEAD") || prev.IsSym(","));
-            if (x.Is("SET")) return !(first.Is("UPDATE") || prev.Is("DELETE") || prev.Is("UPDATE") || prev.Is("ON"));
+            bool ddl = first.Is("CREATE") || first.Is("ALTER");   // ON DELETE CASCADE, FOR INSERT, ON DELETE SET NULL
+            if (x.Is("INSERT") || x.Is("UPDATE") || x.Is("DELETE")) return !(ddl && (prev.Is("ON") || prev.Is("OF") || prev.Is("FOR") || prev.Is("AFTER") || prev.Is("INSTEAD") || prev.IsSym(",")));
+            if (x.Is("SET")) return !(first.Is("UPDATE") || ddl && (prev.Is("DELETE") || prev.Is("UPDATE")));
             if (x.Is("SELECT"))
             {
                 if (prev.Is("UNION") || prev.Is("ALL") || prev.Is("EXCEPT") || prev.Is("INTERSECT") || prev.Is("AS")) return false;

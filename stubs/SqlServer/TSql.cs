@@ -535,9 +535,11 @@ namespace SqlServerStandIn
                 if (t[at + 1].IsSym("(")) { end = Lexer.Close(t, at + 1); count = t.Skip(at + 2).Take(end - at - 2).ToList(); }
                 else { end = at + 1; count = new List<Tok> { t[at + 1] }; }
                 end++;
-                if (end < t.Count && t[end].Is("PERCENT")) end++;
+                bool percent = end < t.Count && t[end].Is("PERCENT");
+                if (percent) end++;
                 if (end + 1 < t.Count && t[end].Is("WITH") && t[end + 1].Is("TIES")) end += 2;
                 t.RemoveRange(at, end - at);
+                if (percent) continue;   // TOP n PERCENT (as TOP 100 PERCENT in views) keeps every row
                 int depth = 0, stop = t.Count;
                 for (int j = i + 1; j < t.Count; j++)
                 {
@@ -872,6 +874,7 @@ namespace SqlServerStandIn
             var cols = new List<List<Tok>>();
             var constraints = new List<List<Tok>>();
             string identity = null;
+            long identitySeed = 1;
             foreach (var el in elements)
             {
                 if (el.Count == 0) continue;
@@ -895,7 +898,16 @@ namespace SqlServerStandIn
                 for (; i < e.Count; i++)
                 {
                     var x = e[i];
-                    if (x.Is("IDENTITY")) { isIdentity = true; if (i + 1 < e.Count && e[i + 1].IsSym("(")) i = Lexer.Close(e, i + 1); }
+                    if (x.Is("IDENTITY"))
+                    {
+                        isIdentity = true;
+                        if (i + 1 < e.Count && e[i + 1].IsSym("("))
+                        {
+                            var seed = Lexer.Args(e, i + 1, out int c);
+                            if (seed.Count > 0 && seed[0].Count == 1 && long.TryParse(seed[0][0].Text, out long s0)) identitySeed = s0;
+                            i = c;
+                        }
+                    }
                     else if (x.Is("NOT") && i + 1 < e.Count && e[i + 1].Is("NULL")) { notNull = true; i++; }
                     else if (x.Is("NOT") && i + 3 < e.Count && e[i + 1].Is("FOR")) { i += 2; }
                     else if (x.Is("PRIMARY")) { pk = true; i++; }
@@ -961,6 +973,15 @@ namespace SqlServerStandIn
                 o.Add(new Tok(K.Sym, ")"));
             }
             o.Add(new Tok(K.Sym, ")"));
+            if (identity != null && identitySeed != 1)
+            {
+                o.AddRange(Lexer.Lex("; INSERT INTO sqlite_sequence (name, seq) VALUES"));
+                o.Add(new Tok(K.Sym, "("));
+                o.Add(new Tok(K.Str, t[open - 1].Text));
+                o.Add(new Tok(K.Sym, ","));
+                o.Add(new Tok(K.Num, (identitySeed - 1).ToString(CultureInfo.InvariantCulture)));
+                o.Add(new Tok(K.Sym, ")"));
+            }
             return o;
         }
 
