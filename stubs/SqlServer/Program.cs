@@ -139,7 +139,7 @@ namespace SqlServerStandIn
                 {
                     var from = new IPEndPoint(IPAddress.Any, 0);
                     byte[] req;
-                    try { req = udp.Receive(ref from); } catch (SocketException) { continue; }
+                    try { req = udp.Receive(ref from); } catch (Exception) { continue; }
                     if (req.Length == 0) continue;
                     IEnumerable<string> names = Program.Instances;
                     if (req[0] == 0x04)

@@ -72,6 +72,7 @@ namespace SqlServerStandIn
             }
             catch (IOException) { }
             catch (ObjectDisposedException) { }
+            catch (Exception e) { Console.Error.WriteLine("[" + sql.Spid + "] connection dropped: " + e.Message); }   // one bad client must not end the server
             finally
             {
                 sql.Dispose();
