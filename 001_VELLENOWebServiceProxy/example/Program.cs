@@ -18,7 +18,7 @@ static class Program
         done.WaitOne();
         string text;
         try { text = result((T)last); }
-        catch (Exception ex) { text = "fault: " + (ex.InnerException ?? ex).Message; }
+        catch (Exception ex) { text = "fault: " + (ex.InnerException ?? ex).Message.Split('\n')[0]; }
         Console.WriteLine(call + " -> " + text);
         return text;
     }
@@ -47,7 +47,7 @@ static class Program
         Show<RetrieveTipCompletedEventArgs>("RetrieveTip(1)", e => e.Result);
         client.RetrieveFormatAsync(gorodId);
         Show<RetrieveFormatCompletedEventArgs>("RetrieveFormat(1)", e => e.Result);
-        const string tip = "Стенд", rayon = "Вахитовский", format = "A4", period = "1";
+        const string tip = "Стенд в подъезде", rayon = "Вахитовский", format = "A4", period = "1";
         client.RetrieveDistrictAsync(gorodId, tip);
         Show<RetrieveDistrictCompletedEventArgs>("RetrieveDistrict(1, " + tip + ")", e => e.Result);
 
