@@ -34,7 +34,7 @@ namespace Booking.Tests
             {
                 try { new System.Net.Sockets.TcpClient("127.0.0.1", port).Close(); break; }
                 catch (System.Net.Sockets.SocketException) when (i < 150 && !server.HasExited) { Thread.Sleep(200); }
-                catch (System.Net.Sockets.SocketException e) { throw new InvalidOperationException("the SQL Server stand-in did not start: " + log, e); }
+                catch (System.Net.Sockets.SocketException e) { Dispose(); throw new InvalidOperationException("the SQL Server stand-in did not start: " + log, e); }
             }
         }
 

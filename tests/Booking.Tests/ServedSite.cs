@@ -53,7 +53,8 @@ http {{ access_log off; client_body_temp_path {Folder}/tmp;
             nginx = Start("nginx", $"-p {Folder} -c {Folder}/nginx.conf");
             Client = new ProcessParamManagerSoapClient(new BasicHttpBinding { MaxReceivedMessageSize = int.MaxValue },
                 new EndpointAddress($"http://127.0.0.1:{httpPort}/ProcessParamManager.asmx"));
-            WaitForService(httpPort);
+            try { WaitForService(httpPort); }
+            catch { Dispose(); throw; }
         }
 
         public Database Database { get; } = new Database();
