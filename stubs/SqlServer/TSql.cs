@@ -300,7 +300,7 @@ namespace SqlServerStandIn
                 else if (parts.Count >= 2 && parts[0] != null && parts[0].Text.Equals("dbo", StringComparison.OrdinalIgnoreCase)) parts.RemoveAt(0);
                 string sys = null;
                 if (parts.Count >= 2 && parts[0] != null && SysMap.TryGetValue(parts[0].Text + "." + parts[1].Text, out sys)) { parts.RemoveAt(0); }
-                else if (parts[0] != null && parts.Count <= 2 && SysMap.TryGetValue(parts[0].Text, out sys) && !parts[0].Text.Contains(".")) { if (!ctx.IsTable(parts[0].Text) && parts[0].Text.StartsWith("sys", StringComparison.OrdinalIgnoreCase)) { } else sys = null; }
+                else if (parts[0] != null && parts.Count <= 2 && SysMap.TryGetValue(parts[0].Text, out sys) && ctx.IsTable(parts[0].Text)) sys = null;   // sysobjects unless a table has that name
                 if (sys != null)
                 {
                     result.SysTables.Add(sys);
@@ -397,7 +397,6 @@ namespace SqlServerStandIn
                     case "COUNT_BIG": o.Add(new Tok(K.Word, "count")); continue;
                     case "CHARINDEX": case "LEFT": case "RIGHT": o.Add(new Tok(K.Word, "tsql_" + f.ToLowerInvariant())); continue;
                     case "SCOPE_IDENTITY":
-                        Lexer.Close(t, i + 1);
                         o.AddRange(Lexer.Lex("last_insert_rowid()"));
                         i = Lexer.Close(t, i + 1);
                         continue;
@@ -661,14 +660,13 @@ namespace SqlServerStandIn
         /// <summary>a + b becomes a || b where both sides are text (or one is text and the other unknown).</summary>
         List<Tok> Concat(List<Tok> t)
         {
-            var chainText = new Dictionary<int, bool>();
             for (int i = 1; i < t.Count - 1; i++)
             {
                 if (!t[i].IsSym("+")) continue;
                 if (t[i - 1].Kind == K.Sym && !t[i - 1].IsSym(")")) continue;   // unary plus
                 Ty l = LeftType(t, i - 1), r = RightType(t, i + 1);
                 bool prevConcat = false;
-                for (int j = i - 1; j > 0 && !(t[j].Kind == K.Sym && (t[j].IsSym(",") || t[j].IsSym("(") || t[j].IsSym("=") || t[j].IsSym("||") && false)); j--)
+                for (int j = i - 1; j > 0 && !(t[j].IsSym(",") || t[j].IsSym("(") || t[j].IsSym("=")); j--)
                 {
                     if (t[j].IsSym("||")) { prevConcat = true; break; }
                     if (t[j].IsSym("+") || t[j].IsSym("-") || t[j].IsSym("*") || t[j].IsSym("/")) break;
@@ -1020,7 +1018,7 @@ namespace SqlServerStandIn
                     if (o.Count > 0) o.Add(new Tok(K.Sym, ";"));
                     o.AddRange(t.Take(at));
                     o.AddRange(Lexer.Lex("ADD COLUMN"));
-                    o.AddRange(d.Select(x => x.Text == "INTEGER" ? x : x));
+                    o.AddRange(d);
                 }
                 return o;
             }
