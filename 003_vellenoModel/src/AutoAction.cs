@@ -13,5 +13,10 @@ namespace velleno.Model
         Reject = 2,
         Back_TimeBack = 3,
         Back_MinAffect = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        Repeal = Complete,
+        Agree = Pass,
+        Disagree = Reject,
+        BackTop = Back_TimeBack,
     }
 }

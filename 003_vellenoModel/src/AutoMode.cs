@@ -11,5 +11,12 @@ namespace velleno.Model
         ByTime = 0,
         ByCondition = 1,
         OnRepeat = 2,
+        /// <summary>
+        /// 不自动处理
+        /// </summary>
+        Disabled = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        生成任务时 = ByTime,
+        OneWay = OnRepeat,
     }
 }

@@ -25,6 +25,13 @@ namespace velleno.Model
         /// 表单数据记录ID，无默认内容
         /// </summary>
         ID = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        Creator = Builder, 创建者 = Builder, CreateUser = Builder,
+        LastModifier = LastMender, 修改者 = LastMender, CurUser = LastMender,
+        LastUpdated = LastModified, 修改时间 = LastModified, UpdateTime = LastModified, UPDATETIME = LastModified,
+        BuildTime = LastModified, CurDate = LastModified,
+        密级 = SecLevel, Security = SecLevel, FlowExer = SecLevel,
+        记录ID = ID, GUID = ID, FlowState = ID,
     }
 
 }

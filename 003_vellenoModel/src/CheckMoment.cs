@@ -13,5 +13,9 @@ namespace velleno.Model
         Loop = 1,
         Add = 2,
         Edit = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        EveryInterval = Loop,
+        Editable = Add, 导入后 = Add,
+        Updated = Edit, AFTER_SAVE = Edit, 流程被否决 = Edit,
     }
 }

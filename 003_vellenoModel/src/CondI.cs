@@ -94,7 +94,13 @@ namespace velleno.Model
         /// 指定时间。工作任务于系统预设时点终止。接于其后的工作环节需要等待。
         /// <para>或根据指定的时间字段的实际值进行判定。</para>
         /// </summary>
-        AppointByField
+        AppointByField,
+        // 调用方使用的其他名称，与上面的成员同值
+        Unlimited = None,
+        FollowPreStep = AppointByPrev, 默认 = AppointByPrev, Custom = AppointByPrev,
+        Accumulative = RelatedTime,
+        AppointedTime = AbsoluteTime,
+        FieldValueDeadline = AppointByField,
     }
 
     /// <summary>
@@ -139,6 +145,9 @@ namespace velleno.Model
         /// 抄送件
         /// </summary>
         CC = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        Serial = Approve, Normal = Approve, 审核 = Approve,
+        Parallel = Transaction, 会签 = Transaction, Task = Transaction,
     }
 
     #endregion
@@ -161,6 +170,10 @@ namespace velleno.Model
         Pending,
         /// <summary> 已办件 </summary>
         Finished,
+        // 调用方使用的其他名称，与上面的成员同值
+        Applied = Flow,
+        ApplyProcessed = Pending, ToDo = Pending, Handling = Pending, Trans2Me = Pending, Undone = Pending,
+        ApplyCompleted = Finished, Default = Finished, Trans2LE = Finished, Overdue = Finished,
     }
 
     #endregion

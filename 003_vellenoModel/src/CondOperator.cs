@@ -22,5 +22,22 @@ namespace velleno.Model
         最大的 = 14,
         最小的 = 15,
         属于 = 16,
+        // 调用方使用的其他名称，与上面的成员同值
+        Equal = 等于,
+        IsNotNull = 不等于, NotEqual = 不等于,
+        Contains = 包含, Include = 包含,
+        NotContains = 不包含, NotInclude = 不包含,
+        Between = 介于, Section = 介于, 在之间 = 介于,
+        Greater = 大于, GreaterThan = 大于,
+        Less = 小于, LessThan = 小于,
+        GreaterEqual = 大于等于, GreaterOrEqual = 大于等于, GreaterThanOrEqual = 大于等于, 大于或等于 = 大于等于, 不小于 = 大于等于,
+        LessEqual = 小于等于, LessOrEqual = 小于等于, LessThanOrEqual = 小于等于, 小于或等于 = 小于等于, 不大于 = 小于等于,
+        BeginWith = 始于, HeadInclude = 始于, NoLess = 始于, Startswith = 始于, 以开始 = 始于, 左包含 = 始于,
+        EndWith = 止于, Endswith = 止于, TailInclude = 止于, 以结束 = 止于, 右包含 = 止于,
+        ContainsForce = 包含全部, 不属于 = 包含全部,
+        ContainHere = 包含于, ContainSubstr = 包含于,
+        NotContainSubstr = 不包含于, NotContainsHere = 不包含于,
+        Maximum = 最大的, SortDescending = 最大的, 前 = 最大的,
+        Minimum = 最小的, SortDescendingStr = 最小的, 后 = 最小的,
     }
 }

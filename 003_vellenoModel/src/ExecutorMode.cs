@@ -28,5 +28,13 @@ namespace velleno.Model
         /// 自主选择
         /// </summary>
         AssignByFields = 5,
+        // 调用方使用的其他名称，与上面的成员同值
+        Fixed = Assigned, 指定人员 = Assigned, Users = Assigned, TplField = Assigned, Dynamic = Assigned,
+        Fuzzy = Assigned, XmlDefined = Assigned,
+        AssignedByPrev = AssignByPrev, XmlSetByPrev = AssignByPrev, Proposer = AssignByPrev, Select = AssignByPrev,
+        智能计算的上级 = AssignByPrev, Any = AssignByPrev,
+        AssignedByFlowOrPrev = AssignByPrevInAssigned, Mixed = AssignByPrevInAssigned, 选择人员 = AssignByPrevInAssigned,
+        All = AllButAssigned, Finish = AllButAssigned,
+        Manual = AssignByFields,
     }
 }

@@ -17,5 +17,7 @@ namespace velleno.Model
         /// 调阅该表单，并按查询指定的分组调阅
         /// </summary>
         Specified = 2,
+        // 调用方使用的其他名称，与上面的成员同值
+        OnlyCorpse = Specified,
     }
 }

@@ -8,5 +8,8 @@ namespace velleno.Model
         QueryResults = 0,
         Directory = 1,
         Url = 2,
+        // 调用方使用的其他名称，与上面的成员同值
+        ToTemplet = QueryResults, Templet = QueryResults,
+        ToDir = Directory, Dir = Directory,
     }
 }

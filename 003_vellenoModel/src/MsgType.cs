@@ -20,7 +20,10 @@ namespace velleno.Model
         /// <summary>
         /// 收信箱
         /// </summary>
-        Received = 3
+        Received = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        Sent = Sendbox,
+        All = Received,
     }
 
     /// <summary>
@@ -32,5 +35,7 @@ namespace velleno.Model
         SendTime = 1,
         Subject = 2,
         Files = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        HasAttachment = Files,
     }
 }

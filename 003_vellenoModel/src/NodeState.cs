@@ -36,6 +36,14 @@ namespace velleno.Model
         /// <summary>
         /// 中止状态
         /// </summary>
-        Abort = 7
+        Abort = 7,
+        // 调用方使用的其他名称，与上面的成员同值
+        Working = Received, Counterment = Received, Reject = Received, Handing = Received, Processing = Received,
+        Doing = Received, None = Received,
+        Undo = Partially, Waiting = Partially, Communicating = Partially,
+        Sended = Passed, HaveSubmit = Passed,
+        Committed = Rejected, 已否决 = Rejected, HaveRejected = Rejected, SelectFinish = Rejected,
+        HasPassed = Completed, Finished = Completed,
+        Ignored = Abort,
     }
 }

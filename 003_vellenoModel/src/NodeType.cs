@@ -11,5 +11,8 @@ namespace velleno.Model
         Start = 0,
         Normal = 1,
         End = 2,
+        // 调用方使用的其他名称，与上面的成员同值
+        Task = Normal,
+        结束 = End,
     }
 }

@@ -9,5 +9,10 @@ namespace velleno.Model
         Day = 1,
         Month = 2,
         Year = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        无周期 = None,
+        天 = Day,
+        月 = Month,
+        年 = Year,
     }
 }

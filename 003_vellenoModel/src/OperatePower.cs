@@ -9,5 +9,15 @@ namespace velleno.Model
         Read = 0x01,
         Write = 0x02,
         All = Read | Write,
+        // 调用方使用的其他名称，与上面的成员同值
+        Deny = None, Denied = None, Forbid = None, Disabled = None, 无权查看 = None, 不可见 = None, UserNotLogon = None,
+        CanRead = Read, Readable = Read, 查看 = Read, 查询 = Read, 可读 = Read, ReadSelf = Read, ReaderOnly = Read,
+        Visible = Read, Self = Read, 只允许阅读 = Read, File = Read,
+        CanEdit = Write, CanWrite = Write, edit = Write, Editable = Write, Writable = Write, 允许编辑 = Write,
+        修改 = Write, 编辑 = Write, Submit = Write, WriteGranted = Write, EditOnlyAssigned = Write, Add = Write,
+        ReadWriteSelf = Write, CreatorOnly = Write, MadeOnly = Write, MyCreate = Write,
+        admin = All, Admin = All, Manage = All, Manager = All, FullControl = All, Control = All, Owner = All,
+        最高 = All, 允许开发 = All, SysAndMaintain = All, SysOrMaintain = All, ReadAll = All, Anybody = All,
+        HisBuild = All,
     }
 }

@@ -38,4 +38,44 @@ namespace velleno.Model
         /// <summary>AI聊天</summary>
         public bool AiChat { get; set; }
     }
+
+    /// <summary>
+    /// 流程步骤对记录的权限：可编辑和隐藏的字段、可读写的子模板（表名）以及删除、布局、退回等操作
+    /// </summary>
+    [System.Serializable]
+    public class Power
+    {
+        public System.Collections.Generic.List<int> EditableFieldIds { get; set; }
+
+        public System.Collections.Generic.List<int> HiddenFieldIds { get; set; }
+
+        public System.Collections.Generic.List<string> ReadableSubTemplets { get; set; }
+
+        public System.Collections.Generic.List<string> WritableSubTemplets { get; set; }
+
+        /// <summary>允许删除已完成的流程</summary>
+        public bool AllowDelFinished { get; set; }
+
+        /// <summary>允许删除未完成的流程</summary>
+        public bool AllowDelUnfinished { get; set; }
+
+        /// <summary>允许调整布局</summary>
+        public bool AllowLayout { get; set; }
+
+        /// <summary>允许退回</summary>
+        public bool AllowBack { get; set; }
+
+        /// <summary>
+        /// 子模板可读（可写的子模板也可读）
+        /// </summary>
+        public bool SubTempletReadable(string tableName)
+        {
+            return ReadableSubTemplets != null && ReadableSubTemplets.Contains(tableName) || SubTempletWritable(tableName);
+        }
+
+        public bool SubTempletWritable(string tableName)
+        {
+            return WritableSubTemplets != null && WritableSubTemplets.Contains(tableName);
+        }
+    }
 }

@@ -16,6 +16,14 @@ namespace velleno.Model
         /// <summary> 主动处决；驳回。 </summary>
         Reject,
         /// <summary> 任一节点完成后调用，用来检查是否应该执行审批动作。 </summary>
-        Complete = 4
+        Complete = 4,
+        /// <summary> 退回 </summary>
+        回退 = 5,
+        /// <summary> 转交 </summary>
+        转交 = 6,
+        // 调用方使用的其他名称，与上面的成员同值
+        None = Any, 无 = Any,
+        Accept = Pass,
+        Commit = Complete,
     }
 }

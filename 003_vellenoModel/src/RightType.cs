@@ -16,6 +16,8 @@ namespace velleno.Model
         /// <summary> 用户权限 </summary>
         Reserved,//用户权限
         /// <summary> 高级权限 </summary>
-        Best,//高级权限
+        Best,//高级权限,
+        // 调用方使用的其他名称，与上面的成员同值
+        企业版 = Best,
     }
 }

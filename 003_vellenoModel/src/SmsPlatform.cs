@@ -11,5 +11,8 @@ namespace velleno.Model
         B,
         /// <summary> 不知 </summary>
         C,
+        // 调用方使用的其他名称，与上面的成员同值
+        合路 = A,
+        蜘蛛 = B,
     }
 }

@@ -22,6 +22,15 @@ namespace velleno.Model
         /// <summary> Skype </summary>
         Skype,
         /// <summary> 阿里中国站 </summary>
-        AliChina
+        AliChina,
+        /// <summary> 整数 </summary>
+        整数,
+        /// <summary> 日期 </summary>
+        日期,
+        // 调用方使用的其他名称，与上面的成员同值
+        eMail = EMail, Email = EMail, Constant = EMail,
+        Mobile = MobilePhone, Phone = MobilePhone, Template = MobilePhone,
+        Client = UserName, DynamicType = UserName,
+        Base_unit = UnitName, Unit = UnitName, Structure = UnitName,
     }
 }

@@ -44,6 +44,12 @@ namespace velleno.Model
         /// 以后
         /// </summary>
         After = 6,
+        // 调用方使用的其他名称，与上面的成员同值
+        上1个 = Previous,
+        本 = Current,
+        下1个 = Next,
+        上n个 = Last,
+        下n个 = Future,
     }
     /// <summary>
     /// Month is 0 and Week is 1, the opposite of Period, so values cannot be cast across.
@@ -56,6 +62,12 @@ namespace velleno.Model
         Year = 3,
         Day = 4,
         Hour = 5,
+        // 调用方使用的其他名称，与上面的成员同值
+        年份 = Year,
+        天 = Day,
+        月份 = Month,
+        星期 = Week,
+        季度 = Quarter,
     }
 
     /// <summary>

@@ -25,6 +25,15 @@ namespace velleno.Model
         /// <summary> 人员扩展属性2 </summary>
         UserAttr2, 
         /// <summary> 人员扩展属性3 </summary>
-        UserAttr3 
+        UserAttr3,
+        /// <summary> 自增数字 </summary>
+        自增数字,
+        // 调用方使用的其他名称，与上面的成员同值
+        操作者用户名 = UserName,
+        操作者真实姓名 = UserRealName,
+        Unit = UserUnit, 操作者所属机构 = UserUnit,
+        操作者IP地址 = UserIP,
+        Time = Now, NowTime = Now, DateTime = Now, 操作时间 = Now, 当前时间 = Now, 当前日期时间 = Now, LastModifiedTime = Now,
+        UserEmail = UserMail,
     }
 }

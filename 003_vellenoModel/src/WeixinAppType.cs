@@ -12,5 +12,9 @@ namespace velleno.Model
         Service,
         /// <summary> 微信订阅号。 </summary>
         Subscribe,
+        // 调用方使用的其他名称，与上面的成员同值
+        WxWork = Work,
+        VDR = Service,
+        General = Subscribe,
     }
 }

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using velleno.Model;
 
 namespace velleno.Dto;
 

@@ -2,6 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.DataAnnotations;
+using velleno.Model;
+using DataType = velleno.Model.DataType;
 
 namespace velleno.Dto
 {

@@ -1,0 +1,14 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// AI 功能的授权
+    /// </summary>
+    public enum AiLicenseType
+    {
+        未申请ai功能 = 0,
+        试用 = 1,
+        未授权 = 2,
+        // 调用方使用的其他名称，与上面的成员同值
+        Trial = 试用,
+    }
+}

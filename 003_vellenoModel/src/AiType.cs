@@ -1,0 +1,23 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// AI 应用的模型类型（决定调用的接口）
+    /// </summary>
+    public enum AiType
+    {
+        OpenAI = 0,
+        Qwen = 1,
+        Gemini = 2,
+        Claude = 3,
+        Ollama = 4,
+        /// <summary> 百度 PaddleOCR </summary>
+        PaddleOcr = 5,
+        /// <summary> 百度 OCR </summary>
+        Ocr = 6,
+        火山方舟 = 7,
+        AzureFileUri = 8,
+        // 调用方使用的其他名称，与上面的成员同值
+        OpenAi = OpenAI, CLOUD = OpenAI, Anthropic = Claude, REMOTE = Ollama,
+        百度PaddleOCR = PaddleOcr, 百度OCR = Ocr,
+    }
+}

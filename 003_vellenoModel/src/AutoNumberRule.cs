@@ -1,0 +1,40 @@
+using System;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 自动编号的规则：前缀、随机串或时间串、顺序号、后缀依次组成编号，以 XML 保存在字段选项中
+    /// </summary>
+    [Serializable]
+    public class AutoNumberRule
+    {
+        public AutoNumberRule()
+        {
+            SerialDigit = 3;
+            SerialInitValue = 1;
+            StepValue = 1;
+        }
+
+        public string Prefix { get; set; }
+
+        public bool RandomString { get; set; }
+
+        public string TimeFormat { get; set; }
+
+        /// <summary>
+        /// 顺序号最少的位数
+        /// </summary>
+        public byte SerialDigit { get; set; }
+
+        public int SerialInitValue { get; set; }
+
+        public int StepValue { get; set; }
+
+        /// <summary>
+        /// 顺序号重新开始的周期
+        /// </summary>
+        public NumberPeriod NumberPeriod { get; set; }
+
+        public string Suffix { get; set; }
+    }
+}

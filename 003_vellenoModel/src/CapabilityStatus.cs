@@ -1,0 +1,14 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 探测到的能力状态
+    /// </summary>
+    public enum CapabilityStatus
+    {
+        Unknown = 0,
+        Supported = 1,
+        Unsupported = 2,
+        // 调用方使用的其他名称，与上面的成员同值
+        Enabled = Supported,
+    }
+}

@@ -1,0 +1,50 @@
+using System;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 结转：把满足条件的记录统计（StatMap）或逐条（DetailMap）写入另一模板
+    /// </summary>
+    [Serializable]
+    public class Carryover
+    {
+        public Carryover()
+        {
+            StatMap = new StatMap();
+            DetailMap = new DetailMap();
+            CarryMoment = new CarryMoment();
+        }
+
+        public string Name { get; set; }
+
+        public bool Enabled { get; set; }
+
+        public Filter Condition { get; set; }
+
+        public CarryMoment CarryMoment { get; set; }
+
+        public StatMap StatMap { get; set; }
+
+        public DetailMap DetailMap { get; set; }
+
+        /// <summary>
+        /// 定时自动执行
+        /// </summary>
+        public bool AutoRun { get; set; }
+
+        public DateTime? LastRun { get; set; }
+
+        /// <summary>
+        /// 结转后删除源记录
+        /// </summary>
+        public bool DelSource { get; set; }
+
+        /// <summary>
+        /// 在一个模板的结转中标识本结转的键
+        /// </summary>
+        public string UniqueKey(int tid)
+        {
+            return tid + "|" + Name;
+        }
+    }
+}

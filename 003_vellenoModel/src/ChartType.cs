@@ -1,0 +1,15 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 图表的类型，名称即前端图表的类型名
+    /// </summary>
+    public enum ChartType
+    {
+        bar = 0,
+        line = 1,
+        pie = 2,
+        area = 3,
+        // 调用方使用的其他名称，与上面的成员同值
+        Pie = pie,
+    }
+}

@@ -1,0 +1,31 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 统计函数。名称即 SQL 的聚合函数名（sum、avg、max、min、count、var、stdev）
+    /// </summary>
+    public enum ComputeFunction
+    {
+        sum = 0,
+        avg = 1,
+        max = 2,
+        min = 3,
+        count = 4,
+        /// <summary> 不相同数据项的个数 </summary>
+        DistinctCount = 5,
+        /// <summary> 非空数据项的个数 </summary>
+        CountData = 6,
+        var = 7,
+        stdev = 8,
+        /// <summary> 最早的日期 </summary>
+        EarliestDate = 9,
+        /// <summary> 最晚的日期 </summary>
+        LatestDate = 10,
+        /// <summary> 取原值 </summary>
+        Raw = 11,
+        /// <summary> 累计 </summary>
+        Roll = 12,
+        // 调用方使用的其他名称，与上面的成员同值
+        Sum = sum, Avg = avg, Average = avg, Max = max, Min = min, Count = count,
+        Var = var, StDev = stdev, Getraw = Raw,
+    }
+}

@@ -1,0 +1,24 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 模板数据的备份：模板、字段、数据表和附件文件
+    /// </summary>
+    [Serializable]
+    public class DataBackup
+    {
+        public Templet Templet { get; set; }
+
+        public List<Field> Fields { get; set; }
+
+        public DataTable DataTable { get; set; }
+
+        /// <summary>
+        /// 记录中引用的上传文件
+        /// </summary>
+        public List<string> DataFiles { get; set; }
+    }
+}

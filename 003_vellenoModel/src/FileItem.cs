@@ -1,0 +1,25 @@
+using System;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 一个上传的文件：显示名称和保存的文件名
+    /// </summary>
+    [Serializable]
+    public class FileItem
+    {
+        public FileItem()
+        {
+        }
+
+        public FileItem(string name, string file)
+        {
+            Name = name;
+            File = file;
+        }
+
+        public string Name { get; set; }
+
+        public string File { get; set; }
+    }
+}

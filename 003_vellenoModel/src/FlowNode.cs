@@ -1,0 +1,88 @@
+using System;
+using System.Collections.Generic;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 流程定义中的一个步骤
+    /// </summary>
+    [Serializable]
+    public class FlowNode
+    {
+        public FlowNode()
+        {
+            Power = new Power();
+            Nexts = new List<Next>();
+        }
+
+        public string ID { get; set; }
+
+        public int FlowID { get; set; }
+
+        public string Name { get; set; }
+
+        public NodeType Type { get; set; }
+
+        public TaskType TaskType { get; set; }
+
+        /// <summary>
+        /// 办理人
+        /// </summary>
+        public Executor Executor { get; set; }
+
+        public Notify Notify { get; set; }
+
+        /// <summary>
+        /// 后续步骤
+        /// </summary>
+        public List<Next> Nexts { get; set; }
+
+        /// <summary>
+        /// 有多个后续步骤时由办理人选择
+        /// </summary>
+        public bool ChoiceNextManually { get; set; }
+
+        /// <summary>
+        /// 本步骤对记录的权限
+        /// </summary>
+        public Power Power { get; set; }
+
+        /// <summary>
+        /// 多人办理时的协同规则
+        /// </summary>
+        public Coordinate Coordinate { get; set; }
+
+        public TimeLimit TimeLimit { get; set; }
+
+        /// <summary>
+        /// 结束步骤要等待完成的步骤
+        /// </summary>
+        public List<string> WaitNodes { get; set; }
+
+        public AutoProcess AutoProcess { get; set; }
+
+        public List<TransferLog> TransferLogs { get; set; }
+
+        /// <summary>
+        /// 没有办理人时自动跳过
+        /// </summary>
+        public bool AutoSkip { get; set; }
+
+        /// <summary>
+        /// 上级已办理过时跳过
+        /// </summary>
+        public bool SkipOnHigher { get; set; }
+
+        /// <summary>
+        /// 驳回即否决整个流程
+        /// </summary>
+        public bool RejectToVeto { get; set; }
+
+        /// <summary>
+        /// 通过时的处理结果文字
+        /// </summary>
+        public string PassText { get; set; }
+
+        public string RejectText { get; set; }
+    }
+}

@@ -1,0 +1,27 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 数值的特殊显示格式
+    /// </summary>
+    public enum NumSpecialFormat
+    {
+        None = 0,
+        /// <summary> 千分位分隔 </summary>
+        Thousands = 1,
+        /// <summary> 百分比 </summary>
+        Percent = 2,
+        /// <summary> 千分比 </summary>
+        Permillage = 3,
+        /// <summary> 以万为单位 </summary>
+        TenThousand = 4,
+        /// <summary> 进度条 </summary>
+        Progress = 5,
+        /// <summary> 科学计数法 </summary>
+        Scientific = 6,
+        /// <summary> 自定义格式 </summary>
+        Custom = 7,
+        // 调用方使用的其他名称，与上面的成员同值
+        Hundredth = Percent, Ratio = Percent, Rate = Percent, Quotiety = Percent,
+        Thousandth = Permillage,
+    }
+}

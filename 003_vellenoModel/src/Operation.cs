@@ -1,0 +1,18 @@
+using System;
+using System.Collections.Generic;
+
+namespace velleno.Model
+{
+    /// <summary>
+    /// 运营中心中的一项：属于 Roles 的用户可以看到满足 Condition 的记录
+    /// </summary>
+    [Serializable]
+    public class Operation
+    {
+        public string Name { get; set; }
+
+        public List<string> Roles { get; set; }
+
+        public Filter Condition { get; set; }
+    }
+}

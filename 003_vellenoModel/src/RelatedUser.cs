@@ -1,0 +1,23 @@
+namespace velleno.Model
+{
+    /// <summary>
+    /// 办理人设定中的相关用户
+    /// </summary>
+    public enum RelatedUser
+    {
+        None = 0,
+        /// <summary> 流程发起者（记录的创建者） </summary>
+        Creator = 1,
+        /// <summary> 上一步的办理人 </summary>
+        PreviousExecuter = 2,
+        /// <summary> 指定的用户 </summary>
+        SpecifiedUser = 3,
+        /// <summary> 指定者自己 </summary>
+        指定者自己 = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        Null = None, 无 = None,
+        FlowCreator = Creator, Creater = Creator, CreatedUser = Creator, RelatedCreator = Creator, CrtRelated = Creator,
+        ActualExecuter = PreviousExecuter, Sender = PreviousExecuter, Handovered = PreviousExecuter,
+        指定用户 = SpecifiedUser, ASpecSingle = SpecifiedUser, FixedUser = SpecifiedUser, Assigned = SpecifiedUser,
+    }
+}
