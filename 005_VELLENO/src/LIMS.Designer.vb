@@ -30,7 +30,6 @@ Partial Class LIMS
     '
     Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
     Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-    Me.AutoSize = True
     Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
     Me.ClientSize = New System.Drawing.Size(792, 566)
     Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
