@@ -1,4 +1,5 @@
 using velleno.Model;
+using velleno.Utility;
 using System;
 using System.Collections.Generic;
 using System.Net.Http;

@@ -2,7 +2,7 @@ using System.Collections.Generic;
 using System.Net;
 using System.Net.Http;
 using System.Web.Http;
-using velleno.DAL;
+using velleno.Utility;
 using velleno.Model;
 
 namespace velleno.api

@@ -1,10 +1,14 @@
 using System;
 using System.IO;
 using System.Text.RegularExpressions;
+using System.Net;
+using System.Net.Http;
 using System.Net.Http.Headers;
+using System.Web;
 using System.Web.Http;
 using velleno;
 using velleno.Model;
+using velleno.Utility;
 
 namespace velleno.api
 {
@@ -23,11 +27,39 @@ namespace velleno.api
             // Returning null gives a success response to a CORS preflight request.
             return null; // HTTP20X
         }
+        /// <summary>
+        /// 下载记录中文件或图片字段所含的一个文件：api/datafile?tid=&amp;rid=&amp;fid=&amp;file=（file 为保存名）
+        /// </summary>
+        public HttpResponseMessage Get(int tid, int rid, int fid, string file)
+        {
+            var res = Helper.CheckPower(this);
+            if (res != null) return res;
+            if (!IsSafeFileName(file)) return Helper.getResponse(this, ErrCode.调用方法或参数错误, "文件名无效！");
+            var t = Templets.getTempletById(tid);
+            var f = Fields.getFieldById(fid);
+            if (t == null || f == null || f.TempletId != tid || !f.IsFilePhoto) return Helper.getResponse(this, HttpStatusCode.NotFound);
+            var o = Data.getObjItem(tid, rid, false);
+            if (o == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
+            if (Power.Protected(o, t.SecOptions, Operate.Read) || !Power.FieldReadable(f, Power.getTempletPower(tid))) return Helper.getResponse(this, ErrCode.没有权限);
+
+            object value;
+            FileItem item;
+            if (!o.Data.TryGetValue(f, out value) || !TryFindFile(value as string, file, out item)) return Helper.getResponse(this, HttpStatusCode.NotFound);
+            var path = Path.Combine(Sys.AppPath, f.DataType == DataType.UploadPicture ? "UploadPicts" : "UploadFiles", Sys.DatabaseType.ToString(), item.File);
+            if (!File.Exists(path)) return Helper.getResponse(this, HttpStatusCode.NotFound);
+
+            var name = string.IsNullOrEmpty(item.Name) ? item.File : item.Name;
+            var response = new HttpResponseMessage(HttpStatusCode.OK) { Content = new StreamContent(File.OpenRead(path)) };
+            response.Content.Headers.ContentType = new MediaTypeHeaderValue(MimeMapping.GetMimeMapping(name));
+            response.Content.Headers.TryAddWithoutValidation("Content-Disposition", MakeContentDisposition(name));
+            return response;
+        }
+
         // Helper methods
         private static bool TryFindFile(string value, string fileName, out FileItem fileItem)
         {
-            FileItem[] files = ui.ToFiles(value);
-            for (int i = 0; i < files.Length; i++)
+            var files = ui.ToFiles(value);
+            for (int i = 0; i < files.Count; i++)
             {
                 FileItem item = files[i];
                 if (Util.LaxEquals(item.File, fileName))

@@ -8,7 +8,7 @@ using System.Web;
 using System.Web.Http;
 using System.Web.Http.Routing;
 using System.Web.Security;
-using velleno.DAL;
+using velleno.Utility;
 using velleno.Model;
 
 namespace velleno.api
@@ -104,6 +104,13 @@ namespace velleno.api
             // token.
             var td = statusCode == HttpStatusCode.OK ? tryGetNewToken(controller.RequestContext.RouteData) : null;
             return controller.Request.CreateResponse(statusCode, new ApiResult(td, data, paging));
+        }
+
+        public static HttpResponseMessage getResponse(this ApiController controller, HttpStatusCode statusCode = HttpStatusCode.OK)
+        {
+            // A reply with no data: success (200) or a bare status such as 404.
+            var td = statusCode == HttpStatusCode.OK ? tryGetNewToken(controller.RequestContext.RouteData) : null;
+            return controller.Request.CreateResponse(statusCode, new ApiResult(td));
         }
 
         public static HttpResponseMessage getResponse(this ApiController controller, ErrCode code, string msg = null, HttpStatusCode statusCode = HttpStatusCode.OK)

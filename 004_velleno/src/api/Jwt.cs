@@ -1,7 +1,7 @@
 using System;
 using System.Security.Cryptography;
 using System.Text;
-using velleno.DAL;
+using velleno.Utility;
 using velleno.Model;
 
 namespace velleno.api

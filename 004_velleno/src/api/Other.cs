@@ -12,6 +12,7 @@ using System.Web.Http.Filters;
 using System.Web.Cors;
 using System.Web.Http.Cors;
 using velleno.Model;
+using Task = System.Threading.Tasks.Task;
 
 namespace velleno.api
 {

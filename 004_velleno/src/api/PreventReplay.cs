@@ -5,7 +5,7 @@ using System.Net;
 using System.Web;
 using System.Web.Http.Controllers;
 using System.Web.Http.Filters;
-using velleno.DAL;
+using velleno.Utility;
 
 namespace velleno.api
 {

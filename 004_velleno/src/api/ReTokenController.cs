@@ -1,4 +1,5 @@
 using velleno.Model;
+using velleno.Utility;
 using System;
 using System.Net.Http;
 using System.Web;

@@ -7,6 +7,7 @@ using System.Web.Http;
 using System.Net.Http;
 using System.Web.UI.WebControls;
 using velleno.Model;
+using velleno.Utility;
 using System.Net;
 
 namespace velleno.api

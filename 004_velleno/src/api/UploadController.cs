@@ -5,7 +5,7 @@ using System.Net.Http;
 using System.Text.RegularExpressions;
 using System.Web;
 using System.Web.Http;
-using velleno.DAL;
+using velleno.Utility;
 using velleno.Model;
 
 namespace velleno.api

@@ -10,9 +10,8 @@ using System.Web.Security;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Web.Http.Results;
-using velleno.DAL;
+using velleno.Utility;
 using velleno.Model;
-using Utility;
 
 namespace velleno.api
 {
