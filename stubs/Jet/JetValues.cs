@@ -358,7 +358,7 @@ namespace Jet
                     string t1 = JetValues.Text(s1), t2 = JetValues.Text(s2);
                     if (t1 == null || t2 == null || !JetValues.TryNumber(start, out double from)) return null;
                     return (long)(t1.IndexOf(t2, Math.Min(t1.Length, (int)from - 1), StringComparison.OrdinalIgnoreCase) + 1);
-                default: throw new InvalidOperationException("Undefined function '" + name + "' in expression.");
+                default: throw new OleDbException("Undefined function '" + name + "' in expression.");
             }
         }
 
@@ -417,7 +417,7 @@ namespace Jet
                 case "h": return (long)d.Hour;
                 case "n": return (long)d.Minute;
                 case "s": return (long)d.Second;
-                default: throw new InvalidOperationException("Invalid procedure call (interval '" + interval + "').");
+                default: throw new OleDbException("Invalid procedure call (interval '" + interval + "').");
             }
         }
 
@@ -434,7 +434,7 @@ namespace Jet
                 case "h": return d.AddHours(i);
                 case "n": return d.AddMinutes(i);
                 case "s": return d.AddSeconds(i);
-                default: throw new InvalidOperationException("Invalid procedure call (interval '" + interval + "').");
+                default: throw new OleDbException("Invalid procedure call (interval '" + interval + "').");
             }
         }
 
@@ -451,7 +451,7 @@ namespace Jet
                 case "h": return (long)(new DateTime(b.Year, b.Month, b.Day, b.Hour, 0, 0) - new DateTime(a.Year, a.Month, a.Day, a.Hour, 0, 0)).TotalHours;
                 case "n": return (long)(new DateTime(b.Year, b.Month, b.Day, b.Hour, b.Minute, 0) - new DateTime(a.Year, a.Month, a.Day, a.Hour, a.Minute, 0)).TotalMinutes;
                 case "s": return (long)(Second(b) - Second(a)).TotalSeconds;
-                default: throw new InvalidOperationException("Invalid procedure call (interval '" + interval + "').");
+                default: throw new OleDbException("Invalid procedure call (interval '" + interval + "').");
             }
         }
     }
