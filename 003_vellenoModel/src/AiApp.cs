@@ -42,6 +42,51 @@ public class AiApp
     [field: OptionalField(VersionAdded = 2)]
     public AiDocumentCapabilities DocumentCapabilities { get; set; } = new AiDocumentCapabilities();
 
+    /// <summary>
+    /// 调用接口时附加的参数（JSON 对象，或一个字符串）。以文本保存，所以设置可以二进制序列化。
+    /// </summary>
+    public object ApiType
+    {
+        get { return ParseJson(apiType); }
+        set { apiType = value == null ? null : value is string ? (string)value : value.ToString(); }
+    }
+
+    private string apiType;
+
+    /// <summary>
+    /// 其他设置（JSON 对象）
+    /// </summary>
+    public object Other
+    {
+        get { return ParseJson(other) ?? new Newtonsoft.Json.Linq.JObject(); }
+        set { other = value == null ? null : value is string ? (string)value : value.ToString(); }
+    }
+
+    private string other;
+
+    /// <summary>
+    /// 采样温度，空时由模型决定
+    /// </summary>
+    public double? Temperature { get; set; }
+
+    public string BaseUrl
+    {
+        get { return Endpoint; }
+        set { Endpoint = value; }
+    }
+
+    private static object ParseJson(string text)
+    {
+        if (string.IsNullOrWhiteSpace(text)) return null;
+        string t = text.Trim();
+        if (t.StartsWith("{") || t.StartsWith("["))
+        {
+            try { return Newtonsoft.Json.Linq.JToken.Parse(t); }
+            catch (Newtonsoft.Json.JsonException) { }
+        }
+        return text;
+    }
+
     public AiApp()
     {
         // The ID is built from "AI" plus the result of Util.RanCode(3).

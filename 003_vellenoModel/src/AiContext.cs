@@ -14,5 +14,10 @@ namespace velleno.Model
         public string SystemPrompt { get; set; }
 
         public string Prompt { get; set; }
+
+        /// <summary>
+        /// 回复的最大 token 数，空时由模型决定
+        /// </summary>
+        public int? MaxOutputTokens { get; set; }
     }
 }

@@ -40,6 +40,27 @@ public class AiDocumentCapabilities
 
     public string ProbeError { get; set; } = string.Empty;
 
+    /// <summary>
+    /// 探测得出的建议输入方式
+    /// </summary>
+    public System.Collections.Generic.List<FileInputMode> RecommendedModes { get; set; }
+
+    /// <summary>
+    /// 可以把文档转换为 Markdown
+    /// </summary>
+    public bool SupportsDocumentToMarkdown { get; set; }
+
+    /// <summary>
+    /// 探测的结论
+    /// </summary>
+    public string ValidationMessage { get; set; }
+
+    public FileInputMode DefaultInputMode
+    {
+        get { return PreferredInputMode; }
+        set { PreferredInputMode = value; }
+    }
+
     public bool HasUsableDocumentConversion()
     {
         // Markdown output is mandatory. Beyond that, at least one of PDF, image or direct DOCX

@@ -55,6 +55,21 @@ namespace velleno.Model
         /// <summary>插图父级URL</summary>
         public string PictBaseUrl { get; set; }
 
+        public string Pict
+        {
+            get { return PictBaseUrl; }
+            set { PictBaseUrl = value; }
+        }
+
+        /// <summary>
+        /// 取话题时所用的过滤器，同 Filter
+        /// </summary>
+        public string FromFilter
+        {
+            get { return Filter; }
+            set { Filter = value; }
+        }
+
         /// <summary>插图素材</summary>
         public List<string> Picts { get; set; } = new List<string>();
 

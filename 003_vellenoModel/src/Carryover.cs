@@ -32,7 +32,22 @@ namespace velleno.Model
         /// </summary>
         public bool AutoRun { get; set; }
 
-        public DateTime? LastRun { get; set; }
+        /// <summary>
+        /// 新增记录后结转
+        /// </summary>
+        public bool FromInsert { get; set; }
+
+        /// <summary>
+        /// 修改记录后结转
+        /// </summary>
+        public bool FromModify { get; set; }
+
+        /// <summary>
+        /// 作为按钮：0 不作按钮，1 也作按钮，2 只作按钮（不自动结转）
+        /// </summary>
+        public int AsButton { get; set; }
+
+        public DateTime LastRun { get; set; }
 
         /// <summary>
         /// 结转后删除源记录
@@ -46,5 +61,10 @@ namespace velleno.Model
         {
             return tid + "|" + Name;
         }
+
+        /// <summary>
+        /// 作为按钮时的文字
+        /// </summary>
+        public string ButtonText { get; set; }
     }
 }

@@ -20,4 +20,37 @@ namespace velleno.Model
         public bool Write;
         public bool Admin;
     }
+
+    /// <summary>
+    /// 记录或信息的一条评论（表 Comments）
+    /// </summary>
+    [Serializable]
+    public class Comment
+    {
+        public Comment()
+        {
+        }
+
+        public Comment(int id, string userName, string content, DateTime time, DateTime? editTime)
+        {
+            ID = id;
+            UserName = userName;
+            Content = content;
+            Time = time;
+            EditTime = editTime;
+        }
+
+        public int ID { get; set; }
+
+        public string UserName { get; set; }
+
+        public string Content { get; set; }
+
+        public DateTime Time { get; set; }
+
+        /// <summary>
+        /// 最后修改的时间，没有修改过时为空
+        /// </summary>
+        public DateTime? EditTime { get; set; }
+    }
 }

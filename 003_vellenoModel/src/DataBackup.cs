@@ -10,6 +10,17 @@ namespace velleno.Model
     [Serializable]
     public class DataBackup
     {
+        public DataBackup()
+        {
+        }
+
+        public DataBackup(Templet templet, List<Field> fields, DataTable dataTable)
+        {
+            Templet = templet;
+            Fields = fields;
+            DataTable = dataTable;
+        }
+
         public Templet Templet { get; set; }
 
         public List<Field> Fields { get; set; }
@@ -17,8 +28,8 @@ namespace velleno.Model
         public DataTable DataTable { get; set; }
 
         /// <summary>
-        /// 记录中引用的上传文件
+        /// 记录中引用的上传文件：文件名和大小
         /// </summary>
-        public List<string> DataFiles { get; set; }
+        public List<KeyValuePair<string, long>> DataFiles { get; set; }
     }
 }

@@ -7,11 +7,15 @@ namespace velleno.Model
     /// 按某种取数方式得到的记录索引及其缓存时间
     /// </summary>
     [Serializable]
-    public struct DataIndexCache
+    public class DataIndexCache
     {
         public getData_setting DataReader;
         public List<ObjIndex> ObjIndexes;
         public DateTime CacheTime;
+
+        public DataIndexCache()
+        {
+        }
 
         public DataIndexCache(getData_setting reader, List<ObjIndex> indexes)
         {

@@ -55,17 +55,22 @@ namespace velleno.Model
         InternetTime = 25,
         /// <summary> Unix 时间戳 </summary>
         RawTimestamp = 26,
+        /// <summary> 日期（“ly_”一组格式，与上面的同名格式宽度不同） </summary>
+        ly_date = 27,
+        ly_DateTime = 28,
+        ly_Minute = 29,
+        ly_Time = 30,
         // 调用方使用的其他名称，与上面的成员同值
-        default_ = DateTime, Full = DateTime, Detail = DateTime, Second = DateTime, ly_DateTime = DateTime,
+        default_ = DateTime, Full = DateTime, Detail = DateTime, Second = DateTime,
         DateAndTime = DateTime, TimeDate = DateTime, Datetime = DateTime,
-        DateOnly = Date, ShortDate = Date, YMD = Date, YearMonthDay = Date, ly_date = Date, Day = Date, YD = Date,
+        DateOnly = Date, ShortDate = Date, YMD = Date, YearMonthDay = Date, Day = Date, YD = Date,
         日期 = Date, 年月日 = Date,
-        DateHourMin = DateMinute, ly_Minute = DateMinute, 日期时间 = DateMinute, 日期分钟 = DateMinute,
+        DateHourMin = DateMinute, 日期时间 = DateMinute, 日期分钟 = DateMinute,
         Y = Year, yyyy = Year, 年 = Year, 年份 = Year,
         YM = YearMonth, 年月 = YearMonth,
         季度 = Quarter,
         月日 = MD,
-        ly_Time = Time, 时间 = Time,
+        时间 = Time,
         时分 = HourMinute,
         年周 = Week,
     }

@@ -9,7 +9,7 @@ namespace velleno.Model
     [Serializable]
     public class DefaultLayoutRule
     {
-        public List<string> Roles { get; set; }
+        public string[] Roles { get; set; }
 
         public Filter Condition { get; set; }
 

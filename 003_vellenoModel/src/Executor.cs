@@ -48,8 +48,8 @@ namespace velleno.Model
         public RelatedUser Excluded { get; set; }
 
         /// <summary>
-        /// 排除已指定的办理人
+        /// 排除的用户（用户名）
         /// </summary>
-        public bool ExcludeAssigned { get; set; }
+        public StringCollection ExcludeAssigned { get; set; }
     }
 }

@@ -67,6 +67,9 @@ namespace velleno.Model
 
 		public string AppID { get; set; }
 
+		[System.Xml.Serialization.XmlIgnore]
+		public string ClientID { get { return AppID; } set { AppID = value; } }
+
 		public string Name { get; set; }
 
 		public string Secret { get; set; }

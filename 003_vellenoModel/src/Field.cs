@@ -245,5 +245,12 @@ namespace velleno.Model
         {
             return ID ^ (TempletId << 16) ^ (FieldName == null ? 0 : FieldName.GetHashCode());
         }
+
+        [XmlIgnore, JsonIgnore]
+        public int TempletID
+        {
+            get { return TempletId; }
+            set { TempletId = value; }
+        }
     }
 }

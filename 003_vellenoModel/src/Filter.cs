@@ -54,5 +54,13 @@ namespace velleno.Model
                 return writer.ToString();
             }
         }
+
+        /// <summary>
+        /// 读出的条件属于给定的模板：把过滤器的模板ID改为它
+        /// </summary>
+        public void ValidateEqualFields(int templetId)
+        {
+            TempletID = templetId;
+        }
     }
 }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Xml.Serialization;
 
 namespace velleno.Model
 {
@@ -13,6 +14,10 @@ namespace velleno.Model
         {
             Power = new Power();
             Nexts = new List<Next>();
+            // TaskType 和 TimeUnit 没有 0 值，XmlSerializer 不接受未定义的值
+            TaskType = TaskType.Approve;
+            TimeLimit = new TimeLimit { TimeUnit = TimeUnit.Day };
+            Notify = new Notify { BeforeTimeUnit = TimeUnit.Day };
         }
 
         public string ID { get; set; }
@@ -84,5 +89,24 @@ namespace velleno.Model
         public string PassText { get; set; }
 
         public string RejectText { get; set; }
+
+        /// <summary>
+        /// 办理时写入记录字段的值
+        /// </summary>
+        public List<FieldMap> FieldMaps { get; set; }
+
+        [XmlIgnore]
+        public string NodeId
+        {
+            get { return ID; }
+            set { ID = value; }
+        }
+
+        [XmlIgnore]
+        public TaskType NodeType
+        {
+            get { return TaskType; }
+            set { TaskType = value; }
+        }
     }
 }

@@ -8,6 +8,16 @@ namespace velleno.Model
     [Serializable]
     public class FreeLayout
     {
+        public FreeLayout()
+        {
+        }
+
+        public FreeLayout(string name, string htmlTemplet)
+        {
+            Name = name;
+            HtmlTemplet = htmlTemplet;
+        }
+
         public string Name { get; set; }
 
         public string HtmlTemplet { get; set; }

@@ -30,6 +30,11 @@ namespace velleno.Model
             ManagedUnits = managedUnits;
         }
 
+        public static explicit operator string(Identity identity)
+        {
+            return identity.ToString();
+        }
+
         public override string ToString()
         {
             return UserName + "|" + UnitID + "|" + IsRector;

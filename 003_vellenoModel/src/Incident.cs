@@ -13,5 +13,7 @@ namespace velleno.Model
         Report = 1,
         Chart = 2,
         Detail = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        Map = Chart,
     }
 }

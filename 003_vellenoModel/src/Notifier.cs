@@ -12,9 +12,9 @@ namespace velleno.Model
 
         public string Name { get; set; }
 
-        public List<int> Exer { get; set; }
+        public ICollection<int> Exer { get; set; }
 
-        public List<int> NotExer { get; set; }
+        public ICollection<int> NotExer { get; set; }
 
         public NotifyWay NotifyWay { get; set; }
 

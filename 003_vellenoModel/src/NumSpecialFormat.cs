@@ -20,8 +20,12 @@ namespace velleno.Model
         Scientific = 6,
         /// <summary> 自定义格式 </summary>
         Custom = 7,
+        /// <summary> 比率（百分比，但不放大） </summary>
+        Ratio = 8,
+        /// <summary> 费率 </summary>
+        Rate = 9,
         // 调用方使用的其他名称，与上面的成员同值
-        Hundredth = Percent, Ratio = Percent, Rate = Percent, Quotiety = Percent,
+        Hundredth = Percent, Quotiety = Percent,
         Thousandth = Permillage,
     }
 }

@@ -16,7 +16,7 @@ namespace velleno.Model
         /// <summary>
         /// 小数位数
         /// </summary>
-        public int DecimalBitLength { get; set; }
+        public byte DecimalBitLength { get; set; }
 
         /// <summary>
         /// 小数位不足时补 0

@@ -83,5 +83,20 @@ namespace velleno.Model
                 return hash;
             }
         }
+
+        public int DirID
+        {
+            get { return DirId; }
+            set { DirId = value; }
+        }
+
+        /// <summary>
+        /// 字段的值，记录中没有该字段时为 null
+        /// </summary>
+        public object GetValue(Field f)
+        {
+            object v;
+            return f != null && Data != null && Data.TryGetValue(f, out v) ? v : null;
+        }
     }
 }

@@ -11,7 +11,7 @@ namespace velleno.Model
     {
         public string Name { get; set; }
 
-        public List<string> Roles { get; set; }
+        public string[] Roles { get; set; }
 
         public Filter Condition { get; set; }
     }

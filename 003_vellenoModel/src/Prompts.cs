@@ -7,6 +7,10 @@ namespace velleno.Model
     {
         public string ArticleJson { get; }
         public string Design { get; }
+
+        public string WriteArticle { get { return ArticleJson; } }
+
+        public string TempletDesign { get { return Design; } }
         public string WriteHelper { get; }
         public string EditLayouter { get; }
         public string Chat { get; }

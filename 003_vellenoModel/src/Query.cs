@@ -48,7 +48,7 @@ namespace velleno.Model
         // 调用方使用的其他名称，与上面的成员同值
         DataField = Top1, 取出所有符合条件的数据 = Top1, 驱动查询所有信息 = Top1, SrcFieldValueList = Top1, Default = Top1,
         Collapse = Top1,
-        StatField = Statistics, ComputedResult = Statistics, Compute = Statistics, Statistic = Statistics,
-        Number = Count, DateField = Count, HitCount = Count,
+        StatField = Statistics, ComputedResult = Statistics, Compute = Statistics,
+        Statistic = Count, Number = Count, DateField = Count, HitCount = Count,
     }
 }

@@ -19,6 +19,12 @@ namespace velleno.Model
         /// <summary>
         /// 企业号应用程序类型
         /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string AppID {
+            get { return ID; }
+            set { ID = value; }
+        }
+
         public WeixinAppType Type {
             get;
             set;

@@ -1,8 +1,11 @@
+using System;
+
 namespace velleno.Model
 {
     /// <summary>
-    /// 办理人设定中的相关用户
+    /// 办理人设定中的相关用户；作为排除的用户时可以组合
     /// </summary>
+    [Flags]
     public enum RelatedUser
     {
         None = 0,
@@ -11,9 +14,9 @@ namespace velleno.Model
         /// <summary> 上一步的办理人 </summary>
         PreviousExecuter = 2,
         /// <summary> 指定的用户 </summary>
-        SpecifiedUser = 3,
+        SpecifiedUser = 4,
         /// <summary> 指定者自己 </summary>
-        指定者自己 = 4,
+        指定者自己 = 8,
         // 调用方使用的其他名称，与上面的成员同值
         Null = None, 无 = None,
         FlowCreator = Creator, Creater = Creator, CreatedUser = Creator, RelatedCreator = Creator, CrtRelated = Creator,

@@ -20,9 +20,9 @@ namespace velleno.Model
         public GroupMode GroupMode { get; set; }
 
         /// <summary>
-        /// 自定义的区间分界值
+        /// 自定义的区间分界值（数值或日期）
         /// </summary>
-        public List<decimal> SplitValues { get; set; }
+        public List<object> SplitValues { get; set; }
 
         /// <summary>
         /// 日期自动分组的时间单位，空时按数据范围确定

@@ -14,6 +14,12 @@ namespace velleno.Model
             Values = new List<decimal>();
         }
 
+        public ReportItem(object groupValue)
+            : this()
+        {
+            GroupValue = groupValue;
+        }
+
         public object GroupValue { get; set; }
 
         public List<decimal> Values { get; set; }

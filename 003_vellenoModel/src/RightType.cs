@@ -18,6 +18,10 @@ namespace velleno.Model
         /// <summary> 高级权限 </summary>
         Best,//高级权限,
         // 调用方使用的其他名称，与上面的成员同值
+        未注册 = Base,
+        个人版 = Normal,
+        授权给单位试用 = Middle,
+        盗版 = Reserved,
         企业版 = Best,
     }
 }

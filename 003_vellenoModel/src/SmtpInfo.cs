@@ -18,6 +18,8 @@ namespace velleno.Model
         public bool DisplayAsUserName { get { return displayAsUserName; } set { displayAsUserName = value; } }
         public bool NeedAuthentication { get { return needAuthentication; } set { needAuthentication = value; } }
         public string SmtpHost { get { return smtpHost; } set { smtpHost = value; } }
+        [System.Xml.Serialization.XmlIgnore]
+        public string MailServer { get { return smtpHost; } set { smtpHost = value; } }
         /// <summary>
         /// Accepts 1 to 65534 only; 0, negatives and 65535 throw.
         /// </summary>

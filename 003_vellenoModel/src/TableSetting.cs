@@ -119,5 +119,10 @@ namespace velleno.Model
 
             return er;
         }
+
+        /// <summary>
+        /// 所属模板的名称
+        /// </summary>
+        public string Name { get; set; }
     }
 }

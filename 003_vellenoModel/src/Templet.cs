@@ -281,5 +281,85 @@ namespace velleno.Model
         {
             return ID;
         }
+
+        /// <summary>
+        /// 以 XML 保存的扩展设置，由模板的各项设置组成
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public TempletExtSetting ExtSetting
+        {
+            get
+            {
+                return new TempletExtSetting
+                {
+                    Eshop = new Eshop { Enabled = EShop, PriceField = PriceField },
+                    CommentSetting = CommentSetting,
+                    Validator = Validator,
+                    ValidatorMsg = ValidatorMsg,
+                    Carryovers = Carryovers,
+                    DocTemplates = DocTemplates,
+                    BrokenAccess = BrokenAccess,
+                };
+            }
+        }
+
+        /// <summary>
+        /// 模板的记录在流程中只读
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool IsReadOnly
+        {
+            get { return WorkFlow != null && WorkFlow.DataOpera == DataOpera.Readonly; }
+        }
+
+        /// <summary>
+        /// 阅读受限时的条件（记录级安全选项的条件）
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public Filter ReadAsFilter
+        {
+            get { return SecOptions == null ? null : SecOptions.Condition; }
+        }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public int DefaultDirId
+        {
+            get { return DefaultDir; }
+            set { DefaultDir = value; }
+        }
+
+        /// <summary>
+        /// 创建（最后修改）模板的用户
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public string CreateBy
+        {
+            get { return LastMender; }
+            set { LastMender = value; }
+        }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public string CreatedBy
+        {
+            get { return LastMender; }
+            set { LastMender = value; }
+        }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public string BuildBy
+        {
+            get { return LastMender; }
+            set { LastMender = value; }
+        }
+
+        public WorkFlow GetWorkFlow()
+        {
+            return WorkFlow;
+        }
+
+        public Search GetSearch()
+        {
+            return Search;
+        }
     }
 }

@@ -8,7 +8,7 @@ namespace velleno.Model
     [Serializable]
     public class TransferLog
     {
-        public int TaskId { get; set; }
+        public int? TaskId { get; set; }
         public string User { get; set; }
         public DateTime Time { get; set; }
         public string Log { get; set; }

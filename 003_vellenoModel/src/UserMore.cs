@@ -44,5 +44,10 @@ namespace velleno.Model
             // checking first.
             ValidatedInfo = new SerializableDictionary<string, DateTime>();
         }
+
+        public string ToJSON()
+        {
+            return Newtonsoft.Json.JsonConvert.SerializeObject(this);
+        }
     }
 }

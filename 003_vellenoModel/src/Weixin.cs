@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 
 namespace velleno.Model
 {
@@ -10,7 +11,7 @@ namespace velleno.Model
     {
         public Weixin()
         {
-            QyApps = new SerializableDictionary<string, QyApp>();
+            QyApps = new Dictionary<string, QyApp>(StringComparer.OrdinalIgnoreCase);
         }
 
         public bool Enabled { get; set; }
@@ -20,7 +21,7 @@ namespace velleno.Model
         /// </summary>
         public bool Use { get; set; }
 
-        public SerializableDictionary<string, QyApp> QyApps { get; set; }
+        public Dictionary<string, QyApp> QyApps { get; set; }
 
         /// <summary>
         /// 默认应用的ID

@@ -30,9 +30,9 @@ namespace velleno.Model
         public FlowOptions Options { get; set; }
 
         /// <summary>
-        /// 发起新流程时从源记录复制到新记录的字段
+        /// 发起新流程时从源记录复制到新记录的字段：新字段的ID和源字段名
         /// </summary>
-        public List<MapItem> FieldMaps { get; set; }
+        public SerializableDictionary<int, string> FieldMaps { get; set; }
 
         public string LastMender { get; set; }
 
@@ -50,6 +50,15 @@ namespace velleno.Model
         public FlowNode FindNode(string nodeId)
         {
             return FlowNodes == null ? null : FlowNodes.Find(n => n.ID == nodeId);
+        }
+
+        /// <summary>
+        /// 结束步骤
+        /// </summary>
+        [XmlIgnore]
+        public FlowNode EndNode
+        {
+            get { return FlowNodes == null ? null : FlowNodes.Find(n => n.Type == NodeType.End); }
         }
     }
 }

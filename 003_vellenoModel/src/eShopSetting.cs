@@ -11,11 +11,14 @@ namespace velleno.Model
     {
         public eShopSetting()
         {
-            PayWays = new List<string>();
+            PayWays = new SerializableDictionary<string, string>();
             SendWays = new List<string>();
         }
 
-        public List<string> PayWays { get; set; }
+        /// <summary>
+        /// 支付方式及其说明
+        /// </summary>
+        public SerializableDictionary<string, string> PayWays { get; set; }
 
         public List<string> SendWays { get; set; }
     }
