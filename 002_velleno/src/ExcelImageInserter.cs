@@ -9,7 +9,6 @@ using System.IO.Compression;
 using System.Text.RegularExpressions;
 using MiniExcelLibs;
 using MiniExcelLibs.Picture;
-using MiniExcelLibs.Enums;
 using System.Runtime.CompilerServices;
 
 namespace velleno
@@ -158,7 +157,6 @@ namespace velleno
                         pictureList.Add(new MiniExcelPicture
                         {
                             ImageBytes = bytes,
-                            ImgType = inMergedRegion ? XlsxImgType.OneCellAnchor : XlsxImgType.AbsoluteAnchor,
                             SheetName = sheetName,
                             CellAddress = originCellRef,
                             WidthPx = finalWpx,
