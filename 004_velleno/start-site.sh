@@ -1,0 +1,53 @@
+#!/bin/bash
+# Starts the web platform's site (004_velleno/src/web, with the booking service's ProcessParamManager.asmx) on
+# http://127.0.0.1:8080/: the databases made from their scripts where missing (the Jet stand-in for the platform's
+# Access databases, the SQL Server stand-in for the booking service's elma3), fastcgi-mono-server4 on 127.0.0.1:9000
+# and nginx in front of it. Build first (dotnet build VELLENO.sln). Runtime files go to run/site/.
+#   004_velleno/start-site.sh          start (the servers keep running in the background)
+#   004_velleno/start-site.sh stop     stop what this script started
+set -e
+ROOT=$(cd "$(dirname "$0")/.." && pwd)
+SITE=$ROOT/004_velleno/src/web
+RUN=$ROOT/run/site
+SQLSERVER=$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe
+
+stop() {
+    [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c 004_velleno/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
+    for p in fastcgi sqlserver; do
+        if [ -f "$RUN/$p.pid" ]; then kill "$(cat "$RUN/$p.pid")" 2>/dev/null || true; rm -f "$RUN/$p.pid"; fi
+    done
+}
+
+listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+
+if [ "$1" = "stop" ]; then stop; exit 0; fi
+
+if [ ! -f "$SITE/bin/velleno.web.dll" ] || [ ! -f "$SQLSERVER" ]; then
+    echo "build first: dotnet build VELLENO.sln" >&2; exit 1
+fi
+stop
+mkdir -p "$RUN/temp/body" "$RUN/temp/fastcgi" "$RUN/temp/proxy" "$RUN/temp/uwsgi" "$RUN/temp/scgi" "$RUN/sqlserver"
+chmod -R 777 "$RUN/temp"
+# the folders the site writes to
+mkdir -p "$SITE/App_Data" "$SITE/Logs" "$SITE/Temp/UnZip" "$SITE/UploadFiles" "$SITE/UploadPicts"
+
+# the platform's databases (Access mode), made where missing
+mono "$SITE/bin/Jet.exe" "$SITE/App_Data/velleno.mdb" "$SITE/App_Data/velleno.access.sql"
+mono "$SITE/bin/Jet.exe" "$SITE/App_Data/ASPNetDB.mdb" "$SITE/App_Data/ASPNetDB.sql"
+
+# the booking service's database on the SQL Server stand-in, unless a server already answers on 1433
+if ! listening 1433; then
+    nohup mono "$SQLSERVER" --data "$RUN/sqlserver" --port 1433 --browser-port 0 \
+        --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
+    echo $! > "$RUN/sqlserver.pid"
+    for i in $(seq 1 60); do grep -q "listening" "$RUN/sqlserver.log" && break; sleep 0.5; done
+fi
+
+cd "$SITE"
+MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:9000 \
+    --logfile="$RUN/fastcgi.log" --loglevels=Standard > "$RUN/fastcgi.out" 2>&1 &
+echo $! > "$RUN/fastcgi.pid"
+cd "$ROOT"
+nginx -p "$ROOT/" -c 004_velleno/site.nginx.conf -e run/site/nginx-error.log
+for i in $(seq 1 60); do listening 9000 && break; sleep 0.5; done
+echo "site: http://127.0.0.1:8080/login.aspx (booking service: http://127.0.0.1:8080/ProcessParamManager.asmx)"
