@@ -25,12 +25,8 @@ namespace velleno.Model
     /// 记录或信息的一条评论（表 Comments）
     /// </summary>
     [Serializable]
-    public class Comment
+    public struct Comment
     {
-        public Comment()
-        {
-        }
-
         public Comment(int id, string userName, string content, DateTime time, DateTime? editTime)
         {
             ID = id;

@@ -10,6 +10,8 @@ namespace velleno.Model
     {
         public string jti { get; set; }
         public string user { get; set; }
-        public long exp { get; set; }
+        /// <summary>签发时间（Unix 时间戳，秒）</summary>
+        public double iat { get; set; }
+        public double exp { get; set; }
     }
 }

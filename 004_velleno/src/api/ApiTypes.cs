@@ -95,7 +95,7 @@ namespace velleno.api
         public string summary;
         public string content;
         public string tags;
-        public byte? seclevel;
+        public int? seclevel;
         public bool? commentable;
         public bool? sticky;
         public bool? toweixin;
@@ -178,7 +178,7 @@ namespace velleno.api
         public string summary;
         public string content;
         public string tags;
-        public byte seclevel;
+        public int seclevel;
         public bool commentable;
         public bool sticky;
         public bool audited;
