@@ -14,9 +14,9 @@ namespace velleno.Model
         Back_TimeBack = 3,
         Back_MinAffect = 4,
         // 调用方使用的其他名称，与上面的成员同值
-        Repeal = Complete,
-        Agree = Pass,
-        Disagree = Reject,
+        Repeal = Complete, UseProcessor = Complete,
+        Agree = Pass, Approve = Pass, AutoApprove = Pass,
+        Disagree = Reject, AutoReject = Reject,
         BackTop = Back_TimeBack,
     }
 }

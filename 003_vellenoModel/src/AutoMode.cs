@@ -16,7 +16,8 @@ namespace velleno.Model
         /// </summary>
         Disabled = 3,
         // 调用方使用的其他名称，与上面的成员同值
-        生成任务时 = ByTime,
-        OneWay = OnRepeat,
+        生成任务时 = ByTime, TimeOut = ByTime,
+        OneWay = OnRepeat, FullAuto = OnRepeat,
+        Conditional = ByCondition,
     }
 }

@@ -36,5 +36,25 @@ namespace velleno.Model
         public NumberPeriod NumberPeriod { get; set; }
 
         public string Suffix { get; set; }
+
+        /// <summary>
+        /// 检查规则，有误时返回说明，无误时返回 null
+        /// </summary>
+        public string CheckValid()
+        {
+            if (!RandomString && string.IsNullOrEmpty(TimeFormat) && SerialDigit == 0)
+                return "随机字符串、时间和顺序号至少要有一项";
+            if (!string.IsNullOrEmpty(TimeFormat))
+            {
+                try { DateTime.Now.ToString(TimeFormat); }
+                catch (FormatException) { return "时间格式无效"; }
+            }
+            if (SerialDigit > 0)
+            {
+                if (SerialInitValue < 0) return "顺序号初始值不能小于 0";
+                if (StepValue < 1) return "顺序号递增值不能小于 1";
+            }
+            return null;
+        }
     }
 }

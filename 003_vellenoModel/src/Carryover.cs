@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 
 namespace velleno.Model
 {
@@ -15,7 +16,19 @@ namespace velleno.Model
             CarryMoment = new CarryMoment();
         }
 
+        public string ID { get; set; }
+
         public string Name { get; set; }
+
+        /// <summary>
+        /// 目标模板的ID
+        /// </summary>
+        public int TargetTempletID { get; set; }
+
+        /// <summary>
+        /// 同时结转的附属模板（表名）
+        /// </summary>
+        public List<string> SyncCarryover { get; set; }
 
         public bool Enabled { get; set; }
 

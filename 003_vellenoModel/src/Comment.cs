@@ -48,5 +48,11 @@ namespace velleno.Model
         /// 最后修改的时间，没有修改过时为空
         /// </summary>
         public DateTime? EditTime { get; set; }
+
+        public DateTime? LastModified
+        {
+            get { return EditTime; }
+            set { EditTime = value; }
+        }
     }
 }

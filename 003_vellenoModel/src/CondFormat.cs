@@ -12,6 +12,15 @@ namespace velleno.Model
 
         public string CssClass { get; set; }
 
+        public string BgColor { get; set; }
+
+        public string ForeColor { get; set; }
+
+        /// <summary>
+        /// 应用格式的字段，空时为整行
+        /// </summary>
+        public string FormatRange { get; set; }
+
         public bool AtTop { get; set; }
     }
 }

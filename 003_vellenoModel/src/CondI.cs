@@ -29,7 +29,10 @@ namespace velleno.Model
         /// <summary> 整体范围。 </summary>
         All,
         /// <summary> 部分范围。 </summary>
-        Some
+        Some,
+        // 调用方使用的其他名称，与上面的成员同值
+        CustomValue = Some,
+        AllValue = All,
     }
 
     #endregion
@@ -96,10 +99,11 @@ namespace velleno.Model
         /// </summary>
         AppointByField,
         // 调用方使用的其他名称，与上面的成员同值
-        Unlimited = None,
-        FollowPreStep = AppointByPrev, 默认 = AppointByPrev, Custom = AppointByPrev,
+        Unlimited = None, 不设期限 = None,
+        FollowPreStep = AppointByPrev, 默认 = AppointByPrev, Custom = AppointByPrev, Own = AppointByPrev,
+        由用户指定处理限时 = AppointByPrev,
         Accumulative = RelatedTime,
-        AppointedTime = AbsoluteTime,
+        AppointedTime = AbsoluteTime, 指定 = AbsoluteTime,
         FieldValueDeadline = AppointByField,
     }
 
@@ -146,8 +150,10 @@ namespace velleno.Model
         /// </summary>
         CC = 3,
         // 调用方使用的其他名称，与上面的成员同值
-        Serial = Approve, Normal = Approve, 审核 = Approve,
-        Parallel = Transaction, 会签 = Transaction, Task = Transaction,
+        Serial = Approve, Normal = Approve, 审核 = Approve, 发起流程 = Approve, 审批 = Approve,
+        Parallel = Transaction, 会签 = Transaction, Task = Transaction, Handing = Transaction, Handle = Transaction,
+        Executing = Transaction,
+        参与 = CC,
     }
 
     #endregion
@@ -171,9 +177,10 @@ namespace velleno.Model
         /// <summary> 已办件 </summary>
         Finished,
         // 调用方使用的其他名称，与上面的成员同值
-        Applied = Flow,
+        Applied = Flow, Flows = Flow, 参与 = Flow,
         ApplyProcessed = Pending, ToDo = Pending, Handling = Pending, Trans2Me = Pending, Undone = Pending,
-        ApplyCompleted = Finished, Default = Finished, Trans2LE = Finished, Overdue = Finished,
+        待办 = Pending, TodoTask = Pending,
+        ApplyCompleted = Finished, Default = Finished, Trans2LE = Finished, Overdue = Finished, 已办 = Finished,
     }
 
     #endregion

@@ -11,5 +11,10 @@ namespace velleno.Model
         public DatePart DatePart;
         public DateSection DateSection;
         public int SectionNum;
+
+        public string ToJson()
+        {
+            return Newtonsoft.Json.JsonConvert.SerializeObject(this);
+        }
     }
 }

@@ -170,6 +170,28 @@ namespace velleno.Model
             get { return ID == 0; }
         }
 
+        /// <summary>
+        /// 不使用编辑器的文本字段
+        /// </summary>
+        [XmlIgnore, JsonIgnore]
+        public bool IsSimpleText
+        {
+            get { return DataType == DataType.Text && !EnEditor; }
+        }
+
+        [XmlIgnore, JsonIgnore]
+        public bool IsFormul
+        {
+            get { return DataType == DataType.Formula; }
+        }
+
+        [XmlIgnore, JsonIgnore]
+        public bool IfReadOnly
+        {
+            get { return NoEdit; }
+            set { NoEdit = value; }
+        }
+
         [XmlIgnore, JsonIgnore]
         public bool Required
         {

@@ -21,5 +21,12 @@ namespace velleno.Model
         public string Name { get; set; }
 
         public string File { get; set; }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public string FileName
+        {
+            get { return File; }
+            set { File = value; }
+        }
     }
 }

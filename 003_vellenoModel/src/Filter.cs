@@ -16,6 +16,7 @@ namespace velleno.Model
         {
             Filters = new List<FilterCondition>();
             LogicOperators = new List<LogicOperator>();
+            Visible = true;
         }
 
         public Filter(int templetId)
@@ -31,6 +32,19 @@ namespace velleno.Model
         public List<FilterCondition> Filters { get; set; }
 
         public List<LogicOperator> LogicOperators { get; set; }
+
+        /// <summary>
+        /// 在过滤器列表中显示
+        /// </summary>
+        public bool Visible { get; set; }
+
+        /// <summary>
+        /// 以名称的散列值代表过滤器的标记（Templet.FindFilter 可以识别）
+        /// </summary>
+        public static string GetHashID(string name)
+        {
+            return "_" + (name ?? "").GetHashCode();
+        }
 
         /// <summary>
         /// 深拷贝，条件可以在副本中修改而不影响原过滤器

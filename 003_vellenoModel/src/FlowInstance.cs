@@ -30,6 +30,14 @@ namespace velleno.Model
             set { FlowDefine = value; }
         }
 
+        /// <summary>
+        /// 超过了计划完成时间（已完成的按完成时间计）
+        /// </summary>
+        public bool IsExceed
+        {
+            get { return EndTime.HasValue && (FinishTime ?? DateTime.Now) > EndTime.Value; }
+        }
+
         public object GetTemplet()
         {
             return FlowDefine;

@@ -91,6 +91,38 @@ namespace velleno.Model
         public string RejectText { get; set; }
 
         /// <summary>
+        /// 可以同时选择多个后续步骤
+        /// </summary>
+        public bool AllowMultiChoiceNext { get; set; }
+
+        /// <summary>
+        /// 驳回即退回到上一步
+        /// </summary>
+        public bool RejectToReturn { get; set; }
+
+        /// <summary>
+        /// 办理说明
+        /// </summary>
+        public string Remarks { get; set; }
+
+        /// <summary>
+        /// 办理时显示办理说明
+        /// </summary>
+        public bool ShowRemarksOnProcess { get; set; }
+
+        /// <summary>
+        /// 必须填写意见
+        /// </summary>
+        public bool OpinionRequired { get; set; }
+
+        [XmlIgnore]
+        public List<FieldMap> OnProcessed
+        {
+            get { return FieldMaps; }
+            set { FieldMaps = value; }
+        }
+
+        /// <summary>
         /// 办理时写入记录字段的值
         /// </summary>
         public List<FieldMap> FieldMaps { get; set; }

@@ -35,5 +35,6 @@ namespace velleno.Model
         AllowStop = Pause,
         AllowRestart = Resume, Running = Resume,
         AllowReset = Cancel,
+        审批 = Submit, Write = Edit, EditFlow = Edit, IsInflow = Read, ViewFlowInfo = Read,
     }
 }

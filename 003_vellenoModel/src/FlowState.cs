@@ -30,6 +30,7 @@ namespace velleno.Model
         已发起 = Running, 运行 = Running, Normal = Running,
         Pausing = Paused, Pause = Paused, Suspend = Paused, Suspended = Paused,
         Completed = Finished, End = Finished, 已结案 = Finished,
+        NotFinished = Running,
         被否决 = Vetoed, Rejected = Vetoed,
     }
 }

@@ -23,5 +23,10 @@ namespace velleno.Model
         public string KeyFieldValue { get; set; }
 
         public SortSetting Sort { get; set; }
+
+        /// <summary>
+        /// 生成的记录数
+        /// </summary>
+        public int Count { get; set; }
     }
 }

@@ -18,6 +18,8 @@ namespace velleno.Model
         /// </summary>
         Specified = 2,
         // 调用方使用的其他名称，与上面的成员同值
-        OnlyCorpse = Specified,
+        OnlyCorpse = Specified, 手动 = Specified, 按照数值 = Specified,
+        OriginalValue = All, 默认 = All,
+        自动 = Auto,
     }
 }

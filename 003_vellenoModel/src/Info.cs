@@ -26,6 +26,8 @@ public enum InfoSortMode : int
         LastCommentTime = 2,
         CommentCount = 3,
         EditTime = 4,
+        // 调用方使用的其他名称，与上面的成员同值
+        PublishTimeDesc = PublishTime,
     }
 
     /// <summary>
@@ -67,6 +69,24 @@ public enum InfoSortMode : int
         public bool Locked { get; set; }
         /// <summary> 已发布 </summary>
         public bool Status { get; set; }
+
+        public DateTime PublishTime { get; set; }
+
+        /// <summary> 最后修改的时间，没有修改过时为空 </summary>
+        public DateTime? LastModified { get; set; }
+
+        /// <summary> 浏览次数 </summary>
+        public int ClickTimes { get; set; }
+
+        public int CommentCount { get; set; }
+
+        /// <summary> 当前用户尚未阅读 </summary>
+        public bool IsNew { get; set; }
+
+        /// <summary>
+        /// 附件：保存的文件名和原文件名
+        /// </summary>
+        public SerializableDictionary<string, string> Attachments { get; set; }
 
         public string Value
         {

@@ -19,7 +19,23 @@ namespace velleno.Model
         /// <summary>
         /// 链接所在的模板和字段，读取字段时填入
         /// </summary>
+        public bool GroupDynConds;
+
+        /// <summary>
+        /// 目标为网址时的网址，ArgField 的值作为参数附在后面
+        /// </summary>
+        public string BaseUrl;
+        public string ArgField;
+
         public int HostTempletID;
         public int FieldID;
+
+        /// <summary>
+        /// 只有一个动态条件，并且它的目标是指定的字段
+        /// </summary>
+        public bool OneConditionTo(string fieldName)
+        {
+            return DynConditions != null && DynConditions.Count == 1 && DynConditions[0].TargetField == fieldName;
+        }
     }
 }

@@ -11,6 +11,6 @@ namespace velleno.Model
         // 调用方使用的其他名称，与上面的成员同值
         Start = First,
         Middle = Betwixt,
-        End = Last,
+        End = Last, eEnd = Last, EndIncluded = Last,
     }
 }

@@ -9,7 +9,8 @@ namespace velleno.Model
         Or = 1,
         Not = 2,
         // 调用方使用的其他名称，与上面的成员同值
-        与 = And, and = And,
-        OR = Or,
+        与 = And, and = And, AND = And, 并且 = And,
+        OR = Or, 或者 = Or,
+        NULL = Not,
     }
 }

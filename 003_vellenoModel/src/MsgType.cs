@@ -22,8 +22,9 @@ namespace velleno.Model
         /// </summary>
         Received = 3,
         // 调用方使用的其他名称，与上面的成员同值
-        Sent = Sendbox,
-        All = Received,
+        Sent = Sendbox, SendBox = Sendbox,
+        All = Received, AllMsg = Received, Accept = Received,
+        Active = Unread,
     }
 
     /// <summary>

@@ -39,11 +39,12 @@ namespace velleno.Model
         Abort = 7,
         // 调用方使用的其他名称，与上面的成员同值
         Working = Received, Counterment = Received, Reject = Received, Handing = Received, Processing = Received,
-        Doing = Received, None = Received,
-        Undo = Partially, Waiting = Partially, Communicating = Partially,
-        Sended = Passed, HaveSubmit = Passed,
+        Doing = Received, None = Received, Running = Received, Executing = Received,
+        Undo = Partially, Waiting = Partially, Communicating = Partially, Ready = Partially, WaitNext = Partially,
+        Sended = Passed, HaveSubmit = Passed, Approved = Passed,
         Committed = Rejected, 已否决 = Rejected, HaveRejected = Rejected, SelectFinish = Rejected,
         HasPassed = Completed, Finished = Completed,
-        Ignored = Abort,
+        Ignored = Abort, Aborted = Abort, Cancelled = Abort,
+        Unstart = Back,
     }
 }

@@ -24,8 +24,27 @@ namespace velleno.Model
         Ratio = 8,
         /// <summary> 费率 </summary>
         Rate = 9,
+        /// <summary> 人民币金额 </summary>
+        RMB = 10,
+        /// <summary> 中文大写金额 </summary>
+        CnUpperMoney = 11,
+        /// <summary> 以千为单位并带单位 </summary>
+        KiloWithUnit = 12,
+        /// <summary> 等级 </summary>
+        Grade = 13,
+        /// <summary> 分数 </summary>
+        Score = 14,
+        /// <summary> 年龄 </summary>
+        Age = 15,
+        /// <summary> 时长 </summary>
+        Duration = 16,
+        /// <summary> 数值表示的日期，转换为日期文本 </summary>
+        日期转换文本 = 17,
+        /// <summary> 数值表示的日期时间，转换为日期时间文本 </summary>
+        日期时间转换文本 = 18,
         // 调用方使用的其他名称，与上面的成员同值
         Hundredth = Percent, Quotiety = Percent,
         Thousandth = Permillage,
+        Pct = Percent, 百分比 = Percent, 自定义 = Custom, 无 = None,
     }
 }

@@ -9,7 +9,14 @@ namespace velleno.Model
     [Serializable]
     public class Operation
     {
+        public string ID { get; set; }
+
         public string Name { get; set; }
+
+        /// <summary>
+        /// 执行前的提示
+        /// </summary>
+        public string Prompt { get; set; }
 
         public string[] Roles { get; set; }
 

@@ -15,5 +15,13 @@ namespace velleno.Model
         public int Amount { get; set; }
         public double Price { get; set; }
         public string Remark { get; set; }
+
+        /// <summary>
+        /// 单价乘数量
+        /// </summary>
+        public double SumPrice
+        {
+            get { return Price * Amount; }
+        }
     }
 }

@@ -34,5 +34,22 @@ namespace velleno.Model
         public SortDirection SortDirection { get; set; }
         public int PageSize { get; set; }
         public int CurPageIndex { get; set; }
+
+        /// <summary>
+        /// 理顺条件：颠倒的时间和价格范围对调，页码和每页条数不小于下限
+        /// </summary>
+        public void LogicProcess()
+        {
+            if (InTimeSpan && StartTime > EndTime)
+            {
+                DateTime t = StartTime; StartTime = EndTime; EndTime = t;
+            }
+            if (InTotalPriceRange && MinTotalPrice > MaxTotalPrice)
+            {
+                double p = MinTotalPrice; MinTotalPrice = MaxTotalPrice; MaxTotalPrice = p;
+            }
+            if (PageSize < 1) PageSize = 20;
+            if (CurPageIndex < 0) CurPageIndex = 0;
+        }
     }
 }

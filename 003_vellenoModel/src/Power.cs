@@ -65,6 +65,31 @@ namespace velleno.Model
         /// <summary>允许退回</summary>
         public bool AllowBack { get; set; }
 
+        /// <summary>允许转交</summary>
+        public bool AllowTransfer { get; set; }
+
+        /// <summary>允许发起沟通</summary>
+        public bool Communicatable { get; set; }
+
+        /// <summary>可以阅读评论</summary>
+        public bool CommentRead { get; set; }
+
+        /// <summary>可以发表评论</summary>
+        public bool CommentWrite { get; set; }
+
+        /// <summary>可以管理评论</summary>
+        public bool CommentAdmin { get; set; }
+
+        /// <summary>可编辑的字段：无、全部，或 EditableFieldIds 中的部分字段</summary>
+        public Range EditableFields { get; set; }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public System.Collections.Generic.List<string> WritableSubTemplet
+        {
+            get { return WritableSubTemplets; }
+            set { WritableSubTemplets = value; }
+        }
+
         /// <summary>
         /// 子模板可读（可写的子模板也可读）
         /// </summary>
@@ -76,6 +101,22 @@ namespace velleno.Model
         public bool SubTempletWritable(string tableName)
         {
             return WritableSubTemplets != null && WritableSubTemplets.Contains(tableName);
+        }
+
+        /// <summary>
+        /// 字段可编辑
+        /// </summary>
+        public bool FieldWritable(int fieldId)
+        {
+            return EditableFieldIds != null && EditableFieldIds.Contains(fieldId);
+        }
+
+        /// <summary>
+        /// 字段未被隐藏
+        /// </summary>
+        public bool FieldVisible(int fieldId)
+        {
+            return HiddenFieldIds == null || !HiddenFieldIds.Contains(fieldId);
         }
     }
 }

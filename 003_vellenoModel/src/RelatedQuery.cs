@@ -10,6 +10,13 @@ namespace velleno.Model
     {
         public string ID { get; set; }
 
+        public string Name { get; set; }
+
+        /// <summary>
+        /// 所在的模板
+        /// </summary>
+        public int HostTempletId { get; set; }
+
         /// <summary>
         /// 引用名，在文档模板中以它引用查询结果
         /// </summary>
@@ -20,5 +27,24 @@ namespace velleno.Model
         public string Filter { get; set; }
 
         public System.Collections.Generic.List<DynCondition> DynConditions { get; set; }
+
+        /// <summary>
+        /// 过滤器与各动态条件依次组合的逻辑运算符
+        /// </summary>
+        public System.Collections.Generic.List<LogicOperator> LogicOperators { get; set; }
+
+        /// <summary>
+        /// 动态条件作为一组（加括号）再与过滤器组合
+        /// </summary>
+        public bool GroupDynConds { get; set; }
+
+        public string SortField { get; set; }
+
+        public System.Web.UI.WebControls.SortDirection SortDirection { get; set; }
+
+        /// <summary>
+        /// 以表格显示时的设置，空时用默认设置
+        /// </summary>
+        public QueryRender TableRender { get; set; }
     }
 }

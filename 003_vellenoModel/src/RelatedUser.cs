@@ -17,6 +17,8 @@ namespace velleno.Model
         SpecifiedUser = 4,
         /// <summary> 指定者自己 </summary>
         指定者自己 = 8,
+        /// <summary> 其他用户 </summary>
+        Other = 16,
         // 调用方使用的其他名称，与上面的成员同值
         Null = None, 无 = None,
         FlowCreator = Creator, Creater = Creator, CreatedUser = Creator, RelatedCreator = Creator, CrtRelated = Creator,

@@ -13,6 +13,8 @@ namespace velleno.Model
         /// </summary>
         public string TempletTable { get; set; }
 
+        public string ID { get; set; }
+
         /// <summary>
         /// 关联模板的ID
         /// </summary>
@@ -37,5 +39,34 @@ namespace velleno.Model
         public Filter ProtectCondition { get; set; }
 
         public RelationLinkType Bond { get; set; }
+
+        /// <summary>
+        /// 主记录必须有关联记录
+        /// </summary>
+        public bool Required { get; set; }
+
+        /// <summary>
+        /// 在主记录中显示的子表列（以逗号分隔的字段名）
+        /// </summary>
+        public string SubDisplayColumns { get; set; }
+
+        /// <summary>
+        /// 子表中由主记录带入的字段（以逗号分隔的字段名）
+        /// </summary>
+        public string GuestFields { get; set; }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public int ChildTempletID
+        {
+            get { return TargetTempletId; }
+            set { TargetTempletId = value; }
+        }
+
+        [System.Xml.Serialization.XmlIgnore]
+        public int TempletId
+        {
+            get { return TargetTempletId; }
+            set { TargetTempletId = value; }
+        }
     }
 }

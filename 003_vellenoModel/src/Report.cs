@@ -19,6 +19,15 @@ namespace velleno.Model
 
         public string Name { get; set; }
 
+        public string Title { get; set; }
+
+        /// <summary>
+        /// 报表末尾的签名位置
+        /// </summary>
+        public string SignPlace { get; set; }
+
+        public List<FieldLayout> FieldLayouts { get; set; }
+
         public int TempletID { get; set; }
 
         public List<ReportGroup> Groups { get; set; }
@@ -53,5 +62,10 @@ namespace velleno.Model
         public string DetailSortField { get; set; }
 
         public SortDirection DetailSortDirection { get; set; }
+
+        public Report FullClone()
+        {
+            return Util.FullClone(this);
+        }
     }
 }

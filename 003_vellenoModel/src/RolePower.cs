@@ -46,6 +46,8 @@ namespace velleno.Model
 
         public FeishuPower FeishuPower { get; set; }
 
+        public AiPower AiPower { get; set; }
+
         public bool TempletCreate
         {
             get { return EnCreatTemplet; }

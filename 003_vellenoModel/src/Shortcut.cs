@@ -3,15 +3,15 @@ using System;
 namespace velleno.Model
 {
     /// <summary>
-    /// 快捷按钮
+    /// 快捷方式：以一种取数方式打开数据
     /// </summary>
     [Serializable]
-    public class Shortcut
+    public struct Shortcut
     {
         public string ID { get; set; }
-        public string Text { get; set; }
-        public string Url { get; set; }
-        public string Icon { get; set; }
-        public string Target { get; set; }
+
+        public string Name { get; set; }
+
+        public getData_setting Reader { get; set; }
     }
 }

@@ -28,5 +28,12 @@ namespace velleno.Model
         public List<TreeBlock> TreeBlocks { get; set; }
 
         public List<SearchBlock> SearchBlocks { get; set; }
+
+        public List<CustomBlock> CustomBlocks { get; set; }
+
+        public SidebarLayout FullClone()
+        {
+            return Util.FullClone(this);
+        }
     }
 }

@@ -27,10 +27,19 @@ namespace velleno.Model
         整数,
         /// <summary> 日期 </summary>
         日期,
+        /// <summary> 网址 </summary>
+        Url,
+        /// <summary> 身份证号 </summary>
+        IDCard,
+        /// <summary> 固定电话 </summary>
+        Telephone,
         // 调用方使用的其他名称，与上面的成员同值
-        eMail = EMail, Email = EMail, Constant = EMail,
+        eMail = EMail, Email = EMail, Constant = EMail, Mail = EMail,
         Mobile = MobilePhone, Phone = MobilePhone, Template = MobilePhone,
-        Client = UserName, DynamicType = UserName,
-        Base_unit = UnitName, Unit = UnitName, Structure = UnitName,
+        Client = UserName, DynamicType = UserName, 真实姓名 = UserName, GeneralUser = UserName,
+        Base_unit = UnitName, Unit = UnitName, Structure = UnitName, OrgName = UnitName,
+        Taobao = Ali, TaoBao = Ali,
+        Alibaba = AliChina, A1688 = AliChina,
+        TelePhone = Telephone,
     }
 }

@@ -18,5 +18,20 @@ namespace velleno.Model
         public string Target { get; set; }
 
         public SerializableDictionary<string, string> Maps { get; set; }
+
+        /// <summary>
+        /// 分组的字段：目标字段和源字段
+        /// </summary>
+        public System.Collections.Generic.List<MapItem> GroupBy { get; set; }
+
+        /// <summary>
+        /// 结转前清除目标中的数据
+        /// </summary>
+        public bool ClearData { get; set; }
+
+        /// <summary>
+        /// 清除的范围
+        /// </summary>
+        public string ClearRange { get; set; }
     }
 }

@@ -6,6 +6,9 @@ namespace velleno.Model
     public enum TableStyle
     {
         BothGrid,
-        HorizontalGrid
+        HorizontalGrid,
+        // 调用方使用的其他名称，与上面的成员同值
+        OneLine = BothGrid,
+        Half = HorizontalGrid,
     }
 }

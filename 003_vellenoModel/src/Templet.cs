@@ -306,6 +306,15 @@ namespace velleno.Model
         /// <summary>
         /// 模板的记录在流程中只读
         /// </summary>
+        /// <summary>
+        /// 未保存在数据库中的模板
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public bool Virtual
+        {
+            get { return ID <= 0; }
+        }
+
         [System.Xml.Serialization.XmlIgnore]
         public bool IsReadOnly
         {

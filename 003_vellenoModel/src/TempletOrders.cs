@@ -15,6 +15,16 @@ namespace velleno.Model
 
         public SerializableDictionary<int, SortSetting> Orders { get; set; }
 
+        public void SetOrders(int folderId, SortSetting sort)
+        {
+            Orders[folderId] = sort;
+        }
+
+        public void RemoveOrders(int folderId)
+        {
+            Orders.Remove(folderId);
+        }
+
         public bool Exists(int folderId)
         {
             return Orders != null && Orders.ContainsKey(folderId);

@@ -9,6 +9,11 @@ namespace velleno.Model
     [Serializable]
     public class UnionQuery
     {
+        public string ID {
+            get;
+            set;
+        }
+
         public string TempletTable {
             get;
             set;

@@ -13,6 +13,7 @@ namespace velleno.Model
         Public,
         // 调用方使用的其他名称，与上面的成员同值
         Mobile = Inner,
-        Web = Public,
+        Web = Public, GlobalDomain = Public, Weixin = Public, Internet = Public,
+        Ip = Local,
     }
 }

@@ -38,6 +38,14 @@ namespace velleno.Model
         public List<int> ManagedUnits { get; set; }
 
         /// <summary>
+        /// 有多个身份（兼任）
+        /// </summary>
+        public bool Pluralistic
+        {
+            get { return Identities.Count > 1; }
+        }
+
+        /// <summary>
         /// 用户的各个身份，第一个是在所属机构中的身份；负责人在其负责的其他机构中另有一个负责人身份
         /// </summary>
         public List<Identity> Identities

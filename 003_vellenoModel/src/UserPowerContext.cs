@@ -1,5 +1,5 @@
 using System;
-using System.Collections.Generic;
+using System.Collections.Concurrent;
 
 namespace velleno.Model
 {
@@ -11,16 +11,16 @@ namespace velleno.Model
     {
         public UserPowerContext()
         {
-            TempletPowers = new Dictionary<int, TempletPower>();
-            DirPowers = new Dictionary<int, OperatePower>();
+            TempletPowers = new ConcurrentDictionary<int, TempletPower>();
+            DirPowers = new ConcurrentDictionary<int, OperatePower>();
             dtCache = DateTime.Now;
         }
 
         public RolePower RolePower { get; set; }
 
-        public Dictionary<int, TempletPower> TempletPowers { get; set; }
+        public ConcurrentDictionary<int, TempletPower> TempletPowers { get; set; }
 
-        public Dictionary<int, OperatePower> DirPowers { get; set; }
+        public ConcurrentDictionary<int, OperatePower> DirPowers { get; set; }
 
         /// <summary>
         /// 缓存的时间

@@ -129,6 +129,24 @@ namespace velleno.Model
         /// <summary>
         /// 查找指定名称的查询
         /// </summary>
+        /// <summary>
+        /// 统计报表（ReportSetting 中的）
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public List<Report> Reports
+        {
+            get { return ReportSetting == null ? null : ReportSetting.Reports; }
+        }
+
+        /// <summary>
+        /// 图表（ChartSetting 中的）
+        /// </summary>
+        [System.Xml.Serialization.XmlIgnore]
+        public List<Chart> Charts
+        {
+            get { return ChartSetting == null ? null : ChartSetting.Charts; }
+        }
+
         public RelatedQuery FindQuery(string qid)
         {
             // With no queries there is no match. Otherwise the result is the first query whose ID
