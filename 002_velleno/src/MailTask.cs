@@ -173,7 +173,7 @@ namespace velleno
             WriteLogOnError = logOnError;
         }
 
-        public static void AsynSend(object toAddrs, string content, string subject, string sender, bool tryDeveloperSmtpOnError, string replyTo = null, NotifyWay? notify = null)
+        public static void AsynSend(object toAddrs, string content, string subject, string sender = null, bool tryDeveloperSmtpOnError = false, string replyTo = null, NotifyWay? notify = null)
         {
             _ = Task.Run(() =>
             {

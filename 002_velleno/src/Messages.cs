@@ -379,7 +379,7 @@ namespace velleno
 			// msgid is included by an OR so the loop still finds it even when it no longer matches
 			// the filter, for example after being marked read while browsing Unread.
 			string query="select ID, Subject, Sender, SendTime from Message where (ID = " + msgid.ToString() + ") or (" + condition.ToString() + ") order by ";
-			if (reader.Sort.SortDirection == MsgSortDirection.Asc) {
+			if (reader.Sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending) {
 				query += orderField + ",ID";
 			} else {
 				query += orderField + " desc,ID desc";

@@ -119,7 +119,7 @@ namespace velleno
             // A blank name falls back to the anonymous role's rights.
             if(string.IsNullOrWhiteSpace(name))
                 return getRolePower("匿名用户");
-            return new UserPowerContext(name).RolePower;
+            return getRolePowerForUser(name);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void setRolePower(string roleName, RolePower rp, RolePower myrp)

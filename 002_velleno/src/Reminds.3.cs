@@ -102,7 +102,7 @@ namespace velleno
         }
 
         // Only enabled reminders checked on execution whose NextTime has come are selected.
-        var table = db.ExecuteDataSet(CommandType.Text, "select ID, TempletID, [Name], Condition, LoopCycle, Receiver, Way, RemindTimes, NextTime, LastCheck, Options from Remind" + Comm.Nolock + " where CheckMoment = " + ((byte)RemindCheck.Execute) + " and Enabled <> 0 and NextTime <= " + currTime).Tables[0].Rows;
+        var table = db.ExecuteDataSet(CommandType.Text, "select ID, TempletID, [Name], Condition, LoopCycle, Receiver, Way, RemindTimes, NextTime, LastCheck, Options from Remind" + Comm.Nolock + " where CheckMoment = " + ((byte)CheckMoment.Loop) + " and Enabled <> 0 and NextTime <= " + currTime).Tables[0].Rows;
         if (table.Count > 0)
         {
           foreach (DataRow row in table)
@@ -604,7 +604,7 @@ namespace velleno
 
               // Only tasks still pending or at state 0, in running flows, are notified; the Notify
               // row is deleted afterwards either way.
-              var sql = "select a.Subject,b.NodeName,b.EndTime,a.TempletID,a.FormID,a.Builder,a.StartTime from Tasks as b" + Comm.Nolock + ", WorkFlows as a" + Comm.Nolock + " where b.FlowID = a.ID and b.ID = " + taskId + " and b.State in (" + ((byte)Task.Gestating) + ",0) and a.State = " + ((byte)velleno.Model.WorkFlow.Running);
+              var sql = "select a.Subject,b.NodeName,b.EndTime,a.TempletID,a.FormID,a.Builder,a.StartTime from Tasks as b" + Comm.Nolock + ", WorkFlows as a" + Comm.Nolock + " where b.FlowID = a.ID and b.ID = " + taskId + " and b.State in (" + ((byte)TaskState.Waiting) + ",0) and a.State = " + ((byte)FlowState.Running);
               var dd = db.ExecuteDataSet(CommandType.Text, sql);
               var rows = dd.Tables[0].Rows;
 
@@ -626,7 +626,7 @@ namespace velleno
                   // empty and the query fails, which goes to the catch.
                   var exerIds = string.Join(",", exers.Split(new[] { '|' }, StringSplitOptions.RemoveEmptyEntries).Where(x => int.TryParse(x, out _)));
                   // Assigned executors who have already given feedback are left out.
-                  sql = "select UserName,ID from UserExInfo as a" + Comm.Nolock + " where ID in (" + exerIds + ") and not exists (select ID from History as c where TaskID = " + taskId + " and c.Exer = a.UserName and c.State <> " + ((byte)velleno.Model.WorkFlow.Running) + ")"; //发给指派执行者尚未反馈者，已反馈的将收到“工作完成！”提醒
+                  sql = "select UserName,ID from UserExInfo as a" + Comm.Nolock + " where ID in (" + exerIds + ") and not exists (select ID from History as c where TaskID = " + taskId + " and c.Exer = a.UserName and c.State <> " + ((byte)TaskState.Running) + ")"; //发给指派执行者尚未反馈者，已反馈的将收到“工作完成！”提醒
 
                   var users = new Dictionary<string, int>();
                   using (var dr = db.ExecuteReader(CommandType.Text, sql))

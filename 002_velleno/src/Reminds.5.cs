@@ -76,7 +76,7 @@ namespace velleno
                                 filter.Filters.Add(Data.BuildCondition(BaseAttribute.UpdateTime.ToString(), CondOperator.GreaterThan,
                                     updateTime.ToString(Time.Default), DataType.DateTime));
                                 filter.LogicOperators.Add(LogicOperator.And);
-                                DataSelect.Command command = Data.getCommand(templet, null, filter, true, false, null, null);
+                                Command command = Data.getCommand(templet, null, filter, true, false, null, null);
                                 // Both clones are taken before the dynamic fields are processed.
                                 // commandAll and commandError keep the plain query, so each can be
                                 // processed later with its own field list.

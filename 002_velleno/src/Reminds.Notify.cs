@@ -426,7 +426,7 @@ namespace velleno
         /// <param name="msgType">消息类型</param>
         /// <returns>消息或实体</returns>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        public static object ProcessWeixinContent(string accessToken, string content, string subject, QyApp app, string sender, string srcUrl, Senparc.NeuChar.ResponseMsgType? msgType)
+        public static object ProcessWeixinContent(string accessToken, string content, string subject, QyApp app, string sender = null, string srcUrl = null, Senparc.NeuChar.ResponseMsgType? msgType = null)
         {
             ff args = new ff();
             args.app = app;
@@ -563,6 +563,131 @@ namespace velleno
                     + "：\n-----------------------------\n" + new Regex("<(.[^>]*)>").Replace(content, new MatchEvaluator(args.SendWx2));
 
             return sdkargs;
+        }
+
+        /// <summary>
+        /// Send 的参数：逐条记录发送邮件或短信，发送完后把结果通知发送人
+        /// </summary>
+        sealed class fa
+        {
+            internal NotifyWay way;
+            internal string subject, replyMail, msg, sendType;
+            internal UserInfo sender;
+            internal Field toField, f;
+            internal Templet t;
+            internal DateTime now;
+            internal char[] chars;
+            internal List<ObjItem> objs;
+            internal int totla;
+
+            internal void SendAll()
+            {
+                int sent = 0, failed = 0;
+                string senderName = sender?.UserName;
+                foreach (ObjItem obj in objs)
+                {
+                    // The target field of the record gives the address or number; a record without
+                    // one counts as failed.
+                    object to;
+                    if (!obj.Data.TryGetValue(toField, out to) || Util.IsDbNullOrNull(to) || string.IsNullOrWhiteSpace(to.ToString()))
+                    {
+                        failed++;
+                        continue;
+                    }
+                    // The field codes of the message take the record's values.
+                    string text = Regs.HasFieldCode.Replace(msg, m =>
+                    {
+                        Field fld = Fields.getField(t.ID, m.Value.Trim(chars));
+                        object v;
+                        return fld != null && obj.Data.TryGetValue(fld, out v) ? Data.getValueString(fld, v) : m.Value;
+                    });
+                    try
+                    {
+                        bool ok;
+                        if (way == NotifyWay.Email)
+                        {
+                            new MailTask(to.ToString(), text, subject, senderName, replyMail, true, false).SendMail(out ok);
+                        }
+                        else
+                        {
+                            string result;
+                            ok = new SmsTask(to.ToString(), Util.ClearHtml(text, false), senderName).SendSms(out result);
+                        }
+                        if (ok) sent++; else failed++;
+                    }
+                    catch (Exception ex)
+                    {
+                        failed++;
+                        Users.SystemLog(senderName + " 发送" + sendType + "到 " + to + " 失败：" + ex.Message);
+                    }
+                }
+                if (sender == null)
+                {
+                    return;
+                }
+                string info = "你 " + now.ToString(Time.CN) + " 发送" + sendType + "的结果：成功 " + sent + " 条，失败 " + failed + " 条。";
+                RemindContent content = new RemindContent();
+                content.MsgContent = info;
+                Notify(NotifyWay.Message, new RemindTo(new Dictionary<string, int> { { sender.UserName, sender.ID } }), sendType + "发送结果", content, null, sender.UserName);
+            }
+        }
+
+        /// <summary>
+        /// ProcessWeixinContent 的参数：逐个处理内容中的 HTML 标签
+        /// </summary>
+        sealed class ff
+        {
+            internal QyApp app;
+            internal string accessToken, mediaid;
+            internal bool asNews;
+
+            /// <summary>
+            /// 图文消息：第一张本站图片上传为封面，含图片的内容按图文发送；标签保持原样
+            /// </summary>
+            internal string SendWx(Match m)
+            {
+                Match img = Regex.Match(m.Value, "^<img\\b[^>]*?\\ssrc\\s*=\\s*[\"']?([^\"' >]+)", RegexOptions.IgnoreCase);
+                if (!img.Success)
+                {
+                    return m.Value;
+                }
+                asNews = true;
+                if (mediaid == null)
+                {
+                    string file = Sys.AppPath + HttpUtility.UrlDecode(img.Groups[1].Value).TrimStart('/', '\\').Replace('/', '\\');
+                    if (System.IO.File.Exists(file))
+                    {
+                        if (app.Type == WeixinAppType.General)
+                        {
+                            var r = Senparc.Weixin.Work.AdvancedAPIs.MediaApi.Upload(accessToken, Senparc.Weixin.Work.UploadMediaFileType.image, file, 10000);
+                            if (r.errcode == Senparc.Weixin.ReturnCode_Work.请求成功) mediaid = r.media_id;
+                        }
+                        else
+                        {
+                            var r = Senparc.Weixin.MP.AdvancedAPIs.MediaApi.UploadTemporaryMedia(accessToken, Senparc.Weixin.MP.UploadMediaFileType.image, file, 10000);
+                            if (r.errcode == Senparc.Weixin.ReturnCode.请求成功) mediaid = r.media_id;
+                        }
+                    }
+                }
+                return m.Value;
+            }
+
+            /// <summary>
+            /// 文本消息：链接保留，换行和段落变为换行，其他标签去掉
+            /// </summary>
+            internal string SendWx2(Match m)
+            {
+                string tag = m.Groups[1].Value.Trim();
+                if (Regex.IsMatch(tag, "^(a\\s|/a$)", RegexOptions.IgnoreCase))
+                {
+                    return m.Value;
+                }
+                if (Regex.IsMatch(tag, "^(br\\b|/p$|/div$|/li$|/tr$|/h\\d$)", RegexOptions.IgnoreCase))
+                {
+                    return "\n";
+                }
+                return "";
+            }
         }
     }
 }

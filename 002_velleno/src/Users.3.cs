@@ -112,7 +112,7 @@ namespace velleno
 					{
 						// Only workflow instances not in the Stop state are rewritten; stopped
 						// ones keep the old role name.
-						drs = db.ExecuteDataSet(tr, CommandType.Text, "select ID,Flow from WorkFlows where State <> " + ((byte)(RegState.Stop)) + " and Flow like '%" + Util.filterForLikeSQL(HttpUtility.HtmlEncode(oldName)) + "%'").Tables[0].Rows;
+						drs = db.ExecuteDataSet(tr, CommandType.Text, "select ID,Flow from WorkFlows where State <> " + ((byte)(FlowState.Aborted)) + " and Flow like '%" + Util.filterForLikeSQL(HttpUtility.HtmlEncode(oldName)) + "%'").Tables[0].Rows;
 						if (drs.Count > 0)
 						{
 							cmd = db.GetSqlStringCommand("update WorkFlows set Flow = @Flow where ID = @ID");

@@ -341,7 +341,7 @@ namespace velleno
                 {
                     cmd = db.GetSqlStringCommand("select * from [" + templet.TableName + "] where ID in (" + g.Value + ")");
                     var fields = Data.LimitRead(templet, cmd, null);
-                    items.AddRange(Data.getObjsInTemplet(templet.ID, cmd, null, fields.Count > 0 ? true : false));
+                    items.AddRange(Data.getObjsInTemplet(templet.ID, cmd, fields.Count > 0 ? true : false));
                 }
             }
             // Only the last command created in the loop is disposed here.

@@ -209,7 +209,7 @@ namespace velleno
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from History where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Tasks where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Snapshot where FlowID = " + flowId);
-                    db.ExecuteNonQuery(trans, CommandType.Text, "update WorkFlows set State = " + ((byte)velleno.Model.WorkFlowState.Start).ToString() + ", StartTime = null where ID = " + flowId);
+                    db.ExecuteNonQuery(trans, CommandType.Text, "update WorkFlows set State = " + ((byte)velleno.Model.FlowState.Start).ToString() + ", StartTime = null where ID = " + flowId);
                 }
                 // 回退流程数据
                 else if (mode == velleno.Model.BackMode.Before)

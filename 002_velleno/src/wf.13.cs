@@ -350,8 +350,8 @@ namespace velleno
 			// At the same level, the node's member flags decide whether a rector or an ordinary
 			// member may skip it.
 			if (me.IsRector)
-				return (node.Executor.DirectLevelMember.Member & Keyword.RectorCanHandle) > 0;
-			return (node.Executor.DirectLevelMember.Member & Keyword.MemberCanHandle) > 0;
+				return (node.Executor.DirectLevelMember.Member & UnitMemberType.Rector) > 0;
+			return (node.Executor.DirectLevelMember.Member & UnitMemberType.Directly) > 0;
 		}
 
 		/// <summary>

@@ -237,7 +237,7 @@ namespace velleno
                         }
                         // Form data stored with the plan wins; the template's current record is
                         // only a fallback when nothing was stored.
-                        objItem = (ObjItem)Util.BinDeserialize<ObjItem>(r["FormData"]) ?? templet.GetData(formid);
+                        objItem = (ObjItem)Util.BinDeserialize<ObjItem>(r["FormData"]) ?? Data.getObjItem(templetid, formid, true);
                         if (objItem == null)
                         {
                             continue;
@@ -248,9 +248,9 @@ namespace velleno
                             {
                                 case DataType.Identity:
                                     var v = objItem.Data[fld] as Identity?;
-                                    // Identity fields whose user or master has State below 2 are
+                                    // Identity fields whose user or unit no longer exists are
                                     // replaced with Sys.Unknown before the new workflow starts.
-                                    if (v == null || v.Value.State < 2 || v.Value.Master.State < 2)
+                                    if (v == null || Users.getUserByID(v.Value.ID) == null || Users.getUnitName(v.Value.UnitID) == "")
                                     {
                                         objItem.Data[fld] = Sys.Unknown;
                                     }
@@ -469,7 +469,7 @@ namespace velleno
                             {
                                 throw new Exception("自动退回时，未找到上一步的流程快照");
                             }
-                            Data.getTemplet(tid, fid).Process((int)prevNodeID, node.ID, auto.Action == AutoAction.BackTop ? BackMode.Top : BackMode.Previous, "<span class='gray'>[系统自动退回]</span>", new UserInfo(0, 0, "System", "系统"));
+                            BackFlow(getFlowInstance(tid, fid), (int)prevNodeID, node.ID, auto.Action == AutoAction.BackTop ? BackMode.Top : BackMode.Previous, "<span class='gray'>[系统自动退回]</span>", new UserInfo(0, 0, "System", "系统"));
                         }
                     }
                     catch (Exception ex)

@@ -101,7 +101,7 @@ public static partial class wf
         }
 
         var sql = "select top " + count + " ID, Subject from WorkFlows where Builder = @Builder and State in (" +
-                  (byte)TaskStates.Undo + "," + (byte)TaskStates.Stop + "," + (byte)TaskStates.Drafted + ")";
+                  (byte)FlowState.Running + "," + (byte)FlowState.Aborted + "," + (byte)FlowState.Draft + ")";
         if (!string.IsNullOrEmpty(keyText))
         {
             sql += " and Subject like '%" + Util.filterForLikeSQL(keyText) + "%'";
@@ -170,9 +170,9 @@ public static partial class wf
         // Only tasks of flows still in the Undo state whose Exers contain this user, and which the
         // user has not already handled in History, are handed over.
         var sql = $"select b.ID, b.Exers from Tasks as b{Comm.Nolock}, WorkFlows as a{Comm.Nolock}" +
-                  $" where b.FlowID = a.ID and a.State = {(byte)TaskStates.Undo}" +
+                  $" where b.FlowID = a.ID and a.State = {(byte)FlowState.Running}" +
                   $" and b.State in ({IngStates})" +
-                  $" and b.Exers like '%|{userID}|%' and not exists (select ID from History as c{Comm.Nolock} where TaskID = b.ID and State <> {(byte)TaskStates.Undo} and c.Exer = @Exer)";
+                  $" and b.Exers like '%|{userID}|%' and not exists (select ID from History as c{Comm.Nolock} where TaskID = b.ID and State <> {(byte)TaskState.Working} and c.Exer = @Exer)";
         var d = new Dictionary<int, string>();
 
         var db = Sys.db;

@@ -18,9 +18,7 @@ namespace velleno
         /// <returns></returns>
         public static Templet getTempletObj(int tid)
         {
-            // A null result passes this cast as null; any object that is not a Templet makes the
-            // cast throw InvalidCastException.
-            return (Templet)Data.getObjItem(new Templet(), tid);
+            return Templets.getTempletById(tid);
         } 
         #endregion
     }

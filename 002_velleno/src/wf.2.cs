@@ -155,7 +155,7 @@ namespace velleno
             DbCommand cmdUpdateFlow = db.GetSqlStringCommand("update WorkFlows set Flow = @Flow, Subject = @Subject, State = @State, StartTime = @StartTime, EndTime = @EndTime, Starter = @Starter where ID = " + flowId.ToString());
             db.AddInParameter(cmdUpdateFlow, "Flow", DbType.String, Util.XmlSerialiaze(flow));
             db.AddInParameter(cmdUpdateFlow, "Subject", DbType.String, subject);
-            db.AddInParameter(cmdUpdateFlow, "State", DbType.Byte, (byte)WfState.InProcess);
+            db.AddInParameter(cmdUpdateFlow, "State", DbType.Byte, (byte)FlowState.Running);
             db.AddInParameter(cmdUpdateFlow, "StartTime", DbType.DateTime, startTime);
             // With no planned end the flow gets Time.MaxTime, which also marks "no deadline" in
             // the task and reminder checks further down.
@@ -526,7 +526,7 @@ namespace velleno
                 {
                     foreach (Match m in matches)
                     {
-                        Field field = Fields.getField(objItem.Item.Table, m.Value.Trim('[', ']'));
+                        Field field = Fields.getField(objItem.TempletId, m.Value.Trim('[', ']'));
                         if (field != null)
                         {
                             lstFields.Add(field);

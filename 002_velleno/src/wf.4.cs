@@ -558,7 +558,7 @@ namespace velleno
                         }
                         if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.移交方))
                         {
-                            curExers[task.Handover.UserName] = task.Handover.ID;
+                            curExers[task.Handover.Value.UserName] = task.Handover.Value.ID;
                         }
                     }
 

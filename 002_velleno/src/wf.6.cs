@@ -13,7 +13,7 @@ namespace velleno
         #region 相关用户列表
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        public static Dictionary<string, int> getExerUsers(Executor exer, NodeContext context)
+        public static Dictionary<string, int> getExerUsers(this Executor exer, NodeContext context)
         {
             // Keyed by user name ignoring case, so a user reached by several rules is kept once; a
             // later rule only overwrites the ID with the same value.
@@ -82,11 +82,11 @@ namespace velleno
             {
                 // MemberOfUnit is a flag set, so Directly, Leader and Underlings can all apply to
                 // the same units and their results are merged.
-                if (exer.MemberOfUnit.HasFlag(RelatedMemberType.Directly))
+                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Directly))
                 {
                     AddUserInUnits(exer.Units, results);
                 }
-                if (exer.MemberOfUnit.HasFlag(RelatedMemberType.Leader))
+                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Leader))
                 {
                     // Units is joined with commas into an IN list; it is non-empty here because of
                     // the Count check above, so the list is never "in ()".
@@ -105,7 +105,7 @@ namespace velleno
                         }
                     }
                 }
-                if (exer.MemberOfUnit.HasFlag(RelatedMemberType.Underlings))
+                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Underlings))
                 {
                     foreach (int unitID in exer.Units)
                     {
@@ -190,16 +190,16 @@ namespace velleno
             // Exclusions run after the inversion, so they also apply in Finish mode.
             if (context != null)
             {
-                if (exer.Excluded.HasFlag(Excluded.FlowCreator) && context.FlowCreator.HasValue)
+                if (exer.Excluded.HasFlag(RelatedUser.FlowCreator) && context.FlowCreator.HasValue)
                 {
                     results.Remove(context.FlowCreator.Value.UserName);
                 }
-                if (exer.Excluded.HasFlag(Excluded.Handovered) && context.Handover.HasValue)
+                if (exer.Excluded.HasFlag(RelatedUser.Handovered) && context.Handover.HasValue)
                 {
                     results.Remove(context.Handover.Value.UserName);
                 }
             }
-            if (exer.Excluded.HasFlag(Excluded.Assigned) && exer.ExcludeAssigned != null)
+            if (exer.Excluded.HasFlag(RelatedUser.Assigned) && exer.ExcludeAssigned != null)
             {
                 foreach (string name in exer.ExcludeAssigned)
                 {

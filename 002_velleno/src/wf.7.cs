@@ -33,7 +33,7 @@ namespace velleno
                     // "All" is restricted only when the caller is not OA and the
                     // viewable-colleague setting lacks the All flag; otherwise sUserIDs stays null
                     // and no executor condition is added at all.
-                    if (!(bOA || (Sys.WorkFlow.ViewableUsers & RelatedColleague.All) > 0))
+                    if (!(bOA || (Sys.WorkFlow.ViewableUsers & Colleague.All) > 0))
                     {
                         var execV = new Executor { RelatedUser = RelatedUser.ASpecSingle, RelatedColleague = Sys.WorkFlow.ViewableUsers };
                         var nodeParams = new NodeContext();
@@ -168,7 +168,7 @@ namespace velleno
                 stringBuilder = new StringBuilder("cc.TaskID = bb.ID and bb.FlowID = aa.ID");
                 if (sExer.Equals("All", StringComparison.OrdinalIgnoreCase))
                 {
-                    if (!(bOA || (Sys.WorkFlow.ViewableUsers & RelatedColleague.All) > 0))
+                    if (!(bOA || (Sys.WorkFlow.ViewableUsers & Colleague.All) > 0))
                     {
                         var execV = new Executor { RelatedUser = RelatedUser.ASpecSingle, RelatedColleague = Sys.WorkFlow.ViewableUsers };
                         var nodeParams = new NodeContext();

@@ -501,23 +501,23 @@ namespace velleno
                 {
                     if (finder.IsExceed.Value)
                     {
-                        // Flows in Processing compare FinishTime with EndTime. All other states
+                        // Finished flows compare FinishTime with EndTime. All other states
                         // compare the current time, which is written into the SQL as a literal.
                         sql += " and (" +
-                            "(State = " + ((byte)FinishState.Processing) + " and FinishTime > EndTime) " +
-                            "or (State <> " + ((byte)FinishState.Processing) + " and " + Time.getSqlTime(DateTime.Now) + " > EndTime))";
+                            "(State = " + ((byte)FlowState.Finished) + " and FinishTime > EndTime) " +
+                            "or (State <> " + ((byte)FlowState.Finished) + " and " + Time.getSqlTime(DateTime.Now) + " > EndTime))";
                     }
                     else
                     {
                         sql += " and (" +
-                            "(State = " + ((byte)FinishState.Processing) + " and FinishTime < EndTime) " +
-                            "or (State <> " + ((byte)FinishState.Processing) + " and " + Time.getSqlTime(DateTime.Now) + " < EndTime))";
+                            "(State = " + ((byte)FlowState.Finished) + " and FinishTime < EndTime) " +
+                            "or (State <> " + ((byte)FlowState.Finished) + " and " + Time.getSqlTime(DateTime.Now) + " < EndTime))";
                     }
                 }
                 if (!String.IsNullOrEmpty(finder.SubjectKey))
                 {
                     // The key is escaped and matched anywhere in the subject.
-                    sql += " and Subject like '%" + finder.SubjectKey.Escape() + "%'";
+                    sql += " and Subject like '%" + Util.filterForLikeSQL(finder.SubjectKey) + "%'";
                 }
                 if (finder.TimeCondition != null)
                 {
