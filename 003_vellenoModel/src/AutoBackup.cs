@@ -21,9 +21,9 @@ namespace velleno.Model
         public LoopCycle LoopCycle { get; set; }
 
         /// <summary>
-        /// 保留的备份份数
+        /// 保留的备份份数，空时全部保留
         /// </summary>
-        public int KeepLast { get; set; }
+        public int? KeepLast { get; set; }
 
         /// <summary>
         /// 只备份数据库，不备份上传的文件

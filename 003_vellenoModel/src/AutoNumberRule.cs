@@ -15,6 +15,16 @@ namespace velleno.Model
             StepValue = 1;
         }
 
+        public AutoNumberRule(string prefix, string timeFormat, string suffix, byte serialDigit, int serialInitValue, int stepValue)
+        {
+            Prefix = prefix;
+            TimeFormat = timeFormat;
+            Suffix = suffix;
+            SerialDigit = serialDigit;
+            SerialInitValue = serialInitValue;
+            StepValue = stepValue;
+        }
+
         public string Prefix { get; set; }
 
         public bool RandomString { get; set; }

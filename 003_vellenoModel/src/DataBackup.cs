@@ -14,11 +14,11 @@ namespace velleno.Model
         {
         }
 
-        public DataBackup(Templet templet, List<Field> fields, DataTable dataTable)
+        public DataBackup(Templet templet, List<Field> fields, List<KeyValuePair<string, long>> dataFiles)
         {
             Templet = templet;
             Fields = fields;
-            DataTable = dataTable;
+            DataFiles = dataFiles;
         }
 
         public Templet Templet { get; set; }

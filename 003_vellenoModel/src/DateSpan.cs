@@ -12,6 +12,13 @@ namespace velleno.Model
         public DateSection DateSection;
         public int SectionNum;
 
+        public DateSpan(DatePart datePart, int sectionNum, DateSection dateSection)
+        {
+            DatePart = datePart;
+            SectionNum = sectionNum;
+            DateSection = dateSection;
+        }
+
         public string ToJson()
         {
             return Newtonsoft.Json.JsonConvert.SerializeObject(this);

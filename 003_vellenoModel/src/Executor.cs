@@ -11,6 +11,12 @@ namespace velleno.Model
     [Serializable]
     public class Executor
     {
+        public Executor()
+        {
+            // ExecutorMode 没有 0 值，XmlSerializer 不接受未定义的值
+            ExecutorMode = ExecutorMode.Assigned;
+        }
+
         public ExecutorMode ExecutorMode { get; set; }
 
         public StringCollection Users { get; set; }

@@ -23,7 +23,7 @@ namespace velleno.Model
         {
             FileSort s;
             if (Orders != null && Orders.TryGetValue(dirId, out s)) return s;
-            return new FileSort { SortAccording = "CreateTime", SortDirection = SortDirection.Descending };
+            return new FileSort(FileSortBy.CreateTime, SortDirection.Descending);
         }
 
         public void SetOrders(int dirId, FileSort sort)

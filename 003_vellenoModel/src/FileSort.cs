@@ -9,10 +9,20 @@ namespace velleno.Model
     [Serializable]
     public class FileSort
     {
+        public FileSort()
+        {
+        }
+
+        public FileSort(FileSortBy sortAccording, SortDirection sortDirection)
+        {
+            SortAccording = sortAccording;
+            SortDirection = sortDirection;
+        }
+
         /// <summary>
-        /// 排序的列
+        /// 排序的列（名称即表 Files 的列名）
         /// </summary>
-        public string SortAccording { get; set; }
+        public FileSortBy SortAccording { get; set; }
 
         public SortDirection SortDirection { get; set; }
     }

@@ -5,6 +5,17 @@ namespace velleno.Model
     /// </summary>
     public class FlowContext
     {
+        public FlowContext()
+        {
+        }
+
+        public FlowContext(FlowInstance flowInstance, FlowNode nodeProcessing, Templet templet)
+        {
+            FlowInstance = flowInstance;
+            NodeProcessing = nodeProcessing;
+            Templet = templet;
+        }
+
         public FlowInstance FlowInstance { get; set; }
 
         public FlowNode NodeProcessing { get; set; }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Collections.Specialized;
 using System.Xml.Serialization;
 
 namespace velleno.Model
@@ -62,7 +63,7 @@ namespace velleno.Model
         /// <summary>
         /// 结束步骤要等待完成的步骤
         /// </summary>
-        public List<string> WaitNodes { get; set; }
+        public StringCollection WaitNodes { get; set; }
 
         public AutoProcess AutoProcess { get; set; }
 

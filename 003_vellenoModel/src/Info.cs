@@ -86,7 +86,7 @@ public enum InfoSortMode : int
         /// <summary>
         /// 附件：保存的文件名和原文件名
         /// </summary>
-        public SerializableDictionary<string, string> Attachments { get; set; }
+        public Dictionary<string, string> Attachments { get; set; }
 
         public string Value
         {

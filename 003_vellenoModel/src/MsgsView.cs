@@ -13,6 +13,17 @@ namespace velleno.Model
             PageSize = 15;
         }
 
+        public MsgsView(MsgType type, int pageSize)
+        {
+            Type = type;
+            PageSize = pageSize;
+        }
+
+        /// <summary>
+        /// 默认显示的消息类别
+        /// </summary>
+        public MsgType Type { get; set; }
+
         public int PageSize { get; set; }
     }
 }

@@ -13,6 +13,12 @@ namespace velleno.Model
             DecimalBitLength = 2;
         }
 
+        public NumberFormat(byte decimalBitLength, bool fullDecimalBits)
+        {
+            DecimalBitLength = decimalBitLength;
+            FullDecimalBits = fullDecimalBits;
+        }
+
         /// <summary>
         /// 小数位数
         /// </summary>

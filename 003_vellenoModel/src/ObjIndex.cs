@@ -17,6 +17,26 @@ namespace velleno.Model
             RecordID = rid;
         }
 
+        public static bool operator ==(ObjIndex x, ObjIndex y)
+        {
+            return x.TempletID == y.TempletID && x.RecordID == y.RecordID;
+        }
+
+        public static bool operator !=(ObjIndex x, ObjIndex y)
+        {
+            return !(x == y);
+        }
+
+        public override bool Equals(object obj)
+        {
+            return obj is ObjIndex && this == (ObjIndex)obj;
+        }
+
+        public override int GetHashCode()
+        {
+            return TempletID ^ (RecordID << 8);
+        }
+
         public int Idx
         {
             get { return RecordID; }

@@ -18,11 +18,11 @@ namespace velleno.Model
         public bool SpecificOrderID { get; set; }
         public string OrderID { get; set; }
         public bool InTimeSpan { get; set; }
-        public DateTime StartTime { get; set; }
-        public DateTime EndTime { get; set; }
+        public DateTime? StartTime { get; set; }
+        public DateTime? EndTime { get; set; }
         public bool InTotalPriceRange { get; set; }
-        public double MinTotalPrice { get; set; }
-        public double MaxTotalPrice { get; set; }
+        public double? MinTotalPrice { get; set; }
+        public double? MaxTotalPrice { get; set; }
         public bool SpecificSubmiter { get; set; }
         public string Submiter { get; set; }
         public bool SpecificStatus { get; set; }
@@ -42,11 +42,11 @@ namespace velleno.Model
         {
             if (InTimeSpan && StartTime > EndTime)
             {
-                DateTime t = StartTime; StartTime = EndTime; EndTime = t;
+                DateTime? t = StartTime; StartTime = EndTime; EndTime = t;
             }
             if (InTotalPriceRange && MinTotalPrice > MaxTotalPrice)
             {
-                double p = MinTotalPrice; MinTotalPrice = MaxTotalPrice; MaxTotalPrice = p;
+                double? p = MinTotalPrice; MinTotalPrice = MaxTotalPrice; MaxTotalPrice = p;
             }
             if (PageSize < 1) PageSize = 20;
             if (CurPageIndex < 0) CurPageIndex = 0;

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Collections.Specialized;
 using System.Web.UI.WebControls;
 
 namespace velleno.Model
@@ -13,7 +14,7 @@ namespace velleno.Model
         public Report()
         {
             Groups = new List<ReportGroup>();
-            ViewFields = new List<string>();
+            ViewFields = new StringCollection();
             ComputeFunction = ComputeFunction.Sum;
         }
 
@@ -35,7 +36,7 @@ namespace velleno.Model
         /// <summary>
         /// 列出的字段
         /// </summary>
-        public List<string> ViewFields { get; set; }
+        public StringCollection ViewFields { get; set; }
 
         /// <summary>
         /// 不作统计的字段

@@ -8,6 +8,14 @@ namespace velleno.Model
     [Serializable]
     public struct Shortcut
     {
+        public Shortcut(string name, getData_setting reader)
+            : this()
+        {
+            ID = "S" + Util.RanCode(5);
+            Name = name;
+            Reader = reader;
+        }
+
         public string ID { get; set; }
 
         public string Name { get; set; }

@@ -10,14 +10,17 @@ namespace velleno.Model
     {
         public StatMap()
         {
-            Maps = new SerializableDictionary<string, string>();
+            Maps = new SerializableDictionary<string, StatSource>();
         }
 
         public bool Enabled { get; set; }
 
         public string Target { get; set; }
 
-        public SerializableDictionary<string, string> Maps { get; set; }
+        /// <summary>
+        /// 目标字段及其统计来源
+        /// </summary>
+        public SerializableDictionary<string, StatSource> Maps { get; set; }
 
         /// <summary>
         /// 分组的字段：目标字段和源字段

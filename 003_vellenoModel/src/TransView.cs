@@ -18,6 +18,13 @@ namespace velleno.Model
             FinishedSort = new TransSort(TransSortField.ReceiveTime, SortDirection.Descending);
         }
 
+        public TransView(TransType defaultType, int pageSize)
+            : this()
+        {
+            DefaultType = defaultType;
+            PageSize = pageSize;
+        }
+
         public TransType DefaultType { get; set; }
 
         public int PageSize { get; set; }

@@ -8,6 +8,16 @@ namespace velleno.Model
     [Serializable]
     public class VarSetting
     {
+        public VarSetting()
+        {
+        }
+
+        public VarSetting(Variable variableType, bool updateOnEdit)
+        {
+            VariableType = variableType;
+            UpdateOnEdit = updateOnEdit;
+        }
+
         public Variable VariableType { get; set; }
 
         public object Argument { get; set; }

@@ -1,5 +1,5 @@
 using System;
-using System.Collections.Generic;
+using System.Collections.Specialized;
 
 namespace velleno.Model
 {
@@ -12,7 +12,7 @@ namespace velleno.Model
         public WorkFlowVars()
         {
             Enabled = true;
-            UnitLevels = new List<string>();
+            UnitLevels = new StringCollection();
         }
 
         public bool Enabled { get; set; }
@@ -35,7 +35,7 @@ namespace velleno.Model
         /// <summary>
         /// 各级机构的名称，下标为机构的层级
         /// </summary>
-        public List<string> UnitLevels { get; set; }
+        public StringCollection UnitLevels { get; set; }
 
         /// <summary>
         /// 下级机构的负责人视为直接下级

@@ -11,14 +11,14 @@ namespace velleno.Model
     {
         public eShopSetting()
         {
-            PayWays = new SerializableDictionary<string, string>();
+            PayWays = new Dictionary<string, string>();
             SendWays = new List<string>();
         }
 
         /// <summary>
         /// 支付方式及其说明
         /// </summary>
-        public SerializableDictionary<string, string> PayWays { get; set; }
+        public Dictionary<string, string> PayWays { get; set; }
 
         public List<string> SendWays { get; set; }
 
