@@ -1,0 +1,64 @@
+using System;
+using System.IO;
+using System.Web;
+using System.Web.UI;
+
+namespace velleno
+{
+    /// <summary>
+    /// Base of the desktop pages, as MobilePage is of the mobile ones: a message goes to the prompt page, AsyncError
+    /// hands the error of an asynchronous postback back to the browser as its message, and on the first load a page
+    /// that needs a signed-in user sends an anonymous visitor to the sign-in page when the system denies anonymous
+    /// access.
+    /// </summary>
+    public class MyPage : Page
+    {
+        /// <summary>Whether the request comes from a mobile browser.</summary>
+        protected bool IsMobile
+        {
+            get { return Util.IsMobile(); }
+        }
+
+        /// <summary>The profile of the user or visitor, as the page compiler gives each page.</summary>
+        protected ProfileCommon Profile
+        {
+            get { return (ProfileCommon)Context.Profile; }
+        }
+
+        protected void ToShowMsg(string msg)
+        {
+            ToShowMsg(msg, PromptType.Info);
+        }
+
+        protected void ToShowMsg(string msg, PromptType type)
+        {
+            Response.Redirect("~/prompt.aspx?type=" + type + "&msg=" + Server.UrlEncode(Util.EncodeBase64(msg)));
+        }
+
+        protected void ToShowMsg(string msg, PromptType type, string returnUrl)
+        {
+            Response.Redirect("~/prompt.aspx?type=" + type + "&returnUrl=" + Server.UrlEncode(returnUrl) + "&msg=" + Server.UrlEncode(Util.EncodeBase64(msg)));
+        }
+
+        protected void AsyncError(object sender, AsyncPostBackErrorEventArgs e)
+        {
+            var sm = sender as ScriptManager;
+            sm.AsyncPostBackErrorMessage = e.Exception.Message;
+            Server.ClearError();
+        }
+
+        protected override void OnPreInit(EventArgs e)
+        {
+            if (!IsPostBack && Sys.DenyAnonymous && !Request.IsAuthenticated)
+            {
+                string pagename = Path.GetFileNameWithoutExtension(Request.Url.AbsolutePath);
+                if (!Util.ArrayContains(ui.noAuthPages, pagename, StringComparer.OrdinalIgnoreCase))
+                {
+                    ui.TryAutoLogin();
+                    Response.Redirect("~/login.aspx?ReturnUrl=" + Server.UrlEncode(ui.getRequestedRelUrl()));
+                }
+            }
+            base.OnPreInit(e);
+        }
+    }
+}
