@@ -22,7 +22,7 @@ listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 
 if [ "$1" = "stop" ]; then stop; exit 0; fi
 
-if [ ! -f "$SITE/bin/velleno.web.dll" ] || [ ! -f "$SQLSERVER" ]; then
+if [ ! -f "$SITE/bin/velleno.site.dll" ] || [ ! -f "$SQLSERVER" ]; then
     echo "build first: dotnet build VELLENO.sln" >&2; exit 1
 fi
 stop

@@ -2,6 +2,10 @@ using System.Collections.Generic;
 using System.Web.Profile;
 using velleno.Model;
 
+// In the namespace velleno: from Web.config's profile section (inherits="velleno.ProfileCommon") the page compiler
+// generates its own global ProfileCommon deriving from this class, which two global ProfileCommon types would clash with.
+namespace velleno;
+
 /// <summary>
 /// Strongly typed access to the per-user profile properties; each getter casts the stored value, so
 /// the property type must match the profile configuration.

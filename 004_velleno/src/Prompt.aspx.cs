@@ -8,11 +8,11 @@ namespace velleno
 {
     public partial class Prompt : MyPage, System.Web.SessionState.IRequiresSessionState
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
             get
             {
-                return ((global::ProfileCommon)(this.Context.Profile));
+                return ((ProfileCommon)(this.Context.Profile));
             }
         }
         

@@ -186,9 +186,9 @@ namespace velleno {
       return String.Equals(scheme, "http", StringComparison.OrdinalIgnoreCase) || String.Equals(scheme, "https", StringComparison.OrdinalIgnoreCase);
     }
 
-    protected global::ProfileCommon Profile {
+    protected ProfileCommon Profile {
       get {
-        return ((global::ProfileCommon)(this.Context.Profile));
+        return ((ProfileCommon)(this.Context.Profile));
       }
     }
 

@@ -141,7 +141,7 @@ namespace velleno
     private bool isLayoutMode;
     private bool isMine;
 
-    protected global::ProfileCommon Profile { get { return (global::ProfileCommon)this.Context.Profile; } }
+    protected ProfileCommon Profile { get { return (ProfileCommon)this.Context.Profile; } }
     protected global::ASP.global_asax ApplicationInstance { get { return (global::ASP.global_asax)this.Context.ApplicationInstance; } }
     protected void Page_Load(object sender, EventArgs e)
     {

@@ -2,6 +2,8 @@
 // table aspnet_Profile of the Access database (connectionStringName), one row a user. The values are kept as ASP.NET
 // serializes them (SettingsPropertyValue.SerializedValue): PropertyNames lists name:S|B:start:length: for each value,
 // strings are laid end to end in PropertyValuesString, binary values in PropertyValuesBinary; length -1 is null.
+// A property that leaves the form to the provider (ProviderSpecific, as the properties of a profile class do) is kept
+// as a string when it is one or a primitive, in binary when its type is serializable, else as XML.
 // Anonymous visitors (anonymousIdentification) get a user row marked IsAnonymous when their profile is first saved.
 using System;
 using System.Collections.Generic;
@@ -43,7 +45,8 @@ namespace AccessProviders
             foreach (SettingsProperty p in collection)
             {
                 if (p.SerializeAs == SettingsSerializeAs.ProviderSpecific)
-                    p.SerializeAs = p.PropertyType.IsPrimitive || p.PropertyType == typeof(string) ? SettingsSerializeAs.String : SettingsSerializeAs.Xml;
+                    p.SerializeAs = p.PropertyType.IsPrimitive || p.PropertyType == typeof(string) ? SettingsSerializeAs.String
+                        : p.PropertyType.IsSerializable ? SettingsSerializeAs.Binary : SettingsSerializeAs.Xml;
                 values.Add(new SettingsPropertyValue(p));
             }
             string userName = context["UserName"] as string;
