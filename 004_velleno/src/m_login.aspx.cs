@@ -43,7 +43,7 @@ namespace velleno
                     ToShowMsg("自动登录验证信息无效！", PromptType.Error);
                 }
                 toOrderVerify.Visible = String.Equals("OrderVerify.aspx", Request["ReturnUrl"], StringComparison.OrdinalIgnoreCase);
-                ui.SetVisibility(Sys.EnPasswordRecovery, forgetPwd);
+                ui.SetVisible(Sys.EnPasswordRecovery, forgetPwd);
                 this.vcodeArea.Visible = Sys.UseLoginVerifyCode;
                 aReg.Visible = Sys.EnableUserReg;
             }

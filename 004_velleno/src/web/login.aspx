@@ -1,10 +1,10 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="Login.aspx.cs" Inherits="velleno.web.Login" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.Login" EnableViewStateMac="false" EnableEventValidation="false" %>
 <%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="Login">
 <head runat="server">
-    <title>登录<%= velleno.web.comm.Vars.OrgName + velleno.web.comm.Vars.SysName %></title>
+    <title>登录<%= velleno.Sys.FullName %></title>
     <script type="text/javascript">
         if (self != parent && location.href.indexOf("top=1") > -1) top.location = location;
     </script>
@@ -17,7 +17,24 @@
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
     </asp:ScriptManager>
-    
+
+    <div id="tbox" runat="server" class="tbox">
+        主题：<asp:RadioButtonList ID="rblTheme" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+            <asp:ListItem Value="Theme" Text="默认" Selected="True" />
+        </asp:RadioButtonList>
+        输入：<asp:RadioButtonList ID="rblInput" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+            <asp:ListItem Value="UserName" Text="输入用户名" Selected="True" />
+            <asp:ListItem Value="SelectUser" Text="选择用户名" />
+        </asp:RadioButtonList>
+        <asp:CheckBox ID="cbVcode" runat="server" Text="验证码" />
+        <asp:CheckBox ID="wxLogin" runat="server" Text="微信扫码登录" />
+        <asp:CheckBox ID="fsLogin" runat="server" Text="飞书扫码登录" />
+        <asp:CheckBox ID="smsLogin" runat="server" Text="短信验证登录" />
+        <a id="aMakeLink" runat="server" href="#" onclick="return ShowPop('linker_popup',true);">登录链接</a>
+        <asp:Button ID="btnDo" runat="server" CssClass="btn" Text="保 存" OnClick="DoSave" />
+    </div>
+    <div id="lbox" runat="server" class="lbox"></div>
+
     <uc1:pop ID="box" runat="server" ShowCloseButton="false" Title="登录" ShowCanelButton="false" OkButtonText="登 录" HideOnOkClientClick="false" OnOkClick="toLogin">
     <ContentTemplate>
         用户名：<asp:TextBox ID="tbUser" runat="server" Width="120px"></asp:TextBox><asp:DropDownList ID="ddlUsers" runat="server" Width="124px" Visible="false"></asp:DropDownList>
@@ -30,10 +47,12 @@
         </div>
         <asp:CheckBox ID="RememberMe" runat="server" Text="下次自动登录" />
         <div class="sep"></div>
-        <asp:HyperLink ID="toOrderVerify" runat="server" NavigateUrl="~/orderVerify.aspx">我不想登录，希望直接提交订单</asp:HyperLink>
+        <div id="skip" runat="server"><asp:HyperLink ID="toOrderVerify" runat="server" NavigateUrl="~/orderVerify.aspx">我不想登录，希望直接提交订单</asp:HyperLink></div>
+        <div id="more" runat="server" class="more"></div>
     </ContentTemplate>
     </uc1:pop>
-    
+    <div id="bbox" runat="server" class="bbox"></div>
+
     <asp:Button ID="resetPwdRecovery" runat="server" CausesValidation="false" CssClass="hide" OnClick="ResetPwdRecovery" />
     <uc1:pop ID="pop" runat="server" Title="找回密码" ShowCanelButton="false" ShowOkButton="false" OnClientCanel="$f('resetPwdRecovery').click();">
     <ContentTemplate>
@@ -69,7 +88,7 @@
                      </div>
                </asp:WizardStep>
                 <asp:WizardStep ID="WizardStep3" runat="server">
-                    <div class="contArea">密码已发送到您的邮箱。</div>
+                    <div id="_msg" runat="server" class="contArea">密码已发送到您的邮箱。</div>
                 </asp:WizardStep>
             </WizardSteps>
             <NavigationButtonStyle CssClass="btn" />
@@ -77,7 +96,28 @@
         </asp:Wizard>
     </ContentTemplate>
     </uc1:pop>
-    
+
+    <uc1:pop ID="pwd" runat="server" Title="请修改初始密码…" ShowCloseButton="false" ShowCanelButton="false" ShowOkButton="false">
+    <ContentTemplate>
+        <div class="contArea">
+            新 密 码：<asp:TextBox ID="tbNew" runat="server" Width="120px" TextMode="Password"></asp:TextBox><br />
+            确认密码：<asp:TextBox ID="tbVerify" runat="server" Width="120px" TextMode="Password"></asp:TextBox>
+        </div>
+        <div style="text-align:right"><asp:Button ID="btnChange" runat="server" CssClass="btn" Text="修 改" OnClick="ChangePwd" /></div>
+    </ContentTemplate>
+    </uc1:pop>
+
+    <uc1:pop ID="linker" runat="server" Title="登录链接" ShowOkButton="false" CanelButtonText="关闭">
+    <ContentTemplate>
+        登录方式：<asp:RadioButtonList ID="rblWays" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+            <asp:ListItem Value="" Text="用户名密码" Selected="True" />
+            <asp:ListItem Value="sms" Text="短信验证" />
+            <asp:ListItem Value="weixin" Text="微信扫码" />
+            <asp:ListItem Value="feishu" Text="飞书扫码" />
+        </asp:RadioButtonList>
+    </ContentTemplate>
+    </uc1:pop>
+    <asp:Literal ID="fsjs" runat="server" Visible="false" />
     </form>
 </body>
 </html>

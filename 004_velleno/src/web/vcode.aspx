@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="vcode.aspx.cs" Inherits="velleno.web.vcode" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.vcode" EnableViewStateMac="true" EnableEventValidation="false" %>
 
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server">
