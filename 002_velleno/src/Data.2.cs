@@ -336,19 +336,19 @@ namespace velleno
                                     // ">" and "<=" compare with the end of the named period and
                                     // ">=" and "<" with its start, so a day is handled as a whole.
                                     DateTime dt1 = Time.getTimePoint(keyword, co == CondOperator.GreaterThan || co == CondOperator.LessOrEqual);
-                                    fName = fName + sign(co) + Time.getSqlTime(dt1);
+                                    fName = fName + getQueryOperator(co) + Time.getSqlTime(dt1);
                                 }
                                 else if (type == DbType.Decimal)
                                 {
                                     if (!decimal.TryParse(keyword, out decimal d))
                                         throw new Exception("指定的字段只能输入数字作为搜索关键字！");
 
-                                    fName = fName + sign(co) + "@" + p;
+                                    fName = fName + getQueryOperator(co) + "@" + p;
                                     db.AddInParameter(dbc, p, DbType.Decimal, d);
                                 }
                                 else
                                 {
-                                    fName = fName + sign(co) + "@" + p;
+                                    fName = fName + getQueryOperator(co) + "@" + p;
                                     db.AddInParameter(dbc, p, DbType.String, isMultiSelect ? "|" + keyword + "|" : keyword);
                                 }
                                 break;
@@ -431,7 +431,7 @@ namespace velleno
                 {
                     if (sField.IsDynamicType && !dynamicFields.Contains(sField))
                         dynamicFields.Add(sField);
-                    dbc.CommandText += sortSQL(sField, st.SortDirection, null);
+                    dbc.CommandText += MakeSortSQL(sField, st.SortDirection, null);
                 }
             }
 

@@ -30,7 +30,7 @@ namespace velleno
             int index, tail;
             int charStrCounts = 0;
             string fileFolder = Sys.DatabaseType.ToString();
-            TempletPower tp = Data.getTempletPower(objItem);
+            TempletPower tp = Power.getTempletPower(objItem.TempletId);
             Dictionary<Field, Object> hashData = objItem.Data;
 
             List<Field> flds = new List<Field>(hashData.Count);

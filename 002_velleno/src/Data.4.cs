@@ -36,7 +36,7 @@ namespace velleno
 
 			TempletPower sp = Power.getTempletPower(sourceTempletId);
 			TempletPower tp = Power.getTempletPower(targetTempletId);
-			if (!isFlowMode && !Power.Addable(targetTempletId, tp)) throw new Exception("没有权限！");
+			if (!isFlowMode && !Power.Addable(targetTempletId, tp, false)) throw new Exception("没有权限！");
 
 			if (target.Generators == null || target.Generators.Count == 0) throw new Exception("《" + target.Name + "》中，该生成规则已被删除或已失效！");
 			gener = target.Generators.Find(g => g.SourceTemplet == source.TableName);
@@ -514,7 +514,7 @@ namespace velleno
                                     // serialFields collects the last serial used per field across
                                     // all rows and child tasks. setLastSerialValue stores it once
                                     // at the end.
-                                    pair.Value.Value = GetCurrentAutoNum(trans, pair.Key, target.TableName, serialFields, dt);
+                                    pair.Value.Value = AutoNumber(db, trans, pair.Key, target.TableName, serialFields, dt);
                                 }
                                 param4.Value = id.RecordID;
                                 db.ExecuteNonQuery(cmdAutoNum, trans);
@@ -555,7 +555,7 @@ namespace velleno
                                 {
                                     foreach (KeyValuePair<Field, DbParameter> pair in item.AutoNumberParam)
                                     {
-                                        pair.Value.Value = GetCurrentAutoNum(trans, pair.Key, templetS.TableName, serialFields, dt);
+                                        pair.Value.Value = AutoNumber(db, trans, pair.Key, templetS.TableName, serialFields, dt);
                                     }
                                     // Uses the ID parameter by position; it was added last when
                                     // the command was built.
@@ -638,7 +638,7 @@ namespace velleno
                     field2 = Fields.getFieldById(context.ForeignFieldID);
                     if (String.IsNullOrEmpty(keyFieldValue)) throw new Exception("必须输入\"" + field2.Name + "\"！");
                     if (field1 == null || field2 == null) throw new Exception("错误：关联字段已被删除！");
-                    if (!Power.FieldEditable(field2, tp)) throw new Exception("对《" + target.Name + "》的字段\"" + field2.Name + "\"没有编辑权限！");
+                    if (!Power.FieldEditable(field2, tp, null)) throw new Exception("对《" + target.Name + "》的字段\"" + field2.Name + "\"没有编辑权限！");
                     keys.Append("[" + field2.FieldName + "],");
                     values.Append("@" + field2.FieldName + ",");
                     db.AddInParameter(cmdInsert, field2.FieldName, Fields.getDbtype(field2), keyFieldValue);
@@ -749,7 +749,7 @@ namespace velleno
                             {
                                 foreach (KeyValuePair<Field, DbParameter> pair in param3)
                                 {
-                                    pair.Value.Value = GetCurrentAutoNum(trans, pair.Key, targetTableName, serialFields, dt);
+                                    pair.Value.Value = AutoNumber(db, trans, pair.Key, targetTableName, serialFields, dt);
                                 }
                                 param4.Value = id.RecordID;
                                 db.ExecuteNonQuery(cmdAutoNum, trans);
@@ -832,7 +832,7 @@ namespace velleno
                                     {
                                         foreach (KeyValuePair<Field, DbParameter> pair in param3)
                                         {
-                                            pair.Value.Value = GetCurrentAutoNum(trans, pair.Key, r.TempletTable, serialFields, dt);
+                                            pair.Value.Value = AutoNumber(db, trans, pair.Key, r.TempletTable, serialFields, dt);
                                         }
                                         param4.Value = id;
                                         db.ExecuteNonQuery(cmdAutoNum, trans);

@@ -113,7 +113,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object bPIPWOIsTD8s1jXUWSH(object a, System.Web.UI.WebControls.SortDirection b, object c)
         {
-            return getQryString((Field)a, b, (string)c);
+            return MakeSortSQL((Field)a, b, (string)c);
         }
         /// <summary>
         /// The options apply only to this match. For example, IgnoreCase makes "ABC" match the
@@ -380,7 +380,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object yr2vYaIZTgWqR4HSajL(object a)
         {
-            return GetDefaultValue((Field)a);
+            return getDefaultValue((Field)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void dWLylxIBwO2xKMRSKaJ(object a, velleno.Model.DataType b)
@@ -470,7 +470,7 @@ namespace velleno
             // Exceptions thrown inside the action stay on the returned Task and reach no caller
             // unless someone observes that Task. HttpContext.Current is generally null on the pool
             // thread, so the action should not rely on the web session.
-            return System.Threading.Tasks.Task.Run((Action)a);
+            return System.Threading.Tasks.Task.Run((System.Action)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool qPXqRZIGhFXCBE5xSG1(object a)

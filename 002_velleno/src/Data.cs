@@ -161,7 +161,7 @@ namespace velleno
                         // steps read the final value.
                         foreach (KeyValuePair<Field, DbParameter> kvp in serialParams)
                         {
-                            cmdText = GetNewSerial(dbTrans, kvp.Key, templet.TableName, tempIds, now);
+                            cmdText = AutoNumber(db, dbTrans, kvp.Key, templet.TableName, tempIds, now);
                             kvp.Value.Value = cmdText;
                             data[kvp.Key] = cmdText;
                         }

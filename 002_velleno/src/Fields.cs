@@ -35,7 +35,7 @@ namespace velleno
         /// <param name="tid">字段所属模板的ID</param>
         /// <param name="onlyReadable">是否仅返回当前用户可以查看的字段</param>
         /// <param name="onlyVisible">是否仅返回没有被隐藏的字段</param>
-        public static List<Field> getFields(int tid, bool onlyReadable, bool onlyVisible)
+        public static List<Field> getFields(int tid, bool onlyReadable, bool onlyVisible = false)
         {
             // Cached per templet and returned as a copy. Fields whose RowIndex_Design is -1 come
             // last, and ties are broken by ID. onlyVisible removes hidden fields; onlyReadable

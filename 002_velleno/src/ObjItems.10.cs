@@ -14,9 +14,14 @@ namespace velleno
     public static partial class Data
     {
         //取回记录索引
-        public static List<ObjIndex> GetObjIndexes(getData_setting setting, bool cache)
+        public static List<ObjIndex> GetObjIndexes(getData_setting setting, bool cache, bool ignorePower = false)
         {
             List<ObjIndex> list = null;
+            if (ignorePower && !setting.IgnorePower)
+            {
+                setting = (getData_setting)setting.FullClone();
+                setting.IgnorePower = true;
+            }
             switch (setting.Way)
             {
                 case GettingDataWay.ByTempletID:
@@ -393,7 +398,7 @@ namespace velleno
         }
 
         //获取最后浏览过的数据对应的getData_setting，优先获取缓存对应的
-        public static getData_setting GetLastReader(int? readerHash)
+        public static getData_setting GetLastReader(int? readerHash = null)
         {
             // A reader looked up by hash takes priority. Next comes the reader of the index cache,
             // and last the one saved in the user profile.
@@ -604,13 +609,19 @@ namespace velleno
         }
 
         //删除所有可删除的记录
-        public static int delObjItems(int tid, DataIndexCache? dataIndex)
+        /// <param name="ignorePower">忽略权限判定</param>
+        /// <param name="ignoreProtect">忽略模板的删除保护</param>
+        /// <param name="outerTrans">在调用方的事务中删除，由调用方提交</param>
+        /// <param name="syncRelated">同步删除关联模板中的记录</param>
+        public static int delObjItems(int tid, DataIndexCache? dataIndex, bool ignorePower = false, bool ignoreProtect = false, System.Data.Common.DbTransaction outerTrans = null, bool syncRelated = true)
         {
+            if (!ignorePower && !Power.Deletable(tid))
+                throw new Exception("没有权限！");
             Database db = DatabaseFactory.CreateDatabase();
             System.Data.Common.DbCommand cmd;
             Templet templet = Templets.getTempletById(tid);
             string where;
-            if (!dataIndex.HasValue)//delAll
+            if (dataIndex == null)//delAll
             {
                 cmd = db.GetSqlStringCommand("delete from [" + templet.TableName + "]");
                 where = "1 = 1";
@@ -622,7 +633,7 @@ namespace velleno
                 // from the reader instead of a literal id list.
                 if (data.ObjIndexes == null || data.ObjIndexes.Count > 200)
                 {
-                    KeyValuePair<string, System.Data.Common.DbParameterCollection> kvp = getCmdByDataReader(tid, "ID", data.DataReader, true);
+                    KeyValuePair<string, System.Data.Common.DbParameterCollection> kvp = getCmdByDataReader(tid, "ID", data.DataReader, !ignorePower);
                     cmd = db.GetSqlStringCommand("delete from [" + templet.TableName + "] where ID in (" + kvp.Key + ")");
                     appendParams(cmd, kvp.Value);
                     where = "ID in (" + kvp.Key + ")";
@@ -642,21 +653,22 @@ namespace velleno
                 }
                 // ProcessDelProtect may change cmd. sql is read from it only afterwards, so the
                 // final delete uses the changed text. Delete-all skips this step.
-                ProcessDelProtect(templet, cmd);//可能修改cmd，除非dataIndex为null，否则之后修改
+                if (!ignoreProtect)
+                    ProcessDelProtect(templet, cmd);//可能修改cmd，除非dataIndex为null，否则之后修改
             }
             string sql = cmd.CommandText;
             int count;
-            using (var conn = db.CreateConnection())
+            using (var conn = outerTrans == null ? db.CreateConnection() : null)
             {
-                conn.Open();
-                var trans = conn.BeginTransaction();
+                if (conn != null) conn.Open();
+                var trans = outerTrans ?? conn.BeginTransaction();
                 try
                 {
                     #region 删除关联记录（包括上一级目录为此模板中指定的关联记录、通过键关联模板中的关联记录）
                     // Related records, comments and workflow rows are deleted before the main
                     // rows, because their subqueries select from the template table through where.
                     // Once the main rows are gone, those subqueries would find nothing.
-                    if (templet.Relations != null && templet.Relations.Count > 0)
+                    if (syncRelated && templet.Relations != null && templet.Relations.Count > 0)
                     {
                         foreach (Relation relation in templet.Relations)
                         {
@@ -669,7 +681,7 @@ namespace velleno
                                     TempletPower powerOfForTemplet = Power.getTempletPower(forTemplet.ID);
                                     // A missing permission throws inside the try block, so every
                                     // delete already run in this transaction is rolled back.
-                                    if (powerOfForTemplet.MainPower < OperatePower.修改)//非超级权限必须有修改权限
+                                    if (!ignorePower && powerOfForTemplet.MainPower < OperatePower.修改)//非超级权限必须有修改权限
                                         throw new Exception("操作失败：同步删除“" + forTemplet.Name + "”中关联记录时出错：没有权限！");
 
                                     //删除关联的记录
@@ -726,14 +738,14 @@ namespace velleno
                     // transaction commits only after it.
                     cmd.CommandText = sql;
                     count = db.ExecuteNonQuery(cmd, trans);
-                    trans.Commit();
+                    if (outerTrans == null) trans.Commit();
                     #endregion
                 }
                 catch
                 {
                     // Any failure undoes all the deletes, and the exception is rethrown to the
-                    // caller.
-                    trans.Rollback();
+                    // caller; a caller's transaction is left to the caller.
+                    if (outerTrans == null) trans.Rollback();
                     throw;
                 }
             }

@@ -21,7 +21,7 @@ namespace velleno
         /// <param name="ids">记录ID集，以逗号分割</param>
         /// <param name="ignorePower">忽略权限判定</param>
         /// <returns>实际删除数</returns>
-        public static int delObjItems(int tid, string ids, bool ignorePower)
+        public static int delObjItems(int tid, string ids, bool ignorePower = false)
         {
             Database db = DatabaseFactory.CreateDatabase();
             Templet t = Templets.getTempletById(tid);
@@ -285,7 +285,7 @@ namespace velleno
         {
             using (DataView dv = new DataView(Comm.GlobalDs.Tables["Fields"]))
             {
-                dv.RowFilter = "DataType = " + (byte)FieldType.Serial + " and TempletID = " + tid;
+                dv.RowFilter = "DataType = " + (byte)DataType.SerialNumber + " and TempletID = " + tid;
                 if (dv.Count > 0)//只处理有自动增长字段的情况
                 {
                     Database db = DatabaseFactory.CreateDatabase();

@@ -94,7 +94,7 @@ namespace velleno
                     {
                         throw new Exception("错误：关联字段已被删除！");
                     }
-                    if (!Power.FieldEditable(relationField, powerDemand, null, true))
+                    if (!Power.FieldEditable(relationField, powerDemand, null))
                     {
                         throw new Exception("对《" + templet2.Name + "》的字段\"" + relationField.Name + "\"没有编辑权限！");
                     }
@@ -137,7 +137,7 @@ namespace velleno
                         Field field6 = Fields.getField(templetId, pair.Key);
                         if (((field5 != null) && (field6 != null)) && Fields.MayGeneratorTo(field6))
                         {
-                            if (!Power.FieldEditable(field6, powerDemand, null, true))
+                            if (!Power.FieldEditable(field6, powerDemand, null))
                             {
                                 throw new Exception("对《" + templet2.Name + "》的字段\"" + field6.Name + "\"没有编辑权限！");
                             }
@@ -394,7 +394,7 @@ namespace velleno
                     {
                         throw new Exception("错误：关联字段已被删除！");
                     }
-                    if (!Power.FieldEditable(field8, powerDemand, null, true))
+                    if (!Power.FieldEditable(field8, powerDemand, null))
                     {
                         throw new Exception("对《" + templet2.Name + "》的字段\"" + field8.Name + "\"没有编辑权限！");
                     }

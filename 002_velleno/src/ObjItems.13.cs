@@ -568,7 +568,7 @@ namespace velleno
             {
                 return "";
             }
-            return Regexes.regCondVar.Replace(input,
+            return Regs.CondVar.Replace(input,
                 delegate(Match m)
                 {
                     try
@@ -595,7 +595,7 @@ namespace velleno
             {
                 return "";
             }
-            return Regexes.regCondVar.Replace(input,
+            return Regs.CondVar.Replace(input,
                 delegate(Match m)
                 {
                     try
@@ -701,7 +701,7 @@ namespace velleno
                 Field field;
                 // A value written as a field code compares against that field of the same record,
                 // not against the literal text.
-                if (!string.IsNullOrEmpty(ft.Value1) && Regexes.regFieldCode.IsMatch(ft.Value1))// 处理对象字段
+                if (!string.IsNullOrEmpty(ft.Value1) && Regs.FieldCode.IsMatch(ft.Value1))// 处理对象字段
                 {
                     field = Fields.getField(tid, ft.Value1.Trim("[]".ToCharArray()));
                     if (field == null)
@@ -711,7 +711,7 @@ namespace velleno
                     }
                     value1 = Util.ObjectToString(getFieldValue(objItem, field));
                 }
-                if (!string.IsNullOrEmpty(ft.Value2) && Regexes.regFieldCode.IsMatch(ft.Value2))
+                if (!string.IsNullOrEmpty(ft.Value2) && Regs.FieldCode.IsMatch(ft.Value2))
                 {
                     field = Fields.getField(tid, ft.Value2.Trim("[]".ToCharArray()));
                     if (field == null)

@@ -238,14 +238,14 @@ namespace velleno
         /// <returns>操作成功则返回true。</returns>
         public static bool SyncData(Templet t, Relation r, bool synDelete, bool synAdd, out string msg)
         {
-            return SyncData(t, r, synDelete, synAdd, Util.getCurrentUserName(), out msg);
+            return SyncData(t, r, synDelete, synAdd, Util.getCurrentUserName(), DateTime.Now, out msg);
         }
 
         /// <summary>
         /// One transaction covers the delete and the insert. Either every new row and its
         /// running-number update is committed, or none is.
         /// </summary>
-        internal static bool SyncData(Templet t, Relation r, bool synDelete, bool synAdd, string userName, out string msg)
+        internal static bool SyncData(Templet t, Relation r, bool synDelete, bool synAdd, string userName, DateTime now, out string msg)
         {
             Templet templet = Templets.getTemplet(r.TempletTable);
             if (templet == null || !Templets.IsValidRelation(t.ID, r))
@@ -256,13 +256,12 @@ namespace velleno
             // Permission is checked against the linked table, not the master, and a lack of it
             // throws instead of returning false.
             TempletPower tp = Power.getFreshTempletPower(templet.ID, userName);
-            if (tp.MainPower < PowerState.增删改)
+            if (tp.MainPower < OperatePower.修改)
             {
                 throw new Exception("同步操作失败：对《" + templet.Name + "》没有权限！");
             }
 
             Dictionary<int, int> dictLockedSerialField = new Dictionary<int, int>();
-            DateTime now = DateTime.Now;
             Database db = DatabaseFactory.CreateDatabase();
             using (DbConnection conn = db.CreateConnection())
             {

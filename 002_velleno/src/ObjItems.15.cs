@@ -13,7 +13,7 @@ namespace velleno
     public static partial class Data
     {
         // 根据 srcId 得到 keyText 的候选项
-        public static string[] GetCompletionList(string keyText, int count, string srcId, string context)
+        public static string[] GetCompletionList(string keyText, int count, string srcId, string context, string inputExclude = null, DbTransaction trans = null, RolePower rolePower = null)
         {
             int fid;
             if (int.TryParse(srcId, out fid))
@@ -201,24 +201,24 @@ namespace velleno
                 {
                     case "UserName":      // 用户登录帐号
                         if (Comm.Vars.EnRealName)
-                            return Users.getRealNames(count, keyText, false);
+                            return Users.getRealNames(count, keyText, false, inputExclude);
                         else
-                            return Users.getUserNames(count, keyText);
+                            return Users.getUserNames(count, keyText, inputExclude);
                     case "UnitName":      // 部门名称
-                        return Users.getUnitNames(count, keyText, false);
+                        return Users.getUnitNames(count, keyText, false, inputExclude);
                     case "UnitNameWithID":      // 部门名称含编号
-                        return Users.getUnitNames(count, keyText, true);
+                        return Users.getUnitNames(count, keyText, true, inputExclude);
                     case "RoleName":     // 角色 
-                        return Users.getRoleNames(count, keyText);
+                        return Users.getRoleNames(count, keyText, inputExclude);
                     case "Exer":    // 办理人
                         int tempId;
                         if (int.TryParse(context, out tempId))
                             return wf.getExers(tempId, keyText);
                         break;
                     case "UserIdenName":    // 用户登录名
-                        return Users.getUserNames(count, keyText);
+                        return Users.getUserNames(count, keyText, inputExclude);
                     case "UserRealName":  // 用户真实姓名
-                        return Users.getRealNames(count, keyText, true);
+                        return Users.getRealNames(count, keyText, true, inputExclude);
                     case "Templet":     // 模板名称 
                         bool inputEmpty = string.IsNullOrEmpty(keyText);
                         List<string> items = new List<string>();
@@ -618,19 +618,19 @@ namespace velleno
                 if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程添加但该流程禁止更新数据
                     return false;
                 // 记录ID不是取负数 而是0 是已定义的数值 所以上传表单新增时不要直接调用这个方法
-                return !Power.Protected(t.ID, rid, t.SecOptions, Model.Operate.Add);
+                return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Add);
             case Model.Operate.Edit:
                 if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.AddOnly) // 模板作为独立表单 或者 从流程编辑但该流程禁止插入数据
                     return false;
-                return !Power.Protected(t.ID, rid, t.SecOptions, Model.Operate.Edit);
+                return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Edit);
             case Model.Operate.Save:
                 if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.AddOnly) // 模板作为独立表单 或者 从流程保存但该流程禁止插入数据
                     return false;
-                return !Power.Protected(t.ID, rid, t.SecOptions, Model.Operate.Save);
+                return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Save);
             case Model.Operate.Delete:
                 if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程删除但该流程禁止更新数据
                     return false;
-                return !Power.Protected(t.ID, rid, t.SecOptions, Model.Operate.Delete);
+                return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Delete);
             case Model.Operate.Read:
                 if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程查看但该流程禁止更新数据
                     return false;

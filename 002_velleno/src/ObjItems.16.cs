@@ -252,9 +252,9 @@ namespace velleno
         /// <returns></returns>
         public static bool LockAutoNumber(int fid)
         {
-            // Shares Fields.fLock with the unlock and serial-update code, so lock checks and
+            // Shares Fields.fsLock with the unlock and serial-update code, so lock checks and
             // serial writes never interleave.
-            lock (Fields.fLock)
+            lock (Fields.fsLock)
             {
                 // Outside a web request the managed thread ID is used as the lock owner in place
                 // of a session ID.
@@ -282,7 +282,7 @@ namespace velleno
         /// <param name="fids"></param>
         internal static void UnlockAutoNumber(ICollection<int> fids)
         {
-            lock (Fields.fLock)
+            lock (Fields.fsLock)
             {
                 foreach (int id in fids)
                 {
@@ -360,7 +360,7 @@ namespace velleno
         internal static void setLastSerialValue(Database db, DbTransaction trans,
             Dictionary<int, int> fieldLastSerial, DateTime now)
         {
-            lock (Fields.fLock)
+            lock (Fields.fsLock)
             {
                 string tms = now.ToString(Time.Default);
                 foreach (KeyValuePair<int, int> kv in fieldLastSerial)

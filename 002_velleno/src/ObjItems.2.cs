@@ -326,7 +326,7 @@ namespace velleno
             return new KeyValuePair<string, List<DbParameter>>(sql, paras);
         }
 
-        private static string MakeSortSQL(int tid, string sortField, SortDirection sortDirection, string otherSortPart)
+        private static string MakeSortSQL(int tid, string sortField, SortDirection sortDirection, string otherSortPart = null)
         {
             Field f = Fields.getField(tid, sortField);
             if (f != null)
@@ -344,7 +344,7 @@ namespace velleno
             return " order by "+otherSortPart.TrimStart(',');
         }
 
-        private static string MakeSortSQL(Field f, SortDirection sortDirection, string otherSortPart)
+        private static string MakeSortSQL(Field f, SortDirection sortDirection, string otherSortPart = null)
         {
             if (f.DataType == DataType.FileCabinet)
             {
@@ -362,7 +362,7 @@ namespace velleno
             return MakeSortSQL(f.FieldName, sortDirection, otherSortPart);
         }
 
-        private static string MakeSortSQL(string sortFieldName, SortDirection sortDirection, string otherSortPart)
+        private static string MakeSortSQL(string sortFieldName, SortDirection sortDirection, string otherSortPart = null)
         {
             if (sortDirection == SortDirection.Descending)
             {

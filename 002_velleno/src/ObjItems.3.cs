@@ -458,7 +458,7 @@ namespace velleno
         /// 根据目标字段，及它的自动完成数据源的设置计算出自动填充的值
         /// </summary>
         /// <returns>应该自动填充的值</returns>
-        public static string getAutoFillValue(Field f, Dictionary<string, string> fid_condValues, int? rid)
+        public static string getAutoFillValue(Field f, Dictionary<string, string> fid_condValues, int? rid = null)
         {
             // Builds a filter on the source template from the configured filter plus one condition
             // per dynamic condition. The first matching auto-complete value is returned. Null

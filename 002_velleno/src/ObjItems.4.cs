@@ -118,7 +118,7 @@ namespace velleno
                                 if (format.SpecialFormat == NumSpecialFormat.Quotiety)
                                     str = val.ToString();
                                 else
-                                    str = Comm.getDoubleTxt(Convert.ToDouble(val), format, false);
+                                    str = Comm.getDoubleTxt(Convert.ToDecimal(val), format, false);
 
                                 dic[str] = null;
                                 if (dic.Count > count)

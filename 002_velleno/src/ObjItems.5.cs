@@ -136,7 +136,7 @@ namespace velleno
                                 // A child table may be filled without list rights only when a
                                 // workflow is being started and the child table's RefFrom points
                                 // back to this table.
-                                if (!(flow != null && refPower.RefFrom == tid) && refPower.MainPower <= RecordPower.RefShow)
+                                if (!(flow != null && refPower.RefFrom == tid) && refPower.MainPower <= OperatePower.Read)
                                     throw new Exception("同步添加《" + subTemplet.Name + "》时出错：没有权限！");
                                 Field keyField = Fields.getField(tid, r.KeyField);
                                 if (keyField == null)
@@ -430,7 +430,7 @@ namespace velleno
                                     {
                                         TempletPower refPower = Power.getTempletPower(subTemplet.ID);
 
-                                        if (!(flow != null && refPower.RefFrom == tid) && refPower.MainPower <= RecordPower.RefShow)
+                                        if (!(flow != null && refPower.RefFrom == tid) && refPower.MainPower <= OperatePower.Read)
                                             throw new Exception("同步添加《" + subTemplet.Name + "》时出错：没有权限！");
 
                                         DbCommand dbCmd = db.GetSqlStringCommand("update [" + r.TempletTable + "] set [" + r.ForeignKeyField + "] = @newValue where [" + r.ForeignKeyField + "] = @oldValue");
@@ -523,7 +523,7 @@ namespace velleno
                                         fieldValTxt = Time.getTimeText(dt, f.DateTimeType);
                                         break;
                                     case DbType.Double:
-                                        fieldValTxt = Comm.getDoubleTxt(Convert.ToDouble(val), Fields.getNumFormat(f), true);
+                                        fieldValTxt = Comm.getDoubleTxt(Convert.ToDecimal(val), Fields.getNumFormat(f), true);
                                         break;
                                     case DbType.Boolean:
                                         bool bl;

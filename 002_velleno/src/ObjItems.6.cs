@@ -37,7 +37,7 @@ namespace velleno
             if (records.Count == 0) return new List<ObjIndex>();
 
             //权限检查
-            if (!HttpContext.Current.Request.IsAuthenticated && Power.getTempletPower(tid).MainPower < PowerLevel.PartUse)
+            if (!HttpContext.Current.Request.IsAuthenticated && Power.getTempletPower(tid).MainPower < OperatePower.Submit)
             {
                 throw new Exception("没有权限！");
             }
@@ -340,7 +340,7 @@ namespace velleno
                         if (tt != null)
                         {
                             string info;
-                            if (SyncData(t, r, r.SynDelete, r.SynAdd, curUserName, out info))
+                            if (SyncData(t, r, r.SynDelete, r.SynAdd, curUserName, now, out info))
                             {
                                 // Linked templates with a default directory of -1 or greater have
                                 // their directory index rebuilt along with this one.

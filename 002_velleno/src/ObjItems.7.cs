@@ -76,7 +76,7 @@ namespace velleno
                         CondOperator co = cond.Operator;
                         string v1 = ReplaceVarValue(cond.Value1), v2 = ReplaceVarValue(cond.Value2);
                         bool isV1Empty = string.IsNullOrEmpty(v1);
-                        bool isV1FieldCode = !isV1Empty && Regexes.regFieldCode.IsMatch(cond.Value1);
+                        bool isV1FieldCode = !isV1Empty && Regs.FieldCode.IsMatch(cond.Value1);
                         if (isV1Empty)
                         {
                             if (co == CondOperator.Greater || co == CondOperator.GreaterEqual || co == CondOperator.Less || co == CondOperator.LessEqual)
@@ -287,7 +287,7 @@ namespace velleno
                                     }
                                 break;
                             case CondOperator.Section:
-								bool isV2FieldCode = !string.IsNullOrEmpty(cond.Value2) && Regexes.regFieldCode.IsMatch(cond.Value2);
+								bool isV2FieldCode = !string.IsNullOrEmpty(cond.Value2) && Regs.FieldCode.IsMatch(cond.Value2);
 								bool isV2Empty = string.IsNullOrEmpty(v2);
 								if (isV2FieldCode)
 								{

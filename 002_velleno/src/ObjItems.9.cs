@@ -14,7 +14,7 @@ namespace velleno
         /// <param name="strFields">逗号分隔的字段名</param>
         /// <param name="protectProcess">是否进行保护过滤</param>
         /// <returns>Key为SQL命令文本，Value为DbParameterCollection类型的SQL参数集</returns>
-        internal static KeyValuePair<string, DbParameterCollection> getCmdByDataReader(int tid, string strFields, getData_setting setting, bool protectProcess)
+        internal static KeyValuePair<string, DbParameterCollection> getCmdByDataReader(int tid, string strFields, getData_setting setting, bool protectProcess = true)
         {
             SortSetting setting2 = strFields.Equals("ID", StringComparison.OrdinalIgnoreCase) ? null : setting.SortSetting;
             switch (setting.Way)
@@ -22,7 +22,7 @@ namespace velleno
                 case GettingDataWay.ByTemplet:
                     Templet templet = Templets.getTempletById(tid);
 
-                    KeyValuePair<DbCommand, List<Field>> cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, false);
+                    KeyValuePair<DbCommand, List<Field>> cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, setting.IgnorePower);
 
                     bool dynCol = cmdKvp.Value.Count > 0;
 
@@ -46,7 +46,7 @@ namespace velleno
                     int dirid = (int)setting.Argument;
                     templet = Templets.getTempletById(tid);
 
-                    cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, false);
+                    cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, setting.IgnorePower);
                     dynCol = cmdKvp.Value.Count > 0;
 
                     if (strFields == "*")
@@ -82,7 +82,7 @@ namespace velleno
 
                     templet = Templets.getTempletById(tid);
 
-                    cmdKvp = GenerateCommand(null, templet, setting2, filters, false);
+                    cmdKvp = GenerateCommand(null, templet, setting2, filters, setting.IgnorePower);
                     dynCol = cmdKvp.Value.Count > 0;
 
                     if (strFields == "*")
@@ -231,7 +231,7 @@ namespace velleno
 
                     templet = Templets.getTempletById(tid);
 
-                    cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, false);
+                    cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, setting.IgnorePower);
                     dynCol = cmdKvp.Value.Count > 0;
 
                     if (strFields == "*")
@@ -463,7 +463,7 @@ namespace velleno
                 throw new Exception("没有权限！");
 
             Field identyField = Fields.getField(tid, templet.FirstIdenField);
-            if (identyField == null || !Power.FieldEditable(identyField, tp, null, false))
+            if (identyField == null || !Power.FieldEditable(identyField, tp, null))
                 throw new Exception(Fields.Editable(identyField, false) ? "没有权限！" : "该标识字段不可编辑！");
 
             setIden(objItem, newIden, true);

@@ -22,7 +22,7 @@ namespace velleno
         /// <param name="rid">RowID</param>
         /// <param name="ignorePower">是否跳过权限判断</param>
         /// <returns>ObjItem</returns>
-        public static ObjItem getObjItem(int tid, int rid, bool ignorePower)
+        public static ObjItem getObjItem(int tid, int rid, bool ignorePower = false, List<Field> fields = null)
         {
             Database db = DatabaseFactory.CreateDatabase();
             String tableName = (String)Templets.getAttribute(tid, "TableName");
@@ -66,7 +66,14 @@ namespace velleno
                     db.AddInParameter(cmd, "builder", DbType.String, HttpContext.Current.User.Identity.Name);
                 List<ObjItem> list = getObjsInTemplet(tid, cmd, false);
                 // With no matching or permitted row the result is null.
-                return list.Count > 0 ? list[0] : null;
+                if (list.Count == 0)
+                    return null;
+                // With a field list the item holds only those fields.
+                if (fields != null)
+                    foreach (Field f in new List<Field>(list[0].Data.Keys))
+                        if (!fields.Contains(f))
+                            list[0].Data.Remove(f);
+                return list[0];
             }
         }
         #endregion
@@ -141,7 +148,7 @@ namespace velleno
                     {
                         try
                         {
-                            txt = Comm.getDoubleTxt(Convert.ToDouble(value), f.NumberFormat, true);
+                            txt = Comm.getDoubleTxt(Convert.ToDecimal(value), f.NumberFormat, true);
                         }
                         catch
                         {
@@ -333,7 +340,7 @@ namespace velleno
         
         #region 键值
 
-        public static bool IsRepeated(Database db, DbTransaction trans, Field f, string value, int? oriRowId)
+        public static bool IsRepeated(Database db, DbTransaction trans, Field f, string value, int? oriRowId = null)
         {
             // An empty or null value is never treated as a duplicate.
             if (string.IsNullOrEmpty(value))
@@ -499,7 +506,7 @@ namespace velleno
         /// <param name="cmd"></param>
         /// <param name="fields">要展开的查询字段</param>
         /// <param name="hasDynFieldInCondition">是否有查询字段作为筛选条件</param>
-        public static void ProcessDynamicField(DbCommand cmd, List<Field> fields, bool hasDynFieldInCondition)
+        public static void ProcessDynamicField(DbCommand cmd, List<Field> fields, bool hasDynFieldInCondition = false)
         {
             // With no fields to expand and no dynamic condition the command is left exactly as it
             // is.
@@ -511,9 +518,9 @@ namespace velleno
             KeyValuePair<String, List<DbParameter>> dynamicPart = getDynamicFieldPart(fields, alias);
 
             //替换第一个select .... from 标记
-            String sql = Regexes.regSqlKey.Replace(cmd.CommandText, delegate(Match m)
+            String sql = Regs.SqlKey.Replace(cmd.CommandText, delegate(Match m)
             {
-                return dynamicPart.Key + " from " + m.Groups["tableName"].Value + " as " + alias;
+                return dynamicPart.Key + " from " + m.Groups["table"].Value + " as " + alias;
             }, 1);
 
             if (hasDynFieldInCondition) //包含查询字段条件，封衣

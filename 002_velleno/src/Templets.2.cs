@@ -362,7 +362,7 @@ namespace velleno
             return null;
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        static Templet getTempletByTableName(string tableName)
+        internal static Templet getTempletByTableName(string tableName)
         {
             // Linear scan over cached templets only; a templet that has never been loaded is not
             // found here and null is returned.
