@@ -122,7 +122,7 @@ namespace velleno
                                 FileInfo finfo = new FileInfo(Sys.AppPath + "UploadFiles\\" + fileFolder + "\\" + v_Item[1]);
                                 if (finfo.Exists)
                                 {
-                                    string onclick = $"return filebox(\"{HttpUtility.JavaScriptStringEncode(v_Item[1])}\",\"{HttpUtility.JavaScriptStringEncode(v_Item[0])}\",null,\"{HttpUtility.JavaScriptStringEncode(fileFolder)}\",\"{HttpUtility.JavaScriptStringEncode(finfo.Length.ToFileSizeStr())}\",\"{HttpUtility.JavaScriptStringEncode(Sys.InternetUrl)}\");";
+                                    string onclick = $"return filebox(\"{HttpUtility.JavaScriptStringEncode(v_Item[1])}\",\"{HttpUtility.JavaScriptStringEncode(v_Item[0])}\",null,\"{HttpUtility.JavaScriptStringEncode(fileFolder)}\",\"{HttpUtility.JavaScriptStringEncode(Util.FormatSize(finfo.Length))}\",\"{HttpUtility.JavaScriptStringEncode(Sys.InternetUrl)}\");";
                                     curSB.Append($"<a href='#' onclick='{HttpUtility.HtmlEncode(onclick)}'>{dispName}</a>");
                                 }
                                 else

@@ -138,7 +138,7 @@ namespace velleno {
 							else if (!ComputeQuery(null, ufield, new DataTable(), objItem, null, out ovalue))
 								throw new Exception($"检查数据重复性时，取“{ufield.Name}”的值失败！");
 
-							var svalue = Util.AsString(ufield, ovalue);
+							var svalue = getCondValue(ufield, ovalue);
 							if (dbType == DbType.DateTime)
 							{
 								db.AddInParameter(fcmd_check,
@@ -154,7 +154,7 @@ namespace velleno {
 						else if (dbType == DbType.DateTime)
 						{
 							db.AddInParameter(fcmd_check,
-								unionKey, DbType.String, Util.AsString(ufield, objItem.GetValue(ufield)));
+								unionKey, DbType.String, getCondValue(ufield, objItem.GetValue(ufield)));
 						}
 						else
 						{

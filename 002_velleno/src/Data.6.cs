@@ -31,11 +31,6 @@ namespace velleno
             return (string)a + (string)b + (string)c + (string)d;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void rl2wox5vhWFKklUC4YX(object a, object b, object c, CondOperator d, object e)
-        {
-            AppendCondition((StringBuilder)a, (Field)b, (Field)c, d, (string)e);
-        }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object LogicText(velleno.Model.LogicOperator logic)
         {
             return logicToString(logic);
@@ -358,11 +353,6 @@ namespace velleno
         {
             return ((Exception)a).Message;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void qmknNmIk68Zeep2MNxQ(object a, object b)
-        {
-            logInfo((Templet)a, (string)b);
-        }
         /// <summary>
         /// The reader keeps its connection open until the reader is disposed. The caller owns the
         /// reader and must close it.
@@ -400,11 +390,6 @@ namespace velleno
         internal static char JZ6CxUIfiTXHRoULs3G(object a, int b)
         {
             return (char)((string)a)[(Int32)b];
-        }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object HCgvIXISjV1pj7OjYFL(object a, velleno.Model.RightType b, object c)
-        {
-            return tagOfRight((string)a, (RightType)b, (string)c);
         }
         /// <summary>
         /// IndexOf with a string argument is culture-sensitive and returns -1 when the text is not

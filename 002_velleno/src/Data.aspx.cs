@@ -680,9 +680,6 @@ internal static bool StringEndsWith(object a, object b, StringComparison c)
         => ((string)a).EndsWith((string)b, c);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
-internal static object CallConvertString(object s)
-        => ConvertString((string)s);
 
 
 /// <summary>

@@ -178,7 +178,7 @@ namespace velleno
                         Text = (parts.Length > 1 && parts[1] != "" ? parts[1] : url)
                     };
                 case DataType.MultiLine:
-                    if(Fields.isRichText(f))
+                    if(Fields.getRealField(f).IsRichText)
                         return Util.ClearHtmlTags((string)v, false);
                     return v;
                 case DataType.Number:
@@ -187,7 +187,7 @@ namespace velleno
                     DbType ftp = (f.DataType == DataType.Number ? DbType.Decimal : (DbType)f.Argument);
                     if(ftp == DbType.Decimal)
                     {
-                        txt = Fields.formatNumber(Convert.ToDecimal(v), f.getNumberFormat(), !isXls);
+                        txt = Comm.getDoubleTxt(Convert.ToDecimal(v), f.getNumberFormat(), !isXls);
                         decimal num;
                         // For Excel, the formatted text is returned as a decimal when it parses
                         // back, so the cell stays numeric. Text carrying symbols stays a string.

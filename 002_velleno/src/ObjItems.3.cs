@@ -253,7 +253,7 @@ namespace velleno
             if (t == null) return;
             ProcessReadCondition(t.ID, cmd, Power.getTempletPower(t.ID));
             if (!t.SecOptions.DisRead) return;
-            if (Power.InRoles(t.SecOptions.ExceptiveRoles)) return;
+            if (Users.InRoles(t.SecOptions.ExceptiveRoles)) return;
             if (t.SecOptions.Condition == null)
             {
                 // With no protection condition, every row is hidden. The statement is replaced by
@@ -333,7 +333,7 @@ namespace velleno
         {
             if (t == null || !t.SecOptions.DisDel)
                 return;
-            if (Power.InRoles(t.SecOptions.ExceptiveRoles)) return;
+            if (Users.InRoles(t.SecOptions.ExceptiveRoles)) return;
             if (t.SecOptions.Condition == null)
                 throw new Exception("模板的数据保护设置不允许删除数据!");
             string sql = cmd.CommandText;
