@@ -355,7 +355,7 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         static Templet getTempletFromCache(int tid)
         {
-            if (OahHvgl46L.TryGetValue(tid, out var t))
+            if (dic.TryGetValue(tid, out var t))
             {
                 return t;
             }
@@ -366,7 +366,7 @@ namespace velleno
         {
             // Linear scan over cached templets only; a templet that has never been loaded is not
             // found here and null is returned.
-            foreach (var t in OahHvgl46L.Values)
+            foreach (var t in dic.Values)
             {
                 if (t.TableName == tableName)
                 {
@@ -379,13 +379,13 @@ namespace velleno
         static void SetCache(Templet t)
         {
             // Replaces any existing entry for the same ID with the given instance.
-            OahHvgl46L.AddOrUpdate(t.ID, t, (tid, t1) => t);
+            dic.AddOrUpdate(t.ID, t, (tid, t1) => t);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void RemoveFromCache(int tid)
         {
-            OahHvgl46L.TryRemove(tid, out _);
+            dic.TryRemove(tid, out _);
         }
         #endregion
 
@@ -559,7 +559,7 @@ namespace velleno
             // workflow otherwise.
             if (Sys.WorkFlow.Enabled)
             {
-                t.WorkFlow = wf.GetByTid(t.ID);//v6.9 去掉 t.PowerAs没有时再查WorkFlow
+                t.WorkFlow = wf.getTempletWorkFlow(t.ID);//v6.9 去掉 t.PowerAs没有时再查WorkFlow
             }
 
             return t;

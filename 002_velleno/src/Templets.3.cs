@@ -142,7 +142,7 @@ namespace velleno
                 ss.Add((int)r["ID"]);
             List<Templet> ts = ss.ConvertAll<Templet>(delegate(int tid)
             {
-                return Templet.loadTemplet(tid);
+                return getTempletById(tid);
             });
             ts.Sort();
             // The entry uses a sliding one-day expiry and cannot be evicted under memory pressure.
@@ -364,7 +364,7 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static Templet getTemplet(string templetTable)
         {
-            Templet t = loadTemplet(templetTable);
+            Templet t = getTempletByTableName(templetTable);
             DataRow[] rs;
 
             if (t == null)
@@ -376,8 +376,8 @@ namespace velleno
                 if (rs.Length == 0)
                     return t;
 
-                t = (Templet)rs[0];
-                t.Precede();
+                t = Init(rs[0]);
+                SetCache(t);
             }
 
             return t;

@@ -314,7 +314,7 @@ namespace velleno
             
             folders = new List<TempletFolder>(folders);//复制，防止缓存的数据被改
 
-            if (sort == null || folders.Count < 2 || (sort.According == SortAccording.FieldDefined && sort.SortDirection == SortDirection.Ascending)) return folders;
+            if (sort == null || folders.Count < 2 || (sort.According == SortAccording.FieldDefined && sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending)) return folders;
 
             if (sort.According == SortAccording.ClientInput)
             {
@@ -336,7 +336,7 @@ namespace velleno
             }
             else
             {
-                int xs = sort.SortDirection == SortDirection.Ascending ? 1 : -1;
+                int xs = sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending ? 1 : -1;
                 if (sort.According == SortAccording.FieldDefined)
                     folders.Sort((x, y) => { return xs * (x.ID - y.ID); });
                 else

@@ -218,7 +218,6 @@ namespace velleno
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public TempletHolder()
             {
-                pKaPLGBiXEc0QNZZYSv(this);
             }
 
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -238,7 +237,6 @@ namespace velleno
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FolderOrderComparer()
             {
-                yCDDLFBo3IoZlfpcS0u(this);
             }
 
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]

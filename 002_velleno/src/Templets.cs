@@ -37,12 +37,12 @@ namespace velleno
             a = Util.SpecificCharsProcess(a, Util.SpecificChars.File);
             if (string.IsNullOrEmpty(a)) throw new Exception("模板名不能为空！");
             if (a.IndexOfAny("\\/".ToCharArray()) > -1) throw new Exception("模板名不允许包含斜杠等特殊字符！");
-            if (ExistsOfTemplet(a)) throw new Exception("已存在名为“" + a + "”的模板！");
+            if (ExistTempletName(a)) throw new Exception("已存在名为“" + a + "”的模板！");
             return a;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static void renameTemplet(int tid, string newName)
         {
-            if (getTempletPower(tid).MainPower < OperatePower.SysAndMaintain) throw new Exception("没有权限！");
+            if (Power.getTempletPower(tid).MainPower < OperatePower.SysAndMaintain) throw new Exception("没有权限！");
             var t = getTempletById(tid);
             t.Name = ValidTempletName(newName);
             Update(t);
@@ -184,7 +184,7 @@ namespace velleno
             if (list.Count > 1)
             {
                 var folderIds = subdirs.ConvertAll(delegate (TempletFolder a) { return a.ID; });
-                var direct = setting.SortDirection == SortDirection.Rise ? 1 : -1;
+                var direct = setting.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending ? 1 : -1;
                 if (setting.According == SortAccording.Name)
                 {
                     list.Sort((a, b) =>
