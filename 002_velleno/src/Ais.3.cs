@@ -11,6 +11,8 @@ using velleno.Model;
 using velleno.Dto;
 using Field = velleno.Model.Field;
 using Templet = velleno.Model.Templet;
+using Filter = velleno.Dto.Filter;
+using Task = System.Threading.Tasks.Task;
 using static velleno.Sys;
 
 namespace velleno

@@ -5,6 +5,7 @@ using Newtonsoft.Json.Linq;
 using velleno.Dto;
 using Field = velleno.Model.Field;
 using Templet = velleno.Model.Templet;
+using Task = System.Threading.Tasks.Task;
 using velleno.Model;
 using System;
 using System.Collections.Generic;

@@ -1252,5 +1252,69 @@ namespace velleno
         }
 
         #endregion
+
+        #region 分层的动态字段
+
+        /// <summary>
+        /// 按引用关系把动态字段分层：第0层只引用有物理列的字段，第n层引用到第n-1层的字段
+        /// </summary>
+        /// <param name="withDepends">动态字段所引用的动态字段也列入</param>
+        public static SortedDictionary<int, List<Field>> Layered(List<Field> fields, bool withDepends)
+        {
+            List<Field> dyn = new List<Field>();
+            foreach (Field f in fields)
+            {
+                if (f == null || !f.IsDynamicType || dyn.Contains(f))
+                    continue;
+                dyn.Add(f);
+                if (withDepends)
+                    foreach (Field r in Fields.getRefedFields(f))
+                        if (r.IsDynamicType && !dyn.Contains(r))
+                            dyn.Add(r);
+            }
+            Dictionary<Field, int> levels = new Dictionary<Field, int>();
+            SortedDictionary<int, List<Field>> layers = new SortedDictionary<int, List<Field>>();
+            foreach (Field f in dyn)
+            {
+                int level = LayerOf(f, dyn, levels, new HashSet<Field>());
+                List<Field> list;
+                if (!layers.TryGetValue(level, out list))
+                    layers[level] = list = new List<Field>();
+                list.Add(f);
+            }
+            return layers;
+        }
+
+        private static int LayerOf(Field f, List<Field> dyn, Dictionary<Field, int> levels, HashSet<Field> visiting)
+        {
+            int level;
+            if (levels.TryGetValue(f, out level))
+                return level;
+            // visiting stops at fields that refer to each other.
+            if (!visiting.Add(f))
+                return 0;
+            level = 0;
+            foreach (Field r in Fields.getRefedFields(f))
+                if (r.IsDynamicType && dyn.Contains(r) && !r.Equals(f))
+                    level = Math.Max(level, LayerOf(r, dyn, levels, visiting) + 1);
+            levels[f] = level;
+            return level;
+        }
+
+        /// <summary>
+        /// 动态字段的列表达式片段（每项以逗号开头），列名加上前缀
+        /// </summary>
+        /// <param name="alias">外层表的别名，查询字段的子查询以它关联当前行</param>
+        public static DynPart getDynamicSql(List<Field> fields, string alias, string prefix)
+        {
+            KeyValuePair<string, List<DbParameter>> part = getDynamicFieldPart(fields, alias);
+            string sql = part.Key;
+            if (!string.IsNullOrEmpty(prefix))
+                foreach (Field f in fields)
+                    sql = Regex.Replace(sql, @"\) as " + Regex.Escape(f.FieldName) + @"(?=,\(|$)", ") as " + prefix + f.FieldName);
+            return new DynPart(sql, part.Value);
+        }
+
+        #endregion
     }
 }

@@ -11,6 +11,7 @@ using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading.Tasks;
+using Task = System.Threading.Tasks.Task;
 
 namespace velleno
 {
@@ -659,7 +660,7 @@ namespace velleno
             Filter filter = null;
             if (!string.IsNullOrWhiteSpace(filterName))
             {
-                filter = templet.FindFilter(filterName, false);
+                filter = templet.FindFilter(filterName);
                 if (filter == null)
                     throw new Exception("知识库服务指定的过滤器不存在：" + filterName);
             }
@@ -689,7 +690,7 @@ namespace velleno
             {
                 // A missing named filter throws. TryGetKnowledgeFile catches this and returns
                 // false.
-                filter = templet.FindFilter(filterName, false) as Filter ?? throw new Exception("知识库服务指定的过滤器不存在：" + filterName);
+                filter = templet.FindFilter(filterName) as Filter ?? throw new Exception("知识库服务指定的过滤器不存在：" + filterName);
             }
 
             filter = Util.FullClone<Filter>(filter ?? new Filter(templet.ID));

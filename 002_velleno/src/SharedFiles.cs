@@ -36,7 +36,7 @@ namespace velleno
         /// </summary>
         public static List<SharedFile> getFiles(int dirid, FileSort sort)
         {
-            string sql = "select ID, [Name], FileName, [Size], Creator, CreateTime from Files where Dir = " + dirid + " order by " + QuoteColumn(sort.SortAccording);
+            string sql = "select ID, [Name], FileName, [Size], Creator, CreateTime from Files where Dir = " + dirid + " order by " + QuoteColumn(sort.SortAccording.ToString());
             if (sort.SortDirection == SortDirection.Descending)
             {
                 // ID is the tiebreaker, so rows with equal sort values keep a stable order.
@@ -100,11 +100,11 @@ namespace velleno
             if (string.IsNullOrEmpty(subDirIds)) return new List<SharedFile>(); //无查看权限
             if (sort.SortDirection == SortDirection.Descending)
             {
-                sql += " and Dir in (" + subDirIds + ") order by " + QuoteColumn(sort.SortAccording) + " desc, ID desc";
+                sql += " and Dir in (" + subDirIds + ") order by " + QuoteColumn(sort.SortAccording.ToString()) + " desc, ID desc";
             }
             else
             {
-                sql += " and Dir in (" + subDirIds + ") order by " + QuoteColumn(sort.SortAccording) + ", ID";
+                sql += " and Dir in (" + subDirIds + ") order by " + QuoteColumn(sort.SortAccording.ToString()) + ", ID";
             }
             List<SharedFile> files = new List<SharedFile>();
             SharedFile file;
