@@ -164,7 +164,7 @@ namespace velleno
                             return Model.OperatePower.Self;
                     }
                     return Model.OperatePower.Denied;
-                case Model.OperatePower.All:
+                case Model.OperatePower.Write:
                     // The creator, or a user allowed to manage others' records, gets Manage even
                     // when the record's level is above ReadPower.
                     if (tp.AdminMadeByOther || string.Equals(objItem.Creator, Users.getCurrentUser().UserName))
@@ -362,7 +362,7 @@ namespace velleno
             {
                 case Model.OperatePower.Self:
                     return tp.ReadPower >= field.SecLevel;
-                case Model.OperatePower.All:
+                case Model.OperatePower.Write:
                     // With no writable-field list, static fields compare against SecLevel and
                     // dynamic fields against MdPowers.
                     if (IsTableEmptyOrNull(tp.WritableFieldIds))

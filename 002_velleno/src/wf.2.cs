@@ -555,7 +555,7 @@ namespace velleno
                                 // an unparsable value throws.
                                 dt = DateTime.Parse(objVal.ToString());
                             }
-                            val = dt.getTimeText(Fields.getExpFormat(field));
+                            val = Time.getTimeText(dt, Fields.getExpFormat(field));
                             break;
                         case DbType.Currency:
                         case DbType.Date:
