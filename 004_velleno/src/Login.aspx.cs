@@ -305,7 +305,7 @@ namespace velleno
 
                             if (System.IO.File.Exists(Sys.AppPath + "agreement.htm"))
                             {
-                                var agree = Request.Form[this.postEventArgumentID];
+                                var agree = Request.Form[postEventArgumentID];
                                 if (agree != "true")
                                     throw new Exception("该手机号尚未注册，如需注册请勾选\"同意用户协议\"！");
                             }
@@ -468,7 +468,7 @@ namespace velleno
                         else
                         {
                             string pwd;
-                            try { pwd = velleno.Model.Users.ResetPassword(u, null); }
+                            try { pwd = Users.ResetPassword(u, null); }
                             catch (Exception ex) { throw new Exception("重设密码失败：" + ex.Message); }
                             bool sent;
                             string sendMsg = SendPassword(u, pwd, out sent);
@@ -484,13 +484,13 @@ namespace velleno
                     if (tbAnswer.Text == "")
                         throw new Exception("请输入密码答案！");
                     string pwd2;
-                    try { pwd2 = velleno.Model.Users.ResetPassword(u, tbAnswer.Text); }
+                    try { pwd2 = Users.ResetPassword(u, tbAnswer.Text); }
                     catch
                     {
                         if (u.IsLockedOut)
                         {
                             u.UnlockUser();
-                            try { pwd2 = velleno.Model.Users.ResetPassword(u, tbAnswer.Text); }
+                            try { pwd2 = Users.ResetPassword(u, tbAnswer.Text); }
                             catch
                             {
                                 //重设密码时做的失败重试也计算在登录失败次数中！
@@ -587,7 +587,7 @@ namespace velleno
             var smtp = Sys.SmtpInfo;
             try
             {
-                MailTask mt = new MailTask(user.Email, mailContent, subject);
+                MailTask mt = new MailTask(user.Email, mailContent, subject, "找回密码", null, true, true);
                 bool sent;
                 mt.SendMail(out sent);
                 if (sent)
@@ -689,7 +689,7 @@ namespace velleno
             catch { ok = false; }
             if (ok)
             {
-                velleno.Model.Users.OperaLog(u, "修改密码");
+                Users.OperaLog(u, "修改密码");
                 FormsAuthentication.SetAuthCookie(u, RememberMe.Checked);
                 Session.RemoveAll();
                 ui.UserLogined(u, "登录…");
@@ -722,7 +722,7 @@ namespace velleno
             if (!(Request.IsAuthenticated && ui.My.RolePower.SysAdmin))
                 throw new Exception("没有权限！请以管理员身份登录后操作。");
 
-            string json = Request.Form[this.postEventArgumentID];
+            string json = Request.Form[postEventArgumentID];
             LoginOption option = Util.ParseJson<LoginOption>(json, false);
             if (option.LoginMode == LoginMode.SelectUser && Users.getUserCount() > 100)
                 throw new Exception("当前用户数较多，只允许输入用户名登录！");

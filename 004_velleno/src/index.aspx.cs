@@ -9,11 +9,6 @@ using System.Web.SessionState;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using velleno.Model;
-using velleno.DAL;
-using velleno.DAL.Interface;
-using velleno.BLL;
-using velleno.BLL.Base;
-using velleno.bgtask;
 using velleno;
 using Senparc.Weixin.MP;
 

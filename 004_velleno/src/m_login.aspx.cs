@@ -213,7 +213,7 @@ namespace velleno
             string subject = Sys.OrgName + Sys.SysName + " - 找回密码";
             _ = Sys.SmtpInfo;
             MailTask c = new MailTask(user.Email, content, subject, "找回密码", null, true, true);
-            return c.SendMail();
+            return c.SendMail(out _);
         }
 
         protected void ResetPwdRecovery(object sender, EventArgs e)

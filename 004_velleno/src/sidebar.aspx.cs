@@ -907,7 +907,7 @@ namespace velleno
         foreach (DataRowView drv in dv)
         {
           int id = (int)drv["ID"];
-          if (Power.getDirPower(id) >= DirPower.Visible)
+          if (Power.getDirPower(id) >= OperatePower.Visible)
           {
             TreeNode newNode = new TreeNode((string)drv["DirName"]);
             newNode.NavigateUrl = newNode.Value = id.ToString();
@@ -922,7 +922,7 @@ namespace velleno
         foreach (DataRowView drv in dv)
         {
           int id = (int)drv["ID"];
-          if (Power.getDirPower(id) >= DirPower.Visible)
+          if (Power.getDirPower(id) >= OperatePower.Visible)
             items.Add(new KeyValuePair<int, string>(id, (string)drv["DirName"]));
         }
         string orders = "," + ss.SortExpression + ",";//将序列两端包裹起来，便于查找：
@@ -1427,7 +1427,7 @@ namespace velleno
             if (fc.Value1.StartsWith("{"))//说明指定的是动态的时段
             {
               DateSpan ds = Util.ParseJson<DateSpan>(fc.Value1, false);
-              KeyValuePair<DateTime, DateTime> spans = Time.getDatePoints(ds);
+              KeyValuePair<DateTime, DateTime> spans = Data.getDatePoints(ds);
               value1 = Time.getTimeText(spans.Key, dateFmt);
               value2 = Time.getTimeText(spans.Value, dateFmt);
             }

@@ -7,7 +7,6 @@ using System.Data;
 using velleno.Model;
 using System.Data.SqlClient;
 using System.Text;
-using velleno.DAL;
 using System.Text.RegularExpressions;
 using System.IO;
 

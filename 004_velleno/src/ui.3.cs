@@ -8,10 +8,6 @@ using System.Web.UI.WebControls;
 using System.Data;
 using System.Security.Cryptography;
 using velleno.Model;
-using velleno.BLL;
-using velleno.BLL.Util;
-using velleno.Configuration;
-using velleno.Dictionary;
 
 namespace velleno
 {

@@ -307,7 +307,7 @@ namespace velleno
             TableLayout tl = t.ViewSetting.TableSetting.GetDefaultLayout();
             // Columns hidden in the default table layout are dropped before any relation-based
             // filtering.
-            if (tl.HiddenCols != null && tl.HiddenCols.Count > 0) fs.RemoveAll(delegate (Field f) { return tl.HiddenCols.Contains(f.ID); });
+            if (tl.HiddenCols != null && tl.HiddenCols.Count > 0) fs.RemoveAll(delegate (Field f) { return tl.HiddenCols.Contains(f.FieldName); });
             if (hostTemplet != null && hostTemplet.Relations != null)
             {
                 int idx = hostTemplet.Relations.FindIndex(delegate (velleno.Model.Relation r) { return r.TempletId == tid; });
@@ -381,7 +381,7 @@ namespace velleno
                     throw new Exception("意外的时段参数：" + span.ToString());
             }
 
-            KeyValuePair<DateTime, DateTime> rang = Time.getDatePoints(currSpan);
+            KeyValuePair<DateTime, DateTime> rang = Data.getDatePoints(currSpan);
             FilterCondition cond = new FilterCondition();
             cond.FieldName = BaseAttribute.DateTime.ToString();
             cond.DataType = DataType.DateTime;
@@ -534,7 +534,7 @@ namespace velleno
             {
                 try
                 {
-                    Configuration cfg = WebConfigurationManager.OpenWebConfiguration(HttpRuntime.AppDomainAppVirtualPath);
+                    System.Configuration.Configuration cfg = WebConfigurationManager.OpenWebConfiguration(HttpRuntime.AppDomainAppVirtualPath);
                     ConnectionStringsSection connections = cfg.ConnectionStrings;
                     // "SqlDB" holds the business database and "SqlProviderDB" the membership
                     // database. Both must exist in web.config, otherwise a NullReferenceException
@@ -595,7 +595,7 @@ namespace velleno
                     if (Winrar.ExistsWinrar())
                     {
                         filePath = System.IO.Path.ChangeExtension(filePath, ".rar");
-                        Winrar.Rar(dbFiles, filePath);
+                        Winrar.Rar(dbFiles.Cast<string>(), filePath);
                     }
                     else
                     {

@@ -12,10 +12,8 @@ using System.Web.Http;
 using System.Web.Cors;
 using System.Xml.Serialization;
 using velleno.Model;
-using velleno.DAL;
 using Timer = System.Timers.Timer;
 using Jil;
-using Comm = velleno.Utility.Comm;
 
 namespace velleno
 {

@@ -175,7 +175,7 @@ using System.Threading;
             Server.ClearError();
 
             // Caps the title at 280 characters so the redirect URL stays bounded.
-            if (title.Length > 280) title = velleno.Util.TrimStr(title, 280);
+            if (title.Length > 280) title = Util.TrimStr(title, 280);
 
             string fileName = Path.GetFileNameWithoutExtension(Request.FilePath).ToLower();
             if (fileName == "prompt" || fileName == "notice") // 防止自己调自己，导致循环
