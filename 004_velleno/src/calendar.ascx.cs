@@ -16,11 +16,11 @@ namespace velleno
         protected HtmlTable body;
         protected UpdatePanel cld;
 
-        protected global::ProfileCommon Profile
+        protected ProfileCommon Profile
         {
             get
             {
-                return (this.Context.Profile as global::ProfileCommon);
+                return (this.Context.Profile as ProfileCommon);
             }
         }
         protected global::ASP.global_asax ApplicationInstance
