@@ -39,7 +39,7 @@ namespace velleno {
       case DataType.TrueOrFalse: return "是/否";
       case DataType.Photo: return "图片";
       case DataType.File: return "文件";
-      case DataType.Link: return "链接";
+      case DataType.HyperLink: return "链接";
       case DataType.Formula: return "公式";
       case DataType.QueryBox: return "查询";
       case DataType.AutoNumber: return "自动编号";
@@ -390,7 +390,7 @@ namespace velleno {
               }
             }
             break;
-          case DataType.Link:
+          case DataType.HyperLink:
             string[] temp = ((string)val).Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
             if(temp.Length > 0) {
               string url = temp[0];
