@@ -368,7 +368,7 @@ namespace velleno
         /// 同一个节点是否通过
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans)
+        public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans = null)
         {
             //流程起草者直接发布的情况
             if (instance.State == FlowState.Normal && instance.Creator.UserName == userName)

@@ -6,7 +6,7 @@ namespace velleno.Model
     /// 公告信息的一条评论（表 InfoComment）
     /// </summary>
     [Serializable]
-    public class InfoComment
+    public struct InfoComment
     {
         public int ID { get; set; }
         public int InfoID { get; set; }

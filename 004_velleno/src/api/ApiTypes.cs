@@ -129,7 +129,8 @@ namespace velleno.api
 
     public class BackInfo
     {
-        public string backtarget;
+        /// <summary>The snapshot of the flow to go back to.</summary>
+        public int backtarget;
         public BackMode? mode;
         public string comment;
     }

@@ -109,7 +109,7 @@ namespace velleno.api {
                     NumberFormat nf;
                     if (function == ComputeFunction.求记录数 || !fieldNF.TryGetValue(fv.Key, out nf)) 
                         nf = new NumberFormat(2, false);
-                    string vt = Comm.getDoubleTxt(fv.Value, nf, false);
+                    string vt = Comm.getDoubleTxt(Convert.ToDecimal(fv.Value), nf, false);
                     if (function != ComputeFunction.求记录数) vt = nf.CurrencySymbol + vt + nf.Unit;
                     string onm;
                     if (!fieldIds.TryGetValue(fv.Key, out onm)) onm = fv.Key;
