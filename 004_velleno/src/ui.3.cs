@@ -87,7 +87,7 @@ namespace velleno
                                     editable = draftBiteInHand || ((flowContext.NodeProcessing != null) && flowContext.NodeProcessing.Power.SubTempletWritable(source.TableName) && !Power.Protected(source, Operate.Write));
                                 }
                                 else
-                                    editable = tp.MainPower > Operate.Read && !Power.RefedSourceDisabled(source, tp, flowContext, Operate.Write) && !Power.Protected(source, Operate.Write);
+                                    editable = tp.MainPower > OperatePower.Read && !Power.RefedSourceDisabled(source, tp, flowContext, Operate.Write) && !Power.Protected(source, Operate.Write);
                                 qFields = null;
                                 List<Filter> filters = new List<Filter>();
                                 HashSet<string> qFieldNames = new HashSet<string>();
@@ -372,22 +372,21 @@ namespace velleno
                         {
                             string attr = m.Groups["attr"].Value;
                             if (string.IsNullOrEmpty(attr))
-                                return My.UserName;
+                                return My.UserInfo.UserName;
 
                             switch (attr.ToLower())
                             {
-                                case "name": return My.UserName;
-                                case "department": return My.UserInfo.Department;
-                                case "title": return My.UserInfo.Title;
+                                case "name": return My.UserInfo.UserName;
+                                case "department": return Users.getUnitName(My.UserInfo.UnitID);
                                 default: return "";
                             }
                         }
                     case "creator":
-                        return objItem.Creator.UserName;
+                        return objItem.Creator;
                     case "createddate":
-                        return objItem.TimeOfCreation.ToString("yyyy-MM-dd");
+                        return objItem.LastModified.ToString("yyyy-MM-dd");
                     case "modifier":
-                        return objItem.LastModifier.UserName;
+                        return objItem.LastMender;
                     case "modifieddate":
                         return objItem.LastModified.ToString("yyyy-MM-dd");
                     default:
@@ -497,7 +496,7 @@ namespace velleno
 
             if (string.IsNullOrEmpty(usedDetailLayout) && t.ViewSetting.DetailSetting.DefaultLayoutRules != null)
             {
-                var rule = t.ViewSetting.DetailSetting.DefaultLayoutRules.FindLast(r => string.IsNullOrEmpty(r.Role) || objItem.Operator.IsInRoles(r.Role.Split(',')) || r.Role == glb.OwnerRole && objItem.Creator.ID == My.UserInfo.ID);
+                var rule = t.ViewSetting.DetailSetting.DefaultLayoutRules.FindLast(r => string.IsNullOrEmpty(r.Role) || Users.InRoles(r.Role.Split(','), My.Roles) || r.Role == glb.OwnerRole && objItem.Creator == My.UserInfo.UserName);
                 if (rule != null)
                     usedDetailLayout = rule.DefaultLayout;
             }
