@@ -347,7 +347,7 @@ namespace velleno
                 rightCol.Add(item);
             }
             int maxCount = Math.Max(leftCol.Count, rightCol.Count);
-            html.AppendLine("<div class='detailTitle'>" + Data.getIdenString(t, objItem, true));
+            html.AppendLine("<div class='detailTitle'>" + Data.getIdenString(t, objItem, true, false));
             html.AppendLine("<div class='attr'>" + Users.getDisplayName(objItem.Builder) + " · " + Time.getTimeText(objItem.LastModified, DateTimeType.Detail) + " 更新"
                 + (objItem.Builder == objItem.LastMender ? "" : " by " + Users.getDisplayName(objItem.LastMender)) + "</div>");
             html.AppendLine("</div>");

@@ -26,21 +26,21 @@ namespace velleno
 
 			StringBuilder sbHtml = new StringBuilder();
 			DataType dataType = Fields.getDataType(f);
-			if (dataType == DataType.Binary) return "<span class='gray'>[该字段不允许搜索]</span>";
+			if (dataType == DataType.Photo || dataType == DataType.File || dataType == DataType.Signature) return "<span class='gray'>[该字段不允许搜索]</span>";
 			string moreTxt = "";
 
 			int templetId = f.TempletId;
 			string acf = templetId + "|" + fid;
 
 			DbType dbType = Fields.getDbtype(f);
-			if (dataType == DataType.Options || dataType == DataType.SingleRel || dataType == DataType.Logical || (dataType == DataType.SecLevels && (BaseAttribute)f.Argument == BaseAttribute.Option))
+			if (dataType == DataType.Options || dataType == DataType.MultipleList || dataType == DataType.YesNo || (dataType == DataType.Attribute && (BaseAttribute)f.Argument == BaseAttribute.SecLevel))
 			{
 				List<string> opts;
-				if (dataType == DataType.Logical) opts = new List<string> { "是", "否" };
-				else if (dataType == DataType.SecLevels) opts = new List<string>(Enum.GetNames(typeof(SecLevels)));
+				if (dataType == DataType.YesNo) opts = new List<string> { "是", "否" };
+				else if (dataType == DataType.Attribute) opts = new List<string>(Enum.GetNames(typeof(SecLevels)));
 				else
 				{
-					opts = f.DataType == DataType.DynCond ? Fields.getQuerySrcField(f.Query.Value).Options : f.Options;
+					opts = f.DataType == DataType.Query ? Fields.getQuerySrcField(f.Query.Value).Options : f.Options;
 
 					// Only the first 20 options become buttons; the rest are reachable through the
 					// text input added alongside.
@@ -233,7 +233,7 @@ namespace velleno
 			}
 			else if (days == 7) // 可能是周数或是7天
 			{
-				return Analysis.getTimeGroupText(start, end, ItemLocation.Group, TimeSpanUnit.Week);
+				return Analysis.getTimeGroupText(start, end, ItemLocation.Betwixt, TimeSpanUnit.Week);
 			}
 			else if (days == 1)
 				return start.ToString("yyyy年M月d日");
