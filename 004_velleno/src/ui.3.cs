@@ -158,7 +158,7 @@ namespace velleno
                                                 if (rpt == null)
                                                     return string.Format(glb.ReportSolutionNotFound, rn);
 
-                                                return Report.Execute(rq, rpt, objItem, flowContext, false, true).Html;
+                                                return Analyst.RenderReport(source, rq, objItem, rpt, qFields, flowContext);
                                             }
                                         case "chart":
                                             {
@@ -169,7 +169,7 @@ namespace velleno
                                                 if (chart == null)
                                                     return string.Format(glb.ChartSolutionNotFound, rn);
 
-                                                return Report.Execute(rq, chart, objItem, flowContext).Data;
+                                                return Analyst.RenderChart(source, rq, objItem, chart, flowContext);
                                             }
                                         default: // Table类型
                                             {
