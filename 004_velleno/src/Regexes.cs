@@ -22,8 +22,8 @@ namespace velleno
         /// <summary>The suffix of a related query's code, .R for a repeated row or a function such as .sum.</summary>
         public static readonly Regex RelatedQuerySuffixCode = new Regex(@"\.(?:R|sum|avg|max|min|var|stdev|count)$", Options);
 
-        /// <summary>A variable of a layout: $date$, $datetime$, $my$, $my.name$, $creator$, $modifier$, $modifieddate$...</summary>
-        public static readonly Regex HtmlVariable = new Regex(@"\$(?<name>date|datetime|my|creator|createddate|modifier|modifieddate)(?:\.(?<attr>\w+))?\$", Options);
+        /// <summary>A variable of a layout or a report footer: $date$, $my.name$, $creator$, $UserName$, $TID$...</summary>
+        public static readonly Regex HtmlVariable = new Regex(@"\$(?<name>[A-Za-z_]\w*)(?:\.(?<attr>\w+))?\$", Options);
 
         /// <summary>The element of a layout repeated at the top (paging-header) or the bottom (paging-footer) of each printed page.</summary>
         public static readonly Regex pageHeader = new Regex(@"(?<body><(?<tag>\w+)[^>]*\bpaging-header\b[^>]*>.*?</\k<tag>>)", Options | RegexOptions.Singleline);

@@ -1326,7 +1326,7 @@ namespace velleno
           rp.ViewFields.Add(rg.OrderBy);
         }
         //获取报表：
-        ReportData r = Analysis.BuildReport(rp, new DataIndexCache(gds));
+        ReportData r = Analysis.BuildReport(rp, gds);
 
         // 如果出了错或者标准的报表无法显示数据，则直接向客户端返回消息
         if (r.ReportItems == null || r.ReportItems.Count == 0) return "无数据";
