@@ -452,7 +452,7 @@ namespace velleno
             string key = dtValue.ToString(baseFormat);
             // Keys are compared after formatting with the view's pattern, so "yyyyMM" matches any
             // date within that month. StartValue must be a DateTime or the cast throws.
-            ReportItem ri = data.ReportItems.Find(x => ((DateTime)x.GroupValue.StartValue).ToString(baseFormat) == key);
+            ReportItem ri = data.ReportItems.Find(x => ((DateTime)((GroupInfo)x.GroupValue).StartValue).ToString(baseFormat) == key);
             if (ri != null)
             {
                 // The count is the last value of the item. In stats mode the computed figure is
