@@ -1,9 +1,9 @@
+using System.Data.OleDb;
 namespace VELLENO
 {
     #region USING DIRECTIVES
     using System;
     using System.Data;
-    using System.Data.OleDb;
     using System.IO;
     using System.Drawing;
     using VELLENO.Class;

@@ -43,7 +43,6 @@ namespace VELLENO
             new MenuEntry("Enquiry", "Subjectwise Followup", delegate { return new SubjectwiseEnquiryFollowup(); }),
             new MenuEntry("Enquiry", "Callerwise Followup", delegate { return new CallerwiseFollowup(); }),
             new MenuEntry("Enquiry", "Call Summary", delegate { return new CallSummaryOfDay(); }),
-            new MenuEntry("Enquiry", "Remarks", delegate { return new Remarks(); }),
             new MenuEntry("Student", "Registration", delegate { return new frmStudentRegistrations(); }),
             new MenuEntry("Student", "Batch Search", delegate { return new frmBatchsearch(); }),
             new MenuEntry("Student", "Identity Card", delegate { return new IdentityForm(); }),
@@ -93,13 +92,14 @@ namespace VELLENO
             InitializeComponent();
         }
 
-        private void frmMainMDI_Load(object sender, EventArgs e)
+        /// <summary>Runs once the window is on screen, so that the login box stands over it.</summary>
+        private void frmMainMDI_Shown(object sender, EventArgs e)
         {
             ControlClass cont = new ControlClass();
             if (!ConnectDatabase())
             {
                 boolForceToClose = true;
-                Close();
+                BeginInvoke(new MethodInvoker(Close));
                 return;
             }
             getSettings.LoadConfiguration();
@@ -107,7 +107,7 @@ namespace VELLENO
             if (login.ShowDialog(this) != DialogResult.OK)
             {
                 boolForceToClose = true;
-                Close();
+                BeginInvoke(new MethodInvoker(Close));
                 return;
             }
             lblUser.Text = "User: " + getSettings.currentUserName;
@@ -246,6 +246,8 @@ namespace VELLENO
                 return;
             }
             frm.MdiParent = this;
+            frm.StartPosition = FormStartPosition.Manual;
+            frm.Location = Point.Empty;
             frm.Show();
         }
 
@@ -336,7 +338,7 @@ namespace VELLENO
 
         private void frmMainMDI_FormClosing(object sender, FormClosingEventArgs e)
         {
-            if (boolForceToClose)
+            if (boolForceToClose || e.CloseReason != CloseReason.UserClosing)
                 return;
             if (getSettings.Message_Confirmation("Do you want to exit CIMS?") != DialogResult.Yes)
                 e.Cancel = true;
@@ -378,6 +380,7 @@ namespace VELLENO
             // 
             // pnlNavigation
             // 
+            this.pnlNavigation.AutoScroll = true;
             this.pnlNavigation.BackColor = System.Drawing.Color.SteelBlue;
             this.pnlNavigation.Controls.Add(this.navigationPane);
             this.pnlNavigation.Dock = System.Windows.Forms.DockStyle.Left;
@@ -387,7 +390,8 @@ namespace VELLENO
             // 
             // navigationPane
             // 
-            this.navigationPane.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.navigationPane.AutoSize = false;
+            this.navigationPane.Location = new System.Drawing.Point(0, 0);
             this.navigationPane.Name = "navigationPane";
             this.navigationPane.TabIndex = 0;
             // 
@@ -416,7 +420,7 @@ namespace VELLENO
             this.WindowState = System.Windows.Forms.FormWindowState.Maximized;
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.frmMainMDI_FormClosing);
             this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.frmMainMDI_FormClosed);
-            this.Load += new System.EventHandler(this.frmMainMDI_Load);
+            this.Shown += new System.EventHandler(this.frmMainMDI_Shown);
             this.pnlNavigation.ResumeLayout(false);
             this.statusStrip1.ResumeLayout(false);
             this.statusStrip1.PerformLayout();

@@ -1,8 +1,8 @@
+using System.Data.OleDb;
 namespace VELLENO.Class
 {
     using System;
     using System.Data;
-    using System.Data.OleDb;
 
     /// <summary>
     /// Builds the single-row Images table that report logos are bound to.

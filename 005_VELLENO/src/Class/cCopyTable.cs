@@ -364,10 +364,10 @@ namespace VELLENO.Class
                 destination.Open();
 
                 //Fill source records in Dataset
-                OleDbDataAdapter daSource = new System.Data.OleDb.OleDbDataAdapter(sourceSQL, source.ConnectionString);
+                OleDbDataAdapter daSource = new OleDbDataAdapter(sourceSQL, source.ConnectionString);
                 daSource.Fill(dsSource);
                 //Fill destination records in Dataset
-                OleDbDataAdapter daDestination = new System.Data.OleDb.OleDbDataAdapter(sourceSQL, destination.ConnectionString);
+                OleDbDataAdapter daDestination = new OleDbDataAdapter(sourceSQL, destination.ConnectionString);
                 daDestination.Fill(dsdestination);
 
                 //Create the data readers using the commands
@@ -593,10 +593,10 @@ namespace VELLENO.Class
                 }
                 errorNo = bossTable + "'s records not Updated.";
                 //Fill source records in Dataset
-                OleDbDataAdapter daSource = new System.Data.OleDb.OleDbDataAdapter(selectSrc + bossTable, source.ConnectionString);
+                OleDbDataAdapter daSource = new OleDbDataAdapter(selectSrc + bossTable, source.ConnectionString);
                 daSource.Fill(dsSource);
                 //Fill destination records in Dataset
-                OleDbDataAdapter daDestination = new System.Data.OleDb.OleDbDataAdapter(selectSrc + bossTable, destination.ConnectionString);
+                OleDbDataAdapter daDestination = new OleDbDataAdapter(selectSrc + bossTable, destination.ConnectionString);
                 daDestination.Fill(dsdestination);
 
                 IDbCommand dCommand = null;

@@ -140,7 +140,7 @@ namespace VELLENO.Class
 
         #region Configuration
         /// <summary>The version of the program; its first two parts name the database folder.</summary>
-        public static string[] ver = Application.ProductVersion.Split('.');
+        public static string[] ver = typeof(getSettings).Assembly.GetName().Version.ToString().Split('.');
 
         public static DataSet dsConfig = new DataSet();
         public static string stax = "0";

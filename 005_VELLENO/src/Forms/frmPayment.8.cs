@@ -113,6 +113,14 @@ namespace VELLENO.Forms
             m_PaymentID = payId == "" ? 0 : Convert.ToInt32(payId);
         }
 
+        /// <summary>The remarks of the saved payment, once its fees are paid (Remarks).</summary>
+        private void btnRemark_Click(object sender, EventArgs e)
+        {
+            Remarks frm = new Remarks();
+            frm.payid = m_PaymentID;
+            frm.ShowDialog(this);
+        }
+
         private void tbReciept_Leave(object sender, EventArgs e)
         {
             TextBox txt = (TextBox)sender;

@@ -332,56 +332,56 @@ namespace VELLENO.Forms
             // panel1
             // 
             this.panel1.Name = "panel1";
-            this.panel1.Location = new System.Drawing.Point(10, 274);
+            this.panel1.Location = new System.Drawing.Point(10, 303);
             this.panel1.Size = new System.Drawing.Size(200, 60);
             this.panel1.AutoScroll = true;
             // 
             // lblStudName
             // 
             this.lblStudName.Name = "lblStudName";
-            this.lblStudName.Location = new System.Drawing.Point(10, 20);
+            this.lblStudName.Location = new System.Drawing.Point(287, 52);
             this.lblStudName.Size = new System.Drawing.Size(110, 23);
-            this.lblStudName.Text = "Stud Name";
+            this.lblStudName.Text = "Stud Name :";
             // 
             // lblFees
             // 
             this.lblFees.Name = "lblFees";
-            this.lblFees.Location = new System.Drawing.Point(128, 20);
+            this.lblFees.Location = new System.Drawing.Point(10, 20);
             this.lblFees.Size = new System.Drawing.Size(110, 23);
             this.lblFees.Text = "Fees";
             // 
             // lblCourseName
             // 
             this.lblCourseName.Name = "lblCourseName";
-            this.lblCourseName.Location = new System.Drawing.Point(246, 20);
+            this.lblCourseName.Location = new System.Drawing.Point(10, 52);
             this.lblCourseName.Size = new System.Drawing.Size(110, 23);
-            this.lblCourseName.Text = "Course Name";
+            this.lblCourseName.Text = "Course Name :";
             // 
             // lblSetInstallment
             // 
             this.lblSetInstallment.Name = "lblSetInstallment";
-            this.lblSetInstallment.Location = new System.Drawing.Point(364, 20);
+            this.lblSetInstallment.Location = new System.Drawing.Point(132, 20);
             this.lblSetInstallment.Size = new System.Drawing.Size(110, 23);
             this.lblSetInstallment.Text = "Set Installment";
             // 
             // txtNoOfInstallment
             // 
             this.txtNoOfInstallment.Name = "txtNoOfInstallment";
-            this.txtNoOfInstallment.Location = new System.Drawing.Point(482, 20);
+            this.txtNoOfInstallment.Location = new System.Drawing.Point(254, 20);
             this.txtNoOfInstallment.Size = new System.Drawing.Size(150, 23);
             this.txtNoOfInstallment.Enter += new System.EventHandler(this.txtNoOfInstallment_Enter);
             // 
             // groupBox1
             // 
             this.groupBox1.Name = "groupBox1";
-            this.groupBox1.Location = new System.Drawing.Point(220, 274);
+            this.groupBox1.Location = new System.Drawing.Point(220, 303);
             this.groupBox1.Size = new System.Drawing.Size(200, 60);
             this.groupBox1.Text = "group Box1";
             // 
             // chkCheque
             // 
             this.chkCheque.Name = "chkCheque";
-            this.chkCheque.Location = new System.Drawing.Point(640, 20);
+            this.chkCheque.Location = new System.Drawing.Point(416, 20);
             this.chkCheque.Size = new System.Drawing.Size(130, 23);
             this.chkCheque.Text = "Cheque";
             this.chkCheque.UseVisualStyleBackColor = true;
@@ -389,8 +389,8 @@ namespace VELLENO.Forms
             // btnCancel
             // 
             this.btnCancel.Name = "btnCancel";
-            this.btnCancel.Location = new System.Drawing.Point(778, 20);
-            this.btnCancel.Size = new System.Drawing.Size(80, 23);
+            this.btnCancel.Location = new System.Drawing.Point(558, 20);
+            this.btnCancel.Size = new System.Drawing.Size(90, 23);
             this.btnCancel.Text = "Cancel";
             this.btnCancel.UseVisualStyleBackColor = true;
             this.btnCancel.Click += new System.EventHandler(this.btnCancel_Click);
@@ -398,8 +398,8 @@ namespace VELLENO.Forms
             // btnSave
             // 
             this.btnSave.Name = "btnSave";
-            this.btnSave.Location = new System.Drawing.Point(10, 49);
-            this.btnSave.Size = new System.Drawing.Size(80, 23);
+            this.btnSave.Location = new System.Drawing.Point(660, 20);
+            this.btnSave.Size = new System.Drawing.Size(90, 23);
             this.btnSave.Text = "Save";
             this.btnSave.UseVisualStyleBackColor = true;
             this.btnSave.KeyDown += new System.Windows.Forms.KeyEventHandler(this.btnSave_KeyDown);
@@ -409,7 +409,7 @@ namespace VELLENO.Forms
             // 
             this.GrpCheq.Name = "GrpCheq";
             this.GrpCheq.Location = new System.Drawing.Point(10, 8);
-            this.GrpCheq.Size = new System.Drawing.Size(848, 90);
+            this.GrpCheq.Size = new System.Drawing.Size(865, 90);
             this.GrpCheq.Text = "Grp Cheq";
             this.GrpCheq.Visible = false;
             this.GrpCheq.Controls.Add(this.txtBankAddress);
@@ -430,41 +430,41 @@ namespace VELLENO.Forms
             // lblBankBranch
             // 
             this.lblBankBranch.Name = "lblBankBranch";
-            this.lblBankBranch.Location = new System.Drawing.Point(168, 20);
+            this.lblBankBranch.Location = new System.Drawing.Point(172, 20);
             this.lblBankBranch.Size = new System.Drawing.Size(110, 23);
             this.lblBankBranch.Text = "Bank Branch";
             // 
             // txtBankName
             // 
             this.txtBankName.Name = "txtBankName";
-            this.txtBankName.Location = new System.Drawing.Point(286, 20);
+            this.txtBankName.Location = new System.Drawing.Point(409, 20);
             this.txtBankName.Size = new System.Drawing.Size(150, 23);
             // 
             // lblBankName
             // 
             this.lblBankName.Name = "lblBankName";
-            this.lblBankName.Location = new System.Drawing.Point(444, 20);
+            this.lblBankName.Location = new System.Drawing.Point(294, 23);
             this.lblBankName.Size = new System.Drawing.Size(110, 23);
-            this.lblBankName.Text = "Bank Name";
+            this.lblBankName.Text = "Bank Name :";
             // 
             // txtCheckno
             // 
             this.txtCheckno.Name = "txtCheckno";
-            this.txtCheckno.Location = new System.Drawing.Point(562, 20);
+            this.txtCheckno.Location = new System.Drawing.Point(571, 20);
             this.txtCheckno.Size = new System.Drawing.Size(150, 23);
             // 
             // lblChequeNo
             // 
             this.lblChequeNo.Name = "lblChequeNo";
-            this.lblChequeNo.Location = new System.Drawing.Point(720, 20);
+            this.lblChequeNo.Location = new System.Drawing.Point(733, 20);
             this.lblChequeNo.Size = new System.Drawing.Size(110, 23);
             this.lblChequeNo.Text = "Cheque No";
             // 
             // btnRecipt
             // 
             this.btnRecipt.Name = "btnRecipt";
-            this.btnRecipt.Location = new System.Drawing.Point(98, 49);
-            this.btnRecipt.Size = new System.Drawing.Size(80, 23);
+            this.btnRecipt.Location = new System.Drawing.Point(762, 20);
+            this.btnRecipt.Size = new System.Drawing.Size(90, 23);
             this.btnRecipt.Text = "Recipt";
             this.btnRecipt.UseVisualStyleBackColor = true;
             this.btnRecipt.Click += new System.EventHandler(this.btnRecipt_Click);
@@ -472,7 +472,7 @@ namespace VELLENO.Forms
             // cmbCourseName
             // 
             this.cmbCourseName.Name = "cmbCourseName";
-            this.cmbCourseName.Location = new System.Drawing.Point(186, 49);
+            this.cmbCourseName.Location = new System.Drawing.Point(125, 49);
             this.cmbCourseName.Size = new System.Drawing.Size(150, 23);
             this.cmbCourseName.FormattingEnabled = true;
             this.cmbCourseName.SelectedIndexChanged += new System.EventHandler(this.cmbCourseName_SelectedIndexChanged);
@@ -480,7 +480,7 @@ namespace VELLENO.Forms
             // ddlStudName
             // 
             this.ddlStudName.Name = "ddlStudName";
-            this.ddlStudName.Location = new System.Drawing.Point(344, 49);
+            this.ddlStudName.Location = new System.Drawing.Point(402, 49);
             this.ddlStudName.Size = new System.Drawing.Size(150, 23);
             this.ddlStudName.FormattingEnabled = true;
             this.ddlStudName.SelectedIndexChanged += new System.EventHandler(this.ddlStudName_SelectedIndexChanged);
@@ -488,21 +488,21 @@ namespace VELLENO.Forms
             // label15
             // 
             this.label15.Name = "label15";
-            this.label15.Location = new System.Drawing.Point(502, 49);
+            this.label15.Location = new System.Drawing.Point(564, 52);
             this.label15.Size = new System.Drawing.Size(110, 23);
             this.label15.Text = "Course Fee :";
             // 
             // label14
             // 
             this.label14.Name = "label14";
-            this.label14.Location = new System.Drawing.Point(620, 49);
+            this.label14.Location = new System.Drawing.Point(152, 81);
             this.label14.Size = new System.Drawing.Size(110, 23);
-            this.label14.Text = "Set Installment :";
+            this.label14.Text = "Other Fees :";
             // 
             // txtCourseFee
             // 
             this.txtCourseFee.Name = "txtCourseFee";
-            this.txtCourseFee.Location = new System.Drawing.Point(738, 49);
+            this.txtCourseFee.Location = new System.Drawing.Point(679, 49);
             this.txtCourseFee.Size = new System.Drawing.Size(150, 23);
             this.txtCourseFee.TextChanged += new System.EventHandler(this.txtCourseFee_TextChanged);
             this.txtCourseFee.Leave += new System.EventHandler(this.txtCourseFee_Leave);
@@ -510,7 +510,7 @@ namespace VELLENO.Forms
             // panel2
             // 
             this.panel2.Name = "panel2";
-            this.panel2.Location = new System.Drawing.Point(10, 342);
+            this.panel2.Location = new System.Drawing.Point(10, 371);
             this.panel2.Size = new System.Drawing.Size(900, 220);
             this.panel2.AutoScroll = true;
             this.panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -519,15 +519,15 @@ namespace VELLENO.Forms
             // label1
             // 
             this.label1.Name = "label1";
-            this.label1.Location = new System.Drawing.Point(10, 78);
+            this.label1.Location = new System.Drawing.Point(429, 81);
             this.label1.Size = new System.Drawing.Size(110, 23);
-            this.label1.Text = "Courses :";
+            this.label1.Text = "Tax :";
             // 
             // btnSetInstallment
             // 
             this.btnSetInstallment.Name = "btnSetInstallment";
-            this.btnSetInstallment.Location = new System.Drawing.Point(128, 78);
-            this.btnSetInstallment.Size = new System.Drawing.Size(80, 23);
+            this.btnSetInstallment.Location = new System.Drawing.Point(841, 49);
+            this.btnSetInstallment.Size = new System.Drawing.Size(90, 23);
             this.btnSetInstallment.Text = "Set Installment";
             this.btnSetInstallment.UseVisualStyleBackColor = true;
             this.btnSetInstallment.Click += new System.EventHandler(this.btnSetInstallment_Click);
@@ -535,8 +535,8 @@ namespace VELLENO.Forms
             // pnlDetails
             // 
             this.pnlDetails.Name = "pnlDetails";
-            this.pnlDetails.Location = new System.Drawing.Point(10, 570);
-            this.pnlDetails.Size = new System.Drawing.Size(878, 147);
+            this.pnlDetails.Location = new System.Drawing.Point(10, 599);
+            this.pnlDetails.Size = new System.Drawing.Size(888, 147);
             this.pnlDetails.AutoScroll = true;
             this.pnlDetails.Visible = false;
             this.pnlDetails.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -556,7 +556,7 @@ namespace VELLENO.Forms
             // 
             this.grbpnl.Name = "grbpnl";
             this.grbpnl.Location = new System.Drawing.Point(10, 70);
-            this.grbpnl.Size = new System.Drawing.Size(848, 61);
+            this.grbpnl.Size = new System.Drawing.Size(858, 61);
             this.grbpnl.Text = "grbpnl";
             this.grbpnl.Controls.Add(this.txtPnlBankAddress);
             this.grbpnl.Controls.Add(this.label7);
@@ -574,33 +574,33 @@ namespace VELLENO.Forms
             // label7
             // 
             this.label7.Name = "label7";
-            this.label7.Location = new System.Drawing.Point(168, 20);
+            this.label7.Location = new System.Drawing.Point(172, 23);
             this.label7.Size = new System.Drawing.Size(110, 23);
             this.label7.Text = "txtpnl Bank Name :";
             // 
             // txtpnlBankName
             // 
             this.txtpnlBankName.Name = "txtpnlBankName";
-            this.txtpnlBankName.Location = new System.Drawing.Point(286, 20);
+            this.txtpnlBankName.Location = new System.Drawing.Point(287, 20);
             this.txtpnlBankName.Size = new System.Drawing.Size(150, 23);
             // 
             // label8
             // 
             this.label8.Name = "label8";
-            this.label8.Location = new System.Drawing.Point(444, 20);
+            this.label8.Location = new System.Drawing.Point(449, 23);
             this.label8.Size = new System.Drawing.Size(110, 23);
             this.label8.Text = "txtpnl Check No :";
             // 
             // txtpnlCheckNo
             // 
             this.txtpnlCheckNo.Name = "txtpnlCheckNo";
-            this.txtpnlCheckNo.Location = new System.Drawing.Point(562, 20);
+            this.txtpnlCheckNo.Location = new System.Drawing.Point(564, 20);
             this.txtpnlCheckNo.Size = new System.Drawing.Size(150, 23);
             // 
             // label9
             // 
             this.label9.Name = "label9";
-            this.label9.Location = new System.Drawing.Point(720, 20);
+            this.label9.Location = new System.Drawing.Point(726, 20);
             this.label9.Size = new System.Drawing.Size(110, 23);
             this.label9.Text = "";
             // 
@@ -614,42 +614,42 @@ namespace VELLENO.Forms
             // lblStudentPaid
             // 
             this.lblStudentPaid.Name = "lblStudentPaid";
-            this.lblStudentPaid.Location = new System.Drawing.Point(128, 8);
+            this.lblStudentPaid.Location = new System.Drawing.Point(132, 8);
             this.lblStudentPaid.Size = new System.Drawing.Size(110, 23);
             this.lblStudentPaid.Text = "Student Paid";
             // 
             // lblInstalment
             // 
             this.lblInstalment.Name = "lblInstalment";
-            this.lblInstalment.Location = new System.Drawing.Point(246, 8);
+            this.lblInstalment.Location = new System.Drawing.Point(254, 8);
             this.lblInstalment.Size = new System.Drawing.Size(110, 23);
             this.lblInstalment.Text = "Instalment";
             // 
             // lblInstallmentno
             // 
             this.lblInstallmentno.Name = "lblInstallmentno";
-            this.lblInstallmentno.Location = new System.Drawing.Point(364, 8);
+            this.lblInstallmentno.Location = new System.Drawing.Point(376, 8);
             this.lblInstallmentno.Size = new System.Drawing.Size(110, 23);
             this.lblInstallmentno.Text = "Installmentno";
             // 
             // label13
             // 
             this.label13.Name = "label13";
-            this.label13.Location = new System.Drawing.Point(482, 8);
+            this.label13.Location = new System.Drawing.Point(498, 8);
             this.label13.Size = new System.Drawing.Size(110, 23);
-            this.label13.Text = "Pnl Close :";
+            this.label13.Text = "";
             // 
             // label12
             // 
             this.label12.Name = "label12";
-            this.label12.Location = new System.Drawing.Point(600, 8);
+            this.label12.Location = new System.Drawing.Point(620, 8);
             this.label12.Size = new System.Drawing.Size(110, 23);
             this.label12.Text = "";
             // 
             // label11
             // 
             this.label11.Name = "label11";
-            this.label11.Location = new System.Drawing.Point(718, 8);
+            this.label11.Location = new System.Drawing.Point(742, 8);
             this.label11.Size = new System.Drawing.Size(110, 23);
             this.label11.Text = "";
             // 
@@ -663,8 +663,8 @@ namespace VELLENO.Forms
             // btnPnlClose
             // 
             this.btnPnlClose.Name = "btnPnlClose";
-            this.btnPnlClose.Location = new System.Drawing.Point(128, 37);
-            this.btnPnlClose.Size = new System.Drawing.Size(80, 23);
+            this.btnPnlClose.Location = new System.Drawing.Point(132, 37);
+            this.btnPnlClose.Size = new System.Drawing.Size(90, 23);
             this.btnPnlClose.Text = "Pnl Close";
             this.btnPnlClose.UseVisualStyleBackColor = true;
             this.btnPnlClose.Click += new System.EventHandler(this.btnPnlClose_Click);
@@ -672,7 +672,7 @@ namespace VELLENO.Forms
             // lstCourses
             // 
             this.lstCourses.Name = "lstCourses";
-            this.lstCourses.Location = new System.Drawing.Point(10, 725);
+            this.lstCourses.Location = new System.Drawing.Point(10, 754);
             this.lstCourses.Size = new System.Drawing.Size(600, 180);
             this.lstCourses.CheckBoxes = true;
             this.lstCourses.View = System.Windows.Forms.View.List;
@@ -681,7 +681,7 @@ namespace VELLENO.Forms
             // chkAllCourse
             // 
             this.chkAllCourse.Name = "chkAllCourse";
-            this.chkAllCourse.Location = new System.Drawing.Point(216, 78);
+            this.chkAllCourse.Location = new System.Drawing.Point(10, 78);
             this.chkAllCourse.Size = new System.Drawing.Size(130, 23);
             this.chkAllCourse.Text = "All Course";
             this.chkAllCourse.UseVisualStyleBackColor = true;
@@ -690,8 +690,8 @@ namespace VELLENO.Forms
             // groupBox5
             // 
             this.groupBox5.Name = "groupBox5";
-            this.groupBox5.Location = new System.Drawing.Point(620, 725);
-            this.groupBox5.Size = new System.Drawing.Size(296, 61);
+            this.groupBox5.Location = new System.Drawing.Point(620, 754);
+            this.groupBox5.Size = new System.Drawing.Size(304, 61);
             this.groupBox5.Text = "group Box5";
             this.groupBox5.Controls.Add(this.rdbNo);
             this.groupBox5.Controls.Add(this.rdbYes);
@@ -707,7 +707,7 @@ namespace VELLENO.Forms
             // rdbYes
             // 
             this.rdbYes.Name = "rdbYes";
-            this.rdbYes.Location = new System.Drawing.Point(148, 20);
+            this.rdbYes.Location = new System.Drawing.Point(152, 20);
             this.rdbYes.Size = new System.Drawing.Size(130, 23);
             this.rdbYes.Text = "Yes";
             this.rdbYes.UseVisualStyleBackColor = true;
@@ -716,27 +716,27 @@ namespace VELLENO.Forms
             // label2
             // 
             this.label2.Name = "label2";
-            this.label2.Location = new System.Drawing.Point(354, 78);
+            this.label2.Location = new System.Drawing.Point(10, 110);
             this.label2.Size = new System.Drawing.Size(110, 23);
-            this.label2.Text = "Other Fees :";
+            this.label2.Text = "txtotherfeespaid :";
             // 
             // txtOtherFees
             // 
             this.txtOtherFees.Name = "txtOtherFees";
-            this.txtOtherFees.Location = new System.Drawing.Point(472, 78);
+            this.txtOtherFees.Location = new System.Drawing.Point(267, 78);
             this.txtOtherFees.Size = new System.Drawing.Size(150, 23);
             // 
             // label32
             // 
             this.label32.Name = "label32";
-            this.label32.Location = new System.Drawing.Point(630, 78);
+            this.label32.Location = new System.Drawing.Point(389, 110);
             this.label32.Size = new System.Drawing.Size(110, 23);
-            this.label32.Text = "lstfeestypes :";
+            this.label32.Text = "Remaining Amount :";
             // 
             // lstfeestypes
             // 
             this.lstfeestypes.Name = "lstfeestypes";
-            this.lstfeestypes.Location = new System.Drawing.Point(10, 913);
+            this.lstfeestypes.Location = new System.Drawing.Point(10, 942);
             this.lstfeestypes.Size = new System.Drawing.Size(600, 180);
             this.lstfeestypes.CheckBoxes = true;
             this.lstfeestypes.View = System.Windows.Forms.View.List;
@@ -745,19 +745,19 @@ namespace VELLENO.Forms
             // txtTax
             // 
             this.txtTax.Name = "txtTax";
-            this.txtTax.Location = new System.Drawing.Point(748, 78);
+            this.txtTax.Location = new System.Drawing.Point(544, 78);
             this.txtTax.Size = new System.Drawing.Size(150, 23);
             // 
             // txtotherfeespaid
             // 
             this.txtotherfeespaid.Name = "txtotherfeespaid";
-            this.txtotherfeespaid.Location = new System.Drawing.Point(10, 107);
+            this.txtotherfeespaid.Location = new System.Drawing.Point(125, 107);
             this.txtotherfeespaid.Size = new System.Drawing.Size(150, 23);
             // 
             // label3
             // 
             this.label3.Name = "label3";
-            this.label3.Location = new System.Drawing.Point(168, 107);
+            this.label3.Location = new System.Drawing.Point(666, 110);
             this.label3.Size = new System.Drawing.Size(110, 23);
             this.label3.Text = "Discount :";
             // 
@@ -785,7 +785,7 @@ namespace VELLENO.Forms
             // tabModifyPayments
             // 
             this.tabModifyPayments.Name = "tabModifyPayments";
-            this.tabModifyPayments.Location = new System.Drawing.Point(10, 1337);
+            this.tabModifyPayments.Location = new System.Drawing.Point(10, 1366);
             this.tabModifyPayments.Text = "Modify Payments";
             this.tabModifyPayments.AutoScroll = true;
             this.tabModifyPayments.Controls.Add(this.gbModifyPayment);
@@ -793,8 +793,8 @@ namespace VELLENO.Forms
             // btnDiscount
             // 
             this.btnDiscount.Name = "btnDiscount";
-            this.btnDiscount.Location = new System.Drawing.Point(286, 107);
-            this.btnDiscount.Size = new System.Drawing.Size(80, 23);
+            this.btnDiscount.Location = new System.Drawing.Point(287, 107);
+            this.btnDiscount.Size = new System.Drawing.Size(90, 23);
             this.btnDiscount.Text = "Discount";
             this.btnDiscount.UseVisualStyleBackColor = true;
             this.btnDiscount.Click += new System.EventHandler(this.btnDiscount_Click);
@@ -802,28 +802,28 @@ namespace VELLENO.Forms
             // label4
             // 
             this.label4.Name = "label4";
-            this.label4.Location = new System.Drawing.Point(374, 107);
+            this.label4.Location = new System.Drawing.Point(112, 139);
             this.label4.Size = new System.Drawing.Size(110, 23);
-            this.label4.Text = "Remaining Amount :";
+            this.label4.Text = "Reg No1 :";
             // 
             // lblRemainingAmount
             // 
             this.lblRemainingAmount.Name = "lblRemainingAmount";
-            this.lblRemainingAmount.Location = new System.Drawing.Point(492, 107);
+            this.lblRemainingAmount.Location = new System.Drawing.Point(504, 107);
             this.lblRemainingAmount.Size = new System.Drawing.Size(150, 23);
             this.lblRemainingAmount.ReadOnly = true;
             // 
             // lblDiscount
             // 
             this.lblDiscount.Name = "lblDiscount";
-            this.lblDiscount.Location = new System.Drawing.Point(650, 107);
+            this.lblDiscount.Location = new System.Drawing.Point(781, 107);
             this.lblDiscount.Size = new System.Drawing.Size(150, 23);
             this.lblDiscount.ReadOnly = true;
             // 
             // tabRefund
             // 
             this.tabRefund.Name = "tabRefund";
-            this.tabRefund.Location = new System.Drawing.Point(10, 1676);
+            this.tabRefund.Location = new System.Drawing.Point(10, 1705);
             this.tabRefund.Text = "Refund";
             this.tabRefund.AutoScroll = true;
             this.tabRefund.Controls.Add(this.gbRefund);
@@ -831,7 +831,7 @@ namespace VELLENO.Forms
             // tabExpenses
             // 
             this.tabExpenses.Name = "tabExpenses";
-            this.tabExpenses.Location = new System.Drawing.Point(10, 1827);
+            this.tabExpenses.Location = new System.Drawing.Point(10, 1856);
             this.tabExpenses.Text = "Expenses";
             this.tabExpenses.AutoScroll = true;
             this.tabExpenses.Controls.Add(this.groupBox2);
@@ -845,57 +845,57 @@ namespace VELLENO.Forms
             // label23
             // 
             this.label23.Name = "label23";
-            this.label23.Location = new System.Drawing.Point(168, 20);
+            this.label23.Location = new System.Drawing.Point(172, 23);
             this.label23.Size = new System.Drawing.Size(110, 23);
             this.label23.Text = "Expenses :";
             // 
             // cmbExpenses
             // 
             this.cmbExpenses.Name = "cmbExpenses";
-            this.cmbExpenses.Location = new System.Drawing.Point(286, 20);
+            this.cmbExpenses.Location = new System.Drawing.Point(287, 20);
             this.cmbExpenses.Size = new System.Drawing.Size(150, 23);
             this.cmbExpenses.FormattingEnabled = true;
             // 
             // label22
             // 
             this.label22.Name = "label22";
-            this.label22.Location = new System.Drawing.Point(444, 20);
+            this.label22.Location = new System.Drawing.Point(449, 23);
             this.label22.Size = new System.Drawing.Size(110, 23);
             this.label22.Text = "Expense Date :";
             // 
             // label25
             // 
             this.label25.Name = "label25";
-            this.label25.Location = new System.Drawing.Point(562, 20);
+            this.label25.Location = new System.Drawing.Point(214, 52);
             this.label25.Size = new System.Drawing.Size(110, 23);
-            this.label25.Text = "Delete Expense :";
+            this.label25.Text = "Expenses Remarks :";
             // 
             // dtExpenseDate
             // 
             this.dtExpenseDate.Name = "dtExpenseDate";
-            this.dtExpenseDate.Location = new System.Drawing.Point(680, 20);
+            this.dtExpenseDate.Location = new System.Drawing.Point(564, 20);
             this.dtExpenseDate.Size = new System.Drawing.Size(110, 23);
             // 
             // label24
             // 
             this.label24.Name = "label24";
-            this.label24.Location = new System.Drawing.Point(798, 20);
+            this.label24.Location = new System.Drawing.Point(686, 20);
             this.label24.Size = new System.Drawing.Size(110, 23);
-            this.label24.Text = "Save Expense :";
+            this.label24.Text = "";
             // 
             // btnDeleteExpense
             // 
             this.btnDeleteExpense.Name = "btnDeleteExpense";
-            this.btnDeleteExpense.Location = new System.Drawing.Point(10, 49);
-            this.btnDeleteExpense.Size = new System.Drawing.Size(80, 23);
+            this.btnDeleteExpense.Location = new System.Drawing.Point(808, 20);
+            this.btnDeleteExpense.Size = new System.Drawing.Size(90, 23);
             this.btnDeleteExpense.Text = "Delete Expense";
             this.btnDeleteExpense.UseVisualStyleBackColor = true;
             // 
             // cmbSaveExpense
             // 
             this.cmbSaveExpense.Name = "cmbSaveExpense";
-            this.cmbSaveExpense.Location = new System.Drawing.Point(98, 49);
-            this.cmbSaveExpense.Size = new System.Drawing.Size(80, 23);
+            this.cmbSaveExpense.Location = new System.Drawing.Point(10, 49);
+            this.cmbSaveExpense.Size = new System.Drawing.Size(90, 23);
             this.cmbSaveExpense.Text = "Save Expense";
             this.cmbSaveExpense.UseVisualStyleBackColor = true;
             // 
@@ -903,7 +903,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox2.Name = "groupBox2";
             this.groupBox2.Location = new System.Drawing.Point(10, 8);
-            this.groupBox2.Size = new System.Drawing.Size(926, 278);
+            this.groupBox2.Size = new System.Drawing.Size(920, 278);
             this.groupBox2.Text = "group Box2";
             this.groupBox2.Controls.Add(this.txtExpenseAmount);
             this.groupBox2.Controls.Add(this.label23);
@@ -923,8 +923,8 @@ namespace VELLENO.Forms
             // btnClearExpense
             // 
             this.btnClearExpense.Name = "btnClearExpense";
-            this.btnClearExpense.Location = new System.Drawing.Point(186, 49);
-            this.btnClearExpense.Size = new System.Drawing.Size(80, 23);
+            this.btnClearExpense.Location = new System.Drawing.Point(112, 49);
+            this.btnClearExpense.Size = new System.Drawing.Size(90, 23);
             this.btnClearExpense.Text = "Clear Expense";
             this.btnClearExpense.UseVisualStyleBackColor = true;
             // 
@@ -937,49 +937,49 @@ namespace VELLENO.Forms
             // txtExpensesRemarks
             // 
             this.txtExpensesRemarks.Name = "txtExpensesRemarks";
-            this.txtExpensesRemarks.Location = new System.Drawing.Point(274, 49);
+            this.txtExpensesRemarks.Location = new System.Drawing.Point(329, 49);
             this.txtExpensesRemarks.Size = new System.Drawing.Size(150, 23);
             // 
             // comButton2
             // 
             this.comButton2.Name = "comButton2";
-            this.comButton2.Location = new System.Drawing.Point(432, 49);
-            this.comButton2.Size = new System.Drawing.Size(80, 23);
+            this.comButton2.Location = new System.Drawing.Point(491, 49);
+            this.comButton2.Size = new System.Drawing.Size(90, 23);
             this.comButton2.Text = "com Button2";
             this.comButton2.UseVisualStyleBackColor = true;
             // 
             // btnReports
             // 
             this.btnReports.Name = "btnReports";
-            this.btnReports.Location = new System.Drawing.Point(520, 49);
-            this.btnReports.Size = new System.Drawing.Size(80, 23);
+            this.btnReports.Location = new System.Drawing.Point(593, 49);
+            this.btnReports.Size = new System.Drawing.Size(90, 23);
             this.btnReports.Text = "Reports";
             this.btnReports.UseVisualStyleBackColor = true;
             // 
             // btnSearchRegNo
             // 
             this.btnSearchRegNo.Name = "btnSearchRegNo";
-            this.btnSearchRegNo.Location = new System.Drawing.Point(808, 107);
-            this.btnSearchRegNo.Size = new System.Drawing.Size(80, 23);
+            this.btnSearchRegNo.Location = new System.Drawing.Point(10, 136);
+            this.btnSearchRegNo.Size = new System.Drawing.Size(90, 23);
             this.btnSearchRegNo.Text = "Search Reg No";
             this.btnSearchRegNo.UseVisualStyleBackColor = true;
             // 
             // txtRegNo1
             // 
             this.txtRegNo1.Name = "txtRegNo1";
-            this.txtRegNo1.Location = new System.Drawing.Point(10, 136);
+            this.txtRegNo1.Location = new System.Drawing.Point(227, 136);
             this.txtRegNo1.Size = new System.Drawing.Size(150, 23);
             // 
             // txtregno2
             // 
             this.txtregno2.Name = "txtregno2";
-            this.txtregno2.Location = new System.Drawing.Point(168, 136);
+            this.txtregno2.Location = new System.Drawing.Point(389, 136);
             this.txtregno2.Size = new System.Drawing.Size(150, 23);
             // 
             // rdbDoublePrint
             // 
             this.rdbDoublePrint.Name = "rdbDoublePrint";
-            this.rdbDoublePrint.Location = new System.Drawing.Point(326, 136);
+            this.rdbDoublePrint.Location = new System.Drawing.Point(551, 136);
             this.rdbDoublePrint.Size = new System.Drawing.Size(130, 23);
             this.rdbDoublePrint.Text = "Double Print";
             this.rdbDoublePrint.UseVisualStyleBackColor = true;
@@ -987,7 +987,7 @@ namespace VELLENO.Forms
             // rdbSinglePrint
             // 
             this.rdbSinglePrint.Name = "rdbSinglePrint";
-            this.rdbSinglePrint.Location = new System.Drawing.Point(464, 136);
+            this.rdbSinglePrint.Location = new System.Drawing.Point(693, 136);
             this.rdbSinglePrint.Size = new System.Drawing.Size(130, 23);
             this.rdbSinglePrint.Text = "Single Print";
             this.rdbSinglePrint.UseVisualStyleBackColor = true;
@@ -995,44 +995,44 @@ namespace VELLENO.Forms
             // btnPrintSchd
             // 
             this.btnPrintSchd.Name = "btnPrintSchd";
-            this.btnPrintSchd.Location = new System.Drawing.Point(602, 136);
-            this.btnPrintSchd.Size = new System.Drawing.Size(80, 23);
+            this.btnPrintSchd.Location = new System.Drawing.Point(835, 136);
+            this.btnPrintSchd.Size = new System.Drawing.Size(90, 23);
             this.btnPrintSchd.Text = "Print Schd";
             this.btnPrintSchd.UseVisualStyleBackColor = true;
             // 
             // btnEditSchd
             // 
             this.btnEditSchd.Name = "btnEditSchd";
-            this.btnEditSchd.Location = new System.Drawing.Point(690, 136);
-            this.btnEditSchd.Size = new System.Drawing.Size(80, 23);
+            this.btnEditSchd.Location = new System.Drawing.Point(10, 165);
+            this.btnEditSchd.Size = new System.Drawing.Size(90, 23);
             this.btnEditSchd.Text = "Edit Schd";
             this.btnEditSchd.UseVisualStyleBackColor = true;
             // 
             // btnSchCancel
             // 
             this.btnSchCancel.Name = "btnSchCancel";
-            this.btnSchCancel.Location = new System.Drawing.Point(778, 136);
-            this.btnSchCancel.Size = new System.Drawing.Size(80, 23);
+            this.btnSchCancel.Location = new System.Drawing.Point(112, 165);
+            this.btnSchCancel.Size = new System.Drawing.Size(90, 23);
             this.btnSchCancel.Text = "Sch Cancel";
             this.btnSchCancel.UseVisualStyleBackColor = true;
             // 
             // pictureBox1
             // 
             this.pictureBox1.Name = "pictureBox1";
-            this.pictureBox1.Location = new System.Drawing.Point(10, 165);
+            this.pictureBox1.Location = new System.Drawing.Point(214, 165);
             this.pictureBox1.Size = new System.Drawing.Size(100, 70);
             this.pictureBox1.Click += new System.EventHandler(this.pictureBox1_Click);
             // 
             // txtIncrementalSearch
             // 
             this.txtIncrementalSearch.Name = "txtIncrementalSearch";
-            this.txtIncrementalSearch.Location = new System.Drawing.Point(118, 165);
+            this.txtIncrementalSearch.Location = new System.Drawing.Point(326, 165);
             this.txtIncrementalSearch.Size = new System.Drawing.Size(150, 23);
             // 
             // tabMonthlyPayment
             // 
             this.tabMonthlyPayment.Name = "tabMonthlyPayment";
-            this.tabMonthlyPayment.Location = new System.Drawing.Point(10, 2137);
+            this.tabMonthlyPayment.Location = new System.Drawing.Point(10, 2166);
             this.tabMonthlyPayment.Text = "Monthly Payment";
             this.tabMonthlyPayment.AutoScroll = true;
             this.tabMonthlyPayment.Controls.Add(this.grpbMonthlyPay);
@@ -1040,7 +1040,7 @@ namespace VELLENO.Forms
             // cmbStudNameMonthlyPay
             // 
             this.cmbStudNameMonthlyPay.Name = "cmbStudNameMonthlyPay";
-            this.cmbStudNameMonthlyPay.Location = new System.Drawing.Point(10, 20);
+            this.cmbStudNameMonthlyPay.Location = new System.Drawing.Point(125, 20);
             this.cmbStudNameMonthlyPay.Size = new System.Drawing.Size(150, 23);
             this.cmbStudNameMonthlyPay.FormattingEnabled = true;
             // 
@@ -1056,7 +1056,7 @@ namespace VELLENO.Forms
             // 
             this.grpbMonthlyPay.Name = "grpbMonthlyPay";
             this.grpbMonthlyPay.Location = new System.Drawing.Point(10, 8);
-            this.grpbMonthlyPay.Size = new System.Drawing.Size(936, 749);
+            this.grpbMonthlyPay.Size = new System.Drawing.Size(956, 749);
             this.grpbMonthlyPay.Text = "Monthly Pay";
             this.grpbMonthlyPay.Controls.Add(this.cmbStudNameMonthlyPay);
             this.grpbMonthlyPay.Controls.Add(this.lstSubjectsMonthlyPay);
@@ -1106,49 +1106,49 @@ namespace VELLENO.Forms
             // lblSubNameMothlyPay
             // 
             this.lblSubNameMothlyPay.Name = "lblSubNameMothlyPay";
-            this.lblSubNameMothlyPay.Location = new System.Drawing.Point(168, 20);
+            this.lblSubNameMothlyPay.Location = new System.Drawing.Point(287, 20);
             this.lblSubNameMothlyPay.Size = new System.Drawing.Size(110, 23);
             this.lblSubNameMothlyPay.Text = "Sub Name Mothly Pay";
             // 
             // lblStudNameMonthlyPay
             // 
             this.lblStudNameMonthlyPay.Name = "lblStudNameMonthlyPay";
-            this.lblStudNameMonthlyPay.Location = new System.Drawing.Point(286, 20);
+            this.lblStudNameMonthlyPay.Location = new System.Drawing.Point(10, 23);
             this.lblStudNameMonthlyPay.Size = new System.Drawing.Size(110, 23);
-            this.lblStudNameMonthlyPay.Text = "Stud Name Monthly Pay";
+            this.lblStudNameMonthlyPay.Text = "Stud Name Monthly Pay :";
             // 
             // lblPayDate
             // 
             this.lblPayDate.Name = "lblPayDate";
-            this.lblPayDate.Location = new System.Drawing.Point(404, 20);
+            this.lblPayDate.Location = new System.Drawing.Point(409, 20);
             this.lblPayDate.Size = new System.Drawing.Size(110, 23);
             this.lblPayDate.Text = "Pay Date";
             // 
             // lblMonthlyDiscount
             // 
             this.lblMonthlyDiscount.Name = "lblMonthlyDiscount";
-            this.lblMonthlyDiscount.Location = new System.Drawing.Point(522, 20);
+            this.lblMonthlyDiscount.Location = new System.Drawing.Point(10, 52);
             this.lblMonthlyDiscount.Size = new System.Drawing.Size(110, 23);
-            this.lblMonthlyDiscount.Text = "Monthly Discount";
+            this.lblMonthlyDiscount.Text = "Monthly Discount :";
             // 
             // lblTotalAmount
             // 
             this.lblTotalAmount.Name = "lblTotalAmount";
-            this.lblTotalAmount.Location = new System.Drawing.Point(640, 20);
+            this.lblTotalAmount.Location = new System.Drawing.Point(531, 20);
             this.lblTotalAmount.Size = new System.Drawing.Size(110, 23);
             this.lblTotalAmount.Text = "Total Amount";
             // 
             // lblTax
             // 
             this.lblTax.Name = "lblTax";
-            this.lblTax.Location = new System.Drawing.Point(758, 20);
+            this.lblTax.Location = new System.Drawing.Point(653, 20);
             this.lblTax.Size = new System.Drawing.Size(110, 23);
             this.lblTax.Text = "Tax";
             // 
             // lblPaymentAmt
             // 
             this.lblPaymentAmt.Name = "lblPaymentAmt";
-            this.lblPaymentAmt.Location = new System.Drawing.Point(10, 49);
+            this.lblPaymentAmt.Location = new System.Drawing.Point(775, 20);
             this.lblPaymentAmt.Size = new System.Drawing.Size(110, 23);
             this.lblPaymentAmt.Text = "Payment Amt";
             // 
@@ -1162,32 +1162,32 @@ namespace VELLENO.Forms
             // txtMonthlyDiscount
             // 
             this.txtMonthlyDiscount.Name = "txtMonthlyDiscount";
-            this.txtMonthlyDiscount.Location = new System.Drawing.Point(128, 49);
+            this.txtMonthlyDiscount.Location = new System.Drawing.Point(125, 49);
             this.txtMonthlyDiscount.Size = new System.Drawing.Size(150, 23);
             this.txtMonthlyDiscount.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.txtMonthlyDiscount_KeyPress);
             // 
             // txtTotalMonthlyPay
             // 
             this.txtTotalMonthlyPay.Name = "txtTotalMonthlyPay";
-            this.txtTotalMonthlyPay.Location = new System.Drawing.Point(286, 49);
+            this.txtTotalMonthlyPay.Location = new System.Drawing.Point(287, 49);
             this.txtTotalMonthlyPay.Size = new System.Drawing.Size(150, 23);
             // 
             // txtMonthlyTax
             // 
             this.txtMonthlyTax.Name = "txtMonthlyTax";
-            this.txtMonthlyTax.Location = new System.Drawing.Point(444, 49);
+            this.txtMonthlyTax.Location = new System.Drawing.Point(449, 49);
             this.txtMonthlyTax.Size = new System.Drawing.Size(150, 23);
             // 
             // txtSubjectFees
             // 
             this.txtSubjectFees.Name = "txtSubjectFees";
-            this.txtSubjectFees.Location = new System.Drawing.Point(602, 49);
+            this.txtSubjectFees.Location = new System.Drawing.Point(611, 49);
             this.txtSubjectFees.Size = new System.Drawing.Size(150, 23);
             // 
             // dtMonthlyPayDate
             // 
             this.dtMonthlyPayDate.Name = "dtMonthlyPayDate";
-            this.dtMonthlyPayDate.Location = new System.Drawing.Point(760, 49);
+            this.dtMonthlyPayDate.Location = new System.Drawing.Point(773, 49);
             this.dtMonthlyPayDate.Size = new System.Drawing.Size(110, 23);
             this.dtMonthlyPayDate.ValueChanged += new System.EventHandler(this.dtMonthlyPayDate_ValueChanged);
             // 
@@ -1204,7 +1204,7 @@ namespace VELLENO.Forms
             // 
             this.grpbChequeDetMonthlyPay.Name = "grpbChequeDetMonthlyPay";
             this.grpbChequeDetMonthlyPay.Location = new System.Drawing.Point(10, 386);
-            this.grpbChequeDetMonthlyPay.Size = new System.Drawing.Size(848, 90);
+            this.grpbChequeDetMonthlyPay.Size = new System.Drawing.Size(858, 90);
             this.grpbChequeDetMonthlyPay.Text = "Cheque Det Monthly Pay";
             this.grpbChequeDetMonthlyPay.Visible = false;
             this.grpbChequeDetMonthlyPay.Controls.Add(this.txtMonthlyPayBranchName);
@@ -1225,41 +1225,41 @@ namespace VELLENO.Forms
             // label26
             // 
             this.label26.Name = "label26";
-            this.label26.Location = new System.Drawing.Point(168, 20);
+            this.label26.Location = new System.Drawing.Point(172, 23);
             this.label26.Size = new System.Drawing.Size(110, 23);
             this.label26.Text = "Monthly Pay Bank Name :";
             // 
             // txtMonthlyPayBankName
             // 
             this.txtMonthlyPayBankName.Name = "txtMonthlyPayBankName";
-            this.txtMonthlyPayBankName.Location = new System.Drawing.Point(286, 20);
+            this.txtMonthlyPayBankName.Location = new System.Drawing.Point(287, 20);
             this.txtMonthlyPayBankName.Size = new System.Drawing.Size(150, 23);
             // 
             // label27
             // 
             this.label27.Name = "label27";
-            this.label27.Location = new System.Drawing.Point(444, 20);
+            this.label27.Location = new System.Drawing.Point(449, 23);
             this.label27.Size = new System.Drawing.Size(110, 23);
             this.label27.Text = "Monthly Pay Cheq No :";
             // 
             // txtMonthlyPayCheqNo
             // 
             this.txtMonthlyPayCheqNo.Name = "txtMonthlyPayCheqNo";
-            this.txtMonthlyPayCheqNo.Location = new System.Drawing.Point(562, 20);
+            this.txtMonthlyPayCheqNo.Location = new System.Drawing.Point(564, 20);
             this.txtMonthlyPayCheqNo.Size = new System.Drawing.Size(150, 23);
             // 
             // label28
             // 
             this.label28.Name = "label28";
-            this.label28.Location = new System.Drawing.Point(720, 20);
+            this.label28.Location = new System.Drawing.Point(10, 52);
             this.label28.Size = new System.Drawing.Size(110, 23);
             this.label28.Text = "Monthly Cheque Date :";
             // 
             // btnCloseMonthlyPay
             // 
             this.btnCloseMonthlyPay.Name = "btnCloseMonthlyPay";
-            this.btnCloseMonthlyPay.Location = new System.Drawing.Point(148, 78);
-            this.btnCloseMonthlyPay.Size = new System.Drawing.Size(80, 23);
+            this.btnCloseMonthlyPay.Location = new System.Drawing.Point(152, 78);
+            this.btnCloseMonthlyPay.Size = new System.Drawing.Size(90, 23);
             this.btnCloseMonthlyPay.Text = "Close Monthly Pay";
             this.btnCloseMonthlyPay.UseVisualStyleBackColor = true;
             this.btnCloseMonthlyPay.Click += new System.EventHandler(this.btnCloseMonthlyPay_Click);
@@ -1267,8 +1267,8 @@ namespace VELLENO.Forms
             // btnClearMonthlyPay
             // 
             this.btnClearMonthlyPay.Name = "btnClearMonthlyPay";
-            this.btnClearMonthlyPay.Location = new System.Drawing.Point(236, 78);
-            this.btnClearMonthlyPay.Size = new System.Drawing.Size(80, 23);
+            this.btnClearMonthlyPay.Location = new System.Drawing.Point(254, 78);
+            this.btnClearMonthlyPay.Size = new System.Drawing.Size(90, 23);
             this.btnClearMonthlyPay.Text = "Clear Monthly Pay";
             this.btnClearMonthlyPay.UseVisualStyleBackColor = true;
             this.btnClearMonthlyPay.Click += new System.EventHandler(this.btnClearMonthlyPay_Click);
@@ -1276,8 +1276,8 @@ namespace VELLENO.Forms
             // btnSaveMonthlyPay
             // 
             this.btnSaveMonthlyPay.Name = "btnSaveMonthlyPay";
-            this.btnSaveMonthlyPay.Location = new System.Drawing.Point(324, 78);
-            this.btnSaveMonthlyPay.Size = new System.Drawing.Size(80, 23);
+            this.btnSaveMonthlyPay.Location = new System.Drawing.Point(356, 78);
+            this.btnSaveMonthlyPay.Size = new System.Drawing.Size(90, 23);
             this.btnSaveMonthlyPay.Text = "Save Monthly Pay";
             this.btnSaveMonthlyPay.UseVisualStyleBackColor = true;
             this.btnSaveMonthlyPay.Click += new System.EventHandler(this.btnSaveMonthlyPay_Click);
@@ -1285,8 +1285,8 @@ namespace VELLENO.Forms
             // btnSetMonthlyDisc
             // 
             this.btnSetMonthlyDisc.Name = "btnSetMonthlyDisc";
-            this.btnSetMonthlyDisc.Location = new System.Drawing.Point(412, 78);
-            this.btnSetMonthlyDisc.Size = new System.Drawing.Size(80, 23);
+            this.btnSetMonthlyDisc.Location = new System.Drawing.Point(458, 78);
+            this.btnSetMonthlyDisc.Size = new System.Drawing.Size(90, 23);
             this.btnSetMonthlyDisc.Text = "Set Monthly Disc";
             this.btnSetMonthlyDisc.UseVisualStyleBackColor = true;
             this.btnSetMonthlyDisc.Click += new System.EventHandler(this.btnSetMonthlyDisc_Click);
@@ -1294,7 +1294,7 @@ namespace VELLENO.Forms
             // rdbDiscPerc
             // 
             this.rdbDiscPerc.Name = "rdbDiscPerc";
-            this.rdbDiscPerc.Location = new System.Drawing.Point(500, 78);
+            this.rdbDiscPerc.Location = new System.Drawing.Point(560, 78);
             this.rdbDiscPerc.Size = new System.Drawing.Size(130, 23);
             this.rdbDiscPerc.Text = "Disc Perc";
             this.rdbDiscPerc.UseVisualStyleBackColor = true;
@@ -1303,7 +1303,7 @@ namespace VELLENO.Forms
             // rdbDiscAmt
             // 
             this.rdbDiscAmt.Name = "rdbDiscAmt";
-            this.rdbDiscAmt.Location = new System.Drawing.Point(638, 78);
+            this.rdbDiscAmt.Location = new System.Drawing.Point(702, 78);
             this.rdbDiscAmt.Size = new System.Drawing.Size(130, 23);
             this.rdbDiscAmt.Text = "Disc Amt";
             this.rdbDiscAmt.UseVisualStyleBackColor = true;
@@ -1312,8 +1312,8 @@ namespace VELLENO.Forms
             // btnSetMonthlyTaxRate
             // 
             this.btnSetMonthlyTaxRate.Name = "btnSetMonthlyTaxRate";
-            this.btnSetMonthlyTaxRate.Location = new System.Drawing.Point(776, 78);
-            this.btnSetMonthlyTaxRate.Size = new System.Drawing.Size(80, 23);
+            this.btnSetMonthlyTaxRate.Location = new System.Drawing.Point(844, 78);
+            this.btnSetMonthlyTaxRate.Size = new System.Drawing.Size(90, 23);
             this.btnSetMonthlyTaxRate.Text = "Set Monthly Tax Rate";
             this.btnSetMonthlyTaxRate.UseVisualStyleBackColor = true;
             this.btnSetMonthlyTaxRate.Click += new System.EventHandler(this.btnSetMonthlyTaxRate_Click);
@@ -1327,14 +1327,14 @@ namespace VELLENO.Forms
             // lblChequeDate
             // 
             this.lblChequeDate.Name = "lblChequeDate";
-            this.lblChequeDate.Location = new System.Drawing.Point(10, 49);
+            this.lblChequeDate.Location = new System.Drawing.Point(726, 20);
             this.lblChequeDate.Size = new System.Drawing.Size(110, 23);
             this.lblChequeDate.Text = "Cheque Date";
             // 
             // dtMonthlyChequeDate
             // 
             this.dtMonthlyChequeDate.Name = "dtMonthlyChequeDate";
-            this.dtMonthlyChequeDate.Location = new System.Drawing.Point(128, 49);
+            this.dtMonthlyChequeDate.Location = new System.Drawing.Point(125, 49);
             this.dtMonthlyChequeDate.Size = new System.Drawing.Size(110, 23);
             // 
             // panel4
@@ -1347,8 +1347,8 @@ namespace VELLENO.Forms
             // btnMonthlyReceipt
             // 
             this.btnMonthlyReceipt.Name = "btnMonthlyReceipt";
-            this.btnMonthlyReceipt.Location = new System.Drawing.Point(168, 107);
-            this.btnMonthlyReceipt.Size = new System.Drawing.Size(80, 23);
+            this.btnMonthlyReceipt.Location = new System.Drawing.Point(172, 107);
+            this.btnMonthlyReceipt.Size = new System.Drawing.Size(90, 23);
             this.btnMonthlyReceipt.Text = "Monthly Receipt";
             this.btnMonthlyReceipt.UseVisualStyleBackColor = true;
             this.btnMonthlyReceipt.Click += new System.EventHandler(this.btnMonthlyReceipt_Click_1);
@@ -1356,40 +1356,40 @@ namespace VELLENO.Forms
             // txtSetMonthlyDisc
             // 
             this.txtSetMonthlyDisc.Name = "txtSetMonthlyDisc";
-            this.txtSetMonthlyDisc.Location = new System.Drawing.Point(256, 107);
+            this.txtSetMonthlyDisc.Location = new System.Drawing.Point(274, 107);
             this.txtSetMonthlyDisc.Size = new System.Drawing.Size(150, 23);
             // 
             // lblTaxRate
             // 
             this.lblTaxRate.Name = "lblTaxRate";
-            this.lblTaxRate.Location = new System.Drawing.Point(414, 107);
+            this.lblTaxRate.Location = new System.Drawing.Point(436, 107);
             this.lblTaxRate.Size = new System.Drawing.Size(110, 23);
             this.lblTaxRate.Text = "Tax Rate";
             // 
             // lblMonthlySubFees
             // 
             this.lblMonthlySubFees.Name = "lblMonthlySubFees";
-            this.lblMonthlySubFees.Location = new System.Drawing.Point(532, 107);
+            this.lblMonthlySubFees.Location = new System.Drawing.Point(558, 107);
             this.lblMonthlySubFees.Size = new System.Drawing.Size(110, 23);
             this.lblMonthlySubFees.Text = "Monthly Sub Fees";
             // 
             // txtTotMonthlySubFees
             // 
             this.txtTotMonthlySubFees.Name = "txtTotMonthlySubFees";
-            this.txtTotMonthlySubFees.Location = new System.Drawing.Point(650, 107);
+            this.txtTotMonthlySubFees.Location = new System.Drawing.Point(680, 107);
             this.txtTotMonthlySubFees.Size = new System.Drawing.Size(150, 23);
             // 
             // lblPercSign
             // 
             this.lblPercSign.Name = "lblPercSign";
-            this.lblPercSign.Location = new System.Drawing.Point(808, 107);
+            this.lblPercSign.Location = new System.Drawing.Point(10, 136);
             this.lblPercSign.Size = new System.Drawing.Size(110, 23);
             this.lblPercSign.Text = "Perc Sign";
             // 
             // rdbMonthlyDoublePrint
             // 
             this.rdbMonthlyDoublePrint.Name = "rdbMonthlyDoublePrint";
-            this.rdbMonthlyDoublePrint.Location = new System.Drawing.Point(10, 136);
+            this.rdbMonthlyDoublePrint.Location = new System.Drawing.Point(132, 136);
             this.rdbMonthlyDoublePrint.Size = new System.Drawing.Size(130, 23);
             this.rdbMonthlyDoublePrint.Text = "Monthly Double Print";
             this.rdbMonthlyDoublePrint.UseVisualStyleBackColor = true;
@@ -1397,7 +1397,7 @@ namespace VELLENO.Forms
             // rdbMonthlySinglePrint
             // 
             this.rdbMonthlySinglePrint.Name = "rdbMonthlySinglePrint";
-            this.rdbMonthlySinglePrint.Location = new System.Drawing.Point(148, 136);
+            this.rdbMonthlySinglePrint.Location = new System.Drawing.Point(274, 136);
             this.rdbMonthlySinglePrint.Size = new System.Drawing.Size(130, 23);
             this.rdbMonthlySinglePrint.Text = "Monthly Single Print";
             this.rdbMonthlySinglePrint.UseVisualStyleBackColor = true;
@@ -1405,33 +1405,33 @@ namespace VELLENO.Forms
             // lblInstChequeDate
             // 
             this.lblInstChequeDate.Name = "lblInstChequeDate";
-            this.lblInstChequeDate.Location = new System.Drawing.Point(10, 49);
+            this.lblInstChequeDate.Location = new System.Drawing.Point(10, 52);
             this.lblInstChequeDate.Size = new System.Drawing.Size(110, 23);
-            this.lblInstChequeDate.Text = "Inst Cheque Date";
+            this.lblInstChequeDate.Text = "Inst Cheque Date :";
             // 
             // dtInstChequeDate
             // 
             this.dtInstChequeDate.Name = "dtInstChequeDate";
-            this.dtInstChequeDate.Location = new System.Drawing.Point(128, 49);
+            this.dtInstChequeDate.Location = new System.Drawing.Point(125, 49);
             this.dtInstChequeDate.Size = new System.Drawing.Size(110, 23);
             // 
             // lblProvisionalReceipt
             // 
             this.lblProvisionalReceipt.Name = "lblProvisionalReceipt";
-            this.lblProvisionalReceipt.Location = new System.Drawing.Point(276, 165);
+            this.lblProvisionalReceipt.Location = new System.Drawing.Point(488, 165);
             this.lblProvisionalReceipt.Size = new System.Drawing.Size(110, 23);
             this.lblProvisionalReceipt.Text = "Provisional Receipt";
             // 
             // txtProvReceipt
             // 
             this.txtProvReceipt.Name = "txtProvReceipt";
-            this.txtProvReceipt.Location = new System.Drawing.Point(394, 165);
+            this.txtProvReceipt.Location = new System.Drawing.Point(610, 165);
             this.txtProvReceipt.Size = new System.Drawing.Size(150, 23);
             // 
             // txtInstTax
             // 
             this.txtInstTax.Name = "txtInstTax";
-            this.txtInstTax.Location = new System.Drawing.Point(552, 165);
+            this.txtInstTax.Location = new System.Drawing.Point(772, 165);
             this.txtInstTax.Size = new System.Drawing.Size(150, 23);
             this.txtInstTax.TextChanged += new System.EventHandler(this.txtInstTax_TextChanged);
             this.txtInstTax.Leave += new System.EventHandler(this.txtInstTax_Leave);
@@ -1439,21 +1439,21 @@ namespace VELLENO.Forms
             // label29
             // 
             this.label29.Name = "label29";
-            this.label29.Location = new System.Drawing.Point(286, 136);
+            this.label29.Location = new System.Drawing.Point(416, 139);
             this.label29.Size = new System.Drawing.Size(110, 23);
             this.label29.Text = "Reg No Monthly :";
             // 
             // txtRegNoMonthly
             // 
             this.txtRegNoMonthly.Name = "txtRegNoMonthly";
-            this.txtRegNoMonthly.Location = new System.Drawing.Point(404, 136);
+            this.txtRegNoMonthly.Location = new System.Drawing.Point(531, 136);
             this.txtRegNoMonthly.Size = new System.Drawing.Size(150, 23);
             // 
             // btnsearchRegNoMonthly
             // 
             this.btnsearchRegNoMonthly.Name = "btnsearchRegNoMonthly";
-            this.btnsearchRegNoMonthly.Location = new System.Drawing.Point(562, 136);
-            this.btnsearchRegNoMonthly.Size = new System.Drawing.Size(80, 23);
+            this.btnsearchRegNoMonthly.Location = new System.Drawing.Point(693, 136);
+            this.btnsearchRegNoMonthly.Size = new System.Drawing.Size(90, 23);
             this.btnsearchRegNoMonthly.Text = "btnsearch Reg No Monthly";
             this.btnsearchRegNoMonthly.UseVisualStyleBackColor = true;
             this.btnsearchRegNoMonthly.Click += new System.EventHandler(this.btnsearchRegNoMonthly_Click);
@@ -1461,14 +1461,14 @@ namespace VELLENO.Forms
             // label30
             // 
             this.label30.Name = "label30";
-            this.label30.Location = new System.Drawing.Point(650, 136);
+            this.label30.Location = new System.Drawing.Point(112, 168);
             this.label30.Size = new System.Drawing.Size(110, 23);
-            this.label30.Text = "Course Level M :";
+            this.label30.Text = "Contact Monthly :";
             // 
             // tabOtherFees
             // 
             this.tabOtherFees.Name = "tabOtherFees";
-            this.tabOtherFees.Location = new System.Drawing.Point(10, 2918);
+            this.tabOtherFees.Location = new System.Drawing.Point(10, 2947);
             this.tabOtherFees.Text = "Other Fees";
             this.tabOtherFees.AutoScroll = true;
             this.tabOtherFees.Controls.Add(this.groupBox3);
@@ -1477,7 +1477,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox3.Name = "groupBox3";
             this.groupBox3.Location = new System.Drawing.Point(10, 8);
-            this.groupBox3.Size = new System.Drawing.Size(936, 531);
+            this.groupBox3.Size = new System.Drawing.Size(947, 463);
             this.groupBox3.Text = "group Box3";
             this.groupBox3.Controls.Add(this.rdbOthFDoubleRecpt);
             this.groupBox3.Controls.Add(this.rdbOthFSingleRecpt);
@@ -1524,7 +1524,7 @@ namespace VELLENO.Forms
             // rdbOthFSingleRecpt
             // 
             this.rdbOthFSingleRecpt.Name = "rdbOthFSingleRecpt";
-            this.rdbOthFSingleRecpt.Location = new System.Drawing.Point(148, 20);
+            this.rdbOthFSingleRecpt.Location = new System.Drawing.Point(152, 20);
             this.rdbOthFSingleRecpt.Size = new System.Drawing.Size(130, 23);
             this.rdbOthFSingleRecpt.Text = "Oth FSingle Recpt";
             this.rdbOthFSingleRecpt.UseVisualStyleBackColor = true;
@@ -1532,8 +1532,8 @@ namespace VELLENO.Forms
             // btnOthFReceipt
             // 
             this.btnOthFReceipt.Name = "btnOthFReceipt";
-            this.btnOthFReceipt.Location = new System.Drawing.Point(286, 20);
-            this.btnOthFReceipt.Size = new System.Drawing.Size(80, 23);
+            this.btnOthFReceipt.Location = new System.Drawing.Point(294, 20);
+            this.btnOthFReceipt.Size = new System.Drawing.Size(90, 23);
             this.btnOthFReceipt.Text = "Oth FReceipt";
             this.btnOthFReceipt.UseVisualStyleBackColor = true;
             this.btnOthFReceipt.Click += new System.EventHandler(this.btnOthFReceipt_Click);
@@ -1548,14 +1548,14 @@ namespace VELLENO.Forms
             // txtOthFRegNo
             // 
             this.txtOthFRegNo.Name = "txtOthFRegNo";
-            this.txtOthFRegNo.Location = new System.Drawing.Point(374, 20);
+            this.txtOthFRegNo.Location = new System.Drawing.Point(396, 20);
             this.txtOthFRegNo.Size = new System.Drawing.Size(150, 23);
             // 
             // btnOthFGo
             // 
             this.btnOthFGo.Name = "btnOthFGo";
-            this.btnOthFGo.Location = new System.Drawing.Point(532, 20);
-            this.btnOthFGo.Size = new System.Drawing.Size(80, 23);
+            this.btnOthFGo.Location = new System.Drawing.Point(558, 20);
+            this.btnOthFGo.Size = new System.Drawing.Size(90, 23);
             this.btnOthFGo.Text = "Oth FGo";
             this.btnOthFGo.UseVisualStyleBackColor = true;
             this.btnOthFGo.Click += new System.EventHandler(this.btnOthFGo_Click);
@@ -1563,21 +1563,21 @@ namespace VELLENO.Forms
             // label48
             // 
             this.label48.Name = "label48";
-            this.label48.Location = new System.Drawing.Point(620, 20);
+            this.label48.Location = new System.Drawing.Point(660, 23);
             this.label48.Size = new System.Drawing.Size(110, 23);
             this.label48.Text = "Oth FStud Name :";
             // 
             // label49
             // 
             this.label49.Name = "label49";
-            this.label49.Location = new System.Drawing.Point(738, 20);
+            this.label49.Location = new System.Drawing.Point(438, 52);
             this.label49.Size = new System.Drawing.Size(110, 23);
-            this.label49.Text = "Other Fees :";
+            this.label49.Text = "Oth FProv Recpt :";
             // 
             // ddlOthFStudName
             // 
             this.ddlOthFStudName.Name = "ddlOthFStudName";
-            this.ddlOthFStudName.Location = new System.Drawing.Point(10, 49);
+            this.ddlOthFStudName.Location = new System.Drawing.Point(775, 20);
             this.ddlOthFStudName.Size = new System.Drawing.Size(150, 23);
             this.ddlOthFStudName.FormattingEnabled = true;
             this.ddlOthFStudName.SelectedIndexChanged += new System.EventHandler(this.ddlOthFStudName_SelectedIndexChanged);
@@ -1594,15 +1594,15 @@ namespace VELLENO.Forms
             // lblOtherFeesType
             // 
             this.lblOtherFeesType.Name = "lblOtherFeesType";
-            this.lblOtherFeesType.Location = new System.Drawing.Point(168, 49);
+            this.lblOtherFeesType.Location = new System.Drawing.Point(10, 49);
             this.lblOtherFeesType.Size = new System.Drawing.Size(110, 23);
             this.lblOtherFeesType.Text = "Other Fees Type";
             // 
             // txtOthFClose
             // 
             this.txtOthFClose.Name = "txtOthFClose";
-            this.txtOthFClose.Location = new System.Drawing.Point(286, 49);
-            this.txtOthFClose.Size = new System.Drawing.Size(80, 23);
+            this.txtOthFClose.Location = new System.Drawing.Point(132, 49);
+            this.txtOthFClose.Size = new System.Drawing.Size(90, 23);
             this.txtOthFClose.Text = "Oth FClose";
             this.txtOthFClose.UseVisualStyleBackColor = true;
             this.txtOthFClose.Click += new System.EventHandler(this.txtOthFClose_Click);
@@ -1610,8 +1610,8 @@ namespace VELLENO.Forms
             // txtOthFClear
             // 
             this.txtOthFClear.Name = "txtOthFClear";
-            this.txtOthFClear.Location = new System.Drawing.Point(374, 49);
-            this.txtOthFClear.Size = new System.Drawing.Size(80, 23);
+            this.txtOthFClear.Location = new System.Drawing.Point(234, 49);
+            this.txtOthFClear.Size = new System.Drawing.Size(90, 23);
             this.txtOthFClear.Text = "Oth FClear";
             this.txtOthFClear.UseVisualStyleBackColor = true;
             this.txtOthFClear.Click += new System.EventHandler(this.txtOthFClear_Click);
@@ -1619,8 +1619,8 @@ namespace VELLENO.Forms
             // btnOthFSave
             // 
             this.btnOthFSave.Name = "btnOthFSave";
-            this.btnOthFSave.Location = new System.Drawing.Point(462, 49);
-            this.btnOthFSave.Size = new System.Drawing.Size(80, 23);
+            this.btnOthFSave.Location = new System.Drawing.Point(336, 49);
+            this.btnOthFSave.Size = new System.Drawing.Size(90, 23);
             this.btnOthFSave.Text = "Oth FSave";
             this.btnOthFSave.UseVisualStyleBackColor = true;
             this.btnOthFSave.Click += new System.EventHandler(this.btnOthFSave_Click);
@@ -1635,47 +1635,47 @@ namespace VELLENO.Forms
             // txtOthFProvRecpt
             // 
             this.txtOthFProvRecpt.Name = "txtOthFProvRecpt";
-            this.txtOthFProvRecpt.Location = new System.Drawing.Point(550, 49);
+            this.txtOthFProvRecpt.Location = new System.Drawing.Point(553, 49);
             this.txtOthFProvRecpt.Size = new System.Drawing.Size(150, 23);
             // 
             // label51
             // 
             this.label51.Name = "label51";
-            this.label51.Location = new System.Drawing.Point(708, 49);
+            this.label51.Location = new System.Drawing.Point(10, 81);
             this.label51.Size = new System.Drawing.Size(110, 23);
             this.label51.Text = "Other Fee Amt :";
             // 
             // txtOtherFeeAmt
             // 
             this.txtOtherFeeAmt.Name = "txtOtherFeeAmt";
-            this.txtOtherFeeAmt.Location = new System.Drawing.Point(10, 78);
+            this.txtOtherFeeAmt.Location = new System.Drawing.Point(125, 78);
             this.txtOtherFeeAmt.Size = new System.Drawing.Size(150, 23);
             // 
             // lblOtherFees
             // 
             this.lblOtherFees.Name = "lblOtherFees";
-            this.lblOtherFees.Location = new System.Drawing.Point(168, 78);
+            this.lblOtherFees.Location = new System.Drawing.Point(287, 78);
             this.lblOtherFees.Size = new System.Drawing.Size(110, 23);
             this.lblOtherFees.Text = "Other Fees";
             // 
             // label54
             // 
             this.label54.Name = "label54";
-            this.label54.Location = new System.Drawing.Point(286, 78);
+            this.label54.Location = new System.Drawing.Point(409, 81);
             this.label54.Size = new System.Drawing.Size(110, 23);
             this.label54.Text = "Oth FTax Rate :";
             // 
             // txtOthFTaxRate
             // 
             this.txtOthFTaxRate.Name = "txtOthFTaxRate";
-            this.txtOthFTaxRate.Location = new System.Drawing.Point(404, 78);
+            this.txtOthFTaxRate.Location = new System.Drawing.Point(524, 78);
             this.txtOthFTaxRate.Size = new System.Drawing.Size(150, 23);
             // 
             // btnSetOthFTax
             // 
             this.btnSetOthFTax.Name = "btnSetOthFTax";
-            this.btnSetOthFTax.Location = new System.Drawing.Point(562, 78);
-            this.btnSetOthFTax.Size = new System.Drawing.Size(80, 23);
+            this.btnSetOthFTax.Location = new System.Drawing.Point(686, 78);
+            this.btnSetOthFTax.Size = new System.Drawing.Size(90, 23);
             this.btnSetOthFTax.Text = "Set Oth FTax";
             this.btnSetOthFTax.UseVisualStyleBackColor = true;
             this.btnSetOthFTax.Click += new System.EventHandler(this.btnSetOthFTax_Click);
@@ -1683,7 +1683,7 @@ namespace VELLENO.Forms
             // chkOthFCheque
             // 
             this.chkOthFCheque.Name = "chkOthFCheque";
-            this.chkOthFCheque.Location = new System.Drawing.Point(650, 78);
+            this.chkOthFCheque.Location = new System.Drawing.Point(788, 78);
             this.chkOthFCheque.Size = new System.Drawing.Size(130, 23);
             this.chkOthFCheque.Text = "Oth FCheque";
             this.chkOthFCheque.UseVisualStyleBackColor = true;
@@ -1692,7 +1692,7 @@ namespace VELLENO.Forms
             // dtOthFPayDate
             // 
             this.dtOthFPayDate.Name = "dtOthFPayDate";
-            this.dtOthFPayDate.Location = new System.Drawing.Point(788, 78);
+            this.dtOthFPayDate.Location = new System.Drawing.Point(10, 107);
             this.dtOthFPayDate.Size = new System.Drawing.Size(110, 23);
             this.dtOthFPayDate.ValueChanged += new System.EventHandler(this.dtOthFPayDate_ValueChanged);
             this.dtOthFPayDate.Leave += new System.EventHandler(this.dtOthFPayDate_Leave);
@@ -1700,8 +1700,8 @@ namespace VELLENO.Forms
             // grpbOthFChequeDetl
             // 
             this.grpbOthFChequeDetl.Name = "grpbOthFChequeDetl";
-            this.grpbOthFChequeDetl.Location = new System.Drawing.Point(10, 425);
-            this.grpbOthFChequeDetl.Size = new System.Drawing.Size(808, 90);
+            this.grpbOthFChequeDetl.Location = new System.Drawing.Point(220, 357);
+            this.grpbOthFChequeDetl.Size = new System.Drawing.Size(696, 90);
             this.grpbOthFChequeDetl.Text = "Oth FCheque Detl";
             this.grpbOthFChequeDetl.Visible = false;
             this.grpbOthFChequeDetl.Controls.Add(this.dtOthFChequeDate);
@@ -1722,79 +1722,79 @@ namespace VELLENO.Forms
             // label55
             // 
             this.label55.Name = "label55";
-            this.label55.Location = new System.Drawing.Point(128, 20);
+            this.label55.Location = new System.Drawing.Point(132, 23);
             this.label55.Size = new System.Drawing.Size(110, 23);
             this.label55.Text = "Oth FBranch :";
             // 
             // txtOthFBranch
             // 
             this.txtOthFBranch.Name = "txtOthFBranch";
-            this.txtOthFBranch.Location = new System.Drawing.Point(246, 20);
+            this.txtOthFBranch.Location = new System.Drawing.Point(247, 20);
             this.txtOthFBranch.Size = new System.Drawing.Size(150, 23);
             // 
             // label56
             // 
             this.label56.Name = "label56";
-            this.label56.Location = new System.Drawing.Point(404, 20);
+            this.label56.Location = new System.Drawing.Point(409, 23);
             this.label56.Size = new System.Drawing.Size(110, 23);
             this.label56.Text = "Oth FBank Name :";
             // 
             // txtOthFBankName
             // 
             this.txtOthFBankName.Name = "txtOthFBankName";
-            this.txtOthFBankName.Location = new System.Drawing.Point(522, 20);
+            this.txtOthFBankName.Location = new System.Drawing.Point(524, 20);
             this.txtOthFBankName.Size = new System.Drawing.Size(150, 23);
             // 
             // label57
             // 
             this.label57.Name = "label57";
-            this.label57.Location = new System.Drawing.Point(680, 20);
+            this.label57.Location = new System.Drawing.Point(10, 52);
             this.label57.Size = new System.Drawing.Size(110, 23);
             this.label57.Text = "Oth FCheque No :";
             // 
             // txtOthFChequeNo
             // 
             this.txtOthFChequeNo.Name = "txtOthFChequeNo";
-            this.txtOthFChequeNo.Location = new System.Drawing.Point(10, 49);
+            this.txtOthFChequeNo.Location = new System.Drawing.Point(125, 49);
             this.txtOthFChequeNo.Size = new System.Drawing.Size(150, 23);
             // 
             // label58
             // 
             this.label58.Name = "label58";
-            this.label58.Location = new System.Drawing.Point(168, 49);
+            this.label58.Location = new System.Drawing.Point(287, 49);
             this.label58.Size = new System.Drawing.Size(110, 23);
             this.label58.Text = "";
             // 
             // txtTotalOthFPayAmt
             // 
             this.txtTotalOthFPayAmt.Name = "txtTotalOthFPayAmt";
-            this.txtTotalOthFPayAmt.Location = new System.Drawing.Point(10, 107);
+            this.txtTotalOthFPayAmt.Location = new System.Drawing.Point(132, 107);
             this.txtTotalOthFPayAmt.Size = new System.Drawing.Size(150, 23);
             // 
             // txtOthFTaxAmt
             // 
             this.txtOthFTaxAmt.Name = "txtOthFTaxAmt";
-            this.txtOthFTaxAmt.Location = new System.Drawing.Point(168, 107);
+            this.txtOthFTaxAmt.Location = new System.Drawing.Point(294, 107);
             this.txtOthFTaxAmt.Size = new System.Drawing.Size(150, 23);
             // 
             // label60
             // 
             this.label60.Name = "label60";
-            this.label60.Location = new System.Drawing.Point(326, 107);
+            this.label60.Location = new System.Drawing.Point(10, 139);
             this.label60.Size = new System.Drawing.Size(110, 23);
-            this.label60.Text = "Search Contact OF :";
+            this.label60.Text = "Contact Other Fee :";
             // 
             // label61
             // 
             this.label61.Name = "label61";
-            this.label61.Location = new System.Drawing.Point(444, 107);
+            this.label61.Location = new System.Drawing.Point(456, 107);
             this.label61.Size = new System.Drawing.Size(110, 23);
-            this.label61.Text = "Contact Other Fee :";
+            this.label61.Text = "";
             // 
             // label63
             // 
             this.label63.Name = "label63";
-            this.label63.Location = new System.Drawing.Point(562, 107);
+            this.label63.Location = new System.Drawing.Point(578, 107);
             this.label63.Size = new System.Drawing.Size(110, 23);
             this.label63.Text = "";
             // 
@@ -2036,7 +2036,7 @@ namespace VELLENO.Forms
             // 
             this.gbInstallmentPayment.Name = "gbInstallmentPayment";
             this.gbInstallmentPayment.Location = new System.Drawing.Point(10, 8);
-            this.gbInstallmentPayment.Size = new System.Drawing.Size(956, 1297);
+            this.gbInstallmentPayment.Size = new System.Drawing.Size(953, 1326);
             this.gbInstallmentPayment.Text = "Installment Payment";
             this.gbInstallmentPayment.Controls.Add(this.panel1);
             this.gbInstallmentPayment.Controls.Add(this.lblStudName);
@@ -2100,7 +2100,7 @@ namespace VELLENO.Forms
             // 
             this.gbModifyPayment.Name = "gbModifyPayment";
             this.gbModifyPayment.Location = new System.Drawing.Point(10, 8);
-            this.gbModifyPayment.Size = new System.Drawing.Size(886, 307);
+            this.gbModifyPayment.Size = new System.Drawing.Size(920, 307);
             this.gbModifyPayment.Text = "Modify Payment";
             this.gbModifyPayment.Controls.Add(this.rdbRegNo);
             this.gbModifyPayment.Controls.Add(this.rdbDate);
@@ -2123,7 +2123,7 @@ namespace VELLENO.Forms
             // 
             this.gbRefund.Name = "gbRefund";
             this.gbRefund.Location = new System.Drawing.Point(10, 8);
-            this.gbRefund.Size = new System.Drawing.Size(914, 119);
+            this.gbRefund.Size = new System.Drawing.Size(887, 119);
             this.gbRefund.Text = "Refund";
             this.gbRefund.Controls.Add(this.btnSearchContactRefund);
             this.gbRefund.Controls.Add(this.label21);
@@ -2145,8 +2145,8 @@ namespace VELLENO.Forms
             // groupBox6
             // 
             this.groupBox6.Name = "groupBox6";
-            this.groupBox6.Location = new System.Drawing.Point(620, 913);
-            this.groupBox6.Size = new System.Drawing.Size(296, 61);
+            this.groupBox6.Location = new System.Drawing.Point(620, 942);
+            this.groupBox6.Size = new System.Drawing.Size(304, 61);
             this.groupBox6.Text = "group Box6";
             this.groupBox6.Controls.Add(this.rdbCourseLevel);
             this.groupBox6.Controls.Add(this.rdbSubjectLevel);
@@ -2162,7 +2162,7 @@ namespace VELLENO.Forms
             // rdbSubjectLevel
             // 
             this.rdbSubjectLevel.Name = "rdbSubjectLevel";
-            this.rdbSubjectLevel.Location = new System.Drawing.Point(148, 20);
+            this.rdbSubjectLevel.Location = new System.Drawing.Point(152, 20);
             this.rdbSubjectLevel.Size = new System.Drawing.Size(130, 23);
             this.rdbSubjectLevel.Text = "Subject Level";
             this.rdbSubjectLevel.UseVisualStyleBackColor = true;
@@ -2171,14 +2171,14 @@ namespace VELLENO.Forms
             // label50
             // 
             this.label50.Name = "label50";
-            this.label50.Location = new System.Drawing.Point(710, 165);
+            this.label50.Location = new System.Drawing.Point(234, 244);
             this.label50.Size = new System.Drawing.Size(110, 23);
-            this.label50.Text = "Course Level :";
+            this.label50.Text = "Contact No :";
             // 
             // lstCourseLevel
             // 
             this.lstCourseLevel.Name = "lstCourseLevel";
-            this.lstCourseLevel.Location = new System.Drawing.Point(10, 1101);
+            this.lstCourseLevel.Location = new System.Drawing.Point(10, 1130);
             this.lstCourseLevel.Size = new System.Drawing.Size(600, 180);
             this.lstCourseLevel.CheckBoxes = true;
             this.lstCourseLevel.View = System.Windows.Forms.View.List;
@@ -2188,7 +2188,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox7.Name = "groupBox7";
             this.groupBox7.Location = new System.Drawing.Point(220, 484);
-            this.groupBox7.Size = new System.Drawing.Size(296, 61);
+            this.groupBox7.Size = new System.Drawing.Size(304, 61);
             this.groupBox7.Text = "group Box7";
             this.groupBox7.Controls.Add(this.rdbCourseLevel_M);
             this.groupBox7.Controls.Add(this.rdbSubjectLevel_M);
@@ -2204,7 +2204,7 @@ namespace VELLENO.Forms
             // rdbSubjectLevel_M
             // 
             this.rdbSubjectLevel_M.Name = "rdbSubjectLevel_M";
-            this.rdbSubjectLevel_M.Location = new System.Drawing.Point(148, 20);
+            this.rdbSubjectLevel_M.Location = new System.Drawing.Point(152, 20);
             this.rdbSubjectLevel_M.Size = new System.Drawing.Size(130, 23);
             this.rdbSubjectLevel_M.Text = "Subject Level M";
             this.rdbSubjectLevel_M.UseVisualStyleBackColor = true;
@@ -2213,9 +2213,9 @@ namespace VELLENO.Forms
             // label52
             // 
             this.label52.Name = "label52";
-            this.label52.Location = new System.Drawing.Point(768, 136);
+            this.label52.Location = new System.Drawing.Point(795, 136);
             this.label52.Size = new System.Drawing.Size(110, 23);
-            this.label52.Text = "Search Contact Mon :";
+            this.label52.Text = "";
             // 
             // lstCourseLevel_M
             // 
@@ -2229,15 +2229,15 @@ namespace VELLENO.Forms
             // label53
             // 
             this.label53.Name = "label53";
-            this.label53.Location = new System.Drawing.Point(828, 165);
+            this.label53.Location = new System.Drawing.Point(10, 241);
             this.label53.Size = new System.Drawing.Size(110, 23);
-            this.label53.Text = "Search By Contact I :";
+            this.label53.Text = "";
             // 
             // btnSearchByContactI
             // 
             this.btnSearchByContactI.Name = "btnSearchByContactI";
-            this.btnSearchByContactI.Location = new System.Drawing.Point(10, 241);
-            this.btnSearchByContactI.Size = new System.Drawing.Size(80, 23);
+            this.btnSearchByContactI.Location = new System.Drawing.Point(132, 241);
+            this.btnSearchByContactI.Size = new System.Drawing.Size(90, 23);
             this.btnSearchByContactI.Text = "Search By Contact I";
             this.btnSearchByContactI.UseVisualStyleBackColor = true;
             this.btnSearchByContactI.Click += new System.EventHandler(this.btnSearchByContactI_Click);
@@ -2245,14 +2245,14 @@ namespace VELLENO.Forms
             // txtContactNo
             // 
             this.txtContactNo.Name = "txtContactNo";
-            this.txtContactNo.Location = new System.Drawing.Point(98, 241);
+            this.txtContactNo.Location = new System.Drawing.Point(349, 241);
             this.txtContactNo.Size = new System.Drawing.Size(150, 23);
             // 
             // btnSearchContactMon
             // 
             this.btnSearchContactMon.Name = "btnSearchContactMon";
             this.btnSearchContactMon.Location = new System.Drawing.Point(10, 165);
-            this.btnSearchContactMon.Size = new System.Drawing.Size(80, 23);
+            this.btnSearchContactMon.Size = new System.Drawing.Size(90, 23);
             this.btnSearchContactMon.Text = "Search Contact Mon";
             this.btnSearchContactMon.UseVisualStyleBackColor = true;
             this.btnSearchContactMon.Click += new System.EventHandler(this.btnSearchContactMon_Click);
@@ -2260,21 +2260,21 @@ namespace VELLENO.Forms
             // txtContactMonthly
             // 
             this.txtContactMonthly.Name = "txtContactMonthly";
-            this.txtContactMonthly.Location = new System.Drawing.Point(98, 165);
+            this.txtContactMonthly.Location = new System.Drawing.Point(227, 165);
             this.txtContactMonthly.Size = new System.Drawing.Size(150, 23);
             // 
             // label59
             // 
             this.label59.Name = "label59";
-            this.label59.Location = new System.Drawing.Point(256, 165);
+            this.label59.Location = new System.Drawing.Point(389, 165);
             this.label59.Size = new System.Drawing.Size(110, 23);
             this.label59.Text = "";
             // 
             // btnSearchContactOF
             // 
             this.btnSearchContactOF.Name = "btnSearchContactOF";
-            this.btnSearchContactOF.Location = new System.Drawing.Point(680, 107);
-            this.btnSearchContactOF.Size = new System.Drawing.Size(80, 23);
+            this.btnSearchContactOF.Location = new System.Drawing.Point(700, 107);
+            this.btnSearchContactOF.Size = new System.Drawing.Size(90, 23);
             this.btnSearchContactOF.Text = "Search Contact OF";
             this.btnSearchContactOF.UseVisualStyleBackColor = true;
             this.btnSearchContactOF.Click += new System.EventHandler(this.btnSearchContactOF_Click);
@@ -2282,13 +2282,13 @@ namespace VELLENO.Forms
             // txtContactOtherFee
             // 
             this.txtContactOtherFee.Name = "txtContactOtherFee";
-            this.txtContactOtherFee.Location = new System.Drawing.Point(768, 107);
+            this.txtContactOtherFee.Location = new System.Drawing.Point(125, 136);
             this.txtContactOtherFee.Size = new System.Drawing.Size(150, 23);
             // 
             // label62
             // 
             this.label62.Name = "label62";
-            this.label62.Location = new System.Drawing.Point(10, 136);
+            this.label62.Location = new System.Drawing.Point(287, 136);
             this.label62.Size = new System.Drawing.Size(110, 23);
             this.label62.Text = "";
             // 
@@ -2296,7 +2296,7 @@ namespace VELLENO.Forms
             // 
             this.btnSearchContactRefund.Name = "btnSearchContactRefund";
             this.btnSearchContactRefund.Location = new System.Drawing.Point(10, 20);
-            this.btnSearchContactRefund.Size = new System.Drawing.Size(80, 23);
+            this.btnSearchContactRefund.Size = new System.Drawing.Size(90, 23);
             this.btnSearchContactRefund.Text = "Search Contact Refund";
             this.btnSearchContactRefund.UseVisualStyleBackColor = true;
             this.btnSearchContactRefund.Click += new System.EventHandler(this.btnSearchContactRefund_Click);
@@ -2304,106 +2304,106 @@ namespace VELLENO.Forms
             // label21
             // 
             this.label21.Name = "label21";
-            this.label21.Location = new System.Drawing.Point(98, 20);
+            this.label21.Location = new System.Drawing.Point(112, 23);
             this.label21.Size = new System.Drawing.Size(110, 23);
             this.label21.Text = "Contact Refund :";
             // 
             // txtContactRefund
             // 
             this.txtContactRefund.Name = "txtContactRefund";
-            this.txtContactRefund.Location = new System.Drawing.Point(216, 20);
+            this.txtContactRefund.Location = new System.Drawing.Point(227, 20);
             this.txtContactRefund.Size = new System.Drawing.Size(150, 23);
             // 
             // lblRefundableAmount
             // 
             this.lblRefundableAmount.Name = "lblRefundableAmount";
-            this.lblRefundableAmount.Location = new System.Drawing.Point(374, 20);
+            this.lblRefundableAmount.Location = new System.Drawing.Point(389, 20);
             this.lblRefundableAmount.Size = new System.Drawing.Size(110, 23);
             this.lblRefundableAmount.Text = "Refundable Amount";
             // 
             // label64
             // 
             this.label64.Name = "label64";
-            this.label64.Location = new System.Drawing.Point(492, 20);
+            this.label64.Location = new System.Drawing.Point(560, 52);
             this.label64.Size = new System.Drawing.Size(110, 23);
-            this.label64.Text = "Refund Close :";
+            this.label64.Text = "Refund Amount :";
             // 
             // lblAlreadyRefunded
             // 
             this.lblAlreadyRefunded.Name = "lblAlreadyRefunded";
-            this.lblAlreadyRefunded.Location = new System.Drawing.Point(610, 20);
+            this.lblAlreadyRefunded.Location = new System.Drawing.Point(511, 20);
             this.lblAlreadyRefunded.Size = new System.Drawing.Size(110, 23);
             this.lblAlreadyRefunded.Text = "Already Refunded";
             // 
             // label20
             // 
             this.label20.Name = "label20";
-            this.label20.Location = new System.Drawing.Point(728, 20);
+            this.label20.Location = new System.Drawing.Point(10, 81);
             this.label20.Size = new System.Drawing.Size(110, 23);
-            this.label20.Text = "Refund Receipt :";
+            this.label20.Text = "cls Combo Box1 :";
             // 
             // label17
             // 
             this.label17.Name = "label17";
-            this.label17.Location = new System.Drawing.Point(10, 49);
+            this.label17.Location = new System.Drawing.Point(633, 20);
             this.label17.Size = new System.Drawing.Size(110, 23);
-            this.label17.Text = "Refund Save :";
+            this.label17.Text = "";
             // 
             // lblTotalAountPaid
             // 
             this.lblTotalAountPaid.Name = "lblTotalAountPaid";
-            this.lblTotalAountPaid.Location = new System.Drawing.Point(128, 49);
+            this.lblTotalAountPaid.Location = new System.Drawing.Point(755, 20);
             this.lblTotalAountPaid.Size = new System.Drawing.Size(110, 23);
             this.lblTotalAountPaid.Text = "Total Aount Paid";
             // 
             // label18
             // 
             this.label18.Name = "label18";
-            this.label18.Location = new System.Drawing.Point(246, 49);
+            this.label18.Location = new System.Drawing.Point(10, 49);
             this.label18.Size = new System.Drawing.Size(110, 23);
-            this.label18.Text = "Refund Amount :";
+            this.label18.Text = "";
             // 
             // label19
             // 
             this.label19.Name = "label19";
-            this.label19.Location = new System.Drawing.Point(364, 49);
+            this.label19.Location = new System.Drawing.Point(132, 49);
             this.label19.Size = new System.Drawing.Size(110, 23);
-            this.label19.Text = "cls Combo Box1 :";
+            this.label19.Text = "";
             // 
             // btnRefundClose
             // 
             this.btnRefundClose.Name = "btnRefundClose";
-            this.btnRefundClose.Location = new System.Drawing.Point(482, 49);
-            this.btnRefundClose.Size = new System.Drawing.Size(80, 23);
+            this.btnRefundClose.Location = new System.Drawing.Point(254, 49);
+            this.btnRefundClose.Size = new System.Drawing.Size(90, 23);
             this.btnRefundClose.Text = "Refund Close";
             this.btnRefundClose.UseVisualStyleBackColor = true;
             // 
             // btnRefundReceipt
             // 
             this.btnRefundReceipt.Name = "btnRefundReceipt";
-            this.btnRefundReceipt.Location = new System.Drawing.Point(570, 49);
-            this.btnRefundReceipt.Size = new System.Drawing.Size(80, 23);
+            this.btnRefundReceipt.Location = new System.Drawing.Point(356, 49);
+            this.btnRefundReceipt.Size = new System.Drawing.Size(90, 23);
             this.btnRefundReceipt.Text = "Refund Receipt";
             this.btnRefundReceipt.UseVisualStyleBackColor = true;
             // 
             // btnRefundSave
             // 
             this.btnRefundSave.Name = "btnRefundSave";
-            this.btnRefundSave.Location = new System.Drawing.Point(658, 49);
-            this.btnRefundSave.Size = new System.Drawing.Size(80, 23);
+            this.btnRefundSave.Location = new System.Drawing.Point(458, 49);
+            this.btnRefundSave.Size = new System.Drawing.Size(90, 23);
             this.btnRefundSave.Text = "Refund Save";
             this.btnRefundSave.UseVisualStyleBackColor = true;
             // 
             // txtRefundAmount
             // 
             this.txtRefundAmount.Name = "txtRefundAmount";
-            this.txtRefundAmount.Location = new System.Drawing.Point(746, 49);
+            this.txtRefundAmount.Location = new System.Drawing.Point(675, 49);
             this.txtRefundAmount.Size = new System.Drawing.Size(150, 23);
             // 
             // clsComboBox1
             // 
             this.clsComboBox1.Name = "clsComboBox1";
-            this.clsComboBox1.Location = new System.Drawing.Point(10, 78);
+            this.clsComboBox1.Location = new System.Drawing.Point(125, 78);
             this.clsComboBox1.Size = new System.Drawing.Size(150, 23);
             this.clsComboBox1.FormattingEnabled = true;
             // 
@@ -2418,7 +2418,7 @@ namespace VELLENO.Forms
             // rdbDate
             // 
             this.rdbDate.Name = "rdbDate";
-            this.rdbDate.Location = new System.Drawing.Point(148, 20);
+            this.rdbDate.Location = new System.Drawing.Point(152, 20);
             this.rdbDate.Size = new System.Drawing.Size(130, 23);
             this.rdbDate.Text = "Date";
             this.rdbDate.UseVisualStyleBackColor = true;
@@ -2427,7 +2427,7 @@ namespace VELLENO.Forms
             // rdbname
             // 
             this.rdbname.Name = "rdbname";
-            this.rdbname.Location = new System.Drawing.Point(286, 20);
+            this.rdbname.Location = new System.Drawing.Point(294, 20);
             this.rdbname.Size = new System.Drawing.Size(130, 23);
             this.rdbname.Text = "rdbname";
             this.rdbname.UseVisualStyleBackColor = true;
@@ -2436,15 +2436,15 @@ namespace VELLENO.Forms
             // label16
             // 
             this.label16.Name = "label16";
-            this.label16.Location = new System.Drawing.Point(424, 20);
+            this.label16.Location = new System.Drawing.Point(538, 23);
             this.label16.Size = new System.Drawing.Size(110, 23);
-            this.label16.Text = "button1 :";
+            this.label16.Text = "dtto :";
             // 
             // button1
             // 
             this.button1.Name = "button1";
-            this.button1.Location = new System.Drawing.Point(542, 20);
-            this.button1.Size = new System.Drawing.Size(80, 23);
+            this.button1.Location = new System.Drawing.Point(436, 20);
+            this.button1.Size = new System.Drawing.Size(90, 23);
             this.button1.Text = "button1";
             this.button1.UseVisualStyleBackColor = true;
             this.button1.Click += new System.EventHandler(this.button1_Click);
@@ -2452,51 +2452,51 @@ namespace VELLENO.Forms
             // dtto
             // 
             this.dtto.Name = "dtto";
-            this.dtto.Location = new System.Drawing.Point(630, 20);
+            this.dtto.Location = new System.Drawing.Point(653, 20);
             this.dtto.Size = new System.Drawing.Size(110, 23);
             this.dtto.Leave += new System.EventHandler(this.dtto_Leave);
             // 
             // dtfrom
             // 
             this.dtfrom.Name = "dtfrom";
-            this.dtfrom.Location = new System.Drawing.Point(748, 20);
+            this.dtfrom.Location = new System.Drawing.Point(775, 20);
             this.dtfrom.Size = new System.Drawing.Size(110, 23);
             this.dtfrom.Leave += new System.EventHandler(this.dtfrom_Leave);
             // 
             // label6
             // 
             this.label6.Name = "label6";
-            this.label6.Location = new System.Drawing.Point(10, 49);
+            this.label6.Location = new System.Drawing.Point(10, 52);
             this.label6.Size = new System.Drawing.Size(110, 23);
             this.label6.Text = "Reg No :";
             // 
             // label5
             // 
             this.label5.Name = "label5";
-            this.label5.Location = new System.Drawing.Point(128, 49);
+            this.label5.Location = new System.Drawing.Point(491, 52);
             this.label5.Size = new System.Drawing.Size(110, 23);
-            this.label5.Text = "com Button3 :";
+            this.label5.Text = "Student :";
             // 
             // txtRegNo
             // 
             this.txtRegNo.Name = "txtRegNo";
-            this.txtRegNo.Location = new System.Drawing.Point(246, 49);
+            this.txtRegNo.Location = new System.Drawing.Point(125, 49);
             this.txtRegNo.Size = new System.Drawing.Size(150, 23);
             this.txtRegNo.TextChanged += new System.EventHandler(this.txtRegNo_TextChanged);
             // 
             // comButton3
             // 
             this.comButton3.Name = "comButton3";
-            this.comButton3.Location = new System.Drawing.Point(404, 49);
-            this.comButton3.Size = new System.Drawing.Size(80, 23);
+            this.comButton3.Location = new System.Drawing.Point(287, 49);
+            this.comButton3.Size = new System.Drawing.Size(90, 23);
             this.comButton3.Text = "com Button3";
             this.comButton3.UseVisualStyleBackColor = true;
             // 
             // comButton1
             // 
             this.comButton1.Name = "comButton1";
-            this.comButton1.Location = new System.Drawing.Point(492, 49);
-            this.comButton1.Size = new System.Drawing.Size(80, 23);
+            this.comButton1.Location = new System.Drawing.Point(389, 49);
+            this.comButton1.Size = new System.Drawing.Size(90, 23);
             this.comButton1.Text = "com Button1";
             this.comButton1.UseVisualStyleBackColor = true;
             // 
@@ -2510,7 +2510,7 @@ namespace VELLENO.Forms
             // cmbStudent
             // 
             this.cmbStudent.Name = "cmbStudent";
-            this.cmbStudent.Location = new System.Drawing.Point(580, 49);
+            this.cmbStudent.Location = new System.Drawing.Point(606, 49);
             this.cmbStudent.Size = new System.Drawing.Size(150, 23);
             this.cmbStudent.FormattingEnabled = true;
             this.cmbStudent.SelectedIndexChanged += new System.EventHandler(this.cmbStudent_SelectedIndexChanged);
@@ -2518,7 +2518,7 @@ namespace VELLENO.Forms
             // rdbSearchByContactNo
             // 
             this.rdbSearchByContactNo.Name = "rdbSearchByContactNo";
-            this.rdbSearchByContactNo.Location = new System.Drawing.Point(738, 49);
+            this.rdbSearchByContactNo.Location = new System.Drawing.Point(768, 49);
             this.rdbSearchByContactNo.Size = new System.Drawing.Size(130, 23);
             this.rdbSearchByContactNo.Text = "Search By Contact No";
             this.rdbSearchByContactNo.UseVisualStyleBackColor = true;
@@ -2533,29 +2533,30 @@ namespace VELLENO.Forms
             // btnRemark
             // 
             this.btnRemark.Name = "btnRemark";
-            this.btnRemark.Location = new System.Drawing.Point(256, 241);
-            this.btnRemark.Size = new System.Drawing.Size(80, 23);
+            this.btnRemark.Location = new System.Drawing.Point(511, 241);
+            this.btnRemark.Size = new System.Drawing.Size(90, 23);
             this.btnRemark.Text = "Remark";
             this.btnRemark.UseVisualStyleBackColor = true;
+            this.btnRemark.Click += new System.EventHandler(this.btnRemark_Click);
             // 
             // lblRemarks
             // 
             this.lblRemarks.Name = "lblRemarks";
-            this.lblRemarks.Location = new System.Drawing.Point(344, 241);
+            this.lblRemarks.Location = new System.Drawing.Point(613, 244);
             this.lblRemarks.Size = new System.Drawing.Size(110, 23);
-            this.lblRemarks.Text = "Remarks";
+            this.lblRemarks.Text = "Remarks :";
             // 
             // txtRemarks
             // 
             this.txtRemarks.Name = "txtRemarks";
-            this.txtRemarks.Location = new System.Drawing.Point(462, 241);
+            this.txtRemarks.Location = new System.Drawing.Point(728, 241);
             this.txtRemarks.Size = new System.Drawing.Size(150, 23);
             // 
             // btnTaxSet
             // 
             this.btnTaxSet.Name = "btnTaxSet";
-            this.btnTaxSet.Location = new System.Drawing.Point(620, 241);
-            this.btnTaxSet.Size = new System.Drawing.Size(80, 23);
+            this.btnTaxSet.Location = new System.Drawing.Point(10, 270);
+            this.btnTaxSet.Size = new System.Drawing.Size(90, 23);
             this.btnTaxSet.Text = "Tax Set";
             this.btnTaxSet.UseVisualStyleBackColor = true;
             this.btnTaxSet.Click += new System.EventHandler(this.btnTaxSet_Click);

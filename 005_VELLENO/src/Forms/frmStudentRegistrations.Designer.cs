@@ -293,8 +293,8 @@ namespace VELLENO.Forms
             // btnOFFont
             // 
             this.btnOFFont.Name = "btnOFFont";
-            this.btnOFFont.Location = new System.Drawing.Point(128, 20);
-            this.btnOFFont.Size = new System.Drawing.Size(80, 23);
+            this.btnOFFont.Location = new System.Drawing.Point(132, 20);
+            this.btnOFFont.Size = new System.Drawing.Size(90, 23);
             this.btnOFFont.Text = "OFFont";
             this.btnOFFont.UseVisualStyleBackColor = true;
             this.btnOFFont.Click += new System.EventHandler(this.btnOFFont_Click);
@@ -302,8 +302,8 @@ namespace VELLENO.Forms
             // btnOFFColor
             // 
             this.btnOFFColor.Name = "btnOFFColor";
-            this.btnOFFColor.Location = new System.Drawing.Point(216, 20);
-            this.btnOFFColor.Size = new System.Drawing.Size(80, 23);
+            this.btnOFFColor.Location = new System.Drawing.Point(234, 20);
+            this.btnOFFColor.Size = new System.Drawing.Size(90, 23);
             this.btnOFFColor.Text = "OFFColor";
             this.btnOFFColor.UseVisualStyleBackColor = true;
             this.btnOFFColor.Click += new System.EventHandler(this.btnOFFColor_Click);
@@ -311,15 +311,15 @@ namespace VELLENO.Forms
             // label1
             // 
             this.label1.Name = "label1";
-            this.label1.Location = new System.Drawing.Point(10, 8);
+            this.label1.Location = new System.Drawing.Point(122, 40);
             this.label1.Size = new System.Drawing.Size(110, 23);
-            this.label1.Text = "Student :";
+            this.label1.Text = "Increment Search :";
             // 
             // groupBox1
             // 
             this.groupBox1.Name = "groupBox1";
-            this.groupBox1.Location = new System.Drawing.Point(10, 407);
-            this.groupBox1.Size = new System.Drawing.Size(942, 125);
+            this.groupBox1.Location = new System.Drawing.Point(10, 436);
+            this.groupBox1.Size = new System.Drawing.Size(909, 125);
             this.groupBox1.AutoScroll = true;
             this.groupBox1.Controls.Add(this.label1);
             this.groupBox1.Controls.Add(this.ddlStudent);
@@ -337,46 +337,46 @@ namespace VELLENO.Forms
             // ddlStudent
             // 
             this.ddlStudent.Name = "ddlStudent";
-            this.ddlStudent.Location = new System.Drawing.Point(128, 8);
+            this.ddlStudent.Location = new System.Drawing.Point(125, 8);
             this.ddlStudent.Size = new System.Drawing.Size(150, 23);
             this.ddlStudent.FormattingEnabled = true;
             // 
             // lblStudent
             // 
             this.lblStudent.Name = "lblStudent";
-            this.lblStudent.Location = new System.Drawing.Point(286, 8);
+            this.lblStudent.Location = new System.Drawing.Point(10, 11);
             this.lblStudent.Size = new System.Drawing.Size(110, 23);
-            this.lblStudent.Text = "Student";
+            this.lblStudent.Text = "Student :";
             // 
             // btnDelete
             // 
             this.btnDelete.Name = "btnDelete";
-            this.btnDelete.Location = new System.Drawing.Point(404, 8);
-            this.btnDelete.Size = new System.Drawing.Size(80, 23);
+            this.btnDelete.Location = new System.Drawing.Point(287, 8);
+            this.btnDelete.Size = new System.Drawing.Size(90, 23);
             this.btnDelete.Text = "Delete";
             this.btnDelete.UseVisualStyleBackColor = true;
             // 
             // btnCancel
             // 
             this.btnCancel.Name = "btnCancel";
-            this.btnCancel.Location = new System.Drawing.Point(492, 8);
-            this.btnCancel.Size = new System.Drawing.Size(80, 23);
+            this.btnCancel.Location = new System.Drawing.Point(389, 8);
+            this.btnCancel.Size = new System.Drawing.Size(90, 23);
             this.btnCancel.Text = "Cancel";
             this.btnCancel.UseVisualStyleBackColor = true;
             // 
             // btnClear
             // 
             this.btnClear.Name = "btnClear";
-            this.btnClear.Location = new System.Drawing.Point(580, 8);
-            this.btnClear.Size = new System.Drawing.Size(80, 23);
+            this.btnClear.Location = new System.Drawing.Point(491, 8);
+            this.btnClear.Size = new System.Drawing.Size(90, 23);
             this.btnClear.Text = "Clear";
             this.btnClear.UseVisualStyleBackColor = true;
             // 
             // btnSave
             // 
             this.btnSave.Name = "btnSave";
-            this.btnSave.Location = new System.Drawing.Point(668, 8);
-            this.btnSave.Size = new System.Drawing.Size(80, 23);
+            this.btnSave.Location = new System.Drawing.Point(593, 8);
+            this.btnSave.Size = new System.Drawing.Size(90, 23);
             this.btnSave.Text = "Save";
             this.btnSave.UseVisualStyleBackColor = true;
             this.btnSave.KeyDown += new System.Windows.Forms.KeyEventHandler(this.btnSave_KeyDown);
@@ -385,7 +385,7 @@ namespace VELLENO.Forms
             // groupBox2
             // 
             this.groupBox2.Name = "groupBox2";
-            this.groupBox2.Location = new System.Drawing.Point(10, 540);
+            this.groupBox2.Location = new System.Drawing.Point(10, 569);
             this.groupBox2.Size = new System.Drawing.Size(200, 60);
             this.groupBox2.Text = "group Box2";
             // 
@@ -400,14 +400,14 @@ namespace VELLENO.Forms
             // label22
             // 
             this.label22.Name = "label22";
-            this.label22.Location = new System.Drawing.Point(128, 8);
+            this.label22.Location = new System.Drawing.Point(132, 11);
             this.label22.Size = new System.Drawing.Size(110, 23);
             this.label22.Text = "DOB :";
             // 
             // txtDOB
             // 
             this.txtDOB.Name = "txtDOB";
-            this.txtDOB.Location = new System.Drawing.Point(246, 8);
+            this.txtDOB.Location = new System.Drawing.Point(247, 8);
             this.txtDOB.Size = new System.Drawing.Size(110, 23);
             this.txtDOB.ValueChanged += new System.EventHandler(this.txtDOB_ValueChanged);
             this.txtDOB.Leave += new System.EventHandler(this.txtDOB_Leave);
@@ -415,82 +415,82 @@ namespace VELLENO.Forms
             // lblMark
             // 
             this.lblMark.Name = "lblMark";
-            this.lblMark.Location = new System.Drawing.Point(364, 8);
+            this.lblMark.Location = new System.Drawing.Point(369, 8);
             this.lblMark.Size = new System.Drawing.Size(110, 23);
             this.lblMark.Text = "Mark";
             // 
             // txtAddress
             // 
             this.txtAddress.Name = "txtAddress";
-            this.txtAddress.Location = new System.Drawing.Point(482, 8);
+            this.txtAddress.Location = new System.Drawing.Point(491, 8);
             this.txtAddress.Size = new System.Drawing.Size(150, 23);
             // 
             // groupBox3
             // 
             this.groupBox3.Name = "groupBox3";
-            this.groupBox3.Location = new System.Drawing.Point(220, 540);
+            this.groupBox3.Location = new System.Drawing.Point(220, 569);
             this.groupBox3.Size = new System.Drawing.Size(200, 60);
             this.groupBox3.Text = "group Box3";
             // 
             // txtEMail
             // 
             this.txtEMail.Name = "txtEMail";
-            this.txtEMail.Location = new System.Drawing.Point(640, 8);
+            this.txtEMail.Location = new System.Drawing.Point(653, 8);
             this.txtEMail.Size = new System.Drawing.Size(150, 23);
             // 
             // label14
             // 
             this.label14.Name = "label14";
-            this.label14.Location = new System.Drawing.Point(798, 8);
+            this.label14.Location = new System.Drawing.Point(294, 40);
             this.label14.Size = new System.Drawing.Size(110, 23);
-            this.label14.Text = "Femail :";
+            this.label14.Text = "LName :";
             // 
             // label13
             // 
             this.label13.Name = "label13";
-            this.label13.Location = new System.Drawing.Point(10, 37);
+            this.label13.Location = new System.Drawing.Point(571, 40);
             this.label13.Size = new System.Drawing.Size(110, 23);
-            this.label13.Text = "Mail :";
+            this.label13.Text = "MName :";
             // 
             // label12
             // 
             this.label12.Name = "label12";
-            this.label12.Location = new System.Drawing.Point(128, 37);
+            this.label12.Location = new System.Drawing.Point(10, 69);
             this.label12.Size = new System.Drawing.Size(110, 23);
-            this.label12.Text = "LName :";
+            this.label12.Text = "FName :";
             // 
             // label11
             // 
             this.label11.Name = "label11";
-            this.label11.Location = new System.Drawing.Point(246, 37);
+            this.label11.Location = new System.Drawing.Point(389, 69);
             this.label11.Size = new System.Drawing.Size(110, 23);
-            this.label11.Text = "MName :";
+            this.label11.Text = "Class :";
             // 
             // label10
             // 
             this.label10.Name = "label10";
-            this.label10.Location = new System.Drawing.Point(364, 37);
+            this.label10.Location = new System.Drawing.Point(666, 69);
             this.label10.Size = new System.Drawing.Size(110, 23);
-            this.label10.Text = "FName :";
+            this.label10.Text = "Stream :";
             // 
             // label9
             // 
             this.label9.Name = "label9";
-            this.label9.Location = new System.Drawing.Point(482, 37);
+            this.label9.Location = new System.Drawing.Point(10, 98);
             this.label9.Size = new System.Drawing.Size(110, 23);
-            this.label9.Text = "New College :";
+            this.label9.Text = "College :";
             // 
             // label8
             // 
             this.label8.Name = "label8";
-            this.label8.Location = new System.Drawing.Point(600, 37);
+            this.label8.Location = new System.Drawing.Point(287, 98);
             this.label8.Size = new System.Drawing.Size(110, 23);
-            this.label8.Text = "Class :";
+            this.label8.Text = "Reference :";
             // 
             // rdoFemail
             // 
             this.rdoFemail.Name = "rdoFemail";
-            this.rdoFemail.Location = new System.Drawing.Point(718, 37);
+            this.rdoFemail.Location = new System.Drawing.Point(10, 37);
             this.rdoFemail.Size = new System.Drawing.Size(130, 23);
             this.rdoFemail.Text = "Femail";
             this.rdoFemail.UseVisualStyleBackColor = true;
@@ -498,7 +498,7 @@ namespace VELLENO.Forms
             // rdoMail
             // 
             this.rdoMail.Name = "rdoMail";
-            this.rdoMail.Location = new System.Drawing.Point(10, 66);
+            this.rdoMail.Location = new System.Drawing.Point(152, 37);
             this.rdoMail.Size = new System.Drawing.Size(130, 23);
             this.rdoMail.Text = "Mail";
             this.rdoMail.UseVisualStyleBackColor = true;
@@ -506,68 +506,68 @@ namespace VELLENO.Forms
             // label7
             // 
             this.label7.Name = "label7";
-            this.label7.Location = new System.Drawing.Point(148, 66);
+            this.label7.Location = new System.Drawing.Point(10, 174);
             this.label7.Size = new System.Drawing.Size(110, 23);
-            this.label7.Text = "Stream :";
+            this.label7.Text = "Registration No :";
             // 
             // label6
             // 
             this.label6.Name = "label6";
-            this.label6.Location = new System.Drawing.Point(266, 66);
+            this.label6.Location = new System.Drawing.Point(287, 174);
             this.label6.Size = new System.Drawing.Size(110, 23);
-            this.label6.Text = "College :";
+            this.label6.Text = "Home No :";
             // 
             // label5
             // 
             this.label5.Name = "label5";
-            this.label5.Location = new System.Drawing.Point(384, 66);
+            this.label5.Location = new System.Drawing.Point(564, 174);
             this.label5.Size = new System.Drawing.Size(110, 23);
-            this.label5.Text = "Reference :";
+            this.label5.Text = "Batch :";
             // 
             // label4
             // 
             this.label4.Name = "label4";
-            this.label4.Location = new System.Drawing.Point(502, 66);
+            this.label4.Location = new System.Drawing.Point(152, 232);
             this.label4.Size = new System.Drawing.Size(110, 23);
-            this.label4.Text = "snap :";
+            this.label4.Text = "Semester :";
             // 
             // label3
             // 
             this.label3.Name = "label3";
-            this.label3.Location = new System.Drawing.Point(620, 66);
+            this.label3.Location = new System.Drawing.Point(531, 232);
             this.label3.Size = new System.Drawing.Size(110, 23);
-            this.label3.Text = "Registration No :";
+            this.label3.Text = "Contact No :";
             // 
             // txtLName
             // 
             this.txtLName.Name = "txtLName";
-            this.txtLName.Location = new System.Drawing.Point(738, 66);
+            this.txtLName.Location = new System.Drawing.Point(409, 37);
             this.txtLName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtMName
             // 
             this.txtMName.Name = "txtMName";
-            this.txtMName.Location = new System.Drawing.Point(10, 95);
+            this.txtMName.Location = new System.Drawing.Point(686, 37);
             this.txtMName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtFName
             // 
             this.txtFName.Name = "txtFName";
-            this.txtFName.Location = new System.Drawing.Point(168, 95);
+            this.txtFName.Location = new System.Drawing.Point(125, 66);
             this.txtFName.Size = new System.Drawing.Size(150, 23);
             // 
             // label2
             // 
             this.label2.Name = "label2";
-            this.label2.Location = new System.Drawing.Point(326, 95);
+            this.label2.Location = new System.Drawing.Point(10, 261);
             this.label2.Size = new System.Drawing.Size(110, 23);
-            this.label2.Text = "Home No :";
+            this.label2.Text = "FMob :";
             // 
             // pnlCollege
             // 
             this.pnlCollege.Name = "pnlCollege";
-            this.pnlCollege.Location = new System.Drawing.Point(430, 540);
-            this.pnlCollege.Size = new System.Drawing.Size(472, 60);
+            this.pnlCollege.Location = new System.Drawing.Point(430, 569);
+            this.pnlCollege.Size = new System.Drawing.Size(501, 60);
             this.pnlCollege.AutoScroll = true;
             this.pnlCollege.Visible = false;
             this.pnlCollege.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -580,97 +580,97 @@ namespace VELLENO.Forms
             // 
             this.btnColPnlClose.Name = "btnColPnlClose";
             this.btnColPnlClose.Location = new System.Drawing.Point(10, 8);
-            this.btnColPnlClose.Size = new System.Drawing.Size(80, 23);
+            this.btnColPnlClose.Size = new System.Drawing.Size(90, 23);
             this.btnColPnlClose.Text = "Col Pnl Close";
             this.btnColPnlClose.UseVisualStyleBackColor = true;
             // 
             // btnColegesave
             // 
             this.btnColegesave.Name = "btnColegesave";
-            this.btnColegesave.Location = new System.Drawing.Point(98, 8);
-            this.btnColegesave.Size = new System.Drawing.Size(80, 23);
+            this.btnColegesave.Location = new System.Drawing.Point(112, 8);
+            this.btnColegesave.Size = new System.Drawing.Size(90, 23);
             this.btnColegesave.Text = "Colegesave";
             this.btnColegesave.UseVisualStyleBackColor = true;
             // 
             // label31
             // 
             this.label31.Name = "label31";
-            this.label31.Location = new System.Drawing.Point(186, 8);
+            this.label31.Location = new System.Drawing.Point(214, 11);
             this.label31.Size = new System.Drawing.Size(110, 23);
             this.label31.Text = "Colege Name :";
             // 
             // groupBox4
             // 
             this.groupBox4.Name = "groupBox4";
-            this.groupBox4.Location = new System.Drawing.Point(10, 608);
+            this.groupBox4.Location = new System.Drawing.Point(10, 637);
             this.groupBox4.Size = new System.Drawing.Size(200, 60);
             this.groupBox4.Text = "group Box4";
             // 
             // label17
             // 
             this.label17.Name = "label17";
-            this.label17.Location = new System.Drawing.Point(444, 95);
+            this.label17.Location = new System.Drawing.Point(287, 261);
             this.label17.Size = new System.Drawing.Size(110, 23);
-            this.label17.Text = "Batch :";
+            this.label17.Text = "MMob :";
             // 
             // btnNewCollege
             // 
             this.btnNewCollege.Name = "btnNewCollege";
-            this.btnNewCollege.Location = new System.Drawing.Point(562, 95);
-            this.btnNewCollege.Size = new System.Drawing.Size(80, 23);
+            this.btnNewCollege.Location = new System.Drawing.Point(287, 66);
+            this.btnNewCollege.Size = new System.Drawing.Size(90, 23);
             this.btnNewCollege.Text = "New College";
             this.btnNewCollege.UseVisualStyleBackColor = true;
             // 
             // txtClass
             // 
             this.txtClass.Name = "txtClass";
-            this.txtClass.Location = new System.Drawing.Point(650, 95);
+            this.txtClass.Location = new System.Drawing.Point(504, 66);
             this.txtClass.Size = new System.Drawing.Size(150, 23);
             // 
             // txtStream
             // 
             this.txtStream.Name = "txtStream";
-            this.txtStream.Location = new System.Drawing.Point(10, 124);
+            this.txtStream.Location = new System.Drawing.Point(781, 66);
             this.txtStream.Size = new System.Drawing.Size(150, 23);
             // 
             // label16
             // 
             this.label16.Name = "label16";
-            this.label16.Location = new System.Drawing.Point(168, 124);
+            this.label16.Location = new System.Drawing.Point(564, 261);
             this.label16.Size = new System.Drawing.Size(110, 23);
-            this.label16.Text = "Course :";
+            this.label16.Text = "Last Reg No :";
             // 
             // cmbCollege
             // 
             this.cmbCollege.Name = "cmbCollege";
-            this.cmbCollege.Location = new System.Drawing.Point(286, 124);
+            this.cmbCollege.Location = new System.Drawing.Point(125, 95);
             this.cmbCollege.Size = new System.Drawing.Size(150, 23);
             this.cmbCollege.FormattingEnabled = true;
             // 
             // label15
             // 
             this.label15.Name = "label15";
-            this.label15.Location = new System.Drawing.Point(444, 124);
+            this.label15.Location = new System.Drawing.Point(152, 290);
             this.label15.Size = new System.Drawing.Size(110, 23);
-            this.label15.Text = "dg Subject :";
+            this.label15.Text = "F LName :";
             // 
             // txtReference
             // 
             this.txtReference.Name = "txtReference";
-            this.txtReference.Location = new System.Drawing.Point(562, 124);
+            this.txtReference.Location = new System.Drawing.Point(402, 95);
             this.txtReference.Size = new System.Drawing.Size(150, 23);
             // 
             // label29
             // 
             this.label29.Name = "label29";
-            this.label29.Location = new System.Drawing.Point(720, 124);
+            this.label29.Location = new System.Drawing.Point(429, 290);
             this.label29.Size = new System.Drawing.Size(110, 23);
-            this.label29.Text = "Hear From :";
+            this.label29.Text = "F FName :";
             // 
             // pb_snap
             // 
             this.pb_snap.Name = "pb_snap";
-            this.pb_snap.Location = new System.Drawing.Point(838, 124);
+            this.pb_snap.Location = new System.Drawing.Point(564, 95);
             this.pb_snap.Size = new System.Drawing.Size(100, 70);
             this.pb_snap.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom;
             this.pb_snap.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -678,33 +678,33 @@ namespace VELLENO.Forms
             // label30
             // 
             this.label30.Name = "label30";
-            this.label30.Location = new System.Drawing.Point(10, 200);
+            this.label30.Location = new System.Drawing.Point(10, 319);
             this.label30.Size = new System.Drawing.Size(110, 23);
-            this.label30.Text = "Category :";
+            this.label30.Text = "F MName :";
             // 
             // txtRegistrationNo
             // 
             this.txtRegistrationNo.Name = "txtRegistrationNo";
-            this.txtRegistrationNo.Location = new System.Drawing.Point(128, 200);
+            this.txtRegistrationNo.Location = new System.Drawing.Point(125, 171);
             this.txtRegistrationNo.Size = new System.Drawing.Size(150, 23);
             // 
             // label33
             // 
             this.label33.Name = "label33";
-            this.label33.Location = new System.Drawing.Point(286, 200);
+            this.label33.Location = new System.Drawing.Point(287, 319);
             this.label33.Size = new System.Drawing.Size(110, 23);
-            this.label33.Text = "lstbatch :";
+            this.label33.Text = "M MName :";
             // 
             // txtHomeNo
             // 
             this.txtHomeNo.Name = "txtHomeNo";
-            this.txtHomeNo.Location = new System.Drawing.Point(404, 200);
+            this.txtHomeNo.Location = new System.Drawing.Point(402, 171);
             this.txtHomeNo.Size = new System.Drawing.Size(150, 23);
             // 
             // txtColegeName
             // 
             this.txtColegeName.Name = "txtColegeName";
-            this.txtColegeName.Location = new System.Drawing.Point(304, 8);
+            this.txtColegeName.Location = new System.Drawing.Point(329, 8);
             this.txtColegeName.Size = new System.Drawing.Size(150, 23);
             // 
             // tabControl1
@@ -814,7 +814,7 @@ namespace VELLENO.Forms
             // IssuedMaterials
             // 
             this.IssuedMaterials.Name = "IssuedMaterials";
-            this.IssuedMaterials.Location = new System.Drawing.Point(10, 1551);
+            this.IssuedMaterials.Location = new System.Drawing.Point(10, 1580);
             this.IssuedMaterials.Text = "Issued Materials";
             this.IssuedMaterials.AutoScroll = true;
             this.IssuedMaterials.Controls.Add(this.groupBox9);
@@ -823,7 +823,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox9.Name = "groupBox9";
             this.groupBox9.Location = new System.Drawing.Point(10, 8);
-            this.groupBox9.Size = new System.Drawing.Size(896, 278);
+            this.groupBox9.Size = new System.Drawing.Size(900, 278);
             this.groupBox9.Text = "group Box9";
             this.groupBox9.Controls.Add(this.dtIssueDate);
             this.groupBox9.Controls.Add(this.label28);
@@ -849,87 +849,87 @@ namespace VELLENO.Forms
             // label28
             // 
             this.label28.Name = "label28";
-            this.label28.Location = new System.Drawing.Point(128, 20);
+            this.label28.Location = new System.Drawing.Point(234, 23);
             this.label28.Size = new System.Drawing.Size(110, 23);
-            this.label28.Text = "Issue :";
+            this.label28.Text = "Material :";
             // 
             // btnIssue
             // 
             this.btnIssue.Name = "btnIssue";
-            this.btnIssue.Location = new System.Drawing.Point(246, 20);
-            this.btnIssue.Size = new System.Drawing.Size(80, 23);
+            this.btnIssue.Location = new System.Drawing.Point(132, 20);
+            this.btnIssue.Size = new System.Drawing.Size(90, 23);
             this.btnIssue.Text = "Issue";
             this.btnIssue.UseVisualStyleBackColor = true;
             // 
             // label35
             // 
             this.label35.Name = "label35";
-            this.label35.Location = new System.Drawing.Point(334, 20);
+            this.label35.Location = new System.Drawing.Point(511, 23);
             this.label35.Size = new System.Drawing.Size(110, 23);
-            this.label35.Text = "Material :";
+            this.label35.Text = "Student :";
             // 
             // label36
             // 
             this.label36.Name = "label36";
-            this.label36.Location = new System.Drawing.Point(452, 20);
+            this.label36.Location = new System.Drawing.Point(10, 52);
             this.label36.Size = new System.Drawing.Size(110, 23);
-            this.label36.Text = "Student :";
+            this.label36.Text = "Issueremarks :";
             // 
             // cmbMaterial
             // 
             this.cmbMaterial.Name = "cmbMaterial";
-            this.cmbMaterial.Location = new System.Drawing.Point(570, 20);
+            this.cmbMaterial.Location = new System.Drawing.Point(349, 20);
             this.cmbMaterial.Size = new System.Drawing.Size(150, 23);
             this.cmbMaterial.FormattingEnabled = true;
             // 
             // cmbStudent
             // 
             this.cmbStudent.Name = "cmbStudent";
-            this.cmbStudent.Location = new System.Drawing.Point(728, 20);
+            this.cmbStudent.Location = new System.Drawing.Point(626, 20);
             this.cmbStudent.Size = new System.Drawing.Size(150, 23);
             this.cmbStudent.FormattingEnabled = true;
             // 
             // btnDeleteIssue
             // 
             this.btnDeleteIssue.Name = "btnDeleteIssue";
-            this.btnDeleteIssue.Location = new System.Drawing.Point(10, 49);
-            this.btnDeleteIssue.Size = new System.Drawing.Size(80, 23);
+            this.btnDeleteIssue.Location = new System.Drawing.Point(788, 20);
+            this.btnDeleteIssue.Size = new System.Drawing.Size(90, 23);
             this.btnDeleteIssue.Text = "Delete Issue";
             this.btnDeleteIssue.UseVisualStyleBackColor = true;
             // 
             // txtIssueremarks
             // 
             this.txtIssueremarks.Name = "txtIssueremarks";
-            this.txtIssueremarks.Location = new System.Drawing.Point(98, 49);
+            this.txtIssueremarks.Location = new System.Drawing.Point(125, 49);
             this.txtIssueremarks.Size = new System.Drawing.Size(150, 23);
             // 
             // label37
             // 
             this.label37.Name = "label37";
-            this.label37.Location = new System.Drawing.Point(256, 49);
+            this.label37.Location = new System.Drawing.Point(287, 49);
             this.label37.Size = new System.Drawing.Size(110, 23);
-            this.label37.Text = "Clear Issue Data :";
+            this.label37.Text = "";
             // 
             // btnClearIssueData
             // 
             this.btnClearIssueData.Name = "btnClearIssueData";
-            this.btnClearIssueData.Location = new System.Drawing.Point(374, 49);
-            this.btnClearIssueData.Size = new System.Drawing.Size(80, 23);
+            this.btnClearIssueData.Location = new System.Drawing.Point(409, 49);
+            this.btnClearIssueData.Size = new System.Drawing.Size(90, 23);
             this.btnClearIssueData.Text = "Clear Issue Data";
             this.btnClearIssueData.UseVisualStyleBackColor = true;
             // 
             // btnReport
             // 
             this.btnReport.Name = "btnReport";
-            this.btnReport.Location = new System.Drawing.Point(462, 49);
-            this.btnReport.Size = new System.Drawing.Size(80, 23);
+            this.btnReport.Location = new System.Drawing.Point(511, 49);
+            this.btnReport.Size = new System.Drawing.Size(90, 23);
             this.btnReport.Text = "Report";
             this.btnReport.UseVisualStyleBackColor = true;
             // 
             // checkBox2
             // 
             this.checkBox2.Name = "checkBox2";
-            this.checkBox2.Location = new System.Drawing.Point(550, 49);
+            this.checkBox2.Location = new System.Drawing.Point(613, 49);
             this.checkBox2.Size = new System.Drawing.Size(130, 23);
             this.checkBox2.Text = "check Box2";
             this.checkBox2.UseVisualStyleBackColor = true;
@@ -943,16 +943,16 @@ namespace VELLENO.Forms
             // btnIcard
             // 
             this.btnIcard.Name = "btnIcard";
-            this.btnIcard.Location = new System.Drawing.Point(756, 8);
-            this.btnIcard.Size = new System.Drawing.Size(80, 23);
+            this.btnIcard.Location = new System.Drawing.Point(695, 8);
+            this.btnIcard.Size = new System.Drawing.Size(90, 23);
             this.btnIcard.Text = "Icard";
             this.btnIcard.UseVisualStyleBackColor = true;
             // 
             // btnDetails
             // 
             this.btnDetails.Name = "btnDetails";
-            this.btnDetails.Location = new System.Drawing.Point(844, 8);
-            this.btnDetails.Size = new System.Drawing.Size(80, 23);
+            this.btnDetails.Location = new System.Drawing.Point(797, 8);
+            this.btnDetails.Size = new System.Drawing.Size(90, 23);
             this.btnDetails.Text = "Details";
             this.btnDetails.UseVisualStyleBackColor = true;
             this.btnDetails.Click += new System.EventHandler(this.btnDetails_Click);
@@ -960,7 +960,7 @@ namespace VELLENO.Forms
             // tbICard
             // 
             this.tbICard.Name = "tbICard";
-            this.tbICard.Location = new System.Drawing.Point(10, 1861);
+            this.tbICard.Location = new System.Drawing.Point(10, 1890);
             this.tbICard.Text = "tb ICard";
             this.tbICard.AutoScroll = true;
             this.tbICard.Controls.Add(this.pnlICard);
@@ -968,15 +968,15 @@ namespace VELLENO.Forms
             // groupBox6
             // 
             this.groupBox6.Name = "groupBox6";
-            this.groupBox6.Location = new System.Drawing.Point(220, 608);
+            this.groupBox6.Location = new System.Drawing.Point(220, 637);
             this.groupBox6.Size = new System.Drawing.Size(200, 60);
             this.groupBox6.Text = "group Box6";
             // 
             // groupBox5
             // 
             this.groupBox5.Name = "groupBox5";
-            this.groupBox5.Location = new System.Drawing.Point(430, 608);
-            this.groupBox5.Size = new System.Drawing.Size(434, 61);
+            this.groupBox5.Location = new System.Drawing.Point(430, 637);
+            this.groupBox5.Size = new System.Drawing.Size(446, 61);
             this.groupBox5.Text = "group Box5";
             this.groupBox5.Controls.Add(this.rdbArchive);
             this.groupBox5.Controls.Add(this.rdbInactive);
@@ -985,35 +985,35 @@ namespace VELLENO.Forms
             // cmbBatch
             // 
             this.cmbBatch.Name = "cmbBatch";
-            this.cmbBatch.Location = new System.Drawing.Point(562, 200);
+            this.cmbBatch.Location = new System.Drawing.Point(679, 171);
             this.cmbBatch.Size = new System.Drawing.Size(150, 23);
             this.cmbBatch.FormattingEnabled = true;
             // 
             // label20
             // 
             this.label20.Name = "label20";
-            this.label20.Location = new System.Drawing.Point(720, 200);
+            this.label20.Location = new System.Drawing.Point(564, 319);
             this.label20.Size = new System.Drawing.Size(110, 23);
-            this.label20.Text = "lstcourse :";
+            this.label20.Text = "M LName :";
             // 
             // label32
             // 
             this.label32.Name = "label32";
-            this.label32.Location = new System.Drawing.Point(10, 229);
+            this.label32.Location = new System.Drawing.Point(10, 348);
             this.label32.Size = new System.Drawing.Size(110, 23);
-            this.label32.Text = "chkcourse :";
+            this.label32.Text = "M FName :";
             // 
             // label34
             // 
             this.label34.Name = "label34";
-            this.label34.Location = new System.Drawing.Point(128, 229);
+            this.label34.Location = new System.Drawing.Point(409, 348);
             this.label34.Size = new System.Drawing.Size(110, 23);
-            this.label34.Text = "chkbatch :";
+            this.label34.Text = "State :";
             // 
             // gdvCourse
             // 
             this.gdvCourse.Name = "gdvCourse";
-            this.gdvCourse.Location = new System.Drawing.Point(10, 677);
+            this.gdvCourse.Location = new System.Drawing.Point(10, 706);
             this.gdvCourse.Size = new System.Drawing.Size(600, 180);
             this.gdvCourse.Columns.Add(this.select1);
             this.gdvCourse.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.gdvCourse_CellClick);
@@ -1021,8 +1021,8 @@ namespace VELLENO.Forms
             // grbFeesStruct
             // 
             this.grbFeesStruct.Name = "grbFeesStruct";
-            this.grbFeesStruct.Location = new System.Drawing.Point(10, 865);
-            this.grbFeesStruct.Size = new System.Drawing.Size(846, 90);
+            this.grbFeesStruct.Location = new System.Drawing.Point(10, 894);
+            this.grbFeesStruct.Size = new System.Drawing.Size(874, 90);
             this.grbFeesStruct.Text = "grb Fees Struct";
             this.grbFeesStruct.Controls.Add(this.txtTotalAmount);
             this.grbFeesStruct.Controls.Add(this.txtTaxAmount);
@@ -1047,42 +1047,42 @@ namespace VELLENO.Forms
             // txtTaxAmount
             // 
             this.txtTaxAmount.Name = "txtTaxAmount";
-            this.txtTaxAmount.Location = new System.Drawing.Point(128, 20);
+            this.txtTaxAmount.Location = new System.Drawing.Point(132, 20);
             this.txtTaxAmount.Size = new System.Drawing.Size(110, 23);
             this.txtTaxAmount.Text = "Tax Amount";
             // 
             // lblFees
             // 
             this.lblFees.Name = "lblFees";
-            this.lblFees.Location = new System.Drawing.Point(246, 20);
+            this.lblFees.Location = new System.Drawing.Point(254, 20);
             this.lblFees.Size = new System.Drawing.Size(110, 23);
             this.lblFees.Text = "Fees";
             // 
             // label18
             // 
             this.label18.Name = "label18";
-            this.label18.Location = new System.Drawing.Point(364, 20);
+            this.label18.Location = new System.Drawing.Point(376, 20);
             this.label18.Size = new System.Drawing.Size(110, 23);
             this.label18.Text = "";
             // 
             // lblTax
             // 
             this.lblTax.Name = "lblTax";
-            this.lblTax.Location = new System.Drawing.Point(482, 20);
+            this.lblTax.Location = new System.Drawing.Point(498, 20);
             this.lblTax.Size = new System.Drawing.Size(110, 23);
             this.lblTax.Text = "Tax";
             // 
             // label23
             // 
             this.label23.Name = "label23";
-            this.label23.Location = new System.Drawing.Point(600, 20);
+            this.label23.Location = new System.Drawing.Point(620, 20);
             this.label23.Size = new System.Drawing.Size(110, 23);
             this.label23.Text = "";
             // 
             // dgSubject
             // 
             this.dgSubject.Name = "dgSubject";
-            this.dgSubject.Location = new System.Drawing.Point(10, 963);
+            this.dgSubject.Location = new System.Drawing.Point(10, 992);
             this.dgSubject.Size = new System.Drawing.Size(600, 180);
             this.dgSubject.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgCourse_CellClick);
             this.dgSubject.Columns.Add(this.Select);
@@ -1095,14 +1095,14 @@ namespace VELLENO.Forms
             // lblPernlContMark
             // 
             this.lblPernlContMark.Name = "lblPernlContMark";
-            this.lblPernlContMark.Location = new System.Drawing.Point(246, 229);
+            this.lblPernlContMark.Location = new System.Drawing.Point(10, 200);
             this.lblPernlContMark.Size = new System.Drawing.Size(110, 23);
             this.lblPernlContMark.Text = "Pernl Cont Mark";
             // 
             // lblLNameMark
             // 
             this.lblLNameMark.Name = "lblLNameMark";
-            this.lblLNameMark.Location = new System.Drawing.Point(364, 229);
+            this.lblLNameMark.Location = new System.Drawing.Point(132, 200);
             this.lblLNameMark.Size = new System.Drawing.Size(110, 23);
             this.lblLNameMark.Text = "LName Mark";
             // 
@@ -1115,7 +1115,7 @@ namespace VELLENO.Forms
             // txtIncrementSearch
             // 
             this.txtIncrementSearch.Name = "txtIncrementSearch";
-            this.txtIncrementSearch.Location = new System.Drawing.Point(118, 37);
+            this.txtIncrementSearch.Location = new System.Drawing.Point(237, 37);
             this.txtIncrementSearch.Size = new System.Drawing.Size(150, 23);
             this.txtIncrementSearch.TextChanged += new System.EventHandler(this.txtIncrementSearch_TextChanged);
             // 
@@ -1130,7 +1130,7 @@ namespace VELLENO.Forms
             // rdbInactive
             // 
             this.rdbInactive.Name = "rdbInactive";
-            this.rdbInactive.Location = new System.Drawing.Point(148, 20);
+            this.rdbInactive.Location = new System.Drawing.Point(152, 20);
             this.rdbInactive.Size = new System.Drawing.Size(130, 23);
             this.rdbInactive.Text = "Inactive";
             this.rdbInactive.UseVisualStyleBackColor = true;
@@ -1138,7 +1138,7 @@ namespace VELLENO.Forms
             // rdbActive
             // 
             this.rdbActive.Name = "rdbActive";
-            this.rdbActive.Location = new System.Drawing.Point(286, 20);
+            this.rdbActive.Location = new System.Drawing.Point(294, 20);
             this.rdbActive.Size = new System.Drawing.Size(130, 23);
             this.rdbActive.Text = "Active";
             this.rdbActive.UseVisualStyleBackColor = true;
@@ -1146,35 +1146,37 @@ namespace VELLENO.Forms
             // lblCategory
             // 
             this.lblCategory.Name = "lblCategory";
-            this.lblCategory.Location = new System.Drawing.Point(482, 229);
+            this.lblCategory.Location = new System.Drawing.Point(531, 203);
             this.lblCategory.Size = new System.Drawing.Size(110, 23);
-            this.lblCategory.Text = "Category";
+            this.lblCategory.Text = "Category :";
             // 
             // ddlHearFrom
             // 
             this.ddlHearFrom.Name = "ddlHearFrom";
-            this.ddlHearFrom.Location = new System.Drawing.Point(600, 229);
+            this.ddlHearFrom.Location = new System.Drawing.Point(369, 200);
             this.ddlHearFrom.Size = new System.Drawing.Size(150, 23);
             this.ddlHearFrom.FormattingEnabled = true;
+            this.ddlHearFrom.Items.AddRange(new object[] { "Select", "Newspaper", "Friends", "Pamphlet", "Hoarding", "Internet", "Other" });
             // 
             // lblHearFrom
             // 
             this.lblHearFrom.Name = "lblHearFrom";
-            this.lblHearFrom.Location = new System.Drawing.Point(758, 229);
+            this.lblHearFrom.Location = new System.Drawing.Point(254, 203);
             this.lblHearFrom.Size = new System.Drawing.Size(110, 23);
-            this.lblHearFrom.Text = "Hear From";
+            this.lblHearFrom.Text = "Hear From :";
             // 
             // ddlCategory
             // 
             this.ddlCategory.Name = "ddlCategory";
-            this.ddlCategory.Location = new System.Drawing.Point(10, 258);
+            this.ddlCategory.Location = new System.Drawing.Point(646, 200);
             this.ddlCategory.Size = new System.Drawing.Size(150, 23);
             this.ddlCategory.FormattingEnabled = true;
+            this.ddlCategory.Items.AddRange(new object[] { "Select", "OPEN", "SC", "ST", "NT", "OBC", "VJ", "OTHER..." });
             // 
             // label21
             // 
             this.label21.Name = "label21";
-            this.label21.Location = new System.Drawing.Point(718, 20);
+            this.label21.Location = new System.Drawing.Point(742, 20);
             this.label21.Size = new System.Drawing.Size(110, 23);
             this.label21.Text = "";
             // 
@@ -1188,35 +1190,35 @@ namespace VELLENO.Forms
             // MonthlyCourseFees
             // 
             this.MonthlyCourseFees.Name = "MonthlyCourseFees";
-            this.MonthlyCourseFees.Location = new System.Drawing.Point(128, 49);
+            this.MonthlyCourseFees.Location = new System.Drawing.Point(132, 49);
             this.MonthlyCourseFees.Size = new System.Drawing.Size(110, 23);
             this.MonthlyCourseFees.Text = "Monthly Course Fees";
             // 
             // lblMonthlyTax
             // 
             this.lblMonthlyTax.Name = "lblMonthlyTax";
-            this.lblMonthlyTax.Location = new System.Drawing.Point(246, 49);
+            this.lblMonthlyTax.Location = new System.Drawing.Point(254, 49);
             this.lblMonthlyTax.Size = new System.Drawing.Size(110, 23);
             this.lblMonthlyTax.Text = "Monthly Tax";
             // 
             // txtMonthlyTaxAmt
             // 
             this.txtMonthlyTaxAmt.Name = "txtMonthlyTaxAmt";
-            this.txtMonthlyTaxAmt.Location = new System.Drawing.Point(364, 49);
+            this.txtMonthlyTaxAmt.Location = new System.Drawing.Point(376, 49);
             this.txtMonthlyTaxAmt.Size = new System.Drawing.Size(110, 23);
             this.txtMonthlyTaxAmt.Text = "Monthly Tax Amt";
             // 
             // txtTotalMonthlyAmt
             // 
             this.txtTotalMonthlyAmt.Name = "txtTotalMonthlyAmt";
-            this.txtTotalMonthlyAmt.Location = new System.Drawing.Point(482, 49);
+            this.txtTotalMonthlyAmt.Location = new System.Drawing.Point(498, 49);
             this.txtTotalMonthlyAmt.Size = new System.Drawing.Size(110, 23);
             this.txtTotalMonthlyAmt.Text = "Total Monthly Amt";
             // 
             // lstbatch
             // 
             this.lstbatch.Name = "lstbatch";
-            this.lstbatch.Location = new System.Drawing.Point(10, 1151);
+            this.lstbatch.Location = new System.Drawing.Point(10, 1180);
             this.lstbatch.Size = new System.Drawing.Size(600, 180);
             this.lstbatch.CheckBoxes = true;
             this.lstbatch.View = System.Windows.Forms.View.List;
@@ -1224,7 +1226,7 @@ namespace VELLENO.Forms
             // lstcourse
             // 
             this.lstcourse.Name = "lstcourse";
-            this.lstcourse.Location = new System.Drawing.Point(10, 1339);
+            this.lstcourse.Location = new System.Drawing.Point(10, 1368);
             this.lstcourse.Size = new System.Drawing.Size(600, 180);
             this.lstcourse.CheckBoxes = true;
             this.lstcourse.View = System.Windows.Forms.View.List;
@@ -1232,7 +1234,7 @@ namespace VELLENO.Forms
             // chkcourse
             // 
             this.chkcourse.Name = "chkcourse";
-            this.chkcourse.Location = new System.Drawing.Point(168, 258);
+            this.chkcourse.Location = new System.Drawing.Point(808, 200);
             this.chkcourse.Size = new System.Drawing.Size(130, 23);
             this.chkcourse.Text = "chkcourse";
             this.chkcourse.UseVisualStyleBackColor = true;
@@ -1240,7 +1242,7 @@ namespace VELLENO.Forms
             // chkbatch
             // 
             this.chkbatch.Name = "chkbatch";
-            this.chkbatch.Location = new System.Drawing.Point(306, 258);
+            this.chkbatch.Location = new System.Drawing.Point(10, 229);
             this.chkbatch.Size = new System.Drawing.Size(130, 23);
             this.chkbatch.Text = "chkbatch";
             this.chkbatch.UseVisualStyleBackColor = true;
@@ -1262,7 +1264,7 @@ namespace VELLENO.Forms
             // 
             this.pnlICard.Name = "pnlICard";
             this.pnlICard.Location = new System.Drawing.Point(10, 8);
-            this.pnlICard.Size = new System.Drawing.Size(986, 796);
+            this.pnlICard.Size = new System.Drawing.Size(976, 796);
             this.pnlICard.AutoScroll = true;
             this.pnlICard.Controls.Add(this.dgvCheckList);
             this.pnlICard.Controls.Add(this.btnExit);
@@ -1286,7 +1288,7 @@ namespace VELLENO.Forms
             // rdbBatchwise
             // 
             this.rdbBatchwise.Name = "rdbBatchwise";
-            this.rdbBatchwise.Location = new System.Drawing.Point(148, 20);
+            this.rdbBatchwise.Location = new System.Drawing.Point(152, 20);
             this.rdbBatchwise.Size = new System.Drawing.Size(130, 23);
             this.rdbBatchwise.Text = "Batchwise";
             this.rdbBatchwise.UseVisualStyleBackColor = true;
@@ -1294,7 +1296,7 @@ namespace VELLENO.Forms
             // rdbStudentwise
             // 
             this.rdbStudentwise.Name = "rdbStudentwise";
-            this.rdbStudentwise.Location = new System.Drawing.Point(286, 20);
+            this.rdbStudentwise.Location = new System.Drawing.Point(294, 20);
             this.rdbStudentwise.Size = new System.Drawing.Size(130, 23);
             this.rdbStudentwise.Text = "Studentwise";
             this.rdbStudentwise.UseVisualStyleBackColor = true;
@@ -1303,7 +1305,7 @@ namespace VELLENO.Forms
             // 
             this.btnExit.Name = "btnExit";
             this.btnExit.Location = new System.Drawing.Point(10, 8);
-            this.btnExit.Size = new System.Drawing.Size(80, 23);
+            this.btnExit.Size = new System.Drawing.Size(90, 23);
             this.btnExit.Text = "Exit";
             this.btnExit.UseVisualStyleBackColor = true;
             this.btnExit.Click += new System.EventHandler(this.btnExit_Click);
@@ -1311,15 +1313,15 @@ namespace VELLENO.Forms
             // btnPrint
             // 
             this.btnPrint.Name = "btnPrint";
-            this.btnPrint.Location = new System.Drawing.Point(98, 8);
-            this.btnPrint.Size = new System.Drawing.Size(80, 23);
+            this.btnPrint.Location = new System.Drawing.Point(112, 8);
+            this.btnPrint.Size = new System.Drawing.Size(90, 23);
             this.btnPrint.Text = "Print";
             this.btnPrint.UseVisualStyleBackColor = true;
             // 
             // cmbStudentForIcard
             // 
             this.cmbStudentForIcard.Name = "cmbStudentForIcard";
-            this.cmbStudentForIcard.Location = new System.Drawing.Point(424, 20);
+            this.cmbStudentForIcard.Location = new System.Drawing.Point(436, 20);
             this.cmbStudentForIcard.Size = new System.Drawing.Size(150, 23);
             this.cmbStudentForIcard.FormattingEnabled = true;
             this.cmbStudentForIcard.SelectedIndexChanged += new System.EventHandler(this.cmbStudentForIcard_SelectedIndexChanged);
@@ -1327,7 +1329,7 @@ namespace VELLENO.Forms
             // lblICard
             // 
             this.lblICard.Name = "lblICard";
-            this.lblICard.Location = new System.Drawing.Point(582, 20);
+            this.lblICard.Location = new System.Drawing.Point(598, 20);
             this.lblICard.Size = new System.Drawing.Size(110, 23);
             this.lblICard.Text = "ICard";
             // 
@@ -1335,7 +1337,7 @@ namespace VELLENO.Forms
             // 
             this.gbRegistrationDate.Name = "gbRegistrationDate";
             this.gbRegistrationDate.Location = new System.Drawing.Point(10, 82);
-            this.gbRegistrationDate.Size = new System.Drawing.Size(630, 61);
+            this.gbRegistrationDate.Size = new System.Drawing.Size(650, 61);
             this.gbRegistrationDate.Text = "Registration Date";
             this.gbRegistrationDate.Controls.Add(this.dtpToDate);
             this.gbRegistrationDate.Controls.Add(this.dtpFromDate);
@@ -1353,29 +1355,29 @@ namespace VELLENO.Forms
             // dtpFromDate
             // 
             this.dtpFromDate.Name = "dtpFromDate";
-            this.dtpFromDate.Location = new System.Drawing.Point(128, 20);
+            this.dtpFromDate.Location = new System.Drawing.Point(132, 20);
             this.dtpFromDate.Size = new System.Drawing.Size(110, 23);
             this.dtpFromDate.ValueChanged += new System.EventHandler(this.dtpFromDate_ValueChanged);
             // 
             // label25
             // 
             this.label25.Name = "label25";
-            this.label25.Location = new System.Drawing.Point(246, 20);
+            this.label25.Location = new System.Drawing.Point(254, 20);
             this.label25.Size = new System.Drawing.Size(110, 23);
-            this.label25.Text = "Date :";
+            this.label25.Text = "";
             // 
             // label24
             // 
             this.label24.Name = "label24";
-            this.label24.Location = new System.Drawing.Point(364, 20);
+            this.label24.Location = new System.Drawing.Point(376, 20);
             this.label24.Size = new System.Drawing.Size(110, 23);
             this.label24.Text = "";
             // 
             // btnImport
             // 
             this.btnImport.Name = "btnImport";
-            this.btnImport.Location = new System.Drawing.Point(276, 37);
-            this.btnImport.Size = new System.Drawing.Size(80, 23);
+            this.btnImport.Location = new System.Drawing.Point(399, 37);
+            this.btnImport.Size = new System.Drawing.Size(90, 23);
             this.btnImport.Text = "Import";
             this.btnImport.UseVisualStyleBackColor = true;
             this.btnImport.Click += new System.EventHandler(this.btnImport_Click);
@@ -1383,21 +1385,21 @@ namespace VELLENO.Forms
             // txtSemester
             // 
             this.txtSemester.Name = "txtSemester";
-            this.txtSemester.Location = new System.Drawing.Point(444, 258);
+            this.txtSemester.Location = new System.Drawing.Point(267, 229);
             this.txtSemester.Size = new System.Drawing.Size(150, 23);
             // 
             // label26
             // 
             this.label26.Name = "label26";
-            this.label26.Location = new System.Drawing.Point(602, 258);
+            this.label26.Location = new System.Drawing.Point(10, 377);
             this.label26.Size = new System.Drawing.Size(110, 23);
-            this.label26.Text = "Collage Del :";
+            this.label26.Text = "City :";
             // 
             // btnCollageDel
             // 
             this.btnCollageDel.Name = "btnCollageDel";
-            this.btnCollageDel.Location = new System.Drawing.Point(720, 258);
-            this.btnCollageDel.Size = new System.Drawing.Size(80, 23);
+            this.btnCollageDel.Location = new System.Drawing.Point(429, 229);
+            this.btnCollageDel.Size = new System.Drawing.Size(90, 23);
             this.btnCollageDel.Text = "Collage Del";
             this.btnCollageDel.UseVisualStyleBackColor = true;
             this.btnCollageDel.Click += new System.EventHandler(this.btnCollageDel_Click);
@@ -1405,19 +1407,19 @@ namespace VELLENO.Forms
             // txtContactNo
             // 
             this.txtContactNo.Name = "txtContactNo";
-            this.txtContactNo.Location = new System.Drawing.Point(10, 287);
+            this.txtContactNo.Location = new System.Drawing.Point(646, 229);
             this.txtContactNo.Size = new System.Drawing.Size(150, 23);
             // 
             // txtFMob
             // 
             this.txtFMob.Name = "txtFMob";
-            this.txtFMob.Location = new System.Drawing.Point(168, 287);
+            this.txtFMob.Location = new System.Drawing.Point(125, 258);
             this.txtFMob.Size = new System.Drawing.Size(150, 23);
             // 
             // txtMMob
             // 
             this.txtMMob.Name = "txtMMob";
-            this.txtMMob.Location = new System.Drawing.Point(326, 287);
+            this.txtMMob.Location = new System.Drawing.Point(402, 258);
             this.txtMMob.Size = new System.Drawing.Size(150, 23);
             // 
             // select1
@@ -1428,14 +1430,14 @@ namespace VELLENO.Forms
             // cboLastRegNo
             // 
             this.cboLastRegNo.Name = "cboLastRegNo";
-            this.cboLastRegNo.Location = new System.Drawing.Point(484, 287);
+            this.cboLastRegNo.Location = new System.Drawing.Point(679, 258);
             this.cboLastRegNo.Size = new System.Drawing.Size(150, 23);
             this.cboLastRegNo.FormattingEnabled = true;
             // 
             // chkAll
             // 
             this.chkAll.Name = "chkAll";
-            this.chkAll.Location = new System.Drawing.Point(186, 8);
+            this.chkAll.Location = new System.Drawing.Point(214, 8);
             this.chkAll.Size = new System.Drawing.Size(130, 23);
             this.chkAll.Text = "All";
             this.chkAll.UseVisualStyleBackColor = true;
@@ -1444,7 +1446,7 @@ namespace VELLENO.Forms
             // chkAllCourse
             // 
             this.chkAllCourse.Name = "chkAllCourse";
-            this.chkAllCourse.Location = new System.Drawing.Point(642, 287);
+            this.chkAllCourse.Location = new System.Drawing.Point(10, 287);
             this.chkAllCourse.Size = new System.Drawing.Size(130, 23);
             this.chkAllCourse.Text = "All Course";
             this.chkAllCourse.UseVisualStyleBackColor = true;
@@ -1453,7 +1455,7 @@ namespace VELLENO.Forms
             // chkDate
             // 
             this.chkDate.Name = "chkDate";
-            this.chkDate.Location = new System.Drawing.Point(482, 20);
+            this.chkDate.Location = new System.Drawing.Point(498, 20);
             this.chkDate.Size = new System.Drawing.Size(130, 23);
             this.chkDate.Text = "Date";
             this.chkDate.UseVisualStyleBackColor = true;
@@ -1462,92 +1464,92 @@ namespace VELLENO.Forms
             // txtF_LName
             // 
             this.txtF_LName.Name = "txtF_LName";
-            this.txtF_LName.Location = new System.Drawing.Point(780, 287);
+            this.txtF_LName.Location = new System.Drawing.Point(267, 287);
             this.txtF_LName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtF_FName
             // 
             this.txtF_FName.Name = "txtF_FName";
-            this.txtF_FName.Location = new System.Drawing.Point(10, 316);
+            this.txtF_FName.Location = new System.Drawing.Point(544, 287);
             this.txtF_FName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtF_MName
             // 
             this.txtF_MName.Name = "txtF_MName";
-            this.txtF_MName.Location = new System.Drawing.Point(168, 316);
+            this.txtF_MName.Location = new System.Drawing.Point(125, 316);
             this.txtF_MName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtM_MName
             // 
             this.txtM_MName.Name = "txtM_MName";
-            this.txtM_MName.Location = new System.Drawing.Point(326, 316);
+            this.txtM_MName.Location = new System.Drawing.Point(402, 316);
             this.txtM_MName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtM_LName
             // 
             this.txtM_LName.Name = "txtM_LName";
-            this.txtM_LName.Location = new System.Drawing.Point(484, 316);
+            this.txtM_LName.Location = new System.Drawing.Point(679, 316);
             this.txtM_LName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtM_FName
             // 
             this.txtM_FName.Name = "txtM_FName";
-            this.txtM_FName.Location = new System.Drawing.Point(642, 316);
+            this.txtM_FName.Location = new System.Drawing.Point(125, 345);
             this.txtM_FName.Size = new System.Drawing.Size(150, 23);
             // 
             // label39
             // 
             this.label39.Name = "label39";
-            this.label39.Location = new System.Drawing.Point(800, 316);
+            this.label39.Location = new System.Drawing.Point(287, 377);
             this.label39.Size = new System.Drawing.Size(110, 23);
-            this.label39.Text = "State :";
+            this.label39.Text = "Pincode :";
             // 
             // label38
             // 
             this.label38.Name = "label38";
-            this.label38.Location = new System.Drawing.Point(10, 345);
+            this.label38.Location = new System.Drawing.Point(10, 406);
             this.label38.Size = new System.Drawing.Size(110, 23);
-            this.label38.Text = "City :";
+            this.label38.Text = "Remarks :";
             // 
             // label40
             // 
             this.label40.Name = "label40";
-            this.label40.Location = new System.Drawing.Point(128, 345);
+            this.label40.Location = new System.Drawing.Point(287, 345);
             this.label40.Size = new System.Drawing.Size(110, 23);
-            this.label40.Text = "Pincode :";
+            this.label40.Text = "";
             // 
             // cboState
             // 
             this.cboState.Name = "cboState";
-            this.cboState.Location = new System.Drawing.Point(246, 345);
+            this.cboState.Location = new System.Drawing.Point(524, 345);
             this.cboState.Size = new System.Drawing.Size(150, 23);
             this.cboState.FormattingEnabled = true;
             // 
             // cboCity
             // 
             this.cboCity.Name = "cboCity";
-            this.cboCity.Location = new System.Drawing.Point(404, 345);
+            this.cboCity.Location = new System.Drawing.Point(125, 374);
             this.cboCity.Size = new System.Drawing.Size(150, 23);
             this.cboCity.FormattingEnabled = true;
             // 
             // txtPincode
             // 
             this.txtPincode.Name = "txtPincode";
-            this.txtPincode.Location = new System.Drawing.Point(562, 345);
+            this.txtPincode.Location = new System.Drawing.Point(402, 374);
             this.txtPincode.Size = new System.Drawing.Size(150, 23);
             // 
             // label41
             // 
             this.label41.Name = "label41";
-            this.label41.Location = new System.Drawing.Point(720, 345);
+            this.label41.Location = new System.Drawing.Point(564, 374);
             this.label41.Size = new System.Drawing.Size(110, 23);
-            this.label41.Text = "Remarks :";
+            this.label41.Text = "";
             // 
             // gbSearch
             // 
             this.gbSearch.Name = "gbSearch";
             this.gbSearch.Location = new System.Drawing.Point(10, 276);
-            this.gbSearch.Size = new System.Drawing.Size(956, 159);
+            this.gbSearch.Size = new System.Drawing.Size(832, 159);
             this.gbSearch.Text = "Search";
             this.gbSearch.Controls.Add(this.rdbCoursewise);
             this.gbSearch.Controls.Add(this.rdbBatchwise);
@@ -1563,7 +1565,7 @@ namespace VELLENO.Forms
             // 
             this.gbSettings.Name = "gbSettings";
             this.gbSettings.Location = new System.Drawing.Point(10, 443);
-            this.gbSettings.Size = new System.Drawing.Size(876, 337);
+            this.gbSettings.Size = new System.Drawing.Size(946, 337);
             this.gbSettings.Text = "Settings";
             this.gbSettings.Controls.Add(this.gbICardLayout);
             this.gbSettings.Controls.Add(this.gbFont);
@@ -1582,7 +1584,7 @@ namespace VELLENO.Forms
             // 
             this.gbICardLayout.Name = "gbICardLayout";
             this.gbICardLayout.Location = new System.Drawing.Point(10, 53);
-            this.gbICardLayout.Size = new System.Drawing.Size(532, 61);
+            this.gbICardLayout.Size = new System.Drawing.Size(541, 61);
             this.gbICardLayout.Text = "ICard Layout";
             this.gbICardLayout.Controls.Add(this.label19);
             this.gbICardLayout.Controls.Add(this.lblHorizontal);
@@ -1594,19 +1596,19 @@ namespace VELLENO.Forms
             this.label19.Name = "label19";
             this.label19.Location = new System.Drawing.Point(10, 20);
             this.label19.Size = new System.Drawing.Size(110, 23);
-            this.label19.Text = "Vertical :";
+            this.label19.Text = "";
             // 
             // lblHorizontal
             // 
             this.lblHorizontal.Name = "lblHorizontal";
-            this.lblHorizontal.Location = new System.Drawing.Point(128, 20);
+            this.lblHorizontal.Location = new System.Drawing.Point(274, 23);
             this.lblHorizontal.Size = new System.Drawing.Size(110, 23);
-            this.lblHorizontal.Text = "Horizontal";
+            this.lblHorizontal.Text = "Horizontal :";
             // 
             // rdbVertical
             // 
             this.rdbVertical.Name = "rdbVertical";
-            this.rdbVertical.Location = new System.Drawing.Point(246, 20);
+            this.rdbVertical.Location = new System.Drawing.Point(132, 20);
             this.rdbVertical.Size = new System.Drawing.Size(130, 23);
             this.rdbVertical.Text = "Vertical";
             this.rdbVertical.UseVisualStyleBackColor = true;
@@ -1614,7 +1616,7 @@ namespace VELLENO.Forms
             // rdbHorizontal
             // 
             this.rdbHorizontal.Name = "rdbHorizontal";
-            this.rdbHorizontal.Location = new System.Drawing.Point(384, 20);
+            this.rdbHorizontal.Location = new System.Drawing.Point(389, 20);
             this.rdbHorizontal.Size = new System.Drawing.Size(130, 23);
             this.rdbHorizontal.Text = "Horizontal";
             this.rdbHorizontal.UseVisualStyleBackColor = true;
@@ -1623,7 +1625,7 @@ namespace VELLENO.Forms
             // 
             this.gbFont.Name = "gbFont";
             this.gbFont.Location = new System.Drawing.Point(10, 122);
-            this.gbFont.Size = new System.Drawing.Size(844, 61);
+            this.gbFont.Size = new System.Drawing.Size(916, 61);
             this.gbFont.Text = "Font";
             this.gbFont.Controls.Add(this.lblOFColorFont);
             this.gbFont.Controls.Add(this.btnOFFont);
@@ -1645,7 +1647,7 @@ namespace VELLENO.Forms
             // rdb1Stripe
             // 
             this.rdb1Stripe.Name = "rdb1Stripe";
-            this.rdb1Stripe.Location = new System.Drawing.Point(148, 20);
+            this.rdb1Stripe.Location = new System.Drawing.Point(152, 20);
             this.rdb1Stripe.Size = new System.Drawing.Size(130, 23);
             this.rdb1Stripe.Text = "rdb1 Stripe";
             this.rdb1Stripe.UseVisualStyleBackColor = true;
@@ -1654,7 +1656,7 @@ namespace VELLENO.Forms
             // 
             this.gbIdType.Name = "gbIdType";
             this.gbIdType.Location = new System.Drawing.Point(10, 191);
-            this.gbIdType.Size = new System.Drawing.Size(434, 61);
+            this.gbIdType.Size = new System.Drawing.Size(446, 61);
             this.gbIdType.Text = "Id Type";
             this.gbIdType.Controls.Add(this.rdbDetails);
             this.gbIdType.Controls.Add(this.rdbStandard);
@@ -1671,7 +1673,7 @@ namespace VELLENO.Forms
             // rdbStandard
             // 
             this.rdbStandard.Name = "rdbStandard";
-            this.rdbStandard.Location = new System.Drawing.Point(148, 20);
+            this.rdbStandard.Location = new System.Drawing.Point(152, 20);
             this.rdbStandard.Size = new System.Drawing.Size(130, 23);
             this.rdbStandard.Text = "Standard";
             this.rdbStandard.UseVisualStyleBackColor = true;
@@ -1679,7 +1681,7 @@ namespace VELLENO.Forms
             // rdb2Stripe
             // 
             this.rdb2Stripe.Name = "rdb2Stripe";
-            this.rdb2Stripe.Location = new System.Drawing.Point(286, 20);
+            this.rdb2Stripe.Location = new System.Drawing.Point(294, 20);
             this.rdb2Stripe.Size = new System.Drawing.Size(130, 23);
             this.rdb2Stripe.Text = "rdb2 Stripe";
             this.rdb2Stripe.UseVisualStyleBackColor = true;
@@ -1687,15 +1689,15 @@ namespace VELLENO.Forms
             // lblColor
             // 
             this.lblColor.Name = "lblColor";
-            this.lblColor.Location = new System.Drawing.Point(424, 20);
+            this.lblColor.Location = new System.Drawing.Point(436, 20);
             this.lblColor.Size = new System.Drawing.Size(110, 23);
             this.lblColor.Text = "Color";
             // 
             // btnColor
             // 
             this.btnColor.Name = "btnColor";
-            this.btnColor.Location = new System.Drawing.Point(542, 20);
-            this.btnColor.Size = new System.Drawing.Size(80, 23);
+            this.btnColor.Location = new System.Drawing.Point(558, 20);
+            this.btnColor.Size = new System.Drawing.Size(90, 23);
             this.btnColor.Text = "Color";
             this.btnColor.UseVisualStyleBackColor = true;
             this.btnColor.Click += new System.EventHandler(this.btnColor_Click);
@@ -1703,21 +1705,21 @@ namespace VELLENO.Forms
             // pnlColorICard
             // 
             this.pnlColorICard.Name = "pnlColorICard";
-            this.pnlColorICard.Location = new System.Drawing.Point(454, 191);
+            this.pnlColorICard.Location = new System.Drawing.Point(466, 191);
             this.pnlColorICard.Size = new System.Drawing.Size(200, 60);
             this.pnlColorICard.AutoScroll = true;
             // 
             // lblTop
             // 
             this.lblTop.Name = "lblTop";
-            this.lblTop.Location = new System.Drawing.Point(630, 20);
+            this.lblTop.Location = new System.Drawing.Point(660, 20);
             this.lblTop.Size = new System.Drawing.Size(110, 23);
             this.lblTop.Text = "Top";
             // 
             // lblBottom
             // 
             this.lblBottom.Name = "lblBottom";
-            this.lblBottom.Location = new System.Drawing.Point(748, 20);
+            this.lblBottom.Location = new System.Drawing.Point(782, 20);
             this.lblBottom.Size = new System.Drawing.Size(110, 23);
             this.lblBottom.Text = "Bottom";
             // 
@@ -1725,7 +1727,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox7.Name = "groupBox7";
             this.groupBox7.Location = new System.Drawing.Point(10, 260);
-            this.groupBox7.Size = new System.Drawing.Size(394, 61);
+            this.groupBox7.Size = new System.Drawing.Size(406, 61);
             this.groupBox7.Text = "group Box7";
             this.groupBox7.Controls.Add(this.dtpValidUpto);
             this.groupBox7.Controls.Add(this.label43);
@@ -1741,14 +1743,14 @@ namespace VELLENO.Forms
             // label43
             // 
             this.label43.Name = "label43";
-            this.label43.Location = new System.Drawing.Point(128, 20);
+            this.label43.Location = new System.Drawing.Point(132, 20);
             this.label43.Size = new System.Drawing.Size(110, 23);
-            this.label43.Text = "Valid Upto :";
+            this.label43.Text = "";
             // 
             // chkValidUpto
             // 
             this.chkValidUpto.Name = "chkValidUpto";
-            this.chkValidUpto.Location = new System.Drawing.Point(246, 20);
+            this.chkValidUpto.Location = new System.Drawing.Point(254, 20);
             this.chkValidUpto.Size = new System.Drawing.Size(130, 23);
             this.chkValidUpto.Text = "Valid Upto";
             this.chkValidUpto.UseVisualStyleBackColor = true;
@@ -1757,22 +1759,22 @@ namespace VELLENO.Forms
             // lblTitlePayment
             // 
             this.lblTitlePayment.Name = "lblTitlePayment";
-            this.lblTitlePayment.Location = new System.Drawing.Point(324, 8);
+            this.lblTitlePayment.Location = new System.Drawing.Point(356, 8);
             this.lblTitlePayment.Size = new System.Drawing.Size(110, 23);
             this.lblTitlePayment.Text = "Title Payment";
             // 
             // lblCheckCount
             // 
             this.lblCheckCount.Name = "lblCheckCount";
-            this.lblCheckCount.Location = new System.Drawing.Point(442, 8);
+            this.lblCheckCount.Location = new System.Drawing.Point(478, 8);
             this.lblCheckCount.Size = new System.Drawing.Size(110, 23);
             this.lblCheckCount.Text = "Check Count";
             // 
             // btnGo
             // 
             this.btnGo.Name = "btnGo";
-            this.btnGo.Location = new System.Drawing.Point(700, 20);
-            this.btnGo.Size = new System.Drawing.Size(80, 23);
+            this.btnGo.Location = new System.Drawing.Point(720, 20);
+            this.btnGo.Size = new System.Drawing.Size(90, 23);
             this.btnGo.Text = "Go";
             this.btnGo.UseVisualStyleBackColor = true;
             this.btnGo.Click += new System.EventHandler(this.btnGo_Click);
@@ -1801,14 +1803,14 @@ namespace VELLENO.Forms
             // label27
             // 
             this.label27.Name = "label27";
-            this.label27.Location = new System.Drawing.Point(560, 8);
+            this.label27.Location = new System.Drawing.Point(600, 8);
             this.label27.Size = new System.Drawing.Size(110, 23);
-            this.label27.Text = "picture Box2 :";
+            this.label27.Text = "";
             // 
             // tabDocument
             // 
             this.tabDocument.Name = "tabDocument";
-            this.tabDocument.Location = new System.Drawing.Point(10, 2689);
+            this.tabDocument.Location = new System.Drawing.Point(10, 2718);
             this.tabDocument.Text = "Document";
             this.tabDocument.AutoScroll = true;
             this.tabDocument.Controls.Add(this.pnlMain);
@@ -1817,7 +1819,7 @@ namespace VELLENO.Forms
             // 
             this.pnlMain.Name = "pnlMain";
             this.pnlMain.Location = new System.Drawing.Point(10, 8);
-            this.pnlMain.Size = new System.Drawing.Size(956, 590);
+            this.pnlMain.Size = new System.Drawing.Size(940, 590);
             this.pnlMain.AutoScroll = true;
             this.pnlMain.Controls.Add(this.pnlMiddle);
             this.pnlMain.Controls.Add(this.pnlBottom);
@@ -1829,7 +1831,7 @@ namespace VELLENO.Forms
             // 
             this.pnlMiddle.Name = "pnlMiddle";
             this.pnlMiddle.Location = new System.Drawing.Point(10, 88);
-            this.pnlMiddle.Size = new System.Drawing.Size(926, 314);
+            this.pnlMiddle.Size = new System.Drawing.Size(845, 314);
             this.pnlMiddle.AutoScroll = true;
             this.pnlMiddle.Controls.Add(this.dgvAttachment);
             this.pnlMiddle.Controls.Add(this.pnlMiddleTop);
@@ -1873,7 +1875,7 @@ namespace VELLENO.Forms
             // 
             this.pnlMTop.Name = "pnlMTop";
             this.pnlMTop.Location = new System.Drawing.Point(10, 196);
-            this.pnlMTop.Size = new System.Drawing.Size(896, 102);
+            this.pnlMTop.Size = new System.Drawing.Size(815, 102);
             this.pnlMTop.AutoScroll = true;
             this.pnlMTop.Controls.Add(this.tblDocumentDetails);
             // 
@@ -1881,7 +1883,7 @@ namespace VELLENO.Forms
             // 
             this.tblDocumentDetails.Name = "tblDocumentDetails";
             this.tblDocumentDetails.Location = new System.Drawing.Point(10, 8);
-            this.tblDocumentDetails.Size = new System.Drawing.Size(866, 78);
+            this.tblDocumentDetails.Size = new System.Drawing.Size(785, 78);
             this.tblDocumentDetails.ColumnCount = 4;
             this.tblDocumentDetails.RowCount = 2;
             this.tblDocumentDetails.Controls.Add(this.label44);
@@ -1896,35 +1898,35 @@ namespace VELLENO.Forms
             // label44
             // 
             this.label44.Name = "label44";
-            this.label44.Location = new System.Drawing.Point(10, 8);
+            this.label44.Location = new System.Drawing.Point(10, 11);
             this.label44.Size = new System.Drawing.Size(110, 23);
             this.label44.Text = "Document Type :";
             // 
             // cboDocumentType
             // 
             this.cboDocumentType.Name = "cboDocumentType";
-            this.cboDocumentType.Location = new System.Drawing.Point(128, 8);
+            this.cboDocumentType.Location = new System.Drawing.Point(125, 8);
             this.cboDocumentType.Size = new System.Drawing.Size(150, 23);
             this.cboDocumentType.FormattingEnabled = true;
             // 
             // txtSourcePath
             // 
             this.txtSourcePath.Name = "txtSourcePath";
-            this.txtSourcePath.Location = new System.Drawing.Point(286, 8);
+            this.txtSourcePath.Location = new System.Drawing.Point(287, 8);
             this.txtSourcePath.Size = new System.Drawing.Size(150, 23);
             // 
             // label45
             // 
             this.label45.Name = "label45";
-            this.label45.Location = new System.Drawing.Point(444, 8);
+            this.label45.Location = new System.Drawing.Point(10, 40);
             this.label45.Size = new System.Drawing.Size(110, 23);
-            this.label45.Text = "Browse :";
+            this.label45.Text = "Submission Date :";
             // 
             // btnBrowse
             // 
             this.btnBrowse.Name = "btnBrowse";
-            this.btnBrowse.Location = new System.Drawing.Point(562, 8);
-            this.btnBrowse.Size = new System.Drawing.Size(80, 23);
+            this.btnBrowse.Location = new System.Drawing.Point(449, 8);
+            this.btnBrowse.Size = new System.Drawing.Size(90, 23);
             this.btnBrowse.Text = "Browse";
             this.btnBrowse.UseVisualStyleBackColor = true;
             this.btnBrowse.Click += new System.EventHandler(this.btnBrowse_Click);
@@ -1932,8 +1934,8 @@ namespace VELLENO.Forms
             // btnAdd
             // 
             this.btnAdd.Name = "btnAdd";
-            this.btnAdd.Location = new System.Drawing.Point(650, 8);
-            this.btnAdd.Size = new System.Drawing.Size(80, 23);
+            this.btnAdd.Location = new System.Drawing.Point(551, 8);
+            this.btnAdd.Size = new System.Drawing.Size(90, 23);
             this.btnAdd.Text = "Add";
             this.btnAdd.UseVisualStyleBackColor = true;
             this.btnAdd.Click += new System.EventHandler(this.btnAdd_Click);
@@ -1942,7 +1944,7 @@ namespace VELLENO.Forms
             // 
             this.pnlBottom.Name = "pnlBottom";
             this.pnlBottom.Location = new System.Drawing.Point(10, 410);
-            this.pnlBottom.Size = new System.Drawing.Size(284, 60);
+            this.pnlBottom.Size = new System.Drawing.Size(326, 60);
             this.pnlBottom.AutoScroll = true;
             this.pnlBottom.Controls.Add(this.btnSave_Attachment);
             this.pnlBottom.Controls.Add(this.btnClose);
@@ -1952,7 +1954,7 @@ namespace VELLENO.Forms
             // 
             this.btnSave_Attachment.Name = "btnSave_Attachment";
             this.btnSave_Attachment.Location = new System.Drawing.Point(10, 8);
-            this.btnSave_Attachment.Size = new System.Drawing.Size(80, 23);
+            this.btnSave_Attachment.Size = new System.Drawing.Size(90, 23);
             this.btnSave_Attachment.Text = "Save Attachment";
             this.btnSave_Attachment.UseVisualStyleBackColor = true;
             this.btnSave_Attachment.Click += new System.EventHandler(this.btnSave_Attachment_Click);
@@ -1960,8 +1962,8 @@ namespace VELLENO.Forms
             // btnClose
             // 
             this.btnClose.Name = "btnClose";
-            this.btnClose.Location = new System.Drawing.Point(98, 8);
-            this.btnClose.Size = new System.Drawing.Size(80, 23);
+            this.btnClose.Location = new System.Drawing.Point(112, 8);
+            this.btnClose.Size = new System.Drawing.Size(90, 23);
             this.btnClose.Text = "Close";
             this.btnClose.UseVisualStyleBackColor = true;
             this.btnClose.Click += new System.EventHandler(this.btnClose_Click);
@@ -1969,8 +1971,8 @@ namespace VELLENO.Forms
             // pnlTop
             // 
             this.pnlTop.Name = "pnlTop";
-            this.pnlTop.Location = new System.Drawing.Point(304, 410);
-            this.pnlTop.Size = new System.Drawing.Size(572, 60);
+            this.pnlTop.Location = new System.Drawing.Point(346, 410);
+            this.pnlTop.Size = new System.Drawing.Size(574, 60);
             this.pnlTop.AutoScroll = true;
             this.pnlTop.Controls.Add(this.label46);
             this.pnlTop.Controls.Add(this.cboStudentName);
@@ -1980,14 +1982,14 @@ namespace VELLENO.Forms
             // label46
             // 
             this.label46.Name = "label46";
-            this.label46.Location = new System.Drawing.Point(10, 8);
+            this.label46.Location = new System.Drawing.Point(10, 11);
             this.label46.Size = new System.Drawing.Size(110, 23);
             this.label46.Text = "Student Name :";
             // 
             // cboStudentName
             // 
             this.cboStudentName.Name = "cboStudentName";
-            this.cboStudentName.Location = new System.Drawing.Point(128, 8);
+            this.cboStudentName.Location = new System.Drawing.Point(125, 8);
             this.cboStudentName.Size = new System.Drawing.Size(150, 23);
             this.cboStudentName.FormattingEnabled = true;
             this.cboStudentName.SelectedIndexChanged += new System.EventHandler(this.cboStudentName_SelectedIndexChanged);
@@ -1995,14 +1997,14 @@ namespace VELLENO.Forms
             // label47
             // 
             this.label47.Name = "label47";
-            this.label47.Location = new System.Drawing.Point(286, 8);
+            this.label47.Location = new System.Drawing.Point(287, 11);
             this.label47.Size = new System.Drawing.Size(110, 23);
             this.label47.Text = "lnk Close :";
             // 
             // lnkClose
             // 
             this.lnkClose.Name = "lnkClose";
-            this.lnkClose.Location = new System.Drawing.Point(404, 8);
+            this.lnkClose.Location = new System.Drawing.Point(402, 8);
             this.lnkClose.Size = new System.Drawing.Size(150, 23);
             this.lnkClose.Text = "lnk Close";
             this.lnkClose.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.lnkClose_LinkClicked);
@@ -2017,7 +2019,7 @@ namespace VELLENO.Forms
             // 
             this.pnlViewImage.Name = "pnlViewImage";
             this.pnlViewImage.Location = new System.Drawing.Point(10, 478);
-            this.pnlViewImage.Size = new System.Drawing.Size(602, 96);
+            this.pnlViewImage.Size = new System.Drawing.Size(618, 96);
             this.pnlViewImage.AutoScroll = true;
             this.pnlViewImage.Visible = false;
             this.pnlViewImage.Controls.Add(this.pbDocument);
@@ -2034,7 +2036,7 @@ namespace VELLENO.Forms
             // lnkDownload
             // 
             this.lnkDownload.Name = "lnkDownload";
-            this.lnkDownload.Location = new System.Drawing.Point(118, 8);
+            this.lnkDownload.Location = new System.Drawing.Point(122, 8);
             this.lnkDownload.Size = new System.Drawing.Size(150, 23);
             this.lnkDownload.Text = "lnk Download";
             this.lnkDownload.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.lnkDownload_LinkClicked);
@@ -2042,7 +2044,7 @@ namespace VELLENO.Forms
             // lnkPrint
             // 
             this.lnkPrint.Name = "lnkPrint";
-            this.lnkPrint.Location = new System.Drawing.Point(276, 8);
+            this.lnkPrint.Location = new System.Drawing.Point(284, 8);
             this.lnkPrint.Size = new System.Drawing.Size(150, 23);
             this.lnkPrint.Text = "lnk Print";
             this.lnkPrint.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.lnkPrint_LinkClicked);
@@ -2050,21 +2052,21 @@ namespace VELLENO.Forms
             // lnkCloseDocument
             // 
             this.lnkCloseDocument.Name = "lnkCloseDocument";
-            this.lnkCloseDocument.Location = new System.Drawing.Point(434, 8);
+            this.lnkCloseDocument.Location = new System.Drawing.Point(446, 8);
             this.lnkCloseDocument.Size = new System.Drawing.Size(150, 23);
             this.lnkCloseDocument.Text = "lnk Close Document";
             // 
             // label48
             // 
             this.label48.Name = "label48";
-            this.label48.Location = new System.Drawing.Point(738, 8);
+            this.label48.Location = new System.Drawing.Point(653, 8);
             this.label48.Size = new System.Drawing.Size(110, 23);
-            this.label48.Text = "Submission Date :";
+            this.label48.Text = "";
             // 
             // dtpSubmissionDate
             // 
             this.dtpSubmissionDate.Name = "dtpSubmissionDate";
-            this.dtpSubmissionDate.Location = new System.Drawing.Point(10, 37);
+            this.dtpSubmissionDate.Location = new System.Drawing.Point(125, 37);
             this.dtpSubmissionDate.Size = new System.Drawing.Size(110, 23);
             this.dtpSubmissionDate.Leave += new System.EventHandler(this.dtpSubmissionDate_Leave);
             // 
@@ -2119,8 +2121,8 @@ namespace VELLENO.Forms
             // btnReports
             // 
             this.btnReports.Name = "btnReports";
-            this.btnReports.Location = new System.Drawing.Point(186, 8);
-            this.btnReports.Size = new System.Drawing.Size(80, 23);
+            this.btnReports.Location = new System.Drawing.Point(214, 8);
+            this.btnReports.Size = new System.Drawing.Size(90, 23);
             this.btnReports.Text = "Reports";
             this.btnReports.UseVisualStyleBackColor = true;
             this.btnReports.Click += new System.EventHandler(this.btnReports_Click);
@@ -2128,40 +2130,40 @@ namespace VELLENO.Forms
             // pictureBox2
             // 
             this.pictureBox2.Name = "pictureBox2";
-            this.pictureBox2.Location = new System.Drawing.Point(678, 8);
+            this.pictureBox2.Location = new System.Drawing.Point(722, 8);
             this.pictureBox2.Size = new System.Drawing.Size(100, 70);
             // 
             // txtStudNameSearch
             // 
             this.txtStudNameSearch.Name = "txtStudNameSearch";
-            this.txtStudNameSearch.Location = new System.Drawing.Point(788, 20);
+            this.txtStudNameSearch.Location = new System.Drawing.Point(10, 49);
             this.txtStudNameSearch.Size = new System.Drawing.Size(150, 23);
             this.txtStudNameSearch.TextChanged += new System.EventHandler(this.txtStudNameSearch_TextChanged);
             // 
             // label49
             // 
             this.label49.Name = "label49";
-            this.label49.Location = new System.Drawing.Point(10, 49);
+            this.label49.Location = new System.Drawing.Point(172, 49);
             this.label49.Size = new System.Drawing.Size(110, 23);
             this.label49.Text = "";
             // 
             // txtRemarks
             // 
             this.txtRemarks.Name = "txtRemarks";
-            this.txtRemarks.Location = new System.Drawing.Point(10, 374);
+            this.txtRemarks.Location = new System.Drawing.Point(125, 403);
             this.txtRemarks.Size = new System.Drawing.Size(150, 23);
             // 
             // label50
             // 
             this.label50.Name = "label50";
-            this.label50.Location = new System.Drawing.Point(168, 374);
+            this.label50.Location = new System.Drawing.Point(287, 403);
             this.label50.Size = new System.Drawing.Size(110, 23);
             this.label50.Text = "";
             // 
             // rdbDetails2
             // 
             this.rdbDetails2.Name = "rdbDetails2";
-            this.rdbDetails2.Location = new System.Drawing.Point(286, 20);
+            this.rdbDetails2.Location = new System.Drawing.Point(294, 20);
             this.rdbDetails2.Size = new System.Drawing.Size(130, 23);
             this.rdbDetails2.Text = "Details2";
             this.rdbDetails2.UseVisualStyleBackColor = true;
@@ -2170,15 +2172,15 @@ namespace VELLENO.Forms
             // label51
             // 
             this.label51.Name = "label51";
-            this.label51.Location = new System.Drawing.Point(304, 20);
+            this.label51.Location = new System.Drawing.Point(336, 20);
             this.label51.Size = new System.Drawing.Size(110, 23);
-            this.label51.Text = "HFont :";
+            this.label51.Text = "";
             // 
             // btnHFont
             // 
             this.btnHFont.Name = "btnHFont";
-            this.btnHFont.Location = new System.Drawing.Point(422, 20);
-            this.btnHFont.Size = new System.Drawing.Size(80, 23);
+            this.btnHFont.Location = new System.Drawing.Point(458, 20);
+            this.btnHFont.Size = new System.Drawing.Size(90, 23);
             this.btnHFont.Text = "HFont";
             this.btnHFont.UseVisualStyleBackColor = true;
             this.btnHFont.Click += new System.EventHandler(this.btnHFont_Click);
@@ -2186,8 +2188,8 @@ namespace VELLENO.Forms
             // btnHFColor
             // 
             this.btnHFColor.Name = "btnHFColor";
-            this.btnHFColor.Location = new System.Drawing.Point(510, 20);
-            this.btnHFColor.Size = new System.Drawing.Size(80, 23);
+            this.btnHFColor.Location = new System.Drawing.Point(560, 20);
+            this.btnHFColor.Size = new System.Drawing.Size(90, 23);
             this.btnHFColor.Text = "HFColor";
             this.btnHFColor.UseVisualStyleBackColor = true;
             this.btnHFColor.Click += new System.EventHandler(this.btnHFColor_Click);
@@ -2195,14 +2197,14 @@ namespace VELLENO.Forms
             // label53
             // 
             this.label53.Name = "label53";
-            this.label53.Location = new System.Drawing.Point(598, 20);
+            this.label53.Location = new System.Drawing.Point(662, 20);
             this.label53.Size = new System.Drawing.Size(110, 23);
             this.label53.Text = "";
             // 
             // label52
             // 
             this.label52.Name = "label52";
-            this.label52.Location = new System.Drawing.Point(716, 20);
+            this.label52.Location = new System.Drawing.Point(784, 20);
             this.label52.Size = new System.Drawing.Size(110, 23);
             this.label52.Text = "";
             // 

@@ -173,7 +173,7 @@ namespace VELLENO.Forms
             // 
             this.groupBox1.Name = "groupBox1";
             this.groupBox1.Location = new System.Drawing.Point(10, 378);
-            this.groupBox1.Size = new System.Drawing.Size(666, 60);
+            this.groupBox1.Size = new System.Drawing.Size(754, 60);
             this.groupBox1.AutoScroll = true;
             this.groupBox1.Controls.Add(this.label1);
             this.groupBox1.Controls.Add(this.btnDelete);
@@ -188,20 +188,20 @@ namespace VELLENO.Forms
             this.label1.Name = "label1";
             this.label1.Location = new System.Drawing.Point(10, 8);
             this.label1.Size = new System.Drawing.Size(110, 23);
-            this.label1.Text = "Delete :";
+            this.label1.Text = "";
             // 
             // groupBox5
             // 
             this.groupBox5.Name = "groupBox5";
-            this.groupBox5.Location = new System.Drawing.Point(686, 378);
+            this.groupBox5.Location = new System.Drawing.Point(10, 446);
             this.groupBox5.Size = new System.Drawing.Size(200, 60);
             this.groupBox5.Text = "group Box5";
             // 
             // grbFeesStruct
             // 
             this.grbFeesStruct.Name = "grbFeesStruct";
-            this.grbFeesStruct.Location = new System.Drawing.Point(10, 446);
-            this.grbFeesStruct.Size = new System.Drawing.Size(846, 90);
+            this.grbFeesStruct.Location = new System.Drawing.Point(10, 514);
+            this.grbFeesStruct.Size = new System.Drawing.Size(874, 90);
             this.grbFeesStruct.Text = "grb Fees Struct";
             this.grbFeesStruct.Controls.Add(this.txtTotalAmount);
             this.grbFeesStruct.Controls.Add(this.txtTaxAmount);
@@ -226,42 +226,42 @@ namespace VELLENO.Forms
             // txtTaxAmount
             // 
             this.txtTaxAmount.Name = "txtTaxAmount";
-            this.txtTaxAmount.Location = new System.Drawing.Point(128, 20);
+            this.txtTaxAmount.Location = new System.Drawing.Point(132, 20);
             this.txtTaxAmount.Size = new System.Drawing.Size(110, 23);
             this.txtTaxAmount.Text = "Tax Amount";
             // 
             // lblFees
             // 
             this.lblFees.Name = "lblFees";
-            this.lblFees.Location = new System.Drawing.Point(246, 20);
+            this.lblFees.Location = new System.Drawing.Point(254, 20);
             this.lblFees.Size = new System.Drawing.Size(110, 23);
             this.lblFees.Text = "Fees";
             // 
             // label18
             // 
             this.label18.Name = "label18";
-            this.label18.Location = new System.Drawing.Point(364, 20);
+            this.label18.Location = new System.Drawing.Point(376, 20);
             this.label18.Size = new System.Drawing.Size(110, 23);
             this.label18.Text = "";
             // 
             // lblTax
             // 
             this.lblTax.Name = "lblTax";
-            this.lblTax.Location = new System.Drawing.Point(482, 20);
+            this.lblTax.Location = new System.Drawing.Point(498, 20);
             this.lblTax.Size = new System.Drawing.Size(110, 23);
             this.lblTax.Text = "Tax";
             // 
             // label23
             // 
             this.label23.Name = "label23";
-            this.label23.Location = new System.Drawing.Point(600, 20);
+            this.label23.Location = new System.Drawing.Point(620, 20);
             this.label23.Size = new System.Drawing.Size(110, 23);
             this.label23.Text = "";
             // 
             // dgSubject
             // 
             this.dgSubject.Name = "dgSubject";
-            this.dgSubject.Location = new System.Drawing.Point(10, 544);
+            this.dgSubject.Location = new System.Drawing.Point(10, 612);
             this.dgSubject.Size = new System.Drawing.Size(600, 180);
             this.dgSubject.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgCourse_CellClick);
             this.dgSubject.Columns.Add(this.Select);
@@ -269,8 +269,8 @@ namespace VELLENO.Forms
             // btnDelete
             // 
             this.btnDelete.Name = "btnDelete";
-            this.btnDelete.Location = new System.Drawing.Point(128, 8);
-            this.btnDelete.Size = new System.Drawing.Size(80, 23);
+            this.btnDelete.Location = new System.Drawing.Point(132, 8);
+            this.btnDelete.Size = new System.Drawing.Size(90, 23);
             this.btnDelete.Text = "Delete";
             this.btnDelete.UseVisualStyleBackColor = true;
             this.btnDelete.Click += new System.EventHandler(this.btnDelete_Click);
@@ -278,8 +278,8 @@ namespace VELLENO.Forms
             // btnCancel
             // 
             this.btnCancel.Name = "btnCancel";
-            this.btnCancel.Location = new System.Drawing.Point(216, 8);
-            this.btnCancel.Size = new System.Drawing.Size(80, 23);
+            this.btnCancel.Location = new System.Drawing.Point(234, 8);
+            this.btnCancel.Size = new System.Drawing.Size(90, 23);
             this.btnCancel.Text = "Cancel";
             this.btnCancel.UseVisualStyleBackColor = true;
             this.btnCancel.Click += new System.EventHandler(this.btnCancel_Click);
@@ -287,8 +287,8 @@ namespace VELLENO.Forms
             // btnClear
             // 
             this.btnClear.Name = "btnClear";
-            this.btnClear.Location = new System.Drawing.Point(304, 8);
-            this.btnClear.Size = new System.Drawing.Size(80, 23);
+            this.btnClear.Location = new System.Drawing.Point(336, 8);
+            this.btnClear.Size = new System.Drawing.Size(90, 23);
             this.btnClear.Text = "Clear";
             this.btnClear.UseVisualStyleBackColor = true;
             this.btnClear.Click += new System.EventHandler(this.btnClear_Click);
@@ -296,8 +296,8 @@ namespace VELLENO.Forms
             // btnSave
             // 
             this.btnSave.Name = "btnSave";
-            this.btnSave.Location = new System.Drawing.Point(392, 8);
-            this.btnSave.Size = new System.Drawing.Size(80, 23);
+            this.btnSave.Location = new System.Drawing.Point(438, 8);
+            this.btnSave.Size = new System.Drawing.Size(90, 23);
             this.btnSave.Text = "Save";
             this.btnSave.UseVisualStyleBackColor = true;
             this.btnSave.Click += new System.EventHandler(this.btnSave_Click);
@@ -305,7 +305,7 @@ namespace VELLENO.Forms
             // groupBox2
             // 
             this.groupBox2.Name = "groupBox2";
-            this.groupBox2.Location = new System.Drawing.Point(620, 544);
+            this.groupBox2.Location = new System.Drawing.Point(620, 612);
             this.groupBox2.Size = new System.Drawing.Size(200, 60);
             this.groupBox2.Text = "group Box2";
             // 
@@ -319,41 +319,41 @@ namespace VELLENO.Forms
             // label22
             // 
             this.label22.Name = "label22";
-            this.label22.Location = new System.Drawing.Point(128, 8);
+            this.label22.Location = new System.Drawing.Point(132, 11);
             this.label22.Size = new System.Drawing.Size(110, 23);
             this.label22.Text = "DOB :";
             // 
             // txtDOB
             // 
             this.txtDOB.Name = "txtDOB";
-            this.txtDOB.Location = new System.Drawing.Point(246, 8);
+            this.txtDOB.Location = new System.Drawing.Point(247, 8);
             this.txtDOB.Size = new System.Drawing.Size(110, 23);
             this.txtDOB.ValueChanged += new System.EventHandler(this.txtDOB_ValueChanged);
             // 
             // lblMark
             // 
             this.lblMark.Name = "lblMark";
-            this.lblMark.Location = new System.Drawing.Point(364, 8);
+            this.lblMark.Location = new System.Drawing.Point(369, 8);
             this.lblMark.Size = new System.Drawing.Size(110, 23);
             this.lblMark.Text = "Mark";
             // 
             // txtAddress
             // 
             this.txtAddress.Name = "txtAddress";
-            this.txtAddress.Location = new System.Drawing.Point(482, 8);
+            this.txtAddress.Location = new System.Drawing.Point(491, 8);
             this.txtAddress.Size = new System.Drawing.Size(150, 23);
             // 
             // groupBox3
             // 
             this.groupBox3.Name = "groupBox3";
-            this.groupBox3.Location = new System.Drawing.Point(10, 732);
+            this.groupBox3.Location = new System.Drawing.Point(10, 800);
             this.groupBox3.Size = new System.Drawing.Size(200, 60);
             this.groupBox3.Text = "group Box3";
             // 
             // txtReference
             // 
             this.txtReference.Name = "txtReference";
-            this.txtReference.Location = new System.Drawing.Point(640, 8);
+            this.txtReference.Location = new System.Drawing.Point(653, 8);
             this.txtReference.Size = new System.Drawing.Size(150, 23);
             // 
             // txtEMail
@@ -366,63 +366,63 @@ namespace VELLENO.Forms
             // label14
             // 
             this.label14.Name = "label14";
-            this.label14.Location = new System.Drawing.Point(168, 37);
+            this.label14.Location = new System.Drawing.Point(456, 40);
             this.label14.Size = new System.Drawing.Size(110, 23);
-            this.label14.Text = "Femail :";
+            this.label14.Text = "LName :";
             // 
             // label13
             // 
             this.label13.Name = "label13";
-            this.label13.Location = new System.Drawing.Point(286, 37);
+            this.label13.Location = new System.Drawing.Point(10, 69);
             this.label13.Size = new System.Drawing.Size(110, 23);
-            this.label13.Text = "Mail :";
+            this.label13.Text = "MName :";
             // 
             // label29
             // 
             this.label29.Name = "label29";
-            this.label29.Location = new System.Drawing.Point(404, 37);
+            this.label29.Location = new System.Drawing.Point(287, 69);
             this.label29.Size = new System.Drawing.Size(110, 23);
-            this.label29.Text = "LName :";
+            this.label29.Text = "FName :";
             // 
             // label12
             // 
             this.label12.Name = "label12";
-            this.label12.Location = new System.Drawing.Point(522, 37);
+            this.label12.Location = new System.Drawing.Point(666, 69);
             this.label12.Size = new System.Drawing.Size(110, 23);
-            this.label12.Text = "MName :";
+            this.label12.Text = "Class :";
             // 
             // label11
             // 
             this.label11.Name = "label11";
-            this.label11.Location = new System.Drawing.Point(640, 37);
+            this.label11.Location = new System.Drawing.Point(10, 98);
             this.label11.Size = new System.Drawing.Size(110, 23);
-            this.label11.Text = "FName :";
+            this.label11.Text = "Stream :";
             // 
             // label10
             // 
             this.label10.Name = "label10";
-            this.label10.Location = new System.Drawing.Point(758, 37);
+            this.label10.Location = new System.Drawing.Point(287, 98);
             this.label10.Size = new System.Drawing.Size(110, 23);
-            this.label10.Text = "New College :";
+            this.label10.Text = "College :";
             // 
             // label9
             // 
             this.label9.Name = "label9";
-            this.label9.Location = new System.Drawing.Point(10, 66);
+            this.label9.Location = new System.Drawing.Point(10, 174);
             this.label9.Size = new System.Drawing.Size(110, 23);
-            this.label9.Text = "Class :";
+            this.label9.Text = "Home No :";
             // 
             // label8
             // 
             this.label8.Name = "label8";
-            this.label8.Location = new System.Drawing.Point(128, 66);
+            this.label8.Location = new System.Drawing.Point(571, 203);
             this.label8.Size = new System.Drawing.Size(110, 23);
-            this.label8.Text = "Stream :";
+            this.label8.Text = "F FName :";
             // 
             // rdoFemail
             // 
             this.rdoFemail.Name = "rdoFemail";
-            this.rdoFemail.Location = new System.Drawing.Point(246, 66);
+            this.rdoFemail.Location = new System.Drawing.Point(172, 37);
             this.rdoFemail.Size = new System.Drawing.Size(130, 23);
             this.rdoFemail.Text = "Femail";
             this.rdoFemail.UseVisualStyleBackColor = true;
@@ -430,7 +430,7 @@ namespace VELLENO.Forms
             // rdoMail
             // 
             this.rdoMail.Name = "rdoMail";
-            this.rdoMail.Location = new System.Drawing.Point(384, 66);
+            this.rdoMail.Location = new System.Drawing.Point(314, 37);
             this.rdoMail.Size = new System.Drawing.Size(130, 23);
             this.rdoMail.Text = "Mail";
             this.rdoMail.UseVisualStyleBackColor = true;
@@ -438,71 +438,71 @@ namespace VELLENO.Forms
             // label7
             // 
             this.label7.Name = "label7";
-            this.label7.Location = new System.Drawing.Point(522, 66);
+            this.label7.Location = new System.Drawing.Point(132, 232);
             this.label7.Size = new System.Drawing.Size(110, 23);
-            this.label7.Text = "College :";
+            this.label7.Text = "F LName :";
             // 
             // label6
             // 
             this.label6.Name = "label6";
-            this.label6.Location = new System.Drawing.Point(640, 66);
+            this.label6.Location = new System.Drawing.Point(409, 232);
             this.label6.Size = new System.Drawing.Size(110, 23);
-            this.label6.Text = "snap :";
+            this.label6.Text = "State :";
             // 
             // label5
             // 
             this.label5.Name = "label5";
-            this.label5.Location = new System.Drawing.Point(758, 66);
+            this.label5.Location = new System.Drawing.Point(10, 261);
             this.label5.Size = new System.Drawing.Size(110, 23);
-            this.label5.Text = "Home No :";
+            this.label5.Text = "M MName :";
             // 
             // label4
             // 
             this.label4.Name = "label4";
-            this.label4.Location = new System.Drawing.Point(10, 95);
+            this.label4.Location = new System.Drawing.Point(287, 261);
             this.label4.Size = new System.Drawing.Size(110, 23);
-            this.label4.Text = "Course :";
+            this.label4.Text = "M LName :";
             // 
             // label3
             // 
             this.label3.Name = "label3";
-            this.label3.Location = new System.Drawing.Point(128, 95);
+            this.label3.Location = new System.Drawing.Point(564, 261);
             this.label3.Size = new System.Drawing.Size(110, 23);
-            this.label3.Text = "Hear From :";
+            this.label3.Text = "M FName :";
             // 
             // txtLName
             // 
             this.txtLName.Name = "txtLName";
-            this.txtLName.Location = new System.Drawing.Point(246, 95);
+            this.txtLName.Location = new System.Drawing.Point(571, 37);
             this.txtLName.Size = new System.Drawing.Size(150, 23);
             this.txtLName.Leave += new System.EventHandler(this.txtLName_Leave);
             // 
             // txtMName
             // 
             this.txtMName.Name = "txtMName";
-            this.txtMName.Location = new System.Drawing.Point(404, 95);
+            this.txtMName.Location = new System.Drawing.Point(125, 66);
             this.txtMName.Size = new System.Drawing.Size(150, 23);
             this.txtMName.Leave += new System.EventHandler(this.txtMName_Leave);
             // 
             // txtFName
             // 
             this.txtFName.Name = "txtFName";
-            this.txtFName.Location = new System.Drawing.Point(562, 95);
+            this.txtFName.Location = new System.Drawing.Point(402, 66);
             this.txtFName.Size = new System.Drawing.Size(150, 23);
             this.txtFName.Leave += new System.EventHandler(this.txtFName_Leave);
             // 
             // label2
             // 
             this.label2.Name = "label2";
-            this.label2.Location = new System.Drawing.Point(720, 95);
+            this.label2.Location = new System.Drawing.Point(132, 290);
             this.label2.Size = new System.Drawing.Size(110, 23);
-            this.label2.Text = "Category :";
+            this.label2.Text = "F MName :";
             // 
             // pnlCollege
             // 
             this.pnlCollege.Name = "pnlCollege";
-            this.pnlCollege.Location = new System.Drawing.Point(220, 732);
-            this.pnlCollege.Size = new System.Drawing.Size(472, 60);
+            this.pnlCollege.Location = new System.Drawing.Point(220, 800);
+            this.pnlCollege.Size = new System.Drawing.Size(501, 60);
             this.pnlCollege.AutoScroll = true;
             this.pnlCollege.Visible = false;
             this.pnlCollege.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -515,7 +515,7 @@ namespace VELLENO.Forms
             // 
             this.btnColPnlClose.Name = "btnColPnlClose";
             this.btnColPnlClose.Location = new System.Drawing.Point(10, 8);
-            this.btnColPnlClose.Size = new System.Drawing.Size(80, 23);
+            this.btnColPnlClose.Size = new System.Drawing.Size(90, 23);
             this.btnColPnlClose.Text = "Col Pnl Close";
             this.btnColPnlClose.UseVisualStyleBackColor = true;
             this.btnColPnlClose.Click += new System.EventHandler(this.btnColPnlClose_Click);
@@ -523,8 +523,8 @@ namespace VELLENO.Forms
             // btnColegesave
             // 
             this.btnColegesave.Name = "btnColegesave";
-            this.btnColegesave.Location = new System.Drawing.Point(98, 8);
-            this.btnColegesave.Size = new System.Drawing.Size(80, 23);
+            this.btnColegesave.Location = new System.Drawing.Point(112, 8);
+            this.btnColegesave.Size = new System.Drawing.Size(90, 23);
             this.btnColegesave.Text = "Colegesave";
             this.btnColegesave.UseVisualStyleBackColor = true;
             this.btnColegesave.Click += new System.EventHandler(this.btnColegesave_Click);
@@ -532,29 +532,29 @@ namespace VELLENO.Forms
             // label31
             // 
             this.label31.Name = "label31";
-            this.label31.Location = new System.Drawing.Point(186, 8);
+            this.label31.Location = new System.Drawing.Point(214, 11);
             this.label31.Size = new System.Drawing.Size(110, 23);
             this.label31.Text = "Colege Name :";
             // 
             // groupBox4
             // 
             this.groupBox4.Name = "groupBox4";
-            this.groupBox4.Location = new System.Drawing.Point(702, 732);
+            this.groupBox4.Location = new System.Drawing.Point(731, 800);
             this.groupBox4.Size = new System.Drawing.Size(200, 60);
             this.groupBox4.Text = "group Box4";
             // 
             // label17
             // 
             this.label17.Name = "label17";
-            this.label17.Location = new System.Drawing.Point(10, 124);
+            this.label17.Location = new System.Drawing.Point(409, 290);
             this.label17.Size = new System.Drawing.Size(110, 23);
-            this.label17.Text = "All :";
+            this.label17.Text = "Pincode :";
             // 
             // btnNewCollege
             // 
             this.btnNewCollege.Name = "btnNewCollege";
-            this.btnNewCollege.Location = new System.Drawing.Point(128, 124);
-            this.btnNewCollege.Size = new System.Drawing.Size(80, 23);
+            this.btnNewCollege.Location = new System.Drawing.Point(564, 66);
+            this.btnNewCollege.Size = new System.Drawing.Size(90, 23);
             this.btnNewCollege.Text = "New College";
             this.btnNewCollege.UseVisualStyleBackColor = true;
             this.btnNewCollege.Click += new System.EventHandler(this.btnNewCollege_Click);
@@ -562,40 +562,40 @@ namespace VELLENO.Forms
             // txtClass
             // 
             this.txtClass.Name = "txtClass";
-            this.txtClass.Location = new System.Drawing.Point(216, 124);
+            this.txtClass.Location = new System.Drawing.Point(781, 66);
             this.txtClass.Size = new System.Drawing.Size(150, 23);
             // 
             // txtStream
             // 
             this.txtStream.Name = "txtStream";
-            this.txtStream.Location = new System.Drawing.Point(374, 124);
+            this.txtStream.Location = new System.Drawing.Point(125, 95);
             this.txtStream.Size = new System.Drawing.Size(150, 23);
             // 
             // label16
             // 
             this.label16.Name = "label16";
-            this.label16.Location = new System.Drawing.Point(532, 124);
+            this.label16.Location = new System.Drawing.Point(10, 319);
             this.label16.Size = new System.Drawing.Size(110, 23);
-            this.label16.Text = "All Course :";
+            this.label16.Text = "Enq Remarks :";
             // 
             // cmbCollege
             // 
             this.cmbCollege.Name = "cmbCollege";
-            this.cmbCollege.Location = new System.Drawing.Point(650, 124);
+            this.cmbCollege.Location = new System.Drawing.Point(402, 95);
             this.cmbCollege.Size = new System.Drawing.Size(150, 23);
             this.cmbCollege.FormattingEnabled = true;
             // 
             // label15
             // 
             this.label15.Name = "label15";
-            this.label15.Location = new System.Drawing.Point(808, 124);
+            this.label15.Location = new System.Drawing.Point(531, 319);
             this.label15.Size = new System.Drawing.Size(110, 23);
-            this.label15.Text = "F FName :";
+            this.label15.Text = "City :";
             // 
             // pb_snap
             // 
             this.pb_snap.Name = "pb_snap";
-            this.pb_snap.Location = new System.Drawing.Point(10, 153);
+            this.pb_snap.Location = new System.Drawing.Point(564, 95);
             this.pb_snap.Size = new System.Drawing.Size(100, 70);
             this.pb_snap.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom;
             this.pb_snap.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
@@ -604,9 +604,9 @@ namespace VELLENO.Forms
             // label33
             // 
             this.label33.Name = "label33";
-            this.label33.Location = new System.Drawing.Point(118, 153);
+            this.label33.Location = new System.Drawing.Point(10, 348);
             this.label33.Size = new System.Drawing.Size(110, 23);
-            this.label33.Text = "F LName :";
+            this.label33.Text = "Contact No :";
             this.label33.Click += new System.EventHandler(this.label33_Click);
             this.label33.MouseHover += new System.EventHandler(this.label33_MouseHover);
             this.label33.MouseLeave += new System.EventHandler(this.label33_MouseLeave);
@@ -614,14 +614,14 @@ namespace VELLENO.Forms
             // txtHomeNo
             // 
             this.txtHomeNo.Name = "txtHomeNo";
-            this.txtHomeNo.Location = new System.Drawing.Point(236, 153);
+            this.txtHomeNo.Location = new System.Drawing.Point(125, 171);
             this.txtHomeNo.Size = new System.Drawing.Size(150, 23);
             this.txtHomeNo.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.txtHomeNo_KeyPress);
             // 
             // gdvCourse
             // 
             this.gdvCourse.Name = "gdvCourse";
-            this.gdvCourse.Location = new System.Drawing.Point(10, 800);
+            this.gdvCourse.Location = new System.Drawing.Point(10, 868);
             this.gdvCourse.Size = new System.Drawing.Size(600, 180);
             this.gdvCourse.Columns.Add(this.select1);
             this.gdvCourse.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.gdvCourse_CellClick);
@@ -629,21 +629,21 @@ namespace VELLENO.Forms
             // label32
             // 
             this.label32.Name = "label32";
-            this.label32.Location = new System.Drawing.Point(394, 153);
+            this.label32.Location = new System.Drawing.Point(287, 348);
             this.label32.Size = new System.Drawing.Size(110, 23);
-            this.label32.Text = "State :";
+            this.label32.Text = "MMob :";
             // 
             // label30
             // 
             this.label30.Name = "label30";
-            this.label30.Location = new System.Drawing.Point(512, 153);
+            this.label30.Location = new System.Drawing.Point(564, 348);
             this.label30.Size = new System.Drawing.Size(110, 23);
-            this.label30.Text = "M MName :";
+            this.label30.Text = "FMob :";
             // 
             // txtColegeName
             // 
             this.txtColegeName.Name = "txtColegeName";
-            this.txtColegeName.Location = new System.Drawing.Point(304, 8);
+            this.txtColegeName.Location = new System.Drawing.Point(329, 8);
             this.txtColegeName.Size = new System.Drawing.Size(150, 23);
             // 
             // tabFollowup
@@ -661,7 +661,7 @@ namespace VELLENO.Forms
             // 
             this.grbAddStatus.Name = "grbAddStatus";
             this.grbAddStatus.Location = new System.Drawing.Point(10, 99);
-            this.grbAddStatus.Size = new System.Drawing.Size(630, 61);
+            this.grbAddStatus.Size = new System.Drawing.Size(670, 61);
             this.grbAddStatus.Text = "grb Add Status";
             this.grbAddStatus.Visible = false;
             this.grbAddStatus.Controls.Add(this.txtStatus);
@@ -679,7 +679,7 @@ namespace VELLENO.Forms
             // rdbunproductive
             // 
             this.rdbunproductive.Name = "rdbunproductive";
-            this.rdbunproductive.Location = new System.Drawing.Point(168, 20);
+            this.rdbunproductive.Location = new System.Drawing.Point(172, 20);
             this.rdbunproductive.Size = new System.Drawing.Size(130, 23);
             this.rdbunproductive.Text = "rdbunproductive";
             this.rdbunproductive.UseVisualStyleBackColor = true;
@@ -687,8 +687,8 @@ namespace VELLENO.Forms
             // btnSaveStatus
             // 
             this.btnSaveStatus.Name = "btnSaveStatus";
-            this.btnSaveStatus.Location = new System.Drawing.Point(306, 20);
-            this.btnSaveStatus.Size = new System.Drawing.Size(80, 23);
+            this.btnSaveStatus.Location = new System.Drawing.Point(314, 20);
+            this.btnSaveStatus.Size = new System.Drawing.Size(90, 23);
             this.btnSaveStatus.Text = "Save Status";
             this.btnSaveStatus.UseVisualStyleBackColor = true;
             this.btnSaveStatus.Click += new System.EventHandler(this.btnSaveStatus_Click);
@@ -696,7 +696,7 @@ namespace VELLENO.Forms
             // rdbProductive
             // 
             this.rdbProductive.Name = "rdbProductive";
-            this.rdbProductive.Location = new System.Drawing.Point(394, 20);
+            this.rdbProductive.Location = new System.Drawing.Point(416, 20);
             this.rdbProductive.Size = new System.Drawing.Size(130, 23);
             this.rdbProductive.Text = "Productive";
             this.rdbProductive.UseVisualStyleBackColor = true;
@@ -712,7 +712,7 @@ namespace VELLENO.Forms
             // cmbStatus
             // 
             this.cmbStatus.Name = "cmbStatus";
-            this.cmbStatus.Location = new System.Drawing.Point(168, 8);
+            this.cmbStatus.Location = new System.Drawing.Point(172, 8);
             this.cmbStatus.Size = new System.Drawing.Size(150, 23);
             this.cmbStatus.FormattingEnabled = true;
             this.cmbStatus.SelectedIndexChanged += new System.EventHandler(this.cmbStatus_SelectedIndexChanged);
@@ -720,9 +720,9 @@ namespace VELLENO.Forms
             // label28
             // 
             this.label28.Name = "label28";
-            this.label28.Location = new System.Drawing.Point(326, 8);
+            this.label28.Location = new System.Drawing.Point(10, 40);
             this.label28.Size = new System.Drawing.Size(110, 23);
-            this.label28.Text = "Interested :";
+            this.label28.Text = "Call Back :";
             // 
             // gdview
             // 
@@ -741,14 +741,14 @@ namespace VELLENO.Forms
             // label36
             // 
             this.label36.Name = "label36";
-            this.label36.Location = new System.Drawing.Point(168, 8);
+            this.label36.Location = new System.Drawing.Point(172, 11);
             this.label36.Size = new System.Drawing.Size(110, 23);
             this.label36.Text = "cmbcourse :";
             // 
             // cmbcourse
             // 
             this.cmbcourse.Name = "cmbcourse";
-            this.cmbcourse.Location = new System.Drawing.Point(286, 8);
+            this.cmbcourse.Location = new System.Drawing.Point(287, 8);
             this.cmbcourse.Size = new System.Drawing.Size(150, 23);
             this.cmbcourse.FormattingEnabled = true;
             this.cmbcourse.SelectedIndexChanged += new System.EventHandler(this.cmbcourse_SelectedIndexChanged);
@@ -756,41 +756,41 @@ namespace VELLENO.Forms
             // label37
             // 
             this.label37.Name = "label37";
-            this.label37.Location = new System.Drawing.Point(444, 8);
+            this.label37.Location = new System.Drawing.Point(449, 11);
             this.label37.Size = new System.Drawing.Size(110, 23);
             this.label37.Text = "Search Lname :";
             // 
             // txtSearchLname
             // 
             this.txtSearchLname.Name = "txtSearchLname";
-            this.txtSearchLname.Location = new System.Drawing.Point(562, 8);
+            this.txtSearchLname.Location = new System.Drawing.Point(564, 8);
             this.txtSearchLname.Size = new System.Drawing.Size(150, 23);
             // 
             // txtSearchFname
             // 
             this.txtSearchFname.Name = "txtSearchFname";
-            this.txtSearchFname.Location = new System.Drawing.Point(720, 8);
+            this.txtSearchFname.Location = new System.Drawing.Point(726, 8);
             this.txtSearchFname.Size = new System.Drawing.Size(150, 23);
             // 
             // label38
             // 
             this.label38.Name = "label38";
-            this.label38.Location = new System.Drawing.Point(10, 37);
+            this.label38.Location = new System.Drawing.Point(660, 40);
             this.label38.Size = new System.Drawing.Size(110, 23);
-            this.label38.Text = "Registered Course :";
+            this.label38.Text = "Enquiry To :";
             // 
             // label39
             // 
             this.label39.Name = "label39";
-            this.label39.Location = new System.Drawing.Point(128, 37);
+            this.label39.Location = new System.Drawing.Point(10, 69);
             this.label39.Size = new System.Drawing.Size(110, 23);
-            this.label39.Text = "Enquiry Course :";
+            this.label39.Text = "Enquiry From :";
             // 
             // panel1
             // 
             this.panel1.Name = "panel1";
             this.panel1.Location = new System.Drawing.Point(10, 196);
-            this.panel1.Size = new System.Drawing.Size(926, 176);
+            this.panel1.Size = new System.Drawing.Size(880, 176);
             this.panel1.AutoScroll = true;
             this.panel1.Controls.Add(this.grbAddStatus);
             this.panel1.Controls.Add(this.lnkNew);
@@ -812,8 +812,8 @@ namespace VELLENO.Forms
             // btnCancelStatus
             // 
             this.btnCancelStatus.Name = "btnCancelStatus";
-            this.btnCancelStatus.Location = new System.Drawing.Point(532, 20);
-            this.btnCancelStatus.Size = new System.Drawing.Size(80, 23);
+            this.btnCancelStatus.Location = new System.Drawing.Point(558, 20);
+            this.btnCancelStatus.Size = new System.Drawing.Size(90, 23);
             this.btnCancelStatus.Text = "Cancel Status";
             this.btnCancelStatus.UseVisualStyleBackColor = true;
             this.btnCancelStatus.Click += new System.EventHandler(this.btnCancelStatus_Click);
@@ -821,35 +821,35 @@ namespace VELLENO.Forms
             // lblStudent
             // 
             this.lblStudent.Name = "lblStudent";
-            this.lblStudent.Location = new System.Drawing.Point(444, 8);
+            this.lblStudent.Location = new System.Drawing.Point(334, 8);
             this.lblStudent.Size = new System.Drawing.Size(110, 23);
             this.lblStudent.Text = "Student";
             // 
             // label40
             // 
             this.label40.Name = "label40";
-            this.label40.Location = new System.Drawing.Point(562, 8);
+            this.label40.Location = new System.Drawing.Point(491, 40);
             this.label40.Size = new System.Drawing.Size(110, 23);
-            this.label40.Text = "Call Back :";
+            this.label40.Text = "Remarks :";
             // 
             // label42
             // 
             this.label42.Name = "label42";
-            this.label42.Location = new System.Drawing.Point(680, 8);
+            this.label42.Location = new System.Drawing.Point(456, 8);
             this.label42.Size = new System.Drawing.Size(110, 23);
-            this.label42.Text = "Remarks :";
+            this.label42.Text = "";
             // 
             // label41
             // 
             this.label41.Name = "label41";
-            this.label41.Location = new System.Drawing.Point(798, 8);
+            this.label41.Location = new System.Drawing.Point(578, 8);
             this.label41.Size = new System.Drawing.Size(110, 23);
-            this.label41.Text = "Save Call :";
+            this.label41.Text = "";
             // 
             // chkInterested
             // 
             this.chkInterested.Name = "chkInterested";
-            this.chkInterested.Location = new System.Drawing.Point(10, 37);
+            this.chkInterested.Location = new System.Drawing.Point(700, 8);
             this.chkInterested.Size = new System.Drawing.Size(130, 23);
             this.chkInterested.Text = "Interested";
             this.chkInterested.UseVisualStyleBackColor = true;
@@ -857,35 +857,35 @@ namespace VELLENO.Forms
             // dtCallBack
             // 
             this.dtCallBack.Name = "dtCallBack";
-            this.dtCallBack.Location = new System.Drawing.Point(148, 37);
+            this.dtCallBack.Location = new System.Drawing.Point(125, 37);
             this.dtCallBack.Size = new System.Drawing.Size(110, 23);
             this.dtCallBack.ValueChanged += new System.EventHandler(this.dtCallBack_ValueChanged);
             // 
             // lblCallBackDate
             // 
             this.lblCallBackDate.Name = "lblCallBackDate";
-            this.lblCallBackDate.Location = new System.Drawing.Point(266, 37);
+            this.lblCallBackDate.Location = new System.Drawing.Point(247, 37);
             this.lblCallBackDate.Size = new System.Drawing.Size(110, 23);
             this.lblCallBackDate.Text = "Call Back Date";
             // 
             // label34
             // 
             this.label34.Name = "label34";
-            this.label34.Location = new System.Drawing.Point(384, 37);
+            this.label34.Location = new System.Drawing.Point(369, 37);
             this.label34.Size = new System.Drawing.Size(110, 23);
-            this.label34.Text = "Delete Remark :";
+            this.label34.Text = "";
             // 
             // txtRemarks
             // 
             this.txtRemarks.Name = "txtRemarks";
-            this.txtRemarks.Location = new System.Drawing.Point(502, 37);
+            this.txtRemarks.Location = new System.Drawing.Point(606, 37);
             this.txtRemarks.Size = new System.Drawing.Size(150, 23);
             // 
             // btnSaveCall
             // 
             this.btnSaveCall.Name = "btnSaveCall";
-            this.btnSaveCall.Location = new System.Drawing.Point(660, 37);
-            this.btnSaveCall.Size = new System.Drawing.Size(80, 23);
+            this.btnSaveCall.Location = new System.Drawing.Point(768, 37);
+            this.btnSaveCall.Size = new System.Drawing.Size(90, 23);
             this.btnSaveCall.Text = "Save Call";
             this.btnSaveCall.UseVisualStyleBackColor = true;
             this.btnSaveCall.Click += new System.EventHandler(this.btnSaveCall_Click);
@@ -893,7 +893,7 @@ namespace VELLENO.Forms
             // label35
             // 
             this.label35.Name = "label35";
-            this.label35.Location = new System.Drawing.Point(748, 37);
+            this.label35.Location = new System.Drawing.Point(10, 66);
             this.label35.Size = new System.Drawing.Size(110, 23);
             this.label35.Text = "";
             // 
@@ -906,7 +906,7 @@ namespace VELLENO.Forms
             // rdbRegisteredCourse
             // 
             this.rdbRegisteredCourse.Name = "rdbRegisteredCourse";
-            this.rdbRegisteredCourse.Location = new System.Drawing.Point(246, 37);
+            this.rdbRegisteredCourse.Location = new System.Drawing.Point(10, 37);
             this.rdbRegisteredCourse.Size = new System.Drawing.Size(130, 23);
             this.rdbRegisteredCourse.Text = "Registered Course";
             this.rdbRegisteredCourse.UseVisualStyleBackColor = true;
@@ -914,7 +914,7 @@ namespace VELLENO.Forms
             // rdbEnquiryCourse
             // 
             this.rdbEnquiryCourse.Name = "rdbEnquiryCourse";
-            this.rdbEnquiryCourse.Location = new System.Drawing.Point(384, 37);
+            this.rdbEnquiryCourse.Location = new System.Drawing.Point(152, 37);
             this.rdbEnquiryCourse.Size = new System.Drawing.Size(130, 23);
             this.rdbEnquiryCourse.Text = "Enquiry Course";
             this.rdbEnquiryCourse.UseVisualStyleBackColor = true;
@@ -922,7 +922,7 @@ namespace VELLENO.Forms
             // rdbAll
             // 
             this.rdbAll.Name = "rdbAll";
-            this.rdbAll.Location = new System.Drawing.Point(522, 37);
+            this.rdbAll.Location = new System.Drawing.Point(294, 37);
             this.rdbAll.Size = new System.Drawing.Size(130, 23);
             this.rdbAll.Text = "All";
             this.rdbAll.UseVisualStyleBackColor = true;
@@ -930,8 +930,8 @@ namespace VELLENO.Forms
             // comButton1
             // 
             this.comButton1.Name = "comButton1";
-            this.comButton1.Location = new System.Drawing.Point(660, 37);
-            this.comButton1.Size = new System.Drawing.Size(80, 23);
+            this.comButton1.Location = new System.Drawing.Point(436, 37);
+            this.comButton1.Size = new System.Drawing.Size(90, 23);
             this.comButton1.Text = "com Button1";
             this.comButton1.UseVisualStyleBackColor = true;
             this.comButton1.Click += new System.EventHandler(this.comButton1_Click);
@@ -939,49 +939,51 @@ namespace VELLENO.Forms
             // lblValidPernlCont
             // 
             this.lblValidPernlCont.Name = "lblValidPernlCont";
-            this.lblValidPernlCont.Location = new System.Drawing.Point(630, 153);
+            this.lblValidPernlCont.Location = new System.Drawing.Point(287, 171);
             this.lblValidPernlCont.Size = new System.Drawing.Size(110, 23);
             this.lblValidPernlCont.Text = "Valid Pernl Cont";
             // 
             // lblValidLastNm
             // 
             this.lblValidLastNm.Name = "lblValidLastNm";
-            this.lblValidLastNm.Location = new System.Drawing.Point(748, 153);
+            this.lblValidLastNm.Location = new System.Drawing.Point(409, 171);
             this.lblValidLastNm.Size = new System.Drawing.Size(110, 23);
             this.lblValidLastNm.Text = "Valid Last Nm";
             // 
             // ddlHearFrom
             // 
             this.ddlHearFrom.Name = "ddlHearFrom";
-            this.ddlHearFrom.Location = new System.Drawing.Point(10, 229);
+            this.ddlHearFrom.Location = new System.Drawing.Point(646, 171);
             this.ddlHearFrom.Size = new System.Drawing.Size(150, 23);
             this.ddlHearFrom.FormattingEnabled = true;
+            this.ddlHearFrom.Items.AddRange(new object[] { "Select", "Newspaper", "Friends", "Pamphlet", "Hoarding", "Internet", "Other" });
             // 
             // lblHearFrom
             // 
             this.lblHearFrom.Name = "lblHearFrom";
-            this.lblHearFrom.Location = new System.Drawing.Point(168, 229);
+            this.lblHearFrom.Location = new System.Drawing.Point(531, 174);
             this.lblHearFrom.Size = new System.Drawing.Size(110, 23);
-            this.lblHearFrom.Text = "Hear From";
+            this.lblHearFrom.Text = "Hear From :";
             // 
             // ddlCategory
             // 
             this.ddlCategory.Name = "ddlCategory";
-            this.ddlCategory.Location = new System.Drawing.Point(286, 229);
+            this.ddlCategory.Location = new System.Drawing.Point(125, 200);
             this.ddlCategory.Size = new System.Drawing.Size(150, 23);
             this.ddlCategory.FormattingEnabled = true;
+            this.ddlCategory.Items.AddRange(new object[] { "Select", "OPEN", "SC", "ST", "NT", "OBC", "VJ", "OTHER..." });
             // 
             // lblCategory
             // 
             this.lblCategory.Name = "lblCategory";
-            this.lblCategory.Location = new System.Drawing.Point(444, 229);
+            this.lblCategory.Location = new System.Drawing.Point(10, 203);
             this.lblCategory.Size = new System.Drawing.Size(110, 23);
-            this.lblCategory.Text = "Category";
+            this.lblCategory.Text = "Category :";
             // 
             // txtTotalMonthlyAmt
             // 
             this.txtTotalMonthlyAmt.Name = "txtTotalMonthlyAmt";
-            this.txtTotalMonthlyAmt.Location = new System.Drawing.Point(718, 20);
+            this.txtTotalMonthlyAmt.Location = new System.Drawing.Point(742, 20);
             this.txtTotalMonthlyAmt.Size = new System.Drawing.Size(110, 23);
             this.txtTotalMonthlyAmt.Text = "Total Monthly Amt";
             // 
@@ -995,55 +997,55 @@ namespace VELLENO.Forms
             // lblMonthlyTax
             // 
             this.lblMonthlyTax.Name = "lblMonthlyTax";
-            this.lblMonthlyTax.Location = new System.Drawing.Point(128, 49);
+            this.lblMonthlyTax.Location = new System.Drawing.Point(132, 49);
             this.lblMonthlyTax.Size = new System.Drawing.Size(110, 23);
             this.lblMonthlyTax.Text = "Monthly Tax";
             // 
             // MonthlyCourseFees
             // 
             this.MonthlyCourseFees.Name = "MonthlyCourseFees";
-            this.MonthlyCourseFees.Location = new System.Drawing.Point(246, 49);
+            this.MonthlyCourseFees.Location = new System.Drawing.Point(254, 49);
             this.MonthlyCourseFees.Size = new System.Drawing.Size(110, 23);
             this.MonthlyCourseFees.Text = "Monthly Course Fees";
             // 
             // txtMonthlyFees
             // 
             this.txtMonthlyFees.Name = "txtMonthlyFees";
-            this.txtMonthlyFees.Location = new System.Drawing.Point(364, 49);
+            this.txtMonthlyFees.Location = new System.Drawing.Point(376, 49);
             this.txtMonthlyFees.Size = new System.Drawing.Size(110, 23);
             this.txtMonthlyFees.Text = "Monthly Fees";
             // 
             // label21
             // 
             this.label21.Name = "label21";
-            this.label21.Location = new System.Drawing.Point(482, 49);
+            this.label21.Location = new System.Drawing.Point(498, 49);
             this.label21.Size = new System.Drawing.Size(110, 23);
             this.label21.Text = "";
             // 
             // lblCount
             // 
             this.lblCount.Name = "lblCount";
-            this.lblCount.Location = new System.Drawing.Point(748, 37);
+            this.lblCount.Location = new System.Drawing.Point(538, 37);
             this.lblCount.Size = new System.Drawing.Size(110, 23);
             this.lblCount.Text = "Count";
             // 
             // dtEnquiryTo
             // 
             this.dtEnquiryTo.Name = "dtEnquiryTo";
-            this.dtEnquiryTo.Location = new System.Drawing.Point(10, 66);
+            this.dtEnquiryTo.Location = new System.Drawing.Point(775, 37);
             this.dtEnquiryTo.Size = new System.Drawing.Size(110, 23);
             // 
             // dtEnquiryFrom
             // 
             this.dtEnquiryFrom.Name = "dtEnquiryFrom";
-            this.dtEnquiryFrom.Location = new System.Drawing.Point(128, 66);
+            this.dtEnquiryFrom.Location = new System.Drawing.Point(125, 66);
             this.dtEnquiryFrom.Size = new System.Drawing.Size(110, 23);
             // 
             // btnshow
             // 
             this.btnshow.Name = "btnshow";
-            this.btnshow.Location = new System.Drawing.Point(246, 66);
-            this.btnshow.Size = new System.Drawing.Size(80, 23);
+            this.btnshow.Location = new System.Drawing.Point(247, 66);
+            this.btnshow.Size = new System.Drawing.Size(90, 23);
             this.btnshow.Text = "btnshow";
             this.btnshow.UseVisualStyleBackColor = true;
             this.btnshow.Click += new System.EventHandler(this.btnshow_Click);
@@ -1052,7 +1054,7 @@ namespace VELLENO.Forms
             // chkDatewise
             // 
             this.chkDatewise.Name = "chkDatewise";
-            this.chkDatewise.Location = new System.Drawing.Point(334, 66);
+            this.chkDatewise.Location = new System.Drawing.Point(349, 66);
             this.chkDatewise.Size = new System.Drawing.Size(130, 23);
             this.chkDatewise.Text = "Datewise";
             this.chkDatewise.UseVisualStyleBackColor = true;
@@ -1066,8 +1068,8 @@ namespace VELLENO.Forms
             // btnDeleteRemark
             // 
             this.btnDeleteRemark.Name = "btnDeleteRemark";
-            this.btnDeleteRemark.Location = new System.Drawing.Point(10, 66);
-            this.btnDeleteRemark.Size = new System.Drawing.Size(80, 23);
+            this.btnDeleteRemark.Location = new System.Drawing.Point(132, 66);
+            this.btnDeleteRemark.Size = new System.Drawing.Size(90, 23);
             this.btnDeleteRemark.Text = "Delete Remark";
             this.btnDeleteRemark.UseVisualStyleBackColor = true;
             this.btnDeleteRemark.Click += new System.EventHandler(this.btnDeleteRemark_Click);
@@ -1075,7 +1077,7 @@ namespace VELLENO.Forms
             // chkAll
             // 
             this.chkAll.Name = "chkAll";
-            this.chkAll.Location = new System.Drawing.Point(562, 229);
+            this.chkAll.Location = new System.Drawing.Point(287, 200);
             this.chkAll.Size = new System.Drawing.Size(130, 23);
             this.chkAll.Text = "All";
             this.chkAll.UseVisualStyleBackColor = true;
@@ -1084,7 +1086,7 @@ namespace VELLENO.Forms
             // chkAllCourse
             // 
             this.chkAllCourse.Name = "chkAllCourse";
-            this.chkAllCourse.Location = new System.Drawing.Point(700, 229);
+            this.chkAllCourse.Location = new System.Drawing.Point(429, 200);
             this.chkAllCourse.Size = new System.Drawing.Size(130, 23);
             this.chkAllCourse.Text = "All Course";
             this.chkAllCourse.UseVisualStyleBackColor = true;
@@ -1098,123 +1100,123 @@ namespace VELLENO.Forms
             // txtF_FName
             // 
             this.txtF_FName.Name = "txtF_FName";
-            this.txtF_FName.Location = new System.Drawing.Point(10, 258);
+            this.txtF_FName.Location = new System.Drawing.Point(686, 200);
             this.txtF_FName.Size = new System.Drawing.Size(150, 23);
             // 
             // label19
             // 
             this.label19.Name = "label19";
-            this.label19.Location = new System.Drawing.Point(168, 258);
+            this.label19.Location = new System.Drawing.Point(10, 229);
             this.label19.Size = new System.Drawing.Size(110, 23);
-            this.label19.Text = "M LName :";
+            this.label19.Text = "";
             // 
             // txtF_LName
             // 
             this.txtF_LName.Name = "txtF_LName";
-            this.txtF_LName.Location = new System.Drawing.Point(286, 258);
+            this.txtF_LName.Location = new System.Drawing.Point(247, 229);
             this.txtF_LName.Size = new System.Drawing.Size(150, 23);
             // 
             // cboState
             // 
             this.cboState.Name = "cboState";
-            this.cboState.Location = new System.Drawing.Point(444, 258);
+            this.cboState.Location = new System.Drawing.Point(524, 229);
             this.cboState.Size = new System.Drawing.Size(150, 23);
             this.cboState.FormattingEnabled = true;
             // 
             // txtM_MName
             // 
             this.txtM_MName.Name = "txtM_MName";
-            this.txtM_MName.Location = new System.Drawing.Point(602, 258);
+            this.txtM_MName.Location = new System.Drawing.Point(125, 258);
             this.txtM_MName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtM_LName
             // 
             this.txtM_LName.Name = "txtM_LName";
-            this.txtM_LName.Location = new System.Drawing.Point(760, 258);
+            this.txtM_LName.Location = new System.Drawing.Point(402, 258);
             this.txtM_LName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtM_FName
             // 
             this.txtM_FName.Name = "txtM_FName";
-            this.txtM_FName.Location = new System.Drawing.Point(10, 287);
+            this.txtM_FName.Location = new System.Drawing.Point(679, 258);
             this.txtM_FName.Size = new System.Drawing.Size(150, 23);
             // 
             // label20
             // 
             this.label20.Name = "label20";
-            this.label20.Location = new System.Drawing.Point(168, 287);
+            this.label20.Location = new System.Drawing.Point(10, 287);
             this.label20.Size = new System.Drawing.Size(110, 23);
-            this.label20.Text = "F MName :";
+            this.label20.Text = "";
             // 
             // txtF_MName
             // 
             this.txtF_MName.Name = "txtF_MName";
-            this.txtF_MName.Location = new System.Drawing.Point(286, 287);
+            this.txtF_MName.Location = new System.Drawing.Point(247, 287);
             this.txtF_MName.Size = new System.Drawing.Size(150, 23);
             // 
             // txtPincode
             // 
             this.txtPincode.Name = "txtPincode";
-            this.txtPincode.Location = new System.Drawing.Point(444, 287);
+            this.txtPincode.Location = new System.Drawing.Point(524, 287);
             this.txtPincode.Size = new System.Drawing.Size(150, 23);
             // 
             // label50
             // 
             this.label50.Name = "label50";
-            this.label50.Location = new System.Drawing.Point(602, 287);
+            this.label50.Location = new System.Drawing.Point(686, 287);
             this.label50.Size = new System.Drawing.Size(110, 23);
-            this.label50.Text = "Enq Remarks :";
+            this.label50.Text = "";
             // 
             // txtEnqRemarks
             // 
             this.txtEnqRemarks.Name = "txtEnqRemarks";
-            this.txtEnqRemarks.Location = new System.Drawing.Point(720, 287);
+            this.txtEnqRemarks.Location = new System.Drawing.Point(125, 316);
             this.txtEnqRemarks.Size = new System.Drawing.Size(150, 23);
             // 
             // label24
             // 
             this.label24.Name = "label24";
-            this.label24.Location = new System.Drawing.Point(10, 316);
+            this.label24.Location = new System.Drawing.Point(287, 316);
             this.label24.Size = new System.Drawing.Size(110, 23);
-            this.label24.Text = "City :";
+            this.label24.Text = "";
             // 
             // label25
             // 
             this.label25.Name = "label25";
-            this.label25.Location = new System.Drawing.Point(128, 316);
+            this.label25.Location = new System.Drawing.Point(409, 316);
             this.label25.Size = new System.Drawing.Size(110, 23);
-            this.label25.Text = "Contact No :";
+            this.label25.Text = "";
             // 
             // cboCity
             // 
             this.cboCity.Name = "cboCity";
-            this.cboCity.Location = new System.Drawing.Point(246, 316);
+            this.cboCity.Location = new System.Drawing.Point(646, 316);
             this.cboCity.Size = new System.Drawing.Size(150, 23);
             this.cboCity.FormattingEnabled = true;
             // 
             // label26
             // 
             this.label26.Name = "label26";
-            this.label26.Location = new System.Drawing.Point(404, 316);
+            this.label26.Location = new System.Drawing.Point(808, 316);
             this.label26.Size = new System.Drawing.Size(110, 23);
-            this.label26.Text = "MMob :";
+            this.label26.Text = "";
             // 
             // txtContactNo
             // 
             this.txtContactNo.Name = "txtContactNo";
-            this.txtContactNo.Location = new System.Drawing.Point(522, 316);
+            this.txtContactNo.Location = new System.Drawing.Point(125, 345);
             this.txtContactNo.Size = new System.Drawing.Size(150, 23);
             // 
             // txtMMob
             // 
             this.txtMMob.Name = "txtMMob";
-            this.txtMMob.Location = new System.Drawing.Point(680, 316);
+            this.txtMMob.Location = new System.Drawing.Point(402, 345);
             this.txtMMob.Size = new System.Drawing.Size(150, 23);
             // 
             // txtFMob
             // 
             this.txtFMob.Name = "txtFMob";
-            this.txtFMob.Location = new System.Drawing.Point(10, 345);
+            this.txtFMob.Location = new System.Drawing.Point(679, 345);
             this.txtFMob.Size = new System.Drawing.Size(150, 23);
             // 
             // tabControl1
@@ -1312,7 +1314,7 @@ namespace VELLENO.Forms
             // 
             this.pnlFollowupSearch.Name = "pnlFollowupSearch";
             this.pnlFollowupSearch.Location = new System.Drawing.Point(10, 568);
-            this.pnlFollowupSearch.Size = new System.Drawing.Size(888, 107);
+            this.pnlFollowupSearch.Size = new System.Drawing.Size(907, 107);
             this.pnlFollowupSearch.AutoScroll = true;
             this.pnlFollowupSearch.Controls.Add(this.cmbsubject);
             this.pnlFollowupSearch.Controls.Add(this.label36);
@@ -1335,8 +1337,8 @@ namespace VELLENO.Forms
             // btnFollowupReminder
             // 
             this.btnFollowupReminder.Name = "btnFollowupReminder";
-            this.btnFollowupReminder.Location = new System.Drawing.Point(480, 8);
-            this.btnFollowupReminder.Size = new System.Drawing.Size(80, 23);
+            this.btnFollowupReminder.Location = new System.Drawing.Point(540, 8);
+            this.btnFollowupReminder.Size = new System.Drawing.Size(90, 23);
             this.btnFollowupReminder.Text = "Followup Reminder";
             this.btnFollowupReminder.UseVisualStyleBackColor = true;
             this.btnFollowupReminder.Click += new System.EventHandler(this.btnFollowupReminder_Click);
@@ -1344,8 +1346,8 @@ namespace VELLENO.Forms
             // btnEnquirySource
             // 
             this.btnEnquirySource.Name = "btnEnquirySource";
-            this.btnEnquirySource.Location = new System.Drawing.Point(568, 8);
-            this.btnEnquirySource.Size = new System.Drawing.Size(80, 23);
+            this.btnEnquirySource.Location = new System.Drawing.Point(642, 8);
+            this.btnEnquirySource.Size = new System.Drawing.Size(90, 23);
             this.btnEnquirySource.Text = "Enquiry Source";
             this.btnEnquirySource.UseVisualStyleBackColor = true;
             this.btnEnquirySource.Click += new System.EventHandler(this.btnEnquirySource_Click);
