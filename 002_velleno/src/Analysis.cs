@@ -16,7 +16,7 @@ namespace velleno
     /// <summary>
     /// 报表统计、分析功能
     /// </summary>
-    public static class Analysis
+    public static partial class Analysis
     {
         private static readonly DateTime MaxTime = new DateTime(9998, 12, 29, 1, 13, 31);
         private static readonly decimal MaxNumber = new decimal(999999999927836);

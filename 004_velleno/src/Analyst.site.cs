@@ -97,6 +97,38 @@ namespace velleno
             return title + Util.RenderControlHTML(tb);
         }
 
+        /// <summary>
+        /// The reader of a record's related query (a report or chart of $D1 in a detail layout): the query's filter on
+        /// its source form, joined by And to its dynamic conditions, each comparing a source field with the record's
+        /// value of the target field (as a link's conditions are made concrete). Null when the source form is gone.
+        /// </summary>
+        private static getData_setting MakeReader(Templet t, RelatedQuery rq, ObjItem objItem, FlowContext flowContext)
+        {
+            Templet source = Templets.getTemplet(rq.TempletTable);
+            if (source == null) return null;
+            Filter named = string.IsNullOrEmpty(rq.Filter) || source.Filters == null ? null : source.Filters.Find(f => f.Name == rq.Filter);
+            Filter ftr = named == null ? new Filter(source.ID) : (Filter)named.FullClone();
+            if (rq.DynConditions != null && rq.DynConditions.Count > 0)
+            {
+                int own = ftr.Filters.Count;
+                foreach (DynCondition dc in rq.DynConditions)
+                {
+                    Field src = Fields.getField(source.ID, dc.SourceField);
+                    if (src == null) return null;
+                    Field target = string.IsNullOrEmpty(dc.TargetField) ? null : Fields.getField(objItem.TempletId, dc.TargetField);
+                    string value = target == null ? dc.CondValue : Util.AsText(Data.getFieldValue(objItem, target));
+                    var fc = new FilterCondition { CondIndex = ftr.Filters.Count + 1, FieldName = dc.SourceField, Operator = dc.Operator, DataType = Fields.getDataType(src) };
+                    if (fc.DataType == DataType.YesNo) fc.BoolValue = Util.TryParseBool(value, out bool b) && b;
+                    else fc.Value1 = value;
+                    ftr.Filters.Add(fc);
+                }
+                if (own > 0) ftr.LogicOperators.Add(LogicOperator.And);
+                for (int i = 0; i < rq.DynConditions.Count - 1; i++)
+                    ftr.LogicOperators.Add(rq.LogicOperators != null && i < rq.LogicOperators.Count ? rq.LogicOperators[i] : LogicOperator.And);
+            }
+            return new getData_setting(GettingDataWay.ByFilter, ftr);
+        }
+
         static HtmlTableCell HeaderCell(string text, string fieldName, int width)
         {
             HtmlTableCell th = new HtmlTableCell("th");

@@ -545,8 +545,8 @@ namespace velleno
                         bool b;
                         if (value is bool) b = (bool)value;
                         else if (!Util.TryParseBool(value.ToString(), out b)) b = false;
-                        if (!b) return Sys.StrOfFalse;
-                        return Sys.StrOfTrue;
+                        if (!b) return "否";
+                        return "是";
                     }
                     else
                         return HttpUtility.HtmlEncode(Util.AsText(value));
@@ -603,7 +603,7 @@ namespace velleno
                     }
                 case DataType.整合签名:
                     var sgn = new Signature(value as string);
-                    return Sys.VmLink(sgn.ToPhoto(), "pic_16_wkf.png");
+                    return sgn.ToPhoto();
                 default: throw new Exception(nameof(DataType) + "枚举值超出有效范围！");
             }
         }
