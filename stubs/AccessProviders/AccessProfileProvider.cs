@@ -4,7 +4,8 @@
 // strings are laid end to end in PropertyValuesString, binary values in PropertyValuesBinary; length -1 is null.
 // A property that leaves the form to the provider (ProviderSpecific, as the properties of a profile class do) is kept
 // as a string when it is one or a primitive, in binary when its type is serializable, else as XML.
-// Anonymous visitors (anonymousIdentification) get a user row marked IsAnonymous when their profile is first saved.
+// Anonymous visitors (anonymousIdentification) get a user row marked IsAnonymous when their profile is first saved; a
+// property that names no default gets a new object of its class.
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
@@ -44,32 +45,50 @@ namespace AccessProviders
             if (collection == null || collection.Count == 0) return values;
             foreach (SettingsProperty p in collection)
             {
+                // The properties of a profile class carry no allowAnonymous: they follow anonymous identification, as
+                // the site sets each property's allowAnonymous (ui's start).
+                if (!(p.Attributes["AllowAnonymous"] is bool allow) || !allow) p.Attributes["AllowAnonymous"] = System.Web.Security.AnonymousIdentificationModule.Enabled;
                 if (p.SerializeAs == SettingsSerializeAs.ProviderSpecific)
                     p.SerializeAs = p.PropertyType.IsPrimitive || p.PropertyType == typeof(string) ? SettingsSerializeAs.String
                         : p.PropertyType.IsSerializable ? SettingsSerializeAs.Binary : SettingsSerializeAs.Xml;
                 values.Add(new SettingsPropertyValue(p));
             }
             string userName = context["UserName"] as string;
-            if (string.IsNullOrEmpty(userName)) return values;
-            using (var conn = db.Open())
+            var stored = new HashSet<string>();
+            if (!string.IsNullOrEmpty(userName))
+                using (var conn = db.Open())
+                {
+                    DataTable t = AccessDb.Table(conn, "SELECT p.PropertyNames, p.PropertyValuesString, p.PropertyValuesBinary, u.UserId FROM aspnet_Profile p " +
+                        "INNER JOIN aspnet_Users u ON p.UserId = u.UserId WHERE u.UserName = ?", userName);
+                    if (t.Rows.Count > 0)
+                    {
+                        DataRow r = t.Rows[0];
+                        Parse(Convert.ToString(r[0]), Convert.ToString(r[1]), r[2] as byte[] ?? new byte[0], values, stored);
+                        AccessDb.Execute(conn, "UPDATE aspnet_Users SET LastActivityDate = ? WHERE UserId = ?", AccessDb.Now, r[3]);
+                    }
+                }
+            // A value never stored and without a default is a new object of its class, as ASP.NET gives a property
+            // whose default is empty (a string is empty).
+            foreach (SettingsPropertyValue v in values)
             {
-                DataTable t = AccessDb.Table(conn, "SELECT p.PropertyNames, p.PropertyValuesString, p.PropertyValuesBinary, u.UserId FROM aspnet_Profile p " +
-                    "INNER JOIN aspnet_Users u ON p.UserId = u.UserId WHERE u.UserName = ?", userName);
-                if (t.Rows.Count == 0) return values;
-                DataRow r = t.Rows[0];
-                Parse(Convert.ToString(r[0]), Convert.ToString(r[1]), r[2] as byte[] ?? new byte[0], values);
-                AccessDb.Execute(conn, "UPDATE aspnet_Users SET LastActivityDate = ? WHERE UserId = ?", AccessDb.Now, r[3]);
+                Type type = v.Property.PropertyType;
+                if (stored.Contains(v.Name) || v.Property.DefaultValue != null && Convert.ToString(v.Property.DefaultValue).Length > 0) continue;
+                if (type == typeof(string)) v.PropertyValue = "";
+                else if (!type.IsValueType && !type.IsAbstract && type.GetConstructor(Type.EmptyTypes) != null) v.PropertyValue = Activator.CreateInstance(type);
+                else continue;
+                v.IsDirty = false;
             }
             return values;
         }
 
-        static void Parse(string names, string text, byte[] binary, SettingsPropertyValueCollection values)
+        static void Parse(string names, string text, byte[] binary, SettingsPropertyValueCollection values, HashSet<string> stored)
         {
             string[] parts = names.Split(':');
             for (int i = 0; i + 3 < parts.Length; i += 4)
             {
                 SettingsPropertyValue v = values[parts[i]];
                 if (v == null) continue;
+                stored.Add(v.Name);
                 int start = int.Parse(parts[i + 2]), length = int.Parse(parts[i + 3]);
                 if (length < 0)
                 {
