@@ -1316,5 +1316,69 @@ namespace velleno
         }
 
         #endregion
+
+        #region 相关查询
+
+        /// <summary>
+        /// 相关查询：目标模板中按查询的过滤器和动态条件（取自主记录的字段值）找到的记录
+        /// </summary>
+        /// <param name="fields">记录只带这些字段；为null时带全部字段</param>
+        /// <param name="flowContext">在流程中查看时不受目标模板的权限限制</param>
+        /// <param name="brokenAccess">允许越权查看相关记录</param>
+        public static List<ObjItem> Query(RelatedQuery rq, ObjItem oi, List<Field> fields, FlowContext flowContext, bool brokenAccess = false)
+        {
+            Templet t = Templets.getTemplet(rq.TempletTable);
+            if (t == null)
+                return null;
+            Filter filter;
+            if (string.IsNullOrEmpty(rq.Filter))
+                filter = new Filter(t.ID);
+            else
+            {
+                Filter named = t.Filters.Find(item => item.Name == rq.Filter);
+                if (named == null)
+                    return null;
+                filter = named.FullClone();
+            }
+            if (rq.DynConditions != null && rq.DynConditions.Count > 0)
+            {
+                // The conditions follow the filter's own, joined by the query's operators; a
+                // condition whose host field is gone makes the query find nothing.
+                if (filter.Filters.Count > 0)
+                    filter.LogicOperators.Add(LogicOperator.And);
+                foreach (DynCondition dc in rq.DynConditions)
+                {
+                    FilterCondition fc = new FilterCondition();
+                    fc.CondIndex = filter.Filters.Count + 1;
+                    fc.FieldName = dc.SourceField;
+                    fc.Operator = dc.Operator;
+                    if (string.IsNullOrEmpty(dc.TargetField))
+                        fc.Value1 = dc.CondValue;
+                    else
+                    {
+                        Field hf = oi == null ? null : Fields.getField(oi.TempletId, dc.TargetField);
+                        if (hf == null)
+                            return new List<ObjItem>();
+                        fc.Value1 = ValueText(getFieldValue(oi, hf));
+                    }
+                    Field sf = Fields.getField(t.ID, dc.SourceField);
+                    if (sf != null)
+                    {
+                        fc.DataType = sf.DataType;
+                        if (sf.DataType == DataType.YesNo)
+                            Util.TryParseBool(fc.Value1, out fc.BoolValue);
+                    }
+                    filter.Filters.Add(fc);
+                }
+                if (rq.LogicOperators != null)
+                    filter.LogicOperators.AddRange(rq.LogicOperators);
+            }
+            SortSetting sort = string.IsNullOrEmpty(rq.SortField) ? t.ViewSetting.DefaultSort : new SortSetting(SortAccording.Field, rq.SortField, rq.SortDirection);
+            getData_setting setting = new getData_setting(GettingDataWay.Filter, filter, sort, true, int.MaxValue, 0, brokenAccess || flowContext != null);
+            int total;
+            return getObjItems(t, setting, fields, false, true, out total, setting.IgnorePower);
+        }
+
+        #endregion
     }
 }

@@ -27,7 +27,7 @@ namespace velleno
         /// <param name="tpl">模板</param>
         /// <param name="debugMode">调试模式</param>
         [MethodImpl(MethodImplOptions.NoInlining)]
-        private static List<Dictionary<string, object>> BuildQueryRows(RelatedQuery rq, Dictionary<string, string> colSelected, ObjItem oi, Templet tpl,bool debugMode)
+        private static List<Dictionary<string, object>> getRelatedSubList(RelatedQuery rq, Dictionary<string, string> colSelected, ObjItem oi, Templet tpl,bool debugMode)
         {
             List<Field> fields = new List<Field>();
             Field field;

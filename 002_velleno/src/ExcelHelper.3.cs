@@ -63,7 +63,7 @@ namespace velleno
                             // With HDR=YES a blank header comes back from the provider as an empty
                             // or generated name. Blank names are replaced here with a positional
                             // one, e.g. the third column becomes "字段3".
-                            if (Str.IsEmpty(colName))
+                            if (string.IsNullOrWhiteSpace(colName))
                                 colName = "字段" + (i + 1);
                             else
                             {

@@ -53,7 +53,7 @@ namespace velleno
 
                     Templet subTemplet = Templets.getTemplet(relation.TempletTable);
                     if (subTemplet == null) continue;
-                    TempletPower subPower = Users.getTempletPower(subTemplet.ID, userName);
+                    TempletPower subPower = Power.getFreshTempletPower(subTemplet.ID, userName);
                     // Adding to a child table needs at least the power level checked here. Update
                     // sync has no such check.
                     if (relation.SynAdd && (int)subPower.MainPower < 2)
@@ -79,7 +79,7 @@ namespace velleno
 
             // Attachment source files are expected in a "Files" folder beside the spreadsheet.
             string dir = Path.GetDirectoryName(xlsPath) + "\\Files\\";
-            setting.tp = Users.getTempletPower(tid);
+            setting.tp = Power.getFreshTempletPower(tid, userName);
             setting.fields = Fields.getFields(tid, false, false);
             List<Field> otherFlds = new List<Field>();
             // allFields keeps the skipped fields so key matching can still use them.

@@ -40,7 +40,7 @@ namespace velleno
 
                 // A colIndex that falls in a skipped gap never matches, so the loop runs to the
                 // end and an empty string comes back.
-                if (curIndex == colIndex) return getNodeText(node);
+                if (curIndex == colIndex) return node.InnerText;
             }
             // A missing or skipped column reads as empty text, not as an error.
             return "";
@@ -50,7 +50,7 @@ namespace velleno
         /// Builds an item holding the values already bound to a command, keyed by field; parameters
         /// with no matching field in the templet are left out.
         /// </summary>
-        private static ObjItem CreateIdNameObj(DbParameterCollection paramColl, int templetId, int id)
+        private static ObjItem ToObjItem(DbParameterCollection paramColl, int templetId, int id)
         {
             ObjItem obj = new ObjItem();
             obj.TempletId = templetId;
@@ -59,7 +59,7 @@ namespace velleno
             {
                 Field field = Fields.getField(templetId, p.ParameterName.TrimStart('@'));
                 if (field == null) continue;
-                obj.Data[field] = syncImportDataValue(field, Util.AsText(p.Value));
+                obj.Data[field] = Data.ParseFieldValue(field, Util.AsText(p.Value));
             }
 
             return obj;
@@ -137,7 +137,7 @@ namespace velleno
         /// Binds user-derived variable fields before the row is written. When updating, only fields
         /// set to refresh on edit are bound again, so the rest keep their stored values.
         /// </summary>
-        private static void ExecuteExcelImportBeforeEvent(DbCommand cmd, List<Field> varFieldList, int? rid, ExcelImportDetail progress)
+        private static void SetOtherFieldParams(DbCommand cmd, List<Field> varFieldList, int? rid, ExcelImportDetail progress)
         {
             Database db = Sys.db;
             foreach (Field f in varFieldList)
@@ -157,7 +157,7 @@ namespace velleno
         /// Binds the permission and audit columns. DirID and Builder are set only on insert, so an
         /// update keeps the record's folder and its creator.
         /// </summary>
-        private static void addPermParams(DbCommand cmd, Templet ctpl, object origDirId, bool isUpdate, string userName, string now)
+        private static void SetSystemParams(DbCommand cmd, Templet ctpl, object origDirId, bool isUpdate, string userName, string now)
         {
             Database db = Sys.db;
             if (!isUpdate) db.AddInParameter(cmd, "DirID", DbType.Int32, ctpl.DefaultDirId);
@@ -180,7 +180,7 @@ namespace velleno
         /// Binds a field's default value for a column the sheet does not supply. Types not listed
         /// are bound as a null string.
         /// </summary>
-        private static void addDefaultValueParam(DbCommand cmd, Field f)
+        private static void AddDefaultParam(DbCommand cmd, Field f)
         {
             Database db = Sys.db;
             switch (f.DataType)
@@ -208,7 +208,7 @@ namespace velleno
                         db.AddInParameter(cmd, f.FieldName, DbType.DateTime, null);
                         return;
                     }
-                    if (f.DefaultVal == Regs.Now) //如果默认值为now则直接当前时间
+                    if (Regs.Now.IsMatch(f.DefaultVal)) //如果默认值为now则直接当前时间
                     {
                         db.AddInParameter(cmd, f.FieldName, DbType.DateTime, DateTime.Now.ToString(Time.Default));
                         return;
@@ -230,7 +230,7 @@ namespace velleno
         /// row. A minor problem, such as a missing or disallowed file, is returned as text while
         /// the row goes on.
         /// </summary>
-        private static string addFieldValueParam(DbCommand cmd, Field field, string val, string tempFolder, int? rid, List<FileOperation> fileOperationList)
+        private static string SetFieldParam(DbCommand cmd, Field field, string val, string tempFolder, int? rid, List<FileOperation> fileOperationList)
         {
             Database db = Sys.db;
             if (field.DataType == DataType.Number || field.DataType == DataType.SingleLineText)
@@ -368,7 +368,7 @@ namespace velleno
                                 string savedFileName;
                                 // A file named more than once in the same import is moved only
                                 // once, and every row refers to the same saved name.
-                                int i = fileOperationList.FindIndex(op => op.OrgFileName == fileName);
+                                int i = fileOperationList.FindIndex(op => op.OriFileName == fileName);
                                 if (i > -1) //本次导入中已存在该文件
                                 {
                                     savedFileName = fileOperationList[i].FileName;
@@ -421,7 +421,7 @@ namespace velleno
                     return progress.UserName;
 
                 case Variable.UserRealName:
-                    return Users.getUserRealName(progress.UserName);
+                    return Users.getDisplayName(progress.UserName);
 
                 case Variable.UserUnit:
                     return Users.getUserUnitName(progress.UserName);
@@ -468,7 +468,7 @@ namespace velleno
         /// Lines are inserted at position 0, so they are written in reverse. The log therefore
         /// starts with the operation line and ends with the separator just before the error lines.
         /// </summary>
-        private static void printErrSummary(string tableName, int okRows, int dataRows, bool isUpdate, int errRows, StringBuilder sbError, string errFile, string user)
+        private static void SaveErrorReport(string tableName, int okRows, int dataRows, bool isUpdate, int errRows, StringBuilder sbError, string errFile, string user)
         {
             sbError.Insert(0, "-----------------------------------------------------------" + Environment.NewLine);
             sbError.Insert(0, "错误记录：" + Environment.NewLine);

@@ -92,8 +92,6 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static double MaxValue(double a, double b) { return Math.Max(a, b); }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void SetOnlyHeader(object a, bool b) { ((OpenXmlConfiguration)a).OnlyHeader = b; }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static object DynamicColumnsToArray(object a) { return ((List<DynamicExcelColumn>)a).ToArray(); }
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SetDynamicColumns(object a, object b) { ((MiniExcelLibs.Configuration)a).DynamicColumns = (DynamicExcelColumn[])b; }
@@ -101,8 +99,6 @@ namespace velleno
         internal static void SaveExcelFile(object a, object b, bool c, object d, ExcelType e, object f, bool g) { MiniExcel.SaveAs((string)a, b, c, (string)d, e, (IConfiguration)f, g); }
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static object GetTempletField(int tid, object a) { return Fields.getField(tid, (string)a); }
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void SetColumnDisplayFormat(object a, object b) { ((ExcelColumnAttribute)a).DisplayFormat = (string)b; }
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SetColumnIndex(object a, int b) { ((ExcelColumnAttribute)a).Index = b; }
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -170,7 +166,7 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static object TrimChars(object a, object b) { return ((string)a).Trim((char[])b); }
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static object FormatFieldValue(object a, object b, bool c) { return Y25tIqaCPf((Field)a, b, c); }
+        internal static object FormatFieldValue(object a, object b, bool c) { return valueFormatExport((Field)a, b, c); }
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static object SplitText(object a, object b) { return ((string)a).Split((char[])b); }
         [MethodImpl(MethodImplOptions.NoInlining)]

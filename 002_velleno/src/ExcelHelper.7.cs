@@ -164,15 +164,15 @@ namespace velleno
 			public Predicate<string> KeyMatcher;
 		}
 
-		private sealed class FieldPermissionFilter
+		private sealed class ImportContext
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			public FieldPermissionFilter()
+			public ImportContext()
 			{
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsFieldEditable(Field f)
+			internal bool IsSkippedField(Field f)
 			{
 				// Dynamic fields and secretText fields always pass. Any other field passes only in
 				// update mode, and then only when Power.FieldEditable returns false, because the
@@ -187,29 +187,29 @@ namespace velleno
 				}
 				if (this.updateMode)
 				{
-					return !Power.FieldEditable(f, this.TempletPower, null);
+					return !Power.FieldEditable(f, this.tp, null);
 				}
 				return false;
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool MatchesFilterValue(Filter ft)
+			internal bool MatchesAcFilter(Filter ft)
 			{
 				// Filter names are compared ordinally and case-sensitively with the auto-complete
 				// filter. Null equals null.
-				return ExcelHelper.FieldPermissionFilter.StringsEqual(ExcelHelper.FieldPermissionFilter.GetFilterName(ft), this.AutoComplete.Filter);
+				return ExcelHelper.ImportContext.StringsEqual(ExcelHelper.ImportContext.GetFilterName(ft), this.ac.Filter);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool MatchesFilterName(Filter ft)
+			internal bool MatchesAcFilterXls(Filter ft)
 			{
-				return ExcelHelper.FieldPermissionFilter.StringsEqual(ft.Name, this.AutoComplete.Filter);
+				return ExcelHelper.ImportContext.StringsEqual(ft.Name, this.ac.Filter);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool EqualsFilterValue(Filter ft)
+			internal bool MatchesAcFilterXml(Filter ft)
 			{
-				return (string)ExcelHelper.FieldPermissionFilter.GetFilterName(ft) == this.AutoComplete.Filter;
+				return (string)ExcelHelper.ImportContext.GetFilterName(ft) == this.ac.Filter;
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
@@ -226,9 +226,9 @@ namespace velleno
 
 			public bool updateMode;
 
-			public TempletPower TempletPower;
+			public TempletPower tp;
 
-			public AutoComplete AutoComplete;
+			public AutoComplete ac;
 
 			public List<Field> fields;
 
@@ -239,48 +239,48 @@ namespace velleno
 			public Predicate<Filter> ValueFilter;
 		}
 
-		private sealed class ColumnRuleFilter
+		private sealed class XlsxImport
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			public ColumnRuleFilter()
+			public XlsxImport()
 			{
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsRequiredColumn(Field f)
+			internal bool IsUniqueKeyField(Field f)
 			{
 				// A column counts only when the field allows neither repeats nor nulls and its
 				// name is in cols exactly as stored, since List.Contains is case-sensitive.
-				return !ExcelHelper.ColumnRuleFilter.GetAllowRepeat(f) && !f.AllowNull && this.cols.Contains(f.Name);
+				return !ExcelHelper.XlsxImport.GetAllowRepeat(f) && !f.AllowNull && this.cols.Contains(f.Name);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNonRepeatingColumn(Field f)
+			internal bool IsKeyField(Field f)
 			{
 				return !f.AllowRepeat && this.cols.Contains(f.Name);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal int CompareColumnOrder(Field x, Field y)
+			internal int CompareKeyFields(Field x, Field y)
 			{
 				// IndexOf returns -1 for a name not in cols, so such a field sorts ahead of every
 				// listed one. With cols ["a","b"], a field "c" gets -1 and comes before "a" at 0.
-				return this.cols.IndexOf((string)ExcelHelper.ColumnRuleFilter.GetFieldName(x)).CompareTo(this.cols.IndexOf((string)ExcelHelper.ColumnRuleFilter.GetFieldName(y)));
+				return this.cols.IndexOf((string)ExcelHelper.XlsxImport.GetFieldName(x)).CompareTo(this.cols.IndexOf((string)ExcelHelper.XlsxImport.GetFieldName(y)));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool HasMatchingField(string fn)
+			internal bool IsTargetField(string fn)
 			{
 				// The search runs over the permission filter's field list, with this object's cols
 				// used for the column check.
 				ExcelHelper.ColumnReferenceFilter reference = new ExcelHelper.ColumnReferenceFilter();
 				reference.Parent = this;
 				reference.ReferenceName = fn;
-				return this.Filter.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNotInColumns(KeyValuePair<Field, DbCommand> kvp)
+			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				return !this.cols.Contains(kvp.Key.Name);
 			}
@@ -299,7 +299,7 @@ namespace velleno
 
 			public List<string> cols;
 
-			public ExcelHelper.FieldPermissionFilter Filter;
+			public ExcelHelper.ImportContext context;
 
 			public Predicate<string> ColumnNameMatcher;
 		}
@@ -321,47 +321,47 @@ namespace velleno
 
 			public string ReferenceName;
 
-			public ExcelHelper.ColumnRuleFilter Parent;
+			public ExcelHelper.XlsxImport Parent;
 		}
 
-		private sealed class ColumnUniqueFilter
+		private sealed class XlsImport
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			public ColumnUniqueFilter()
+			public XlsImport()
 			{
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsUniqueColumn(Field f)
+			internal bool IsUniqueKeyField(Field f)
 			{
 				// The field name is lowered before the lookup, so only lowercase entries in cols
 				// can ever match here. ToLower follows the current culture.
-				return !f.AllowRepeat && !f.AllowNull && this.cols.Contains(((string)ExcelHelper.ColumnUniqueFilter.GetFieldName(f)).ToLower());
+				return !f.AllowRepeat && !f.AllowNull && this.cols.Contains(((string)ExcelHelper.XlsImport.GetFieldName(f)).ToLower());
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNonRepeatingColumn(Field f)
+			internal bool IsKeyField(Field f)
 			{
-				return !ExcelHelper.ColumnUniqueFilter.GetAllowRepeat(f) && this.cols.Contains((string)ExcelHelper.ColumnUniqueFilter.ToLowerString(ExcelHelper.ColumnUniqueFilter.GetFieldName(f)));
+				return !ExcelHelper.XlsImport.GetAllowRepeat(f) && this.cols.Contains((string)ExcelHelper.XlsImport.ToLowerString(ExcelHelper.XlsImport.GetFieldName(f)));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal int CompareColumnOrder(Field x, Field y)
+			internal int CompareKeyFields(Field x, Field y)
 			{
-				return this.cols.IndexOf(((string)ExcelHelper.ColumnUniqueFilter.GetFieldName(x)).ToLower()).CompareTo(this.cols.IndexOf((string)ExcelHelper.ColumnUniqueFilter.ToLowerString(y.Name)));
+				return this.cols.IndexOf(((string)ExcelHelper.XlsImport.GetFieldName(x)).ToLower()).CompareTo(this.cols.IndexOf((string)ExcelHelper.XlsImport.ToLowerString(y.Name)));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool HasMatchingField(string fn)
+			internal bool IsTargetField(string fn)
 			{
 				ExcelHelper.FieldReferenceFilter reference = new ExcelHelper.FieldReferenceFilter();
 				reference.Parent = this;
 				reference.ReferenceName = fn;
-				return this.Fields.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNotInColumns(KeyValuePair<Field, DbCommand> kvp)
+			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				// The key's name is looked up exactly as stored, without lowering.
 				return !this.cols.Contains(kvp.Key.Name);
@@ -387,22 +387,22 @@ namespace velleno
 
 			public List<string> cols;
 
-			public ExcelHelper.FieldPermissionFilter Fields;
+			public ExcelHelper.ImportContext context;
 
 			public Predicate<string> NameMatcher;
 		}
 
-		private sealed class TempNameMatcher
+		private sealed class ColumnAlias
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			public TempNameMatcher()
+			public ColumnAlias()
 			{
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool MatchesTargetName(Field f)
+			internal bool MatchesField(Field f)
 			{
-				return string.Equals((string)ExcelHelper.TempNameMatcher.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
+				return string.Equals((string)ExcelHelper.ColumnAlias.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
@@ -437,51 +437,51 @@ namespace velleno
 
 			public string ReferenceName;
 
-			public ExcelHelper.ColumnUniqueFilter Parent;
+			public ExcelHelper.XlsImport Parent;
 		}
 
-		private sealed class ColumnIndexFilter
+		private sealed class XmlImport
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			public ColumnIndexFilter()
+			public XmlImport()
 			{
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsRequiredUniqueColumn(Field f)
+			internal bool IsUniqueKeyField(Field f)
 			{
 				// A field qualifies only when it allows neither repeats nor nulls and has an entry
 				// in colIndexes.
-				return !f.AllowRepeat && !f.AllowNull && this.colIndexes.ContainsKey((string)ExcelHelper.ColumnIndexFilter.GetFieldName(f));
+				return !f.AllowRepeat && !f.AllowNull && this.colIndexes.ContainsKey((string)ExcelHelper.XmlImport.GetFieldName(f));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNonRepeatingColumn(Field f)
+			internal bool IsKeyField(Field f)
 			{
 				return !f.AllowRepeat && this.colIndexes.ContainsKey(f.Name);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal int CompareColumnIndex(Field x, Field y)
+			internal int CompareKeyFields(Field x, Field y)
 			{
 				// Both names must be keys of colIndexes, or the indexer throws
 				// KeyNotFoundException, so only fields that passed one of the ContainsKey checks
 				// can be sorted. The order follows the stored column positions, e.g. 3 vs 1 puts y
 				// first.
-				return this.colIndexes[(string)ExcelHelper.ColumnIndexFilter.GetFieldName(x)].CompareTo(this.colIndexes[y.Name]);
+				return this.colIndexes[(string)ExcelHelper.XmlImport.GetFieldName(x)].CompareTo(this.colIndexes[y.Name]);
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool HasMatchingField(string fn)
+			internal bool IsTargetField(string fn)
 			{
 				ExcelHelper.ColumnIndexReferenceFilter reference = new ExcelHelper.ColumnIndexReferenceFilter();
 				reference.Parent = this;
 				reference.ReferenceName = fn;
-				return this.PermissionFilter.fields.Exists(new Predicate<Field>(reference.MatchesReference));
+				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			internal bool IsNotInIndexes(KeyValuePair<Field, DbCommand> kvp)
+			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				return !this.colIndexes.ContainsKey(kvp.Key.Name);
 			}
@@ -494,7 +494,7 @@ namespace velleno
 
 			public Dictionary<string, int> colIndexes;
 
-			public ExcelHelper.FieldPermissionFilter PermissionFilter;
+			public ExcelHelper.ImportContext context;
 
 			public Predicate<string> NameMatcher;
 		}
@@ -521,7 +521,7 @@ namespace velleno
 
 			public string ReferenceName;
 
-			public ExcelHelper.ColumnIndexFilter Parent;
+			public ExcelHelper.XmlImport Parent;
 		}
 
 		private sealed class FileMoveMatcher

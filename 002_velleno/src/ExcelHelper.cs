@@ -49,7 +49,7 @@ namespace velleno
             string txt = null;
             if(ex == ".xlsx")
             {
-                IDictionary<int, string> keys = MiniExcelLibs.MiniExcel.ReadTemplateKeys(fi.FullName);
+                IDictionary<int, string> keys = ReadTemplateKeys(fi.FullName);
                 if(!Util.Have(keys))
                     throw new Exception("文件中没有标记代码，不能作为模板！");
 
@@ -266,7 +266,7 @@ namespace velleno
 
             if(docTemplate.Type == DocumentType.Excel)
             {
-                IDictionary<int, string> keys = MiniExcelLibs.MiniExcel.ReadTemplateKeys(tplFile);
+                IDictionary<int, string> keys = ReadTemplateKeys(tplFile);
                 if(keys == null) throw new Exception("该模板文件没有有效的标记代码！");
                 string txt = string.Join("", keys.Values);
 

@@ -562,6 +562,15 @@ namespace velleno
             public int EndColIndex;
             public int EndRowIndex;
             public string GenericSegmentCoord;
+
+            public RegionMergeDescriptor(int startCol, int startRow, int endCol, int endRow, string origin)
+            {
+                StartColIndex = startCol;
+                StartRowIndex = startRow;
+                EndColIndex = endCol;
+                EndRowIndex = endRow;
+                GenericSegmentCoord = origin;
+            }
         }
     }
 }
