@@ -1,0 +1,133 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using VELLENO.Class;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace Institute.Tests
+{
+    /// <summary>
+    /// A fresh CIMSDB.mdb made from the schema in a temp folder, joined as the program joins it:
+    /// ControlClass sets the paths, the folder becomes the database folder, DataManager opens
+    /// the shared connection and getSettings reads the Configuration row.
+    /// </summary>
+    public abstract class Institute : IDisposable
+    {
+        protected readonly string Folder;
+        internal readonly clsGetData GetData = new clsGetData();
+        internal readonly DataSync Sync = new DataSync();
+        /// <summary>The texts of the message boxes the program showed; each is answered as Answer says.</summary>
+        protected readonly List<string> Messages = new List<string>();
+        protected DialogResult Answer = DialogResult.Yes;
+        private readonly Timer closer = new Timer();
+
+        protected Institute()
+        {
+            Folder = Path.Combine(Path.GetTempPath(), "cims-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(Folder);
+            new ControlClass();
+            ControlClass.s_getDBPath = Folder;
+            string schema = Path.Combine(Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath), "CIMSDB.sql");
+            StringWriter error = new StringWriter();
+            TextWriter stderr = Console.Error;
+            Console.SetError(error);
+            int made = Jet.Program.Main(new[] { Path.Combine(Folder, "CIMSDB.mdb"), schema });
+            Console.SetError(stderr);
+            Assert.True(made == 0, error.ToString());
+            Assert.True(DataManager.funAppDBConnection());
+            getSettings.LoadConfiguration();
+            closer.Interval = 50;
+            closer.Tick += delegate { AnswerMessageBoxes(); };
+            closer.Start();
+        }
+
+        /// <summary>Closes the program's message boxes (modal, on this thread) and keeps their texts.</summary>
+        private void AnswerMessageBoxes()
+        {
+            foreach (Form f in new List<Form>(EnumerateForms()))
+            {
+                if (f.GetType().Name != "MessageBoxForm")
+                    continue;
+                FieldInfo text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+                Messages.Add(text == null ? f.Text : (string)text.GetValue(f));
+                f.DialogResult = Answer;
+            }
+        }
+
+        private static IEnumerable<Form> EnumerateForms()
+        {
+            foreach (Form f in Application.OpenForms)
+                yield return f;
+        }
+
+        /// <summary>Signs in through the program's login form.</summary>
+        protected bool SignIn(string user, string password)
+        {
+            using (VELLENO.Forms.frmLogin login = new VELLENO.Forms.frmLogin())
+            {
+                Set(login, "txtUserName", user);
+                Set(login, "txtPassword", password);
+                Call(login, "btnLogin_Click", login, EventArgs.Empty);
+                return login.DialogResult == DialogResult.OK;
+            }
+        }
+
+        protected static void Set(object form, string control, string text)
+        {
+            ((Control)Field(form, control)).Text = text;
+        }
+
+        protected static void SetField(object obj, string name, object value)
+        {
+            obj.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).SetValue(obj, value);
+        }
+
+        protected static object Field(object obj, string name)
+        {
+            for (Type t = obj.GetType(); t != null; t = t.BaseType)
+            {
+                FieldInfo f = t.GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance | BindingFlags.Static);
+                if (f != null)
+                    return f.GetValue(obj);
+            }
+            throw new MissingFieldException(obj.GetType().Name, name);
+        }
+
+        protected static object Call(object obj, string method, params object[] args)
+        {
+            MethodInfo m = obj.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance);
+            try
+            {
+                return m.Invoke(obj, args);
+            }
+            catch (TargetInvocationException e)
+            {
+                throw e.InnerException;
+            }
+        }
+
+        protected DataTable Query(string sql)
+        {
+            return GetData.getInfo(sql, "T").Tables[0];
+        }
+
+        protected object Scalar(string sql)
+        {
+            return GetData.getInfo(sql);
+        }
+
+        public void Dispose()
+        {
+            closer.Stop();
+            closer.Dispose();
+            if (DataManager.conn != null)
+                DataManager.conn.Close();
+            try { Directory.Delete(Folder, true); } catch (IOException) { }
+        }
+    }
+}

@@ -1,0 +1,284 @@
+using System;
+using System.Data;
+using System.Linq;
+using System.Windows.Forms;
+using VELLENO;
+using VELLENO.Class;
+using VELLENO.Forms;
+using Xunit;
+
+namespace Institute.Tests
+{
+    /// <summary>One test a job (I1-I16), through the program's own classes, behind the licence check.</summary>
+    public class JobTests : Institute
+    {
+        int NewStudent(string first, string last, int reg)
+        {
+            int id = new clsID().MaxID("StudentReg", "StudID");
+            object[] names = { "StudID", "FName", "MName", "LName", "Contact", "EMailID", "Reg", "StudStatus", "RegistrationNumber", "JoinDate", "DOB" };
+            object[] values = { id, first, "", last, "9800000" + id, first.ToLower() + "@example.org", reg, 1, "000000" + id, DateTime.Now.Date, new DateTime(2000, 1, 1) };
+            Assert.Equal(1, Sync.SaveData("StudentReg", names, values, 10));
+            return id;
+        }
+
+        void NewCourse(int course, int subject, int fees)
+        {
+            Assert.Equal(1, Sync.SaveData("Course", new object[] { "CourseID", "Name", "Fees", "IsCourseLevel" }, new object[] { course, "Course " + course, fees, false }, 3));
+            Assert.Equal(1, Sync.SaveData("SubjectCourse", new object[] { "CourseID", "Name", "Fees", "Course" }, new object[] { subject, "Subject " + subject, fees, course }, 3));
+        }
+
+        [Fact]
+        public void I1_NoLicenceIsInForceAndAMadeUpKeyIsRefused()
+        {
+            CheckLicenseExpiry check = new CheckLicenseExpiry();
+            Assert.False(check.chkLicense());
+            Assert.False(check.chkTrialLicense());
+            using (license lic = new license())
+            {
+                for (int i = 1; i <= 5; i++)
+                {
+                    ((Control)Field(lic, "txtAppKey" + i)).Text = "12345";
+                    ((Control)Field(lic, "txtUnlockKey" + i)).Text = "123456";
+                }
+                ((RadioButton)Field(lic, "rdbPremium")).Checked = true;
+                Call(lic, "btnOk_Click", lic, EventArgs.Empty);
+                Assert.NotEqual(DialogResult.OK, lic.DialogResult);
+            }
+            Assert.False(check.chkLicense());
+            Assert.Contains(Messages, m => m.StartsWith("Invalid license key"));
+        }
+
+        [Fact]
+        public void I2_TheAdministratorSignsInAndAWrongPasswordIsRefused()
+        {
+            Assert.False(SignIn("admin", "wrong"));
+            Assert.True(SignIn("admin", "admin"));
+            Assert.True(getSettings.isAdmin);
+            Assert.Equal(1, getSettings.currentuserID);
+            getSettings.UserPermission(25);
+            Assert.True(getSettings.bIsAdd_UP && getSettings.bIsDelete_UP);
+        }
+
+        [Fact]
+        public void I3_AnEnquiryIsFoundByTheFollowUpSearchAndDeleted()
+        {
+            int id = NewStudent("Asha", "Rao", 0);
+            DataSet found = new cClass().Fetch_EnquiryFollowup("Ash", "", 0, 0, 1, false, DateTime.Now, DateTime.Now, "");
+            Assert.Equal(id, Convert.ToInt32(found.Tables[0].Rows.Cast<DataRow>().Single()["StudID"]));
+            Assert.Equal(1, Sync.deleteenquiry(id.ToString()));
+            Assert.Empty(Query("SELECT StudID FROM StudentReg WHERE StudID=" + id).Rows);
+        }
+
+        [Fact]
+        public void I4_RegisteredStudentsOfABatchAreListedForIdentityCards()
+        {
+            int a = NewStudent("Ravi", "Kumar", 1);
+            NewStudent("Enquiry", "Only", 0);
+            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 5, a, 0 }, 2));
+            using (DataGridView grid = new DataGridView())
+            using (DateTimePicker from = new DateTimePicker())
+            using (DateTimePicker to = new DateTimePicker())
+            using (CheckBox byDate = new CheckBox())
+            {
+                grid.Columns.Add(new DataGridViewCheckBoxColumn());
+                grid.Columns.Add("studname", "Name");
+                grid.Columns.Add("ic_studid", "Id");
+                grid.Columns.Add("regno", "Reg No");
+                new cClass().Fill_StudentForICard(grid, 2, 5, from, to, byDate);
+                Assert.Equal(1, grid.Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
+                Assert.Equal(a, Convert.ToInt32(grid.Rows[0].Cells["ic_studid"].Value));
+            }
+        }
+
+        [Fact]
+        public void I5_DeletingACourseTakesItsSubjectsBatchesAndPayments()
+        {
+            NewCourse(1, 10, 5000);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID" }, new object[] { 7, 1, 10 }, 2));
+            Assert.Equal(1, Sync.deletecourse("1"));
+            Assert.Equal("0", Scalar("SELECT COUNT(*) FROM SubjectCourse WHERE Course=1"));
+            Assert.Equal("0", Scalar("SELECT COUNT(*) FROM Batch WHERE nCourseID=10"));
+            Assert.Equal("0", Scalar("SELECT COUNT(*) FROM PaymentDetails WHERE CourseID=10"));
+        }
+
+        [Fact]
+        public void I6_TheTimetableOfAnInstructorListsTheDaysOfHisBatches()
+        {
+            NewCourse(1, 10, 5000);
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 4, "Mira", "Sen", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 3, "Morning", 10, 4, "R1" }, 4));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 2, new DateTime(1899, 12, 30, 9, 0, 0), new DateTime(1899, 12, 30, 10, 0, 0) }, 3));
+            using (InstructorWiseTimeTableReport frm = new InstructorWiseTimeTableReport())
+            {
+                frm.CreateControl();
+                Call(frm, "InstructorWiseTimeTableReport_Load", frm, EventArgs.Empty);
+                ((ComboBox)Field(frm, "cmbInstructor")).SelectedIndex = 1;
+                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                DataTable dt = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
+                Assert.Equal("Tuesday", dt.Rows.Cast<DataRow>().Single()["Day"]);
+                Assert.Equal("Morning", dt.Rows[0]["Batch"]);
+            }
+        }
+
+        [Fact]
+        public void I7_ADiscountIsSpreadOverTheUnpaidInstallments()
+        {
+            Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID", "RemainingAmount" }, new object[] { 1, 1, 10, 9000 }, 3));
+            for (int i = 1; i <= 3; i++)
+                Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "Discount" },
+                    new object[] { i, 1, 1, 0, 3000, i, 0 }, 6));
+            Assert.True(new cClass().DiscountOnAllInstallmentT(8000, 1000, false, 1, 1, true));
+            Assert.Equal("8000", Scalar("SELECT RemainingAmount FROM PaymentDetails WHERE PayID=1"));
+            DataTable inst = Query("SELECT InstallmentAmount, Discount FROM InstallmentDetails ORDER BY InstalmentNo");
+            Assert.Equal(new[] { 2667, 2667, 2666 }, inst.Rows.Cast<DataRow>().Select(r => Convert.ToInt32(r[0])).ToArray());
+            Assert.Equal(1000, inst.Rows.Cast<DataRow>().Sum(r => Convert.ToInt32(r[1])));
+        }
+
+        [Fact]
+        public void I8_ThePaymentsOfAStudentAreReportedWithTheirSubject()
+        {
+            int id = NewStudent("Nina", "Das", 1);
+            NewCourse(1, 10, 5000);
+            Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID" }, new object[] { 1, id, 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "PayDate", "ReceiptNo" },
+                new object[] { 1, 1, id, 2500, 2500, 1, DateTime.Now.Date, "R1" }, 7));
+            DataSet ds = new cClass().Fetch_PaymentDetails(id, 1, "", "");
+            DataRow row = ds.Tables[0].Rows.Cast<DataRow>().Single();
+            Assert.Equal("Nina Das", row["StudentName"]);
+            Assert.Equal("Subject 10", row["Subject"]);
+            Assert.Equal(2500, Convert.ToInt32(row["StudPay"]));
+        }
+
+        [Fact]
+        public void I9_TheMonthlyAttendanceCountsTheDaysEachStudentWasPresent()
+        {
+            int id = NewStudent("Om", "Pal", 1);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, id, 0 }, 2));
+            DateTime month = new DateTime(DateTime.Now.Year, DateTime.Now.Month, 1);
+            for (int day = 0; day < 2; day++)
+            {
+                Assert.Equal(1, Sync.SaveData("AttendanceMaster", new object[] { "AttendanceID", "BatchId", "AttendanceDate" }, new object[] { day + 1, 3, month.AddDays(day) }, 2));
+                Assert.Equal(1, Sync.SaveData("AttendanceTransaction", new object[] { "AttendanceID", "StudentID" }, new object[] { day + 1, id }, 1));
+            }
+            using (MonthlyAttendaceReport frm = new MonthlyAttendaceReport())
+            {
+                frm.CreateControl();
+                Call(frm, "MonthlyAttendaceReport_Load", frm, EventArgs.Empty);
+                ((ComboBox)Field(frm, "cmbBatch")).SelectedIndex = 1;
+                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                DataTable dt = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
+                Assert.Equal(2, Convert.ToInt32(dt.Rows.Cast<DataRow>().Single()["Days Present"]));
+            }
+        }
+
+        [Fact]
+        public void I10_AStaffRecordIsUpdatedInPlace()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name" }, new object[] { 4, "Mira", "Sen" }, 2));
+            DataSync staff = new DataSync { Trainer_ID = 4, T_FName = "Mira", T_LName = "Sen-Roy", T_City = "Pune", T_DOJ = DateTime.Now.Date, T_DOB = new DateTime(1990, 5, 1), Teaching = true, Remarks = "" };
+            Assert.Equal(1, staff.funUpdateTrainerReg());
+            DataRow row = Query("SELECT L_Name, City, Teaching FROM TrainerDetails WHERE TrainerID=4").Rows[0];
+            Assert.Equal("Sen-Roy", row["L_Name"]);
+            Assert.Equal("Pune", row["City"]);
+            Assert.True(Convert.ToBoolean(row["Teaching"]));
+        }
+
+        [Fact]
+        public void I11_TheResultsOfATestAreReportedForItsBatch()
+        {
+            int id = NewStudent("Uma", "Iyer", 1);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("Tests", new object[] { "TestID", "TestName", "MaximumMarks", "BatchID" }, new object[] { 1, "Unit 1", 50, 3 }, 3));
+            Assert.Equal(1, Sync.SaveData("TestResults", new object[] { "TestID", "BatchID", "TestDate", "StudID", "MarksObtained", "StudAbsent" },
+                new object[] { 1, 3, DateTime.Now.Date, id, 42, false }, 5));
+            using (BatchTestResult frm = new BatchTestResult())
+            {
+                frm.CreateControl();
+                Call(frm, "BatchTestResult_Load", frm, EventArgs.Empty);
+                ((ComboBox)Field(frm, "cmbBatch")).SelectedIndex = 1;
+                ((ComboBox)Field(frm, "cmbTest")).SelectedIndex = 1;
+                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                Assert.NotNull(obj.studReceipt.crystalReport);
+                obj.studReceipt.Dispose();
+            }
+        }
+
+        [Fact]
+        public void I12_ExpenseTypesAreSavedAndRefusedTwice()
+        {
+            getSettings.isAdmin = true;
+            getSettings.UserPermission(23);
+            using (frmSettings frm = new frmSettings())
+            {
+                Set(frm, "txtExpenseType", "Rent");
+                Call(frm, "btnSaveExpence_Click", frm, EventArgs.Empty);
+                Set(frm, "txtExpenseType", "Rent");
+                Call(frm, "btnSaveExpence_Click", frm, EventArgs.Empty);
+            }
+            Assert.Equal("1", Scalar("SELECT COUNT(*) FROM ExpenseTypes WHERE Type='Rent'"));
+            Assert.Contains("This expense type already exists.", Messages);
+        }
+
+        [Fact]
+        public void I13_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
+        {
+            int id = NewStudent("Lata", "Roy", 1);
+            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1/sms?u=[userid]&to=[mobile]&text=[message]', SmsUserID='inst'"));
+            CreateSMS sms = new CreateSMS();
+            sms.alSendTo.Add("Contact");
+            int count = 0;
+            string url = sms.sendsms(id.ToString(), "Hello", ref count);
+            Assert.Equal("http://127.0.0.1/sms?u=inst&to=9800000" + id + "&text=Hello", url);
+            Assert.True(sms.Insert_SMSDetails(new[] { "msg=Hello&stud=" + id }, "GSM", "General"));
+            Assert.Equal(id.ToString(), Scalar("SELECT StudID FROM SmsLog"));
+        }
+
+        [Fact]
+        public void I14_TheDocumentsOfAStudentReplaceThoseSavedBefore()
+        {
+            using (DataGridView grid = new DataGridView())
+            {
+                grid.Columns.Add("doc_id", "");
+                grid.Columns.Add("submissiondate", "");
+                grid.Columns.Add("imagename", "");
+                grid.Columns.Add(new DataGridViewImageColumn { Name = "image" });
+                grid.Columns.Add("size", "");
+                grid.AllowUserToAddRows = false;
+                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "3");
+                Assert.True(new cClass().Attached_Document_I(grid, 9));
+                Assert.True(new cClass().Attached_Document_I(grid, 9));
+            }
+            DataTable docs = Query("SELECT Image_Name, Image_Document FROM Attached_Documents WHERE StudId=9");
+            Assert.Equal("marks.jpg", docs.Rows.Cast<DataRow>().Single()["Image_Name"]);
+            Assert.Equal(new byte[] { 1, 2, 3 }, (byte[])docs.Rows[0]["Image_Document"]);
+        }
+
+        [Fact]
+        public void I15_ABackupCopiesTheDatabaseIntoADatedFolder()
+        {
+            string target = System.IO.Path.Combine(Folder, "backup");
+            System.IO.Directory.CreateDirectory(target);
+            using (Backup frm = new Backup())
+            {
+                ((FolderBrowserDialog)Field(frm, "folderBrowserDialog1")).SelectedPath = target;
+                SetField(frm, "FilePath", target);
+                Call(frm, "btnGoBackup_Click", frm, EventArgs.Empty);
+            }
+            Assert.True(System.IO.File.Exists(System.IO.Path.Combine(target, "VELLENOBackup_" + DateTime.Now.ToString("yyyyMMdd"), "CIMSDB.mdb")));
+        }
+
+        [Fact]
+        public void I16_TheFinancialYearAndReceiptNumberComeFromTheSettings()
+        {
+            Assert.Equal(1, Sync.UpdateTable("Configuration", new object[] { "1", "FinancialYear", "CurrentReceiptNo" }, new object[] { "1", "2030-2031", 41 }, 2));
+            getSettings.LoadConfiguration();
+            Assert.Equal(new DateTime(2030, 4, 1), getSettings.dtFrom);
+            Assert.Equal(new DateTime(2031, 3, 31), getSettings.dtTo);
+            Assert.Equal("2030-2031/41", getSettings.getReceiptNo());
+        }
+    }
+}
