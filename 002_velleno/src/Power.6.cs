@@ -271,6 +271,14 @@ namespace velleno
         #region 从数据表权限
 
         /// <summary>
+        /// 可编辑他人创建的记录
+        /// </summary>
+        public static bool EditAll(TempletPower tp)
+        {
+            return tp.AdminMadeByOther;
+        }
+
+        /// <summary>
         /// 管理员是否对某表格具有数据管理权(注意：非删除权)
         /// </summary>
         /// <param name="tid">表格模板ID</param>

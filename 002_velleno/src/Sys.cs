@@ -202,6 +202,34 @@ namespace velleno
         public static readonly object Unknown = DBNull.Value;
 
         /// <summary>
+        /// 导入时推断列类型所用的正则
+        /// </summary>
+        public static readonly Dictionary<Util.ValidateType, string> expValidates = new Dictionary<Util.ValidateType, string>
+        {
+            { Util.ValidateType.时间, @"^\d{4}[-/.年]\d{1,2}[-/.月]\d{1,2}日?(\s+\d{1,2}:\d{1,2}(:\d{1,2})?)?$" },
+            { Util.ValidateType.整数, @"^[+-]?\d+$" },
+            { Util.ValidateType.手机号, @"^(\+?86)?1[3-9]\d{9}$" },
+        };
+
+        /// <summary>
+        /// 各模板的后台处理进度
+        /// </summary>
+        public static readonly ProcessRegistry Procedurator = new ProcessRegistry();
+
+        public sealed class ProcessRegistry
+        {
+            readonly System.Collections.Concurrent.ConcurrentDictionary<int, velleno.Model.ProcessInfo> items = new System.Collections.Concurrent.ConcurrentDictionary<int, velleno.Model.ProcessInfo>();
+
+            /// <summary>
+            /// 模板的处理进度，首次查找时建立：报告结转，不限次数
+            /// </summary>
+            public velleno.Model.ProcessInfo Seek(int tid)
+            {
+                return items.GetOrAdd(tid, id => new velleno.Model.ProcessInfo { Report = true });
+            }
+        }
+
+        /// <summary>
         /// 不支持 Oracle 数据库
         /// </summary>
         public static bool Oracle { get { return false; } }
