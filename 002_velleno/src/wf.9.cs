@@ -191,7 +191,6 @@ namespace velleno
                 case Model.FlowOperate.Archive: throw new Exception("该功能暂未实现！");
                 default: throw new Exception("意外的FlowAction枚举值：" + action.ToString());
             }
-            Data.DataImport.DelPlaceholder();
         }
 
         /// <summary>
