@@ -1380,5 +1380,166 @@ namespace velleno
         }
 
         #endregion
+
+        #region 快照
+
+        /// <summary>
+        /// 符合条件的记录的快照图片（data:URL），用于随提醒发送：报表、图表或明细。
+        /// 出错时返回说明文字。
+        /// </summary>
+        /// <param name="name">报表或图表的名称</param>
+        public static string getSnapshot(Templet t, Filter filter, Incident incident, string name)
+        {
+            try
+            {
+                // Reminders run without a user, so the snapshot reads all matching records.
+                getData_setting setting = new getData_setting(GettingDataWay.Filter, filter ?? new Filter(t.ID)) { IgnorePower = true };
+                List<string> heads = new List<string>();
+                List<List<string>> rows = new List<List<string>>();
+                string title = t.Name;
+                if ((incident & Incident.Report) != 0)
+                {
+                    Report report = t.ViewSetting.Reports == null ? null : t.ViewSetting.Reports.Find(r => r.Name == name);
+                    if (report == null)
+                        return "报表“" + name + "”已不存在！";
+                    ReportData data = Analysis.BuildReport(report, new DataIndexCache(setting, null));
+                    title += " - " + report.Name;
+                    heads.Add("分组");
+                    foreach (ReportItem item in data.ReportItems)
+                    {
+                        List<string> row = new List<string> { Util.AsText(item.GroupValue) };
+                        row.AddRange(item.Values.ConvertAll(v => v.ToString("0.##")));
+                        rows.Add(row);
+                    }
+                    if (data.TotalValues != null)
+                    {
+                        List<string> row = new List<string> { "合计" };
+                        row.AddRange(data.TotalValues.ConvertAll(v => v.ToString("0.##")));
+                        rows.Add(row);
+                    }
+                    int cols = rows.Count == 0 ? 1 : rows.Max(r => r.Count);
+                    for (int i = 1; i < cols; i++)
+                        heads.Add("值" + i);
+                    return SnapshotTable(title, heads, rows);
+                }
+                if ((incident & Incident.Chart) != 0)
+                {
+                    Chart chart = t.ViewSetting.Charts == null ? null : t.ViewSetting.Charts.Find(c => c.Name == name);
+                    if (chart == null)
+                        return "图表“" + name + "”已不存在！";
+                    Field fx = Fields.getField(t.ID, chart.FieldX), fy = Fields.getField(t.ID, chart.FieldY);
+                    if (fx == null)
+                        return "图表“" + name + "”的分类字段已被删除！";
+                    DbCommand ids = getCommand(t.ID, "ID", setting);
+                    string y = fy == null ? "count(*)" : StatExpression(chart.ComputeFunction, "[" + fy.FieldName + "]");
+                    DbCommand cmd = Sys.db.GetSqlStringCommand("select [" + fx.FieldName + "]," + y + " from [" + t.TableName + "] where ID in (" + ids.CommandText + ") group by [" + fx.FieldName + "] order by 1");
+                    AddParams(cmd, ids.Parameters);
+                    List<string> labels = new List<string>();
+                    List<decimal> values = new List<decimal>();
+                    using (IDataReader reader = Sys.db.ExecuteReader(cmd))
+                        while (reader.Read())
+                        {
+                            labels.Add(getValueString(fx, reader[0]));
+                            values.Add(Util.IsDbNullOrNull(reader[1]) ? 0 : Convert.ToDecimal(reader[1]));
+                        }
+                    return SnapshotBars(t.Name + " - " + chart.Name, labels, values);
+                }
+                // Details: the visible fields of the matching records, as a table.
+                List<Field> fields = Fields.getFields(t.ID, false, true).FindAll(f => !f.IsFilePhoto);
+                heads.AddRange(fields.ConvertAll(f => f.Name));
+                int total;
+                foreach (ObjItem item in getObjItems(t, setting, fields, false, true, out total, true))
+                    rows.Add(fields.ConvertAll(f => Util.TrimStr(Util.ClearHtmlTags(getValueString(f, getFieldValue(item, f)), false), 40)));
+                return SnapshotTable(title, heads, rows);
+            }
+            catch (Exception ex)
+            {
+                return "生成快照时出错：" + ex.Message;
+            }
+        }
+
+        private static string SnapshotTable(string title, List<string> heads, List<List<string>> rows)
+        {
+            const int rowHeight = 24, pad = 6, maxRows = 50;
+            if (rows.Count > maxRows)
+                rows = rows.GetRange(0, maxRows);
+            using (var font = new System.Drawing.Font("Droid Sans Fallback", 10f))
+            using (var bold = new System.Drawing.Font("Droid Sans Fallback", 11f, System.Drawing.FontStyle.Bold))
+            using (var measure = new System.Drawing.Bitmap(1, 1))
+            using (var mg = System.Drawing.Graphics.FromImage(measure))
+            {
+                int cols = Math.Max(heads.Count, rows.Count == 0 ? 0 : rows.Max(r => r.Count));
+                int[] widths = new int[cols];
+                for (int c = 0; c < cols; c++)
+                {
+                    float w = c < heads.Count ? mg.MeasureString(heads[c], font).Width : 0;
+                    foreach (var r in rows)
+                        if (c < r.Count) w = Math.Max(w, mg.MeasureString(r[c] ?? "", font).Width);
+                    widths[c] = Math.Min((int)w + pad * 2, 300);
+                }
+                int width = Math.Max(widths.Sum() + 1, (int)mg.MeasureString(title, bold).Width + pad * 2);
+                int height = rowHeight * (rows.Count + 2) + 1;
+                using (var bmp = new System.Drawing.Bitmap(width, height))
+                using (var g = System.Drawing.Graphics.FromImage(bmp))
+                {
+                    g.Clear(System.Drawing.Color.White);
+                    g.DrawString(title, bold, System.Drawing.Brushes.Black, pad, pad / 2);
+                    int top = rowHeight;
+                    for (int i = -1; i < rows.Count; i++)
+                    {
+                        List<string> cells = i < 0 ? heads : rows[i];
+                        if (i < 0)
+                            g.FillRectangle(System.Drawing.Brushes.Gainsboro, 0, top, width - 1, rowHeight);
+                        int left = 0;
+                        for (int c = 0; c < cols; c++)
+                        {
+                            g.DrawRectangle(System.Drawing.Pens.Gray, left, top, widths[c], rowHeight);
+                            if (c < cells.Count)
+                                g.DrawString(cells[c] ?? "", font, System.Drawing.Brushes.Black, new System.Drawing.RectangleF(left + pad, top + 4, widths[c] - pad, rowHeight - 4));
+                            left += widths[c];
+                        }
+                        top += rowHeight;
+                    }
+                    return PngDataUrl(bmp);
+                }
+            }
+        }
+
+        private static string SnapshotBars(string title, List<string> labels, List<decimal> values)
+        {
+            const int barWidth = 40, gap = 20, chartHeight = 240, top = 30, labelHeight = 40;
+            int width = Math.Max(300, labels.Count * (barWidth + gap) + gap);
+            decimal max = values.Count == 0 ? 0 : values.Max();
+            using (var font = new System.Drawing.Font("Droid Sans Fallback", 9f))
+            using (var bold = new System.Drawing.Font("Droid Sans Fallback", 11f, System.Drawing.FontStyle.Bold))
+            using (var bmp = new System.Drawing.Bitmap(width, top + chartHeight + labelHeight))
+            using (var g = System.Drawing.Graphics.FromImage(bmp))
+            {
+                g.Clear(System.Drawing.Color.White);
+                g.DrawString(title, bold, System.Drawing.Brushes.Black, 6, 4);
+                int baseLine = top + chartHeight;
+                g.DrawLine(System.Drawing.Pens.Gray, 0, baseLine, width, baseLine);
+                for (int i = 0; i < labels.Count; i++)
+                {
+                    int h = max <= 0 ? 0 : (int)(values[i] / max * (chartHeight - 20));
+                    int x = gap + i * (barWidth + gap);
+                    g.FillRectangle(System.Drawing.Brushes.SteelBlue, x, baseLine - h, barWidth, h);
+                    g.DrawString(values[i].ToString("0.##"), font, System.Drawing.Brushes.Black, x, baseLine - h - 16);
+                    g.DrawString(Util.TrimStr(labels[i] ?? "", 8), font, System.Drawing.Brushes.Black, new System.Drawing.RectangleF(x - gap / 2, baseLine + 4, barWidth + gap, labelHeight - 4));
+                }
+                return PngDataUrl(bmp);
+            }
+        }
+
+        private static string PngDataUrl(System.Drawing.Bitmap bmp)
+        {
+            using (var ms = new System.IO.MemoryStream())
+            {
+                bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
+                return "data:image/png;base64," + Convert.ToBase64String(ms.ToArray());
+            }
+        }
+
+        #endregion
     }
 }
