@@ -156,5 +156,23 @@ Public Class LIMS
 
     
   End Sub
+
+  Private lastActivated As Form
+
+  Private Sub LIMS_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
+    lastActivated = MyBase.ActiveMdiChild
+  End Sub
+
+  ''' <summary>
+  ''' The screens' Load handlers take the active child to be the HS menu that opened them. Under Mono a
+  ''' new child is already the active one while its Load runs, and is reported active only after it, so
+  ''' the child last reported active is given while it is open.
+  ''' </summary>
+  Public Shadows ReadOnly Property ActiveMdiChild() As Form
+    Get
+      If lastActivated IsNot Nothing AndAlso Not lastActivated.IsDisposed Then Return lastActivated
+      Return MyBase.ActiveMdiChild
+    End Get
+  End Property
 End Class
 End Namespace

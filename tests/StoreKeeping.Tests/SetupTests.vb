@@ -1,0 +1,107 @@
+Imports System.Data.SqlClient
+
+''' <summary>S2-S7: office and district, signatories, commodities, health facilities, donors, opening balances.</summary>
+Public Class SetupTests
+    Implements IDisposable
+
+    Private ReadOnly db As New HsServer()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        db.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Office_name_is_filled_and_saved_through_its_TableAdapter()
+        Dim ds As New hsDataSet()
+        Dim adapter As New officeNameTableAdapter()
+        adapter.Fill(ds.officeName)
+        ds.officeName(0).officename = "District Health Office Lalitpur"
+        Dim manager As New TableAdapterManager With {.officeNameTableAdapter = adapter}
+
+        Assert.Equal(1, manager.UpdateAll(ds))
+        Assert.Equal("District Health Office Lalitpur", New officeNameTableAdapter().GetData()(0).officename)
+    End Sub
+
+    <Fact>
+    Public Sub Choosing_the_current_district_keeps_one_district_current()
+        Dim ds As New hsDataSet()
+        Dim adapter As New currentDistrict1TableAdapter()
+        adapter.Fill(ds.currentDistrict1)
+        ds.currentDistrict1(0).id = 25
+        ds.currentDistrict1(0).districtname = "Lalitpur"
+        Assert.Equal(1, New TableAdapterManager With {.currentDistrict1TableAdapter = adapter}.UpdateAll(ds))
+        Assert.Equal(25, New currentDistrictBLL().findall()(0).id)
+
+        Assert.True(New districtBLL().updatedistrict(25))
+        Assert.Equal({25}, New districtTableAdapter().GetData().Where(Function(r) r.currentDistrict).Select(Function(r) r.id))
+    End Sub
+
+    <Fact>
+    Public Sub Signatories_are_saved_and_read_back()
+        Dim ds As New hsDataSet()
+        Dim adapter As New personaldetailsTableAdapter()
+        adapter.Fill(ds.personaldetails)
+        ds.personaldetails.AddpersonaldetailsRow("Store keeper", "Officer", "Accountant", "Chief", "", "", "2083/05/01")
+        Call New TableAdapterManager With {.personaldetailsTableAdapter = adapter}.UpdateAll(ds)
+
+        Assert.Equal("Officer", New personalBLL().personaldetail()(0).field2)
+    End Sub
+
+    <Fact>
+    Public Sub An_item_code_can_be_used_only_once()
+        Dim ds As New hsDataSet()
+        Dim groups As New groupNameTableAdapter()
+        ds.groupName.AddgroupNameRow("Family Planning")
+        Call New TableAdapterManager With {.groupNameTableAdapter = groups}.UpdateAll(ds)
+        Dim group As Integer = ds.groupName(0).id
+
+        Dim items As New groupDetailsTableAdapter()
+        ds.groupDetails.Rows.Add(Nothing, "FP-1", "1", group, "Condom", "Pcs", 7, True, False)
+        Dim manager As New TableAdapterManager With {.groupDetailsTableAdapter = items}
+        manager.UpdateAll(ds)
+        Assert.Equal("Condom", New groupdetailsBLL().findbyid(ds.groupDetails(0).id)(0).itemName)
+
+        ds.groupDetails.Rows.Add(Nothing, "FP-1", "2", group, "Pills", "Cycle", 8, True, False)
+        Dim duplicate = Assert.Throws(Of SqlException)(Sub() manager.UpdateAll(ds))
+        Assert.Equal(2627, duplicate.Number)
+        Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM groupDetails")))
+    End Sub
+
+    <Fact>
+    Public Sub Health_facilities_are_listed_by_district_and_type()
+        Dim ds As New hsDataSet()
+        Dim adapter As New healthFacilityDetails1TableAdapter()
+        ds.healthFacilityDetails1.Rows.Add(Nothing, 27, 3, "Kalimati HP")
+        ds.healthFacilityDetails1.Rows.Add(Nothing, 27, 4, "Teku SHP")
+        Call New TableAdapterManager With {.healthFacilityDetails1TableAdapter = adapter}.UpdateAll(ds)
+
+        Assert.Equal({"Kalimati HP"}, New healthBLL().selecthealthfacilitydetails(27, 3).Select(Function(r) r.healthFacilityName))
+    End Sub
+
+    <Fact>
+    Public Sub Donors_are_saved_and_found_by_id()
+        Dim ds As New hsDataSet()
+        Dim adapter As New donorsTableAdapter()
+        ds.donors.AdddonorsRow("UNFPA", "301")
+        ds.donors.AdddonorsRow("Logistics Management Division", "")
+        Call New TableAdapterManager With {.donorsTableAdapter = adapter}.UpdateAll(ds)
+
+        adapter.FillBy(ds.donors, ds.donors(1).id)
+        Assert.Equal({"Logistics Management Division"}, ds.donors.Select(Function(r) r.name))
+    End Sub
+
+    <Fact>
+    Public Sub An_item_has_one_opening_balance_a_year()
+        Dim ob As Integer = db.Item("Amoxicillin", 100)
+        Dim item As Integer = CInt(db.Scalar("SELECT itemId FROM openingBalance WHERE id = @p0", ob))
+        Dim ds As New hsDataSet()
+        Dim adapter As New openingBalance1TableAdapter()
+        adapter.FillBy(ds.openingBalance1, HsServer.Year)
+        Assert.Equal(100D, ds.openingBalance1.Single().openingBal)
+
+        ds.openingBalance1.Rows.Add(Nothing, HsServer.Year, item, 5, 1, "C", "Tab", "Amoxicillin", "SB-2")
+        Dim duplicate = Assert.Throws(Of SqlException)(Sub() Call New TableAdapterManager With {.openingBalance1TableAdapter = adapter}.UpdateAll(ds))
+        Assert.Equal(2627, duplicate.Number)
+        Assert.Single(New openingbalanceBLL().findall(HsServer.Year))
+    End Sub
+End Class

@@ -1,0 +1,97 @@
+Imports System.Windows.Forms
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.Shared
+
+''' <summary>S14-S17: closing a fiscal year, the reports, the stock balance and the monthly LMIS figures.</summary>
+Public Class YearTests
+    Implements IDisposable
+
+    Private ReadOnly db As New HsServer()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        db.Dispose()
+    End Sub
+
+    ''' <summary>An item with opening 10, 5 received on 2083/04/10 and 3 issued on 2083/05/02.</summary>
+    Private Function Movements() As Integer
+        Dim ob As Integer = db.Item("Metronidazole", 10)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '')")
+        Dim receipt As Integer = db.Insert("INSERT INTO itemReceived (daNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('D-1', '2083', '04', '10', @p0, '', @p1)", donor, HsServer.Year)
+        db.Scalar("INSERT INTO itemReceivedDetails (itemReceivedId, itemName, receivedQty, unitRate) VALUES (@p0, @p1, 5, 2.5)", receipt, ob)
+        Dim hf As Integer = db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Kalimati HP')")
+        Dim issue As Integer = db.Insert("INSERT INTO itemIssued (hfNo, year, month, day, distirct, healthFacilityType, healthFacilityName, fiscalyear) VALUES ('H-1', '2083', '05', '02', 27, 3, @p0, @p1)", hf, HsServer.Year)
+        db.Scalar("INSERT INTO itemIssuedDetails (itemIssuedId, itemId, issueQuantity, unitRate) VALUES (@p0, @p1, 3, 2.5)", issue, ob)
+        Return ob
+    End Function
+
+    <Fact>
+    Public Sub Closing_a_year_carries_each_items_stock_into_the_next()
+        Dim ob As Integer = Movements()
+        closefiscalyears(HsServer.Year)
+
+        Assert.Equal("84/85", New fiscalyearBLL().currentfiscalyear().Single().year)
+        Assert.True(CBool(db.Scalar("SELECT closed FROM fiscalYear WHERE year = @p0", HsServer.Year)))
+        Assert.Equal(12D, New openingbalanceBLL().findall("84/85").Single().openingBal)
+    End Sub
+
+    <Fact>
+    Public Sub A_failed_close_leaves_the_year_open()
+        Dim ob As Integer = Movements()
+        db.Scalar("INSERT INTO fiscalYear (year, currentfy, closed) VALUES ('84/85', 0, 0)")
+        db.Scalar("INSERT INTO openingBalance (fiscalYear, itemId, openingBal) SELECT '84/85', itemId, 1 FROM openingBalance WHERE id = @p0", ob)
+
+        Assert.ThrowsAny(Of Exception)(Sub() closefiscalyears(HsServer.Year))
+        Assert.Equal(HsServer.Year, New fiscalyearBLL().currentfiscalyear().Single().year)
+        Assert.False(CBool(db.Scalar("SELECT closed FROM fiscalYear WHERE year = @p0", HsServer.Year)))
+    End Sub
+
+    <Fact>
+    Public Sub The_menu_hands_the_period_and_program_to_the_program_report()
+        db.Item("Zinc", 5)
+        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
+        ' The menu opens its forms inside the application's LIMS, its default instance.
+        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
+            lims.Show()
+            Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
+            menu.ComboBox2.SelectedItem = "05"
+            menu.Button21.PerformClick()
+
+            Dim report As Report11 = lims.MdiChildren.OfType(Of Report11)().Single()
+            Dim document As ReportDocument = report.CrystalReportViewer1.ReportSource
+            Dim value = Function(name As String) CType(document.DataDefinition.ParameterFields(name).CurrentValues(0), ParameterDiscreteValue).Value
+            Assert.Equal("Program of Zinc", value("program"))
+            Assert.Equal("2083/05/00", value("fyear"))
+            Assert.Equal("2084/03/32", value("syear"))
+            report.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Stock_balance_of_a_year_lists_opening_received_and_issued()
+        Movements()
+        balance.bal_del(HsServer.Year)
+
+        Assert.Equal(3, CInt(db.Scalar("SELECT COUNT(*) FROM balance")))
+        Assert.Equal(15D, CDec(db.Scalar("SELECT SUM(received_qty) FROM balance")))
+        Assert.Equal(3D, CDec(db.Scalar("SELECT SUM(issued_qty) FROM balance")))
+        Assert.Equal("2083/05/02", db.Scalar("SELECT [Date] FROM balance WHERE issued_qty > 0"))
+    End Sub
+
+    <Fact>
+    Public Sub Month_report_gives_the_previous_balance_and_the_months_movements()
+        Movements()
+        balance.new_bal_del(HsServer.Year)
+        Assert.True(balance.monthreport("20830432", "20830501", "20830532"))
+
+        Assert.Equal(15D, CDec(db.Scalar("SELECT prevBal FROM monthReport")))
+        Assert.Equal(3D, CDec(db.Scalar("SELECT issQty FROM monthReport")))
+        Assert.Equal(12D, CDec(db.Scalar("SELECT stock FROM monthReport")))
+    End Sub
+
+    <Fact>
+    Public Sub Todays_Nepali_date_comes_from_the_calendar_table()
+        Dim bs As String = webbased.GetNepaliDate()
+        Assert.Matches("^\d{4}/\d{2}/\d{2}$", bs)
+        Assert.InRange(CInt(bs.Substring(0, 4)), Now.Year + 56, Now.Year + 57)
+    End Sub
+End Class
