@@ -925,6 +925,8 @@ namespace velleno
                 {//非微客户端
                     // The login mark slides for 8 hours and is kept until it is idle that long or
                     // removed explicitly.
+                    // Mono's cache fails to replace an entry that has a sliding expiration, so the old mark goes first.
+                    HttpRuntime.Cache.Remove(getLoginMark(userName));
                     HttpRuntime.Cache.Insert(getLoginMark(userName), now, null, DateTime.MaxValue, TimeSpan.FromHours(8), CacheItemPriority.NotRemovable, null);//缓存登录状态
 
                     System.Web.HttpContext.Current.Session["LoginTime"] = now;
