@@ -17,7 +17,7 @@ namespace velleno
         public static async Task<string> ChatAsync(AiApp app, AiContext context, string format)
         {
             IReadOnlyList<object> messages = BuildMessages(context);
-            string url = BuildEndpointUrl(app.Endpoint, "chat");
+            string url = ResolveProviderEndpoint(app.Endpoint, "chat");
             // Endpoints whose path ends in "/responses" (a trailing slash is ignored) take the
             // input/text payload shape and their own output parsing; every other endpoint gets the
             // chat-completions shape.
@@ -34,7 +34,7 @@ namespace velleno
                     response_format = isJson ? new { type = "json_object" } : null
                 };
                 // The reply text is read from the first choice only; further choices are dropped.
-                return await PostJsonAsync(app, chatPayload, "choices[0].message.content", url);
+                return await RequestAsync(app, chatPayload, "choices[0].message.content", url);
             }
 
             object payload = new
@@ -46,12 +46,12 @@ namespace velleno
             var request = new HttpRequestMessage(HttpMethod.Post, url);
             request.Content = new StringContent(JsonConvert.SerializeObject(payload), Encoding.UTF8, "application/json");
             request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
-            HttpResponseMessage response = await GetHttp.SendAsync(request);
+            HttpResponseMessage response = await http.SendAsync(request);
             string json = await response.Content.ReadAsStringAsync();
             // A failed status throws before the body is parsed, with a message built from the
             // status and the body that was read.
-            if (!response.IsSuccessStatusCode) throw new HttpRequestException(GetApiErrorMessage(response, json));
-            return ParseResponsesOutput(json);
+            if (!response.IsSuccessStatusCode) throw new HttpRequestException(ReportError(response, json));
+            return ParseResponsesText(json);
         }
 
         /// <summary>
@@ -60,7 +60,7 @@ namespace velleno
         /// </summary>
         private static async Task<string> OllamaChatAsync(AiApp app, AiContext context, string format)
         {
-            return await PostJsonAsync(
+            return await RequestAsync(
                 app,
                 new { model = app.Model, messages = BuildMessages(context), format = format, stream = false },
                 "message.content",
@@ -72,7 +72,7 @@ namespace velleno
             // The whole file is loaded into memory and sent as one base64 image on a single user
             // message.
             string base64Data = Convert.ToBase64String(File.ReadAllBytes(inputPath));
-            return await PostJsonAsync(
+            return await RequestAsync(
                 app,
                 new
                 {
@@ -89,20 +89,20 @@ namespace velleno
             // Only PDF, image and DOCX MIME types are accepted, compared without regard to letter
             // case; anything else throws before the file is read.
             if (!string.Equals(mime, "application/pdf", StringComparison.OrdinalIgnoreCase)
-                && !MimeIsImage(mime)
+                && !IsImageMimeType(mime)
                 && !string.Equals(mime, "application/vnd.openxmlformats-officedocument.wordprocessingml.document", StringComparison.OrdinalIgnoreCase))
             {
                 throw new NotSupportedException("Mistral OCR 当前仅支持 PDF、图片和 DOCX 文件。");
             }
 
             string base64Data = Convert.ToBase64String(File.ReadAllBytes(inputPath));
-            string documentUrl = !MimeIsImage(mime) ? ToDataUrl(mime, base64Data) : null;
-            string imageUrl = MimeIsImage(mime) ? ToDataUrl(mime, base64Data) : null;
+            string documentUrl = !IsImageMimeType(mime) ? ToDataUrl(mime, base64Data) : null;
+            string imageUrl = IsImageMimeType(mime) ? ToDataUrl(mime, base64Data) : null;
             // Images go in an image_url field and documents in a document_url field, both as data
             // URLs built from the same base64 content.
-            string payloadType = MimeIsImage(mime) ? "image_url" : "document_url";
+            string payloadType = IsImageMimeType(mime) ? "image_url" : "document_url";
             object filePayload;
-            if (MimeIsImage(mime))
+            if (IsImageMimeType(mime))
             {
                 filePayload = new { type = payloadType, image_url = imageUrl };
             }
@@ -110,7 +110,7 @@ namespace velleno
             {
                 filePayload = new { type = payloadType, document_url = documentUrl };
             }
-            string url = BuildOcrUrl(app.Endpoint);
+            string url = ResolveMistralOcrEndpoint(app.Endpoint);
             var request = new HttpRequestMessage(HttpMethod.Post, url);
             request.Content = new StringContent(JsonConvert.SerializeObject(new
             {
@@ -119,9 +119,9 @@ namespace velleno
                 output_format = "markdown"
             }), Encoding.UTF8, "application/json");
             request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
-            HttpResponseMessage response = await GetHttp.SendAsync(request);
+            HttpResponseMessage response = await http.SendAsync(request);
             string json = await response.Content.ReadAsStringAsync();
-            if (!response.IsSuccessStatusCode) throw new HttpRequestException(GetApiErrorMessage(response, json));
+            if (!response.IsSuccessStatusCode) throw new HttpRequestException(ReportError(response, json));
             return ParseOcrResult(json);
         }
     }

@@ -28,7 +28,7 @@ namespace velleno
             {
                 throw new Exception("该模型尚未通过文档转换能力检测。");
             }
-            string mime = GetMime(inputPath);
+            string mime = MimeTypes.GetMimeType(inputPath);
             // The file is accepted when either the capability check on the extension or the app's
             // MIME support passes, so one of the two is enough.
             if (!capabilities.SupportsExtension(inputPath) && !SupportsMime(app, mime))
@@ -50,7 +50,7 @@ namespace velleno
 
         private static async Task<string> CallChatAsync(AiApp app, string inputPath, string prompt, string mime)
         {
-            string url = Url(app.Endpoint, "chat");
+            string url = ResolveProviderEndpoint(app.Endpoint, "chat");
             // An endpoint ending in "/responses" (case-insensitive, trailing slashes ignored) gets
             // the input-array body and its own request; any other endpoint uses the chat
             // "messages" shape and reads choices[0].message.content.
@@ -70,18 +70,18 @@ namespace velleno
                         new
                         {
                             role = "user",
-                            content = ResponsesContent(prompt, mime, data, fileName)
+                            content = GetResponsesDocumentInput(prompt, mime, data, fileName)
                         }
                     }
                 };
                 HttpRequestMessage request = new HttpRequestMessage(HttpMethod.Post, url) { Content = new StringContent(JsonConvert.SerializeObject(body), Encoding.UTF8, "application/json") };
                 request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
-                var response = await Client.SendAsync(request);
+                var response = await http.SendAsync(request);
                 var content = await response.Content.ReadAsStringAsync();
                 // A non-success status raises HttpRequestException with the status and body text
                 // instead of parsing the error reply as a result.
-                if (!response.IsSuccessStatusCode) throw new HttpRequestException(Msg(response, content));
-                return Parse(content);
+                if (!response.IsSuccessStatusCode) throw new HttpRequestException(ReportError(response, content));
+                return ParseResponsesText(content);
             }
 
             body = new
@@ -92,23 +92,23 @@ namespace velleno
                     new
                     {
                         role = "user",
-                        content = InputContent(prompt, mime, data, fileName)
+                        content = GetSseSsrDocumentMessages(prompt, mime, data, fileName)
                     }
                 }
             };
 
-            return await JsonAsync(app, body, "choices[0].message.content", url);
+            return await RequestAsync(app, body, "choices[0].message.content", url);
         }
 
         private static async Task<string> CallResponsesAsync(AiApp app, string inputPath, string prompt)
         {
-            string mime = GetMime(inputPath);
+            string mime = MimeTypes.GetMimeType(inputPath);
             string data = await FileDataAsync(app, inputPath, mime);
-            string url = Url(app.Endpoint, "responses");
+            string url = ResolveProviderEndpoint(app.Endpoint, "responses");
             object file;
             // Images go as input_image with image_url; every other MIME type goes as input_file
             // with file_data.
-            if (!IsImage(mime))
+            if (!IsImageMimeType(mime))
             {
                 file = new { type = "input_file", file_data = data };
             }
@@ -135,10 +135,10 @@ namespace velleno
             HttpRequestMessage request = new HttpRequestMessage(HttpMethod.Post, url);
             request.Content = new StringContent(json, Encoding.UTF8, "application/json");
             request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
-            var response = await Client.SendAsync(request);
+            var response = await http.SendAsync(request);
             var content = await response.Content.ReadAsStringAsync();
-            if (!response.IsSuccessStatusCode) throw new HttpRequestException(Msg(response, content));
-            return Parse(content);
+            if (!response.IsSuccessStatusCode) throw new HttpRequestException(ReportError(response, content));
+            return ParseResponsesText(content);
         }
     }
 }

@@ -21,16 +21,16 @@ namespace velleno
         {
             // Gemini takes the API key in the URL, so no Authorization header is set here, unlike
             // the OpenAI call.
-            string url = Ais.BuildGeminiUrl(app.Endpoint, app.Model, app.ApiKey);
+            string url = Ais.BuildGeminiGenerateUrl(app.Endpoint, app.Model, app.ApiKey);
             string content = JsonConvert.SerializeObject(body);
             HttpRequestMessage request = new HttpRequestMessage(HttpMethod.Post, url) { Content = new StringContent(content, Encoding.UTF8, "application/json") };
-            HttpResponseMessage response = await Ais.httpClient.SendAsync(request);
+            HttpResponseMessage response = await Ais.http.SendAsync(request);
             string text = await response.Content.ReadAsStringAsync();
             // The raw body goes into the exception message, because provider error details are
             // only in the response text.
             if (!response.IsSuccessStatusCode)
             {
-                throw new HttpRequestException(Ais.BuildHttpErrorMessage(response, text));
+                throw new HttpRequestException(Ais.ReportError(response, text));
             }
             JObject jsonObject = JObject.Parse(text);
             // Fast path: a reply whose first part holds text is returned as is, and later parts
@@ -74,11 +74,11 @@ namespace velleno
                 Content = new StringContent(content, Encoding.UTF8, "application/json")
             };
             request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
-            HttpResponseMessage response = await Ais.httpClient.SendAsync(request);
+            HttpResponseMessage response = await Ais.http.SendAsync(request);
             string text = await response.Content.ReadAsStringAsync();
             if (!response.IsSuccessStatusCode)
             {
-                throw new HttpRequestException(Ais.BuildHttpErrorMessage(response, text));
+                throw new HttpRequestException(Ais.ReportError(response, text));
             }
             JObject jsonObject;
             try
@@ -110,7 +110,7 @@ namespace velleno
                 throw new ArgumentNullException("app");
             }
             AiDocumentCapabilities newObject = new AiDocumentCapabilities();
-            newObject.ApiProtocol = Ais.GetApiProtocol(app);
+            newObject.ApiProtocol = Ais.GetProtocol(app);
             newObject.LastProbeAt = DateTime.Now;
             AiDocumentCapabilities aiDocumentCapabilities = newObject;
             List<string> details = new List<string>();
@@ -120,7 +120,7 @@ namespace velleno
             string docxSample = options.DocxSample();
             string pdfSample = options.PdfSample();
             string imageSample = options.ImageSample();
-            List<FileInputMode> candidates = Ais.GetCandidateInputModes(app);
+            List<FileInputMode> candidates = Ais.GetDocumentConversionInputModeCandidates(app);
             // Baidu PaddleOCR gets its own PDF prompt and skips the DOCX probe entirely.
             bool isBaidu = aiDocumentCapabilities.ApiProtocol == AiApiProtocol.BaiduPaddleOcr;
             string pdfPrompt = isBaidu ? options.BaiduPdfPrompt() : options.PdfPrompt();
@@ -140,7 +140,7 @@ namespace velleno
                     aiDocumentCapabilities.MarkdownOutput = CapabilityStatus.Supported;
                     aiDocumentCapabilities.DocxInputMode = docxResult.GetInputMode();
                     Ais.ApplyDocxInputMode(aiDocumentCapabilities, docxResult.GetInputMode());
-                    details.Add("DOCX 支持（" + Ais.DescribeInputMode(docxResult.GetInputMode()) + "）");
+                    details.Add("DOCX 支持（" + Ais.GetDocumentInputModeName(docxResult.GetInputMode()) + "）");
                 }
                 else
                 {
@@ -160,7 +160,7 @@ namespace velleno
                 // Both the PDF and the image probe call ApplyPreferredInputMode, so with both
                 // passing the image mode is applied last.
                 Ais.ApplyPreferredInputMode(aiDocumentCapabilities, pdfResult.GetInputMode());
-                details.Add($"PDF 支持（{Ais.DescribePdfInputMode(pdfResult.GetInputMode())}）");
+                details.Add($"PDF 支持（{Ais.GetDocumentInputModeName(pdfResult.GetInputMode())}）");
             }
             else
             {
@@ -176,7 +176,7 @@ namespace velleno
                 aiDocumentCapabilities.MarkdownOutput = CapabilityStatus.Supported;
                 Ais.ApplyImageInputMode(aiDocumentCapabilities, imageResult.GetInputMode());
                 Ais.ApplyPreferredInputMode(aiDocumentCapabilities, imageResult.GetInputMode());
-                details.Add("图片支持（" + Ais.DescribeInputMode(imageResult.GetInputMode()) + "）");
+                details.Add("图片支持（" + Ais.GetDocumentInputModeName(imageResult.GetInputMode()) + "）");
             }
             else
             {
@@ -195,10 +195,10 @@ namespace velleno
             // summary message.
             if (!aiDocumentCapabilities.HasUsableDocumentConversion())
             {
-                aiDocumentCapabilities.ProbeError = Ais.BuildNoConversionMessage(app, aiDocumentCapabilities);
+                aiDocumentCapabilities.ProbeError = Ais.DescribeMissingCapabilities(app, aiDocumentCapabilities);
             }
             // Normalization runs last so it sees every field set above.
-            Ais.NormalizeCapabilities(aiDocumentCapabilities);
+            aiDocumentCapabilities.Normalize();
             return aiDocumentCapabilities;
         }
     }

@@ -22,7 +22,7 @@ namespace velleno
         /// </summary>
         public static async Task<string> UploadGeminiFileAsync(AiApp app, string inputPath, string mime)
         {
-            string uploadUrl = GeminiFilesUrl(app.Endpoint, app.ApiKey);
+            string uploadUrl = BuildGeminiUploadUrl(app.Endpoint, app.ApiKey);
             FileInfo fileInfo = new FileInfo(inputPath);
             var body = new { file = new { display_name = Path.GetFileName(inputPath) } };
             var start = new HttpRequestMessage(HttpMethod.Post, uploadUrl) { Content = new StringContent(JsonConvert.SerializeObject(body), Encoding.UTF8, "application/json") };
@@ -32,9 +32,9 @@ namespace velleno
             // one chunk starting at offset 0.
             start.Headers.Add("X-Goog-Upload-Header-Content-Length", fileInfo.Length.ToString());
             start.Headers.Add("X-Goog-Upload-Header-Content-Type", mime);
-            var startResp = await httpClient.SendAsync(start);
+            var startResp = await http.SendAsync(start);
             string startText = await startResp.Content.ReadAsStringAsync();
-            if (!startResp.IsSuccessStatusCode) throw new HttpRequestException(Message(startResp, startText));
+            if (!startResp.IsSuccessStatusCode) throw new HttpRequestException(ReportError(startResp, startText));
             // The start request returns no file. The session URL in this header is the only way to
             // send the bytes.
             if (!startResp.Headers.TryGetValues("X-Goog-Upload-URL", out var urls)) throw new Exception("Gemini Files API 未返回上传地址。");
@@ -47,9 +47,9 @@ namespace velleno
             upload.Headers.Add("X-Goog-Upload-Command", "upload, finalize");
             upload.Headers.Add("X-Goog-Upload-Offset", "0");
             upload.Content.Headers.ContentType = new MediaTypeHeaderValue(mime);
-            var uploadResp = await httpClient.SendAsync(upload);
+            var uploadResp = await http.SendAsync(upload);
             string uploadText = await uploadResp.Content.ReadAsStringAsync();
-            if (!uploadResp.IsSuccessStatusCode) throw new HttpRequestException(Message(uploadResp, uploadText));
+            if (!uploadResp.IsSuccessStatusCode) throw new HttpRequestException(ReportError(uploadResp, uploadText));
             var json = JObject.Parse(uploadText);
             // Accepts the URI either nested under "file" or at the top level of the response.
             string fileUri = json.SelectToken("file.uri")?.ToString() ?? json.SelectToken("uri")?.ToString();
@@ -67,11 +67,11 @@ namespace velleno
             {
                 try
                 {
-                    var output = await RequestAsync(app, inputPath, BuildMarkerPrompt(marker), mode);
-                    if (AiTextContainsMarker(output, marker)) return new ModeProbeResult { Success = true, Mode = mode, Message = $"{DescribeMode(mode)} 支持" };
-                    failures.Add($"{DescribeMode(mode)} 不支持");
+                    var output = await CallProtocolAsync(app, inputPath, GetProbePrompt(marker), mode);
+                    if (AiTextContainsMarker(output, marker)) return new ModeProbeResult { Success = true, Mode = mode, Message = $"{GetDocumentInputModeName(mode)} 支持" };
+                    failures.Add($"{GetDocumentInputModeName(mode)} 不支持");
                 }
-                catch (Exception ex) { failures.Add($"{DescribeMode(mode)} {Clip(ex.Message)}"); }
+                catch (Exception ex) { failures.Add($"{GetDocumentInputModeName(mode)} {SummarizeFileInputError(ex.Message)}"); }
             }
             // Mode stays at its default when nothing succeeded, so callers must check Success
             // before using it.

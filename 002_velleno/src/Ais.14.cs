@@ -40,7 +40,7 @@ namespace velleno {
         /// 组装 OpenAI Files API 的 multipart/form-data 请求并解析 file_id。
         /// </summary>
         private static async Task<string> PostFileAsync(AiApp app, string inputPath, string mime, string purpose) {
-            string url = KNYTjXxxl(app.Endpoint, "files");
+            string url = ResolveProviderEndpoint(app.Endpoint, "files");
             // The file stream stays open until the response is read, because the content is
             // streamed during SendAsync.
             using (MultipartFormDataContent content = new MultipartFormDataContent())
@@ -56,12 +56,12 @@ namespace velleno {
                 req.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
                 req.Content = content;
 
-                HttpResponseMessage resp = await mk7qSwBBYI.SendAsync(req);
+                HttpResponseMessage resp = await http.SendAsync(req);
                 string json = await resp.Content.ReadAsStringAsync();
                 // The response body is read before the status check, so the thrown message can
                 // include the provider's error text.
                 if (!resp.IsSuccessStatusCode)
-                    throw new HttpRequestException(iaNqquPtf9(resp, json));
+                    throw new HttpRequestException(ReportError(resp, json));
 
                 var obj = JObject.Parse(json);
                 JToken idToken = obj.SelectToken("id");

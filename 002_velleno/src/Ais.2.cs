@@ -164,7 +164,7 @@ namespace velleno
             {
                 // Only native input shows the bare name. Other modes add their description in
                 // full-width parentheses, for example "PDF（…）".
-                enabled.Add((mode == FileInputMode.Native) ? name : (name + "（" + DescribeInputMode(mode) + "）"));
+                enabled.Add((mode == FileInputMode.Native) ? name : (name + "（" + GetDocumentInputModeName(mode) + "）"));
                 return;
             }
             // Every status other than Enabled is listed as unsupported.
@@ -382,7 +382,7 @@ namespace velleno
                     text = text + "/models/" + model + ":generateContent";
                 }
             }
-            return AppendApiKey(text, apiKey);
+            return AppendKeyParam(text, apiKey);
         }
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static string BuildGeminiUploadUrl(string url, string apiKey)
@@ -401,7 +401,7 @@ namespace velleno
                     version = match.Groups[1].Value;
                 }
             }
-            return AppendApiKey("https://generativelanguage.googleapis.com/upload/" + version + "/files", apiKey);
+            return AppendKeyParam("https://generativelanguage.googleapis.com/upload/" + version + "/files", apiKey);
         }
     }
 }

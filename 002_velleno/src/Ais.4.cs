@@ -267,7 +267,7 @@ namespace velleno
         {
             // Only license type 0 consumes trial uses; any other type returns without touching the
             // count.
-            if (AiLicense.GetAiLicenseType(Sys.GetLicenseCode()) != 0) return;
+            if (Sys.Ai.License != AiLicenseType.试用) return;
 
             // The count stops at zero and never goes negative.
             if (Sys.Ai.TryTimes > 0)

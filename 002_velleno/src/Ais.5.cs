@@ -48,7 +48,6 @@ namespace velleno
         /// real string.
         /// </summary>
         internal static bool StringInstanceEquals(object a, object b, StringComparison c) { return ((string)a).Equals((string)b, c); }
-        internal static object CallStringPairHelper(object a, object b) { return JPZJyOEgV((string)a, (string)b); }
 
         /// <summary>
         /// A plain holder of seven strings. Every field starts null until the constructor call or a
@@ -70,7 +69,7 @@ namespace velleno
             public string Text5 { get { return text5; } set { text5 = value; } }
             public string Text6 { get { return text6; } set { text6 = value; } }
             public string Text7 { get { return text7; } set { text7 = value; } }
-            public TextRecord() { pDL2UO9wyifpSBjGqiO(this); }
+            public TextRecord() { }
         }
 
         /// <summary>
@@ -84,7 +83,7 @@ namespace velleno
             public bool Supported { get { return supported; } set { supported = value; } }
             public velleno.Model.FileInputMode Mode { get { return mode; } set { mode = value; } }
             public string Note { get { return note; } set { note = value; } }
-            public FileInputChoice() { ib0Eqg9M2C5qwxMs2Ua(this); }
+            public FileInputChoice() { }
         }
 
         /// <summary>

@@ -57,7 +57,7 @@ namespace velleno
                             DateTime now = DateTime.Now;
                             // A task with no saved run time counts as never run, so it is due at
                             // once.
-                            if (!LastWrite.TryGetValue(task.ID, out var lastExec))
+                            if (!lastWrites.TryGetValue(task.ID, out var lastExec))
                             {
                                 lastExec = DateTime.MinValue;
                             }
@@ -88,8 +88,8 @@ namespace velleno
                                 var ctx = new AiContext() { SystemPrompt = task.Role + Environment.NewLine + Prompts.ArticleJson, Prompt = prompt };
                                 string json = await CallAsync(app, ctx, "json");
                                 //生成结果
-                                article = CreateAiArticle(task, json, 254, int.MaxValue, wf);
-                                Push(article, task);
+                                article = ParseArticle(task, json, 254, int.MaxValue, wf);
+                                SaveAsInfo(article, task);
                             }
                             else
                             {
@@ -118,7 +118,7 @@ namespace velleno
                                 DbCommand cmd;
                                 if (fldTitle != null)
                                 {
-                                    article = CreateAiArticle(task, json, fldTitle.ContentLen, fldContent.ContentLen, wf);
+                                    article = ParseArticle(task, json, fldTitle.ContentLen, fldContent.ContentLen, wf);
                                     // Table and column names come from task configuration and are
                                     // spliced into the SQL; only the values are parameters.
                                     cmd = db.GetSqlStringCommand($"insert into {task.TargetTable} ({task.TitleField},{task.ContentField},Builder,LastMender,LastModified) values (@Title, @Content,@Builder,@LastMender,@LastModified)");
@@ -128,7 +128,7 @@ namespace velleno
                                 {
                                     // With no title field the title is not length-limited, but it
                                     // is still produced and queued in LastTitles below.
-                                    article = CreateAiArticle(task, json, int.MaxValue, fldContent.ContentLen, wf);
+                                    article = ParseArticle(task, json, int.MaxValue, fldContent.ContentLen, wf);
                                     cmd = db.GetSqlStringCommand($"insert into {task.TargetTable} ({task.ContentField},Builder,LastMender,LastModified) values (@Content,@Builder,@LastMender,@LastModified)");
                                 }
                                 db.AddInParameter(cmd, "Content", DbType.String, article.Content);
@@ -148,7 +148,7 @@ namespace velleno
                             LastTitles.Enqueue(article.Title);
                             // Recorded only after a successful write, so a failed task is retried
                             // on the next pass instead of waiting a full Interval.
-                            LastWrite[task.ID] = now; //记录最后执行时间
+                            lastWrites[task.ID] = now; //记录最后执行时间
                             if (Sys.Ai.License == AiLicenseType.试用)
                             {
                                 Sys.Ai.TryTimes -= 1;
@@ -162,11 +162,11 @@ namespace velleno
                             {
                                 throw new Exception($"AI 任务\"{task.Name}\"的任务来源模板标记字段类型不正确，必须使用是/否类型");
                             }
-                            List<Field> fromFlds = GetFromFields(tplTopic.ID, task);
+                            List<Field> fromFlds = GetPromptFields(tplTopic.ID, task);
                             // Starts from the task's saved filter, cloned so the shared filter is
                             // not changed, or an empty filter if none exists. The "是" condition is
                             // then joined with AND.
-                            Filter filter = WfNormal.GetSaveFilter(tplTopic, task.FromFilter, false);
+                            Filter filter = tplTopic.FindFilter(task.FromFilter);
                             filter = filter != null ? filter.FullClone() : new Filter(tplTopic.ID);
                             filter.Filters.Add(Data.BuildCondition(task.MarkField, CondOperator.等于, "是", DataType.是否));
                             filter.LogicOperators.Add(LogicOperator.与);
@@ -185,8 +185,8 @@ namespace velleno
                                     //AI提示词，提示词里代入填值
                                     ctx = new AiContext()
                                     {
-                                        SystemPrompt = BuildPrompt(tplTopic.ID, item, task.Role) + Environment.NewLine + Prompts.ArticleJson,
-                                        Prompt = BuildPrompt(tplTopic.ID, item, task.Prompt)
+                                        SystemPrompt = ReplaceFieldCodes(tplTopic.ID, item, task.Role) + Environment.NewLine + Prompts.ArticleJson,
+                                        Prompt = ReplaceFieldCodes(tplTopic.ID, item, task.Prompt)
                                     };
                                 }
                                 else
@@ -215,8 +215,8 @@ namespace velleno
                                     //AI提示词，提示词里代入填值
                                     ctx = new AiContext()
                                     {
-                                        SystemPrompt = BuildPrompt(tplTopic.ID, item, task.Role) + Environment.NewLine + bm,
-                                        Prompt = BuildPrompt(tplTopic.ID, item, task.Prompt)
+                                        SystemPrompt = ReplaceFieldCodes(tplTopic.ID, item, task.Role) + Environment.NewLine + bm,
+                                        Prompt = ReplaceFieldCodes(tplTopic.ID, item, task.Prompt)
                                     };
                                 }
                                 string json = await CallAsync(app, ctx, "json");
@@ -226,12 +226,12 @@ namespace velleno
                                 {
                                     // Same limits as the topic-task push: title capped at 254,
                                     // content unbounded.
-                                    article = CreateAiArticle(task, json, 254, int.MaxValue, wf);
-                                    Push(article, task);
+                                    article = ParseArticle(task, json, 254, int.MaxValue, wf);
+                                    SaveAsInfo(article, task);
                                 }
                                 else
                                 {
-                                    article = CreateAiArticle(task, json, fldTitle != null ? fldTitle.ContentLen : int.MaxValue, fldContent.ContentLen, wf);
+                                    article = ParseArticle(task, json, fldTitle != null ? fldTitle.ContentLen : int.MaxValue, fldContent.ContentLen, wf);
                                     DbCommand cmd;
                                     // A different target table gets a new row. The same table is
                                     // updated in place, and that update also sets the mark field.
@@ -302,8 +302,6 @@ namespace velleno
                         if (reportErrors.Add(task.ID))
                         {
                             string str = $"AI任务\"{task.Name}\"出错：{ex.Message}";
-                            // This user object is built but never used here.
-                            Sys.User user = new Sys.User(Sys.Identity.UserName);
                             Reminds.ErrorNotify(str);
                             Users.SystemLog(str);
                         }
@@ -314,19 +312,19 @@ namespace velleno
                 if (tasks.Exists(x => x.TaskType == AiTaskType.话题))
                 {
                     //清理无效的执行记录
-                    if (LastWrite.Count > tasks.Count)
+                    if (lastWrites.Count > tasks.Count)
                     {
-                        foreach (var key in LastWrite.Keys.ToList())
+                        foreach (var key in lastWrites.Keys.ToList())
                         {
                             if (!tasks.Any(x => x.ID == key))
                             {
-                                LastWrite.Remove(key);
+                                lastWrites.Remove(key);
                             }
                         }
                     }
                     //保存执行记录
                     var cmd = db.GetSqlStringCommand("update Vars set Remark = @Remark where [Key] = 'LastWrite'");
-                    db.AddInParameter(cmd, "Remark", DbType.String, LastWrite.ToJson());
+                    db.AddInParameter(cmd, "Remark", DbType.String, Util.ToJson(lastWrites));
                     db.ExecuteNonQuery(cmd);
                 }
             }

@@ -16,8 +16,8 @@ namespace velleno
         public static async Task<string> Completion(AiApp app, AiContext context, string format = "")
         {
             // Streaming is turned off, so the whole answer arrives in one response body.
-            var buildinjson = new { model = app.Model, messages = BuildSend(context), format = format, stream = false };
-            return await PostJsonAsync(app, buildinjson, "completion", null);
+            var buildinjson = new { model = app.Model, messages = BuildMessages(context), format = format, stream = false };
+            return await RequestAsync(app, buildinjson, "completion", null);
         }
 
         public static async Task<string> InputFiles(FileInputMode mode, AiApp app, string inputPath, string prompt = "")
@@ -28,13 +28,13 @@ namespace velleno
                 case FileInputMode.Summarize:
                     // Cloud apps send the file as an inline attachment; any other model type goes
                     // through AttachAsyncContinue.
-                    return app.ModelType == AiType.CLOUD ? await AttachAsync(app, inputPath, prompt) : await AttachAsyncContinue(app, inputPath, prompt);
+                    return app.ModelType == AiType.CLOUD ? await AttachAsync(app, inputPath, MimeTypes.GetMimeType(inputPath), prompt) : await AttachAsyncContinue(app, inputPath, prompt);
                 case FileInputMode.Inference:
                     return await GenerateCompletion(app, inputPath, prompt);
                 default:
                     // Any mode other than Recognize, Summarize or Inference fails before any file
                     // or network access.
-                    throw new NotSupportedException("暂不支持上传方式：" + ModeName(mode));
+                    throw new NotSupportedException("暂不支持上传方式：" + GetDocumentInputModeName(mode));
             }
         }
 
@@ -58,18 +58,18 @@ namespace velleno
             var json = JsonConvert.SerializeObject(payload);
             // The embeddings path is appended to the endpoint, whereas AttachAsync posts to the
             // endpoint exactly as configured.
-            var path = CombineUrl(app.Endpoint, "embeddings");
+            var path = ResolveProviderEndpoint(app.Endpoint, "embeddings");
 
             var req = new HttpRequestMessage(HttpMethod.Post, path);
             req.Content = new StringContent(json, Encoding.UTF8, "application/json");
             req.Headers.Authorization = new System.Net.Http.Headers.AuthenticationHeaderValue("Bearer", app.ApiKey);
 
-            var resp = await Http.SendAsync(req);
+            var resp = await http.SendAsync(req);
             var body = await resp.Content.ReadAsStringAsync();
             // The response body is read before the status check, so error text from the service
             // ends up in the exception message.
             if (!resp.IsSuccessStatusCode)
-                throw new HttpRequestException(FormatErr(resp, body));
+                throw new HttpRequestException(ReportError(resp, body));
 
             return ParseEmbedding(body);
         }
@@ -95,7 +95,7 @@ namespace velleno
                                 content = new object[]
                                 {
                                     new { type = "text", text = prompt },
-                                    IsImage(mime)
+                                    IsImageMimeType(mime)
                                         ? new { type = "image", source = new { type = "base64", media_type = mime, data = Convert.ToBase64String(bytes) } }
                                         : new { type = "document", source = new { type = "base64", media_type = mime, data = Convert.ToBase64String(bytes) } }
                                 }
@@ -111,10 +111,10 @@ namespace velleno
             // 加上版本头，防止个别代理拒绝
             req.Headers.Add("anthropic-version", "2023-06-01");
 
-            var resp = await Http.SendAsync(req);
+            var resp = await http.SendAsync(req);
             var body = await resp.Content.ReadAsStringAsync();
             if (!resp.IsSuccessStatusCode)
-                throw new HttpRequestException(FormatErr(resp, body));
+                throw new HttpRequestException(ReportError(resp, body));
 
             // JObject.Parse throws if a success response body is not a JSON object; that exception
             // is not wrapped.

@@ -23,10 +23,10 @@ namespace velleno
         /// </summary>
         private static async Task<string> GeminiAnalyzeLocalFileAsync(string inputPath, AiApp app, string prompt)
         {
-            var mime = GetMimeType(inputPath);
+            var mime = MimeTypes.GetMimeType(inputPath);
             // The upload must finish first because the returned file_uri is what the generate
             // request references instead of the file bytes.
-            var fileUri = await GeminiUploadFileAsync(app, inputPath, mime);
+            var fileUri = await UploadGeminiFileAsync(app, inputPath, mime);
 
             var body = new
             {
@@ -41,7 +41,7 @@ namespace velleno
                 }
             };
 
-            return await PostGeminiContentAsync(app, body);
+            return await CallGeminiAsync(app, body);
         }
 
         /// <summary>
@@ -66,18 +66,18 @@ namespace velleno
                 }
             };
 
-            return await PostGeminiContentAsync(app, body);
+            return await CallGeminiAsync(app, body);
         }
 
         public static async Task<string> AnalyzeLocalFileWithFormatAsync(AiApp app, AiContext context, string format)
         {
             // The reply text is read from choices[0].message.content of the response to the
             // endpoint's "chat" entry.
-            return await PostChatContentAsync(app,
+            return await RequestAsync(app,
                 new
                 {
                     model = app.Model,
-                    messages = NewMessages(context),
+                    messages = BuildMessages(context),
                     format,
                     stream = false,
                     think = false
@@ -86,7 +86,7 @@ namespace velleno
 
         public static async Task<string> AnalyzeLocalFileWithInlineBase64Async(string inputPath, AiApp app, string prompt)
         {
-            string mime = GetMimeType(inputPath);
+            string mime = MimeTypes.GetMimeType(inputPath);
 
             FileInfo fi = new FileInfo(inputPath);
             // The size check runs before any provider branch, so every path below (including
@@ -99,28 +99,28 @@ namespace velleno
             // NotSupportedException rather than falling back to another format.
             if (app.ModelType == AiType.Ollama)
             {
-                if (!IsImageMime(mime))
+                if (!IsImageMimeType(mime))
                     throw new NotSupportedException("Ollama 当前仅支持图片 InlineBase64 测试。");
 
-                return await OllamaAnalyzeLocalFileAsync(app, inputPath, prompt);
+                return await OllamaMultimodalChatAsync(app, prompt, inputPath);
             }
 
             if (app.ModelType == AiType.AzureFileUri)
-                return await AzureFileUriAnalyzeWithInlineBase64Async(app, inputPath, prompt, mime);
+                return await CallResponsesAsync(app, inputPath, prompt);
 
             if (app.ModelType == AiType.OpenAi)
-                return await OpenAiAnalyzeWithInlineBase64Async(app, inputPath, prompt, mime);
+                return await CallResponsesAsync(app, inputPath, prompt);
 
             // Order matters: Anthropic is tested before Gemini, so an app whose type or protocol
             // matches both goes to Anthropic; anything matching neither falls through to the
             // OpenAI-compatible request.
-            if (app.ModelType == AiType.Anthropic || GetApiProtocol(app) == AiApiProtocol.Anthropic)
-                return await AnthropicAnalyzeWithInlineBase64Async(app, inputPath, prompt, mime);
+            if (app.ModelType == AiType.Anthropic || GetProtocol(app) == AiApiProtocol.Anthropic)
+                return await AttachAsync(app, inputPath, mime, prompt);
 
-            if (app.ModelType == AiType.Gemini || GetApiProtocol(app) == AiApiProtocol.Gemini)
+            if (app.ModelType == AiType.Gemini || GetProtocol(app) == AiApiProtocol.Gemini)
                 return await GeminiAnalyzeWithInlineBase64Async(app, inputPath, prompt, mime);
 
-            return await CompatibleAnalyzeWithInlineBase64Async(app, inputPath, prompt, mime);
+            return await CallChatAsync(app, inputPath, prompt, mime);
         }
     }
 }

@@ -154,7 +154,7 @@ namespace velleno {
             // The summary is built from the result whether the probe succeeded or not, since
             // failures are reported in ValidationMessage rather than thrown.
             var re = Task.Run(() => ProbeDocumentConversionCapabilityAsync(app)).GetAwaiter().GetResult();
-            message = GetCapabilitySummary(re);
+            message = DescribeCapabilities(re);
             return re;
         }
 
@@ -640,7 +640,7 @@ namespace velleno {
                 // An explicit fileType from ApiType wins over the one derived from the MIME type.
                 // If no type can be derived, the field is omitted.
                 if (!payload.ContainsKey("fileType")) {
-                    var kind = GetBaiduFileTypeFromMime(mime ?? GetMimeType(inputPath));
+                    var kind = GetBaiduFileTypeFromMime(mime ?? MimeTypes.GetMimeType(inputPath));
                     if (kind.HasValue) {
                         payload["fileType"] = kind.Value;
                     }

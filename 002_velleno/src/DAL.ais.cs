@@ -309,7 +309,7 @@ namespace velleno
 
 					// Gemini also gets the key as a query parameter. The Bearer header below is
 					// still sent to every provider.
-					if (app.ReadOnlyProvider == FoundationModelsProvider.Gemini)
+					if (GetProtocol(app) == AiApiProtocol.Gemini)
 					{
 						finalUrl = AppendKeyParam(finalUrl, app.ApiKey);
 					}
@@ -626,7 +626,8 @@ namespace velleno
 				var code = match.Value.Trim('[', ']');
 
 				// 获取字段值
-				var value = Content.SpecifiedValue(tid, obj, code, out List<string> _);
+				var f = Fields.getField(tid, code);
+				var value = f == null ? match.Value : Data.getValueString(f, Data.getFieldValue(obj, f));
 
 				// 返回替换后的内容
 				return value;
@@ -957,7 +958,7 @@ namespace velleno
 				// Each target position is n * spacing shifted by a random amount in [-0.5, 0.5).
 				// Example: 24 paragraphs and 6 images give spacing 4, so the targets lie near 0,
 				// 4, 8, 12, 16 and 20.
-				positions.Add(n * spacing + Ais.oegqKNqEPF.NextDouble() - 0.5);
+				positions.Add(n * spacing + Ais.random.NextDouble() - 0.5);
 			}
 
 			// 已插入的图片数
@@ -1031,7 +1032,7 @@ namespace velleno
 			// probability weights[i]/total. Example: weights 3,2,1 (total 6) give index 0 for
 			// draws 0–2, index 1 for 3–4 and index 2 for 5. The final return is reached only if
 			// total exceeds the sum of the weights.
-			var value = velleno.Ais.oegqKNqEPF.Next(total);
+			var value = velleno.Ais.random.Next(total);
 
 			for (int i = 0; i < weights.Count; i++)
 			{
@@ -1064,7 +1065,7 @@ namespace velleno
 			try
 			{
 				//AI 应用
-				var app = Ai.getApp(appid);
+				var app = Sys.Ai.getApp(appid);
 
 				// AI 应用不存在
 				if (app == null)

@@ -29,16 +29,16 @@ namespace velleno
             switch (app.ModelType)
             {
                 case AiType.百度OCR:
-                    response = await ChatBaiduOcr(app, context, format);
+                    response = await CallBaiduOcrInputAsync(app, context);
                     break;
                 case AiType.百度PaddleOCR:
-                    response = await ChatPaddleOcr(app, context, format);
+                    response = await CallBaiduOcrInputAsync(app, context);
                     break;
                 case AiType.火山方舟:
-                    response = await ChatVolcArk(app, context, format);
+                    response = await CallChatCompletionsAsync(app, context, format);
                     break;
                 default:
-                    response = await ChatLocalModel(app, context, format);
+                    response = await OllamaChatAsync(app, context, format);
                     break;
             }
 
@@ -50,7 +50,7 @@ namespace velleno
         {
             // Only PDF or an image MIME type passes; the PDF check ignores case. Anything else is
             // refused before the file is read.
-            if (!string.Equals(mime, "application/pdf", StringComparison.OrdinalIgnoreCase) && !IsImageMime(mime))
+            if (!string.Equals(mime, "application/pdf", StringComparison.OrdinalIgnoreCase) && !IsImageMimeType(mime))
                 throw new NotSupportedException("百度 PaddleOCR 仅支持 PDF 和图片文件。");
 
             // The whole file is read into memory and Base64-encoded, so the JSON body is about
@@ -68,21 +68,21 @@ namespace velleno
 
             var jsonRequest = JsonConvert.SerializeObject(requestData);
 
-            var request = new HttpRequestMessage(HttpMethod.Post, ResolveEndpoint(app.Endpoint))
+            var request = new HttpRequestMessage(HttpMethod.Post, ResolvePaddleOcrEndpoint(app.Endpoint))
             {
                 Content = new StringContent(jsonRequest, Encoding.UTF8, "application/json")
             };
 
             request.Headers.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
 
-            var response = await httpClient.SendAsync(request);
+            var response = await http.SendAsync(request);
             var responseData = await response.Content.ReadAsStringAsync();
             // The body is read before the status check so that the error message can carry the
             // service's reply.
             if (!response.IsSuccessStatusCode)
-                throw new HttpRequestException(BuildErrorMessage(response, responseData));
+                throw new HttpRequestException(ReportError(response, responseData));
 
-            return ParseOcrResponse(responseData);
+            return ExtractBaiduOcrText(responseData);
         }
     }
 }
