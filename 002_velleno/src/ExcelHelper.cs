@@ -218,9 +218,6 @@ namespace velleno
                 case DataType.Reference:
                     // A Reference is formatted by the type of the field it points to.
                     return valueFormatExport(Fields.getRealField(f), v, isXls);
-                case DataType.DateTime:
-                    if(v is DateTime) return Time.getTimeText((DateTime)v, DateTimeType.DateTime);
-                    return v;
                 case DataType.System:
                     if((BaseAttribute)f.Argument == BaseAttribute.LastModified)
                         return Time.getTimeText((DateTime)v, Fields.getDateTimeType(f));

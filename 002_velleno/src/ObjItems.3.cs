@@ -500,9 +500,6 @@ namespace velleno
                             }
                             finalFieldValue = Util.getCurrentUserName();
                             break;
-                        case BaseAttribute.Creator:
-                            finalFieldValue = Util.getCurrentUserName();
-                            break;
                         case BaseAttribute.LastMender:
                             finalFieldValue = DateTime.Now.ToString();
                             break;

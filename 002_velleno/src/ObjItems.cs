@@ -136,7 +136,6 @@ namespace velleno
                 case DataType.ShortText:
                 case DataType.SingleChoice:
                 case DataType.LongText:
-                case DataType.RichText:
                     return (String)value;
                 case DataType.Number:
                 case DataType.Computational:
@@ -201,7 +200,7 @@ namespace velleno
                 case DataType.Query:    //涉及查询字段时解包递归
                     // Lookup fields are formatted as the field their query points to.
                     return getValueString(Fields.MergeQuerySource(f), value);
-                case DataType.Link:
+                case DataType.HyperLink:
                     String[] part = ((String)value).Split(new char[]{'|'});
                     String link = part[0].Trim();
                     Match schemeMatch = Regex.Match(link, "^(\\w{3,})://");
