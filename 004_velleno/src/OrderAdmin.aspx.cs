@@ -279,7 +279,7 @@ namespace velleno
             string orderid = (string)GvOrders.DataKeys[e.RowIndex].Value;
             eShop.delOrder(orderid);
             BindOrders();
-            velleno.Utility.Users.OperaLog("删除订单：" + orderid); 
+            Users.OperaLog("删除订单：" + orderid); 
         }
 
         protected void CanelOrder(object sender, EventArgs e)

@@ -5,7 +5,6 @@ using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using velleno.Model;
-using velleno.Notify;
 using velleno.Utility;
 using System.Web.UI.HtmlControls;
 using System.Web.Security;

@@ -12,11 +12,11 @@ namespace velleno.web
     /// </summary>
     public class addToCart : Page, IRequiresSessionState
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
             get
             {
-                return ((global::ProfileCommon)(Context.Profile));
+                return ((ProfileCommon)(Context.Profile));
             }
         }
 
@@ -63,25 +63,25 @@ namespace velleno.web
                 {
                     string sPriceUnit = "";
                     double sPrice = 0;
-                    velleno.Model.ObjItem item = velleno.DAL.ObjItem.getObjItem(tid, rid, false); //获取商品全息信息
+                    velleno.Model.ObjItem item = Data.getObjItem(tid, rid, false); //获取商品全息信息
                     if (item != null)
                     {
-                        string sIden = velleno.BLL.ObjItem.getIdenString(item, true, false);
-                        velleno.Model.Templet temp = velleno.DAL.Templet.getTempletById(item.TempletId); //获取模板
-                        velleno.Model.Field field = velleno.DAL.Field.getField(item.TempletId, temp.PriceField); //获取模板中设定的价格字段
+                        string sIden = Data.getIdenString(Templets.getTempletById(item.TempletId), item, true, false);
+                        velleno.Model.Templet temp = Templets.getTempletById(item.TempletId); //获取模板
+                        velleno.Model.Field field = Fields.getField(item.TempletId, temp.PriceField); //获取模板中设定的价格字段
                         if (field != null)
                         {
-                            sPriceUnit = velleno.DAL.Field.getUnit(field);
+                            sPriceUnit = Fields.getUnit(field);
                             if (item.Data.ContainsKey(field)) 
                             {
-                                if(!velleno.Common.funcs.IsDbNullOrNull(item.Data[field]))
+                                if(!Util.IsDbNullOrNull(item.Data[field]))
                                     sPrice = Convert.ToDouble(item.Data[field]);
                             }
                             else
                             {
-                                if (comm.Vars.EmailNotifyOnError)
+                                if (Sys.EmailNotifyOnError)
                                 {
-                                    comm.ErrorNotify("用户“" + velleno.Common.funcs.getCurrentUserName() + "”对商品“" + sIden + "”的价格没有查看权限，因此无法订购！");
+                                    Reminds.ErrorNotify("用户“" + Util.getUserName() + "”对商品“" + sIden + "”的价格没有查看权限，因此无法订购！");
                                     throw new Exception("你的权限不足以查看该商品的价格，无法添加到购物车！系统已用邮件通知了管理员。");
                                 }
                                 else
@@ -90,9 +90,9 @@ namespace velleno.web
                         }
                         else
                         {
-                            if (comm.Vars.EmailNotifyOnError)
+                            if (Sys.EmailNotifyOnError)
                             {
-                                comm.ErrorNotify("商品“" + sIden + "”所属的模板未设置有效的价格字段，客户无法订购！");
+                                Reminds.ErrorNotify("商品“" + sIden + "”所属的模板未设置有效的价格字段，客户无法订购！");
                                 throw new Exception("无法获取商品价格信息，因此未能将其加入到购物车！系统已用邮件通知了管理员。");
                             }
                             else

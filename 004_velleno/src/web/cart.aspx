@@ -1,4 +1,4 @@
-<%@ Page language="c#" Inherits="velleno.web.cart" CodeFile="cart.aspx.cs" AutoEventWireup="false" %>
+<%@ Page language="c#" Inherits="velleno.cart" AutoEventWireup="true" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="cart">

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="eShopSetting.aspx.cs" Inherits="velleno.web.eShopSetting" ResponseEncoding="UTF-8" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.eShopSetting" ResponseEncoding="UTF-8" EnableEventValidation="false" %>
 <%@ Register Src="~/UserControls/PageBuilding.ascx" TagName="pageBuilding" TagPrefix="storm" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="eShopSetting">
@@ -89,7 +89,7 @@
         
         <ajaxToolkit:TabPanel ID="tab2" runat="server" HeaderText="订单计费规则管理">
             <ContentTemplate>
-            <asp:UpdatePanel ID="up2" runat="server" RenderMode="Inline" ChildrenAsTriggers="true" UpdateMode="Conditional">
+            <asp:UpdatePanel ID="pricerule" runat="server" RenderMode="Inline" ChildrenAsTriggers="true" UpdateMode="Conditional">
             <ContentTemplate>
             <asp:GridView ID="GvRules" runat="server" 
                     GridLines="None" DataKeyNames="RuleName" ShowFooter="True" 

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="OrderAdmin.aspx.cs" Inherits="velleno.web.OrderAdmin" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.OrderAdmin" EnableEventValidation="false" %>
 <%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
@@ -55,7 +55,7 @@
                 <asp:BoundField HeaderText="订单金额" DataField="TotalPrice" DataFormatString="{0:F2}" HtmlEncode="false" SortExpression="TotalPrice" HeaderStyle-Width="80px" />
                 <asp:BoundField HeaderText="下单人" DataField="Submiter" HeaderStyle-Width="72px" HeaderStyle-Wrap="false" />
                 <asp:TemplateField HeaderText="送货地址" ItemStyle-HorizontalAlign="Left">
-                    <ItemTemplate><%#: velleno.Common.funcs.TrimStr((string)velleno.Common.funcs.ToNotNull(Eval("Address"), ""), 15) %></ItemTemplate>
+                    <ItemTemplate><%#: velleno.Utility.Util.TrimStr((string)velleno.Utility.Util.ToNotNull(Eval("Address"), ""), 15) %></ItemTemplate>
                 </asp:TemplateField>
                 <asp:TemplateField HeaderText="下单时间" SortExpression="SubmitTime" ItemStyle-HorizontalAlign="Center" HeaderStyle-Width="68px">
                     <ItemTemplate><span title="<%# ((DateTime)Eval("SubmitTime")).ToString() %>"><%# ((DateTime)Eval("SubmitTime")).ToString("yyyy-MM-dd") %></span></ItemTemplate>
@@ -73,7 +73,7 @@
             </Columns>
         </asp:GridView>
         </div>
-        <div class="box">
+        <div class="box" id="divPager" runat="server">
         <table id="pager" runat="server" cellpadding="0" cellspacing="0">
             <tr>
             <td class="pagertd">
@@ -83,7 +83,7 @@
                 <asp:LinkButton ID="lbLast" runat="server" CommandArgument="Last" CommandName="Page" Text="尾页>>" OnClick="jumpToPage" />
             </td>
             <td align="center">
-                <asp:Label ID="recordCount" runat="server" CssClass="gray" />
+                <span id="count" runat="server" class="gray"></span>
             </td>
             <td align="right" valign="middle">
                 <asp:DropDownList ID="ddlPager" runat="server" AutoPostBack="true" OnSelectedIndexChanged="jumpToPage" />

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="OrderVerify.aspx.cs" Inherits="velleno.web.OrderVerify" EnableViewStateMac="true" EnableEventValidation="false" Trace="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.OrderVerify" EnableViewStateMac="true" EnableEventValidation="false" Trace="false" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="OrderVerify">
 <head runat="server">
