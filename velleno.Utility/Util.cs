@@ -205,7 +205,7 @@ namespace velleno.Utility
         /// <summary>
         /// 统计字符数，中日韩等全角字符按 2 个计。
         /// </summary>
-        public static int CountCharsAsCHS(string s)
+        public static int CountCharsAsCHS(this string s)
         {
             if (string.IsNullOrEmpty(s)) return 0;
             int n = 0;

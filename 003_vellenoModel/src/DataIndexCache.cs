@@ -17,7 +17,7 @@ namespace velleno.Model
         {
         }
 
-        public DataIndexCache(getData_setting reader, List<ObjIndex> indexes)
+        public DataIndexCache(getData_setting reader, List<ObjIndex> indexes = null)
         {
             DataReader = reader;
             ObjIndexes = indexes;

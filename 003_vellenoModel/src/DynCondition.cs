@@ -7,7 +7,7 @@ namespace velleno.Model
     /// CondValue 是目标字段的取值已知时的固定值。
     /// </summary>
     [Serializable]
-    public struct DynCondition
+    public class DynCondition
     {
         public string SourceField;
         public CondOperator Operator;

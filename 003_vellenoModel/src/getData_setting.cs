@@ -28,7 +28,7 @@ namespace velleno.Model
             Argument = argument;
         }
 
-        public getData_setting(GettingDataWay way, object argument, SortSetting sortSetting, bool getAll, int pageSize, int pageIndex, bool ignorePower)
+        public getData_setting(GettingDataWay way, object argument, SortSetting sortSetting, bool getAll, int pageSize, int pageIndex = 0, bool ignorePower = false)
             : this(way, argument)
         {
             SortSetting = sortSetting;
