@@ -113,7 +113,7 @@ namespace velleno.Model
         SideBar = 6,
         HomePage = 7,
         // 调用方使用的其他名称，与上面的成员同值
-        EditWin = MultiColEdit, Search = MultiColEdit, 高级搜索 = MultiColEdit, 编辑版式 = MultiColEdit, Edit = MultiColEdit,
+        EditWin = MultiColEdit, AddForm = MultiColEdit, Search = MultiColEdit, 高级搜索 = MultiColEdit, 编辑版式 = MultiColEdit, Edit = MultiColEdit,
         DataMain = DisplayDetail, Detail = DisplayDetail, Free = DisplayDetail, Display = DisplayDetail,
         Table = DisplayTable, TableView = DisplayTable, Query = DisplayTable,
         鼠标双击弹出表单 = SingleColEdit, Upright = SingleColEdit,

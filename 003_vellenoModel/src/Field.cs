@@ -207,6 +207,20 @@ namespace velleno.Model
         }
 
         [XmlIgnore, JsonIgnore]
+        public DataType ValueType
+        {
+            get { return DataType; }
+        }
+
+        /// <summary>A restore marks the current fields that the backup no longer holds.</summary>
+        [XmlIgnore, JsonIgnore]
+        public bool Deleted { get; set; }
+
+        /// <summary>Null for a backed-up field the current templet lacks: the data restore adds it.</summary>
+        [XmlIgnore, JsonIgnore]
+        public bool? New { get; set; }
+
+        [XmlIgnore, JsonIgnore]
         public object BaseInfo
         {
             get { return Argument; }

@@ -21,5 +21,10 @@ namespace velleno.Model
         public string[] Roles { get; set; }
 
         public Filter Condition { get; set; }
+
+        /// <summary>
+        /// 动作：给字段赋值
+        /// </summary>
+        public List<Action> Actions { get; set; } = new List<Action>();
     }
 }
