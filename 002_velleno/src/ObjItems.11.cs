@@ -262,7 +262,8 @@ namespace velleno
         /// 清空表单记录
         /// </summary>
         /// <param name="tid"></param>
-        public static void ClearObjItem(int tid)
+        /// <returns>删除的记录数</returns>
+        public static int ClearObjItem(int tid)
         {
             if (!Power.EnDataAdmin(tid))
             {
@@ -270,10 +271,11 @@ namespace velleno
             }
 
             // The null cache argument selects the overload that deletes all records of the form.
-            delObjItems(tid, (DataIndexCache?)null);
+            int count = delObjItems(tid, (DataIndexCache?)null);
 
             //清除数据后，应该将所有Serial类型字段的自动增长数归到初始值
             ResetAutoNumber(tid);
+            return count;
         }
 
         /// <summary>
