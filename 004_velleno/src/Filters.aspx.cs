@@ -23,10 +23,10 @@ namespace velleno
                 //验证模板是否存在
                 int tid;
                 if (!int.TryParse(Request["tid"], out tid)) ToShowMsg("参数错误！", PromptType.Error);
-                Templet t = DAL.Templets.getTempletById(tid);
+                Templet t = Templets.getTempletById(tid);
                 if (t == null) ToShowMsg("指定的模板不存在！", PromptType.Alert);
-                tp = DAL.Power.getTempletPower(tid);
-                if (!DAL.Power.EnDataAdmin(tid, tp))//无数据管理权限时不能浏览
+                tp = Power.getTempletPower(tid);
+                if (!Power.EnDataAdmin(tid, tp))//无数据管理权限时不能浏览
                 {
                     ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                 }
@@ -34,7 +34,7 @@ namespace velleno
                 //绑定过滤器
                 BindFilters(t);
             }
-            else tp = DAL.Power.getTempletPower(int.Parse(Request["tid"]));
+            else tp = Power.getTempletPower(int.Parse(Request["tid"]));
             sm.RegisterAsyncPostBackControl(btnSort);
         }
 
@@ -143,12 +143,12 @@ namespace velleno
                 if (tp.MainPower != OperatePower.Manage)
                     throw new Exception("你没有权限进行该操作！");
                 int tid = int.Parse(Request["tid"]);
-                Templet t = DAL.Templets.getTempletById(tid);
+                Templet t = Templets.getTempletById(tid);
                 Filter filter = t.Filters.Find((f) => { return f.Name == filterName; });
                 if (filter != null)
                 {
                     t.Filters.Remove(filter);
-                    DAL.Templets.Update(t);
+                    Templets.Update(t);
                     ScriptManager.RegisterStartupScript(this, GetType(), "reloadBar", "reloadBar();", true);
                 }
                 BindFilters(t);//绑定全部过滤器
@@ -160,7 +160,7 @@ namespace velleno
             else if (e.CommandName == "showRefed")
             {
                 int tid = int.Parse(Request["tid"]);
-                Templet t = DAL.Templets.getTempletById(tid);
+                Templet t = Templets.getTempletById(tid);
                 string refText = Data.getFilterRefs(t, filterName);
                 if (string.IsNullOrEmpty(refText)) throw new Exception("未找到对该过滤器的引用。");
                 BindFilters(t);
@@ -199,7 +199,7 @@ namespace velleno
             try
             {
                 int tid = int.Parse(Request["tid"]);
-                Templet t = DAL.Templets.getTempletById(tid);
+                Templet t = Templets.getTempletById(tid);
                 t.Filters.Sort((x, y) =>
                 {
                     int xIndex = coll.IndexOf(x.Name), yIndex = coll.IndexOf(y.Name);
@@ -207,7 +207,7 @@ namespace velleno
                     if (yIndex == -1) yIndex = int.MaxValue;
                     return xIndex.CompareTo(yIndex);
                 });
-                DAL.Templets.Update(t);
+                Templets.Update(t);
             }
             catch { }
         }

@@ -16,7 +16,6 @@ using System.Text.RegularExpressions;
 using System.Web.Services;
 using System.Runtime.Serialization.Formatters.Binary;
 using velleno.Model;
-using Milestone;
 
 namespace velleno
 {
@@ -406,7 +405,7 @@ namespace velleno
 						t.FolderID = _folderid;
 
 						Templets.Update( t );  //数据库元数据的恢复,根据模板中ID匹配
-						Data.ClearData( gw.curTemplet ); //清空原先的表数据,重建附件和关系所需要的表和字段
+						Data.ClearObjItem( gw.curTemplet.ID ); //清空原先的表数据,重建附件和关系所需要的表和字段
 
 						gw.curFields = Fields.getFields( gw.curTemplet.ID, false, false );
 						gw.curFields.ForEach( f => f.Deleted = true );
@@ -643,7 +642,7 @@ namespace velleno
 						bool curAdm = adm && db && !Power.Protected( t, Operate.管理 );  //移动端不能进行批量管理，同时没有该模板的管理权限也不能进行批量管理
 
 						string cls = "obj data t" + t.ID;
-						if( db || ( tp.ReadPower == int.MaxValue && !tp.ReadConditions.Have() ) ) //有数据管理权限或者没有查看条件
+						if( db || ( tp.ReadPower == int.MaxValue && !Util.Have(tp.ReadConditions) ) ) //有数据管理权限或者没有查看条件
 						{
 							sb.Append( "<div adm='1' class='" + cls + "'><div><b title='数量'>" + Templets.Count( t.TableName ) + "</b></div><span tid='" + t.ID + "'" );
 							if( curAdm ) sb.Append( " class='c'>" + t.Name + "</span><input type='checkbox' class='r' /></div>" );
@@ -763,7 +762,7 @@ namespace velleno
 			{
 				if( this.unzipPath == null ) //此段用于删除模板文件夹
 				{
-					Sys.Files.AddTo( this.templetFolderId );
+					Comm.CleanUploadedFiles();
 				}
 				else //此段用于删除备份文件临时解压文件
 				{

@@ -44,7 +44,7 @@ namespace velleno
                 {                    
                     try
                     {
-                        Configuration config = WebConfigurationManager.OpenWebConfiguration("~");
+                        System.Configuration.Configuration config = WebConfigurationManager.OpenWebConfiguration("~");
                         SqlConnectionStringBuilder cnStringBuilder = new SqlConnectionStringBuilder(config.ConnectionStrings.ConnectionStrings["SqlProviderDB"].ConnectionString);
                         string providerDB = cnStringBuilder.InitialCatalog;
                         cnStringBuilder.ConnectionString = config.ConnectionStrings.ConnectionStrings["SqlDB"].ConnectionString;
@@ -457,7 +457,7 @@ namespace velleno
                     if (hasConfig)
                     {
                         WriteUpgradeStatus("正在更新配置文件 …");
-                        Configuration config = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~");
+                        System.Configuration.Configuration config = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~");
 
                         XmlDocument mydoc = new XmlDocument();
                         mydoc.XmlResolver = null;

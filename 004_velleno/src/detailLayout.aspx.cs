@@ -9,7 +9,6 @@ using System.Collections.Generic;
 using velleno.Model;
 using System.Text.RegularExpressions;
 using velleno.Utility;
-using velleno.DAL;
 
 namespace velleno
 {

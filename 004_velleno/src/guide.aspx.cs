@@ -17,17 +17,15 @@ using System.Web.Script.Services;
 using Jil;
 using velleno;
 using velleno.Model;
-using velleno.DAL;
 using System.Runtime.Serialization.Formatters.Binary;
-using velleno.BLL;
 
 namespace velleno
 {
     public partial class guide : MyPage
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
-            get { return (global::ProfileCommon)Context.Profile; }
+            get { return (ProfileCommon)Context.Profile; }
         }
 
         protected new global::ASP.global_asax ApplicationInstance

@@ -335,7 +335,7 @@ namespace velleno
             if (Winrar.ExistsWinrar())
             {
                 filePath = Path.ChangeExtension(filePath, ".rar");
-                Winrar.Rar(files, filePath);
+                Winrar.Rar(System.Linq.Enumerable.Cast<string>(files), filePath);
             }
             else
             {

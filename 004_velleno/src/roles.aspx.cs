@@ -8,8 +8,6 @@ namespace velleno
 	using System.Web.UI.HtmlControls;
 	using System.Collections.Generic;
 	using velleno.Model;
-	using velleno.Configuration;
-	using velleno.BLL;
 	using System.Web.Services;
 	using System.Linq;
 
@@ -53,20 +51,20 @@ namespace velleno
 		protected global::System.Web.UI.HtmlControls.HtmlGenericControl commPower;
 		protected global::System.Web.UI.HtmlControls.HtmlGenericControl tPowers;
 		protected global::System.Web.UI.HtmlControls.HtmlGenericControl info;
-		protected global::pop attr;
+		protected pop attr;
 		protected PlaceHolder phPowers;
-		protected global::pop tps;
+		protected pop tps;
 		protected global::System.Web.UI.HtmlControls.HtmlGenericControl anonyRole;
 		protected PlaceHolder phRoles;
 		protected global::System.Web.UI.UpdatePanel objsDiv;
 		protected global::System.Web.UI.WebControls.LinkButton lbShow;
 		protected global::System.Web.UI.HtmlControls.HtmlForm form1;
 
-		protected new global::ProfileCommon Profile
+		protected new ProfileCommon Profile
 		{
 			get
 			{
-				return ((global::ProfileCommon)(this.Context.Profile));
+				return ((ProfileCommon)(this.Context.Profile));
 			}
 		}
 		

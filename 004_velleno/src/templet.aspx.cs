@@ -2,13 +2,11 @@ using System;
 using System.Collections.Generic;
 using System.Web.UI;
 using System.Data;
-using CommonMark.Syntax;
 using System.Web.UI.WebControls;
 using System.Web.UI.HtmlControls;
 using System.Text.RegularExpressions;
 using System.Text;
 using velleno.Model;
-using velleno.BLL;
 using System.Web.SessionState;
 using System.Collections;
 using System.Web;
@@ -199,7 +197,7 @@ namespace velleno
 
         private void BindLinkCurrentFields()
         {
-            List<Field> fs = Fields.getFields(tid);
+            List<Field> fs = Fields.getFields(tid, false);
             fs.RemoveAll(f =>
                     f.DataType == DataType.备注文本
                     || (f.DataType == DataType.单行文本 && f.ContentLen > 255)
@@ -217,7 +215,7 @@ namespace velleno
 
         private void RptFieldsBind()
         {
-            List<Field> fs = Fields.getFields(tid);
+            List<Field> fs = Fields.getFields(tid, false);
 
             Fields.SortFields(fs, LayoutType.编辑版式);
 
@@ -405,10 +403,10 @@ namespace velleno
                     }
                 }
 
-                var fs = Fields.getFields(templet.ID);
+                var fs = Fields.getFields(templet.ID, false);
                 foreach (Field f in fs)
                 {
-                    if (f.DataType == DataType.多行文本 && f.Query != null)
+                    if (f.DataType == DataType.Query && f.Query != null)
                     {
                         var q = f.Query.Value;
 
@@ -853,7 +851,7 @@ namespace velleno
                 Util.LimitDdlWidth(ddlFilters, 275);
                 #endregion
 
-                List<Field> fs = Fields.getFields(t.ID, carryoverOrClone: true);
+                List<Field> fs = Fields.getFields(t.ID, false);
 
                 int curfid = int.Parse(curFieldId.Value);
                 List<Field> ls = fs.FindAll(f =>
@@ -887,7 +885,7 @@ namespace velleno
                 BindDdls(ls, false, false, ddlResultFields2);
 
                 #region 过滤用源字段
-                fs = Fields.getFields(tid);
+                fs = Fields.getFields(tid, false);
                 fs.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.签名字段 || f.ID == curfid);
                 BindDdls(fs, false, true, ddlTargetFields, ddlTargetFields3, ddlTargetFields4, ddlTargetFields5, ddlTargetFields6);
                 #endregion
@@ -1008,7 +1006,7 @@ namespace velleno
         {
             computableItems.Items.Clear();
 
-            var fields = Fields.getFields(tid);
+            var fields = Fields.getFields(tid, false);
 
             fields.RemoveAll(field =>
             {
@@ -1100,7 +1098,7 @@ namespace velleno
                 if (field.DataType == DataType.公式函数字段 &&
                     HasLoopRef(fid, field.TempletId, field.Formula)) return true;
 
-                if (field.DataType == DataType.多行文本 &&
+                if (field.DataType == DataType.Query &&
                     HasLoopRef(fid, field.TempletId, field.Query.Value)) return true;
             }
             return false;
@@ -1169,7 +1167,7 @@ namespace velleno
             add_2.Attributes["class"] = "";
             add_3.Attributes["class"] = "";
 
-            var fs = Fields.getFields(t.ID, carryoverOrClone: true);
+            var fs = Fields.getFields(t.ID, false);
             fs.RemoveAll(f => f.IsFilePhoto || f.IsRichText || !Util.Is(Fields.getDbtype(f), System.Data.DbType.DateTime, System.Data.DbType.Decimal, System.Data.DbType.String));
             BindDdls(fs, false, true, ddlSrcFields, ddlSrcFields3, ddlSrcFields4, ddlSrcFields5);
         }
@@ -1180,7 +1178,7 @@ namespace velleno
             if (t == null) return;
 
             #region 过滤器
-            var fs = Fields.getFields(t.ID, carryoverOrClone: true);
+            var fs = Fields.getFields(t.ID, false);
 
             ddlFilters_Ac.DataSource = t.Filters;
             ddlFilters_Ac.DataTextField = "Name";
@@ -1222,7 +1220,7 @@ namespace velleno
                         !f.IsFilePhoto && !f.IsRichText && f.DataType != DataType.下拉菜单), false, true, ddlSrcFields_Ac,
                 ddlSrcFields3_Ac, ddlSrcFields4_Ac, ddlSrcFields5_Ac, ddlSrcFields6_Ac);
 
-            var ls = Fields.getFields(tid);
+            var ls = Fields.getFields(tid, false);
             ls.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.签名字段);
             BindDdls(ls, false, true, ddlTarFields_Ac, ddlTarFields3_Ac, ddlTarFields4_Ac, ddlTarFields5_Ac, ddlTarFields6_Ac);
 
@@ -1390,7 +1388,7 @@ namespace velleno
                     }
                     break;
 
-                case DataType.多行文本:
+                case DataType.Query:
                     var q = new Query
                     {
                         DynConditions = new List<DynCondition>(4),
@@ -1611,7 +1609,7 @@ namespace velleno
                             throw new Exception("默认值超出了允许的长度！");
                         try
                         {
-                            ui.ValidateSpecialText(Data.ReplaceVarValue(strDefVal, DateTimeType.ahh时mm分), tmpValue, "默认值");
+                            ui.ValidateSpecialText(Data.ReplaceVarValue(strDefVal), tmpValue, "默认值");
                         }
                         catch
                         {
@@ -1906,7 +1904,7 @@ namespace velleno
             field.Visible = !cbVisible.Checked;
             field.AllowNull = field.DataType != DataType.是否字段 && !required.Checked;
             field.AllowRepeat = !distinct.Checked;
-            if (field.DataType != DataType.多行文本 && field.DataType != DataType.公式函数字段
+            if (field.DataType != DataType.Query && field.DataType != DataType.公式函数字段
                 && field.DataType != DataType.自动编号 && field.DataType != DataType.系统变量)
                 field.Note = tbNote.Text.Trim();
             else field.Note = null;
@@ -1916,7 +1914,7 @@ namespace velleno
             if (Templets.Count(t.TableName) == 0)
             {
                 if (fid == 0)
-                    newId = Fields.addField(field, t.ID);
+                    newId = Fields.addField(field, t.ID, false);
                 else
                     Fields.Update(field);
             }
@@ -1926,13 +1924,13 @@ namespace velleno
                 {
                     if (field.DataType == DataType.自动编号)
                     {
-                        newId = Fields.addField(field, t.ID);
+                        newId = Fields.addField(field, t.ID, false);
                         Field fTemp = Fields.getFieldById(newId);
                         Data.ReBuildNumbers(fTemp);
                     }
                     else
                     {
-                        newId = Fields.addField(field, t.ID);
+                        newId = Fields.addField(field, t.ID, false);
                         if (!string.IsNullOrEmpty(field.DefaultVal) && field.AllowRepeat)
                         {
                             Field f = Fields.getFieldById(newId);
@@ -2332,7 +2330,7 @@ namespace velleno
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.多行文本:
+                case DataType.Query:
                     Query q = f.Query.Value;
                     Templet qt = Templets.getTemplet(q.TempletTable);
                     if (qt != null)
@@ -2371,7 +2369,7 @@ namespace velleno
 
                 case DataType.图片字段:
                 case DataType.附件字段:
-                case DataType.备注文本:
+                case DataType.HyperLink:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal + "</b>");
                     break;

@@ -423,7 +423,7 @@ namespace velleno
                 ddlUqts.DataTextField = "Name";
                 ddlUqts.DataValueField = "TableName";
                 ddlUqts.DataBind();
-                key = fields.FindAll(f => Fields.MayasUnion(f));
+                key = fields.FindAll(f => Fields.MayasUnionKey(f));
                 ok1 = key.Count > 0;
                 if (ok1)
                 {
@@ -458,7 +458,6 @@ namespace velleno
                         bool not = f.EnEditor || Sys.DatabaseType == DatabaseType.Oracle && (f.ContentLen < 1 || f.ContentLen > 4000);
                         return !not;
                     case DataType.DateTime:
-                    case DataType.Time:
                     case DataType.Integer:
                     case DataType.Attach:
                         return false;

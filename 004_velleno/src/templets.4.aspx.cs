@@ -76,7 +76,7 @@ namespace velleno
                         {
                             Relation rel = t.Relations[i];
                             string log;
-                            Data.SyncData(t, rel, rel.SynDelete, rel.SynAdd, ui.My.UserInfo.UserName, null, out log);
+                            Data.SyncData(t, rel, rel.SynDelete, rel.SynAdd, out log);
                             // This substring is the SQL Server truncation message. It is replaced
                             // with a hint that the child key field is shorter than the parent key
                             // values.
@@ -401,7 +401,7 @@ namespace velleno
 
                     ddl = new DropDownList();
                     ddl.ID = "ddl_" + f.ID;
-                    ui.InitDdlViaOptions(ddl, f.Argument, null, true);
+                    ui.InitDdlViaOptions(ddl, Fields.getRealField(f).Options, null, true);
                     li.Controls.Add(ddl);
 
                     ulFilter.Controls.Add(li);

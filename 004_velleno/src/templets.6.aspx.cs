@@ -7,7 +7,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.Web.UI.HtmlControls;
-using velleno.DAL;
 using velleno.Model;
 using System.Web.Script.Serialization;
 using Jil;

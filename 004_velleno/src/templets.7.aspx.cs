@@ -21,7 +21,7 @@ namespace velleno
         {
             // Adds one range row per decimal field and then one yes/no row per boolean field, so
             // all range filters come before all yes/no filters whatever the field order.
-            List<Field> fields = Fields.getFields(Templets.getCurTempletId(), true);
+            List<Field> fields = Fields.getFields(int.Parse(curTempletId.Value), true);
             int count = 0;
             foreach (Field f in fields)
             {
@@ -56,7 +56,7 @@ namespace velleno
             }
             // The field list is read a second time for the boolean pass instead of reusing the
             // first list.
-            fields = Fields.getFields(Templets.getCurTempletId(), true);
+            fields = Fields.getFields(int.Parse(curTempletId.Value), true);
             foreach (Field f in fields)
             {
                 if (Fields.getDbtype(f) == DbType.Boolean)

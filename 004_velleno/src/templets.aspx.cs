@@ -7,8 +7,6 @@ using System.Data.Common;
 using System.Text;
 using velleno.Model;
 using System.Web.UI.WebControls;
-using velleno.BLL;
-using velleno.DAL;
 
 namespace velleno
 {
@@ -297,7 +295,7 @@ namespace velleno
                 foreach (Carryover co in templet.Carryovers) if (co.Enabled)
                     {
                         bool need2_Delete = co.CarryMoment.Enabled && (co.AutoRun || co.CarryMoment.OnChange);
-                        bool allow = (mainAllow || !need2_Delete && Time.InMoment(co.CarryMoment))
+                        bool allow = (mainAllow || !need2_Delete && Data.InMoment(co.CarryMoment))
                             && Power.Carryoverable(templet, co);
                         if (allow && !Util.Have(co.SyncCarryover))
                         {
@@ -305,7 +303,7 @@ namespace velleno
                             if (temps.Exists(p => p.ID == co.TargetTempletID)) allow = false;
                         }
                         if (allow) sb.AppendLine("<input type='button' class='btn smaller' onclick=\"carryover(this,'" + co.ID + "');\" value='" + Util.EncodeHtmlQuots(co.ButtonText) + "' />");
-                        else if (!Time.InMoment(co.CarryMoment)) sb.AppendLine("<input type='button' class='btn smaller' disabled title='非结转时段，或本周期已结转' value='" + Util.EncodeHtmlQuots(co.ButtonText) + "' />");
+                        else if (!Data.InMoment(co.CarryMoment)) sb.AppendLine("<input type='button' class='btn smaller' disabled title='非结转时段，或本周期已结转' value='" + Util.EncodeHtmlQuots(co.ButtonText) + "' />");
                         else if (!Power.Carryoverable(templet, co)) sb.AppendLine("<input type='button' class='btn smaller' disabled title='没有权限' value='" + Util.EncodeHtmlQuots(co.ButtonText) + "' />");
                     }
             phCos.Text = sb.ToString();
@@ -329,7 +327,7 @@ namespace velleno
             uf.RemoveAll(p =>
             {
                 if (p.IsFormul) { reFillFields.Add(p.ID); return true; }
-                return p.DataType == DataType.图片 || p.DataType == DataType.附件 || p.DataType == DataType.多行文本 ||
+                return p.DataType == DataType.图片 || p.DataType == DataType.附件字段 || p.DataType == DataType.Query ||
                     p.DataType == DataType.电子邮件 || p.DataType == DataType.财务金额自动大写 || p.DataType == DataType.财务金额手工填写 ||
                     p.DataType == DataType.自由内容设定 || p.IfReadOnly || p.ContentLen > 100 || !_Fields(tid).Contains(p) ||
                     p.DataType == DataType.指定用户唯一值;
@@ -390,10 +388,10 @@ namespace velleno
             {
                 switch (uf.DataType)
                 {
-                    case DataType.多行文本:
-                        string text = (uf.DataType == DataType.多行文本 && uf.EnEditor) ? _ck.Text : _tb.Text.Trim();
+                    case DataType.单行文本:
+                        string text = (uf.DataType == DataType.单行文本 && uf.EnEditor) ? _ck.Text : _tb.Text.Trim();
                         if (uf.ContentLen > 0 && text.Length > uf.ContentLen) throw new Exception("输入的内容长度超出了字段限制（" + uf.ContentLen + "）！");
-                        if (uf.DataType == DataType.多行文本 && !Comm.IsMatchRule(text, uf.Regex, uf.DataType)) throw new Exception(uf.Name + "字段的输入不符合规范！");
+                        if (uf.DataType == DataType.单行文本 && !Comm.IsMatchRule(text, uf.Regex, uf.DataType)) throw new Exception(uf.Name + "字段的输入不符合规范！");
                         val = Util.ReplaceUnprintableChars(text);
                         break;
                     case DataType.数值:
@@ -412,7 +410,7 @@ namespace velleno
                             val = dt;
                         }
                         break;
-                    case DataType.附加选项:
+                    case DataType.选择列表:
                         if (uf.Options.Count > 5) val = _ddl.SelectedValue;
                         else val = _rbl.SelectedValue;
                         break;
@@ -426,7 +424,7 @@ namespace velleno
                         val = _cb.Checked;
                         break;
                     case DataType.图片:
-                    case DataType.附件:
+                    case DataType.附件字段:
                         val = Request.Form[postEventArgumentID];
                         break;
                     case DataType.链接:
@@ -444,7 +442,7 @@ namespace velleno
                         ui.ValidateSpecialText(text, (SpecialTexts)uf.Argument, uf.Name, uf.AllowNull);
                         val = text;
                         break;
-                    case DataType.颜色:
+                    case DataType.保密级别:
                         val = byte.Parse(_ddl.SelectedValue);
                         break;
                     case DataType.变量值:
@@ -453,7 +451,7 @@ namespace velleno
                         switch (((VarSetting)uf.Argument).VariableType)
                         {
                             case Variable.当前用户:
-                                if (Users.getUserInfo(text).ID <= 0) throw new Exception("\"" + text + "\"不是一个有效的用户名！");
+                                if (Users.getUserInfo(text, false).ID <= 0) throw new Exception("\"" + text + "\"不是一个有效的用户名！");
                                 break;
                             case Variable.当前用户实名:
                                 if (Users.getUserInfo(text, true).ID <= 0) throw new Exception("\"" + text + "\"不是一个有效的用户名或用户实名！");

@@ -39,12 +39,12 @@ namespace velleno.web
             vellenoDbName = sqlCon.InitialCatalog;
             if (!IsPostBack)
             {
-                if (!ui.UserContext.RolePower.SysAdmin)
-                    ToShowMsg("没有权限！", Comm.PromptType.Alert);
-                btnDbZip.Visible = Comm.Vars.DatabaseType == velleno.Model.DatabaseType.Access;
+                if (!ui.My.RolePower.SysAdmin)
+                    ToShowMsg("没有权限！", PromptType.Alert);
+                btnDbZip.Visible = Sys.DatabaseType == velleno.Model.DatabaseType.Access;
                 Util.DeleteFolder(Server.MapPath(".") + "\\Temp\\UnZip\\");
             }
-            ui.SetVisibility(Request.IsLocal && Directory.Exists(Server.MapPath("~/App_Data/Demo")), init, liInit);
+            ui.SetVisible(Request.IsLocal && Directory.Exists(Server.MapPath("~/App_Data/Demo")), init, liInit);
 
             if (Request.IsLocal && Directory.Exists(Server.MapPath("~/App_Data/Demo")) && Request["tag"] == "init")
                 ClientScript.RegisterStartupScript(GetType(), "DefaultTab", "defTab=1;", true);
@@ -68,11 +68,11 @@ namespace velleno.web
                     else
                     {
                         File.Delete(tempPath);
-                        hasDB = GenerateBackupFile(tempPath);
+                        hasDB = ui.Backup(ref tempPath, false);
                     }
                 }
                 else
-                    hasDB = GenerateBackupFile(tempPath);
+                    hasDB = ui.Backup(ref tempPath, false);
 
                 string upgue = "setUpg(false,'loading2',backupArea);";
                 if (!hasDB)
@@ -93,7 +93,7 @@ namespace velleno.web
 
         protected void BackupDB(object sender, EventArgs e)
         {
-            string filename = Comm.Vars.OrgName + Comm.Vars.SysName + "调试数据_" + DateTime.Now.ToString("yyyyMMdd") + ".zip";
+            string filename = Sys.OrgName + Sys.SysName + "调试数据_" + DateTime.Now.ToString("yyyyMMdd") + ".zip";
             string tempPath = Server.MapPath(".") + "\\App_Data\\Temp\\" + filename;
             try
             {
@@ -106,11 +106,11 @@ namespace velleno.web
                     else
                     {
                         File.Delete(tempPath);
-                        hasDB = GenerateDebugFile(tempPath);
+                        hasDB = ui.Backup(ref tempPath, true);
                     }
                 }
                 else
-                    hasDB = GenerateDebugFile(tempPath);
+                    hasDB = ui.Backup(ref tempPath, true);
 
                 string upgue = "setUpg(false,'loading3','btns3');";
                 if (!hasDB)
@@ -515,7 +515,7 @@ namespace velleno.web
 
         protected void ZipDatabase(object sender, EventArgs e)
         {
-            DbHelper.CompactAccessDB();
+            DbHelper.CompactDatabase();
             Users.OperaLog("压缩数据库");
             throw new Exception("已成功压缩数据库！");
         }

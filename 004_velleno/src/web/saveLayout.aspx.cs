@@ -7,8 +7,6 @@ namespace velleno.web
     using System.Web.UI;
 
     using velleno.Model;
-    using velleno.DAL;
-    using velleno.Common;
 
     public class saveLayout : Page, IRequiresSessionState
     {
@@ -37,13 +35,13 @@ namespace velleno.web
             {
                 Dictionary<int, FieldPosition> layoutDic = new Dictionary<int, FieldPosition>();
 
-                List<string> list = funcs.SplitStringAsList(layout, new char[] { '|' }, false);
+                List<string> list = Util.SplitStringAsList(layout, new char[] { '|' }, false);
                 foreach (string str in list)
                 {
                     string[] strs = str.Split(new char[] { ',' });
                     layoutDic.Add(int.Parse(strs[0]), new FieldPosition(int.Parse(strs[1]), int.Parse(strs[2])));
                 }
-                Field.UpdateLayout(layoutDic, layoutType);
+                Fields.UpdateLayout(layoutDic, layoutType);
                 Response.Write("版面保存成功！");
             }
             catch (Exception ex)

@@ -15,7 +15,7 @@ namespace velleno.web
         {
             if(!IsPostBack)
             {
-                this.rblTemplets.DataSource = Templets.getTemplets(OperatePower.编辑);
+                this.rblTemplets.DataSource = Templets.getTemplets(OperatePower.编辑, true);
                 this.rblTemplets.DataTextField = "Name";
                 this.rblTemplets.DataValueField = "ID";
                 this.rblTemplets.DataBind();
@@ -25,7 +25,7 @@ namespace velleno.web
                 }
                 else
                 {
-                    base.ToShowMsg("当前没有可用于录入数据的模板！", PromptType.Info, 1);
+                    base.ToShowMsg("当前没有可用于录入数据的模板！", PromptType.Info);
                 }
             }
         }

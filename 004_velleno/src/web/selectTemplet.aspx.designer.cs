@@ -1,0 +1,7 @@
+namespace velleno.web
+{
+    public partial class selectTemplet
+    {
+        protected global::System.Web.UI.WebControls.RadioButtonList rblTemplets;
+    }
+}
