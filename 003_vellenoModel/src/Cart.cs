@@ -54,6 +54,17 @@ namespace velleno.Model
             else Goods.Add(new OrderItem { Tid = tid, Rid = rid, Amount = 1 });
         }
 
+        /// <summary>
+        /// 加入一件新商品，带名称和单价；车中的商品须为同一价格单位（一张订单只有一个单位）
+        /// </summary>
+        public void Add(int tid, int rid, string goodsName, double price, string unit)
+        {
+            if (Goods.Count > 0 && !string.Equals(PriceUnit ?? "", unit ?? ""))
+                throw new Exception("该商品的价格单位“" + unit + "”与购物车中商品的“" + PriceUnit + "”不同，不能一起订购！");
+            PriceUnit = unit;
+            Goods.Add(new OrderItem { Tid = tid, Rid = rid, GoodsName = goodsName, Price = price, Amount = 1 });
+        }
+
         public void SetQuantity(int tid, int rid, int amount)
         {
             OrderItem item = Find(tid, rid);

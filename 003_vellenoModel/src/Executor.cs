@@ -46,7 +46,8 @@ namespace velleno.Model
 
         public Colleague RelatedColleague { get; set; }
 
-        public UnitLevelMember DirectLevelMember { get; set; }
+        // a field: the pages set its level and members in place
+        public UnitLevelMember DirectLevelMember;
 
         /// <summary>
         /// 排除的用户

@@ -15,5 +15,7 @@ namespace velleno.Model
         public DateTime Time { get; set; }
         /// <summary> 最后修改的时间，没有修改过时为空 </summary>
         public DateTime? LastModified { get; set; }
+        /// <summary> 已通过审核 </summary>
+        public bool Audited { get; set; }
     }
 }

@@ -13,7 +13,7 @@ namespace velleno.Model
         {
         }
 
-        public SortSetting(SortAccording according, string sortExpression, SortDirection sortDirection)
+        public SortSetting(SortAccording according, string sortExpression, SortDirection sortDirection = SortDirection.Ascending)
         {
             According = according;
             SortExpression = sortExpression;
