@@ -218,7 +218,8 @@ namespace velleno
                 UserName = r["UserName"] as string,
                 Content = r["Content"] as string,
                 Time = Convert.ToDateTime(r["Time"]),
-                LastModified = r["EditTime"] is DBNull ? (DateTime?)null : Convert.ToDateTime(r["EditTime"])
+                LastModified = r["EditTime"] is DBNull ? (DateTime?)null : Convert.ToDateTime(r["EditTime"]),
+                Audited = Convert.ToBoolean(Util.ToNotNull(r["Audited"], false))
             };
         }
 

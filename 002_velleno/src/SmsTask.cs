@@ -92,7 +92,7 @@ namespace velleno
 
 					byte[] postData = EncodeType.GetBytes(poststr);
 
-					string url = @"http://sms.10690221.com:9011/hy/";
+					string url = (ConfigurationManager.AppSettings["SmsGateway"] ?? @"http://sms.10690221.com:9011/") + "hy/";
 					HttpWebRequest webrequest = (HttpWebRequest)WebRequest.Create(url);
 					webrequest.Method = "POST";
 					webrequest.ContentType = "application/x-www-form-urlencoded;charset=utf-8";
@@ -171,7 +171,7 @@ namespace velleno
 				}
 				else
 				{
-					string url = "https://submit.10690221.com/send/ordinarykv?uid=" + this.smsSetting.UserID + "&password="
+					string url = (ConfigurationManager.AppSettings["SmsGateway"] ?? "https://submit.10690221.com/") + "send/ordinarykv?uid=" + this.smsSetting.UserID + "&password="
 						+ Util.MD5(this.smsSetting.Password, false).ToLower()
 						+ "&mobile=" + this.number + "&msg=" + System.Web.HttpUtility.UrlEncode(this.content, Encoding.UTF8);
 

@@ -11,7 +11,7 @@ using Microsoft.Practices.EnterpriseLibrary.Data;
 
 namespace velleno
 {
-    public static class Sys
+    public static partial class Sys
     {
         public static readonly Database db;
 
