@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.Collections.Specialized;
+using System.Runtime.Serialization;
 
 namespace velleno.Model
 {
@@ -41,5 +43,42 @@ namespace velleno.Model
         /// 下级机构的负责人视为直接下级
         /// </summary>
         public bool SubRectorDirectly { get; set; }
+
+        [OptionalField]
+        WorkDaySetting workDaySetting;
+
+        /// <summary>
+        /// 工作日设置（系统设置页）：周末是否上班，以及按日期调整的工作日和非工作日
+        /// </summary>
+        public WorkDaySetting WorkDaySetting
+        {
+            get { return workDaySetting ?? (workDaySetting = new WorkDaySetting()); }
+            set { workDaySetting = value; }
+        }
+    }
+
+    [Serializable]
+    public class WorkDaySetting
+    {
+        public WorkDaySetting()
+        {
+            AdjustItems = new List<WorkDayAdjust>();
+        }
+
+        public bool WorkAtWeekend { get; set; }
+
+        public List<WorkDayAdjust> AdjustItems { get; set; }
+    }
+
+    /// <summary>
+    /// 一段日期调整为工作日或非工作日（如节假日）
+    /// </summary>
+    [Serializable]
+    public class WorkDayAdjust
+    {
+        public string Subject { get; set; }
+        public DateTime StartDate { get; set; }
+        public DateTime EndDate { get; set; }
+        public bool IsWorkday { get; set; }
     }
 }

@@ -1,5 +1,6 @@
 using System;
 using System.Web;
+using System.Web.UI;
 using System.Collections.Generic;
 using System.Web.UI.WebControls;
 using velleno.Model;

@@ -11,10 +11,9 @@ using System.Text;
 using System.Web.UI.WebControls;
 using System.Text.RegularExpressions;
 using System.Security.Cryptography;
-using Profile = ProfileCommon;
+using Profile = velleno.ProfileCommon;
 using System.Threading;
 using Jil;
-using velleno.DAL;
 
 namespace velleno
 {
@@ -24,7 +23,7 @@ namespace velleno
     public partial class ajax : System.Web.UI.Page, System.Web.SessionState.IRequiresSessionState
     {
         protected new global::ASP.global_asax ApplicationInstance { get { return (global::ASP.global_asax)this.Context.ApplicationInstance; } }
-        protected new global::ProfileCommon Profile { get { return (global::ProfileCommon)this.Context.Profile; } }
+        protected new ProfileCommon Profile { get { return (ProfileCommon)this.Context.Profile; } }
 
         protected void Page_Load(object sender, EventArgs e)
         {
@@ -558,7 +557,7 @@ namespace velleno
                 {
                     Sys.TempletOrders.SetOrders(int.Parse(folder), so);
                     Sys.Save();
-                    Templets.TempletChanged();
+                    Templets.TempletChanged(null);
                 }
                 else
                 {

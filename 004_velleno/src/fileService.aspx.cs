@@ -101,7 +101,7 @@ namespace velleno
 					if (!string.IsNullOrEmpty(newName))
 						action += $"（{file.Name}）";
 
-					Users.OperaLog(ui.My.UserInfo.UserName, action, LogType.UploadFile);
+					Users.OperaLog(ui.My.UserInfo.UserName, action);
 				}
 			}
 			catch (Exception ex)

@@ -12,7 +12,6 @@ using System.Web.UI.WebControls;
 using System.Collections.Generic;
 using System.Collections.Concurrent;
 using velleno.Model;
-using velleno.DAL;
 
 namespace velleno
 {
@@ -193,6 +192,8 @@ namespace velleno
                                     }
                                     ids += "'" + path + "',";
                                     names += "'" + Regex.Replace(name, @"[\[\]\{\}]+", "") + "',";
+                                    // 编辑时上传的文件按上传控件的标识记下，控件回发时取走
+                                    if (!hasDir && !string.IsNullOrEmpty(Request["UploadID"])) ui.AddUploadedFile(Request["UploadID"], path, name);
                                     if (hasDir)
                                     {
                                         SharedFile sfile = new SharedFile(name, path)
@@ -272,7 +273,7 @@ namespace velleno
                         if (argPieces.Length != 4 || !int.TryParse(argPieces[0], out tid) || !int.TryParse(argPieces[3], out setter))
                             throw new Exception("参数错误！");
                         TempletPower power = Power.getTempletPower(tid);
-                        if (power.MainPower < (int)PowerOpt.Edit) throw new Exception("没有权限！");
+                        if (power.MainPower < OperatePower.Write) throw new Exception("没有权限！");
                         Templet templet = Templets.getTempletById(tid);
                         if (templet == null) throw new Exception("参数指定的模板不存在！");
                         if (Power.Protected(templet, Operate.Modify)) throw new Exception("操作目标被数据保护禁止编辑！");
@@ -305,12 +306,13 @@ namespace velleno
                         }
 
                         int processed;
-                        if (setter < 1) processed = Data.toRefill(tid, data);
+                        string rids = string.Join(",", Data.GetObjIndexes(data, false).ConvertAll(x => x.RecordID.ToString()));
+                        if (setter < 1) processed = Data.toRefill(tid, rids);
                         else
                         {
                             Field setterField = Fields.getFieldById(setter);
                             if (setterField == null || setterField.TempletId != tid || !setterField.IsAutoFill) throw new Exception("参数指定的字段不是一个自动填充字段！");
-                            processed = Data.ReAutoFill(setterField, data);
+                            processed = Data.ReAutoFill(tid, new List<int> { setter }, rids, out string refilled, null, true);
                         }
                         throw new Exception(processed > 0 ? string.Format("成功处理 {0} 行《{1}》。", processed.ToString(), templet.Name) : "未处理任何记录！");
                     }

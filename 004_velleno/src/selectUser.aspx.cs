@@ -10,8 +10,6 @@ using System.Web.UI.WebControls.WebParts;
 
 using System.Xml.Linq;
 
-using velleno.BLL;
-using velleno.BLL.Util;
 
 using velleno.Model;
 

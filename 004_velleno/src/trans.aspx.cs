@@ -13,7 +13,6 @@ using System.Linq;
 using System.Web.Profile;
 using System.Web.Services;
 using velleno.Model;
-using velleno.DAL;
 using velleno.Utility;
 
 namespace velleno
@@ -674,14 +673,14 @@ namespace velleno
         sb.Append("<tr class='dr' flowid='" + ti.FlowID.ToString() + "'>");
         sb.Append("<td class='ico'>" + ico + "</td>");
         sb.Append("<td class='hide2'>");
-        if (ti.FlowCreator == ti.Handover.UserName)
-          sb.Append("<a href='#' onclick='return user(\"" + ti.Handover.UserName + "\");'>" + Users.getDisplayName(ti.Handover) + "</a>");
+        if (ti.FlowCreator == ti.Handover.Value.UserName)
+          sb.Append("<a href='#' onclick='return user(\"" + ti.Handover.Value.UserName + "\");'>" + Users.getDisplayName(ti.Handover.Value) + "</a>");
         else
         {
           sb.Append("<a href='#' onclick='return user(\"" + ti.FlowCreator + "\");'>"
             + Users.getDisplayName(ti.FlowCreator) + "</a><span class='seper'>/</span>");
-          sb.Append("<a href='#' onclick='return user(\"" + ti.Handover.UserName + "\");'>"
-            + Users.getDisplayName(ti.Handover) + "</a>");
+          sb.Append("<a href='#' onclick='return user(\"" + ti.Handover.Value.UserName + "\");'>"
+            + Users.getDisplayName(ti.Handover.Value) + "</a>");
         }
         sb.Append("</td>");
         sb.Append("<td><a href='detail.aspx?tid=" + templetid + "&rid=" + formid + "&mode=flow");
@@ -1033,7 +1032,7 @@ namespace velleno
       if (getCurTransView() != TransType.Flows)
       {
         string sponsor = f.Creator.UserName;
-        isdoneBySponsor = ad.Handover.UserName == sponsor && f.StartTime == ad.StartTime;
+        isdoneBySponsor = ad.Handover.Value.UserName == sponsor && f.StartTime == ad.StartTime;
         if (!isdoneBySponsor)
           sb.AppendLine("<li>发起人： <a href='#' onclick='return user(\"" + sponsor + "\");'>"
             + Users.getDisplayName(sponsor) + "</a>，" + Time.getTimeText(f.StartTime) + "</li>");
@@ -1041,8 +1040,8 @@ namespace velleno
 
       //显示交办人和办理日期
       sb.AppendLine("<li>" + (isdoneBySponsor ? "发起人/交办人" : "交办人") + "： <a href='#' onclick='return user(\""
-        + ad.Handover.UserName + "\");'>"
-        + Users.getDisplayName(ad.Handover.UserName) + "</a>，" + Time.getTimeText(ad.StartTime) + "</li>");
+        + ad.Handover.Value.UserName + "\");'>"
+        + Users.getDisplayName(ad.Handover.Value.UserName) + "</a>，" + Time.getTimeText(ad.StartTime) + "</li>");
       //显示可能的办理时限
       if (ad.EndTime.HasValue)
         sb.AppendLine("<li>计划完成时间： " + Time.getTimeText(ad.EndTime) + "</li>");

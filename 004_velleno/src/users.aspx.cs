@@ -10,7 +10,6 @@ using System.Text.RegularExpressions;
 using System.Linq;
 using System.IO;
 using velleno.Model;
-using velleno.DAL;
 using velleno.Utility;
 using System.Collections.Specialized;
 using System.Security.Cryptography;
@@ -168,7 +167,7 @@ namespace velleno
                     roles.Items.Add(new ListItem(Server.HtmlEncode(role), role));
 
                 if (roles.Items.Count == 0) { rolesArea.Visible = false; rolesAdmin.Visible = true; }
-                if (roles.Items.Count > 60) attr.Width = "500";
+                if (roles.Items.Count > 60) attr.Width = 500;
 
                 cbRector.Attributes["onclick"] = "setManagedUnitsArea();";
 
@@ -516,7 +515,7 @@ namespace velleno
         {
             RolePower my = ui.My.RolePower;
             if (!my.UserAdmin)
-                return Util.ToJson(new ba<string>("你没有权限执行该操作！"), false);
+                return Util.ToJson(new { msg = "你没有权限执行该操作！" }, false);
 
             string[] ss = ids.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             List<string> list = new List<string>();
@@ -546,7 +545,7 @@ namespace velleno
             if (list.Count > 0)
                 list2.Insert(0, "已删除 " + list.Count + " 个用户！");
 
-            bb<List<string>, string> d = new bb<List<string>, string>(list, Util.ListToString(list2, "<br />", false));
+            var d = new { ids = list, msg = Util.ListToString(list2, "<br />", false) };
             return Util.ToJson(d, false);
         }
 
@@ -923,7 +922,7 @@ namespace velleno
             {
                 string user = ss[1];
                 Users.MoveUser(user, unitid);
-                Users.OperaLog("移动用户“" + user + "”到" + velleno.DAL.Users.getUnitName(unitid));
+                Users.OperaLog("移动用户“" + user + "”到" + Users.getUnitName(unitid));
             }
             else
             {
@@ -939,7 +938,7 @@ namespace velleno
                         o += x + "、";
                     }
                     Users.MoveUsers(sss, unitid);
-                    Users.OperaLog("移动一批用户到" + velleno.DAL.Users.getUnitName(unitid) + "：" + o.TrimEnd(new char[] { '、' }));
+                    Users.OperaLog("移动一批用户到" + Users.getUnitName(unitid) + "：" + o.TrimEnd(new char[] { '、' }));
                 }
             }
 

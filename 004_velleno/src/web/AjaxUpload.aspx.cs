@@ -16,11 +16,11 @@ namespace velleno.web
     /// </summary>
     public class AjaxUpload : Page, IRequiresSessionState
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
             get
             {
-                return ((global::ProfileCommon)(Context.Profile));
+                return ((ProfileCommon)(Context.Profile));
             }
         }
 
@@ -53,7 +53,7 @@ namespace velleno.web
                         string sUploadID = Server.UrlDecode(Request["UploadID"]); //取得唯一标识
                         bool isPhoto = bool.Parse(Request["photo"]);
                         string sPhysicalApplicationPath = Request.PhysicalApplicationPath;
-                        string sPattern = velleno.BLL.Comm.getUploadAllowedExts(isPhoto);
+                        string sPattern = Comm.getUploadAllowedExts(isPhoto, false);
                         for (int i = 0; i < files.Count; i++)
                         {
                             string sFile = System.IO.Path.GetFileName(files[i].FileName).Replace('\'', '‘').Replace('#', '＃');
@@ -61,12 +61,12 @@ namespace velleno.web
                             if (strFiles != "") { strFiles += ","; }
                             strFiles += "'" + sFile + "'";
                             string sFileName = System.IO.Path.GetFileNameWithoutExtension(sFile);
-                            string sTempFile = "F" + velleno.Common.funcs.GenerateRanString() + System.IO.Path.GetExtension(sFile).ToLower();
+                            string sTempFile = "F" + Util.GenerateRanString() + System.IO.Path.GetExtension(sFile).ToLower();
                             if (isPhoto)
                             { //照片如果大于最大限制，则自动缩小
                                 int maxsize;
-                                if (comm.Vars.PhotoLimit >= 1)
-                                { maxsize = comm.Vars.PhotoLimit; }
+                                if (Sys.PhotoLimit >= 1)
+                                { maxsize = Sys.PhotoLimit; }
                                 else
                                 { maxsize = int.MaxValue; }
                                 try
@@ -82,15 +82,15 @@ namespace velleno.web
                             {
                                 files[i].SaveAs(string.Format("{0}{1}{2}", sPhysicalApplicationPath, "Temp\\", sTempFile));
                             }
-                            if (comm.UploadedFiles.ContainsKey(sUploadID))
+                            if (ui.UploadedFiles.ContainsKey(sUploadID))
                             {
-                                comm.UploadedFiles[sUploadID].Add(sTempFile, sFileName);
+                                ui.UploadedFiles[sUploadID].Add(sTempFile, sFileName);
                             }
                             else
                             {
                                 Dictionary<string, string> dic = new Dictionary<string, string>();
                                 dic.Add(sTempFile, sFileName);
-                                comm.UploadedFiles.Add(sUploadID, dic);
+                                ui.UploadedFiles.Add(sUploadID, dic);
                             }
                         }
                     }

@@ -4,13 +4,13 @@ using System.Web;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using velleno.Model;
-using velleno.BLL;
-using velleno.DAL;
 
 namespace velleno.web
 {
     public partial class Favorites : System.Web.UI.Page , System.Web.SessionState.IRequiresSessionState
     {
+        protected ProfileCommon Profile { get { return (ProfileCommon)Context.Profile; } }
+
         protected void Page_Load(object sender, EventArgs e)
         {
             string action = Request["action"];
@@ -19,7 +19,7 @@ namespace velleno.web
             {
                 case "add":
                     //如果mod没有开启收藏功能，阻断
-                    if (comm.Vars.EnFavorites)
+                    if (Sys.EnFavorites)
                     {
                         Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache);
                         Response.Cache.SetNoStore();
@@ -38,12 +38,12 @@ namespace velleno.web
                         //如果tempid大于零，标识是模板项目；等于零，标识是信息项目
                         if (tempid > 0)
                         {
-                            title = velleno.BLL.ObjItem.getIdenString(tempid, recordid, true, true);
-                            if (string.IsNullOrEmpty(title)) title = velleno.BLL.ObjItem.getIdenString(tempid, recordid, false, true);
+                            title = Data.getIdenString(Templets.getTempletById(tempid), Data.getObjItem(tempid, recordid, true), true, true);
+                            if (string.IsNullOrEmpty(title)) title = Data.getIdenString(Templets.getTempletById(tempid), Data.getObjItem(tempid, recordid, true), false, true);
                         }
                         else if (tempid == 0)
                         {
-                            CompactInfo i = velleno.DAL.Info.getCompactInfo(recordid);
+                            CompactInfo i = Infos.getCompactInfo(recordid);
                             if (i != null) title = i.Title;
                             else
                             {

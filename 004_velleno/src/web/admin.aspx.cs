@@ -9,10 +9,7 @@ using System.Web.Configuration;
 using System.Collections.Generic;
 using System.Net.Mail;
 using System.Text;
-using Sys = velleno.Model.Environment;
-using pop = velleno.web.UserControl.PopWindow;
 using velleno.Model;
-using velleno.BLL;
 using velleno.Utility;
 
 namespace velleno.web {
@@ -110,7 +107,7 @@ namespace velleno.web {
 
 		protected void Page_Load( object sender, EventArgs e ) {
 			if ( !IsPostBack ) {
-				if ( !ui.UserContext.RolePower.SysAdmin ) {
+				if ( !ui.My.RolePower.SysAdmin ) {
 					ToShowMsg( ui.getNoRightMsg(), PromptType.Alert );
 				}
 				initEditControls();
@@ -187,7 +184,15 @@ namespace velleno.web {
 			v.UploadAllowedExtensions = tbAllowExts.Text.Replace( " ", "" ).Replace( "|", "" ).Trim( ',', '，' );
 
 			if ( ViewState[ "Links" ] != null ) {
-				v.Links = (Dictionary<string, string>)ViewState[ "Links" ];
+				// 常用链接即顶部栏的自定义图标（文字和地址）
+				var icons = Sys.TopIcons ?? new List<Icon>();
+				v.TopIcons = new List<Icon>();
+				foreach ( var kv in (Dictionary<string, string>)ViewState[ "Links" ] ) {
+					Icon icon = icons.Find( i => i.Text == kv.Key );
+					icon.Text = kv.Key;
+					icon.Url = kv.Value;
+					v.TopIcons.Add( icon );
+				}
 			}
 
 			v.WorkFlow.Enabled = cbWf.Checked;
@@ -329,7 +334,7 @@ namespace velleno.web {
 				Sys.DataCenterText = v.DataCenterText;
 				Sys.TransCenterText = v.TransCenterText;
 				Sys.RootDirName = v.RootDirName;
-				Sys.Links = v.Links;
+				Sys.TopIcons = v.TopIcons;
 				bool enRealNameChanged = !Sys.EnRealName.Equals( v.EnRealName );
 				Sys.EnabledUserFields = v.EnabledUserFields;
 				Sys.SmtpInfo = v.SmtpInfo;
@@ -353,7 +358,7 @@ namespace velleno.web {
 				}
 
 				if ( enRealNameChanged ) {
-					ui.UserContext.UserInfo = Users.getUserInfo( User.Identity.Name, false );
+					ui.My.UserInfo = Users.getUserInfo( User.Identity.Name, false );
 				}
 
 				if ( needUpdateTemplet ) {
@@ -417,7 +422,13 @@ namespace velleno.web {
 			tbTypes.Text = Sys.InfoCategory;
 			cbAdminCommentOwn.Checked = Sys.AllowAdminCommentOwn;
 			cbAuthorDelComment.Checked = Sys.AllowAuthorDelComment;
-			ViewState[ "Links" ] = Sys.Links;
+			var links = new Dictionary<string, string>();
+			if ( Sys.TopIcons != null ) {
+				foreach ( Icon icon in Sys.TopIcons ) {
+					links[ icon.Text ?? "" ] = icon.Url;
+				}
+			}
+			ViewState[ "Links" ] = links;
 			BindLinks();
 			cbWf.Checked = Sys.WorkFlow.Enabled;
 			this.cbWeixin.Checked = Sys.Weixin.Enabled;

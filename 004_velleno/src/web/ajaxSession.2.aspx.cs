@@ -15,7 +15,7 @@ namespace velleno.web
         const string actionName = "action";
         string action;
 
-        protected void Page_Load(object sender, EventArgs e)
+        protected void Page_Init(object sender, EventArgs e)
         {
             if (Request.QueryString.AllKeys.Contains(actionName))
                 action = Request.QueryString[actionName];

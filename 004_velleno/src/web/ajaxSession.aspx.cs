@@ -4,7 +4,6 @@ using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using velleno.Model;
-using velleno.Common;
 
 namespace velleno.web
 {
@@ -29,7 +28,7 @@ namespace velleno.web
                     detail = new ExcelImportDetail();
                     detail.Status = "Completed";
                 }
-                Response.Write(funcs.JsonSerialiaze(detail));
+                Response.Write(Util.JsonSerialiaze(detail));
                 Response.Flush();
                 Response.End();
                 return;

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="info.aspx.cs" Inherits="velleno.web.info" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.info" EnableViewStateMac="false" EnableEventValidation="false" ValidateRequest="false" %>
 <%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
@@ -16,32 +16,40 @@
         </Scripts>
     </asp:ScriptManager>
     <div id="pageTitle" runat="server" class="pageTitle"></div>
-    <div id="attrs" runat="server"></div>
-    <div id="content" runat="server"></div>
-    <table id="footer" runat="server" cellspacing="4">
-        <tr>
-            <td id="tdTags" runat="server"></td>
-            <td id="admin" runat="server" align="right">
+    <div id="attrs" runat="server" class="attrs"></div>
+    <div id="content" runat="server" class="content"></div>
+    <div id="footer" runat="server" class="footer">
+        <div id="tdTags" runat="server" class="tags"></div>
+        <div class="toolbtns">
             <asp:LinkButton ID="lbReader" runat="server" Text="查看已读用户" OnClick="ShowReader"></asp:LinkButton>
-            <asp:UpdatePanel ID="upTop" runat="server" UpdateMode="Conditional" RenderMode="Inline"><ContentTemplate><a id="aTop" runat="server" class="top" onserverclick="SetTop">置顶</a></ContentTemplate></asp:UpdatePanel>
-            <a id="aFav" runat="server" href="#">收藏</a><a id="aEdit" runat="server">编辑</a><asp:LinkButton ID="lbDel" runat="server" Text="删除" OnClientClick="return confirm('确定删除吗？');" OnClick="Del"></asp:LinkButton>
-            </td>
-        </tr>
-    </table>
-    <div id="nearby" runat="server"></div>
+            <button id="aAudit" runat="server" class="btn rd small f0 audit" title="审核通过" onserverclick="AuditPass">审核</button>
+            <asp:UpdatePanel ID="upTop" runat="server" UpdateMode="Conditional" RenderMode="Inline"><ContentTemplate><button id="aTop" runat="server" class="btn rd small f0 top" title="置顶" onserverclick="SetTop">置顶</button></ContentTemplate></asp:UpdatePanel>
+            <button id="aFav" runat="server" type="button" class="btn rd small f0 fav" title="收藏">收藏</button>
+            <button id="aEdit" runat="server" type="button" class="btn rd small f0 edit" title="编辑">编辑</button>
+            <button id="lbDel" runat="server" class="btn rd small f0 del" title="删除" onclick="if(!confirm('确定删除吗？'))return false;" onserverclick="Del">删除</button>
+        </div>
+    </div>
+    <div id="nearby" runat="server" class="nearby"></div>
     <div id="rela" runat="server">
         <div class="blockTitle">相关阅读：</div>
-        <div id="relaLinks" runat="server"></div>
+        <ul id="relaLinks" runat="server"></ul>
     </div>
-    <asp:UpdatePanel ID="upMent" runat="server" UpdateMode="Conditional" RenderMode="Inline">
+    <asp:UpdatePanel ID="ments" runat="server" UpdateMode="Conditional" RenderMode="Block">
         <ContentTemplate>
             <div id="comments" runat="server">
-                <div class="blockTitle">评论列表：</div>
+                <a name="ments"></a>
+                <div class="blockTitle">评论列表<asp:Label ID="mCount" runat="server" />：
+                    <span id="write" runat="server"><a href="#write" onclick="return toWrite();">撰写评论</a></span>
+                    <span id="delAll" runat="server"><a href="#" onclick="return del(null);">全部删除</a></span>
+                </div>
                 <div id="divMent" runat="server"></div>
+                <div id="pager" runat="server" class="pager"></div>
             </div>
+            <asp:HiddenField ID="editId" runat="server" Value="" />
+            <asp:HiddenField ID="curPageIndex" runat="server" Value="0" OnValueChanged="toCommentPage" />
+            <asp:Button ID="btnDel" runat="server" CssClass="hide" OnClick="DelComment" />
         </ContentTemplate>
     </asp:UpdatePanel>
-    <asp:HiddenField ID="editId" runat="server" Value="" />
     <div id="writeMent" runat="server">
         <div class="blockTitle">发表评论：</div>
         <div id="mentArea">
@@ -50,8 +58,18 @@
             <asp:Button ID="btnMent" runat="server" CssClass="btn" OnClientClick="return PreSubmit();" Text="发表评论" Width="66px" OnClick="SubmitComment" />
         </div>
     </div>
-    
-    <uc1:pop ID="reader" runat="server" Title="已读用户" ShowOkButton="false" CanelButtonText="关闭" Width="420"><ContentTemplate><div id="readers" runat="server"></div></ContentTemplate></uc1:pop>
+
+    <uc1:pop ID="reader" runat="server" Title="已读用户" ShowOkButton="false" CanelButtonText="关闭" Width="420" Visible="false"><ContentTemplate><div id="readers" runat="server"></div></ContentTemplate></uc1:pop>
+    <uc1:pop ID="aud" runat="server" Title="审核" Width="420" OnOkClick="DoAudit">
+    <ContentTemplate>
+        <asp:RadioButtonList ID="rblAudit" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+            <asp:ListItem Value="true" Text="通过" Selected="True" />
+            <asp:ListItem Value="false" Text="不通过" />
+        </asp:RadioButtonList><br />
+        不通过的原因（将以消息通知作者）：<br />
+        <asp:TextBox ID="tbOpn" runat="server" TextMode="MultiLine" Rows="4" Width="96%" />
+    </ContentTemplate>
+    </uc1:pop>
     </form>
 </body>
 </html>

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="sms.aspx.cs" Inherits="velleno.web.sms" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.sms" EnableViewStateMac="true" EnableEventValidation="false" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="sms">
@@ -22,9 +22,13 @@
             短信内容：<br /><asp:TextBox ID="smsBody" runat="server" Width="98%" TextMode="MultiLine" Rows="8"></asp:TextBox><br />
             <div id="divCount">还可输入<span id="count">250</span>字</div>
         </div>
+        <div id="resultArea" runat="server" visible="false">
+            <div id="resultMsg" runat="server" class="msgarea"></div>
+            <asp:Button ID="btnContinue" runat="server" Text="继续发送" CssClass="btn" OnClick="SendSms" />
+        </div>
     </ContentTemplate>
     </asp:UpdatePanel>
-    <div class="btnArea">
+    <div id="btnArea" runat="server" class="btnArea">
         <table>
             <tr>
                 <td class="left"><a id="dl" runat="server" href="http://sms-client.example/download.aspx?file=smsclient.rar" target="_blank" title="使用短信平台客户端软件，自由发送任意短信！">下载客户端软件</a></td>

@@ -1,4 +1,5 @@
 using System;
+using System.Configuration;
 using System.Web;
 using System.Web.Security;
 using System.Web.UI;
@@ -20,7 +21,7 @@ namespace velleno.web
 		{
 			if (!IsPostBack)
 			{
-			    if (!ui.UserContext.RolePower.SysAdmin)
+			    if (!ui.My.RolePower.SysAdmin)
 			        ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
 				
 				ddlPlat.DataSource = Enum.GetNames(typeof(SmsPlatform));
@@ -35,7 +36,7 @@ namespace velleno.web
 				if (entCode == "" || uid == "" || pass == "")
 				{
 					status.InnerHtml = "请输入企业代码、账号和密码并点击“保存”按钮！";
-					ui.SetVisibility(false, liPwd, chgpwd);
+					ui.SetVisible(false, liPwd, chgpwd);
 				}
 				else
 					status.InnerHtml = "正在查询账户状态…";
@@ -70,7 +71,7 @@ namespace velleno.web
 				{
 					case SmsPlatform.中信: {
 						String sPwd = FormsAuthentication.HashPasswordForStoringInConfigFile(entCode + pass, "MD5").ToLower();
-						String sURL = "http://203.0.113.31/hy/m?uid=" + HttpUtility.UrlEncode(uid, System.Text.Encoding.GetEncoding("GBK"));
+						String sURL = (ConfigurationManager.AppSettings["SmsGateway"] ?? "http://203.0.113.31/") + "hy/m?uid=" + HttpUtility.UrlEncode(uid, System.Text.Encoding.GetEncoding("GBK"));
 						sURL = sURL + "&auth=" + HttpUtility.UrlEncode(sPwd, System.Text.Encoding.GetEncoding("GBK")) + "&encode=GBK";
 						HttpWebRequest request = (HttpWebRequest)WebRequest.Create(sURL);
 			            request.Method = "GET";
@@ -142,7 +143,7 @@ namespace velleno.web
 			
 			ScriptManager.RegisterStartupScript(up1, this.GetType(), "SaveOK", "setTimeout('getStatus();',0);ShowMsgPop('账户设置已保存！');", true);
 
-			ui.SetVisibility(plat == SmsPlatform.容联云, liPwd, chgpwd);
+			ui.SetVisible(plat == SmsPlatform.容联云, liPwd, chgpwd);
 			up.Update();
 		}
 		

@@ -1,4 +1,6 @@
-<%@ Page Language="c#" CodeFile="Admin.aspx.cs" AutoEventWireup="True" Inherits="velleno.web.Admin" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="c#" AutoEventWireup="True" Inherits="velleno.web.admin" EnableViewStateMac="true" EnableEventValidation="false" ValidateRequest="false" %>
+<%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="atk" %>
+<%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 
@@ -24,11 +26,14 @@
                         <li title="本软件系统的自定义名称">系统名称：<asp:TextBox runat="server" ID="sysName" MaxLength="255" Width="200px" /></li>
                         <li>数据中心自定义名称：<asp:TextBox runat="server" ID="dataCenter" Width="140px" /></li>
                         <li>根目录的自定义名称：<asp:TextBox runat="server" ID="rootDir" Width="140px" /></li>
+                        <li>事务中心自定义名称：<asp:TextBox runat="server" ID="transCenter" Width="140px" /></li>
+                        <li><asp:CheckBox ID="cbLog" runat="server" Text="记录用户的操作日志" /></li>
                     </ul>
                     
                     <div class="zone">☉ 用户 & 登录</div>
                     <ul>
-                        <li title="设置是否必须要求登录后才能访问"><asp:CheckBox ID="cbDenyAnons" runat="server" Text="禁止匿名用户访问" /></li>
+                        <li title="设置是否允许未登录的用户访问"><asp:CheckBox ID="cbEnAnons" runat="server" Text="允许匿名用户访问" /></li>
+                        <li><asp:CheckBox ID="cbRepeatlogin" runat="server" Text="允许同一账号同时在多处登录" /></li>
                         <li><asp:CheckBox ID="cbVcode" Text="登录时要求输入验证码" runat="server" /></li>
                         <li title="设置用户登录时是从用户列表中选择用户名登录还是直接输入用户名登录">用户登录方式：<asp:RadioButtonList ID="rblLoginMode" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
                     <asp:ListItem Value="SelectName" Text="选择用户名登录"></asp:ListItem>
@@ -40,6 +45,7 @@
                     <div class="zone">☉ 信息中心</div>
                     <ul>
                         <li>信息中心自定义名称：<asp:TextBox runat="server" ID="infoCenter" Width="140px" /></li>
+                        <li>信息中心的栏目（以逗号分隔）：<asp:TextBox runat="server" ID="tbTypes" Width="300px" /></li>
                         <li>信息类型：<asp:DropDownList ID="ddlInfoType" runat="server">
                 <asp:ListItem Value="信息" Text="信息"></asp:ListItem>
                     <asp:ListItem Value="通知/公告" Text="通知/公告"></asp:ListItem>
@@ -63,7 +69,27 @@
             <asp:ListItem Value="Advanced" Text="高级"></asp:ListItem>
         </asp:RadioButtonList>
                         </li>
+                        <li><asp:CheckBox ID="cbViewable" runat="server" Text="允许在编辑器中浏览服务器上的文件" /></li>
+                        <li>系统简介（登录页显示）：<br /><asp:TextBox runat="server" ID="tbHelp" Width="80%" TextMode="MultiLine" Rows="3" /></li>
                     </ul>
+
+                    <div class="zone">☉ 工作流</div>
+                    <ul>
+                        <li><asp:CheckBox ID="cbWf" runat="server" Text="启用工作流" AutoPostBack="true" OnCheckedChanged="cbWfChanged" /></li>
+                    </ul>
+                    <asp:UpdatePanel ID="forWorkflow" runat="server" UpdateMode="Conditional" RenderMode="Block">
+                    <ContentTemplate>
+                    <ul>
+                        <li>可查看其事务的同事：<asp:CheckBoxList ID="cblViewTask" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
+                            <asp:ListItem Value="2" Text="同级" />
+                            <asp:ListItem Value="8" Text="直接下级" />
+                            <asp:ListItem Value="16" Text="所有下级" />
+                        </asp:CheckBoxList></li>
+                        <li><asp:CheckBox ID="cbAsDirectly" runat="server" Text="下级机构的负责人视为直接下级" /></li>
+                        <li><a id="aWorkday" runat="server" href="#" onserverclick="ShowAdjust">工作日设置</a></li>
+                    </ul>
+                    </ContentTemplate>
+                    </asp:UpdatePanel>
                     
                     <div class="zone" title="设置常用的链接，这些链接将会显示在系统主界面的右上方。">☉ 常用链接</div>
                             <asp:UpdatePanel ID="upLinks" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
@@ -102,7 +128,9 @@
                         <asp:CheckBox ID="eShop" runat="server" Text="启用电子商务功能" />
                             <asp:HyperLink ID="toEShopSetting" runat="server" NavigateUrl="~/eshopsetting.aspx">电子商务选项设置</asp:HyperLink>
                         </li>
-                        <!--<li><asp:CheckBox ID="innersms" runat="server" Text="启用系统内部短信功能" /></li>-->
+                        <li><asp:CheckBox ID="cbMsg" runat="server" Text="启用系统内部消息功能" /></li>
+                        <li><asp:CheckBox ID="cbWeixin" runat="server" Text="启用微信功能" />
+                            <asp:HyperLink ID="hlWeixin" runat="server" Text="微信设置" NavigateUrl="wxadmin.aspx" /></li>
                         <li><asp:CheckBox ID="sms" runat="server" Text="启用短信收发功能" />
                             <asp:HyperLink ID="hlsms" runat="server" Text="短信收发功能设置" NavigateUrl="smsadmin.aspx" />
                         </li>
@@ -121,7 +149,7 @@
 
             <atk:TabPanel ID="tab2" runat="server" HeaderText="用户信息">
                <ContentTemplate>
-                    <asp:UpdatePanel ID="up2" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+                    <asp:UpdatePanel ID="userinfos" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
                 <ContentTemplate>
                     <table cellspacing="1" class="normal" style="margin-top:1em">
                         <tr>
@@ -137,8 +165,9 @@
                          <tr>
                             <td><span class="bold">电话号码：</span><asp:CheckBox ID="cbPhone" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbPhone_r" runat="server" Text="必填" />)</td>
                             <td><span class="bold">真实姓名：</span><asp:CheckBox ID="cbRealName" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbRealName_r" runat="server" Text="必填" />)</td>
-                            <td>&nbsp;</td>
+                            <td><span class="bold">微信账号：</span><asp:CheckBox ID="cbWxAccount" runat="server" AutoPostBack="true" oncheckedchanged="cbChanged" Text="启用该项目" /> (<asp:CheckBox ID="cbWxAccount_r" runat="server" Text="必填" />)</td>
                         </tr>
+                        <tr><td colspan="3"><asp:CheckBox ID="cbEnChange" runat="server" Text="允许用户自己修改真实姓名" /></td></tr>
                    </table>
                </ContentTemplate>
             </asp:UpdatePanel>
@@ -147,7 +176,7 @@
             
             <atk:TabPanel ID="tab3" runat="server" HeaderText="邮件发送设置">
                 <ContentTemplate>
-                <asp:UpdatePanel ID="up3" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
+                <asp:UpdatePanel ID="mail" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
                 <ContentTemplate>
                     <ul style="margin-top:1em">
                         <li>发件邮箱地址：<asp:TextBox ID="tbFromEamil" runat="server" Width="160px" /></li>
@@ -170,6 +199,22 @@
                     onclick="saveOption" OnClientClick="UpdateEditorElement()" CssClass="btn" /></div>
         </ContentTemplate>
         </asp:UpdatePanel>
+        <uc1:pop ID="days" runat="server" Title="工作日设置" Width="560" OnOkClick="SaveWorkDay" Visible="false">
+        <ContentTemplate>
+            周六、周日：<asp:DropDownList ID="ddlWeekendAs" runat="server"><asp:ListItem Value="false" Text="非工作日" /><asp:ListItem Value="true" Text="工作日" /></asp:DropDownList>
+            <table class="normal" cellspacing="1">
+                <tr class="header"><td>主题</td><td>日期</td><td>类型</td><td>操作</td></tr>
+                <asp:PlaceHolder ID="phItems" runat="server" />
+                <tr>
+                    <td><asp:TextBox ID="tbSubject" runat="server" Width="100px" /></td>
+                    <td><asp:TextBox ID="tbStart" runat="server" Width="80px" />～<asp:TextBox ID="tbEnd" runat="server" Width="80px" /></td>
+                    <td><asp:DropDownList ID="ddlDayType" runat="server"><asp:ListItem Value="false" Text="非工作日" /><asp:ListItem Value="true" Text="工作日" /></asp:DropDownList></td>
+                    <td><asp:LinkButton ID="lbAdd" runat="server" OnClick="AddAdjust">添加</asp:LinkButton></td>
+                </tr>
+            </table>
+            <asp:Button ID="btnDelAdjust" runat="server" CssClass="hide" OnClick="DelAdjust" />
+        </ContentTemplate>
+        </uc1:pop>
         <asp:Image runat="server" ID="loading" ImageUrl="images/loading.gif" />
         <atk:AlwaysVisibleControlExtender runat="server" ID="avce" TargetControlID="loading"
             HorizontalSide="Center" VerticalSide="Middle" />

@@ -1,0 +1,103 @@
+//------------------------------------------------------------------------------
+// The controls of trans.aspx (the markup's runat="server" elements).
+//------------------------------------------------------------------------------
+
+namespace velleno {
+
+    public partial class trans {
+
+        protected global::System.Web.UI.HtmlControls.HtmlForm form1;
+        protected global::System.Web.UI.ScriptManager s1;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl flowsText;
+        protected global::System.Web.UI.HtmlControls.HtmlInputButton addFlow;
+        protected global::System.Web.UI.HtmlControls.HtmlInputButton btnFind;
+        protected global::System.Web.UI.HtmlControls.HtmlInputButton btnPlan;
+        protected global::System.Web.UI.HtmlControls.HtmlInputButton viewOther;
+        protected global::System.Web.UI.UpdatePanel _flows;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl myArea;
+        protected global::System.Web.UI.WebControls.PlaceHolder ph_my;
+        protected global::System.Web.UI.UpdatePanel _tasks;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl taskArea;
+        protected global::System.Web.UI.WebControls.PlaceHolder ph;
+        protected global::System.Web.UI.UpdatePanel upPager;
+        protected global::System.Web.UI.HtmlControls.HtmlTable PagerBar;
+        protected global::System.Web.UI.WebControls.LinkButton btnFirst;
+        protected global::System.Web.UI.WebControls.LinkButton btnPrevious;
+        protected global::System.Web.UI.WebControls.Label lblCount;
+        protected global::System.Web.UI.WebControls.LinkButton btnNext;
+        protected global::System.Web.UI.WebControls.LinkButton btnLast;
+        protected global::System.Web.UI.WebControls.DropDownList ddlPager;
+        protected global::System.Web.UI.WebControls.DropDownList ddlPagesize;
+        protected global::System.Web.UI.WebControls.Button btnOpera;
+        protected global::velleno.pop toView;
+        protected global::System.Web.UI.WebControls.RadioButton rbAll;
+        protected global::System.Web.UI.WebControls.RadioButton rbOne;
+        protected global::System.Web.UI.HtmlControls.HtmlInputText tbUser;
+        protected global::System.Web.UI.WebControls.RadioButtonList rblTypes;
+        protected global::velleno.pop findFlows;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl liType;
+        protected global::System.Web.UI.WebControls.CheckBox cbType;
+        protected global::System.Web.UI.WebControls.DropDownList ddlType;
+        protected global::System.Web.UI.WebControls.CheckBox cbCond;
+        protected global::System.Web.UI.WebControls.CheckBox cbState;
+        protected global::System.Web.UI.WebControls.DropDownList ddlState;
+        protected global::System.Web.UI.WebControls.CheckBox cbExceed;
+        protected global::System.Web.UI.WebControls.RadioButtonList rblExceed;
+        protected global::System.Web.UI.WebControls.CheckBox cbSubject;
+        protected global::System.Web.UI.WebControls.TextBox tbSubject;
+        protected global::System.Web.UI.WebControls.CheckBox cbTime;
+        protected global::System.Web.UI.WebControls.DropDownList ddlTime;
+        protected global::System.Web.UI.WebControls.RadioButton rbInput;
+        protected global::System.Web.UI.WebControls.TextBox tbTime1;
+        protected global::System.Web.UI.WebControls.TextBox tbTime2;
+        protected global::System.Web.UI.WebControls.RadioButton rbSelect;
+        protected global::System.Web.UI.WebControls.DropDownList ddly;
+        protected global::System.Web.UI.WebControls.DropDownList ddlm;
+        protected global::System.Web.UI.WebControls.DropDownList ddld;
+        protected global::velleno.pop findTasks;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl liType_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbType_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddlType_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbCond_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbState_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddlState_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbExceed_Tasks;
+        protected global::System.Web.UI.WebControls.RadioButtonList rblExceed_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbSubject_Tasks;
+        protected global::System.Web.UI.WebControls.TextBox tbSubject_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbTime_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddlTime_Tasks;
+        protected global::System.Web.UI.WebControls.RadioButton rbInput_Tasks;
+        protected global::System.Web.UI.WebControls.TextBox tbTime1_Tasks;
+        protected global::System.Web.UI.WebControls.TextBox tbTime2_Tasks;
+        protected global::System.Web.UI.WebControls.RadioButton rbSelect_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddly_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddlm_Tasks;
+        protected global::System.Web.UI.WebControls.DropDownList ddld_Tasks;
+        protected global::System.Web.UI.WebControls.CheckBox cbUsers;
+        protected global::System.Web.UI.WebControls.DropDownList ddlUsers;
+        protected global::System.Web.UI.WebControls.TextBox tbUsers;
+        protected global::velleno.pop steps;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl dlSteps;
+        protected global::velleno.pop step;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl ulOv;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl taskdetail;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl translog;
+        protected global::velleno.pop zb;
+        protected global::System.Web.UI.WebControls.DropDownList ddlNodes;
+        protected global::System.Web.UI.WebControls.TextBox tbSrc;
+        protected global::System.Web.UI.WebControls.TextBox tbTo;
+        protected global::velleno.pop jhs;
+        protected global::System.Web.UI.HtmlControls.HtmlTable ps;
+        protected global::System.Web.UI.HtmlControls.HtmlTableCell tdBuilder;
+        protected global::System.Web.UI.WebControls.PlaceHolder phPlans;
+        protected global::System.Web.UI.WebControls.TextBox tbFlow;
+        protected global::System.Web.UI.WebControls.Button btnAddPlan;
+        protected global::velleno.pop jh;
+        protected global::System.Web.UI.WebControls.TextBox tbStart;
+        protected global::System.Web.UI.WebControls.TextBox tbFqcy;
+        protected global::System.Web.UI.WebControls.DropDownList ddlTimeUnit;
+        protected global::System.Web.UI.WebControls.CheckBox cbMax;
+        protected global::System.Web.UI.WebControls.TextBox tbTimes;
+    }
+}
