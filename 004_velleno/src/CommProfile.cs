@@ -394,24 +394,15 @@ namespace velleno
                     if ( float.TryParse( context.Request["ratio"], out ratio ) )
                         pixelsPerModule = ( int ) Math.Ceiling( pixelsPerModule * ratio );
 
-                    var encoder = new Gma.QrCodeNet.Encoding.QrEncoder( Gma.QrCodeNet.Encoding.ErrorCorrectionLevel.Q );
-
-                    Gma.QrCodeNet.Encoding.QrCode qrCode;
-                    if ( encoder.TryEncode( text, out qrCode ) )
+                    QRCoder.QRCodeData qrCode = null;
+                    try { qrCode = new QRCoder.QRCodeGenerator().CreateQrCode( text, QRCoder.QRCodeGenerator.ECCLevel.Q ); }
+                    catch ( QRCoder.Exceptions.DataTooLongException ) { }
+                    if ( qrCode != null )
                     {
                         // 设置主色为“暗夜烟雨”sass配色方案 $led的色值
 
-                        var render = new Gma.QrCodeNet.Encoding.Windows.Render.GraphicsRenderer(
-                            new Gma.QrCodeNet.Encoding.Windows.Render.FixedModuleSize( pixelsPerModule,
-                                Gma.QrCodeNet.Encoding.Windows.Render.QuietZoneModules.Two ),
-                                new System.Drawing.SolidBrush( System.Drawing.Color.FromArgb( 40, 45, 64 ) ),
-                                System.Drawing.Brushes.White );
-
-                        var drawArea = render.SizeCalculator.GetSize( qrCode.Matrix.Width );
-                        barCode = new System.Drawing.Bitmap( drawArea.CodeWidth, drawArea.CodeWidth );
-
-                        using ( System.Drawing.Graphics g = System.Drawing.Graphics.FromImage( barCode ) )
-                            render.Draw( g, qrCode.Matrix );
+                        barCode = new QRCoder.QRCode( qrCode ).GetGraphic( pixelsPerModule,
+                                System.Drawing.Color.FromArgb( 40, 45, 64 ), System.Drawing.Color.White, true );
                     }
                     else
                         barCode = new System.Drawing.Bitmap( context.Server.MapPath( "~/images/noexpand.gif" ) );

@@ -107,7 +107,7 @@ namespace velleno
             try
             {
                 if (sender == btnEn)
-                    result.Value = Util.Encrypto(txt, psw);
+                    result.Value = Convert.ToBase64String(Util.Encrypto(txt, psw));
                 else result.Value = Util.Decrypto(txt, psw);
             }
             catch
