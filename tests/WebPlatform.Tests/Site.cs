@@ -20,10 +20,14 @@ namespace WebPlatform.Tests
             Directory.CreateDirectory(appData);
             string here = AppDomain.CurrentDomain.BaseDirectory;
             File.Copy(Path.Combine(here, "velleno.Utility.dll.config"), Path.Combine(bin, "velleno.Utility.dll.config"));
+            // System.Web's configuration (membership, roles) reads the site's Web.config: the tests' own configuration.
+            File.Copy(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile, Path.Combine(Root, "Web.config"));
             if (Jet.Program.Main(new[] { Path.Combine(appData, "velleno.mdb"), Path.Combine(here, "velleno.access.sql") }) != 0)
                 throw new InvalidOperationException("the database could not be made from velleno.access.sql");
             AppDomain.CurrentDomain.SetData(".appPath", Root);
             AppDomain.CurrentDomain.SetData(".appVPath", "/");
+            // As under the site's host, Mono's System.Web then reads its configuration from the site's Web.config.
+            AppDomain.CurrentDomain.SetData(".:!MonoAspNetHostedApp!:.", "yes");
             AppDomain.CurrentDomain.SetData("DataDirectory", appData);
         }
 

@@ -1,4 +1,5 @@
 using System.Data;
+using System.Linq;
 using velleno;
 using velleno.Model;
 using Xunit;
@@ -13,7 +14,7 @@ namespace WebPlatform.Tests
         public void TheSiteStartsOnTheAccessDatabaseAndUpgradesIt()
         {
             // Comm's start: Sys finds the Access (Jet) database, the upgrade runs through, the cached tables load.
-            Assert.Contains("admin", Users.getAdminRoles());
+            Assert.Contains("admin", Users.getAdminRoles().Cast<string>());
             Assert.True(Sys.IsAccess);
             Assert.Equal(DatabaseType.Access, Sys.DatabaseType);
             // The upgrade added what the base lacks, and recorded the version that upgraded it.
