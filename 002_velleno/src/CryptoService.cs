@@ -74,6 +74,8 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static string Decrypto(string Source)
         {
+            // nothing decrypts to nothing, as on .NET (Mono's decryptor refuses an empty final block)
+            if (Source.Length == 0) return "";
             Byte[] bOut = Convert.FromBase64String(Source);
             MemoryStream ms = new MemoryStream(bOut, 0, bOut.Length);
 

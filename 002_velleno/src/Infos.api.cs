@@ -13,7 +13,7 @@ namespace velleno
     /// </summary>
     public static partial class Infos
     {
-        const string InfoColumns = "ID, Title, Content, Attach, [Time], EditTime, Author, Tags, Summary, SecLevel, AllowComment, AtTop, ClickTimes, Category, Audited";
+        const string InfoColumns = "ID, Title, Content, Attach, [Time], EditTime, Author, Tags, Summary, SecLevel, AllowComment, AtTop, ClickTimes, Category, Audited, (select count(*) from InfoComment where InfoComment.InfoID = Info.ID) as CommentCount";
 
         static Info ReadInfo(IDataReader r)
         {
@@ -32,7 +32,8 @@ namespace velleno
                 AtTop = Convert.ToBoolean(Util.ToNotNull(r["AtTop"], false)),
                 ClickTimes = Convert.ToInt32(Util.ToNotNull(r["ClickTimes"], 0)),
                 Category = r["Category"] as string,
-                Audited = Convert.ToBoolean(Util.ToNotNull(r["Audited"], false))
+                Audited = Convert.ToBoolean(Util.ToNotNull(r["Audited"], false)),
+                CommentCount = Convert.ToInt32(r["CommentCount"])
             };
             info.Status = info.Audited;
             // Attachments are kept as "name#file|name#file".

@@ -36,15 +36,13 @@ namespace velleno
         }
 
         /// <summary>
-        /// 读取信息（含评论数），以及读者所在列表（由读取命令和列表设置决定）中的上一条、下一条，和有相同标签的信息
+        /// 读取信息，以及读者所在列表（由读取命令和列表设置决定）中的上一条、下一条，和有相同标签的信息
         /// </summary>
         public static InfoContext getInfoContext(int id, InfoListSetting setting, InfoReadCommand command, InfoPower power)
         {
             string me = Util.getUserName();
             var info = getInfo(id, me, power);
             if (info == null) return null;
-            using (var cmd = Command("select count(*) from InfoComment where InfoID = @P0", id))
-                info.CommentCount = Convert.ToInt32(Sys.db.ExecuteScalar(cmd));
 
             var context = new InfoContext { CurrentInfo = info };
             var all = new InfoListSetting { PageSize = int.MaxValue, SortMode = setting == null ? default(InfoSortMode) : setting.SortMode };

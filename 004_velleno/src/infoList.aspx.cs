@@ -81,7 +81,8 @@ namespace velleno
                     Util.TrySetListValue(this.ddlSort, default(Model.InfoSortMode).ToString());
                     Util.TrySetListValue(this.ddlPagesize, "10");
                     ui.SetVisible(false, this.navArea, this.divRange, this.divAuthor, this.divType);
-                    this.listArea.Attributes["class"] = "alone";
+                    // Mono's UpdatePanel has no Attributes: the class goes on its element from the client
+                    ScriptManager.RegisterStartupScript(this, GetType(), "alone", "document.getElementById('" + listArea.ClientID + "').className='alone';", true);
                 }
                 PageState state = Session["PageState_Infos"] as PageState;
                 if (state != null && state.Ver == Request["v"])//external url维持

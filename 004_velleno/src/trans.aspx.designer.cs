@@ -88,7 +88,7 @@ namespace velleno {
         protected global::System.Web.UI.WebControls.TextBox tbSrc;
         protected global::System.Web.UI.WebControls.TextBox tbTo;
         protected global::velleno.pop jhs;
-        protected global::System.Web.UI.HtmlControls.HtmlTable ps;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl ps;
         protected global::System.Web.UI.HtmlControls.HtmlTableCell tdBuilder;
         protected global::System.Web.UI.WebControls.PlaceHolder phPlans;
         protected global::System.Web.UI.WebControls.TextBox tbFlow;

@@ -148,6 +148,9 @@ namespace velleno
                 BuildTree();
 
                 tv.Nodes[0].Text = Users.getRootName();
+                // the root is selected here, not in the markup: Mono raises SelectedNodeChanged for a node selected
+                // while the tree is being built, before the page's other controls exist
+                tv.Nodes[0].Selected = true;
 
                 string keyUnitId = Request["unitid"];
                 if (keyUnitId != null)

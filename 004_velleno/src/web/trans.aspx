@@ -150,10 +150,10 @@
 
     <uc1:pop ID="jhs" runat="server" Title="工作计划" ShowOkButton="false" Width="560" Visible="false">
     <ContentTemplate>
-        <table id="ps" runat="server" class="normal" cellspacing="1">
+        <div id="ps" runat="server"><table class="normal" cellspacing="1">
             <tr class="header"><td id="tdBuilder" runat="server">创建人</td><td>事务</td><td>已执行</td><td>操作</td></tr>
             <asp:PlaceHolder ID="phPlans" runat="server" />
-        </table>
+        </table></div>
         按主题添加事务：<asp:TextBox ID="tbFlow" runat="server" /><asp:Button ID="btnAddPlan" runat="server" Text="添加" CssClass="btn" OnClick="AddPlan" />
     </ContentTemplate>
     </uc1:pop>

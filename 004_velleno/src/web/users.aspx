@@ -136,7 +136,7 @@
         <ContentTemplate>
             <asp:TreeView ID="tv" NodeWrap="False" LineImagesFolder="images/tree" SelectedNodeStyle-BackColor="#BBBBBB" ExpandDepth="1" NodeStyle-HorizontalPadding="3px" ShowLines="True" CssClass="tree" OnSelectedNodeChanged="ShowUnit" runat="server">
             <Nodes>
-                <asp:TreeNode Text="公司" Selected="True" Value="0" />
+                <asp:TreeNode Text="公司" Value="0" />
                 <asp:TreeNode Text="功能" Value="-1" SelectAction="Expand">
                     <asp:TreeNode Text="搜索用户" ImageUrl="images/data_find.gif" NavigateUrl="javascript:ShowSearch();" />
                     <asp:TreeNode Text="查找用户" NavigateUrl="javascript:ShowPop('au_popup');" />
