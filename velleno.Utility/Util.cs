@@ -242,7 +242,7 @@ namespace velleno.Utility
         /// <summary>
         /// 去掉结尾的 end（一次，不分大小写）。
         /// </summary>
-        public static string TrimEnd(string s, string end)
+        public static string TrimEnd(this string s, string end)
         {
             if (string.IsNullOrEmpty(s) || string.IsNullOrEmpty(end)) return s;
             return s.EndsWith(end, StringComparison.OrdinalIgnoreCase) ? s.Substring(0, s.Length - end.Length) : s;
@@ -251,7 +251,7 @@ namespace velleno.Utility
         /// <summary>
         /// 去掉开头的 start（一次，不分大小写）。
         /// </summary>
-        public static string TrimStart(string s, string start)
+        public static string TrimStart(this string s, string start)
         {
             if (string.IsNullOrEmpty(s) || string.IsNullOrEmpty(start)) return s;
             return s.StartsWith(start, StringComparison.OrdinalIgnoreCase) ? s.Substring(start.Length) : s;

@@ -6,7 +6,7 @@ namespace velleno.Model
     /// 精简的记录：索引和一个字段（如排序字段）的值
     /// </summary>
     [Serializable]
-    public class CompactObj
+    public struct CompactObj
     {
         public CompactObj()
         {

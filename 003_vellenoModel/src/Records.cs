@@ -24,6 +24,10 @@ namespace velleno.Model
 
         public List<int> Ids { get; set; }
 
+        /// <summary>记录所属的模板（Tid 的另一名称）</summary>
+        [System.Xml.Serialization.XmlIgnore, Newtonsoft.Json.JsonIgnore]
+        public int TempletID { get => Tid; set => Tid = value; }
+
         public List<ObjIndex> ToIndexes()
         {
             return Ids.ConvertAll(id => new ObjIndex(Tid, id));
