@@ -7,7 +7,6 @@ using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
-using velleno.DAL;
 using velleno.Model;
 using velleno.Utility;
 
@@ -283,9 +282,9 @@ namespace velleno
                 ddlVars.Items.Add(new ListItem(f.Name, "[" + f.FieldName + "]"));
 
             ListItem li;
-            foreach (BaseAttribute attr in System.Enum.GetValues(typeof(BaseAttribute)))
+            foreach (BaseAttribute attr in ui.BaseAttributes)
             {
-                li = new ListItem(Fields.getBaseAttrName(attr), "[" + attr.ToString() + "]");
+                li = new ListItem(Fields.getBaseAttrName(attr), "[" + ui.AttrName(attr) + "]");
                 ddlVars.Items.Add(li);
             }
             foreach (string v in System.Enum.GetNames(typeof(Variable)))
@@ -420,9 +419,9 @@ namespace velleno
                         li.Attributes.Add("strFormat", Time.getFormat(Fields.getDateTimeType(f), false));
                     ddpl.Items.Add(li);
                 }
-                foreach (BaseAttribute attr in System.Enum.GetValues(typeof(BaseAttribute))) // 系统内置属性无row_parent属性
+                foreach (BaseAttribute attr in ui.BaseAttributes) // 系统内置属性无row_parent属性
                 {
-                    ListItem li = new ListItem(Fields.getBaseAttrName(attr), attr.ToString());
+                    ListItem li = new ListItem(Fields.getBaseAttrName(attr), ui.AttrName(attr));
                     DbType type = Fields.getAttrDbType(attr);
                     li.Attributes.Add("dbType", type.ToString());
                     if (type == DbType.DateTime)

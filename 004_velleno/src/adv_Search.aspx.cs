@@ -9,7 +9,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using velleno.Model;
 using velleno.Utility;
-using velleno.DAL;
 using System.Data;
 
 namespace velleno
@@ -171,10 +170,10 @@ namespace velleno
             foreach (Field field in fields) ddlVars.Items.Add(new ListItem(field.Name, "[" + field.FieldName + "]"));
             ListItem item;
             string itemTxt;
-            foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
+            foreach (BaseAttribute ba in ui.BaseAttributes)
             {
                 itemTxt = Fields.getBaseAttrName(ba);
-                item = new ListItem(itemTxt, "[" + ba.ToString() + "]");
+                item = new ListItem(itemTxt, "[" + ui.AttrName(ba) + "]");
                 ddlVars.Items.Add(item);
             }
             foreach (string name in Enum.GetNames(typeof(Variable)))
@@ -307,9 +306,9 @@ namespace velleno
                     dpl.Items.Add(item);
                 }
                 // 第二步，添加系统变量
-                foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
+                foreach (BaseAttribute ba in ui.BaseAttributes)
                 {
-                    item = new ListItem(Fields.getBaseAttrName(ba), ba.ToString());
+                    item = new ListItem(Fields.getBaseAttrName(ba), ui.AttrName(ba));
                     dbType = Fields.getAttrDbType(ba);
                     item.Attributes.Add("dbType", dbType.ToString());
                     if (dbType == DbType.DateTime) item.Attributes.Add("strFormat", Time.Normal);

@@ -6,8 +6,6 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Text;
 using velleno.Model;
-using velleno.BLL;
-using velleno.BLL.Util;
 using System.Data;
 
 namespace velleno
@@ -37,7 +35,7 @@ namespace velleno
             {
                 if (string.IsNullOrEmpty(Request["tid"]))    // 由公共地址chart.aspx进入
                 {
-                    KeyValuePair<bool, int> tmp = velleno.BLL.Data.InSameTemplet();
+                    KeyValuePair<bool, int> tmp = Data.InSameTemplet(null);
                     if (!tmp.Key)
                     {
                         if (tmp.Value >= 0)
@@ -176,11 +174,11 @@ namespace velleno
                     ddlXs.Items.Add(item);
                 }
 
-                types.Add(BaseAttribute.Datetime.ToString(), DataType.Date.ToString()); // 添加Datetime属性为特殊的DateTime字段
+                types.Add(ui.AttrName(BaseAttribute.Datetime), DataType.Date.ToString()); // 添加Datetime属性为特殊的DateTime字段
                 // 添加基本属性字段到X轴字段里
-                foreach (BaseAttribute attr in Enum.GetValues(typeof(BaseAttribute)))
+                foreach (BaseAttribute attr in ui.BaseAttributes)
                 {
-                    ListItem item = new ListItem(Fields.getBaseAttrName(attr), attr.ToString());
+                    ListItem item = new ListItem(Fields.getBaseAttrName(attr), ui.AttrName(attr));
                     ddlXs.Items.Add(item);
                 }
 
@@ -242,7 +240,7 @@ namespace velleno
             }
             else    // 没有数值字段，统计只能用“计数”
             {
-                ddlStatMode.SelectedValue = "count";
+                ddlStatMode.SelectedValue = ((int)ComputeFunction.count).ToString();
                 ddlStatMode.Enabled = false;    // 以统计方式只能是“计数”
                 cblYs.Visible = false;  // 隐藏统计字段列表
             }
@@ -341,9 +339,9 @@ namespace velleno
         void InitSetting(velleno.Model.Chart cs)
         {
             this.ViewState["curChartName"] = cs.Name;
-            ddlType.SelectedValue = cs.ChartType.ToString();
+            ddlType.SelectedValue = ((int)cs.ChartType).ToString();
             if (ddlStatMode.Enabled) // 存在数值字段时，才初始化统计方式
-                ddlStatMode.SelectedValue = cs.ComputeFunction.ToString();
+                ddlStatMode.SelectedValue = ((int)cs.ComputeFunction).ToString();
             if (!Util.TrySetListValue(ddlXs, cs.FieldX))
                 throw new Exception("图表设置已失效！");
             if (cs.ComputeFunction != ComputeFunction.计数)
@@ -371,7 +369,7 @@ namespace velleno
             else
                 ddlSortMode.SelectedValue = "";
 
-            ddlGroupby.SelectedValue = cs.GroupMode.ToString();
+            ddlGroupby.SelectedValue = ((int)cs.GroupMode).ToString();
             if (cs.GroupMode == velleno.Model.GroupMode.手动)   // 只有日期和数值类型才有手动分组，若原先设置了手动分组但修改为数值类型的字段则不显示
             {
                 velleno.Model.Field f = Fields.getField(tid, cs.FieldX);
@@ -435,13 +433,13 @@ namespace velleno
                     gd = ui.getReader(Request);
                     // 切换视图时，只有面向初始表视图时才记录最后一次图表统计条件
                     if (Util.IsNumeric(Request["tid"]))
-                        velleno.BLL.Data.SetLastReader(gd);
+                        Data.SetLastReader(gd);
                     this.ViewState["r"] = ui.ReaderJson(gd);    // 第一次赋值
                 }
                 else
                     gd = ui.ParseReader(this.ViewState["r"] as string);
                 this.Page.Title = gd.Description;
-                object data = velleno.BLL.Analyst.getData(tid, gd, config, name);   // 返回echart格式数据
+                object data = Analyst.getData(tid, gd, config, name);   // 返回echart格式数据
                 UpdateLayoutMenu();
                 string js = "chartData = " + Util.ToJson(data, false) + ";updateChart();";
                 ScriptManager.RegisterStartupScript(this, this.GetType(), "build", js, true);

@@ -9,7 +9,6 @@ using System.Web;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
-using velleno.DAL;
 using velleno.Model;
 using velleno.Utility;
 
@@ -1272,10 +1271,10 @@ namespace velleno
             ul.Append("</li>");
 
             string flowCreator = flow.Creator.UserName;
-            if (task.Handover.UserName != flowCreator || flow.StartTime != task.StartTime)
+            if (task.Handover.Value.UserName != flowCreator || flow.StartTime != task.StartTime)
                 if (isCurrentTask)
                     ul.AppendLine("<li>发起人： <a href='#' onclick='return user(\"" + flowCreator + "\");'>" + Users.getDisplayName(flowCreator) + "</a>，" + Time.getTimeText(flow.StartTime, null) + "</li>");
-            ul.AppendLine("<li>" + (task.Handover.UserName == flowCreator && flow.StartTime == task.StartTime ? "发起人/交办人" : "交办人") + "： <a href='#' onclick='return user(\"" + task.Handover.UserName + "\");'>" + Users.getDisplayName(task.Handover) + "</a>，" + Time.getTimeText(task.StartTime, null) + "</li>");
+            ul.AppendLine("<li>" + (task.Handover.Value.UserName == flowCreator && flow.StartTime == task.StartTime ? "发起人/交办人" : "交办人") + "： <a href='#' onclick='return user(\"" + task.Handover.Value.UserName + "\");'>" + Users.getDisplayName(task.Handover) + "</a>，" + Time.getTimeText(task.StartTime, null) + "</li>");
 
             if (task.EndTime != null)
                 ul.AppendLine("<li>计划完成时间： " + Time.getTimeText(task.EndTime, null) + "</li>");
@@ -1359,7 +1358,7 @@ namespace velleno
 
             #region 提醒
             ViewState["CurrentTaskID"] = idTask;
-            bool canRemind = isCurrent && Util.Is(ui.My.UserInfo.UserName, flow.Creator.UserName, task.Handover.UserName);
+            bool canRemind = isCurrent && Util.Is(ui.My.UserInfo.UserName, flow.Creator.UserName, task.Handover.Value.UserName);
             step.ShowOkButton = canRemind;
             if (canRemind)
                 step.OnOkClientClick = curNode.Notify.NotifyWays == NotifyWay.None ? "return showAndExit('当前步骤未指定通知方式！');"
@@ -2950,7 +2949,7 @@ namespace velleno
                 }
             }
             //流程撤回记录，流程回退记录
-            List<BackRecord> backLogs = wf.getBackRecord(flowId);
+            List<BackRecord> backLogs = wf.getBackRecord(flowId, null);
             if (backLogs.Count > 0)
             {
                 html.AppendLine("<div id='todos'>流程回退记录</div>");

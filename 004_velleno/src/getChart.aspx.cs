@@ -11,6 +11,7 @@ using System.Xml.Linq;
 using System.Drawing;
 using System.Drawing.Imaging;
 using Drawing2D = System.Drawing.Drawing2D;
+using Point = System.Drawing.Point;
 
 namespace velleno
 {
@@ -550,7 +551,7 @@ namespace velleno
         {
             string str;
 
-            str =Comm . getDoubleTxt(Convert.ToDouble(obj), new velleno.Model.NumberFormat(), false);
+            str =Comm . getDoubleTxt(Convert.ToDecimal(obj), new velleno.Model.NumberFormat(), false);
 
             return str;
         }

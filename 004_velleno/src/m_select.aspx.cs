@@ -34,7 +34,7 @@ namespace velleno
                             ToShowMsg("系统已禁用工作流功能！", PromptType.Info);
                         prefix = "发起";
 						nextpage = "edit.aspx?mode=flow&tid=";
-                        var wfs = ui.My.StartableFlows;
+                        var wfs = wf.getStartableFlows(ui.My.UserInfo);
                         if (wfs.Count > 0)
                         {
                             var ms = new List<Templet>();

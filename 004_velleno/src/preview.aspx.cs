@@ -5,7 +5,7 @@ using System.Text.RegularExpressions;
 using System.Web.UI.HtmlControls;
 using System.Web.SessionState;
 using velleno.Model;
-using static velleno.Model.Sys;
+using static velleno.Sys;
 
 namespace velleno
 {

@@ -1,4 +1,3 @@
-using velleno.DAL;
 using velleno.Model;
 using System;
 using System.IO;

@@ -345,9 +345,9 @@ namespace velleno
                 srcFields.DataTextField = "Name";
                 srcFields.DataValueField = "ID";
                 srcFields.DataBind();
-                foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
+                foreach (BaseAttribute ba in ui.BaseAttributes)
                     if (ba != BaseAttribute.CreateTime)
-                        srcFields.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ba.ToString()));
+                        srcFields.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ui.AttrName(ba)));
                 srcFields.SelectedIndex = 0;
 
                 fields.RemoveAll((f) => !f.Visible || f.DataType == DataType.SubRows);

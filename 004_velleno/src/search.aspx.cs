@@ -15,7 +15,7 @@ namespace velleno
     {
         private Templet t;
 
-        new protected global::ProfileCommon Profile => (global::ProfileCommon)(Context.Profile as global::ProfileCommon); 
+        new protected ProfileCommon Profile => (ProfileCommon)(Context.Profile as ProfileCommon); 
 
         protected new ASP.global_asax ApplicationInstance { 
             get { 
@@ -43,7 +43,7 @@ namespace velleno
             if (ViewState["View"] == null)
             {
                 DataViews view = q.HasValue ? q.Value.View : velleno.ui.getDefaultView(t);
-                Util.TrySetListValue(ddlViews, view.ToString());
+                Util.TrySetListValue(ddlViews, ((int)view).ToString());
             }
             if (IsPostBack || ddlFilter.Visible)
             {
@@ -201,7 +201,7 @@ namespace velleno
                         // start and end shown in the field's format.
                         if (f.Value1.StartsWith("{")) {
                             dtSpan = Util.ParseJson<DateSpan>(f.Value1);
-                            dtPair = Time.getDatePoints(dtSpan);
+                            dtPair = Data.getDatePoints(dtSpan);
                             value = Time.getTimeText(dtPair.Key, format);
                             btwValue = Time.getTimeText(dtPair.Value, format);
                         }
@@ -226,8 +226,8 @@ namespace velleno
                     Field rInfolist = Fields.getRealField(field);
                     if (rDataType == DataType.Boolean || rDataType == DataType.Enum ||
                         rDataType == DataType.User ||
-                        rDataType == DataType.Security && field.Argument == (int)BaseAttribute.Security) {
-                        li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname'>" + velleno.Util.TrimStr(fname, 5) + "</span>"));
+                        rDataType == DataType.Security && (BaseAttribute)field.Argument == BaseAttribute.Security) {
+                        li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname'>" + Util.TrimStr(fname, 5) + "</span>"));
                         ICollection<string> list = rInfolist.Options;
                         if (rDataType == DataType.Boolean) list = new string[] { "是", "否" };
                         else if (rDataType == DataType.Security) list = Enum.GetNames(typeof(velleno.Model.SecLevels));
@@ -272,7 +272,7 @@ namespace velleno
                         string fname2 = fname;
                         if (isSuc) 
                             fname2 += fopt == CondOperator.MaximumSest ? "最大" : "最小";
-                        li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname" + (dbt == DbType.DateTime && isBtw ? " dateTrigger" : "") + "'>" + velleno.Util.TrimStr(fname2, 5) + "</span>"));
+                        li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname" + (dbt == DbType.DateTime && isBtw ? " dateTrigger" : "") + "'>" + Util.TrimStr(fname2, 5) + "</span>"));
                         TextBox txt = new TextBox();
                         txt.Text = value;
                         li.Controls.Add(txt);
@@ -526,7 +526,7 @@ namespace velleno
                         li.Attributes["type"] = "static";
                         break;
                     case DataType.Security:
-                        if (f.Argument == (int)BaseAttribute.Security) li.Attributes["type"] = "static";
+                        if ((BaseAttribute)f.Argument == BaseAttribute.Security) li.Attributes["type"] = "static";
                         break;
                 }
                 HtmlGenericControl b = new HtmlGenericControl("b");
@@ -648,7 +648,7 @@ namespace velleno
                     f.Value1 = value[0] as string;
                     if (opt == CondOperator.Between)
                         f.Value2 = value[1] as string;
-                    if (f.FieldName == velleno.Model.BaseAttribute.Security.ToString())
+                    if (f.FieldName == ui.AttrName(velleno.Model.BaseAttribute.Security))
                     {
                         // Security values arrive as level names from the selector and are stored
                         // as their numeric byte value, e.g. the name of a level whose byte is 2

@@ -9,8 +9,6 @@ using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 
 
-using velleno.BLL;
-using velleno.BLL.Util;
 
 using velleno.Model;
 using System.Collections.Generic;

@@ -325,7 +325,7 @@ namespace velleno
                         sb.Append(ui.getDetailHtml(curTemplet, item, layout, tPower));
                         break;
                     case OverViewFormat.Html:
-                        string html3 = ui.getDetailHtml(curTemplet.ViewSetting.OverViewSetting.HtmlTemplet, item);
+                        string html3 = ui.getDetailHtml(curTemplet.ViewSetting.OverViewSetting.HtmlTemplet, item, null);
                         sb.AppendLine("<div class=" + ((html3.IndexOf("<p><a class=\"title\"") == 0) ? "'item_link'" : "'item_rich'") + (protectedT ? " tid='" + curTemplet.ID + "'" : "") + " idx='" + idx + "'>");
                         sb.AppendLine(html3);
                         break;
@@ -371,7 +371,7 @@ namespace velleno
             if (!Power.EnDataAdmin(tid)) throw new Exception("没有权限！");
 
             Templet t = Templets.getTempletById(tid);
-            rblMode.SelectedValue = t.ViewSetting.OverViewSetting.ViewFormat.ToString();
+            rblMode.SelectedValue = ((int)t.ViewSetting.OverViewSetting.ViewFormat).ToString();
             divHtml.Style["display"] = t.ViewSetting.OverViewSetting.ViewFormat == OverViewFormat.Html ? "" : "none";
             List<Field> fs = Fields.getFields(tid, false, true);
             Fields.SortFields(fs, LayoutType.Table);
@@ -380,7 +380,7 @@ namespace velleno
                 string prom = "<div class='pmt infoico'>在这里，您可以像Word中那样使用图片、表格等任意元素排版，并在适当位置插入字段的代码（可在左下方查询。浏览时代码会替换为字段的值）。以下是代码列表：</div>";
                 StringBuilder sb = new StringBuilder(prom);
                 foreach (Field f in fs) sb.Append(f.Name + "：[" + f.FieldName + "]<br />");
-                foreach (BaseAttribute att in Enum.GetValues(typeof(BaseAttribute))) sb.Append(Fields.getBaseAttrName(att) + "：[" + att.ToString() + "]<br />");
+                foreach (BaseAttribute att in ui.BaseAttributes) sb.Append(Fields.getBaseAttrName(att) + "：[" + ui.AttrName(att) + "]<br />");
                 foreach (Variable v in Enum.GetValues(typeof(Variable))) sb.Append("[" + Data.getVariableName(v) + "]：$" + v.ToString() + "$<br />");
                 ckHtml.Text = sb.ToString();
             }
@@ -466,8 +466,8 @@ namespace velleno
             ddlfs.DataTextField = "Name";
             ddlfs.DataValueField = "FieldName";
             ddlfs.DataBind();
-            foreach (BaseAttribute a in Enum.GetValues(typeof(BaseAttribute)))
-                if (a != BaseAttribute.SubmiterDept) ddlfs.Items.Add(new ListItem(Fields.getBaseAttrName(a), a.ToString()));
+            foreach (BaseAttribute a in ui.BaseAttributes)
+                if (a != BaseAttribute.SubmiterDept) ddlfs.Items.Add(new ListItem(Fields.getBaseAttrName(a), ui.AttrName(a)));
             Util.LimitDdlWidth(ddlfs, 200);
         }
 

@@ -13,7 +13,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using velleno.Model;
-using velleno.DAL;
 using System.Text;
 using System.IO;
 using System.Text.RegularExpressions;
@@ -153,11 +152,11 @@ namespace velleno
         private bool editProtectCondly;
         private int oprColWidth, total;
 
-        protected global::ProfileCommon Profile
+        protected ProfileCommon Profile
         {
             get
             {
-                return (global::ProfileCommon)(this.Context.Profile);
+                return (ProfileCommon)(this.Context.Profile);
             }
         }
 
@@ -429,8 +428,8 @@ namespace velleno
                 if (smsBatch || mailBatch)
                 {
                     Util.BindList(ddlfc, fields, "Name", "FieldName");
-                    foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
-                        ddlfc.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ba.ToString()));
+                    foreach (BaseAttribute ba in ui.BaseAttributes)
+                        ddlfc.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ui.AttrName(ba)));
                 }
                 InitSearcher(curLayout.SearchLayout);
                 ViewState["tid"] = tid;
@@ -600,7 +599,7 @@ namespace velleno
                                     {
                                         //旧版的日期区间值 兼容处理
                                         var ds = Util.ParseJson<DateSpan>(fc.Value1);
-                                        var dp = Time.getDatePoints(ds);
+                                        var dp = Data.getDatePoints(ds);
                                         value1 = Time.getTimeText(dp.Key, dateFmt);
                                         value2 = Time.getTimeText(dp.Value, dateFmt);
                                     }
@@ -1031,7 +1030,7 @@ namespace velleno
                     {
                         bool auto = item.CarryMoment.Enabled && (item.AutoRun || item.CarryMoment.OnChange);
                         bool toCarryover;
-                        if (fullPower || !auto && Time.InMoment(item.CarryMoment)) toCarryover = Power.Carryoverable(t, item);
+                        if (fullPower || !auto && Data.InMoment(item.CarryMoment)) toCarryover = Power.Carryoverable(t, item);
                         else toCarryover = false;
                         if (toCarryover && !Util.Have(item.SyncCarryover))
                         {
@@ -1046,7 +1045,7 @@ namespace velleno
                         if (toCarryover)
                             sb.AppendLine("<input type='button' class='btn smaller' onclick=\"carryover('" + item.ID + "');\" value='"
                                 + Util.EncodeHtmlQuots(item.ButtonText) + "' />");
-                        else if (!Time.InMoment(item.CarryMoment))
+                        else if (!Data.InMoment(item.CarryMoment))
                             sb.AppendLine("<input type='button' class='btn smaller' disabled title='当前非操作时段' value='"
                                 + Util.EncodeHtmlQuots(item.ButtonText) + "' />");
                         else if (!Power.Carryoverable(t, item))
@@ -1843,7 +1842,7 @@ namespace velleno
             else
             {
                 var counts = total;
-                var nnil = Data.delCurObjItems(t.ID, setting);
+                var nnil = Data.delCurObjItems(t.ID, setting, false);
                 gv.EditIndex = -1;
                 if (nnil > 0)
                     if (stats.SelectedValue != "Field") Items["UpdateFooter"] = true;
@@ -1879,7 +1878,7 @@ namespace velleno
             if (rbSelected.Checked)
             {
                 var ids = curObjItemId.Value;
-                var indexes = Data.toObjIndexList(t.ID, ids);
+                var indexes = new Records(t.ID, Util.getInts(ids)).ToIndexes();
                 if (indexes.Count == 0) throw new Exception("当前没有选择任何记录！");
                 reader = new getData_setting(GettingDataWay.ByKeys, indexes, setting.SortSetting, true, int.MaxValue);
                 reader.Description = t.Name + "(部分)";
@@ -2062,7 +2061,7 @@ namespace velleno
                     var op = fc.Operator;
                     fc.Value1 = value[0] as string;
                     if (op == CondOperator.Between) fc.Value2 = value[1] as string;
-                    if (fc.FieldName == BaseAttribute.SecretLevel.ToString())
+                    if (fc.FieldName == ui.AttrName(BaseAttribute.SecretLevel))
                     {
                         //转换为密级的值
                         fc.Value1 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value1)).ToString();
@@ -2180,7 +2179,7 @@ namespace velleno
                 indexlist = new List<ObjIndex>();
                 foreach (string id in idlist) indexlist.Add(new ObjIndex(t.ID, int.Parse(id)));
             }
-            Records list = Data.GetObjIndexes(fid, templetid, ftempletid, indexlist);
+            Records list = Data.ToRecords(templetid, Data.GetObjIndexes(fid, templetid, ftempletid, indexlist));
             if (list.Ids.Count == 0) throw new Exception("没有任何相关数据！");
             var rs = new getData_setting(GettingDataWay.ByKeys, list);
             rs.Description = "关联数据";
@@ -2203,7 +2202,7 @@ namespace velleno
         {
             ulFilter.Controls.Clear();
             var fields = new List<Field>(getFields(false));
-            foreach (string fn in Enum.GetNames(typeof(BaseAttribute)))
+            foreach (string fn in Array.ConvertAll(ui.BaseAttributes, ui.AttrName))
                 fields.Add(Fields.getField(t.ID, fn));
             foreach (Field f in fields)
                 if (f.DataType != DataType.Signature)
@@ -2252,7 +2251,7 @@ namespace velleno
                         {
                             TextBox tbb = new TextBox();
                             tbb.ID = "tb1_" + fn;
-                            string acfid = fn == BaseAttribute.SecretLevel.ToString() ? fn : f.TempletId + "|" + fn;
+                            string acfid = fn == ui.AttrName(BaseAttribute.SecretLevel) ? fn : f.TempletId + "|" + fn;
                             tbb.Attributes["acfid"] = acfid;
                             tbb.Attributes["enchars"] = "numeric({allow:'+-.'})";
                             li2.Controls.Add(tbb);
@@ -2377,7 +2376,7 @@ namespace velleno
                     Filter filter = new Filter();
                     filter.TempletID = t.ID;
                     FilterCondition limitDateFC = new FilterCondition();
-                    limitDateFC.FieldName = BaseAttribute.LastMdfDate.ToString();
+                    limitDateFC.FieldName = ui.AttrName(BaseAttribute.LastMdfDate);
                     limitDateFC.Operator = CondOperator.GreaterThan;
                     limitDateFC.Value1 = new DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day).AddSeconds(-1).ToString();
                     filter.Filters.Add(limitDateFC);
@@ -2402,7 +2401,7 @@ namespace velleno
                     Filter filter = new Filter();
                     filter.TempletID = t.ID;
                     FilterCondition limitDateFC = new FilterCondition();
-                    limitDateFC.FieldName = BaseAttribute.Builder.ToString();
+                    limitDateFC.FieldName = ui.AttrName(BaseAttribute.Builder);
                     limitDateFC.Operator = CondOperator.EqualsTo;
                     limitDateFC.Value1 = Util.getUserName();
                     filter.Filters.Add(limitDateFC);
@@ -2463,9 +2462,9 @@ namespace velleno
                 li.Selected = !curLayout.HiddenCols.Contains(li.Value);
                 fs.Items.Add(li);
             }
-            foreach (BaseAttribute attr in Enum.GetValues(typeof(BaseAttribute)))
+            foreach (BaseAttribute attr in ui.BaseAttributes)
             {
-                li = new ListItem(Fields.getBaseAttrName(attr).Trim(new char[] { '[', ']' }), attr.ToString());
+                li = new ListItem(Fields.getBaseAttrName(attr).Trim(new char[] { '[', ']' }), ui.AttrName(attr));
                 li.Selected = !curLayout.HiddenCols.Contains(li.Value);
                 fs.Items.Add(li);
             }
@@ -2754,7 +2753,7 @@ namespace velleno
             {
                 //必须用if防止fieldToUpdate=-1
                 if (fieldToUpdate > 0) f = Fields.getFieldById(fieldToUpdate);
-                else if (fieldToUpdate == 0) f = Fields.getField(t.ID, BaseAttribute.SecretLevel.ToString());
+                else if (fieldToUpdate == 0) f = Fields.getField(t.ID, ui.AttrName(BaseAttribute.SecretLevel));
                 if (updateValue == 0 || fieldToUpdate == 0)
                 {
                     switch (f.DataType)

@@ -10,12 +10,10 @@ using System.Web.UI.WebControls.WebParts;
 using System.Xml.Linq;
 using System.Collections.Generic;
 using velleno.Utility;
-using velleno.BLL.Util;
 using velleno.Model;
 using System.Text;
 using System.Security.Permissions;
 using System.Web.Services;
-using velleno.BLL;
 
 namespace velleno {
     public partial class thumb : MyPage, System.Web.SessionState.IRequiresSessionState {

@@ -310,7 +310,7 @@ namespace velleno
                 {
                     FilterCondition fc = new FilterCondition()
                     {
-                        FieldName = BaseAttribute.CreateTime.ToString(),
+                        FieldName = ui.AttrName(BaseAttribute.CreateTime),
                         DataType = DataType.DateTime,
                         Operator = CondOperator.Later,
                         Value1 = dateTime,

@@ -2,7 +2,6 @@ using System;
 using System.Web;
 using System.Web.UI;
 using System.Web.SessionState;
-using velleno.BLL;
 
 namespace velleno.web
 {
@@ -12,11 +11,11 @@ namespace velleno.web
     /// </summary>
     public class getOverview : Page, IRequiresSessionState
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
             get
             {
-                return ((global::ProfileCommon)(Context.Profile));
+                return ((ProfileCommon)(Context.Profile));
             }
         }
 
@@ -36,7 +35,7 @@ namespace velleno.web
             int iId, iRoot;
             if (int.TryParse(Request["tid"], out iId) && int.TryParse(Request["rid"], out iRoot))
             {
-                string strHTML = ObjItem.getOverView(iId, iRoot, false);
+                string strHTML = Data.getOverView(iId, iRoot, false);
                 Response.Write(strHTML);
             } //如果不存在该ID或不可读或不可见或不具备查看全息信息的权限，则输出空字符串即可
             Response.BufferOutput = true;

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="selectDir.aspx.cs" Inherits="velleno.web.selectDir" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.selectDir" EnableViewStateMac="true" EnableEventValidation="false" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="selectDir">
 <head runat="server">
@@ -16,6 +16,7 @@
 </head>
 <body>
     <form id="form1" runat="server">
+        <div id="ment" runat="server" class="ment"></div>
         <div class="box" title="提示：可双击选定目录。">        
             <asp:TreeView ID="dirTree" runat="server" 
                 CssClass="tree" ExpandDepth="2" Font-Size="9pt" 

@@ -1,1 +1,0 @@
-<%@ Page Language="C#" AutoEventWireup="false" Inherits="velleno.web.chart" EnableViewStateMac="true" EnableEventValidation="false" %>
