@@ -219,7 +219,7 @@ namespace velleno
 
                   // With fixed receivers, the recipients come from the named fields of the
                   // matching records, not from a stored user list.
-                  if (receivers.ExecutorMode == ExecutorMode.Fixed)
+                  if (receivers.ExecutorMode == ExecutorMode.FieldUser)
                   {
                     var names = new StringBuilder();
                     var userFields = new StringBuilder();
