@@ -518,7 +518,8 @@ namespace velleno
         {
             // Every check below compares the lowercased folder path by suffix. Only the listed
             // work, upload and backup folders allow downloads.
-            string path = fi.DirectoryName.ToLower();
+            // with Windows separators, whatever the host's
+            string path = fi.DirectoryName.ToLower().Replace('/', '\\');
 
             if (path.EndsWith(@"\app_data\temp")) return true;
             if (fi.Name.EndsWith("smslog.csv", StringComparison.OrdinalIgnoreCase)) return true;
@@ -538,7 +539,7 @@ namespace velleno
             if (Sys.AutoBackup.Path == null) return false;
             // The backup folder matches only if it is exactly the configured path, after removing
             // trailing backslashes.
-            if (path == Sys.AutoBackup.Path.TrimEnd('\\').ToLower()) return true;
+            if (path == Sys.AutoBackup.Path.Replace('/', '\\').TrimEnd('\\').ToLower()) return true;
 
             return false;
         }

@@ -380,7 +380,7 @@ namespace velleno
                 DbCommand cmd = db.GetSqlStringCommand("select ID from Units where UnitName = @UnitName and ParentID = @ParentID");
                 db.AddInParameter(cmd, "UnitName", DbType.String, unitName);
                 db.AddInParameter(cmd, "ParentID", DbType.Int32, unitid);
-                result = db.ExecuteScalar(cmd);
+                result = db.ExecuteScalar(cmd, trans);
                 if (Util.NotNull(result))
                     throw new Exception("该机构下已存在名为" + unitName + "的子机构！");
                 // The same command is reused, so the UnitName and ParentID parameters bound for
@@ -388,11 +388,11 @@ namespace velleno
                 // insert.
                 cmd.CommandText = "insert into Units (UnitName,ParentID,Deep) values (@UnitName,@ParentID,@Deep)";
                 db.AddInParameter(cmd, "Deep", DbType.Int32, getUnitLevel(unitid) + 1);
-                db.ExecuteNonQuery(cmd);
+                db.ExecuteNonQuery(cmd, trans);
                 // The new ID is read back by name and parent; this relies on the duplicate check
                 // above, which keeps at most one such row.
                 cmd.CommandText = "select ID from Units where UnitName = @UnitName and ParentID = @ParentID";
-                result = db.ExecuteScalar(cmd);
+                result = db.ExecuteScalar(cmd, trans);
                 // Anything other than an int, including null or DBNull, is treated as a failed
                 // insert, and the exception is thrown before Commit.
                 if (!(result is int))

@@ -53,6 +53,7 @@ namespace velleno {
 
     public static string getTimeUnitName(TimeSpanUnit spanUnit) {
       switch(spanUnit) {
+      case TimeSpanUnit.Millisecond: return "毫秒";
       case TimeSpanUnit.Second: return "秒";
       case TimeSpanUnit.Minute: return "分钟";
       case TimeSpanUnit.Hour: return "小时";
@@ -68,7 +69,7 @@ namespace velleno {
 
     public static void BindComputeFuncsList(DropDownList ddl) {
       ddl.Items.Clear();
-      foreach(ComputeFunction cf in Enum.GetValues(typeof(ComputeFunction))) {
+      foreach(ComputeFunction cf in new[] { ComputeFunction.sum, ComputeFunction.avg, ComputeFunction.max, ComputeFunction.min, ComputeFunction.var, ComputeFunction.stdev, ComputeFunction.count }) {
         ddl.Items.Add(new ListItem(getComputeFuncsText(cf), cf.ToString()));
       }
     }
