@@ -60,6 +60,13 @@ namespace velleno.Model
         /// </summary>
         public bool DontStatistics { get; set; }
 
+        /// <summary>打印时显示标题、打印人和打印时间</summary>
+        public bool ShowTitle { get; set; }
+
+        public bool ShowPrinter { get; set; }
+
+        public bool ShowPrintTime { get; set; }
+
         public string DetailSortField { get; set; }
 
         public SortDirection DetailSortDirection { get; set; }

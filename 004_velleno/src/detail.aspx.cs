@@ -1274,7 +1274,7 @@ namespace velleno
             if (task.Handover.Value.UserName != flowCreator || flow.StartTime != task.StartTime)
                 if (isCurrentTask)
                     ul.AppendLine("<li>发起人： <a href='#' onclick='return user(\"" + flowCreator + "\");'>" + Users.getDisplayName(flowCreator) + "</a>，" + Time.getTimeText(flow.StartTime, null) + "</li>");
-            ul.AppendLine("<li>" + (task.Handover.Value.UserName == flowCreator && flow.StartTime == task.StartTime ? "发起人/交办人" : "交办人") + "： <a href='#' onclick='return user(\"" + task.Handover.Value.UserName + "\");'>" + Users.getDisplayName(task.Handover) + "</a>，" + Time.getTimeText(task.StartTime, null) + "</li>");
+            ul.AppendLine("<li>" + (task.Handover.Value.UserName == flowCreator && flow.StartTime == task.StartTime ? "发起人/交办人" : "交办人") + "： <a href='#' onclick='return user(\"" + task.Handover.Value.UserName + "\");'>" + Users.getDisplayName(task.Handover.Value) + "</a>，" + Time.getTimeText(task.StartTime, null) + "</li>");
 
             if (task.EndTime != null)
                 ul.AppendLine("<li>计划完成时间： " + Time.getTimeText(task.EndTime, null) + "</li>");

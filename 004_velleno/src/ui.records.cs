@@ -1,4 +1,5 @@
 using System.Web;
+using System.Web.UI.WebControls;
 using velleno.Model;
 
 namespace velleno
@@ -43,6 +44,15 @@ namespace velleno
                 default: page = "table.aspx"; break;
             }
             return newVersion ? page + "?v=" + Util.RanCode(3) : page;
+        }
+
+        /// <summary>
+        /// 在字段列表后加入记录的属性（值为属性名）；selected 为是否选中
+        /// </summary>
+        public static void AppendAttrItems(ListControl list, bool selected)
+        {
+            foreach (BaseAttribute attr in BaseAttributes)
+                list.Items.Add(new ListItem(Fields.getBaseAttrName(attr).Trim('[', ']'), AttrName(attr)) { Selected = selected });
         }
 
         /// <summary>

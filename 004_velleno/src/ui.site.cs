@@ -66,7 +66,7 @@ namespace velleno
         }
 
         /// <summary>A field's value in a detail layout, in the format that its code names ({yyyy-MM-dd}, {0.00}) where given.</summary>
-        private static string getHtmlByFieldCode(Field field, object value, int rid, string format, FlowContext flowContext)
+        public static string getHtmlByFieldCode(Field field, object value, int rid, string format, FlowContext flowContext)
         {
             string fmt = string.IsNullOrEmpty(format) ? null : format.Trim('{', '}');
             if (!string.IsNullOrEmpty(fmt) && value is IFormattable && !(value is Enum))

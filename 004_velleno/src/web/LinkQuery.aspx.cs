@@ -5,6 +5,9 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using System.Data.SqlClient;
 using velleno.Model;
+using velleno.Common;
+using velleno.BLL;
+using velleno.DAL;
 
 namespace velleno.web
 {

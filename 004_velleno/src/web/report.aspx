@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="report.aspx.cs" Inherits="velleno.web.report" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.report" EnableViewStateMac="true" EnableEventValidation="false" %>
 
 <%@ Register src="UserControls/pop.ascx" tagname="pop" tagprefix="uc" %>
 
@@ -7,6 +7,8 @@
 <head runat="server">
     <title></title>
 	<meta http-equiv="X-UA-Compatible" content="IE=7" />
+    <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/report.js" type="text/javascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">
@@ -21,21 +23,21 @@
                 <div class="item">根据什么进行分组统计？</div>
                     <div class="setting">
                         <table cellspacing="0" cellpadding="0" class="autoWidth"><tr><td id="tdSetting">
-                            选择：<asp:DropDownList ID="ddlG1" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP1" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox ID="tbSep1" 
+                            选择：<asp:DropDownList ID="ddlG1" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP1" runat="server"></asp:DropDownList><asp:DropDownList ID="ddlSpan1" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox ID="tbSep1" 
                                     runat="server" Width="220px"></asp:TextBox></span></span>&nbsp;&nbsp;排序：<asp:DropDownList ID="ddlSort1" runat="server"></asp:DropDownList><asp:DropDownList ID="sort1" runat="server"></asp:DropDownList>
-                            <div id="group2" runat="server" class="hide">二级：<asp:DropDownList ID="ddlG2" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP2" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
+                            <div id="group2" runat="server" class="hide">二级：<asp:DropDownList ID="ddlG2" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP2" runat="server"></asp:DropDownList><asp:DropDownList ID="ddlSpan2" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
                                     ID="tbSep2" runat="server" Width="220px"></asp:TextBox></span></span>&nbsp;&nbsp;排序：<asp:DropDownList 
                                     ID="ddlSort2" runat="server"></asp:DropDownList><asp:DropDownList 
                                     ID="sort2" runat="server"></asp:DropDownList></div>
-                            <div id="group3" runat="server" class="hide">三级：<asp:DropDownList ID="ddlG3" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP3" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
+                            <div id="group3" runat="server" class="hide">三级：<asp:DropDownList ID="ddlG3" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP3" runat="server"></asp:DropDownList><asp:DropDownList ID="ddlSpan3" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
                                     ID="tbSep3" runat="server" Width="220px"></asp:TextBox></span></span>&nbsp;&nbsp;排序：<asp:DropDownList 
                                     ID="ddlSort3" runat="server"></asp:DropDownList><asp:DropDownList 
                                     ID="sort3" runat="server"></asp:DropDownList></div>
-                            <div id="group4" runat="server" class="hide">四级：<asp:DropDownList ID="ddlG4" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP4" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
+                            <div id="group4" runat="server" class="hide">四级：<asp:DropDownList ID="ddlG4" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP4" runat="server"></asp:DropDownList><asp:DropDownList ID="ddlSpan4" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
                                     ID="tbSep4" runat="server" Width="220px"></asp:TextBox></span></span>&nbsp;&nbsp;排序：<asp:DropDownList 
                                     ID="ddlSort4" runat="server"></asp:DropDownList><asp:DropDownList 
                                     ID="sort4" runat="server"></asp:DropDownList></div>
-                            <div id="group5" runat="server" class="hide">五级：<asp:DropDownList ID="ddlG5" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP5" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
+                            <div id="group5" runat="server" class="hide">五级：<asp:DropDownList ID="ddlG5" runat="server"></asp:DropDownList><span class="hide">&nbsp;<asp:DropDownList ID="ddlP5" runat="server"></asp:DropDownList><asp:DropDownList ID="ddlSpan5" runat="server"></asp:DropDownList><span class="hide">：<asp:TextBox 
                                     ID="tbSep5" runat="server" Width="220px"></asp:TextBox></span></span>&nbsp;&nbsp;排序：<asp:DropDownList 
                                     ID="ddlSort5" runat="server"></asp:DropDownList><asp:DropDownList 
                                     ID="sort5" runat="server"></asp:DropDownList></div>
@@ -62,7 +64,7 @@
                 </div>
                 <div id="divDetailSort">
                 <div class="item">明细记录如何排序？</div>
-                <div class="setting">选择：<asp:DropDownList ID="ddlDetailSort" runat="server"></asp:DropDownList><asp:DropDownList ID="sortDetail" runat="server">
+                <div class="setting"><asp:HiddenField ID="detail_sort" runat="server" />选择：<asp:DropDownList ID="ddlDetailSort" runat="server"></asp:DropDownList><asp:DropDownList ID="sortDetail" runat="server">
                     <asp:ListItem Value="ASC" Selected="True">升序</asp:ListItem>
                     <asp:ListItem Value="DESC">降序</asp:ListItem>
                 </asp:DropDownList></div>
@@ -90,7 +92,9 @@
         <div id="btnArea" class="footBtnArea">
             <input type="button" class="btn" style="width:66px" value="报表设置" onclick="ShowPop('p_popup',true);" />
 	        <asp:Button ID="btnSave" runat="server" CssClass="btn" 
-                Width="66px" Text="保存设置" OnClick="SaveAsDefault" OnClientClick="PreSave();" />
+                Width="66px" Text="保存设置" OnClick="ManageReports" OnClientClick="PreSave();" />
+            <input type="button" runat="server" class="btn" id="btnManage" value="报表管理" onclick="showManage();" />
+            <input type="button" runat="server" class="btn" id="btnExport" value="导出" onclick="exportReport();" />
 	        <input type="button" onclick="history.go(-1);" value="返回" class="btn" />
             <input type="button" runat="server" class="btn" id="btnPrint" value="打印" onclick="self.print();" 
                 accesskey="P" />
@@ -98,6 +102,19 @@
     </ContentTemplate>
 </asp:UpdatePanel>
 
+    <asp:UpdatePanel ID="reportList" runat="server" UpdateMode="Conditional" RenderMode="Block"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+    <uc:pop ID="m" runat="server" Title="报表管理" ShowOkButton="False" CanelButtonText="关闭" Width="450">
+        <ContentTemplate>
+            <div id="allReports" runat="server"><asp:PlaceHolder ID="phReports" runat="server"></asp:PlaceHolder></div>
+            <fieldset><legend>默认报表规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
+        </ContentTemplate>
+    </uc:pop>
+    <uc:pop ID="rule" runat="server" Title="默认报表规则" OnOkClick="SaveRule" Width="400">
+        <ContentTemplate>
+            角色：<asp:TextBox ID="tbRoles" runat="server"></asp:TextBox><br />
+            使用报表：<asp:DropDownList ID="ddlAll" runat="server"></asp:DropDownList>
+        </ContentTemplate>
+    </uc:pop>
     </form>
 </body>
 </html>

@@ -43,14 +43,14 @@ namespace velleno.web
 				t = Templets.getTempletById(tid);
 				if(t == null)
 					ToShowMsg("指定的模板不存在！",PromptType.Alert);
-				if(t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.NotSupport) //流程表单
+				if(t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.FlowOnly) //流程表单
 					ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！",PromptType.Alert);
 
 				setting = ui.getReader(Request);
 				this.ViewState["tid"] = tid;
 				tp = Power.getTempletPower(tid);
-				ui.SetVisibility(tp.MainPower == OperatePower.Count, m);
-				ui.SetVisibility(!Power.Protected(t, Operate.Advanced), btnExport, btnPrint);
+				ui.SetVisible(tp.MainPower == OperatePower.FullControl, m);
+				ui.SetVisible(!Power.Protected(t, Operate.Export), btnExport, btnPrint);
 
 				#region 生成报表区
 
@@ -61,7 +61,7 @@ namespace velleno.web
 				{
 					try
 					{
-						if(tp.MainPower != OperatePower.Count && sender == null)
+						if(tp.MainPower != OperatePower.FullControl && sender == null)
 						{
 							rs.Groups.RemoveAll(g=>(!Power.FieldReadable(Fields.getField(tid, g.GroupBy))));
 
@@ -112,7 +112,7 @@ namespace velleno.web
 					catch
 					{
 						EmptyPrompt.Visible = true;
-						ui.SetVisibility(false, reportTitle, dataArea,footer);
+						ui.SetVisible(false, reportTitle, dataArea,footer);
 						EmptyPrompt.InnerHtml = "<img src='images/info.gif' align='absMiddle' /> 可能由于权限原因，或模板被修改，报表设置已失效，请重新设置！";
 					}
 				}
@@ -124,7 +124,7 @@ namespace velleno.web
 				#endregion
 
 				#region 报表管理
-				if(tp.MainPower == OperatePower.Count)
+				if(tp.MainPower == OperatePower.FullControl)
 				{
 					btnManage.Visible = !EmptyPrompt.Visible;
 					UpdateLayoutMenu();
@@ -132,7 +132,7 @@ namespace velleno.web
 				else
 				{
 					bool hasReports = t.ViewSetting.ReportSetting.Reports != null && t.ViewSetting.ReportSetting.Reports.Count > 1;
-					ui.SetVisibility(hasReports, btnManage, reportList);
+					ui.SetVisible(hasReports, btnManage, reportList);
 					if(hasReports)
 					{
 						UpdateLayoutMenu();
@@ -275,18 +275,18 @@ namespace velleno.web
 				if(f == null)
 					continue;
 				DbType dbt = Fields.getDbtype(f);
-                if (dbt == DbType.Double && Fields.getNumFormat(f).SpecialFormat == NumSpecialFormat.Score)
+                if (dbt == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat == NumSpecialFormat.Score)
                     dbt = DbType.String;
                 if (f.DataType == DataType.Option)
                 {
                     BaseAttribute att = (BaseAttribute)f.Argument;
-                    if (att == BaseAttribute.DepartFullName || att == BaseAttribute.RoleNames)
+                    if (att == BaseAttribute.Builder || att == BaseAttribute.LastMender)
                         dbt = DbType.String;
                 }
-				if(!(rs.ShowDetail || dbt == DbType.Double))
+				if(!(rs.ShowDetail || dbt == DbType.Decimal))
 					continue;
 
-				if(dbt == DbType.Double)
+				if(dbt == DbType.Decimal)
 				{
 					formats.Add(Fields.getNumFormat(f));
 					fieldsNum.Add(f);
@@ -389,7 +389,7 @@ namespace velleno.web
 			string footerHtml = "";
 			if(rs.ShowPrinter)
 			{
-				footerHtml += "打印：" + Users.getDisplayName(ui.UserContext.UserInfo) + "&nbsp;&nbsp;";
+				footerHtml += "打印：" + Users.getDisplayName(ui.My.UserInfo) + "&nbsp;&nbsp;";
 			}
 			if(rs.ShowPrintTime)
 			{
@@ -400,13 +400,13 @@ namespace velleno.web
 				footerHtml += DateTime.Now.ToString("g");
 			}
 			this.footer.InnerHtml = footerHtml;
-			ui.SetVisibility(true, reportTitle, dataArea, footer);
+			ui.SetVisible(true, reportTitle, dataArea, footer);
 			
 			if(!IsPostBack)
 				ViewState["curReportName"] = rs.Name;
 			up.Update();
 
-			if(this.IsPostBack && this.tp.MainPower == OperatePower.Count)
+			if(this.IsPostBack && this.tp.MainPower == OperatePower.FullControl)
 			{
 				this.btnManage.Visible = true;
 				this.upBtns.Update();
@@ -424,8 +424,8 @@ namespace velleno.web
 				DataType dt = Fields.getDataType(f);
 				if (dt == DataType.Attachment || dt == DataType.Enum ||
 					(dt == DataType.String && !f.EnEditor && f.ContentLen > 0 && f.ContentLen <= 50) ||
-					dt == DataType.Boolean || dt == DataType.Double || dt == DataType.DateTime ||
-					dt == DataType.Integer || dt == DataType.Editor || dt == DataType.Relation)
+					dt == DataType.Boolean || dt == DataType.Numeric || dt == DataType.DateTime ||
+					dt == DataType.Integer || dt == DataType.Variable || dt == DataType.Relation)
 					forGroup.Add(f);
 				if(dt != DataType.String || (f.ContentLen > 0 && f.ContentLen <= 255))
 					colFields.Add(f);
@@ -451,7 +451,7 @@ namespace velleno.web
 				{
 					ListItem li = new ListItem(f.Name, f.FieldName);
 					DbType dt = Fields.getDbtype(f);
-					if(dt == DbType.Double)
+					if(dt == DbType.Decimal)
 						li.Attributes["type"] = DataType.Integer.ToString();
 					else if(dt == DbType.DateTime)
 						li.Attributes["type"] = DataType.DateTime.ToString();
@@ -468,7 +468,7 @@ namespace velleno.web
 					string name = strs[i];
 					BaseAttribute ba = (BaseAttribute)Enum.Parse(typeof(BaseAttribute), name);
 					ListItem li = new ListItem(Fields.getBaseAttrName(ba),name);
-					if(ba == BaseAttribute.OperateTime)
+					if(ba == BaseAttribute.LastModified)
 						li.Attributes["type"] = DataType.DateTime.ToString();
 					group.Items.Add(li);
 				}
@@ -515,7 +515,7 @@ namespace velleno.web
 			foreach(Field f in colFields)
 			{
 				li1 = new ListItem(f.Name,f.FieldName);
-				li1.Selected = Fields.getDbtype(f) == DbType.Double;
+				li1.Selected = Fields.getDbtype(f) == DbType.Decimal;
 				li1.Attributes["v"] = f.FieldName;
 				this.cblFields.Items.Add(li1);
 			}
@@ -523,7 +523,7 @@ namespace velleno.web
 			cblFields.Attributes["onclick"] = "setSortItems();";
 
 			//只保留数字类型的字段
-			colFields.RemoveAll(f => Fields.getDbtype(f) != DbType.Double);
+			colFields.RemoveAll(f => Fields.getDbtype(f) != DbType.Decimal);
 
 			DropDownList[] sordDs = new DropDownList[] { ddlSort1, ddlSort2, ddlSort3, ddlSort4, ddlSort5 };
 			foreach(DropDownList sordD in sordDs)
@@ -698,12 +698,12 @@ namespace velleno.web
 						GroupInfo gp = (GroupInfo)value;
 						if(Util.IsDbNullOrNull(gp.StartValue) || Util.IsDbNullOrNull(gp.EndValue))
 							return;
-						td.InnerText = Analysis.getTimeGroupText((DateTime)gp.StartValue,(DateTime)gp.EndValue,gp.Location);
+						td.InnerText = Analysis.getTimeGroupText((DateTime)gp.StartValue,(DateTime)gp.EndValue,gp.Location,null);
 					}
 					else if(value is DateTime)
 						td.InnerText = Time.getTimeText((DateTime)value, f.DateTimeType);
 					break;
-				case DbType.Double:
+				case DbType.Decimal:
 					if(value is GroupInfo)
 					{
 						GroupInfo gp = (GroupInfo)value;
@@ -745,12 +745,12 @@ namespace velleno.web
 			{
 				HtmlTableCell td1 = new HtmlTableCell();
 				if(Power.FieldReadable(f))
-                     td1.InnerHtml = ui.makeValueHtml(f, (int)rowDetail["ID"], rowDetail[f.FieldName], false);
+                     td1.InnerHtml = ui.makeValueHtml(f, (int)rowDetail["ID"], rowDetail[f.FieldName], PhotoDisplay.None);
 				else
 					td1.InnerHtml = "<div class='hideValue'>******</div>";
                 Field realF = Fields.getRealField(f);
 				if(realF.DataType == DataType.Blob || realF.DataType == DataType.Number || (realF.DataType == DataType.String &&
-					(realF.EnEditor || realF.ContentLen <= 0 || realF.ContentLen > 20) || realF.DataType == DataType.Expand))
+					(realF.EnEditor || realF.ContentLen <= 0 || realF.ContentLen > 20) || realF.DataType == DataType.MultipleList))
 					td1.Attributes.Add("class", "left");
 				trDetail.Cells.Add(td1);
 			}
@@ -771,7 +771,7 @@ namespace velleno.web
 		/// <param name="level">所在的级</param>
 		/// <param name="totalText">合计文本标签</param>
 		/// <returns>行</returns>
-		private HtmlTableRow MakeTotalRow(HtmlTableRow trTotal, int colSpan, List<double> values, int level, string totalText, bool showTotalBg)
+		private HtmlTableRow MakeTotalRow(HtmlTableRow trTotal, int colSpan, List<decimal> values, int level, string totalText, bool showTotalBg)
 		{
 			if(colSpan > 0)
 			{
@@ -840,7 +840,7 @@ namespace velleno.web
 					if(Enum.IsDefined(typeof(TimeSpanUnit), timeSpan))
 						rg.AutoTimeSpan = (TimeSpanUnit)Enum.Parse(typeof(TimeSpanUnit), timeSpan);
 				}
-				if(dbt == DbType.Double || dbt == DbType.DateTime)
+				if(dbt == DbType.Decimal || dbt == DbType.DateTime)
 				{
 					if(rg.GroupMode == GroupMode.Specified)
 					{
@@ -932,7 +932,7 @@ namespace velleno.web
 				}
 				sv.Sort();
 			}
-			else if(dbType == DbType.Double)
+			else if(dbType == DbType.Decimal)
 			{
 				foreach(string str in strs)
 				{
@@ -978,7 +978,7 @@ namespace velleno.web
 			foreach(string str in strs)
 			{
 				string[] sts = str.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
-				stsLayout.Add(new FieldLayout(sts[0], -1, int.Parse(sts[1])));
+				stsLayout.Add(new FieldLayout(sts[0], int.Parse(sts[1])));
 			}
 			Report rs = this.MakeReportSetting();
 			rs.Name = newName;
@@ -1017,7 +1017,7 @@ namespace velleno.web
 			strCur = new System.Text.RegularExpressions.Regex("\\&").Replace(strCur, "?", 1);
 			StringBuilder sb = new StringBuilder();
 			string curReportName = this.ViewState["curReportName"] as string;
-			if(tp.MainPower == OperatePower.Count)
+			if(tp.MainPower == OperatePower.FullControl)
 			{
 				if(!string.IsNullOrEmpty(curReportName))
 				{
@@ -1029,7 +1029,7 @@ namespace velleno.web
 
 			if(t.ViewSetting.ReportSetting.Reports != null && t.ViewSetting.ReportSetting.Reports.Count > 0)
 			{
-				if(tp.MainPower == OperatePower.Count)
+				if(tp.MainPower == OperatePower.FullControl)
 					sb.AppendLine("<div></div>");
 				foreach(Report r in t.ViewSetting.ReportSetting.Reports)
 				{
@@ -1052,7 +1052,7 @@ namespace velleno.web
 			{
 				name = ui.GetDefaultLayout(t.ViewSetting.ReportSetting.DefaultLayoutRules, t.ViewSetting.ReportSetting.DefaultReport);
 			}
-			return t.ViewSetting.ReportSetting.GetReport(name);
+			return t.ViewSetting.ReportSetting.FindReport(name);
 		}
 		/// <summary>
 		/// 绑定报表管理表格
@@ -1137,9 +1137,9 @@ namespace velleno.web
 			}
 
 			DbType dt = Fields.getDbtype(f);
-			bool numScore = group != null && (dt == DbType.Double || dt == DbType.DateTime) && group.GroupMode != GroupMode.All;
+			bool numScore = group != null && (dt == DbType.Decimal || dt == DbType.DateTime) && group.GroupMode != GroupMode.All;
 
-			int width = ui.getFieldWidth(f, false, dictLayout);
+			int width = Fields.getFieldWidth(f, false, dictLayout);
 			if(!numScore)
 				return width;
 			return width * 2 + 4;
@@ -1157,11 +1157,11 @@ namespace velleno.web
 			bool numScore = group != null && group.GroupMode != GroupMode.All;
 			if(numScore)
 			{
-				DbType dt = Fields.getAttrDbType(ba.ToString());
-				numScore = (dt == DbType.Double || dt == DbType.DateTime);
+				DbType dt = Fields.getAttrDbType(ba);
+				numScore = (dt == DbType.Decimal || dt == DbType.DateTime);
 			}
 
-			int width = ui.getAttrFieldWidth(ba);
+			int width = Fields.getAttrFieldWidth(ba);
 			if(!numScore)
 				return width;
 			return width * 2 + 4;
@@ -1185,7 +1185,7 @@ namespace velleno.web
 			ReportSetting rs;
 			Report orgPublicReport;
 
-			string argument = Request.Form[this.postEventArgumentID];
+			string argument = Request.Form[postEventArgumentID];
 			if(argument.IndexOf('_') > 0)
 			{
 				string[] strs = argument.Split(new char[] { '_' });
