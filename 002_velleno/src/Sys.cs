@@ -499,7 +499,8 @@ namespace velleno
             // The whole settings object lives in one binary-serialized row keyed 'Vars'. Renaming
             // or removing members of EnvironmentVars can break reading rows that were already
             // stored.
-            var vars = Util.BinDeserialize<EnvironmentVars>(db.ExecuteScalar(CommandType.Text, "select BinValue from Vars where [Key] = 'Vars'"));
+            // A database without stored settings (a new one) gets the defaults below as well.
+            var vars = Util.BinDeserialize<EnvironmentVars>(db.ExecuteScalar(CommandType.Text, "select BinValue from Vars where [Key] = 'Vars'")) ?? new EnvironmentVars();
 
             if(vars != null)
             {
@@ -537,11 +538,7 @@ namespace velleno
                 return vars;
             }
 
-            // Only reached when the query yields no stored blob: no row, or a value that
-            // deserializes to null. None of the defaults above are applied here, so properties
-            // such as RootDirName, TempletOrders or WorkFlow stay null and callers that
-            // dereference them will throw.
-            return new EnvironmentVars();
+            return vars;
         }
     }
 }
