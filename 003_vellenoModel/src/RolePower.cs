@@ -44,6 +44,9 @@ namespace velleno.Model
 
         public WeixinPower WeixinPower { get; set; }
 
+        /// <summary>下载权限（附件、目录文件）</summary>
+        public DownloadPower DownloadPower { get; set; }
+
         public FeishuPower FeishuPower { get; set; }
 
         public AiPower AiPower { get; set; }

@@ -23,6 +23,9 @@ namespace velleno.Model
         /// </summary>
         public OperatePower MainPower { get; set; }
 
+        /// <summary>可下载记录的文件</summary>
+        public bool Download { get; set; }
+
         /// <summary>
         /// 阅读级别，可以阅读密级不高于它的记录；-1 表示不能阅读他人的记录
         /// </summary>

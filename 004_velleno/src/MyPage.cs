@@ -40,6 +40,12 @@ namespace velleno
             Response.Redirect("~/prompt.aspx?type=" + type + "&returnUrl=" + Server.UrlEncode(returnUrl) + "&msg=" + Server.UrlEncode(Util.EncodeBase64(msg)));
         }
 
+        /// <summary>Registers a start-up script under the key, in a partial update too.</summary>
+        protected void RegScript(string script, string key)
+        {
+            ScriptManager.RegisterStartupScript(this, GetType(), key, script, true);
+        }
+
         protected void AsyncError(object sender, AsyncPostBackErrorEventArgs e)
         {
             var sm = sender as ScriptManager;

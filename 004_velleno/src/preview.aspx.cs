@@ -63,7 +63,7 @@ namespace velleno
                     // DatabaseType inserted.
                     if (Util.LaxEquals(bizDir, "temp"))
                         url = bizDir + "/" + fileName;
-                    else url = bizDir + "/" + DatabaseType.ToString() + "/" + fileName;
+                    else url = bizDir + "/" + Sys.DatabaseType.ToString() + "/" + fileName;
 
                     // tid and sign are passed through unchanged so the image request carries the
                     // same credentials.
@@ -117,16 +117,16 @@ namespace velleno
             switch (type)
             {
                 case "uploadfiles":
-                    return combineInside(Path.Combine(AppPath, "UploadFiles", DatabaseType.ToString()), fileName);
+                    return combineInside(Path.Combine(AppPath, "UploadFiles", Sys.DatabaseType.ToString()), fileName);
                 case "files":
-                    return combineInside(Path.Combine(AppPath, "Files", DatabaseType.ToString()), fileName);
+                    return combineInside(Path.Combine(AppPath, "Files", Sys.DatabaseType.ToString()), fileName);
                 case "infoattach":
-                    return combineInside(Path.Combine(AppPath, "InfoAttach", DatabaseType.ToString()), fileName);
+                    return combineInside(Path.Combine(AppPath, "InfoAttach", Sys.DatabaseType.ToString()), fileName);
                 case "temp":
                     return combineInside(Path.Combine(AppPath, "Temp"), fileName);
                 // Unlike fileService, an unknown dir falls back to UploadFiles.
                 default:
-                    return combineInside(Path.Combine(AppPath, "UploadFiles", DatabaseType.ToString()), fileName);
+                    return combineInside(Path.Combine(AppPath, "UploadFiles", Sys.DatabaseType.ToString()), fileName);
             }
         }
 
