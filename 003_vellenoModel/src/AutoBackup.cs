@@ -9,6 +9,14 @@ namespace velleno.Model
     [Serializable]
     public class AutoBackup
     {
+        /// <summary>
+        /// 新的设置每天备份一次
+        /// </summary>
+        public AutoBackup()
+        {
+            LoopCycle = new LoopCycle { Quantity = 1, TimeUnit = TimeSpanUnit.Day };
+        }
+
         public bool Enabled { get; set; }
 
         /// <summary>
