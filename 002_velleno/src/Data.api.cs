@@ -46,9 +46,9 @@ namespace velleno
             var result = new Dictionary<string, object>();
             foreach (string name in fieldNames)
             {
-                Field f = Fields.getField(t.ID, name);
-                BaseAttribute ba;
-                bool isAttr = f == null && Enum.TryParse(name, out ba);
+                // An attribute (Builder, LastModified...) is read from the record itself, not as a field.
+                bool isAttr = Enum.IsDefined(typeof(BaseAttribute), name);
+                Field f = isAttr ? null : Fields.getField(t.ID, name);
                 if (f == null && !isAttr) continue;
                 object value = null;
                 int count = 0;
@@ -65,6 +65,17 @@ namespace velleno
                 result[name] = fun == ComputeFunction.求记录数 ? (object)count : value;
             }
             return result;
+        }
+
+        /// <summary>
+        /// The SQL aggregate of a compute function: its first declared name (sum, avg, max...), as the later names
+        /// (求和, Sum...) share its value and ToString may give any of them.
+        /// </summary>
+        internal static string SqlFunctionName(ComputeFunction fun)
+        {
+            foreach (var field in typeof(ComputeFunction).GetFields(System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Static))
+                if ((ComputeFunction)field.GetValue(null) == fun) return field.Name;
+            return fun.ToString();
         }
 
         static object getObjItemAttr(ObjItem o, string name)

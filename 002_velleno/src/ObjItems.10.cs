@@ -282,7 +282,8 @@ namespace velleno
         //删除（单记录（编号前端源码可见）批量操作）后由过程更新
         public static void RemoveObjIndex(int tid, string ids)
         {
-            if (HttpContext.Current.Session["CurObjIndexes"] != null)
+            // A request without a session (the REST API) has no cached index list to update.
+            if (HttpContext.Current.Session != null && HttpContext.Current.Session["CurObjIndexes"] != null)
             {
                 List<ObjIndex> list = ((DataIndexCache)HttpContext.Current.Session["CurObjIndexes"]).ObjIndexes;
                 // The ids are wrapped in commas so a match is whole-word. "1,23" becomes ",1,23,",
@@ -434,7 +435,7 @@ namespace velleno
         //清空缓存的记录索引
         public static void ClearObjIndexCache()
         {
-            HttpContext.Current.Session.Remove("CurObjIndexes");
+            if (HttpContext.Current.Session != null) HttpContext.Current.Session.Remove("CurObjIndexes");
         }
 
         //改变数据记录索引缓存

@@ -328,7 +328,7 @@ namespace velleno
                 }
                 // Dynamic fields are aggregated too, though they are left out of the inner select,
                 // since ProcessDynamicField adds them to the inner query.
-                sbSelect.Append(fun.ToString() + "([" + fname + "]) as _" + fname + ",");
+                sbSelect.Append(SqlFunctionName(fun) + "([" + fname + "]) as _" + fname + ",");
             }
             sqL = sqL.TrimEnd(new char[] { ',' });
             string sql = "select " + sqL + " from [" + t.TableName + "]";
@@ -355,7 +355,8 @@ namespace velleno
             else
             {
                 //若基于缓存
-                if (System.Web.HttpContext.Current.Session["CurObjIndexes"] != null)
+                // A request without a session (the REST API) has no cached index list.
+                if (System.Web.HttpContext.Current.Session != null && System.Web.HttpContext.Current.Session["CurObjIndexes"] != null)
                 {
                     List<ObjIndex> indexes = ((DataIndexCache)System.Web.HttpContext.Current.Session["CurObjIndexes"]).ObjIndexes;
                     // The cached index list is used only when it is small and comes entirely from

@@ -146,10 +146,13 @@ namespace velleno
         public static bool Protected(ObjItem objItem, SecOptions sec, Operate protectMode)
         {
             // Add, export and import ignore the record and its condition and depend only on the
-            // flag and the role exemption. Edit, delete and sort fall through to the exemption and
-            // condition checks below only when their flag is set.
+            // flag and the role exemption. Read, edit, delete and sort fall through to the exemption
+            // and condition checks below only when their flag is set.
             switch (protectMode)
             {
+                case Operate.Read:
+                    if (!sec.DisRead) return false;
+                    break;
                 case Operate.EditRecord:
                     if (!sec.DisEdit) return false;
                     break;

@@ -12,10 +12,11 @@ namespace velleno.Model
         {
         }
 
-        public FileItem(string name, string file)
+        /// <summary>The stored file first, then its display name, as ui.ToFiles and KbKnowledge make one.</summary>
+        public FileItem(string file, string name)
         {
-            Name = name;
             File = file;
+            Name = name;
         }
 
         public string Name { get; set; }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Net;
 using System.Net.Http;
 using System.Web;
@@ -68,7 +69,8 @@ namespace velleno.api
                 string msg;
                 var added = Data.saveObjItems(tid, null, new List<Dictionary<string, object>> { record }, dirid, out msg, DateTime.Now);
                 if (added.Count == 0) return Helper.getResponse(this, ErrCode.操作失败, msg);
-                var rid = added[0].RecordID;
+                // The list holds the records the user saved in the same second: the new one is the last.
+                var rid = added.Max(i => i.RecordID);
                 return Helper.getResponse(this, new ae<int, string>(rid, Helper.baseUrl + "api/" + tid + "/" + rid), null, HttpStatusCode.Created);
             }
             catch (Exception ex)
@@ -128,11 +130,12 @@ namespace velleno.api
         {
             var r = new Dictionary<string, object>
             {
-                { BaseAttribute.ID.ToString(), o.ID },
-                { BaseAttribute.Builder.ToString(), o.Builder },
-                { BaseAttribute.LastMender.ToString(), o.LastMender },
-                { BaseAttribute.LastModified.ToString(), o.LastModified },
-                { BaseAttribute.SecLevel.ToString(), o.SecLevel }
+                // Named as the attributes' first names (an aliased enum value has no reliable ToString).
+                { "ID", o.ID },
+                { "Builder", o.Builder },
+                { "LastMender", o.LastMender },
+                { "LastModified", o.LastModified },
+                { "SecLevel", o.SecLevel }
             };
             if (o.Data != null)
                 foreach (var kv in o.Data)

@@ -22,10 +22,15 @@ CREATE TABLE [Templets] ([ID] AUTOINCREMENT PRIMARY KEY, [Name] TEXT(255) NOT NU
 
 CREATE TABLE [Fields] ([ID] AUTOINCREMENT PRIMARY KEY, [Name] TEXT(255) NOT NULL, FieldName TEXT(255) NOT NULL,
   DataType BYTE DEFAULT 0, ContentLen INTEGER DEFAULT 0, EnEditor YESNO DEFAULT false, AllowNull YESNO DEFAULT true,
-  AllowRepeat YESNO DEFAULT true, DefaultVal MEMO, Options MEMO, SecLevel INTEGER DEFAULT 0, TempletID INTEGER DEFAULT 0,
+  AllowRepeat YESNO DEFAULT true, DefaultVal MEMO, Options MEMO, SecLevel BYTE DEFAULT 0, TempletID INTEGER DEFAULT 0,
   InnerLink IMAGE, AutoComplete IMAGE, Formula MEMO, Query IMAGE, Visible YESNO DEFAULT true,
   ColIndex_Display INTEGER DEFAULT 0, RowIndex_Display INTEGER DEFAULT 0, ColIndex_MultiRowEdit INTEGER DEFAULT 0,
   ColWidth_MultiRowEdit INTEGER DEFAULT 0, RowIndex_Design INTEGER DEFAULT 0, RowIndex_SingleColEdit INTEGER DEFAULT 0);
+
+-- The columns every form's data table starts with: Templets copies them when a form is created
+-- ("select * into [table] from Tem_Init where 1 <> 1"); the form's fields are added to that copy.
+CREATE TABLE [Tem_Init] ([ID] AUTOINCREMENT PRIMARY KEY, DirID INTEGER DEFAULT 0, SecLevel BYTE DEFAULT 0,
+  Builder TEXT(255), LastMender TEXT(255), LastModified DATETIME);
 
 -- Permissions of roles on forms, directories and the system.
 CREATE TABLE [TempletPower] (TempletID INTEGER NOT NULL, [Role] TEXT(255) NOT NULL, Power BYTE DEFAULT 0,
