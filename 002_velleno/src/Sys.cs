@@ -513,6 +513,7 @@ namespace velleno
                 if(vars.DirOrders == null) vars.DirOrders = new DirOrders();
                 if(vars.WorkFlow == null) vars.WorkFlow = new WorkFlowVars();
                 if(vars.AutoBackup == null) vars.AutoBackup = new AutoBackup();
+                else if(vars.AutoBackup.LoopCycle == null) vars.AutoBackup.LoopCycle = new AutoBackup().LoopCycle;
                 if(vars.PublicUrls == null) vars.PublicUrls = new Dictionary<UrlType, string>();
                 if(vars.SmsSetting == null) vars.SmsSetting = new SmsSetting();
                 if(vars.Weixin == null) vars.Weixin = new Weixin();
