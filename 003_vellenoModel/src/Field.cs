@@ -15,6 +15,8 @@ namespace velleno.Model
     {
         public Field()
         {
+            Name = string.Empty;
+            Options = new List<string>();
             AllowNull = true;
             AllowRepeat = true;
             Visible = true;

@@ -24,7 +24,7 @@ namespace velleno {
 
     public static void BindDataTypeList(ListControl list) {
       list.Items.Clear();
-      foreach(DataType type in Enum.GetValues(typeof(DataType))) {
+      foreach(DataType type in new HashSet<DataType>((DataType[])Enum.GetValues(typeof(DataType)))) {// each type once, though it has several names
         list.Items.Add(new ListItem(getDataTypeName(type), type.ToString()));
       }
     }
