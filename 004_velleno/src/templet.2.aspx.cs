@@ -472,7 +472,7 @@ namespace velleno
                 if (src == cbAc) enAutoComplete.Checked = cbAc.Checked;
                 else if (enAutoComplete.Checked && ui.AllowPopHelp("autocomplete"))
                     pop.RegisterScript("ShowPopHelp('AutoComplete', 0);");
-                cbAc.Checked = true;
+                cbAc.Checked = enAutoComplete.Checked;
                 if (src.Checked) this.FillAcFields(null, null);
             }
         }

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="Backup.aspx.cs" Inherits="velleno.web.Backup" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.Backup" EnableViewStateMac="false" EnableEventValidation="false" %>
 <%@ Register Assembly="AjaxControlToolkit" Namespace="AjaxControlToolkit" TagPrefix="ajax" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
@@ -10,7 +10,7 @@
 </head>
 <body>
     <form id="form1" runat="server">
-    <asp:ScriptManager ID="s1" runat="server" AsyncPostBackTimeout="1200" EnablePageMethods="true">
+    <asp:ScriptManager ID="s1" runat="server" AsyncPostBackTimeout="1200" EnablePageMethods="true" OnAsyncPostBackError="AsyncError">
         <Scripts>
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
@@ -25,11 +25,16 @@
                         <li>　　　<asp:CheckBox ID="cbCleanFiles" runat="server" Checked="true" Text="清理垃圾文件" /></li>
                         <li>　　　<asp:CheckBox ID="cbDelThumbs" runat="server" Text="清空系统缩略图缓存" /></li>
                         <li>　　　<asp:CheckBox ID="cbDelInactiveAnonys" runat="server" Checked="true" Text="清除最近30天内未访问本系统的匿名用户数据" /></li>
+                        <li>　　　<asp:CheckBox ID="cbLog" runat="server" Text="清除用户操作日志" /></li>
                     </ul>
                     <br />
                     <asp:UpdatePanel ID="upClean" runat="server" UpdateMode="Conditional" RenderMode="Inline">
                         <ContentTemplate>
                         <asp:Button ID="btnExe" runat="server" OnClientClick="return doClean();" CssClass="btn" Width="66px" Text="开始清理" OnClick="ExeClean" />
+                        <span id="liInit" runat="server"><span id="init" runat="server">
+                            <input type="button" id="initDemo" runat="server" class="btn" value="初始化为演示版" onserverclick="initAs" />
+                            <input type="button" id="initNew" runat="server" class="btn" value="初始化为全新系统" onserverclick="initAs" />
+                        </span></span>
                     </ContentTemplate>
                     </asp:UpdatePanel>
                  </span>
@@ -57,6 +62,8 @@
                 <asp:Button ID="btnRestartApp" runat="server" CssClass="btn" Width="90px" OnClientClick="setUpg(true,'loading3','btns3');" Text="重新启动系统" OnClick="RestartApp" />
                 <asp:Button ID="btnSwitchDatabase" runat="server" OnClientClick="return confirm('切换数据库意味着将当前系统切换到以另一套数据库为基础的完全独立的系统，这会导致当前所有用户及设置等完全失效！\n确定要切换数据库吗？');" CssClass="btn" Width="78px" Text="切换数据库" OnClick="SwitchDatabase" />
                 <asp:Button ID="btnDbZip" runat="server" OnClientClick="return confirm('确定要压缩数据库吗？');" CssClass="btn" Width="78px" Text="压缩数据库" OnClick="ZipDatabase" />
+                <asp:Button ID="btnDb" runat="server" CssClass="btn" Text="下载调试数据" OnClientClick="setUpg(true,'loading3','btns3');" OnClick="BackupDB" />
+                <asp:Button ID="viewErrLog" runat="server" CssClass="btn" Text="查看错误日志" OnClientClick="window.open('ErrorLog.txt');return false;" />
                 </div>
             </div>
         </ContentTemplate>

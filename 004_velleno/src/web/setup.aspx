@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="setup.aspx.cs" Inherits="velleno.web.setup" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.setup" EnableEventValidation="false" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -7,7 +7,7 @@
 </head>
 <body style="margin:3em 8%;font-size:9pt;font-family:Arial;">
     <form id="form1" runat="server">
-        <asp:ScriptManager ID="s1" runat="server" AsyncPostBackTimeout="300">
+        <asp:ScriptManager ID="s1" runat="server" AsyncPostBackTimeout="300" OnAsyncPostBackError="AsyncError">
             <Scripts>
                 <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
             </Scripts>
@@ -32,10 +32,11 @@
                             </asp:UpdatePanel>
                         </td>
                     </tr>
+                    <tr><td></td><td class="description"><span id="sqlTool" runat="server">没有SQL Server？<a id="sqlLink" runat="server" target="_blank">下载 SQL Server Express</a></span></td></tr>
                     <tr><td align="right">身份验证：</td><td><asp:DropDownList ID="ddlAuthmodes" runat="server" Width="206px">
                         <asp:ListItem Value="windows" Selected="True" Text="Windows 身份验证"></asp:ListItem>
                         <asp:ListItem Value="sqlserver" Text="SQL Server 身份验证"></asp:ListItem>
-                    </asp:DropDownList></td></tr>
+                    </asp:DropDownList> <span id="authTxt" runat="server" class="description"></span></td></tr>
                     <tr id="trName" style="display:none"><td align="right">用户名：</td><td><asp:TextBox ID="tbUserName" runat="server" Width="200px"></asp:TextBox></td></tr>
                     <tr id="trPass" style="display:none"><td align="right">密　码：</td><td><asp:TextBox ID="tbPassword" runat="server" TextMode="Password" Width="200px"></asp:TextBox></td></tr>
                 </table>

@@ -1,212 +1,118 @@
-<%@ Page Language="C#" AutoEventWireup="true" ValidateRequest="false" EnableViewStateMac="true" EnableEventValidation="false" CodeBehind="templets.aspx.cs" Inherits="velleno.web.templets" %>
-
-<%@ Register Src="UserControls/FileUploader.ascx" TagName="FileUploader" TagPrefix="uc1" %>
-<%@ Register Src="UserControls/pop.ascx" TagName="pop" TagPrefix="uc2" %>
+<%@ Page Language="C#" AutoEventWireup="true" ValidateRequest="false" EnableViewStateMac="true" EnableEventValidation="false" Inherits="velleno.templets" %>
+<%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="templets">
 <head runat="server">
     <title></title>
-    <meta http-equiv="X-UA-Compatible" content="IE=7" />
-
     <script type="text/javascript" src="js/comm.js"></script>
     <script type="text/javascript" src="ckeditor/ckeditor.js"></script>
     <script type="text/javascript" src="js/templets.js"></script>
 </head>
 <body>
     <form id="form1" runat="server">
-    <asp:HiddenField ID="curFolderId" runat="server" />
-    <asp:HiddenField ID="curTempletId" runat="server" />
-    <asp:HiddenField ID="selectedTids" runat="server" />
-    <asp:HiddenField ID="pasteSource" runat="server" />
-    <asp:ScriptManager ID="s1" runat="server" EnablePageMethods="true" AsyncPostBackTimeout="1200">
-        <Scripts>
-            <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
-        </Scripts>
-    </asp:ScriptManager>
-    <div class="menu" id="objMenu">
-        <a accesskey="O" href="#" runat="server" id="Open" onserverclick="ShowData">打开</a>
-        <a accesskey="A" href="#" onclick="toAddData()" id="appendData" runat="server">添加　　　 Alt+A</a>
-        <a accesskey="S" href="#" onclick="return Search();" runat="server" id="Search">搜索 　　　Alt+S</a>
-        <a accesskey="D" href="#" onclick="return design()" id="design" runat="server">设计 　　　Alt+D</a>
-        <a accesskey="E" href="#" runat="server" id="export" onserverclick="ExportTemplet">导出　　　 Alt+E</a>
-        <div></div>
-        <a accesskey="T" href="#" onclick="return setSource()" id="cut" runat="server">剪切　　　 Alt+T</a>
-        <a accesskey="C" href="#" onclick="return setSource()" id="copy" runat="server">复制　　　 Alt+C</a>
-        <a accesskey="X" href="#" onclick="return del()" id="del" runat="server">删除 　　　Alt+X</a>
-        <a accesskey="N" href="#" onclick="return rename()" id="rename" runat="server">重命名　　 Alt+N</a>
-        <a accesskey="B" href="#" runat="server" id="fastFilter" onserverclick="ShowFastFilter">快捷筛选　 Alt+B</a>
-        <a accesskey="F" href="#" runat="server" id="filtersAdmin">过滤器　　 Alt+F</a>
-        <a href="#" onclick="shortcutAdded()" runat="server" id="shortcut" onserverclick="AddShortcut">添加快捷方式</a>
-        <div></div>
-        <a accesskey="M" href="#" runat="server" id="dataManage" onserverclick="ShowDataManage">数据管理　 Alt+M</a>
-        <a accesskey="P" href="#" runat="server" id="showPower" onserverclick="ShowPower">权限 　　　Alt+P</a>
-        <a accesskey="R" href="#" runat="server" id="showAttributes" onserverclick="ShowAttributes">属性 　　　Alt+R</a>
-    </div>
-    <div class="menu" id="folderMenu" runat="server">
-        <a accesskey="O" href="#" onclick="return openFolder()">打开 　　　Alt+O</a>
-        <a accesskey="D" href="#" onclick="return confirm('确定删除该文件夹吗？');" runat="server" id="delFolder" onserverclick="DelFolder">删除 　　　Alt+D</a>
-        <a accesskey="N" href="#" onclick="return renameFolder()" runat="server" id="renameDir">重命名　　 Alt+N</a>
-    </div>
-    <div class="menu" id="bodyMenu" runat="server">
-        <a accesskey="B" href="#" onclick="return setSelected()" id="backupSelected" runat="server" onserverclick="DataBackup">备份选中数据 Alt+B</a>
-        <a accesskey="R" href="#" id="restore" runat="server" onserverclick="showRestore">从备份中恢复 Alt+R</a>
-        <span id="forTemplet" runat="server">
-        <a accesskey="A" href="#" onclick="return addTemplet()">添加模板　 　Alt+A</a>
-        <a accesskey="I" href="#" id="import" runat="server" onserverclick="showRestore">导入模板　　 Alt+I</a>
-        <a accesskey="E" href="#" onclick="return setSelected()" id="exportSelected" runat="server" onserverclick="ExportTemplet">导出选中模板 Alt+E</a>
-        <a accesskey="F" href="#" id="exportAll" runat="server" onserverclick="ExportTemplet">导出所有模板 Alt+F</a>
-        <div></div>
-        <a accesskey="T" href="#" onclick="return setSource()" id="cutSelected" runat="server">剪切选中模板 Alt+T</a>
-        <a accesskey="P" href="#" id="paste" runat="server" onserverclick="Paste">粘贴　 　　　Alt+P</a>
-        <a accesskey="C" href="#" onclick="return addFolder();">新建文件夹　 Alt+C</a>
-        </span>
-    </div>
-    <asp:UpdatePanel ID="upSortMenus" runat="server" RenderMode="Inline" UpdateMode="Conditional">
-        <ContentTemplate>
-        <div id="sub_sort" runat="server" class="menu" onmouseout="hideSubMenu(this)">
-            <a accesskey="N" href="#" id="byName" runat="server" onserverclick="Sort">名称　 　　　Alt+N</a>
-            <a accesskey="T" href="#" id="byTime" class="Ascending" runat="server" onserverclick="Sort">创建时间 　　Alt+T</a>
-        </div>
-     </ContentTemplate>
-    </asp:UpdatePanel>
-    <div class="menu" id="sub_filters"></div>
-    <div id="filters" runat="server"></div>
-    <uc2:pop ID="power" Width="420" HideOnOkClientClick="false" OnClientUpdated="setReadCond();" HelpSubject="power" OnOkClick="savePowers" runat="server">
-    <ContentTemplate>
-        <fieldset><legend>角色：<asp:DropDownList ID="roles" runat="server" AutoPostBack="true" OnSelectedIndexChanged="InitPower" /></legend>
-            <div style="padding:0.5em 3px 3px 0">
-            <asp:CheckBox ID="cbFullPower" runat="server" Text="完全控制" />
-            <div id="rwPower" style="padding-left:20px">
-                浏览权限：<span style="+margin-left:4px"><asp:DropDownList ID="ddlReadPower" runat="server"></asp:DropDownList></span>&nbsp;<asp:CheckBox ID="cbReadCond" Text="仅允许浏览符合条件的记录：" runat="server" /><a href="javascript:void(0);" onclick="return ShowFilter(this);">设置条件</a><img src="images/what.gif" alt="如何设置浏览权限？" onclick="What('SecLevel')" class="what" /><br />
-                编辑权限：<asp:RadioButton runat="server" ID="rbNo" Text="无" GroupName="editPower" /><asp:RadioButton runat="server" ID="rbAll" Text="全部字段" GroupName="editPower" /><asp:RadioButton runat="server" ID="rbSome" Text="指定字段" GroupName="editPower" />
-                        <fieldset id="fsMaintainField">
-                        <asp:CheckBoxList ID="cblFields" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"></asp:CheckBoxList>
-                </fieldset>
-                <span id="spanOptions"><asp:CheckBox ID="cbEnAdd" Text="允许添加记录" runat="server" />　<asp:CheckBox ID="cbProtOthers" Text="禁止编辑他人添加的记录" runat="server" /></span>
-            </div>
-            </div>
-        </fieldset>
-        <asp:CheckBox ID="cbApplyToAll" Text="应用到所有角色" runat="server" />
-    </ContentTemplate>
-    </uc2:pop>
-    <uc2:pop ID="attr" HelpSubject="templets" HideOnOkClientClick="false" Width="400" OnOkClick="saveAttributes" runat="server">
-    <ContentTemplate>
-    <AjaxControlToolkit:TabContainer ID="tabs" runat="server">
-        <AjaxControlToolkit:TabPanel ID="tab1" runat="server" HeaderText="常规">
-        <ContentTemplate>
-            默认浏览视图：<asp:DropDownList ID="ddlViews" runat="server">
-            </asp:DropDownList><br />
-            默认排序方式：<asp:DropDownList ID="ddlSort" runat="server">
-            </asp:DropDownList><asp:DropDownList ID="ddlfx" runat="server">
-                <asp:ListItem Value="ASC">从小到大</asp:ListItem>
-                <asp:ListItem Value="DESC">从大到小</asp:ListItem>
-            </asp:DropDownList><br />
-            默认保存目录：<asp:RadioButton ID="rbDir" GroupName="DefaultDir" runat="server" Text="" /><a href="#" title="点击选择目录" onclick="return showDirTree()" id="aDefaultDir" runat="server" onserverclick="DirChanged"></a>
-                <asp:RadioButton ID="rbNone" GroupName="DefaultDir" Text="不关联到目录" runat="server" /><br />
-            主标识：<asp:DropDownList ID="fieldList_m" runat="server"></asp:DropDownList><img src="images/what.gif" alt="查看解释" onclick="What('FirstIden')" class="what" /><br />
-            副标识：<asp:DropDownList ID="fieldList_s" runat="server"></asp:DropDownList><img src="images/what.gif" alt="查看解释" onclick="What('SecondIden')" class="what" />
-            <div id="aboutEshop" runat="server">
-                <div class="sepline"></div>
-                <asp:CheckBox ID="cbEShop" Text="启用电子商务功能" runat="server" OnCheckedChanged="cbEShop_changed" OnLoad="cbEShop_changed" AutoPostBack="True" />
-                <asp:Literal ID="lblPrice" Text=" - 价格字段：" runat="server"></asp:Literal><asp:DropDownList ID="ddlPrice" runat="server">
-                </asp:DropDownList>
-            </div>
-        </ContentTemplate>
-        </AjaxControlToolkit:TabPanel>
-        <AjaxControlToolkit:TabPanel ID="tab2" runat="server" HeaderText="数据保护">
-        <ContentTemplate>
-            <fieldset id="safe"><legend>保护方式</legend>
-                <asp:CheckBox ID="cbDisRead" Text="禁止浏览" runat="server" />&nbsp;
-                <asp:CheckBox ID="cbDisEdit" Text="禁止编辑" runat="server" />&nbsp;
-                <asp:CheckBox ID="cbDisDel" Text="禁止删除" runat="server" />
-            </fieldset>
-            <asp:CheckBox ID="cbRange" Text="仅保护符合条件的记录：" runat="server" /><a href="javascript:void(0);" onclick="return ShowFilter(this);">设置条件</a><br />
-            <br />
-            <fieldset><legend>其它选项</legend>
-                <asp:CheckBox ID="cbDisAdd" Text="禁止添加/导入数据" runat="server" />&nbsp; <asp:CheckBox ID="cbDisExport" Text="禁止导出/备份数据" runat="server" />
-                                <asp:CheckBoxList ID="cblRoles" runat="server" RepeatLayout="Flow" RepeatDirection="Horizontal"></asp:CheckBoxList>                
-            </fieldset>
-        </ContentTemplate>
-        </AjaxControlToolkit:TabPanel>
-    </AjaxControlToolkit:TabContainer>
-    </ContentTemplate>
-    </uc2:pop>
-    <uc2:pop ID="ff" Width="450" HideOnOkClientClick="false" OnClientCanel="$('#curFilterTid').val('');" OnOkClientClick="return checkCond();" OnClientUpdated="InitFilter('ff_popup');" HelpSubject="fastFilter" OnOkClick="doFilter" runat="server">
-    <ContentTemplate>
-        <asp:HiddenField ID="curFilterTid" runat="server" />
-        <ul id="ulFilter" runat="server"></ul>
-        <a href="#" onclick="return SaveSC();" class="saveasShortcut">保存为快捷方式</a><span id="saveShortcut" class="hidden">：<asp:TextBox ID="tbShortcutName" runat="server" /><asp:ImageButton ID="saveShortcut" runat="server" ToolTip="保存" ImageAlign="AbsMiddle" OnClick="SaveasShortcut" ImageUrl="images/saveShortcut.gif" /></span>
-        <AjaxControlToolkit:TextBoxWatermarkExtender TargetControlID="tbShortcutName" WatermarkText="输入快捷方式名称" WatermarkCssClass="gray" runat="server" />
-    </ContentTemplate>
-    </uc2:pop>
-    <uc2:pop ID="dm" ShowOkButton="false" OnClientUpdated="try{initLytebox();}catch(e){}" CanelButtonText="关闭" Width="412" runat="server">
-    <ContentTemplate>
-        <fieldset id="fsData" runat="server"><legend>数据管理</legend>
-            <div class="pad">
-                <asp:Button ID="backup" runat="server" class="btn" Text="备份" OnClick="DataBackup" />
-                <asp:Button ID="clearAll" runat="server" OnClick="ClearAll" Text="清空" OnClientClick="return confirm('该操作将会清空所有基于此模板的数据，且不可恢复。请务必慎重!\n确定要全部清空吗？');" CssClass="btn" />
-                <asp:Button ID="removeTo" runat="server" OnClientClick="return showDirTree()" OnClick="RemoveTo" CssClass="btn" Text="移到指定目录" Width="90px" />
-            </div>
-        </fieldset><br />
-        <fieldset id="fsIO" runat="server"><legend>数据交换</legend>
-            <div class="pad">
-                <input type="button" id="uploadXls" onclick="return false;" class="btn" style="width:66px" value="导入Excel" runat="server" />
-                <asp:Button ID="btnToExcel" runat="server" OnClick="ToExcel" Text="导出Excel" Width="72px" ToolTip="将数据导出到一个Excel文件" class="btn" />
-                <asp:Button ID="excel" runat="server" OnClick="MakeExcelTemplet" Text="下载Excel表单" Width="94px" ToolTip="下载Excel表单以批量录入可供导入的数据" class="btn" />
-                <div id="fu"><input id="xlsToUpload" runat="server" type="file" contenteditable="false" name="xlsToUpload" title="从一个Excel文件或包含Excel文件的ZIP文件包导入，并用于更新或追加数据" onchange="return xlsFileUpload();" /></div>
-            </div>
-        </fieldset><br />
-        <fieldset id="update" runat="server">
-            <legend>批量更新：<asp:DropDownList ID="ddlFieldsForUpdate" OnSelectedIndexChanged="SetEditControls" AutoPostBack="true" runat="server"></asp:DropDownList></legend>
-            <div id="editArea" style="padding:2px" runat="server">
-            <asp:TextBox ID="_tb" Width="99%" Visible="false" runat="server" />
-            <span id="ddlspan" visible="false" runat="server"><asp:Literal ID="ddltext" runat="server"></asp:Literal><asp:DropDownList ID="_ddl" runat="server"></asp:DropDownList></span>
-            <asp:CheckBox ID="_cb" runat="server" Visible="false" />
-            <asp:CheckBoxList ID="_cbl" runat="server" Width="100%" RepeatDirection="Horizontal" RepeatLayout="Flow" Visible="false"></asp:CheckBoxList>
-            <asp:RadioButtonList ID="_rbl" runat="server" Width="100%" RepeatLayout="Flow" RepeatDirection="Horizontal" Visible="false"></asp:RadioButtonList>
-            <asp:TextBox ID="_ck" runat="server" CssClass="ck" TextMode="MultiLine" Visible="false"></asp:TextBox>
-            <uc1:FileUploader ID="_uploader" runat="server" Visible="false" />
-            <table id="_hl" runat="server" cellspacing="0" style="table-layout:fixed;width:98%" visible="false">
-                <tr><td style="width:60px">链接文字：</td><td><asp:TextBox ID="_tbText" Width="99%" runat="server" /></td></tr>
-                <tr><td>链接地址：</td><td><asp:TextBox ID="_tbUrl" Width="99%" runat="server" /></td></tr>
-            </table>
-            </div>
-        </fieldset>
-        <table id="updateFilter" runat="server">
-            <tr>
-        <td>
-            <asp:CheckBox ID="cbFilter" runat="server" Text="仅更新符合条件的记录：" /><a href="javascript:void(0);" onclick="return ShowFilter(this);">设置条件</a>
-        </td>
-        <td align="right">
-            <asp:Button ID="btnUpdate" runat="server" Text="更新" OnClientClick="return doConfirm();" OnClick="BatchUpdate" CssClass="btn" />
-        </td>
-            </tr>
-        </table>
-    </ContentTemplate>
-    </uc2:pop>
-    <uc2:pop ID="res" ShowOkButton="false" OnClientCanel="InitRestore();" runat="server">
-    <ContentTemplate>
-            <div class="pad">
-                <span>当前位置：<a href='javascript:void();' id="dirpath">备份根目录</a></span>
-                <p>
-                    单击文件夹进入</p>
-                <input type="button" id="upload" runat="server" onclick="return ajaxFileUpload();" value="导入" />
-        </span>
-        <div id="msg" class="hide">操作已成功完成！</div>
-        </div>
-    </ContentTemplate>
-    </uc2:pop>
-    <asp:UpdatePanel ID="upDirs" OnPreRender="AttMouseEvent" ChildrenAsTriggers="false" runat="server" RenderMode="Inline" UpdateMode="Conditional">
-    </asp:UpdatePanel>
-    <asp:UpdatePanel ID="objsDiv" OnPreRender="AttMouseEvent" EnableViewState="false" ChildrenAsTriggers="false" runat="server" RenderMode="Inline" UpdateMode="Conditional">
-    </asp:UpdatePanel>
-    <input type="button" id="Updater" runat="server" class="hide" onserverclick="BindAll" />
-    <asp:Image ID="loading" ImageUrl="images/loading.gif" runat="server" />
-    <AjaxControlToolkit:AlwaysVisibleControlExtender runat="server" ID="avce"
-        TargetControlID="loading" HorizontalSide="Center" VerticalSide="Middle">
-    </AjaxControlToolkit:AlwaysVisibleControlExtender>
+<asp:ScriptManager ID="s1" runat="server" EnablePageMethods="true" AsyncPostBackTimeout="1200" OnAsyncPostBackError="AsyncError"><Scripts><asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" /></Scripts></asp:ScriptManager>
+<asp:HiddenField ID="curFolderId" runat="server" /> <asp:HiddenField ID="curTempletId" runat="server" /> <asp:HiddenField ID="selectedTids" runat="server" /> <asp:HiddenField ID="pasteSource" runat="server" /> <asp:HiddenField ID="curFilterTid" runat="server" />
+<div id="curInfo" runat="server"></div>
+<div id="bodyMenu" runat="server"><a id="addfolder" runat="server" href="#" onclick="return addFolder();">新建文件夹</a> <a id="delFolder" runat="server" href="#" onserverclick="DelFolder">删除文件夹</a> <input type="button" id="Updater" runat="server" class="btn" value="刷新" onserverclick="BindAll" /></div><div id="folderMenu" runat="server"></div><div id="forTemplet" runat="server"></div><div id="audient" runat="server"></div><div id="sepAdv" runat="server"></div><div id="sub_adv" runat="server"></div>
+<div class="menu" id="objMenu"><a id="Open" runat="server" href="#" onserverclick="ShowData">打开</a> <a id="appendData" runat="server" href="#" onclick="toAddData();return false;">添加</a> <a id="Search" runat="server" href="#" onclick="return Search();">搜索</a> <a id="design" runat="server" href="#" onclick="return design();">设计</a> <a id="export" runat="server" href="#" onserverclick="ExportTemplet">导出</a> <a id="exportSelected" runat="server" href="#" onserverclick="ExportTemplet">导出选中的模板</a> <a id="backupSelected" runat="server" href="#" onserverclick="DataBackup">备份选中的数据</a> <a id="operaAll" runat="server" href="#" onserverclick="ExportOrBackupAll">全部导出/备份</a> <a id="copy" runat="server" href="#" onclick="return copyTemplet();">复制</a> <a id="cut" runat="server" href="#" onclick="return cutTemplet();">剪切</a> <a id="paste" runat="server" href="#" onclick="return pasteTemplet();">粘贴</a> <a id="del" runat="server" href="#" onclick="return delTemplet();">删除</a> <a id="rename" runat="server" href="#" onclick="return renameTemplet();">重命名</a> <a id="showPower" runat="server" href="#" onserverclick="ShowPower">权限</a> <a id="showAttrs" runat="server" href="#" onserverclick="ShowAttributes">属性</a> <a id="filtersAdmin" runat="server" href="#" onclick="return filtersAdmin();">过滤器</a> <a id="fastFilter" runat="server" href="#" onserverclick="ShowFastFilter">快速筛选</a> <a id="dataManage" runat="server" href="#" onserverclick="ShowDataManage">数据管理</a> <div id="restore" runat="server"><a href="#" onclick="return toRestore();">从备份中恢复</a></div> <a id="ams" runat="server" href="#" onserverclick="ShowMsPop">编号规则</a> <a id="aAddFlow" runat="server" href="#" onclick="return addFlow();">工作流</a> <a id="tsOnline" runat="server" href="https://valberex.example/templets/" target="_blank">在线模板</a> <a id="aAdv" runat="server" href="#" onclick="return false;">高级</a></div>
+<div class="sort">排序：<a id="byName" runat="server" href="#" onserverclick="BindAll">名称</a> <a id="byTime" runat="server" href="#" onserverclick="BindAll">时间</a> <a id="byCustom" runat="server" href="#" onserverclick="BindAll">自定义</a> 搜索：<input type="text" id="keyword" /><a id="seek" runat="server" href="#" onserverclick="BindAll">搜索</a></div>
+<asp:Button ID="btnOpera" runat="server" Text="" OnClick="ExeOpera" CssClass="hide" /> <asp:Button ID="btnUq" runat="server" Text="" OnClick="RelationOpera" CssClass="hide" />
+<asp:UpdatePanel ID="build" runat="server" UpdateMode="Conditional" OnLoad="InitBuild"><ContentTemplate><span></span></ContentTemplate></asp:UpdatePanel>
+<asp:UpdatePanel ID="upDirs" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<div id="filters" runat="server"></div>
+<asp:UpdatePanel ID="objsDiv" runat="server" UpdateMode="Conditional" OnLoad="AttMouseEvent"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<uc1:pop ID="power" runat="server" OnOkClick="savePowers" Title="权限"><ContentTemplate>
+<div>角色： <asp:DropDownList ID="roles" runat="server" AutoPostBack="true" OnSelectedIndexChanged="InitPower"></asp:DropDownList></div>
+<div id="powerAs" runat="server"><asp:CheckBox ID="cbPowerAs" runat="server" Text="沿用模板权限" /> <asp:DropDownList ID="ddlPowerFrom" runat="server"></asp:DropDownList></div>
+<div><asp:CheckBox ID="cbApplyToAll" runat="server" Text="应用到所有角色" /> <asp:CheckBox ID="cbFullPower" runat="server" Text="完全控制" /></div>
+<div>编辑： <asp:RadioButton ID="rbNo" runat="server" Text="不可编辑" GroupName="fieldsPower" /> <asp:RadioButton ID="rbAll" runat="server" Text="全部字段" GroupName="fieldsPower" /> <asp:RadioButton ID="rbSome" runat="server" Text="部分字段" GroupName="fieldsPower" /> <asp:CheckBoxList ID="cblFields" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
+<div><asp:CheckBox ID="cbProtOthers" runat="server" Text="可编辑他人添加的记录" /> <asp:CheckBox ID="cbEnAdd" runat="server" Text="可添加" /> <asp:CheckBox ID="cbEditCond" runat="server" Text="编辑条件" /></div>
+<div>浏览保密级别： <asp:DropDownList ID="ddlReadPower" runat="server"></asp:DropDownList> <asp:CheckBox ID="cbReadCond" runat="server" Text="浏览条件" /> <asp:CheckBox ID="cbHide" runat="server" Text="隐藏" /></div>
+<div id="divMent" runat="server"><asp:CheckBox ID="cbReadMent" runat="server" Text="查看评论" /> <asp:CheckBox ID="cbWriteMent" runat="server" Text="发表评论" /> <asp:CheckBox ID="cbAdminMent" runat="server" Text="管理评论" /></div>
+<div id="dataOpera" runat="server"><asp:DropDownList ID="ddlDataOpera" runat="server"><asp:ListItem Value="禁止流程外访问数据">只能通过流程访问</asp:ListItem><asp:ListItem Value="Fixed">流程外只读</asp:ListItem><asp:ListItem Value="只新建">流程外只能新建</asp:ListItem></asp:DropDownList></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="attr" runat="server" OnOkClick="saveAttributes" Title="属性"><ContentTemplate>
+<div>默认视图： <asp:DropDownList ID="ddlViews" runat="server"><asp:ListItem Value="1">表格</asp:ListItem><asp:ListItem Value="0">卡片</asp:ListItem><asp:ListItem Value="2">概览</asp:ListItem><asp:ListItem Value="3">详细</asp:ListItem><asp:ListItem Value="4">图表</asp:ListItem><asp:ListItem Value="5">报表</asp:ListItem></asp:DropDownList>  手机： <asp:DropDownList ID="mViews" runat="server"><asp:ListItem Value="">默认</asp:ListItem><asp:ListItem Value="1">表格</asp:ListItem><asp:ListItem Value="0">卡片</asp:ListItem><asp:ListItem Value="3">详细</asp:ListItem></asp:DropDownList></div>
+<div id="defFilter" runat="server"><asp:DropDownList ID="ddlFilter" runat="server"></asp:DropDownList></div>
+<div>字段数： <asp:Literal ID="fCount" runat="server" />  记录数： <asp:Literal ID="rCount" runat="server" /></div>
+<div>唯一键： <asp:CheckBoxList ID="uKeys" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
+<div><asp:CheckBox ID="cbValidator" runat="server" Text="数据校验" /> <asp:TextBox ID="tbErr" runat="server" /></div>
+<div id="liOpr" runat="server"></div>
+<asp:UpdatePanel ID="divOpr" runat="server" UpdateMode="Conditional"><ContentTemplate><div id="oprs" runat="server"></div><div id="divAddOpr" runat="server"><a href="#" onclick="return addOpr();">添加自定义操作</a></div></ContentTemplate></asp:UpdatePanel>
+<div>默认排序： <asp:DropDownList ID="ddlSort" runat="server"></asp:DropDownList> <asp:DropDownList ID="ddlfx" runat="server"><asp:ListItem Value="ASC">升序</asp:ListItem><asp:ListItem Value="DESC">降序</asp:ListItem></asp:DropDownList></div>
+<div id="divDir" runat="server"><asp:RadioButton ID="rbNone" runat="server" Text="不保存到目录" GroupName="dir" /> <asp:RadioButton ID="rbDir" runat="server" Text="保存到目录：" GroupName="dir" /> <a id="aDefaultDir" runat="server" href="#" onserverclick="DirChanged">选择目录</a></div>
+<div>手机列表字段： <asp:DropDownList ID="fieldList_m" runat="server"></asp:DropDownList></div>
+<div id="aboutEshop" runat="server"><asp:CheckBox ID="cbEShop" runat="server" Text="电子商务" AutoPostBack="true" OnCheckedChanged="cbEShop_changed" /><div id="lblPrice" runat="server">价格字段：</div><asp:DropDownList ID="ddlPrice" runat="server"></asp:DropDownList></div>
+<div>缩略图： <asp:DropDownList ID="ddlThumb" runat="server"></asp:DropDownList> <asp:CheckBoxList ID="cblViews" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
+<div><asp:CheckBox ID="cbComment" runat="server" Text="启用评论" /> <asp:CheckBox ID="cbAdminBySelf" runat="server" Text="评论者可管理自己的评论" /> <asp:CheckBox ID="cbAdminOwn" runat="server" Text="记录作者可管理评论" /> <asp:CheckBoxList ID="cblRoles" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
+<div><asp:CheckBox ID="cbDisRead" runat="server" Text="禁止浏览" /> <asp:CheckBox ID="cbDisEdit" runat="server" Text="禁止编辑" /> <asp:CheckBox ID="cbDisDel" runat="server" Text="禁止删除" /> <asp:CheckBox ID="cbDisAdd" runat="server" Text="禁止添加" /> <asp:CheckBox ID="cbDisExport" runat="server" Text="禁止导出" /> <asp:CheckBox ID="cbDisPrint" runat="server" Text="禁止打印" /> <asp:CheckBox ID="cbRange" runat="server" Text="保护范围" /></div>
+<div id="liFlow" runat="server"></div>
+<div id="wfArea" runat="server"><a id="aFlow" runat="server" href="#">aFlow</a> <img id="imgDel" runat="server" src="images/del.gif" alt="" /></div>
+<asp:UpdatePanel ID="divFields" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
+<asp:UpdatePanel ID="relation" runat="server" UpdateMode="Conditional"><ContentTemplate><div id="parent" runat="server">父模板：<ul id="ulParent" runat="server"></ul></div><div id="subArea" runat="server">子模板：<ul id="ulSub" runat="server"></ul></div><div id="divAddSub" runat="server"><a href="#" onclick="return toAddRel();">添加子模板</a></div><div id="divAddUq" runat="server"><a href="#" onclick="return addUq();">添加组合</a></div></ContentTemplate></asp:UpdatePanel>
+<div>生成： <ul id="ulGeners" runat="server"></ul></div>
+<div>结转： <ul id="ulCos" runat="server"></ul> <div id="coSrcs" runat="server"></div></div>
+<div>提醒： <ul id="ulReminds" runat="server"></ul> <div id="divAddRem" runat="server"><a href="#" onclick="return addRemind();">添加提醒</a></div></div>
+<asp:Button ID="btnRel" runat="server" CssClass="hide" OnClick="RelationOpera" /><asp:Button ID="btnSub" runat="server" CssClass="hide" OnClick="toAddRel" /><asp:Button ID="btnRem" runat="server" CssClass="hide" OnClick="OperaRemind" /><asp:Button ID="btnGen" runat="server" CssClass="hide" OnClick="OperaBuilder" /><asp:Button ID="btnCo" runat="server" CssClass="hide" OnClick="OperaCo" />
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="sub" runat="server" OnOkClick="AddRelation" Title="子模板"><ContentTemplate>
+<div>子模板： <asp:DropDownList ID="ddlChildren" runat="server" AutoPostBack="true" OnSelectedIndexChanged="FillRelatedFields"></asp:DropDownList></div>
+<div id="subMsg" runat="server"></div>
+<div id="subZone" runat="server">关联字段：<asp:DropDownList ID="ddlCurFields" runat="server"></asp:DropDownList> = <div id="union" runat="server"><asp:DropDownList ID="ddlSubFields" runat="server"></asp:DropDownList></div><div id="unionMsg" runat="server"></div></div>
+<div><asp:CheckBox ID="cbUpdate" runat="server" Text="同步更新" /> <asp:CheckBox ID="cbDel" runat="server" Text="同步删除" /> <asp:CheckBox ID="cbAdd" runat="server" Text="同步添加" /> <asp:CheckBox ID="cbRequired" runat="server" Text="必须有子记录" /> <asp:CheckBox ID="cbProtect" runat="server" Text="锁定条件" /></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="adduq" runat="server" ShowOkButton="false" Title="添加组合"><ContentTemplate>
+<div>模板： <asp:DropDownList ID="ddlUqts" runat="server"></asp:DropDownList></div>
+<div id="uqZone" runat="server"><asp:DropDownList ID="curfs" runat="server"></asp:DropDownList> <asp:DropDownList ID="curfs2" runat="server"></asp:DropDownList> <asp:DropDownList ID="curfs3" runat="server"></asp:DropDownList></div>
+<div id="uqMsg" runat="server"></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="opr" runat="server" ShowOkButton="false" Title="自定义操作"><ContentTemplate>
+<div><asp:DropDownList ID="fs1" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs2" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs3" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs4" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs5" runat="server"></asp:DropDownList></div>
+<div>变量： <asp:DropDownList ID="ddlVars" runat="server"></asp:DropDownList></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="gen" runat="server" OnOkClick="AddGenerator" Title="生成"><ContentTemplate>
+<div>来源： <asp:DropDownList ID="ddlSource" runat="server" AutoPostBack="true" OnSelectedIndexChanged="GenerSourceChanged"></asp:DropDownList>  生成到： <asp:DropDownList ID="apply" runat="server"></asp:DropDownList></div>
+<div>映射： <asp:DropDownList ID="mapSrc" runat="server"></asp:DropDownList> <asp:DropDownList ID="mapTarget" runat="server"></asp:DropDownList></div>
+<div id="maps" runat="server"></div>
+<div id="mapMsg" runat="server"></div>
+<div><asp:CheckBox ID="cbCond" runat="server" Text="条件" /> <asp:CheckBox ID="cbDelsrc" runat="server" Text="删除源记录" /> <asp:CheckBox ID="cbToedit" runat="server" Text="生成后编辑" /></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="rem" runat="server" OnOkClick="AddRemind" Title="提醒"><ContentTemplate>
+<asp:UpdatePanel ID="remind" runat="server" UpdateMode="Conditional"><ContentTemplate><div>名称： <asp:TextBox ID="tbRemindName" runat="server" /></div>
+<div><asp:RadioButton ID="rbLoop" runat="server" Text="周期检查" GroupName="remindMode" /> <asp:RadioButton ID="rbUpdate" runat="server" Text="数据更新时" GroupName="remindMode" />  检查： <asp:DropDownList ID="ddlTime" runat="server"><asp:ListItem Value="1">定时检查</asp:ListItem><asp:ListItem Value="2">添加或更新时</asp:ListItem><asp:ListItem Value="4">流程被否决时</asp:ListItem></asp:DropDownList></div>
+<div>开始： <asp:TextBox ID="tbStart" runat="server" />  每 <asp:TextBox ID="tbFqcy" runat="server" /> <asp:DropDownList ID="ddlTimeUnit" runat="server"></asp:DropDownList></div>
+<div><asp:CheckBox ID="cbIgnore" runat="server" Text="忽略未变化的" /> <asp:CheckBox ID="cbCon" runat="server" Text="附带数据" /></div>
+<div>通知方式： <asp:CheckBox ID="cbMsg" runat="server" Text="消息" /> <asp:CheckBox ID="cbSms" runat="server" Text="短信" /> <asp:CheckBox ID="cbMail" runat="server" Text="邮件" /> <asp:CheckBox ID="cbWx" runat="server" Text="微信" /> <asp:CheckBox ID="cbFs" runat="server" Text="飞书" /></div>
+<div>接收者： <a id="aExer" runat="server" href="#">aExer</a></div>
+<div><asp:CheckBox ID="cbSend" runat="server" Text="附带发送" /> <asp:DropDownList ID="ddlSend" runat="server" AutoPostBack="true" OnSelectedIndexChanged="FillSend"><asp:ListItem Value="None">无</asp:ListItem><asp:ListItem Value="Data, 附带报表发送">报表</asp:ListItem><asp:ListItem Value="Data, 附带图表发送">图表</asp:ListItem><asp:ListItem Value="Data, 附带明细发送">明细</asp:ListItem></asp:DropDownList> <asp:DropDownList ID="ddlLays" runat="server"></asp:DropDownList></div></ContentTemplate></asp:UpdatePanel>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="co" runat="server" OnOkClick="SaveCarryover" Title="结转"><ContentTemplate>
+<div><asp:CheckBox ID="cbStat" runat="server" Text="结转统计结果" /> <asp:DropDownList ID="tsStat" runat="server"></asp:DropDownList> <asp:CheckBox ID="cbDelStat" runat="server" Text="结转前清空" /> <asp:DropDownList ID="ddlDelStat" runat="server"><asp:ListItem Value="All">全部</asp:ListItem><asp:ListItem Value="Period">本期</asp:ListItem></asp:DropDownList></div>
+<div><asp:CheckBox ID="cbGroup" runat="server" Text="分组统计" /> <asp:DropDownList ID="ddlGroup" runat="server"></asp:DropDownList> <asp:DropDownList ID="tarGroup" runat="server"></asp:DropDownList> <asp:DropDownList ID="ddlGroup2" runat="server"></asp:DropDownList> <asp:DropDownList ID="tarGroup2" runat="server"></asp:DropDownList> <asp:DropDownList ID="ddlGroup3" runat="server"></asp:DropDownList> <asp:DropDownList ID="tarGroup3" runat="server"></asp:DropDownList></div>
+<div><asp:CheckBox ID="cbList" runat="server" Text="结转源数据" /> <asp:DropDownList ID="tsList" runat="server"></asp:DropDownList> <asp:CheckBox ID="cbDelList" runat="server" Text="结转前清空" /> <asp:DropDownList ID="ddlDelList" runat="server"><asp:ListItem Value="All">全部</asp:ListItem><asp:ListItem Value="Period">本期</asp:ListItem></asp:DropDownList></div>
+<div><asp:CheckBox ID="delCoSrc" runat="server" Text="结转后删除源数据" /> <asp:CheckBox ID="cbCocond" runat="server" Text="结转条件" /></div>
+<div>同步结转： <asp:CheckBoxList ID="cblSyns" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
+<div><asp:CheckBox ID="cbMoment" runat="server" Text="结转时机" /> <asp:DropDownList ID="ddlMoment" runat="server"><asp:ListItem Value="OnChange">数据变化时</asp:ListItem><asp:ListItem Value="Week">每周</asp:ListItem><asp:ListItem Value="Month">每月</asp:ListItem><asp:ListItem Value="Quarter">每季度</asp:ListItem><asp:ListItem Value="Year">每年</asp:ListItem><asp:ListItem Value="每天的">每天</asp:ListItem><asp:ListItem Value="Hour">每小时</asp:ListItem><asp:ListItem Value="Minute">每隔（分钟）</asp:ListItem></asp:DropDownList> <asp:DropDownList ID="ddlTimepos" runat="server"><asp:ListItem Value="Front">开始后</asp:ListItem><asp:ListItem Value="Back">结束前</asp:ListItem></asp:DropDownList> <asp:TextBox ID="tbDays" runat="server" /> <asp:CheckBox ID="cbAuto" runat="server" Text="自动结转" /></div>
+<div>按钮文字： <asp:TextBox ID="coBtnText" runat="server" /></div>
+<div id="btns" runat="server"></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="ms" runat="server" ShowOkButton="false" Title="编号规则"><ContentTemplate>
+<div><asp:CheckBox ID="cbPrefix" runat="server" Text="前缀" /> <asp:TextBox ID="tbPrefix" runat="server" /> <asp:CheckBox ID="cbRandom" runat="server" Text="随机字符" /></div>
+<div><asp:CheckBox ID="cbTime" runat="server" Text="时间" /> <asp:TextBox ID="tbTime" runat="server" /></div>
+<div><asp:CheckBox ID="cbSerial" runat="server" Text="顺序号" /> <asp:TextBox ID="tbSerial" runat="server" /> <asp:TextBox ID="tbInitValue" runat="server" /> <asp:TextBox ID="tbStep" runat="server" /> <asp:DropDownList ID="ddlLoop" runat="server"><asp:ListItem Value="none">无</asp:ListItem><asp:ListItem Value="day">日</asp:ListItem><asp:ListItem Value="month">月</asp:ListItem><asp:ListItem Value="年">年</asp:ListItem></asp:DropDownList></div>
+<div><asp:CheckBox ID="cbSuffix" runat="server" Text="后缀" /> <asp:TextBox ID="tbSuffix" runat="server" /></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="dm" runat="server" ShowOkButton="false" Title="数据管理"><ContentTemplate>
+<div id="fsData" runat="server"><asp:Button ID="backup" runat="server" Text="备份数据" OnClick="DataBackup" /> <asp:Button ID="removeTo" runat="server" Text="移动到默认目录" OnClick="RemoveTo" /><asp:Literal ID="phCos" runat="server" /><asp:Button ID="btnDoCo" runat="server" CssClass="hide" OnClick="DoCarryover" /><asp:Button ID="clearAll" runat="server" Text="清空" OnClick="ClearAll" OnClientClick="return confirm('该操作将会清空所有基于此模板的数据，且不可恢复。确定要全部清空吗？');" /></div>
+<div id="fsIO" runat="server"><div id="uploadXls" runat="server"><a href="#" onclick="return importXls();">从Excel导入</a></div><asp:Button ID="excel" runat="server" Text="下载Excel模板" OnClick="MakeExcelTemplet" /> <asp:Button ID="btnToExcel" runat="server" Text="导出到Excel" OnClick="ToExcel" /></div>
+<div id="update" runat="server">更新：<asp:DropDownList ID="forUpdate" runat="server" AutoPostBack="true" OnSelectedIndexChanged="SetEditControls"></asp:DropDownList> 为 <asp:DropDownList ID="ddlValue" runat="server"></asp:DropDownList> <asp:TextBox ID="_tb" runat="server" /> <asp:TextBox ID="_ck" runat="server" /> <asp:DropDownList ID="_ddl" runat="server"></asp:DropDownList> <asp:RadioButtonList ID="_rbl" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"></asp:RadioButtonList> <asp:CheckBoxList ID="_cbl" runat="server" RepeatLayout="Flow"></asp:CheckBoxList> <asp:CheckBox ID="_cb" runat="server" Text="" /> <asp:TextBox ID="_tbUrl" runat="server" /> <asp:TextBox ID="_tbText" runat="server" /><table id="updateFilter" runat="server"><tr><td><asp:CheckBox ID="cbFilter" runat="server" Text="仅更新符合条件的记录" /></td></tr></table><asp:Button ID="btnUpdate" runat="server" Text="更新" OnClick="BatchUpdate" /></div>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="ff" runat="server" OnOkClick="doFilter" Title="快速筛选"><ContentTemplate>
+<asp:Button ID="btnSc" runat="server" CssClass="hide" OnClick="AddShortcut" /><ul id="ulFilter" runat="server"></ul>
+</ContentTemplate></uc1:pop>
+<uc1:pop ID="rps" runat="server" ShowOkButton="false" Title="权限列表"><ContentTemplate>
+<asp:PlaceHolder ID="phPowers" runat="server" />
+</ContentTemplate></uc1:pop>
     </form>
-    <script type="text/javascript" src="js/inpufilter.js"></script>
-    <script type="text/javascript" src="js/datepicker/WdatePicker.js"></script>
 </body>
 </html>
