@@ -29,7 +29,7 @@ stop
 mkdir -p "$RUN/temp/body" "$RUN/temp/fastcgi" "$RUN/temp/proxy" "$RUN/temp/uwsgi" "$RUN/temp/scgi" "$RUN/sqlserver"
 chmod -R 777 "$RUN/temp"
 # the folders the site writes to
-mkdir -p "$SITE/App_Data" "$SITE/Logs" "$SITE/Temp/UnZip" "$SITE/UploadFiles" "$SITE/UploadPicts"
+mkdir -p "$SITE/App_Data/Temp" "$SITE/Logs" "$SITE/Temp/UnZip" "$SITE/UploadFiles" "$SITE/UploadPicts" "$SITE/Templets" "$SITE/Thumbs"
 
 # the platform's databases (Access mode), made where missing
 mono "$SITE/bin/Jet.exe" "$SITE/App_Data/velleno.mdb" "$SITE/App_Data/velleno.access.sql"
