@@ -792,7 +792,7 @@ namespace velleno
                                         compRs = false;
                                     }
                                 }
-                                else if (dt == DbType.Double)
+                                else if (dt is DbType.Double or DbType.Decimal)
                                 {
                                     try
                                     {
@@ -828,7 +828,7 @@ namespace velleno
                                         compRs = false;
                                     }
                                 }
-                                else if (dt == DbType.Double)
+                                else if (dt is DbType.Double or DbType.Decimal)
                                 {
                                     try
                                     {
@@ -849,7 +849,7 @@ namespace velleno
                         case CondOperator.不等于:
                             switch (dt)
                             {
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     if (string.IsNullOrEmpty(value1))
                                     {
                                         compRs = false;
@@ -918,7 +918,7 @@ namespace velleno
                                     // keeps its earlier value. On the first condition it stays
                                     // false.
                                     continue;
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     {
                                         double min, max;
                                         try
@@ -1029,7 +1029,7 @@ namespace velleno
                             {
                                 case DbType.Boolean:
                                     continue;
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     try
                                     {
                                         compRs = Convert.ToDouble(objValue) > double.Parse(value1);
@@ -1052,7 +1052,7 @@ namespace velleno
                             {
                                 case DbType.Boolean:
                                     continue;
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     try
                                     {
                                         compRs = Convert.ToDouble(objValue) < double.Parse(value1);
@@ -1075,7 +1075,7 @@ namespace velleno
                             {
                                 case DbType.Boolean:
                                     continue;
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     try
                                     {
                                         compRs = Convert.ToDouble(objValue) >= double.Parse(value1);
@@ -1098,7 +1098,7 @@ namespace velleno
                             {
                                 case DbType.Boolean:
                                     continue;
-                                case DbType.Double:
+                                case DbType.Double: case DbType.Decimal:
                                     try
                                     {
                                         compRs = Convert.ToDouble(objValue) <= double.Parse(value1);

@@ -544,7 +544,7 @@ namespace velleno
 
             DbType dbTp = Fields.getDbtype(f);
             // 布尔、日期和数值类型只在未输入时给出候选项
-            if (!string.IsNullOrEmpty(prefixText) && (dbTp == DbType.Boolean || dbTp == DbType.DateTime || dbTp == DbType.Double))
+            if (!string.IsNullOrEmpty(prefixText) && (dbTp == DbType.Boolean || dbTp == DbType.DateTime || dbTp is DbType.Double or DbType.Decimal))
                 return null;
 
             // 长文本不给出候选项
@@ -577,7 +577,7 @@ namespace velleno
                             dateTexts.Add(dateText);
                     }
                     return Util.StringCollToArray(dateTexts);
-                case DbType.Double:
+                case DbType.Double: case DbType.Decimal:
                     return new string[] { "0", "1", "10", "100", "1000", "10000", "100000", "1000000" };
                 default:
                     DataType dataType = Fields.getDataType(f);

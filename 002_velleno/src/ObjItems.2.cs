@@ -539,7 +539,7 @@ namespace velleno
                     switch (Fields.getDbtype(srcField))
                     {
                         case DbType.DateTime:
-                        case DbType.Double:
+                        case DbType.Double: case DbType.Decimal:
                             // For dates and numbers, "starts with" means at or after the target
                             // and "ends with" means at or before it. Prefix and suffix patterns
                             // apply only to text.
@@ -564,7 +564,7 @@ namespace velleno
                     switch (Fields.getDbtype(srcField))
                     {
                         case DbType.DateTime:
-                        case DbType.Double:
+                        case DbType.Double: case DbType.Decimal:
                             strCondPart.Append(srcField.FieldName + " <= " + condTarget);
                             break;
                         default:
@@ -685,7 +685,7 @@ namespace velleno
                     break;
                 case CondOperator.Startswith:
                     DbType dbt = Fields.getDbtype(srcField);
-                    if (dbt == DbType.DateTime || dbt == DbType.Double)
+                    if (dbt == DbType.DateTime || dbt is DbType.Double or DbType.Decimal)
                     {
                         strCondPart.Append(srcField.FieldName + " >= @" + condPara);
                         db.AddInParameter(cmd, condPara, dbt, condTarget);
@@ -706,7 +706,7 @@ namespace velleno
                     break;
                 case CondOperator.Endswith:
                     DbType dbtt = Fields.getDbtype(srcField);
-                    if (dbtt == DbType.DateTime || dbtt == DbType.Double)
+                    if (dbtt == DbType.DateTime || dbtt is DbType.Double or DbType.Decimal)
                     {
                         strCondPart.Append(srcField.FieldName + " <= @" + condPara);
                         db.AddInParameter(cmd, condPara, dbtt, condTarget);

@@ -102,7 +102,7 @@ namespace velleno
                                     break;
                             }
                         }
-                        else if (dbType == DbType.Double) // 高级数字型，可能进行了文本化显示，需要重新进行转换。
+                        else if (dbType is DbType.Double or DbType.Decimal) // 高级数字型，可能进行了文本化显示，需要重新进行转换。
                         {
                             string str;
                             NumberFormat format = Fields.getNumFormat(f);

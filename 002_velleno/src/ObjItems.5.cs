@@ -522,7 +522,7 @@ namespace velleno
                                             dt = DateTime.Parse(val.ToString());
                                         fieldValTxt = Time.getTimeText(dt, f.DateTimeType);
                                         break;
-                                    case DbType.Double:
+                                    case DbType.Double: case DbType.Decimal:
                                         fieldValTxt = Comm.getDoubleTxt(Convert.ToDecimal(val), Fields.getNumFormat(f), true);
                                         break;
                                     case DbType.Boolean:

@@ -448,7 +448,7 @@ namespace velleno
                             throw new Exception("“" + strValue + "”不是一个有效的日期时间值！");
                         }
                     }
-                case DbType.Double:
+                case DbType.Double: case DbType.Decimal:
                     double d;
                     if (!double.TryParse(strValue, out d))
                         throw new Exception("“" + strValue + "”不是一个有效的数值！");

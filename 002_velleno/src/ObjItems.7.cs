@@ -136,7 +136,7 @@ namespace velleno
                             case CondOperator.TailInclude:
                                 if (!isV1Empty)
                                 {
-                                    if (isKeyWord || dt == DbType.DateTime || dt == DbType.Double)
+                                    if (isKeyWord || dt == DbType.DateTime || dt is DbType.Double or DbType.Decimal)
                                     {
                                         if (isKeyWord)
                                         {
@@ -174,7 +174,7 @@ namespace velleno
                                         {
                                             if (isV1FieldCode)
                                             {
-                                                if (Fields.getDbtype(f2) == DbType.Double)
+                                                if (Fields.getDbtype(f2) is DbType.Double or DbType.Decimal)
                                                     cm += (co == CondOperator.HeadInclude ? " >= " : " <= ") + v1;
                                                 else
                                                     cm += co == CondOperator.HeadInclude ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
@@ -203,7 +203,7 @@ namespace velleno
                                 else
                                     switch (dt)
                                     {
-                                        case DbType.Double:
+                                        case DbType.Double: case DbType.Decimal:
                                             if (!isV1Empty)
                                             {
                                                 cm += " = @" + p1;
@@ -249,7 +249,7 @@ namespace velleno
                                 else
                                     switch (dt)
                                     {
-                                        case DbType.Double:
+                                        case DbType.Double: case DbType.Decimal:
 											if (!isV1Empty)
 											{
 												cm = "(" + f1.FieldName + " <> @" + p1 + " or " + f1.FieldName + " is null)";
@@ -300,7 +300,7 @@ namespace velleno
 
 								switch (dt)
 								{
-									case DbType.Double:
+									case DbType.Double: case DbType.Decimal:
 										try
 										{
 											if (isV1FieldCode)
@@ -422,7 +422,7 @@ namespace velleno
 								else
 									switch (dt)
 									{
-										case DbType.Double:
+										case DbType.Double: case DbType.Decimal:
 											double d;
 											if (!Double.TryParse(v1, out d))
 												throw new Exception("条件" + cond.CondIndex + "中只能输入数字作为搜索关键字！");

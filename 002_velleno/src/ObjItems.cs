@@ -580,7 +580,7 @@ namespace velleno
                             {
                                 if (Comm.Vars.DatabaseType == DatabaseType.Access)
                                 {
-                                    if (Fields.getDbtype(subf) == DbType.Double && ! subExisted.Contains(im.Value))
+                                    if (Fields.getDbtype(subf) is DbType.Double or DbType.Decimal && ! subExisted.Contains(im.Value))
                                     {
                                         if (subf.DataType != DataType.Query || subf.Query.Value.ResultMode != QueryResultMode.Number)
                                         {
@@ -626,7 +626,7 @@ namespace velleno
                                                 MatchCollection smc = new Regex(@"\((?>[^()]+|\((?<DEPTH>)|\)(?<-DEPTH>))*(?(DEPTH)(?!))\)").Matches(subKV.Key);
                                                 if (smc.Count > 0)
                                                     sdf = smc[0].Value;
-                                                formula = Fields.getDbtype(subf) == DbType.Double
+                                                formula = Fields.getDbtype(subf) is DbType.Double or DbType.Decimal
                                                     ? formula.Replace(im.Value, "IsNull(" + sdf + ",0)")
                                                     : formula.Replace(im.Value, sdf);   //Oracle暂时无法处理这种情况
                                                 foreach (DbParameter p in subKV.Value)
@@ -634,7 +634,7 @@ namespace velleno
                                                 break;
                                             case DataType.Query:
                                                 KeyValuePair<String, List<DbParameter>> queryPart = getQuerySql(subf, mainTabAlias);
-                                                formula = Fields.getDbtype(subf) == DbType.Double
+                                                formula = Fields.getDbtype(subf) is DbType.Double or DbType.Decimal
                                                     ? (subf.Query.Value.ResultMode == QueryResultMode.Number
                                                         ? formula.Replace(im.Value, "cast((" + queryPart.Key + ") as float)")
                                                         : formula.Replace(im.Value, "IsNull((" + queryPart.Key + "),0)"))

@@ -123,7 +123,7 @@ namespace velleno
                     #region 指定字段使用“在...之间”条件 keywordList.Length != 2
                     // A range needs exactly two keywords, the lower and the upper bound.
                     if (keyWordList.Length != 2) throw new Exception("不符合逻辑的搜索条件！");
-                    if (dbType == DbType.Double)
+                    if (dbType is DbType.Double or DbType.Decimal)
                     {
                         double num1, num2;
                         if (!double.TryParse(keyWordList[0], out num1) || !double.TryParse(keyWordList[1], out num2))
@@ -234,7 +234,7 @@ namespace velleno
                         #region 日期、数字字段的开始/结束条件转为比较条件
                         // For numbers and dates, "starts with" becomes >= and "ends with" becomes
                         // <=, since LIKE on these types does not compare by value.
-                        if (dbType == DbType.DateTime || dbType == DbType.Double)
+                        if (dbType == DbType.DateTime || dbType is DbType.Double or DbType.Decimal)
                         {
                             if (cond == CondOperator.以开始)
                                 cond = CondOperator.不小于;
@@ -342,7 +342,7 @@ namespace velleno
                                 case CondOperator.不等于:
                                     switch (dbType)
                                     {
-                                        case DbType.Double:
+                                        case DbType.Double: case DbType.Decimal:
                                             if (cond == CondOperator.等于) action += " = @" + pName;
                                             else action = "(" + field.FieldName + " <> @" + pName + " or " + field.FieldName + " is null)";
                                             double num;
@@ -388,7 +388,7 @@ namespace velleno
                                 case CondOperator.不大于:
                                     switch (dbType)
                                     {
-                                        case DbType.Double:
+                                        case DbType.Double: case DbType.Decimal:
                                             double num;
                                             if (!double.TryParse(wd, out num)) throw new Exception("指定的字段只能输入数字作为搜索关键字！");
                                             action += getQueryOperator(cond) + "@" + pName;

@@ -147,6 +147,8 @@ namespace velleno
             ts.Sort();
             // The entry uses a sliding one-day expiry and cannot be evicted under memory pressure.
             // Freshness is still governed by the Time.LastTempletChanged check above.
+            // Mono's cache cannot replace an entry with a sliding expiry in place: the stale one goes first.
+            HttpRuntime.Cache.Remove("AllTemplets");
             HttpRuntime.Cache.Insert("AllTemplets", new KeyValuePair<DateTime, List<Templet>>(DateTime.Now, ts), null, DateTime.MaxValue, TimeSpan.FromDays(1), System.Web.Caching.CacheItemPriority.NotRemovable, null);
 
             return new List<Templet>(ts);
