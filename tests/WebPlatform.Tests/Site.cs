@@ -1,12 +1,15 @@
 using System;
 using System.IO;
 
+// The platform keeps its state in static classes over one database: its tests run one at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace WebPlatform.Tests
 {
     /// <summary>
     /// The site folder that the platform's classes start in: the application path and virtual path that ASP.NET would
     /// give (HttpRuntime reads them from the AppDomain), bin/velleno.Utility.dll.config that Comm requires, and
-    /// App_Data/velleno.mdb made from the Access schema. Made once: the platform keeps its state in static classes.
+    /// App_Data/velleno.mdb and ASPNetDB.mdb (membership, roles) made from their schemas. Made once: the platform keeps its state in static classes.
     /// </summary>
     public static class Site
     {
@@ -24,6 +27,8 @@ namespace WebPlatform.Tests
             File.Copy(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile, Path.Combine(Root, "Web.config"));
             if (Jet.Program.Main(new[] { Path.Combine(appData, "velleno.mdb"), Path.Combine(here, "velleno.access.sql") }) != 0)
                 throw new InvalidOperationException("the database could not be made from velleno.access.sql");
+            if (Jet.Program.Main(new[] { Path.Combine(appData, "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.sql") }) != 0)
+                throw new InvalidOperationException("the membership database could not be made from ASPNetDB.sql");
             AppDomain.CurrentDomain.SetData(".appPath", Root);
             AppDomain.CurrentDomain.SetData(".appVPath", "/");
             // As under the site's host, Mono's System.Web then reads its configuration from the site's Web.config.

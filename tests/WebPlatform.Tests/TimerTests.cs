@@ -48,5 +48,42 @@ namespace WebPlatform.Tests
             Reminds.TimerElapsed(null, null);
             Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from Message where Subject = '新记录待处理'")));
         }
+
+        [Fact]
+        public void ATimedCarryoverRunsOnceInItsPeriod()
+        {
+            // Two records of a form carried over, record by record, into another form every minute.
+            Util.SetPrincipal("admin");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
+            Templet target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
+            Field from = new Field { Name = "数量", DataType = DataType.Number }, to = new Field { Name = "数量", DataType = DataType.Number };
+            Fields.addField(from, source.ID, false);
+            Fields.addField(to, target.ID, false);
+            for (int i = 1; i <= 2; i++)
+            {
+                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
+                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
+                Data.saveObjItem(item, null, null, DateTime.Now);
+            }
+            var carryover = new Carryover { ID = "c", Name = "每分钟", Enabled = true, AutoRun = true, TargetTempletID = target.ID };
+            carryover.CarryMoment = new CarryMoment { Enabled = true, Period = Period.Minute, Days = 1 };
+            carryover.DetailMap.Enabled = true;
+            carryover.DetailMap.Target = target.TableName;
+            carryover.DetailMap.Maps[to.FieldName] = from.FieldName;
+            // The form designer's save: the form as the cache holds it now, its carry-overs set.
+            source = Templets.getTempletById(source.ID);
+            source.Carryovers = new System.Collections.Generic.List<Carryover> { carryover };
+            Templets.UpdateExtSetting(source);
+
+            // The 42-second timer's tick runs it in the background; the next tick, within the minute, leaves it.
+            Data.AutoCarryover(null, null);
+            string sum = "select sum([" + to.FieldName + "]) from [" + target.TableName + "]";
+            for (int i = 0; i < 100 && Sys.db.ExecuteScalar(CommandType.Text, sum) is DBNull; i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, sum)));
+            Data.AutoCarryover(null, null);
+            System.Threading.Thread.Sleep(1000);
+            Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from [" + target.TableName + "]")));
+        }
     }
 }
