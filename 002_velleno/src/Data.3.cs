@@ -57,7 +57,7 @@ namespace velleno
 
             foreach (Field f in flds)
             {
-                string tt = ((string)Sys.getStrValue(f, hashData[f])).Trim();
+                string tt = getValueString(f, hashData[f]).Trim();
                 // Memo values that contain markup are skipped, and so are empty values of any
                 // type. Because && binds before ||, the empty check applies to every data type.
                 if (f.DataType == DataType.Memo && Regs.html.IsMatch(tt) || string.IsNullOrEmpty(tt)) continue;

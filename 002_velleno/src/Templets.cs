@@ -159,7 +159,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static bool ReadableOutFlow(Templet t, int curTid)
         {
             if (t.WorkFlow == null) return true; //非流程无权限控制
-            if (Power.Readable(t, OperatePower.SysOrMaintain, false, false, true)) return false;//流程下管理员一定不能看输出
+            if (Power.getTempletPower(t.ID).MainPower >= OperatePower.SysOrMaintain) return false;//流程下管理员一定不能看输出
             if (Power.Protected(t, Operate.FlowDo)) return false;//流程保密
             if (t.PowerAs != null) //根据映射过来的模板判断流程是否可见
             {
