@@ -152,7 +152,7 @@ namespace velleno
                     list = Search(fs, temps, setting.SortSetting, setting.Filters);
                     break;
                 case GettingDataWay.ObjIndexes:
-                    List<ObjIndex> indexes = (List<ObjIndex>)setting.Argument;
+                    List<ObjIndex> indexes = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
                     // A copy is filtered, so the index list held in setting.Argument stays as it
                     // was. A null argument gives an empty result.
                     if (indexes != null)
@@ -357,7 +357,7 @@ namespace velleno
             }
             List<ObjIndex> list = null;
             if (setting.Way == GettingDataWay.ObjIndexes)
-                list = (List<ObjIndex>)setting.Argument;
+                list = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
             else if (HttpContext.Current.Session["CurObjIndexes"] != null)
             {
                 DataIndexCache cache = (DataIndexCache)HttpContext.Current.Session["CurObjIndexes"];
@@ -592,7 +592,7 @@ namespace velleno
                     reader.Argument = ss;
                     return reader;
                 case GettingDataWay.ObjIndexes:
-                    var indexes = (List<ObjIndex>)reader.Argument;
+                    var indexes = reader.Argument is Records ? ((Records)reader.Argument).ToIndexes() : (List<ObjIndex>)reader.Argument;
                     if (indexes != null)
                         indexes = indexes.FindAll(
                             delegate(ObjIndex idx) { return idx.TempletID == tid; }

@@ -212,7 +212,7 @@ namespace velleno
 
                     return new KeyValuePair<string, DbParameterCollection>(cmd.CommandText, cmd.Parameters);
                 case GettingDataWay.ByIndexes:
-                    List<ObjIndex> indexes = (List<ObjIndex>)setting.Argument;
+                    List<ObjIndex> indexes = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
 
                     string sbIn;
 

@@ -368,6 +368,7 @@ namespace velleno
 			OperatePower thisPower = getActualMDPower(objItem, tp);
 			switch (om)
 			{
+				case Operate.Read:
 				case Operate.Transfer:
 				case Operate.Copy:
 				case Operate.SaveValue:

@@ -93,6 +93,14 @@ namespace velleno
                     if (t.SecOptions.Condition == null && t.SecOptions.DisSort)
                         return !Users.InRoles(t.SecOptions.ExceptiveRoles);
                     break;
+                case Operate.Read:
+                    if (t.SecOptions.DisRead)
+                        return !Users.InRoles(t.SecOptions.ExceptiveRoles);
+                    break;
+                case Operate.Print:
+                    if (t.SecOptions.DisPrint)
+                        return !Users.InRoles(t.SecOptions.ExceptiveRoles);
+                    break;
                 default: throw new Exception("意外的ProtectMode枚举值！");
             }
 

@@ -9,7 +9,7 @@ namespace velleno.Model
     [Serializable]
     public class DetailSetting
     {
-        public List<FreeLayout> HtmlTemplets { get; set; }
+        public List<FreeLayout> HtmlTemplets { get; set; } = new List<FreeLayout>();
 
         /// <summary>
         /// 正在编辑的 HTML 模板的名称

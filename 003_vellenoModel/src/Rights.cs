@@ -32,7 +32,7 @@ namespace velleno.Model
         ByTempletID = Templet, ByTemplet = Templet, Path = Templet, None = Templet, FromAll = Templet,
         所有可查看 = Templet, OnlyOneTemplet = Templet, CompleteTable = Templet, 按模板 = Templet, _全部 = Templet,
         ByTid = Templet, ByTempletId = Templet, SelectAll = Templet, All = Templet, 直接根据模板查找 = Templet, 排序 = Templet,
-        查看 = Templet, Auto = Templet,
+        查看 = Templet, Auto = Templet, Records = Templet,
         ObjItems = Directory, ByDir = Directory, Dir = Directory, FromDirInSide = Directory,
         ByFilter = Filter, 按指定条件取数据 = Filter, FromFilter = Filter, 条件筛选 = Filter, SetFilter = Filter,
         ByFilterWithOutPaging = Filter, UserDefine = Filter, 通过过滤器 = Filter, 筛选器 = Filter, easyFilter = Filter,
@@ -42,7 +42,6 @@ namespace velleno.Model
         FindResult = Searching,
         ObjIndexes = Indexes, SelectedData = Indexes, ByIndexes = Indexes, IndexCache = Indexes, ByKeys = Indexes,
         ByRecordID = Indexes, PK = Indexes, _指定对象 = Indexes, Favorites = Indexes, PartialOfRecords = Indexes,
-        Records = Indexes,
         ByTempletFilter = FilterReference, ByFilterName = FilterReference, ApplyToTemplet = FilterReference,
         ByNamedFilter = FilterReference, ByNamedBloc = FilterReference, 通过过滤器名称 = FilterReference,
     }
