@@ -71,7 +71,7 @@ namespace velleno
                 if (!isAdmin && !view.ChartChangable)   // 使用默认（非管理员的时候）
                 {
                     upSetting.ContentTemplateContainer.Controls.Clear(); // 清除设置面板中的控件
-                    upSetting.Attributes["class"] = "hidden";
+                    upSetting.Visible = false;
                     ui.SetVisible(false, m, rule, btnManage, chartList);
                     btnBuild.CssClass = "hide";
                     ClientScript.RegisterStartupScript(this.GetType(), "init", "var myChart = initChart(" + tid + ");getDefaulted();", true);

@@ -14,7 +14,7 @@ namespace velleno {
         protected global::System.Web.UI.HtmlControls.HtmlAnchor toNext;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl headinfo;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl pageTitle;
-        protected global::System.Web.UI.HtmlControls.HtmlTable layoutTable;
+        protected global::System.Web.UI.HtmlControls.HtmlGenericControl layoutTable;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl main;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl taskForm;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl taskTitle;

@@ -810,7 +810,7 @@ namespace velleno
                     divs.Controls.Add(divul);
                     divs.Controls.Add(divdo);
                     searcher.ContentTemplateContainer.Controls.Add(divs);
-                    if (!IsPostBack) searcher.Attributes["class"] = sl.Mode.ToString();
+                    if (!IsPostBack) ScriptManager.RegisterStartupScript(searcher, GetType(), "setMode", "$('#searcher').attr('class','" + sl.Mode + "');", true);
                 }
                 if (IsPostBack)
                     ScriptManager.RegisterStartupScript(searcher, GetType(), "setMode", "$('#searcher').attr('class','" + sl.Mode + "');", true);

@@ -109,7 +109,7 @@
 						</asp:DropDownList>
 					</li>
 					</ul>
-        <asp:UpdatePanel runat="server" ID="up" ChildrenAsTriggers="true" RenderMode="Block">
+        <asp:UpdatePanel runat="server" ID="up" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Block">
             <ContentTemplate>
             <div class="footBtnArea">
                 <asp:Button ID="btnDoSearch" runat="server" Text="搜索" CssClass="btn" onclick="doSearch" />
@@ -119,7 +119,7 @@
                 <asp:Button ID="btnLayout" runat="server" Text="版式" CssClass="btn" OnClientClick="return showLayouts();" />
                 <input type="button" id="btnBack" runat="server" onclick="history.go(-1);" value="返回" class="btn" />
                 <span id="menuSave" runat="server" class="menu">
-                    <a href="#" onclick="return ShowPop('<%=filterAttr.ClientHandlerID %>',true);">保存为过滤器</a>
+                    <a href="#" onclick="return ShowPop('<%=filterAttr.ClientID %>',true);">保存为过滤器</a>
                     <a href="#" onclick="return toPrompt('保存为快捷方式：', toSavesc);">保存为快捷方式</a>
                     <a href="#" onclick="return saveAsLayout();">保存为搜索版式</a>
                 </span>

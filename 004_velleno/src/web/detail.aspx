@@ -23,8 +23,7 @@
         <div id="headinfo" runat="server" class="headinfo"></div>
         <div id="pageTitle" class="pageTitle" runat="server"></div>
         <div id="body">
-        <table cellspacing="1" runat="server" id="layoutTable" enableviewstate="False" class="normal">
-        </table>
+        <div runat="server" id="layoutTable" enableviewstate="False" class="normal"></div>
         <div id="main" runat="server" enableviewstate="False"></div>
         </div>
         <div id="taskForm" runat="server" visible="false" class="taskForm">
