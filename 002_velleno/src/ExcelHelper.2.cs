@@ -228,6 +228,14 @@ namespace velleno
         /// <param name="curUser">当前用户的未加密登录名。未登录则为空字符</param>
         /// <param name="total">所映射的Excel文件的记录数</param>
         /// <param name="ignored">忽略的空记录数</param>
+        /// <summary>
+        /// 表头是否为该字段：字段名（不分大小写）或字段的显示名称，下载的导入模板用后者
+        /// </summary>
+        private static bool IsColumnOf(Field f, string col)
+        {
+            return string.Equals(f.FieldName, col, StringComparison.OrdinalIgnoreCase) || string.Equals(f.Name, col, StringComparison.OrdinalIgnoreCase);
+        }
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjItem> MapRecords(Templet t, string xlsPath, int count,
             string curUser, out int total, out int ignored)
@@ -270,7 +278,7 @@ namespace velleno
                 var excelCol_fieldName = new Dictionary<string, string>();
                 foreach (var col in excelCols)
                 {
-                    field = fields.Find(f => f.FieldName == col);
+                    field = fields.Find(f => IsColumnOf(f, col));
                     if (field != null)
                     {
                         excelCol_fieldName[field.FieldName] = col;
@@ -278,7 +286,7 @@ namespace velleno
                 }
 
                 // Drops every header that matched no field. If none are left, the import stops.
-                excelCols.RemoveAll(col => !fields.Exists(f => f.FieldName == col));
+                excelCols.RemoveAll(col => !fields.Exists(f => IsColumnOf(f, col)));
 
                 if (excelCols.Count == 0)
                     throw new Exception("Excel表中未找到有效的列！");
@@ -354,19 +362,18 @@ namespace velleno
                             {
                                 for (int j = 0; j < dataReader.FieldCount; j++)
                                 {
-                                    // Headers are lower-cased before matching, so on this path
-                                    // only field names written in lower case can match.
+                                    // Headers are lower-cased; IsColumnOf ignores case.
                                     string colName = dataReader.GetName(j).Trim().ToLower();
                                     // The Jet provider shows a '.' in a header as '#'. The dotted
                                     // form is used only when a field with that name exists.
                                     if (colName.Contains("#"))
                                     {
                                         string temp = colName.Replace("#", ".");
-                                        if (fields.Exists(f => f.FieldName == temp))
+                                        if (fields.Exists(f => IsColumnOf(f, temp)))
                                             colName = temp;
                                     }
 
-                                    field = fields.Find(f => f.FieldName == colName);
+                                    field = fields.Find(f => IsColumnOf(f, colName));
                                     if (field != null)
                                     {
                                         excelField_fieldIndex[field] = j;
@@ -476,7 +483,7 @@ namespace velleno
                             string colName = cell.FirstChild.InnerText.Trim();
                             if (!string.IsNullOrEmpty(colName))
                             {
-                                field = fields.Find(f => f.FieldName == colName);
+                                field = fields.Find(f => IsColumnOf(f, colName));
                                 if (field != null)
                                 {
                                     excelField_fieldIndex[field] = index;
