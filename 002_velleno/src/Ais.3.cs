@@ -204,14 +204,14 @@ namespace velleno
 
 					string vt = null;
 					if (field.DataType == DataType.Varchar) {
-						vt = Fields.getDataType(field).ToString();
+						vt = Fields.getDataType(field).Name();
 					} else if (field.DataType == DataType.SpecialText && field.Argument is SpecialTexts c) {
-						vt = c.Type.ToString();
+						vt = c.Type.Name();
 					} else if (field.DataType == DataType.Variable && field.Argument is VarSetting v1) {
-						vt = v1.VariableType.ToString();
+						vt = v1.VariableType.Name();
                     }
                     // The last argument is true when the field disallows repeated values.
-                    fields2.Add(new FieldInfo(field.Name, field.FieldName, field.DataType.ToString(), vt, Fields.getRealField(field).Options?.ToArray(), !field.AllowRepeat));
+                    fields2.Add(new FieldInfo(field.Name, field.FieldName, field.DataType.Name(), vt, Fields.getRealField(field).Options?.ToArray(), !field.AllowRepeat));
 				}
 				// A table whose fields are all hidden or flowcharts gets no fields entry.
 				if (fields2.Count > 0) {
@@ -225,7 +225,7 @@ namespace velleno
 				// 服务器环境
 				timezone = TimeZoneInfo.Local.Id,
 				now = DateTime.Now.ToString(Time.Default),
-				database = Sys.DatabaseType.ToString().Replace("SQLServer", "SQL Server "),
+				database = Sys.DatabaseType.Name().Replace("SQLServer", "SQL Server "),
 
 				// 仅包含可以使用的 table
 				tables = tables,
@@ -335,8 +335,8 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetFieldHelp(Field field)
         {
-            var dataType = field.DataType.ToString();
-            var displayDataType = Fields.getDataType(field).ToString();
+            var dataType = field.DataType.Name();
+            var displayDataType = Fields.getDataType(field).Name();
             return new {
                 id = field.ID,
                 name = field.Name,
@@ -368,7 +368,7 @@ namespace velleno
             return new {
                 table = new { id = templet.ID, name = templet.Name, tableName = templet.TableName },
                 sourceField,
-                resultMode = query.ResultMode.ToString()
+                resultMode = query.ResultMode.Name()
             };
         }
 
@@ -387,7 +387,7 @@ namespace velleno
                 id = f.ID,
                 name = f.Name,
                 fieldName = f.FieldName,
-                dataType = f.DataType.ToString()
+                dataType = f.DataType.Name()
             };
         }
 

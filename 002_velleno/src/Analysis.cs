@@ -400,7 +400,7 @@ namespace velleno
                     if (report.Except != null && report.Except.Contains(item.UniqueName))
                         continue;
                     colNames.Add(item.UniqueName);
-                    selectFields.Append(report.ComputeFunction.ToString() + "(" + item.UniqueName + "),");
+                    selectFields.Append(Data.SqlFunction(report.ComputeFunction) + "(" + item.UniqueName + "),");
                 }
 
                 bool needCountColumn = report.ShowCount || report.Groups.Exists(g => g.OrderBy == "Count");

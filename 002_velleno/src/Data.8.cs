@@ -1152,6 +1152,24 @@ namespace velleno
             return ExecuteCarry(t, target, sql, s, dyn, null, userName, now, trans);
         }
 
+        /// <summary>
+        /// 统计方式在SQL中的函数名。枚举有同值的别名（如 求和 = sum），ToString() 不一定给出函数名
+        /// </summary>
+        internal static string SqlFunction(ComputeFunction fun)
+        {
+            switch (fun)
+            {
+                case ComputeFunction.sum: return "sum";
+                case ComputeFunction.avg: return "avg";
+                case ComputeFunction.max: case ComputeFunction.LatestDate: return "max";
+                case ComputeFunction.min: case ComputeFunction.EarliestDate: return "min";
+                case ComputeFunction.count: case ComputeFunction.CountData: return "count";
+                case ComputeFunction.var: return "var";
+                case ComputeFunction.stdev: return "stdev";
+                default: return fun.ToString();
+            }
+        }
+
         private static string StatExpression(ComputeFunction fun, string col)
         {
             switch (fun)

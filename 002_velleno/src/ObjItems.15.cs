@@ -180,7 +180,7 @@ namespace velleno
                         if (p.Value.Count > 0)
                             ProcessDynamicField(cmd, p.Value, true);
 
-                        cmd.CommandText = Regex.Replace(cmd.CommandText, "^select \\*", "select " + ac.ComputeFunction + "(" + ac.FieldName + ")");
+                        cmd.CommandText = Regex.Replace(cmd.CommandText, "^select \\*", "select " + SqlFunction(ac.ComputeFunction) + "(" + ac.FieldName + ")");
 
                         return new string[] { db.ExecuteScalar(cmd).ToString() };
                     }
@@ -445,7 +445,7 @@ namespace velleno
                             break;
                         case QueryResultMode.ComputedResult:    // 表达式结果
                             selectSQL = "select " + innerSelectSQL.TrimStart(',') + " from [" + q.TempletTable + "] as " + tempTableAlias;
-                            selectSQL = "select " + q.ComputeFunction + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4);
+                            selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4);
                             break;
                         case QueryResultMode.HitCount:  // 记录个数
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
@@ -463,7 +463,7 @@ namespace velleno
                             break;
                         case QueryResultMode.ComputedResult:    // 表达式结果
                             selectSQL = "select " + innerSelectSQL.TrimStart(',') + " from [" + q.TempletTable + "] as " + tempTableAlias;
-                            selectSQL = "select " + q.ComputeFunction + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4) + " where " + whereSQL.ToString();
+                            selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4) + " where " + whereSQL.ToString();
                             break;
                         case QueryResultMode.HitCount:  // 记录个数
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
@@ -484,7 +484,7 @@ namespace velleno
                             selectSQL = "select top 1 " + dbTableField + " from [" + q.TempletTable + "] where not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
                         case QueryResultMode.ComputedResult:    // 表达式结果
-                            selectSQL = "select " + q.ComputeFunction + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
+                            selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
                             break;
                         case QueryResultMode.HitCount:  // 记录个数
                             selectSQL = "select count(*) from [" + q.TempletTable + "]";
@@ -499,7 +499,7 @@ namespace velleno
                             selectSQL = "select top 1 " + dbTableField + " from [" + q.TempletTable + "] where " + whereSQL.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
                         case QueryResultMode.ComputedResult:    // 表达式结果
-                            selectSQL = "select " + q.ComputeFunction + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + whereSQL.ToString();
+                            selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + whereSQL.ToString();
                             break;
                         case QueryResultMode.HitCount:  // 记录个数
                             selectSQL = "select count(*) from [" + q.TempletTable + "] where " + whereSQL.ToString();

@@ -244,7 +244,7 @@ namespace velleno
                             // Compute mode does not select ID, so the leading comma of the field
                             // list is trimmed. For example ",A,B" becomes "A,B".
                             sql = "select " + dynFields.TrimStart(',') + " from [" + q.TempletTable + "] as " + extAlias;
-                            sql = "select " + q.ComputeFunction + "(" + q.SourceField + ") from (" + sql + ") as N" + Util.RanCode(4);
+                            sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + sql + ") as N" + Util.RanCode(4);
                             break;
                         case QueryResultMode.Count:
                             sql = "select ID" + dynFields + " from [" + q.TempletTable + "] as " + extAlias;
@@ -265,7 +265,7 @@ namespace velleno
                             break;
                         case QueryResultMode.Compute:
                             sql = "select " + dynFields.ToString().TrimStart(',') + " from [" + q.TempletTable + "] as " + extAlias;
-                            sql = "select " + q.ComputeFunction + "(" + q.SourceField + ") from (" + sql + ") as N" + Util.RanCode(4)
+                            sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + sql + ") as N" + Util.RanCode(4)
                                 + " where " + strCondPart.ToString();
                             break;
                         case QueryResultMode.Count:
@@ -295,7 +295,7 @@ namespace velleno
                             sql = "select top 1 " + selectPart + " from [" + q.TempletTable + "] where not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
                         case QueryResultMode.Compute:
-                            sql = "select " + q.ComputeFunction + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
+                            sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
                             break;
                         case QueryResultMode.Count:
                             sql = "select count(*) from [" + q.TempletTable + "]";
@@ -312,7 +312,7 @@ namespace velleno
                             sql = "select top 1 " + selectPart + " from [" + q.TempletTable + "] where " + strCondPart.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
                         case QueryResultMode.Compute:
-                            sql = "select " + q.ComputeFunction + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + strCondPart.ToString();
+                            sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + strCondPart.ToString();
                             break;
                         case QueryResultMode.Count:
                             sql = "select count(*) from [" + q.TempletTable + "] where " + strCondPart.ToString();

@@ -618,7 +618,7 @@ namespace velleno
                         // The aggregate runs over the filtered query wrapped as a derived table.
                         // The dynamic field must be part of that inner select, which is why it is
                         // added above.
-                        cmd.CommandText = "select " + ac.ComputeFunction + "(" + ac.FieldName + ") from (" + cmd.CommandText + ") as t";
+                        cmd.CommandText = "select " + SqlFunction(ac.ComputeFunction) + "(" + ac.FieldName + ") from (" + cmd.CommandText + ") as t";
                         object value = d.ExecuteScalar(cmd);
                         if (Util.IsDbNullOrNull(value)) return null;
                         return new string[] { Util.ObjectToString(value) };
