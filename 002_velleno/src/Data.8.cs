@@ -1155,7 +1155,7 @@ namespace velleno
         /// <summary>
         /// 统计方式在SQL中的函数名。枚举有同值的别名（如 求和 = sum），ToString() 不一定给出函数名
         /// </summary>
-        internal static string SqlFunction(ComputeFunction fun)
+        public static string SqlFunction(ComputeFunction fun)
         {
             switch (fun)
             {

@@ -340,9 +340,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldReadable(Model.Field f)
         {
-            // Both checks must pass; the call with null rights dereferences tp.MainPower in the
-            // overload below.
-            return FieldReadable(f, null) && FieldReadable(f, getTempletPower(f.TempletId));
+            return f != null && FieldReadable(f, getTempletPower(f.TempletId));
         }
 
         /// <summary>

@@ -443,7 +443,7 @@ namespace velleno
                             if (!Power.FieldReadable(fiY)) throw new Exception("对图表统计字段没有权限！");
                         }
 
-                        yFields.Add(new ChartCol(fiY.Name, ss, cs.ComputeFunction + "([" + ss + "])"));
+                        yFields.Add(new ChartCol(fiY.Name, ss, Data.SqlFunction(cs.ComputeFunction) + "([" + ss + "])"));
                         dtChart.Columns.Add(new DataColumn(ss, typeof(decimal)));
                         isPercents.Add(Fields.getNumFormat(fiY).SpecialFormat == NumSpecialFormat.Percent);
                     }

@@ -606,7 +606,7 @@ namespace velleno
         protected void doSearch(object sender, EventArgs e)
         {
             Filter filter = BuildFilter();
-            getData_setting a = new getData_setting(GettingDataWay.Search, filter);
+            getData_setting a = new getData_setting(GettingDataWay.ByFilter, filter);
             a.SortSetting = t.ViewSetting.DefaultSort;
             a.Description = t.Name + " > 搜索结果";
             List<ObjIndex> qResults;
@@ -648,7 +648,7 @@ namespace velleno
             shortcatName = Util.SpecificCharsProcess(shortcatName, Util.SpecificChars.Symbol, Util.SpecificCharsProcessMode.Remove);
             if (string.IsNullOrEmpty(shortcatName)) throw new Exception("请输入有效的快捷方式名称！");
             filter.Name = shortcatName;
-            getData_setting a = new getData_setting(GettingDataWay.Search, filter);
+            getData_setting a = new getData_setting(GettingDataWay.ByFilter, filter);
             a.SortSetting = Templets.getDefaultSort(filter.TempletID);
             a.Description = t.Name + " - " + shortcatName;
             Data.getCommand(t, null, filter, true, false, null, null);

@@ -462,7 +462,7 @@ namespace velleno.web
 					group.Items.Insert(0, new ListItem("-未选择-",""));
 					group.SelectedIndex = 0;
 				}
-				string[] strs = Enum.GetNames(typeof(BaseAttribute));
+				string[] strs = Array.ConvertAll(ui.BaseAttributes, ui.AttrName);
 				for(int i = 0; i < strs.Length; i++)
 				{
 					string name = strs[i];
@@ -1149,7 +1149,7 @@ namespace velleno.web
 		{
 			if(layouts != null)
 			{
-				int pos = layouts.FindIndex(fl => string.Equals(fl.FieldName, ba.ToString(), StringComparison.OrdinalIgnoreCase));
+				int pos = layouts.FindIndex(fl => string.Equals(fl.FieldName, ui.AttrName(ba), StringComparison.OrdinalIgnoreCase));
 				if(pos > -1)
 					return layouts[pos].ColumnWidth;
 			}
