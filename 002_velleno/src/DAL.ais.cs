@@ -58,7 +58,7 @@ namespace velleno
 				messages = messages
 			};
 
-			return (await RequestAsync(app, requestBody, "/choices/0/message/content"));
+			return (await RequestAsync(app, requestBody, "choices[0].message.content"));
 		}
 
 		/// <summary>
@@ -125,7 +125,7 @@ namespace velleno
 			// 路径为 /models/{model}:generateContent
 			var modelPath = "/models/" + app.Model + ":generateContent";
 
-			return (await RequestAsync(app, requestBody, "/candidates/0/content/parts/0/text", modelPath));
+			return (await RequestAsync(app, requestBody, "candidates[0].content.parts[0].text", modelPath));
 		}
 
 		/// <summary>
@@ -144,7 +144,7 @@ namespace velleno
 				messages = BuildMessages(context)
 			};
 
-			return (await RequestAsync(app, requestBody, "/result"));
+			return (await RequestAsync(app, requestBody, "result"));
 		}
 
 		/// <summary>
@@ -223,7 +223,7 @@ namespace velleno
 				output_format = textFormat
 			};
 
-			return (await RequestAsync(app, requestBody, "/output_text"));
+			return (await RequestAsync(app, requestBody, "output_text"));
 		}
 
 		#endregion
