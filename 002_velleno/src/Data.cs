@@ -319,22 +319,21 @@ namespace velleno
                                     //精确地匹配：与原记录一样
                                     Generator gener = srcTemplet.ID == templet.ID ? subTemplet.Generators.Find(delegate (Generator g)
                                     {
-                                        return g.TargetQuery == null && g.FilterTable == templet.TableName;
+                                        return g.Condition == null && g.SourceTemplet == templet.TableName;
                                     }) : null;
                                     //一对多匹配：子表生成到源表的字段是g.SourceField == formrelation.ForeignKeyField
                                     if (gener == null)
                                         gener = subTemplet.Generators.Find(delegate (Generator g)
                                         {
-                                            // Otherwise a generator whose target query's first
-                                            // table is this table or its monthly table and which
-                                            // has a condition on this table's default display
-                                            // field.
-                                            return g.TargetQuery != null &&
+                                            // Otherwise a generator whose source is this table or
+                                            // its monthly table and whose condition is on this
+                                            // table's main identifier field.
+                                            return g.Condition != null &&
                                                 (new string[] {templet.TableName, Time.getMonthTable(templet.TableName)})
-                                                .Contains(g.TargetQuery.Tables[0]) &&
-                                                g.TargetQuery.Conditions.Find(delegate (FilterCondition c)
+                                                .Contains(g.SourceTemplet) &&
+                                                g.Condition.Filters.Find(delegate (FilterCondition c)
                                             {
-                                                return c.FieldName == g.TargetQuery.Tables[0] + "." + templet.DefaultDisplay;
+                                                return c.FieldName == templet.FirstIdenField;
                                             }) != null;
                                         });
 
@@ -386,7 +385,7 @@ namespace velleno
                             {
                                 Generator gener = templet.Generators.Find(delegate (Generator g)
                                 {
-                                    return g.SourceQuery != null && g.SourceQuery.Tables[0].TableName == srcTemplet.TableName;
+                                    return g.SourceTemplet == srcTemplet.TableName;
                                 });
                                 // The source record is deleted in the same transaction only when
                                 // the generator from that source is set to delete its source.
