@@ -244,16 +244,45 @@ namespace velleno
         }
 
         /// <summary>
-        /// 多行录入页的保存：新记录加入模板（关联字段取主记录的值），返回保存的记录；失败时 TempletID 为0
+        /// 多行录入页的保存：载入的记录（ID 在 oriIDs 中）更新该记录，其余为新记录（关联字段取主记录的值）；返回保存的记录，失败时 TempletID 为0
         /// </summary>
         public static Records saveObjItems(Templet t, KeyValuePair<int, string>? keyFieldValue, Dictionary<string, object>[] records,
             List<int> oriIDs, int? genSourceTid, CompactObj? main, int? dirid, bool ignorePower, ref bool deledPrompted, out string msg,
             DateTime now, bool editSubFromFlow)
         {
-            if (!ignorePower && !editSubFromFlow && !Power.Addable(t.ID, false)) throw new Exception("没有权限！");
-            List<ObjIndex> saved = saveObjItems(t.ID, keyFieldValue, new List<Dictionary<string, object>>(records), dirid, out msg, now);
-            if (saved == null || saved.Count == 0 && records.Length > 0) return new Records();
-            return ToRecords(t.ID, saved);
+            // A row loaded from a record (its ID among oriIDs) updates that record; the other rows are new records.
+            var news = new List<Dictionary<string, object>>();
+            var ids = new List<int>();
+            foreach (var rec in records)
+            {
+                object idValue;
+                int id;
+                if (oriIDs != null && rec.TryGetValue("ID", out idValue) && int.TryParse(Util.AsText(idValue), out id) && oriIDs.Contains(id))
+                {
+                    ObjItem item = getObjItem(t.ID, id, false);
+                    if (item == null) continue;
+                    if (!ignorePower && !editSubFromFlow && !Power.AllowOperate(item, Operate.Edit, Power.getTempletPower(t.ID), t))
+                        throw new Exception("没有权限编辑该记录！");
+                    foreach (var kv in rec)
+                    {
+                        int fid;
+                        Field f = int.TryParse(kv.Key, out fid) ? Fields.getFieldById(fid) : null;
+                        if (f != null && f.TempletId == t.ID) item.Data[f] = ParseFieldValue(f, Util.AsText(kv.Value));
+                    }
+                    saveObjItem(item, null, null, now, null);
+                    ids.Add(id);
+                }
+                else news.Add(rec);
+            }
+            msg = "";
+            if (news.Count > 0)
+            {
+                if (!ignorePower && !editSubFromFlow && !Power.Addable(t.ID, false)) throw new Exception("没有权限！");
+                List<ObjIndex> saved = saveObjItems(t.ID, keyFieldValue, news, dirid, out msg, now);
+                if (saved == null || saved.Count == 0) return new Records();
+                ids.AddRange(saved.ConvertAll(i => i.RecordID));
+            }
+            return ids.Count == 0 ? new Records() : new Records(t.ID, ids);
         }
     }
 }

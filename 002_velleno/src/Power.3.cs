@@ -361,7 +361,7 @@ namespace velleno
 			// allows handling records made by others.
 			if (om == Operate.Delete)
 			{
-				if (tp.MainPower == OperatePower.CanEdit) return true;
+				if (tp.MainPower >= OperatePower.CanEdit) return true;
 				if (tp.Visible) return tp.AdminMadeByOther;
 				return false;
 			}
@@ -378,7 +378,7 @@ namespace velleno
 					// only read.
 					return thisPower > OperatePower.CanRead;
 				case Operate.Edit:
-					return thisPower == OperatePower.CanEdit;
+					return thisPower >= OperatePower.CanEdit;
 				default:
 					// Any other operation is not expected here and raises an error instead of
 					// being silently refused.
