@@ -1,0 +1,214 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Text;
+using Newtonsoft.Json;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// The data jobs through the business layer, as the pages call it: records and folders (W8), search (W9), reports
+    /// (W10), Excel export and import (W16), and forms designed by the AI from its reply (W22), on the Jet stand-in.
+    /// </summary>
+    public class DataTests
+    {
+        public DataTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        /// <summary>A new form with the fields 名称 (text, no repeats) and 数量 (number, two places).</summary>
+        static Templet NewForm(string name, out Field title, out Field qty)
+        {
+            int tid = Templets.addTemplet(name + " " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = false, Visible = true }, tid, false);
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, tid, false);
+            List<Field> fs = Fields.getFields(tid, false, false);
+            title = fs.First(f => f.Name == "名称");
+            qty = fs.First(f => f.Name == "数量");
+            return Templets.getTempletById(tid);
+        }
+
+        static int Save(Templet t, Field title, string name, Field qty, decimal q)
+        {
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[title] = name;
+            o.Data[qty] = q;
+            return Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+        }
+
+        static getData_setting All(Templet t) => new getData_setting(GettingDataWay.Templet, t.ID);
+
+        [Fact]
+        public void RecordsAreSavedCheckedReadChangedAndDeleted()
+        {
+            Field title, qty;
+            Templet t = NewForm("记录", out title, out qty);
+            int id1 = Save(t, title, "苹果", qty, 3.456m), id2 = Save(t, title, "梨", qty, 5);
+            Assert.True(id2 > id1);
+            // 名称 allows no repeats.
+            Assert.Contains("重复", Assert.ThrowsAny<Exception>(() => Save(t, title, "苹果", qty, 1)).Message);
+
+            ObjItem read = Data.getObjItem(t.ID, id1, true);
+            Assert.Equal("苹果", read.Data[title]);
+            Assert.Equal(3.46m, Convert.ToDecimal(read.Data[qty]));   // the field's two places
+
+            read.Data[qty] = 10m;
+            Data.saveObjItem(read, null, null, DateTime.Now, null, null);
+            Assert.Equal(10m, Convert.ToDecimal(Data.getObjItem(t.ID, id1, true).Data[qty]));
+
+            var big = new getData_setting(GettingDataWay.Filter, Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.GreaterThan, "6"));
+            Assert.Equal(1, Data.delObjItems(t.ID, new DataIndexCache(big, null), true));
+            Assert.Equal(1, Data.getCount(t.ID, All(t)));
+            Assert.Null(Data.getObjItem(t.ID, id1, true));
+        }
+
+        [Fact]
+        public void ASearchFindsTheRecordsItsFilterNames()
+        {
+            Field title, qty;
+            Templet t = NewForm("检索", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            int id = Save(t, title, "乙", qty, 2);
+            Save(t, title, "丙", qty, 3);
+
+            Filter byName = Data.BuildFilter(t.ID, title.FieldName, DataType.Text, CondOperator.Contains, "乙");
+            int total;
+            var items = Data.getObjItems(t, new getData_setting(GettingDataWay.Filter, byName), null, false, true, out total, true);
+            Assert.Equal(id, Assert.Single(items).ID);
+            Assert.True(Data.MatchFilter(items[0], byName));
+
+            Filter over1 = Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.GreaterThan, "1");
+            Assert.Equal(2, Data.getCount(t.ID, new getData_setting(GettingDataWay.Filter, over1)));
+            Assert.False(Data.MatchFilter(Data.getObjItem(t.ID, id - 1, true), over1));
+        }
+
+        [Fact]
+        public void AReportGroupsAndTotalsTheRecords()
+        {
+            Field title, qty;
+            Templet t = NewForm("报表", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+            Save(t, title, "丙", qty, 12);
+
+            var report = new Report { TempletID = t.ID, Name = "汇总", ShowCount = true };
+            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(qty.FieldName);
+            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
+            Assert.Equal(3, data.ReportItems.Count);
+            Assert.Equal(new[] { 15m, 3m }, data.TotalValues);   // the sum of 数量 and the count
+        }
+
+        [Fact]
+        public void AnExportedWorkbookImportsIntoAnotherForm()
+        {
+            Field title, qty, title2, qty2;
+            Templet t = NewForm("导出", out title, out qty), t2 = NewForm("导入", out title2, out qty2);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2.5m);
+            FileInfo xlsx = ExcelHelper.ExportExcel(t.ID, All(t));
+            Assert.True(xlsx.Exists);
+
+            // The rows page reads a workbook whose headers are the fields' names into new records.
+            int count, ignored;
+            List<ObjItem> mapped = ExcelHelper.MapRecords(t2, xlsx.FullName, 100, "admin", out count, out ignored);
+            Assert.Equal(new HashSet<string> { "甲", "乙" }, new HashSet<string>(mapped.Select(o => (string)o.Data[title2])));
+
+            // The import (templets page) saves them; its progress tells how many.
+            var progress = new ExcelImportDetail { UserName = "admin", BasePath = Site.Root, ClientIP = "127.0.0.1" };
+            ExcelHelper.ImportExcel(t2.ID, xlsx.FullName, false, progress);
+            Assert.Equal(2, progress.ImportCount);
+            Assert.Equal(2, Data.getCount(t2.ID, All(t2)));
+
+            // An import template has the headers and one empty row.
+            Assert.True(ExcelHelper.MakeExcelTemplet(t2.ID).Exists);
+        }
+
+        [Fact]
+        public void FoldersAndCommentsAreMadeChangedAndDeleted()
+        {
+            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            int sub = Dirs.addDir("子目录", root);
+            Assert.Contains(Dirs.getSubDirs(root, null), d => d.ID == sub);
+            Dirs.RenameDir(sub, "子目录2");
+            Assert.Equal("子目录2", Dirs.getDirName(sub));
+            Dirs.delDir(sub);
+            Assert.Null(Dirs.getDirById(sub));
+
+            Field title, qty;
+            Templet t = NewForm("评论", out title, out qty);
+            int id = Save(t, title, "甲", qty, 1);
+            int c = Comments.AddComment(t.ID, id, "好", "admin");
+            int pages, total;
+            Assert.Single(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
+            Comments.UpdateComment(c, "很好", "admin");
+            Assert.Equal("很好", Comments.getComment(c).Value.Content);
+            Comments.DelComment(c);
+            Assert.Empty(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
+        }
+
+        [Fact]
+        public void TheAiDesignsFormsFromItsReply()
+        {
+            // The prompts that Ais reads from the site (App_Data/AI); the site does not hold them yet.
+            string ai = Path.Combine(Site.Root, "App_Data", "AI");
+            Directory.CreateDirectory(ai);
+            foreach (string f in new[] { "basic.css", "artJson.ai", "design.ai", "article.ai", "layoutEdit.ai", "chat.ai", "kb.ai" })
+                if (!File.Exists(Path.Combine(ai, f))) File.WriteAllText(Path.Combine(ai, f), f);
+
+            // The AI's design: customers and their orders, related by the customer's name.
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), customers = "客户 " + tag, orders = "订单 " + tag;
+            string design = JsonConvert.SerializeObject(new
+            {
+                FolderName = "AI " + tag,
+                Description = "客户与订单",
+                Templets = new object[]
+                {
+                    new { Name = customers, IdenField = "名称", Fields = new object[] {
+                        new { Name = "名称", DataType = "Text", ContentLen = 50, AllowNull = false, AllowRepeat = false },
+                        new { Name = "电话", DataType = "Text", ContentLen = 20, AllowNull = true, AllowRepeat = true } } },
+                    new { Name = orders, Fields = new object[] {
+                        new { Name = "客户", DataType = "Text", ContentLen = 50, AllowNull = true, AllowRepeat = true },
+                        new { Name = "金额", DataType = "Numeric", AllowNull = true, AllowRepeat = true } } },
+                },
+                Relations = new[] { new { MainTemplet = customers, SubTemplet = orders, KeyField = "名称", ForeignKeyField = "客户" } },
+            });
+
+            // An OpenAI-style chat completions service on this machine that answers with the design.
+            string asked = null;
+            var listener = new HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:18094/");
+            listener.Start();
+            try
+            {
+                var served = listener.GetContextAsync().ContinueWith(task =>
+                {
+                    var c = task.Result;
+                    using (var r = new StreamReader(c.Request.InputStream)) asked = r.ReadToEnd();
+                    byte[] b = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(new { choices = new[] { new { message = new { role = "assistant", content = design } } } }));
+                    c.Response.ContentType = "application/json";
+                    c.Response.OutputStream.Write(b, 0, b.Length);
+                    c.Response.Close();
+                });
+                Sys.Ai.Apps["test"] = new AiApp { ID = "test", Name = "test", Endpoint = "http://127.0.0.1:18094/v1/chat/completions", ApiKey = "k", Model = "m", ModelType = AiType.Ollama };
+
+                string msg;
+                Assert.True(Ais.DesignTemplets(0, "test", "设计客户和订单", out msg), msg);
+                served.Wait();
+                Assert.Contains("设计客户和订单", asked);
+                Assert.StartsWith("设计了 2 个模板。", msg);
+            }
+            finally { listener.Stop(); }
+
+            List<Templet> all = Templets.getTemplets();
+            Templet customer = all.Single(t => t.Name == customers), order = all.Single(t => t.Name == orders);
+            Assert.Equal(new HashSet<string> { "客户", "金额" }, new HashSet<string>(Fields.getFields(order.ID, false, false).Select(f => f.Name)));
+            Relation relation = Assert.Single(Templets.getTempletById(customer.ID).Relations);
+            Assert.Equal(order.TableName, relation.TempletTable);
+        }
+    }
+}
