@@ -19,7 +19,9 @@ namespace velleno
             if (!Util.IsNullOrEmpty(value))
             {
                 cell.Attributes["val"] = value is DateTime ? ((DateTime)value).ToString(Time.getFormat(f.DateTimeType)) : Util.AsText(value);
-                cell.InnerHtml = ui.makeValueHtml(f, 0, value, PhotoDisplay.ImageSmall);
+                // Values imported from a sheet come as the sheet holds them (text, double): shown as their text.
+                try { cell.InnerHtml = ui.makeValueHtml(f, 0, value, PhotoDisplay.ImageSmall); }
+                catch (InvalidCastException) { cell.InnerText = Util.AsText(value); }
             }
             return cell;
         }
