@@ -29,18 +29,9 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         static ExcelHelper()
         {
-            // Matches template placeholders like {{Name}} or {{$D2.Name}}. The optional query
-            // prefix picks a numbered data set, and the field name must be 2 to 20 word
-            // characters, so {{A}} is left untouched. IgnoreCase only matters for the "D" in the
-            // prefix.
-            expRegex = new Regex(@"\{\{(?<query>\$D\d+\.)?(?<field>\w{2,20})\}\}", RegexOptions.Compiled | RegexOptions.IgnoreCase);
-            // Matches field references in square brackets, such as [Title] or "$D1. [Title]". The
-            // prefix allows one optional whitespace character after its dot. A bracketed name of
-            // one character, or of more than 20, is not treated as a field.
-            regField = new Regex(@"(?<query>\$D\d+\.\s?)?\[(?<field>\w{2,20})\]", RegexOptions.Compiled | RegexOptions.IgnoreCase);
-            // Matches variables between dollar signs, such as $UserName$. The name must be 2 to 15
-            // word characters, so a single "$x$" or text with a lone "$" is left as is.
-            regVar = new Regex(@"\$(?<var>\w{2,15})\$", RegexOptions.Compiled | RegexOptions.IgnoreCase);
+            // The template tags are those of expRegex, regField and regVar as declared (the templated export and the
+            // Word library read {Field}, {# Field #} and {@ Var @}); an older generation's {{Name}}, [Name] and $Var$
+            // patterns were set here over them.
             // These names are record attributes, kept apart from template-defined fields. Matching
             // against this array is by exact string, so casing must agree wherever it is checked.
             RecordAttrs = new string[] { "ID", "Builder", "LastMender", "LastModified", "SecLevel" };

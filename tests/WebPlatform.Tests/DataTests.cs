@@ -152,6 +152,45 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ARecordFillsAnExcelAndAWordTemplate()
+        {
+            Field title, qty;
+            Templet t = NewForm("模板化导出", out title, out qty);
+            int id = Save(t, title, "甲", qty, 2);
+            string dir = Path.Combine(Site.Root, "DocTemplates");
+            Directory.CreateDirectory(dir);
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+
+            // Excel: {{Field}} cells, as MiniExcel fills them.
+            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, tag + ".xlsx"),
+                new[] { new Dictionary<string, object> { { "名称", "{{" + title.FieldName + "}}" }, { "数量", "{{" + qty.FieldName + "}}" } } });
+            FileInfo xlsx = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".xlsx", "单据"), t, null, id);
+            var row = MiniExcelLibs.MiniExcel.Query(xlsx.FullName, useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
+            Assert.Equal("甲", row["名称"]);
+
+            // Word: {# Field #} and {@ Variable @} tags.
+            string docx = Path.Combine(dir, tag + ".docx");
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(docx)))
+            {
+                void put(string entry, string xml)
+                {
+                    zip.PutNextEntry(new ICSharpCode.SharpZipLib.Zip.ZipEntry(entry));
+                    byte[] b = Encoding.UTF8.GetBytes("<?xml version=\"1.0\" encoding=\"UTF-8\"?>" + xml);
+                    zip.Write(b, 0, b.Length);
+                }
+                put("[Content_Types].xml", "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/word/document.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.wordprocessingml.document.main+xml\"/></Types>");
+                put("_rels/.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"word/document.xml\"/></Relationships>");
+                put("word/document.xml", "<w:document xmlns:w=\"http://schemas.openxmlformats.org/wordprocessingml/2006/main\"><w:body><w:p><w:r><w:t>名称：{# " + title.FieldName + " #}，填表人：{@ UserName @}</w:t></w:r></w:p></w:body></w:document>");
+            }
+            FileInfo word = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".docx", "单据"), t, null, id);
+            string text;
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(word.FullName))
+            using (var r = new StreamReader(zip.GetInputStream(zip.GetEntry("word/document.xml"))))
+                text = System.Text.RegularExpressions.Regex.Replace(r.ReadToEnd(), "<[^>]+>", "");
+            Assert.Contains("名称：甲，填表人：admin", text);
+        }
+
+        [Fact]
         public void TheAiDesignsFormsFromItsReply()
         {
             // The prompts that Ais reads from the site (App_Data/AI); the site does not hold them yet.
