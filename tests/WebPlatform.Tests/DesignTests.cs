@@ -1,0 +1,82 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// The design centre's work on forms (W6) through the business layer as its pages call it: importing exported
+    /// forms, and the data management's batch update.
+    /// </summary>
+    public class DesignTests
+    {
+        public DesignTests() { Site.Ready(); }
+
+        [Fact]
+        public void ExportedFormsImportAsNewFormsThatReferToEachOther()
+        {
+            // Two forms, the second with a field that looks up the first, exported as the design centre does.
+            Util.SetPrincipal("admin");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet master = Templets.getTempletById(Templets.addTemplet("客户 " + tag, 0));
+            Templet detail = Templets.getTempletById(Templets.addTemplet("订单 " + tag, 0));
+            Field name = new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 };
+            Fields.addField(name, master.ID, false);
+            Field customer = new Field { Name = "客户", DataType = DataType.Query };
+            customer.Query = new Query { TempletTable = master.TableName, SourceField = name.FieldName, DynConditions = new List<DynCondition>(), LogicOperators = new List<LogicOperator>() };
+            Fields.addField(customer, detail.ID, false);
+            var pack = new TempletPack
+            {
+                Templets = new Dictionary<Templet, List<Field>>
+                {
+                    { Util.FullClone(master), Fields.getFields(master.ID, false, false) },
+                    { Util.FullClone(detail), Fields.getFields(detail.ID, false, false) },
+                },
+                HashedPassword = Util.MD5("secret", false),
+            };
+            pack = Util.FullClone(pack);
+
+            // The pack's password is checked before the import.
+            Assert.False(Templets.ValidateProtectPassword("wrong", pack.HashedPassword));
+            Assert.True(Templets.ValidateProtectPassword("secret", pack.HashedPassword));
+            int before = Templets.getTempletCount();
+            Templets.ImportTemplet(pack.Templets, 0);
+
+            // Both come in as new forms with new names and tables, and the lookup follows the imported master.
+            Assert.Equal(before + 2, Templets.getTempletCount());
+            Templet newMaster = Templets.getTemplets().Find(t => t.Name.StartsWith("客户 " + tag) && t.ID != master.ID);
+            Templet newDetail = Templets.getTemplets().Find(t => t.Name.StartsWith("订单 " + tag) && t.ID != detail.ID);
+            Assert.NotEqual(master.TableName, newMaster.TableName);
+            Field newCustomer = Fields.getFields(newDetail.ID, false, false).Find(f => f.Name == "客户");
+            Assert.Equal(newMaster.TableName, newCustomer.Query.Value.TempletTable);
+        }
+
+        [Fact]
+        public void ABatchUpdateSetsTheFieldOfTheRecordsThatMatch()
+        {
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("批量 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field state = new Field { Name = "状态", DataType = DataType.Text, ContentLen = 20 };
+            Fields.addField(state, t.ID, false);
+            state = Fields.getField(t.ID, state.FieldName);
+            foreach (string v in new[] { "新", "新", "旧" })
+            {
+                var item = new ObjItem { TempletId = t.ID, Builder = "admin", LastMender = "admin" };
+                item.Data[state] = v;
+                Data.saveObjItem(item, null, null, DateTime.Now);
+            }
+
+            // The data management's update, limited by a filter (state = 新), then over all records.
+            Filter onlyNew = Data.BuildFilter(t.ID, state.FieldName, DataType.Text, CondOperator.Equal, "新");
+            Assert.Equal(2, Data.BatchUpdate(state, "已处理", onlyNew, false));
+            string count = "select count(*) from [" + t.TableName + "] where [" + state.FieldName + "] = '已处理'";
+            Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+            Assert.Equal(3, Data.BatchUpdate(state, "已处理"));
+            Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+        }
+    }
+}
