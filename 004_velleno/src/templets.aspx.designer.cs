@@ -10,7 +10,7 @@ namespace velleno
         protected global::System.Web.UI.HtmlControls.HtmlAnchor exportSelected;
         protected global::System.Web.UI.UpdatePanel build;
         protected global::System.Web.UI.WebControls.HiddenField curFolderId;
-        protected global::velleno.pop seek;
+        protected global::System.Web.UI.HtmlControls.HtmlAnchor seek;
         protected global::System.Web.UI.UpdatePanel upDirs;
         protected global::System.Web.UI.WebControls.HiddenField curTempletId;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl filters;
