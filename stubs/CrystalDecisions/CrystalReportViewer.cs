@@ -1,6 +1,6 @@
 // Stand-in for Crystal Reports' Windows Forms viewer (CrystalDecisions.Windows.Forms): a plain replacement that lets
 // the programs' code run. It renders no layout: it shows the report's name, says when its .rpt layout is not in this
-// build, lists the parameter values and shows the rows of each data table the report was given in a grid.
+// build, lists the parameter values and shows the rows of each data table the report was given, one grid under another.
 using System.Collections.Generic;
 using System.Windows.Forms;
 using CrystalDecisions.CrystalReports.Engine;
@@ -12,7 +12,7 @@ namespace CrystalDecisions.Windows.Forms
     public class CrystalReportViewer : UserControl
     {
         readonly Label header = new Label { Dock = DockStyle.Top, AutoSize = true, Padding = new Padding(4) };
-        readonly TabControl tables = new TabControl { Dock = DockStyle.Fill };
+        readonly Panel tables = new Panel { Dock = DockStyle.Fill, AutoScroll = true };
         object reportSource;
 
         public CrystalReportViewer()
@@ -56,7 +56,7 @@ namespace CrystalDecisions.Windows.Forms
         {
             var report = Document();
             if (reportSource is ICachedReport) reportSource = report;
-            tables.TabPages.Clear();
+            tables.Controls.Clear();
             if (report == null) { header.Text = ""; return; }
 
             var lines = new List<string> { "Report: " + (report.LayoutName ?? report.GetType().Name) };
@@ -68,19 +68,20 @@ namespace CrystalDecisions.Windows.Forms
                 lines.Add(field.Name + " = " + string.Join(", ", field.CurrentValues));
             header.Text = string.Join("\n", lines);
 
-            int most = -1;
+            // Each table the report was given, under its name, in a grid as high as its rows (up to a
+            // limit): all of them are seen at once, as on a printed report.
+            var shown = new List<Control>();
             foreach (Table table in report.Database.Tables)
             {
                 if (table.Source == null) continue;
                 int rows = table.Source is System.Data.DataTable data ? data.Rows.Count : ((System.Collections.IList)table.Source).Count;
-                var grid = new DataGridView { Dock = DockStyle.Fill, ReadOnly = true, AllowUserToAddRows = false, DataSource = table.Source };
+                shown.Add(new Label { Dock = DockStyle.Top, AutoSize = true, Padding = new Padding(2, 6, 2, 2), Text = table.Name + " (" + rows + ")" });
+                var grid = new DataGridView { Dock = DockStyle.Top, ReadOnly = true, AllowUserToAddRows = false, DataSource = table.Source, Height = System.Math.Min(320, 48 + 22 * rows) };
                 grid.DataError += (s, e) => e.ThrowException = false;
-                var page = new TabPage(table.Name);
-                page.Controls.Add(grid);
-                tables.TabPages.Add(page);
-                // The tab with the most rows comes to the front (a logo table is usually handed in first).
-                if (rows > most) { most = rows; tables.SelectedTab = page; }
+                shown.Add(grid);
             }
+            // The last control added docks first, so the list goes in from its end.
+            for (int i = shown.Count - 1; i >= 0; i--) tables.Controls.Add(shown[i]);
         }
     }
 }
