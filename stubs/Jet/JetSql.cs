@@ -84,8 +84,11 @@ namespace Jet
                 if (c == '[' || c == '`')
                 {
                     string name = Quoted(s, ref i, c == '[' ? ']' : '`', c);
-                    // [a.b] names a column of a table (Jet names hold no dots)
+                    // [a.b] names a column of a table; an alias ([Reg. No.]) or a part around a dot that is empty
+                    // or set off by spaces is one name
                     string[] parts = name.Split('.');
+                    if ((list.Count > 0 && list[list.Count - 1].Is("AS")) || parts.Any(p => p.Length == 0 || p.Trim() != p))
+                        parts = new[] { name };
                     for (int p = 0; p < parts.Length; p++)
                     {
                         if (p > 0) list.Add(Node.O("."));
@@ -335,6 +338,9 @@ namespace Jet
                 {
                     if (prev != null && prev.Kind == K.Word && !Keywords.Contains(prev.Text) && (i < 2 || !seq[i - 2].Is("INTO")))
                         continue;   // a function's arguments: done with the function below
+                    // Jet takes a list that ends in a comma, IN (1,2,): SQLite does not
+                    if (prev != null && prev.Is("IN") && n.Kids.Count > 1 && n.Kids[n.Kids.Count - 1].Text == ",")
+                        n.Kids.RemoveAt(n.Kids.Count - 1);
                     Rewrite(n.Kids, schema, tables, paramNames, markers, st);
                     continue;
                 }

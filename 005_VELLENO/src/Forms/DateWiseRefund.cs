@@ -37,7 +37,7 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("'From' date should not be greater than 'To' date.");
                 return;
             }
-            DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg No], r.RefundAmount AS [Refund Amount], r.RefundDate AS [Refund Date] " +
+            DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg. No.], r.RefundAmount AS [Refund Amount], r.RefundDate AS [Refund Date] " +
                 "FROM Refund r INNER JOIN StudentReg sr ON sr.StudID=r.StudID WHERE r.RefundDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "# ORDER BY r.RefundDate", "Refund");
             grdReport.DataSource = ds.Tables[0];
             if (ds.Tables[0].Rows.Count == 0)

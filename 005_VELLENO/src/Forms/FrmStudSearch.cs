@@ -24,7 +24,7 @@ namespace VELLENO.Forms
         private void btnSearch_Click(object sender, EventArgs e)
         {
             DataManager.GetConnection();
-            OleDbDataAdapter da = new OleDbDataAdapter("SELECT StudID, (FName & ' ' & MName & ' ' & LName) AS Name, RegistrationNumber AS [Reg No], Contact, " +
+            OleDbDataAdapter da = new OleDbDataAdapter("SELECT StudID, (FName & ' ' & MName & ' ' & LName) AS Name, RegistrationNumber AS [Reg. No.], Contact, " +
                 "IIF(Reg=1,'Registered','Enquiry') AS Status FROM StudentReg WHERE (FName LIKE ? OR LName LIKE ? OR Contact LIKE ?) ORDER BY FName, LName", DataManager.conn);
             string like = txtSearch.Text.Trim() + "%";
             da.SelectCommand.Parameters.AddWithValue("@p0", like);

@@ -51,7 +51,7 @@ namespace VELLENO.Forms
             string period = " AND am.AttendanceDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(from) + "# AND #" + getSettings.get_set_Date_MMddyyyy(to) + "#";
             int batch = Convert.ToInt32(cmbBatch.SelectedValue);
             string taken = GetData.getInfo("SELECT COUNT(*) FROM AttendanceMaster am WHERE am.BatchID=" + batch + period);
-            DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg No], " +
+            DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg. No.], " +
                 "(SELECT COUNT(*) FROM AttendanceTransaction tr INNER JOIN AttendanceMaster am ON am.AttendanceID=tr.AttendanceID WHERE tr.StudentID=sr.StudID AND am.BatchID=" + batch + period + ") AS [Days Present] " +
                 "FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID WHERE sb.nStatus=0 AND sb.nBatchID=" + batch + " ORDER BY sr.FName", "Attendance");
             grdReport.DataSource = ds.Tables[0];

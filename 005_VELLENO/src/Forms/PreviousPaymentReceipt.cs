@@ -55,7 +55,7 @@ namespace VELLENO.Forms
                 cmbStudent.Focus();
                 return;
             }
-            DataSet ds = GetData.getInfo("SELECT InstID, PayDate AS [Pay Date], StudPay AS [Paid Amount], IIF(ReceiptNo IS NULL, ProvReceipt, ReceiptNo) AS [Receipt No] FROM InstallmentDetails WHERE StudPay>0 AND StudID=" + Convert.ToInt32(cmbStudent.SelectedValue) + " ORDER BY PayDate", "InstallmentDetails");
+            DataSet ds = GetData.getInfo("SELECT InstID, PayDate AS [Pay Date], StudPay AS [Paid Amount], IIF(ReceiptNo IS NULL, ProvReceipt, ReceiptNo) AS [Receipt No.] FROM InstallmentDetails WHERE StudPay>0 AND StudID=" + Convert.ToInt32(cmbStudent.SelectedValue) + " ORDER BY PayDate", "InstallmentDetails");
             grdReport.DataSource = ds.Tables[0];
             grdReport.Columns[0].Visible = false;
             if (ds.Tables[0].Rows.Count == 0)
