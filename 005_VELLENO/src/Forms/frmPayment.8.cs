@@ -26,8 +26,9 @@ namespace VELLENO.Forms
             setStudName();
             pop = true;
             rdbNo.Checked = true;
+            // The list's values are text (Fillcombo), and Mono matches a value by its type too.
             if (m_Studid > 0)
-                ddlStudName.SelectedValue = m_Studid;
+                ddlStudName.SelectedValue = m_Studid.ToString();
         }
 
         /// <summary>
@@ -235,8 +236,8 @@ namespace VELLENO.Forms
 
         /// <summary>
         /// Records the amount entered against the unpaid instalment next in turn: the payment,
-        /// its date, cheque and receipt number, the remaining amount of the plan, and the turn of
-        /// the following instalment.
+        /// its date, cheque and receipt number, the subject's share, the remaining amount of the
+        /// plan, and the turn of the following instalment.
         /// </summary>
         private void PayCurrentInstallment()
         {
@@ -258,6 +259,10 @@ namespace VELLENO.Forms
             if (ds.Tables[0].Rows.Count > 1)
                 dbsync.Myquery("UPDATE InstallmentDetails SET currentInstallment=True WHERE InstID=" + ds.Tables[0].Rows[1]["InstID"]);
             int paidFee = pay - tax;
+            // The subject's share of the payment, which the subject-wise reports and changePayment read.
+            if (rdbNo.Checked)
+                dbsync.SaveData("SubjectWisePaymentDistrinbution", new object[] { "InstID", "SubjectID", "RemainingAmount", "PaidAmount", "Discount" },
+                    new object[] { ds.Tables[0].Rows[0]["InstID"], Convert.ToInt32(cmbCourseName.SelectedValue), remainingAmount, paidFee, 0 }, 4);
             dbsync.Myquery("UPDATE PaymentDetails SET RemainingAmount=RemainingAmount-" + paidFee + ", TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
             dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND PayID=" + m_PaymentID);
             object[] cfgNames = { "1", "CurrentReceiptNo" };

@@ -374,13 +374,21 @@ namespace VELLENO.Forms
         #endregion
 
         /// <summary>
-        /// Win32 LockWindowUpdate takes one window handle and suspends painting of that window
-        /// until it is called again with IntPtr.Zero. Only one window on the desktop can be locked
-        /// at a time, so every lock must be paired with an unlock, including on exception paths, or
-        /// the screen stays frozen.
+        /// LockWindowUpdate takes one window handle and suspends the layout of that window until
+        /// it is called again with IntPtr.Zero (Win32's user32 call, which Mono lacks, suspended
+        /// its painting). Only one window is locked at a time, so every lock must be paired with an
+        /// unlock.
         /// </summary>
-        [DllImport("user32.dll", EntryPoint = "LockWindowUpdate")]
-        private static extern bool LockWindowUpdate(IntPtr hWndLock);
+        private static Control lockedWindow;
+        private static bool LockWindowUpdate(IntPtr hWndLock)
+        {
+            if (lockedWindow != null)
+                lockedWindow.ResumeLayout();
+            lockedWindow = hWndLock == IntPtr.Zero ? null : Control.FromHandle(hWndLock);
+            if (lockedWindow != null)
+                lockedWindow.SuspendLayout();
+            return true;
+        }
 
         /// <summary>
         /// Standard Windows Forms disposal. The disposing flag is true when Dispose is called from
