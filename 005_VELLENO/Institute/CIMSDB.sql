@@ -19,11 +19,13 @@ CREATE TABLE Role_Assign (Role_Assign_Id LONG PRIMARY KEY, Role_Id LONG, Module_
   IsEdit YESNO, IsDelete YESNO, IsPrint YESNO, Status LONG DEFAULT 0);
 
 -- Students and enquiries
+-- A student's row is read by position up to column 26 (SetFields of the registration and enquiry forms): 17 JoinDate,
+-- 18 Reference, 19 RegistrationNumber, 21 Picture, 22 StudStatus, 24 Category, 25 HearFrom, 26 Semester.
 CREATE TABLE StudentReg (StudID LONG PRIMARY KEY, FName TEXT(50), MName TEXT(50), LName TEXT(50), Gender SHORT, DOB DATETIME,
   Address TEXT(255), City TEXT(50), Contact TEXT(50), FMob TEXT(50), MMob TEXT(50), Home TEXT(50), EMailID TEXT(100), CollegeID LONG,
-  Stream TEXT(50), Class TEXT(50), Reg SHORT, RegistrationNumber TEXT(50), JoinDate DATETIME, Semester TEXT(20), F_FName TEXT(50),
-  F_MName TEXT(50), F_LName TEXT(50), M_FName TEXT(50), M_MName TEXT(50), M_LName TEXT(50), State TEXT(50), Pincode TEXT(15),
-  Reference TEXT(50), Picture OLEOBJECT, StudStatus LONG, StatusDate DATETIME, Category TEXT(50), HearFrom TEXT(50), Remarks TEXT(255));
+  Stream TEXT(50), Class TEXT(50), Reg SHORT, JoinDate DATETIME, Reference TEXT(50), RegistrationNumber TEXT(50), Remarks TEXT(255),
+  Picture OLEOBJECT, StudStatus LONG, StatusDate DATETIME, Category TEXT(50), HearFrom TEXT(50), Semester TEXT(20), F_FName TEXT(50),
+  F_MName TEXT(50), F_LName TEXT(50), M_FName TEXT(50), M_MName TEXT(50), M_LName TEXT(50), State TEXT(50), Pincode TEXT(15));
 CREATE TABLE StudentCourse (StudID LONG, CourseID LONG);
 CREATE TABLE StudentSubject (StudID LONG, CourseID LONG);
 CREATE TABLE StudentBatch (nBatchID LONG, nStudentID LONG, nStatus LONG DEFAULT 0);

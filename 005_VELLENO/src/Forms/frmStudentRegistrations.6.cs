@@ -75,9 +75,11 @@ namespace VELLENO.Forms
                 txtRegistrationNo.Focus();
                 return false;
             }
+            // A tick is true once clicked, 1 when SetFields loaded it (Mono formats that as "1").
             bool subject = false;
+            dgSubject.EndEdit();
             for (int i = 0; i < dgSubject.RowCount; i++)
-                if (dgSubject.Rows[i].Cells[0].EditedFormattedValue.ToString() == "True")
+                if (Convert.ToBoolean(dgSubject.Rows[i].Cells[0].Value))
                     subject = true;
             if (!subject)
             {
@@ -99,13 +101,13 @@ namespace VELLENO.Forms
             for (int i = 0; i < dgSubject.RowCount; i++)
             {
                 dgSubject.EndEdit();
-                if (dgSubject.Rows[i].Cells[0].EditedFormattedValue.ToString() == "True")
+                if (Convert.ToBoolean(dgSubject.Rows[i].Cells[0].Value))
                     subjectID += dgSubject.Rows[i].Cells[1].Value.ToString() + ",";
             }
             for (int j = 0; j < gdvCourse.RowCount; j++)
             {
                 gdvCourse.EndEdit();
-                if (gdvCourse.Rows[j].Cells[0].EditedFormattedValue.ToString() == "True")
+                if (Convert.ToBoolean(gdvCourse.Rows[j].Cells[0].Value))
                     courseID += gdvCourse.Rows[j].Cells[1].Value.ToString() + ",";
             }
             if (imgSource == "Browse" || imgSource == "WebCam")
@@ -145,7 +147,8 @@ namespace VELLENO.Forms
 
         /// <summary>
         /// The second step of a registration: the fees of the student (StudFeeDetails: fee, tax
-        /// and total of the chosen courses) and the batches ticked in the batch list.
+        /// and total of the chosen courses) and the batches ticked in the batch list, when it
+        /// lists batches.
         /// </summary>
         private int registerStudent()
         {
@@ -154,6 +157,9 @@ namespace VELLENO.Forms
             object[] feeValues = { maxID.MaxID("StudFeeDetails", "StudFeeID"), ID, fees, Convert.ToInt32(tax), Convert.ToInt32(totalamt) };
             if (dbsync.SaveData("StudFeeDetails", feeNames, feeValues, 4) != 1)
                 return 0;
+            // The batches of the student are those of the batch list when it lists any; frmBatch sets them otherwise.
+            if (lstbatch.Items.Count == 0)
+                return 1;
             dbsync.Myquery("DELETE FROM StudentBatch WHERE nStudentID=" + ID);
             object[] batchNames = { "nBatchID", "nStudentID", "nStatus" };
             foreach (ListViewItem item in lstbatch.CheckedItems)

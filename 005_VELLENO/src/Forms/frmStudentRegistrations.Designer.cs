@@ -1141,6 +1141,7 @@ namespace VELLENO.Forms
             this.rdbActive.Location = new System.Drawing.Point(294, 20);
             this.rdbActive.Size = new System.Drawing.Size(130, 23);
             this.rdbActive.Text = "Active";
+            this.rdbActive.Checked = true;
             this.rdbActive.UseVisualStyleBackColor = true;
             // 
             // lblCategory
