@@ -24,7 +24,7 @@ Public Class synchronize
         ' If findall returns no rows, Rows(0) throws here, before any connection is opened.
         Dim districtid As String = dystuct.Rows(0)("id")
 
-        Dim NewConnection As New SqlConnection("Data Source=203.0.113.10;Initial Catalog=ns3cpaccess1_june132011LMIS;User ID=<db-user>;Password=<db-password>")
+        Dim NewConnection As New SqlConnection("Data Source=" & My.Settings.lmisServer & ";Initial Catalog=ns3cpaccess1_june132011LMIS;User ID=<db-user>;Password=<db-password>")
         NewConnection.Open()
 
         Dim localserver As String = _

@@ -59,11 +59,11 @@ Public Class upload
         If MsgBox("Are you sure to upload the data in web based system?", vbYesNo, "Web Based LMIS") = MsgBoxResult.Yes Then
             ' The upload always covers the month before the current local-calendar month.
             Dim entrymonth As Integer = DateAndTime.Month(GetNepaliDate()) - 1
-            Dim myConnectionString As String = "Data Source=203.0.113.10;Initial Catalog=<database>;User ID=<user>;Password=<password>"
+            Dim myConnectionString As String = "Data Source=" & My.Settings.lmisServer & ";Initial Catalog=<database>;User ID=<user>;Password=<password>"
             Dim myconnection2 As New SqlConnection
             myconnection2.ConnectionString = myConnectionString
 
-            Dim myConnectionString2 As String = "Data Source=203.0.113.10;Initial Catalog=<database>;User ID=<user>;Password=<password>"
+            Dim myConnectionString2 As String = "Data Source=" & My.Settings.lmisServer & ";Initial Catalog=<database>;User ID=<user>;Password=<password>"
             Dim myConnection As New SqlConnection
             myConnection.ConnectionString = myConnectionString2
 

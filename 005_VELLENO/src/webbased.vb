@@ -7,7 +7,7 @@ Module webbased
 
     Public Sub checkconn()
         Dim conn2 As OleDbConnection = New OleDbConnection
-        conn2.ConnectionString = "Provider = SQLOLEDB; Data Source=203.0.113.10;Initial Catalog=your_database;User ID=your_user;Password=your_password"
+        conn2.ConnectionString = "Provider = SQLOLEDB; Data Source=" & My.Settings.lmisServer & ";Initial Catalog=your_database;User ID=your_user;Password=your_password"
         Try
             conn2.Open()
             MessageBox.Show("Connection is successfull")

@@ -49,6 +49,15 @@ Namespace My
                 Return CType(Me("hsConnectionString"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("203.0.113.10")>  _
+        Public ReadOnly Property lmisServer() As String
+            Get
+                Return CType(Me("lmisServer"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
