@@ -17,7 +17,11 @@ Public Class HsServer
     Private ReadOnly folder As String
     Private ReadOnly output As New Text.StringBuilder()
 
-    Public Sub New()
+    ''' <summary>The stand-in's port.</summary>
+    Public ReadOnly Port As Integer
+
+    ''' <summary>Other databases: name=script, the script beside the tests.</summary>
+    Public Sub New(ByVal ParamArray databases() As String)
         folder = Path.Combine(Path.GetTempPath(), "hs-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
@@ -25,9 +29,10 @@ Public Class HsServer
         File.WriteAllText(users, "WORKGROUP:" & Environment.UserName & ":x" & vbLf)
         Environment.SetEnvironmentVariable("NTLM_USER_FILE", users)
 
-        Dim port As Integer = FreePort()
-        Dim start As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --data ""{2}"" --schema hs=""{3}""",
-            Path.Combine(here, "SqlServer.exe"), port, folder, Path.Combine(here, "hs.sql")))
+        Port = FreePort()
+        Dim others As String = String.Concat(databases.Select(Function(d) String.Format(" --schema ""{0}={1}""", d.Split("="c)(0), Path.Combine(here, d.Split("="c)(1)))))
+        Dim start As New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --data ""{2}"" --schema hs=""{3}""{4}",
+            Path.Combine(here, "SqlServer.exe"), Port, folder, Path.Combine(here, "hs.sql"), others))
         start.UseShellExecute = False
         start.RedirectStandardOutput = True
         start.RedirectStandardError = True
