@@ -1,0 +1,121 @@
+using System;
+using System.Collections.Specialized;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Text;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// The work pages' jobs through the business layer, as the pages call it: messages (W12), SMS through the gateway
+    /// that the setting SmsGateway names (W13), bulletins with comments (W14), downloads (W15), units (W19).
+    /// </summary>
+    public class WorkTests
+    {
+        public WorkTests() { Site.Ready(); }
+
+        static UserInfo Admin { get { Util.SetPrincipal("admin"); return Users.getUserInfo("admin", false); } }
+
+        [Fact]
+        public void AMessageToOneUserReachesThatUser()
+        {
+            // msg.aspx: the recipients typed in one box are each sent the message.
+            var admin = Admin;
+            var msg = new Message { Subject = "周会", Content = "<p>周五开会</p>", Sender = "admin", SendTime = DateTime.Now };
+            var to = new Executor { ExecutorMode = ExecutorMode.EachOne, Users = new StringCollection { "admin" } };
+            Messages.SendMsg(msg, to);
+            int id = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select max(ID) from Message"));
+            Assert.Equal("周会", Messages.getMsg(admin, id).Subject);
+        }
+
+        [Fact]
+        public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
+        {
+            // sms.aspx: the platform's form post, to the gateway that the test's configuration points at this machine.
+            Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "corp", UserID = "u1", Password = "pw", Enabled = true };
+            var listener = new HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:18092/");
+            // another run of these tests may hold the port for a while
+            for (int i = 0; ; i++)
+                try { listener.Start(); break; }
+                catch (Exception) when (i < 60) { System.Threading.Thread.Sleep(1000); listener = new HttpListener(); listener.Prefixes.Add("http://127.0.0.1:18092/"); }
+            try
+            {
+                string posted = null;
+                System.Threading.Tasks.Task serve(string reply) => listener.GetContextAsync().ContinueWith(t =>
+                {
+                    var c = t.Result;
+                    using (var r = new StreamReader(c.Request.InputStream)) posted = c.Request.Url.AbsolutePath + "?" + r.ReadToEnd();
+                    byte[] b = Encoding.ASCII.GetBytes(reply);
+                    c.Response.OutputStream.Write(b, 0, b.Length);
+                    c.Response.Close();
+                });
+
+                string msg;
+                var served = serve("0,1");
+                Assert.True(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.True(served.Wait(30000));
+                Assert.StartsWith("/hy/?uid=u1", posted);
+                Assert.Contains("mobile=13800000000", posted);
+
+                served = serve("-1");
+                Assert.False(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.True(served.Wait(30000));
+                Assert.Equal("权限验证失败！", msg);
+            }
+            finally { listener.Stop(); }
+        }
+
+        [Fact]
+        public void ABulletinIsReadWithItsCommentsNeighboursAndTags()
+        {
+            // infoEdit, info and infoList: publish, comment, stick, read in the list's context.
+            var admin = Admin;
+            var power = new InfoPower { AllowRead = true, ReadLevel = 255, AllowComment = true, AllowAdmin = true, AllowPublish = true };
+            string tag = "标签" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            int first = Infos.saveInfo(new Info { Title = "第一条", Content = "甲", Author = "admin", Tags = tag, AllowComment = true, Audited = true }, false);
+            int second = Infos.saveInfo(new Info { Title = "第二条", Content = "乙", Author = "admin", Tags = tag + ",其他", AllowComment = true, Audited = true }, false);
+            Infos.AddComment(second, "好", "admin", power);
+
+            var context = Infos.getInfoContext(second, new InfoListSetting { PageSize = 20 }, new InfoReadCommand(), power);
+            Assert.Equal(1, context.CurrentInfo.CommentCount);
+            Assert.Contains(context.Related, c => c.ID == first);
+            Assert.Equal(first, (context.PrevInfo ?? context.NextInfo).ID);
+            Assert.Contains(tag, Infos.getTopTags(100).Cast<string>());
+
+            Infos.SwitchTopStatus(first);
+            Assert.True(Infos.getInfo(first, "admin", power).AtTop);
+            Infos.SwitchTopStatus(first);
+            Assert.False(Infos.getInfo(first, "admin", power).AtTop);
+        }
+
+        [Fact]
+        public void FilesDownloadFromTheirFoldersOnlyOnAnyHost()
+        {
+            // download.aspx and fileService.aspx ask Comm.AllowDownload, whose folder rules are written with '\'.
+            string attach = Path.Combine(Site.Root, "InfoAttach", Sys.DatabaseType.ToString());
+            Directory.CreateDirectory(attach);
+            File.WriteAllText(Path.Combine(attach, "a.txt"), "a");
+            Assert.True(Comm.AllowDownload(new FileInfo(Path.Combine(attach, "a.txt"))));
+            Assert.False(Comm.AllowDownload(new FileInfo(Path.Combine(Site.Root, "App_Data", "velleno.mdb"))));
+        }
+
+        [Fact]
+        public void AUnitIsAddedUnderItsParent()
+        {
+            // users.aspx: the unit tree (its root), then addUnit.
+            Util.SetPrincipal("admin");
+            Assert.False(string.IsNullOrEmpty(Users.getRootName()));
+            string name = "研发部" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            int id = Users.CreateUnit(name, 0);
+            Assert.Equal(name, Users.getUnitName(id));
+            Assert.Throws<Exception>(() => Users.CreateUnit(name, 0));
+        }
+    }
+}
