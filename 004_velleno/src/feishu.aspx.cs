@@ -16,8 +16,6 @@ using System.Web.Script.Services;
 using Jil;
 using velleno;
 using velleno.Model;
-using velleno.DAL;
-using velleno.BLL;
 using Senparc.CO2NET.Extensions;
 using Senparc.CO2NET.HttpUtility;
 using Senparc.Weixin;
@@ -31,9 +29,9 @@ namespace velleno
 {
     public partial class feishu : MyPage
     {
-        protected new global::ProfileCommon Profile
+        protected new ProfileCommon Profile
         {
-            get { return (global::ProfileCommon)Context.Profile; }
+            get { return (ProfileCommon)Context.Profile; }
         }
 
         protected new global::ASP.global_asax ApplicationInstance

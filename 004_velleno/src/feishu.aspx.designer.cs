@@ -20,7 +20,7 @@ namespace velleno
 
         protected global::System.Web.UI.WebControls.TextBox tbSecret;
 
-        protected global::pop app;
+        protected pop app;
 
         protected global::System.Web.UI.WebControls.DropDownList ddlLink;
 
@@ -28,7 +28,7 @@ namespace velleno
 
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl divLink;
 
-        protected global::pop ml;
+        protected pop ml;
 
         protected global::System.Web.UI.HtmlControls.HtmlForm form1;
     }

@@ -1,5 +1,4 @@
 using velleno.Model;
-using velleno.BLL;
 using System;
 using System.Web;
 using System.Web.Security;

@@ -10,10 +10,6 @@ using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 
 using velleno.Model;
-using velleno.DAL;
-using velleno.DAL.Interface;
-using velleno.BLL;
-using velleno.BLL.Base;
 using velleno;
 using Senparc.Weixin;
 using Senparc.Weixin.Work.AdvancedAPIs;
@@ -74,7 +70,7 @@ namespace velleno {
 
     protected global::System.Web.UI.WebControls.TextBox tbAesKey;
 
-    protected global::pop app;
+    protected pop app;
 
     protected global::System.Web.UI.WebControls.DropDownList ddlLink;
 
@@ -82,13 +78,13 @@ namespace velleno {
 
     protected global::System.Web.UI.HtmlControls.HtmlGenericControl divLink;
 
-    protected global::pop ml;
+    protected pop ml;
 
     protected global::System.Web.UI.WebControls.TextBox tbKey;
 
     protected global::System.Web.UI.WebControls.TextBox tbReply;
 
-    protected global::pop ar;
+    protected pop ar;
 
     protected global::System.Web.UI.HtmlControls.HtmlForm form1;
 
@@ -160,7 +156,7 @@ namespace velleno {
       this.ViewState["CurAppID"] = null;
       app.Title = "添加应用";
       // A new app starts as a WeCom app, the type that needs a numeric agent ID.
-      ddlType.SelectedValue = WeixinAppType.企业微信.ToString();
+      ddlType.SelectedValue = ((int)WeixinAppType.企业微信).ToString();
       tbID.Text = "";
       tbAccount.Text = "";
       tbCorpid.Text = "";
@@ -219,7 +215,7 @@ namespace velleno {
     protected void DirChanged(object sender, System.EventArgs e) {
       // The event argument is the ID of the chosen directory; a value that is not an integer
       // throws.
-      String dirId = this.Request.Form[this.postEventArgumentID];
+      String dirId = this.Request.Form[postEventArgumentID];
       Dir dir = Dirs.getDirById(Int32.Parse(dirId));
       this.aDir.Attributes["dirid"] = dirId;
       this.aDir.InnerText = dir.DirName;
@@ -236,7 +232,7 @@ namespace velleno {
     }
 
     protected void OperaApp(object sender, System.EventArgs e) {
-      string value = this.Request.Form[this.postEventArgumentID];
+      string value = this.Request.Form[postEventArgumentID];
       if (String.IsNullOrEmpty(value)) throw new Exception("参数错误！");
       // The argument has the form "operation_key" and is split at the first underscore, so the key
       // itself may contain further underscores.
@@ -252,7 +248,7 @@ namespace velleno {
           app.Title = "编辑应用";
           tbID.Text = found.AgentID.ToString();
           tbAccount.Text = found.Account;
-          ddlType.SelectedValue = found.Type.ToString();
+          ddlType.SelectedValue = ((int)found.Type).ToString();
           tbName.Text = found.Name;
           tbCorpid.Text = found.CorpID;
           tbSecret.Text = found.Secret;
@@ -328,7 +324,7 @@ namespace velleno {
     }
 
     protected void OperaReplies(object sender, System.EventArgs e) {
-      var value = this.Request.Form[this.postEventArgumentID];
+      var value = this.Request.Form[postEventArgumentID];
       // The argument has the form "command|argument". Empty parts are dropped, so a command with
       // an empty argument fails the length check.
       var vs = value.Split(new Char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
@@ -443,9 +439,9 @@ namespace velleno {
       return tr;
     }
 
-    protected global::ProfileCommon Profile {
+    protected ProfileCommon Profile {
       get {
-        return ((global::ProfileCommon)(this.Context.Profile));
+        return ((ProfileCommon)(this.Context.Profile));
       }
     }
 
