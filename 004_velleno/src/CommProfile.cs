@@ -189,7 +189,8 @@ namespace velleno
 
             if ( Power.getFreshRolePower().SysAdmin )
             {
-                string file = Sys.AppPath + Util.TrimStart( context.Request.RawUrl.ToLower(), Sys.VirtualPath ).Replace( "/", @"\" );
+                // the path keeps its case (file names are case-sensitive on Linux); the application's path is the same length
+                string file = Sys.AppPath + context.Request.RawUrl.Substring( Sys.VirtualPath.Length ).Replace( "/", @"\" );
                 response.ContentType = "text/plain";
                 response.Charset = "UTF-8";
                 string content = System.IO.File.ReadAllText( file, Util.GetEncoding( file ) );
@@ -216,7 +217,7 @@ namespace velleno
         {
             HttpRequest request = context.Request;
             HttpResponse response = context.Response;
-            string file = Sys.AppPath + Util.TrimStart( context.Request.RawUrl.ToLower(), Sys.VirtualPath ).Replace( "/", @"\" );
+            string file = Sys.AppPath + context.Request.RawUrl.Substring( Sys.VirtualPath.Length ).Replace( "/", @"\" );
             int idx = file.IndexOf( "?" );
             if ( idx > -1 ) file = file.Substring( 0, idx );
             var fileInfo = new System.IO.FileInfo( file );
