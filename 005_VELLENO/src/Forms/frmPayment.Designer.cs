@@ -410,8 +410,7 @@ namespace VELLENO.Forms
             this.GrpCheq.Name = "GrpCheq";
             this.GrpCheq.Location = new System.Drawing.Point(10, 8);
             this.GrpCheq.Size = new System.Drawing.Size(865, 90);
-            this.GrpCheq.Text = "Grp Cheq";
-            this.GrpCheq.Visible = false;
+            this.GrpCheq.Text = "Cheque";
             this.GrpCheq.Controls.Add(this.txtBankAddress);
             this.GrpCheq.Controls.Add(this.lblBankBranch);
             this.GrpCheq.Controls.Add(this.txtBankName);
@@ -424,15 +423,15 @@ namespace VELLENO.Forms
             // txtBankAddress
             // 
             this.txtBankAddress.Name = "txtBankAddress";
-            this.txtBankAddress.Location = new System.Drawing.Point(10, 20);
+            this.txtBankAddress.Location = new System.Drawing.Point(125, 20);
             this.txtBankAddress.Size = new System.Drawing.Size(150, 23);
             // 
             // lblBankBranch
             // 
             this.lblBankBranch.Name = "lblBankBranch";
-            this.lblBankBranch.Location = new System.Drawing.Point(172, 20);
+            this.lblBankBranch.Location = new System.Drawing.Point(10, 23);
             this.lblBankBranch.Size = new System.Drawing.Size(110, 23);
-            this.lblBankBranch.Text = "Bank Branch";
+            this.lblBankBranch.Text = "Bank Branch :";
             // 
             // txtBankName
             // 
@@ -450,15 +449,15 @@ namespace VELLENO.Forms
             // txtCheckno
             // 
             this.txtCheckno.Name = "txtCheckno";
-            this.txtCheckno.Location = new System.Drawing.Point(571, 20);
+            this.txtCheckno.Location = new System.Drawing.Point(686, 20);
             this.txtCheckno.Size = new System.Drawing.Size(150, 23);
             // 
             // lblChequeNo
             // 
             this.lblChequeNo.Name = "lblChequeNo";
-            this.lblChequeNo.Location = new System.Drawing.Point(733, 20);
+            this.lblChequeNo.Location = new System.Drawing.Point(571, 23);
             this.lblChequeNo.Size = new System.Drawing.Size(110, 23);
-            this.lblChequeNo.Text = "Cheque No";
+            this.lblChequeNo.Text = "Cheque No :";
             // 
             // btnRecipt
             // 
@@ -576,7 +575,7 @@ namespace VELLENO.Forms
             this.label7.Name = "label7";
             this.label7.Location = new System.Drawing.Point(172, 23);
             this.label7.Size = new System.Drawing.Size(110, 23);
-            this.label7.Text = "txtpnl Bank Name :";
+            this.label7.Text = "Bank Name :";
             // 
             // txtpnlBankName
             // 
@@ -589,7 +588,7 @@ namespace VELLENO.Forms
             this.label8.Name = "label8";
             this.label8.Location = new System.Drawing.Point(449, 23);
             this.label8.Size = new System.Drawing.Size(110, 23);
-            this.label8.Text = "txtpnl Check No :";
+            this.label8.Text = "Cheque No :";
             // 
             // txtpnlCheckNo
             // 
@@ -718,7 +717,7 @@ namespace VELLENO.Forms
             this.label2.Name = "label2";
             this.label2.Location = new System.Drawing.Point(10, 110);
             this.label2.Size = new System.Drawing.Size(110, 23);
-            this.label2.Text = "txtotherfeespaid :";
+            this.label2.Text = "Other Fees Paid :";
             // 
             // txtOtherFees
             // 
@@ -804,7 +803,7 @@ namespace VELLENO.Forms
             this.label4.Name = "label4";
             this.label4.Location = new System.Drawing.Point(112, 139);
             this.label4.Size = new System.Drawing.Size(110, 23);
-            this.label4.Text = "Reg No1 :";
+            this.label4.Text = "Total Fees :";
             // 
             // lblRemainingAmount
             // 
@@ -2429,53 +2428,53 @@ namespace VELLENO.Forms
             this.rdbname.Name = "rdbname";
             this.rdbname.Location = new System.Drawing.Point(294, 20);
             this.rdbname.Size = new System.Drawing.Size(130, 23);
-            this.rdbname.Text = "rdbname";
+            this.rdbname.Text = "Student";
             this.rdbname.UseVisualStyleBackColor = true;
             this.rdbname.CheckedChanged += new System.EventHandler(this.rdbname_CheckedChanged);
             // 
             // label16
             // 
             this.label16.Name = "label16";
-            this.label16.Location = new System.Drawing.Point(538, 23);
+            this.label16.Location = new System.Drawing.Point(538, 75);
             this.label16.Size = new System.Drawing.Size(110, 23);
-            this.label16.Text = "dtto :";
+            this.label16.Text = "";
             // 
             // button1
             // 
             this.button1.Name = "button1";
             this.button1.Location = new System.Drawing.Point(436, 20);
             this.button1.Size = new System.Drawing.Size(90, 23);
-            this.button1.Text = "button1";
+            this.button1.Text = "View";
             this.button1.UseVisualStyleBackColor = true;
             this.button1.Click += new System.EventHandler(this.button1_Click);
             // 
             // dtto
             // 
             this.dtto.Name = "dtto";
-            this.dtto.Location = new System.Drawing.Point(653, 20);
+            this.dtto.Location = new System.Drawing.Point(742, 20);
             this.dtto.Size = new System.Drawing.Size(110, 23);
             this.dtto.Leave += new System.EventHandler(this.dtto_Leave);
             // 
             // dtfrom
             // 
             this.dtfrom.Name = "dtfrom";
-            this.dtfrom.Location = new System.Drawing.Point(775, 20);
+            this.dtfrom.Location = new System.Drawing.Point(590, 20);
             this.dtfrom.Size = new System.Drawing.Size(110, 23);
             this.dtfrom.Leave += new System.EventHandler(this.dtfrom_Leave);
             // 
             // label6
             // 
             this.label6.Name = "label6";
-            this.label6.Location = new System.Drawing.Point(10, 52);
-            this.label6.Size = new System.Drawing.Size(110, 23);
-            this.label6.Text = "Reg No :";
+            this.label6.Location = new System.Drawing.Point(705, 23);
+            this.label6.Size = new System.Drawing.Size(35, 23);
+            this.label6.Text = "To :";
             // 
             // label5
             // 
             this.label5.Name = "label5";
-            this.label5.Location = new System.Drawing.Point(491, 52);
-            this.label5.Size = new System.Drawing.Size(110, 23);
-            this.label5.Text = "Student :";
+            this.label5.Location = new System.Drawing.Point(538, 23);
+            this.label5.Size = new System.Drawing.Size(50, 23);
+            this.label5.Text = "From :";
             // 
             // txtRegNo
             // 

@@ -417,7 +417,7 @@ namespace VELLENO.Forms
             this.lblMark.Name = "lblMark";
             this.lblMark.Location = new System.Drawing.Point(369, 8);
             this.lblMark.Size = new System.Drawing.Size(110, 23);
-            this.lblMark.Text = "Mark";
+            this.lblMark.Text = "Address :";
             // 
             // txtAddress
             // 
@@ -520,9 +520,9 @@ namespace VELLENO.Forms
             // label5
             // 
             this.label5.Name = "label5";
-            this.label5.Location = new System.Drawing.Point(564, 174);
+            this.label5.Location = new System.Drawing.Point(564, 319);
             this.label5.Size = new System.Drawing.Size(110, 23);
-            this.label5.Text = "Batch :";
+            this.label5.Text = "M LName :";
             // 
             // label4
             // 
@@ -691,9 +691,9 @@ namespace VELLENO.Forms
             // label33
             // 
             this.label33.Name = "label33";
-            this.label33.Location = new System.Drawing.Point(287, 319);
+            this.label33.Location = new System.Drawing.Point(670, 142);
             this.label33.Size = new System.Drawing.Size(110, 23);
-            this.label33.Text = "M MName :";
+            this.label33.Text = "Add Photo";
             // 
             // txtHomeNo
             // 
@@ -992,9 +992,9 @@ namespace VELLENO.Forms
             // label20
             // 
             this.label20.Name = "label20";
-            this.label20.Location = new System.Drawing.Point(564, 319);
+            this.label20.Location = new System.Drawing.Point(564, 174);
             this.label20.Size = new System.Drawing.Size(110, 23);
-            this.label20.Text = "M LName :";
+            this.label20.Text = "Batch :";
             // 
             // label32
             // 
@@ -1097,14 +1097,14 @@ namespace VELLENO.Forms
             this.lblPernlContMark.Name = "lblPernlContMark";
             this.lblPernlContMark.Location = new System.Drawing.Point(10, 200);
             this.lblPernlContMark.Size = new System.Drawing.Size(110, 23);
-            this.lblPernlContMark.Text = "Pernl Cont Mark";
+            this.lblPernlContMark.Text = "";
             // 
             // lblLNameMark
             // 
             this.lblLNameMark.Name = "lblLNameMark";
             this.lblLNameMark.Location = new System.Drawing.Point(132, 200);
             this.lblLNameMark.Size = new System.Drawing.Size(110, 23);
-            this.lblLNameMark.Text = "LName Mark";
+            this.lblLNameMark.Text = "";
             // 
             // pbMagn
             // 
@@ -1515,9 +1515,9 @@ namespace VELLENO.Forms
             // label40
             // 
             this.label40.Name = "label40";
-            this.label40.Location = new System.Drawing.Point(287, 345);
+            this.label40.Location = new System.Drawing.Point(287, 319);
             this.label40.Size = new System.Drawing.Size(110, 23);
-            this.label40.Text = "";
+            this.label40.Text = "M MName :";
             // 
             // cboState
             // 

@@ -335,7 +335,7 @@ namespace VELLENO.Forms
             this.lblMark.Name = "lblMark";
             this.lblMark.Location = new System.Drawing.Point(369, 8);
             this.lblMark.Size = new System.Drawing.Size(110, 23);
-            this.lblMark.Text = "Mark";
+            this.lblMark.Text = "Address :";
             // 
             // txtAddress
             // 
@@ -941,14 +941,14 @@ namespace VELLENO.Forms
             this.lblValidPernlCont.Name = "lblValidPernlCont";
             this.lblValidPernlCont.Location = new System.Drawing.Point(287, 171);
             this.lblValidPernlCont.Size = new System.Drawing.Size(110, 23);
-            this.lblValidPernlCont.Text = "Valid Pernl Cont";
+            this.lblValidPernlCont.Text = "";
             // 
             // lblValidLastNm
             // 
             this.lblValidLastNm.Name = "lblValidLastNm";
             this.lblValidLastNm.Location = new System.Drawing.Point(409, 171);
             this.lblValidLastNm.Size = new System.Drawing.Size(110, 23);
-            this.lblValidLastNm.Text = "Valid Last Nm";
+            this.lblValidLastNm.Text = "";
             // 
             // ddlHearFrom
             // 
