@@ -679,9 +679,9 @@ namespace VELLENO.Forms
             }
 
             grdPayments.DataSource = ds.Tables[0];
-            grdPayments.Columns["StudId"].Visible = false;
-            grdPayments.Columns["InstId"].Visible = false;
-            grdPayments.Columns["PayId"].Visible = false;
+            grdPayments.Columns["StudID"].Visible = false;
+            grdPayments.Columns["InstID"].Visible = false;
+            grdPayments.Columns["PayID"].Visible = false;
             grdPayments.Columns["PaymentMode"].Visible = false;
             grdPayments.Columns["Name"].HeaderText = "Student Name";
             grdPayments.Columns["PayDate"].HeaderText = "Payment Date";

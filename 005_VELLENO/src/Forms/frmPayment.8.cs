@@ -34,7 +34,8 @@ namespace VELLENO.Forms
         /// <summary>
         /// Shows the instalment plan saved for the chosen subject (rdbNo) or for the subjects paid
         /// together (rdbYes): its instalments, what is paid and what remains. With no plan saved
-        /// yet the fee stands as the remaining amount and the panel waits for "Set Installment".
+        /// yet the fee stands as the remaining amount and the panel waits for "Set Installment";
+        /// with one, Save takes the payment of its next instalment.
         /// </summary>
         private void SetData()
         {
@@ -94,6 +95,7 @@ namespace VELLENO.Forms
             txtNoOfInstallment.Text = totalInstallments.ToString();
             lblRemainingAmount.Text = remainingAmount.ToString();
             btnRecipt.Enabled = true;
+            btnSave.Enabled = remainingAmount > 0;   // the next instalment is paid on the saved plan
             CreateInstallments(totalInstallments);
         }
 
