@@ -1,7 +1,15 @@
+using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Net.Http;
 using System.Threading;
+using System.Web;
+using System.Web.Http;
+using System.Web.Http.Routing;
 using velleno;
 using velleno.api;
 using velleno.Model;
+using velleno.Utility;
 using Xunit;
 
 namespace WebPlatform.Tests
@@ -9,6 +17,83 @@ namespace WebPlatform.Tests
     public class ApiTests
     {
         public ApiTests() { Site.Ready(); }
+
+        /// <summary>
+        /// A controller as Web API hands it a request: the admin signed in, the API on, and, as in the API, a request
+        /// with no session.
+        /// </summary>
+        static T Controller<T>(string url) where T : ApiController, new()
+        {
+            Sys.Api.Enabled = true;
+            HttpContext.Current = new HttpContext(new HttpRequest("", url, ""), new HttpResponse(new StringWriter()));
+            Util.SetPrincipal("admin");
+            var c = new T { Request = new HttpRequestMessage(HttpMethod.Get, url), Configuration = new HttpConfiguration() };
+            c.RequestContext.RouteData = new HttpRouteData(new HttpRoute());
+            // As the host's route values, which answer null for a value the route lacks.
+            c.RequestContext.RouteData.Values["Token"] = null;
+            return c;
+        }
+
+        static ApiResult Result(HttpResponseMessage response, HttpStatusCode status = HttpStatusCode.OK)
+        {
+            Assert.Equal(status, response.StatusCode);
+            return (ApiResult)((ObjectContent)response.Content).Value;
+        }
+
+        [Fact]
+        public void RecordsAreAddedListedSummedAndDeletedThroughTheApi()
+        {
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("接口 " + System.Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, tid, false);
+            var fields = Fields.getFields(tid, false, false);
+            int title = fields.Find(f => f.Name == "名称").ID, qty = fields.Find(f => f.Name == "数量").ID;
+
+            // POST api/{tid}: values by field id; the new record's id comes back.
+            var created = new List<int>();
+            foreach (var v in new[] { new[] { "苹果", "3" }, new[] { "梨", "5" } })
+            {
+                var res = Result(Controller<DataController>("http://127.0.0.1/api/" + tid).Post(tid, new Dictionary<string, string> { { title.ToString(), v[0] }, { qty.ToString(), v[1] } }), HttpStatusCode.Created);
+                created.Add(((ae<int, string>)res.data).id);
+            }
+            Assert.True(created[1] > created[0]);
+
+            // GET api/{tid}/{rid}: the record, readable on a form that protects no reading.
+            var one = (Dictionary<string, object>)Result(Controller<DataController>("http://127.0.0.1/api/" + tid + "/" + created[0]).Get(tid, created[0])).data;
+            Assert.Equal("苹果", one[title.ToString()]);
+            // GET api/{tid}: the list, paged.
+            var list = Result(Controller<DataController>("http://127.0.0.1/api/" + tid).Get(tid, pagesize: 1));
+            Assert.Equal(2, list.paging.total);
+
+            // GET api/{tid}/compute: the sum of a number field over all records, and the count of a text field.
+            var sum = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: qty.ToString())).data;
+            Assert.Equal(8m, decimal.Parse(sum[qty.ToString()]));
+            var count = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: title.ToString(), function: ComputeFunction.求记录数)).data;
+            Assert.Equal("2", count[title.ToString()]);
+
+            // DELETE api/{tid}/{rid}
+            Assert.Equal(0, Result(Controller<DataController>("http://127.0.0.1/api/" + tid + "/" + created[1]).Delete(tid, created[1])).code);
+            Assert.Equal(1, (int)Result(Controller<DataCountController>("http://127.0.0.1/api/" + tid + "/count").Get(tid)).data);
+        }
+
+        [Fact]
+        public void TheFieldsOfAFormAreListedThroughTheApi()
+        {
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("字段 " + System.Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = false, AllowRepeat = true, Visible = true }, tid, false);
+            int fid = Fields.getFields(tid, false, false).Find(f => f.Name == "名称").ID;
+
+            // GET api/{tid}/fields: id -> name; with full=true and api/{tid}/fields/{fid}: the field's definition.
+            var names = (Dictionary<int, string>)Result(Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields").Get(tid)).data;
+            Assert.Equal("名称", names[fid]);
+            var full = (List<velleno.api.FieldInfo>)Result(Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields?full=true").Get(tid, full: true)).data;
+            Assert.Equal(50, Assert.Single(full).length);
+            var one = (velleno.api.FieldInfo)Result(Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields/" + fid).Get(tid, fid)).data;
+            Assert.False(one.allownull);
+            Assert.Equal(HttpStatusCode.NotFound, Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields/0").Get(tid, int.MaxValue).StatusCode);
+        }
 
         [Fact]
         public void ASignedInTokenIsReadBackUntilItIsRefreshedAndATamperedOneIsRefused()
