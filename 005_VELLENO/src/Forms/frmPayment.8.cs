@@ -261,12 +261,33 @@ namespace VELLENO.Forms
             if (ds.Tables[0].Rows.Count > 1)
                 dbsync.Myquery("UPDATE InstallmentDetails SET currentInstallment=True WHERE InstID=" + ds.Tables[0].Rows[1]["InstID"]);
             int paidFee = pay - tax;
-            // The subject's share of the payment, which the subject-wise reports and changePayment read.
-            if (rdbNo.Checked)
+            if (rdbYes.Checked)
+            {
+                // Subjects paid together share the payment out (DistributePayments): each subject's
+                // share and its lower remaining amount.
+                string subjects = "";
+                foreach (DataRow dr in GetData.getInfo("SELECT CourseID FROM PaymentDetails WHERE StudID=" + m_Studid + " AND MultipleCourseIds=True AND PaymentMode<>2 AND PaymentMode<>3", "PaymentDetails").Tables[0].Rows)
+                    subjects += dr["CourseID"] + ",";
+                DistributePayments share = new DistributePayments();
+                share.job = "Payment";
+                share.studid = m_Studid;
+                share.sids = subjects.TrimEnd(',');
+                share.paymentamount = paidFee;
+                share.totalremaining = remainingAmount;
+                share.istallmentid = Convert.ToInt32(ds.Tables[0].Rows[0]["InstID"]);
+                share.paymentdate = payDate;
+                share.ShowDialog(this);
+                dbsync.Myquery("UPDATE PaymentDetails SET TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND MultipleCourseIds=True AND StudID=" + m_Studid);
+            }
+            else
+            {
+                // The subject's share of the payment, which the subject-wise reports and changePayment read.
                 dbsync.SaveData("SubjectWisePaymentDistrinbution", new object[] { "InstID", "SubjectID", "RemainingAmount", "PaidAmount", "Discount" },
                     new object[] { ds.Tables[0].Rows[0]["InstID"], Convert.ToInt32(cmbCourseName.SelectedValue), remainingAmount, paidFee, 0 }, 4);
-            dbsync.Myquery("UPDATE PaymentDetails SET RemainingAmount=RemainingAmount-" + paidFee + ", TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
-            dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND PayID=" + m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET RemainingAmount=RemainingAmount-" + paidFee + ", TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND PayID=" + m_PaymentID);
+            }
             object[] cfgNames = { "1", "CurrentReceiptNo" };
             object[] cfgValues = { "1", getSettings.currentReceiptNo + 1 };
             dbsync.UpdateTable("Configuration", cfgNames, cfgValues, 1);
