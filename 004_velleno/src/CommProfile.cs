@@ -38,6 +38,8 @@ namespace velleno
         public HomeLayout HomeLayout;
         /// <summary> 自定义首页设计源代码 </summary>
         public string HomeSource;
+        /// <summary> 移动端首页：简版或电脑版首页 </summary>
+        public MobileHome MobileHome;
         /// <summary> 我的事物视图 </summary>
         public TransView TransView;
         /// <summary> 我的公告视图 </summary>

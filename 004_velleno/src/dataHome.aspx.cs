@@ -11,9 +11,6 @@ using System.Web.UI.WebControls.WebParts;
 using System.Web.UI.HtmlControls;
 using System.Xml.XPath;
 using velleno.Model;
-using velleno.DAL;
-using velleno.BLL;
-using velleno.BLL.Util;
 using System.Xml.Linq;
 using System.IO.Compression;
 using System.Security;
@@ -436,7 +433,7 @@ namespace velleno
             var kv = Data.InSameTemplet(gds);
             if (kv.Key)
             {
-                ui.ToViewPage(kv.Value);
+                ui.ToViewPage(Templets.getTempletById(kv.Value));
                 return;
             }
             ui.ToViewPage(DataViews.List);
@@ -551,11 +548,11 @@ namespace velleno
             this.toolzone.Visible = !noFavs;
         }
 
-        protected global::ProfileCommon Profile
+        protected ProfileCommon Profile
         {
             get
             {
-                return ((global::ProfileCommon)(this.Context.Profile));
+                return ((ProfileCommon)(this.Context.Profile));
             }
         }
 

@@ -49,7 +49,6 @@ namespace velleno
                 Session["FrameInPageTheme"] = styleID;
             else
                 Session["FrameInPageTheme"] = null;
-            ui.My.setTheme(HttpContext.Current);
             #endregion
 
             lr.Attributes["user"] = User.Identity.Name;

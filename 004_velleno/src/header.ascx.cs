@@ -16,14 +16,14 @@ namespace velleno
                 bool isAuth = Request.IsAuthenticated;
 
                 var my = ui.My;
-                ui.SetVisibility(true, liBrowse, liFind, liViews);
+                ui.SetVisible(true, liBrowse, liFind, liViews);
                 velleno.Model.RolePower pwr = my.RolePower;
                 aMsg.Visible = Sys.EnableMessage ? isAuth : false;
-                ui.SetVisibility(my.DataAdmin, liAdd, liData);
+                ui.SetVisible(my.DataAdmin, liAdd, liData);
                 liTrans.Visible = isAuth && Sys.WorkFlow.Enabled;
                 liInfo.Visible = pwr.InfoPower.AllowRead || pwr.InfoPower.AllowPublish;
                 var dirPow = Power.getDirPower(0);
-                ui.SetVisibility(dirPow > Model.OperatePower.No, dirMenu, liDir);
+                ui.SetVisible(dirPow > Model.OperatePower.No, dirMenu, liDir);
                 liDesign.Visible = my.TempletAdmin;
                 liFav.Visible = Sys.EnFavorites && Profile.Favorites != null && Profile.Favorites.Count > 0;
                 liSc.Visible = Profile.MyShortcuts != null && Profile.MyShortcuts.Count > 0;

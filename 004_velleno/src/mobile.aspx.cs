@@ -36,7 +36,7 @@ namespace velleno
                 RolePower rp = my.RolePower;
                 bool useAuthed = Request.IsAuthenticated;
                 bool isPc = true;
-                if (!useAuthed) ui.SetVisibility(false, pwd, chgpwd);
+                if (!useAuthed) ui.SetVisible(false, pwd, chgpwd);
 
                 favs.Visible = Sys.EnFavorites && Profile.Favorites != null && Profile.Favorites.Count > 0;
                 scs.Visible = Profile.MyShortcuts != null && Profile.MyShortcuts.Count > 0;
@@ -45,14 +45,14 @@ namespace velleno
                 b_wx.Visible = Sys.Weixin.Enabled && rp.WeixinPower.AllowSend;
                 b_sms.Visible = Sys.SmsSetting.Enabled && rp.SmsPower.AllowSend;
                 b_info.Visible = rp.InfoPower.AllowPublish;
-                b_flow.Visible = Sys.WorkFlow.Enabled && my.StartableFlows.Count > 0;
+                b_flow.Visible = Sys.WorkFlow.Enabled && my.FlowStartable;
                 b_flows.Visible = useAuthed && Sys.WorkFlow.Enabled;
                 b_infos.Visible = rp.SysAdmin || rp.InfoPower.AllowRead || rp.InfoPower.AllowPublish;
                 b_msgs.Visible = Sys.EnableMessage && useAuthed;
                 b_design.Visible = my.TempletAdmin;
-                ui.SetVisibility(my.DataAdmin, b_data, b_add);
-                ui.SetVisibility(isPc, b_search, b_view);
-                OperatePower p = Power.getDirPower();
+                ui.SetVisible(my.DataAdmin, b_data, b_add);
+                ui.SetVisible(isPc, b_search, b_view);
+                OperatePower p = Power.getDirPower(0);
                 b_dir.Visible = p > 0;
                 sysadmin.Visible = rp.SysAdmin;
                 useradmin.Visible = !rp.SysAdmin && rp.UserAdmin;

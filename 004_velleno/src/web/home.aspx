@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="home.aspx.cs" Inherits="velleno.web.home" EnableViewStateMac="true" EnableEventValidation="true" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.home" EnableViewStateMac="true" EnableEventValidation="true" %>
 <%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
@@ -110,6 +110,11 @@
                             <asp:CompareValidator ID="NewPasswordCompare" runat="server" ControlToCompare="NewPassword"
                                 ControlToValidate="ConfirmNewPassword" Display="Dynamic" ErrorMessage="“确认新密码”与“新密码”项必须匹配。"
                                 ValidationGroup="ctl02$ChangePassword1"></asp:CompareValidator>
+                        </td>
+                    </tr>
+                    <tr>
+                        <td align="center" colspan="2" class="red">
+                            <asp:Literal ID="FailureText" runat="server" EnableViewState="False"></asp:Literal>
                         </td>
                     </tr>
                     <tr>

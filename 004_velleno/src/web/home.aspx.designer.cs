@@ -33,9 +33,9 @@ namespace velleno.web
         protected System.Web.UI.HtmlControls.HtmlGenericControl liHelp;
         protected System.Web.UI.HtmlControls.HtmlGenericControl start;
         protected System.Web.UI.WebControls.DropDownList ddlThemes;
-        protected global::ASP.usercontrols_pop_ascx myTheme;
+        protected global::velleno.pop myTheme;
         protected System.Web.UI.WebControls.ChangePassword chgPass;
-        protected global::ASP.usercontrols_pop_ascx pwd;
+        protected global::velleno.pop pwd;
         protected System.Web.UI.HtmlControls.HtmlForm form1;
     }
 }
