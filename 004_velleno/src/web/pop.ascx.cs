@@ -16,7 +16,7 @@ namespace velleno
     /// The pop-up box (UserControls/pop.ascx): a head with the title, the close mark and a loading image, the body
     /// that holds the page's ContentTemplate, both in the update panel upPop, and below it the buttons OK (a postback
     /// that raises OkClick), Cancel, Help and an optional custom button. The browser shows and hides the box
-    /// (ShowPop(id, show)); scripts that the page registers run when the box is rendered or updated.
+    /// (ShowPop(id) and HideDialog(id) of js/comm.js; the box is rendered hidden); scripts that the page registers run when the box is rendered or updated.
     /// </summary>
     public partial class pop : System.Web.UI.UserControl
     {
@@ -182,7 +182,7 @@ namespace velleno
 
         public void Hide()
         {
-            RegisterScript("ShowPop('" + popup.ClientID + "',false);");
+            RegisterScript("HideDialog('" + popup.ClientID + "');");
             Update();
         }
 
@@ -193,7 +193,7 @@ namespace velleno
         /// </summary>
         protected void UpdatePanel_PreRender(object sender, EventArgs e)
         {
-            string hide = "ShowPop('" + popup.ClientID + "',false);";
+            string hide = "HideDialog('" + popup.ClientID + "');";
             if (Title != null) title.InnerHtml = Title;
             if (OkButtonText != null) btnOK.Text = OkButtonText;
             if (CanelButtonText != null) btnCanel.Value = CanelButtonText;

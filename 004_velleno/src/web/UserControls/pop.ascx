@@ -1,5 +1,5 @@
 <%@ Control Language="C#" AutoEventWireup="true" Inherits="velleno.pop" %>
-<div id="popup" runat="server" class="pop">
+<div id="popup" runat="server" class="pop" style="display:none;">
     <asp:UpdatePanel ID="upPop" runat="server" UpdateMode="Conditional" RenderMode="Inline" OnPreRender="UpdatePanel_PreRender">
     <ContentTemplate>
     <div class="head">

@@ -1,0 +1,293 @@
+/* comm.js: the site's shared script (missing from the first commit), in its plainest working form: the functions
+   that the markup and the code-made scripts of two or more pages call. Plain DOM script; the pages' own code also
+   uses jQuery ($), which this file loads (js/jquery.js, copied from the jQuery package at build). */
+
+(function () {
+    if (window.jQuery) return;
+    var s = document.getElementsByTagName('script');
+    var base = s[s.length - 1].src.replace(/comm\.js([?#].*)?$/, '');
+    document.write('<script type="text/javascript" src="' + base + 'jquery.js"><\/script>');
+})();
+
+/** The element of the given id (an element is passed through). */
+function $f(id) {
+    return typeof id == 'string' ? document.getElementById(id) : id;
+}
+
+/** The site's top window (the frameset of default.aspx, or this window). */
+function getTop() {
+    try { if (window.top.document) return window.top; } catch (e) { }
+    return window;
+}
+
+/** A GET request to the site; calls back with the answer's text. */
+function getText(url, callback) {
+    var xhr = new XMLHttpRequest();
+    xhr.open('GET', url, true);
+    xhr.onreadystatechange = function () {
+        if (xhr.readyState == 4 && callback) callback(xhr.status == 200 ? xhr.responseText : '');
+    };
+    xhr.send(null);
+}
+
+function enc(s) { return encodeURIComponent(s == null ? '' : s); }
+
+/* ---- the pop boxes (UserControls/pop.ascx renders <div id="<ID>_popup" class="pop">, hidden) ---- */
+
+var shownPops = [];
+
+/** Shows the pop box of the given id (the second argument is ignored); false stops the link that called it. */
+function ShowPop(id) {
+    var el = $f(id);
+    if (!el) return false;
+    el.style.display = 'block';
+    if (window.getComputedStyle && getComputedStyle(el).position == 'static') {
+        // no style sheet places it: a box over the page's middle
+        el.style.position = 'fixed';
+        el.style.zIndex = 1000;
+        el.style.background = '#fff';
+        el.style.border = '1px solid #888';
+        el.style.padding = '8px';
+        el.style.left = Math.max(0, (document.documentElement.clientWidth - el.offsetWidth) / 2) + 'px';
+        el.style.top = Math.max(0, (document.documentElement.clientHeight - el.offsetHeight) / 3) + 'px';
+    }
+    for (var i = shownPops.length - 1; i >= 0; i--) if (shownPops[i] == el.id) shownPops.splice(i, 1);
+    shownPops.push(el.id);
+    return false;
+}
+
+/** Hides the pop box of the given id, or the one shown last. */
+function HideDialog(id) {
+    if (!id) id = shownPops[shownPops.length - 1];
+    var el = $f(id);
+    if (el) el.style.display = 'none';
+    for (var i = shownPops.length - 1; i >= 0; i--) if (shownPops[i] == (el ? el.id : id)) shownPops.splice(i, 1);
+    return false;
+}
+
+/** A message (HTML) in a box on top of the page, until it is closed or the next message comes; title optional. */
+function ShowMsgPop(html, title) {
+    var box = $f('msgPop');
+    if (!box) {
+        box = document.createElement('div');
+        box.id = 'msgPop';
+        box.className = 'msgPop';
+        box.style.cssText = 'position:fixed;top:20%;left:50%;width:360px;margin-left:-180px;z-index:1001;'
+            + 'background:#fff;border:1px solid #888;padding:10px;';
+        document.body.appendChild(box);
+    }
+    box.innerHTML = '<div class="close" style="float:right;cursor:pointer" title="关闭" onclick="HideDialog(\'msgPop\');">×</div>'
+        + (title ? '<div class="title"><b>' + title + '</b></div>' : '') + '<div class="body">' + html + '</div>';
+    return ShowPop(box);
+}
+
+/** An alert in the top window. */
+function winalert(msg) {
+    getTop().alert(msg);
+}
+
+/* ---- help ---- */
+
+/** The pop help of a subject (popHelp.aspx answers [subject, html]), shown after delay ms; "don't show again" tells the server. */
+function ShowPopHelp(subject, delay) {
+    setTimeout(function () {
+        getText('popHelp.aspx?subject=' + enc(subject), function (text) {
+            var ans = text ? JSON.parse(text) : null;
+            if (ans && ans[1]) ShowMsgPop(ans[1] + '<p><a href="#" onclick="getText(\'popHelp.aspx?subject=' + enc(subject)
+                + '&nolongerShow=true\');return HideDialog(\'msgPop\');">不再提示</a></p>');
+        });
+    }, delay || 0);
+    return false;
+}
+
+/** Explains a subject ("What is ...?") with its pop help. */
+function What(subject, title) {
+    getText('popHelp.aspx?action=what&subject=' + enc(subject), function (text) {
+        var ans = text ? JSON.parse(text) : null;
+        if (ans && ans[1]) ShowMsgPop(ans[1], title);
+    });
+    return false;
+}
+
+/** The help page of a subject (this page's name when none), at an anchor. */
+function showHelp(subject, fullWindow, anchor) {
+    if (!subject) subject = location.pathname.replace(/^.*\//, '').replace(/\.aspx$/i, '');
+    return toPopup('help.aspx?subject=' + enc(subject) + (anchor ? '#' + anchor : ''));
+}
+
+/* ---- windows and navigation ---- */
+
+/** Opens the address in a new window; false stops the link that called it. */
+function toPopup(url) {
+    var w = window.open(url, '_blank', 'width=800,height=600,resizable=yes,scrollbars=yes');
+    if (!w) location.href = url;
+    return false;
+}
+
+/** Loads the address in the main frame (or this window). */
+function toLoad(url) {
+    var main = getTop().frames['mainFrame'];
+    (main || window).location.href = url;
+    return false;
+}
+
+/** Back to the previous page, or closes a window opened by the site. */
+function back() {
+    if (history.length > 1) history.back();
+    else window.close();
+    return false;
+}
+
+/** Signs out and goes to the sign-in page. */
+function logout() {
+    if (!confirm('确定要退出吗？')) return false;
+    getText('ajax.aspx?action=logout', function () { getTop().location.href = 'login.aspx'; });
+    return false;
+}
+
+/** Scrolls the page to its top. */
+function scrollToTop() {
+    window.scrollTo(0, 0);
+}
+
+/** Keeps the event from going on (to the page's own click handlers and the link). */
+function CanelEvent(e) {
+    e = e || window.event;
+    if (e) {
+        if (e.stopPropagation) e.stopPropagation();
+        e.cancelBubble = true;
+    }
+    return false;
+}
+
+/** Shows or hides a menu (id or element). */
+function showSubMenu(id) {
+    var el = $f(id);
+    if (el) el.style.display = 'block';
+}
+
+function hideSubMenu(id) {
+    var el = $f(id);
+    if (el) el.style.display = 'none';
+}
+
+/** Fits the frame that holds this page to its content. */
+function tryFitParent() {
+    try { if (window.frameElement) window.frameElement.style.height = document.documentElement.scrollHeight + 'px'; } catch (e) { }
+}
+
+/* ---- users, messages, files ---- */
+
+/** The user's page. */
+function user(name) {
+    return toPopup('users.aspx?user=' + enc(name));
+}
+
+/** Writes a message (msg), a mail or an SMS to the receivers, with a subject. */
+function toSend(type, to, subject) {
+    var page = type == 'mail' ? 'mail.aspx' : type == 'sms' ? 'sms.aspx' : 'send.aspx';
+    return toPopup(page + '?to=' + enc(to) + (subject ? '&subject=' + enc(subject) : ''));
+}
+
+/** Downloads a file of a folder (download.aspx: TempData, InfoAttach, AutoBakup, ...; none: the uploaded files). */
+function down(file, name, dir) {
+    location.href = 'download.aspx?file=' + enc(file) + (name ? '&name=' + enc(name) : '') + (dir ? '&dir=' + enc(dir) : '');
+    return false;
+}
+
+/** A file shown in a list (its name, folder, database type, size): downloads it under its name. */
+function filebox(file, name, dir) {
+    return down(file, name ? name.replace(/\.[^.]*$/, '') : null, dir);
+}
+
+/** Whether a checkbox inside the element is checked; says so when none is. */
+function hasSelected(id) {
+    var el = $f(id), cbs = el ? el.getElementsByTagName('input') : [];
+    for (var i = 0; i < cbs.length; i++) if (cbs[i].type == 'checkbox' && cbs[i].checked) return true;
+    alert('请先选择！');
+    return false;
+}
+
+/** Checks or unchecks every checkbox inside the element as the given checkbox is. */
+function SelectAll(cb, id) {
+    var el = $f(id), cbs = el ? el.getElementsByTagName('input') : [];
+    for (var i = 0; i < cbs.length; i++) if (cbs[i].type == 'checkbox') cbs[i].checked = cb.checked;
+}
+
+/* ---- records ---- */
+
+/** Adds a record (form tid, record rid; tid 0: a bulletin) to the favourites. */
+function addToFav(tid, rid) {
+    getText('ajax.aspx?action=addFavorite&tid=' + tid + '&rid=' + rid, function (text) { ShowMsgPop(text); });
+    return false;
+}
+
+/** Adds a record (a good) to the shopping cart. */
+function addToCart(tid, rid) {
+    getText('ajax.aspx?action=addToCart&tid=' + tid + '&rid=' + rid, function (text) { ShowMsgPop(text); });
+    return false;
+}
+
+/* The record chosen in the folder and gallery pages (hidden field curObjItem: "tid|rid"). */
+function curObj() {
+    var f = $f('curObjItem');
+    return f && f.value ? f.value.split('|') : null;
+}
+
+function toFav() {
+    var o = curObj();
+    return o ? addToFav(o[0], o[1]) : false;
+}
+
+function toCart() {
+    var o = curObj();
+    return o ? addToCart(o[0], o[1]) : false;
+}
+
+/** The records of the chosen record's form. */
+function openTemplet() {
+    var o = curObj();
+    if (o) location.href = 'table.aspx?tid=' + o[0];
+    return false;
+}
+
+/** Asks before deleting. */
+function delConfirm() {
+    return confirm('确定要删除吗？');
+}
+
+/** Asks before the batch operation. */
+function doConfirm() {
+    return confirm('确定要执行该操作吗？');
+}
+
+/** The condition (kept in the session under key) edited or shown in the search page. */
+function ShowFilter(tid, key, readonly) {
+    return toPopup('advSearch.aspx?mode=temp' + (tid ? '&tid=' + tid : '') + '&SessionName=' + enc(key) + (readonly ? '&readonly=true' : ''));
+}
+
+/** The drawn progress of a record's workflow. */
+function viewFlow(tid, rid) {
+    return toPopup('flow.aspx?tid=' + tid + '&rid=' + rid);
+}
+
+/* ---- long postbacks ---- */
+
+/** Shows (or hides) the waiting note loadingId and hides (or shows) the area (id or element) while the server works. */
+function setUpg(show, loadingId, area) {
+    var l = $f(loadingId), a = $f(area);
+    if (l) { l.className = l.className.replace(/\bhide\b/, ''); l.style.display = show ? 'block' : 'none'; }
+    if (a) a.style.display = show ? 'none' : '';
+}
+
+/** The cleaning's report. */
+function doCleanComplete(msg) {
+    ShowMsgPop(msg);
+}
+
+/** Puts the text of the rich-text editors (CKEditor, when loaded) into their fields before a postback. */
+function UpdateEditorElement(id) {
+    if (!window.CKEDITOR) return;
+    for (var name in CKEDITOR.instances)
+        if (!id || name == id) CKEDITOR.instances[name].updateElement();
+}
