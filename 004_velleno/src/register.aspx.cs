@@ -13,10 +13,6 @@ using System.Web.UI.WebControls;
 
 using velleno;
 using velleno.Model;
-using velleno.BLL;
-using Cyroto;
-using Cyroto.Util;
-using Cyroto.Util.Web;
 
 
 namespace velleno {
@@ -222,7 +218,7 @@ namespace velleno {
 
 					//显示角色列表
 					string[] _roles = Roles.GetRolesForUser();
-					divRoles.InnerText = Cyroto.Util.Util.ListToString(_roles, "，", false);
+					divRoles.InnerText = Util.ListToString(_roles, "，", false);
 				}
 				#endregion
 				#endregion

@@ -1,20 +1,23 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="reg.aspx.cs" Inherits="velleno.web.reg" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.regPage" EnableViewStateMac="true" EnableEventValidation="false" %>
+<%@ Register Src="~/UserControls/pop.ascx" TagName="pop" TagPrefix="uc1" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
-<html xmlns="http://www.w3.org/1999/xhtml" id="reg">
-<head runat="server"><title><%=ViewState["title"] %></title><meta http-equiv="X-UA-Compatible" content="IE=7" />
+<html xmlns="http://www.w3.org/1999/xhtml" id="reg" runat="server">
+<head runat="server"><title></title><meta http-equiv="X-UA-Compatible" content="IE=7" />
     <script src="js/comm.js" type="text/ecmascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">
-    <asp:ScriptManager ID="s1" runat="server">
+    <asp:ScriptManager ID="s1" runat="server" OnAsyncPostBackError="AsyncError">
         <Scripts>
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
     </asp:ScriptManager>
     <asp:ValidationSummary ID="ValSum" runat="server" ShowMessageBox="true" ShowSummary="false" />
-      <div class="pageTitle"><%=ViewState["title"] %></div>
-      <table cellspacing="1" class="normal" id="regTable">
+      <div id="titler" runat="server" class="titler" visible="false"><%= velleno.Sys.FullName %> - 用户注册</div>
+      <div id="pageTitle" runat="server" class="pageTitle"><%= Title %></div>
+      <div id="agreement" runat="server" visible="false"><a href="agreement.htm" target="_blank">用户协议</a></div>
+      <table cellspacing="1" class="normal" id="regTable"><tbody id="tbody" runat="server">
         <tr id="tr_UserName" runat="server">
           <td style="width:50%"><dl><dt>用户名：</dt><dd>注册用户名长度限制为1－50字。</dd></dl></td>
           <td valign="bottom">
@@ -64,6 +67,12 @@
             <asp:RegularExpressionValidator ID="RegularVal_phone" runat="server" SetFocusOnError="true" ValidationExpression=".{7,}" ControlToValidate="phone" Display="None" ErrorMessage="请输入有效的电话号码！"></asp:RegularExpressionValidator>
           </td>
         </tr>
+        <tr id="tr_smscode" runat="server">
+          <td><dl><dt>短信验证码：</dt><dd>发送到上面手机号的验证码。</dd></dl></td>
+          <td valign="bottom"><asp:TextBox ID="smscode" runat="server" Width="150px"></asp:TextBox><span id="required_smscode" runat="server" class="required">*</span>
+              <asp:RequiredFieldValidator ID="RequiredVal_smscode" runat="server" ControlToValidate="smscode" Display="None" ErrorMessage="请输入短信验证码！"></asp:RequiredFieldValidator>
+          </td>
+        </tr>
         <tr id="tr_Address" runat="server">
           <td><dl><dt>地址：</dt><dd>请输入详细的联系地址，以便必要时提供递送服务。</dd></dl></td>
           <td valign="bottom"><asp:TextBox ID="address" runat="server" Width="280px"></asp:TextBox><span id="required_address" runat="server" class="required">*</span>
@@ -103,15 +112,32 @@
         </tr>
         <tr id="tr_Vcode" runat="server">
           <td><dl><dt>验证码：</dt><dd>请输入验证码（右边图片中显示的字符）。</dd></dl></td>
-          <td><asp:TextBox ID="vcode" runat="server" Width="150px"></asp:TextBox><img src="vcode.aspx" alt="验证码。若看不清楚，请点击以刷新。" style="cursor:pointer;height:19px;vertical-align:top" onclick="this.src='vcode.aspx?time='+new Date().getTime();" /></td>
+          <td><asp:TextBox ID="vcode" runat="server" Width="150px"></asp:TextBox><span id="required_Vcode" runat="server" class="required">*</span><img src="vcode.aspx" alt="验证码。若看不清楚，请点击以刷新。" style="cursor:pointer;height:19px;vertical-align:top" onclick="this.src='vcode.aspx?time='+new Date().getTime();" /></td>
         </tr>
-     </table>
+        <tr id="tr_role" runat="server">
+          <td><dl><dt>角色：</dt></dl></td>
+          <td><div id="divRoles" runat="server"></div></td>
+        </tr>
+     </tbody></table>
      <asp:CheckBox ID="AutoLogin" runat="server" Checked="true" Text="注册成功后自动登录系统" />
     <asp:UpdatePanel ID="footup" runat="server" RenderMode="Inline">
       <ContentTemplate>
-         <div class="footBtnArea"><input id="btnSubmit" runat="server" class="btn" type="button" value="注 册" onserverclick="submit" /></div>
+         <div class="footBtnArea"><asp:Button ID="btnSubmit" runat="server" CssClass="btn" Text="注 册" OnClick="submit" />
+           <input id="btnChgpwd" runat="server" class="btn" type="button" value="修改密码" onclick="ShowPop('pwd_popup',true);" />
+           <input id="btnBack" runat="server" class="btn" type="button" value="返回" onclick="history.go(-1);" />
+           <a id="loginLink" runat="server" href="login.aspx">已有帐号，登录</a></div>
     </ContentTemplate>
     </asp:UpdatePanel>
+    <uc1:pop ID="pwd" runat="server" Title="修改密码" ShowCanelButton="false" ShowOkButton="false">
+    <ContentTemplate>
+        <div class="contArea">
+            原 密 码：<asp:TextBox ID="tbOldPwd" runat="server" Width="120px" TextMode="Password"></asp:TextBox><br />
+            新 密 码：<asp:TextBox ID="tbNewPwd" runat="server" Width="120px" TextMode="Password"></asp:TextBox><br />
+            确认密码：<asp:TextBox ID="tbVerify" runat="server" Width="120px" TextMode="Password"></asp:TextBox>
+        </div>
+        <div style="text-align:right"><asp:Button ID="btnChange" runat="server" CssClass="btn" Text="修 改" CausesValidation="false" OnClick="ChangePwd" /></div>
+    </ContentTemplate>
+    </uc1:pop>
     </form>
 </body>
 </html>
