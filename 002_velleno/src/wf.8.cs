@@ -168,6 +168,8 @@ namespace velleno
                                 orderByField = "b.Handover";
                                 break;
                             case TransSortField.SendTime:
+                            // the pending view's default: the last step was processed when this task arrived
+                            case TransSortField.LastProcessed:
                                 orderByField = "b.StartTime";
                                 break;
                             case TransSortField.EndTime:

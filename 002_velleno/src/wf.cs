@@ -56,7 +56,8 @@ namespace velleno
             _RefreshDt = false;
             EndStates = "4,2,3";
             IngStates = "1,0";
-            TodoFlowStates = "1,4";
+            // the flows in progress or suspended, by the numbers the model gives them (written as 1,4)
+            TodoFlowStates = (byte)FlowState.Running + "," + (byte)FlowState.Paused;
             _Roles = Comm.GlobalDs.Tables["Users"];
             // The consistency check runs only when the static constructor fires on a day of the
             // month divisible by 7 (the 7th, 14th, 21st or 28th), so at most once per application

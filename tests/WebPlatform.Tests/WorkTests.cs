@@ -117,5 +117,42 @@ namespace WebPlatform.Tests
             Assert.Equal(name, Users.getUnitName(id));
             Assert.Throws<Exception>(() => Users.CreateUnit(name, 0));
         }
+
+        [Fact]
+        public void AFlowStartsItsTaskIsTransferredAndPassedAndItEnds()
+        {
+            // trans.aspx and the detail page's flow actions: a form with a flow start -> 审批 (admin) -> end.
+            var admin = Admin;
+            Identity me = admin.Identities[0];
+            int tid = Templets.addTemplet("流程 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            var task = new FlowNode { ID = "n1", Name = "审批", Type = NodeType.Normal, TaskType = TaskType.Transaction, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
+            start.Nexts.Add(new Next { NextID = task.ID });
+            task.Nexts.Add(new Next { NextID = end.ID });
+            var flow = new WorkFlow { TempletID = tid, FlowNodes = new System.Collections.Generic.List<FlowNode> { start, task, end }, LastMender = "admin" };
+            wf.Save(flow);
+            flow = wf.getTempletWorkFlow(tid);
+
+            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
+            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "请假申请", Identity = me }, DateTime.Now, null);
+            item = Data.getObjItem(tid, rid, true);
+            var instance = wf.getFlowInstance(tid, rid);
+            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+
+            // The task waits in the user's pending list.
+            int pageCount, total;
+            var pending = wf.getTasks(admin, true, "admin", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total);
+            var ti = pending.Find(t => t.FlowID == instance.ID);
+            Assert.NotNull(ti);
+            Assert.Equal("审批", ti.Node.Name);
+
+            // Transferred from admin to admin (the task stays), then passed: the flow ends.
+            wf.Transfer(wf.getFlowInstance(instance.ID), task.ID, "admin", "admin", admin);
+            item = Data.getObjItem(tid, rid, true);
+            instance = wf.getFlowInstance(instance.ID);
+            wf.ProcessTask(ti.TaskID, task, item, wf.getNextSteps(instance, task, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
+            Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
+        }
     }
 }

@@ -199,7 +199,7 @@
                     onclick="saveOption" OnClientClick="UpdateEditorElement()" CssClass="btn" /></div>
         </ContentTemplate>
         </asp:UpdatePanel>
-        <uc1:pop ID="days" runat="server" Title="工作日设置" Width="560" OnOkClick="SaveWorkDay" Visible="false">
+        <uc1:pop ID="days" runat="server" Title="工作日设置" Width="560" OnOkClick="SaveWorkDay">
         <ContentTemplate>
             周六、周日：<asp:DropDownList ID="ddlWeekendAs" runat="server"><asp:ListItem Value="false" Text="非工作日" /><asp:ListItem Value="true" Text="工作日" /></asp:DropDownList>
             <table class="normal" cellspacing="1">

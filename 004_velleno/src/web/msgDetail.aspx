@@ -28,7 +28,7 @@
         <input type="button" id="btnForward" runat="server" class="btn" value="转发" />
         <input type="button" id="btnDel" runat="server" class="btn" value="删除" onclick="if(!confirm('确定要删除该消息吗？'))return false;" onserverclick="btnDel_ServerClick" />
     </div>
-    <uc1:pop ID="sendee" runat="server" Title="收件人" ShowOkButton="false" Visible="false">
+    <uc1:pop ID="sendee" runat="server" Title="收件人" ShowOkButton="false">
     <ContentTemplate>
         共 <asp:Literal ID="total" runat="server" /> 人（粗体为已读）：
         <div id="findDiv" runat="server"><input type="text" id="kw" onkeyup="findSendee(this.value);" /></div>

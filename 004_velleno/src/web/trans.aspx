@@ -69,7 +69,7 @@
 
     <asp:Button ID="btnOpera" runat="server" CssClass="hide" OnClick="ExeOpera" />
 
-    <uc1:pop ID="toView" runat="server" Title="查看他人事务" OnOkClick="ViewUserTrans" Visible="false">
+    <uc1:pop ID="toView" runat="server" Title="查看他人事务" OnOkClick="ViewUserTrans">
     <ContentTemplate>
         <asp:RadioButton ID="rbAll" runat="server" GroupName="who" Text="所有用户" /><br />
         <asp:RadioButton ID="rbOne" runat="server" GroupName="who" Text="指定用户：" Checked="true" /><input type="text" id="tbUser" runat="server" /><br />
@@ -81,7 +81,7 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="findFlows" runat="server" Title="查找事务" Width="520" OnOkClick="FindFlows" OkButtonText="查找" Visible="false">
+    <uc1:pop ID="findFlows" runat="server" Title="查找事务" Width="520" OnOkClick="FindFlows" OkButtonText="查找">
     <ContentTemplate>
         <ul>
             <li id="liType" runat="server"><asp:CheckBox ID="cbType" runat="server" Text="类型：" /><asp:DropDownList ID="ddlType" runat="server" />
@@ -102,7 +102,7 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="findTasks" runat="server" Title="查找任务" Width="520" OnOkClick="FindTasks" OkButtonText="查找" Visible="false">
+    <uc1:pop ID="findTasks" runat="server" Title="查找任务" Width="520" OnOkClick="FindTasks" OkButtonText="查找">
     <ContentTemplate>
         <ul>
             <li id="liType_Tasks" runat="server"><asp:CheckBox ID="cbType_Tasks" runat="server" Text="类型：" /><asp:DropDownList ID="ddlType_Tasks" runat="server" />
@@ -126,13 +126,13 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="steps" runat="server" Title="办理进度" ShowOkButton="false" Width="520" Visible="false">
+    <uc1:pop ID="steps" runat="server" Title="办理进度" ShowOkButton="false" Width="520">
     <ContentTemplate>
         <dl id="dlSteps" runat="server" class="steps"></dl>
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="step" runat="server" Title="任务" OkButtonText="转办" OnOkClick="ToTransfer" Width="520" Visible="false">
+    <uc1:pop ID="step" runat="server" Title="任务" OkButtonText="转办" OnOkClick="ToTransfer" Width="520">
     <ContentTemplate>
         <ul id="ulOv" runat="server" class="ov"></ul>
         <div id="taskdetail" runat="server" class="detail"></div>
@@ -140,7 +140,7 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="zb" runat="server" Title="转办" OnOkClick="TaskTransfer" Visible="false">
+    <uc1:pop ID="zb" runat="server" Title="转办" OnOkClick="TaskTransfer">
     <ContentTemplate>
         步骤：<asp:DropDownList ID="ddlNodes" runat="server" /><br />
         将办理人：<asp:TextBox ID="tbSrc" runat="server" /><br />
@@ -148,7 +148,7 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="jhs" runat="server" Title="工作计划" ShowOkButton="false" Width="560" Visible="false">
+    <uc1:pop ID="jhs" runat="server" Title="工作计划" ShowOkButton="false" Width="560">
     <ContentTemplate>
         <div id="ps" runat="server"><table class="normal" cellspacing="1">
             <tr class="header"><td id="tdBuilder" runat="server">创建人</td><td>事务</td><td>已执行</td><td>操作</td></tr>
@@ -158,7 +158,7 @@
     </ContentTemplate>
     </uc1:pop>
 
-    <uc1:pop ID="jh" runat="server" Title="计划" OnOkClick="SavePlan" Visible="false">
+    <uc1:pop ID="jh" runat="server" Title="计划" OnOkClick="SavePlan">
     <ContentTemplate>
         开始检查时间：<asp:TextBox ID="tbStart" runat="server" /><br />
         周期：每<asp:TextBox ID="tbFqcy" runat="server" Width="40px" /><asp:DropDownList ID="ddlTimeUnit" runat="server" /><br />
