@@ -95,6 +95,7 @@ namespace velleno
             if (string.IsNullOrEmpty(msg.Subject))
                 throw new Exception("必须输入消息主题！");
             msg.Sender = Util.getUserName();
+            msg.SendTime = DateTime.Now;
 
             msg.Content = ckContent.Text.Trim();
             if (string.IsNullOrEmpty(msg.Content))

@@ -140,7 +140,7 @@ namespace velleno
 
         #region 初始化流程搜索对话框
 
-        for (int year = 1950; year <= 2025; year++)
+        for (int year = 1950; year <= DateTime.Now.Year; year++)
         {
           string yyyy = year.ToString() + "年";
           ddly.Items.Add(new ListItem(yyyy, year.ToString()));
