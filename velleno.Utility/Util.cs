@@ -394,25 +394,17 @@ namespace velleno.Utility
             /// <summary>标点和符号</summary>
             Symbol = 128,
             FieldName = Spaces | Control,
-            File = Control,
             FileNameIllegalChars = FileName | Control,
-            文件名非法字符 = FileNameIllegalChars,
-            InvalidFileNameChars = FileNameIllegalChars,
-            DocName = FileNameIllegalChars,
         }
 
         public enum SpecificCharsProcessMode
         {
             /// <summary>删除</summary>
             None = 0,
-            Remove = None,
-            DelChars = None,
             /// <summary>去掉首尾的这些字符</summary>
             Trim = 1,
-            Discard = Trim,
             /// <summary>换成对应的全角字符</summary>
             Replace = 2,
-            处理成半角字符 = Replace,
             /// <summary>换成空格，再去掉首尾空格</summary>
             ToBlank = 3,
         }
@@ -469,18 +461,12 @@ namespace velleno.Utility
         public enum ValidateType
         {
             Email,
-            EmailAddress = Email,
-            邮箱 = Email,
             MobilePhone,
-            Mobile = MobilePhone,
-            手机号 = MobilePhone,
             /// <summary>电话（座机或手机）</summary>
             Phone,
             Url,
-            URL = Url,
             Domain,
             IP,
-            IPAddress = IP,
             整数,
             /// <summary>日期时间</summary>
             时间,

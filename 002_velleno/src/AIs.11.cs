@@ -36,11 +36,11 @@ namespace velleno
                 throw new Exception("该模型检测结果不支持当前文件类型，请重新检测或更换文档转换模型。");
             }
             FileInputMode inputMode = capabilities.GetPreferredInputMode(inputPath);
-            if (inputMode == FileInputMode.Unavailable) inputMode = capabilities.PreferredInputMode;
+            if (inputMode == FileInputMode.None) inputMode = capabilities.PreferredInputMode;
             // A file whose MIME type the app supports can still be sent even when neither the
             // per-extension nor the default input mode is set; it falls back to embedding the file
             // as a data URL.
-            if (inputMode == FileInputMode.Unavailable && SupportsMime(app, mime)) inputMode = FileInputMode.DataUrl;
+            if (inputMode == FileInputMode.None && SupportsMime(app, mime)) inputMode = FileInputMode.DataUrl;
             string result = CleanResult(await RunDocumentAsync(app, inputPath, SafeFileName(Path.GetFileName(inputPath)), inputMode));
             // A reply that is empty or only whitespace after cleaning counts as a failure, so
             // callers never receive an empty conversion.

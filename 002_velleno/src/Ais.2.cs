@@ -160,7 +160,7 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddCapability(List<string> enabled, List<string> unsupported, string name, CapabilityStatus status, FileInputMode mode)
         {
-            if (status == CapabilityStatus.Enabled)
+            if (status == CapabilityStatus.Supported)
             {
                 // Only native input shows the bare name. Other modes add their description in
                 // full-width parentheses, for example "PDF（…）".

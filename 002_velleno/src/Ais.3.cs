@@ -182,7 +182,7 @@ namespace velleno
 
             var tables = new Dictionary<int, string>();      // 可访问的 table.id => title
 			var tables2 = new Dictionary<int, List<FieldInfo>>(); // 上下文中涉及的 table.id => fields
-			foreach (var m in Templets.getTemplets(OperatePower.Visible, true)) {
+			foreach (var m in Templets.getTemplets(OperatePower.Read, true)) {
 				var tid = m.ID;
 				if (!Power.getTempletPower(tid).Visible)
 					continue;
@@ -197,13 +197,13 @@ namespace velleno
 
 				var fields2 = new List<FieldInfo>();
 				foreach (var field in Fields.getFields(tid, true, true)) {
-					if (field.DataType == DataType.Flowchart)
+					if (field.DataType == DataType.Signature)
 						continue;
 					if (field.Visible == false)
 						continue;
 
 					string vt = null;
-					if (field.DataType == DataType.Varchar) {
+					if (field.DataType == DataType.Formula) {
 						vt = Fields.getDataType(field).Name();
 					} else if (field.DataType == DataType.SpecialText && field.Argument is SpecialTexts c) {
 						vt = c.Type.Name();
@@ -262,7 +262,7 @@ namespace velleno
             // the check, r stays null (or unchanged) and json keeps whatever the parser produced.
             if (r == null || string.IsNullOrWhiteSpace(r.intent) || r.intent == "unknown") {
                 if (LooksLikeHtmlContent(text)) {
-                    r = new AiChatResponse { intent = "chat", execution = Execution.Stream, reply = text.Trim(), reply_format = ReplyFormat.Html };
+                    r = new AiChatResponse { intent = "chat", execution = Execution.Stream, reply = text.Trim(), reply_format = ReplyFormat.html };
                     // 使 json 输出是内部可解析的结构
                     json = Util.ToCleanJson(r);
                 }
@@ -298,7 +298,7 @@ namespace velleno
             // Flowchart fields are skipped here as in the chat table list. Unlike that list,
             // hidden fields are included.
             foreach (var field in Fields.getFields(tid, false, false)) {
-                if (field.DataType == DataType.Flowchart)
+                if (field.DataType == DataType.Signature)
                     continue;
 
                 items.Add(GetFieldHelp(field));
@@ -348,7 +348,7 @@ namespace velleno
                 format = Util.NoneAs(field.Format, null),
                 note = Util.NoneAs(field.Note, null),
                 remark = Util.NoneAs(field.Remark, null),
-                formula = field.DataType == DataType.Calculate ? Util.NoneAs(field.Formula, null) : null,
+                formula = field.DataType == DataType.Formula ? Util.NoneAs(field.Formula, null) : null,
                 query = field.Query.HasValue ? GetCalculateQueryHelp(field) : null
             };
         }

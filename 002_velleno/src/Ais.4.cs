@@ -246,12 +246,12 @@ namespace velleno
         /// 其他格式把原始换行符（\r\n / \n / \r）替换为 <br />，不带包裹。
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        public static string RenderReply(string reply, ReplyFormat format = ReplyFormat.Text)
+        public static string RenderReply(string reply, ReplyFormat format = ReplyFormat.text)
         {
             // Null, empty and whitespace replies are returned unchanged.
             if (string.IsNullOrWhiteSpace(reply)) return reply;
 
-            if (format == ReplyFormat.Html)
+            if (format == ReplyFormat.html)
             {
                 return "<div class=\"htmlBox\">" + Comm.MarkdownHtml(reply) + "</div>";
             }

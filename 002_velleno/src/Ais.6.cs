@@ -81,7 +81,7 @@ namespace velleno
                                 }
                             }
 
-                            ReplyFormat wf = ReplyFormat.Markdown;
+                            ReplyFormat wf = ReplyFormat.markdown;
                             AiArticle article;
                             if (task.WriteIn == WriteIn.话题表)
                             {
@@ -96,19 +96,19 @@ namespace velleno
                                 Templet tpl = Templets.getTemplet(task.TargetTable) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的写入模板");
                                 Field fldTitle = string.IsNullOrEmpty(task.TitleField) ? null : Fields.getField(tpl.ID, task.TitleField);
                                 Field fldContent = Fields.getField(tpl.ID, task.ContentField) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的写入内容字段");
-                                if (fldTitle != null && fldTitle.DataType != DataType.文本)
+                                if (fldTitle != null && fldTitle.DataType != DataType.Text)
                                 {
                                     throw new Exception($"AI 任务\"{task.Name}\"写入的标题字段类型不正确，必须使用文本类型");
                                 }
-                                if (fldContent.DataType != DataType.文本)
+                                if (fldContent.DataType != DataType.Text)
                                 {
                                     throw new Exception($"AI 任务\"{task.Name}\"写入的内容字段类型不正确，必须使用文本类型");
                                 }
                                 // A rich-text content field keeps Markdown; a plain field switches
                                 // the JSON instruction from "markdown" to the enum name "Text".
-                                wf = fldContent.IsRichText ? ReplyFormat.Markdown : ReplyFormat.Text;
+                                wf = fldContent.IsRichText ? ReplyFormat.markdown : ReplyFormat.text;
                                 string jsonInstr = Prompts.ArticleJson;
-                                if (wf != ReplyFormat.Markdown)
+                                if (wf != ReplyFormat.markdown)
                                 {
                                     jsonInstr = jsonInstr.Replace("markdown", wf.ToString());
                                 }
@@ -158,7 +158,7 @@ namespace velleno
                         {
                             Templet tplTopic = Templets.getTemplet(task.TopicTable) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的任务来源模板");
                             Field fldMark = Fields.getField(tplTopic.ID, task.MarkField) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的任务来源模板标记字段");
-                            if (fldMark.DataType != DataType.是否)
+                            if (fldMark.DataType != DataType.YesNo)
                             {
                                 throw new Exception($"AI 任务\"{task.Name}\"的任务来源模板标记字段类型不正确，必须使用是/否类型");
                             }
@@ -168,15 +168,15 @@ namespace velleno
                             // then joined with AND.
                             Filter filter = tplTopic.FindFilter(task.FromFilter);
                             filter = filter != null ? filter.FullClone() : new Filter(tplTopic.ID);
-                            filter.Filters.Add(Data.BuildCondition(task.MarkField, CondOperator.等于, "是", DataType.是否));
-                            filter.LogicOperators.Add(LogicOperator.与);
+                            filter.Filters.Add(Data.BuildCondition(task.MarkField, CondOperator.等于, "是", DataType.YesNo));
+                            filter.LogicOperators.Add(LogicOperator.And);
                             // Takes at most 12 records per run, ordered by ascending ID, so large
                             // backlogs are worked through over several runs.
-                            getData_setting gds = new getData_setting(GettingDataWay.条件筛选, filter, new SortSetting(SortAccording.ID顺序, "ID", System.Web.UI.WebControls.SortDirection.Ascending), true, 12, 0, false);
+                            getData_setting gds = new getData_setting(GettingDataWay.Filter, filter, new SortSetting(SortAccording.ID, "ID", System.Web.UI.WebControls.SortDirection.Ascending), true, 12, 0, false);
                             List<ObjItem> objItems = Data.getObjItems(tplTopic, gds, fromFlds, false, true, out int total, true);
                             foreach (ObjItem item in objItems)
                             {
-                                ReplyFormat wf = ReplyFormat.Markdown;
+                                ReplyFormat wf = ReplyFormat.markdown;
                                 Field fldTitle = null;
                                 Field fldContent = null;
                                 AiContext ctx;
@@ -197,17 +197,17 @@ namespace velleno
                                     Templet tpl = Templets.getTemplet(task.TargetTable) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的写入模板");
                                     fldTitle = string.IsNullOrEmpty(task.TitleField) ? null : Fields.getField(tpl.ID, task.TitleField);
                                     fldContent = Fields.getField(tpl.ID, task.ContentField) ?? throw new Exception($"未找到 AI 任务\"{task.Name}\"的写入内容字段");
-                                    if (fldTitle != null && fldTitle.DataType != DataType.文本)
+                                    if (fldTitle != null && fldTitle.DataType != DataType.Text)
                                     {
                                         throw new Exception($"AI 任务\"{task.Name}\"写入的标题字段类型不正确，必须使用文本类型");
                                     }
-                                    if (fldContent.DataType != DataType.文本)
+                                    if (fldContent.DataType != DataType.Text)
                                     {
                                         throw new Exception($"AI 任务\"{task.Name}\"写入的内容字段类型不正确，必须使用文本类型");
                                     }
-                                    wf = fldContent.IsRichText ? ReplyFormat.Markdown : ReplyFormat.Text;
+                                    wf = fldContent.IsRichText ? ReplyFormat.markdown : ReplyFormat.text;
                                     string bm = Prompts.ArticleJson;
-                                    if (wf != ReplyFormat.Markdown)
+                                    if (wf != ReplyFormat.markdown)
                                     {
                                         bm = bm.Replace("markdown", wf.ToString());
                                     }

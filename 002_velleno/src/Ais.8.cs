@@ -24,12 +24,12 @@ namespace velleno
         {
             switch (mode)
             {
-                case FileInputMode.Recognize:
-                case FileInputMode.Summarize:
+                case FileInputMode.DataUrl:
+                case FileInputMode.ExtractedText:
                     // Cloud apps send the file as an inline attachment; any other model type goes
                     // through AttachAsyncContinue.
-                    return app.ModelType == AiType.CLOUD ? await AttachAsync(app, inputPath, MimeTypes.GetMimeType(inputPath), prompt) : await AttachAsyncContinue(app, inputPath, prompt);
-                case FileInputMode.Inference:
+                    return app.ModelType == AiType.OpenAI ? await AttachAsync(app, inputPath, MimeTypes.GetMimeType(inputPath), prompt) : await AttachAsyncContinue(app, inputPath, prompt);
+                case FileInputMode.Native:
                     return await GenerateCompletion(app, inputPath, prompt);
                 default:
                     // Any mode other than Recognize, Summarize or Inference fails before any file
@@ -46,7 +46,7 @@ namespace velleno
 
             object payload;
             // 1) 按类型构造请求体
-            if (app.ModelType == AiType.REMOTE)
+            if (app.ModelType == AiType.Ollama)
             {
                 payload = new { model = app.Model, input = input };
             }

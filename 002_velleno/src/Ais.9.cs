@@ -108,13 +108,13 @@ namespace velleno
             if (app.ModelType == AiType.AzureFileUri)
                 return await CallResponsesAsync(app, inputPath, prompt);
 
-            if (app.ModelType == AiType.OpenAi)
+            if (app.ModelType == AiType.OpenAI)
                 return await CallResponsesAsync(app, inputPath, prompt);
 
             // Order matters: Anthropic is tested before Gemini, so an app whose type or protocol
             // matches both goes to Anthropic; anything matching neither falls through to the
             // OpenAI-compatible request.
-            if (app.ModelType == AiType.Anthropic || GetProtocol(app) == AiApiProtocol.Anthropic)
+            if (app.ModelType == AiType.Claude || GetProtocol(app) == AiApiProtocol.Claude)
                 return await AttachAsync(app, inputPath, mime, prompt);
 
             if (app.ModelType == AiType.Gemini || GetProtocol(app) == AiApiProtocol.Gemini)

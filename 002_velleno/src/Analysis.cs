@@ -188,7 +188,7 @@ namespace velleno
 				DbType ty = Fields.getDbtype(viewField);
 				// Numbers shown in thousandth or hundredth format are handled as text, so they are
 				// neither summed nor used as numeric columns in the detail table.
-				if (ty == DbType.Decimal && Util.Is(Fields.getNumFormat(viewField).SpecialFormat, NumSpecialFormat.Thousandth, NumSpecialFormat.Hundredth))
+				if (ty == DbType.Decimal && Util.Is(Fields.getNumFormat(viewField).SpecialFormat, NumSpecialFormat.Permillage, NumSpecialFormat.Percent))
 				{
 					ty = DbType.String;
 				}
@@ -310,7 +310,7 @@ namespace velleno
 						string selectstr = asName + "." + prefix + field.FieldName;
 						// Numeric query results are cast to float outside Access so they can be
 						// summed and grouped as numbers.
-						if (field.DataType == DataType.Query && field.Query.Value.ResultMode == QueryResultMode.Number)
+						if (field.DataType == DataType.Query && field.Query.Value.ResultMode == QueryResultMode.Count)
 						{
 							if (!Sys.IsAccess)
 								selectstr = "cast(" + selectstr + " as float) as " + prefix + field.FieldName;
@@ -765,12 +765,12 @@ namespace velleno
                             value1 = MaxNumber;
                             value2 = MaxNumber + 1;
                         }
-                        ItemLocation loc = groupNum == 0 ? ItemLocation.Start : ItemLocation.Middle;
+                        ItemLocation loc = groupNum == 0 ? ItemLocation.First : ItemLocation.Betwixt;
                         // The range reaching past max is marked End; the sentinel range is
                         // excluded by the MaxNumber bound.
                         if (value2 > max && value2 < MaxNumber - 1)
                         {
-                            loc = ItemLocation.End;
+                            loc = ItemLocation.Last;
                         }
                         cmd.Parameters[velleno.Comm.ParamPrefix + "GroupStart" + groupIndex].Value = value1;
                         cmd.Parameters[velleno.Comm.ParamPrefix + "GroupEnd" + groupIndex].Value = value2;
@@ -875,10 +875,10 @@ namespace velleno
                             // the sentinel value.
                             value2 = MaxTime.AddSeconds(1);
                         }
-                        ItemLocation loc = i == 0 ? ItemLocation.Start : ItemLocation.Middle;
+                        ItemLocation loc = i == 0 ? ItemLocation.First : ItemLocation.Betwixt;
                         if (value2 > max && value2 < MaxTime)
                         {
-                            loc = ItemLocation.End;
+                            loc = ItemLocation.Last;
                         }
                         cmd.Parameters[velleno.Comm.ParamPrefix + "GroupStart" + groupIndex].Value = value1;
                         cmd.Parameters[velleno.Comm.ParamPrefix + "GroupEnd" + groupIndex].Value = value2;
@@ -1065,12 +1065,12 @@ namespace velleno
                             //2011-1-1 3:2-3:3
                             return dt1.ToString(Util.onlyDatePart(dt1) ? "yyyy-M-d" : "yy-M-d H:mm");
                         }
-                        else if (location == ItemLocation.Start && dt2.Second == 0)
+                        else if (location == ItemLocation.First && dt2.Second == 0)
                         {
                             //2011-1-1 3:0-3:3
                             return dt1.ToString(Util.onlyDatePart(dt1) ? "yyyy-M-d" : "yy-M-d H:mm");
                         }
-                        else if (location == ItemLocation.End && dt1.Second == 0)
+                        else if (location == ItemLocation.Last && dt1.Second == 0)
                         {
                             //2011-1-1 3:2-3:4
                             return dt1.ToString(Util.onlyDatePart(dt1) ? "yyyy-M-d" : "yy-M-d H:mm");
@@ -1084,12 +1084,12 @@ namespace velleno
                             //2011-1-1 3:00-4:00
                             return dt1.ToString("yy-M-d H时");
                         }
-                        else if (location == ItemLocation.Start && dt2.Second == 0 && dt2.Minute == 0)
+                        else if (location == ItemLocation.First && dt2.Second == 0 && dt2.Minute == 0)
                         {
                             //2011-1-1 3:00-5:00
                             return dt1.ToString("yy-M-d H时");
                         }
-                        else if (location == ItemLocation.End && dt1.Second == 0 && dt1.Minute == 0)
+                        else if (location == ItemLocation.Last && dt1.Second == 0 && dt1.Minute == 0)
                         {
                             //2011-1-1 5:00-6:00
                             return dt1.ToString("yy-M-d H时");
@@ -1103,12 +1103,12 @@ namespace velleno
                             //2011-1-1-2011-1-2
                             return dt1.ToString("yyyy-M-d");
                         }
-                        else if (location == ItemLocation.Start && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
+                        else if (location == ItemLocation.First && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
                         {
                             //2011-1-1-2011-1-3
                             return dt1.ToString("yyyy-M-d");
                         }
-                        else if (location == ItemLocation.End && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
+                        else if (location == ItemLocation.Last && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
                         {
                             //2011-1-2-2011-1-3
                             return dt1.ToString("yyyy-M-d");
@@ -1124,12 +1124,12 @@ namespace velleno
                                 //2011-1-1-2011-2-1
                                 return dt1.ToString("yyyy年M月");
                             }
-                            else if (location == ItemLocation.Start && dt2.Day == 1 && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
+                            else if (location == ItemLocation.First && dt2.Day == 1 && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
                             {
                                 //2011-1-1-2011-3-1
                                 return dt1.ToString("yyyy年M月");
                             }
-                            else if (location == ItemLocation.End && dt1.Day == 1 && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
+                            else if (location == ItemLocation.Last && dt1.Day == 1 && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
                             {
                                 //2011-2-1-2011-3-1
                                 return dt1.ToString("yyyy年M月");
@@ -1143,12 +1143,12 @@ namespace velleno
                                 //2011-1-1-2012-1-1
                                 return dt1.ToString("yyyy年");
                             }
-                            else if (location == ItemLocation.Start && dt2.Month == 1 && dt2.Day == 1 && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
+                            else if (location == ItemLocation.First && dt2.Month == 1 && dt2.Day == 1 && dt2.Hour == 0 && dt2.Minute == 0 && dt2.Second == 0)
                             {
                                 //2011-1-1-2013-1-1
                                 return dt1.ToString("yyyy年");
                             }
-                            else if (location == ItemLocation.End && dt1.Month == 1 && dt1.Day == 1 && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
+                            else if (location == ItemLocation.Last && dt1.Month == 1 && dt1.Day == 1 && dt1.Hour == 0 && dt1.Minute == 0 && dt1.Second == 0)
                             {
                                 //2012-1-1-2013-1-1
                                 return dt1.ToString("yyyy年");
@@ -1644,7 +1644,7 @@ namespace velleno
         private static bool NeedMerge(GroupMode groupMode, DbType type)
         {
             // OnlyCorpse forces grouping by exact value even for date and number fields.
-            if (groupMode == GroupMode.OnlyCorpse)
+            if (groupMode == GroupMode.Specified)
             {
                 return false;
             }

@@ -622,7 +622,7 @@ namespace velleno
             // For number fields, a rule of the form "min,max" is a range, not a regex. Either end
             // can be left out: "10,100", ",5" and "3," are all valid. The separator can be an
             // ASCII or full-width comma.
-            if (dataType == DataType.Number && Regex.IsMatch(strRegex, "^(-?\\d+(\\.\\d+)?)?[,，](-?\\d+(\\.\\d+)?)?$"))
+            if (dataType == DataType.Numeric && Regex.IsMatch(strRegex, "^(-?\\d+(\\.\\d+)?)?[,，](-?\\d+(\\.\\d+)?)?$"))
             {
                 mines = strRegex.Split(new char[] { ',', '，' });
                 if (!decimal.TryParse(input, out value))
@@ -704,9 +704,9 @@ namespace velleno
             string baseUrl = Sys.InternetUrl;
             if (string.IsNullOrEmpty(baseUrl))
             {
-                if (!Sys.PublicUrls.TryGetValue(UrlType.Web, out baseUrl))
+                if (!Sys.PublicUrls.TryGetValue(UrlType.Public, out baseUrl))
                 {
-                    Sys.PublicUrls.TryGetValue(UrlType.Mobile, out baseUrl);
+                    Sys.PublicUrls.TryGetValue(UrlType.Inner, out baseUrl);
                 }
             }
 
@@ -821,7 +821,7 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
             basePath = Sys.AppPath + "UploadPicts\\" + Sys.DatabaseType.ToString();
             dic = getRepeatFiles(basePath);
             cols = Sys.db.ExecuteDataSet(CommandType.Text,
-"select f.FieldName, t.TableName from Fields f, Templets t where f.DataType = " + (int)DataType.Picture + " and f.TempletID = t.ID").Tables[0].Rows;
+"select f.FieldName, t.TableName from Fields f, Templets t where f.DataType = " + (int)DataType.Photo + " and f.TempletID = t.ID").Tables[0].Rows;
             foreach (KeyValuePair<string, List<string>> kv in dic)
             {
                 key = kv.Key;
@@ -948,7 +948,7 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
                     if (!okmFld.IsFilePhoto) continue;
                     if (sqlFields.Length > 0) sqlFields += ",";
                     sqlFields += "[" + okmFld.FieldName + "]";
-                    isPictLst.Add(okmFld.DataType == DataType.Picture);
+                    isPictLst.Add(okmFld.DataType == DataType.Photo);
                 }
 
                 if (sqlFields != "")

@@ -797,7 +797,7 @@ namespace velleno
 				var content = article.Content;
 
 				// 如果按 Markdown 格式返回
-				if (format == ReplyFormat.Markdown)
+				if (format == ReplyFormat.markdown)
 				{
 					// Markdown is turned into HTML before images are inserted and before the
 					// length check, so the limits apply to the final HTML.
@@ -805,7 +805,7 @@ namespace velleno
 				}
 
 				// 如果需要插入图片
-				if (format != ReplyFormat.Text)
+				if (format != ReplyFormat.text)
 				{
 					content = Ais.InsertRandomImages(content, ai);
 				}
@@ -815,7 +815,7 @@ namespace velleno
 				if (content.Length > maxContentLen)
 				{
 					// 纯文本时直接截断
-					if (format == ReplyFormat.Text)
+					if (format == ReplyFormat.text)
 					{
 						// Same rule as the title: maxContentLen - 1 characters plus "…" equals the
 						// limit.

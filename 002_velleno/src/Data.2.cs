@@ -27,7 +27,7 @@ namespace velleno
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
             // A read-only workflow with a folder restriction yields a query that never matches any
             // row.
-            if (t == null || t.WorkFlow != null && t.WorkFlow.DataOpera == velleno.Model.DataOpera.Read && ss.RestrictDir)
+            if (t == null || t.WorkFlow != null && t.WorkFlow.DataOpera == velleno.Model.DataOpera.Readonly && ss.RestrictDir)
                 return new Command(db.GetSqlStringCommand("select * from [" + t.TableName + "] where 1 <> 1"), new List<Field>());
 
             Command cmd = getCommand(t, null, fcs, false, false, null, null);
@@ -95,21 +95,21 @@ namespace velleno
                 CondOperator co = ss.CondOperator;
                 // ContainsForce builds the same SQL as Contains; only the joining word between
                 // keywords differs, as set near the end of this block.
-                if (co == CondOperator.ContainsForce)
-                    co = CondOperator.Contains;
+                if (co == CondOperator.包含全部)
+                    co = CondOperator.包含;
 
                 // An empty keyword with Equal searches for blank values and with NotEqual for
                 // non-blank values; other operators add no condition.
                 if (emptyKeyWord)
                 {
-                    if (co == CondOperator.Equal)
+                    if (co == CondOperator.等于)
                     {
                         if (type == DbType.String)
                             dbc.CommandText = dbc.CommandText + " and (" + searchField.FieldName + " is null or " + searchField.FieldName + " like '')";
                         else
                             dbc.CommandText = dbc.CommandText + " and " + searchField.FieldName + " is null";
                     }
-                    else if (co == CondOperator.NotEqual)
+                    else if (co == CondOperator.不等于)
                     {
                         if (type == DbType.String)
                             dbc.CommandText = dbc.CommandText + " and " + searchField.FieldName + " > ''";
@@ -117,11 +117,11 @@ namespace velleno
                             dbc.CommandText = dbc.CommandText + " and " + searchField.FieldName + " is not null";
                     }
                 }
-                else if ((co == CondOperator.Maximum || co == CondOperator.Minimum) && Util.IsNumeric(ss.KeyWord))
+                else if ((co == CondOperator.最大的 || co == CondOperator.最小的) && Util.IsNumeric(ss.KeyWord))
                 {
-                    string order = co == CondOperator.Maximum ? " order by [" + searchField.FieldName + "] desc" : " order by [" + searchField.FieldName + "]";
+                    string order = co == CondOperator.最大的 ? " order by [" + searchField.FieldName + "] desc" : " order by [" + searchField.FieldName + "]";
                     if (!searchField.FieldName.Equals("ID", StringComparison.OrdinalIgnoreCase))
-                        order += co == CondOperator.Maximum ? ",ID desc" : ",ID";
+                        order += co == CondOperator.最大的 ? ",ID desc" : ",ID";
 
                     if (searchField.IsDynamicType)
                     {
@@ -139,7 +139,7 @@ namespace velleno
                     else
                         dbc.CommandText = dbc.CommandText + " and ID in (select top " + ss.KeyWord + " ID from [" + t.TableName + "] where [" + searchField.FieldName + "] is not null" + order + ")";
                 }
-                else if (co == CondOperator.Between)
+                else if (co == CondOperator.介于)
                 {
                     // Between needs exactly two keywords; for example, "10 20" gives a lower bound
                     // of 10 and an upper bound of 20.
@@ -177,17 +177,17 @@ namespace velleno
                         bool ok = false;
                         switch (sfield.DataType)
                         {
-                            case DataType.SingleText:
+                            case DataType.Text:
                                 // Only single-line text without the editor is accepted for
                                 // Between.
-                                ok = sfield.DataType == DataType.SingleText && !sfield.EnEditor;
+                                ok = sfield.DataType == DataType.Text && !sfield.EnEditor;
                                 break;
-                            case DataType.ComputeNumber:
-                            case DataType.SelectNumber:
-                            case DataType.Department:
-                            case DataType.Position:
-                            case DataType.Role:
-                            case DataType.User:
+                            case DataType.AutoNumber:
+                            case DataType.SingleList:
+                            case DataType.SpecialText:
+                            case DataType.Variable:
+                            case DataType.HyperLink:
+                            case DataType.MultipleList:
                                 ok = true;
                                 break;
                         }
@@ -202,7 +202,7 @@ namespace velleno
                 }
                 else if (type == DbType.Boolean)
                 {
-                    if (co == CondOperator.GreaterThan || co == CondOperator.LessThan || co == CondOperator.GreaterOrEqual || co == CondOperator.LessOrEqual)
+                    if (co == CondOperator.大于 || co == CondOperator.小于 || co == CondOperator.大于等于 || co == CondOperator.小于等于)
                         throw new Exception("不符合逻辑的搜索条件！");
 
                     if (!Util.TryParseBool(kw, out bool bl))
@@ -213,7 +213,7 @@ namespace velleno
                     if (Sys.IsAccess)
                     {
                         // A negative test also matches null, so unset flags count as "not true".
-                        if (co == CondOperator.NotEqual || co == CondOperator.NotContains)
+                        if (co == CondOperator.不等于 || co == CondOperator.不包含)
                             dbc.CommandText = dbc.CommandText + " and (" + searchField.FieldName + " <> " + bl.ToString().ToLower() + " or " + searchField.FieldName + " is null)";
                         else
                             dbc.CommandText = dbc.CommandText + " and [" + searchField.FieldName + "] = " + bl.ToString().ToLower();
@@ -221,7 +221,7 @@ namespace velleno
                     else
                     {
                         string p = "P" + Util.RanCode(-1);
-                        if (co == CondOperator.NotEqual || co == CondOperator.NotContains)
+                        if (co == CondOperator.不等于 || co == CondOperator.不包含)
                             dbc.CommandText = dbc.CommandText + " and (" + searchField.FieldName + " <> @" + p + " or " + searchField.FieldName + " is null)";
                         else
                             dbc.CommandText = dbc.CommandText + " and [" + searchField.FieldName + "] = @" + p;
@@ -232,10 +232,10 @@ namespace velleno
                 else
                 {
                     DataType sType = Fields.getDataType(searchField);
-                    bool isMultiSelect = sType == DataType.MultiSelect;
-                    if (sType == DataType.ReceiptStatus || sType == DataType.FlowStatus || sType == DataType.FillinStatus)
+                    bool isMultiSelect = sType == DataType.MultipleList;
+                    if (sType == DataType.Photo || sType == DataType.Photo || sType == DataType.Signature)
                     {
-                        if (co != CondOperator.NotContains && co != CondOperator.Contains)
+                        if (co != CondOperator.不包含 && co != CondOperator.包含)
                             throw new Exception("指定的字段只能使用“包含”或“不包含”的搜索模式！");
                     }
 
@@ -243,10 +243,10 @@ namespace velleno
                     // giving a range rather than a text match.
                     if (type == DbType.DateTime || type == DbType.Decimal)
                     {
-                        if (co == CondOperator.BeginWith)
-                            co = CondOperator.GreaterOrEqual;
-                        else if (co == CondOperator.EndWith)
-                            co = CondOperator.LessOrEqual;
+                        if (co == CondOperator.始于)
+                            co = CondOperator.大于等于;
+                        else if (co == CondOperator.止于)
+                            co = CondOperator.小于等于;
                     }
 
                     StringBuilder sb = new StringBuilder(" and (");
@@ -267,11 +267,11 @@ namespace velleno
                         string fName = searchField.FieldName;
                         switch (co)
                         {
-                            case CondOperator.Contains:
-                            case CondOperator.NotContains:
+                            case CondOperator.包含:
+                            case CondOperator.不包含:
                                 if (type == DbType.DateTime)
                                 {
-                                    if (co == CondOperator.Contains)
+                                    if (co == CondOperator.包含)
                                         fName = "@" + p + " like '%' + " + Time.AsText(searchField.FieldName, Fields.getDateTimeType(searchField)) + " + '%'";
                                     else
                                         fName = fName + " is null or @" + p + " not like '%' + " + Time.AsText(searchField.FieldName, Fields.getDateTimeType(searchField)) + " + '%'";
@@ -280,32 +280,32 @@ namespace velleno
                                 }
                                 else
                                 {
-                                    if (co == CondOperator.Contains)
+                                    if (co == CondOperator.包含)
                                         fName += " like @" + p;
                                     else
                                         fName = searchField.FieldName + " is null or " + searchField.FieldName + " not like @" + p;
 
                                     db.AddInParameter(dbc, p, DbType.String, "%" + tempStr + "%");
 
-                                    if (co == CondOperator.NotContains)
+                                    if (co == CondOperator.不包含)
                                         fName = "(" + fName + ")";
                                 }
                                 break;
-                            case CondOperator.Equal:
-                            case CondOperator.NotEqual:
+                            case CondOperator.等于:
+                            case CondOperator.不等于:
                                 if (type == DbType.DateTime)
                                 {
                                     // Date equality means anywhere inside the period the keyword
                                     // names, from its start point to its end point.
                                     DateTime dt1 = Time.getTimePoint(keyword, false), dt2 = Time.getTimePoint(keyword, true);
-                                    if (co == CondOperator.Equal)
+                                    if (co == CondOperator.等于)
                                         fName = fName + " between " + Time.getSqlTime(dt1) + " and " + Time.getSqlTime(dt2);
                                     else
                                         fName = "(" + searchField.FieldName + " not between " + Time.getSqlTime(dt1) + " and " + Time.getSqlTime(dt2) + " or " + searchField.FieldName + " is null)";
                                 }
                                 else if (type == DbType.Decimal)
                                 {
-                                    if (co == CondOperator.Equal)
+                                    if (co == CondOperator.等于)
                                         fName = fName + " = @" + p;
                                     else
                                         fName = "(" + searchField.FieldName + " <> @" + p + " or " + searchField.FieldName + " is null)";
@@ -317,7 +317,7 @@ namespace velleno
                                 }
                                 else
                                 {
-                                    if (co == CondOperator.Equal)
+                                    if (co == CondOperator.等于)
                                         fName = fName + " = @" + p;
                                     else
                                         fName = "(" + searchField.FieldName + " <> @" + p + " or " + searchField.FieldName + " is null)";
@@ -327,15 +327,15 @@ namespace velleno
                                     db.AddInParameter(dbc, p, DbType.String, isMultiSelect ? "|" + keyword + "|" : keyword);
                                 }
                                 break;
-                            case CondOperator.GreaterThan:
-                            case CondOperator.LessThan:
-                            case CondOperator.GreaterOrEqual:
-                            case CondOperator.LessOrEqual:
+                            case CondOperator.大于:
+                            case CondOperator.小于:
+                            case CondOperator.大于等于:
+                            case CondOperator.小于等于:
                                 if (type == DbType.DateTime)
                                 {
                                     // ">" and "<=" compare with the end of the named period and
                                     // ">=" and "<" with its start, so a day is handled as a whole.
-                                    DateTime dt1 = Time.getTimePoint(keyword, co == CondOperator.GreaterThan || co == CondOperator.LessOrEqual);
+                                    DateTime dt1 = Time.getTimePoint(keyword, co == CondOperator.大于 || co == CondOperator.小于等于);
                                     fName = fName + getQueryOperator(co) + Time.getSqlTime(dt1);
                                 }
                                 else if (type == DbType.Decimal)
@@ -352,21 +352,21 @@ namespace velleno
                                     db.AddInParameter(dbc, p, DbType.String, isMultiSelect ? "|" + keyword + "|" : keyword);
                                 }
                                 break;
-                            case CondOperator.BeginWith:
-                            case CondOperator.EndWith:
+                            case CondOperator.始于:
+                            case CondOperator.止于:
                                 if (isMultiSelect)
                                 {
                                     fName = fName + " like @" + p;
                                     // With delimiters, "|a%" matches values whose first option
                                     // begins with "a", and "%a|" matches values whose last option
                                     // ends with "a".
-                                    string s = co == CondOperator.BeginWith ? "|" + keyword + "%" : "%" + keyword + "|";
+                                    string s = co == CondOperator.始于 ? "|" + keyword + "%" : "%" + keyword + "|";
                                     db.AddInParameter(dbc, p, DbType.String, s);
                                 }
                                 else
                                 {
                                     fName = fName + " like @" + p;
-                                    db.AddInParameter(dbc, p, DbType.String, co == CondOperator.BeginWith ? tempStr + "%" : "%" + tempStr);
+                                    db.AddInParameter(dbc, p, DbType.String, co == CondOperator.始于 ? tempStr + "%" : "%" + tempStr);
                                 }
                                 break;
                         }
@@ -375,7 +375,7 @@ namespace velleno
                         {
                             // Negative operators and ContainsForce need every keyword to hold
                             // (AND); other operators need any one to hold (OR).
-                            if (ss.CondOperator == CondOperator.NotContains || ss.CondOperator == CondOperator.NotEqual || ss.CondOperator == CondOperator.ContainsForce)
+                            if (ss.CondOperator == CondOperator.不包含 || ss.CondOperator == CondOperator.不等于 || ss.CondOperator == CondOperator.包含全部)
                                 sb.Append(" and ");
                             else
                                 sb.Append(" or ");
@@ -394,7 +394,7 @@ namespace velleno
             {
                 // A search across all fields skips single-line text and hypertext fields.
                 List<Field> fields = Fields.getFields(ss.TempletId, true, true);
-                fields.RemoveAll(f => f.DataType == DataType.SingleText || f.DataType == DataType.HyperText);
+                fields.RemoveAll(f => f.DataType == DataType.Text || f.DataType == DataType.HyperLink);
                 // With more than 15 fields and several keywords, only string fields remain, which
                 // bounds the number of LIKE terms to fields times keywords.
                 if (fields.Count > 15 && kws.Length > 1)
@@ -501,14 +501,14 @@ namespace velleno
             FilterCondition fc;
             fc = new FilterCondition();
             fc.FieldName = BaseAttribute.Builder.ToString();
-            fc.DataType = DataType.SingleText;
-            fc.Operator = CondOperator.Equal;
+            fc.DataType = DataType.Text;
+            fc.Operator = CondOperator.等于;
             fc.Value1 = wbName;
             f.Filters.Add(fc);
             fc = new FilterCondition();
             fc.FieldName = BaseAttribute.LastModified.ToString();
             fc.DataType = DataType.DateTime;
-            fc.Operator = CondOperator.Equal;
+            fc.Operator = CondOperator.等于;
             fc.Value1 = fetchTime.ToString(Time.Default);
             f.Filters.Add(fc);
             f.LogicOperators.Add(LogicOperator.And);

@@ -41,7 +41,7 @@ namespace velleno
                 if (!Util.Contains(excludeFields, item.FieldName) && Power.FieldReadable(item, tp))
                     flds.Add(item);
             }
-            Fields.SortFields(flds, LayoutType.DataMain);
+            Fields.SortFields(flds, LayoutType.DisplayDetail);
             Templet t = Templets.getTempletById(objItem.TempletId);
             string mainIden = t.FirstIdenField;
 
@@ -60,7 +60,7 @@ namespace velleno
                 string tt = getValueString(f, hashData[f]).Trim();
                 // Memo values that contain markup are skipped, and so are empty values of any
                 // type. Because && binds before ||, the empty check applies to every data type.
-                if (f.DataType == DataType.Memo && Regs.html.IsMatch(tt) || string.IsNullOrEmpty(tt)) continue;
+                if (f.DataType == DataType.SpecialText && Regs.html.IsMatch(tt) || string.IsNullOrEmpty(tt)) continue;
                 Field real = Fields.getRealField(f);
                 StringBuilder curSB;
                 // The main identifier and the hover fields go into a separate builder that is
@@ -139,7 +139,7 @@ namespace velleno
                         }
                         curSB.Append("；");
                     }
-                    else if (real.DataType == DataType.Html)
+                    else if (real.DataType == DataType.Signature)
                     {
                         curSB.Append(string.Concat(connector, tt, "；"));
                         // The added 1 counts the trailing "；". The markup is not counted.
@@ -160,7 +160,7 @@ namespace velleno
                 {
                     // Plain-text summaries never list attachments or photos.
                     if (real.IsFilePhoto) continue;
-                    if (real.IsRichText || real.DataType == DataType.Html)
+                    if (real.IsRichText || real.DataType == DataType.Signature)
                         tt = Util.ClearHtmlTags(tt, false);
                     index = Math.Min(count - charStrCounts - Util.CountCharsAsCHS(connector), 50);
                     // As in the HTML branch, running out of budget ends the whole summary, not
@@ -202,19 +202,19 @@ namespace velleno
             {
                 FieldName = keyField.FieldName,
                 DataType = Fields.getDataType(keyField),
-                Operator = CondOperator.Equal,
+                Operator = CondOperator.等于,
                 Value1 = keyValue,
                 CondIndex = 1
             });
             // Unless the user may administer records built by others or holds write-granted power,
             // only records they built themselves are editable.
-            if (!(tp.AdminMadeByOther || tp.MainPower == OperatePower.WriteGranted))
+            if (!(tp.AdminMadeByOther || tp.MainPower == OperatePower.Write))
             {
                 _pwrfilter.Filters.Add(new FilterCondition()
                 {
                     FieldName = BaseAttribute.Builder.ToString(),
                     DataType = DataType.Text,
-                    Operator = CondOperator.Equal,
+                    Operator = CondOperator.等于,
                     Value1 = Util.getUserName(),
                     CondIndex = 2
                 });
@@ -226,7 +226,7 @@ namespace velleno
             {
                 // Edit conditions are alternatives, so a record qualifies if it matches any of
                 // them. They are skipped when write power is granted.
-                if (tp.EditConditions != null && tp.EditConditions.Count > 0 && tp.MainPower != OperatePower.WriteGranted)
+                if (tp.EditConditions != null && tp.EditConditions.Count > 0 && tp.MainPower != OperatePower.Write)
                 {
                     StringBuilder _sb = new StringBuilder();
                     for (int fi = 0; fi < tp.EditConditions.Count; fi++)
@@ -283,7 +283,7 @@ namespace velleno
             Filter new_filter = Util.FullClone(trk.Relation.ProtectCondition);
             // Null keys are filtered out of the subquery, because NOT IN against a list containing
             // NULL matches no row in SQL.
-            new_filter.Filters.Add(new FilterCondition() { FieldName = trk.Relation.KeyField, Operator = CondOperator.NotEqual, Value1 = null });
+            new_filter.Filters.Add(new FilterCondition() { FieldName = trk.Relation.KeyField, Operator = CondOperator.不等于, Value1 = null });
             new_filter.LogicOperators.Add(LogicOperator.And);
             return getCommand(trk.Templet.ID, trk.Relation.KeyField, new getData_setting(GettingDataWay.Filter, new_filter));
         }

@@ -194,13 +194,13 @@ namespace velleno
                     {
                         // Auto numbers are not inserted. They are filled row by row after the
                         // insert so that each row gets the next serial.
-                        if (field.DataType == DataType.AutoNum) field5s.Add(field);
+                        if (field.DataType == DataType.AutoNumber) field5s.Add(field);
                         else if (field.DataType == DataType.Formula)
                         {
                             keys.Append("[" + field.FieldName + "],");
                             values.Append("@" + field.FieldName + ",");
                             VarSetting vs = (VarSetting)field.Argument;
-                            db.AddInParameter(cmdInsert, field.FieldName, Fields.getDbtype(field), getVariableValue(vs.VariableType, vs.VariableType == Variable.Time ? (object)dt : vs.Argument));
+                            db.AddInParameter(cmdInsert, field.FieldName, Fields.getDbtype(field), getVariableValue(vs.VariableType, vs.VariableType == Variable.Now ? (object)dt : vs.Argument));
                         }
                         else if (!String.IsNullOrEmpty(field.DefaultVal))
                         {
@@ -220,7 +220,7 @@ namespace velleno
 				else
 				{
 					ni = toObjIndexList(sourceTempletId, Util.AsText(sourceData));
-					gs = new getData_setting(GettingDataWay.SelectedData, ni);
+					gs = new getData_setting(GettingDataWay.Indexes, ni);
 				}
 				addCondition(gs, gener.Condition);
                 DbCommand cmdSourceSelect = getCommand(sourceTempletId, "*", gs, context.Sort == null ? gs.SortSetting : context.Sort, true, false, specialFields);
@@ -356,13 +356,13 @@ namespace velleno
                                         disRepeated2.Add(field, 0);
                                     if (!field.IsDynamicType && !specialFields2.Contains(field))
                                     {
-                                        if (field.DataType == DataType.AutoNum) field5s.Add(field);
+                                        if (field.DataType == DataType.AutoNumber) field5s.Add(field);
                                         else if (field.DataType == DataType.Formula)
                                         {
                                             keys3.Append("[" + field.FieldName + "],");
                                             values3.Append("@" + field.FieldName + ",");
                                             VarSetting vs = (VarSetting)field.Argument;
-                                            db.AddInParameter(cmdInsert2, field.FieldName, Fields.getDbtype(field), getVariableValue(vs.VariableType, vs.VariableType == Variable.Time ? (object)dt : vs.Argument));
+                                            db.AddInParameter(cmdInsert2, field.FieldName, Fields.getDbtype(field), getVariableValue(vs.VariableType, vs.VariableType == Variable.Now ? (object)dt : vs.Argument));
                                         }
                                         else if (!String.IsNullOrEmpty(field.DefaultVal))
                                         {
@@ -648,7 +648,7 @@ namespace velleno
                 foreach (Field field in allFields)
                 {
                     if (field.IsDynamicType || (field2 != null && field.ID == field2.ID)) continue;
-                    if (field.DataType == DataType.AutoNum) field5s.Add(field);
+                    if (field.DataType == DataType.AutoNumber) field5s.Add(field);
                     else
                     {
                         keys.Append(field.FieldName + ",");
@@ -668,7 +668,7 @@ namespace velleno
                     ni = toObjIndexList(sourceTempletId, sql4);
                     // If the list is null, idList is empty.
                     string idList = ni == null ? "" : string.Join(",", ni.ConvertAll(o => o.RecordID.ToString()));
-                    gs = new getData_setting(GettingDataWay.SelectedData, ni);
+                    gs = new getData_setting(GettingDataWay.Indexes, ni);
                     if (gener.Condition != null)
                     {
                         addCondition(gs, gener.Condition);
@@ -784,7 +784,7 @@ namespace velleno
                                 Field keyField = Fields.getField(targetTempletId, r.KeyField), foreignField = Fields.getField(templetS.ID, r.ForeignKeyField);
                                 // Only auto-number parent keys are handled: the copy gets a new
                                 // key, so children must be re-pointed to it.
-                                if (!(Fields.MayasKey(keyField) && keyField.DataType == DataType.AutoNum && Fields.MayasForeignKey(foreignField))) continue;
+                                if (!(Fields.MayasKey(keyField) && keyField.DataType == DataType.AutoNumber && Fields.MayasForeignKey(foreignField))) continue;
 
                                 keys = new StringBuilder();
                                 param3 = new Dictionary<Field, DbParameter>();
@@ -795,8 +795,8 @@ namespace velleno
                                     // Child columns are copied as they are, except the foreign
                                     // key, which is recomputed, and auto numbers, which are
                                     // renumbered.
-                                    if (!field.IsDynamicType && field.DataType != DataType.AutoNum && field.FieldName != r.ForeignKeyField) keys.Append("," + field.FieldName);
-                                    if (field.DataType == DataType.AutoNum)
+                                    if (!field.IsDynamicType && field.DataType != DataType.AutoNumber && field.FieldName != r.ForeignKeyField) keys.Append("," + field.FieldName);
+                                    if (field.DataType == DataType.AutoNumber)
                                     {
                                         cmdText5 += "[" + field.FieldName + "] = @" + field.FieldName + ",";
                                         db.AddInParameter(cmdAutoNum, field.FieldName, DbType.String);

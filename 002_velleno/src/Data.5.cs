@@ -94,7 +94,7 @@ namespace velleno {
 				throw new Exception("该字段要求必须输入！");
 			// Integer values are normalised by NumberFormat before the duplicate and source
 			// checks, so those checks compare the stored form.
-			if (field.f.DataType == DataType.Integer)
+			if (field.f.DataType == DataType.Numeric)
 				value = limitDecimal(value, field.f.NumberFormat);
 
 			if (!field.f.AllowRepeat && IsRepeated(field.f, value, rid))
@@ -242,7 +242,7 @@ namespace velleno {
 					sql += "," + vf.FieldName + "=@" + vf.FieldName;
 					// A last-modified-time variable takes the same timestamp written to
 					// LastModified, so both columns agree.
-					string varValue = getVariableValue(v.VariableType, v.VariableType == Variable.LastModifiedTime ? (object)lastModified : (object)v.Argument, null);
+					string varValue = getVariableValue(v.VariableType, v.VariableType == Variable.Now ? (object)lastModified : (object)v.Argument, null);
 
 					//尽管该修改不会导致数据重复性发生变化，但还是要检查重复性
 					if (vf.AllowRepeat == false && IsRepeated(command.Transaction, vf, varValue, rid))
@@ -355,7 +355,7 @@ namespace velleno {
 			// Reminders are evaluated with the same timestamp that was saved.
 			Time.SetLastUpdatedTime();
 
-			Reminds.CheckRemind(templet, CheckMoment.AFTER_SAVE, lastModified, 0);
+			Reminds.CheckRemind(templet, CheckMoment.Edit, lastModified, 0);
 		}
 
 	}

@@ -71,7 +71,7 @@ namespace velleno
                     Util.SetPrincipal(Sys.Identity.UserName);
                     // A configured condition selects records by filter; otherwise the template ID
                     // is used as a path.
-                    var setting = c.Condition != null ? new getData_setting(GettingDataWay.Filter, c.Condition) : new getData_setting(GettingDataWay.Path, t.ID);
+                    var setting = c.Condition != null ? new getData_setting(GettingDataWay.Filter, c.Condition) : new getData_setting(GettingDataWay.Templet, t.ID);
                     var s = Carryover(t, c, setting, Sys.Identity.UserName);
                     var ss = "自动结转|" + t.Name;
                     if (!string.IsNullOrEmpty(s))

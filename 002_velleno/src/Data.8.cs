@@ -745,7 +745,7 @@ namespace velleno
                         Field target = Fields.getField(field.TempletId, dc.TargetField);
                         if (target == null)
                             continue;
-                        string key = target.DataType != DataType.SysField ? target.ID.ToString() : target.FieldName;
+                        string key = target.DataType != DataType.Attribute ? target.ID.ToString() : target.FieldName;
                         if (!added.Add(key))
                             continue;
                         object targetVal = getFreshValue(objItem, target);
@@ -1048,7 +1048,7 @@ namespace velleno
         {
             getData_setting setting = new getData_setting(GettingDataWay.Templet, t.ID);
             if (onlyChanged && c.LastRun > Time.MinTime)
-                addCondition(setting, BuildFilter(t.ID, BaseAttribute.LastModified.ToString(), DataType.DateTime, CondOperator.GreaterThan, c.LastRun.ToString(Time.Default)));
+                addCondition(setting, BuildFilter(t.ID, BaseAttribute.LastModified.ToString(), DataType.DateTime, CondOperator.大于, c.LastRun.ToString(Time.Default)));
             string msg = Carryover(t, c, setting, Sys.Identity.UserName);
             c.LastRun = DateTime.Now;
             Templets.UpdateExtSetting(t);

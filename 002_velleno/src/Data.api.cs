@@ -33,7 +33,7 @@ namespace velleno
                 if (p > 0) { if (tar.LogicOperators.Count > p - 1) tar.LogicOperators.RemoveAt(p - 1); }
                 else if (tar.LogicOperators.Count > 0) tar.LogicOperators.RemoveAt(0);
             }
-            return new getData_setting(GettingDataWay.ByFilter, tar);
+            return new getData_setting(GettingDataWay.Filter, tar);
         }
 
         /// <summary>
@@ -60,9 +60,9 @@ namespace velleno
                     if (v == null || v is DBNull) continue;
                     count++;
                     int c = value == null ? 0 : Comparer.Default.Compare(v, value);
-                    if (value == null || (fun == ComputeFunction.求最大值 && c > 0) || (fun == ComputeFunction.求最小值 && c < 0)) value = v;
+                    if (value == null || (fun == ComputeFunction.max && c > 0) || (fun == ComputeFunction.min && c < 0)) value = v;
                 }
-                result[name] = fun == ComputeFunction.求记录数 ? (object)count : value;
+                result[name] = fun == ComputeFunction.count ? (object)count : value;
             }
             return result;
         }

@@ -38,7 +38,7 @@ namespace velleno
             }
 
             Field fld;
-            CheckMoment remMom = CheckMoment.Editable;
+            CheckMoment remMom = CheckMoment.Add;
             Database db = Sys.db;
             object obj;
             string sql, param, val, cmdText;
@@ -53,7 +53,7 @@ namespace velleno
                 {
                     if (flow == null)
                     {
-                        if (Power.getTempletPower(templetId).MainPower < OperatePower.Submit)
+                        if (Power.getTempletPower(templetId).MainPower < OperatePower.Write)
                             throw new Exception("没有权限！");
                     }
                     else if (flow.StartNode.Executor.Roles == null || !flow.StartNode.Executor.Roles.Contains("匿名用户"))
@@ -107,12 +107,12 @@ namespace velleno
                             param += fld.FieldName + ",";
                             val += "@" + fld.FieldName + ",";
                             obj = kvp.Value;
-                            if (fld.DataType == DataType.Decimal)
+                            if (fld.DataType == DataType.Numeric)
                                 obj = limitDecimal(obj, fld.NumberFormat);
                             db.AddInParameter(cmd, fld.FieldName, Fields.getDbtype(fld), obj);
                             // Serial numbers are not checked for repeats here because their value
                             // is assigned only after all other checks.
-                            if (fld.DataType == DataType.SerialNumber)
+                            if (fld.DataType == DataType.AutoNumber)
                                 serialParams.Add(fld, cmd.Parameters[cmd.Parameters.Count - 1]);
                             else if (!fld.AllowRepeat && IsRepeated(dbTrans, fld, obj, null))
                                 throw new Exception("\"" + fld.Name + "\"已重复！");
@@ -142,7 +142,7 @@ namespace velleno
                             obj = ParseFieldValue(fd, autoVal);
                             param += fd.FieldName + ",";
                             val += "@" + fd.FieldName + ",";
-                            if (fd.DataType == DataType.Decimal)
+                            if (fd.DataType == DataType.Numeric)
                                 obj = limitDecimal(obj, fd.NumberFormat);
                             data[fd] = obj;
                             // A null auto-fill value is stored as DBNull.
@@ -367,8 +367,8 @@ namespace velleno
                                                 genContext.KeyFieldID = keyField.ID;
                                                 genContext.ForeignFieldID = frnField.ID;
                                                 genContext.KeyFieldValue = Util.AsText(getFieldValue(objItem, keyField));
-                                                Filter condition = BuildFilter(srcRelTempl.ID, srcRelation.ForeignKeyField, Fields.getDataType(fldRef), CondOperator.Equal, Util.AsText(getFieldValue(srcForm, fldRef)), null);
-                                                genContext.SourceData = new getData_setting(GettingDataWay.SetFilter, condition);
+                                                Filter condition = BuildFilter(srcRelTempl.ID, srcRelation.ForeignKeyField, Fields.getDataType(fldRef), CondOperator.等于, Util.AsText(getFieldValue(srcForm, fldRef)), null);
+                                                genContext.SourceData = new getData_setting(GettingDataWay.Filter, condition);
                                                 Generator newGenerator;
                                                 AddTo(dbTrans, genContext, false, out newGenerator);
                                             }
@@ -459,14 +459,14 @@ namespace velleno
                 {
                     if (flow == null)
                     {
-                        if (Power.getTempletPower(templetId).MainPower < OperatePower.Submit)
+                        if (Power.getTempletPower(templetId).MainPower < OperatePower.Write)
                             throw new Exception("没有权限！");
                     }
                     else if (flow.StartNode.Executor.Roles == null || !flow.StartNode.Executor.Roles.Contains("匿名用户"))
                         throw new Exception("没有权限！");
                 }
 
-                remMom = CheckMoment.Updated;
+                remMom = CheckMoment.Edit;
                 newId = objItem.ID;
                 // On SQL Server a row lock hint is added; Access does not accept the hint.
                 sql = "update [" + templet.TableName + "]" + (Sys.IsAccess ? "" : " with (rowlock)") + " set DirID=@DirID,SecLevel=@SecLevel,LastMender=@LastMender,LastModified=@LastModified,";
@@ -561,11 +561,11 @@ namespace velleno
                         obj = kvp.Value;
                         // Serial numbers are never rewritten on edit, and dynamic fields have no
                         // stored column, so both are left out of the SET list.
-                        if (fld.IsDynamicType || fld.DataType == DataType.SerialNumber) continue;
+                        if (fld.IsDynamicType || fld.DataType == DataType.AutoNumber) continue;
                         if (!fld.AllowRepeat && IsRepeated(dbTrans, fld, obj, newId))
                             throw new Exception("\"" + fld.Name + "\"已重复！");
                         sql += fld.FieldName + "=@" + fld.FieldName + ",";
-                        if (fld.DataType == DataType.Decimal)
+                        if (fld.DataType == DataType.Numeric)
                             obj = limitDecimal(obj, fld.NumberFormat);
                         db.AddInParameter(cmd, fld.FieldName, Fields.getDbtype(fld), obj);
                     }
@@ -575,7 +575,7 @@ namespace velleno
                     if (flow != null && flowAttrs != null)
                     {
                         UserInfo attendeeInfo = Users.getUserInfo(userName, false);
-                        if (!Power.FlowOperable(objItem.TempletId, objItem.ID, attendeeInfo, FlowOperate.EditData))
+                        if (!Power.FlowOperable(objItem.TempletId, objItem.ID, attendeeInfo, FlowOperate.Edit))
                             throw new Exception("流程当前状态下不允许您编辑！");
 
                         DateTime endTime = flowAttrs.EndTime ?? Time.MaxTime;
@@ -615,7 +615,7 @@ namespace velleno
                                     fld = Fields.getField(templetId, r.KeyField);
                                     // Serial-number keys are skipped because they do not change on
                                     // edit.
-                                    if (fld != null && fld.DataType != DataType.SerialNumber)
+                                    if (fld != null && fld.DataType != DataType.AutoNumber)
                                         oldValues[r.TempletTable] = new KeyValuePair<Field, object>(fld, reader[r.KeyField]);
                                 }
                             }
@@ -754,7 +754,7 @@ namespace velleno
         /// </summary>
         public static RightType ProcessByID(string regCode)
         {
-            return RightType.未注册;
+            return RightType.Base;
         }
 
         /// <summary>
@@ -815,7 +815,7 @@ namespace velleno
                     try
                     {
                         Util.SetPrincipal(Sys.Identity.UserName);
-                        var setting = c.Condition != null ? new getData_setting(GettingDataWay.Filter, c.Condition) : new getData_setting(GettingDataWay.Path, t.ID);
+                        var setting = c.Condition != null ? new getData_setting(GettingDataWay.Filter, c.Condition) : new getData_setting(GettingDataWay.Templet, t.ID);
                         var s = Carryover(t, c, setting, Sys.Identity.UserName);
                         Users.SystemLog("定时结转|" + t.Name + (string.IsNullOrEmpty(s) ? "" : "：" + Util.TrimStart(s, "结转：")));
                     }

@@ -31,19 +31,19 @@ namespace velleno
                 int sep = v0.IndexOf('~');
                 if (values.Count > 1)
                 {
-                    fc.Operator = CondOperator.ContainHere;
+                    fc.Operator = CondOperator.包含于;
                     fc.Value1 = string.Join("|", values);
                 }
                 else if (sep < 0)
                 {
-                    fc.Operator = CondOperator.Equal;
+                    fc.Operator = CondOperator.等于;
                     if (fc.DataType == DataType.YesNo) fc.BoolValue = v0 == "是" || Util.TryParseBool(v0, out bool b) && b;
                     else fc.Value1 = v0;
                 }
                 else
                 {
                     string a = v0.Substring(0, sep), z = v0.Substring(sep + 1);
-                    fc.Operator = a.Length == 0 ? CondOperator.LessThanOrEqual : z.Length == 0 ? CondOperator.GreaterThanOrEqual : CondOperator.Between;
+                    fc.Operator = a.Length == 0 ? CondOperator.小于等于 : z.Length == 0 ? CondOperator.大于等于 : CondOperator.介于;
                     fc.Value1 = a.Length == 0 ? z : a;
                     fc.Value2 = a.Length == 0 || z.Length == 0 ? null : z;
                 }

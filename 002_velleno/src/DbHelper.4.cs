@@ -191,7 +191,7 @@ namespace velleno
                 TryExecute(db, "ALTER TABLE [RolePower] ADD COLUMN Dd_AllowBatchSend yesno default false");
                 // Every binding that existed before AppType was added is set to Robot, overriding
                 // the column default of 0.
-                db.ExecuteNonQuery(CommandType.Text, "update [AppBinds] set AppType = " + ((byte)AppType.Robot).ToString());
+                db.ExecuteNonQuery(CommandType.Text, "update [AppBinds] set AppType = " + ((byte)AppType.Weixin).ToString());
                 db.ExecuteNonQuery(CommandType.Text, "update [RolePower] set Fs_AllowSend = false, Fs_AllowBatchSend = false, Dd_AllowSend = false, Dd_AllowBatchSend = false");
             }
             else
@@ -201,7 +201,7 @@ namespace velleno
                 TryExecute(db, "ALTER TABLE [RolePower] ADD Fs_AllowBatchSend bit default 0");
                 TryExecute(db, "ALTER TABLE [RolePower] ADD Dd_AllowSend bit default 0");
                 TryExecute(db, "ALTER TABLE [RolePower] ADD Dd_AllowBatchSend bit default 0");
-                db.ExecuteNonQuery(CommandType.Text, "update [AppBinds] set AppType = " + ((byte)AppType.Robot).ToString());
+                db.ExecuteNonQuery(CommandType.Text, "update [AppBinds] set AppType = " + ((byte)AppType.Weixin).ToString());
                 db.ExecuteNonQuery(CommandType.Text, "update [RolePower] set Fs_AllowSend = 0, Fs_AllowBatchSend = 0, Dd_AllowSend = 0, Dd_AllowBatchSend = 0");
             }
         }
@@ -217,7 +217,7 @@ namespace velleno
             // Only rows still NULL are touched, so values that have already been set survive a
             // rerun. A reminder with no LoopCycle gets EveryInterval, and one with a LoopCycle
             // gets the value 1 below.
-            db.ExecuteNonQuery(CommandType.Text, "update [Remind] set [CheckMoment] = " + ((byte)CheckMoment.EveryInterval).ToString() + " where [CheckMoment] is null and (LoopCycle is null or LoopCycle like '')");
+            db.ExecuteNonQuery(CommandType.Text, "update [Remind] set [CheckMoment] = " + ((byte)CheckMoment.Loop).ToString() + " where [CheckMoment] is null and (LoopCycle is null or LoopCycle like '')");
             db.ExecuteNonQuery(CommandType.Text, "update [Remind] set [CheckMoment] = 1 where [CheckMoment] is null and LoopCycle is not null and LoopCycle not like ''");
         }
 

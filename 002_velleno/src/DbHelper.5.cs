@@ -279,14 +279,14 @@ namespace velleno
 			QyApp defapp = Sys.Weixin.getDefaultQyApp();
 			// If the default app is missing or is not a VDR app, the first VDR app in QyApps is
 			// used instead.
-			if (defapp == null || defapp.Type != WeixinAppType.VDR)
+			if (defapp == null || defapp.Type != WeixinAppType.Service)
 				foreach (KeyValuePair<string, QyApp> q in Sys.Weixin.QyApps)
-					if (q.Value.Type == WeixinAppType.VDR)
+					if (q.Value.Type == WeixinAppType.Service)
 					{
 						defapp = q.Value;
 						break;
 					}
-			if (defapp != null && defapp.Type == WeixinAppType.VDR)
+			if (defapp != null && defapp.Type == WeixinAppType.Service)
 			{
 				// 绑定之前的VDR信息
 				DbCommand cmd = db.GetSqlStringCommand("insert into AppBinds (AppID, AppUser, UserName) select @AppID, Weixin, UserName from UserExInfo where Weixin > ''");

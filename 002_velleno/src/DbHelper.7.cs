@@ -93,7 +93,7 @@ namespace velleno
                         string sqlCmd;
                         // The SQL Server 2000 path truncates the log with NO_LOG. Later versions
                         // switch to simple recovery instead, then shrink, leaving 20% free space.
-                        if (Sys.DatabaseType == velleno.Model.DatabaseType.SqlServer)//sql server 2000
+                        if (Sys.DatabaseType == velleno.Model.DatabaseType.SQLServer)//sql server 2000
                         {
                             sqlCmd = @"use master;Backup Log " + quotedName + " with no_log; DUMP TRANSACTION " + quotedName + " WITH NO_LOG; IF DB_ID(N'"
                                    + SqlDBName.Replace("'", "''") + @"') IS NOT NULL DBCC SHRINKDATABASE (" + quotedName + @", 20)";

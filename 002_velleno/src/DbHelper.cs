@@ -47,21 +47,21 @@ namespace velleno
 				switch (version)
 				{
 				case "09":
-					return DatabaseType.SqlServer2005;
+					return DatabaseType.SQLServer2005;
 				case "10":
-					return DatabaseType.SqlServer2008;
+					return DatabaseType.SQLServer2008;
 				case "11":
-					return DatabaseType.SqlServer2012;
+					return DatabaseType.SQLServer2012;
 				case "12":
-					return DatabaseType.SqlServer2014;
+					return DatabaseType.SQLServer2014;
 				case "13":
-					return DatabaseType.SqlServer2016;
+					return DatabaseType.SQLServer2016;
 				case "14":
-					return DatabaseType.SqlServer2017;
+					return DatabaseType.SQLServer2017;
 				case "15":
-					return DatabaseType.SqlServer2019;
+					return DatabaseType.SQLServer2019;
 				case "16":
-					return DatabaseType.SqlServer2022;
+					return DatabaseType.SQLServer2022;
 				default:
 					throw new Exception("不支持的SQL Server版本！");
 				}
@@ -94,22 +94,22 @@ namespace velleno
 					}
 					text = "TEXT(" + field.ContentLen.ToString() + ")";
 					break;
-				case DataType.CheckBox:
+				case DataType.MultipleList:
 				case DataType.File:
-				case DataType.Image:
-				case DataType.DropList:
-				case DataType.Choosing:
+				case DataType.Photo:
+				case DataType.HyperLink:
+				case DataType.Signature:
 					text = "MEMO";
 					break;
 				case DataType.YesNo:
 					text = "yesno";
 					break;
-				case DataType.RadioBox:
-				case DataType.EmailText:
-				case DataType.IpText:
+				case DataType.SingleList:
+				case DataType.SpecialText:
+				case DataType.AutoNumber:
 					text = "TEXT(255)";
 					break;
-				case DataType.DateTimeBox:
+				case DataType.Variable:
 					// A DateTimeBox column is DATETIME only when its Argument maps to
 					// DbType.DateTime. Any other format is stored as text.
 					if (Fields.getVariableDbType(field.Argument) == DbType.DateTime)
@@ -120,18 +120,18 @@ namespace velleno
 					text = "TEXT(255)";
 					break;
 				case DataType.Formula:
-				case DataType.Set:
+				case DataType.Query:
 					// Formula and Set fields have no physical column to add or alter. On delete,
 					// text stays empty because DROP COLUMN does not use a type.
-					if (action == Operate.DeleteField)
+					if (action == Operate.Delete)
 					{
 						break;
 					}
 					throw new Exception("公式和查询类型字段不允许添加和修改物理字段！");
-				case DataType.Number:
+				case DataType.Numeric:
 					text = "Currency";
 					break;
-				case DataType.Time:
+				case DataType.DateTime:
 					text = "DATETIME";
 					break;
 				default:
@@ -142,7 +142,7 @@ namespace velleno
 			{
 				switch (field.DataType)
 				{
-				case DataType.DateTimeBox:
+				case DataType.Variable:
 					if (Fields.getVariableDbType(field.Argument) == DbType.DateTime)
 					{
 						text = "DATETIME";
@@ -151,19 +151,19 @@ namespace velleno
 					text = "nvarchar(255)";
 					break;
 				case DataType.Formula:
-				case DataType.Set:
-					if (action == Operate.DeleteField)
+				case DataType.Query:
+					if (action == Operate.Delete)
 					{
 						break;
 					}
 					throw new Exception("公式和查询类型字段不允许添加和修改物理字段！");
-				case DataType.Choosing:
+				case DataType.Signature:
 					text = "nvarchar(max)";
 					break;
-				case DataType.DropList:
+				case DataType.HyperLink:
 					text = "nvarchar(4000)";
 					break;
-				case DataType.RadioBox:
+				case DataType.SingleList:
 					text = "nvarchar(1000)";
 					break;
 				case DataType.Text:
@@ -176,26 +176,26 @@ namespace velleno
 					}
 					text = "nvarchar(max)";
 					break;
-				case DataType.Number:
+				case DataType.Numeric:
 					text = "Decimal(28,10)";
 					break;
-				case DataType.Time:
+				case DataType.DateTime:
 					text = "DATETIME";
 					break;
-				case DataType.CheckBox:
+				case DataType.MultipleList:
 					text = "nvarchar(4000)";
 					break;
 				case DataType.File:
-				case DataType.Image:
+				case DataType.Photo:
 					text = "nvarchar(max)";
 					break;
 				case DataType.YesNo:
 					text = "bit";
 					break;
-				case DataType.EmailText:
+				case DataType.SpecialText:
 					text = "nvarchar(500)";
 					break;
-				case DataType.IpText:
+				case DataType.AutoNumber:
 					text = "nvarchar(255)";
 					break;
 				default:
@@ -208,16 +208,16 @@ namespace velleno
 			string column = EscapeIdentifier(field.FieldName);
 			switch (action)
 			{
-			case Operate.AddField:
+			case Operate.Add:
 				if (Sys.DatabaseType == DatabaseType.Access)
 				{
 					// Jet SQL requires the COLUMN keyword in ADD; T-SQL does not.
 					return "ALTER TABLE [" + table + "] ADD COLUMN [" + column + "] " + text;
 				}
 				return "ALTER TABLE [" + table + "] ADD [" + column + "] " + text;
-			case Operate.DeleteField:
+			case Operate.Delete:
 				return "ALTER TABLE [" + table + "] DROP COLUMN [" + column + "]";
-			case Operate.ModifyField:
+			case Operate.Edit:
 				return "ALTER TABLE [" + table + "] ALTER COLUMN [" + column + "] " + text;
 			default:
 				throw new Exception(action.ToString() + "不是有效的Action参数！");

@@ -88,7 +88,7 @@ namespace velleno
 			}
 			// The folder's own ID is added only when it is readable; an empty string means nothing
 			// in this subtree was found.
-			if (Power.chkDirPower(dirid, OperatePower.Readable))
+			if (Power.chkDirPower(dirid, OperatePower.Read))
 				ids.Append($"{dirid},");
 			return ids.ToString().TrimEnd(',');
 		}
@@ -193,7 +193,7 @@ namespace velleno
 			string sqlstr;
 			Database db;
 			DbCommand dbcmd;
-			if ((int)Power.getDirPower(dirid) < (int)OperatePower.Editable)
+			if ((int)Power.getDirPower(dirid) < (int)OperatePower.Write)
 				throw new Exception("没有权限！");
 			else
 				name = checkName(name, dirid);
@@ -279,7 +279,7 @@ namespace velleno
             Dir d;
             // Renaming needs exactly the Writable level, not merely some level at or above
             // Editable.
-            if (Power.getDirPower(dirid) != OperatePower.Writable)
+            if (Power.getDirPower(dirid) != OperatePower.Write)
                 throw new Exception("没有权限！");
             else
                 d = getDirById(dirid);
@@ -310,7 +310,7 @@ namespace velleno
         /// <param name="dirid">指定目录。</param>
         public static void delDir(int dirid)
         {
-            if (Power.getDirPower(dirid) != OperatePower.Writable)
+            if (Power.getDirPower(dirid) != OperatePower.Write)
                 throw new Exception("没有权限！");
             else if (dirsCount(dirid) > 0 || hasObjs(dirid))
                 throw new Exception("该目录不为空，禁止删除！");
@@ -412,9 +412,9 @@ namespace velleno
             int pid;
             if (srcid == tarid)
                 throw new Exception("目标目录和源目录相同！");
-            if (!Power.chkDirPower(srcid, OperatePower.Writable))
+            if (!Power.chkDirPower(srcid, OperatePower.Write))
                 throw new Exception("没有权限！");
-            if (!Power.chkDirPower(tarid, OperatePower.Editable))
+            if (!Power.chkDirPower(tarid, OperatePower.Write))
                 throw new Exception("没有权限！");
             pid = tarid;
             // The loop climbs from the target to the root. If it passes the source, the move would

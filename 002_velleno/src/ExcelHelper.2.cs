@@ -36,7 +36,7 @@ namespace velleno
             foreach (string fieldName in colSelected.Keys)
             {
                 field = Fields.getField(tpl.ID,fieldName);
-                if (field != null && field.DataType != DataType.Picture)
+                if (field != null && field.DataType != DataType.Photo)
                     fields.Add(field);
             }
 
@@ -77,7 +77,7 @@ namespace velleno
                         if (debugMode)
                             rowData.Add("LastModified", rec.LastModified);
                         else
-                            rowData.Add("LastModified", Time.getTimeText(rec.LastModified, DateTimeType.Datetime));
+                            rowData.Add("LastModified", Time.getTimeText(rec.LastModified, DateTimeType.DateTime));
                     }
 
                     if (colSelected.ContainsKey("SecLevel"))
@@ -214,7 +214,7 @@ namespace velleno
         public static FileInfo MakeExcelTemplet(int tid)
         {
             // A template is an export with no data source, one empty row, and debug-mode values.
-            return ExportExcel(tid, new getData_setting(GettingDataWay.None),
+            return ExportExcel(tid, new getData_setting(GettingDataWay.Templet),
                 rqPublish: null, colSelected:null, emptyRow:true,debugMode:true);
         }
 
@@ -251,7 +251,7 @@ namespace velleno
             var fields = Fields.getFields(tid, false, false);
             // Picture fields are never filled from the sheet, so they get no value in the imported
             // records.
-            fields.RemoveAll(f => f.DataType == DataType.Picture);
+            fields.RemoveAll(f => f.DataType == DataType.Photo);
 
             DateTime nowTime = DateTime.Now;
             int fieldCount = fields.Count;

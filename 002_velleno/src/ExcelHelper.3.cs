@@ -129,22 +129,22 @@ namespace velleno
                                 containsText = true;
                                 DataType dataType;
                                 if (value is double || value is float || value is int)
-                                    dataType = DataType.数字;
+                                    dataType = DataType.Numeric;
                                 else if (value is DateTime)
                                 {
-                                    dataType = DataType.日期时间;
+                                    dataType = DataType.DateTime;
                                     colAttr.LastValue = value;
                                 }
                                 else if (value is bool)
-                                    dataType = DataType.布尔;
+                                    dataType = DataType.YesNo;
                                 else if (decimal.TryParse(valueStr, out decimal _) && valueStr.StartsWith("0") == false)
-                                    dataType = DataType.数字;
+                                    dataType = DataType.Numeric;
                                 else if (DateTime.TryParse(valueStr, out DateTime _))
-                                    dataType = DataType.日期时间;
+                                    dataType = DataType.DateTime;
                                 else if (Util.TryParseBool(valueStr, out bool _))
-                                    dataType = DataType.布尔;
+                                    dataType = DataType.YesNo;
                                 else
-                                    dataType = DataType.文本;
+                                    dataType = DataType.Text;
 
                                 if (colAttr.FirstValue == null)
                                     colAttr.FirstValue = value;
@@ -172,24 +172,24 @@ namespace velleno
                             if (colAttr.ExistTypes.Count == 1)
                                 field.DataType = colAttr.ExistTypes.FirstOrDefault().Key;
                             else
-                                field.DataType = DataType.文本;
-                            if (field.DataType == DataType.文本)
+                                field.DataType = DataType.Text;
+                            if (field.DataType == DataType.Text)
                             {
                                 // The order matters: the date pattern is tried first, then
                                 // integer, then mobile number. Only the first match applies.
                                 if (ValidateValue(Util.ValidateType.时间, colAttr))
                                 {
-                                    field.DataType = DataType.特殊文本;
+                                    field.DataType = DataType.SpecialText;
                                     field.Argument = new SpecialTexts(SpecialText.日期, null);
                                 }
                                 else if (ValidateValue(Util.ValidateType.整数, colAttr))
                                 {
-                                    field.DataType = DataType.特殊文本;
+                                    field.DataType = DataType.SpecialText;
                                     field.Argument = new SpecialTexts(SpecialText.整数, null);
                                 }
-                                else if (ValidateValue(Util.ValidateType.手机号, colAttr) && Regex.IsMatch(colAttr.LastValue.ToString(), Sys.expValidates[Util.ValidateType.整数], RegexOptions.IgnoreCase) == false)
+                                else if (ValidateValue(Util.ValidateType.MobilePhone, colAttr) && Regex.IsMatch(colAttr.LastValue.ToString(), Sys.expValidates[Util.ValidateType.整数], RegexOptions.IgnoreCase) == false)
                                 {
-                                    field.DataType = DataType.手机;
+                                    field.DataType = DataType.SpecialText;
                                 }
                                 else
                                 {
@@ -201,14 +201,14 @@ namespace velleno
                                         field.ContentLen = 0;
                                 }
                             }
-                            else if (field.DataType == DataType.日期时间)
+                            else if (field.DataType == DataType.DateTime)
                                 field.DateTimeType = GetDateTimeType(colAttr.LastValue);
-                            else if (field.DataType == DataType.数字 && ValidateValue(Util.ValidateType.整数, colAttr))
+                            else if (field.DataType == DataType.Numeric && ValidateValue(Util.ValidateType.整数, colAttr))
                             {
-                                field.DataType = DataType.特殊文本;
+                                field.DataType = DataType.SpecialText;
                                 field.Argument = new SpecialTexts(SpecialText.整数, null);
                             }
-                            if (field.DataType == DataType.特殊文本)
+                            if (field.DataType == DataType.SpecialText)
                             {
                                 // Every 特殊文本 field, whether it came from text or from numbers,
                                 // gets a fixed length of 255.
@@ -260,38 +260,38 @@ namespace velleno
         {
             // A missing value defaults to 日期.
             if (Convert.IsDBNull(value))
-                return DateTimeType.日期;
+                return DateTimeType.Date;
             if (value is DateTime)
             {
                 var date = (DateTime)value;
                 // A DateTime with no time part maps to 日期; any time component gives 日期时间.
                 if (Util.onlyDatePart(date))
-                    return DateTimeType.日期;
+                    return DateTimeType.Date;
                 else
-                    return DateTimeType.日期时间;
+                    return DateTimeType.DateMinute;
             }
             string str = value + "";
             // "月" is tested before "日" so that a full date like "2020年3月5日" maps to 年月日 and not
             // 月日.
             if (str.Contains("月"))
-                return DateTimeType.年月日;
+                return DateTimeType.Date;
             if (str.EndsWith("年"))
-                return DateTimeType.年;
+                return DateTimeType.Year;
             if (str.Contains("日"))
-                return DateTimeType.月日;
+                return DateTimeType.MD;
             // "2020-3" matches 年月 and "2020" matches 年份. Both are tested before the colon count
             // below.
             if (Regex.IsMatch(str, @"^\d{4}\-\d{1,2}$"))
-                return DateTimeType.年月;
+                return DateTimeType.YearMonth;
             if (Regex.IsMatch(str, @"^\d{4}$"))
-                return DateTimeType.年份;
+                return DateTimeType.Year;
             // With no colon the value is a plain date, one colon means hour and minute, and two or
             // more colons mean full date and time.
             if (Regex.Matches(str, ":").Count == 0)
-                return DateTimeType.日期;
+                return DateTimeType.Date;
             if (Regex.Matches(str, ":").Count == 1)
-                return DateTimeType.时分;
-            return DateTimeType.日期时间;
+                return DateTimeType.HourMinute;
+            return DateTimeType.DateMinute;
         }
 
 

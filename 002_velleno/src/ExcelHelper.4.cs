@@ -64,7 +64,7 @@ namespace velleno
 
                     // Foreign keys are rewritten only for relations that sync updates through a
                     // non-autonumber key, since the update never changes an autonumber.
-                    if (relation.SynUpdate && keyField.DataType != velleno.Model.DataType.自动编号)
+                    if (relation.SynUpdate && keyField.DataType != velleno.Model.DataType.AutoNumber)
                     {
                         DbCommand cmdFk = db.GetSqlStringCommand("update [" + relation.TempletTable + "] set [" + relation.ForeignKeyField + "] = @newValue where [" + relation.ForeignKeyField + "] = @oldValue");
                         db.AddInParameter(cmdFk, "newValue", Fields.getDbtype(keyField));
@@ -187,7 +187,7 @@ namespace velleno
                     if (fld.AutoComplete.HasValue)
                     {
                         setting.ac = fld.AutoComplete.Value;
-                        if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.取出所有符合条件的数据)
+                        if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.Top1)
                             dictAcLimit.Add(fld, setting.ac);
                         bool missing = index < 0;
                         if (setting.ac.AutoFill && (missing || !setting.ac.Editable))
@@ -215,7 +215,7 @@ namespace velleno
                         }
                     }
 
-                    if (fld.DataType == velleno.Model.DataType.自动编号)
+                    if (fld.DataType == velleno.Model.DataType.AutoNumber)
                     {
                         AutoNumberRule autoNumberRule = fld.AutoNumberRule;
                         if (!autoNumberRule.RandomString)
@@ -228,7 +228,7 @@ namespace velleno
                         }
                         index = Int32.MaxValue;
                     }
-                    else if (fld.DataType == velleno.Model.DataType.附件)
+                    else if (fld.DataType == velleno.Model.DataType.Variable)
                     {
                         otherFlds.Add(fld);
                         continue;
@@ -248,7 +248,7 @@ namespace velleno
 
                     insertFlds.Append(fld.FieldName + ",");
                     insertVals.Append("@" + fld.FieldName + ",");
-                    if (!setting.updateMode && fld.DataType != velleno.Model.DataType.自动编号 && !Power.FieldEditable(fld, setting.tp, null))
+                    if (!setting.updateMode && fld.DataType != velleno.Model.DataType.AutoNumber && !Power.FieldEditable(fld, setting.tp, null))
                         index = -1;
                     fieldIndexes.Add(fld, index);
                 }
@@ -281,7 +281,7 @@ namespace velleno
                         else
                             useValue = fieldIndexes.TryGetValue(unionField, out fldIndex) && fldIndex >= 0;
                         if (!useValue)
-                            useValue = unionField.DataType == velleno.Model.DataType.附件 && ((VarSetting)unionField.Argument).UpdateOnEdit;
+                            useValue = unionField.DataType == velleno.Model.DataType.Variable && ((VarSetting)unionField.Argument).UpdateOnEdit;
 
                         string colName = unionKey;
                         if (dbtype == DbType.DateTime)
@@ -360,7 +360,7 @@ namespace velleno
                         updateSql += " and (";
                         for (int i = 0; i < setting.tp.EditConditions.Count; i++)
                         {
-                            DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.按指定条件取数据, setting.tp.EditConditions[i]), null, false, false, null);
+                            DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.Filter, setting.tp.EditConditions[i]), null, false, false, null);
                             if (i > 0)
                                 updateSql += " or ";
 
@@ -372,7 +372,7 @@ namespace velleno
 
                     if (_templet.SecOptions.DisEdit && _templet.SecOptions.Condition != null && !Users.InRoles(_templet.SecOptions.ExceptiveRoles))
                     {
-                        DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.按指定条件取数据, _templet.SecOptions.Condition), null, false, false, null);
+                        DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.Filter, _templet.SecOptions.Condition), null, false, false, null);
                         updateSql += " and not ID in (" + dbcTep.CommandText + ")";
                         Data.AddParams(dbCmd2, dbcTep.Parameters, false);
                     }
@@ -441,7 +441,7 @@ namespace velleno
                             }
                             try
                             {
-                                if (kv.Key.DataType == velleno.Model.DataType.自动编号)
+                                if (kv.Key.DataType == velleno.Model.DataType.AutoNumber)
                                 {
                                     if (!setting.updateMode)
                                     {
@@ -461,7 +461,7 @@ namespace velleno
                                                 Data.LockAutoNumber(kv.Key.ID);
                                                 lockedSerials.Add(kv.Key.ID);
                                                 int serialNO = kvl.Key;
-                                                if (autoNumberRule.NumberPeriod == NumberPeriod.无周期 ||
+                                                if (autoNumberRule.NumberPeriod == NumberPeriod.None ||
                                                     Data.InSamePeriod(kv.Key.ID, now, autoNumberRule.NumberPeriod))
                                                     serialNO = serialNO < 0 ? autoNumberRule.SerialInitValue : serialNO + autoNumberRule.StepValue;
                                                 else serialNO = autoNumberRule.SerialInitValue;
@@ -504,7 +504,7 @@ namespace velleno
                                                     if (kv2.Key.FieldName != dc.TargetField) continue;
 
                                                     newValue = Util.AsText(row[imp.cols[kv2.Value]]).Trim();
-                                                    if (kv2.Key.DataType == velleno.Model.DataType.日期时间)
+                                                    if (kv2.Key.DataType == velleno.Model.DataType.DateTime)
                                                     {
                                                         DateTime dt;
                                                         if (Util.IsNumeric(newValue))
@@ -522,7 +522,7 @@ namespace velleno
                                     }
                                     else
                                         newValue = Util.AsText(row[imp.cols[kv.Value]]).Trim();
-                                    if (kv.Key.DataType == velleno.Model.DataType.字符 || kv.Key.DataType == velleno.Model.DataType.文本)
+                                    if (kv.Key.DataType == velleno.Model.DataType.SpecialText || kv.Key.DataType == velleno.Model.DataType.Text)
                                         newValue = Util.ReplaceUnprintableChars(newValue);
                                     string err = SetFieldParam(cmd, kv.Key, newValue, dir, setting.updateMode ? rowId : (int?)null, files);
                                     if (!string.IsNullOrEmpty(err))
@@ -588,7 +588,7 @@ namespace velleno
                                     else if (dictChkUnion.TryGetValue(para.ParameterName, out unionField))
                                     {
                                         object value;
-                                        if (unionField.DataType == velleno.Model.DataType.公式)
+                                        if (unionField.DataType == velleno.Model.DataType.Formula)
                                         {
                                             if (!Data.ComputeFormula(transaction, unionField, new DataTable(), cmd.Parameters, setting.updateMode ? rowId : (int?)null, out value))
                                                 throw new Exception("检查组合唯一性时取“" + unionField.Name + "”失败！");
@@ -752,7 +752,7 @@ namespace velleno
                             if (fld.AutoComplete.HasValue)
                             {
                                 setting.ac = fld.AutoComplete.Value;
-                                if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.取出所有符合条件的数据)
+                                if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.Top1)
                                     dictAcLimit.Add(fld, setting.ac);
                                 bool missing = index < 0;
                                 if (setting.ac.AutoFill && (missing || !setting.ac.Editable))
@@ -778,7 +778,7 @@ namespace velleno
                                 }
                             }
 
-                            if (fld.DataType == velleno.Model.DataType.自动编号)
+                            if (fld.DataType == velleno.Model.DataType.AutoNumber)
                             {
                                 AutoNumberRule autoNumberRule = fld.AutoNumberRule;
                                 if (!autoNumberRule.RandomString)
@@ -790,7 +790,7 @@ namespace velleno
                                 }
                                 index = Int32.MaxValue;
                             }
-                            else if (fld.DataType == velleno.Model.DataType.附件)
+                            else if (fld.DataType == velleno.Model.DataType.Variable)
                             {
                                 otherFlds.Add(fld);
                                 continue;
@@ -810,7 +810,7 @@ namespace velleno
 
                             insertFlds.Append(fld.FieldName + ",");
                             insertVals.Append("@" + fld.FieldName + ",");
-                            if (!setting.updateMode && fld.DataType != velleno.Model.DataType.自动编号 && !Power.FieldEditable(fld, setting.tp, null))
+                            if (!setting.updateMode && fld.DataType != velleno.Model.DataType.AutoNumber && !Power.FieldEditable(fld, setting.tp, null))
                                 index = -1;
                             fieldIndexes.Add(fld, index);
                         }
@@ -841,7 +841,7 @@ namespace velleno
                                 else
                                     useValue = fieldIndexes.TryGetValue(unionField, out fldIndex) && fldIndex >= 0;
                                 if (!useValue)
-                                    useValue = unionField.DataType == velleno.Model.DataType.附件 && ((VarSetting)unionField.Argument).UpdateOnEdit;
+                                    useValue = unionField.DataType == velleno.Model.DataType.Variable && ((VarSetting)unionField.Argument).UpdateOnEdit;
 
                                 string colName = unionKey;
                                 if (dbtype == DbType.DateTime)
@@ -919,7 +919,7 @@ namespace velleno
                                 updateSql += " and (";
                                 for (int i = 0; i < setting.tp.EditConditions.Count; i++)
                                 {
-                                    DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.按指定条件取数据, setting.tp.EditConditions[i]), null, false, false, null);
+                                    DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.Filter, setting.tp.EditConditions[i]), null, false, false, null);
                                     if (i > 0)
                                         updateSql += " or ";
 
@@ -931,7 +931,7 @@ namespace velleno
 
                             if (_templet.SecOptions.DisEdit && _templet.SecOptions.Condition != null && !Users.InRoles(_templet.SecOptions.ExceptiveRoles))
                             {
-                                DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.按指定条件取数据, _templet.SecOptions.Condition), null, false, false, null);
+                                DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.Filter, _templet.SecOptions.Condition), null, false, false, null);
                                 updateSql += " and not ID in (" + dbcTep.CommandText + ")";
                                 Data.AddParams(dbCmd2, dbcTep.Parameters, false);
                             }
@@ -995,7 +995,7 @@ namespace velleno
 
                                     try
                                     {
-                                        if (kv.Key.DataType == velleno.Model.DataType.自动编号)
+                                        if (kv.Key.DataType == velleno.Model.DataType.AutoNumber)
                                         {
                                             if (!setting.updateMode)
                                             {
@@ -1015,7 +1015,7 @@ namespace velleno
                                                         lockedSerials.Add(kv.Key.ID);
                                                         int serialNO = kvl.Key;
 
-                                                        if (autoNumberRule.NumberPeriod == NumberPeriod.无周期 ||
+                                                        if (autoNumberRule.NumberPeriod == NumberPeriod.None ||
                                                             Data.InSamePeriod(kv.Key.ID, now, autoNumberRule.NumberPeriod))
                                                             serialNO = serialNO < 0 ? autoNumberRule.SerialInitValue : serialNO + autoNumberRule.StepValue;
                                                         else serialNO = autoNumberRule.SerialInitValue;
@@ -1062,7 +1062,7 @@ namespace velleno
                                                             // column list. This equals the ordinal only when no
                                                             // header was dropped as a repeat.
                                                             newValue = Util.AsText(r[kv2.Value]).Trim();
-                                                            if (kv2.Key.DataType == velleno.Model.DataType.日期时间)
+                                                            if (kv2.Key.DataType == velleno.Model.DataType.DateTime)
                                                             {
                                                                 DateTime dt;
                                                                 if (Util.IsNumeric(newValue))
@@ -1081,7 +1081,7 @@ namespace velleno
                                             else
                                                 newValue = Util.AsText(r[kv.Value]).Trim();
 
-                                            if (kv.Key.DataType == velleno.Model.DataType.字符 || kv.Key.DataType == velleno.Model.DataType.文本)
+                                            if (kv.Key.DataType == velleno.Model.DataType.SpecialText || kv.Key.DataType == velleno.Model.DataType.Text)
                                                 newValue = Util.ReplaceUnprintableChars(newValue);
 
                                             string err = SetFieldParam(cmd, kv.Key, newValue, dir, setting.updateMode ? rowId : (int?)null, files);
@@ -1149,7 +1149,7 @@ namespace velleno
                                             else if (dictChkUnion.TryGetValue(para.ParameterName, out unionField))
                                             {
                                                 object value;
-                                                if (unionField.DataType == velleno.Model.DataType.公式)
+                                                if (unionField.DataType == velleno.Model.DataType.Formula)
                                                 {
                                                     if (!Data.ComputeFormula(transaction, unionField, new DataTable(), cmd.Parameters, setting.updateMode ? rowId : (int?)null, out value))
                                                         throw new Exception("检查组合唯一性时取“" + unionField.Name + "”失败！");
@@ -1363,7 +1363,7 @@ namespace velleno
                     if (fld.AutoComplete.HasValue)
                     {
                         setting.ac = fld.AutoComplete.Value;
-                        if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.取出所有符合条件的数据)
+                        if (setting.ac.LimitInSource && setting.ac.ResultMode == QueryResultMode.Top1)
                             dictAcLimit.Add(fld, setting.ac);
                         bool missing = index < 0;
                         // An auto-fill field is derived when its column is absent or when the user
@@ -1394,7 +1394,7 @@ namespace velleno
                         }
                     }
 
-                    if (fld.DataType == velleno.Model.DataType.自动编号)
+                    if (fld.DataType == velleno.Model.DataType.AutoNumber)
                     {
                         AutoNumberRule autoNumberRule = fld.AutoNumberRule;
                         if (!autoNumberRule.RandomString)
@@ -1413,7 +1413,7 @@ namespace velleno
                         // has the column. The file's value is never used.
                         index = Int32.MaxValue;
                     }
-                    else if (fld.DataType == velleno.Model.DataType.附件)
+                    else if (fld.DataType == velleno.Model.DataType.Variable)
                     {
                         // Attachment fields are bound separately after the other fields. They are
                         // not added to fieldIndexes, so the row loop never reads them from a cell.
@@ -1441,7 +1441,7 @@ namespace velleno
                     insertVals.Append("@" + fld.FieldName + ",");
                     // On insert, a field the user may not edit is forced to its default even when
                     // the column exists.
-                    if (!setting.updateMode && fld.DataType != velleno.Model.DataType.自动编号 && !Power.FieldEditable(fld, setting.tp, null))
+                    if (!setting.updateMode && fld.DataType != velleno.Model.DataType.AutoNumber && !Power.FieldEditable(fld, setting.tp, null))
                         index = -1;
                     fieldIndexes.Add(fld, index);
                 }
@@ -1481,7 +1481,7 @@ namespace velleno
                         // An attachment key that is rewritten on edit still counts as supplied by
                         // the row.
                         if (!useValue)
-                            useValue = unionField.DataType == velleno.Model.DataType.附件 && ((VarSetting)unionField.Argument).UpdateOnEdit;
+                            useValue = unionField.DataType == velleno.Model.DataType.Variable && ((VarSetting)unionField.Argument).UpdateOnEdit;
 
                         string colName = unionKey;
                         // DateTime keys are compared as formatted text so the check follows the
@@ -1579,7 +1579,7 @@ namespace velleno
                         updateSql += " and (";
                         for (int i = 0; i < setting.tp.EditConditions.Count; i++)
                         {
-                            DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.按指定条件取数据, setting.tp.EditConditions[i]), null, false, false, null);
+                            DbCommand dbcTep = Data.getCommand(tid, "ID", new getData_setting(GettingDataWay.Filter, setting.tp.EditConditions[i]), null, false, false, null);
                             if (i > 0)
                                 updateSql += " or ";
 
@@ -1593,7 +1593,7 @@ namespace velleno
                     // unless the user holds an exempt role.
                     if (_templet.SecOptions.DisEdit && _templet.SecOptions.Condition != null && !Users.InRoles(_templet.SecOptions.ExceptiveRoles))
                     {
-                        DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.按指定条件取数据, _templet.SecOptions.Condition), null, false, false, null);
+                        DbCommand dbcTep = Data.getCommand(_templet.ID, "ID", new getData_setting(GettingDataWay.Filter, _templet.SecOptions.Condition), null, false, false, null);
                         updateSql += " and not ID in (" + dbcTep.CommandText + ")";
                         Data.AddParams(dbCmd2, dbcTep.Parameters, false);
                     }
@@ -1672,7 +1672,7 @@ namespace velleno
 
                             try
                             {
-                                if (kv.Key.DataType == velleno.Model.DataType.自动编号)
+                                if (kv.Key.DataType == velleno.Model.DataType.AutoNumber)
                                 {
                                     if (!setting.updateMode)
                                     {
@@ -1705,7 +1705,7 @@ namespace velleno
                                                 // is still in the same period. Otherwise it restarts
                                                 // at SerialInitValue. A negative stored value also
                                                 // starts at SerialInitValue.
-                                                if (autoNumberRule.NumberPeriod == NumberPeriod.无周期 ||
+                                                if (autoNumberRule.NumberPeriod == NumberPeriod.None ||
                                                     Data.InSamePeriod(kv.Key.ID, now, autoNumberRule.NumberPeriod))
                                                     serialNO = serialNO < 0 ? autoNumberRule.SerialInitValue : serialNO + autoNumberRule.StepValue;
                                                 else serialNO = autoNumberRule.SerialInitValue;
@@ -1769,7 +1769,7 @@ namespace velleno
                                                     if (kv2.Value <= -1 || kv2.Value >= Int32.MaxValue || !Comm.EqualStr(kv2.Key.FieldName, dc.TargetField)) continue;
 
                                                     newValue = getCellText(cells, kv2.Value).Trim();
-                                                    if (kv2.Key.DataType == velleno.Model.DataType.日期时间)
+                                                    if (kv2.Key.DataType == velleno.Model.DataType.DateTime)
                                                     {
                                                         DateTime dt;
                                                         // A numeric date cell is treated as an OLE
@@ -1797,7 +1797,7 @@ namespace velleno
                                     else
                                         newValue = getCellText(cells, kv.Value).Trim();
 
-                                    if (kv.Key.DataType == velleno.Model.DataType.字符 || kv.Key.DataType == velleno.Model.DataType.文本)
+                                    if (kv.Key.DataType == velleno.Model.DataType.SpecialText || kv.Key.DataType == velleno.Model.DataType.Text)
                                         newValue = Util.ReplaceUnprintableChars(newValue);
 
                                     string err = SetFieldParam(cmd, kv.Key, newValue, dir, setting.updateMode ? rowId : (int?)null, files);
@@ -1890,7 +1890,7 @@ namespace velleno
                                     else if (dictChkUnion.TryGetValue(para.ParameterName, out unionField))
                                     {
                                         object value;
-                                        if (unionField.DataType == velleno.Model.DataType.公式)
+                                        if (unionField.DataType == velleno.Model.DataType.Formula)
                                         {
                                             if (!Data.ComputeFormula(transaction, unionField, new DataTable(), cmd.Parameters, setting.updateMode ? rowId : (int?)null, out value))
                                                 throw new Exception("检查组合唯一性时取“" + unionField.Name + "”失败！");
@@ -2063,7 +2063,7 @@ namespace velleno
             Data.UpdateDirIndex(dirTemplets);
             // Reminders are checked for the main template and every synced child, timed as after
             // import.
-            Reminds.CheckRemind(remindTemplets, CheckMoment.导入后, now, 0);
+            Reminds.CheckRemind(remindTemplets, CheckMoment.Add, now, 0);
         }
     }
 }

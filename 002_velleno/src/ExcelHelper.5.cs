@@ -96,7 +96,7 @@ namespace velleno
 
                         // System fields are keyed by name and other fields by ID, and only the
                         // first condition for each key is added.
-                        string key = target.DataType != DataType.SysField ? target.ID.ToString() : target.FieldName;
+                        string key = target.DataType != DataType.Attribute ? target.ID.ToString() : target.FieldName;
                         if (addedKeys.ContainsKey(key)) continue;
 
                         object targetVal;
@@ -185,19 +185,19 @@ namespace velleno
             Database db = Sys.db;
             switch (f.DataType)
             {
-                case DataType.SingleLineText:
-                case DataType.MultiLineText:
-                case DataType.SingleSelect:
-                case DataType.MultiSelect:
-                case DataType.Url:
+                case DataType.Text:
+                case DataType.SpecialText:
+                case DataType.SingleList:
+                case DataType.MultipleList:
+                case DataType.HyperLink:
                     db.AddInParameter(cmd, f.FieldName, DbType.String, f.DefaultVal ?? "");
                     return;
-                case DataType.Checkbox:
+                case DataType.YesNo:
                     bool b;
                     if (!Util.TryParseBool(f.DefaultVal, out b)) b = false;
                     db.AddInParameter(cmd, f.FieldName, DbType.Boolean, b);
                     return;
-                case DataType.Number:
+                case DataType.Numeric:
                     // decimal.Parse throws on a default that is not numeric, which stops the row.
                     if (!string.IsNullOrEmpty(f.DefaultVal)) db.AddInParameter(cmd, f.FieldName, DbType.Decimal, decimal.Parse(f.DefaultVal));
                     else db.AddInParameter(cmd, f.FieldName, DbType.Decimal, null);
@@ -233,7 +233,7 @@ namespace velleno
         private static string SetFieldParam(DbCommand cmd, Field field, string val, string tempFolder, int? rid, List<FileOperation> fileOperationList)
         {
             Database db = Sys.db;
-            if (field.DataType == DataType.Number || field.DataType == DataType.SingleLineText)
+            if (field.DataType == DataType.Numeric || field.DataType == DataType.Text)
             {
                 if (!Comm.IsMatchRule(val, field.Regex, field.DataType)) throw new Exception("字段\"" + field.Name + "\"的值不符合输入规范！");
             }
@@ -242,13 +242,13 @@ namespace velleno
             if (string.IsNullOrEmpty(val))
             {
                 // A checkbox is never treated as missing, because an empty cell means its default.
-                if (!field.AllowNull && field.DataType != DataType.Checkbox)
+                if (!field.AllowNull && field.DataType != DataType.YesNo)
                 {
                     if (field.AutoComplete.HasValue && field.AutoComplete.Value.AutoFill) throw new Exception("必填字段\"" + field.Name + "\"自动填充取值失败！");
                     throw new Exception("字段\"" + field.Name + "\"不能为空！");
                 }
 
-                if (field.DataType == DataType.Checkbox)
+                if (field.DataType == DataType.YesNo)
                 {
                     bool bv = false;
                     Util.TryParseBool(field.DefaultVal, out bv);
@@ -270,13 +270,13 @@ namespace velleno
                 DateTime dt;
                 switch (field.DataType)
                 {
-                    case DataType.SingleLineText:
-                    case DataType.MultiLineText:
+                    case DataType.Text:
+                    case DataType.SpecialText:
                         if(field.ContentLen>0 && val.Length> field.ContentLen) throw new Exception("\"" + field.Name + "\"内容长度超出了限制！");
                         db.AddInParameter(cmd, field.FieldName, DbType.String, val);
                         break;
 
-                    case DataType.Number:
+                    case DataType.Numeric:
                         // Plain parsing comes first, then float style for exponents such as
                         // "1.5E3", and only after that are the currency symbol and unit stripped.
                         if (!decimal.TryParse(val, out bi) && !decimal.TryParse(val, System.Globalization.NumberStyles.Float, null, out bi))
@@ -327,12 +327,12 @@ namespace velleno
                         db.AddInParameter(cmd, field.FieldName, DbType.DateTime, val);
                         break;
 
-                    case DataType.SingleSelect:
+                    case DataType.SingleList:
                         if (!field.Options.Contains(val)) throw new Exception("\"" + field.Name + "\"的值不在预设选项之内！");
                         db.AddInParameter(cmd, field.FieldName, DbType.String, val);
                         break;
 
-                    case DataType.MultiSelect:
+                    case DataType.MultipleList:
                         // The "、" separator is turned into "|", and the stored value is wrapped as
                         // "|a|b|" so that each option can be matched with its delimiters.
                         val = val.Trim('|', ' ').Replace("、", "|");
@@ -340,19 +340,19 @@ namespace velleno
                         db.AddInParameter(cmd, field.FieldName, DbType.String, string.IsNullOrEmpty(val) ? "" : "|" + val + "|");
                         break;
 
-                    case DataType.Checkbox:
+                    case DataType.YesNo:
                         val = val.ToLower().Trim();
                         db.AddInParameter(cmd, field.FieldName, DbType.Boolean, val == "是" || val == "true" || val == "yes" || val == "1");
                         break;
 
-                    case DataType.Url:
+                    case DataType.HyperLink:
                         if (!Util.RegexValidate(Util.ValidateType.Url, val.Split('|')[0], null, true)) throw new Exception("\"" + field.Name + "\"为无效的URL地址！");
                         db.AddInParameter(cmd, field.FieldName, DbType.String, val);
                         break;
 
-                    case DataType.Image:
-                    case DataType.Attachment:
-                        bool isImg = field.DataType == DataType.Image;
+                    case DataType.Photo:
+                    case DataType.File:
+                        bool isImg = field.DataType == DataType.Photo;
                         // File names may be separated by "|", "、", "," or "，", and each one must
                         // be a bare name with an extension.
                         List<string> fileNames = Util.SplitToList(val, new char[] { '|', '、', ',', '，' }, false);
@@ -395,7 +395,7 @@ namespace velleno
                         db.AddInParameter(cmd, field.FieldName, DbType.String, saveval.TrimEnd('|'));
                         break;
 
-                    case DataType.Information:
+                    case DataType.Variable:
                         db.AddInParameter(cmd, field.FieldName, DbType.String, val);
                         break;
 
@@ -429,7 +429,7 @@ namespace velleno
                 case Variable.UserIP:
                     return progress.ClientIP;
 
-                case Variable.NowTime:
+                case Variable.Now:
                     DateTime now = DateTime.Now;
                     return now.ToString(Time.Default);
 
@@ -439,7 +439,7 @@ namespace velleno
                     Sys.db.AddInParameter(cmd, "UserName", DbType.String, progress.UserName);
                     return Sys.db.ExecuteScalar(cmd) as string;
 
-                case Variable.UserEmail:
+                case Variable.UserMail:
                     if (Users.IsAnonymous(progress.UserName)) return null;
                     user = Membership.GetUser(progress.UserName, false);
                     if (user == null) return null;

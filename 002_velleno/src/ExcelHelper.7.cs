@@ -181,7 +181,7 @@ namespace velleno
 				{
 					return true;
 				}
-				if (f.DataType == DataType.secretText)
+				if (f.DataType == DataType.Attribute)
 				{
 					return true;
 				}

@@ -125,7 +125,7 @@ namespace velleno
             string txt = null;
             switch(f.DataType)
             {
-                case DataType.MuliLineOption:
+                case DataType.File:
                     StringBuilder sb = new StringBuilder();
                     foreach(string t in Util.SplitToList((string)v, new char[] { '|' }, false))
                     {
@@ -136,7 +136,7 @@ namespace velleno
                         sb.Append(t0 + "、");
                     }
                     return sb.ToString().TrimEnd('、');
-                case DataType.MuliTextOption:
+                case DataType.Photo:
                     string[] ss = ((string)v).Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
                     txt = "";
                     foreach(string s in ss)
@@ -162,7 +162,7 @@ namespace velleno
                         }
                     }
                     return txt;
-                case DataType.Hyperlink:
+                case DataType.HyperLink:
                     string link = v as string;
                     if(link == null) return v;
 
@@ -177,14 +177,14 @@ namespace velleno
                         Url = url,
                         Text = (parts.Length > 1 && parts[1] != "" ? parts[1] : url)
                     };
-                case DataType.MultiLine:
+                case DataType.Text:
                     if(Fields.getRealField(f).IsRichText)
                         return Util.ClearHtmlTags((string)v, false);
                     return v;
-                case DataType.Number:
+                case DataType.Numeric:
                 case DataType.Formula:
                     // The Argument of a Formula field holds the DbType of its result.
-                    DbType ftp = (f.DataType == DataType.Number ? DbType.Decimal : (DbType)f.Argument);
+                    DbType ftp = (f.DataType == DataType.Numeric ? DbType.Decimal : (DbType)f.Argument);
                     if(ftp == DbType.Decimal)
                     {
                         txt = Comm.getDoubleTxt(Convert.ToDecimal(v), f.getNumberFormat(), !isXls);
@@ -209,16 +209,16 @@ namespace velleno
                         return (Util.AsBool(v) ? "是" : "否");
                     }
                     return v;
-                case DataType.Date:
+                case DataType.DateTime:
                     return Time.getTimeText((DateTime)v, f.DateTimeType);
-                case DataType.MultiOption:
+                case DataType.MultipleList:
                     return ((string)v).Trim('|').Replace('|', '、');
-                case DataType.Boolean:
+                case DataType.YesNo:
                     return ((bool)v ? "是" : "否");
-                case DataType.Reference:
+                case DataType.Query:
                     // A Reference is formatted by the type of the field it points to.
                     return valueFormatExport(Fields.getRealField(f), v, isXls);
-                case DataType.System:
+                case DataType.Attribute:
                     if((BaseAttribute)f.Argument == BaseAttribute.LastModified)
                         return Time.getTimeText((DateTime)v, Fields.getDateTimeType(f));
                     return v;
@@ -246,7 +246,7 @@ namespace velleno
                 List<ObjIndex> indexes = new List<ObjIndex> {new ObjIndex(tid, recordid.Value)};
                 setting = new getData_setting(GettingDataWay.Indexes, indexes);
             }
-            else if(Sys.LicenseType != RightType.企业版)
+            else if(Sys.LicenseType != RightType.Best)
                 throw new Exception("系统当前授权不支持批量模板化导出！");
 
             TempletPower power = Power.getTempletPower(tid);
@@ -261,7 +261,7 @@ namespace velleno
             bool needFirstField = !string.IsNullOrEmpty(firstIdenField) && Fields.getField(tid, firstIdenField) != null;
             if(needFirstField) dicFields[firstIdenField] = null;
 
-            if(docTemplate.Type == DocumentType.Excel)
+            if(docTemplate.Type == DocumentType.XLSX)
             {
                 IDictionary<int, string> keys = ReadTemplateKeys(tplFile);
                 if(keys == null) throw new Exception("该模板文件没有有效的标记代码！");
@@ -286,7 +286,7 @@ namespace velleno
                 foreach(string fldName in dicFields.Keys)
                 {
                     Field fd = Fields.getField(tid, fldName);
-                    if(fd != null && fd.DataType != DataType.System)
+                    if(fd != null && fd.DataType != DataType.Attribute)
                     {
                         if(Power.FieldReadable(fd, power))
                             fList.Add(fd);
@@ -295,7 +295,7 @@ namespace velleno
                         dicAttrs[fldName] = null;
                 }
             }
-            else if(docTemplate.Type == DocumentType.Word)
+            else if(docTemplate.Type == DocumentType.DOCX)
             {
                 string txt = MiniSoftware.MiniWord.ReadTemplateTexts(tplFile);
                 if(string.IsNullOrEmpty(txt)) throw new Exception("该模板文件没有有效的标记代码！");
@@ -329,7 +329,7 @@ namespace velleno
                 foreach(string fldName in dicFields.Keys)
                 {
                     Field fd = Fields.getField(tid, fldName);
-                    if(fd != null && fd.DataType != DataType.System && Power.FieldReadable(fd, power))
+                    if(fd != null && fd.DataType != DataType.Attribute && Power.FieldReadable(fd, power))
                         fList.Add(fd);
                 }
             }
@@ -349,7 +349,7 @@ namespace velleno
                     dicRQT.Add(rq, dt);
             }
             bool hasSubDs = (dicRQT.Count > 0);
-            bool isXls = (docTemplate.Type == DocumentType.Excel);  //是否导出excel
+            bool isXls = (docTemplate.Type == DocumentType.XLSX);  //是否导出excel
             List<RelatedQuery> rqs = new List<RelatedQuery>(dicRQT.Keys);   //左连接表
             // A random folder name keeps concurrent exports from mixing their files.
             string tmpPath = Path.Combine(Sys.AppPath, "App_Data\\Temp\\E" + Util.RanCode(5));
@@ -455,7 +455,7 @@ namespace velleno
                 DateTime dt = (DateTime)field;
                 return rid + "." + dt.ToString("yyyyMMdd");
             }
-            return rid + "." + Util.SpecificCharsProcess(Util.AsText(field), Util.SpecificChars.文件名非法字符, Util.SpecificCharsProcessMode.处理成半角字符);
+            return rid + "." + Util.SpecificCharsProcess(Util.AsText(field), Util.SpecificChars.FileNameIllegalChars, Util.SpecificCharsProcessMode.Replace);
         }
 
         private static object Data_getVariableValue(string varName, int tabID, int recordid)

@@ -193,7 +193,7 @@ namespace velleno
             // emptiness and duplicate checks apply to the cleaned name, and the cleaned name is
             // returned.
             itemName = Util.SpecificCharsProcess(itemName, Util.SpecificChars.FieldName,
-                Util.SpecificCharsProcessMode.Discard);
+                Util.SpecificCharsProcessMode.Trim);
             if (string.IsNullOrEmpty(itemName))
             {
                 throw new Exception("字段名不能为空！");
@@ -292,20 +292,20 @@ namespace velleno
                 case DataType.SpecialText:
                     itemOptions = Util.ToJson(f.Argument, false);
                     break;
-                case DataType.Currency:
+                case DataType.Variable:
                     itemOptions = Util.XmlSerialiaze(f.Argument);
                     break;
                 case DataType.Signature:
                     // The stored rule holds the inverse of NoEdit, and ToField inverts it back.
                     itemOptions = Util.ToJson(new SignRule(!f.NoEdit), false);
                     break;
-                case DataType.SingleChoice:
-                case DataType.MultipleChoice:
+                case DataType.SingleList:
+                case DataType.MultipleList:
                     // Choice options are joined with '|'. ToField splits on the same character, so
                     // an option containing '|' does not survive the round trip.
                     itemOptions = Util.ListToString(f.Options, "|", false);
                     break;
-                case DataType.Number:
+                case DataType.Numeric:
                     itemOptions = Util.XmlSerialiaze(f.NumberFormat);
                     break;
                 case DataType.DateTime:
@@ -367,7 +367,7 @@ namespace velleno
             int fid = (int)obj;
             // Link fields and fields with auto-complete trigger DbHelper.AddOptimizePlan. This
             // happens both here and in Update.
-            if (f.DataType == DataType.Link || f.AutoComplete.HasValue)
+            if (f.DataType == DataType.Query || f.AutoComplete.HasValue)
             {
                 DbHelper.AddOptimizePlan();
             }
@@ -415,7 +415,7 @@ namespace velleno
                     cons.Add(new KeyValuePair<int, string>(f.TempletId, m.Groups["fn"].Value));
                 }
             }
-            else if (f.DataType == DataType.Link)
+            else if (f.DataType == DataType.Query)
             {
                 // A Link field is invalid without a query or when the query's source templet no
                 // longer exists.
@@ -431,13 +431,13 @@ namespace velleno
                 }
                 switch (q.ResultMode)
                 {
-                    case QueryResultMode.DataField:
+                    case QueryResultMode.Top1:
                         cons.Add(new KeyValuePair<int, string>(srcTable.ID, q.SourceField));
                         // In DataField mode, the sort field must also exist in the source templet.
                         cons.Add(new KeyValuePair<int, string>(srcTable.ID, q.SortField));
                         break;
 
-                    case QueryResultMode.StatField:
+                    case QueryResultMode.Statistics:
                         cons.Add(new KeyValuePair<int, string>(srcTable.ID, q.SourceField));
                         break;
                 }
@@ -517,14 +517,14 @@ namespace velleno
             }
             switch (layoutType)
             {
-                case LayoutType.Table:
+                case LayoutType.DisplayTable:
                     // This list ranks data types in the table view when both index keys and
                     // EnEditor are equal.
                     var orderedTypes = new List<DataType>()
                     {
-                        DataType.AutoNumber, DataType.Text, DataType.SpecialText, DataType.SingleChoice, DataType.DateTime,
-                        DataType.Number, DataType.Formula, DataType.Link, DataType.MultipleChoice, DataType.SocialUnit,
-                        DataType.YesOrNo, DataType.RichText, DataType.UploadFile, DataType.Currency
+                        DataType.AutoNumber, DataType.Text, DataType.SpecialText, DataType.SingleList, DataType.DateTime,
+                        DataType.Numeric, DataType.Formula, DataType.Query, DataType.MultipleList, DataType.HyperLink,
+                        DataType.YesNo, DataType.Photo, DataType.File, DataType.Variable
                     };
                     fields.Sort((x, y) =>
                     {
@@ -673,7 +673,7 @@ namespace velleno
         {
             // For a Link field, the date type comes from the final source field of its query
             // chain.
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 f = getRealField(f);
             }
@@ -830,11 +830,11 @@ namespace velleno
             string itemOptions = dr["Options"] as string;
             switch (f.DataType)
             {
-                case DataType.Currency:
+                case DataType.Variable:
                     VarSetting varcy = Util.XmlDeserialize<VarSetting>(itemOptions);
                     // A variable of date type also carries its date format in Argument. An
                     // unreadable value defaults to DateTime.
-                    if (varcy.VariableType == Variable.DateTime)
+                    if (varcy.VariableType == Variable.Now)
                     {
                         DateTimeType dtt;
                         if (!Enum.TryParse(Util.AsText(varcy.Argument), out dtt))
@@ -850,7 +850,7 @@ namespace velleno
                     // A missing or unreadable rule means the field stays editable.
                     f.NoEdit = sr != null && !sr.Editable;
                     break;
-                case DataType.Number:
+                case DataType.Numeric:
                     f.NumberFormat = Util.XmlDeserialize<NumberFormat>(itemOptions) ?? new NumberFormat();
                     break;
                 case DataType.DateTime:
@@ -865,8 +865,8 @@ namespace velleno
                         f.DateTimeType = DateTimeType.DateTime;
                     }
                     break;
-                case DataType.SingleChoice:
-                case DataType.MultipleChoice:
+                case DataType.SingleList:
+                case DataType.MultipleList:
                     f.Options = Util.SplitToList(itemOptions, new char[] { '|' }, false);
                     break;
                 case DataType.Formula:
@@ -894,7 +894,7 @@ namespace velleno
                         }
                     }
                     break;
-                case DataType.Link:
+                case DataType.Query:
                     f.Query = Util.BinDeserialize<Query?>(dr["Query"]);
                     break;
                 case DataType.AutoNumber:
@@ -936,7 +936,7 @@ namespace velleno
             f.Visible = (bool)dr["Visible"];
             // Regex is read only for Number and Text fields, and Note is read for every type
             // except AutoNumber. Other types load these as null.
-            if (f.DataType == DataType.Number || f.DataType == DataType.Text)
+            if (f.DataType == DataType.Numeric || f.DataType == DataType.Text)
             {
                 f.Regex = dr["Regex"] as string;
             }
@@ -980,8 +980,8 @@ namespace velleno
                 }
                 else if (!f.IsDynamicType)
                 {
-                    cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Change)));
-                    if (srcf.DataType != DataType.MultipleChoice && f.DataType == DataType.MultipleChoice)
+                    cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Edit)));
+                    if (srcf.DataType != DataType.MultipleList && f.DataType == DataType.MultipleList)
                     {
                         // Access concatenates with & and cuts strings with mid. The other branch
                         // uses + and substring.
@@ -990,7 +990,7 @@ namespace velleno
                         // delimiters, for example "red" becomes "|red|".
                         cmds.Add(db.GetSqlStringCommand("update [" + srct.TableName + "] set [" + srcf.FieldName + "] = '|' " + concat + " [" + srcf.FieldName + "] " + concat + " '|' where [" + srcf.FieldName + "] > ''"));
                     }
-                    else if (srcf.DataType == DataType.MultipleChoice && f.DataType != DataType.MultipleChoice)
+                    else if (srcf.DataType == DataType.MultipleList && f.DataType != DataType.MultipleList)
                     {
                         // Converting back strips one character from each end, only where the value
                         // is wrapped in '|'. For example, "|a|b|" becomes "a|b".
@@ -1009,12 +1009,12 @@ namespace velleno
                 // outside 1..255.
                 if (!(Sys.IsAccess && (srcf.ContentLen > 255 || srcf.ContentLen < 1) && (f.ContentLen > 255 || f.ContentLen < 1)))
                 {
-                    cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Change)));
+                    cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Edit)));
                 }
             }
-            else if (f.DataType == DataType.Currency && getVariableDbType(f.Argument) != getVariableDbType(srcf.Argument))
+            else if (f.DataType == DataType.Variable && getVariableDbType(f.Argument) != getVariableDbType(srcf.Argument))
             {
-                cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Change)));
+                cmds.Add(db.GetSqlStringCommand(DbHelper.getModifySql(tableName, f, Operate.Edit)));
             }
             string sql = "update Fields set [Name] = @Name, FieldName = @FieldName, DataType = @DataType, ContentLen = @ContentLen, EnEditor = @EnEditor, "
                 + "AllowNull = @AllowNull, AllowRepeat = @AllowRepeat, DefaultVal = @DefaultVal, Options = @Options, SecLevel = @SecLevel, TempletID = @TempletId, "
@@ -1042,7 +1042,7 @@ namespace velleno
             string itemOptions = "";
             switch (f.DataType)
             {
-                case DataType.Currency:
+                case DataType.Variable:
                     itemOptions = Util.XmlSerialiaze(f.Argument);
                     break;
                 case DataType.Formula:
@@ -1054,11 +1054,11 @@ namespace velleno
                 case DataType.SpecialText:
                     itemOptions = Util.ToJson(f.Argument, false);
                     break;
-                case DataType.Number:
+                case DataType.Numeric:
                     itemOptions = Util.XmlSerialiaze(f.NumberFormat);
                     break;
-                case DataType.SingleChoice:
-                case DataType.MultipleChoice:
+                case DataType.SingleList:
+                case DataType.MultipleList:
                     itemOptions = Util.ListToString(f.Options, "|", false);
                     break;
                 case DataType.DateTime:
@@ -1099,7 +1099,7 @@ namespace velleno
             DbHelper.ExeTransaction(db, cmds);
             // Reload first, then drop the caches, so the next read rebuilds from the updated rows.
             Comm.RefreshGlobalDs("Fields");
-            if (f.DataType == DataType.Link || f.AutoComplete.HasValue)
+            if (f.DataType == DataType.Query || f.AutoComplete.HasValue)
             {
                 DbHelper.AddOptimizePlan();
             }
@@ -1119,7 +1119,7 @@ namespace velleno
             // This collects the fields named by a Link's dynamic conditions or by a formula,
             // recursing into referenced dynamic fields. Duplicates are removed at the end.
             var list = new List<Field>();
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 // The cast throws when Query has no value.
                 foreach (var dc in ((Query)f.Query).DynConditions)
@@ -1210,7 +1210,7 @@ namespace velleno
             // This follows Link conditions and formula tokens recursively with no visited set. It
             // stops at the first match.
             bool result = false;
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 foreach (var dc in ((Query)f.Query).DynConditions)
                 {
@@ -1272,7 +1272,7 @@ namespace velleno
             }
             var list = new HashSet<Field>();
             Field tf;
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 foreach (var dc in ((Query)f.Query).DynConditions)
                 {
@@ -1432,13 +1432,13 @@ namespace velleno
             {
                 return getDeletedField();
             }
-            if (q.ResultMode == QueryResultMode.DateField)
+            if (q.ResultMode == QueryResultMode.Count)
             {
                 // DateField mode yields a synthetic Number field with no ID or name.
                 return new Field()
                 {
                     TempletId = t.ID,
-                    DataType = DataType.Number
+                    DataType = DataType.Numeric
                 };
             }
             Field srcf = getField(t.ID, q.SourceField);
@@ -1446,7 +1446,7 @@ namespace velleno
             {
                 return getDeletedField();
             }
-            if (srcf.DataType == DataType.Link)
+            if (srcf.DataType == DataType.Query)
             {
                 return getQuerySrcField(srcf.Query.Value);
             }
@@ -1485,11 +1485,11 @@ namespace velleno
             switch ((DbType)f.Argument)
             {
                 case DbType.Decimal:
-                    return DataType.Number;
+                    return DataType.Numeric;
                 case DbType.DateTime:
                     return DataType.DateTime;
                 case DbType.Boolean:
-                    return DataType.YesOrNo;
+                    return DataType.YesNo;
                 default:
                     return DataType.Text;
             }
@@ -1502,7 +1502,7 @@ namespace velleno
         public static NumberFormat getNumFormat(Field f)
         {
             NumberFormat nf = null;
-            if (f.DataType == DataType.Number)
+            if (f.DataType == DataType.Numeric)
             {
                 nf = f.NumberFormat;
             }
@@ -1513,16 +1513,16 @@ namespace velleno
                     nf = f.NumberFormat;
                 }
             }
-            else if (f.DataType == DataType.Link)
+            else if (f.DataType == DataType.Query)
             {
                 Query q = f.Query.Value;
-                if (q.ResultMode == QueryResultMode.DataField)
+                if (q.ResultMode == QueryResultMode.Top1)
                 {
                     return getNumFormat(getQuerySrcField(q));
                 }
                 // Count and DistinctCount results fall through to the default format, because the
                 // source field's format would not fit a count.
-                if (q.ResultMode == QueryResultMode.StatField && q.ComputeFunction != ComputeFunction.Count && q.ComputeFunction != ComputeFunction.DistinctCount)
+                if (q.ResultMode == QueryResultMode.Statistics && q.ComputeFunction != ComputeFunction.count && q.ComputeFunction != ComputeFunction.DistinctCount)
                 {
                     return getNumFormat(getQuerySrcField(q));
                 }
@@ -1561,7 +1561,7 @@ namespace velleno
                         width_fieldName = "ColWidth_MultiRowEdit";
                         break;
                     }
-                case LayoutType.Table:
+                case LayoutType.DisplayTable:
                     {
                         index_fieldName = "ColIndex_Display";
                         // The table view stores its row position in RowIndex_Display, passed in
@@ -1663,22 +1663,22 @@ namespace velleno
                     return DbType.String;
                 case DataType.DateTime:
                     return DbType.DateTime;
-                case DataType.Number:
+                case DataType.Numeric:
                     return DbType.Decimal;
                 case DataType.Formula:
                     return (DbType)f.Argument;
-                case DataType.YesOrNo:
+                case DataType.YesNo:
                     return DbType.Boolean;
                 // A Link takes the type of its source field. A missing source gives String, and
                 // DateField mode gives Decimal.
-                case DataType.Link:
+                case DataType.Query:
                     Query q = f.Query.Value;
                     Templet t = Templets.getTemplet(q.TempletTable);
                     if (t == null)
                     {
                         return DbType.String;
                     }
-                    if (q.ResultMode == QueryResultMode.DateField)
+                    if (q.ResultMode == QueryResultMode.Count)
                     {
                         return DbType.Decimal;
                     }
@@ -1689,13 +1689,13 @@ namespace velleno
                     }
                     // Count, DistinctCount and Avg over a non-Link source always give a number,
                     // whatever the source type.
-                    if (qf.DataType != DataType.Link && q.ResultMode == QueryResultMode.StatField
-                        && (q.ComputeFunction == ComputeFunction.Count || q.ComputeFunction == ComputeFunction.DistinctCount || q.ComputeFunction == ComputeFunction.Avg))
+                    if (qf.DataType != DataType.Query && q.ResultMode == QueryResultMode.Statistics
+                        && (q.ComputeFunction == ComputeFunction.count || q.ComputeFunction == ComputeFunction.DistinctCount || q.ComputeFunction == ComputeFunction.avg))
                     {
                         return DbType.Decimal;
                     }
                     return getDbtype(qf);
-                case DataType.Currency:
+                case DataType.Variable:
                     return getVariableDbType(f.Argument);
             }
             return DbType.String;
@@ -1730,7 +1730,7 @@ namespace velleno
             var idList = new List<int>();
             lock (fsLock)
             {
-                foreach (DataRow dr in Table.Select("TempletId = " + tid + " and DataType = " + (byte)DataType.Currency))
+                foreach (DataRow dr in Table.Select("TempletId = " + tid + " and DataType = " + (byte)DataType.Variable))
                 {
                     idList.Add((int)dr["ID"]);
                 }
@@ -1760,11 +1760,11 @@ namespace velleno
         {
             switch (attr)
             {
-                case BaseAttribute.Creator:
+                case BaseAttribute.Builder:
                     return "[创建人]";
-                case BaseAttribute.LastModifier:
+                case BaseAttribute.LastMender:
                     return "[更新人]";
-                case BaseAttribute.LastUpdated:
+                case BaseAttribute.LastModified:
                     return "[更新时间]";
                 case BaseAttribute.SecLevel:
                     return "[保密级别]";
@@ -1783,10 +1783,10 @@ namespace velleno
         {
             switch (ba)
             {
-                case BaseAttribute.Creator:
-                case BaseAttribute.LastModifier:
+                case BaseAttribute.Builder:
+                case BaseAttribute.LastMender:
                     return DbType.String;
-                case BaseAttribute.LastUpdated:
+                case BaseAttribute.LastModified:
                     return DbType.DateTime;
                 case BaseAttribute.SecLevel:
                 case BaseAttribute.ID:
@@ -1807,7 +1807,7 @@ namespace velleno
             if (objVar is VarSetting)
             {
                 VarSetting var = (VarSetting)objVar;
-                if (var.VariableType == Variable.DateTime)
+                if (var.VariableType == Variable.Now)
                 {
                     return DbType.DateTime;
                 }
@@ -1815,7 +1815,7 @@ namespace velleno
             }
             if (Enum.TryParse<Variable>(objVar as string, true, out v))
             {
-                if (v == Variable.DateTime)
+                if (v == Variable.Now)
                 {
                     return DbType.DateTime;
                 }
@@ -1832,7 +1832,7 @@ namespace velleno
         {
             // Only one level is resolved here, but getQuerySrcField itself follows nested Link
             // fields.
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 return getQuerySrcField(f.Query.Value);
             }
@@ -1910,10 +1910,10 @@ namespace velleno
             DataType data = getDataType(f);
             switch (data)
             {
-                case DataType.SingleChoice:
+                case DataType.SingleList:
                     return f.Options.Contains(strValue);
 
-                case DataType.MultipleChoice:
+                case DataType.MultipleList:
                     {
                         // Multiple-choice values may be separated by '|' or '、'. Empty pieces are
                         // skipped, and each remaining piece must be one of the options.
@@ -1929,7 +1929,7 @@ namespace velleno
                         return true;
                     }
                 case DataType.Formula:
-                case DataType.Currency:
+                case DataType.Variable:
                 case DataType.Attribute:
                     {
                         DbType dbtype = getDbtype(f);
@@ -1948,7 +1948,7 @@ namespace velleno
                     }
                 case DataType.SpecialText:
                     return ValidateSpecialText((SpecialTexts)f.Argument, strValue, f.AllowNull);
-                case DataType.SocialUnit:
+                case DataType.HyperLink:
                     {
                         // Only the part before the first '|' is validated.
                         return Util.RegexValidate(Util.ValidateType.KeySocialUnit, strValue.Split('|')[0], null, true);
@@ -1968,15 +1968,15 @@ namespace velleno
             if (f.DataType == DataType.SpecialText)
             {
                 SpecialTexts st = (SpecialTexts)f.Argument;
-                if (st.Type == SpecialText.Base_unit)
+                if (st.Type == SpecialText.UnitName)
                 {
                     return true;
                 }
             }
-            if (f.DataType == DataType.Currency)
+            if (f.DataType == DataType.Variable)
             {
                 VarSetting vs = (VarSetting)(f.Argument);
-                if (vs.VariableType == Variable.Unit)
+                if (vs.VariableType == Variable.UserUnit)
                 {
                     return true;
                 }
@@ -1994,7 +1994,7 @@ namespace velleno
             {
                 return true;
             }
-            if (f.DataType == DataType.Link)
+            if (f.DataType == DataType.Query)
             {
                 return IsDateField(getQuerySrcField(f.Query.Value));
             }
@@ -2004,7 +2004,7 @@ namespace velleno
             }
             if (f.DataType == DataType.Attribute)
             {
-                return (BaseAttribute)f.Argument == BaseAttribute.LastUpdated;
+                return (BaseAttribute)f.Argument == BaseAttribute.LastModified;
             }
             return false;
         }
@@ -2167,27 +2167,27 @@ namespace velleno
                                 result = Math.Max(result, Util.getStringWidth(f.Name) + 2);
                                 break;
                             }
-                        case DataType.MultipleChoice:
+                        case DataType.MultipleList:
                             {
                                 result = 120;
                                 break;
                             }
-                        case DataType.SocialUnit:
+                        case DataType.HyperLink:
                             {
                                 result = 90;
                                 break;
                             }
-                        case DataType.RichText:
+                        case DataType.Photo:
                             {
                                 result = showThumbs ? 104 : 180;
                                 break;
                             }
-                        case DataType.UploadFile:
+                        case DataType.File:
                             {
                                 result = 180;
                                 break;
                             }
-                        case DataType.Link:
+                        case DataType.Query:
                             {
                                 // A Link uses its source field's width, still honouring the saved
                                 // width looked up by the source field's ID.
@@ -2196,7 +2196,7 @@ namespace velleno
                         case DataType.SpecialText:
                             {
                                 SpecialTexts st = (SpecialTexts)f.Argument;
-                                if (st.Type == SpecialText.eMail)
+                                if (st.Type == SpecialText.EMail)
                                     result = 95;
                                 else
                                     result = 84;
@@ -2220,7 +2220,7 @@ namespace velleno
         {
             switch (ba)
             {
-                case BaseAttribute.LastUpdated:
+                case BaseAttribute.LastModified:
                     return 114;
                 case BaseAttribute.SecLevel:
                     return 60;
@@ -2286,16 +2286,16 @@ namespace velleno
                             result = 240;
                         }
                         break;
-                    case DataType.MultipleChoice:
+                    case DataType.MultipleList:
                         result = 180;
                         break;
-                    case DataType.Link:
+                    case DataType.Query:
                         return getFieldWidth_Rows(getQuerySrcField(f.Query.Value));
-                    case DataType.RichText:
-                    case DataType.UploadFile:
+                    case DataType.Photo:
+                    case DataType.File:
                         result = 160;
                         break;
-                    case DataType.SocialUnit:
+                    case DataType.HyperLink:
                         result = 210;
                         break;
                     case DataType.AutoNumber:

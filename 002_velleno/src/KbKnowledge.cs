@@ -254,13 +254,13 @@ namespace velleno
             if (templet == null) throw new Exception("未找到知识库模板，请先生成知识库模板。");
 
             AiApp chatApp = Sys.Ai.getApp(service.ChatAppID) ?? throw new Exception("该知识库服务所使用的问答 AI 应用不存在。");
-            if (!chatApp.HasCapability(AiAppCapability.AiConversation))
+            if (!chatApp.HasCapability(AiAppCapability.Chat))
                 throw new Exception("该知识库服务所使用的 AI 应用未启用“对话”用途。");
 
             AiApp embeddingApp = GetEmbeddingApp();
             // The embedding app is resolved before the quota and question checks, so a missing
             // embedding model is reported first.
-            if (Sys.Ai.License == AiLicenseType.Trial && Sys.Ai.TryTimes < 1)
+            if (Sys.Ai.License == AiLicenseType.试用 && Sys.Ai.TryTimes < 1)
                 throw new Exception("AI 功能试用额度已用完！");
 
             if (string.IsNullOrWhiteSpace(question))
@@ -669,10 +669,10 @@ namespace velleno
             // template's cached filter. With no named filter, a new filter on the template is
             // used.
             filter = Util.FullClone<Filter>(filter ?? new Filter(templet.ID));
-            filter.Filters.Add(Data.BuildCondition("enabled", CondOperator.Equal, "是", DataType.tinyint, null));
+            filter.Filters.Add(Data.BuildCondition("enabled", CondOperator.等于, "是", DataType.YesNo, null));
             // An AND operator is needed only when the enabled condition is not the only one. This
             // keeps LogicOperators one shorter than Filters.
-            if (filter.Filters.Count > 1) filter.LogicOperators.Add(LogicOperator.and);
+            if (filter.Filters.Count > 1) filter.LogicOperators.Add(LogicOperator.And);
 
             Command getCommand = Data.getCommand(templet, (SortSetting)null, filter, false, false, null, null);
             return Data.getIndexes(templet, getCommand, false).Ids;
@@ -694,10 +694,10 @@ namespace velleno
             }
 
             filter = Util.FullClone<Filter>(filter ?? new Filter(templet.ID));
-            filter.Filters.Add(Data.BuildCondition("enabled", CondOperator.Equal, "是", DataType.tinyint, null));
+            filter.Filters.Add(Data.BuildCondition("enabled", CondOperator.等于, "是", DataType.YesNo, null));
             // The record ID is added as a condition so the check passes only if this exact record
             // is enabled and matches the service filter.
-            filter.Filters.Add(Data.BuildCondition("ID", CondOperator.Equal, rid.ToString(), DataType.Int, null));
+            filter.Filters.Add(Data.BuildCondition("ID", CondOperator.等于, rid.ToString(), DataType.Numeric, null));
 
             return Data.GetObjIndexes(new getData_setting(GettingDataWay.Filter, filter, (SortSetting)null, true, int.MaxValue, 0, true), false, false).Count > 0;
         }
@@ -1899,7 +1899,7 @@ namespace velleno
             string text = value as string;
             // Only text fields with a positive ContentLen are truncated, and the cut is in UTF-16
             // code units. A ContentLen of 0 means no limit is applied here.
-            if (text != null && field.DataType == DataType.text && field.ContentLen > 0 && text.Length > field.ContentLen)
+            if (text != null && field.DataType == DataType.Text && field.ContentLen > 0 && text.Length > field.ContentLen)
             {
                 return text.Substring(0, field.ContentLen);
             }

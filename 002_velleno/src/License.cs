@@ -69,9 +69,9 @@ namespace velleno
         /// </summary>
         static RightType Edition { get { return Sys.LicenseType; } }
 
-        static bool IsFree { get { return Edition == RightType.未注册; } }
+        static bool IsFree { get { return Edition == RightType.Base; } }
 
-        static bool IsTimeLimited { get { return Edition == RightType.授权给单位试用 || Edition == RightType.盗版; } }
+        static bool IsTimeLimited { get { return Edition == RightType.Middle || Edition == RightType.盗版; } }
 
         /// <summary>
         /// 授权到期时间，不限时为 DateTime.MaxValue
@@ -125,14 +125,14 @@ namespace velleno
         public static int getUserLimit()
         {
             if (IsFree) return UsersLimitOnFree;
-            if (Edition == RightType.个人版) return UsersLimitOnPersonal;
+            if (Edition == RightType.Normal) return UsersLimitOnPersonal;
             return int.MaxValue;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool OutofRecordLimit()
         {
             if (IsFree) return OutofRecordLimit(RecordLimitOnFree);
-            if (Edition == RightType.个人版) return OutofRecordLimit(RecordLimitOnPersonal);
+            if (Edition == RightType.Normal) return OutofRecordLimit(RecordLimitOnPersonal);
             if (IsTimeLimited) return OutofRecordLimit(RecordLimitOnDisguiseCracked);
             return false;
         }

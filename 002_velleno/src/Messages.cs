@@ -90,7 +90,7 @@ namespace velleno
 			// test below.
 			string my="|"+userInfo.ID.ToString()+"|";
 			StringBuilder condition=new StringBuilder();
-			if(msgType==MsgType.Sent) {
+			if(msgType==MsgType.Sendbox) {
 				condition.Append("Sender = '" + SqlStr(userInfo.UserName) + "' and DeletedBySender = 0");
 			} else {
 				condition.Append("Reader like '%" + my + "%'");
@@ -111,7 +111,7 @@ namespace velleno
 				if (!string.IsNullOrEmpty(finder.FileKey))
 					condition.Append(" and Files like '%" + Util.filterForLikeSQL(finder.FileKey) + "%'");
 	
-				if (msgType == MsgType.Sent) {
+				if (msgType == MsgType.Sendbox) {
 					// 搜索收件人
 					if (!string.IsNullOrEmpty(finder.Sendee)) {
 						string[] users = finder.Sendee.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
@@ -158,7 +158,7 @@ namespace velleno
 				case MsgsSortField.Subject:
 					orderField="Subject";
 					break;
-				case MsgsSortField.HasAttachment:
+				case MsgsSortField.Files:
 					// Sorting by attachment orders on the file text itself, which is empty when
 					// there are none.
 					orderField=Sys.IsAccess?"Files":"cast(Files as nvarchar(4000))";	// Files为ntext类型，在SqlServer中不能直接比较。
@@ -168,7 +168,7 @@ namespace velleno
 			}
 			// Only the All view needs [Read] to flag unread items. The Read and Unread views
 			// already imply it.
-			bool containsIsNew=(msgType==MsgType.All);
+			bool containsIsNew=(msgType==MsgType.Received);
 			string sql="select ID, Sender, Subject, Files, SendTime"+(containsIsNew?", [Read]":"")+" from Message"+Comm.Nolock+" where " + where;
 			sql=DbHelper.getCurPageSql(sql,total,pageSize,pageIndex,
 				orderField,"ID",sort.SortDirection,out pageCount);
@@ -305,7 +305,7 @@ namespace velleno
 			MsgFinder finder=reader.Finder;
 			MsgType msgType=reader.Type;
 			StringBuilder condition=new StringBuilder();
-			if(msgType==MsgType.Sent) {
+			if(msgType==MsgType.Sendbox) {
 				condition.Append("Sender = '" + SqlStr(userInfo.UserName) + "' and DeletedBySender = 0");
 			} else {
 				condition.Append("Reader like '%|" + userInfo.ID.ToString() + "|%'");
@@ -326,7 +326,7 @@ namespace velleno
 				if (!string.IsNullOrEmpty(finder.FileKey))
 					condition.Append(" and Files like '%" + Util.filterForLikeSQL(finder.FileKey) + "%'");
 	
-				if (msgType == MsgType.Sent) {
+				if (msgType == MsgType.Sendbox) {
 					// 搜索收件人
 					if (!string.IsNullOrEmpty(finder.Sendee)) {
 						string[] users = finder.Sendee.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
@@ -368,7 +368,7 @@ namespace velleno
 				case MsgsSortField.Subject:
 					orderField="Subject";
 					break;
-				case MsgsSortField.HasAttachment:
+				case MsgsSortField.Files:
 					// This must give the same order as the page list for prev and next to match
 					// what the user saw.
 					orderField="len(Files)";
@@ -564,7 +564,7 @@ namespace velleno
 			Database db=Sys.db;
 			
 			string sql;
-			if (msgType == MsgType.Sent) {
+			if (msgType == MsgType.Sendbox) {
 				sql="update Message set DeletedBySender = "+Comm.DbTrue+" where Sender = '" + SqlStr(userInfo.UserName) + "' and DeletedBySender = 0";
 				if (!(ids.Equals("All", StringComparison.OrdinalIgnoreCase)))
 					sql += " and ID in (" + SafeIds(ids) + ")";

@@ -24,14 +24,14 @@ namespace velleno
             }
             switch (setting.Way)
             {
-                case GettingDataWay.ByTempletID:
+                case GettingDataWay.Templet:
                     int tid = (int)setting.Argument;
                     list = Search(tid, setting.SortSetting, setting.Filters, setting.IgnorePower);
                     break;
-                case GettingDataWay.ObjItems:
+                case GettingDataWay.Directory:
                     list = getObjItems((int)setting.Argument, setting.SortSetting, setting.Filters);
                     break;
-                case GettingDataWay.ByFilter://仅限符合条件的记录
+                case GettingDataWay.Filter://仅限符合条件的记录
                     Filter ftr = (Filter)setting.Argument;
                     List<Filter> app = new List<Filter> { ftr };
                     // The link or page filter comes first and the caller's extra filters follow
@@ -40,7 +40,7 @@ namespace velleno
                         app.AddRange(setting.Filters);
                     list = Search(ftr.TempletID, setting.SortSetting, app, setting.IgnorePower);
                     break;
-                case GettingDataWay.ByTempletFilter:
+                case GettingDataWay.FilterReference:
                     KeyValuePair<int, string> tid_filterName = (KeyValuePair<int, string>)setting.Argument;
                     Templet outterTemplet = Templets.getTempletById(tid_filterName.Key);
                     if (outterTemplet == null)
@@ -53,15 +53,15 @@ namespace velleno
                     // Clone first so the caller's setting keeps its ByTempletFilter way. The
                     // recursive call then caches the list under the resolved ByFilter setting.
                     setting = (getData_setting)setting.FullClone();
-                    setting.Way = GettingDataWay.ByFilter;
+                    setting.Way = GettingDataWay.Filter;
                     setting.Argument = ftr;
                     // Returns straight away, because the recursive call already did the caching.
                     return GetObjIndexes(setting, cache);
-                case GettingDataWay.ByLink:
+                case GettingDataWay.InnerLink:
                     InnerLink innerLink = (InnerLink)setting.Argument;
                     switch (innerLink.Target)
                     {
-                        case InnerLinkTarget.ToTemplet:
+                        case InnerLinkTarget.QueryResults:
                             Templet tp = Templets.getTemplet(innerLink.TempletTable);
                             if (tp == null)//被删除
                                 throw new Exception("链接已失效：链接目标已被删除！");
@@ -108,7 +108,7 @@ namespace velleno
                                     condTargetField = Fields.getRealField(condTargetField);
                                     if (condTargetField.AutoComplete != null)//若此时设有自动完成则需要过滤符合的记录
                                         fc.TargetAcDelimiterChars = condTargetField.AutoComplete.Value.DelimiterChars;
-                                    if (condSourceField.DataType == DataType.布尔型)
+                                    if (condSourceField.DataType == DataType.YesNo)
                                     {
                                         bool result;
                                         // A condition value that doesn't parse as a boolean counts
@@ -128,19 +128,19 @@ namespace velleno
                             // The link is turned into a plain ByFilter or ObjItems request on a
                             // clone. The caller's ByLink setting is left unchanged.
                             setting = (getData_setting)setting.FullClone();
-                            setting.Way = GettingDataWay.ByFilter;
+                            setting.Way = GettingDataWay.Filter;
                             setting.Argument = ftr;
                             break;
-                        case InnerLinkTarget.ToDir:
+                        case InnerLinkTarget.Directory:
                             setting = (getData_setting)setting.FullClone();
-                            setting.Way = GettingDataWay.ObjItems;
+                            setting.Way = GettingDataWay.Directory;
                             setting.Argument = innerLink.TargetDirID;
                             break;
                         default:
                             throw new Exception("意外的InnerLinkTarget枚举值！");
                     }
                     return GetObjIndexes(setting, cache);
-                case GettingDataWay.Advanced:
+                case GettingDataWay.Searching:
                     SearchSetting fs = (SearchSetting)setting.Argument;
                     List<Templet> temps;
                     // When the search is limited to one template, no template list is passed.
@@ -148,10 +148,10 @@ namespace velleno
                     if (fs.RestrictTemplet)
                         temps = new List<Templet>();
                     else
-                        temps = Templets.getTemplets(OperatePower.查询, false);
+                        temps = Templets.getTemplets(OperatePower.Read, false);
                     list = Search(fs, temps, setting.SortSetting, setting.Filters);
                     break;
-                case GettingDataWay.ObjIndexes:
+                case GettingDataWay.Indexes:
                     List<ObjIndex> indexes = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
                     // A copy is filtered, so the index list held in setting.Argument stays as it
                     // was. A null argument gives an empty result.
@@ -346,17 +346,17 @@ namespace velleno
                 setting = GetLastReader(null);
             // These ways name their template directly, so the answer is true without loading any
             // records, even if none match.
-            if (setting.Way == GettingDataWay.ByTempletID)
+            if (setting.Way == GettingDataWay.Templet)
                 return new KeyValuePair<bool, int>(true, (int)setting.Argument);
-            if (setting.Way == GettingDataWay.ByFilter)
+            if (setting.Way == GettingDataWay.Filter)
                 return new KeyValuePair<bool, int>(true, ((Filter)setting.Argument).TempletID);
-            if (setting.Way == GettingDataWay.ByTempletFilter)
+            if (setting.Way == GettingDataWay.FilterReference)
             {
                 var tid_filterName = (KeyValuePair<int, string>)setting.Argument;
                 return new KeyValuePair<bool, int>(true, tid_filterName.Key);
             }
             List<ObjIndex> list = null;
-            if (setting.Way == GettingDataWay.ObjIndexes)
+            if (setting.Way == GettingDataWay.Indexes)
                 list = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
             else if (HttpContext.Current.Session["CurObjIndexes"] != null)
             {
@@ -485,7 +485,7 @@ namespace velleno
                 // Near the end the window is cut short. curIndex 95 in 100 gives 85..99.
                 int to = Math.Min(indexes.Count - 1, from + 20);
                 const string objItemsSortField = "MainIdentification";
-                var sortSetting = new SortSetting(SortAccording.按指定字段, objItemsSortField, SortDirection.Ascending);
+                var sortSetting = new SortSetting(SortAccording.Field, objItemsSortField, SortDirection.Ascending);
                 return getCompactObjsByIndexes(indexes.GetRange(from, to - from + 1), sortSetting);
             }
             firstObjIndex = lastObjIndex = null;
@@ -539,15 +539,15 @@ namespace velleno
             reader = (getData_setting)reader.FullClone();
             switch (reader.Way)
             {
-                case GettingDataWay.ByTempletID:
-                case GettingDataWay.ByFilter:
-                    if ((reader.Way == GettingDataWay.ByFilter ? ((Filter)reader.Argument).TempletID : (int)reader.Argument) == tid)
+                case GettingDataWay.Templet:
+                case GettingDataWay.Filter:
+                    if ((reader.Way == GettingDataWay.Filter ? ((Filter)reader.Argument).TempletID : (int)reader.Argument) == tid)
                         return reader;
                     else
-                        return new getData_setting(GettingDataWay.ObjIndexes, null);
-                case GettingDataWay.ObjItems:
+                        return new getData_setting(GettingDataWay.Indexes, null);
+                case GettingDataWay.Directory:
                 {
-                    getData_setting setting = new getData_setting(GettingDataWay.ObjItems, (int)reader.Argument);
+                    getData_setting setting = new getData_setting(GettingDataWay.Directory, (int)reader.Argument);
                     Filter tpFilter = new Filter();
                     tpFilter.TempletID = tid;
                     Dir dir = Dirs.getDirById((int)reader.Argument);
@@ -558,18 +558,18 @@ namespace velleno
                     setting.Filters.Add(tpFilter);
                     return setting;
                 }
-                case GettingDataWay.ByLink:
+                case GettingDataWay.InnerLink:
                     InnerLink link = (InnerLink)reader.Argument;
                     switch (link.Target)
                     {
-                        case InnerLinkTarget.ToTemplet:
+                        case InnerLinkTarget.QueryResults:
                             Templet templet = Templets.getTemplet(link.TempletTable);
                             if (templet == null || templet.ID != tid)
-                                return new getData_setting(GettingDataWay.ObjIndexes, null);
+                                return new getData_setting(GettingDataWay.Indexes, null);
                             return reader;
-                        case InnerLinkTarget.ToDir:
+                        case InnerLinkTarget.Directory:
                         {
-                            getData_setting setting = new getData_setting(GettingDataWay.ObjItems, link.TargetDirID);
+                            getData_setting setting = new getData_setting(GettingDataWay.Directory, link.TargetDirID);
                             Filter tpFilter = new Filter();
                             tpFilter.TempletID = tid;
                             Dir dir = Dirs.getDirById(link.TargetDirID);
@@ -583,15 +583,15 @@ namespace velleno
                         default:
                             throw new Exception("意外的InnerLinkTarget枚举值！");
                     }
-                case GettingDataWay.Advanced:
+                case GettingDataWay.Searching:
                     SearchSetting ss = (SearchSetting)reader.Argument;
                     if (ss.RestrictTemplet && ss.TempletId != tid)
-                        return new getData_setting(GettingDataWay.ObjIndexes, null);
+                        return new getData_setting(GettingDataWay.Indexes, null);
                     ss.RestrictTemplet = true;
                     ss.TempletId = tid;
                     reader.Argument = ss;
                     return reader;
-                case GettingDataWay.ObjIndexes:
+                case GettingDataWay.Indexes:
                     var indexes = reader.Argument is Records ? ((Records)reader.Argument).ToIndexes() : (List<ObjIndex>)reader.Argument;
                     if (indexes != null)
                         indexes = indexes.FindAll(
@@ -599,10 +599,10 @@ namespace velleno
                         );
                     reader.Argument = indexes;
                     return reader;
-                case GettingDataWay.ByTempletFilter:
+                case GettingDataWay.FilterReference:
                     var tid_filterName = (KeyValuePair<int, string>)reader.Argument;
                     if (tid_filterName.Key != tid)
-                        return new getData_setting(GettingDataWay.ObjIndexes, null);
+                        return new getData_setting(GettingDataWay.Indexes, null);
                     return reader;
                 default:
                     throw new Exception("意外的GettingDataWay枚举值！");
@@ -682,7 +682,7 @@ namespace velleno
                                     TempletPower powerOfForTemplet = Power.getTempletPower(forTemplet.ID);
                                     // A missing permission throws inside the try block, so every
                                     // delete already run in this transaction is rolled back.
-                                    if (!ignorePower && powerOfForTemplet.MainPower < OperatePower.修改)//非超级权限必须有修改权限
+                                    if (!ignorePower && powerOfForTemplet.MainPower < OperatePower.Write)//非超级权限必须有修改权限
                                         throw new Exception("操作失败：同步删除“" + forTemplet.Name + "”中关联记录时出错：没有权限！");
 
                                     //删除关联的记录

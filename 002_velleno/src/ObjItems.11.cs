@@ -37,12 +37,12 @@ namespace velleno
             // Owners, and users who can administer records made by others, delete by ID alone;
             // writers fall to the next branch and are limited to records they built; read-only
             // users get an exception.
-            if (ignorePower || tp.MainPower == OperatePower.Owner || tp.AdminMadeByOther)
+            if (ignorePower || tp.MainPower == OperatePower.All || tp.AdminMadeByOther)
             {
                 qWhereIds = "ID in (" + ids + ")";
                 qDelComments = "delete from Comment where Tid = " + tid + " and Rid in (" + ids + ")";
             }
-            else if (tp.MainPower > OperatePower.Readable)
+            else if (tp.MainPower > OperatePower.Read)
             {
                 //按照自己建立的来算
                 qWhereIds = "Builder = '" + HttpContext.Current.User.Identity.Name.Replace("'", "''") + "' and ID in (" + ids + ")";
@@ -88,7 +88,7 @@ namespace velleno
                                     if (f != null && tRelated != null)
                                     {
                                         tp1 = Power.getTempletPower(tRelated.ID);
-                                        if (!ignorePower && tp1.MainPower < OperatePower.Writable)
+                                        if (!ignorePower && tp1.MainPower < OperatePower.Write)
                                         {
                                             throw new Exception("同步删除“" + tRelated.Name + "”中关联记录时出错：没有权限！");
                                         }
@@ -287,7 +287,7 @@ namespace velleno
         {
             using (DataView dv = new DataView(Comm.GlobalDs.Tables["Fields"]))
             {
-                dv.RowFilter = "DataType = " + (byte)DataType.SerialNumber + " and TempletID = " + tid;
+                dv.RowFilter = "DataType = " + (byte)DataType.AutoNumber + " and TempletID = " + tid;
                 if (dv.Count > 0)//只处理有自动增长字段的情况
                 {
                     Database db = DatabaseFactory.CreateDatabase();

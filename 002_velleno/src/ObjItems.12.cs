@@ -177,7 +177,7 @@ namespace velleno
                         // Only non-repeatable fields that will actually receive a value are
                         // checked for uniqueness: those with a default, 变量 fields, and mapped or
                         // relation fields.
-                        if (!string.IsNullOrEmpty(fld.DefaultVal) || (fld.DataType == DataType.变量) || list2.Contains(fld))
+                        if (!string.IsNullOrEmpty(fld.DefaultVal) || (fld.DataType == DataType.Variable) || list2.Contains(fld))
                         {
                             dictionary.Add(fld, 0);
                         }
@@ -188,11 +188,11 @@ namespace velleno
                     // database.
                     if ((!fld.IsDynamicType && !list2.Contains(fld)))
                     {
-                        if (fld.DataType == DataType.自动编号)
+                        if (fld.DataType == DataType.AutoNumber)
                         {
                             list4.Add(fld);
                         }
-                        else if (fld.DataType == DataType.变量)
+                        else if (fld.DataType == DataType.Variable)
                         {
                             fields.Append("[" + fld.FieldName + "],");
                             values.Append("@" + fld.FieldName + ",");
@@ -412,7 +412,7 @@ namespace velleno
                 {
                     if (!field11.IsDynamicType && ((field8 == null) || (field11.ID != field8.ID)))
                     {
-                         if (field11.DataType == DataType.自动编号)
+                         if (field11.DataType == DataType.AutoNumber)
                         {
                             list6.Add(field11);
                         }

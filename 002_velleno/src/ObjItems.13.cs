@@ -190,7 +190,7 @@ namespace velleno
                                     TempletPower tp = Power.getTempletPower(foreignTemp.ID);
                                     // Any power below edit rights on the linked template stops the
                                     // whole save before anything is written.
-                                    if (tp.MainPower < OperatePower.允许编辑)
+                                    if (tp.MainPower < OperatePower.Write)
                                     {
                                         throw new Exception("操作失败：同步更新“" + foreignTemp.Name + "”中关联字段时出错：没有权限！");
                                     }
@@ -335,19 +335,19 @@ namespace velleno
                         // yet; it is resolved for each template in the loop.
                         switch (sort.According)
                         {
-                            case SortAccording.对象主键:
+                            case SortAccording.FirstIdenField:
                                 dt.Columns.Add(new DataColumn("val", typeof(string)));
                                 break;
-                            case SortAccording.修建时间:
+                            case SortAccording.CreationTime:
                                 dt.Columns.Add(new DataColumn("val", typeof(DateTime)));
                                 sortby = sort.According.ToString();
                                 break;
-                            case SortAccording.记录ID:
+                            case SortAccording.ID:
                                 dt.Columns.Add(new DataColumn("val", typeof(byte)));
                                 sortby = sort.According.ToString();
                                 break;
-                            case SortAccording.修改时间:
-                            case SortAccording.修改者:
+                            case SortAccording.LastModified:
+                            case SortAccording.LastMender:
                                 dt.Columns.Add(new DataColumn("val", typeof(string)));
                                 sortby = sort.According.ToString();
                                 break;
@@ -357,11 +357,11 @@ namespace velleno
                         {
                             tid = item.Key;
                             temp = Templets.getTempletById(tid);
-                            if (Power.Protected(temp, Operate.查看))
+                            if (Power.Protected(temp, Operate.Read))
                             {
                                 continue;
                             }
-                            if (sort.According == SortAccording.对象主键)
+                            if (sort.According == SortAccording.FirstIdenField)
                             {
                                 // Each template sorts by its own first identifying field. A
                                 // template without one falls back to 修建时间, so its rows sort by
@@ -369,7 +369,7 @@ namespace velleno
                                 sortby = temp.FirstIdenField;
                                 if (string.IsNullOrEmpty(sortby))
                                 {
-                                    sortby = SortAccording.修建时间.ToString();
+                                    sortby = SortAccording.CreationTime.ToString();
                                     sortsql = MakeSortSQL(sortby, sort.SortDirection);
                                 }
                                 else
@@ -377,7 +377,7 @@ namespace velleno
                                     sortsql = MakeSortSQL(tid, sortby, sort.SortDirection);
                                 }
                             }
-                            else if (sort.According == SortAccording.自定字段)
+                            else if (sort.According == SortAccording.Field)
                             {
                                 sortby = sort.SortExpression;
                                 sortsql = MakeSortSQL(tid, sortby, sort.SortDirection);
@@ -395,14 +395,14 @@ namespace velleno
                                 TempletPower power = Power.getTempletPower(tid);
                                 switch (power.MainPower)
                                 {
-                                    case OperatePower.无权查看:
+                                    case OperatePower.None:
                                         continue;
-                                    case OperatePower.允许开发:
+                                    case OperatePower.All:
                                         break;
-                                    case OperatePower.只允许阅读:
+                                    case OperatePower.Read:
                                         rightsql = " and SecLevel <= " + power.ReadPower;
                                         break;
-                                    case OperatePower.允许编辑:
+                                    case OperatePower.Write:
                                         if (power.ReadPower > -1)
                                         {
                                             if (power.AdminMadeByOther)
@@ -448,12 +448,12 @@ namespace velleno
                                     dr["tid"] = tid;
                                     dr["rid"] = (int)reader["ID"];
                                     // For 自定字段 no "val" column exists, so no sort value is stored.
-                                    if (sort.According != SortAccording.自定字段)
+                                    if (sort.According != SortAccording.Field)
                                     {
                                         // Non-string key values are turned into text to fit the
                                         // string "val" column. For example an int 12 becomes "12"
                                         // and sorts as text, after "100".
-                                        if (sort.According == SortAccording.对象主键 && reader[sortby].GetType() != typeof(string))
+                                        if (sort.According == SortAccording.FirstIdenField && reader[sortby].GetType() != typeof(string))
                                         {
                                             dr["val"] = Util.ObjectToString(reader[sortby]);
                                         }
@@ -514,18 +514,18 @@ namespace velleno
         {
             switch (varType)
             {
-                case Variable.操作时间:
+                case Variable.Now:
                     // Time values are returned as text in the Time.Default format.
                     return (now ?? DateTime.Now).ToString(Time.Default);
-                case Variable.操作者用户名:
+                case Variable.UserName:
                     return Util.getCurrentUserName();
-                case Variable.操作者所属机构:
+                case Variable.UserUnit:
                     // The unit and display name are looked up by the identity name of the current
                     // request.
                     return Users.getUserUnitName(HttpContext.Current.User.Identity.Name);
-                case Variable.操作者真实姓名:
+                case Variable.UserRealName:
                     return Users.getDisplayName(HttpContext.Current.User.Identity.Name);
-                case Variable.操作者IP地址:
+                case Variable.UserIP:
                     return Util.GetClientIP();
                 default:
                     // Every Variable member must have a case here; a new member without one throws
@@ -541,15 +541,15 @@ namespace velleno
         {
             switch (varType)
             {
-                case Variable.操作时间:
+                case Variable.Now:
                     return "当时时间";
-                case Variable.操作者用户名:
+                case Variable.UserName:
                     return "操作者的用户名";
-                case Variable.操作者所属机构:
+                case Variable.UserUnit:
                     return "操作者所属机构";
-                case Variable.操作者真实姓名:
+                case Variable.UserRealName:
                     return "操作者真实姓名";
-                case Variable.操作者IP地址:
+                case Variable.UserIP:
                     return "操作者的IP地址";
                 default:
                     // This switch lists the same members as getVariableValue; a member added to
@@ -630,19 +630,19 @@ namespace velleno
             }
             // Base attributes come from the record's own properties, not from Data. Argument must
             // then hold a BaseAttribute.
-            if (f.DataType == DataType.基础属性)
+            if (f.DataType == DataType.Attribute)
             {
                 switch ((BaseAttribute)f.Argument)
                 {
-                    case BaseAttribute.创建者:
+                    case BaseAttribute.Builder:
                         return objItem.Builder;
-                    case BaseAttribute.修改时间:
+                    case BaseAttribute.LastModified:
                         return objItem.LastModified;
-                    case BaseAttribute.修改者:
+                    case BaseAttribute.LastMender:
                         return objItem.LastMender;
-                    case BaseAttribute.密级:
+                    case BaseAttribute.SecLevel:
                         return objItem.SecLevel;
-                    case BaseAttribute.记录ID:
+                    case BaseAttribute.ID:
                         return objItem.ID;
                     default:
                         throw new Exception("意外的BaseAttribute枚举值：" + (BaseAttribute)f.Argument);
@@ -697,7 +697,7 @@ namespace velleno
                 }
                 DbType dt = Fields.getDbtype(f);
                 objValue = getFieldValue(objItem, f);// 将与本字段进行判定
-                isSelectedField = Fields.getDataType(f) == DataType.选择字段;
+                isSelectedField = Fields.getDataType(f) == DataType.MultipleList;
                 Field field;
                 // A value written as a field code compares against that field of the same record,
                 // not against the literal text.
@@ -730,7 +730,7 @@ namespace velleno
                     switch (ft.Operator)
                     {
                         case CondOperator.等于:
-                            if (f.DataType == DataType.布尔字段)
+                            if (f.DataType == DataType.YesNo)
                             {
                                 compRs = false;
                             }
@@ -740,7 +740,7 @@ namespace velleno
                             }
                             break;
                         case CondOperator.不等于:
-                            if (f.DataType == DataType.布尔字段)
+                            if (f.DataType == DataType.YesNo)
                             {
                                 compRs = true;
                             }
@@ -768,7 +768,7 @@ namespace velleno
                         case CondOperator.不包含:
                             compRs = fieldStr.IndexOf(value1) == -1;
                             break;
-                        case CondOperator.左包含:
+                        case CondOperator.始于:
                             // Select field values are stored with "|" around each option, so a
                             // leading "|" keeps a partial option from matching. For dates and
                             // numbers 左包含 means "at least" and 右包含 means "at most".
@@ -809,7 +809,7 @@ namespace velleno
                                 }
                             }
                             break;
-                        case CondOperator.右包含:
+                        case CondOperator.止于:
                             if (isSelectedField)
                             {
                                 compRs = fieldStr.EndsWith(value1 + "|");
@@ -890,7 +890,7 @@ namespace velleno
                                     compRs = ft.BoolValue == compRs;
                                     break;
                                 default:
-                                    if (f != null && f.DataType == DataType.选择字段)
+                                    if (f != null && f.DataType == DataType.MultipleList)
                                     {
                                         // A select field equals only a single selected option, for
                                         // example "|A|" for value1 "A".
@@ -1070,7 +1070,7 @@ namespace velleno
                                     break;
                             }
                             break;
-                        case CondOperator.大于或等于:
+                        case CondOperator.大于等于:
                             switch (dt)
                             {
                                 case DbType.Boolean:
@@ -1093,7 +1093,7 @@ namespace velleno
                                     break;
                             }
                             break;
-                        case CondOperator.小于或等于:
+                        case CondOperator.小于等于:
                             switch (dt)
                             {
                                 case DbType.Boolean:
@@ -1116,8 +1116,8 @@ namespace velleno
                                     break;
                             }
                             break;
-                        case CondOperator.前:
-                        case CondOperator.后:
+                        case CondOperator.最大的:
+                        case CondOperator.最小的:
                             // 前 and 后 cannot be worked out from one record, so the matching IDs
                             // are fetched by query and cached in the session.
                             compRs = getTopIds(tid, ft).Contains(objItem.ID);// 使用sql
@@ -1160,7 +1160,7 @@ namespace velleno
                 Filter filter = new Filter();
                 filter.TempletID = tid;
                 filter.Filters.Add(cond);
-                getData_setting setting = new getData_setting(GettingDataWay.ByFilterWithOutPaging, filter);
+                getData_setting setting = new getData_setting(GettingDataWay.Filter, filter);
                 try
                 {
                     // GetObjIndexes is called with false as its second argument.

@@ -29,78 +29,78 @@ namespace velleno
             DateTime now = DateTime.Now;
             switch (dateSpan.DatePart)
             {
-                case DatePart.上1个:
+                case DatePart.Previous:
                     switch (dateSpan.DateSection)
                     {
-                        case DateSection.月份:
+                        case DateSection.Month:
                             // AddDays(1 - Day) moves to the 1st of the current month before any
                             // month shift. Doing it first means the shift never starts from a day,
                             // such as the 31st, that the target month lacks.
                             begin = now.AddDays(1 - now.Day).AddMonths(-1);
                             break;
-                        case DateSection.星期:
+                        case DateSection.Week:
                             // DayOfWeek formatted with "d" is its number, 0 for Sunday to 6 for
                             // Saturday. Subtracting it from 1 moves back to Monday, and the extra
                             // -7 steps one week further back.
                             begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")) - 7);
                             break;
-                        case DateSection.季度:
+                        case DateSection.Quarter:
                             // (Month - 1) % 3 is the month's offset inside its quarter. For May
                             // the offset is 1, so -3 - 1 moves back to January, and AddDays(1 -
                             // Day) then moves to the 1st of that month.
                             begin = now.AddMonths(-3 - (now.Month - 1) % 3).AddDays(1 - now.Day);
                             break;
-                        case DateSection.年份:
+                        case DateSection.Year:
                             begin = new DateTime(now.Year - 1, 1, 1);
                             break;
-                        case DateSection.天:
+                        case DateSection.Day:
                             begin = now.AddDays(-1);
                             break;
                         default:
                             throw new Exception("意外的DateSection枚举值！");
                     }
                     break;
-                case DatePart.本:
+                case DatePart.Current:
                     switch (dateSpan.DateSection)
                     {
-                        case DateSection.月份:
+                        case DateSection.Month:
                             begin = now.AddDays(1 - now.Day);
                             break;
-                        case DateSection.星期:
+                        case DateSection.Week:
                             begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")));
                             break;
-                        case DateSection.季度:
+                        case DateSection.Quarter:
                             begin = now.AddMonths(-((now.Month - 1) % 3)).AddDays(1 - now.Day);
                             break;
-                        case DateSection.年份:
+                        case DateSection.Year:
                             begin = new DateTime(now.Year, 1, 1);
                             break;
-                        case DateSection.天:
+                        case DateSection.Day:
                             begin = now;
                             break;
                         default:
                             throw new Exception("意外的DateSection枚举值！");
                     }
                     break;
-                case DatePart.下1个:
+                case DatePart.Next:
                     switch (dateSpan.DateSection)
                     {
-                        case DateSection.月份:
+                        case DateSection.Month:
                             begin = now.AddDays(1 - now.Day).AddMonths(1);
                             break;
-                        case DateSection.星期:
+                        case DateSection.Week:
                             begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")) + 7);
                             break;
-                        case DateSection.季度:
+                        case DateSection.Quarter:
                             // This reaches the previous quarter's first month and then adds 3
                             // months, giving the first day of the next quarter. For May this is -4
                             // months to January, then +3 to April, then the 1st.
                             begin = now.AddMonths(-3 - (now.Month - 1) % 3).AddDays(1 - now.Day).AddMonths(3);
                             break;
-                        case DateSection.年份:
+                        case DateSection.Year:
                             begin = new DateTime(now.Year + 1, 1, 1);
                             break;
-                        case DateSection.天:
+                        case DateSection.Day:
                             begin = now.AddDays(1);
                             break;
                         default:
@@ -110,44 +110,44 @@ namespace velleno
                 // Here begin is shifted from now by SectionNum whole units and keeps its time of
                 // day. A quarter is 3 months and a week is 7 days. A SectionNum of 0 gives begin
                 // equal to now.
-                case DatePart.上n个:
+                case DatePart.Last:
                     switch (dateSpan.DateSection)
                     {
-                        case DateSection.月份:
+                        case DateSection.Month:
                             begin = now.AddMonths(-1 * dateSpan.SectionNum);
                             break;
-                        case DateSection.星期:
+                        case DateSection.Week:
                             begin = now.AddDays(-7 * dateSpan.SectionNum);
                             break;
-                        case DateSection.季度:
+                        case DateSection.Quarter:
                             begin = now.AddMonths(-3 * dateSpan.SectionNum);
                             break;
-                        case DateSection.年份:
+                        case DateSection.Year:
                             begin = now.AddYears(-1 * dateSpan.SectionNum);
                             break;
-                        case DateSection.天:
+                        case DateSection.Day:
                             begin = now.AddDays(-1 * dateSpan.SectionNum);
                             break;
                         default:
                             throw new Exception("意外的DateSection枚举值！");
                     }
                     break;
-                case DatePart.下n个:
+                case DatePart.Future:
                     switch (dateSpan.DateSection)
                     {
-                        case DateSection.月份:
+                        case DateSection.Month:
                             begin = now.AddMonths(dateSpan.SectionNum);
                             break;
-                        case DateSection.星期:
+                        case DateSection.Week:
                             begin = now.AddDays(7 * dateSpan.SectionNum);
                             break;
-                        case DateSection.季度:
+                        case DateSection.Quarter:
                             begin = now.AddMonths(3 * dateSpan.SectionNum);
                             break;
-                        case DateSection.年份:
+                        case DateSection.Year:
                             begin = now.AddYears(dateSpan.SectionNum);
                             break;
-                        case DateSection.天:
+                        case DateSection.Day:
                             begin = now.AddDays(dateSpan.SectionNum);
                             break;
                         default:
@@ -158,25 +158,25 @@ namespace velleno
                     throw new Exception("意外的DatePart枚举值！");
             }
 
-            if (dateSpan.DatePart != DatePart.上n个 && dateSpan.DatePart != DatePart.下n个)
+            if (dateSpan.DatePart != DatePart.Last && dateSpan.DatePart != DatePart.Future)
             {
                 switch (dateSpan.DateSection)
                 {
-                    case DateSection.月份:
+                    case DateSection.Month:
                         // The end is derived from the first day of the period: one period later,
                         // minus a day. A February start therefore ends on the 28th or 29th.
                         end = begin.AddMonths(1).AddDays(-1);
                         break;
-                    case DateSection.星期:
+                    case DateSection.Week:
                         end = begin.AddDays(6);
                         break;
-                    case DateSection.季度:
+                    case DateSection.Quarter:
                         end = begin.AddMonths(3).AddDays(-1);
                         break;
-                    case DateSection.年份:
+                    case DateSection.Year:
                         end = begin.AddYears(1).AddDays(-1);
                         break;
-                    case DateSection.天:
+                    case DateSection.Day:
                         end = begin;
                         break;
                     default:
@@ -256,7 +256,7 @@ namespace velleno
             // Permission is checked against the linked table, not the master, and a lack of it
             // throws instead of returning false.
             TempletPower tp = Power.getFreshTempletPower(templet.ID, userName);
-            if (tp.MainPower < OperatePower.修改)
+            if (tp.MainPower < OperatePower.Write)
             {
                 throw new Exception("同步操作失败：对《" + templet.Name + "》没有权限！");
             }
@@ -295,15 +295,15 @@ namespace velleno
                         foreach (Field f in fields)
                         {
                             // 只补有默认值的字段，以及流水号和自动编号字段
-                            if (!f.IsDynamicType && f.FieldName != r.ForeignKeyField && f.DataType != DataType.固定流程
-                                && f.DataType != DataType.系列号 && (!string.IsNullOrEmpty(f.DefaultVal) || f.DataType == DataType.流水号 || f.DataType == DataType.自动编号))
+                            if (!f.IsDynamicType && f.FieldName != r.ForeignKeyField && f.DataType != DataType.Signature
+                                && f.DataType != DataType.Attribute && (!string.IsNullOrEmpty(f.DefaultVal) || f.DataType == DataType.Variable || f.DataType == DataType.AutoNumber))
                             {
                                 fieldString += "," + f.FieldName;
                                 valueString += ",";
-                                if (f.DataType == DataType.流水号)
+                                if (f.DataType == DataType.Variable)
                                 {
                                     VarSetting vs = (VarSetting)f.Argument;
-                                    if (vs.VariableType == Variable.当前时间)
+                                    if (vs.VariableType == Variable.Now)
                                     {
                                         valueString += Time.getSqlTimeString(now);
                                     }
@@ -317,27 +317,27 @@ namespace velleno
                                 }
                                 switch (f.DataType)
                                 {
-                                    case DataType.英文:
-                                    case DataType.DecimalsWithUnit:
-                                    case DataType.Tag:
+                                    case DataType.Text:
+                                    case DataType.SpecialText:
+                                    case DataType.SingleList:
                                         valueString += "'" + f.DefaultVal.Replace("'", "''") + "'";
                                         break;
-                                    case DataType.数字:
+                                    case DataType.Numeric:
                                         valueString += f.DefaultVal;
                                         break;
-                                    case DataType.时间:
+                                    case DataType.DateTime:
                                         // A default of "now" (any case) uses the same timestamp as
                                         // the audit columns. Any other value must parse as a date,
                                         // or the whole sync rolls back.
                                         DateTime dt = f.DefaultVal.ToLower() == "now" ? now : DateTime.Parse(f.DefaultVal);
                                         valueString += Time.getSqlTimeString(dt);
                                         break;
-                                    case DataType.多选:
+                                    case DataType.MultipleList:
                                         // A multi-select value is stored wrapped in pipes. A
                                         // default of "a|b|" becomes "|a|b|".
                                         valueString += "'|" + f.DefaultVal.Trim('|') + "|'";
                                         break;
-                                    case DataType.布尔:
+                                    case DataType.YesNo:
                                         bool b;
                                         if (!Util.TryParseBool(f.DefaultVal, out b))
                                         {
@@ -354,7 +354,7 @@ namespace velleno
                                             valueString += b ? "1" : "0";
                                         }
                                         break;
-                                    case DataType.PhoneWithAreaCode:
+                                    case DataType.HyperLink:
                                         string defaultAreaCode;
                                         string defaultPhoneNo;
                                         // An "area|number" default such as "010|123" splits into
@@ -372,7 +372,7 @@ namespace velleno
                                         }
                                         valueString += "'" + defaultAreaCode.Replace("'", "''") + "|" + defaultPhoneNo.Replace("'", "''") + "'";
                                         break;
-                                    case DataType.自动编号:
+                                    case DataType.AutoNumber:
                                         valueString += "@" + f.FieldName;
                                         // Auto numbers are bound as string parameters per row,
                                         // which is why this case needs the row-by-row path below.
@@ -471,7 +471,7 @@ namespace velleno
             Filter filter = new Filter();
             filter.TempletID = f.TempletId;
             FilterCondition fc = new FilterCondition();
-            fc.DataType = DataType.Tag;
+            fc.DataType = DataType.SingleList;
             fc.FieldName = f.FieldName;
             fc.Operator = CondOperator.不等于;
             fc.Value1 = "";
@@ -563,7 +563,7 @@ namespace velleno
             Filter filter = new Filter();
             filter.TempletID = f.TempletId;
             FilterCondition fc = new FilterCondition();
-            fc.DataType = DataType.Tag;
+            fc.DataType = DataType.SingleList;
             fc.FieldName = f.FieldName;
             fc.Operator = CondOperator.不等于;
             fc.Value1 = "";
@@ -621,7 +621,7 @@ namespace velleno
                 AutoComplete ac = kvp.Value;
                 // Only fields restricted to their source in "驱动查询所有信息" mode are checked. Empty or
                 // missing values are skipped.
-                if (ac.LimitInSource && ac.ResultMode == QueryResultMode.驱动查询所有信息)
+                if (ac.LimitInSource && ac.ResultMode == QueryResultMode.Top1)
                 {
                     Field field = kvp.Key;
                     object objVal;
@@ -693,7 +693,7 @@ namespace velleno
             foreach (KeyValuePair<Field, AutoComplete> kvp in dictAcFields)
             {
                 AutoComplete ac = kvp.Value;
-                if (ac.LimitInSource && ac.ResultMode == QueryResultMode.驱动查询所有信息)
+                if (ac.LimitInSource && ac.ResultMode == QueryResultMode.Top1)
                 {
                     Field field = kvp.Key;
                     object objVal = parameters[Comm.ParamPrefix + "P" + field.ID.ToString()].Value;
@@ -747,7 +747,7 @@ namespace velleno
         public static bool CheckAcLimit(Field f, AutoComplete ac, object value)
         {
             // Fields outside source-restricted "驱动查询所有信息" mode always pass.
-            if (!ac.LimitInSource || ac.ResultMode != QueryResultMode.驱动查询所有信息)
+            if (!ac.LimitInSource || ac.ResultMode != QueryResultMode.Top1)
             {
                 // 查询模式为普通时是不支持已指定规则验证的（查询操作和编辑操作权限可能不一样）
                 return true;

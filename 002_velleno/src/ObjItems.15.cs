@@ -68,21 +68,21 @@ namespace velleno
                             continue;
 
                         // 处理属性字段
-                        if (condField.DataType == DataType.Attr)
+                        if (condField.DataType == DataType.Attribute)
                             switch ((BaseAttribute)condField.Argument)
                             {
-                                case BaseAttribute.CreateUser:
+                                case BaseAttribute.Builder:
                                     if (!codeMaps.TryGetValue(condField.FieldName, out text))
                                         text = Util.getCurrentUserName();
                                     break;
-                                case BaseAttribute.CurUser:
+                                case BaseAttribute.LastMender:
                                     text = Util.getCurrentUserName();
                                     break;
-                                case BaseAttribute.CurDate:
+                                case BaseAttribute.LastModified:
                                     text = DateTime.Now.ToString();
                                     break;
-                                case BaseAttribute.FlowExer:
-                                case BaseAttribute.FlowState:
+                                case BaseAttribute.SecLevel:
+                                case BaseAttribute.ID:
                                     if (!codeMaps.TryGetValue(condField.FieldName, out text))
                                         continue;
                                     break;
@@ -111,7 +111,7 @@ namespace velleno
                             }
                         }
 
-                        if (!string.IsNullOrEmpty(text) || condField.DataType == DataType.Option)
+                        if (!string.IsNullOrEmpty(text) || condField.DataType == DataType.SingleList)
                         {
                             FilterCondition fc = new FilterCondition();
                             fc.FieldName = cond.SourceField;
@@ -122,7 +122,7 @@ namespace velleno
 
                             fc.Operator = cond.Operator;
 
-                            if (realField.DataType == DataType.Flag)
+                            if (realField.DataType == DataType.YesNo)
                             {
                                 if (!Util.TryParseBool(text, out fc.BoolValue))
                                     continue;
@@ -136,7 +136,7 @@ namespace velleno
 
                 acFilter.TempletID = acTemplet.ID;
 
-                if (ac.ResultMode == QueryResultMode.SrcFieldValueList)     // 字段值列表
+                if (ac.ResultMode == QueryResultMode.Top1)     // 字段值列表
                 {
                     Field valueField = Fields.getField(acTemplet.ID, ac.FieldName);
                     if (valueField != null && (isPseudo || Power.FieldReadable(valueField)))
@@ -148,7 +148,7 @@ namespace velleno
                             FilterCondition fc = new FilterCondition();
                             fc.DataType = valueField.DataType;
                             fc.FieldName = valueField.FieldName;
-                            fc.Operator = isPseudo ? CondOperator.Equal : CondOperator.NoLess;
+                            fc.Operator = isPseudo ? CondOperator.等于 : CondOperator.始于;
                             fc.Value1 = keyText;
                             acFilter.Filters.Add(fc);
                         }
@@ -157,7 +157,7 @@ namespace velleno
                         if (Fields.IsAttrField(ac.SortField))
                             ss = new SortSetting((SortAccording)Enum.Parse(typeof(SortAccording), ac.SortField), ac.SortField, ac.SortDirection);
                         else
-                            ss = new SortSetting(SortAccording.User, ac.SortField, ac.SortDirection);
+                            ss = new SortSetting(SortAccording.Field, ac.SortField, ac.SortDirection);
 
                         bool refFlowRestrict = isPseudo || (Power.getTempletPower(f.TempletId).RefFrom == acTemplet.ID && acTemplet.WorkFlow != null);
 
@@ -170,7 +170,7 @@ namespace velleno
                     KeyValuePair<DbCommand, List<Field>> p = GenerateCommand(db, acTemplet, null, acFilter, true);
                     DbCommand cmd = p.Key;
 
-                    if (ac.ResultMode == QueryResultMode.ComputedResult)
+                    if (ac.ResultMode == QueryResultMode.Statistics)
                     {
                         Field outputField = Fields.getField(acTemplet.ID, ac.FieldName);
 
@@ -184,7 +184,7 @@ namespace velleno
 
                         return new string[] { db.ExecuteScalar(cmd).ToString() };
                     }
-                    else // QueryResultMode.HitCount
+                    else // QueryResultMode.Count
                     {
                         if (p.Value.Count > 0)
                             ProcessDynamicField(cmd, p.Value, true);
@@ -222,7 +222,7 @@ namespace velleno
                     case "Templet":     // 模板名称 
                         bool inputEmpty = string.IsNullOrEmpty(keyText);
                         List<string> items = new List<string>();
-                        foreach (Templet t in Templets.getTemplets(OperatePower.Readable, false))
+                        foreach (Templet t in Templets.getTemplets(OperatePower.Read, false))
                             if (inputEmpty || t.Name.IndexOf(keyText, StringComparison.OrdinalIgnoreCase) > -1)
                                 if (Power.getTempletPower(t.ID).Visible)
                                     items.Add(t.Name);
@@ -351,7 +351,7 @@ namespace velleno
 
             switch (q.ResultMode)
             {
-                case QueryResultMode.SrcFieldValueList: // 字段值列表
+                case QueryResultMode.Top1: // 字段值列表
                     Field sourceField = Fields.getField(sourceTemplet.ID, q.SourceField);
                     AddToList(sourceFields, valueFieldsSQL, sourceTemplet.ID, q.SourceField);
                     AddToList(sourceFields, valueFieldsSQL, sourceTemplet.ID, q.SortField);
@@ -359,22 +359,22 @@ namespace velleno
                     {
                         if (Comm.Vars.DatabaseType == DatabaseType.Access)
                         {
-                            if (sourceField.DataType == DataType.Looper ||
-                                sourceField.DataType == DataType.Identifier ||
-                                sourceField.DataType == DataType.User ||
-                                sourceField.DataType == DataType.Unit ||
+                            if (sourceField.DataType == DataType.Photo ||
+                                sourceField.DataType == DataType.File ||
+                                sourceField.DataType == DataType.MultipleList ||
+                                sourceField.DataType == DataType.HyperLink ||
                                 (sourceField.DataType == DataType.Text && (sourceField.ContentLen > 255 || sourceField.ContentLen < 1))
                                 )
                                 dbTableField = "cstr(" + q.SourceField + ")";
                         }
-                        else if (Comm.Vars.DatabaseType == DatabaseType.SqlServer)
+                        else if (Comm.Vars.DatabaseType == DatabaseType.SQLServer)
                         {
                             if (sourceField.IsFilePhoto || (sourceField.DataType == DataType.Text && (sourceField.ContentLen < 1 || sourceField.ContentLen > 4000)))
                                 dbTableField = "convert(nvarchar(4000)," + q.SourceField + ")";
                         }
                     }
                     break;
-                case QueryResultMode.ComputedResult:    // 表达式结果（SrcFieldValue 用于指代参与运算的字段名）
+                case QueryResultMode.Statistics:    // 表达式结果（SrcFieldValue 用于指代参与运算的字段名）
                     AddToList(sourceFields, valueFieldsSQL, sourceTemplet.ID, q.SourceField);
                     break;
             }
@@ -439,15 +439,15 @@ namespace velleno
                 if (whereSQL.Length == 0)
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.SrcFieldValueList: // 字段值列表
+                        case QueryResultMode.Top1: // 字段值列表
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select top 1 " + dbTableField + " from (" + selectSQL + ") as N" + Util.RanCode(4) + " where not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.ComputedResult:    // 表达式结果
+                        case QueryResultMode.Statistics:    // 表达式结果
                             selectSQL = "select " + innerSelectSQL.TrimStart(',') + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4);
                             break;
-                        case QueryResultMode.HitCount:  // 记录个数
+                        case QueryResultMode.Count:  // 记录个数
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select count(*) from (" + selectSQL + ") as N" + Util.RanCode(4);
                             break;
@@ -457,15 +457,15 @@ namespace velleno
                 else
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.SrcFieldValueList: // 字段值列表
+                        case QueryResultMode.Top1: // 字段值列表
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select top 1 " + dbTableField + " from (" + selectSQL + ") as N" + Util.RanCode(4) + " where " + whereSQL.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.ComputedResult:    // 表达式结果
+                        case QueryResultMode.Statistics:    // 表达式结果
                             selectSQL = "select " + innerSelectSQL.TrimStart(',') + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + selectSQL + ") as N" + Util.RanCode(4) + " where " + whereSQL.ToString();
                             break;
-                        case QueryResultMode.HitCount:  // 记录个数
+                        case QueryResultMode.Count:  // 记录个数
                             selectSQL = "select ID" + innerSelectSQL + " from [" + q.TempletTable + "] as " + tempTableAlias;
                             selectSQL = "select count(*) from (" + selectSQL + ") as N" + Util.RanCode(4) + " where " + whereSQL.ToString();
                             break;
@@ -480,13 +480,13 @@ namespace velleno
                 if (whereSQL.Length == 0)
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.SrcFieldValueList: // 字段值列表
+                        case QueryResultMode.Top1: // 字段值列表
                             selectSQL = "select top 1 " + dbTableField + " from [" + q.TempletTable + "] where not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.ComputedResult:    // 表达式结果
+                        case QueryResultMode.Statistics:    // 表达式结果
                             selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
                             break;
-                        case QueryResultMode.HitCount:  // 记录个数
+                        case QueryResultMode.Count:  // 记录个数
                             selectSQL = "select count(*) from [" + q.TempletTable + "]";
                             break;
                         default:
@@ -495,13 +495,13 @@ namespace velleno
                 else
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.SrcFieldValueList: // 字段值列表
+                        case QueryResultMode.Top1: // 字段值列表
                             selectSQL = "select top 1 " + dbTableField + " from [" + q.TempletTable + "] where " + whereSQL.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(sourceTemplet.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.ComputedResult:    // 表达式结果
+                        case QueryResultMode.Statistics:    // 表达式结果
                             selectSQL = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + whereSQL.ToString();
                             break;
-                        case QueryResultMode.HitCount:  // 记录个数
+                        case QueryResultMode.Count:  // 记录个数
                             selectSQL = "select count(*) from [" + q.TempletTable + "] where " + whereSQL.ToString();
                             break;
                         default:
@@ -581,7 +581,7 @@ namespace velleno
                     return new string[] { "0", "1", "10", "100", "1000", "10000", "100000", "1000000" };
                 default:
                     DataType dataType = Fields.getDataType(f);
-                    if (dataType == DataType.Option || dataType == DataType.User)
+                    if (dataType == DataType.SingleList || dataType == DataType.MultipleList)
                     {
                         List<string> options;
                         if (f.DataType != DataType.Query)
@@ -598,7 +598,7 @@ namespace velleno
                     FilterCondition fc = new FilterCondition();
                     fc.DataType = f.DataType;
                     fc.FieldName = f.FieldName;
-                    fc.Operator = string.IsNullOrEmpty(prefixText) ? CondOperator.NotEqual : CondOperator.NoLess;
+                    fc.Operator = string.IsNullOrEmpty(prefixText) ? CondOperator.不等于 : CondOperator.始于;
                     fc.Value1 = prefixText;
                     filter.Filters.Add(fc);
                     return getFieldValues(filter, f.FieldName, null, count, false, true);
@@ -615,24 +615,24 @@ namespace velleno
         switch (om)
         {
             case Model.Operate.Add:
-                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程添加但该流程禁止更新数据
+                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.Disable) // 模板作为独立表单 或者 从流程添加但该流程禁止更新数据
                     return false;
                 // 记录ID不是取负数 而是0 是已定义的数值 所以上传表单新增时不要直接调用这个方法
                 return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Add);
             case Model.Operate.Edit:
-                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.AddOnly) // 模板作为独立表单 或者 从流程编辑但该流程禁止插入数据
+                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.Enable) // 模板作为独立表单 或者 从流程编辑但该流程禁止插入数据
                     return false;
                 return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Edit);
             case Model.Operate.Save:
-                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.AddOnly) // 模板作为独立表单 或者 从流程保存但该流程禁止插入数据
+                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera != Model.DataOpera.Enable) // 模板作为独立表单 或者 从流程保存但该流程禁止插入数据
                     return false;
                 return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Save);
             case Model.Operate.Delete:
-                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程删除但该流程禁止更新数据
+                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.Disable) // 模板作为独立表单 或者 从流程删除但该流程禁止更新数据
                     return false;
                 return !Power.Protected(getObjItem(t.ID, rid, true), t.SecOptions, Model.Operate.Delete);
             case Model.Operate.Read:
-                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.DisHandle) // 模板作为独立表单 或者 从流程查看但该流程禁止更新数据
+                if (!isDirectFlow && powerAs_t != null && powerAs_t.WorkFlow != null && powerAs_t.WorkFlow.DataOpera == Model.DataOpera.Disable) // 模板作为独立表单 或者 从流程查看但该流程禁止更新数据
                     return false;
                 return true;
             default:

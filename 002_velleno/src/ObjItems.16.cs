@@ -128,7 +128,7 @@ namespace velleno
                                 insCmdText += ",";
                                 // Constant fields are not copied. They get a value worked out from
                                 // the current time.
-                                if (fld.DataType == DataType.常量)
+                                if (fld.DataType == DataType.Variable)
                                 {
                                     VarSetting vs = (VarSetting)fld.Argument;
                                     Variable type = vs.VariableType;
@@ -147,7 +147,7 @@ namespace velleno
                                     // Ordinary fields copy the source value. Auto-number fields
                                     // copy it too, and the update below overwrites it.
                                     insCmdText += fld.FieldName;
-                                    if (fld.DataType == DataType.自动编号)
+                                    if (fld.DataType == DataType.AutoNumber)
                                     {
                                         updCmdText += fld.FieldName + " = @" + fld.FieldName + ",";
                                         db.AddInParameter(cmdUpdate, fld.FieldName, DbType.String);
@@ -322,11 +322,11 @@ namespace velleno
             {
                 // Day, month and year periods compare only the calendar parts named, never the
                 // time of day.
-                case NumberPeriod.天:
+                case NumberPeriod.Day:
                     return source.Year == time.Year && source.Month == time.Month && source.Day == time.Day;
-                case NumberPeriod.月:
+                case NumberPeriod.Month:
                     return source.Year == time.Year && source.Month == time.Month;
-                case NumberPeriod.年:
+                case NumberPeriod.Year:
                     return source.Year == time.Year;
                 default:
                     throw new Exception("意外的NumberPeriod枚举值：" + period.ToString());
@@ -410,7 +410,7 @@ namespace velleno
 
             // Only templates that allow viewing are examined. A template is returned only if it is
             // visible and has changes.
-            List<Templet> templets = Templets.getTemplets(OperatePower.查看, false);
+            List<Templet> templets = Templets.getTemplets(OperatePower.Read, false);
             TempletPower tp;
             int rst;
             bool byBuilder;
@@ -427,15 +427,15 @@ namespace velleno
                 switch (tp.MainPower)
                 {
                     // A template whose main power is invisible is left out entirely.
-                    case OperatePower.不可见:
+                    case OperatePower.None:
                         continue;
-                    case OperatePower.查看:
+                    case OperatePower.Read:
                         // With view power, only records at or below the user's read level are
                         // counted.
                         cmdText = "select count(*) from [" + tmpl.TableName + "] where SecLevel <= "
                             + tp.ReadPower + " and " + sqlCondition;
                         break;
-                    case OperatePower.编辑:
+                    case OperatePower.Write:
                         // A read level of -1 or below means the user may read none of this
                         // template's records, so it is skipped.
                         if (tp.ReadPower <= -1)
@@ -456,7 +456,7 @@ namespace velleno
                             byBuilder = true;
                         }
                         break;
-                    case OperatePower.最高:
+                    case OperatePower.All:
                         cmdText = "select count(*) from [" + tmpl.TableName + "] where " + sqlCondition;
                         break;
                     default:

@@ -79,7 +79,7 @@ namespace velleno
             string selectPart = q.SourceField;
             switch (q.ResultMode)
             {
-                case QueryResultMode.Default:
+                case QueryResultMode.Top1:
                     f = Fields.getField(t.ID, q.SourceField);
                     AddToList(dynfs, fieldNames, t.ID, q.SourceField);
                     AddToList(dynfs, fieldNames, t.ID, q.SortField);
@@ -87,8 +87,8 @@ namespace velleno
                     {
                         if (Comm.Vars.DatabaseType == DatabaseType.MySql)
                         {
-                            if (f.DataType == DataType.Number || f.DataType == DataType.FlowStatus || f.DataType == DataType.Attachment ||
-                                f.DataType == DataType.ChangeColor ||
+                            if (f.DataType == DataType.Numeric || f.DataType == DataType.Photo || f.DataType == DataType.File ||
+                                f.DataType == DataType.File ||
                                 (f.DataType == DataType.Text && (f.ContentLen > 255 || f.ContentLen < 1))
                               )
                             {
@@ -97,7 +97,7 @@ namespace velleno
                                 selectPart = "cstr(" + q.SourceField + ")";
                             }
                         }
-                        else if (Comm.Vars.DatabaseType == DatabaseType.MSSql)
+                        else if (Comm.Vars.DatabaseType == DatabaseType.SQLServer)
                         {
                             if (f.IsFilePhoto || (f.DataType == DataType.Text &&
                                                   (f.ContentLen < 1 || f.ContentLen > 4000))
@@ -112,7 +112,7 @@ namespace velleno
                         }
                     }
                     break;
-                case QueryResultMode.Compute:
+                case QueryResultMode.Statistics:
                     AddToList(dynfs, fieldNames, t.ID, q.SourceField);
                     break;
             }
@@ -232,7 +232,7 @@ namespace velleno
                 {
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.Default:
+                        case QueryResultMode.Top1:
                             // Dynamic fields are computed in an inner select. The outer query can
                             // then filter and sort on them by name as if they were ordinary
                             // columns.
@@ -240,7 +240,7 @@ namespace velleno
                             sql = "select top 1 " + selectPart + " from (" + sql + ") as N" + Util.RanCode(4) +
                                   " where not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.Compute:
+                        case QueryResultMode.Statistics:
                             // Compute mode does not select ID, so the leading comma of the field
                             // list is trimmed. For example ",A,B" becomes "A,B".
                             sql = "select " + dynFields.TrimStart(',') + " from [" + q.TempletTable + "] as " + extAlias;
@@ -258,12 +258,12 @@ namespace velleno
                 {
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.Default:
+                        case QueryResultMode.Top1:
                             sql = "select ID" + dynFields + " from [" + q.TempletTable + "] as " + extAlias;
                             sql = "select top 1 " + selectPart + " from (" + sql + ") as N" + Util.RanCode(4) +
                                   " where " + strCondPart.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.Compute:
+                        case QueryResultMode.Statistics:
                             sql = "select " + dynFields.ToString().TrimStart(',') + " from [" + q.TempletTable + "] as " + extAlias;
                             sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from (" + sql + ") as N" + Util.RanCode(4)
                                 + " where " + strCondPart.ToString();
@@ -288,13 +288,13 @@ namespace velleno
                 {
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.Default:
+                        case QueryResultMode.Top1:
                             // Rows whose source value is null are skipped, so the single row
                             // returned carries a value. The trailing ID sort breaks ties so the
                             // same row is picked each time.
                             sql = "select top 1 " + selectPart + " from [" + q.TempletTable + "] where not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.Compute:
+                        case QueryResultMode.Statistics:
                             sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "]";
                             break;
                         case QueryResultMode.Count:
@@ -308,10 +308,10 @@ namespace velleno
                 {
                     switch (q.ResultMode)
                     {
-                        case QueryResultMode.Default:
+                        case QueryResultMode.Top1:
                             sql = "select top 1 " + selectPart + " from [" + q.TempletTable + "] where " + strCondPart.ToString() + " and not " + q.SourceField + " is null" + MakeSortSQL(t.ID, q.SortField, q.SortDirection, ",ID");
                             break;
-                        case QueryResultMode.Compute:
+                        case QueryResultMode.Statistics:
                             sql = "select " + SqlFunction(q.ComputeFunction) + "(" + q.SourceField + ") from [" + q.TempletTable + "] where " + strCondPart.ToString();
                             break;
                         case QueryResultMode.Count:
@@ -346,7 +346,7 @@ namespace velleno
 
         private static string MakeSortSQL(Field f, SortDirection sortDirection, string otherSortPart = null)
         {
-            if (f.DataType == DataType.FileCabinet)
+            if (f.DataType == DataType.AutoNumber)
             {
                 if (sortDirection == SortDirection.Descending)
                 {
@@ -438,23 +438,23 @@ namespace velleno
         {
             switch (Operator)
             {
-                case CondOperator.Equal:
+                case CondOperator.等于:
                     return " = ";
-                case CondOperator.NotEqual:
+                case CondOperator.不等于:
                     return " <> ";
-                case CondOperator.GreaterThan:
+                case CondOperator.大于:
                     return " > ";
-                case CondOperator.LessThan:
+                case CondOperator.小于:
                     return " < ";
-                case CondOperator.GreaterThanOrEqual:
+                case CondOperator.大于等于:
                     return " >= ";
-                case CondOperator.LessThanOrEqual:
+                case CondOperator.小于等于:
                     return " <= ";
-                case CondOperator.Contains:
-                case CondOperator.Startswith:
-                case CondOperator.Endswith:
+                case CondOperator.包含:
+                case CondOperator.始于:
+                case CondOperator.止于:
                     return " like ";
-                case CondOperator.NotContains:
+                case CondOperator.不包含:
                     return " not like ";
                 default:
                     throw new Exception("不支持的查询条件操作符！");
@@ -466,31 +466,31 @@ namespace velleno
         {
             switch (condOperator)
             {
-                case CondOperator.Equal:
+                case CondOperator.等于:
                     strCondPart.Append(srcField.FieldName + " = " + condTarget);
                     break;
-                case CondOperator.NotEqual:
+                case CondOperator.不等于:
                     strCondPart.Append(srcField.FieldName + " <> " + condTarget);
                     break;
-                case CondOperator.GreaterThan:
+                case CondOperator.大于:
                     strCondPart.Append(srcField.FieldName + " > " + condTarget);
                     break;
-                case CondOperator.LessThan:
+                case CondOperator.小于:
                     strCondPart.Append(srcField.FieldName + " < " + condTarget);
                     break;
-                case CondOperator.GreaterThanOrEqual:
+                case CondOperator.大于等于:
                     strCondPart.Append(srcField.FieldName + " >= " + condTarget);
                     break;
-                case CondOperator.LessThanOrEqual:
+                case CondOperator.小于等于:
                     strCondPart.Append(srcField.FieldName + " <= " + condTarget);
                     break;
-                case CondOperator.Contains:
-                case CondOperator.NotContains:
+                case CondOperator.包含:
+                case CondOperator.不包含:
                     if (srcField.AutoComplete != null && !string.IsNullOrEmpty(srcField.AutoComplete.Value.DelimiterChars))
                     {
                         string acdelchars = srcField.AutoComplete.Value.DelimiterChars;
                         string sf = srcField.FieldName;
-                        if (condOperator == CondOperator.NotContains)
+                        if (condOperator == CondOperator.不包含)
                         {
                             strCondPart.Append("not ");
                         }
@@ -505,17 +505,17 @@ namespace velleno
                     }
                     else
                     {
-                        strCondPart.Append(srcField.FieldName + (condOperator == CondOperator.NotContains ? " not" : "") +
+                        strCondPart.Append(srcField.FieldName + (condOperator == CondOperator.不包含 ? " not" : "") +
                             " like " + "'%' + " + condTarget + " + '%'");
                     }
                     break;
-                case CondOperator.ContainHere:
-                case CondOperator.NotContainsHere:
+                case CondOperator.包含于:
+                case CondOperator.不包含于:
                     if (acTarget != null && !string.IsNullOrEmpty(acTarget.Value.DelimiterChars))
                     {
                         string acdelchars = acTarget.Value.DelimiterChars;
                         string sf = srcField.FieldName;
-                        if (condOperator == CondOperator.NotContainsHere)
+                        if (condOperator == CondOperator.不包含于)
                         {
                             strCondPart.Append("not ");
                         }
@@ -531,11 +531,11 @@ namespace velleno
                     {
                         // Without delimiters this is a plain substring test of the source inside
                         // the target.
-                        strCondPart.Append(condTarget + (condOperator == CondOperator.NotContainsHere ? " not" : "") +
+                        strCondPart.Append(condTarget + (condOperator == CondOperator.不包含于 ? " not" : "") +
                             " like " + "'%' + " + srcField.FieldName + " + '%'");
                     }
                     break;
-                case CondOperator.Startswith:
+                case CondOperator.始于:
                     switch (Fields.getDbtype(srcField))
                     {
                         case DbType.DateTime:
@@ -546,7 +546,7 @@ namespace velleno
                             strCondPart.Append(srcField.FieldName + " >= " + condTarget);
                             break;
                         default:
-                            if (Fields.getDataType(srcField) == DataType.Attachment)
+                            if (Fields.getDataType(srcField) == DataType.File)
                             {
                                 // Attachment values are matched from a "|" marker, so the prefix
                                 // test is anchored at that marker and not at the start of the
@@ -560,7 +560,7 @@ namespace velleno
                             break;
                     }
                     break;
-                case CondOperator.Endswith:
+                case CondOperator.止于:
                     switch (Fields.getDbtype(srcField))
                     {
                         case DbType.DateTime:
@@ -568,7 +568,7 @@ namespace velleno
                             strCondPart.Append(srcField.FieldName + " <= " + condTarget);
                             break;
                         default:
-                            if (Fields.getDataType(srcField) == DataType.Attachment)
+                            if (Fields.getDataType(srcField) == DataType.File)
                             {
                                 strCondPart.Append(srcField.FieldName + " like '%' + " + condTarget + " + '|'");
                             }
@@ -592,32 +592,32 @@ namespace velleno
             string condPara = "P" + Util.RanCode(4);
             switch (condOperator)
             {
-                case CondOperator.Equal:
+                case CondOperator.等于:
                     strCondPart.Append(srcField.FieldName + " = @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.NotEqual:
+                case CondOperator.不等于:
                     strCondPart.Append(srcField.FieldName + " <> @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.GreaterThan:
+                case CondOperator.大于:
                     strCondPart.Append(srcField.FieldName + " > @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.LessThan:
+                case CondOperator.小于:
                     strCondPart.Append(srcField.FieldName + " < @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.GreaterThanOrEqual:
+                case CondOperator.大于等于:
                     strCondPart.Append(srcField.FieldName + " >= @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.LessThanOrEqual:
+                case CondOperator.小于等于:
                     strCondPart.Append(srcField.FieldName + " <= @" + condPara);
                     db.AddInParameter(cmd, condPara, Fields.getDbtype(srcField), condTarget);
                     break;
-                case CondOperator.Contains:
-                case CondOperator.NotContains:
+                case CondOperator.包含:
+                case CondOperator.不包含:
                     // The escaped text is used only inside like patterns. Equality uses the raw
                     // value.
                     string t = escapeLikeValue(condTarget);
@@ -625,7 +625,7 @@ namespace velleno
                     {
                         string acdelchars = srcField.AutoComplete.Value.DelimiterChars;
                         string sf = srcField.FieldName;
-                        if (condOperator == CondOperator.NotContains)
+                        if (condOperator == CondOperator.不包含)
                         {
                             strCondPart.Append("not ");
                         }
@@ -645,19 +645,19 @@ namespace velleno
                     }
                     else
                     {
-                        strCondPart.Append(srcField.FieldName + (condOperator == CondOperator.NotContains ? " not" : "") +
+                        strCondPart.Append(srcField.FieldName + (condOperator == CondOperator.不包含 ? " not" : "") +
                             " like @" + condPara);
                         db.AddInParameter(cmd, condPara, DbType.String, "%" + t + "%");
                     }
 
                     break;
-                case CondOperator.ContainHere:
-                case CondOperator.NotContainsHere:
+                case CondOperator.包含于:
+                case CondOperator.不包含于:
                     if (acTarget != null && !string.IsNullOrEmpty(acTarget.Value.DelimiterChars))
                     {
                         string acdelchars = acTarget.Value.DelimiterChars;
                         string sf = srcField.FieldName;
-                        if (condOperator == CondOperator.NotContainsHere)
+                        if (condOperator == CondOperator.不包含于)
                         {
                             strCondPart.Append("not ");
                         }
@@ -678,12 +678,12 @@ namespace velleno
                     }
                     else
                     {
-                        strCondPart.Append("@" + condPara + (condOperator == CondOperator.NotContainsHere ? " not" : "") +
+                        strCondPart.Append("@" + condPara + (condOperator == CondOperator.不包含于 ? " not" : "") +
                             " like " + "'%' + " + srcField.FieldName + " + '%'");
                         db.AddInParameter(cmd, condPara, DbType.String, condTarget);
                     }
                     break;
-                case CondOperator.Startswith:
+                case CondOperator.始于:
                     DbType dbt = Fields.getDbtype(srcField);
                     if (dbt == DbType.DateTime || dbt is DbType.Double or DbType.Decimal)
                     {
@@ -694,7 +694,7 @@ namespace velleno
                     {
                         condTarget = escapeLikeValue(condTarget);
                         strCondPart.Append(srcField.FieldName + " like @" + condPara);
-                        if (Fields.getDataType(srcField) == DataType.Attachment)
+                        if (Fields.getDataType(srcField) == DataType.File)
                         {
                             db.AddInParameter(cmd, condPara, DbType.String, "|" + condTarget + "%");
                         }
@@ -704,7 +704,7 @@ namespace velleno
                         }
                     }
                     break;
-                case CondOperator.Endswith:
+                case CondOperator.止于:
                     DbType dbtt = Fields.getDbtype(srcField);
                     if (dbtt == DbType.DateTime || dbtt is DbType.Double or DbType.Decimal)
                     {
@@ -715,7 +715,7 @@ namespace velleno
                     {
                         condTarget = escapeLikeValue(condTarget);
                         strCondPart.Append(srcField.FieldName + " like @" + condPara);
-                        if (Fields.getDataType(srcField) == DataType.Attachment)
+                        if (Fields.getDataType(srcField) == DataType.File)
                         {
                             db.AddInParameter(cmd, condPara, DbType.String, "%" + condTarget + "|");
                         }
@@ -765,7 +765,7 @@ namespace velleno
         public static List<ObjIndex> getObjItemsByTempletIndir(int dirid, int tid, List<Filter> filters, SortSetting sort)
         {
             Templet t = Templets.getTempletById(tid);
-            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Read)
+            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Readonly)
             {
                 // Templates whose workflow data operation is Read return null and not an empty
                 // list, so callers must check for null.

@@ -99,10 +99,10 @@ namespace velleno
                 {
                     case OperatePower.None:
                         continue;
-                    case OperatePower.ReaderOnly:
+                    case OperatePower.Read:
                         c = "[DirID] = " + dirid + " and SecLevel <= " + tp.ReadPower;
                         break;
-                    case OperatePower.CreatorOnly:
+                    case OperatePower.Write:
                         // A negative read power means the user cannot read other users' records
                         // either, so the template is skipped.
                         if (tp.ReadPower < 0) continue; // 非创建者也无只读权限
@@ -112,7 +112,7 @@ namespace velleno
                             c = "[DirID] = " + dirid
                                 + " and (SecLevel <= " + tp.ReadPower + " or Builder = '" + HttpContext.Current.User.Identity.Name.Replace("'", "''") + "')";
                         break;
-                    case OperatePower.Anybody:
+                    case OperatePower.All:
                         c = "[DirID] = " + dirid;
                         break;
                     default:
@@ -162,7 +162,7 @@ namespace velleno
         /// </summary>
         private static void ProcessReadCondition(int tid, DbCommand cmd, TempletPower tp)
         {
-            if (tp.MainPower == OperatePower.Anybody)
+            if (tp.MainPower == OperatePower.All)
                 return;
             if (tp.ReadPower < 0)
                 return;
@@ -177,7 +177,7 @@ namespace velleno
             for (int i = 0; i < tp.ReadConditions.Count; i++)
             {
                 KeyValuePair<string, DbParameterCollection> pair = getCmdByDataReader(tid, "ID",
-                    new getData_setting(GettingDataWay.FromFilter, tp.ReadConditions[i]), false);
+                    new getData_setting(GettingDataWay.Filter, tp.ReadConditions[i]), false);
                 if (i > 0) sqlCond.Append(" or ");
                 sqlCond.Append("ID in (" + pair.Key + ")");
                 if (pair.Value != null)
@@ -267,7 +267,7 @@ namespace velleno
             int whereIndex = DbHelper.getSqlKeywordIndex(sql, "where"),
                 orderIndex = DbHelper.getSqlKeywordIndex(sql, "order");
             KeyValuePair<string, DbParameterCollection> pair = getCmdByDataReader(t.ID, "ID",
-                new getData_setting(GettingDataWay.FromFilter, t.SecOptions.Condition), false);
+                new getData_setting(GettingDataWay.Filter, t.SecOptions.Condition), false);
             if (whereIndex > 0)
             {
                 if (orderIndex > 0)
@@ -339,7 +339,7 @@ namespace velleno
             string sql = cmd.CommandText;
             int whereIndex = DbHelper.getSqlKeywordIndex(sql, "where");
             KeyValuePair<string, DbParameterCollection> pair = getCmdByDataReader(t.ID, "ID",
-                new getData_setting(GettingDataWay.FromFilter, t.SecOptions.Condition), false);
+                new getData_setting(GettingDataWay.Filter, t.SecOptions.Condition), false);
             // delete 不会有 order
             if (whereIndex > 0)
                 sql += " and not ID in (" + pair.Key + ")";
@@ -420,7 +420,7 @@ namespace velleno
             SortSetting ss = new SortSetting(SortAccording.LastModified, "LastModified", SortDirection.Descending);
             FilterCondition fc = new FilterCondition();
             fc.FieldName = fieldName;
-            fc.Operator = CondOperator.IsNotNull;
+            fc.Operator = CondOperator.不等于;
             fc.Value1 = null;
             // This changes the caller's filter by adding an is-not-null condition on the field. An
             // "And" is added only when there is an earlier condition to join it to.
@@ -484,7 +484,7 @@ namespace velleno
                 Field sourceField = Fields.getField(f.TempletId, cond.TargetField);
                 if (sourceField == null) return null;
                 string finalFieldValue;
-                if (sourceField.DataType == DataType.BaseAttribute)
+                if (sourceField.DataType == DataType.Attribute)
                 {
                     switch (sourceField.Argument)
                     {
@@ -531,12 +531,12 @@ namespace velleno
                 }
                 else
                 {
-                    if (sourceField.DataType == DataType.FormulaField)
+                    if (sourceField.DataType == DataType.Formula)
                     {
                         if (!ComputeFormulaValue(sourceField, new DataTable(), fid_condValues, out finalFieldValue))
                             return null;
                     }
-                    else if (sourceField.DataType == DataType.QueryField)
+                    else if (sourceField.DataType == DataType.Query)
                     {
                         if (!ComputeQueryValue(sourceField, new DataTable(), fid_condValues, out finalFieldValue))
                             return null;
@@ -564,7 +564,7 @@ namespace velleno
                 if (subAc != null)
                     fc.TargetAcDelimiterChars = sourceField.AutoComplete.Value.DelimiterChars;
                 fc.Operator = cond.Operator;
-                if (sourceField.DataType == DataType.BoolType)
+                if (sourceField.DataType == DataType.YesNo)
                 {
                     // Boolean fields must parse as booleans, or no value is produced at all.
                     if (!Util.TryParseBool(finalFieldValue, out fc.BoolValue))
@@ -594,7 +594,7 @@ namespace velleno
             SortSetting ss;
             switch (ac.ResultMode)
             {
-                case QueryResultMode.Collapse:
+                case QueryResultMode.Top1:
                     // Collapse returns one value, the first after sorting. A sort field that is
                     // not an attribute falls back to creation-time sorting.
                     if (Fields.IsAttrField(ac.SortField))
@@ -602,7 +602,7 @@ namespace velleno
                     else
                         ss = new SortSetting(SortAccording.CreationTime, ac.SortField, ac.SortDirection);//模板的非基础属性字段无法被折叠
                     return getFieldValues(filter, ac.FieldName, ss, 1, true, false);
-                case QueryResultMode.Compute:
+                case QueryResultMode.Statistics:
                     Templet t = Templets.getTemplet(ac.TempletTable);
                     if (t == null) return null;
                     Field field = Fields.getField(t.ID, ac.FieldName);
@@ -623,7 +623,7 @@ namespace velleno
                         if (Util.IsDbNullOrNull(value)) return null;
                         return new string[] { Util.ObjectToString(value) };
                     }
-                case QueryResultMode.Statistic:
+                case QueryResultMode.Count:
                     d = DatabaseFactory.CreateDatabase();
                     pair = GenerateCommand(d, Templets.getTempletById(filter.TempletID), null, filter, false);
                     using (DbCommand cmd = pair.Key)

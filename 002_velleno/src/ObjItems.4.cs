@@ -23,7 +23,7 @@ namespace velleno
 
             Dictionary<string, string> dic = new Dictionary<string, string>();
             if (sort == null)
-                sort = new SortSetting(SortAccording.Standard, "LastModified", SortDirection.Descending);
+                sort = new SortSetting(SortAccording.LastModified, "LastModified", SortDirection.Descending);
 
             Field sortField = getSortField(sort, t);
             KeyValuePair<DbCommand, List<Field>> kv = GenerateCommand(db, t, sort, filter, ignorePower);
@@ -78,9 +78,9 @@ namespace velleno
                             if (dic.Count > count)
                                 break;
                         }
-                    else if (type != DataType.Connect2 && type != DataType.Connect3)
+                    else if (type != DataType.Photo && type != DataType.File)
                     {
-                        if (type == DataType.Coll)
+                        if (type == DataType.HyperLink)
                         {
                             string uid;
                             // A filter value containing a CJK ideograph selects the second '|'
@@ -115,7 +115,7 @@ namespace velleno
 
                                 // Quotiety values keep their raw text; every other format is
                                 // re-rendered, so the list matches what is displayed.
-                                if (format.SpecialFormat == NumSpecialFormat.Quotiety)
+                                if (format.SpecialFormat == NumSpecialFormat.Percent)
                                     str = val.ToString();
                                 else
                                     str = Comm.getDoubleTxt(Convert.ToDecimal(val), format, false);
@@ -130,11 +130,11 @@ namespace velleno
                             // Resolved to the real field so that the Name and rich-text checks use
                             // the underlying field's settings.
                             f = Fields.getRealField(f);
-                            bool removeHtml = f.DataType == DataType.String && f.EnEditor;
+                            bool removeHtml = f.DataType == DataType.Text && f.EnEditor;
                             while (r.Read())
                             {
                                 string str = Util.ObjectToString(r[fieldName]);
-                                if (f.DataType == DataType.Name)
+                                if (f.DataType == DataType.MultipleList)
                                     str = str.Trim('|').Replace('|', '、');
                                 else if (removeHtml)
                                     str = Util.ClearHtmlTages(str, false);
@@ -215,9 +215,9 @@ namespace velleno
                 case SortAccording.Field:
                     return Fields.getField(t.ID, sort.SortExpression);
                 case SortAccording.Code:
-                case SortAccording.Standard:
+                case SortAccording.LastModified:
                 case SortAccording.Creator:
-                case SortAccording.Modify:
+                case SortAccording.LastMender:
                     return Fields.getField(t.ID, sort.According.ToString());
                 default:
                     throw new Exception("意外的SortAccording枚举值！");
@@ -490,7 +490,7 @@ namespace velleno
             string msg;
             if (t == null)
                 msg = "相关的模板已被删除！";
-            else if (Comm.Vars.DatabaseType == DatabaseType.SqlServer && errMessage == "内存溢出")
+            else if (Comm.Vars.DatabaseType == DatabaseType.SQLServer && errMessage == "内存溢出")
                 msg = "可能由于《" + t.Name + "》中存在包含了日文片假名的记录，导致搜索出错。请去掉日文片假名字符后再试！";
             else
                 msg = "数据读取错误，可能由于《" + t.Name + "》中存在无效的公式或查询类型字段。错误详情：" + errMessage;

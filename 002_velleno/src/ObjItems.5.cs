@@ -175,7 +175,7 @@ namespace velleno
                                                 VarSetting vargument = sf.Argument as VarSetting;
                                                 switch (vargument.VariableType)
                                                 {
-                                                    case Variable.当前日期时间:
+                                                    case Variable.Now:
                                                         sqlValuesStr2 += Time.getSqlTimeString(DateTime.Now);
                                                         break;
                                                     default:
@@ -184,11 +184,11 @@ namespace velleno
                                                 }
                                                 break;
                                             case DataType.Text:
-                                            case DataType.Memo:
+                                            case DataType.SpecialText:
                                             case DataType.File:
                                                 sqlValuesStr2 += "'" + sf.DefaultVal.Replace("'", "''") + "'";
                                                 break;
-                                            case DataType.Int:
+                                            case DataType.Numeric:
                                                 sqlValuesStr2 += sf.DefaultVal;
                                                 break;
                                             case DataType.DateTime:
@@ -202,12 +202,12 @@ namespace velleno
                                                     defTime = DateTime.Parse(sf.DefaultVal);      //会抛出异常
                                                 sqlValuesStr2 += Time.getSqlTimeString(defTime);
                                                 break;
-                                            case DataType.Choose:
+                                            case DataType.MultipleList:
                                                 // Choice values are stored wrapped in bars, e.g. a
                                                 // default "a|b" becomes '|a|b|'.
                                                 sqlValuesStr2 += "'|" + sf.DefaultVal.Trim('|') + "|'";
                                                 break;
-                                            case DataType.Bool:
+                                            case DataType.YesNo:
                                                 bool bol;
                                                 // An unparseable default counts as false.
                                                 if (!Util.TryParseBool(sf.DefaultVal, out  bol))
@@ -217,7 +217,7 @@ namespace velleno
                                                 else
                                                     sqlValuesStr2 += (bol ? "1" : "0");
                                                 break;
-                                            case DataType.Relate:
+                                            case DataType.HyperLink:
                                                 // A relate default "text|id" is split into its two
                                                 // parts; a single value is used for both, e.g. "7"
                                                 // is stored as '7|7'.
@@ -377,7 +377,7 @@ namespace velleno
                         {
                             // Loads the current user's details before the permission check below.
                             Users.getUserInfo(Util.getCurrentUserName(), false);
-                            if (!Power.FlowOperable(objItem.TempletId, objItem.ID, Users.getCurrentUser(), FlowOperate.Mend))
+                            if (!Power.FlowOperable(objItem.TempletId, objItem.ID, Users.getCurrentUser(), FlowOperate.Edit))
                                 throw new Exception("流程当前状态下不允许您编辑！");
 
                             DateTime balanceTime = flowAttrs.EndTime ?? Time.MaxTime;
@@ -535,7 +535,7 @@ namespace velleno
                                         break;
                                     default:
                                         fieldValTxt = Util.ObjectToString(val);
-                                        if (f.DataType == DataType.Choose)
+                                        if (f.DataType == DataType.MultipleList)
                                             fieldValTxt = fieldValTxt.Trim('|').Replace('|', '、');
                                         else if (f.IsRichText)
                                         {
@@ -563,7 +563,7 @@ namespace velleno
                             if (Enum.IsDefined(typeof(Variable), varName))
                             {
                                 Variable varEnum = (Variable)Enum.Parse(typeof(Variable), varName);
-                                if (varEnum == Variable.当前日期时间)
+                                if (varEnum == Variable.Now)
                                     return Time.getTimeText(DateTime.Now, Time.CN_Date);
                                 else
                                     return getVariableValue(varEnum, null);

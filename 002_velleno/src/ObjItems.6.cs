@@ -37,7 +37,7 @@ namespace velleno
             if (records.Count == 0) return new List<ObjIndex>();
 
             //权限检查
-            if (!HttpContext.Current.Request.IsAuthenticated && Power.getTempletPower(tid).MainPower < OperatePower.Submit)
+            if (!HttpContext.Current.Request.IsAuthenticated && Power.getTempletPower(tid).MainPower < OperatePower.Write)
             {
                 throw new Exception("没有权限！");
             }
@@ -414,13 +414,13 @@ namespace velleno
                 // error.
                 case DbType.Boolean: return Util.TryParseBool(strValue, out b) ? b : false;
                 case DbType.String:
-                    if (f.DataType == DataType.ForeignMul)
+                    if (f.DataType == DataType.MultipleList)
                     {
                         // Multi-foreign values are stored with one leading and one trailing bar,
                         // e.g. "3|5" or "|3|5|" becomes "|3|5|".
                         return '|' + strValue.Trim('|') + '|';
                     }
-                    if (f.DataType == DataType.PairEnum)
+                    if (f.DataType == DataType.HyperLink)
                     {
                         string[] vals = strValue.Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
                         // Pair enums keep only the first two parts: "a|b|c" becomes "a|b", and a
@@ -680,7 +680,7 @@ namespace velleno
                 //查询模板内的记录
                 Templet t = Templets.getTempletById(setting.TempletId);
                 // A workflow that forbids data operations gives null rather than an empty list.
-                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Cannot) return null;
+                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) return null;
 
                 if (sort == null)
                 {

@@ -45,9 +45,9 @@ namespace velleno
                 TempletPower tp = Power.getTempletPower(tempid);
                 switch (tp.MainPower)
                 {
-                    case OperatePower.Forbid: return new KeyValuePair<DbCommand, List<Field>>(db.GetSqlStringCommand("select * from [" + t.TableName + "] where 1 <> 1"), new List<Field>());
-                    case OperatePower.ReadSelf: cmd = "select * from [" + t.TableName + "] where SecLevel <= " + tp.ReadPower; break;
-                    case OperatePower.ReadWriteSelf:
+                    case OperatePower.None: return new KeyValuePair<DbCommand, List<Field>>(db.GetSqlStringCommand("select * from [" + t.TableName + "] where 1 <> 1"), new List<Field>());
+                    case OperatePower.Read: cmd = "select * from [" + t.TableName + "] where SecLevel <= " + tp.ReadPower; break;
+                    case OperatePower.Write:
                         if (tp.ReadPower > -1)
                             if (tp.AdminMadeByOther)
                                 cmd = "select * from [" + t.TableName + "] where 1 = 1";
@@ -56,7 +56,7 @@ namespace velleno
                         else
                             cmd = "select * from [" + t.TableName + "] where 1 <> 1";
                         break;
-                    case OperatePower.ReadAll: cmd = "select * from [" + t.TableName + "] where 1 = 1"; break;
+                    case OperatePower.All: cmd = "select * from [" + t.TableName + "] where 1 = 1"; break;
                     default: throw new Exception("意外的模板权限枚举值！");
                 }
             }
@@ -79,9 +79,9 @@ namespace velleno
                         bool isV1FieldCode = !isV1Empty && Regs.FieldCode.IsMatch(cond.Value1);
                         if (isV1Empty)
                         {
-                            if (co == CondOperator.Greater || co == CondOperator.GreaterEqual || co == CondOperator.Less || co == CondOperator.LessEqual)
+                            if (co == CondOperator.大于 || co == CondOperator.大于等于 || co == CondOperator.小于 || co == CondOperator.小于等于)
                                 throw new Exception("条件" + cond.CondIndex + "设置不完整！");
-                            if (String.IsNullOrEmpty(v2) && co == CondOperator.Section)
+                            if (String.IsNullOrEmpty(v2) && co == CondOperator.介于)
                                 throw new Exception("条件" + cond.CondIndex + "设置不完整！");
                         }
 
@@ -91,7 +91,7 @@ namespace velleno
                         Field f1 = Fields.getField(tempid, cond.FieldName);
                         if (f1 == null)
                             throw new Exception("筛选条件所涉及的字段之一已不存在！");
-                        if (f1.IsDynamicType && co != CondOperator.SortDescendingStr && co != CondOperator.SortDescending && !listFields.Contains(f1))
+                        if (f1.IsDynamicType && co != CondOperator.最小的 && co != CondOperator.最大的 && !listFields.Contains(f1))
                             listFields.Add(f1);
                         if (isV1FieldCode)
                         {
@@ -103,21 +103,21 @@ namespace velleno
                         }
 
                         DbType dt = Fields.getDbtype(f1);
-                        bool isKeyWord = Fields.getDataType(f1) == DataType.KeyWord;
+                        bool isKeyWord = Fields.getDataType(f1) == DataType.MultipleList;
 						string filterVal1 = Util.filterForLikeSQL(v1);
                         if (isKeyWord) filterVal1 = "|" + filterVal1 + "|";
 
                         switch (co)
                         {
-                            case CondOperator.Include:
-                            case CondOperator.NotInclude:
+                            case CondOperator.包含:
+                            case CondOperator.不包含:
                                 Field field = Fields.getRealField(f1);
                                 if (field.AutoComplete != null && !String.IsNullOrEmpty(field.AutoComplete.Value.DelimiterChars))  // 做区分符号处理
                                 {
                                     string pName = "P" + Util.RanCode(4);
                                     string delimiter = field.AutoComplete.Value.DelimiterChars;
                                     string fieldName = f1.FieldName;
-                                    string not = co == CondOperator.NotInclude ? "not " : "";
+                                    string not = co == CondOperator.不包含 ? "not " : "";
                                     if (isV1FieldCode)
                                         cm = not + "(" + fieldName + " = " + v1 + " or " + fieldName + " like " + v1 + " + '[" + delimiter + "]%' or " + fieldName + " like '%[" + delimiter + "]' + " + v1 + " or " + fieldName + " like '%[" + delimiter + "]' + " + v1 + " + '[" + delimiter + "]%')";
                                     else
@@ -128,12 +128,12 @@ namespace velleno
                                     break;
                                 }
                                 if (isV1FieldCode)
-                                    cm += (co == CondOperator.NotInclude ? " not" : "") + " like '%' + " + v1 + " + '%'";
+                                    cm += (co == CondOperator.不包含 ? " not" : "") + " like '%' + " + v1 + " + '%'";
                                 else
-                                    cm += (co == CondOperator.NotInclude ? " not" : "") + " like '%" + filterVal1 + "%'";
+                                    cm += (co == CondOperator.不包含 ? " not" : "") + " like '%" + filterVal1 + "%'";
                                 break;
-                            case CondOperator.HeadInclude:
-                            case CondOperator.TailInclude:
+                            case CondOperator.始于:
+                            case CondOperator.止于:
                                 if (!isV1Empty)
                                 {
                                     if (isKeyWord || dt == DbType.DateTime || dt is DbType.Double or DbType.Decimal)
@@ -141,11 +141,11 @@ namespace velleno
                                         if (isKeyWord)
                                         {
                                             if (isV1FieldCode)
-                                                cm += co == CondOperator.HeadInclude ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
+                                                cm += co == CondOperator.始于 ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
                                             else
                                             {
                                                 cm += " like @" + p1;
-                                                string pValue = co == CondOperator.HeadInclude ? "|" + v1 + "%" : "%" + v1 + "|";
+                                                string pValue = co == CondOperator.始于 ? "|" + v1 + "%" : "%" + v1 + "|";
                                                 db.AddInParameter(dbCmd, p1, DbType.String, pValue);
                                             }
 
@@ -155,19 +155,19 @@ namespace velleno
 											if (isV1FieldCode)
 											{
 												if (Fields.getDbtype(f2) == DbType.DateTime)
-													cm += (co == CondOperator.HeadInclude ? " >= " : " <= ") + v1;
+													cm += (co == CondOperator.始于 ? " >= " : " <= ") + v1;
 												else
-													cm += co == CondOperator.HeadInclude ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
+													cm += co == CondOperator.始于 ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
 											}
 											else
 											{
 												DateTime date;
 												if (!DateTime.TryParse(v1, out date))
 													throw new Exception("条件" + cond.CondIndex + "中必须输入有效的日期或时间值！");
-												if (co == CondOperator.TailInclude && Util.onlyDatePart(date))
+												if (co == CondOperator.止于 && Util.onlyDatePart(date))
 													//如果只有日期部分，则截止时应在那天的最后一个时刻
 													date = new DateTime(date.Year, date.Month, date.Day, 23, 59, 59);
-												cm += (co == CondOperator.HeadInclude ? " >= " : " <= ") + Time.getSqlTimeString(date);
+												cm += (co == CondOperator.始于 ? " >= " : " <= ") + Time.getSqlTimeString(date);
 											}
 										}
                                         else //双精度型字段头尾匹配
@@ -175,16 +175,16 @@ namespace velleno
                                             if (isV1FieldCode)
                                             {
                                                 if (Fields.getDbtype(f2) is DbType.Double or DbType.Decimal)
-                                                    cm += (co == CondOperator.HeadInclude ? " >= " : " <= ") + v1;
+                                                    cm += (co == CondOperator.始于 ? " >= " : " <= ") + v1;
                                                 else
-                                                    cm += co == CondOperator.HeadInclude ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
+                                                    cm += co == CondOperator.始于 ? " like '|' + " + v1 + " + '%'" : " like '%' + " + v1 + " + '|'";
                                             }
                                             else
                                             {
                                                 double d;
                                                 if (!Double.TryParse(v1, out d))
                                                     throw new Exception("条件" + cond.CondIndex + "中只能输入数字作为搜索关键字！");
-                                                cm += (co == CondOperator.HeadInclude ? " >= @" : " <= @") + p1;
+                                                cm += (co == CondOperator.始于 ? " >= @" : " <= @") + p1;
                                                 db.AddInParameter(dbCmd, p1, DbType.Double, d);
                                             }
                                         }
@@ -192,11 +192,11 @@ namespace velleno
                                     }
                                 }
                                 if (isV1FieldCode)
-                                    cm += co == CondOperator.HeadInclude ? " like " + v1 + " + '%'" : " like '%' + " + v1;
+                                    cm += co == CondOperator.始于 ? " like " + v1 + " + '%'" : " like '%' + " + v1;
                                 else
-                                    cm += co == CondOperator.HeadInclude ? " like '" + filterVal1 + "%'" : " like '%" + filterVal1 + "'";
+                                    cm += co == CondOperator.始于 ? " like '" + filterVal1 + "%'" : " like '%" + filterVal1 + "'";
                                 break;
-                            case CondOperator.Equal:
+                            case CondOperator.等于:
                                 if (isV1FieldCode)
                                     if (isKeyWord) cm += " = '|' + " + v1 + " + '|'";
                                     else cm += " = " + v1;
@@ -242,7 +242,7 @@ namespace velleno
                                             break;
                                     }
                                 break;
-                            case CondOperator.NotEqual:
+                            case CondOperator.不等于:
                                 if (isV1FieldCode)
                                     if (isKeyWord) cm += " <> '|' + " + v1 + " + '|'";
                                     else cm += " <> " + v1;
@@ -286,7 +286,7 @@ namespace velleno
                                             break;
                                     }
                                 break;
-                            case CondOperator.Section:
+                            case CondOperator.介于:
 								bool isV2FieldCode = !string.IsNullOrEmpty(cond.Value2) && Regs.FieldCode.IsMatch(cond.Value2);
 								bool isV2Empty = string.IsNullOrEmpty(v2);
 								if (isV2FieldCode)
@@ -413,10 +413,10 @@ namespace velleno
 										break;
 								}
 								break;
-							case CondOperator.Greater:
-							case CondOperator.GreaterEqual:
-							case CondOperator.Less:
-							case CondOperator.LessEqual:
+							case CondOperator.大于:
+							case CondOperator.大于等于:
+							case CondOperator.小于:
+							case CondOperator.小于等于:
 								if (isV1FieldCode)
 									cm += getQueryOperator(co) + v1;
 								else
@@ -432,7 +432,7 @@ namespace velleno
                                             DateTime date;
                                             if (!DateTime.TryParse(v1, out date))
                                                 throw new Exception("条件" + cond.CondIndex + "中必须输入有效的日期或时间值！");
-                                            if (co == CondOperator.Greater || co == CondOperator.LessEqual)
+                                            if (co == CondOperator.大于 || co == CondOperator.小于等于)
                                             {
                                                 if (Util.onlyDatePart(date))
                                                     //如果指定了日期而省略了时间，则时间范围应为该日期的0：00到23：59分
@@ -447,13 +447,13 @@ namespace velleno
 											break;
 									}
 								break;
-							case CondOperator.ContainSubstr:
-							case CondOperator.NotContainSubstr:
+							case CondOperator.包含于:
+							case CondOperator.不包含于:
 								if (!String.IsNullOrEmpty(cond.TargetAcDelimiterChars))
 								{
 									string delimiter = cond.TargetAcDelimiterChars;
 									string fieldName = f1.FieldName;
-									string not = co == CondOperator.NotContainSubstr ? "not " : "";
+									string not = co == CondOperator.不包含于 ? "not " : "";
 									if (isV1FieldCode)
 										cm = not + "(" + fieldName + " = " + v1 + " or " + v1 + " like " + fieldName + " + '[" + delimiter + "]%' or " + v1 + " like '%[" + delimiter + "]' + " + fieldName + " or " + v1 + " like '%[" + delimiter + "]' + " + fieldName + " + '[" + delimiter + "]%')";
 									else
@@ -470,21 +470,21 @@ namespace velleno
 									}
 								}
 								else if (isV1FieldCode)
-									cm = v1 + (co == CondOperator.NotContainSubstr ? " not" : "") + " like '%' + [" + cond.FieldName + "] + '%'";
+									cm = v1 + (co == CondOperator.不包含于 ? " not" : "") + " like '%' + [" + cond.FieldName + "] + '%'";
 								else
 								{
 									string p = "P" + Util.RanCode(4);
-									cm = "@" + p + (co == CondOperator.NotContainSubstr ? " not" : "") + " like '%' + [" + cond.FieldName + "] + '%'";
+									cm = "@" + p + (co == CondOperator.不包含于 ? " not" : "") + " like '%' + [" + cond.FieldName + "] + '%'";
 									db.AddInParameter(dbCmd, p, DbType.String, v1);
 								}
 								break;
-							case CondOperator.SortDescendingStr:
-							case CondOperator.SortDescending:
+							case CondOperator.最小的:
+							case CondOperator.最大的:
 								int topCount;
 								if (!int.TryParse(v1, out topCount))
 									throw new Exception("条件" + cond.CondIndex + "中只能输入数字作为搜索关键字！");
-								string topQueryField = co == CondOperator.SortDescending ? " order by [" + cond.FieldName + "] desc" : " order by [" + cond.FieldName + "]";
-								if (!cond.FieldName.Equals("ID", StringComparison.OrdinalIgnoreCase)) topQueryField += co == CondOperator.SortDescending ? ",ID desc" : ",ID";
+								string topQueryField = co == CondOperator.最大的 ? " order by [" + cond.FieldName + "] desc" : " order by [" + cond.FieldName + "]";
+								if (!cond.FieldName.Equals("ID", StringComparison.OrdinalIgnoreCase)) topQueryField += co == CondOperator.最大的 ? ",ID desc" : ",ID";
 								if (f1.IsDynamicType)
 								{
 									//1、构造达到排序效果的语句
@@ -513,7 +513,7 @@ namespace velleno
 						if (j == 0)	condition = cmds[j];
 						else
 						{
-							LogicOperator lo = filter.LogicOperators.Count > j - 1 ? filter.LogicOperators[j - 1] : LogicOperator.OR;
+							LogicOperator lo = filter.LogicOperators.Count > j - 1 ? filter.LogicOperators[j - 1] : LogicOperator.Or;
 							condition = "(" + condition + " " + lo + " " + cmds[j] + ")";
 						}
 					}

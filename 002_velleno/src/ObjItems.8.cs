@@ -186,10 +186,10 @@ namespace velleno
                         }
                     }
                     break;
-                case SortAccording.CreatedTime:
-                case SortAccording.LastModifiedTime:
-                case SortAccording.CreatedUserID:
-                case SortAccording.LastModifiedUserID:
+                case SortAccording.CreationTime:
+                case SortAccording.LastModified:
+                case SortAccording.Creator:
+                case SortAccording.LastMender:
                     Dictionary<int, StringBuilder> tsIDs = getTemplet_ids(indexes);
                     foreach (KeyValuePair<int, StringBuilder> pair in tsIDs)
                     {

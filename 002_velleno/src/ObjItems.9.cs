@@ -19,7 +19,7 @@ namespace velleno
             SortSetting setting2 = strFields.Equals("ID", StringComparison.OrdinalIgnoreCase) ? null : setting.SortSetting;
             switch (setting.Way)
             {
-                case GettingDataWay.ByTemplet:
+                case GettingDataWay.Templet:
                     Templet templet = Templets.getTempletById(tid);
 
                     KeyValuePair<DbCommand, List<Field>> cmdKvp = GenerateCommand(null, templet, setting2, setting.Filters, setting.IgnorePower);
@@ -42,7 +42,7 @@ namespace velleno
                         ProcessReadProtect(templet, cmdKvp.Key);
 
                     return new KeyValuePair<string, DbParameterCollection>(cmdKvp.Key.CommandText, cmdKvp.Key.Parameters);
-                case GettingDataWay.ByDir:
+                case GettingDataWay.Directory:
                     int dirid = (int)setting.Argument;
                     templet = Templets.getTempletById(tid);
 
@@ -75,7 +75,7 @@ namespace velleno
                         ProcessReadProtect(templet, cmdKvp.Key);
 
                     return new KeyValuePair<string, DbParameterCollection>(cmdKvp.Key.CommandText, cmdKvp.Key.Parameters);
-                case GettingDataWay.ByFilter:
+                case GettingDataWay.Filter:
                     List<Filter> filters = new List<Filter> { (Filter)setting.Argument };
                     if (setting.Filters != null)
                         filters.AddRange(setting.Filters);
@@ -101,7 +101,7 @@ namespace velleno
                         ProcessReadProtect(templet, cmdKvp.Key);
 
                     return new KeyValuePair<string, DbParameterCollection>(cmdKvp.Key.CommandText, cmdKvp.Key.Parameters);
-                case GettingDataWay.ByFilterName:
+                case GettingDataWay.FilterReference:
                     KeyValuePair<int, string> tid_filterName = (KeyValuePair<int, string>)setting.Argument;
                     templet = Templets.getTempletById(tid_filterName.Key);
 
@@ -115,16 +115,16 @@ namespace velleno
                         return new KeyValuePair<string, DbParameterCollection>(sql, null);
 
                     setting = (getData_setting)Util.FullClone(setting);
-                    setting.Way = GettingDataWay.ByFilter;
+                    setting.Way = GettingDataWay.Filter;
                     setting.Argument = filter;
 
                     return getCmdByDataReader(tid, strFields, setting, protectProcess);
-                case GettingDataWay.ByInnerLink:
+                case GettingDataWay.InnerLink:
                     InnerLink innerLink = (InnerLink)setting.Argument;
 
                     switch (innerLink.Target)
                     {
-                        case InnerLinkTarget.Templet:
+                        case InnerLinkTarget.QueryResults:
                             templet = Templets.getTemplet(innerLink.TempletTable);
                             if (templet == null)
                                 throw new Exception("链接已失效：链接目标已被删除！");
@@ -168,7 +168,7 @@ namespace velleno
                                         s.TargetAcDelimiterChars = targetField.AutoComplete.Value.DelimiterChars;
                                     }
 
-                                    if (sourceField.DataType == DataType.Bool)
+                                    if (sourceField.DataType == DataType.YesNo)
                                     {
                                         bool boolValue;
                                         if (bool.TryParse(c.CondValue, out boolValue))
@@ -186,20 +186,20 @@ namespace velleno
                             }
 
                             setting = (getData_setting)Util.FullClone(setting);
-                            setting.Way = GettingDataWay.ByFilter;
+                            setting.Way = GettingDataWay.Filter;
                             setting.Argument = filter;
 
                             return getCmdByDataReader(tid, strFields, setting, protectProcess);
-                        case InnerLinkTarget.Dir:
+                        case InnerLinkTarget.Directory:
                             setting = (getData_setting)Util.FullClone(setting);
-                            setting.Way = GettingDataWay.ByDir;
+                            setting.Way = GettingDataWay.Directory;
                             setting.Argument = (int)innerLink.TargetDirID;
 
                             return getCmdByDataReader(tid, strFields, setting, protectProcess);
                     }
 
                     throw new Exception("意外的InnerLinkTarget枚举值！");
-                case GettingDataWay.BySearch:
+                case GettingDataWay.Searching:
                     SearchSetting searchSetting = (SearchSetting)setting.Argument;
                     templet = Templets.getTempletById(tid);
 
@@ -211,7 +211,7 @@ namespace velleno
                         ProcessReadProtect(templet, cmd);
 
                     return new KeyValuePair<string, DbParameterCollection>(cmd.CommandText, cmd.Parameters);
-                case GettingDataWay.ByIndexes:
+                case GettingDataWay.Indexes:
                     List<ObjIndex> indexes = setting.Argument is Records ? ((Records)setting.Argument).ToIndexes() : (List<ObjIndex>)setting.Argument;
 
                     string sbIn;
@@ -289,7 +289,7 @@ namespace velleno
         /// </summary>
         public static void MoveToDir(string ids, int tid, int dirid)
         {
-            if (!Power.chkDirPower(dirid, OperatePower.Add) || !Power.Addable(tid, true))
+            if (!Power.chkDirPower(dirid, OperatePower.Write) || !Power.Addable(tid, true))
                 throw new Exception("没有权限！");
 
             Templet templet = Templets.getTempletById(tid);
@@ -323,7 +323,7 @@ namespace velleno
         /// <param name="setting">已装载对象索引的替代getData_setting类型的对象集</param>
         public static void MoveToDir(int tid, int dirid, getData_setting setting)
         {
-            if (!Power.chkDirPower(dirid, OperatePower.Add) || !Power.Addable(tid, true))
+            if (!Power.chkDirPower(dirid, OperatePower.Write) || !Power.Addable(tid, true))
                 throw new Exception("没有权限！");
 
             if (setting == null)
@@ -380,7 +380,7 @@ namespace velleno
 
             Templet templet = Templets.getTempletById(objItem.TempletId);
             if (!Power.Addable(templet.ID, false))
-                throw new Exception(Power.Protected(templet, Operate.Insert) ?
+                throw new Exception(Power.Protected(templet, Operate.Add) ?
                     templet.Name + " 的数据保护设置禁止添加记录！" : "没有权限！");
 
             foreach (KeyValuePair<Field, object> kvp in objItem.Data)
@@ -438,7 +438,7 @@ namespace velleno
         {
             if (!Power.Addable(objItem.TempletId, true))
                 throw new Exception("没有权限！");
-            if (!Power.chkDirPower(tarDirID, OperatePower.Add))
+            if (!Power.chkDirPower(tarDirID, OperatePower.Write))
                 throw new Exception("没有权限！");
 
             objItem.DirId = tarDirID;
@@ -459,7 +459,7 @@ namespace velleno
             Templet templet = Templets.getTempletById(tid);
             TempletPower tp = Power.getTempletPower(tid);
 
-            if (!Power.AllowOperate(objItem, Operate.Update, tp, templet))
+            if (!Power.AllowOperate(objItem, Operate.Edit, tp, templet))
                 throw new Exception("没有权限！");
 
             Field identyField = Fields.getField(tid, templet.FirstIdenField);
@@ -505,11 +505,11 @@ namespace velleno
 
             foreach (Field f in objItem.Data.Keys)
             {
-                if (templet.ViewSetting.ThumbSetting.HoverShowing.Contains(f.FieldName) && f.DataType != DataType.UploadPicture && Power.FieldReadable(f, tp))
+                if (templet.ViewSetting.ThumbSetting.HoverShowing.Contains(f.FieldName) && f.DataType != DataType.Photo && Power.FieldReadable(f, tp))
                     fields.Add(f);
             }
 
-            Fields.SortFields(fields, LayoutType.TableView);
+            Fields.SortFields(fields, LayoutType.DisplayTable);
 
             foreach (Field field in fields)
             {
@@ -597,7 +597,7 @@ namespace velleno
                             n += Util.CountCharsAsCHS(valueStr + f.Name) + 1;
                         }
                     }
-                    else if (f.DataType == DataType.UploadPicture || f.DataType == DataType.UploadFile)
+                    else if (f.DataType == DataType.Photo || f.DataType == DataType.File)
                     {
                         valueStr = objItem.Data[f] as string;
                         List<string> fileList = Util.SplitStringAsList(valueStr, new char[] { '|' }, false);
@@ -611,7 +611,7 @@ namespace velleno
 
                             if (pair.Length == 2)
                             {
-                                sb.Append("<a href='" + (f.DataType == DataType.UploadPicture ? "UploadPicts" : "UploadFiles")
+                                sb.Append("<a href='" + (f.DataType == DataType.Photo ? "UploadPicts" : "UploadFiles")
                                     + "/" + Comm.Vars.DatabaseType + "/" + pair[1] + "' rel='cb'>" + pair[0] + "</a>");
                                 sb.Append(i < fileList.Count - 1 ? "、" : " ");
                                 n += Util.CountCharsAsCHS(pair[0]) + 1;
@@ -641,7 +641,7 @@ namespace velleno
                 }
                 else
                 {
-                    if (f.DataType == DataType.UploadPicture || f.DataType == DataType.UploadFile)
+                    if (f.DataType == DataType.Photo || f.DataType == DataType.File)
                         continue;
 
                     if (f.DataType == DataType.Text && f.EnEditor)

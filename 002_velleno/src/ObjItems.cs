@@ -40,7 +40,7 @@ namespace velleno
                         // level.
                         sql = "select * from [" + tableName + "] where SecLevel <= " + tPower.ReadPower + " and ID = " + rid;
                         break;
-                    case OperatePower.MadeOnly:
+                    case OperatePower.Write:
                         // With read level -1 a MadeOnly user sees nothing; if AdminMadeByOther is
                         // set the plain ID query is kept.
                         if (tPower.ReadPower > -1)
@@ -103,7 +103,7 @@ namespace velleno
                 f = Fields.getRealField(f);
                 // Rich text and links are cut to 50 characters after removing HTML; shorter values
                 // keep their tags unless clearTagIfEnEditor is set.
-                if (f.IsRichText || f.DataType == DataType.Link)
+                if (f.IsRichText || f.DataType == DataType.Query)
                 {
                     String str = Util.ClearHtmlTages(iden, false);
                     if (str.Length > 50)
@@ -133,16 +133,16 @@ namespace velleno
 
             switch (f.DataType)
             {
-                case DataType.ShortText:
-                case DataType.SingleChoice:
-                case DataType.LongText:
+                case DataType.Text:
+                case DataType.SingleList:
+                case DataType.SpecialText:
                     return (String)value;
-                case DataType.Number:
-                case DataType.Computational:
+                case DataType.Numeric:
+                case DataType.Formula:
                     String txt;
                     // Number fields are always formatted as double; for calculated fields Argument
                     // holds the DbType of the result.
-                    DbType dt = f.DataType == DataType.Number ? System.Data.DbType.Double : (DbType)f.Argument;
+                    DbType dt = f.DataType == DataType.Numeric ? System.Data.DbType.Double : (DbType)f.Argument;
                     if (dt == DbType.Double)
                     {
                         try
@@ -177,16 +177,16 @@ namespace velleno
                         return Util.ObjectToString(value);
                     }
                     return txt;
-                case DataType.Date:
+                case DataType.DateTime:
                     return Time.getTimeText((DateTime)value, f.DateTimeType);
-                case DataType.MultiChoice:
+                case DataType.MultipleList:
                     // Multi-choice values are stored as |a|b|; the outer bars are removed and
                     // inner ones become the list separator.
                     return ((String)value).Trim(new char[]{'|'}).Replace('|', '、');
-                case DataType.Bool:
+                case DataType.YesNo:
                     return (bool)value ? "是": "否" ;
-                case DataType.AttachFile:
-                case DataType.AttachImage:
+                case DataType.File:
+                case DataType.Photo:
                     StringBuilder sb = new StringBuilder();
                     foreach (String li in Util.SplitStringAsList((String)value, new Char[]{'|'}, false))
                     {
@@ -210,19 +210,19 @@ namespace velleno
                     // The text after the first bar is the display text; if it is missing or empty
                     // the address itself is shown.
                     return "<a href='" + HttpUtility.HtmlAttributeEncode(link) + "' target='_blank'>" + HttpUtility.HtmlEncode((part.Length > 1 && part[1] != "") ? part[1] : part[0]) + "</a>";
-                case DataType.IDCode:
-                    return value is DateTime ? Time.getTimeText((DateTime)value, DateTimeType.Full) : (string)value;
-                case DataType.Manual:
+                case DataType.Variable:
+                    return value is DateTime ? Time.getTimeText((DateTime)value, DateTimeType.DateTime) : (string)value;
+                case DataType.Attribute:
                     BaseAttribute att = (BaseAttribute)f.Argument;
                     switch (att)
                     {
-                        case BaseAttribute.BuildTime:
+                        case BaseAttribute.LastModified:
                             return Time.getTimeText((DateTime)value, f.DateTimeType);
-                        case BaseAttribute.Security:
+                        case BaseAttribute.SecLevel:
                             // The security level is shown as an image named after its numeric
                             // value.
                             return "<img src='images/sec" + Convert.ToByte(value) + ".gif' />";
-                        case BaseAttribute.GUID:
+                        case BaseAttribute.ID:
                             return value.ToString();
                         default:
                             return (String)value;
@@ -255,7 +255,7 @@ namespace velleno
                 object value;
                 switch (f.DataType)
                 {
-                    case DataType.ShortText:
+                    case DataType.Text:
                         // A ContentLen of 0 or less means no length limit.
                         if (newIden.Length > f.ContentLen && f.ContentLen > 0)
                         {
@@ -263,7 +263,7 @@ namespace velleno
                         }
                         value = newIden;
                         break;
-                    case DataType.Number:
+                    case DataType.Numeric:
                         String unit = Fields.getUnit(f);
                         // A trailing unit, e.g. "12 kg", is removed before parsing so "12" is
                         // accepted.
@@ -280,7 +280,7 @@ namespace velleno
                             throw new Exception("输入无效！仅接受有效的数字值。");
                         }
                         break;
-                    case DataType.Date:
+                    case DataType.DateTime:
                         try
                         {
                             value = DateTime.Parse(newIden);
@@ -290,13 +290,13 @@ namespace velleno
                             throw new Exception("输入无效！仅接受有效的日期" + (f.DateTimeType == DateTimeType.Date ? "" : "和时间") + "类型值。");
                         }
                         break;
-                    case DataType.Bool:
+                    case DataType.YesNo:
                         bool bValue;
                         if (!Util.TryParseBool(newIden, out bValue))
                             bValue = false;
                         value = bValue;
                         break;
-                    case DataType.SingleChoice:
+                    case DataType.SingleList:
                         if (f.Options.Contains(newIden))
                         {
                             value = newIden;
@@ -306,7 +306,7 @@ namespace velleno
                             throw new Exception("指定的值不在预设的选项范围内！");
                         }
                         break;
-                    case DataType.MultiChoice:
+                    case DataType.MultipleList:
                         List<String> vals = Util.SplitStringAsList(newIden, new Char[]{'、', ','}, false);
                         foreach (String s in vals)
                         {
@@ -354,13 +354,13 @@ namespace velleno
             {
                 switch (f.DataType)
                 {
-                    case DataType.ShortText:
-                    case DataType.SingleChoice:
-                    case DataType.LongText:
-                    case DataType.RichText:
+                    case DataType.Text:
+                    case DataType.SingleList:
+                    case DataType.SpecialText:
+                    case DataType.Photo:
                         db.AddInParameter(cmd, "value", DbType.String, value);
                         break;
-                    case DataType.Number:
+                    case DataType.Numeric:
                         double dValue;
                         // A value that does not parse for a number or date field counts as not
                         // repeated instead of throwing.
@@ -368,12 +368,12 @@ namespace velleno
                             return false;
                         db.AddInParameter(cmd, "value", DbType.Double, dValue);
                         break;
-                    case DataType.Date:
+                    case DataType.DateTime:
                         if (!Util.IsDateTime(value))
                             return false;
                         db.AddInParameter(cmd, "value", DbType.DateTime, value);
                         break;
-                    case DataType.IDCode:
+                    case DataType.Variable:
                         db.AddInParameter(cmd, "value", Fields.getDbtype(f), value);
                         break;
                     // Types not listed are never checked for repeats and always report false.
@@ -402,24 +402,24 @@ namespace velleno
             {
                 switch (f.DataType)
                 {
-                    case DataType.ShortText:
-                    case DataType.SingleChoice:
-                    case DataType.LongText:
-                    case DataType.RichText:
+                    case DataType.Text:
+                    case DataType.SingleList:
+                    case DataType.SpecialText:
+                    case DataType.Photo:
                         db.AddInParameter(cmd, "value", DbType.String, value);
                         break;
-                    case DataType.Number:
+                    case DataType.Numeric:
                         double dValue;
                         if (!double.TryParse(value, out dValue))
                             return -1;
                         db.AddInParameter(cmd, "value", DbType.Double, dValue);
                         break;
-                    case DataType.Date:
+                    case DataType.DateTime:
                         if (!Util.IsDateTime(value))
                             return -1;
                         db.AddInParameter(cmd, "value", DbType.DateTime, value);
                         break;
-                    case DataType.IDCode:
+                    case DataType.Variable:
                         db.AddInParameter(cmd, "value", Fields.getDbtype(f), value);
                         break;
                     default:    //其他类型均不允许重复
@@ -458,11 +458,11 @@ namespace velleno
             String tn = (String)Templets.getAttribute(tid, "TableName");
             if (String.IsNullOrEmpty(tn) || f == null)
                 return false;
-            if (Comm.Vars.DatabaseType == DatabaseType.SqlServer) 
+            if (Comm.Vars.DatabaseType == DatabaseType.SQLServer) 
             {
                 // On SQL Server, attachment fields and short text without a length or longer than
                 // 4000 are skipped and reported as having no repeats.
-                if (f.DataType == DataType.AttachFile || f.DataType == DataType.AttachImage || (f.DataType == DataType.ShortText && (f.ContentLen < 1 || f.ContentLen > 4000)))
+                if (f.DataType == DataType.File || f.DataType == DataType.Photo || (f.DataType == DataType.Text && (f.ContentLen < 1 || f.ContentLen > 4000)))
                 {
                     //这两类字段类型在SQL中被映射为nvarchar(4000)，不能在group by中直接使用
                     return false;
@@ -564,7 +564,7 @@ namespace velleno
                         ps.AddRange(queryPart.Value);
                         processed.Add(f.ID);
                     }
-                    else if (f.DataType == DataType.Computational)  //计算类型字段
+                    else if (f.DataType == DataType.Formula)  //计算类型字段
                     {
                         #region 字段是计算公式类型
                         String formula = f.Formula;
@@ -582,7 +582,7 @@ namespace velleno
                                 {
                                     if (Fields.getDbtype(subf) is DbType.Double or DbType.Decimal && ! subExisted.Contains(im.Value))
                                     {
-                                        if (subf.DataType != DataType.Query || subf.Query.Value.ResultMode != QueryResultMode.Number)
+                                        if (subf.DataType != DataType.Query || subf.Query.Value.ResultMode != QueryResultMode.Count)
                                         {
                                             // On Access, null numeric operands are turned into 0
                                             // with iif so one empty field does not make the whole
@@ -605,14 +605,14 @@ namespace velleno
                                     // bracketed reference is rewritten once, tracked in
                                     // subExisted, because Replace already changes every occurrence
                                     // in the formula.
-                                    if ((subf.DataType == DataType.Number || subf.IsDynamicType) && !subExisted.Contains(im.Value))     //Oracle忽略nvl判断
+                                    if ((subf.DataType == DataType.Numeric || subf.IsDynamicType) && !subExisted.Contains(im.Value))     //Oracle忽略nvl判断
                                     {
                                         switch (subf.DataType)
                                         {
-                                            case DataType.Number:
+                                            case DataType.Numeric:
                                                 formula = formula.Replace(im.Value, "IsNull(" + im.Value + ",0)");
                                                 break;
-                                            case DataType.Computational:
+                                            case DataType.Formula:
                                                 // The nested call uses a fresh processed list, so
                                                 // its parameters are collected here even if the same
                                                 // field is expanded elsewhere.
@@ -635,7 +635,7 @@ namespace velleno
                                             case DataType.Query:
                                                 KeyValuePair<String, List<DbParameter>> queryPart = getQuerySql(subf, mainTabAlias);
                                                 formula = Fields.getDbtype(subf) is DbType.Double or DbType.Decimal
-                                                    ? (subf.Query.Value.ResultMode == QueryResultMode.Number
+                                                    ? (subf.Query.Value.ResultMode == QueryResultMode.Count
                                                         ? formula.Replace(im.Value, "cast((" + queryPart.Key + ") as float)")
                                                         : formula.Replace(im.Value, "IsNull((" + queryPart.Key + "),0)"))
                                                     : formula.Replace(im.Value, "(" + queryPart.Key + ")");

@@ -39,7 +39,7 @@ namespace velleno
                 {
                     string ids = "";
                     if (setting.InAllLowerDir) ids = Dirs.getSubDirIDs(setting.DirId);
-                    else if (Power.chkDirPower(setting.DirId, OperatePower.可读)) ids = setting.DirId.ToString();
+                    else if (Power.chkDirPower(setting.DirId, OperatePower.Read)) ids = setting.DirId.ToString();
                     // If there is no readable folder or no sub-folder ids, a condition that is
                     // always false is added, so the query returns no rows instead of dropping the
                     // folder filter.
@@ -103,7 +103,7 @@ namespace velleno
                 CondOperator cond = setting.CondOperator;
                 // 不属于 is searched as 包含 for building each term. The joining step below still reads
                 // the original operator, so the terms are joined with " and ".
-                if (cond == CondOperator.不属于) cond = CondOperator.包含;
+                if (cond == CondOperator.包含全部) cond = CondOperator.包含;
                 // With no keyword, only "equal" and "not equal" add a condition, meaning empty or
                 // not empty. For string fields an empty string counts as empty. Other operators
                 // leave the field unfiltered.
@@ -118,7 +118,7 @@ namespace velleno
                         else cmd.CommandText += " and " + field.FieldName + " is not null";
                     #endregion
                 }
-                else if (cond == CondOperator.在之间)
+                else if (cond == CondOperator.介于)
                 {
                     #region 指定字段使用“在...之间”条件 keywordList.Length != 2
                     // A range needs exactly two keywords, the lower and the upper bound.
@@ -187,9 +187,9 @@ namespace velleno
                         // editor, or for date, time, publish-time, enum and character types.
                         // Selector and user data-source types, and any type not listed, are
                         // rejected.
-                        if (realField.DataType == DataType.单行文本 || realField.DataType == DataType.多行文本) flag1 = realField.DataType == DataType.单行文本 && !realField.EnEditor;
-                        else if (realField.DataType == DataType.日期型 || realField.DataType == DataType.时间型 || realField.DataType == DataType.发布时间型 || realField.DataType == DataType.枚举型 || realField.DataType == DataType.字符型) flag1 = true;
-                        else if (realField.DataType == DataType.用户数据源型 || realField.DataType == DataType.数据选择器型 || realField.DataType == DataType.多级选择器型) flag1 = false;
+                        if (realField.DataType == DataType.Text || realField.DataType == DataType.MultipleList) flag1 = realField.DataType == DataType.Text && !realField.EnEditor;
+                        else if (realField.DataType == DataType.DateTime || realField.DataType == DataType.SpecialText || realField.DataType == DataType.Variable || realField.DataType == DataType.SingleList || realField.DataType == DataType.HyperLink) flag1 = true;
+                        else if (realField.DataType == DataType.Photo || realField.DataType == DataType.File || realField.DataType == DataType.Signature) flag1 = false;
                         if (!flag1) throw new Exception("不符合逻辑的搜索条件！");
                         
                         cmd.CommandText += " and [" + field.FieldName + "] between @p1 and @p2";
@@ -205,7 +205,7 @@ namespace velleno
                     {
                         bool flag1;
                         CondOperator cond1 = cond;
-                        if (cond1 == CondOperator.大于 || cond1 == CondOperator.小于 || cond1 == CondOperator.不小于 || cond1 == CondOperator.不大于)
+                        if (cond1 == CondOperator.大于 || cond1 == CondOperator.小于 || cond1 == CondOperator.大于等于 || cond1 == CondOperator.小于等于)
                             throw new Exception("不符合逻辑的搜索条件！");
                         if (!Util.TryParseBool(keyWord, out flag1)) throw new Exception("不符合逻辑的搜索条件！");
                         // On SQL Server the boolean is written into the text as a literal. Other
@@ -227,8 +227,8 @@ namespace velleno
                     else
                     {
                         DataType dataType = Fields.getDataType(field);
-                        bool isMultiple = dataType == DataType.多行文本;
-                        if ((dataType == DataType.数据选择器型 || dataType == DataType.用户数据源型 || dataType == DataType.多级选择器型) && cond != CondOperator.不包含 && cond != CondOperator.包含)
+                        bool isMultiple = dataType == DataType.MultipleList;
+                        if ((dataType == DataType.File || dataType == DataType.Photo || dataType == DataType.Signature) && cond != CondOperator.不包含 && cond != CondOperator.包含)
                         { throw new Exception("指定的字段只能使用“包含”或“不包含”的搜索模式！"); }
 
                         #region 日期、数字字段的开始/结束条件转为比较条件
@@ -236,10 +236,10 @@ namespace velleno
                         // <=, since LIKE on these types does not compare by value.
                         if (dbType == DbType.DateTime || dbType is DbType.Double or DbType.Decimal)
                         {
-                            if (cond == CondOperator.以开始)
-                                cond = CondOperator.不小于;
-                            else if (cond == CondOperator.以结束)
-                                cond = CondOperator.不大于;
+                            if (cond == CondOperator.始于)
+                                cond = CondOperator.大于等于;
+                            else if (cond == CondOperator.止于)
+                                cond = CondOperator.小于等于;
                         }
                         #endregion
 
@@ -321,21 +321,21 @@ namespace velleno
                                         }
                                     }
                                     break;
-                                case CondOperator.以开始:
-                                case CondOperator.以结束:
+                                case CondOperator.始于:
+                                case CondOperator.止于:
                                     // Multi-line values are matched inside "|" separators, so a
                                     // start or end match is anchored to a separator. This pattern
                                     // uses the raw keyword rather than the escaped one.
                                     if (isMultiple)
                                     {
                                         action += " like @" + pName;
-                                        string cnname = cond == CondOperator.以开始 ? "|" + wd + "%" : "%" + wd + "|";
+                                        string cnname = cond == CondOperator.始于 ? "|" + wd + "%" : "%" + wd + "|";
                                         db.AddInParameter(cmd, pName, DbType.String, cnname);
                                     }
                                     else
                                     {
                                         action += " like @" + pName;
-                                        db.AddInParameter(cmd, pName, DbType.String, cond == CondOperator.以开始 ? filteredWd + "%" : "%" + filteredWd);
+                                        db.AddInParameter(cmd, pName, DbType.String, cond == CondOperator.始于 ? filteredWd + "%" : "%" + filteredWd);
                                     }
                                     break;
                                 case CondOperator.等于:
@@ -384,8 +384,8 @@ namespace velleno
                                     break;
                                 case CondOperator.大于:
                                 case CondOperator.小于:
-                                case CondOperator.不小于:
-                                case CondOperator.不大于:
+                                case CondOperator.大于等于:
+                                case CondOperator.小于等于:
                                     switch (dbType)
                                     {
                                         case DbType.Double: case DbType.Decimal:
@@ -402,7 +402,7 @@ namespace velleno
                                                 // typed unit, so "> 2020-3-5" excludes the whole
                                                 // day. For < and >=, the start of the unit is used
                                                 // as it is.
-                                                if ((cond == CondOperator.大于 || cond == CondOperator.不大于) && dt.Second == 0)
+                                                if ((cond == CondOperator.大于 || cond == CondOperator.小于等于) && dt.Second == 0)
                                                 {
                                                     if (dt.Minute != 0) dt = new DateTime(dt.Year, dt.Month, dt.Day, dt.Hour, dt.Minute, 59);
                                                     else if (dt.Hour != 0) dt = new DateTime(dt.Year, dt.Month, dt.Day, dt.Hour, 59, 59);
@@ -416,7 +416,7 @@ namespace velleno
                                                 if (!int.TryParse(wd, out year) || year < Time.MinTime.Year || year > 2999)
                                                     throw new Exception("必须输入有效的日期或时间值！");
                                                 dt = new DateTime(year, 1, 1);
-                                                if (cond == CondOperator.大于 || cond == CondOperator.不大于)
+                                                if (cond == CondOperator.大于 || cond == CondOperator.小于等于)
                                                     dt = dt.AddYears(1).AddSeconds(-1);
                                             }
                                             action += getQueryOperator(cond) + Time.getSqlTimeString(dt);
@@ -437,7 +437,7 @@ namespace velleno
                                 // no keyword may match. They are joined with " or " otherwise, so
                                 // any keyword may match. This checks the operator the user chose,
                                 // because 不属于 has already been rewritten to 包含 in cond.
-                                if (setting.CondOperator == CondOperator.不包含 || setting.CondOperator == CondOperator.不等于 || setting.CondOperator == CondOperator.不属于)
+                                if (setting.CondOperator == CondOperator.不包含 || setting.CondOperator == CondOperator.不等于 || setting.CondOperator == CondOperator.包含全部)
                                     strSql.Append(" and ");
                                 else strSql.Append(" or ");
 
@@ -457,7 +457,7 @@ namespace velleno
             else if (flag)
             {
                 List<Field> fields = Fields.getFields(setting.TempletId, true, true);
-                fields.RemoveAll(f => f.DataType == DataType.数字型 || f.DataType == DataType.用户数据源型 || f.DataType == DataType.数据选择器型);
+                fields.RemoveAll(f => f.DataType == DataType.Numeric || f.DataType == DataType.Photo || f.DataType == DataType.File);
                 // With many fields and several keywords, only string fields are searched, to keep
                 // the number of LIKE terms in check. The term count is fields × keywords.
                 if (fields.Count > 15 && keyWordList.Length > 1)

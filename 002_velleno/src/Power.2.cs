@@ -97,7 +97,7 @@ namespace velleno
         private static TempletPower getRefTempletPower(int tid, int refTid, string userName)
         {
             TempletPower t = (TempletPower)getFreshTempletPower(refTid, userName);
-            if (t.MainPower == OperatePower.EditOnlyAssigned)
+            if (t.MainPower == OperatePower.Write)
             {
                 t.WritableAllFields = true;
                 if (t.EditConditions != null)
@@ -181,9 +181,9 @@ namespace velleno
                         if (!tps.TryGetValue(role, out p))
                             continue;
 
-                        if (p.MainPower == OperatePower.Deny)
+                        if (p.MainPower == OperatePower.None)
                             continue;
-                        if (p.MainPower == OperatePower.Admin)
+                        if (p.MainPower == OperatePower.All)
                             return getMaxTempletPower();
 
                         // The first granting role is taken as the base and later roles are merged
@@ -196,7 +196,7 @@ namespace velleno
                         // When two roles both edit only assigned records, their writable fields
                         // are unioned. A role with no edit condition removes the limit entirely;
                         // otherwise only that role's first condition is added.
-                        if (p.MainPower == OperatePower.EditOnlyAssigned && ntp.MainPower == OperatePower.EditOnlyAssigned)
+                        if (p.MainPower == OperatePower.Write && ntp.MainPower == OperatePower.Write)
                         {
                             if (!p.WritableAllFields && !ntp.WritableAllFields)
                             {
@@ -219,8 +219,8 @@ namespace velleno
                                     ntp.EditConditions.Add(first);
                             }
                         }
-                        else if (p.MainPower == OperatePower.EditOnlyAssigned &&
-                            ntp.MainPower < OperatePower.EditOnlyAssigned)
+                        else if (p.MainPower == OperatePower.Write &&
+                            ntp.MainPower < OperatePower.Write)
                         {
                             ntp.WritableAllFields = p.WritableAllFields;
                             ntp.WritableFieldIds = p.WritableFieldIds;
@@ -287,7 +287,7 @@ namespace velleno
                 return new TempletPower();
 
             // A merge that ends at Admin is swapped for the full power so every flag is set.
-            if (ntp.MainPower == OperatePower.Admin)
+            if (ntp.MainPower == OperatePower.All)
                 return getMaxTempletPower();
 
             return ntp;
@@ -312,7 +312,7 @@ namespace velleno
 
             {
                 tp = new TempletPower();
-                tp.MainPower = OperatePower.Admin;
+                tp.MainPower = OperatePower.All;
                 // Int32.MaxValue puts this read level above any role's level, so every record is
                 // readable.
                 tp.ReadPower = Int32.MaxValue;
@@ -347,7 +347,7 @@ namespace velleno
                 foreach (KeyValuePair<string, TempletPower> kvp in tps)
                 {
                     // Deny is never stored; a missing row for a role means Deny.
-                    if (kvp.Value.MainPower != OperatePower.Deny)
+                    if (kvp.Value.MainPower != OperatePower.None)
                         SetDataRow(powerTb, tid, kvp.Key, kvp.Value);
                 }
             }
@@ -365,7 +365,7 @@ namespace velleno
                 {
                     r.Delete();
                 }
-                if (tp.MainPower != OperatePower.Deny)
+                if (tp.MainPower != OperatePower.None)
                 {
                     // One power is written for every role and for the anonymous role alike.
                     string[] roles = Roles.GetAllRoles();
@@ -396,7 +396,7 @@ namespace velleno
                 }
                 foreach (KeyValuePair<int, TempletPower> kvp in tps)
                 {
-                    if (kvp.Value.MainPower != OperatePower.Deny)
+                    if (kvp.Value.MainPower != OperatePower.None)
                         SetDataRow(powerTb, kvp.Key, role, kvp.Value);
                 }
             }
@@ -414,7 +414,7 @@ namespace velleno
                 {
                     r.Delete();
                 }
-                if (tp.MainPower != OperatePower.Deny)
+                if (tp.MainPower != OperatePower.None)
                 {
                     // The role gets the same power on every template in the table.
                     foreach (DataRow r in Templets.Table.Rows)

@@ -29,7 +29,7 @@ namespace velleno
 				dr["EditCondition"] = DBNull.Value;
 
 			//只有可写权限且并非全部字段可写时才保存可写字段
-			if (tp.MainPower == OperatePower.CanWrite && !tp.IsAllFieldsWritable())
+			if (tp.MainPower == OperatePower.Write && !tp.IsAllFieldsWritable())
 				dr["WritableFields"] = Util.IntsToString(tp.WritableFieldIds, "|", true);
 			else
 				dr["WritableFields"] = DBNull.Value;
@@ -74,7 +74,7 @@ namespace velleno
 		public static bool Addable(int tid, TempletPower tp, bool ignoreProtect, WorkFlow workFlow)
 		{
 			// A workflow that does not process one record by add or update blocks adding at once.
-			if (workFlow != null && workFlow.DataOpera != DataOpera.ProcessOneDataAddOrUpdate) return false;
+			if (workFlow != null && workFlow.DataOpera != DataOpera.Enable) return false;
 
 			int? refFrom = tp.RefFrom;//如果是从其他表单添加数据过来
 			if (refFrom != null)
@@ -84,13 +84,13 @@ namespace velleno
 				var rt = Templets.getTempletById(refFrom.Value);
 				if (rt != null && rt.WorkFlow != null)
 				{
-					if (rt.WorkFlow.DataOpera != DataOpera.ProcessOneDataAddOrUpdate) return false;
+					if (rt.WorkFlow.DataOpera != DataOpera.Enable) return false;
 				}
 			}
 
 			// Adding needs more than read rights and the AllowAdd flag, whatever the protection
 			// setting says.
-			if (tp.MainPower <= OperatePower.CanRead || !tp.AllowAdd)
+			if (tp.MainPower <= OperatePower.Read || !tp.AllowAdd)
 			{
 				return false;
 			}
@@ -245,7 +245,7 @@ namespace velleno
 			// Negative directory ids always give full rights, without any role or user check.
 			if (dirid < 0)
 			{
-				return OperatePower.CanEdit;
+				return OperatePower.Write;
 			}
 			string userName = Util.getUserName();
 			if (string.IsNullOrEmpty(userName))
@@ -270,7 +270,7 @@ namespace velleno
 		{
 			if (getRolePowerForUser(userName).SysAdmin)
 			{
-				return OperatePower.CanEdit;
+				return OperatePower.Write;
 			}
 
 			// With directory rights switched off, a user may edit every directory as soon as they
@@ -282,10 +282,10 @@ namespace velleno
 					var tid = (int)dr["ID"];
 					if (Addable(tid, false)) //如果可以添加任一表单,则有完全权限
 					{
-						return OperatePower.CanEdit;
+						return OperatePower.Write;
 					}
 				}
-				return OperatePower.CanRead;
+				return OperatePower.Read;
 			}
 
 			var currDir = Dirs.getDirById(dirid);
@@ -294,18 +294,18 @@ namespace velleno
 			// A directory with no role entries is closed to everyone except its builder.
 			if (firstDp.Count == 0)
 			{
-				if (currDir != null && currDir.Builder == userName) return OperatePower.CanEdit;
-				return OperatePower.UserNotLogon;
+				if (currDir != null && currDir.Builder == userName) return OperatePower.Write;
+				return OperatePower.None;
 			}
 			// The builder gets full rights only when no role already holds CanEdit on this
 			// directory; if one does, the builder still has to reach it through a role.
-			if (!firstDp.ContainsValue(OperatePower.CanEdit) && currDir != null)
+			if (!firstDp.ContainsValue(OperatePower.Write) && currDir != null)
 			{
-				if (currDir.Builder == userName) return OperatePower.CanEdit;
+				if (currDir.Builder == userName) return OperatePower.Write;
 			}
 
 			//从角色中读取权限
-			OperatePower resultOp = OperatePower.UserNotLogon;
+			OperatePower resultOp = OperatePower.None;
 			foreach (string roleName in System.Web.Security.Roles.GetRolesForUser(userName))
 			{
 				// Keeps the highest power across all of the user's roles and stops early at
@@ -313,7 +313,7 @@ namespace velleno
 				if (firstDp.ContainsKey(roleName) && resultOp < firstDp[roleName])
 				{
 					resultOp = firstDp[roleName];
-					if (resultOp == OperatePower.CanEdit)
+					if (resultOp == OperatePower.Write)
 						return resultOp;
 				}
 			}
@@ -327,11 +327,11 @@ namespace velleno
 			// Anonymous users get no directory rights while directory rights are switched off.
 			if (role == "匿名用户" && !Sys.EnDirPower)
 			{
-				return OperatePower.UserNotLogon;
+				return OperatePower.None;
 			}
 			if (getRolePower(role).SysAdmin)
 			{
-				return OperatePower.CanEdit;
+				return OperatePower.Write;
 			}
 			if (Sys.EnDirPower)
 			{
@@ -340,14 +340,14 @@ namespace velleno
 				{
 					return op;
 				}
-				return OperatePower.UserNotLogon;
+				return OperatePower.None;
 			}
 			//未启用目录权限时,只要可在任一表单中新增数据,即有完全权限
 			foreach (var item in getTempletPowers(role))
 			{
-				if (Addable(item.Key, item.Value, false)) return OperatePower.CanEdit;
+				if (Addable(item.Key, item.Value, false)) return OperatePower.Write;
 			}
-			return OperatePower.CanRead;
+			return OperatePower.Read;
 		}
 
 		#endregion
@@ -361,7 +361,7 @@ namespace velleno
 			// allows handling records made by others.
 			if (om == Operate.Delete)
 			{
-				if (tp.MainPower >= OperatePower.CanEdit) return true;
+				if (tp.MainPower >= OperatePower.Write) return true;
 				if (tp.Visible) return tp.AdminMadeByOther;
 				return false;
 			}
@@ -371,14 +371,14 @@ namespace velleno
 				case Operate.Read:
 				case Operate.Transfer:
 				case Operate.Copy:
-				case Operate.SaveValue:
-					return thisPower >= OperatePower.CanRead;
+				case Operate.Save:
+					return thisPower >= OperatePower.Read;
 				case Operate.Assign:
 					// Assign needs more than read, while transfer, copy and saving a value need
 					// only read.
-					return thisPower > OperatePower.CanRead;
+					return thisPower > OperatePower.Read;
 				case Operate.Edit:
-					return thisPower >= OperatePower.CanEdit;
+					return thisPower >= OperatePower.Write;
 				default:
 					// Any other operation is not expected here and raises an error instead of
 					// being silently refused.

@@ -21,9 +21,9 @@ namespace velleno
                 if (!Data.Operatable(t, objItem, om, null))
                     return false;
 
-                if (tp.MainPower == Model.OperatePower.Manage)
+                if (tp.MainPower == Model.OperatePower.All)
                     return true;
-                if (tp.MainPower == Model.OperatePower.Denied)
+                if (tp.MainPower == Model.OperatePower.None)
                     return false;
                 // AdminMadeByOther is checked before the per-record power, so it depends only on
                 // the two flags.
@@ -34,19 +34,19 @@ namespace velleno
                 switch (om)
                 {
                     case Model.Operate.Read:
-                    case Model.Operate.Create:
+                    case Model.Operate.Add:
                     case Model.Operate.Valicate:
                         // Read, Create and Validate need at least Self; the comparison relies on
                         // the enum's numeric order Denied < Self < All < Manage as used throughout
                         // this file.
-                        return (int)actualPower >= (int)Model.OperatePower.Self;
+                        return (int)actualPower >= (int)Model.OperatePower.Read;
                     case Model.Operate.Edit:
                         // Edit needs more than Self, so only All or Manage after edit conditions
                         // are applied.
-                        return (int)actualPower > (int)Model.OperatePower.Self;
+                        return (int)actualPower > (int)Model.OperatePower.Read;
                     case Model.Operate.Delete:
                         // Delete requires full Manage on this record; All is not enough.
-                        return actualPower == Model.OperatePower.Manage;
+                        return actualPower == Model.OperatePower.All;
                     default:
                         // Any Operate value not listed, including a new enum member, fails loudly
                         // instead of granting access.
@@ -67,19 +67,19 @@ namespace velleno
                         case Model.Operate.Edit:
                             // In Modifiable mode the user's own form rights can grant Edit;
                             // otherwise only the flow step rights decide.
-                            if (t.WorkFlow != null && t.WorkFlow.DataOpera == Model.DataOpera.Modifiable && AllowOperate(objItem, Model.Operate.Edit, tp, t))
+                            if (t.WorkFlow != null && t.WorkFlow.DataOpera == Model.DataOpera.Enable && AllowOperate(objItem, Model.Operate.Edit, tp, t))
                                 return true;
                             else return FlowOperable(flowContext.FlowInstance, user, Model.FlowOperate.Edit);
                         case Model.Operate.Delete:
-                            if (t.WorkFlow != null && t.WorkFlow.DataOpera == Model.DataOpera.Modifiable && AllowOperate(objItem, Model.Operate.Delete, tp, t))//为追加业务时可使用此功能
+                            if (t.WorkFlow != null && t.WorkFlow.DataOpera == Model.DataOpera.Enable && AllowOperate(objItem, Model.Operate.Delete, tp, t))//为追加业务时可使用此功能
                                 return true;
                             else return FlowOperable(flowContext.FlowInstance, user, Model.FlowOperate.Delete);
                         case Model.Operate.Read:
-                        case Model.Operate.Create:
+                        case Model.Operate.Add:
                         case Model.Operate.Valicate:
                             // Read, Create and Validate all fall back to the flow's Read right
                             // when the data mode hides data or the plain check fails.
-                            if (t.WorkFlow != null && t.WorkFlow.DataOpera != Model.DataOpera.Invisible && AllowOperate(objItem, Model.Operate.Read, tp, t))
+                            if (t.WorkFlow != null && t.WorkFlow.DataOpera != Model.DataOpera.Disable && AllowOperate(objItem, Model.Operate.Read, tp, t))
                                 return true;
                             else return FlowOperable(flowContext.FlowInstance, user, Model.FlowOperate.Read);
                         default:
@@ -93,9 +93,9 @@ namespace velleno
                     switch (om)
                     {
                         case Model.Operate.Read:
-                        case Model.Operate.Create:
+                        case Model.Operate.Add:
                         case Model.Operate.Valicate:
-                            if (flowContext.Templet.WorkFlow.DataOpera != Model.DataOpera.Invisible && AllowOperate(objItem, Model.Operate.Read, tp, t))
+                            if (flowContext.Templet.WorkFlow.DataOpera != Model.DataOpera.Disable && AllowOperate(objItem, Model.Operate.Read, tp, t))
                                 return true;
 
                             StringCollection participants = wf.getParticipantNodeIds(user, flowContext.FlowInstance);
@@ -111,14 +111,14 @@ namespace velleno
                             return participants.Count == 0;
                         case Model.Operate.Edit:
                         case Model.Operate.Delete:
-                            if (om == Model.Operate.Edit && flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Modifiable && AllowOperate(objItem, Model.Operate.Edit, tp, t))
+                            if (om == Model.Operate.Edit && flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Enable && AllowOperate(objItem, Model.Operate.Edit, tp, t))
                                 return true;
-                            if (om == Model.Operate.Delete && flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Modifiable && AllowOperate(objItem, Model.Operate.Delete, tp, t))
+                            if (om == Model.Operate.Delete && flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Enable && AllowOperate(objItem, Model.Operate.Delete, tp, t))
                                 return true;
 
                             // The flow creator of an instance still in its initial state may write
                             // through the start node's rights without a node being processed.
-                            bool isCreator = flowContext.FlowInstance.State == Model.FlowState.初始化 && flowContext.FlowInstance.Creator.UserName == user.UserName;
+                            bool isCreator = flowContext.FlowInstance.State == Model.FlowState.Inited && flowContext.FlowInstance.Creator.UserName == user.UserName;
                             if (flowContext.NodeProcessing == null && !isCreator)
                                 return false;
                             // NodeProcessing wins when set; the start node is used only for the
@@ -146,33 +146,33 @@ namespace velleno
             //读取数据项主实体权限
             switch (tp.MainPower)
             {
-                case Model.OperatePower.Denied:
-                case Model.OperatePower.Manage:
+                case Model.OperatePower.None:
+                case Model.OperatePower.All:
                     return tp.MainPower;
-                case Model.OperatePower.Self:
+                case Model.OperatePower.Read:
                     // With Self power, a record whose security level exceeds the user's read level
                     // is denied before read conditions are tried.
                     if (objItem.SecLevel > tp.ReadPower)
-                        return Model.OperatePower.Denied;
+                        return Model.OperatePower.None;
                     // No read conditions means every record within the level is readable;
                     // otherwise at least one filter must match.
                     if (IsTableEmptyOrNull(tp.ReadConditions))
-                        return Model.OperatePower.Self;
+                        return Model.OperatePower.Read;
                     foreach (Model.Filter f in tp.ReadConditions)
                     {
                         if (Data.MatchFilter(objItem, f))
-                            return Model.OperatePower.Self;
+                            return Model.OperatePower.Read;
                     }
-                    return Model.OperatePower.Denied;
+                    return Model.OperatePower.None;
                 case Model.OperatePower.Write:
                     // The creator, or a user allowed to manage others' records, gets Manage even
                     // when the record's level is above ReadPower.
                     if (tp.AdminMadeByOther || string.Equals(objItem.Creator, Users.getCurrentUser().UserName))
-                        p = Model.OperatePower.Manage;
+                        p = Model.OperatePower.All;
                     else if (objItem.SecLevel > tp.ReadPower)
-                        p = Model.OperatePower.Denied;
+                        p = Model.OperatePower.None;
                     else
-                        p = Model.OperatePower.Self;
+                        p = Model.OperatePower.Read;
                     break;
                 default:
                     throw new Exception("意外的OperatePower枚举值！");
@@ -180,7 +180,7 @@ namespace velleno
 
             // Edit conditions only narrow rights above Self: a record matching none of them drops
             // to Self, so it stays readable but not editable.
-            if ((int)p > (int)Model.OperatePower.Self && !IsTableEmptyOrNull(tp.EditConditions))//有写入条件时，仅满足条件的数据项可管理
+            if ((int)p > (int)Model.OperatePower.Read && !IsTableEmptyOrNull(tp.EditConditions))//有写入条件时，仅满足条件的数据项可管理
             {
                 foreach (Model.Filter f in tp.EditConditions)
                 {
@@ -189,7 +189,7 @@ namespace velleno
                         return p;
                     }
                 }
-                return Model.OperatePower.Self;
+                return Model.OperatePower.Read;
             }
             return p;
         }
@@ -231,7 +231,7 @@ namespace velleno
 
             // Adding and validating never disable a referenced sub-form, nor does
             // AdminMadeByOther.
-            if (om == Model.Operate.Create || om == Model.Operate.Valicate || om == Model.Operate.AdminMadeByOther)
+            if (om == Model.Operate.Add || om == Model.Operate.Valicate || om == Model.Operate.AdminMadeByOther)
                 return false; //当为添加模式时原则上不应禁用
 
             if (flowContext != null && tp.RefFrom.Value == flowContext.FlowInstance.TempletID) //本业务的列表
@@ -268,11 +268,11 @@ namespace velleno
             // decides: Fixed allows only reading.
             switch (workFlow.DataOpera)
             {
-                case Model.DataOpera.Modifiable:    //引用数据项完全可用
+                case Model.DataOpera.Enable:    //引用数据项完全可用
                     return false;
-                case Model.DataOpera.Fixed:         //在已创建时为固定数据
+                case Model.DataOpera.Readonly:         //在已创建时为固定数据
                     return om != Model.Operate.Read;
-                case Model.DataOpera.Invisible:     //引用数据项完全隐藏
+                case Model.DataOpera.Disable:     //引用数据项完全隐藏
                     return true;
                 default:
                     throw new Exception("意外的DataOpera枚举值：" + workFlow.DataOpera.ToString());
@@ -295,7 +295,7 @@ namespace velleno
             {
                 // In Modifiable mode a field the form rights mark writable stays editable even
                 // outside node processing.
-                if (flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Modifiable && tp.WritableField(f.ID))
+                if (flowContext.Templet.WorkFlow.DataOpera == Model.DataOpera.Enable && tp.WritableField(f.ID))
                     return true;
 
                 // Otherwise editing inside a flow requires a node being processed.
@@ -358,7 +358,7 @@ namespace velleno
 
             switch (tp.MainPower)
             {
-                case Model.OperatePower.Self:
+                case Model.OperatePower.Read:
                     return tp.ReadPower >= field.SecLevel;
                 case Model.OperatePower.Write:
                     // With no writable-field list, static fields compare against SecLevel and
@@ -394,7 +394,7 @@ namespace velleno
                             return tp.ReadPower >= field.MdPowers;
                         }
                     }
-                case Model.OperatePower.Manage:
+                case Model.OperatePower.All:
                     return true;
                 default:
                     // Denied and any other power value hide the field.
@@ -429,7 +429,7 @@ namespace velleno
                     return pw.FieldVisible(field.ID);
                 }
 
-                if (flowContext.Templet.WorkFlow.DataOpera != Model.DataOpera.Invisible && FieldReadable(field, tp))
+                if (flowContext.Templet.WorkFlow.DataOpera != Model.DataOpera.Disable && FieldReadable(field, tp))
                     return true;
 
                 StringCollection participants = wf.getParticipantNodeIds(Users.getCurrentUser(), curTempletInst);

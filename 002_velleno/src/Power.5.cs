@@ -49,7 +49,7 @@ namespace velleno
                 // read.
                 return b || nodes.Count == 0;
             }
-            return tp.MainPower != OperatePower.Disabled;
+            return tp.MainPower != OperatePower.None;
         }
 
         /// <summary>
@@ -66,18 +66,18 @@ namespace velleno
 
             switch (protectMode)
             {
-                case Operate.EditRecord:
+                case Operate.Edit:
                     // Edit, delete and sort are blocked outright here only when no condition is
                     // set; with a condition, ProtectedConditionally decides per record instead, so
                     // this overload returns false for them.
                     if (t.SecOptions.Condition == null && t.SecOptions.DisEdit)
                         return !Users.InRoles(t.SecOptions.ExceptiveRoles);
                     break;
-                case Operate.DeleteRecord:
+                case Operate.Delete:
                     if (t.SecOptions.Condition == null && t.SecOptions.DisDel)
                         return !Users.InRoles(t.SecOptions.ExceptiveRoles);
                     break;
-                case Operate.AddRecord:
+                case Operate.Add:
                     if (t.SecOptions.DisAdd)
                         return !Users.InRoles(t.SecOptions.ExceptiveRoles);
                     break;
@@ -134,9 +134,9 @@ namespace velleno
 
             switch (protectMode)
             {
-                case Operate.EditRecord:
+                case Operate.Edit:
                     return t.SecOptions.DisEdit;
-                case Operate.DeleteRecord:
+                case Operate.Delete:
                     return t.SecOptions.DisDel;
                 case Operate.Sort:
                     return t.SecOptions.DisSort;
@@ -161,13 +161,13 @@ namespace velleno
                 case Operate.Read:
                     if (!sec.DisRead) return false;
                     break;
-                case Operate.EditRecord:
+                case Operate.Edit:
                     if (!sec.DisEdit) return false;
                     break;
-                case Operate.DeleteRecord:
+                case Operate.Delete:
                     if (!sec.DisDel) return false;
                     break;
-                case Operate.AddRecord:
+                case Operate.Add:
                     return sec.DisAdd && !Users.InRoles(sec.ExceptiveRoles);
                 case Operate.Export:
                     return sec.DisExport && !Users.InRoles(sec.ExceptiveRoles);
@@ -221,12 +221,12 @@ namespace velleno
             {
                 switch (flow.State)
                 {
-                    case FlowState.Draft:
-                    case FlowState.AwaitingStart:
+                    case FlowState.None:
+                    case FlowState.Inited:
                         // While the instance is a draft or awaiting start, only its creator may
                         // submit it.
                         return user.UserName == flow.Creator.UserName;
-                    case FlowState.Flowing:
+                    case FlowState.Running:
                         // Any user may submit a flowing instance here; checking that the user
                         // belongs to the current node is left to the caller.
                         return true;
@@ -234,55 +234,55 @@ namespace velleno
                         return false;
                 }
             }
-            if (op == FlowOperate.AllowDelete)
+            if (op == FlowOperate.Delete)
             {
                 // The creator may delete only before the flow starts; after that, deletion needs
                 // full control or execution of a node that allows deleting in the current finished
                 // or unfinished state.
                 if (flow.Creator.UserName == user.UserName
-                    && (flow.State == FlowState.Draft || flow.State == FlowState.AwaitingStart))
+                    && (flow.State == FlowState.None || flow.State == FlowState.Inited))
                     return true;
 
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
 
                 var nodes = flow.State == FlowState.Finished
                     ? wflow.FlowNodes.FindAll(n => n.Power.AllowDelFinished)
                     : wflow.FlowNodes.FindAll(n => n.Power.AllowDelUnfinished);
                 return wf.IsRealExecutor(flow, user, nodes);
             }
-            if (op == FlowOperate.AllowRead)
+            if (op == FlowOperate.Read)
             {
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
 
                 return wf.IsParticipant(flow, user);
             }
-            if (op == FlowOperate.AllowStop)
+            if (op == FlowOperate.Pause)
             {
                 // The state is checked before full control, so even an administrator cannot stop
                 // an instance that is not flowing.
-                if (flow.State != FlowState.Flowing) return false;
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (flow.State != FlowState.Running) return false;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
                 return flow.Creator.UserName == user.UserName;
             }
-            if (op == FlowOperate.AllowRestart)
+            if (op == FlowOperate.Resume)
             {
                 // Restart applies only to aborted instances, for full-control users or the
                 // creator.
                 if (flow.State != FlowState.Aborted) return false;
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
                 return user.UserName == flow.Creator.UserName;
             }
-            if (op == FlowOperate.AllowReset)
+            if (op == FlowOperate.Cancel)
             {
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
 
                 var nodes = wflow.FlowNodes.FindAll(n => n.Power.AllowLayout);
                 return wf.IsRealExecutor(flow, user, nodes);
             }
-            if (op == FlowOperate.AllowEdit)
+            if (op == FlowOperate.Edit)
             {
                 //对于非流程发起者而言，如果不是流程模板管理员也不是流程的当前参与者，则不能编辑整个流程。
-                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.FullControl) return true;
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
 
                 //保证当前用户是流程的当前参与者：
                 var nodeIds = wf.getCurrentNodeIds(flow.GetStatus());

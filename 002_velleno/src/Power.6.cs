@@ -99,12 +99,12 @@ namespace velleno
             {
                 switch (fo)
                 {
-                    case FlowOperate.Modify:
+                    case FlowOperate.Edit:
                         operability |= (curState == FlowState.None || curState == FlowState.Canceled) &&
-                            user.UserName == flow.Creator.UserName ? FlowOperate.Modify : 0;
+                            user.UserName == flow.Creator.UserName ? FlowOperate.Edit : 0;
                         break;
-                    case FlowOperate.Del:
-                        operability |= inDel ? FlowOperate.Del : 0;
+                    case FlowOperate.Delete:
+                        operability |= inDel ? FlowOperate.Delete : 0;
                         break;
                     case FlowOperate.DelTask:
                         operability |= isTaskExer ? FlowOperate.DelTask : 0;
@@ -112,18 +112,18 @@ namespace velleno
                     case FlowOperate.EndForAdmin:
                         // Ending is offered only while the instance is in the Middle state, and
                         // only to a main executor or the creator.
-                        operability |= curState == FlowState.Middle && (isMainExer || user.UserName == flow.Creator.UserName)
+                        operability |= curState == FlowState.Running && (isMainExer || user.UserName == flow.Creator.UserName)
                             ? FlowOperate.EndForAdmin : 0;
                         break;
                     case FlowOperate.Cancel:
                         // Cancel applies only to instances in the End state.
-                        operability |= curState == FlowState.End && (isMainExer || user.UserName == flow.Creator.UserName) ? FlowOperate.Cancel : 0;
+                        operability |= curState == FlowState.Finished && (isMainExer || user.UserName == flow.Creator.UserName) ? FlowOperate.Cancel : 0;
                         break;
                     case FlowOperate.Layout:
                         operability |= inLayout ? FlowOperate.Layout : 0;
                         break;
                     case FlowOperate.Back:
-                        operability |= curState == FlowState.Middle && inBack ? FlowOperate.Back : 0;
+                        operability |= curState == FlowState.Running && inBack ? FlowOperate.Back : 0;
                         break;
                 }
             }
@@ -154,7 +154,7 @@ namespace velleno
                 return true;
 
             var exe = new Executor();
-            exe.RelatedUser = RelatedUser.CreatedUser;
+            exe.RelatedUser = RelatedUser.Creator;
             exe.RelatedColleague = c;
             NodeContext nodeContext = new NodeContext();
             // Each identity of the current user is tried as a handover context. The first one
@@ -250,7 +250,7 @@ namespace velleno
         public static bool Deletable(int tid)
         {
             TempletPower tp = getTempletPower(tid);
-            if (tp.MainPower == OperatePower.CanEdit) return true;
+            if (tp.MainPower == OperatePower.Write) return true;
             return tp.Visible && tp.AdminMadeByOther;
         }
 
@@ -260,7 +260,7 @@ namespace velleno
         static bool HasTempletPower(int tid, bool fresh)
         {
             TempletPower tp = fresh ? getFreshTempletPower(tid) : getTempletPower(tid);
-            return tp.MainPower != OperatePower.Denied;
+            return tp.MainPower != OperatePower.None;
         }
 
         static bool IsTableEmptyOrNull(System.Collections.ICollection items)

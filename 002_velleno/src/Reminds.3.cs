@@ -170,8 +170,8 @@ namespace velleno
                     condition.Filters.Add(new FilterCondition()
                     {
                       DataType = DataType.DateTime,
-                      Operator = CondOperator.Greater,
-                      FieldName = BaseAttribute.UPDATETIME.ToString(),
+                      Operator = CondOperator.大于,
+                      FieldName = BaseAttribute.LastModified.ToString(),
                       Value1 = lastCheck.Value.ToString(Time.Default)
                     });
 
@@ -219,7 +219,7 @@ namespace velleno
 
                   // With fixed receivers, the recipients come from the named fields of the
                   // matching records, not from a stored user list.
-                  if (receivers.ExecutorMode == ExecutorMode.FieldUser)
+                  if (receivers.ExecutorMode == ExecutorMode.AssignByFields)
                   {
                     var names = new StringBuilder();
                     var userFields = new StringBuilder();
@@ -235,31 +235,31 @@ namespace velleno
 
                       // Relation fields cannot be concatenated in SQL, so they are read as dynamic
                       // fields further down.
-                      if (field.DataType == DataType.Relation)
+                      if (field.DataType == DataType.Query)
                       {
                         if (Fields.IsUserField(field))
                         {
-                          specialValues.Add(field, SpecialText.Client);
+                          specialValues.Add(field, SpecialText.UserName);
                           continue;
                         }
 
                         if (Fields.IsUnitField(field))
                         {
-                          specialValues.Add(field, SpecialText.Unit);
+                          specialValues.Add(field, SpecialText.UnitName);
                           continue;
                         }
 
                         var realField = Fields.getRealField(field);
-                        if (realField.DataType == DataType.MultiText)
+                        if (realField.DataType == DataType.SpecialText)
                         {
                           var specialFields = (SpecialTexts)realField.BaseInfo;
                           if (specialFields.Type == SpecialText.EMail)
                           {
                             specialValues.Add(field, SpecialText.EMail);
                           }
-                          else if (specialFields.Type == SpecialText.Mobile)
+                          else if (specialFields.Type == SpecialText.MobilePhone)
                           {
-                            specialValues.Add(field, SpecialText.Mobile);
+                            specialValues.Add(field, SpecialText.MobilePhone);
                           }
                         }
                         continue;
@@ -292,14 +292,14 @@ namespace velleno
                         continue;
                       }
 
-                      if (field.DataType == DataType.MultiText)
+                      if (field.DataType == DataType.SpecialText)
                       {
                         var specialFields = (SpecialTexts)field.BaseInfo;
                         if (specialFields.Type == SpecialText.EMail)
                         {
                           emailFields.Append(nameExp);
                         }
-                        else if (specialFields.Type == SpecialText.Mobile)
+                        else if (specialFields.Type == SpecialText.MobilePhone)
                         {
                           mobilesFields.Append(nameExp);
                         }
@@ -333,7 +333,7 @@ namespace velleno
 
                       var exer = new Executor()
                       {
-                        ExecutorMode = ExecutorMode.TplField,
+                        ExecutorMode = ExecutorMode.Assigned,
                         Units = Users.getUnitIds(users.Distinct().ToArray()),
                         MemberOfUnit = UnitMemberType.Include,
                         Excluded = RelatedUser.指定者自己,
@@ -426,13 +426,13 @@ namespace velleno
 
                             var st = side.Value;
 
-                            if (st == SpecialText.Unit)
+                            if (st == SpecialText.UnitName)
                             {
                               units.Add(val);
                               continue;
                             }
 
-                            if (st == SpecialText.Client)
+                            if (st == SpecialText.UserName)
                             {
                               users.Add(val);
                               continue;
@@ -444,7 +444,7 @@ namespace velleno
                               continue;
                             }
 
-                            if (st == SpecialText.Mobile)
+                            if (st == SpecialText.MobilePhone)
                             {
                               mobiles.Add(val);
                               continue;
@@ -457,7 +457,7 @@ namespace velleno
                       {
                         var exer = new Executor()
                         {
-                          ExecutorMode = ExecutorMode.TplField,
+                          ExecutorMode = ExecutorMode.Assigned,
                           MemberOfUnit = UnitMemberType.Include
                         };
                         if (units.Count > 0)
@@ -626,7 +626,7 @@ namespace velleno
                   // empty and the query fails, which goes to the catch.
                   var exerIds = string.Join(",", exers.Split(new[] { '|' }, StringSplitOptions.RemoveEmptyEntries).Where(x => int.TryParse(x, out _)));
                   // Assigned executors who have already given feedback are left out.
-                  sql = "select UserName,ID from UserExInfo as a" + Comm.Nolock + " where ID in (" + exerIds + ") and not exists (select ID from History as c where TaskID = " + taskId + " and c.Exer = a.UserName and c.State <> " + ((byte)TaskState.Running) + ")"; //发给指派执行者尚未反馈者，已反馈的将收到“工作完成！”提醒
+                  sql = "select UserName,ID from UserExInfo as a" + Comm.Nolock + " where ID in (" + exerIds + ") and not exists (select ID from History as c where TaskID = " + taskId + " and c.Exer = a.UserName and c.State <> " + ((byte)TaskState.Working) + ")"; //发给指派执行者尚未反馈者，已反馈的将收到“工作完成！”提醒
 
                   var users = new Dictionary<string, int>();
                   using (var dr = db.ExecuteReader(CommandType.Text, sql))

@@ -64,7 +64,7 @@ namespace velleno
             string accessToken = null;
             if (app != null)
             {
-                if (app.Type == WeixinAppType.WxWork)
+                if (app.Type == WeixinAppType.Work)
                     accessToken = Senparc.Weixin.Work.AdvancedAPIs.Qy_AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
                 else
                     accessToken = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
@@ -88,7 +88,7 @@ namespace velleno
                 {
                     asNews = true;
                     //图片，上传到微信服务器
-                    if (app.Type == WeixinAppType.WxWork)
+                    if (app.Type == WeixinAppType.Work)
                     {
                         // Once one upload has set mediaid, later image matches on the work app
                         // skip the upload entirely.
@@ -142,7 +142,7 @@ namespace velleno
                 urlNew = Comm.getFullUrl(oriUrl, true);
                 if (!isImg)
                 {
-                    if (app.Type == WeixinAppType.WxWork)
+                    if (app.Type == WeixinAppType.Work)
                     {
                         // Wraps work-app links in a login redirect, so opening the link passes
                         // through sign-in first.

@@ -73,7 +73,7 @@ namespace velleno
                                 // This adds "updated after updateTime" to the rule's saved
                                 // conditions. The matching And operator is added next, so the two
                                 // lists keep one operator for each join.
-                                filter.Filters.Add(Data.BuildCondition(BaseAttribute.UpdateTime.ToString(), CondOperator.GreaterThan,
+                                filter.Filters.Add(Data.BuildCondition(BaseAttribute.LastModified.ToString(), CondOperator.大于,
                                     updateTime.ToString(Time.Default), DataType.DateTime));
                                 filter.LogicOperators.Add(LogicOperator.And);
                                 Command command = Data.getCommand(templet, null, filter, true, false, null, null);
@@ -112,7 +112,7 @@ namespace velleno
 
                                 // Only manual mode reads recipients from the records. Other modes
                                 // resolve users from the executor alone.
-                                if (executor.ExecutorMode == ExecutorMode.Manual)
+                                if (executor.ExecutorMode == ExecutorMode.AssignByFields)
                                 {//仅当指定收件人时才进行查询
                                     StringBuilder userNameIds = new StringBuilder(), mailIds = new StringBuilder(),
                                         mobileIds = new StringBuilder(), unitIds = new StringBuilder();
@@ -125,15 +125,15 @@ namespace velleno
                                         // processed, so it cannot go into the SQL concatenation
                                         // below. It is queued in correspond and read row by row
                                         // later.
-                                        if (field.DataType == DataType.Dynamic)
+                                        if (field.DataType == DataType.Query)
                                         {//动态类型字段的值要在处理动态字段后再读取
                                             if (Fields.IsUserField(field))
                                             {
-                                                correspond.Add(field, SpecialText.DynamicType);
+                                                correspond.Add(field, SpecialText.UserName);
                                             }
                                             else if (Fields.IsUnitField(field))
                                             {
-                                                correspond.Add(field, SpecialText.Structure);
+                                                correspond.Add(field, SpecialText.UnitName);
                                             }
                                             else
                                             {
@@ -142,10 +142,10 @@ namespace velleno
                                                 // text is ignored as a recipient.
                                                 if (realField.DataType != DataType.SpecialText) continue;
                                                 SpecialTexts st = (SpecialTexts)realField.Argument;
-                                                if (st.Type == SpecialText.Constant)
-                                                    correspond.Add(field, SpecialText.Constant);
-                                                else if (st.Type == SpecialText.Template)
-                                                    correspond.Add(field, SpecialText.Template);
+                                                if (st.Type == SpecialText.EMail)
+                                                    correspond.Add(field, SpecialText.EMail);
+                                                else if (st.Type == SpecialText.MobilePhone)
+                                                    correspond.Add(field, SpecialText.MobilePhone);
                                             }
                                             continue;
                                         }
@@ -183,9 +183,9 @@ namespace velleno
                                             // and Template special text as mobile numbers. The
                                             // same mapping is used for dynamic fields.
                                             SpecialTexts st = (SpecialTexts)field.Argument;
-                                            if (st.Type == SpecialText.Constant)
+                                            if (st.Type == SpecialText.EMail)
                                                 mailIds.Append(part);
-                                            else if (st.Type == SpecialText.Template)
+                                            else if (st.Type == SpecialText.MobilePhone)
                                                 mobileIds.Append(part);
                                         }
                                     }
@@ -209,7 +209,7 @@ namespace velleno
                                         string[] userIds = ids.ToString().Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
                                         Executor unitExecutor = new Executor()
                                         {
-                                            ExecutorMode = ExecutorMode.Dynamic,
+                                            ExecutorMode = ExecutorMode.Assigned,
                                             Units = Users.getUnitIds(userIds.Distinct().ToArray()),
                                             MemberOfUnit = UnitMemberType.Include,
                                             Excluded = RelatedUser.None,
@@ -289,16 +289,16 @@ namespace velleno
                                                     if (string.IsNullOrEmpty(value)) continue;
                                                     switch (pair.Value)
                                                     {
-                                                        case SpecialText.Constant:
+                                                        case SpecialText.EMail:
                                                             mailValues.Add(value);
                                                             break;
-                                                        case SpecialText.Template:
+                                                        case SpecialText.MobilePhone:
                                                             mobileValues.Add(value);
                                                             break;
-                                                        case SpecialText.DynamicType:
+                                                        case SpecialText.UserName:
                                                             addItems(userNames, value);
                                                             break;
-                                                        case SpecialText.Structure:
+                                                        case SpecialText.UnitName:
                                                             addItems(unitNames, value);
                                                             break;
                                                     }
@@ -308,7 +308,7 @@ namespace velleno
                                         if (unitNames.Count > 0 || userNames.Count > 0)
                                         {
                                             Executor unitExecutor = new Executor();
-                                            unitExecutor.ExecutorMode = ExecutorMode.Dynamic;
+                                            unitExecutor.ExecutorMode = ExecutorMode.Assigned;
                                             unitExecutor.MemberOfUnit = UnitMemberType.Include;
                                             if (unitNames.Count > 0)
                                                 unitExecutor.Units = Users.getUnitIds(unitNames);
@@ -369,7 +369,7 @@ namespace velleno
                                 // The body parts are built only when the rule uses inbox, email or
                                 // message. Other ways receive empty parts apart from
                                 // defaultMessage.
-                                if ((way & (NotifyWay.Inbox | NotifyWay.Email | NotifyWay.Message)) > NotifyWay.None)
+                                if ((way & (NotifyWay.Message | NotifyWay.Email | NotifyWay.Message)) > NotifyWay.None)
                                 {
                                     // Record details are attached only when exactly one record
                                     // changed and the options ask for data. Several records get
@@ -463,7 +463,7 @@ namespace velleno
                                         else
                                         {
                                             content2 = "<div style=\"background:#f1f1f1;padding:8px;border-radius:4px;color:#ff5522\">" +
-                                                (option.Incident == Incident.Map ? "生成图表失败：" : "生成报表失败：") +
+                                                (option.Incident == Incident.Chart ? "生成图表失败：" : "生成报表失败：") +
                                                 content2 + "</div>";
                                         }
                                         // The report or error box is placed before the details and

@@ -164,14 +164,14 @@ namespace velleno
             }
 
             //微信
-            if (Sys.Weixin.Enabled && (way & NotifyWay.WeChat) != 0)
+            if (Sys.Weixin.Enabled && (way & NotifyWay.Weixin) != 0)
             {
                 QyApp app = Sys.Weixin.getDefaultQyApp();
                 if (app == null)
                 {
                     result += "\n微信发送失败：未设置有效的微信应用！";
                 }
-                else if (app.Type == WeixinAppType.General)
+                else if (app.Type == WeixinAppType.Subscribe)
                 {
                     // A general app addresses enterprise user IDs. Other app types use OpenIDs
                     // bound to the app ID in the branch below.
@@ -356,7 +356,7 @@ namespace velleno
                 }
                 // The target field must be a SpecialText typed as Email. Its Argument is cast to
                 // SpecialTexts, which relies on the DataType check before it.
-                if (args.toField.DataType != DataType.SpecialText || ((SpecialTexts)args.toField.Argument).Type != SpecialText.Email)
+                if (args.toField.DataType != DataType.SpecialText || ((SpecialTexts)args.toField.Argument).Type != SpecialText.EMail)
                 {
                     throw new Exception("发送目标字段不是邮箱类型！");
                 }
@@ -371,7 +371,7 @@ namespace velleno
                 {
                     throw new Exception("当前的短信设置无效！");
                 }
-                if (args.toField.DataType != DataType.SpecialText || ((SpecialTexts)args.toField.Argument).Type != SpecialText.Phone)
+                if (args.toField.DataType != DataType.SpecialText || ((SpecialTexts)args.toField.Argument).Type != SpecialText.MobilePhone)
                 {
                     throw new Exception("发送目标字段不是电话号码类型！");
                 }
@@ -396,7 +396,7 @@ namespace velleno
                     continue;
                 }
                 // ScanCode fields are never fetched for the message text.
-                if (args.f.DataType == DataType.ScanCode)
+                if (args.f.DataType == DataType.Photo)
                 {
                     continue;
                 }
@@ -455,7 +455,7 @@ namespace velleno
             if (sendAsNews)
             {
                 Senparc.NeuChar.Entities.MpNewsArticle article;
-                if (args.app.Type == WeixinAppType.General)
+                if (args.app.Type == WeixinAppType.Subscribe)
                 {
                     article = new Senparc.NeuChar.Entities.MpNewsArticle();
                     article.content = Comm.CssInline(content);
@@ -657,7 +657,7 @@ namespace velleno
                     string file = Sys.AppPath + HttpUtility.UrlDecode(img.Groups[1].Value).TrimStart('/', '\\').Replace('/', '\\');
                     if (System.IO.File.Exists(file))
                     {
-                        if (app.Type == WeixinAppType.General)
+                        if (app.Type == WeixinAppType.Subscribe)
                         {
                             var r = Senparc.Weixin.Work.AdvancedAPIs.MediaApi.Upload(accessToken, Senparc.Weixin.Work.UploadMediaFileType.image, file, 10000);
                             if (r.errcode == Senparc.Weixin.ReturnCode_Work.请求成功) mediaid = r.media_id;

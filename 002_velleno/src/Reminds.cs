@@ -235,7 +235,7 @@ namespace velleno
                     MailTask.AsynSend(targets, con.MailContent, subject, sender);
             }
             if (Sys.SmsSetting.Enabled && !string.IsNullOrEmpty(Sys.SmsSetting.UserID)
-                && (way & NotifyWay.SMS) > 0
+                && (way & NotifyWay.Sms) > 0
                 && !string.IsNullOrEmpty(con.SmsContent))
             {
                 string mobiles = haveUsers ? Users.getMobPhones(users.Values) : "";
@@ -251,7 +251,7 @@ namespace velleno
                     SmsTask.AsynSendSms(mobiles, con.SmsContent, Users.getDisplayName(sender));
                 }
             }
-            if (haveUsers && Sys.Weixin.Enabled && (way & NotifyWay.WorkChat) > 0
+            if (haveUsers && Sys.Weixin.Enabled && (way & NotifyWay.Weixin) > 0
                 && !string.IsNullOrEmpty(con.WeixinContent))
             {
                 var qyapp = Sys.Weixin.getDefaultQyApp();
@@ -382,12 +382,12 @@ namespace velleno
         {
             Executor target = new Executor()
             {
-                ExecutorMode = ExecutorMode.Fuzzy,
+                ExecutorMode = ExecutorMode.Assigned,
                 Roles = Users.getAdminRoles()
             };
             // Administrators are found by their roles. Demo and development setups use only
             // internal messages.
-            NotifyWay way = NotifyWay.Email | NotifyWay.Message | NotifyWay.WorkChat;
+            NotifyWay way = NotifyWay.Email | NotifyWay.Message | NotifyWay.Weixin;
             if (Sys.IsDeveloping || Sys.IsDemo)
                 way = NotifyWay.Message;
 
@@ -428,7 +428,7 @@ namespace velleno
                 throw new Exception("没有需要提醒的用户（不含本人）！");
 
             RemindContent con = new RemindContent { MailContent = content };
-            if ((way & NotifyWay.SMS) > 0)
+            if ((way & NotifyWay.Sms) > 0)
                 con.SmsContent = Util.ClearHtmlTags(content, false);
             con.MsgContent = content;
             con.WeixinContent = content;
@@ -468,7 +468,7 @@ namespace velleno
         /// </summary>
         public static void CheckRemind(Templet templet)
         {
-            CheckRemind(templet, CheckMoment.AddOrUpdate, DateTime.Now.AddMinutes(-1), 0);
+            CheckRemind(templet, CheckMoment.Add, DateTime.Now.AddMinutes(-1), 0);
         }
 
         /// <summary>

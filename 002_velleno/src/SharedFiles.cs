@@ -86,7 +86,7 @@ namespace velleno
                 {
                     subDirIds = Dirs.getSubDirIDs(limitDirid);
                 }
-                else if (Power.chkDirPower(limitDirid, OperatePower.File))
+                else if (Power.chkDirPower(limitDirid, OperatePower.Read))
                 {
                     subDirIds = limitDirid.ToString();
                 }

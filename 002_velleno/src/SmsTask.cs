@@ -78,7 +78,7 @@ namespace velleno
         {
 			// Only this platform sends anything; any other setting returns false without a
 			// request.
-			if (smsSetting.SmsPlatform == velleno.Model.SmsPlatform.蜘蛛)
+			if (smsSetting.SmsPlatform == velleno.Model.SmsPlatform.B)
 			{
 				// A non-empty EnterpriseCode selects the form POST, whose auth hash covers code
 				// plus password. Otherwise the query-string request with a JSON reply is used.
@@ -249,7 +249,7 @@ namespace velleno
             if (this.content.Length > 500)
                 throw new System.Exception("短信内容最多允许500个字！");
 
-            string smsseparator = this.smsSetting.SmsPlatform == Model.SmsPlatform.合路 ? "|" : ",";
+            string smsseparator = this.smsSetting.SmsPlatform == Model.SmsPlatform.A ? "|" : ",";
             // Each run of non-digits becomes one separator, e.g. "13800000000; 13900000000"
             // becomes "13800000000,13900000000".
             this.number = System.Text.RegularExpressions.Regex.Replace(number, @"\D+", smsseparator);

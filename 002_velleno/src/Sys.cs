@@ -208,7 +208,7 @@ namespace velleno
         {
             { Util.ValidateType.时间, @"^\d{4}[-/.年]\d{1,2}[-/.月]\d{1,2}日?(\s+\d{1,2}:\d{1,2}(:\d{1,2})?)?$" },
             { Util.ValidateType.整数, @"^[+-]?\d+$" },
-            { Util.ValidateType.手机号, @"^(\+?86)?1[3-9]\d{9}$" },
+            { Util.ValidateType.MobilePhone, @"^(\+?86)?1[3-9]\d{9}$" },
         };
 
         /// <summary>

@@ -39,7 +39,7 @@ namespace velleno
                 //【系统克隆类→导出→字段属性中有指向模板/字段的源属性→导入/克隆时，需识别模板表名为新模板的表，源属性字段对应的ID（不匹配时用第一个同名ID）做自动调整】
                 if (renamed)
                 {
-                    if (f.DataType == DataType.引用
+                    if (f.DataType == DataType.Query
                         && f.Query != null
                         && f.Query.Value.TempletTable == t.TableName)
                     {
@@ -68,14 +68,14 @@ namespace velleno
 
                 // Numeric fields without an argument, or with Double, are normalised to Decimal so
                 // older exports load with the current numeric type.
-                if (f.DataType == DataType.数值 && f.Argument == null) //v1.2 数值字段增加“小数位数”参数
+                if (f.DataType == DataType.Numeric && f.Argument == null) //v1.2 数值字段增加“小数位数”参数
                     f.Argument = DbType.Decimal;
-                else if (f.DataType == DataType.数值 && f.Argument is DbType && (DbType)f.Argument == DbType.Double) //v1.3 数值字段改用Decimal
+                else if (f.DataType == DataType.Numeric && f.Argument is DbType && (DbType)f.Argument == DbType.Double) //v1.3 数值字段改用Decimal
                     f.Argument = DbType.Decimal;
 
                 // A restore keeps the stored length; a copy or import always uses -1 (maximum
                 // length).
-                if (f.DataType == DataType.大文本 && !forRestore)
+                if (f.DataType == DataType.Text && !forRestore)
                     f.ContentLen = -1; //总是置为-1，表示最大长度（2或4G），避免保存xml时报源串长度超过限定值（剪贴板整块模板字段时）
 
                 newfid = Fields.addField(f, newTid, true, false);

@@ -206,7 +206,7 @@ namespace velleno
             string tidC;
 
             // Deleting a template requires Control power over it.
-            if (Power.getTempletPower(tid).MainPower != OperatePower.Control)
+            if (Power.getTempletPower(tid).MainPower != OperatePower.All)
                 throw new Exception("没有权限！");
 
             db = Sys.db;

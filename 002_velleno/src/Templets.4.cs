@@ -314,7 +314,7 @@ namespace velleno
             
             folders = new List<TempletFolder>(folders);//复制，防止缓存的数据被改
 
-            if (sort == null || folders.Count < 2 || (sort.According == SortAccording.FieldDefined && sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending)) return folders;
+            if (sort == null || folders.Count < 2 || (sort.According == SortAccording.Field && sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending)) return folders;
 
             if (sort.According == SortAccording.ClientInput)
             {
@@ -337,7 +337,7 @@ namespace velleno
             else
             {
                 int xs = sort.SortDirection == System.Web.UI.WebControls.SortDirection.Ascending ? 1 : -1;
-                if (sort.According == SortAccording.FieldDefined)
+                if (sort.According == SortAccording.Field)
                     folders.Sort((x, y) => { return xs * (x.ID - y.ID); });
                 else
                     folders.Sort((x, y) => { return xs * string.Compare(x.Name, y.Name, Sys.CollationCultureInfo, CompareOptions.StringSort); });

@@ -34,7 +34,7 @@ namespace velleno
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] static string ValidTempletName(string a)
         {
-            a = Util.SpecificCharsProcess(a, Util.SpecificChars.File);
+            a = Util.SpecificCharsProcess(a, Util.SpecificChars.Control);
             if (string.IsNullOrEmpty(a)) throw new Exception("模板名不能为空！");
             if (a.IndexOfAny("\\/".ToCharArray()) > -1) throw new Exception("模板名不允许包含斜杠等特殊字符！");
             if (ExistTempletName(a)) throw new Exception("已存在名为“" + a + "”的模板！");
@@ -42,7 +42,7 @@ namespace velleno
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static void renameTemplet(int tid, string newName)
         {
-            if (Power.getTempletPower(tid).MainPower < OperatePower.SysAndMaintain) throw new Exception("没有权限！");
+            if (Power.getTempletPower(tid).MainPower < OperatePower.All) throw new Exception("没有权限！");
             var t = getTempletById(tid);
             t.Name = ValidTempletName(newName);
             Update(t);
@@ -107,8 +107,8 @@ namespace velleno
             }
             else
                 rtn = new List<Templet>(cache3.Values); //虽然cache3是根据业务类型名称排序的，但Dictionary无法保证插入顺序与原始顺序相同，故重新取出数据。
-            if (op == OperatePower.MyCreate) rtn.RemoveAll(a => Util.getUserName() != a.CreateBy); //限制仅供创建者本人使用的业务类型只有创建者有权看到。
-            else if (op == OperatePower.HisBuild) rtn.RemoveAll(a => Util.getUserName() != a.BuildBy); //限制仅供发布者本人使用的业务类型只有发布者有权看到。
+            if (op == OperatePower.Write) rtn.RemoveAll(a => Util.getUserName() != a.CreateBy); //限制仅供创建者本人使用的业务类型只有创建者有权看到。
+            else if (op == OperatePower.All) rtn.RemoveAll(a => Util.getUserName() != a.BuildBy); //限制仅供发布者本人使用的业务类型只有发布者有权看到。
             #endregion
             #region 缓存
             cache1 = HttpRuntime.Cache[key] as ConcurrentDictionary<string, KeyValuePair<DateTime, List<Templet>>>;
@@ -159,7 +159,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static bool ReadableOutFlow(Templet t, int curTid)
         {
             if (t.WorkFlow == null) return true; //非流程无权限控制
-            if (Power.getTempletPower(t.ID).MainPower >= OperatePower.SysOrMaintain) return false;//流程下管理员一定不能看输出
+            if (Power.getTempletPower(t.ID).MainPower >= OperatePower.All) return false;//流程下管理员一定不能看输出
             if (Power.Protected(t, Operate.FlowDo)) return false;//流程保密
             if (t.PowerAs != null) //根据映射过来的模板判断流程是否可见
             {
@@ -167,7 +167,7 @@ namespace velleno
                 if (tidpw == null || tidpw.Value == curTid) return true;
                 t = getTempletById(tidpw.Value); if (t == null) return true;
             }//若为根据权限映射到其他业务类型，则判断权限映射到的模板决定是否有输出权限
-            if (t.WorkFlow.DataOpera != DataOpera.No) return true;
+            if (t.WorkFlow.DataOpera != DataOpera.Disable) return true;
             return false;
         }
         #endregion
@@ -206,7 +206,7 @@ namespace velleno
                         return direct * a.ID.CompareTo(b.ID);
                     });
                 }
-                else if (setting.According == SortAccording.JustOrder)
+                else if (setting.According == SortAccording.DefaultPosition)
                 {
                     var s = setting.SortExpression;
                     if (!string.IsNullOrEmpty(s) && s.IndexOf("|") > -1) s = s.Split('|')[1];
@@ -240,7 +240,7 @@ namespace velleno
             {
                 var field = Fields.getField(t.ID, t.ViewSetting.ThumbSetting.ThumbFieldName);
                 if (field != null)
-                    if (Fields.getDataType(field) == DataType.Files)
+                    if (Fields.getDataType(field) == DataType.Photo)
                         if (Power.FieldReadable(field)) return field;
             }
             return null;
@@ -278,7 +278,7 @@ namespace velleno
             {
                 Templet templetInfo = getTempletById(tid);
                 var fieldsInfo = Fields.getFields(tid, false, false);
-                Fields.SortFields(fieldsInfo, LayoutType.EditWin);
+                Fields.SortFields(fieldsInfo, LayoutType.MultiColEdit);
                 if (templetInfo.WorkFlow != null)
                     wf.UpdateFieldMaps(templetInfo.WorkFlow);//保存映射。
                 var dataFileInfo = SaveAsDataFiles(tid, dir);

@@ -26,7 +26,7 @@ namespace velleno
 					// a working or processed task in a running flow and has no non-working history
 					// entry on that task.
 					DbCommand chk = db.GetSqlStringCommand("select top 1 1 from Tasks as b" + Comm.Nolock + ", WorkFlows as a" + Comm.Nolock
-						+ " where b.FlowID = a.ID and a.State = " + (byte)FlowState.Working + " and b.State in (" + (byte)TaskState.Working + "," + (byte)TaskState.Processed + ") and b.Exers like '%|" + uid + "|%' and not exists (select ID from History as c" + Comm.Nolock
+						+ " where b.FlowID = a.ID and a.State = " + (byte)FlowState.Running + " and b.State in (" + (byte)TaskState.Working + "," + (byte)TaskState.Processed + ") and b.Exers like '%|" + uid + "|%' and not exists (select ID from History as c" + Comm.Nolock
 						+ " where TaskID = b.ID and State <> " + (byte)TaskState.Working + " and c.Exer = @Exer)");
 					db.AddInParameter(chk, "Exer", DbType.String, userName);
 					if (db.ExecuteScalar(chk) != null)

@@ -394,7 +394,7 @@ namespace velleno
 			MembershipUser user = Membership.GetUser(false);
 			// The question and answer are changed only when both are given and the question field
 			// is enabled; otherwise they stay as stored.
-			if (!string.IsNullOrEmpty(Question) && !string.IsNullOrWhiteSpace(Answer) && Sys.UserFieldEnabled(velleno.Model.UserFields.Question))
+			if (!string.IsNullOrEmpty(Question) && !string.IsNullOrWhiteSpace(Answer) && Sys.UserFieldEnabled(velleno.Model.UserFields.PasswordQuestion))
 			{
 				string datasource = Sys.IsAccess ? "AccessProviderDB" : "SqlProviderDB";
 				Microsoft.Practices.EnterpriseLibrary.Data.Database db = new DatabaseProviderFactory().Create(datasource);

@@ -37,8 +37,8 @@ namespace velleno
             bool enabledPhone = enabledFields.ContainsKey(UserFields.Phone);
             bool enabledAddress = enabledFields.ContainsKey(UserFields.Address);
             bool enabledZip = enabledFields.ContainsKey(UserFields.Zip);
-            bool enabledQA = enabledFields.ContainsKey(UserFields.QA);
-            bool enabledAA = enabledFields.ContainsKey(UserFields.AA);
+            bool enabledQA = enabledFields.ContainsKey(UserFields.PasswordQuestion);
+            bool enabledAA = enabledFields.ContainsKey(UserFields.PasswordAnswer);
 
             bool enabledAttr1 = !string.IsNullOrEmpty(Sys.UserAttrs.Attr1);
             bool enabledAttr2 = !string.IsNullOrEmpty(Sys.UserAttrs.Attr2);
@@ -170,8 +170,8 @@ namespace velleno
             if (enabledFields.ContainsKey(UserFields.Phone)) headers.Add("电话");
             if (enabledFields.ContainsKey(UserFields.Address)) headers.Add("地址");
             if (enabledFields.ContainsKey(UserFields.Zip)) headers.Add("邮编");
-            if (enabledFields.ContainsKey(UserFields.QA)) headers.Add("密码问题");
-            if (enabledFields.ContainsKey(UserFields.AA)) headers.Add("密码答案");
+            if (enabledFields.ContainsKey(UserFields.PasswordQuestion)) headers.Add("密码问题");
+            if (enabledFields.ContainsKey(UserFields.PasswordAnswer)) headers.Add("密码答案");
             headers.Add("机构");
             headers.Add("是否负责人");
             headers.Add("角色");

@@ -55,7 +55,7 @@ namespace velleno
 			chkRealName(RealName, null);
 
             MembershipCreateStatus status;
-			if (Sys.UserFieldRequired(Model.UserFields.Question))
+			if (Sys.UserFieldRequired(Model.UserFields.PasswordQuestion))
 			{
 				// When the security question is a required field, the overload that takes a
 				// question and answer is used; it reports failure through status instead of
@@ -293,18 +293,18 @@ namespace velleno
 					+ (Membership.MinRequiredNonAlphanumericCharacters > 0 ? "，并至少包含" + Membership.MinRequiredNonAlphanumericCharacters.ToString() + "个非字母和数字的字符！" : "。"));
 
 			// An empty question or answer keeps the previously saved value instead of clearing it.
-			if (string.IsNullOrEmpty(Question)) Question = Sys.InitUserData[Model.UserFields.Question];
-			if (string.IsNullOrEmpty(Answer)) Answer = Sys.InitUserData[Model.UserFields.Answer];
+			if (string.IsNullOrEmpty(Question)) Question = Sys.InitUserData[Model.UserFields.PasswordQuestion];
+			if (string.IsNullOrEmpty(Answer)) Answer = Sys.InitUserData[Model.UserFields.PasswordAnswer];
 
 			// The whole default set is replaced, not merged, so any field left out of this
 			// dictionary is dropped from the saved defaults.
 			Sys.InitUserData = new Dictionary<Model.UserFields, string>
 			{
 				{ Model.UserFields.Address, Address },
-				{ Model.UserFields.Answer, Answer },
+				{ Model.UserFields.PasswordAnswer, Answer },
 				{ Model.UserFields.Email, Email },
 				{ Model.UserFields.Password, PassWord },
-				{  Model.UserFields.Question, Question },
+				{  Model.UserFields.PasswordQuestion, Question },
 				{ Model.UserFields.Phone, Phone },
 				{ Model.UserFields.Sex, Sex.ToString() },
 				{ Model.UserFields.Zip, Zip }
@@ -362,8 +362,8 @@ namespace velleno
 			string Email = getInitData(Model.UserFields.Email);
 			string Zip = getInitData(Model.UserFields.Zip);
 			string Address = getInitData(Model.UserFields.Address);
-			string Question = getInitData(Model.UserFields.Question);
-			string Answer = getInitData(Model.UserFields.Answer);
+			string Question = getInitData(Model.UserFields.PasswordQuestion);
+			string Answer = getInitData(Model.UserFields.PasswordAnswer);
 			bool b;
 			string RealName = null;
 			try

@@ -18,7 +18,7 @@ namespace velleno
 			StringCollection currentNodes;
 			// Undo and None are the states that still count as pending, so they make up the IN
 			// list, for example "x,y" from the two byte values.
-			string executivePhase = ((byte)NodeState.Undo).ToString() + "," + ((byte)NodeState.None).ToString();
+			string executivePhase = ((byte)NodeState.Partially).ToString() + "," + ((byte)NodeState.Received).ToString();
 
 			currentNodes = new StringCollection();
 
@@ -144,7 +144,7 @@ namespace velleno
 						else
 						{
 							execSql = "select Exer,State,[Percent],[Time],ID,[Ment],0 as sortby from History where TaskID = " + task.ID;
-							execSql += " UNION select UserName," + ((byte)NodeState.None).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
+							execSql += " UNION select UserName," + ((byte)NodeState.Received).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
 								+ strExecutors + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by sortby,ID";
 						}
 					}
@@ -155,7 +155,7 @@ namespace velleno
 						// task.
 						execSql = "select * from (select top 10 Exer,State,[Percent],[Time],ID,[Ment],0 as sortby from History where TaskID = "
 							+ task.ID + " order by ID) t1";
-						execSql += " UNION select * from (select top 10 UserName," + ((byte)NodeState.None).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
+						execSql += " UNION select * from (select top 10 UserName," + ((byte)NodeState.Received).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
 							+ strExecutors + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by ID) t2 order by sortby,ID";
 					}
 
@@ -171,8 +171,8 @@ namespace velleno
 							exec.ExecStatus = (NodeState)Convert.ToByte(rdExecs[1]);//执行状态
 							// On a task whose NodeID starts with "_", once the task is Finished,
 							// anyone who did not finish shows as Ignored rather than pending.
-							if (isCommTask && task.State == NodeState.Finished && exec.ExecStatus != NodeState.Finished)
-								exec.ExecStatus = NodeState.Ignored;
+							if (isCommTask && task.State == NodeState.Completed && exec.ExecStatus != NodeState.Completed)
+								exec.ExecStatus = NodeState.Abort;
 
 							exec.Percent = rdExecs.GetInt32(2);
 							//处理时间，如果此人尚未提交处理结果，则处理时间为空
@@ -290,7 +290,7 @@ namespace velleno
 
 					//查询待办用户名称
 					List<string> execUsers = null;
-					if (Util.Is(task.State, NodeState.None, NodeState.Undo))
+					if (Util.Is(task.State, NodeState.Received, NodeState.Partially))
 					{
 						execUsers = new List<string>();
 						strSql = "select UserName from UserExInfo as a where ID in (" + strExecutors + ") and not exists (select ID from History where TaskID = "
@@ -375,10 +375,10 @@ namespace velleno
 					if (!Convert.IsDBNull(os))
 						execStatus.ExecStatus = (NodeState)Convert.ToByte(os);
 					else
-						execStatus.ExecStatus = NodeState.None;
+						execStatus.ExecStatus = NodeState.Received;
 
-					if (isCommTask && state == NodeState.Finished && execStatus.ExecStatus != NodeState.Finished)
-						execStatus.ExecStatus = NodeState.Ignored;
+					if (isCommTask && state == NodeState.Completed && execStatus.ExecStatus != NodeState.Completed)
+						execStatus.ExecStatus = NodeState.Abort;
 
 					object percent = reader[2];
 					// A DBNull percent, which means no history row, becomes 0.
@@ -444,7 +444,7 @@ namespace velleno
 					execStatus = new UserExecStatus
 					{
 						UserName = userBase.UserName,
-						ExecStatus = NodeState.None,
+						ExecStatus = NodeState.Received,
 						ExecTime = null,
 						IsExceed = DateTime.Now > endTime,
 						Percent = 0,
@@ -454,10 +454,10 @@ namespace velleno
 
 			// Same rule as in the list methods: on a finished task whose NodeID starts with "_",
 			// any state other than Finished becomes Ignored.
-			if (isCommTask && curTask.State == NodeState.Finished)
+			if (isCommTask && curTask.State == NodeState.Completed)
 			{
-				if (execStatus.ExecStatus != NodeState.Finished)
-					execStatus.ExecStatus = NodeState.Ignored;
+				if (execStatus.ExecStatus != NodeState.Completed)
+					execStatus.ExecStatus = NodeState.Abort;
 			}
 
 			return execStatus;
@@ -476,12 +476,12 @@ namespace velleno
 
 			// Update the user's existing history row first; only when no row was affected is a new
 			// Working row inserted. Two concurrent first reports by the same user can both insert.
-			if (db.ExecuteNonQuery(CommandType.Text, "update History set State = " + (byte)NodeState.Working + ", [Time] = "
+			if (db.ExecuteNonQuery(CommandType.Text, "update History set State = " + (byte)NodeState.Received + ", [Time] = "
 				+ timeOfNow + ", [Percent] = " + intPercent + " where TaskID = " + taskId + " and Exer = '" + userName + "'") < 1)
             {
                 //设置执行状态和进度
                 db.ExecuteNonQuery(CommandType.Text, "insert into History (FlowID,TaskID,State,[Percent],Exer,Uid,[Time]) values ("
-                    + flowid + "," + taskId + "," + (byte)NodeState.Working + "," + intPercent + ",'" + userName + "','" + (uid.ToString() ?? "").Replace("'", "''") + "',"+ timeOfNow+")");
+                    + flowid + "," + taskId + "," + (byte)NodeState.Received + "," + intPercent + ",'" + userName + "','" + (uid.ToString() ?? "").Replace("'", "''") + "',"+ timeOfNow+")");
             }
         }
     }

@@ -28,10 +28,10 @@ namespace velleno
             string response;
             switch (app.ModelType)
             {
-                case AiType.百度OCR:
+                case AiType.Ocr:
                     response = await CallBaiduOcrInputAsync(app, context);
                     break;
-                case AiType.百度PaddleOCR:
+                case AiType.PaddleOcr:
                     response = await CallBaiduOcrInputAsync(app, context);
                     break;
                 case AiType.火山方舟:

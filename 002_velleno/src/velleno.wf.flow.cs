@@ -26,7 +26,7 @@ namespace velleno
 			string not = "";
             foreach (var item in flow.FlowNodes)
             {
-                if (item.NodeType == TaskType.Task) continue;
+                if (item.NodeType == TaskType.Transaction) continue;
                 not += "'" + item.ID + "',";
             }
             // An empty "not in ()" would be invalid SQL, so an empty string is returned when every
@@ -62,7 +62,7 @@ namespace velleno
             Task curTask = task.Value;
             // Tasks in either the Doing or Communicating state pass this check. A second open
             // discussion is rejected just below.
-            if (!Util.Is(curTask.State, NodeState.Doing, NodeState.Communicating))
+            if (!Util.Is(curTask.State, NodeState.Received, NodeState.Partially))
                 throw new Exception("只有进行中的任务能发起沟通！");
             // One open discussion per task; InCommunicate counts every discussion row that has not
             // reached Passed.
@@ -103,7 +103,7 @@ namespace velleno
             db.AddInParameter(cmd, "NodeID", DbType.String, commNodeId);
             db.AddInParameter(cmd, "NodeName", DbType.String, "【" + node.Name + "】沟通");
             db.AddInParameter(cmd, "PrevNodeID", DbType.String, node.ID);
-            db.AddInParameter(cmd, "State", DbType.Byte, (byte)NodeState.Doing);
+            db.AddInParameter(cmd, "State", DbType.Byte, (byte)NodeState.Received);
 			db.AddInParameter(cmd, "StartTime", DbType.DateTime, nowStr);
 			// Time.MaxTime serves as "no deadline"; getDoing maps it back to a null EndTime.
 			db.AddInParameter(cmd, "EndTime", DbType.DateTime, Time.MaxTime.ToString(Time.Default));

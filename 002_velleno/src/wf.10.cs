@@ -64,7 +64,7 @@ namespace velleno
             // and not a partial number. Tasks on nodes whose ID starts with an underscore, once
             // Sended, no longer count through Exers. Handover is matched by the prefix 'name|'.
             var sql = @"select top 1 1 from Tasks where FlowID = " + flow.ID
-                + @" and (((NodeID not like '[_]%' or State <> " + (byte)NodeState.Sended + @") and Exers like '%|" + user.ID + @"|%')"
+                + @" and (((NodeID not like '[_]%' or State <> " + (byte)NodeState.Passed + @") and Exers like '%|" + user.ID + @"|%')"
                 + @" or Handover like '" + EscapeSql(user.UserName) + @"|%')";
             return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
@@ -142,17 +142,17 @@ namespace velleno
             string sql;
             switch (transType)
             {
-                case TransType.Applied:
+                case TransType.Flow:
                     sql = @"select TempletID from WorkFlows" + Comm.Nolock + @" where Builder = '" + EscapeSql(user.UserName) + "' group by TempletID order by count(*) desc";
                     break;
-                case TransType.ApplyProcessed:
+                case TransType.Pending:
                     sql = "select a.TempletID from Tasks as b" + Comm.Nolock + " inner join WorkFlows as a" + Comm.Nolock + @" ON b.FlowID = a.ID"
                         + @" where a.[State] = " + (byte)FlowState.Running + " and b.[State] in (" + IngStates + @")"
                         + @" and b.Exers like '%|" + user.ID + @"|%'"
-                        + @" and not exists (select ID from History as c" + Comm.Nolock + @" where TaskID = b.ID and [State] <> " + (byte)NodeState.Working + @" and c.Exer = '" + EscapeSql(user.UserName) + @"')"
+                        + @" and not exists (select ID from History as c" + Comm.Nolock + @" where TaskID = b.ID and [State] <> " + (byte)NodeState.Received + @" and c.Exer = '" + EscapeSql(user.UserName) + @"')"
                         + @" group by a.TempletID order by count(*) desc";
                     break;
-                case TransType.ApplyCompleted:
+                case TransType.Finished:
                     sql = "select b.TempletID from WorkFlows as b" + Comm.Nolock + " left join History as c" + Comm.Nolock + " on c.FlowID = b.ID"
                         + @" where c.Exer = '" + EscapeSql(user.UserName) + "' group by b.TempletID order by count(*) desc";
                     break;
@@ -217,7 +217,7 @@ namespace velleno
                 + @" where ID = " + taskid + " and State in (" + IngStates + @")"
                 + @" and Exers like '%|" + userBase.ID + @"|%'"
                 + @" and (NodeID like '[_]%' or not exists"
-                + @" (select ID from History where TaskID = b.ID and Exer = '" + EscapeSql(userBase.UserName) + @"' and State <> " + (byte)NodeState.Working + "))";
+                + @" (select ID from History where TaskID = b.ID and Exer = '" + EscapeSql(userBase.UserName) + @"' and State <> " + (byte)NodeState.Received + "))";
             return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
 
@@ -262,7 +262,7 @@ namespace velleno
             };
             // The assignment chosen by the previous step is exposed only when the executor mode
             // reads it.
-            if (gn.exer.ExecutorMode == ExecutorMode.AssignedByPrev || gn.exer.ExecutorMode == ExecutorMode.AssignedByFlowOrPrev)
+            if (gn.exer.ExecutorMode == ExecutorMode.AssignByPrev || gn.exer.ExecutorMode == ExecutorMode.AssignByPrevInAssigned)
                 gn.context.ExecutorAssignedByPrev = executorByPrev;
 
             return handovers.FindAll(gn.xp);
@@ -274,11 +274,11 @@ namespace velleno
         {
             switch (viewType)
             {
-                case TransType.Applied:
+                case TransType.Flow:
                     return new TransSort(TransSortField.Started, System.Web.UI.WebControls.SortDirection.Descending);
-                case TransType.ApplyProcessed:
+                case TransType.Pending:
                     return new TransSort(TransSortField.LastProcessed, System.Web.UI.WebControls.SortDirection.Descending);
-                case TransType.ApplyCompleted:
+                case TransType.Finished:
                     return new TransSort(TransSortField.FlowComplete, System.Web.UI.WebControls.SortDirection.Descending);
                 default:
                     throw new Exception("意外的TransType类型枚举值：" + viewType);
@@ -309,7 +309,7 @@ namespace velleno
                     // Commit. Successor lists that loop back to an earlier node would recurse
                     // without end.
                     if (ShouldSkip(handover, flow.Creator, node))
-                        nextList.AddRange(getNextSteps(flow, node, objItem, taskId, handover, node.TaskType == TaskType.Parallel ? ProcessAction.Accept : ProcessAction.Commit));
+                        nextList.AddRange(getNextSteps(flow, node, objItem, taskId, handover, node.TaskType == TaskType.Transaction ? ProcessAction.Pass : ProcessAction.Complete));
                     else
                         nextList.Add(node);
                 }
@@ -332,7 +332,7 @@ namespace velleno
 
             // An action condition applies only on parallel nodes whose condition names an action.
             // On serial nodes only the filter is checked.
-            bool act = node.TaskType == TaskType.Parallel ? fc.ProcessAction != ProcessAction.None : false;
+            bool act = node.TaskType == TaskType.Transaction ? fc.ProcessAction != ProcessAction.Any : false;
             bool filter = fc.Filter != null;
             bool pass = false;  //节点通过允许流转
             bool match = false;  //满足条件允许流转
@@ -341,9 +341,9 @@ namespace velleno
                 // A condition on Reject holds when the tally ends the task as Committed. Any other
                 // named action holds when it ends as HasPassed.
                 if (fc.ProcessAction == ProcessAction.Reject)
-                    pass = getProcessedState(null, taskId, node, userName, action) == NodeState.Committed;
+                    pass = getProcessedState(null, taskId, node, userName, action) == NodeState.Rejected;
                 else
-                    pass = getProcessedState(null, taskId, node, userName, action) == NodeState.HasPassed;
+                    pass = getProcessedState(null, taskId, node, userName, action) == NodeState.Completed;
             }
             if (filter)
                 match = Data.MatchFilter(objItem, fc.Filter);
@@ -371,14 +371,14 @@ namespace velleno
         public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans = null)
         {
             //流程起草者直接发布的情况
-            if (instance.State == FlowState.Normal && instance.Creator.UserName == userName)
+            if (instance.State == FlowState.Running && instance.Creator.UserName == userName)
                 return true;
 
             // With PassByOne, one action is enough to pass the task.
             if (node.Coordinate.PassByOne == true)
                 return true;
 
-            if (node.TaskType == TaskType.Parallel)
+            if (node.TaskType == TaskType.Transaction)
             {
                 if (node.Coordinate.PassByAll == true)
                 {
@@ -389,14 +389,14 @@ namespace velleno
                 }
             }
 
-            var s = ((byte)NodeState.Sended).ToString() + "," + ((byte)NodeState.HasPassed).ToString();
+            var s = ((byte)NodeState.Passed).ToString() + "," + ((byte)NodeState.Completed).ToString();
             // Returns State, ExersCount, the distinct other users whose History entry is Sended or
             // HasPassed, and the distinct other users with any entry that is not Working. The
             // current user is excluded from both counts because their own action is added in C#
             // below.
             var sql = "select State, ExersCount, (select Count(*) from (select distinct Exer from History where TaskID = " + taskId + " and State in (" + s
                 + ") and Exer <> '" + EscapeSql(userName) + @"') as x), (select Count(*) from (select distinct Exer from History where TaskID = " + taskId + @" and Exer <> '" + EscapeSql(userName)
-                + @"' and State <> " + (byte)NodeState.Working + @") as y) from Tasks where ID = " + taskId;
+                + @"' and State <> " + (byte)NodeState.Received + @") as y) from Tasks where ID = " + taskId;
 
             using (var r = trans == null ? Sys.db.ExecuteReader(CommandType.Text, sql) : Sys.db.ExecuteReader(trans, CommandType.Text, sql))
             {
@@ -416,7 +416,7 @@ namespace velleno
 
                     // A null isPassed counts as a pass here, so the caller's pending vote is added
                     // before the threshold test. Serial tasks always count it.
-                    if (node.TaskType == TaskType.Serial || isPassed == null || isPassed == true)
+                    if (node.TaskType == TaskType.Approve || isPassed == null || isPassed == true)
                         committed++;
 
                     bool passed;
@@ -431,7 +431,7 @@ namespace velleno
                     // the threshold can no longer be reached. othersCount is the number of
                     // assignees still to act after this user. Example: exers 5, others 3 and
                     // committed 1 gives 1 + 1 < min(5, 3), so it returns true.
-                    if (node.TaskType == TaskType.Parallel && !node.Coordinate.UsePercent)
+                    if (node.TaskType == TaskType.Transaction && !node.Coordinate.UsePercent)
                     {
                         var othersCount = exers - others - 1;
                         // The vote added above for a null isPassed is taken back so that the
@@ -455,16 +455,16 @@ namespace velleno
             if (coord.PassByOne)
                 return getProcessedState(action, node.TaskType);
 
-            if (node.TaskType == TaskType.Parallel && coord.PassByAll && action == ProcessAction.Reject)
-                return NodeState.Committed;
+            if (node.TaskType == TaskType.Transaction && coord.PassByAll && action == ProcessAction.Reject)
+                return NodeState.Rejected;
 
-            s = ((byte)NodeState.Sended).ToString() + "," + ((byte)NodeState.HasPassed).ToString();
+            s = ((byte)NodeState.Passed).ToString() + "," + ((byte)NodeState.Completed).ToString();
 
             // This is the same tally query as in TaskPassable. Sended and HasPassed entries count
             // as passes, and any entry that is not Working counts as handled.
             var sql = "select State, ExersCount, (select Count(*) from (select distinct Exer from History where TaskID = " + taskId + " and State in (" + s
                 + ") and Exer <> '" + EscapeSql(userName) + @"') as x), (select Count(*) from (select distinct Exer from History where TaskID = " + taskId + @" and Exer <> '" + EscapeSql(userName)
-                + @"' and State <> " + (byte)NodeState.Working + @") as y) from Tasks where ID = " + taskId;
+                + @"' and State <> " + (byte)NodeState.Received + @") as y) from Tasks where ID = " + taskId;
 
             using (var r = trans == null ? Sys.db.ExecuteReader(CommandType.Text, sql) : Sys.db.ExecuteReader(trans, CommandType.Text, sql))
             {
@@ -481,7 +481,7 @@ namespace velleno
 
                     // On a parallel task a Reject adds no pass, while every other action counts
                     // the current user as one more pass.
-                    if (node.TaskType == TaskType.Serial || action != ProcessAction.Reject)
+                    if (node.TaskType == TaskType.Approve || action != ProcessAction.Reject)
                         pass++;
 
                     bool pass1;
@@ -491,20 +491,20 @@ namespace velleno
                         pass1 = pass >= coord.AtLeast || pass >= exers;
 
                     if (pass1)
-                        return node.TaskType == TaskType.Parallel ? NodeState.HasPassed : NodeState.Sended;
+                        return node.TaskType == TaskType.Transaction ? NodeState.Completed : NodeState.Passed;
 
                     // When everyone else has acted and the threshold is still not met, a parallel
                     // task ends as Committed, which is the reject outcome. A serial task moves on
                     // as Sended.
                     if (others + 1 >= exers)
-                        return node.TaskType == TaskType.Parallel ? NodeState.Committed : NodeState.Sended;
+                        return node.TaskType == TaskType.Transaction ? NodeState.Rejected : NodeState.Passed;
 
                     // A parallel task is rejected early once the remaining assignees plus the
                     // passes so far fall below AtLeast.
-                    if (node.TaskType == TaskType.Parallel && !coord.UsePercent && exers - others - 1 + pass < coord.AtLeast)
-                        return NodeState.Committed;
+                    if (node.TaskType == TaskType.Transaction && !coord.UsePercent && exers - others - 1 + pass < coord.AtLeast)
+                        return NodeState.Rejected;
 
-                    return NodeState.Working;
+                    return NodeState.Received;
                 }
                 else
                     return getProcessedState(action, node.TaskType);
@@ -516,16 +516,16 @@ namespace velleno
         {
             // Serial tasks always move on as Sended. For parallel tasks the action decides the
             // result, and any other action value throws.
-            if (taskType == TaskType.Serial)
-                return NodeState.Sended;
+            if (taskType == TaskType.Approve)
+                return NodeState.Passed;
             switch (action)
             {
-                case ProcessAction.Accept:
-                    return NodeState.HasPassed;
+                case ProcessAction.Pass:
+                    return NodeState.Completed;
                 case ProcessAction.Reject:
-                    return NodeState.Committed;
-                case ProcessAction.Commit:
-                    return NodeState.Sended;
+                    return NodeState.Rejected;
+                case ProcessAction.Complete:
+                    return NodeState.Passed;
                 default:
                     throw new Exception("意外的ProcessAction枚举值：" + action);
             }

@@ -47,7 +47,7 @@ namespace velleno
         /// <returns></returns>
         public static bool IsCompleted(NodeState nodeState)
         {
-            return (nodeState == NodeState.HaveRejected || nodeState == NodeState.HaveSubmit || nodeState == NodeState.Completed);
+            return (nodeState == NodeState.Rejected || nodeState == NodeState.Passed || nodeState == NodeState.Completed);
         }
 
         /// <summary>

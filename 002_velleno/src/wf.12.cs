@@ -26,7 +26,7 @@ namespace velleno
             Dictionary<string, int> all;
 
             DbCommand checkCmd = db.GetSqlStringCommand("select top 1 1 from Tasks where FlowID = " + flowId +
-                " and NodeID = @NodeID and State in  (" + ((byte)velleno.Model.TaskState.Running).ToString() + "," + ((byte)velleno.Model.TaskState.Waiting).ToString() + ") and Exers like '%|" + userInfo.ID.ToString() + "|%'");
+                " and NodeID = @NodeID and State in  (" + ((byte)velleno.Model.TaskState.Working).ToString() + "," + ((byte)velleno.Model.TaskState.Waiting).ToString() + ") and Exers like '%|" + userInfo.ID.ToString() + "|%'");
             db.AddInParameter(checkCmd, "NodeID", DbType.String, curNodeId);
 
             // The account in Sys.Identity may roll back from any state. Everyone else needs a
@@ -104,7 +104,7 @@ namespace velleno
 
                 // Only Before mode restores the saved form data. The other mode rolls back the
                 // flow position alone.
-                if (mode == velleno.Model.BackMode.Before)
+                if (mode == velleno.Model.BackMode.MinAffect)
                 {
                     int templetId = flow.TempletID;
                     ObjItem c = snapshot.FormData, s = Data.getObjItem(templetId, flow.FormID, true, null);
@@ -143,8 +143,8 @@ namespace velleno
 
                             // Virtual, flow-info and path fields have no column to restore.
                             if (field.IsVirtual ||
-                                field.DataType == DataType.流程信息 ||
-                                field.DataType == DataType.路径)
+                                field.DataType == DataType.Signature ||
+                                field.DataType == DataType.Photo)
                                 continue;
 
                             sql += field.FieldName + "=@" + field.FieldName + ",";
@@ -173,7 +173,7 @@ namespace velleno
                                 if (keyField == null)
                                     continue;
 
-                                if (keyField.DataType == DataType.流程信息)
+                                if (keyField.DataType == DataType.Signature)
                                     continue;
 
                                 if (s.Data.TryGetValue(keyField, out oldValue) == false)
@@ -209,10 +209,10 @@ namespace velleno
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from History where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Tasks where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Snapshot where FlowID = " + flowId);
-                    db.ExecuteNonQuery(trans, CommandType.Text, "update WorkFlows set State = " + ((byte)velleno.Model.FlowState.Start).ToString() + ", StartTime = null where ID = " + flowId);
+                    db.ExecuteNonQuery(trans, CommandType.Text, "update WorkFlows set State = " + ((byte)velleno.Model.FlowState.Inited).ToString() + ", StartTime = null where ID = " + flowId);
                 }
                 // 回退流程数据
-                else if (mode == velleno.Model.BackMode.Before)
+                else if (mode == velleno.Model.BackMode.MinAffect)
                 {
                     // History rows recorded in the snapshot get back their saved state, percent
                     // and time.
@@ -313,16 +313,16 @@ namespace velleno
 
                 // The End flag means everyone who took part in the flow, as gathered before the
                 // rollback.
-                if ((NotifyTarget.End & node.Notify.OnStart) > 0)
+                if ((NotifyTarget.FlowParticipant & node.Notify.OnStart) > 0)
                     all = new Dictionary<string, int>(creator);
                 else
                 {
-                    all = (NotifyTarget.Exers & node.Notify.OnStart) > 0 ? new Dictionary<string, int>(participator, StringComparer.OrdinalIgnoreCase) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
+                    all = (NotifyTarget.TaskExecutor & node.Notify.OnStart) > 0 ? new Dictionary<string, int>(participator, StringComparer.OrdinalIgnoreCase) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
 
-                    if ((NotifyTarget.Creator & node.Notify.OnStart) > 0)
+                    if ((NotifyTarget.FlowCreator & node.Notify.OnStart) > 0)
                         all[flow.Creator.UserName] = flow.Creator.ID;
 
-                    if ((NotifyTarget.Target & node.Notify.OnStart) > 0)
+                    if ((NotifyTarget.Handover & node.Notify.OnStart) > 0)
                     {
                         // Target means the last processor recorded in the resolved snapshot.
                         Model.Identity user = getIdentity(lastProcessor);
@@ -400,12 +400,12 @@ namespace velleno
                 mail = WebUtility.HtmlEncode(message + (string.IsNullOrEmpty(backMent) ? "" : "退回原因：" + backMent)) + " <a href='detail.aspx?tid=" + flow.TempletID.ToString() + "&rid=" + flow.FormID.ToString() + "&mode=flow'>点此查看</a>。";
 
                 // End again means the full participant list. Creator adds the flow's starter.
-                if ((NotifyTarget.End & startNode.Notify.OnStart) > 0)
+                if ((NotifyTarget.FlowParticipant & startNode.Notify.OnStart) > 0)
                     all = creator;
                 else
                     all = new Dictionary<string, int>();
 
-                if ((NotifyTarget.Creator & startNode.Notify.OnStart) > 0)
+                if ((NotifyTarget.FlowCreator & startNode.Notify.OnStart) > 0)
                     all[flow.Creator.UserName] = flow.Creator.ID;
 
                 Reminds.Notify(startNode.Notify.NotifyWays, new RemindTo(all), title, Reminds.MakeRemindInfo("系统通知", message, mail, mail, mail), null, Sys.Identity.UserName);

@@ -28,7 +28,7 @@ namespace velleno
 				return null;
 			// 只允许撤回上一个节点，且后续节点未处理也未被派发；且当前节点不能是确认节点（通过单据修订来触发的流程）
 			string sql = "select PrevNodeID from Tasks as b where ID in (select max(ID) from Tasks where FlowID = " + flow.ID
-				+ ") and [State] = " + (byte)TaskState.Inited
+				+ ") and [State] = " + (byte)TaskState.Working
 				+ " and Handover like @Handover and not exists (select ID from History where FlowID = " + flow.ID // 排除有跳转的节点
 				+ " and [Time] > b.StartTime) and StartTime >= (select LastModified from ["
 				+ t.TableName + "] where ID = " + flow.FormID + ")";
@@ -67,7 +67,7 @@ namespace velleno
 				object o;
 				/***** 修改单据表单的值表 *****/
 				DbCommand cmd1 = db.GetSqlStringCommand("select PrevNodeID from Tasks as b where ID in (select max(ID) from Tasks where FlowID = " + flowid
-					+ ") and [State] = " + (byte)TaskState.Inited + " and Handover like @Handover"
+					+ ") and [State] = " + (byte)TaskState.Working + " and Handover like @Handover"
 					+ " and not exists (select ID from History where FlowID = " + flowid // 排除有跳转的节点
 					+ " and [Time] > b.StartTime) and StartTime >= (select LastModified from ["
 					+ t.TableName + "] where ID = " + flow.FormID + ")");
@@ -100,8 +100,8 @@ namespace velleno
 							Field f = kvp.Key;
 							// Dynamic, count-of and pop-select fields are not written back as
 							// columns, so they keep their current values.
-							if (f.IsDynamicType || f.DataType == DataType.CountOf) continue;
-							if (f.DataType == DataType.PopSelect) continue;
+							if (f.IsDynamicType || f.DataType == DataType.AutoNumber) continue;
+							if (f.DataType == DataType.Signature) continue;
 							sql = sql + f.FieldName + "=@" + fdTempP(f) + ",";
 							db.AddInParameter(cmd, fdTempP(f), Fields.getDbtype(f), kvp.Value);
 						}
@@ -115,7 +115,7 @@ namespace velleno
 									continue;
 								Field foreignField = Fields.getField(t.ID, r.KeyField);
 								object curValue, oldValue;
-								if (foreignField == null || foreignField.DataType == DataType.CountOf
+								if (foreignField == null || foreignField.DataType == DataType.AutoNumber
 									|| !curItem.Data.TryGetValue(foreignField, out curValue) || !oldItem.Data.TryGetValue(foreignField, out oldValue))
 								{
 									continue;
@@ -211,7 +211,7 @@ namespace velleno
 					// The tasks are deleted after the History and Snapshot rows that reference
 					// them, because those deletions locate their rows through this task query.
 					db.ExecuteNonQuery(trans, CommandType.Text, "delete from Tasks where ID in (" + sql + ")");
-					db.ExecuteNonQuery(trans, CommandType.Text, "update Tasks set State = " + (int)TaskState.Inited
+					db.ExecuteNonQuery(trans, CommandType.Text, "update Tasks set State = " + (int)TaskState.Working
 						+ ", FinishTime = null where ID = " + lastTaskID); // 状态设置为已初始化，而非Handling，毕竟还未审批
 				}
 

@@ -246,7 +246,7 @@ namespace velleno
                         {
                             switch (fld.Type)
                             {
-                                case DataType.Identity:
+                                case DataType.Variable:
                                     var v = objItem.Data[fld] as Identity?;
                                     // Identity fields whose user or unit no longer exists are
                                     // replaced with Sys.Unknown before the new workflow starts.
@@ -255,7 +255,7 @@ namespace velleno
                                         objItem.Data[fld] = Sys.Unknown;
                                     }
                                     break;
-                                case DataType.Poplist:
+                                case DataType.SingleList:
                                     // An empty pick-list field takes the first entry of its '|'
                                     // separated domain.
                                     if (objItem.Data[fld] == null && fld.Domain.Split('|').Length > 0)
@@ -288,7 +288,7 @@ namespace velleno
                         foreach (var n in nodes)
                         {
                             //加载预测处理人
-                            if (n.Executor.ExecutorMode == ExecutorMode.Proposer || n.Executor.ExecutorMode == ExecutorMode.Select)
+                            if (n.Executor.ExecutorMode == ExecutorMode.AssignByPrev || n.Executor.ExecutorMode == ExecutorMode.AssignByPrev)
                             {
                                 // Proposer and Select nodes take their handlers from the
                                 // template's first-step task with the same NodeID; if it is
@@ -316,7 +316,7 @@ namespace velleno
                                 }
                             }
                             //处理时限
-                            if (n.TimeLimit.TimeLimitMode != TimeLimitMode.Custom)
+                            if (n.TimeLimit.TimeLimitMode != TimeLimitMode.AppointByPrev)
                             {
                                 continue;
                             }
@@ -405,7 +405,7 @@ namespace velleno
                         auto = Util.XmlDeserialize<AutoProcess>((string)row["Auto"]);
                         tid = (int)row["TempletID"];
                         fid = (int)row["FormID"];
-                        if (auto.Mode == AutoMode.OneWay)
+                        if (auto.Mode == AutoMode.OnRepeat)
                         {
                             //自动处理超时
                             DateTime etime = (DateTime)row["EndTime"];
@@ -424,7 +424,7 @@ namespace velleno
                                 // The stored condition is narrowed to this form record by ID; the
                                 // count of matches decides whether the condition holds, and zero
                                 // means leave the task alone.
-                                f.Filters.Add(Data.BuildCondition("ID", CondOperator.Equal, fid.ToString(), DataType.Integer, null));
+                                f.Filters.Add(Data.BuildCondition("ID", CondOperator.等于, fid.ToString(), DataType.Numeric, null));
                                 f.LogicOperators.Add(LogicOperator.And);
                                 var templet = Templets.getTempletById(tid);
                                 if (templet == null)
@@ -446,7 +446,7 @@ namespace velleno
                                 }
                             }
                         }
-                        if (Util.Is(auto.Action, AutoAction.Disagree, AutoAction.Repeal, AutoAction.Agree))
+                        if (Util.Is(auto.Action, AutoAction.Reject, AutoAction.Complete, AutoAction.Pass))
                         {
                             objItem = Data.getObjItem(tid, fid, true);
                             var action = (ProcessAction)Enum.Parse(typeof(ProcessAction), auto.Action.ToString());
@@ -469,7 +469,7 @@ namespace velleno
                             {
                                 throw new Exception("自动退回时，未找到上一步的流程快照");
                             }
-                            BackFlow(getFlowInstance(tid, fid), (int)prevNodeID, node.ID, auto.Action == AutoAction.BackTop ? BackMode.Top : BackMode.Previous, "<span class='gray'>[系统自动退回]</span>", new UserInfo(0, 0, "System", "系统"));
+                            BackFlow(getFlowInstance(tid, fid), (int)prevNodeID, node.ID, auto.Action == AutoAction.Back_TimeBack ? BackMode.TimeBack : BackMode.MinAffect, "<span class='gray'>[系统自动退回]</span>", new UserInfo(0, 0, "System", "系统"));
                         }
                     }
                     catch (Exception ex)

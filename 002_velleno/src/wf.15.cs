@@ -101,7 +101,7 @@ public static partial class wf
         }
 
         var sql = "select top " + count + " ID, Subject from WorkFlows where Builder = @Builder and State in (" +
-                  (byte)FlowState.Running + "," + (byte)FlowState.Aborted + "," + (byte)FlowState.Draft + ")";
+                  (byte)FlowState.Running + "," + (byte)FlowState.Aborted + "," + (byte)FlowState.None + ")";
         if (!string.IsNullOrEmpty(keyText))
         {
             sql += " and Subject like '%" + Util.filterForLikeSQL(keyText) + "%'";

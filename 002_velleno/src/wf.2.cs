@@ -56,7 +56,7 @@ namespace velleno
                 xmlExecutor = "";
                 Executor executor = node.Executor;
                 ExecutorMode exerMode = node.Executor.ExecutorMode;
-                if (exerMode == ExecutorMode.XmlSetByPrev || exerMode == ExecutorMode.Mixed)
+                if (exerMode == ExecutorMode.AssignByPrev || exerMode == ExecutorMode.AssignByPrevInAssigned)
                 {
                     // In these modes the previous step must supply an executor keyed by node ID;
                     // that supplied executor replaces the node's own for the user lookup below.
@@ -70,11 +70,11 @@ namespace velleno
                         nc.ExecutorAssignedByPrev = executor;
                     }
                 }
-                if (node.Executor.ExecutorMode == ExecutorMode.Mixed)
+                if (node.Executor.ExecutorMode == ExecutorMode.AssignByPrevInAssigned)
                 {
                     //找到混合模式，此时必须指定executor，且executor的用户都需被包含在node.Executor中定义的指定范围内；符合条件的才能被实际用作处理人；
                     Executor nodeExerWithXmlMode = Util.FullClone<Executor>(node.Executor);
-                    nodeExerWithXmlMode.ExecutorMode = ExecutorMode.XmlDefined;
+                    nodeExerWithXmlMode.ExecutorMode = ExecutorMode.Assigned;
 
                     Dictionary<string, int> dictFullExer = getExerUsers(executor, nc);
                     Dictionary<string, int> dictAuthorized = getExerUsers(nodeExerWithXmlMode, nc);
@@ -188,7 +188,7 @@ namespace velleno
             db.AddInParameter(cmdInsertTask, "NodeID", DbType.String, null);
             db.AddInParameter(cmdInsertTask, "NodeName", DbType.String, null);
             db.AddInParameter(cmdInsertTask, "PrevNodeID", DbType.String, StartNodeID);
-            db.AddInParameter(cmdInsertTask, "State", DbType.Byte, (byte)TaskState.Created);
+            db.AddInParameter(cmdInsertTask, "State", DbType.Byte, (byte)TaskState.Working);
             db.AddInParameter(cmdInsertTask, "StartTime", DbType.DateTime, startTime);
             db.AddInParameter(cmdInsertTask, "EndTime", DbType.DateTime, Time.MaxTime.ToString(Time.Default));
             db.AddInParameter(cmdInsertTask, "Executor", DbType.String, null);
@@ -331,7 +331,7 @@ namespace velleno
             string sCurUser = Users.getDisplayName(uid);
             string shortFormUrl = "detail.aspx?tid=" + iTempletId.ToString() + "&rid=" + rid.ToString() + "&mode=flow";
             string fullFormUrl = Comm.getFullUrl(shortFormUrl, true);
-            if (fn.NotifyWays != NotifyWay.NotNotify && (NTarget = fn.OnComplete) != NotifyTarget.noone)
+            if (fn.NotifyWays != NotifyWay.None && (NTarget = fn.OnComplete) != NotifyTarget.None)
             {
                 // NotifyTarget is read as bit flags: 1 and 2 the starter, 4 this step's handlers,
                 // 8 all participants, which overrides the others here.
@@ -365,10 +365,10 @@ namespace velleno
             foreach (TaskAttrs attrs in lstTaskAttrs)
             {
                 fn = attrs.Node.Notify;
-                if (fn.NotifyWays == NotifyWay.NotNotify)
+                if (fn.NotifyWays == NotifyWay.None)
                     continue;
                 NTarget = fn.OnStart;
-                if (NTarget != NotifyTarget.noone)
+                if (NTarget != NotifyTarget.None)
                 {
                     if ((8 & (int)NTarget) > 0)
                     {   //流程参与者
@@ -443,7 +443,7 @@ namespace velleno
                 #region 安排时点提醒
                 // Timed reminders need a real deadline and a task ID; the task row is read back by
                 // flow and node since its ID was not kept when it was inserted.
-                if (attrs.EndTime < Time.MaxTime && (fn.OnBefore != NotifyTarget.noone || fn.OnTimeout != NotifyTarget.noone))
+                if (attrs.EndTime < Time.MaxTime && (fn.OnBefore != NotifyTarget.None || fn.OnTimeout != NotifyTarget.None))
                 {
                     DbCommand par = db.GetSqlStringCommand("select max(ID) from Tasks where FlowID = " + flowId.ToString() + " and NodeID = @NodeID");
                     db.AddInParameter(par, "NodeID", DbType.String, attrs.Node.ID);
@@ -453,7 +453,7 @@ namespace velleno
                     if (id is int)
                     {
                         int taskId = (int)id;
-                        if (fn.OnBefore != NotifyTarget.noone)
+                        if (fn.OnBefore != NotifyTarget.None)
                         {
                             // dictNotify is passed by ref, so a participant list built here is
                             // reused by the timeout reminder and by later steps.
@@ -471,7 +471,7 @@ namespace velleno
                             });
                         }
 
-                        if (fn.OnTimeout != NotifyTarget.noone)
+                        if (fn.OnTimeout != NotifyTarget.None)
                         {
                             excluded = calcNotifyExers(fn.OnTimeout, ref dictNotify, lstTaskAttrs, attrs.DictExers.Values, uid, uid);
 
@@ -561,7 +561,7 @@ namespace velleno
                         case DbType.Date:
                         default:
                             val = objVal.AsText();
-                            if (field.DataType == DataType.Department)
+                            if (field.DataType == DataType.SpecialText)
                             {
                                 // Department values are stored as "|a|b|" and are shown as "a、b".
                                 val = val.Trim('|').Replace('|', '、');

@@ -27,7 +27,7 @@ namespace velleno
                     dictCurTaskState.Add(dr.GetInt32(0), (NodeState)dr.GetByte(1));
             StringBuilder exactNodeIds = new StringBuilder("'");
             foreach (var node in flowDefine.FlowNodes)
-                if (node.TaskType == TaskType.Normal && node.Type == NodeType.Task)
+                if (node.TaskType == TaskType.Approve && node.Type == NodeType.Normal)
                     exactNodeIds.Append(node.ID + "','");
             //历史记录
             Dictionary<int, HistoryState> dictCurTaskHistory = new Dictionary<int, HistoryState>();
@@ -64,7 +64,7 @@ namespace velleno
             HashSet<string> hPassedNodes, hCorrectNodes = new HashSet<string>();
             WorkFlow flowDefine = flow.FlowDefine;
             foreach (var node in flowDefine.FlowNodes)
-                if (node.Type == NodeType.Task && node.ID != curNode.ID)
+                if (node.Type == NodeType.Normal && node.ID != curNode.ID)
                 {
                     hPassedNodes = new HashSet<string>();
                     collectNextNodes(flowDefine, node, hPassedNodes);
@@ -103,7 +103,7 @@ namespace velleno
             ICollection<int> cCandiIDs;
             ICollection<int> cInnerIDs = new List<int>();
             ICollection<int> cOuterIDs = new List<int>();
-            if ((notify & NotifyTarget.FlowParticipator) > 0)//先检查是否要求发送给流程所有参与者,避免取参与人员执行sql
+            if ((notify & NotifyTarget.FlowParticipant) > 0)//先检查是否要求发送给流程所有参与者,避免取参与人员执行sql
             {
                 if (dictExers == null)
                     dictExers = getFlowParticipator(taskItems, processor);
@@ -111,10 +111,10 @@ namespace velleno
             }
             else
             {
-                cCandiIDs = (notify & NotifyTarget.ExistExers) > 0 ? new List<int>(cIndExUserIDs) : new List<int>();
-                if ((notify & NotifyTarget.Operator) > 0)
+                cCandiIDs = (notify & NotifyTarget.TaskExecutor) > 0 ? new List<int>(cIndExUserIDs) : new List<int>();
+                if ((notify & NotifyTarget.FlowCreator) > 0)
                     cCandiIDs.Add(processor.ID);
-                if ((notify & NotifyTarget.Contacted) > 0 && !cCandiIDs.Contains(contacted.ID))
+                if ((notify & NotifyTarget.Handover) > 0 && !cCandiIDs.Contains(contacted.ID))
                     cCandiIDs.Add(contacted.ID);
             }
             //筛选，内外事项分离

@@ -87,7 +87,7 @@ namespace velleno
             bool autoNext = curNode.Nexts != null
                 && (!curNode.ChoiceNextManually || curNode.Nexts.Count < 2)
                 && !curNode.Coordinate.PassByOne
-                && curNode.Nexts.Exists(n => n.FlowCondition != null && n.FlowCondition.ProcessAction != ProcessAction.无);
+                && curNode.Nexts.Exists(n => n.FlowCondition != null && n.FlowCondition.ProcessAction != ProcessAction.Any);
             if (autoNext || autoTransfer)
             {
                 nextSteps = getNextSteps(flow, curNode, objItem, taskId, uid, action);
@@ -107,13 +107,13 @@ namespace velleno
             var tranState = autoTransfer // 自动流转任务时，取“目标处理状态”
                 ? onceState
                 : getProcessedState(null, taskId, curNode, uid.UserName, action);
-            var rejectAsVeto = curNode.RejectToVeto && tranState == NodeState.已否决;
+            var rejectAsVeto = curNode.RejectToVeto && tranState == NodeState.Rejected;
             #endregion
 
             #region 自动检查会签条件
             if (Util.Have(nextSteps) && !rejectAsVeto)
             {
-                reachEnd = nextSteps.Exists(item => item.Type == NodeType.结束);
+                reachEnd = nextSteps.Exists(item => item.Type == NodeType.End);
                 if (reachEnd && Util.Have(endStep.WaitNodes))
                 {
                     // 流程能否结束得看是否满足了会签节点
@@ -129,10 +129,10 @@ namespace velleno
                 #region 自动检查执行人
                 foreach (FlowNode node in nextSteps)
                 {
-                    if (reachEnd && node.TaskType != TaskType.会签)
+                    if (reachEnd && node.TaskType != TaskType.Transaction)
                         continue;
 
-                    if (node.Type == NodeType.结束)
+                    if (node.Type == NodeType.End)
                         continue;
 
                     if (tasks.Exists(item => item.Node.ID == node.ID))
@@ -143,7 +143,7 @@ namespace velleno
                     Executor exer = node.Executor;
 
                     #region 使用指定的执行者
-                    bool assgined = Util.Is(exer.ExecutorMode, ExecutorMode.智能计算的上级, ExecutorMode.选择人员);
+                    bool assgined = Util.Is(exer.ExecutorMode, ExecutorMode.AssignByPrev, ExecutorMode.AssignByPrevInAssigned);
                     if (assgined)
                     {
                         if (dictExer == null)
@@ -161,11 +161,11 @@ namespace velleno
                     }
                     #endregion
 
-                    if (node.Executor.ExecutorMode == ExecutorMode.选择人员)
+                    if (node.Executor.ExecutorMode == ExecutorMode.AssignByPrevInAssigned)
                     {
                         // 指定的处理者只能在允许的范围内
                         Executor range = Util.FullClone(node.Executor);
-                        range.ExecutorMode = ExecutorMode.指定人员;
+                        range.ExecutorMode = ExecutorMode.Assigned;
                         var assignedExers = getExerUsers(exer, noCtx);
                         var allowedExers = getExerUsers(range, noCtx);
                         curExers = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
@@ -220,7 +220,7 @@ namespace velleno
                         }
                     }
 
-                    if (autoNext && node.TimeLimit.TimeLimitMode == TimeLimitMode.默认 && dictTime.ContainsKey(node.ID) == false)
+                    if (autoNext && node.TimeLimit.TimeLimitMode == TimeLimitMode.AppointByPrev && dictTime.ContainsKey(node.ID) == false)
                     {
                         throw new Exception("在您处理该任务期间，任务状态已发生变化，请重新打开任务进行处理！");
                     }
@@ -268,7 +268,7 @@ namespace velleno
                 db.AddInParameter(transferTaskCmd, "NodeID", DbType.String, null);
                 db.AddInParameter(transferTaskCmd, "NodeName", DbType.String, null);
                 db.AddInParameter(transferTaskCmd, "PrevNodeID", DbType.String, curNode.ID);
-                db.AddInParameter(transferTaskCmd, "State", DbType.Byte, (byte)TaskState.未接收);
+                db.AddInParameter(transferTaskCmd, "State", DbType.Byte, (byte)TaskState.Waiting);
                 db.AddInParameter(transferTaskCmd, "StartTime", DbType.DateTime, stNow);
                 db.AddInParameter(transferTaskCmd, "EndTime", DbType.DateTime, Time.MaxTime.ToString(Time.Default));
                 db.AddInParameter(transferTaskCmd, "Executor", DbType.String, null);
@@ -293,7 +293,7 @@ namespace velleno
                 {
                     sqlCheck += " and Exers like '%|" + uid.ID + "|%' and not exists ("
                         + "select ID from History where TaskID = b.ID and Exer = @Exer"
-                        + " and State <> " + (int)TaskState.执行中 + ")";
+                        + " and State <> " + (int)TaskState.Working + ")";
                 }
                 DbCommand checkCmd = db.GetSqlStringCommand(sqlCheck);
                 if (!autoTransfer)
@@ -301,7 +301,7 @@ namespace velleno
                     db.AddInParameter(checkCmd, "Exer", DbType.String, uid.UserName);
                 }
                 bool notPassedBy =
-                    (flow.State != FlowState.已发起 && curNode.TaskType != TaskType.会签)
+                    (flow.State != FlowState.Running && curNode.TaskType != TaskType.Transaction)
                     || Util.IsDbNullOrNull(db.ExecuteScalar(checkCmd, tran)); // 找到符合条件的任务则放行
                 if (notPassedBy)
                 {
@@ -321,7 +321,7 @@ namespace velleno
                 if (passable && rejectAsVeto)
                 {
                     // 否决流程
-                    db.ExecuteNonQuery(tran, CommandType.Text, "update WorkFlows set State = " + (byte)FlowState.被否决 + ", FinishTime = " + sqlNow + " where ID = " + formID);
+                    db.ExecuteNonQuery(tran, CommandType.Text, "update WorkFlows set State = " + (byte)FlowState.Vetoed + ", FinishTime = " + sqlNow + " where ID = " + formID);
                     db.ExecuteNonQuery(tran, CommandType.Text, "update Tasks set State = " + (byte)TaskState.已取消 + ", FinishTime = " + sqlNow + " where FlowID = " + formID + " and not State in (" + EndStates + ")");
 
                     res.Message = "流程已否决！";
@@ -367,7 +367,7 @@ namespace velleno
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "Executor"].Value = t.ExecutorXML;
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "ExersCount"].Value = t.DictExers.Count;
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "Exers"].Value = t.Exers;
-                            transferTaskCmd.Parameters[Comm.ParamPrefix + "Auto"].Value = autoProcess == null || autoProcess.Mode == AutoMode.生成任务时
+                            transferTaskCmd.Parameters[Comm.ParamPrefix + "Auto"].Value = autoProcess == null || autoProcess.Mode == AutoMode.ByTime
                                 ? (object)DBNull.Value : Util.XmlSerialiaze(autoProcess);
 
                             db.ExecuteNonQuery(transferTaskCmd, tran);
@@ -384,7 +384,7 @@ namespace velleno
                             }
                             #endregion
 
-                            if (autoProcess != null && autoProcess.Mode == AutoMode.生成任务时)
+                            if (autoProcess != null && autoProcess.Mode == AutoMode.ByTime)
                             {
                                 // 自己有权处理的任务，随后自动处理
                                 if (t.DictExers.ContainsKey(uid.UserName))
@@ -509,7 +509,7 @@ namespace velleno
                     if (insertCmd != null && db.ExecuteNonQuery(insertCmd, tran) > 0) // 需要给结束步骤重新插入一条
                         constraintMatched = true;
 
-                    db.ExecuteNonQuery(tran, CommandType.Text, "update WorkFlows set State = " + (byte)FlowState.已结案 + ", FinishTime = " + sqlNow + " where ID = " + formID);
+                    db.ExecuteNonQuery(tran, CommandType.Text, "update WorkFlows set State = " + (byte)FlowState.Finished + ", FinishTime = " + sqlNow + " where ID = " + formID);
                     db.ExecuteNonQuery(tran, CommandType.Text, "update Tasks set State = " + (byte)TaskState.已取消 + ", FinishTime = " + sqlNow + " where FlowID = " + formID + " and not State in (" + EndStates + ")"
                         + getExcludedNodesSql(flow.FlowDefine));
                     db.ExecuteNonQuery(tran, CommandType.Text, "delete from Snapshot where FlowID = " + formID);
@@ -542,21 +542,21 @@ namespace velleno
                 #region 通知任务处理者
                 Notify notify = curNode.Notify;
                 NotifyTarget oTargets = notify.OnComplete;
-                if (notify.NotifyWays != NotifyWay.无 && oTargets != NotifyTarget.无)
+                if (notify.NotifyWays != NotifyWay.None && oTargets != NotifyTarget.None)
                 {
-                    if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程参与者))
+                    if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowParticipant))
                     {
                         participators = getFlowParticipator(flow.ID, flow.Creator);
                         curExers = participators;
                     }
                     else
                     {
-                        curExers = Util.IntHasBit((int)oTargets, (int)NotifyTarget.任务执行者) ? getTaskExers(taskId) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程发起者))
+                        curExers = Util.IntHasBit((int)oTargets, (int)NotifyTarget.TaskExecutor) ? getTaskExers(taskId) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
+                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowCreator))
                         {
                             curExers[flow.Creator.UserName] = flow.Creator.ID;
                         }
-                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.移交方))
+                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.Handover))
                         {
                             curExers[task.Handover.Value.UserName] = task.Handover.Value.ID;
                         }
@@ -569,9 +569,9 @@ namespace velleno
                         content += "最后";
                     content += "处理完毕。";
 
-                    if (curNode.TaskType == TaskType.审核)
+                    if (curNode.TaskType == TaskType.Approve)
                     {
-                        content += "处理结果：" + (tranState == NodeState.已否决 ? curNode.RejectText : curNode.PassText);
+                        content += "处理结果：" + (tranState == NodeState.Rejected ? curNode.RejectText : curNode.PassText);
                     }
 
                     phase = WebUtility.HtmlEncode(content) + " <a href='" + urlPrefix + "'>点此查看详情</a>";
@@ -587,16 +587,16 @@ namespace velleno
                 {
                     notify = endStep.Notify;
                     oTargets = notify.OnComplete;
-                    if (notify.NotifyWays != NotifyWay.无 && oTargets != NotifyTarget.无)
+                    if (notify.NotifyWays != NotifyWay.None && oTargets != NotifyTarget.None)
                     {
-                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程参与者))
+                        if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowParticipant))
                         {
                             curExers = participators ?? getFlowParticipator(flow.ID, flow.Creator);
                         }
                         else
                         {
                             curExers = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                            if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程发起者))
+                            if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowCreator))
                             {
                                 curExers.Add(flow.Creator.UserName, flow.Creator.ID);
                             }
@@ -625,13 +625,13 @@ namespace velleno
 
                     var node = t.Node;
                     notify = node.Notify;
-                    if (notify.NotifyWays != NotifyWay.无)
+                    if (notify.NotifyWays != NotifyWay.None)
                     {
                         oTargets = notify.OnStart;
                         #region 任务开始提示
-                        if (oTargets != NotifyTarget.无 && !dictAutoNodes.ContainsKey(node.ID))
+                        if (oTargets != NotifyTarget.None && !dictAutoNodes.ContainsKey(node.ID))
                         {
-                            if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程参与者))
+                            if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowParticipant))
                             {
                                 if (participators == null)
                                 {
@@ -641,12 +641,12 @@ namespace velleno
                             }
                             else
                             {
-                                curExers = Util.IntHasBit((int)oTargets, (int)NotifyTarget.任务执行者) ? new Dictionary<string, int>(t.DictExers, StringComparer.OrdinalIgnoreCase) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                                if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.流程发起者))
+                                curExers = Util.IntHasBit((int)oTargets, (int)NotifyTarget.TaskExecutor) ? new Dictionary<string, int>(t.DictExers, StringComparer.OrdinalIgnoreCase) : new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
+                                if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.FlowCreator))
                                 {
                                     curExers[flow.Creator.UserName] = flow.Creator.ID;
                                 }
-                                if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.移交方))
+                                if (Util.IntHasBit((int)oTargets, (int)NotifyTarget.Handover))
                                 {
                                     curExers[uid.UserName] = uid.ID;
                                 }
@@ -693,14 +693,14 @@ namespace velleno
                         #endregion
 
                         #region 到期通知
-                        if (t.EndTime < Time.MaxTime && (notify.OnBefore != NotifyTarget.无 || notify.OnTimeout != NotifyTarget.无))
+                        if (t.EndTime < Time.MaxTime && (notify.OnBefore != NotifyTarget.None || notify.OnTimeout != NotifyTarget.None))
                         {
                             var nextTask = db.ExecuteScalar(CommandType.Text,
                                 "select max(ID) from Tasks where FlowID = " + flow.ID + " and NodeID = '" + t.Node.ID + "'");
                             if (nextTask is int)
                             {
                                 int nextTaskId = (int)nextTask;
-                                if (notify.OnBefore != NotifyTarget.无)
+                                if (notify.OnBefore != NotifyTarget.None)
                                 {
                                     var x = calcNotifyExers(notify.OnBefore, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
                                     Reminds.AddTimedNotify(new Notifier
@@ -713,7 +713,7 @@ namespace velleno
                                         NotifyTime = Time.addTimeSpan(t.EndTime, -notify.BeforeNumber, notify.BeforeTimeUnit)
                                     });
                                 }
-                                if (notify.OnTimeout != NotifyTarget.无)
+                                if (notify.OnTimeout != NotifyTarget.None)
                                 {
                                     var x = calcNotifyExers(notify.OnTimeout, ref participators, tasks, t.DictExers.Values, flow.Creator, uid);
                                     Reminds.AddTimedNotify(new Notifier
@@ -738,9 +738,9 @@ namespace velleno
             {
                 #region 通知流程参与人（发起人）：流程被否决
                 var notify = flow.FlowDefine.StartNode.Notify;
-                if (notify.OnStart != NotifyTarget.无 && notify.NotifyWays != NotifyWay.无)
+                if (notify.OnStart != NotifyTarget.None && notify.NotifyWays != NotifyWay.None)
                 {
-                    if (Util.IntHasBit((int)notify.OnStart, (int)NotifyTarget.流程参与者))
+                    if (Util.IntHasBit((int)notify.OnStart, (int)NotifyTarget.FlowParticipant))
                     {
                         curExers = participators ?? getFlowParticipator(flow.ID, flow.Creator);
                     }
@@ -748,7 +748,7 @@ namespace velleno
                     {
                         curExers = new Dictionary<string, int>();
                     }
-                    if (Util.IntHasBit((int)notify.OnStart, (int)NotifyTarget.流程发起者))
+                    if (Util.IntHasBit((int)notify.OnStart, (int)NotifyTarget.FlowCreator))
                     {
                         curExers[flow.Creator.UserName] = flow.Creator.ID;
                     }
@@ -768,7 +768,7 @@ namespace velleno
 
             if (constraintMatched)
             {
-                Reminds.CheckRemind(template, CheckMoment.流程被否决, now, 0);
+                Reminds.CheckRemind(template, CheckMoment.Edit, now, 0);
             }
 
             #endregion
@@ -792,7 +792,7 @@ namespace velleno
         {
             var ids = new List<string>();
             foreach (FlowNode node in flowDefine.FlowNodes)
-                if (node.Type == NodeType.Task) ids.Add(node.ID.Replace("'", "''"));
+                if (node.Type == NodeType.Normal) ids.Add(node.ID.Replace("'", "''"));
             return " and NodeID in ('" + string.Join("','", ids) + "')";
         }
 }

@@ -51,7 +51,7 @@ namespace velleno
                 throw new Exception("意外错误：未找到指定的步骤！");
             }
             bool forTask = taskid.HasValue;
-            if (!forTask && Power.getTempletPower(templet.ID).MainPower != OperatePower.Manage && !Power.getRolePower().UserAdmin)
+            if (!forTask && Power.getTempletPower(templet.ID).MainPower != OperatePower.All && !Power.getRolePower().UserAdmin)
             {
                 throw new Exception("没有该操作权限！");
             }
@@ -166,7 +166,7 @@ namespace velleno
                 {
                     if (srcUsers != null)
                     {
-                        if (node.Executor.ExecutorMode == ExecutorMode.Manual)
+                        if (node.Executor.ExecutorMode == ExecutorMode.AssignByFields)
                         {
                             if (node.Executor.Users == null)
                             {
@@ -193,9 +193,9 @@ namespace velleno
                                     node.Executor.ExcludeAssigned.Add(user);
                                 }
                             }
-                            if ((node.Executor.Excluded & RelatedUser.ActualExecuter) == 0)
+                            if ((node.Executor.Excluded & RelatedUser.PreviousExecuter) == 0)
                             {
-                                node.Executor.Excluded |= RelatedUser.ActualExecuter;
+                                node.Executor.Excluded |= RelatedUser.PreviousExecuter;
                             }
                         }
                     }
@@ -210,7 +210,7 @@ namespace velleno
                     }
                     switch (executor.ExecutorMode)
                     {
-                        case ExecutorMode.Users:
+                        case ExecutorMode.Assigned:
                             if (executor.Users == null)
                             {
                                 executor.Users = new System.Collections.Specialized.StringCollection();
@@ -223,8 +223,8 @@ namespace velleno
                                 }
                             }
                             break;
-                        case ExecutorMode.Any:
-                        case ExecutorMode.All:
+                        case ExecutorMode.AssignByPrev:
+                        case ExecutorMode.AllButAssigned:
                             //自由步骤，安全起见，需要已有任务生成，才能提前转办
                             if (!hasRows)
                             {
@@ -298,7 +298,7 @@ namespace velleno
             Notify notify = node.Notify;
             NotifyTarget notifyTarget = notify.OnStart;
             if (notifyDict.Count > 0 && notify.NotifyWays != NotifyWay.None &&
-                (NotifyTarget.Executors & notifyTarget) > 0)
+                (NotifyTarget.TaskExecutor & notifyTarget) > 0)
             {
                 string msg = "收到转办任务：" + instance.Subject + "｜" + node.Name;
                 string url = "detail.aspx?tid=" + templet.ID + "&rid=" + instance.FormID + "&mode=flow&task=" + taskid;
@@ -325,7 +325,7 @@ namespace velleno
                 foreach (TransferLog log in tlogs)
                 {
                     if (!log.TaskId.HasValue || log.TaskId.Value == taskid)
-                        logs += Time.getTimeText(log.Time, DateTimeType.Second) + " " + Users.getDisplayName(log.User) + " " + log.Log + "<br />";
+                        logs += Time.getTimeText(log.Time, DateTimeType.DateTime) + " " + Users.getDisplayName(log.User) + " " + log.Log + "<br />";
                 }
             }
             return Util.TrimEnd(logs, "<br />");
@@ -377,21 +377,21 @@ namespace velleno
             string decs;
             switch (member.MentFormat)
             {
-                case MentFormat.Plain:
+                case MentFormat.None:
                     return "";
-                case MentFormat.Time:
+                case MentFormat.DateUser:
                     return "<span class='strongBar'>" + now.ToString(Time.CN) + "，" + Users.getDisplayName(identity) + "</span>： ";
-                case MentFormat.Member:
-                case MentFormat.QuotedMember:
+                case MentFormat.User:
+                case MentFormat.Auto:
                     return "<span class='strongBar'>" + Users.getDisplayName(identity) + "</span>： ";
-                case MentFormat.MemberUnit:
-                case MentFormat.QuotedMemberUnit:
+                case MentFormat.UnitUser:
+                case MentFormat.UserDate:
                     return "<span class='strongBar'>" + Users.getUnitName(identity.UnitID) + " - " + Users.getDisplayName(identity) + "</span>： ";
-                case MentFormat.UnitMemberTime:
-                case MentFormat.QuotedUnitMemberTime:
+                case MentFormat.UnitUserDate:
+                case MentFormat.Full:
                     unitname = Users.getUnitName(identity.UnitID);
                     decs = "<span class='strongBar'>";
-                    if (!string.IsNullOrEmpty(unitname) && (member.MentFormat == MentFormat.QuotedUnitMemberTime || unitname != Users.getRootName()))
+                    if (!string.IsNullOrEmpty(unitname) && (member.MentFormat == MentFormat.Full || unitname != Users.getRootName()))
                     {
                         decs += unitname + " - ";
                     }
@@ -419,11 +419,11 @@ namespace velleno
             ObjItem item;
             switch (node.TimeLimit.TimeLimitMode)
             {
-                case TimeLimitMode.Unlimited:
+                case TimeLimitMode.None:
                     return startTime ?? Time.MaxTime;
-                case TimeLimitMode.AppointedTime:
+                case TimeLimitMode.AbsoluteTime:
                     return node.TimeLimit.AppointedTime;
-                case TimeLimitMode.Accumulative:
+                case TimeLimitMode.RelatedTime:
                     switch (node.TimeLimit.TimeUnit)
                     {
                         case TimeUnit.Day:
@@ -437,14 +437,14 @@ namespace velleno
                         default:
                             throw new Exception("意外的TimeUnit枚举值：" + node.TimeLimit.TimeUnit.ToString());
                     }
-                case TimeLimitMode.FollowPreStep:
+                case TimeLimitMode.AppointByPrev:
                     DateTime recTime;
                     if (!recTimes.TryGetValue(node.ID, out recTime))
                     {
                         recTime = startTime ?? Time.MaxTime;
                     }
                     return recTime;
-                case TimeLimitMode.FieldValueDeadline:
+                case TimeLimitMode.AppointByField:
                     if (record is ObjItem)
                     {
                         item = (ObjItem)record;
@@ -572,7 +572,7 @@ namespace velleno
                         }
                     }
                 }
-                if ((RelatedUser.FlowCreator & excluded) > 0 &&
+                if ((RelatedUser.Creator & excluded) > 0 &&
                     context.FlowCreator.HasValue)
                 {
                     if (identity.UserName == context.FlowCreator.Value.UserName)
@@ -580,7 +580,7 @@ namespace velleno
                         return false;
                     }
                 }
-                if ((RelatedUser.ActualExecuter & excluded) > 0 &&
+                if ((RelatedUser.PreviousExecuter & excluded) > 0 &&
                     executor.ExcludeAssigned != null)
                 {
                     if (Util.ContainsItem(executor.ExcludeAssigned, identity.UserName) ||

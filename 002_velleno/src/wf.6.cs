@@ -86,7 +86,7 @@ namespace velleno
                 {
                     AddUserInUnits(exer.Units, results);
                 }
-                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Leader))
+                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Rector))
                 {
                     // Units is joined with commas into an IN list; it is non-empty here because of
                     // the Count check above, so the list is never "in ()".
@@ -105,7 +105,7 @@ namespace velleno
                         }
                     }
                 }
-                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Underlings))
+                if (exer.MemberOfUnit.HasFlag(UnitMemberType.Indirectly))
                 {
                     foreach (int unitID in exer.Units)
                     {
@@ -134,13 +134,13 @@ namespace velleno
             }
             // FlowCreator and Handovered are exclusive, but SpecifiedUser is tested separately, so
             // it can only add when neither of the first two matched.
-            if (exer.RelatedUser != RelatedUser.Null && context != null)
+            if (exer.RelatedUser != RelatedUser.None && context != null)
             {
-                if (exer.RelatedUser == RelatedUser.FlowCreator)
+                if (exer.RelatedUser == RelatedUser.Creator)
                 {
                     AddResults(context.FlowCreator, exer, results, subRerDirectly);
                 }
-                else if (exer.RelatedUser == RelatedUser.Handovered)
+                else if (exer.RelatedUser == RelatedUser.PreviousExecuter)
                 {
                     AddResults(context.Handover, exer, results, subRerDirectly);
                 }
@@ -174,7 +174,7 @@ namespace velleno
             }
             // Finish mode inverts the collected set: the result becomes every user not selected by
             // the rules above.
-            if (exer.ExecutorMode == ExecutorMode.Finish)
+            if (exer.ExecutorMode == ExecutorMode.AllButAssigned)
             {
                 Dictionary<string, int> ned = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
                 foreach (DataRow user in _Roles.Rows)
@@ -190,16 +190,16 @@ namespace velleno
             // Exclusions run after the inversion, so they also apply in Finish mode.
             if (context != null)
             {
-                if (exer.Excluded.HasFlag(RelatedUser.FlowCreator) && context.FlowCreator.HasValue)
+                if (exer.Excluded.HasFlag(RelatedUser.Creator) && context.FlowCreator.HasValue)
                 {
                     results.Remove(context.FlowCreator.Value.UserName);
                 }
-                if (exer.Excluded.HasFlag(RelatedUser.Handovered) && context.Handover.HasValue)
+                if (exer.Excluded.HasFlag(RelatedUser.PreviousExecuter) && context.Handover.HasValue)
                 {
                     results.Remove(context.Handover.Value.UserName);
                 }
             }
-            if (exer.Excluded.HasFlag(RelatedUser.Assigned) && exer.ExcludeAssigned != null)
+            if (exer.Excluded.HasFlag(RelatedUser.SpecifiedUser) && exer.ExcludeAssigned != null)
             {
                 foreach (string name in exer.ExcludeAssigned)
                 {
@@ -232,7 +232,7 @@ namespace velleno
         [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddResults(Identity? idt, Executor exer, Dictionary<string, int> result, bool subRerDirectly)
         {
-            if (idt.HasValue && exer.RelatedColleague != Colleague.Null)
+            if (idt.HasValue && exer.RelatedColleague != Colleague.None)
             {
                 Identity relatedUser = idt.Value;
                 if (exer.RelatedColleague.HasFlag(Colleague.User))
@@ -355,14 +355,14 @@ namespace velleno
                 }
                 // Applied only when a member type is configured; LevelIndex picks which level of
                 // units in the user's unit chain is used.
-                if (exer.RelatedColleague.HasFlag(Colleague.DirectLevelRelative) && exer.DirectLevelMember.Member != UnitMemberType.Null)
+                if (exer.RelatedColleague.HasFlag(Colleague.DirectLevelRelative) && exer.DirectLevelMember.Member != UnitMemberType.None)
                 {
                     var relatedUnits = Users.getDirectLevelUnits(relatedUser, exer.DirectLevelMember.LevelIndex);
                     if (exer.DirectLevelMember.Member.HasFlag(UnitMemberType.Directly))
                     {
                         AddUserInUnits(relatedUnits, result);
                     }
-                    if (exer.DirectLevelMember.Member.HasFlag(UnitMemberType.GeneralManager))
+                    if (exer.DirectLevelMember.Member.HasFlag(UnitMemberType.Rector))
                     {
                         foreach (int unitID in relatedUnits)
                         {
@@ -373,7 +373,7 @@ namespace velleno
                             }
                         }
                     }
-                    if (exer.DirectLevelMember.Member.HasFlag(UnitMemberType.Underlings))
+                    if (exer.DirectLevelMember.Member.HasFlag(UnitMemberType.Indirectly))
                     {
                         foreach (int unitID in relatedUnits)
                         {

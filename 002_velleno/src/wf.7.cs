@@ -25,7 +25,7 @@ namespace velleno
             // form query's command so that query's parameters travel with the final text.
             DbCommand dbCommand = Sys.db.GetSqlStringCommand("null");
 
-            if (transType == TransType.Handling || transType == TransType.Trans2Me)
+            if (transType == TransType.Pending || transType == TransType.Pending)
             {
                 string sUserIDs = null;
                 if (sExer.Equals("All", StringComparison.OrdinalIgnoreCase))
@@ -35,7 +35,7 @@ namespace velleno
                     // and no executor condition is added at all.
                     if (!(bOA || (Sys.WorkFlow.ViewableUsers & Colleague.All) > 0))
                     {
-                        var execV = new Executor { RelatedUser = RelatedUser.ASpecSingle, RelatedColleague = Sys.WorkFlow.ViewableUsers };
+                        var execV = new Executor { RelatedUser = RelatedUser.SpecifiedUser, RelatedColleague = Sys.WorkFlow.ViewableUsers };
                         var nodeParams = new NodeContext();
                         Dictionary<string, int> exclu = null;
                         // Merges the visible colleagues of every identity the user holds; a later
@@ -74,13 +74,13 @@ namespace velleno
                     // Exers holds IDs wrapped in bars, e.g. "|12|34|", so "%|12|%" matches 12 but
                     // not 112. A task stays open for the user until History holds a non-reject
                     // entry by them; a rejected entry does not count as handled.
-                    sRtVals = "b.Exers like '%|" + userInfo.ID.ToString() + "|%' and not exists (select ID from History where TaskID = b.ID and Exer = '" + userInfo.UserName.Replace("'", "''") + "' and State <> " + ((byte)NodeState.Reject).ToString() + ")";
+                    sRtVals = "b.Exers like '%|" + userInfo.ID.ToString() + "|%' and not exists (select ID from History where TaskID = b.ID and Exer = '" + userInfo.UserName.Replace("'", "''") + "' and State <> " + ((byte)NodeState.Received).ToString() + ")";
                 }
                 if (sUserIDs != null)
                     sRtVals = "exists (select ID from UserExInfo u where ID in (" + sUserIDs
                         + ") and b.Exers like '%|'+ " + (Sys.IsAccess ? "cstr(ID)" : "cast(ID as varchar(10))")
                         + " + '|%' and not exists (select ID from History where TaskID = b.ID and Exer = u.UserName and State <> "
-                        + ((byte)NodeState.Reject).ToString() + "))";
+                        + ((byte)NodeState.Received).ToString() + "))";
 
                 // Both the task and its flow must still be in progress; the executor condition is
                 // appended only when one was built.
@@ -119,10 +119,10 @@ namespace velleno
                         stringBuilder.Append(" and (");
                         switch (filter.UserCondition.Value)
                         {
-                            case WorkFlowUser.OccurringUser:
+                            case WorkFlowUser.Creator:
                                 stringBuilder.Append("a.Builder in (" + Users.MakeNamesInSql(users) + ")");
                                 break;
-                            case WorkFlowUser.Reviewer:
+                            case WorkFlowUser.Handover:
                                 for (int r = 0; r < users.Length; r++)
                                 {
                                     if (r > 0) stringBuilder.Append(" or ");
@@ -131,7 +131,7 @@ namespace velleno
                                     stringBuilder.Append("b.Handover like '" + Util.filterForLikeSQL(Users.getUserName(users[r])) + "|%'");
                                 }
                                 break;
-                            case WorkFlowUser.Participant:
+                            case WorkFlowUser.FlowParticipant:
                                 stringBuilder.Append("exists (select ID from Tasks where FlowID = a.ID and (");
                                 for (int r = 0; r < users.Length; r++)
                                 {
@@ -143,7 +143,7 @@ namespace velleno
                                 }
                                 stringBuilder.Append(")) or a.Builder in (" + Users.MakeNamesInSql(users) + ")");
                                 break;
-                            case WorkFlowUser.HandingUser:
+                            case WorkFlowUser.TaskParticipant:
                                 stringBuilder.Append("exists (select ID from Tasks where FlowID = a.ID and (");
                                 for (int r = 0; r < users.Length; r++)
                                 {
@@ -161,7 +161,7 @@ namespace velleno
                 dbCommand.CommandText = "select " + column + " from Tasks as b" + Comm.Nolock + ", WorkFlows as a" + Comm.Nolock + " where b.FlowID = a.ID and " + stringBuilder.ToString();
                 return dbCommand;
             }
-            else if (transType == TransType.Trans2LE)
+            else if (transType == TransType.Finished)
             {
                 // Inner query aliases (aa, bb, cc) are kept apart from the outer a, b, c because
                 // the filters below are built for the inner query.
@@ -170,7 +170,7 @@ namespace velleno
                 {
                     if (!(bOA || (Sys.WorkFlow.ViewableUsers & Colleague.All) > 0))
                     {
-                        var execV = new Executor { RelatedUser = RelatedUser.ASpecSingle, RelatedColleague = Sys.WorkFlow.ViewableUsers };
+                        var execV = new Executor { RelatedUser = RelatedUser.SpecifiedUser, RelatedColleague = Sys.WorkFlow.ViewableUsers };
                         var nodeParams = new NodeContext();
                         Dictionary<string, int> exclu = null;
                         foreach (Identity item in user.Identities)
@@ -229,7 +229,7 @@ namespace velleno
                     {
                         // Handing stands for the whole set of in-progress states rather than one
                         // stored value.
-                        if (filter.State.Value == NodeState.Handing)
+                        if (filter.State.Value == NodeState.Received)
                             stringBuilder.Append(" and bb.State in (" + IngStates + ")");
                         else
                             stringBuilder.Append(" and bb.State = " + ((byte)filter.State.Value).ToString());
@@ -245,17 +245,17 @@ namespace velleno
                         stringBuilder.Append(" and (");
                         switch (filter.UserCondition.Value)
                         {
-                            case WorkFlowUser.OccurringUser:
+                            case WorkFlowUser.Creator:
                                 stringBuilder.Append("aa.Builder in (" + Users.MakeNamesInSql(sExers) + ")");
                                 break;
-                            case WorkFlowUser.Reviewer:
+                            case WorkFlowUser.Handover:
                                 for (int r = 0; r < sExers.Length; r++)
                                 {
                                     if (r > 0) stringBuilder.Append(" or ");
                                     stringBuilder.Append("bb.Handover like '" + Util.filterForLikeSQL(Users.getUserName(sExers[r])) + "|%'");
                                 }
                                 break;
-                            case WorkFlowUser.Participant:
+                            case WorkFlowUser.FlowParticipant:
                                 stringBuilder.Append("exists (select ID from Tasks where FlowID = aa.ID and (");
                                 for (int r = 0; r < sExers.Length; r++)
                                 {
@@ -264,7 +264,7 @@ namespace velleno
                                 }
                                 stringBuilder.Append(")) or aa.Builder in (" + Users.MakeNamesInSql(sExers) + ")");
                                 break;
-                            case WorkFlowUser.HandingUser:
+                            case WorkFlowUser.TaskParticipant:
                                 stringBuilder.Append("exists (select ID from Tasks where FlowID = aa.ID and (");
                                 for (int r = 0; r < sExers.Length; r++)
                                 {

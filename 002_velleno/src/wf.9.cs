@@ -112,7 +112,7 @@ namespace velleno
                 if (reader.Read())
                     workState = (Model.FlowState)reader.GetByte(0);
                 else
-                    workState = Model.FlowState.Nonexistent;
+                    workState = Model.FlowState.None;
             }
             return workState;
         }
@@ -148,22 +148,22 @@ namespace velleno
             switch (action)
             {
                 case Model.FlowOperate.Pause:
-                    if (flow.State != Model.FlowState.Working)
+                    if (flow.State != Model.FlowState.Running)
                         throw new Exception("流程当前状态下不允许执行该操作！");
                     if (!sysAdmin && flow.Creator.UserName != userBase.UserName)
                         throw new Exception("没有权限！");
 
-                    if (db.ExecuteNonQuery(CommandType.Text, "update WorkFlows set State = " + ((byte)Model.FlowState.Pausing).ToString() + " where ID = " + flowid.ToString()) == 0)
+                    if (db.ExecuteNonQuery(CommandType.Text, "update WorkFlows set State = " + ((byte)Model.FlowState.Paused).ToString() + " where ID = " + flowid.ToString()) == 0)
                         throw new Exception("操作失败：要暂停的流程不存在，可能已被删除！");
                     break;
 
-                case Model.FlowOperate.Running:
-                    if (flow.State != Model.FlowState.Pausing)
+                case Model.FlowOperate.Resume:
+                    if (flow.State != Model.FlowState.Paused)
                         throw new Exception("流程当前状态下不允许执行该操作！");
                     if (!sysAdmin && flow.Creator.UserName != userBase.UserName)
                         throw new Exception("没有权限！");
 
-                    if (db.ExecuteNonQuery(CommandType.Text, "update WorkFlows set State = " + ((byte)Model.FlowState.Working).ToString() + " where ID = " + flowid.ToString()) == 0)
+                    if (db.ExecuteNonQuery(CommandType.Text, "update WorkFlows set State = " + ((byte)Model.FlowState.Running).ToString() + " where ID = " + flowid.ToString()) == 0)
                         throw new Exception("操作失败：正在操作的流程不存在，可能已被删除！");
                     break;
 
@@ -182,7 +182,7 @@ namespace velleno
                     if (tempID > 0)
                     {
                         List<Model.ObjIndex> objs = new List<Model.ObjIndex>() { new Model.ObjIndex(tempID, formID) };
-                        Model.DataIndexCache dic = new Model.DataIndexCache(new Model.getData_setting(Model.GettingDataWay.IndexCache, objs), objs);
+                        Model.DataIndexCache dic = new Model.DataIndexCache(new Model.getData_setting(Model.GettingDataWay.Indexes, objs), objs);
                         if (Data.delObjItems(tempID, dic, true, false, null, true) == 0)
                             throw new Exception("由于数据保护或权限不够，删除失败！");
                     }
@@ -230,7 +230,7 @@ namespace velleno
                         Subject = reader[3] as string,
                         State = (Model.FlowState)reader.GetByte(4)
                     };
-                    if (flow.State == Model.FlowState.Nonexistent || reader.IsDBNull(5)) flow.StartTime = null;
+                    if (flow.State == Model.FlowState.None || reader.IsDBNull(5)) flow.StartTime = null;
                     else flow.StartTime = reader.GetDateTime(5);
                     flow.EndTime = reader.GetDateTime(6);
                     if (flow.EndTime >= Time.MaxTime) flow.EndTime = null;
@@ -315,7 +315,7 @@ namespace velleno
                     flow.FormID = reader.GetInt32(0);
                     flow.Subject = reader[1] as string;
                     flow.State = (Model.FlowState)reader.GetByte(2);
-                    if (flow.State == Model.FlowState.Nonexistent || reader.IsDBNull(3)) flow.StartTime = null;
+                    if (flow.State == Model.FlowState.None || reader.IsDBNull(3)) flow.StartTime = null;
                     else flow.StartTime = reader.GetDateTime(3);
                     flow.EndTime = reader.GetDateTime(4);
                     if (flow.EndTime >= Time.MaxTime) flow.EndTime = null;

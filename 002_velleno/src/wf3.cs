@@ -27,7 +27,7 @@ namespace velleno
             Database db = Sys.db;
 
             string sql = "select b.FlowID,b.NodeID,b.NodeName,b.State,b.ExersCount,b.StartTime,b.EndTime,b.FinishTime,b.Handover,b.Executor,a.Subject" +
-                    ",(select count(*) from History where TaskID = b.ID and State in (" + EndStates + ")),(select count(*) from History where TaskID = b.ID and State = " + ((byte)NodeState.SelectFinish) + ")" +
+                    ",(select count(*) from History where TaskID = b.ID and State in (" + EndStates + ")),(select count(*) from History where TaskID = b.ID and State = " + ((byte)NodeState.Rejected) + ")" +
                     " from Tasks as b, WorkFlows as a where b.FlowID = a.ID and b.ID = " + taskid;
             using (IDataReader rd = db.ExecuteReader(CommandType.Text, sql)) {
                 if (rd.Read()) {
@@ -100,7 +100,7 @@ namespace velleno
             // Total and List always apply the same filter. A task is excluded once this user has
             // any history row on it other than Counterment.
             string flowsql = "from Tasks as b" + Comm.Nolock + " inner join WorkFlows as a" + Comm.Nolock + " ON b.FlowID = a.ID where a.[State] in (" + TodoFlowStates + ") and b.[State] in (" + IngStates
-                + ") and b.Exers like '%|" + userInfo.ID + "|%' and not exists (select ID from History as c" + Comm.Nolock + " where TaskID = b.ID and [State] <> " + ((byte)NodeState.Counterment) + " and c.Exer = @UserName)";
+                + ") and b.Exers like '%|" + userInfo.ID + "|%' and not exists (select ID from History as c" + Comm.Nolock + " where TaskID = b.ID and [State] <> " + ((byte)NodeState.Received) + " and c.Exer = @UserName)";
 
             string sql1 = "select count(*) " + flowsql;
 
@@ -139,7 +139,7 @@ namespace velleno
         {
             string sql = "select b.ID,b.FlowID,a.TempletID,a.FormID,a.Subject,b.NodeID,a.Flow,b.StartTime,b.EndTime,b.Handover,a.Builder,b.ExersCount,b.State,b.FinishTime" +
                 ",(select count(*) from History where TaskID = b.ID and State in (" + EndStates + ")) as x" +
-                ",(select count(*) from History where TaskID = b.ID and State = " + ((byte)NodeState.SelectFinish) + ") as y" +
+                ",(select count(*) from History where TaskID = b.ID and State = " + ((byte)NodeState.Rejected) + ") as y" +
                 ",(select sum([Percent]) from History where TaskID = b.ID and State not in (" + EndStates + ")) as z" +
                 ", a.State as fs, a.EndTime as et, a.FinishTime as ft from Tasks b" + Comm.Nolock + ", WorkFlows a" + Comm.Nolock + " where b.FlowID = a.ID and b.ID = " + taskid;
 
@@ -278,28 +278,28 @@ namespace velleno
 
                 string field = "";
                 switch (ps.TransType) {
-                    case global::velleno.Model.TransType.Undone:
+                    case global::velleno.Model.TransType.Pending:
                         switch (ps.Sort.SortField) {
-                            case TransSortField.FlowSubject: field = "a.Subject"; break;
-                            case TransSortField.Executer: field = "a.Builder"; break;
-                            case TransSortField.Handover: field = "b.Handover"; break;
-                            case TransSortField.FinishTime: field = "b.EndTime"; break;
-                            case TransSortField.Status: field = "a.State"; break;
+                            case TransSortField.SubjectKey: field = "a.Subject"; break;
+                            case TransSortField.Sender: field = "a.Builder"; break;
+                            case TransSortField.Receiver: field = "b.Handover"; break;
+                            case TransSortField.EndTime: field = "b.EndTime"; break;
+                            case TransSortField.FState: field = "a.State"; break;
                             default: field = "b.StartTime"; break;
                         }
                         break;
-                    case global::velleno.Model.TransType.Overdue:
+                    case global::velleno.Model.TransType.Finished:
                         switch (ps.Sort.SortField) {
-                            case TransSortField.NodeState: field = "b.State"; break;
-                            case TransSortField.FlowSubject: field = "a.Subject"; break;
-                            case TransSortField.Executer: field = "a.Builder"; break;
-                            case TransSortField.Handover: field = "b.Handover"; break;
-                            case TransSortField.StartTime: field = "b.StartTime"; break;
-                            case TransSortField.FinishTime: field = "b.EndTime"; break;
+                            case TransSortField.State: field = "b.State"; break;
+                            case TransSortField.SubjectKey: field = "a.Subject"; break;
+                            case TransSortField.Sender: field = "a.Builder"; break;
+                            case TransSortField.Receiver: field = "b.Handover"; break;
+                            case TransSortField.SendTime: field = "b.StartTime"; break;
+                            case TransSortField.EndTime: field = "b.EndTime"; break;
                             // This sort field refers to alias c, so it depends on the query from
                             // sqlByTaskFinder defining that alias for the Overdue type.
-                            case TransSortField.ProcessTime: field = "c.[Time]"; break;
-                            case TransSortField.Status: field = "a.State"; break;
+                            case TransSortField.ReceiveTime: field = "c.[Time]"; break;
+                            case TransSortField.FState: field = "a.State"; break;
                         }
                         break;
                 }
@@ -318,8 +318,8 @@ namespace velleno
                 // getTodoList, in the same order: newest start time first, with the ID breaking
                 // ties.
                 string sql = "select b.ID,a.TempletID,a.FormID from Tasks as b" + Comm.Nolock + ", WorkFlows as a" + Comm.Nolock
-                    + " where b.FlowID = a.ID and a.State = " + (byte)FlowState.Normal + " and b.State in (" + IngStates + ") and b.Exers like '%|" + user.ID + "|%'"
-                    + " and not exists (select ID from History as c" + Comm.Nolock + " where TaskID = b.ID and State <> " + (byte)NodeState.Counterment + " and c.Exer = @UserName) order by b.StartTime desc, b.ID desc";
+                    + " where b.FlowID = a.ID and a.State = " + (byte)FlowState.Running + " and b.State in (" + IngStates + ") and b.Exers like '%|" + user.ID + "|%'"
+                    + " and not exists (select ID from History as c" + Comm.Nolock + " where TaskID = b.ID and State <> " + (byte)NodeState.Received + " and c.Exer = @UserName) order by b.StartTime desc, b.ID desc";
                 cmd = Sys.db.GetSqlStringCommand(sql);
                 Sys.db.AddInParameter(cmd, "@UserName", DbType.String, user.UserName ?? "");
             }

@@ -16,7 +16,5 @@ namespace velleno.Model
         Claude = 6,
         BaiduPaddleOcr = 7,
         Ocr = 8,
-        // 调用方使用的其他名称，与上面的成员同值
-        Anthropic = Claude,
     }
 }

@@ -12,7 +12,5 @@ namespace velleno.Model
         Chat = 1,
         Embedding = 2,
         MarkdownConvert = 4,
-        // 调用方使用的其他名称，与上面的成员同值
-        AiConversation = Chat,
     }
 }

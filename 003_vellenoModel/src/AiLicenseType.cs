@@ -8,7 +8,5 @@ namespace velleno.Model
         未申请ai功能 = 0,
         试用 = 1,
         未授权 = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        Trial = 试用,
     }
 }

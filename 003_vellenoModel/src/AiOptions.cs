@@ -13,7 +13,7 @@ public class AiOptions
         // integers from older stored data. Those fall back to the default strategy.
         if (!Enum.IsDefined(typeof(DocumentConversionStrategy), KnowledgeDocumentConversionStrategy))
         {
-            KnowledgeDocumentConversionStrategy = DocumentConversionStrategy.MarkItDownFirst;
+            KnowledgeDocumentConversionStrategy = DocumentConversionStrategy.MarkItDownThenAiModel;
         }
     }
 
@@ -59,5 +59,5 @@ public class AiOptions
     /// </summary>
     [field: OptionalField(VersionAdded = 2)]
     public DocumentConversionStrategy KnowledgeDocumentConversionStrategy { get; set; }
-        = DocumentConversionStrategy.MarkItDownFirst;
+        = DocumentConversionStrategy.MarkItDownThenAiModel;
 }

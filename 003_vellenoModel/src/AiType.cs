@@ -16,8 +16,5 @@ namespace velleno.Model
         Ocr = 6,
         火山方舟 = 7,
         AzureFileUri = 8,
-        // 调用方使用的其他名称，与上面的成员同值
-        OpenAi = OpenAI, CLOUD = OpenAI, Anthropic = Claude, REMOTE = Ollama,
-        百度PaddleOCR = PaddleOcr, 百度OCR = Ocr,
     }
 }

@@ -7,7 +7,5 @@ namespace velleno.Model
     {
         Weixin = 0,
         Feishu = 1,
-        // 调用方使用的其他名称，与上面的成员同值
-        Robot = Weixin,
     }
 }

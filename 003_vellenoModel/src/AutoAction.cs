@@ -13,10 +13,5 @@ namespace velleno.Model
         Reject = 2,
         Back_TimeBack = 3,
         Back_MinAffect = 4,
-        // 调用方使用的其他名称，与上面的成员同值
-        Repeal = Complete, UseProcessor = Complete,
-        Agree = Pass, Approve = Pass, AutoApprove = Pass,
-        Disagree = Reject, AutoReject = Reject,
-        BackTop = Back_TimeBack,
     }
 }

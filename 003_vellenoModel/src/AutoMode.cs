@@ -15,9 +15,5 @@ namespace velleno.Model
         /// 不自动处理
         /// </summary>
         Disabled = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        生成任务时 = ByTime, TimeOut = ByTime,
-        OneWay = OnRepeat, FullAuto = OnRepeat,
-        Conditional = ByCondition,
     }
 }

@@ -25,18 +25,6 @@ namespace velleno.Model
         /// 表单数据记录ID，无默认内容
         /// </summary>
         ID = 4,
-        // 调用方使用的其他名称，与上面的成员同值
-        Creator = Builder, 创建者 = Builder, CreateUser = Builder, CreatorName = Builder, 创建人 = Builder,
-        CreatorID = Builder, Department = Builder, SubmiterDept = Builder,
-        LastModifier = LastMender, 修改者 = LastMender, CurUser = LastMender, MenderName = LastMender,
-        ModifierID = LastMender, Managers = LastMender,
-        LastUpdated = LastModified, 修改时间 = LastModified, UpdateTime = LastModified, UPDATETIME = LastModified,
-        BuildTime = LastModified, CurDate = LastModified, CreateTime = LastModified, 创建时 = LastModified,
-        创建时间 = LastModified, 录入时间 = LastModified, Datetime = LastModified, UploadTime = LastModified,
-        LastMdfDate = LastModified, Stamps = LastModified, DateTime = LastModified,
-        密级 = SecLevel, Security = SecLevel, FlowExer = SecLevel, SecretLevel = SecLevel, 保密级别 = SecLevel,
-        SecrecyLevel = SecLevel, SecLev = SecLevel,
-        记录ID = ID, GUID = ID, FlowState = ID, Modifier = ID, 编号时间 = ID, SortWeight = ID, Sequence = ID, No = ID,
     }
 
 }

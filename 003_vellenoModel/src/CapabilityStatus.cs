@@ -8,7 +8,5 @@ namespace velleno.Model
         Unknown = 0,
         Supported = 1,
         Unsupported = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        Enabled = Supported,
     }
 }

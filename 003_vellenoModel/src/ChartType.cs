@@ -9,7 +9,5 @@ namespace velleno.Model
         line = 1,
         pie = 2,
         area = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        Pie = pie,
     }
 }

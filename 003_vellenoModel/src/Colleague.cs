@@ -29,12 +29,6 @@ namespace velleno.Model
         UnderlingUnit = 256,
         All = User | Lateral | DirectSuperior | DirectUnderling | Underling | DirectLevelRelative | Unit | MangagedUnit | UnderlingUnit,
         // 调用方使用的其他名称，与上面的成员同值
-        Null = None, Empty = None,
-        PeerLevel = Lateral,
-        Superior = DirectSuperior, DirectSuperiors = DirectSuperior, SuperiorLevel = DirectSuperior,
-        DirectUnderlings = DirectUnderling,
-        AllUnderlings = Underling, Subordinates = Underling, InferiorOrDescendant = Underling,
-        Level = DirectLevelRelative, UnitLevel = DirectLevelRelative, DirectLevel = DirectLevelRelative,
-        DirectLevelMember = DirectLevelRelative,
+        DirectSuperiors = DirectSuperior, DirectUnderlings = DirectUnderling, AllUnderlings = Underling, Level = DirectLevelRelative,
     }
 }

@@ -28,18 +28,5 @@ namespace velleno.Model
         表达式 = 13,
         /// <summary> 自定义 </summary>
         自定义 = 14,
-        // 调用方使用的其他名称，与上面的成员同值
-        SUM = sum, Sum = sum, 求和 = sum,
-        AVG = avg, Avg = avg, Average = avg,
-        MAX = max, 求最大值 = max, Max = max,
-        MIN = min, 求最小值 = min, Min = min,
-        COUNT = count, 求记录数 = count, 计数 = count, 记录数 = count, Count = count,
-        VAR = var, Var = var,
-        StDEV = stdev, STDEV = stdev, StDev = stdev,
-        最早 = EarliestDate,
-        最晚 = LatestDate,
-        求非空个数 = CountData,
-        求不相同数据项个数 = DistinctCount,
-        Getraw = Raw,
     }
 }

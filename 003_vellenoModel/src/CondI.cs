@@ -30,9 +30,6 @@ namespace velleno.Model
         All,
         /// <summary> 部分范围。 </summary>
         Some,
-        // 调用方使用的其他名称，与上面的成员同值
-        CustomValue = Some,
-        AllValue = All,
     }
 
     #endregion
@@ -98,13 +95,6 @@ namespace velleno.Model
         /// <para>或根据指定的时间字段的实际值进行判定。</para>
         /// </summary>
         AppointByField,
-        // 调用方使用的其他名称，与上面的成员同值
-        Unlimited = None, 不设期限 = None,
-        FollowPreStep = AppointByPrev, 默认 = AppointByPrev, Custom = AppointByPrev, Own = AppointByPrev,
-        由用户指定处理限时 = AppointByPrev,
-        Accumulative = RelatedTime,
-        AppointedTime = AbsoluteTime, 指定 = AbsoluteTime,
-        FieldValueDeadline = AppointByField,
     }
 
     /// <summary>
@@ -150,10 +140,7 @@ namespace velleno.Model
         /// </summary>
         CC = 3,
         // 调用方使用的其他名称，与上面的成员同值
-        Serial = Approve, Normal = Approve, 审核 = Approve, 发起流程 = Approve, 审批 = Approve,
-        Parallel = Transaction, 会签 = Transaction, Task = Transaction, Handing = Transaction, Handle = Transaction,
-        Executing = Transaction,
-        参与 = CC,
+        Handle = Transaction,
     }
 
     #endregion
@@ -177,10 +164,10 @@ namespace velleno.Model
         /// <summary> 已办件 </summary>
         Finished,
         // 调用方使用的其他名称，与上面的成员同值
-        Applied = Flow, Flows = Flow, 参与 = Flow,
-        ApplyProcessed = Pending, ToDo = Pending, Handling = Pending, Trans2Me = Pending, Undone = Pending,
-        待办 = Pending, TodoTask = Pending,
-        ApplyCompleted = Finished, Default = Finished, Trans2LE = Finished, Overdue = Finished, 已办 = Finished,
+        ToDo = Pending,
+        TodoTask = Pending,
+        Default = Finished,
+        Flows = Flow,
     }
 
     #endregion

@@ -14,11 +14,6 @@ namespace velleno.Model
         /// <summary> 全部隐藏 </summary>
         HideAll = 6,
         // 调用方使用的其他名称，与上面的成员同值
-        Card = Thumbnail,
-        List = Table, Index = Table, Sequenced = Table, eTable = Table, Grid = Table, ListView = Table,
-        Views = Overview,
-        eDetails = Detail, Browse = Detail,
-        eChart = Chart,
-        eReport = Report,
+        List = Table,
     }
 }

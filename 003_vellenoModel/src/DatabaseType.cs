@@ -20,10 +20,5 @@ namespace velleno.Model
         MySql = 11,
         SQLite = 12,
         Oracle = 13,
-        // 调用方使用的其他名称，与上面的成员同值
-        Sql2000 = SQLServer2000, SqlServer2005 = SQLServer2005, SQL2005 = SQLServer2005, SqlServer2008 = SQLServer2008,
-        SqlServer2012 = SQLServer2012, SqlServer2014 = SQLServer2014, SqlServer2016 = SQLServer2016,
-        SqlServer2017 = SQLServer2017, SqlServer2019 = SQLServer2019, SqlServer2022 = SQLServer2022,
-        SqlServer = SQLServer, MsSql = SQLServer, MSSql = SQLServer, MSSQL = SQLServer,
     }
 }

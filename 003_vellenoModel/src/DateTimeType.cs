@@ -62,20 +62,5 @@ namespace velleno.Model
         ly_Time = 30,
         /// <summary> 2024（与 Year 的中文格式不同） </summary>
         Y = 31,
-        // 调用方使用的其他名称，与上面的成员同值
-        default_ = DateTime, Full = DateTime, Detail = DateTime, Second = DateTime,
-        DateAndTime = DateTime, TimeDate = DateTime, Datetime = DateTime,
-        DateOnly = Date, ShortDate = Date, YMD = Date, YearMonthDay = yyyy年MM月dd日, Day = Date, YD = Date,
-        日期 = Date, 年月日 = Date,
-        DateHourMin = DateMinute, 日期时间 = DateMinute, 日期分钟 = DateMinute,
-        yyyy = Y, 年 = Year, 年份 = Year,
-        YM = yyyyM, 年月 = YearMonth,
-        季度 = Quarter,
-        月日 = MD,
-        时间 = Time,
-        时分 = HourMinute,
-        年周 = Week,
-        月 = MM,
-        Server = DateTime, None = DateTime, EX = DateTime, CR = Date,
     }
 }

@@ -13,7 +13,5 @@ namespace velleno.Model
         AiModel = 2,
         /// <summary> 先用 AI 模型，失败时用本地 MarkItDown </summary>
         AiModelThenMarkItDown = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        MarkItDownFirst = MarkItDownThenAiModel,
     }
 }

@@ -9,8 +9,5 @@ namespace velleno.Model
         XLSX = 1,
         DOCX = 2,
         PDF = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        Excel = XLSX,
-        Word = DOCX,
     }
 }

@@ -38,7 +38,7 @@ namespace velleno.Model
             {
                 { UserFields.Address, false },
                 { UserFields.Email, true },
-                { UserFields.PassWord, true },
+                { UserFields.Password, true },
                 { UserFields.PasswordAnswer, true },
                 { UserFields.PasswordQuestion, true },
                 { UserFields.Phone, true },
@@ -330,14 +330,14 @@ namespace velleno.Model
         private string email_NotifyOnError;
         /// <summary>
         /// Null or empty clears the address. Any other value must pass Util.RegexValidate as
-        /// ValidateType.EmailAddress; otherwise the setter throws and the previous value stays.
+        /// ValidateType.Email; otherwise the setter throws and the previous value stays.
         /// </summary>
         public string Email_NotifyOnError
         {
             get { return email_NotifyOnError; }
             set
             {
-                if (string.IsNullOrEmpty(value) || Util.RegexValidate(Util.ValidateType.EmailAddress, value, null, true))
+                if (string.IsNullOrEmpty(value) || Util.RegexValidate(Util.ValidateType.Email, value, null, true))
                 {
                     email_NotifyOnError = value;
                 }

@@ -29,16 +29,7 @@ namespace velleno.Model
         /// </summary>
         AssignByFields = 5,
         // 调用方使用的其他名称，与上面的成员同值
-        Fixed = Assigned, 指定人员 = Assigned, Users = Assigned, TplField = Assigned, Dynamic = Assigned,
-        Fuzzy = Assigned, XmlDefined = Assigned, SpecUsers = Assigned, Private = Assigned, 固定人员 = Assigned,
-        CustomUser = Assigned, 指定的人 = Assigned, 指定用户 = Assigned, CommonExecutor = Assigned, Member = Assigned,
         EachOne = Assigned,
-        AssignedByPrev = AssignByPrev, XmlSetByPrev = AssignByPrev, Proposer = AssignByPrev, Select = AssignByPrev,
-        智能计算的上级 = AssignByPrev, Any = AssignByPrev, MultiLevel = AssignByPrev, 待定人员 = AssignByPrev,
-        ManualSpecify = AssignByPrev,
-        AssignedByFlowOrPrev = AssignByPrevInAssigned, Mixed = AssignByPrevInAssigned, 选择人员 = AssignByPrevInAssigned,
-        All = AllButAssigned, Finish = AllButAssigned, AllMembers = AllButAssigned,
-        Manual = AssignByFields, 动态 = AssignByFields, 依据字段的指示用户处理 = AssignByFields, 依据文档指定的人 = AssignByFields,
-        FieldUser = AssignByFields, Field = AssignByFields,
+        AllMembers = AllButAssigned,
     }
 }

@@ -27,7 +27,5 @@ namespace velleno.Model
         ExtractedText = 128,
         /// <summary> 接口原生支持 </summary>
         Native = 256,
-        // 调用方使用的其他名称，与上面的成员同值
-        Unavailable = None, Recognize = DataUrl, Summarize = ExtractedText, Inference = Native,
     }
 }

@@ -26,7 +26,5 @@ namespace velleno.Model
         /// Redirect pairs with the matching RedirectUrl field.
         /// </summary>
         Redirect = 5,
-        // 调用方使用的其他名称，与上面的成员同值
-        重定向到指定页面 = Redirect,
     }
 }

@@ -28,13 +28,5 @@ namespace velleno.Model
         Submit = 1024,
         /// <summary> 归档 </summary>
         Archive = 2048,
-        // 调用方使用的其他名称，与上面的成员同值
-        AllowRead = Read, Readable = Read,
-        Modify = Edit, EditData = Edit, Mend = Edit, AllowEdit = Edit,
-        Del = Delete, AllowDelete = Delete,
-        AllowStop = Pause,
-        AllowRestart = Resume, Running = Resume,
-        AllowReset = Cancel,
-        审批 = Submit, Write = Edit, EditFlow = Edit, IsInflow = Read, ViewFlowInfo = Read,
     }
 }

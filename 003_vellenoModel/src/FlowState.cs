@@ -24,13 +24,8 @@ namespace velleno.Model
         /// <summary> 已归档 </summary>
         Backup = 8,
         // 调用方使用的其他名称，与上面的成员同值
-        Draft = None, Nonexistent = None,
-        AwaitingStart = Inited, Start = Inited, 初始化 = Inited,
-        Flowing = Running, Working = Running, Middle = Running, Processing = Running, Progressing = Running,
-        已发起 = Running, 运行 = Running, Normal = Running,
-        Pausing = Paused, Pause = Paused, Suspend = Paused, Suspended = Paused,
-        Completed = Finished, End = Finished, 已结案 = Finished,
-        NotFinished = Running,
-        被否决 = Vetoed, Rejected = Vetoed,
+        Progressing = Running,
+        Suspend = Paused,
+        Draft = None, Completed = Finished, Rejected = Vetoed,
     }
 }

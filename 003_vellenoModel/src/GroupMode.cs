@@ -17,9 +17,5 @@ namespace velleno.Model
         /// 调阅该表单，并按查询指定的分组调阅
         /// </summary>
         Specified = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        OnlyCorpse = Specified, 手动 = Specified, 按照数值 = Specified,
-        OriginalValue = All, 默认 = All,
-        自动 = Auto,
     }
 }

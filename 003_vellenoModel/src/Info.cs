@@ -26,8 +26,6 @@ public enum InfoSortMode : int
         LastCommentTime = 2,
         CommentCount = 3,
         EditTime = 4,
-        // 调用方使用的其他名称，与上面的成员同值
-        PublishTimeDesc = PublishTime,
     }
 
     /// <summary>

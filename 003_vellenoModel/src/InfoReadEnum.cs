@@ -26,8 +26,5 @@ namespace velleno.Model
         UnAudit = 9,
         /// <summary> 某年某月发布的 </summary>
         ByYearMonth = 10,
-        // 调用方使用的其他名称，与上面的成员同值
-        RecentlyPublish = Default, PublicList = Default, ByCategoryId = Category, ByAuthor = Own, Private = My,
-        MyMarkup = Comment, BySearch = Search, MyApproval = UnAudit,
     }
 }

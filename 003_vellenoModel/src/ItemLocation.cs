@@ -8,9 +8,5 @@ namespace velleno.Model
         First = 0,
         Betwixt = 1,
         Last = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        Start = First,
-        Middle = Betwixt,
-        End = Last, eEnd = Last, EndIncluded = Last,
     }
 }

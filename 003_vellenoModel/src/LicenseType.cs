@@ -14,7 +14,5 @@ namespace velleno.Model
         永久注册 = 6,
         违规使用 = 7,
         非LED = 8,
-        // 调用方使用的其他名称，与上面的成员同值
-        Student = 免费, Single = 永久个人注册, Foundation = 标准版注册, Plagiarized = 违规使用,
     }
 }

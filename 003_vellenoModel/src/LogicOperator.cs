@@ -8,9 +8,5 @@ namespace velleno.Model
         And = 0,
         Or = 1,
         Not = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        与 = And, and = And, AND = And, 并且 = And,
-        OR = Or, 或者 = Or,
-        NULL = Not,
     }
 }

@@ -7,8 +7,5 @@ namespace velleno.Model
     {
         SelectName = 0,
         InputName = 1,
-        // 调用方使用的其他名称，与上面的成员同值
-        UserName = InputName,
-        SelectUser = SelectName,
     }
 }

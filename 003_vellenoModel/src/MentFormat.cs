@@ -41,14 +41,5 @@ namespace velleno.Model
         /// 单位+用户+日期
         /// </summary>
         UnitUserDate = 7,
-        // 调用方使用的其他名称，与上面的成员同值
-        QuotedMember = Auto,
-        QuotedUnitMemberTime = Full,
-        Time = DateUser,
-        MemberUnit = UnitUser,
-        Member = User,
-        Plain = None,
-        QuotedMemberUnit = UserDate,
-        UnitMemberTime = UnitUserDate,
     }
 }

@@ -22,9 +22,7 @@ namespace velleno.Model
         /// </summary>
         Received = 3,
         // 调用方使用的其他名称，与上面的成员同值
-        Sent = Sendbox, SendBox = Sendbox,
-        All = Received, AllMsg = Received, Accept = Received,
-        Active = Unread,
+        AllMsg = Received,
     }
 
     /// <summary>
@@ -36,7 +34,5 @@ namespace velleno.Model
         SendTime = 1,
         Subject = 2,
         Files = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        HasAttachment = Files,
     }
 }

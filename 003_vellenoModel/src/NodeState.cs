@@ -38,13 +38,10 @@ namespace velleno.Model
         /// </summary>
         Abort = 7,
         // 调用方使用的其他名称，与上面的成员同值
-        Working = Received, Counterment = Received, Reject = Received, Handing = Received, Processing = Received,
-        Doing = Received, None = Received, Running = Received, Executing = Received,
-        Undo = Partially, Waiting = Partially, Communicating = Partially, Ready = Partially, WaitNext = Partially,
-        Sended = Passed, HaveSubmit = Passed, Approved = Passed,
-        Committed = Rejected, 已否决 = Rejected, HaveRejected = Rejected, SelectFinish = Rejected,
-        HasPassed = Completed, Finished = Completed,
-        Ignored = Abort, Aborted = Abort, Cancelled = Abort,
-        Unstart = Back,
+        Processing = Received,
+        Waiting = Partially,
+        // trans.aspx 的任务状态列表以这两个名称取值
+        Finished = Completed, Aborted = Abort,
+        Running = Received,
     }
 }

@@ -12,7 +12,6 @@ namespace velleno.Model
         Normal = 1,
         End = 2,
         // 调用方使用的其他名称，与上面的成员同值
-        Task = Normal, 审批 = Normal, Common = Normal,
-        结束 = End,
+        Common = Normal,
     }
 }

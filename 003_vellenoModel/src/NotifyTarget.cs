@@ -17,11 +17,5 @@ namespace velleno.Model
         FlowCreator = 4,
         /// <summary> 移交方（上一步的办理人） </summary>
         Handover = 8,
-        // 调用方使用的其他名称，与上面的成员同值
-        无 = None, noone = None,
-        流程参与者 = FlowParticipant, FlowParticipator = FlowParticipant, End = FlowParticipant,
-        任务执行者 = TaskExecutor, Exers = TaskExecutor, ExistExers = TaskExecutor, Executors = TaskExecutor,
-        流程发起者 = FlowCreator, Creator = FlowCreator, Operator = FlowCreator,
-        移交方 = Handover, Target = Handover, Contacted = Handover,
     }
 }

@@ -20,10 +20,6 @@ namespace velleno.Model
         /// <summary> 飞书 </summary>
         Feishu = 16,
         // 调用方使用的其他名称，与上面的成员同值
-        无 = None, NotNotify = None,
-        Inbox = Message, System = Message,
-        Mail = Email, EmailAndLetter = Email | Message,
-        SMS = Sms,
-        WorkChat = Weixin, WeChat = Weixin, Wx = Weixin,
+        EmailAndLetter = Email | Message,
     }
 }

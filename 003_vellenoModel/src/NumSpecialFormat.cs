@@ -42,9 +42,5 @@ namespace velleno.Model
         日期转换文本 = 17,
         /// <summary> 数值表示的日期时间，转换为日期时间文本 </summary>
         日期时间转换文本 = 18,
-        // 调用方使用的其他名称，与上面的成员同值
-        Hundredth = Percent, Quotiety = Percent,
-        Thousandth = Permillage,
-        Pct = Percent, 百分比 = Percent, 自定义 = Custom, 无 = None,
     }
 }

@@ -30,15 +30,5 @@ namespace velleno.Model
         AdminMadeByOther = 14,
         /// <summary> 办理流程 </summary>
         FlowDo = 15,
-        // 调用方使用的其他名称，与上面的成员同值
-        查看 = Read, Browse = Read, Query = Read, Readable = Read, 浏览 = Read, View = Read, Reading = Read,
-        Create = Add, Insert = Add, AddRecord = Add, AddField = Add,
-        Update = Edit, Change = Edit, ModifyField = Edit, EditRecord = Edit, 管理 = Edit, Write = Edit, Editing = Edit,
-        修改 = Edit, Modify = Edit,
-        DeleteRecord = Delete, DeleteField = Delete, Deleting = Delete,
-        SaveValue = Save,
-        ExportData = Export, Exporting = Export,
-        Printall = Print, PrintDirect = Print, Printing = Print,
-        ImportExport = Import,
     }
 }

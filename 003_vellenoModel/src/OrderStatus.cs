@@ -11,10 +11,6 @@ namespace velleno.Model
         已完成 = 3,
         已取消 = 4,
         // 调用方使用的其他名称，与上面的成员同值
-        Submited = 待审核, 客户下单 = 待审核,
-        Confirmed = 待付款,
-        Accepted = 待发货,
-        Done = 已完成,
-        Refused = 已取消,
+        客户下单 = 待审核,
     }
 }

@@ -12,8 +12,5 @@ namespace velleno.Model
         Link = 1,
         DetailView = 2,
         Custom = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        Rich = Default, DescWithPhoto = Default,
-        Html = DetailView, Phoyo = DetailView,
     }
 }

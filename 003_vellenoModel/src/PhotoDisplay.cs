@@ -8,9 +8,5 @@ namespace velleno.Model
         Link = 0,
         Photo = 1,
         FirstPhoto = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        Thumbnail = Photo, All = Photo, Editable = Photo, Normal = Photo, ImageSmall = Photo,
-        None = Link, OriForVisit = Link, Icon = Link, Line = Link,
-        First = FirstPhoto,
     }
 }

@@ -16,7 +16,7 @@ namespace velleno.Model
         /// </summary>
         public PhotoView()
         {
-            DisplayMode = PhotoDisplay.Thumbnail;
+            DisplayMode = PhotoDisplay.Photo;
             OnlyFirst = false;
         }
 

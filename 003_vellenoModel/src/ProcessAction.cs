@@ -21,10 +21,5 @@ namespace velleno.Model
         回退 = 5,
         /// <summary> 转交 </summary>
         转交 = 6,
-        // 调用方使用的其他名称，与上面的成员同值
-        None = Any, 无 = Any, 参考 = Any,
-        Accept = Pass, 同意 = Pass,
-        Commit = Complete,
-        否决 = Reject,
     }
 }

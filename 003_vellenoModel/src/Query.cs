@@ -45,10 +45,5 @@ namespace velleno.Model
         Statistics,
         /// <summary> 返回结果集的数量。 </summary>
         Count,
-        // 调用方使用的其他名称，与上面的成员同值
-        DataField = Top1, 取出所有符合条件的数据 = Top1, 驱动查询所有信息 = Top1, SrcFieldValueList = Top1, Default = Top1,
-        Collapse = Top1, 数据记录 = Top1, Records = Top1, First = Top1, QuickList = Top1, Normal = Top1,
-        StatField = Statistics, ComputedResult = Statistics, Compute = Statistics, 数据统计 = Statistics,
-        Statistic = Count, Number = Count, DateField = Count, HitCount = Count, 数量 = Count,
     }
 }

@@ -20,9 +20,7 @@ namespace velleno.Model
         /// <summary> 其他用户 </summary>
         Other = 16,
         // 调用方使用的其他名称，与上面的成员同值
-        Null = None, 无 = None,
-        FlowCreator = Creator, Creater = Creator, CreatedUser = Creator, RelatedCreator = Creator, CrtRelated = Creator,
-        ActualExecuter = PreviousExecuter, Sender = PreviousExecuter, Handovered = PreviousExecuter,
-        指定用户 = SpecifiedUser, ASpecSingle = SpecifiedUser, FixedUser = SpecifiedUser, Assigned = SpecifiedUser,
+        Sender = PreviousExecuter,
+        Creater = Creator, Assigned = SpecifiedUser,
     }
 }

@@ -8,7 +8,5 @@ namespace velleno.Model
         text = 0,
         markdown = 1,
         html = 2,
-        // 调用方使用的其他名称，与上面的成员同值
-        Text = text, Markdown = markdown, Html = html,
     }
 }

@@ -15,7 +15,7 @@ namespace velleno.Model
         {
             Groups = new List<ReportGroup>();
             ViewFields = new StringCollection();
-            ComputeFunction = ComputeFunction.Sum;
+            ComputeFunction = ComputeFunction.sum;
         }
 
         public string Name { get; set; }

@@ -19,12 +19,5 @@ namespace velleno.Model
         Best,//高级权限
         /// <summary> 盗版 </summary>
         盗版,
-        // 调用方使用的其他名称，与上面的成员同值
-        未注册 = Base, None = Base, Basic = Base,
-        个人版 = Normal,
-        授权给单位试用 = Middle, Trial = Middle,
-        企业版 = Best, 旗舰版 = Best, Advanced = Best,
-        Standard = Compact, 标准版 = Compact,
-        正式版 = Reserved, broken = Reserved,
     }
 }

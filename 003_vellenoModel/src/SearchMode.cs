@@ -17,9 +17,5 @@ namespace velleno.Model
         /// 平铺模式。类似：快速定位。
         /// </summary>
         Tile,
-        // 调用方使用的其他名称，与上面的成员同值
-        Traditional = Normal, Simple = Normal, Mode0 = Normal, 预设条件 = Normal, Select = Normal,
-        Navigating = NavLevely, 逐级导航 = NavLevely,
-        占位变量 = Tile, LadderPrice = Tile,
     }
 }

@@ -17,7 +17,5 @@ namespace velleno.Model
         Dark,
         /// <summary> 浅土黄色，适合于处公文：代码字段、文号等字段显示 </summary>
         Buff,
-        // 调用方使用的其他名称，与上面的成员同值
-        eLight = Light,
     }
 }

@@ -12,9 +12,6 @@ namespace velleno.Model
         /// <summary> 不知 </summary>
         C,
         // 调用方使用的其他名称，与上面的成员同值
-        合路 = A,
         蜘蛛 = B,
-        中信 = B,
-        容联云 = C,
     }
 }

@@ -6,15 +6,15 @@ namespace velleno.Model
     public enum SpecialText : byte
     {
         /// <summary> 邮箱地址 </summary>
-        EMail, 
+        EMail,
         /// <summary> 手机号码 </summary>
-        MobilePhone, 
+        MobilePhone,
         /// <summary> QQ号码 </summary>
-        QQ, 
+        QQ,
         /// <summary> MSN地址 </summary>
-        MSN, 
+        MSN,
         /// <summary> 用户名 </summary>
-        UserName, 
+        UserName,
         /// <summary> 单位名 </summary>
         UnitName,
         /// <summary> 阿里旺旺 </summary>
@@ -33,13 +33,5 @@ namespace velleno.Model
         IDCard,
         /// <summary> 固定电话 </summary>
         Telephone,
-        // 调用方使用的其他名称，与上面的成员同值
-        eMail = EMail, Email = EMail, Constant = EMail, Mail = EMail,
-        Mobile = MobilePhone, Phone = MobilePhone, Template = MobilePhone,
-        Client = UserName, DynamicType = UserName, 真实姓名 = UserName, GeneralUser = UserName,
-        Base_unit = UnitName, Unit = UnitName, Structure = UnitName, OrgName = UnitName,
-        Taobao = Ali, TaoBao = Ali,
-        Alibaba = AliChina, A1688 = AliChina,
-        TelePhone = Telephone,
     }
 }

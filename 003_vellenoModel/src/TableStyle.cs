@@ -7,8 +7,5 @@ namespace velleno.Model
     {
         BothGrid,
         HorizontalGrid,
-        // 调用方使用的其他名称，与上面的成员同值
-        OneLine = BothGrid,
-        Half = HorizontalGrid,
     }
 }

@@ -13,8 +13,5 @@ namespace velleno.Model
         Processed = 4,
         /// <summary> 已取消（NodeState.Abort） </summary>
         已取消 = 7,
-        // 调用方使用的其他名称，与上面的成员同值
-        执行中 = Working, Running = Working, Inited = Working, Created = Working,
-        未接收 = Waiting,
     }
 }

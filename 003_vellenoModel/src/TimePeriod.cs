@@ -12,8 +12,6 @@ namespace velleno.Model
         Day = 4,
         Hour = 5,
         Minute = 6,
-        // 调用方使用的其他名称，与上面的成员同值
-        每天的 = Day,
     }
     
     public enum DatePart : int
@@ -46,15 +44,6 @@ namespace velleno.Model
         /// 以后
         /// </summary>
         After = 6,
-        // 调用方使用的其他名称，与上面的成员同值
-        上1个 = Previous, Yesterday = Previous, Past = Previous,
-        本 = Current, RelativeDate = Current, Today = Current, This = Current, 年Y = Current, 季度Q = Current,
-        月M = Current, 星期日WW = Current,
-        下1个 = Next,
-        上n个 = Last, LatestNWeeks = Last, LatestNDays = Last,
-        下n个 = Future, NextNWeeks = Future, NextNDays = Future,
-        SectionBefore = Before,
-        SectionAfter = After,
     }
     /// <summary>
     /// Month is 0 and Week is 1, the opposite of Period, so values cannot be cast across.
@@ -67,12 +56,6 @@ namespace velleno.Model
         Year = 3,
         Day = 4,
         Hour = 5,
-        // 调用方使用的其他名称，与上面的成员同值
-        年份 = Year,
-        天 = Day,
-        月份 = Month,
-        星期 = Week,
-        季度 = Quarter,
     }
 
     /// <summary>

@@ -28,7 +28,6 @@ namespace velleno.Model
         /// <summary>流程完成时间</summary>
         FlowComplete,
         // 调用方使用的其他名称，与上面的成员同值
-        NodeState = State, FlowSubject = SubjectKey, Executer = Sender, Handover = Receiver, StartTime = SendTime,
-        FinishTime = EndTime, ProcessTime = ReceiveTime, Status = FState, 到达时间 = SendTime, UsedTime = ReceiveTime,
+        UsedTime = ReceiveTime,
     }
 }

@@ -16,9 +16,6 @@ namespace velleno.Model
         /// <summary> 全部成员 </summary>
         Include = Rector | Directly | Indirectly,
         // 调用方使用的其他名称，与上面的成员同值
-        Null = None, Empty = None,
-        GeneralManager = Rector, Leader = Rector,
-        Direct = Directly,
-        Indirect = Indirectly, Underlings = Indirectly,
+        Direct = Directly, Indirect = Indirectly,
     }
 }

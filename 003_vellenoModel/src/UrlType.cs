@@ -11,9 +11,5 @@ namespace velleno.Model
         Inner,
         /// <summary> 公共地址 </summary>
         Public,
-        // 调用方使用的其他名称，与上面的成员同值
-        Mobile = Inner,
-        Web = Public, GlobalDomain = Public, Weixin = Public, Internet = Public,
-        Ip = Local,
     }
 }

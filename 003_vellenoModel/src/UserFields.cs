@@ -20,12 +20,9 @@ namespace velleno.Model
         UserGroup = 12,
         Enable = 13,
         // 调用方使用的其他名称，与上面的成员同值
-        PassWord = Password, password = Password, Pwd = Password, PASSWORD = Password,
-        Realname = RealName,
-        Gender = Sex,
-        Tel = Phone, MobiTel = Phone,
-        ZipCode = Zip, ZIP = Zip,
-        Question = PasswordQuestion, QA = PasswordQuestion,
-        Answer = PasswordAnswer, AA = PasswordAnswer,
+        Pwd = Password,
+        ZIP = Zip,
+        Question = PasswordQuestion,
+        Answer = PasswordAnswer,
     }
 }

@@ -12,9 +12,5 @@ namespace velleno.Model
         Service,
         /// <summary> 微信订阅号。 </summary>
         Subscribe,
-        // 调用方使用的其他名称，与上面的成员同值
-        WxWork = Work, 企业微信 = Work, Corp = Work, CorpApp = Work, Qy = Work, QyWechat = Work,
-        VDR = Service, Provider = Service,
-        General = Subscribe,
     }
 }

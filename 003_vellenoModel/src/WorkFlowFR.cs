@@ -40,10 +40,5 @@ namespace velleno.Model
         /// 任务办理人。
         /// </summary>
         TaskParticipant = 3,
-        // 调用方使用的其他名称，与上面的成员同值
-        OccurringUser = Creator,
-        Reviewer = Handover,
-        Participant = FlowParticipant,
-        HandingUser = TaskParticipant,
     }
 }

@@ -174,9 +174,9 @@ namespace velleno
                     DataType dataType = Fields.getDataType(f);
 
                     string strV = (string)value;
-                    if (dataType == DataType.String) return HttpUtility.HtmlEncode(strV);        //文本框
-                    if (dataType == DataType.Grid) return HttpUtility.HtmlEncode(strV.Trim('|').Replace('|', '、'));       //复选框
-                    if (dataType == DataType.Image)
+                    if (dataType == DataType.Text) return HttpUtility.HtmlEncode(strV);        //文本框
+                    if (dataType == DataType.Query) return HttpUtility.HtmlEncode(strV.Trim('|').Replace('|', '、'));       //复选框
+                    if (dataType == DataType.Photo)
                     {
                         // Only the first image entry that has the "name#file" form is rendered as
                         // a thumbnail. If none match, the raw text is shown.
@@ -206,7 +206,7 @@ namespace velleno
                     }
 
                     // Evaluation values become a CSS class level, so they must fit in a byte.
-                    if (f.DataType == DataType.Evaluation) return "<i class='seclev sec" + Convert.ToByte(value) + "'></i>";
+                    if (f.DataType == DataType.Formula) return "<i class='seclev sec" + Convert.ToByte(value) + "'></i>";
                     return ui.TryGetDoubleText(value, numFormat);
                 case DbType.DateTime:
                     if (value is GroupInfo)
@@ -304,12 +304,12 @@ namespace velleno
         {
             switch (computeFunction)
             {
-                case ComputeFunction.Sum: return "合计：";
-                case ComputeFunction.Average: return "平均：";
-                case ComputeFunction.Max: return "最大：";
-                case ComputeFunction.Min: return "最小：";
-                case ComputeFunction.Var: return "方差：";
-                case ComputeFunction.StDEV: return "标准偏差：";
+                case ComputeFunction.sum: return "合计：";
+                case ComputeFunction.avg: return "平均：";
+                case ComputeFunction.max: return "最大：";
+                case ComputeFunction.min: return "最小：";
+                case ComputeFunction.var: return "方差：";
+                case ComputeFunction.stdev: return "标准偏差：";
                 case ComputeFunction.Roll: return "计数：";
                 default:
                     throw new Exception("意外的ComputeFunction枚举值！");
@@ -329,7 +329,7 @@ namespace velleno
                 string vname = Regex.IsMatch(v, "UserUnit\\d+$", RegexOptions.IgnoreCase) ? Regex.Replace(v, "\\d+$","") : v ; //检测用户单位变量如CEO2,SECRETARY3
 
                 Variable variable;
-                if (Enum.TryParse(vname, true, out variable)) return Data.getVariableValue(variable, v, DateTimeType.DateHourMin);
+                if (Enum.TryParse(vname, true, out variable)) return Data.getVariableValue(variable, v, DateTimeType.DateMinute);
                 switch (v)
                 {
                     case "TID":
@@ -351,7 +351,7 @@ namespace velleno
             }
 
             DbType dt = Fields.getDbtype(f);
-            bool isDouble = group != null && (dt == DbType.Decimal || dt == DbType.DateTime) && group.GroupMode != GroupMode.OriginalValue; //分组显示为区间的类型：数值类型、时间类型，如果分组模式为“原值”，则也为false
+            bool isDouble = group != null && (dt == DbType.Decimal || dt == DbType.DateTime) && group.GroupMode != GroupMode.All; //分组显示为区间的类型：数值类型、时间类型，如果分组模式为“原值”，则也为false
             //根据字段布局或系统设置获取列宽
             int w = Fields.getFieldWidth(f, false, dictLayout);
             if (!isDouble) return w;
@@ -368,8 +368,8 @@ namespace velleno
             // Otherwise null turns links off.
             if (setting.Filters == null || setting.Filters.Count == 0)
             {
-                if (setting.Way == GettingDataWay.CompleteTable) return ("view.aspx?tid=" + tid);  //状态表
-                if (setting.Way == GettingDataWay.ByNamedFilter)   //传统筛选视图
+                if (setting.Way == GettingDataWay.Templet) return ("view.aspx?tid=" + tid);  //状态表
+                if (setting.Way == GettingDataWay.FilterReference)   //传统筛选视图
                 {
                     Templet t = Templets.getTempletById(tid);
                     if (t != null && t.Filters != null)
@@ -380,7 +380,7 @@ namespace velleno
                         if (x == t.Filters.Find(item => item.Name == x.Name)) return "view.aspx?tid=" + tid + "&filter=" + Filter.GetHashID(x.Name);
                     }
                 }
-                if (setting.Way == GettingDataWay.ByNamedBloc) //关联数据
+                if (setting.Way == GettingDataWay.FilterReference) //关联数据
                 {
                     KeyValuePair<int, string> tf = (KeyValuePair<int, string>)setting.Argument;
                     if (tf.Key == tid)
@@ -482,7 +482,7 @@ namespace velleno
                     // branch then emits a single category with an equality condition.
                     if (max > min)
                     {
-                        if (cs.GroupMode != GroupMode.OriginalValue)
+                        if (cs.GroupMode != GroupMode.All)
                         {
                             List<decimal> splitValues;
                             if (cs.GroupMode == GroupMode.Auto)
@@ -556,7 +556,7 @@ namespace velleno
 
                     break;
                 case DbType.DateTime:
-                    DateTimeType timeType = fiX == null ? DateTimeType.DateHourMin : fiX.DateTimeType;
+                    DateTimeType timeType = fiX == null ? DateTimeType.DateMinute : fiX.DateTimeType;
 
                     DateTime maxDate, minDate, time;
 
@@ -573,7 +573,7 @@ namespace velleno
 
                     if (maxDate > minDate)
                     {
-                        if (cs.GroupMode != GroupMode.OriginalValue)
+                        if (cs.GroupMode != GroupMode.All)
                         {
                             List<DateTime> splitValues;
                             if (cs.GroupMode == GroupMode.Auto)
@@ -614,7 +614,7 @@ namespace velleno
                                 // can label the first and last ranges differently from the middle
                                 // ones.
                                 if (i == 0) loc = ItemLocation.First;
-                                else loc = isLast ? ItemLocation.Last : ItemLocation.Middle;
+                                else loc = isLast ? ItemLocation.Last : ItemLocation.Betwixt;
 
                                 //分组的真实条件
                                 string cond = fieldX + " >= #" + splitValues[i] + "# and " + fieldX + (isLast ? " <= #" : " < #") + splitValues[i + 1] + "#";
@@ -693,7 +693,7 @@ namespace velleno
 
                     break;
                 default:
-                    if (fiX.DataType == DataType.Dropdown_List)
+                    if (fiX.DataType == DataType.SingleList)
                     {
                         // The categories come from the field's option list, not from the data.
                         // Options with no records still show up with a value of 0, and values
@@ -711,7 +711,7 @@ namespace velleno
                             if (hasLink) dictLink.Add("", "");
                         }
                     }
-                    else if (fiX.DataType == DataType.Grid)
+                    else if (fiX.DataType == DataType.Query)
                     {
                         foreach (string ss in fiX.Options)
                         {
@@ -767,7 +767,7 @@ namespace velleno
             bool desc = cs.SortDirection == SortDirection.Descending;
 
             //处理其他项
-            if (isSolidifyReport && dtChart.Rows.Count > (cs.ChartType == ChartType.Pie ? 8 : 12)) //高于此计数时考虑合并部份项为其他类
+            if (isSolidifyReport && dtChart.Rows.Count > (cs.ChartType == ChartType.pie ? 8 : 12)) //高于此计数时考虑合并部份项为其他类
             {
                 //饼、环形图：8个项  直方图12个项
 
@@ -790,7 +790,7 @@ namespace velleno
                     // The 5th (pie) or 8th (other) largest value caps the threshold. Items at or
                     // above that rank therefore survive even when the 1% base would remove them.
                     // This needs at least 9 or 13 rows, which the enclosing condition guarantees.
-                    maxPer = Convert.ToDecimal(dvRank[cs.ChartType == ChartType.Pie ? 4 : 7][fieldSumName]);
+                    maxPer = Convert.ToDecimal(dvRank[cs.ChartType == ChartType.pie ? 4 : 7][fieldSumName]);
                 }
 
                 // The threshold is the smaller of 1% of the total and the rank-based value. For
@@ -937,19 +937,19 @@ namespace velleno
                 case DateTimeType.YearMonth://年月
                     return ("yyyy年M月");
 
-                case DateTimeType.YearMonthDay://年月日
+                case DateTimeType.yyyy年MM月dd日://年月日
                     return ("yyyy年M月d日");
 
-                case DateTimeType.YMD:
+                case DateTimeType.Date:
                     return "yyyy-M-d";
 
                 case DateTimeType.Year:
                     return ("yyyy年");
 
-                case DateTimeType.DateHourMin:  //日期时分  2009-12-12 12:34
+                case DateTimeType.DateMinute:  //日期时分  2009-12-12 12:34
                     return ("yyyy-M-d H:mm");
 
-                case DateTimeType.YM:
+                case DateTimeType.yyyyM:
                     return ("yyyy-M");
 
                 case DateTimeType.Y:

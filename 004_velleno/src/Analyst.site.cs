@@ -126,7 +126,7 @@ namespace velleno
                 for (int i = 0; i < rq.DynConditions.Count - 1; i++)
                     ftr.LogicOperators.Add(rq.LogicOperators != null && i < rq.LogicOperators.Count ? rq.LogicOperators[i] : LogicOperator.And);
             }
-            return new getData_setting(GettingDataWay.ByFilter, ftr);
+            return new getData_setting(GettingDataWay.Filter, ftr);
         }
 
         static HtmlTableCell HeaderCell(string text, string fieldName, int width)

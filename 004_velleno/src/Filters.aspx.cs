@@ -88,13 +88,13 @@ namespace velleno
                         if (f != null) fv2 = f.Name;
                     }
                     string tstr = getFieldText(filter.TempletID, fc.FieldName);
-                    if (fc.Operator == CondOperator.Between)
+                    if (fc.Operator == CondOperator.介于)
                     {
                         if (fv1.StartsWith("{"))//日期
                         {
                             var ds = Util.ParseJson<DateSpan>(fv1, false);
                             tstr += "在" + Data.getDatePartText(ds.DatePart, ds.DateSection);
-                            if (Util.Is(ds.DatePart, DatePart.LatestNDays, DatePart.NextNDays, DatePart.LatestNWeeks, DatePart.NextNWeeks)) tstr += ds.SectionNum;
+                            if (Util.Is(ds.DatePart, DatePart.Last, DatePart.Future, DatePart.Last, DatePart.Future)) tstr += ds.SectionNum;
                             tstr += ui.getDateSectionText(ds.DateSection) + "内";
                         }
                         else tstr += "介于\"" + HttpUtility.HtmlEncode(fv1) + "\"到\"" + HttpUtility.HtmlEncode(fv2) + "\""; //数字
@@ -102,8 +102,8 @@ namespace velleno
                     else //比较
                     {
                         tstr += fc.Operator
-                        + (Util.Is(fc.Operator, CondOperator.In, CondOperator.NotIn) ? " " : "\"");
-                        if (fc.DataType == DataType.Bool)
+                        + (Util.Is(fc.Operator, CondOperator.包含于, CondOperator.不包含于) ? " " : "\"");
+                        if (fc.DataType == DataType.YesNo)
                         {
                             tstr += (fc.BoolValue ? "是" : "否");
                         }
@@ -111,14 +111,14 @@ namespace velleno
                         {
                             tstr += HttpUtility.HtmlEncode(fv1);
                         }
-                        tstr += (Util.Is(fc.Operator, CondOperator.In, CondOperator.NotIn) ? " 条记录" : "\"");
+                        tstr += (Util.Is(fc.Operator, CondOperator.包含于, CondOperator.不包含于) ? " 条记录" : "\"");
                     }
                     if (i == 0) ctxt = tstr;//第一个比较
                     //后面的比较
                     else switch (filter.LogicOperators[i - 1])
                         {
-                            case LogicOperator.AND: ctxt = "(" + ctxt + " <span class='gray'>并且</span> " + tstr + ")"; break;
-                            case LogicOperator.OR: ctxt = "(" + ctxt + " <span class='gray'>或者</span> " + tstr + ")"; break;
+                            case LogicOperator.And: ctxt = "(" + ctxt + " <span class='gray'>并且</span> " + tstr + ")"; break;
+                            case LogicOperator.Or: ctxt = "(" + ctxt + " <span class='gray'>或者</span> " + tstr + ")"; break;
                         }
                 }
                 if (ctxt.StartsWith("(") && ctxt.EndsWith(")")) ctxt = ctxt.Substring(1, ctxt.Length - 2);
@@ -127,7 +127,7 @@ namespace velleno
                 cb1.Checked = !filter.Visible;
                 cb1.Enabled = false;
                 tr.Cells[3].Controls.Add(cb1);
-                if (tp.MainPower != OperatePower.Manage)
+                if (tp.MainPower != OperatePower.All)
                     ui.SetVisible(false, e.Item.FindControl("ibDel"), e.Item.FindControl("ibEdit"));
             }
         }
@@ -140,7 +140,7 @@ namespace velleno
             string filterName = tr.Attributes["FilterName"];
             if (e.CommandName == "del")
             {
-                if (tp.MainPower != OperatePower.Manage)
+                if (tp.MainPower != OperatePower.All)
                     throw new Exception("你没有权限进行该操作！");
                 int tid = int.Parse(Request["tid"]);
                 Templet t = Templets.getTempletById(tid);

@@ -30,7 +30,7 @@ namespace velleno
                 hlReg.Visible = Sys.EnableUserReg;
                 tbUser.Attributes["onblur"] = ddlUsers.Attributes["onchange"] = "$f('" + tbPassword.ClientID + "').focus();";
 
-                tbUser.Visible = Sys.LoginMode == LoginMode.UserName;
+                tbUser.Visible = Sys.LoginMode == LoginMode.InputName;
                 divVcode.Visible = Sys.UseLoginVerifyCode;
 
                 ddlUsers.Visible = !tbUser.Visible;
@@ -128,7 +128,7 @@ namespace velleno
         {
             velleno.Model.QyApp app = Sys.Weixin.getDefaultQyApp();
             velleno.Model.FeishuApp fsapp = Sys.Feishu.getDefaultApp();
-            bool enWx = Sys.Weixin.Enabled && !IsMobile && app != null && app.Type != WeixinAppType.Corp && !string.IsNullOrEmpty(Sys.InternetUrl);
+            bool enWx = Sys.Weixin.Enabled && !IsMobile && app != null && app.Type != WeixinAppType.Work && !string.IsNullOrEmpty(Sys.InternetUrl);
             bool enSms = Sys.SmsSetting.Enabled && !string.IsNullOrEmpty(Sys.SmsSetting.UserID);
             bool enFs = Sys.Feishu.Enabled && fsapp != null;
             if (!isLayoutMode)
@@ -183,7 +183,7 @@ namespace velleno
                     moreCtrl.Controls.Add(divWxQr);
                     divWxQr.Attributes["class"] = "floatdiv " + app.Type.ToString().ToLower();
                     string redirectUri = Server.UrlEncode(Comm.getFullUrl(ui.getReturnUrl(), true));
-                    if (app.Type == WeixinAppType.Provider)
+                    if (app.Type == WeixinAppType.Service)
                         divWxQr.Attributes["args"] = Util.ToJson(new { divId = divWxQr.ClientID, appid = app.CorpID, agentid = app.AgentID.ToString(), redirect_uri = redirectUri, state = app.ID }, false);
                     else
                         divWxQr.Attributes["args"] = Util.ToJson(new { divId = divWxQr.ClientID, appid = app.CorpID, redirect_uri = redirectUri, scope = "snsapi_login", state = app.ID }, false);
@@ -724,7 +724,7 @@ namespace velleno
 
             string json = Request.Form[postEventArgumentID];
             LoginOption option = Util.ParseJson<LoginOption>(json, false);
-            if (option.LoginMode == LoginMode.SelectUser && Users.getUserCount() > 100)
+            if (option.LoginMode == LoginMode.SelectName && Users.getUserCount() > 100)
                 throw new Exception("当前用户数较多，只允许输入用户名登录！");
             if (Sys.IsDemo && option.Theme != "Theme")
                 throw new Exception("此为演示版，您的修改不会被保存！");
@@ -742,7 +742,7 @@ namespace velleno
 
             if (layoutChanged)
             {
-                bool useTb = option.LoginMode == LoginMode.UserName;
+                bool useTb = option.LoginMode == LoginMode.InputName;
                 tbUser.Visible = useTb;
                 ddlUsers.Visible = !useTb;
                 if (ddlUsers.Visible)

@@ -254,16 +254,16 @@ namespace velleno
                 lb.Attributes.Add("onclick", "return confirm('确定要删除订单 " + order.ID + " 吗?');");
                 LinkButton lbCanel = (LinkButton)e.Row.FindControl("lbCanel");
                 lbCanel.CommandArgument = order.ID;
-                lbCanel.Enabled = order.OrderStatus == OrderStatus.Submited;
-                if (order.OrderStatus != OrderStatus.Submited)
+                lbCanel.Enabled = order.OrderStatus == OrderStatus.待审核;
+                if (order.OrderStatus != OrderStatus.待审核)
                     lbCanel.OnClientClick = null;
                 switch (order.OrderStatus)
                 {
-                    case OrderStatus.Submited: imgName = "status1.gif"; break;
-                    case OrderStatus.Confirmed: imgName = "status2.gif"; break;
-                    case OrderStatus.Accepted: imgName = "status3.gif"; break;
-                    case OrderStatus.Done: imgName = "status4.gif"; break;
-                    case OrderStatus.Refused: imgName = "status5.gif"; break;
+                    case OrderStatus.待审核: imgName = "status1.gif"; break;
+                    case OrderStatus.待付款: imgName = "status2.gif"; break;
+                    case OrderStatus.待发货: imgName = "status3.gif"; break;
+                    case OrderStatus.已完成: imgName = "status4.gif"; break;
+                    case OrderStatus.已取消: imgName = "status5.gif"; break;
                     default: throw new Exception("意外的订单状态枚举值！");
                 }
                 Image img = new Image();
@@ -287,8 +287,8 @@ namespace velleno
             LinkButton b = (LinkButton)sender;
             string orderid = b.CommandArgument;
             Order order=eShop.getOrderById(orderid);
-            if(order.OrderStatus==OrderStatus.Submited)
-                eShop.UpdateOrder(orderid, order.AdminComment, OrderStatus.Refused);
+            if(order.OrderStatus==OrderStatus.待审核)
+                eShop.UpdateOrder(orderid, order.AdminComment, OrderStatus.已取消);
             else throw new Exception("已审核的订单不允许客户取消！");
             BindOrders();
             mainup.Update();

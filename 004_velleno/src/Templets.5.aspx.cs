@@ -32,12 +32,12 @@ namespace velleno
 				{
 					int _tid = int.Parse( tid );
 					TempletPower tp = Power.getTempletPower( _tid );
-					if( tp.MainPower != OperatePower.FullControl )
+					if( tp.MainPower != OperatePower.All )
 						throw new Exception( "对选中的模板之一没有权限！" );
 
 					Templet t = Templets.getTempletById( _tid );
                     List<Field> fs = Fields.getFields(_tid, false, false);
-					Fields.SortFields( fs, LayoutType.鼠标双击弹出表单 );
+					Fields.SortFields( fs, LayoutType.SingleColEdit );
 					if( t.WorkFlow != null ) wf.UpdateFieldMaps( t.WorkFlow );
 					content.Add( t, fs );
 				}
@@ -45,12 +45,12 @@ namespace velleno
 			}
 			else if( sender == operaAll ) //用于选择了右键菜单的批量导出选项的情形
 			{
-				List<Templet> ss = Templets.getTemplets( OperatePower.FullControl, false );
+				List<Templet> ss = Templets.getTemplets( OperatePower.All, false );
 				if( ss.Count == 0 ) throw new Exception( "当前没有任何可供导出的模板！" );
 				foreach( Templet t in ss )  //把全部可管理的模板导出
 				{
                     List<Field> fs = Fields.getFields(t.ID, false, false);
-					Fields.SortFields( fs, LayoutType.鼠标双击弹出表单 );
+					Fields.SortFields( fs, LayoutType.SingleColEdit );
 					if( t.WorkFlow != null ) wf.UpdateFieldMaps( t.WorkFlow );
 					content.Add( t, fs );
 				}
@@ -60,7 +60,7 @@ namespace velleno
 			{
 				Templet t = Templets.getTempletById( int.Parse( curTempletId.Value ) );
                 List<Field> fs = Fields.getFields(t.ID, false, false);
-				Fields.SortFields( fs, LayoutType.鼠标双击弹出表单 );
+				Fields.SortFields( fs, LayoutType.SingleColEdit );
 				if( t.WorkFlow != null ) wf.UpdateFieldMaps( t.WorkFlow );
 				content.Add( t, fs );
 				fileName = t.Name + "(" + DateTime.Now.ToString("yyyy-MM-dd") + ").templet";
@@ -118,7 +118,7 @@ namespace velleno
 			if( sender == backup ) //点击ID为backup的按钮
 			{
 				int tid = int.Parse( backup.Attributes["tid"] );
-				if( !Power.Protected( tid, Operate.管理 ) ) ids.Add( tid );
+				if( !Power.Protected( tid, Operate.Edit ) ) ids.Add( tid );
 			}
 			else if( sender == backupSelected ) //批量备份选中项的情形
 			{
@@ -126,14 +126,14 @@ namespace velleno
 				foreach( string tid in tids )
 				{
 					int _tid = int.Parse( tid );
-					if( !Power.Protected( _tid, Operate.管理 ) ) ids.Add( _tid );
+					if( !Power.Protected( _tid, Operate.Edit ) ) ids.Add( _tid );
 				}
 			}
 			else if( sender == operaAll ) //用于选择了右键菜单的批量备份选项的情形
 			{
-				List<Templet> ss = Templets.getTemplets( OperatePower.FullControl, false );
+				List<Templet> ss = Templets.getTemplets( OperatePower.All, false );
 				foreach( Templet t in ss ) //把全部可管理的模板备份
-					if( !Power.Protected( t, Operate.管理 ) ) ids.Add( t.ID );
+					if( !Power.Protected( t, Operate.Edit ) ) ids.Add( t.ID );
 			}
 			else throw new Exception( "意外错误！" );
 
@@ -165,7 +165,7 @@ namespace velleno
 			else
 				fileName = Sys.FullName;
 
-			fileName = Util.SpecificCharsProcess( fileName, Util.SpecificChars.InvalidFileNameChars, Util.SpecificCharsProcessMode.Replace );
+			fileName = Util.SpecificCharsProcess( fileName, Util.SpecificChars.FileNameIllegalChars, Util.SpecificCharsProcessMode.Replace );
 
 			fileName = Server.MapPath( "~/App_Data/Temp/" + fileName + "_备份_" + System.DateTime.Now.ToString( "yyyyMMdd" ) + ".zip" );
 			Templets.GenerateTempletBackup( ids, pwd, ref fileName );
@@ -393,7 +393,7 @@ namespace velleno
 					int _tid;
 					if( gw.curTemplet != null && overWrite != false ) //已经存在同名表且允许覆盖
 					{
-						if( Power.getTempletPower( gw.curTemplet.ID ).MainPower != OperatePower.FullControl ) //没有表管理权限
+						if( Power.getTempletPower( gw.curTemplet.ID ).MainPower != OperatePower.All ) //没有表管理权限
 							return "{complete:0,msg:'恢复《" + gw.curTemplet.Name + "》时出错：没有权限！'}";
 
 						//执行覆盖操作
@@ -598,7 +598,7 @@ namespace velleno
 
 			List<TempletFolder> tfs = Templets.getSubFolders( folderid, (SortSetting)ViewState["Sort"] );
 
-			List<Templet> ss = Templets.getTemplets( designMode ? OperatePower.FullControl : OperatePower.ReadOnly, true ); //性能提升
+			List<Templet> ss = Templets.getTemplets( designMode ? OperatePower.All : OperatePower.Read, true ); //性能提升
 			ss.RemoveAll( t => Power.getTempletPower( t.ID ).Visible == false );
 
 			foreach( TempletFolder tf in tfs ) //添加目录节点
@@ -616,7 +616,7 @@ namespace velleno
 		{
 			StringBuilder sb = new StringBuilder();
 
-			List<Templet> sss = Templets.getTemplets( designMode ? OperatePower.FullControl : OperatePower.ReadOnly, true ); //性能提升
+			List<Templet> sss = Templets.getTemplets( designMode ? OperatePower.All : OperatePower.Read, true ); //性能提升
 			if( keyword != null ) //搜索满足条件的表
 			{
                 if (!string.IsNullOrEmpty(keyword)) sss.RemoveAll(t => !t.Name.Contains(keyword));
@@ -639,7 +639,7 @@ namespace velleno
 					if( tp.Visible )
 					{
 						bool db = Power.EnDataAdmin( t.ID, tp ); //此表中数据有管理权限，对有模板管理权限的用户有效
-						bool curAdm = adm && db && !Power.Protected( t, Operate.管理 );  //移动端不能进行批量管理，同时没有该模板的管理权限也不能进行批量管理
+						bool curAdm = adm && db && !Power.Protected( t, Operate.Edit );  //移动端不能进行批量管理，同时没有该模板的管理权限也不能进行批量管理
 
 						string cls = "obj data t" + t.ID;
 						if( db || ( tp.ReadPower == int.MaxValue && !Util.Have(tp.ReadConditions) ) ) //有数据管理权限或者没有查看条件
@@ -740,7 +740,7 @@ namespace velleno
 			{
 				int tid = int.Parse( curTempletId.Value );
 				Templet t = Templets.getTempletById( tid );
-				getData_setting set = new getData_setting( GettingDataWay.按模板, tid ) //导出时按照模板自身的排序
+				getData_setting set = new getData_setting( GettingDataWay.Templet, tid ) //导出时按照模板自身的排序
 				{ SortSetting = t.ViewSetting.DefaultSort, Description = t.Name };
 				FileInfo fi = ExcelHelper.ExportExcel( tid, set, null, false, ui.My.RolePower.SysAdmin, Templets.Count( t.TableName ), null ); //这里的totalCount可以为空，是由于AllowPaging已经为false
 				dm.RegisterScript( "down('" + fi.Name + "',null,'TempData');" );

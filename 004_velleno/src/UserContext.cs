@@ -83,8 +83,8 @@ namespace velleno
             UserInfo = Users.getCurrentUser();
             RolePower rp = Power.getRolePower();
             RolePower = rp;
-            DataAdmin = rp.SysAdmin || Templets.getTemplets( OperatePower.Admin, false ).Count > 0;
-            TempletAdmin = rp.SysAdmin || rp.EnCreatTemplet || Templets.getTemplets( OperatePower.Designer, false ).Count > 0;
+            DataAdmin = rp.SysAdmin || Templets.getTemplets( OperatePower.All, false ).Count > 0;
+            TempletAdmin = rp.SysAdmin || rp.EnCreatTemplet || Templets.getTemplets( OperatePower.All, false ).Count > 0;
             System.Web.HttpContext httpContext = System.Web.HttpContext.Current;
             AllowPopHelper = httpContext == null ? false : Sys.AllowPopHelp && ( ( PopHelper ) httpContext.Profile.GetPropertyValue( "PopHelper" ) ).Enabled;
             Roles = httpContext != null && httpContext.Request.IsAuthenticated ? System.Web.Security.Roles.GetRolesForUser() : new[] { "匿名用户" };

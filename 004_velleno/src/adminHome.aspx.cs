@@ -66,12 +66,12 @@ namespace velleno
                 liPath.Visible = Util.IsLocalRequest(Request);
                 if (liPath.Visible) lPath.Text = Server.MapPath(".");
 
-                if (Sys.LicenseType == RightType.旗舰版)
+                if (Sys.LicenseType == RightType.Best)
                 {
                     lLicenseType.Text = this.getLicenseText(Sys.LicenseType, false);
                     regArea.Visible = Data.getTouts() < int.MaxValue || Data.getRightTime() < DateTime.MaxValue;
                 }
-                else if (Sys.LicenseType == RightType.授权给单位试用)
+                else if (Sys.LicenseType == RightType.Middle)
                 {
                     bool outofLimit = Data.RightExpired() || Data.RightRout();
                     lLicenseType.Text = this.getLicenseText(Sys.LicenseType, outofLimit);
@@ -85,7 +85,7 @@ namespace velleno
 
                 if (regArea.Visible)
                 {
-                    if (Sys.LicenseType != RightType.未注册) regTitle.InnerText = "授权升级：";
+                    if (Sys.LicenseType != RightType.Base) regTitle.InnerText = "授权升级：";
                     tbMachineCode.Text = Data.getOrignId();
                 }
                 
@@ -143,14 +143,14 @@ namespace velleno
             bool outOfLimit = false;
             switch (licenseType)
             {
-                case RightType.标准版:
-                case RightType.正式版:
-                case RightType.个人版:
-                case RightType.旗舰版:
+                case RightType.Compact:
+                case RightType.Reserved:
+                case RightType.Normal:
+                case RightType.Best:
                     ok = true;
                     break;
-                case RightType.授权给单位试用:
-                    outOfLimit = Sys.LicenseType == RightType.授权给单位试用 
+                case RightType.Middle:
+                    outOfLimit = Sys.LicenseType == RightType.Middle 
                         && (DateTime.Now <= Sys.RegTime || DateTime.Now > Sys.RegTime.AddDays(91) && Sys.RegTime > Time.MinTime)
                         || Data.RightRout(2002);
                     ok = !outOfLimit;
@@ -164,7 +164,7 @@ namespace velleno
                 Sys.Save();
                 
                 this.lLicenseType.Text = this.getLicenseText(licenseType, outOfLimit);
-                if (licenseType != RightType.旗舰版 && licenseType != RightType.授权给单位试用 || Data.getTouts() < int.MaxValue)
+                if (licenseType != RightType.Best && licenseType != RightType.Middle || Data.getTouts() < int.MaxValue)
                 {
                     this.regTitle.InnerText = "授权升级：";
                     this.tbRegCode.Text = "";
@@ -187,26 +187,26 @@ namespace velleno
             DateTime dt;
             switch (licenseType)
             {
-                case RightType.未注册:
+                case RightType.Base:
                     return "未注册";
-                case RightType.标准版:
+                case RightType.Compact:
                     dt = Data.getRightTime();
                     if (dt == DateTime.MaxValue) return "标准版";
                     return (dt < DateTime.Now ? "授权已过期" : "标准版") + dt.ToString("，yyyy年M月d日到期");
-                case RightType.正式版:
+                case RightType.Reserved:
                     dt = Data.getRightTime();
                     if (dt == DateTime.MaxValue) return "企业版";
                     return (dt < DateTime.Now ? "授权已过期" : "企业版") + dt.ToString("，yyyy年M月d日到期");
-                case RightType.个人版:
+                case RightType.Normal:
                     dt = Data.getRightTime();
                     if (dt == DateTime.MaxValue) return "个人版";
                     return (dt < DateTime.Now ? "授权已过期" : "个人版") + dt.ToString("，yyyy年M月d日到期");
-                case RightType.旗舰版:
+                case RightType.Best:
                     if (outofLimit) return "未注册";
                     dt = Data.getRightTime();
                     if (dt == DateTime.MaxValue) return "旗舰版";
                     return (dt < DateTime.Now ? "授权已过期" : "旗舰版") + dt.ToString("，yyyy年M月d日到期");
-                case RightType.授权给单位试用:
+                case RightType.Middle:
                     if (outofLimit) return "未注册";
 
                     if (Sys.IsAccess) return "标准版";

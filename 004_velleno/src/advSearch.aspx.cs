@@ -146,13 +146,13 @@ namespace velleno
                 TempletPower power = Power.getTempletPower(tid);
                 bool findFlow = t.WorkFlow != null && Request["findflow"] == "1";
                 if (t.WorkFlow != null) power = Power.getMaxTempletPower();
-                if (power.MainPower == OperatePower.Null && !findFlow)
+                if (power.MainPower == OperatePower.None && !findFlow)
                     ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                 if (string.IsNullOrEmpty(mode) || mode == "applyFilter" || mode == "fixedFinder")
                 {
-                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.None)
+                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable)
                         ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
-                    if (Power.Protected(t, Operate.Browse))
+                    if (Power.Protected(t, Operate.Read))
                         ToShowMsg("《" + t.Name + "》被设置为禁止浏览！", PromptType.Alert);
                 }
                 string a0 = t.Name + " > ";
@@ -198,7 +198,7 @@ namespace velleno
                 Page.Title = "搜索 > " + t.Name;
                 bool btnSaveVisible = mode != "fixedFinder" && mode != "temp";
                 bool enDataAdmin = Power.EnDataAdmin(tid, power);
-                bool enLayoutMgr = power.MainPower == OperatePower.DataAdmin;
+                bool enLayoutMgr = power.MainPower == OperatePower.All;
                 btnSave.Visible = btnSaveVisible;
                 if (mode == "addFilter" || mode == "editFilter")
                 {
@@ -334,7 +334,7 @@ namespace velleno
                         ClientScript.RegisterStartupScript(this.GetType(), "ErrPrompt", "alert('条件字段之一已不存在！请重新设置。');", true);
                 }
 
-                if (cond.Operator == CondOperator.Intervals
+                if (cond.Operator == CondOperator.介于
                     && cond.Value1.StartsWith("{")) // 以JSON格式保存的日期跨段
                 {
                     DateSpan ds = Util.ParseJson<DateSpan>(cond.Value1, false);
@@ -400,7 +400,7 @@ namespace velleno
         private void Initial(List<Field> fields)
         {
             DropDownList[] filedsDpls = { dplFileds1, dplFileds2, dplFileds3, dplFileds4, dplFileds5, dplFileds6, dplFileds7, dplFileds8 };
-            Fields.SortFields(fields, LayoutType.Search);
+            Fields.SortFields(fields, LayoutType.MultiColEdit);
             if (fields.Count == 0)
                 ToShowMsg("没有可用的字段！", PromptType.Info);
             foreach (DropDownList ddpl in filedsDpls)
@@ -413,7 +413,7 @@ namespace velleno
                     ListItem li = new ListItem(f.Name, f.ID.ToString());
                     li.Attributes.Add("dbType", type.ToString());
                     DataType dt = Fields.getDataType(f);
-                    if (dt == DataType.LinkField || dt == DataType.RelativeField)  // 查找字段中暂不允许自动补全
+                    if (dt == DataType.HyperLink || dt == DataType.Query)  // 查找字段中暂不允许自动补全
                         li.Attributes.Add("fType", dt.ToString());
                     if (type == DbType.DateTime)
                         li.Attributes.Add("strFormat", Time.getFormat(Fields.getDateTimeType(f), false));
@@ -432,12 +432,12 @@ namespace velleno
                 ddpl.Attributes.Add("onchange", "FiledsChged(this)");
             }
             DropDownList[] opDpls = { dplOper1, dplOper2, dplOper3, dplOper4, dplOper5, dplOper6, dplOper7, dplOper8 };
-            List<CondOperator> actOps = new List<CondOperator> { CondOperator.Equal, CondOperator.NotEqual,
-                CondOperator.MoreThan, CondOperator.LessThan,
-                CondOperator.Contain, CondOperator.NotContain,
-                CondOperator.StartWith, CondOperator.EndWith,
-                CondOperator.Intervals, CondOperator.IsNull, CondOperator.NotNull,
-                CondOperator.CountMoreThan, CondOperator.CountLessThan
+            List<CondOperator> actOps = new List<CondOperator> { CondOperator.等于, CondOperator.不等于,
+                CondOperator.大于, CondOperator.小于,
+                CondOperator.包含, CondOperator.不包含,
+                CondOperator.始于, CondOperator.止于,
+                CondOperator.介于, CondOperator.等于, CondOperator.不等于,
+                CondOperator.大于, CondOperator.小于
             };
             foreach (DropDownList opDpl in opDpls)
             {
@@ -516,7 +516,7 @@ namespace velleno
                     {
                         if (dbType != DbType.DateTime) throw new Exception("条件" + i + "逻辑错误！"); // 日期跨段最后方便再设计动态图形来修正逻辑
 
-                        cond.Operator = CondOperator.Intervals;
+                        cond.Operator = CondOperator.介于;
                         DateSpan ds = new DateSpan();
                         ds.DatePart = (DatePart)System.Enum.Parse(typeof(DatePart), operStr);
                         DropDownList dpl = (DropDownList)FindControl("d_" + i);
@@ -544,7 +544,7 @@ namespace velleno
                     else
                     {
                         cond.Operator = (CondOperator)System.Enum.Parse(typeof(CondOperator), operStr);
-                        if (cond.Operator == CondOperator.CountLessThan || cond.Operator == CondOperator.CountMoreThan)
+                        if (cond.Operator == CondOperator.小于 || cond.Operator == CondOperator.大于)
                         {
                             cond.Value1 = ((TextBox)FindControl("tb1_" + i)).Text.Trim();
                             int num;
@@ -561,7 +561,7 @@ namespace velleno
                                 decimal d = 0M;
                                 if (!string.IsNullOrEmpty(cond.Value1) && !decimal.TryParse(cond.Value1, out d) && !Regs.VarOrCode.IsMatch(cond.Value1))
                                     throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
-                                if (cond.Operator == CondOperator.Intervals && !string.IsNullOrEmpty(cond.Value2) && !decimal.TryParse(cond.Value2, out d) && !Regs.VarOrCode.IsMatch(cond.Value2))
+                                if (cond.Operator == CondOperator.介于 && !string.IsNullOrEmpty(cond.Value2) && !decimal.TryParse(cond.Value2, out d) && !Regs.VarOrCode.IsMatch(cond.Value2))
                                     throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
                             }
                             else if (dbType == DbType.DateTime)
@@ -570,15 +570,15 @@ namespace velleno
                                 string other;
                                 if (!string.IsNullOrEmpty(cond.Value1) && !Time.CheckInputTime(cond.Value1, out other, out time) && !Regs.Now.IsMatch(cond.Value1) && !Regs.VarOrCode.IsMatch(cond.Value1))
                                     throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
-                                if (cond.Operator == CondOperator.Intervals && !string.IsNullOrEmpty(cond.Value2) && !Time.CheckInputTime(cond.Value2, out other, out time)
+                                if (cond.Operator == CondOperator.介于 && !string.IsNullOrEmpty(cond.Value2) && !Time.CheckInputTime(cond.Value2, out other, out time)
                                     && !Regs.Now.IsMatch(cond.Value2) && !Regs.VarOrCode.IsMatch(cond.Value2)) //日期跨段
                                     throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
                             }
-                            else if (cond.Operator == CondOperator.Intervals) // 字段类型不是数字、时间
+                            else if (cond.Operator == CondOperator.介于) // 字段类型不是数字、时间
                                 if ((cond.Value1 == "" || cond.Value2 == "") && !InPlaceholders(placeholders, i - 1))
                                     throw new Exception("条件" + i + "设置不完整！");
 
-                            if (string.IsNullOrEmpty(cond.Value1) && Util.Is(cond.Operator, CondOperator.Contain, CondOperator.NotContain, CondOperator.StartWith, CondOperator.EndWith) && !InPlaceholders(placeholders, i - 1))
+                            if (string.IsNullOrEmpty(cond.Value1) && Util.Is(cond.Operator, CondOperator.包含, CondOperator.不包含, CondOperator.始于, CondOperator.止于) && !InPlaceholders(placeholders, i - 1))
                                 throw new Exception("条件" + i + "设置不完整！");
                         }
                     }
@@ -606,7 +606,7 @@ namespace velleno
         protected void doSearch(object sender, EventArgs e)
         {
             Filter filter = BuildFilter();
-            getData_setting a = new getData_setting(GettingDataWay.ByFilter, filter);
+            getData_setting a = new getData_setting(GettingDataWay.Filter, filter);
             a.SortSetting = t.ViewSetting.DefaultSort;
             a.Description = t.Name + " > 搜索结果";
             List<ObjIndex> qResults;
@@ -624,7 +624,7 @@ namespace velleno
             if (Request["mode"] == "fixedFinder")
             {
                 Data.CacheObjIndexes(qResults, a);
-                string url = ui.getViewPage(DataViews.Index, true);
+                string url = ui.getViewPage(DataViews.Table, true);
                 if (Request["srcmode"] == "select")
                     url += Util.AddUrlParam(url, "mode", "select");
                 ScriptManager.RegisterStartupScript(this.up, this.GetType(), "toResult", "parent.location='" + url + "';", true);
@@ -645,10 +645,10 @@ namespace velleno
         {
             Filter filter = BuildFilter();
             string shortcatName = Request.Form[postEventArgumentID];
-            shortcatName = Util.SpecificCharsProcess(shortcatName, Util.SpecificChars.Symbol, Util.SpecificCharsProcessMode.Remove);
+            shortcatName = Util.SpecificCharsProcess(shortcatName, Util.SpecificChars.Symbol, Util.SpecificCharsProcessMode.None);
             if (string.IsNullOrEmpty(shortcatName)) throw new Exception("请输入有效的快捷方式名称！");
             filter.Name = shortcatName;
-            getData_setting a = new getData_setting(GettingDataWay.ByFilter, filter);
+            getData_setting a = new getData_setting(GettingDataWay.Filter, filter);
             a.SortSetting = Templets.getDefaultSort(filter.TempletID);
             a.Description = t.Name + " - " + shortcatName;
             Data.getCommand(t, null, filter, true, false, null, null);
@@ -722,12 +722,12 @@ namespace velleno
             string favSrch = "search.aspx?tid=" + tid + "&view=default&search=";
             System.Text.StringBuilder html = new System.Text.StringBuilder();
             TempletPower power = Power.getTempletPower(t.ID);
-            if (power.MainPower == OperatePower.DataAdmin)
+            if (power.MainPower == OperatePower.All)
                 html.Append("<a class=\"manage\" href=\"#\" onclick=\"return manageLayout();\">版式管理</a>");
             List<SearchLayout> layouts = t.Search.Layouts;
             if (layouts != null && layouts.Count > 0)
             {
-                if (power.MainPower == OperatePower.DataAdmin)
+                if (power.MainPower == OperatePower.All)
                     html.AppendLine("<div></div>");
                 foreach (SearchLayout f in layouts)
                     html.Append("<a href=\"" + favSrch + HttpUtility.UrlEncode(f.Name) + "\">" + Util.ToHtml(f.Name) + "</a>");

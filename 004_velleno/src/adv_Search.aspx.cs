@@ -31,11 +31,11 @@ namespace velleno
                 TempletPower pt = Power.getTempletPower(tid);
                 bool canFind = t.WorkFlow != null && (Request["findflow"] == "1" || Request["readonly"] == "true");
                 if (t.WorkFlow != null) pt = Power.getMaxTempletPower();     // 流程模板采用“搜索权限”字段控制是否可以浏览（而非搜索）流程表单
-                if (pt.MainPower == OperatePower.查看个人的 && !canFind) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                if (pt.MainPower == OperatePower.Read && !canFind) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                 if (string.IsNullOrEmpty(mode) || mode == "applyFilter" || mode == "fixedFinder")
                 {
-                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.只能通过提交流程来修改) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
-                    if (Power.Protected(t, Operate.浏览)) ToShowMsg("《" + t.Name + "》被设置为禁止浏览！", PromptType.Alert);
+                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Readonly) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
+                    if (Power.Protected(t, Operate.Read)) ToShowMsg("《" + t.Name + "》被设置为禁止浏览！", PromptType.Alert);
                 }
 
                 string preTitle = t.Name + " > ";
@@ -44,7 +44,7 @@ namespace velleno
                     //快速浏览捷径过滤器
                     string filterName = Request["FilterName"];
 
-                    getData_setting gds = new getData_setting(GettingDataWay.通过过滤器名称, new KeyValuePair<int, string>(tid, filterName));
+                    getData_setting gds = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(tid, filterName));
                     gds.SortSetting = t.ViewSetting.DefaultSort;
                     gds.Description = preTitle + filterName;
                     List<ObjIndex> ids = null;
@@ -83,7 +83,7 @@ namespace velleno
 
                 bool templetMode = mode != "fixedFinder" && mode != "temp";
                 bool enDataAdmin = Power.EnDataAdmin(tid, pt);
-                bool isAdmin = pt.MainPower == OperatePower.管理;
+                bool isAdmin = pt.MainPower == OperatePower.All;
                 btnSave.Visible = templetMode;
                 if (mode == "addFilter" || mode == "editFilter")
                 {
@@ -223,11 +223,11 @@ namespace velleno
                     else ClientScript.RegisterStartupScript(this.GetType(), "ErrPrompt", "alert('条件字段之一已不存在！请重新设置。');", true);
                 }
 
-                if (cond.Operator == CondOperator.LastDate1 && cond.Value1.StartsWith("{"))
+                if (cond.Operator == CondOperator.最大的 && cond.Value1.StartsWith("{"))
                 {
                     DateSpan span = Util.ParseJson<DateSpan>(cond.Value1, false);
                     dplOper.SelectedValue = span.DatePart.ToString();
-                    if (Util.Is(span.DatePart, DatePart.年Y, DatePart.季度Q, DatePart.月M, DatePart.星期日WW))
+                    if (Util.Is(span.DatePart, DatePart.Current, DatePart.Current, DatePart.Current, DatePart.Current))
                     {
                         TextBox tb3 = (TextBox)this.FindControl("tb3_" + i);
                         tb3.Text = span.SectionNum.ToString();
@@ -285,7 +285,7 @@ namespace velleno
         private void Initial(List<Field> fields)
         {
             DropDownList[] dpls = new DropDownList[] { dplFileds1, dplFileds2, dplFileds3, dplFileds4, dplFileds5, dplFileds6, dplFileds7, dplFileds8 };
-            Fields.SortFields(fields, LayoutType.高级搜索);
+            Fields.SortFields(fields, LayoutType.MultiColEdit);
             if (fields.Count == 0) ToShowMsg("没有可用的字段！", PromptType.Info);
             DbType dbType;
             int id;
@@ -301,7 +301,7 @@ namespace velleno
                     item = new ListItem(field.Name, (id = field.ID).ToString());
                     item.Attributes.Add("dbType", dbType.ToString());
                     DataType ft = Fields.getDataType(field);
-                    if (ft == DataType.多文件 || ft == DataType.单文件) item.Attributes.Add("fType", ft.ToString());
+                    if (ft == DataType.File || ft == DataType.File) item.Attributes.Add("fType", ft.ToString());
                     if (dbType == DbType.DateTime) item.Attributes.Add("strFormat", Time.getFormat(Fields.getDateTimeType(field), false));
                     dpl.Items.Add(item);
                 }
@@ -319,7 +319,7 @@ namespace velleno
             }
 
             dpls = new DropDownList[] { dplOper1, dplOper2, dplOper3, dplOper4, dplOper5, dplOper6, dplOper7, dplOper8 };
-            List<CondOperator> ops = new List<CondOperator> { CondOperator.等于, CondOperator.不等于, CondOperator.不为空, CondOperator.为空, CondOperator.大于, CondOperator.大于等于, CondOperator.小于, CondOperator.小于等于, CondOperator.介于二者之间, CondOperator.不包含, CondOperator.包含, CondOperator.全部拥有, CondOperator.全部不拥有, CondOperator.任意拥有 };
+            List<CondOperator> ops = new List<CondOperator> { CondOperator.等于, CondOperator.不等于, CondOperator.不等于, CondOperator.等于, CondOperator.大于, CondOperator.大于等于, CondOperator.小于, CondOperator.小于等于, CondOperator.介于, CondOperator.不包含, CondOperator.包含, CondOperator.包含全部, CondOperator.不包含, CondOperator.包含 };
             foreach (DropDownList dpl in dpls)
             {
                 dpl.DataSource = ops;
@@ -395,12 +395,12 @@ namespace velleno
                     {
                         // 日期条件
                         if (dbType != DbType.DateTime) throw new Exception("条件" + i + "逻辑错误！");
-                        fc.Operator = CondOperator.LastDate1;
+                        fc.Operator = CondOperator.最大的;
                         DateSpan span = new DateSpan();
                         span.DatePart = (DatePart)Enum.Parse(typeof(DatePart), op);
                         DropDownList dateSec = (DropDownList)this.FindControl("d_" + i);
                         span.DateSection = (DateSection)Enum.Parse(typeof(DateSection), dateSec.SelectedValue);
-                        if (Util.Is(span.DatePart, DatePart.年Y, DatePart.季度Q, DatePart.月M, DatePart.星期日WW))
+                        if (Util.Is(span.DatePart, DatePart.Current, DatePart.Current, DatePart.Current, DatePart.Current))
                         {
                             TextBox tbNum = (TextBox)this.FindControl("tb3_" + i);
                             if (string.IsNullOrWhiteSpace(tbNum.Text))
@@ -421,7 +421,7 @@ namespace velleno
                     {
                         CondOperator o = (CondOperator)Enum.Parse(typeof(CondOperator), op);
                         fc.Operator = o;
-                        if (o == CondOperator.包含分组资源 || o == CondOperator.包含分组角色)
+                        if (o == CondOperator.属于 || o == CondOperator.属于)
                         {
                             fc.Value1 = ((TextBox)this.FindControl("tb1_" + i)).Text.Trim();
                             int idm;
@@ -437,14 +437,14 @@ namespace velleno
                             if (dbType == DbType.Decimal)
                             {
                                 if (!Data.IsValidDecimal(o, fc.Value1)) throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
-                                if (o == CondOperator.介于二者之间 && !Data.IsValidDecimal(o, fc.Value2)) throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
+                                if (o == CondOperator.介于 && !Data.IsValidDecimal(o, fc.Value2)) throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
                             }
                             else if (dbType == DbType.DateTime)
                             {
                                 if (!Data.IsValidDatetime(o, fc.Value1)) throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
-                                else if (o == CondOperator.介于二者之间 && !Data.IsValidDatetime(o, fc.Value2)) throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
+                                else if (o == CondOperator.介于 && !Data.IsValidDatetime(o, fc.Value2)) throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
                             }
-                            else if (o == CondOperator.介于二者之间) if (fc.Value1 == "" || fc.Value2 == "") if (!forNavLayout && !InPlaceholders(placeholders, i - 1)) throw new Exception("条件" + i + "设置不完整！");
+                            else if (o == CondOperator.介于) if (fc.Value1 == "" || fc.Value2 == "") if (!forNavLayout && !InPlaceholders(placeholders, i - 1)) throw new Exception("条件" + i + "设置不完整！");
                             if (string.IsNullOrEmpty(fc.Value1))
                                 if (o == CondOperator.大于 || o == CondOperator.大于等于 || o == CondOperator.小于 || o == CondOperator.小于等于)
                                     if (!forNavLayout && !InPlaceholders(placeholders, i - 1)) throw new Exception("条件" + i + "设置不完整！");
@@ -471,7 +471,7 @@ namespace velleno
         protected void doSearch(object sender, EventArgs e)
         {
             Filter filter = BuildFilter();
-            getData_setting gds = new getData_setting(GettingDataWay.通过过滤器, filter);
+            getData_setting gds = new getData_setting(GettingDataWay.Filter, filter);
             gds.SortSetting = t.ViewSetting.DefaultSort;
             gds.Description = t.Name + " > 搜索结果";
             List<ObjIndex> ids;
@@ -490,7 +490,7 @@ namespace velleno
             {
                 // 这个功能是应用于下位机执勤信息检索
                 Data.CacheObjIndexes(ids, gds);
-                string viewPage = ui.getViewPage(DataViews.Sequenced, true);
+                string viewPage = ui.getViewPage(DataViews.Table, true);
                 if (Request["srcmode"] == "select") viewPage += Util.AddUrlParam(viewPage, "mode", "select");
                 ScriptManager.RegisterStartupScript(up, this.GetType(), "toResult", "parent.location='" + viewPage + "';", true);
                 Profile.CommProfile.Finder[tid] = filter;
@@ -512,10 +512,10 @@ namespace velleno
         {
             Filter filter = BuildFilter();
             string filterName = Request.Form[postEventArgumentID];
-            filterName = Util.SpecificCharsProcess(filterName, Util.SpecificChars.DocName);
+            filterName = Util.SpecificCharsProcess(filterName, Util.SpecificChars.FileNameIllegalChars);
             if (string.IsNullOrEmpty(filterName)) throw new Exception("请输入有效的捷径名称！");
             filter.Name = filterName;
-            getData_setting gds = new getData_setting(GettingDataWay.通过过滤器, filter);
+            getData_setting gds = new getData_setting(GettingDataWay.Filter, filter);
             gds.SortSetting = Templets.getDefaultSort(filter.TempletID);
             gds.Description = t.Name + " - " + filterName;
             Data.getCommand(t, null, filter, true, false);  // 检查过滤器
@@ -550,14 +550,14 @@ namespace velleno
                 List<int> placeHolders = new List<int>();
                 foreach (string item in sp) placeHolders.Add(int.Parse(item));
                 if (placeHolders.Count == 0) throw new Exception("至少要指定一个占位条件！");
-                layout.Mode = SearchMode.占位变量;
+                layout.Mode = SearchMode.Tile;
                 layout.Filter = BuildFilter(placeHolders);
                 layout.PlaceHolders = placeHolders;
                 if (layout.Filter.Filters.Count < placeHolders.Count) throw new Exception("意外错误：占位条件数量超过了条件总数！");
             }
             else
             {
-                layout.Mode = rblNav.SelectedValue == "Nav" ? SearchMode.逐级导航 : SearchMode.预设条件;
+                layout.Mode = rblNav.SelectedValue == "Nav" ? SearchMode.NavLevely : SearchMode.Normal;
                 layout.Filter = BuildFilter(null, true);
                 if (layout.Filter.Filters.Count == 0) throw new Exception("至少要指定一个搜索条件！");
                 // 若为逐级导航方式，必须保证每个过滤器都使用了相同的字段
@@ -601,11 +601,11 @@ namespace velleno
             string preUrl = "search.aspx?tid=" + tid + "&view=default&search=";
             StringBuilder sb = new StringBuilder();
             TempletPower tp = Power.getTempletPower(t.ID);
-            if (tp.MainPower == OperatePower.管理) sb.Append("<a class=\"manage\" href=\"#\" onclick=\"return manageLayout();\">版式管理</a>");
+            if (tp.MainPower == OperatePower.All) sb.Append("<a class=\"manage\" href=\"#\" onclick=\"return manageLayout();\">版式管理</a>");
             List<SearchLayout> ss = t.Search.Layouts;
             if (ss != null && ss.Count > 0)
             {
-                if (tp.MainPower == OperatePower.管理) sb.AppendLine("<div></div>");
+                if (tp.MainPower == OperatePower.All) sb.AppendLine("<div></div>");
                 foreach (SearchLayout item in ss)
                     sb.Append("<a href=\"" + preUrl + HttpUtility.UrlEncode(item.Name) + "\">" + Util.ToHtml(item.Name) + "</a>");
             }
@@ -656,7 +656,7 @@ namespace velleno
         protected void SaveRule(object sender, EventArgs e)
         {
             TempletPower tp = Power.getTempletPower(tid);
-            if(tp.MainPower != OperatePower.管理) throw new Exception("没有权限！");
+            if(tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
             string ruleid = this.ViewState["RuleID"] as string;
             bool @new = string.IsNullOrEmpty(ruleid);
             if (t.Search.DefaultLayoutRules == null) t.Search.DefaultLayoutRules = new List<DefaultLayoutRule>();

@@ -552,7 +552,7 @@ namespace velleno
             try
             {
                 string folder = Request["folder"];
-                var so = new SortSetting(SortAccording.Custom, Request["orders"]);
+                var so = new SortSetting(SortAccording.Field, Request["orders"]);
                 if (ui.My.RolePower.SysAdmin)
                 {
                     Sys.TempletOrders.SetOrders(int.Parse(folder), so);
@@ -586,7 +586,7 @@ namespace velleno
                 string orders = Request["orders"];
                 SortSetting so;
                 if (Regex.IsMatch(orders, @"^\d+"))
-                    so = new SortSetting(SortAccording.Custom, orders);
+                    so = new SortSetting(SortAccording.Field, orders);
                 else
                 {
                     var ords = orders.Split('|');

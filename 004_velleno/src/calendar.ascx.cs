@@ -107,15 +107,15 @@ namespace velleno
         private Attrs GetContext()
         {
             int templetId = TempletID; var tp = Power.getTempletPower(templetId);
-            if (tp.MainPower == OperatePower.沒有权限) throw new Exception("没有权限！");
+            if (tp.MainPower == OperatePower.None) throw new Exception("没有权限！");
             Templet t = Templets.getTempletById(templetId);
             if (t == null) throw new Exception("绑定的模板不存在！");
-            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.禁止流程外访问数据) throw new Exception("禁止流程外访问数据！");
+            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) throw new Exception("禁止流程外访问数据！");
 
             Field bindField = Fields.getField(templetId, BindField);
             Field valueField = null; Filter bindFilter = null; string baseUrl = null;
             bool inStatsMode = false; NumberFormat vNf = new NumberFormat(2, false);
-            DateTimeType type = DateTimeType.日期;
+            DateTimeType type = DateTimeType.Date;
             CalendarView defView = CalendarView.Day;
             if (bindField != null)
             {
@@ -125,8 +125,8 @@ namespace velleno
                 // The default view follows the field's granularity: year-like types open in Year
                 // view, month and quarter types in Month view, everything else in Day view. Add
                 // links appear only in that view.
-                if (type.Is(DateTimeType.年, DateTimeType.年周)) defView = CalendarView.Year;
-                else if (type.Is(DateTimeType.月, DateTimeType.季度)) defView = CalendarView.Month;
+                if (type.Is(DateTimeType.Year, DateTimeType.Week)) defView = CalendarView.Year;
+                else if (type.Is(DateTimeType.MM, DateTimeType.Quarter)) defView = CalendarView.Month;
 
                 if (!string.IsNullOrEmpty(BindFilter))
                 {
@@ -149,7 +149,7 @@ namespace velleno
                             // format is not grade, currency or percent. The format is then
                             // replaced by two decimals with thousands unit for the summary figure.
                             if (Compute != null && Fields.getDbtype(valueField) == System.Data.DbType.Decimal)
-                                if (!vNf.SpecialFormat.Is(NumSpecialFormat.Grade, NumSpecialFormat.RMB, NumSpecialFormat.Pct))
+                                if (!vNf.SpecialFormat.Is(NumSpecialFormat.Grade, NumSpecialFormat.RMB, NumSpecialFormat.Percent))
                                 {
                                     inStatsMode = true;
                                     vNf.DecimalBitLength = 2;
@@ -226,7 +226,7 @@ namespace velleno
                         linkUrl += "&filter=" + HttpUtility.UrlEncode(BindFilter);
                     // Base-info fields are addressed by field name in the link and all others by
                     // ID.
-                    linkUrl += "&f" + (bindField.DataType == DataType.基础信息 ? bindField.FieldName : bindField.ID.ToString()) + "=";
+                    linkUrl += "&f" + (bindField.DataType == DataType.Attribute ? bindField.FieldName : bindField.ID.ToString()) + "=";
                     body.Attributes["base"] = linkUrl;
                 }
                 else
@@ -296,7 +296,7 @@ namespace velleno
                     td.InnerHtml = "<b>" + cy + "</b>";
                     if (cy == now) td.Attributes["class"] = "now";
                     DateTime dt = new DateTime(cy, 1, 1);
-                    td.Attributes["text"] = Time.getTimeText(dt, DateTimeType.年);
+                    td.Attributes["text"] = Time.getTimeText(dt, DateTimeType.Year);
                     if (addable)
                         td.Controls.Add(new LiteralControl("<a href='" + baseUrl + Server.UrlEncode(Time.getTimeText(dt, context.DateTimeType))
                             + "' class='f-add' title='添加'></a>"));
@@ -334,7 +334,7 @@ namespace velleno
                     if (cm == now.Month)
                         if (Base.Year == now.Year) td.Attributes["class"] = "now";
                     DateTime d = new DateTime(Base.Year, cm, 1);
-                    td.Attributes["text"] = Time.getTimeText(d, DateTimeType.月);
+                    td.Attributes["text"] = Time.getTimeText(d, DateTimeType.MM);
                     if (addable)
                     {
                         string ut = Time.getTimeText(d, context.DateTimeType);
@@ -430,7 +430,7 @@ namespace velleno
                         if (di == now.Day && year == now.Year && month == now.Month)
                             td.Attributes["class"] = "now";
                     }
-                    td.Attributes["text"] = Time.getTimeText(d, DateTimeType.日期);
+                    td.Attributes["text"] = Time.getTimeText(d, DateTimeType.Date);
                     if (addable)
                     {
                         string ut = Time.getTimeText(d, context.DateTimeType);
@@ -516,15 +516,15 @@ namespace velleno
             if (f == null || Util.IsNullOrEmpty(value)) return "";
             switch (f.DataType)
             {
-                case DataType.单行文本:
-                case DataType.单选型:
-                case DataType.下拉菜单型:
-                case DataType.SQL脚本型:
+                case DataType.Text:
+                case DataType.SingleList:
+                case DataType.HyperLink:
+                case DataType.Formula:
                     return f.IsRichText ? Util.ClearHtmlTags(value as string, true) : HttpUtility.HtmlEncode(Util.AsText(value));
-                case DataType.数值型:
-                case DataType.系统整数型:
+                case DataType.Numeric:
+                case DataType.AutoNumber:
                     // For this type, Argument carries the actual DbType.
-                    System.Data.DbType valueDbType = f.DataType == DataType.数值型 ? System.Data.DbType.Decimal : (System.Data.DbType)f.Argument;
+                    System.Data.DbType valueDbType = f.DataType == DataType.Numeric ? System.Data.DbType.Decimal : (System.Data.DbType)f.Argument;
                     if (valueDbType == System.Data.DbType.Decimal)
                     {
                         try { return Comm.getDoubleTxt(Convert.ToDecimal(value), Fields.getNumFormat(f), true); }
@@ -550,27 +550,27 @@ namespace velleno
                     }
                     else
                         return HttpUtility.HtmlEncode(Util.AsText(value));
-                case DataType.日期型:
+                case DataType.DateTime:
                     return Time.getTimeText((DateTime)value, f.DateTimeType);
-                case DataType.多选下拉菜单型:
+                case DataType.MultipleList:
                     string[] vs = ((string)value).Split('|');
                     // Only the last '|' segment is used. Edge '#' are trimmed and inner ones
                     // become '、', so "#a#b#" becomes "a、b".
                     return HttpUtility.HtmlEncode(vs.LastOrDefault().Trim('#').Replace('#', '、'));
-                case DataType.复选框型:
+                case DataType.YesNo:
                     if (!(bool)value)
                         return "否";
                     else
                         return "是";
-                case DataType.引用型:
+                case DataType.Query:
                     // Reference fields are formatted as the field they point to, recursively.
                     return getValueString(Fields.getRealField(f), value);
-                case DataType.编组型:
+                case DataType.SpecialText:
                     string[] itms = ((string)value).Split('|');
                     return HttpUtility.HtmlEncode(itms.LastOrDefault());
-                case DataType.日历提示型:
-                    return value is DateTime ? Time.getTimeText((DateTime)value, DateTimeType.时间) : HttpUtility.HtmlEncode((string)value);
-                case DataType.上传图片型:
+                case DataType.Variable:
+                    return value is DateTime ? Time.getTimeText((DateTime)value, DateTimeType.Time) : HttpUtility.HtmlEncode((string)value);
+                case DataType.Photo:
                     string imgStr = (string)value;
                     foreach (string item in Util.SplitToList(imgStr, '|'))
                     {
@@ -580,7 +580,7 @@ namespace velleno
                             return "<span class='imgBlock'><img src='thumb.ashx?src=" + HttpUtility.HtmlAttributeEncode(items[1]) + "' /></span>";
                     }
                     return "";
-                case DataType.上传附件型:
+                case DataType.File:
                     string rs = "";
                     string attStr = (string)value;
                     foreach (string item in Util.SplitToList(attStr, '|'))
@@ -590,18 +590,18 @@ namespace velleno
                             rs += HttpUtility.HtmlEncode(name) + "、";
                     }
                     return rs.TrimEnd('、');
-                case DataType.基础信息:
+                case DataType.Attribute:
                     switch ((BaseAttribute)f.Argument)
                     {
-                        case BaseAttribute.录入时间:
+                        case BaseAttribute.LastModified:
                             return Time.getTimeText((DateTime)value, f.DateTimeType);
-                        case BaseAttribute.保密级别:
+                        case BaseAttribute.SecLevel:
                             return ((SecLevels)Convert.ToByte(value)) + "级";
-                        case BaseAttribute.编号时间:
+                        case BaseAttribute.ID:
                             return HttpUtility.HtmlEncode("#" + value);
                         default: return HttpUtility.HtmlEncode((string)value);
                     }
-                case DataType.整合签名:
+                case DataType.Signature:
                     var sgn = new Signature(value as string);
                     return sgn.ToPhoto();
                 default: throw new Exception(nameof(DataType) + "枚举值超出有效范围！");
@@ -614,9 +614,9 @@ namespace velleno
             TimeSpanUnit span;
             switch (view)
             {
-                case CalendarView.Day: span = TimeSpanUnit.自然日; break;
-                case CalendarView.Month: span = TimeSpanUnit.自然月; break;
-                default: span = TimeSpanUnit.自然年; break;
+                case CalendarView.Day: span = TimeSpanUnit.Day; break;
+                case CalendarView.Month: span = TimeSpanUnit.Month; break;
+                default: span = TimeSpanUnit.Year; break;
             }
             // The date condition is added to the Util.FullClone result, not to the filter found on
             // the template.
@@ -624,14 +624,14 @@ namespace velleno
             FilterCondition fc = new FilterCondition
             {
                 FieldName = bArg,
-                DataType = DataType.日期型,
+                DataType = DataType.DateTime,
                 CondIndex = (byte)filter.Filters.Count,
-                Operator = CondOperator.不为空或介于之间,
+                Operator = CondOperator.介于,
                 Value1 = dtStart.ToString(Time.Default),
                 Value2 = dtEnd.ToString(Time.Default)
             };
             filter.Filters.Add(fc);
-            filter.LogicOperators.Add(LogicOperator.NULL);
+            filter.LogicOperators.Add(LogicOperator.Not);
             Report tb = new Report
             {
                 TempletID = bField.TempletId,
@@ -642,7 +642,7 @@ namespace velleno
             {
                 AutoTimeSpan = span,
                 GroupBy = bArg,
-                GroupMode = GroupMode.按照数值,
+                GroupMode = GroupMode.Specified,
                 OrderBy = bArg,
                 SortDirection = SortDirection.Ascending
             });
@@ -663,7 +663,7 @@ namespace velleno
                     tb.DetailSortDirection = SortDirection.Ascending;
                 }
             }
-            return Analysis.BuildReport(tb, new getData_setting(GettingDataWay.用过滤器, filter));
+            return Analysis.BuildReport(tb, new getData_setting(GettingDataWay.Filter, filter));
         }
         protected void Page_PreRender(object sender, EventArgs e)
         {

@@ -54,7 +54,7 @@ namespace velleno
                 if (t == null)
                     base.ToShowMsg("相关模板已不存在！", PromptType.Info);
                 if (t.WorkFlow != null
-                    && t.WorkFlow.DataOpera == DataOpera.OnlyWorkFlow // 模板做为工作流表单使用，必须执行操作后才能浏览数据
+                    && t.WorkFlow.DataOpera == DataOpera.Disable // 模板做为工作流表单使用，必须执行操作后才能浏览数据
                     )
                     base.ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
 
@@ -64,9 +64,9 @@ namespace velleno
                 TempletPower myPower = Power.getTempletPower(tid);
                 Page.Title = t.Name;
 
-                btnExport.Visible = !Power.Protected(t, Operate.Printall);
-                btnPrint.Visible = !Power.Protected(t, Operate.PrintDirect);
-                bool isAdmin = myPower.MainPower == OperatePower.Administerable;
+                btnExport.Visible = !Power.Protected(t, Operate.Print);
+                btnPrint.Visible = !Power.Protected(t, Operate.Print);
+                bool isAdmin = myPower.MainPower == OperatePower.All;
                 // 若不是管理员并且不允许切换图表类型时，隐藏切换图表菜单项
                 if (!isAdmin && !view.ChartChangable)   // 使用默认（非管理员的时候）
                 {
@@ -134,15 +134,15 @@ namespace velleno
             {
                 all.RemoveAll(f =>
                 {
-                    if (Fields.getDbtype(f) == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat != NumSpecialFormat.百分比)
+                    if (Fields.getDbtype(f) == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat != NumSpecialFormat.Percent)
                         computableFields.Add(f);    // 下面for循环里判断条件太多，这里合并处理
                     switch (Fields.getDataType(f))
                     {
                         case DataType.Text: return f.ContentLen > 100 || f.ContentLen <= 0 || f.EnEditor; // 纯文本输入框或者长度超过100的文本框不能做为X轴的候选项
-                        case DataType.RefID:
-                        case DataType.GroupID:
-                        case DataType.UserID:
-                        case DataType.MultOption_v:
+                        case DataType.Query:
+                        case DataType.Attribute:
+                        case DataType.Variable:
+                        case DataType.MultipleList:
                             return true; // 外链字段不做为统计字段
                         default: return false;
                     }
@@ -152,8 +152,8 @@ namespace velleno
 
                 // 有多个字段时，按字段类型排序
                 List<DataType> orderedTypes = new List<DataType>() { // 字段排序顺序
-                    DataType.Date_Time, DataType.Date_Week, DataType.Date, DataType.Date_Time_Week, DataType.Text, DataType.Number,
-                    DataType.Bool, DataType.Option, DataType.Time, DataType.YearMonth, DataType.Year
+                    DataType.DateTime, DataType.DateTime, DataType.DateTime, DataType.DateTime, DataType.Text, DataType.Numeric,
+                    DataType.YesNo, DataType.SingleList, DataType.DateTime, DataType.DateTime, DataType.DateTime
                 };
                 all.Sort((x, y) =>
                 {
@@ -168,13 +168,13 @@ namespace velleno
                     ListItem item = new ListItem(f.Name, f.FieldName);
                     DbType type = Fields.getDbtype(f);
                     if (type == DbType.Decimal)
-                        types.Add(f.FieldName, DataType.Number.ToString());
+                        types.Add(f.FieldName, DataType.Numeric.ToString());
                     else if (type == DbType.DateTime)
-                        types.Add(f.FieldName, DataType.Date.ToString());
+                        types.Add(f.FieldName, DataType.DateTime.ToString());
                     ddlXs.Items.Add(item);
                 }
 
-                types.Add(ui.AttrName(BaseAttribute.Datetime), DataType.Date.ToString()); // 添加Datetime属性为特殊的DateTime字段
+                types.Add(ui.AttrName(BaseAttribute.LastModified), DataType.DateTime.ToString()); // 添加Datetime属性为特殊的DateTime字段
                 // 添加基本属性字段到X轴字段里
                 foreach (BaseAttribute attr in ui.BaseAttributes)
                 {
@@ -197,7 +197,7 @@ namespace velleno
                 ClientScript.RegisterStartupScript(this.GetType(), "initTypes", "var types = " + Util.ToJson(types, false) + ";", true);
             }
             else
-                computableFields = all.FindAll(f => Fields.getDbtype(f) == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat != NumSpecialFormat.百分比);
+                computableFields = all.FindAll(f => Fields.getDbtype(f) == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat != NumSpecialFormat.Percent);
             if (computableFields.Count > 0)
             {
                 if (setting != null && !string.IsNullOrEmpty(setting.SortedFields))
@@ -249,7 +249,7 @@ namespace velleno
         /// <summary>更新图表布局列表</summary>
         void UpdateLayoutMenu(bool? adminable = null)
         {
-            bool isAdmin = adminable ?? (Power.getTempletPower(t.ID).MainPower == OperatePower.Administerable);
+            bool isAdmin = adminable ?? (Power.getTempletPower(t.ID).MainPower == OperatePower.All);
             StringBuilder buf = new StringBuilder();
             string curChart = this.ViewState["curChartName"] as string;
             if (isAdmin)
@@ -344,7 +344,7 @@ namespace velleno
                 ddlStatMode.SelectedValue = ((int)cs.ComputeFunction).ToString();
             if (!Util.TrySetListValue(ddlXs, cs.FieldX))
                 throw new Exception("图表设置已失效！");
-            if (cs.ComputeFunction != ComputeFunction.计数)
+            if (cs.ComputeFunction != ComputeFunction.count)
             {
                 bool setted = false;
                 foreach (string str in cs.FieldY.Split(','))
@@ -370,7 +370,7 @@ namespace velleno
                 ddlSortMode.SelectedValue = "";
 
             ddlGroupby.SelectedValue = ((int)cs.GroupMode).ToString();
-            if (cs.GroupMode == velleno.Model.GroupMode.手动)   // 只有日期和数值类型才有手动分组，若原先设置了手动分组但修改为数值类型的字段则不显示
+            if (cs.GroupMode == velleno.Model.GroupMode.Specified)   // 只有日期和数值类型才有手动分组，若原先设置了手动分组但修改为数值类型的字段则不显示
             {
                 velleno.Model.Field f = Fields.getField(tid, cs.FieldX);
                 if (f == null)
@@ -420,7 +420,7 @@ namespace velleno
                 {
                     name = this.ViewState["curChartName"] as string;
                     // 开放图表修改时，每修改了控件项后将清除当前保存的图表名称（管理员除外），视为未保存过图表设置项
-                    if (sender == btnBuild && argv != "first" && Power.getTempletPower(tid).MainPower != OperatePower.Administerable || string.IsNullOrWhiteSpace(name))
+                    if (sender == btnBuild && argv != "first" && Power.getTempletPower(tid).MainPower != OperatePower.All || string.IsNullOrWhiteSpace(name))
                     {
                         this.ViewState["curChartName"] = null;
                         name = ddlXs.SelectedItem.Text + "统计";
@@ -502,7 +502,7 @@ namespace velleno
             List<string> fs = new List<string>();
             foreach (ListItem item in cblYs.Items)
                 if (item.Selected) fs.Add(item.Value);
-            bool isNoYField = chart.ComputeFunction == velleno.Model.ComputeFunction.计数;    // 当统计方式为计数时不需要指定统计字段
+            bool isNoYField = chart.ComputeFunction == velleno.Model.ComputeFunction.count;    // 当统计方式为计数时不需要指定统计字段
             if (!isNoYField && fs.Count == 0)
                 throw new Exception("至少需指定一个统计字段！");
             if (fs.Count > 5)
@@ -552,11 +552,11 @@ namespace velleno
             if (xf == null)
                 throw new Exception("作为横坐标的字段已不存在！");
             DbType dbtype = Fields.getDbtype(xf);
-            chart.GroupMode = velleno.Model.GroupMode.默认;
-            if (dbtype == DbType.Decimal && xf.DataType != DataType.MultOption || dbtype == DbType.DateTime)
+            chart.GroupMode = velleno.Model.GroupMode.All;
+            if (dbtype == DbType.Decimal && xf.DataType != DataType.MultipleList || dbtype == DbType.DateTime)
             {
                 chart.GroupMode = (velleno.Model.GroupMode)Enum.Parse(typeof(velleno.Model.GroupMode), ddlGroupby.SelectedValue);
-                if (chart.GroupMode == velleno.Model.GroupMode.手动)
+                if (chart.GroupMode == velleno.Model.GroupMode.Specified)
                 {
                     string val = SepValues.Text.Trim();
                     if (string.IsNullOrEmpty(val))
@@ -564,7 +564,7 @@ namespace velleno
                     chart.SplitValues = MakeSplitVilues(dbtype, val);
                 }
                 // 当分组类型为自动，并且X轴字段为时间日期类型时，手动指定时间段
-                else if (chart.GroupMode == velleno.Model.GroupMode.自动 && dbtype == DbType.DateTime)
+                else if (chart.GroupMode == velleno.Model.GroupMode.Auto && dbtype == DbType.DateTime)
                 {
                     string timespan = ddlTimeSpan.SelectedValue;
                     if (Enum.IsDefined(typeof(TimeSpanUnit), timespan))  // 为空表示不强制指定时间段统计
@@ -734,7 +734,7 @@ namespace velleno
         protected void SaveRule(object sender, EventArgs e)
         {
             TempletPower power = Power.getTempletPower(tid);    // 因为和布局列表放到了一起，所以权限判断用它管理权限
-            if (power.MainPower != OperatePower.Administerable)
+            if (power.MainPower != OperatePower.All)
                 throw new Exception("没有权限！");
             string ruleid = this.ViewState["RuleID"] as string;
             bool isAdd = string.IsNullOrEmpty(ruleid);

@@ -59,7 +59,7 @@ namespace velleno
                 if (Sys.EnFavorites) BindFavorites();
                 else ui.SetVisible(false, tabFavs, favs);
 
-                List<Templet> tempTemplets = Templets.getTemplets(OperatePower.View, false);
+                List<Templet> tempTemplets = Templets.getTemplets(OperatePower.Read, false);
                 // Non-admins only see the record types whose type-level power is Visible. Admins
                 // see every type returned for View.
                 if (!ui.My.RolePower.SysAdmin) tempTemplets.RemoveAll(t => !Power.getTempletPower(t.ID).Visible);
@@ -196,7 +196,7 @@ namespace velleno
             ListItem li = new ListItem("-包含-", "");          //“无”意味着：搜索时以逗号为分隔符再用from in查询
             ddlfs.Items.Add(li);
             foreach (Field f in fieldLst)
-                if (f.DataType == DataType.FormEditor) continue;
+                if (f.DataType == DataType.Text) continue;
                 else
                 {
                     li = new ListItem(f.Name, f.FieldName);
@@ -207,20 +207,20 @@ namespace velleno
                         DateTimeType fieldType = Fields.getDateTimeType(f);
                         // A display format is attached only for these date and time kinds. Other
                         // DateTime fields carry the type but no "fmt".
-                        if (Util.Is<DateTimeType>(fieldType, DateTimeType.DateTime, DateTimeType.TimeDate, DateTimeType.Year, DateTimeType.YearMonth))
+                        if (Util.Is<DateTimeType>(fieldType, DateTimeType.DateTime, DateTimeType.DateTime, DateTimeType.Year, DateTimeType.YearMonth))
                             li.Attributes["fmt"] = Time.getFormat(fieldType, false);
                     }
                     ddlfs.Items.Add(li);
                 }
 
-            bool rtOfficeRelated = Power.getTempletPower(templet.ID).MainPower == OperatePower.Manage;
+            bool rtOfficeRelated = Power.getTempletPower(templet.ID).MainPower == OperatePower.All;
             foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
             {
                 // Department and SortWeight can only be searched by users with Manage power on
                 // this record type.
-                if (!rtOfficeRelated && (ba == BaseAttribute.Department || ba == BaseAttribute.SortWeight)) continue;
+                if (!rtOfficeRelated && (ba == BaseAttribute.Builder || ba == BaseAttribute.ID)) continue;
                 li = new ListItem(Fields.getBaseAttrName(ba), ba.ToString());
-                li.Attributes["type"] = ba == BaseAttribute.UploadTime ? "DateTime" : "String";           //为了将下拉列表类型的过滤选项和其他的区分开
+                li.Attributes["type"] = ba == BaseAttribute.LastModified ? "DateTime" : "String";           //为了将下拉列表类型的过滤选项和其他的区分开
                 ddlfs.Items.Add(li);
             }
 
@@ -279,7 +279,7 @@ namespace velleno
             SearchProfile sp = new SearchProfile();
             // The search starts as "include". It takes the chosen mode only when a field is
             // chosen.
-            sp.CondOperator = CondOperator.Include;
+            sp.CondOperator = CondOperator.包含;
             sp.KeyWord = kw;
 
             // Data is an enum name but is handled below with the stored records. Every other
@@ -398,7 +398,7 @@ namespace velleno
                 }
             }
 
-            getData_setting gds = new getData_setting(GettingDataWay.Search, sr);
+            getData_setting gds = new getData_setting(GettingDataWay.Searching, sr);
             if (sr.RestrictTemplet)
             {
                 gds.SortSetting = Templets.getDefaultSort(sr.TempletId);
@@ -436,7 +436,7 @@ namespace velleno
                 ui.ToViewPage(Templets.getTempletById(kv.Value));
                 return;
             }
-            ui.ToViewPage(DataViews.List);
+            ui.ToViewPage(DataViews.Table);
         }
 
         /***修改、添加、删除项目****/
@@ -447,7 +447,7 @@ namespace velleno
             // The id comes from the posted event argument. Without View power on the folder, the
             // change is rejected and the previous folder stays.
             Dir d = Dirs.getDirById(int.Parse(id));
-            if (!Power.chkDirPower(d.ID, OperatePower.View))
+            if (!Power.chkDirPower(d.ID, OperatePower.Read))
                 throw new Exception("您没有权限搜索该目录！请重新选择，或联系管理员授予权限。");
 
             this.selectDir.Attributes["dirid"] = id;
@@ -470,7 +470,7 @@ namespace velleno
                 }
 
             // Favourites go through the same cache as search results, so thumb.aspx can show them.
-            getData_setting gds = new getData_setting(GettingDataWay.Favorites, objIndexLst);
+            getData_setting gds = new getData_setting(GettingDataWay.Indexes, objIndexLst);
             gds.Description = "收藏的项目";
             Data.CacheObjIndexes(objIndexLst, gds);
             Response.Redirect("thumb.aspx");

@@ -88,7 +88,7 @@ namespace velleno
             if (!isFlowMode && t.WorkFlow != null)
             {
                 flow = wf.getFlowInstance(tid, rid);
-                if (flow != null && (t.WorkFlow.DataOpera == DataOpera.Disabled || Power.FlowOperable(flow, userBase, FlowOperate.Read)))
+                if (flow != null && (t.WorkFlow.DataOpera == DataOpera.Disable || Power.FlowOperable(flow, userBase, FlowOperate.Read)))
                     isFlowMode = true;
             }
             if (isFlowMode)
@@ -114,18 +114,18 @@ namespace velleno
                     isFlowMode = false;
                     isProcessMode = false;
                 }
-                else if (flow.State == FlowState.Draft)
+                else if (flow.State == FlowState.None)
                 {
                     curNode = flow.FlowDefine.StartNode;
                     isProcessMode = flow.Creator.UserName == userBase.UserName;
                 }
             }
             flowReadMode = flow != null && !isProcessMode;
-            onlyDiscussor = isProcessMode && flow.State != FlowState.Draft && taskId > 0 && wf.InCommunicate(taskId, userBase) &&
+            onlyDiscussor = isProcessMode && flow.State != FlowState.None && taskId > 0 && wf.InCommunicate(taskId, userBase) &&
                 !wf.IsRealExecutor(flow, userBase, new List<FlowNode>() { curNode });
 
             myDraftFlow = isFlowMode
-                && flow.State == FlowState.Draft && flow.Creator.UserName == userBase.UserName;
+                && flow.State == FlowState.None && flow.Creator.UserName == userBase.UserName;
 
             commnuicating = onlyDiscussor || isProcessMode && wf.InCommunicate(taskId);
             #endregion
@@ -247,7 +247,7 @@ namespace velleno
                                     froword = Data.getValueString(field, objs[i].Value);
                                     if (field.DataType == DataType.Query)
                                         field = Fields.getQuerySrcField(field.Query.Value);
-                                    if ((field.DataType == DataType.Text && field.EnEditor) || field.DataType == DataType.Url)
+                                    if ((field.DataType == DataType.Text && field.EnEditor) || field.DataType == DataType.HyperLink)
                                         froword = Util.ClearHtmlTags(froword, false);
                                 }
 
@@ -473,9 +473,9 @@ namespace velleno
             phOprs.Controls.Clear();
 
             //添加自定义操作按钮
-            bool noOpr = t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Allowed;
+            bool noOpr = t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Enable;
             if (!noOpr && t.Operations != null)
-                if (!Power.Protected(t, Operate.Update) || Data.DiyActionNoProtect())
+                if (!Power.Protected(t, Operate.Edit) || Data.DiyActionNoProtect())
                 {
                     string[] roles = ui.My.Roles;
                     foreach (Operation opr in t.Operations)
@@ -503,12 +503,12 @@ namespace velleno
                     else if (!canBDData)
                     {
                         FlowOperate preserved = Power.FlowOperability(flow, ui.My.UserInfo);
-                        delAllowed = (preserved & FlowOperate.Del) > 0;
+                        delAllowed = (preserved & FlowOperate.Delete) > 0;
                     }
                 }
                 else
                     delAllowed = Power.AllowOperate(objItem, Operate.Delete, tp, t);
-                toEdit.Visible = isFlowMode ? false : Power.AllowOperate(objItem, Operate.Update, tp, t);
+                toEdit.Visible = isFlowMode ? false : Power.AllowOperate(objItem, Operate.Edit, tp, t);
                 toDel.Visible = isFlowMode ? false : delAllowed;
                 delFlow.Visible = isFlowMode ? delAllowed : false;
                 btnExport.Visible = (!isFlowMode || !IsMobile) && !Power.Protected(t, Operate.Export); //流程状态下移动端不显示导出按钮，太宽了
@@ -551,23 +551,23 @@ namespace velleno
             {
                 if (!IsPostBack && Request.UrlReferrer != null && Regex.IsMatch(Request.UrlReferrer.ToString(), @"\buser=", RegexOptions.IgnoreCase))
                     ViewState["FromUrl"] = Request.UrlReferrer.ToString();
-                editable = (isProcessMode && !onlyDiscussor) || (t.WorkFlow.DataOpera == DataOpera.Allowed && Power.AllowOperate(objItem, Operate.Update, tp, t));
+                editable = (isProcessMode && !onlyDiscussor) || (t.WorkFlow.DataOpera == DataOpera.Enable && Power.AllowOperate(objItem, Operate.Edit, tp, t));
                 ui.SetVisible(false, toCart, toFav);
 
                 if (isProcessMode)
                 {
-                    delAllowed = isAllPower || curNode.Power.AllowDelUnfinished || (Util.Is(flow.State, FlowState.Draft, FlowState.Vetoed) && flow.Creator.UserName == ui.My.UserInfo.UserName);
+                    delAllowed = isAllPower || curNode.Power.AllowDelUnfinished || (Util.Is(flow.State, FlowState.None, FlowState.Vetoed) && flow.Creator.UserName == ui.My.UserInfo.UserName);
                     idNotRequired = isAllPower || curNode.Power.AllowLayout;
                     backable = isAllPower || curNode.Power.AllowBack;
                     Task? task = wf.getTask(taskId);
                     if (task != null)
                     {
                         ViewState["TaskState"] = task.Value.State;
-                        if (curNode.TaskType == TaskType.Executing)
+                        if (curNode.TaskType == TaskType.Transaction)
                         {
                             UserExecStatus status = wf.getUserExecStatus(task.Value, userBase);
 
-                            showPercent = status.ExecStatus == NodeState.Executing || status.ExecStatus == NodeState.Unstart;
+                            showPercent = status.ExecStatus == NodeState.Received || status.ExecStatus == NodeState.Back;
                             if (showPercent)
                                 btnPercent.Attributes["percent"] = status.Percent.ToString();
                         }
@@ -660,7 +660,7 @@ namespace velleno
                     if (task != null)
                     {
                         pageTitle0 = task.Value.NodeName + " | " + task.Value.FlowSubject;
-                        if (curNode.TaskType == TaskType.Handing)
+                        if (curNode.TaskType == TaskType.Transaction)
                         {
                             ui.SetVisible(true, btnPass, btnReject);
                             btnPass.Text = curNode.PassText;
@@ -681,11 +681,11 @@ namespace velleno
                         btnComplete.CssClass = "btn Draft";
                     }
 
-                    string reqFids = curNode.TaskType == TaskType.Handing && (curNode.RejectToVeto || curNode.RejectToReturn) ? "_|" : "|";
-                    if (curNode.Power.EditableFields != Range.CustomValue)
+                    string reqFids = curNode.TaskType == TaskType.Transaction && (curNode.RejectToVeto || curNode.RejectToReturn) ? "_|" : "|";
+                    if (curNode.Power.EditableFields != Range.Some)
                         foreach (KeyValuePair<Field, object> pair in objItem.Data)
                             if (!pair.Key.AllowNull && Util.IsNullOrEmpty(pair.Value))
-                                if (curNode.Power.EditableFields == Range.AllValue || curNode.Power.EditableFieldIds.Contains(pair.Key.ID))
+                                if (curNode.Power.EditableFields == Range.All || curNode.Power.EditableFieldIds.Contains(pair.Key.ID))
                                     reqFids += pair.Key.ID + "|";
                     if (reqFids.Length > 1)
                         ScriptManager.RegisterStartupScript(this, GetType(), "reqFids", "var reqFids = '" + reqFids + "';", true);
@@ -696,11 +696,11 @@ namespace velleno
                     if (!isAllPower)
                     {
                         FlowOperate operate = Power.FlowOperability(flow, userBase);
-                        delAllowed = (operate & FlowOperate.Del) > 0;
+                        delAllowed = (operate & FlowOperate.Delete) > 0;
                         idNotRequired = (operate & FlowOperate.Layout) > 0;
                     }
                 }
-                if (flow.State == FlowState.Processing)
+                if (flow.State == FlowState.Running)
                     if (!isProcessMode || !backable)
                     {
                         string nextName = wf.getWithdrawable(flow, t, userBase.UserName);
@@ -717,7 +717,7 @@ namespace velleno
                 if (!Power.AllowOperate(objItem, Operate.Read, tp, t) && !CheckBrokenAccess())
                     return;
 
-                editable = Power.AllowOperate(objItem, Operate.Update, tp, t);
+                editable = Power.AllowOperate(objItem, Operate.Edit, tp, t);
                 delAllowed = Power.AllowOperate(objItem, Operate.Delete, tp, t);
             }
 
@@ -771,11 +771,11 @@ namespace velleno
             bool broken = t.BrokenAccess.Enabled && Session["AccessValidated"] as string == tid + "," + rid;
             if (broken) Context.Items["IgnorePower"] = true; //如果是在突破模式下，需要忽略流程运行中是否有权限而组织过滤
             FlowContext context = isFlowMode ? new FlowContext(flow, curNode, t) : null;
-            ui.SetVisible(isProcessMode && flow.State != FlowState.Draft, backto);
-            ui.SetVisible(isProcessMode && flow.State != FlowState.Draft && !commnuicating && curNode.Power.Communicatable, toComm);
+            ui.SetVisible(isProcessMode && flow.State != FlowState.None, backto);
+            ui.SetVisible(isProcessMode && flow.State != FlowState.None && !commnuicating && curNode.Power.Communicatable, toComm);
             ui.SetVisible(isProcessMode && !onlyDiscussor, btnEndComm);
             ui.SetVisible(isProcessMode, au, opn);
-            ui.SetVisible(Request.IsAuthenticated && flow != null && flow.State != FlowState.Draft, step, rmd);
+            ui.SetVisible(Request.IsAuthenticated && flow != null && flow.State != FlowState.None, step, rmd);
             ui.SetVisible(showPercent, btnPercent, prog);
             btnExport.Visible = !broken && (!isFlowMode || !IsMobile) && !Power.Protected(t, Operate.Export); //流程状态下移动端不显示导出按钮，太宽了
             btnPrint.Visible = !Power.Protected(t, Operate.Print);
@@ -791,8 +791,8 @@ namespace velleno
             toEdit.Visible = isFlowMode ? false : editable;
             toDel.Visible = isFlowMode ? false : delAllowed;
             delFlow.Visible = isFlowMode ? delAllowed : false;
-            backFlow.Visible = (isProcessMode && !commnuicating && flow.State == FlowState.Processing) ? backable : false;
-            ui.SetVisible(isProcessMode && !commnuicating && this.flow.State == FlowState.Processing && curNode.Power.AllowTransfer, btnTransfer, tfer);
+            backFlow.Visible = (isProcessMode && !commnuicating && flow.State == FlowState.Running) ? backable : false;
+            ui.SetVisible(isProcessMode && !commnuicating && this.flow.State == FlowState.Running && curNode.Power.AllowTransfer, btnTransfer, tfer);
 
             List<FreeLayout> templets = setting.HtmlTemplets;
             if (layoutAble && !broken)
@@ -816,7 +816,7 @@ namespace velleno
                 #region 表格形式显示
                 main.Visible = false;
 
-                Fields.SortFields(fields, LayoutType.Detail);
+                Fields.SortFields(fields, LayoutType.DisplayDetail);
                 bool rowOdd = true;
                 bool needAdjust = fields.FindIndex(f => f.ColIndex_Display > -1 ? true : f.RowIndex_Display > -1) == -1;
                 List<Field> rowLeft = new List<Field>(),
@@ -881,7 +881,7 @@ namespace velleno
                         if (broken || Power.FieldReadable(f, tp, context))
                         {
                             tdKeyL.InnerText = f.Name;
-                            tdValL.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Editable);
+                            tdValL.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Photo);
                         }
                         else
                             ui.setHiddenField(tdKeyL, tdValL);
@@ -905,7 +905,7 @@ namespace velleno
                         if (broken || Power.FieldReadable(f, tp, context))
                         {
                             tdKeyR.InnerText = f.Name;
-                            tdValR.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Editable);
+                            tdValR.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Photo);
                         }
                         else
                             ui.setHiddenField(tdKeyR, tdValR);
@@ -929,7 +929,7 @@ namespace velleno
                     if (broken || Power.FieldReadable(f, tp, context))
                     {
                         tdKey.InnerText = f.Name;
-                        tdVal.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Editable);
+                        tdVal.InnerHtml = ui.makeValueHtml(f, rid, data[f], PhotoDisplay.Photo);
                     }
                     else
                         ui.setHiddenField(tdKey, tdVal);
@@ -949,7 +949,7 @@ namespace velleno
                         if (Power.FieldEditable(f, tp, context))
                         {
                             sbEditable.Append(f.ID + "|");
-                            if (f.DataType == DataType.Blob)
+                            if (f.DataType == DataType.Signature)
                                 signable += f.ID + "|";
                         }
 
@@ -972,7 +972,7 @@ namespace velleno
             }
 
             #region 加载关联数据入口
-            bool writable = myDraftFlow || (!flowReadMode || t.WorkFlow.DataOpera == DataOpera.Allowed); //仅输入状态下的protected页面，可以添加关联数据
+            bool writable = myDraftFlow || (!flowReadMode || t.WorkFlow.DataOpera == DataOpera.Enable); //仅输入状态下的protected页面，可以添加关联数据
             if (writable && Util.Have(t.Relations))
             {
                 foreach (Relation r in t.Relations)
@@ -1242,11 +1242,11 @@ namespace velleno
             StringBuilder ul = new StringBuilder("<li>任务状态：");
             switch (task.State)
             {
-                case NodeState.Unstart:
-                case NodeState.Executing:
+                case NodeState.Back:
+                case NodeState.Received:
                     ul.Append(task.IsExceed ? "<i class='doingx'></i><span>进行中，已超期</span>" : "<i class='doing'></i><span>进行中</span>");
                     break;
-                case NodeState.WaitNext:
+                case NodeState.Partially:
                     ul.Append(task.IsExceed ? "<i class='donex'></i><span>" + finishTime + " - " + curNode.PassText + "(超期)</span>"
                         : (isSystem ? "<i class='done'></i><span>" + finishTime + " 完成</span>" : "<i class='done'></i><span>" + finishTime + " - " + curNode.PassText + "</span>")); break;
                 case NodeState.Passed:
@@ -1255,7 +1255,7 @@ namespace velleno
                 case NodeState.Rejected:
                     ul.Append(task.IsExceed ? "<i class='cancelx'></i><span>" + finishTime + " - " + curNode.RejectText + "(超期)</span>"
                         : "<i class='cancel'></i><span>" + finishTime + " - " + curNode.RejectText + "</span>"); break;
-                case NodeState.Aborted:
+                case NodeState.Abort:
                     ul.Append("<i class='abort'></i><span>" + finishTime + "已中止</span>"); break;
                 default:
                     throw new Exception("意外的NodeState枚举值：" + task.State);
@@ -1266,7 +1266,7 @@ namespace velleno
 
             int count = task.ExerCount;
             ul.AppendLine("<li>执行人数： " + count + "人");
-            if (task.Finished > 0 && task.State == NodeState.Executing)
+            if (task.Finished > 0 && task.State == NodeState.Received)
                 ul.Append("（" + task.Finished + "人已处理）");
             ul.Append("</li>");
 
@@ -1279,7 +1279,7 @@ namespace velleno
             if (task.EndTime != null)
                 ul.AppendLine("<li>计划完成时间： " + Time.getTimeText(task.EndTime, null) + "</li>");
 
-            bool isCurrent = task.State == NodeState.Unstart || task.State == NodeState.Executing;
+            bool isCurrent = task.State == NodeState.Back || task.State == NodeState.Received;
 
             if (isCurrent && detail.TodoExers != null && detail.TodoExers.Count > 0)
             {
@@ -1300,7 +1300,7 @@ namespace velleno
             if (task.ExerCount > 1)
             {
                 ul.AppendLine("<li class='mtop_s'>处理情况： <div class='progressBar' title='共" + count + "名执行人'>");
-                if (curNode.TaskType == TaskType.Handing)
+                if (curNode.TaskType == TaskType.Transaction)
                 {
                     int b = task.Finished - task.Rejected,
                         c = task.Rejected,
@@ -1409,7 +1409,7 @@ namespace velleno
                 if (!Power.FlowOperable(flow, ui.My.UserInfo, op))
                     throw new Exception("没有权限！");
 
-                if (op == FlowOperate.Write)
+                if (op == FlowOperate.Edit)
                 {
                     Response.Redirect("edit.aspx?mode=flow&tid=" + flow.TempletID + "&rid=" + flow.ID);
                     return;
@@ -1443,14 +1443,14 @@ namespace velleno
             string clk = " onclick=\"getHistory('" + code + "');\"";
             switch (state)
             {
-                case FlowState.Processing:
+                case FlowState.Running:
                     if (flow.IsExceed) return "<div class='doingx'" + clk + ">进行中(超期)</div>";
                     else return "<div class='doing'" + clk + ">进行中</div>";
                 case FlowState.Finished:
                     return "<div class='done'" + clk + ">已完成</div>";
-                case FlowState.Draft:
+                case FlowState.None:
                     return "<div class='wait'" + clk + ">尚未提交</div>";
-                case FlowState.Pause:
+                case FlowState.Paused:
                     return "<div class='pause'" + clk + ">已暂停</div>";
                 case FlowState.Vetoed:
                     return "<div class='veto'" + clk + ">已否决</div>";
@@ -1465,15 +1465,15 @@ namespace velleno
             #region
             switch (instance.State)
             {
-                case FlowState.Processing:
+                case FlowState.Running:
                     if (!instance.IsExceed)
                         return "doing";
                     else return "doingx"; //已超期  
                 case FlowState.Finished:
                     return "done";
-                case FlowState.Draft:
+                case FlowState.None:
                     return "wait";
-                case FlowState.Pause:
+                case FlowState.Paused:
                     return "pause";
                 case FlowState.Vetoed:
                     return "veto";
@@ -1492,7 +1492,7 @@ namespace velleno
             int? fieldIdFK = Templets.getForeignKeyFieldId(t);
             if (fieldIdFK == null || f.ID != fieldIdFK.Value)
             {
-                if (f.DataType == DataType.Blob)
+                if (f.DataType == DataType.Signature)
                 {
                     if (f.NoEdit && Data.Signed(t, rid, f))
                         return; //不允许修改签名的情况下跳过此字段，不编辑也不记录
@@ -1760,7 +1760,7 @@ namespace velleno
             }
             List<ObjIndex> objIndexes = new List<ObjIndex>();
             objIndexes.Add(new ObjIndex(tidDel, ridDel));
-            getData_setting reader = new getData_setting(GettingDataWay.PK, objIndexes);
+            getData_setting reader = new getData_setting(GettingDataWay.Indexes, objIndexes);
             DataIndexCache cache = new DataIndexCache(reader, objIndexes);
             if (Data.delObjItems(tidDel, cache, fromSelf) > 0)
                 p.RegisterScript("RowDeleted(" + ridDel + ");");
@@ -1780,7 +1780,7 @@ namespace velleno
                 throw new Exception("当前正在编辑的字段ID变量丢失！");
             Field f = Fields.getFieldById(fieldID);
             object val = null;
-            string RenderType = f.DataType == DataType.Blob ? Request.Form[postEventArgumentID] : p.Attributes["RenderType"];
+            string RenderType = f.DataType == DataType.Signature ? Request.Form[postEventArgumentID] : p.Attributes["RenderType"];
             int ridSave;
             bool fromSelf = !int.TryParse(RenderType.Split('_')[0], out ridSave);
             if (fromSelf) ridSave = rid;
@@ -1793,9 +1793,9 @@ namespace velleno
             {
                 ObjItem objItem = Data.getObjItem(f.TempletId, ridSave, true);
                 if (isFlowMode)
-                    editable = Power.AllowOperate(tmp, objItem, Operate.Update, tp, context);
+                    editable = Power.AllowOperate(tmp, objItem, Operate.Edit, tp, context);
                 else
-                    editable = Power.AllowOperate(objItem, Operate.Update, tp, tmp);
+                    editable = Power.AllowOperate(objItem, Operate.Edit, tp, tmp);
             }
             if (!editable)
                 throw new Exception("没有权限，或数据保护功能禁止了编辑！");
@@ -1812,7 +1812,7 @@ namespace velleno
                         throw new Exception("输入的数据不符合规范！");
                     val = Util.ReplaceUnprintableChars(text);
                     break;
-                case DataType.Num:
+                case DataType.Numeric:
                     text = _tb.Text.Trim();
                     if (text != "")
                     {
@@ -1828,7 +1828,7 @@ namespace velleno
                         }
                     }
                     break;
-                case DataType.Datetime:
+                case DataType.DateTime:
                     if (!string.IsNullOrEmpty(_tb.Text))
                     {
                         DateTime dt;
@@ -1837,26 +1837,26 @@ namespace velleno
                         val = dt;
                     }
                     break;
-                case DataType.List:
+                case DataType.SingleList:
                     if (f.Options.Count > 8)
                         val = _ddl.SelectedValue;
                     else val = _rbl.SelectedValue;
                     break;
-                case DataType.MultiList:
+                case DataType.MultipleList:
                     text = "|";
                     foreach (ListItem item in _cbl.Items)
                         if (item.Selected) text += item.Value + "|";
                     if (text == "|") text = "";
                     val = text;
                     break;
-                case DataType.Bool:
+                case DataType.YesNo:
                     val = _cb.Checked;
                     break;
                 case DataType.Photo:
                 case DataType.File:
                     val = Request.Form[postEventArgumentID];
                     break;
-                case DataType.Url:
+                case DataType.HyperLink:
                     string txt = _tbText.Text.Trim(),
                         url = _tbUrl.Text.Trim();
                     if (txt == "" && url == "")
@@ -1869,12 +1869,12 @@ namespace velleno
                         val = url + "|" + txt;
                     }
                     break;
-                case DataType.Special:
+                case DataType.SpecialText:
                     text = _tb.Text.Trim();
                     ui.ValidateSpecialText(text, (SpecialTexts)(object)f.Argument, f.Name, f.AllowNull);
                     val = text;
                     break;
-                case DataType.Blob:
+                case DataType.Signature:
                     string str = Request.Form[postEventArgumentID];
                     if (!fromSelf)
                         str = str.Remove(0, str.IndexOf("_") + 1);
@@ -1948,7 +1948,7 @@ namespace velleno
                 foreach (Field sf in fields)
                     if (sf.Visible)
                     {
-                        if (sf.DataType == DataType.VarString)
+                        if (sf.DataType == DataType.Variable)
                         {
                             if (((VarSetting)(object)sf.Argument).UpdateOnEdit)
                                 return true;
@@ -2050,7 +2050,7 @@ namespace velleno
                 if (q.SourceField == fieldName || q.SortField == fieldName || q.DynConditions.Exists(dc => dc.SourceField == fieldName))
                     return true;
             }
-            else if (f.DataType == DataType.Expression)
+            else if (f.DataType == DataType.Formula)
             {
                 MatchCollection ms = Regex.Matches(f.Formula, @"\[(?<fn>\w+)\]");
                 foreach (Match m in ms)
@@ -2072,7 +2072,7 @@ namespace velleno
                 if (sf.ID == f.ID) continue; //是否自身也不需要更新，因为本字段的值已经改变
                 if (sf.ColIndex_Display == 255 && ViewState["CurrentLayoutName"] as string == "Table")
                     continue; //表格版式下设置为隐藏了的字段不参与比较
-                if (sf.DataType == DataType.Expression)
+                if (sf.DataType == DataType.Formula)
                 {
                     if (sf.Formula.IndexOf("[" + f.FieldName + "]") > -1)
                         return true;
@@ -2095,7 +2095,7 @@ namespace velleno
                     foreach (DynCondition dc in q.DynConditions)
                         if (dc.SourceField == f.FieldName || dc.TargetField == f.FieldName)
                             return true;
-                    if (q.SourceField == f.FieldName || (q.ResultMode == QueryResultMode.First && q.SortField == f.FieldName))
+                    if (q.SourceField == f.FieldName || (q.ResultMode == QueryResultMode.Top1 && q.SortField == f.FieldName))
                         return true;
                 }
             }
@@ -2122,14 +2122,14 @@ namespace velleno
 
             ObjItem objItem = Data.getObjItem(tid, rid);
             bool needMust = true;
-            if (curNode.TaskType == TaskType.Handing && action == ProcessAction.Reject)
+            if (curNode.TaskType == TaskType.Transaction && action == ProcessAction.Reject)
                 if (curNode.RejectToVeto || curNode.RejectToReturn)
                     needMust = false;
-            if (needMust && curNode.Power.EditableFields != Range.CustomValue)
+            if (needMust && curNode.Power.EditableFields != Range.Some)
             {
                 foreach (KeyValuePair<Field, object> v in objItem.Data)
                     if (!v.Key.AllowNull && Util.IsNullOrEmpty(v.Value))
-                        if (curNode.Power.EditableFields == Range.AllValue || curNode.Power.EditableFieldIds.Contains(v.Key.ID))
+                        if (curNode.Power.EditableFields == Range.All || curNode.Power.EditableFieldIds.Contains(v.Key.ID))
                             throw new Exception("必填字段“" + v.Key.Name + "”尚未填写！");
             }
             #region 前置条件
@@ -2154,8 +2154,8 @@ namespace velleno
                 && wf.TaskPassable(taskId, curNode, flow, ui.My.UserInfo.UserName, action != ProcessAction.Reject))
             {
                 nextNodes = getNextSteps(curNode, flow, objItem, taskId, action);
-                List<FlowNode> specifyNodes = nextNodes.FindAll(n => n.Executor.ExecutorMode == ExecutorMode.ManualSpecify || n.Executor.ExecutorMode == ExecutorMode.MultiLevel),
-                    timeNodes = nextNodes.FindAll(n => n.TimeLimit.TimeLimitMode == TimeLimitMode.Own);
+                List<FlowNode> specifyNodes = nextNodes.FindAll(n => n.Executor.ExecutorMode == ExecutorMode.AssignByPrev || n.Executor.ExecutorMode == ExecutorMode.AssignByPrev),
+                    timeNodes = nextNodes.FindAll(n => n.TimeLimit.TimeLimitMode == TimeLimitMode.AppointByPrev);
                 if (specifyNodes.Count > 0 || timeNodes.Count > 0)
                 {
                     string title = "指定下一步";
@@ -2167,10 +2167,10 @@ namespace velleno
                         foreach (FlowNode n in specifyNodes)
                         {
                             ListItem li = new ListItem(n.Name, n.ID);
-                            if (n.Executor.ExecutorMode == ExecutorMode.MultiLevel) //是多级用户，需要获取下级用户填充 users
+                            if (n.Executor.ExecutorMode == ExecutorMode.AssignByPrev) //是多级用户，需要获取下级用户填充 users
                             {
                                 Executor exec = Util.FullClone(n.Executor);
-                                exec.ExecutorMode = ExecutorMode.SpecUsers;
+                                exec.ExecutorMode = ExecutorMode.Assigned;
                                 NodeContext context = new NodeContext();
                                 context.FlowCreator = flow.Creator;
                                 context.Handover = identity;
@@ -2271,7 +2271,7 @@ namespace velleno
                 {
                     string nodeId = para[0] as string, jsonExer = para[1] as string;
                     Executor exer = Util.ParseJson<Executor>(jsonExer, false);
-                    exer.ExecutorMode = ExecutorMode.SpecUsers;
+                    exer.ExecutorMode = ExecutorMode.Assigned;
                     users.Add(nodeId, exer);
                 }
                 if (!string.IsNullOrEmpty(codes))
@@ -2369,7 +2369,7 @@ namespace velleno
                             chosens.Add(n);
                     }
                 }
-                bool vetoTo = node.TaskType == TaskType.Handing && node.RejectToVeto && action == ProcessAction.Reject;
+                bool vetoTo = node.TaskType == TaskType.Transaction && node.RejectToVeto && action == ProcessAction.Reject;
                 if (chosens.Count == 0 && !vetoTo)
                 {
                     int sel = node.AllowMultiChoiceNext ? cblNext.SelectedIndex : rblNext.SelectedIndex;
@@ -2438,7 +2438,7 @@ namespace velleno
             if (!int.TryParse(rblBack.SelectedValue, out idSnapshot))
                 throw new Exception("获取历史快照ID失败！");
             string reject = tbBackMent.Text.Trim();
-            BackMode mode = rbFullBack.Checked ? BackMode.BackToNode : BackMode.MinimalAffected;
+            BackMode mode = rbFullBack.Checked ? BackMode.MinAffect : BackMode.MinAffect;
             try
             {
                 wf.BackFlow(flow, idSnapshot, curNode.ID, mode, reject, ui.My.UserInfo);
@@ -2518,7 +2518,7 @@ namespace velleno
                     if (tmp == null) throw new Exception("该模板不存在！");
                     Carryover co = tmp.Carryovers.Find(c => c.ID == coid);
                     if (co == null) throw new Exception("未找到该结转设置，可能已被删除！");
-                    getData_setting reader = new getData_setting(GettingDataWay.PK, new Records(idTemplet, new List<int>() { idRow }), null, true, int.MaxValue, 0, true);
+                    getData_setting reader = new getData_setting(GettingDataWay.Indexes, new Records(idTemplet, new List<int>() { idRow }), null, true, int.MaxValue, 0, true);
                     if (co.Condition != null)
                         reader.Filters = new List<Filter>() { co.Condition };
                     string message = Data.Carryover(tmp, co, reader, ui.My.UserInfo.UserName, null);
@@ -2601,8 +2601,8 @@ namespace velleno
                     Templet tmp = Templets.getTempletById(idTemplet);
                     if (tmp == null) throw new Exception("该模板不存在！");
                     string oprid = oprid_tid_rid[0];
-                    bool noOpr = tmp.WorkFlow != null && tmp.WorkFlow.DataOpera != DataOpera.Allowed;
-                    if (noOpr || tmp.Operations == null || (Power.Protected(tmp, Operate.Update) && !Data.DiyActionNoProtect()))
+                    bool noOpr = tmp.WorkFlow != null && tmp.WorkFlow.DataOpera != DataOpera.Enable;
+                    if (noOpr || tmp.Operations == null || (Power.Protected(tmp, Operate.Edit) && !Data.DiyActionNoProtect()))
                         throw new Exception("没有权限！");
                     Operation opr = tmp.Operations.Find(o => o.ID == oprid);
                     if (opr == null) throw new Exception("错误：该自定义操作已不存在！");
@@ -2619,9 +2619,9 @@ namespace velleno
                 }
                 throw new Exception("参数错误！");
             }
-            bool flowApproving = isFlowMode && flow != null && flow.State == FlowState.Processing;
-            bool doNoOpr = !flowApproving && t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Allowed;
-            if (doNoOpr || t.Operations == null || (Power.Protected(t, Operate.Update) && !Data.DiyActionNoProtect()))
+            bool flowApproving = isFlowMode && flow != null && flow.State == FlowState.Running;
+            bool doNoOpr = !flowApproving && t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Enable;
+            if (doNoOpr || t.Operations == null || (Power.Protected(t, Operate.Edit) && !Data.DiyActionNoProtect()))
                 throw new Exception("没有权限！");
 
             Operation theOpr = t.Operations.Find(o => o.ID == arg);
@@ -2714,9 +2714,9 @@ namespace velleno
             #region
             NotifyWay way = NotifyWay.None;
             if (wdMsg.Checked) way |= NotifyWay.Message;
-            if (wdMail.Checked) way |= NotifyWay.Mail;
+            if (wdMail.Checked) way |= NotifyWay.Email;
             if (wdSms.Checked) way |= NotifyWay.Sms;
-            if (wdWx.Checked) way |= NotifyWay.Wx;
+            if (wdWx.Checked) way |= NotifyWay.Weixin;
             string msg = tbwd.Text.Trim();
             if (!string.IsNullOrEmpty(msg) && way == NotifyWay.None)
                 throw new Exception("请选择通知方式！");
@@ -2822,7 +2822,7 @@ namespace velleno
             html.Append("<div class='freecol'>状态： ");
             switch (inst.State)
             {
-                case FlowState.Processing:
+                case FlowState.Running:
                     if (inst.IsExceed)
                         html.Append("已超期，未完成");
                     else html.Append("进行中");
@@ -2832,10 +2832,10 @@ namespace velleno
                         html.Append("完成于 " + Time.getTimeText(inst.FinishTime, Time.NormalShort) + "（超期）");
                     else html.Append("完成于 " + Time.getTimeText(inst.FinishTime, Time.NormalShort));
                     break;
-                case FlowState.Draft:
+                case FlowState.None:
                     html.Append("尚未提交");
                     break;
-                case FlowState.Pause:
+                case FlowState.Paused:
                     html.Append("已暂停");
                     break;
                 case FlowState.Vetoed:
@@ -2848,7 +2848,7 @@ namespace velleno
 
             string flowCreator = inst.Creator.UserName;
             html.AppendLine("创建： <a href='#' onclick='return user(\"" + flowCreator + "\");'>" + Users.getDisplayName(flowCreator) + "</a>，" + Time.getTimeText(inst.StartTime ?? inst.BuildTime, null) + "<br />");
-            if (inst.State != FlowState.Draft)
+            if (inst.State != FlowState.None)
             {
                 #region
                 if (inst.EndTime != null)
@@ -2925,7 +2925,7 @@ namespace velleno
                     html.Append("共" + doi.ExerCount + "人</div>");
                     html.AppendLine("<div class='freecol right'>");
                     html.AppendLine("<div class='progressBar corner' title='共" + doi.ExerCount + "人'>");
-                    if (node.TaskType == TaskType.Handing)
+                    if (node.TaskType == TaskType.Transaction)
                     {
                         int b = doi.Finished - doi.Rejected,
                             c = doi.Rejected,
@@ -2983,12 +2983,12 @@ namespace velleno
         private static string getBtnText(FlowNode node, NodeState state, int percent)
         {
             string txt = node.PassText;
-            if (node.TaskType == TaskType.Handing && state == NodeState.Rejected)
+            if (node.TaskType == TaskType.Transaction && state == NodeState.Rejected)
                 txt = node.RejectText;
-            else if (state == NodeState.Executing)
+            else if (state == NodeState.Received)
             {
                 if (percent == 100)
-                    state = NodeState.WaitNext;
+                    state = NodeState.Partially;
                 else
                     txt = "完成 " + percent + "%";
             }

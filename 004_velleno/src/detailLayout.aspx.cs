@@ -73,8 +73,8 @@ namespace velleno
                     ddlLayoutsChanged(null, null);
 
                     List<Field> fields = Fields.getFields(tid, false, false);
-                    Fields.SortFields(fields, LayoutType.Query);
-                    List<Templet> tmplts = Templets.getTempletsIgnoreSecOptions(OperatePower.Add, tid);
+                    Fields.SortFields(fields, LayoutType.DisplayTable);
+                    List<Templet> tmplts = Templets.getTempletsIgnoreSecOptions(OperatePower.Write, tid);
                     ddlTemplets.DataSource = tmplts;
                     ddlTemplets.DataTextField = "Name";
                     ddlTemplets.DataValueField = "TableName";
@@ -136,9 +136,9 @@ namespace velleno
                 }
                 else fi = wf.getFlowInstance(tid, rid);
                 if (fi == null) toFlow = false;
-                if (!Power.FlowOperable(tid, rid, ui.My.UserInfo, FlowOperate.IsInflow)) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);  //限制非流程角色看流程信息
+                if (!Power.FlowOperable(tid, rid, ui.My.UserInfo, FlowOperate.Read)) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);  //限制非流程角色看流程信息
             }
-            else if (!Power.AllowOperate(objItem, Operate.View, tPower, t)) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+            else if (!Power.AllowOperate(objItem, Operate.Read, tPower, t)) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
             //流程情况下也需要
             FlowContext flowContext = toFlow ? new FlowContext(fi, curNode, t) : null;
 
@@ -148,7 +148,7 @@ namespace velleno
 
             //条件判断
             List<Field> displayFields = new List<Field>(objItem.Data.Keys);
-            Fields.SortFields(displayFields, LayoutType.Detail);
+            Fields.SortFields(displayFields, LayoutType.DisplayDetail);
 
             //仅当有任何一个字段设置ColInex_Displayd时，才应用左右交替显示到左右两边的规则。
             //方案是将设置了ColInex_Display的字段放置到 tdLeft 或 tdRight
@@ -166,7 +166,7 @@ namespace velleno
                 if (autoCol)
                 {
                     if ((f.DataType == DataType.Text && f.EnEditor)||
-                        f.DataType == DataType.RichText || f.DataType == DataType.Table)
+                        f.DataType == DataType.Photo || f.DataType == DataType.Query)
                         cIndex = 2;
                     else
                     {
@@ -234,7 +234,7 @@ namespace velleno
             if (Power.FieldReadable(f, tp, flowContext))
             {
                 keyCell.InnerText = f.Name;
-                valCell.InnerHtml = ui.makeValueHtml(f, int.Parse(Request["rid"]), value, PhotoDisplay.OriForVisit);
+                valCell.InnerHtml = ui.makeValueHtml(f, int.Parse(Request["rid"]), value, PhotoDisplay.Link);
             }
             else
             {
@@ -778,7 +778,7 @@ namespace velleno
             StringBuilder sb = new StringBuilder();
             sb.AppendLine("<div class='detailTitle'>[" + t.FirstIdenField + "]<div class=\"attr\">[Builder] · [LastModified] 更新</div></div>");
             List<Field> fields = Fields.getFields(tid, false, true);
-            Fields.SortFields(fields, LayoutType.Detail);
+            Fields.SortFields(fields, LayoutType.DisplayDetail);
             //仅当有任何一个字段设置ColInex_Displayd时，才应用左右交替显示到左右两边的规则。
             //方案是将设置了ColInex_Display的字段放置到 tdLeft 或 tdRight
             bool toLeft = true;
@@ -792,7 +792,7 @@ namespace velleno
                 if (autoCol)
                 {
                     if ((f.DataType == DataType.Text && f.EnEditor ) ||
-                        f.DataType == DataType.RichText || f.DataType == DataType.Table) pos = 2;
+                        f.DataType == DataType.Photo || f.DataType == DataType.Query) pos = 2;
                     else
                     {
                         pos = toLeft ? 0 : 1;
@@ -836,7 +836,7 @@ namespace velleno
                     f = left[i];
                     ctlName.InnerText = f.Name;
                     ctlData.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.Templet && f.DataType != DataType.Image)
+                    if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Photo)
                         ctlData.Attributes["fid"] = f.ID.ToString();
                 }
                 HtmlGenericControl col2 = ui.MakeHtmlCtl("div", "col-md-6");//右半格
@@ -852,7 +852,7 @@ namespace velleno
                     f = right[i];
                     ctlName.InnerText = f.Name;
                     ctlData.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.Templet && f.DataType != DataType.Image)
+                    if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Photo)
                         ctlData.Attributes["fid"] = f.ID.ToString();
                 }
             }
@@ -870,7 +870,7 @@ namespace velleno
                 col.Controls.Add(itemrow);
                 ctlName.InnerText = f.Name;
                 ctlData.InnerHtml = "[" + f.FieldName + "]";
-                if (!f.IsDynamicType && f.DataType != DataType.Templet && f.DataType != DataType.Image)
+                if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Photo)
                     ctlData.Attributes["fid"] = f.ID.ToString();
             }
             sb.AppendLine(Util.RenderControlHTML(div));
@@ -1090,16 +1090,16 @@ namespace velleno
 
                     List<Field> fields = Fields.getFields(t.ID, false, false);
                     List<Field> fields2 = fields.FindAll(f => 
-                        !f.IsFilePhoto && !f.IsRichText && f.DataType != DataType.Category);
+                        !f.IsFilePhoto && !f.IsRichText && f.DataType != DataType.SingleList);
                     BindDdls(fields2, false, ddlSourceFields, ddlSourceFields3, ddlSourceFields4, ddlSourceFields5, ddlResultSortFields);
                     ddlResultSortFields.Items.Add(new ListItem("[创建时间]", "ID"));
 
                     List<Field> src = Fields.getFields(tid, false, false);
-                    src.RemoveAll(field => field.DataType == DataType.Category);
+                    src.RemoveAll(field => field.DataType == DataType.SingleList);
                     BindDdls(src, false, ddlTargetFields, ddlTargetFields3, ddlTargetFields4, ddlTargetFields5);
                     Util.TrySetListValue(ddlResultSortFields, t.ViewSetting.DefaultSort.SortExpression);
                     Util.TrySetListValue(ddlSortDirection, t.ViewSetting.DefaultSort.SortDirection.ToString());
-                    if (t.ViewSetting.DefaultSort.According == SortAccording.First) Util.TrySetListValue(ddlSortDirection, SortDirection.Ascending.ToString());
+                    if (t.ViewSetting.DefaultSort.According == SortAccording.FirstIdenField) Util.TrySetListValue(ddlSortDirection, SortDirection.Ascending.ToString());
 
                     cbCond1.Enabled = enFilter;
                     cbCond2.Enabled = ddlCondOperators.Enabled = ddlSourceFields.Enabled = ddlTargetFields.Enabled =
@@ -1309,13 +1309,13 @@ namespace velleno
             System.Data.DbType type = Fields.getDbtype(f2);
             System.Data.DbType type2 = Fields.getDbtype(f);
             if (type != type2) throw new Exception("条件设置错误：条件中所引用的字段之间数据类型不兼容！");
-            if (type == System.Data.DbType.Boolean && cond.Operator != CondOperator.Equal && cond.Operator != CondOperator.NotEqual)
+            if (type == System.Data.DbType.Boolean && cond.Operator != CondOperator.等于 && cond.Operator != CondOperator.不等于)
                 throw new Exception("条件设置错误：根据组成条件的字段的数据类型，条件匹配方式只能选择“等于”或“不等于”！");
         }
 
         private void BindDdls(List<Field> fields, bool addEmptyItem, params DropDownList[] ddls)
         {
-            Field f = fields.Find(field => field.DataType == DataType.Templet); //先那主索引，没有再那StringA1-A20中长度小于255可索引的字段
+            Field f = fields.Find(field => field.DataType == DataType.Query); //先那主索引，没有再那StringA1-A20中长度小于255可索引的字段
             if (f == null) f =
                     fields.Find(field => field.DataType == DataType.Text && field.AllowRepeat && !field.AllowNull &&
                         !field.EnEditor && field.ContentLen > 0 && field.ContentLen <= 255);
@@ -1364,7 +1364,7 @@ namespace velleno
                 {
                     Field f2 = Fields.getField(t.ID, q.SourceField);
                     if (f2.IsDynamicType) return true;
-                    if (f.Query.Value.ResultMode == QueryResultMode.QuickList)
+                    if (f.Query.Value.ResultMode == QueryResultMode.Top1)
                     {
                         f2 = Fields.getField(t.ID, q.SortField);
                         if (f2.IsDynamicType) return true;
@@ -1456,7 +1456,7 @@ namespace velleno
                                 DynCondition dc = new DynCondition();
                                 dc.SourceField = rel.ForeignKeyField;
                                 dc.TargetField = rel.KeyField;
-                                dc.Operator = CondOperator.Equal;
+                                dc.Operator = CondOperator.等于;
                                 rq.DynConditions.Add(dc);
                                 rq.TableRender = null;
                                 if (qs == null) qs = t.ViewSetting.Querys = new List<RelatedQuery>();
@@ -1498,7 +1498,7 @@ namespace velleno
         private void InitByAutoLayout(Templet t, string cmd)
         {
             List<Field> fields = Fields.getFields(tid, false, true);
-            Fields.SortFields(fields, LayoutType.Query);
+            Fields.SortFields(fields, LayoutType.DisplayTable);
             bool horiOptimized = cmd.Equals("Auto3", StringComparison.OrdinalIgnoreCase);
             string html;
             if (horiOptimized) //横向优化
@@ -1621,7 +1621,7 @@ namespace velleno
                         DynCondition dc = new DynCondition();
                         dc.SourceField = rel.ForeignKeyField;
                         dc.TargetField = rel.KeyField;
-                        dc.Operator = CondOperator.Equal;
+                        dc.Operator = CondOperator.等于;
                         rq.DynConditions.Add(dc);
                         rq.TableRender = null;
                         if (qs == null) qs = t.ViewSetting.Querys = new List<RelatedQuery>();

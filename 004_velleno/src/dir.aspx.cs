@@ -78,14 +78,14 @@ namespace velleno
                     pasteSource.Value = (string)Session["PasteSource"];
 
                 setting = Data.GetLastReader();
-                if (setting.Way == GettingDataWay.Dir && (int)setting.Argument == dirid &&
+                if (setting.Way == GettingDataWay.Directory && (int)setting.Argument == dirid &&
                     (setting.Filters == null || setting.Filters.Count == 0))
                 {
                     setting.Fresh = false; //仅刷新排序，仅在不存在检索时
                 }
                 else
                 {
-                    setting = new getData_setting(GettingDataWay.Dir, dirid);
+                    setting = new getData_setting(GettingDataWay.Directory, dirid);
                     setting.Description = dir.DirName;
                     setting.SortSetting = null;
                 }
@@ -97,10 +97,10 @@ namespace velleno
                 BindDirs(null);
 
                 OperatePower op = Power.getDirPower(dirid);
-                bodyAttr.Visible = (dirid > 0 && op == OperatePower.Administer);
-                if ((int)op >= (int)OperatePower.Add)
+                bodyAttr.Visible = (dirid > 0 && op == OperatePower.All);
+                if ((int)op >= (int)OperatePower.Write)
                 {
-                    List<Templet> ts = Templets.getTemplets(OperatePower.Add, false);
+                    List<Templet> ts = Templets.getTemplets(OperatePower.Write, false);
                     ts.RemoveAll(t=>t.DefaultDir < 0 || t.WorkFlow != null);
                     if (ts.Count > 0)
                     {
@@ -134,7 +134,7 @@ namespace velleno
                 }
 
                 dirPower.Visible = Sys.EnDirPower;
-                curDirPower.Visible = Sys.EnDirPower && op == OperatePower.Administer;
+                curDirPower.Visible = Sys.EnDirPower && op == OperatePower.All;
                 addFavorite.Visible = Sys.EnFavorites;
 
                 this.Page.Title = dir.DirName;
@@ -216,7 +216,7 @@ namespace velleno
                                 builder.Append("<div class='obj file'><div title='" + Users.getDisplayName(f.Creator) + " 上传于 " +
                                     Time.getShortTimeText(f.CreateTime) + "'><p>" + Util.FormatSize(finfo.Length) + "</p></div>" +
                                     "<span id='F" + f.ID + "' file='" + f.FileName + "'");
-                                if (dirPower == OperatePower.Administer || f.Creator == user)
+                                if (dirPower == OperatePower.All || f.Creator == user)
                                     builder.Append(" adm='1'");
                             }
                             builder.Append(">" + Util.ToHtml(f.Name) + "</span></div>");
@@ -260,12 +260,12 @@ namespace velleno
                 { sortArg = (SortSetting)(this.ViewState["TempSort"]); }
 
             List<Dir> dirs = Dirs.getSubDirs(dirid, sortArg);
-            bool subAdmin = Power.chkDirPower(dirid, OperatePower.Add);
+            bool subAdmin = Power.chkDirPower(dirid, OperatePower.Write);
             StringBuilder sb = new StringBuilder();
             foreach (Dir d in dirs)
             {
                 sb.Append("<div class='obj dirbg'><div></div><span id='D" + d.ID.ToString() + "'");
-                if (Power.chkDirPower(d.ID, OperatePower.Administer))
+                if (Power.chkDirPower(d.ID, OperatePower.All))
                 {
                     sb.Append(" adm='1'");
                     subAdmin = true;
@@ -423,11 +423,11 @@ namespace velleno
             else
                 ss.SortDirection = SortDirection.Ascending;
             if (s == SortAccording.Name.ToString()) { ss.According = SortAccording.Name; }
-            else if (s == SortAccording.SubTime.ToString()) { ss.According = SortAccording.SubTime; }
-            else { ss.According = SortAccording.FieldName; }
+            else if (s == SortAccording.CreationTime.ToString()) { ss.According = SortAccording.CreationTime; }
+            else { ss.According = SortAccording.Field; }
             setting.SortSetting = ss;
             setting.Fresh = true;
-            if (ss.According == SortAccording.Name || ss.According == SortAccording.SubTime)
+            if (ss.According == SortAccording.Name || ss.According == SortAccording.CreationTime)
             {
                 this.ViewState["TempSort"] = ss; //缓存条件和排序方式
                 BindDirs(null);
@@ -446,7 +446,7 @@ namespace velleno
             a.InnerText = "名称";
             sub_sort.Controls.Add(a);
             a = new HtmlAnchor();
-            a.ID = "_" + SortAccording.SubTime.ToString();
+            a.ID = "_" + SortAccording.CreationTime.ToString();
             a.InnerText = "更新时间";
             sub_sort.Controls.Add(a);
             KeyValuePair<bool, int> result = (KeyValuePair<bool, int>)this.ViewState["InSameTemplet"];
@@ -455,8 +455,8 @@ namespace velleno
                 List<Field> fields = Fields.getFields(result.Value, true, true);
                 fields.RemoveAll(f => f.DataType == DataType.Text ?
                     (f.EnEditor || (Sys.DatabaseType == DatabaseType.Oracle && (f.ContentLen < 1 || f.ContentLen > 4000))) :
-                    (f.DataType == DataType.Html || f.DataType == DataType.Attachment ||
-                    f.DataType == DataType.Image || f.DataType == DataType.Citation));
+                    (f.DataType == DataType.Signature || f.DataType == DataType.File ||
+                    f.DataType == DataType.Photo || f.DataType == DataType.Query));
                 if (fields.Count > 0)
                 {
                     sub_sort.Controls.Add(new LiteralControl("<div></div>"));
@@ -534,7 +534,7 @@ namespace velleno
                 }
 
                 bool vrd = Power.AllowOperate(item, Operate.Read, at.TempletPower, t);
-                bool vwr = Power.AllowOperate(item, Operate.Write, at.TempletPower, t);
+                bool vwr = Power.AllowOperate(item, Operate.Edit, at.TempletPower, t);
                 var addable = at.AllowMainEdit;
                 var vdel = vrd && addable;
                 bool vcart = Sys.EnableEShop && t.EShop;
@@ -863,7 +863,7 @@ namespace velleno
             if (!powers.TryGetValue(role, out p)) p = OperatePower.None;
             rblPowers.SelectedValue = p.ToString();
             RolePower rp = Power.getRolePower(role);
-            if (rp.SysAdmin) { rblPowers.SelectedValue = OperatePower.Administer.ToString(); }
+            if (rp.SysAdmin) { rblPowers.SelectedValue = OperatePower.All.ToString(); }
             rblPowers.Enabled = !rp.SysAdmin;
         }
 
@@ -900,7 +900,7 @@ namespace velleno
         {
             int dirid = int.Parse(curId.Value);
             Dir dir = Dirs.getDirById(dirid);
-            getData_setting readerSetting = new velleno.Model.getData_setting(GettingDataWay.Dir, dirid);
+            getData_setting readerSetting = new velleno.Model.getData_setting(GettingDataWay.Directory, dirid);
             readerSetting.Description = dir.DirName;
 
             ui.AddShortcut(new velleno.Model.Shortcut(dir.DirName, readerSetting));

@@ -148,8 +148,8 @@ namespace velleno
                 List<string> condList = new List<string>(6);
                 condList.Add(Model.CondOperator.大于.ToString());
                 condList.Add(Model.CondOperator.小于.ToString());
-                condList.Add(Model.CondOperator.大于或等于.ToString());
-                condList.Add(Model.CondOperator.小于或等于.ToString());
+                condList.Add(Model.CondOperator.大于等于.ToString());
+                condList.Add(Model.CondOperator.小于等于.ToString());
                 condList.Add(Model.CondOperator.等于.ToString());
                 condList.Add(Model.CondOperator.介于.ToString());
                 ddlcond.DataSource = condList;

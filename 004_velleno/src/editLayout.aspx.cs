@@ -24,7 +24,7 @@ namespace velleno
             if (!IsPostBack)
             {
                 Model.TempletPower tpower = Power.getTempletPower(tid);
-                if (tpower.MainPower != Model.OperatePower.管理) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                if (tpower.MainPower != Model.OperatePower.All) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
 
                 this.Title = t.Name + " > 录入 > 版式管理";
 
@@ -51,7 +51,7 @@ namespace velleno
         void InitScanSet()
         {
             var fields = Fields.getFields(tid, false, false);
-            Util.BindList(ddlScan, fields.FindAll(f => f.DataType == Model.DataType.文本 && !f.EnEditor), "Name", "FieldName");
+            Util.BindList(ddlScan, fields.FindAll(f => f.DataType == Model.DataType.Text && !f.EnEditor), "Name", "FieldName");
             ddlScan.Items.Insert(0, new ListItem("-未设置-", ""));
             var scanSet = t.ViewSetting.EditSetting.ScanSet;
             if (scanSet != null)
@@ -84,10 +84,10 @@ namespace velleno
             var fields = Fields.getFields(tid, false, false);
             if (fields.Count == 0)
                 ToShowMsg("模板《" + t.Name + "》中尚未添加字段！", PromptType.Info);
-            Fields.SortFields(fields, Model.LayoutType.Free);
+            Fields.SortFields(fields, Model.LayoutType.DisplayDetail);
             foreach (var f in fields)
             {
-                if (f.IsDynamicType || f.DataType == Model.DataType.保密级别 || f.DataType == Model.DataType.保存目录) continue;
+                if (f.IsDynamicType || f.DataType == Model.DataType.Attribute || f.DataType == Model.DataType.Attribute) continue;
                 Regex r = new Regex(@"\[" + f.FieldName + @",(?<block>\d+),(?<width>\d+),(?<height>\d+)\]", RegexOptions.IgnoreCase);
                 Match match = string.IsNullOrEmpty(html) ? null : r.Match(html);
                 bool found = match != null && match.Success;
@@ -170,7 +170,7 @@ namespace velleno
         // width: style.width = 20px
         private string getFieldHtml(Model.Field f, bool asBlock, int width, int height)
         {
-            bool isRowsText = f.DataType == Model.DataType.文本 && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0);
+            bool isRowsText = f.DataType == Model.DataType.Text && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0);
             string id = "cb" + f.ID;
             string name = Util.ToHtml(f.Name);
             string style = "";
@@ -313,7 +313,7 @@ namespace velleno
                         str += "角色\"" + Server.HtmlEncode(Util.TrimStr(Util.ListToString(rule.Roles, "、", false), 13)) + "\"";
                         if(rule.ForMobile.HasValue)
                         {
-                            str += rule.MobOperator == Model.LogicOperator.并且 ? "，且" : "，或";
+                            str += rule.MobOperator == Model.LogicOperator.And ? "，且" : "，或";
                             str += "使用" + (rule.ForMobile.Value ? "移动设备" : "电脑");
                         }
                     }
@@ -335,7 +335,7 @@ namespace velleno
         protected void SaveRule(object sender, EventArgs e)
         {
             var p = Power.getTempletPower(tid);
-            if (p.MainPower != Model.OperatePower.管理) throw new Exception("没有权限！");
+            if (p.MainPower != Model.OperatePower.All) throw new Exception("没有权限！");
             string ruleid = this.ViewState["RuleID"] as string;
             bool isnew = string.IsNullOrEmpty(ruleid);
 
@@ -387,7 +387,7 @@ namespace velleno
             this.ViewState["RuleID"] = null;
             cbRoles.Checked = cbDevice.Checked = false;
             tbRoles.Text = "";            
-            rblOpera.SelectedValue = Model.LogicOperator.或者.ToString();
+            rblOpera.SelectedValue = Model.LogicOperator.Or.ToString();
             ddlDevice.SelectedValue = "Mobile";
             BindLayoutsAndRules();
             rule.Show();
@@ -569,7 +569,7 @@ namespace velleno
             var fields = Fields.getFields(tid, false, false);
             double maxNameLen = 0;
 
-            Fields.SortFields(fields, Model.LayoutType.Field);
+            Fields.SortFields(fields, Model.LayoutType.Design);
             HtmlTable tbl = new HtmlTable();
             tbl.Attributes["class"] = "hr";
             tbl.CellSpacing = 1;
@@ -578,10 +578,10 @@ namespace velleno
             List<HtmlTableRow> specialRows = new List<HtmlTableRow>(); //渲染在最后的行
             foreach (var f in fields)
             {
-                if (f.IsDynamicType || f.DataType == Model.DataType.保密级别 || f.DataType == Model.DataType.保存目录) continue;
+                if (f.IsDynamicType || f.DataType == Model.DataType.Attribute || f.DataType == Model.DataType.Attribute) continue;
                 maxNameLen = Math.Max(maxNameLen, Util.getEmWidth(f.Name + (f.AllowNull ? "" : "*")));
 
-                if (f.DataType == Model.DataType.文本 && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0))
+                if (f.DataType == Model.DataType.Text && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0))
                 {
                     row = new HtmlTableRow();
                     addFieldCells(f, row);
@@ -682,23 +682,23 @@ namespace velleno
         private void autoLayout_Mobile()
         {
             var fields = Fields.getFields(tid, false, false);            
-            Fields.SortFields(fields, Model.LayoutType.Field);
+            Fields.SortFields(fields, Model.LayoutType.Design);
 
             var mpContent = content.ContentTemplateContainer.Controls;
             mpContent.Clear();
             foreach (var f in fields)
             {
-                if (f.IsDynamicType || f.DataType == Model.DataType.保密级别 || f.DataType == Model.DataType.保存目录) continue;
+                if (f.IsDynamicType || f.DataType == Model.DataType.Attribute || f.DataType == Model.DataType.Attribute) continue;
                 HtmlGenericControl div = new HtmlGenericControl("div");
                 div.Attributes["class"] = "in-name";
                 string fname = f.Name;
-                if (f.DataType == Model.DataType.数值 && !string.IsNullOrEmpty(f.NumberFormat.Unit))
+                if (f.DataType == Model.DataType.Numeric && !string.IsNullOrEmpty(f.NumberFormat.Unit))
                     fname += "(" + f.NumberFormat.Unit + ")";
-                if(!f.AllowNull && f.DataType!=Model.DataType.布尔)
+                if(!f.AllowNull && f.DataType!=Model.DataType.YesNo)
                     fname += "<span class=\"red\">*</span>";
                 div.InnerHtml = fname;
                 mpContent.Add(div);
-                bool isRowsText = f.DataType == Model.DataType.文本 && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0);
+                bool isRowsText = f.DataType == Model.DataType.Text && (f.EnEditor || f.ContentLen > 50 || f.ContentLen <= 0);
                 HtmlGenericControl c = new HtmlGenericControl("div");
                 c.Attributes["contenteditable"] = "false";
                 c.ID = f.FieldName;
@@ -764,7 +764,7 @@ namespace velleno
         private void addFieldCells(Model.Field f, HtmlTableRow tr)
         {
             HtmlTableCell tdName = new HtmlTableCell();
-            tdName.InnerHtml = Util.ToHtml(f.Name) + (f.AllowNull || f.DataType == Model.DataType.布尔 ? "" : "<span class=\"red\">*</span>");
+            tdName.InnerHtml = Util.ToHtml(f.Name) + (f.AllowNull || f.DataType == Model.DataType.YesNo ? "" : "<span class=\"red\">*</span>");
             tr.Cells.Add(tdName);
             HtmlTableCell tdControl = new HtmlTableCell();
             tdControl.InnerHtml = getFieldHtml(f, f.IsFilePhoto || f.IsRichText, 0, 0);
@@ -777,13 +777,13 @@ namespace velleno
             Model.AfterSaved saved = new Model.AfterSaved();
             Model.ActionSaved actadd = (Model.ActionSaved)byte.Parse(actsAdd.SelectedValue);
             Model.ActionSaved actedit = (Model.ActionSaved)byte.Parse(actsEdit.SelectedValue);
-            if (actadd == Model.ActionSaved.重定向到指定页面)
+            if (actadd == Model.ActionSaved.Redirect)
             {
                 saved.RedirectUrl_Add = tbUrlAdd.Text.Trim();
                 if (string.IsNullOrEmpty(saved.RedirectUrl_Add))
                     throw new Exception("请指定要跳转到的目标页面地址！");
             }
-            if (actedit == Model.ActionSaved.重定向到指定页面)
+            if (actedit == Model.ActionSaved.Redirect)
             {
                 saved.RedirectUrl_Edit = tbUrlEdit.Text.Trim();
                 if (string.IsNullOrEmpty(saved.RedirectUrl_Edit))

@@ -47,7 +47,7 @@ namespace velleno
             if (!IsPostBack)
             {
                 if (!ui.My.RolePower.SysAdmin) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
-                if (Sys.LicenseType!=RightType.Advanced) ToShowMsg("该功能暂未开放！", PromptType.Alert);
+                if (Sys.LicenseType!=RightType.Best) ToShowMsg("该功能暂未开放！", PromptType.Alert);
                 BindApps();
             }
             // These are registered on every request so the buttons keep posting back

@@ -19,7 +19,7 @@ namespace velleno
 
             Templet t = Templets.getTempletById(tid);
             if (t == null) ToShowMsg("该模板不存在，可能已被删除。", PromptType.Info);
-            if (operaMode == OperaMode.Design && Power.getTempletPower(tid).MainPower != OperatePower.FullControl)
+            if (operaMode == OperaMode.Design && Power.getTempletPower(tid).MainPower != OperatePower.All)
                 ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
             Title = t.Name + (operaMode == OperaMode.Design ? " > 流程设计" : " > 流程进度");
 

@@ -113,8 +113,8 @@ namespace velleno
                                 {
                                     switch (ns)
                                     {
-                                        case NodeState.Ready:
-                                        case NodeState.Processing:
+                                        case NodeState.Partially:
+                                        case NodeState.Received:
                                             infoClass += " doing";
                                             break;
 
@@ -122,7 +122,7 @@ namespace velleno
                                             infoClass += " done";
                                             break;
 
-                                        case NodeState.Approved:
+                                        case NodeState.Passed:
                                             infoClass += " pass";
                                             break;
 
@@ -130,7 +130,7 @@ namespace velleno
                                             infoClass += " cancel";
                                             break;
 
-                                        case NodeState.Cancelled:
+                                        case NodeState.Abort:
                                             infoClass += " abort";
                                             break;
 
@@ -215,7 +215,7 @@ namespace velleno
                     if (n.ChoiceNextManually)
                         throw new Exception("步骤\"" + n.Name + "\"设置了自动处理，不能勾选\"由处理人选择下一步骤\"！");
 
-                    if (n.AutoProcess.Mode == AutoMode.Conditional)
+                    if (n.AutoProcess.Mode == AutoMode.ByCondition)
                     {
                         // The condition is taken from Session, not from the posted JSON. If the
                         // session has been lost, this throws even when the designer still shows
@@ -230,18 +230,18 @@ namespace velleno
                             n.AutoProcess.Condition = condition;
                         }
                     }
-                    else if (n.AutoProcess.Mode == AutoMode.TimeOut)
+                    else if (n.AutoProcess.Mode == AutoMode.ByTime)
                     {
                         // A timeout needs a time limit to expire against, so timeout mode with no
                         // deadline is rejected.
-                        if (n.TimeLimit.TimeLimitMode == TimeLimitMode.不设期限)
+                        if (n.TimeLimit.TimeLimitMode == TimeLimitMode.None)
                             throw new Exception("步骤\"" + n.Name + "\"未设置处理时限，因此自动处理设置无效！");
                     }
 
-                    if(n.AutoProcess.Action == AutoAction.UseProcessor && n.TaskType == TaskType.发起流程)
+                    if(n.AutoProcess.Action == AutoAction.Complete && n.TaskType == TaskType.Approve)
                         throw new Exception("步骤\"" + n.Name + "\"自动处理动作与步骤类型不符！");
 
-                    if(Util.Is<AutoAction>(n.AutoProcess.Action, AutoAction.Approve, AutoAction.Reject) && n.TaskType != TaskType.发起流程)
+                    if(Util.Is<AutoAction>(n.AutoProcess.Action, AutoAction.Pass, AutoAction.Reject) && n.TaskType != TaskType.Approve)
                         throw new Exception("步骤\"" + n.Name + "\"自动处理动作与步骤类型不符！");
 
 
@@ -262,15 +262,15 @@ namespace velleno
                             if (nn == null)
                                 continue;
 
-                            if (Util.Is(nn.Executor.ExecutorMode, ExecutorMode.依据文档指定的人, ExecutorMode.依据字段的指示用户处理))
+                            if (Util.Is(nn.Executor.ExecutorMode, ExecutorMode.AssignByFields, ExecutorMode.AssignByFields))
                                 throw new Exception("\"" + n.Name + "\"设置了自动处理，但其下一步步骤依赖其指定处理者！");
-                            if (nn.TimeLimit.TimeLimitMode == TimeLimitMode.由用户指定处理限时)
+                            if (nn.TimeLimit.TimeLimitMode == TimeLimitMode.AppointByPrev)
                                 throw new Exception("\"" + n.Name + "\"设置了自动处理，但其下一步步骤依赖其指定处理时限！");
                         }
                     }
 
-                    if (n.AutoProcess.Mode == AutoMode.FullAuto)
-                        if (Util.Is(n.AutoProcess.Action, AutoAction.AutoApprove, AutoAction.AutoReject))
+                    if (n.AutoProcess.Mode == AutoMode.OnRepeat)
+                        if (Util.Is(n.AutoProcess.Action, AutoAction.Pass, AutoAction.Reject))
                             throw new Exception("\"" + n.Name + "\"设置了自动处理，但处理方式不合逻辑！");
                 }
                 #endregion
@@ -292,7 +292,7 @@ namespace velleno
                 n.Executor = exer;
                 #endregion
 
-                if (exer.ExecutorMode == ExecutorMode.指定的人 && !HasUser(exer))
+                if (exer.ExecutorMode == ExecutorMode.Assigned && !HasUser(exer))
                 {
                     throw new Exception("“" + n.Name + "”步骤的“处理者”，指定范围内不包含任何用户！");
                 }
@@ -324,7 +324,7 @@ namespace velleno
                                 fc.Filter = f;
                                 n.Nexts[i] = next;
                             }
-                            else if (n.TaskType == TaskType.发起流程 && fc.ProcessAction == ProcessAction.无)
+                            else if (n.TaskType == TaskType.Approve && fc.ProcessAction == ProcessAction.Any)
                                 throw new Exception("步骤“" + n.Name + "”的一个流转路径的条件设置无效！");
                         }
                     }
@@ -457,7 +457,7 @@ namespace velleno
                 return true;
             if (exer.Units != null && exer.Units.Count > 0)
                 return true;
-            if (exer.RelatedUser != RelatedUser.无)
+            if (exer.RelatedUser != RelatedUser.None)
                 return true;
             return false;
         }
@@ -471,7 +471,7 @@ namespace velleno
         {
             string json = Util.ToJson(node, false);
             return System.Text.RegularExpressions.Regex.Replace(json, "\"AppointedTime\":\".*?\"",
-                   "\"AppointedTime\":\"" + Time.getTimeText(node.TimeLimit.AppointedTime, DateTimeType.Full) + "\"");
+                   "\"AppointedTime\":\"" + Time.getTimeText(node.TimeLimit.AppointedTime, DateTimeType.DateTime) + "\"");
         }
     }
 }

@@ -111,11 +111,11 @@ namespace velleno
                         if (IsDomainMode(u) || (!Util.IsPrivateIp(u.Host) && u.HostNameType != UriHostNameType.Dns))
                         {
                             if (!IsDomainMode(u)
-                                && Sys.PublicUrls.TryGetValue(UrlType.GlobalDomain, out string _url)
+                                && Sys.PublicUrls.TryGetValue(UrlType.Public, out string _url)
                                 && IsDomainMode(new Uri(_url))) break;  //排除确认使用与公网绑定的IP登录！
-                            type = UrlType.GlobalDomain;
+                            type = UrlType.Public;
                         }
-                        else type = UrlType.Ip;
+                        else type = UrlType.Local;
                     }
                     string preValue = u.GetLeftPart(UriPartial.Authority) + Sys.VirtualPath;
                     if (Sys.PublicUrls.TryGetValue(type, out string prevUrl) && preValue.Equals(prevUrl, StringComparison.OrdinalIgnoreCase))
@@ -249,7 +249,7 @@ namespace velleno
                     var = var.Trim('$');
                     if (!Enum.IsDefined(typeof(Variable), Regex.Replace(var, @"\d+$", ""))) break;
                     Variable vari = (Variable)Enum.Parse(typeof(Variable), Regex.Replace(var, @"\d+$", ""), true);
-                    Response.Write(Data.getVariableValue(vari, var, DateTimeType.Server));
+                    Response.Write(Data.getVariableValue(vari, var, DateTimeType.DateTime));
                     break;
                 case "reCache":
                     string item = Request["item"];
@@ -276,19 +276,19 @@ namespace velleno
                         if (power.MainPower < OperatePower.Write) throw new Exception("没有权限！");
                         Templet templet = Templets.getTempletById(tid);
                         if (templet == null) throw new Exception("参数指定的模板不存在！");
-                        if (Power.Protected(templet, Operate.Modify)) throw new Exception("操作目标被数据保护禁止编辑！");
+                        if (Power.Protected(templet, Operate.Edit)) throw new Exception("操作目标被数据保护禁止编辑！");
                         getData_setting data;
                         int fid;
 
                         if (int.TryParse(argPieces[1], out fid)) //filter by field value
                         {
-                            if (fid < 1) data = new getData_setting(GettingDataWay.ByTempletId, tid);
+                            if (fid < 1) data = new getData_setting(GettingDataWay.Templet, tid);
                             else
                             {
                                 Field field = Fields.getFieldById(fid);
                                 if (field == null || field.TempletId != tid) throw new Exception("参数指定的字段无效！");
-                                Filter filter = Data.BuildFilter(tid, field.FieldName, Fields.getDataType(field), CondOperator.Equal, argPieces[2]);
-                                data = new getData_setting(GettingDataWay.ByFilter, filter);
+                                Filter filter = Data.BuildFilter(tid, field.FieldName, Fields.getDataType(field), CondOperator.等于, argPieces[2]);
+                                data = new getData_setting(GettingDataWay.Filter, filter);
                             }
                         }
                         else
@@ -299,8 +299,8 @@ namespace velleno
                             {
                                 Field field = Fields.getField(tid, ba.ToString());
                                 if (field == null) throw new Exception("参数指定的字段无效！");
-                                Filter filter = Data.BuildFilter(tid, field.FieldName, Fields.getDataType(field), CondOperator.Equal, argPieces[2]);
-                                data = new getData_setting(GettingDataWay.ByFilter, filter);
+                                Filter filter = Data.BuildFilter(tid, field.FieldName, Fields.getDataType(field), CondOperator.等于, argPieces[2]);
+                                data = new getData_setting(GettingDataWay.Filter, filter);
                             }
                             else throw new Exception("参数错误！");
                         }

@@ -23,7 +23,7 @@ namespace velleno
                 liTrans.Visible = isAuth && Sys.WorkFlow.Enabled;
                 liInfo.Visible = pwr.InfoPower.AllowRead || pwr.InfoPower.AllowPublish;
                 var dirPow = Power.getDirPower(0);
-                ui.SetVisible(dirPow > Model.OperatePower.No, dirMenu, liDir);
+                ui.SetVisible(dirPow > Model.OperatePower.None, dirMenu, liDir);
                 liDesign.Visible = my.TempletAdmin;
                 liFav.Visible = Sys.EnFavorites && Profile.Favorites != null && Profile.Favorites.Count > 0;
                 liSc.Visible = Profile.MyShortcuts != null && Profile.MyShortcuts.Count > 0;

@@ -301,7 +301,7 @@ namespace velleno
 			// 问题解答部分特殊处理
 			else if (subject == "faq")
 			{
-				lInitPwd.Text = Users.getInitData(UserFields.PassWord);
+				lInitPwd.Text = Users.getInitData(UserFields.Password);
 
 				string url = Request.Url.GetLeftPart(UriPartial.Path);
 				url = Regex.Replace(url, "help\\.aspx.*$", "default.aspx", RegexOptions.IgnoreCase);
@@ -366,7 +366,7 @@ namespace velleno
 			else if (subject == "weixin")
 			{
 				string url = Sys.InternetUrl;
-				if (!string.IsNullOrEmpty(url) || Sys.PublicUrls.TryGetValue(UrlType.Weixin, out url))
+				if (!string.IsNullOrEmpty(url) || Sys.PublicUrls.TryGetValue(UrlType.Public, out url))
 				{
 					wxUrl.InnerHtml = "，如：<span class=\"red\">" + url + "weixin.aspx</span>";
 					wxUrl2.InnerHtml = wxUrl.InnerHtml;
@@ -381,7 +381,7 @@ namespace velleno
             {
                 string url = Sys.InternetUrl;
                 string autoUrl = "default.aspx?user=tester&timestamp=1626318121&code=df7d4744211695024510bf88f8a002ea";
-                if (!string.IsNullOrEmpty(url) || Sys.PublicUrls.TryGetValue(UrlType.Weixin, out url)) autoUrl = url + autoUrl;
+                if (!string.IsNullOrEmpty(url) || Sys.PublicUrls.TryGetValue(UrlType.Public, out url)) autoUrl = url + autoUrl;
                 autourl.InnerText = autoUrl;
             }
 			else if (subject == "api")

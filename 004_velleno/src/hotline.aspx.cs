@@ -119,8 +119,8 @@ namespace velleno
                 }
                 else
                 {
-                    if (d == ddlRecord) d.DataSource = fs.FindAll(f => f.DataType == DataType.发音);
-                    else d.DataSource = fs.FindAll(f =>(f.IsSimpleText || (f.DataType == DataType.专用 && ((SpecialTexts)f.Argument).Type == SpecialText.TelePhone)));
+                    if (d == ddlRecord) d.DataSource = fs.FindAll(f => f.DataType == DataType.Text);
+                    else d.DataSource = fs.FindAll(f =>(f.IsSimpleText || (f.DataType == DataType.SpecialText && ((SpecialTexts)f.Argument).Type == SpecialText.Telephone)));
                     d.DataTextField = "Name"; d.DataValueField = "FieldName";
                     d.DataBind();
                     if(d==ddlRecord) d.Items.Insert(0, new ListItem("-无-", ""));

@@ -56,7 +56,7 @@ namespace velleno
 						if (Request["dirid"] == null)
 							nextpage = "edit.aspx?tid=";
 						else nextpage = "edit.aspx?dirid=" + Request["dirid"] + "&tid=";
-                        mds = Templets.getTemplets(OperatePower.Add, true);
+                        mds = Templets.getTemplets(OperatePower.Write, true);
                         break;
                 }
                 if (action != "AddFlow" && !ui.My.RolePower.SysAdmin)

@@ -173,7 +173,7 @@ namespace velleno
                 // later; up to 9 are sent now and the send result is shown.
                 if (receiverCount > 9) //邮件数量大时，比如群发或批量发送，则使用异步方式发送
                 {
-                    MailTask.AsynSend(receivers, content, subject, ui.My.UserInfo.UserName, false, byEmail, NotifyWay.System);
+                    MailTask.AsynSend(receivers, content, subject, ui.My.UserInfo.UserName, false, byEmail, NotifyWay.Message);
                     result = "邮件已进入发送队列，发送完成后你会得到消息通知。";
                 }
                 else

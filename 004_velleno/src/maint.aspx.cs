@@ -498,7 +498,7 @@ namespace velleno
                                     throw new Exception("找不到备份的数据库文件！");
 
                                 if (oldDbType == DatabaseType.Access)
-                                    oldDbType = DbHelper.getMssqlVerFromBak(backName, DatabaseType.SQL2005);
+                                    oldDbType = DbHelper.getMssqlVerFromBak(backName, DatabaseType.SQLServer2005);
 
                                 Restore sqlRestore = new Restore();
                                 sqlRestore.Devices.Add(new BackupDeviceItem(backName, DeviceType.File));

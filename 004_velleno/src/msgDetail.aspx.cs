@@ -103,7 +103,7 @@ namespace velleno
 			this.subject.InnerText = msg.Subject;
 			this.contentArea.InnerHtml = msg.Content;
 			this.fromTo.InnerHtml = fromTo;
-			this.tdTime.InnerText = Time.getTimeText(msg.SendTime, DateTimeType.Full);
+			this.tdTime.InnerText = Time.getTimeText(msg.SendTime, DateTimeType.DateTime);
 
 			// 附件容器
 			if (msg.Files != null && msg.Files.Count > 0)
@@ -127,7 +127,7 @@ namespace velleno
 
 			// 更改消息为阅读状态
 			if (string.IsNullOrEmpty(catatory) ||
-				string.Equals(catatory, MsgType.Accept.ToString(), StringComparison.OrdinalIgnoreCase))
+				string.Equals(catatory, MsgType.Received.ToString(), StringComparison.OrdinalIgnoreCase))
 			{
 				Messages.ReadMsg(current, msgid);
 				ClientScript.RegisterStartupScript(this.GetType(), "mark", "msgRead();", true);

@@ -286,13 +286,13 @@ namespace velleno
 			a.Attributes["onclick"] = "return toPopup(this.href);";
 			a.InnerText = t.Name;
 			td.Controls.Add(a);
-			if (tp.MainPower == OperatePower.CanControl)
+			if (tp.MainPower == OperatePower.All)
 			{
 				td.Attributes["class"] = "Admin";
 				td.Attributes["title"] = "完全控制权限";
 			}
 			tr.Cells.Add(td);
-			if (tp.MainPower == OperatePower.CanControl)
+			if (tp.MainPower == OperatePower.All)
 			{
 				//浏览权限
 				td = new HtmlTableCell();
@@ -344,7 +344,7 @@ namespace velleno
 				td = new HtmlTableCell();
 				td.Attributes["class"] = "iconchr";
 				str = "";
-				if (tp.MainPower > OperatePower.CanRead)
+				if (tp.MainPower > OperatePower.Read)
 				{
 					if (tp.AllowAdd)
 						str += "<i class=\"f-add1 fb1 green\" title=\"添加记录\"></i> ";
@@ -421,8 +421,8 @@ namespace velleno
                 if (str2.Length > 0)
 					str2 = "数据保护：" + str2;
 			}
-			if (t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.ReadWrite)
-				str2 += (str2 == "" ? "" : "<br />") + "流程外操作：" + (t.WorkFlow.DataOpera == DataOpera.Deny ? "不允许" : "只读");
+			if (t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Enable)
+				str2 += (str2 == "" ? "" : "<br />") + "流程外操作：" + (t.WorkFlow.DataOpera == DataOpera.Disable ? "不允许" : "只读");
 			if (str2 == "")
 				str2 = "&nbsp;";
 			td.InnerHtml = str2;

@@ -20,7 +20,7 @@ namespace velleno
             {
                 cell.Attributes["val"] = value is DateTime ? ((DateTime)value).ToString(Time.getFormat(f.DateTimeType)) : Util.AsText(value);
                 // Values imported from a sheet come as the sheet holds them (text, double): shown as their text.
-                try { cell.InnerHtml = ui.makeValueHtml(f, 0, value, PhotoDisplay.ImageSmall); }
+                try { cell.InnerHtml = ui.makeValueHtml(f, 0, value, PhotoDisplay.Photo); }
                 catch (InvalidCastException) { cell.InnerText = Util.AsText(value); }
             }
             return cell;

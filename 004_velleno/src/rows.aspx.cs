@@ -65,7 +65,7 @@ namespace velleno
 
                 if (t.WorkFlow != null && Request["mode"] == "flow") ToShowMsg("不允许以多行录入模式发起流程！", PromptType.Alert);
                 if (Data.RightExpired() || Data.RightRout())
-                    if (Sys.LicenseType == RightType.broken)
+                    if (Sys.LicenseType == RightType.Reserved)
                         ToShowMsg("经检查，本系统为盗版，不能继续使用！<br />请访问https://valberex.example购买正版，获取注册码后进入“系统管理-关于本系统”重新注册。", PromptType.Info);
                     else ToShowMsg("根据系统授权状态，不能添加更多数据！请注册或升级授权以解除此限制。", PromptType.Info);
 
@@ -79,9 +79,9 @@ namespace velleno
                 body.Attributes["class"] = bodyClass;
                 body.Attributes["tname"] = t.Name;
 
-                if (tp.MainPower == OperatePower.EditDesign || t.ViewSetting.EditSetting.LayoutChangable) layouts.InnerHtml = getLayoutsMenuHtml();
+                if (tp.MainPower == OperatePower.All || t.ViewSetting.EditSetting.LayoutChangable) layouts.InnerHtml = getLayoutsMenuHtml();
                 else ui.SetVisible(false, layouts, btnLayout);
-                scan.Visible = (tp.MainPower == OperatePower.EditDesign);
+                scan.Visible = (tp.MainPower == OperatePower.All);
 
                 WebControl.DisabledCssClass = null; // 取消按钮禁用效果
                 BuildForm();
@@ -128,7 +128,7 @@ namespace velleno
             }
 
             var sb = new System.Text.StringBuilder();
-            if (tp.MainPower == OperatePower.EditDesign)
+            if (tp.MainPower == OperatePower.All)
             {
                 sb.AppendLine("<a href=\"#\" onclick=\"return ShowPop('scan_popup');\">扫码设置</a>");
                 if (Request["embed"] != "1")
@@ -137,10 +137,10 @@ namespace velleno
                 sb.AppendLine("<a class=\"manage\" href=\"" + Regex.Replace(urlQuery, @"edit\.aspx", "editLayout.aspx", RegexOptions.IgnoreCase) + "\">版式管理</a>");
 
                 var columns = Fields.getFields(tid, false, false);
-                Util.BindList(ddlScan, columns.FindAll(f => f.DataType == DataType.String && f.EnEditor == false), "Name", "FieldName");
+                Util.BindList(ddlScan, columns.FindAll(f => f.DataType == DataType.Text && f.EnEditor == false), "Name", "FieldName");
                 ddlScan.Items.Insert(0, new ListItem("-未设置-", ""));
 
-                var numFields = columns.FindAll(f => f.DataType == DataType.Number);
+                var numFields = columns.FindAll(f => f.DataType == DataType.Numeric);
                 foreach (var ddl in (new[] { ddlCount, ddlPrice, ddlCoeff }))
                 {
                     Util.BindList(ddl, numFields, "Name", "FieldName");
@@ -160,7 +160,7 @@ namespace velleno
             urlQuery += "&layout=";
             if ((t.ViewSetting.EditSetting.Layouts != null) && (t.ViewSetting.EditSetting.Layouts.Count > 0))
             {
-                if (tp.MainPower == OperatePower.EditDesign) sb.AppendLine("<div></div>");
+                if (tp.MainPower == OperatePower.All) sb.AppendLine("<div></div>");
                 foreach (var l in t.ViewSetting.EditSetting.Layouts)
                     sb.AppendLine("<a href=\"" + urlQuery + HttpUtility.UrlEncode(l.Name) + "\">" + Util.ToHtml(l.Name) + "</a>");
             }
@@ -189,9 +189,9 @@ namespace velleno
                     {
                         var fi = wf.getFlowInstance(fid);
                         if (fi != null && fi.TempletID == tp.RefFrom.Value)
-                            if (fi.State == FlowState.NotFinished)
+                            if (fi.State == FlowState.Running)
                                 return fi.Creator.UserName == ui.My.UserInfo.UserName && fi.FlowDefine.StartNode.Power.SubTempletWritable(t.TableName);
-                            else return Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.EditFlow);
+                            else return Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit);
                     }
                 }
             }
@@ -201,10 +201,10 @@ namespace velleno
         private int getKeyFid(AutoComplete ac)
         {
             if (ac.AutoFill && string.IsNullOrEmpty(ac.Filter)
-                && ac.DynConditions.Count == 1 && ac.ResultMode == QueryResultMode.Normal && ac.TopN == 1)
+                && ac.DynConditions.Count == 1 && ac.ResultMode == QueryResultMode.Top1 && ac.TopN == 1)
             {
                 var dc = ac.DynConditions[0];
-                if (dc.Operator == CondOperator.Equal)
+                if (dc.Operator == CondOperator.等于)
                 {
                     string keyfid = Request["keyfid"], afid = Request["fid"];
                     int ikeyfid, iafid;
@@ -248,7 +248,7 @@ namespace velleno
                     ui.SetAutoComplete(tb, f, true);
                     if (!ac.AutoFill) // 只有输入提示时才可以设置高级
                     {
-                        var ti = targetField.DataType == DataType.AttrGroup ?
+                        var ti = targetField.DataType == DataType.Attribute ?
                             templet.ID + "|" + targetField.FieldName : targetField.ID.ToString();
                         ti = string.Format("{0}_{1}_{2}", f.ID, ti, Fields.getDbtype(f));
                         var needfids = getNeedFids(tid, ac);
@@ -267,14 +267,14 @@ namespace velleno
                 {
                     var f = Fields.getField(tid, dc.TargetField);
                     if (f != null && !f.IsDynamicType
-                        && f.DataType != DataType.SourceRows && f.DataType != DataType.Material) r += f.ID.ToString() + ",";
+                        && f.DataType != DataType.Query && f.DataType != DataType.File) r += f.ID.ToString() + ",";
                 }
             return r.TrimEnd(',');
         }
 
         private void InitAdvAcPop()
         {
-            var templets = Templets.getTemplets(OperatePower.Readable, false);
+            var templets = Templets.getTemplets(OperatePower.Read, false);
             ddlTemplets.DataSource = templets;
             ddlTemplets.DataTextField = "Name";
             ddlTemplets.DataValueField = "ID";
@@ -323,7 +323,7 @@ namespace velleno
 
             ddlTempletsChanged(null, null); // 装载筛选字段
 
-            Util.TrySetListValue(srcFields, field.DataType == DataType.AttrGroup ? field.FieldName : fid.ToString());
+            Util.TrySetListValue(srcFields, field.DataType == DataType.Attribute ? field.FieldName : fid.ToString());
             srcFields.Enabled = !isSourceTemplet;
             srcFields.Visible = true;
             ViewState["acfid"] = acfid;
@@ -346,11 +346,11 @@ namespace velleno
                 srcFields.DataValueField = "ID";
                 srcFields.DataBind();
                 foreach (BaseAttribute ba in ui.BaseAttributes)
-                    if (ba != BaseAttribute.CreateTime)
+                    if (ba != BaseAttribute.LastModified)
                         srcFields.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ui.AttrName(ba)));
                 srcFields.SelectedIndex = 0;
 
-                fields.RemoveAll((f) => !f.Visible || f.DataType == DataType.SubRows);
+                fields.RemoveAll((f) => !f.Visible || f.DataType == DataType.Query);
                 foreach (var ddlFields in new[] { ddlFields1, ddlFields2, ddlFields3 })
                 {
                     ddlFields.DataSource = fields;
@@ -398,8 +398,8 @@ namespace velleno
                         rbl.Visible = true;
                         break;
                     default:
-                        l.Text = (f.DataType == DataType.Radio) ? "等于：" : "包含：";
-                        if (f.DataType == DataType.Radio || f.DataType == DataType.Select)
+                        l.Text = (f.DataType == DataType.SingleList) ? "等于：" : "包含：";
+                        if (f.DataType == DataType.SingleList || f.DataType == DataType.SingleList)
                         {
                             ddl.Visible = true;
                             ddl.DataSource = f.Options;
@@ -456,7 +456,7 @@ namespace velleno
                     var fields = Fields.getFields(tid, true, true);
                     foreach (Field field in fields)
                         if (!field.IsDynamicType && field.DataType != DataType.File)
-                            if (field.DataType != DataType.String || (!field.EnEditor && field.ContentLen >= 1 && field.ContentLen <= 100))
+                            if (field.DataType != DataType.Text || (!field.EnEditor && field.ContentLen >= 1 && field.ContentLen <= 100))
                                 if (!hiddenFields.Contains(field.FieldName) && !valFields.Contains(field))
                                 {
                                     valFields.Add(field);
@@ -468,14 +468,14 @@ namespace velleno
                 SortSetting acss = null;
                 Filter acf = null, f1 = null;
                 Filter currentFilter = null;
-                LogicOperator lo = LogicOperator.and;
+                LogicOperator lo = LogicOperator.And;
                 if (ViewState["acfid"] is int) //高级
                 {
                     var af = Fields.getFieldById((int)ViewState["acfid"]);
                     if (af != null && af.AutoComplete.HasValue)
                     {
                         var ac = af.AutoComplete.Value;
-                        acss = new SortSetting(SortAccording.Specified, ac.SortField, ac.SortDirection);
+                        acss = new SortSetting(SortAccording.Field, ac.SortField, ac.SortDirection);
                         if (Util.Have(ac.LogicOperators)) lo = ac.LogicOperators[0];
 
                         var existsFilter = !string.IsNullOrEmpty(ac.Filter);
@@ -554,25 +554,25 @@ namespace velleno
                         {
                             case DbType.DateTime:
                             case DbType.Decimal:
-                                fc.Operator = CondOperator.BetweenOrEqual;
+                                fc.Operator = CondOperator.介于;
                                 fc.Value1 = tb1.Text;
                                 fc.Value2 = tb2.Text;
                                 break;
                             case DbType.Boolean:
-                                fc.Operator = CondOperator.Equal;
+                                fc.Operator = CondOperator.等于;
                                 fc.BoolValue = bool.Parse(rbl.SelectedValue);
                                 break;
                             default:
-                                fc.Operator = fl.DataType == DataType.Radio ? CondOperator.Equal : CondOperator.Contain;
-                                if (fl.DataType == DataType.Radio || fl.DataType == DataType.Select)
+                                fc.Operator = fl.DataType == DataType.SingleList ? CondOperator.等于 : CondOperator.包含;
+                                if (fl.DataType == DataType.SingleList || fl.DataType == DataType.SingleList)
                                     fc.Value1 = ddl.SelectedValue;
                                 else fc.Value1 = tb1.Text;
                                 break;
                         }
-                        if (fc.Operator == CondOperator.Contain && string.IsNullOrEmpty(fc.Value1)) continue;
-                        if (fc.Operator == CondOperator.BetweenOrEqual && string.IsNullOrEmpty(fc.Value1) && string.IsNullOrEmpty(fc.Value2)) continue;
+                        if (fc.Operator == CondOperator.包含 && string.IsNullOrEmpty(fc.Value1)) continue;
+                        if (fc.Operator == CondOperator.介于 && string.IsNullOrEmpty(fc.Value1) && string.IsNullOrEmpty(fc.Value2)) continue;
                         currentFilter.Filters.Add(fc);
-                        if (currentFilter.Filters.Count > 1) currentFilter.LogicOperators.Add(LogicOperator.and);
+                        if (currentFilter.Filters.Count > 1) currentFilter.LogicOperators.Add(LogicOperator.And);
                     }
                 }
 
@@ -588,7 +588,7 @@ namespace velleno
                     {
                         HtmlTableCell th = new HtmlTableCell("th");
                         th.InnerHtml = valField.Name;
-                        if (Fields.getDataType(valField) == DataType.Image)
+                        if (Fields.getDataType(valField) == DataType.Photo)
                             th.Style["width"] = "76px";
                         else th.Style["width"] = Math.Ceiling(Fields.getFieldWidth(valField, true, colpos) * 0.92).ToString() + "px";
                         tr0.Cells.Add(th);
@@ -611,8 +611,8 @@ namespace velleno
                             var dataType = Fields.getDataType(valField);
                             HtmlTableCell td = new HtmlTableCell("td");
                             object value = objItem.Data[valField];
-                            string text = ui.makeValueHtml(valField, objItem.ID, value, PhotoDisplay.Icon);
-                            if (dataType == DataType.Number) td.Attributes["value"] = Util.AsText(value);
+                            string text = ui.makeValueHtml(valField, objItem.ID, value, PhotoDisplay.Link);
+                            if (dataType == DataType.Numeric) td.Attributes["value"] = Util.AsText(value);
                             else if (dataType == DataType.DateTime)
                             {
                                 DateTime dt;
@@ -621,7 +621,7 @@ namespace velleno
                                         ? Time.getTimeText(dt, dateTimeType.Value) : Time.getTimeText(dt, Fields.getDateTimeType(valField));
                                 else td.Attributes["value"] = Util.AsText(value);
                             }
-                            if (dataType == DataType.Image && !string.IsNullOrEmpty(text))
+                            if (dataType == DataType.Photo && !string.IsNullOrEmpty(text))
                             {
                                 int ia = text.IndexOf("</a>");
                                 if (ia > -1 && text.Length > ia + 4) text = text.Substring(0, ia + 4);
@@ -679,7 +679,7 @@ namespace velleno
                     var rel = t.Relations[index];
                     var pt = Templets.getTemplet(rel.TempletTable);
                     if (pt != null)
-                        if (tp.MainPower == OperatePower.EditDesign)
+                        if (tp.MainPower == OperatePower.All)
                             ToShowMsg($"<p>《{t.Name}》要求填写《{pt.Name}》，因此不能使用多行录入版式！</p>" +
                                 $"<p><a href='editLayout.aspx?tid={tid}'>去修改默认版式</a></p>", PromptType.Info);
                         else
@@ -750,7 +750,7 @@ namespace velleno
             bool hasPower;
             fields.RemoveAll(field =>
             {
-                if (field.ID == fidAssigned || field.IsDynamicType || field.DataType == DataType.SourceRows || field.DataType == DataType.Material)
+                if (field.ID == fidAssigned || field.IsDynamicType || field.DataType == DataType.Query || field.DataType == DataType.File)
                     return true;
                 hasPower = subFromFlow || tp.WritableField(field.ID);
                 if (hasPower && !hasFile && field.DataType == DataType.File) hasFile = true;
@@ -777,7 +777,7 @@ namespace velleno
             var hr = new HtmlTableRow(); //列头
             HtmlTableRow mr = new HtmlTableRow(); //模板行，克隆来添加数据行
             hr.ID = "headRow";
-            if (tp.MainPower == OperatePower.EditDesign)
+            if (tp.MainPower == OperatePower.All)
                 hr.Attributes["title"] = "拖动列调整顺序，拖动列边界调整列宽";
             HtmlTableCell hcell = new HtmlTableCell("th");
             hcell.Attributes["class"] = "no";
@@ -794,7 +794,7 @@ namespace velleno
             mr.Controls.Add(hcell);
 
             var hideCols = t.ViewSetting.EditSetting.RowsHiddenCols ?? new StringCollection();
-            if (tp.MainPower == OperatePower.EditDesign && Request["embed"] != "1")
+            if (tp.MainPower == OperatePower.All && Request["embed"] != "1")
             {
                 this.p.Visible = true;
                 foreach (Field f in fields)
@@ -813,7 +813,7 @@ namespace velleno
                 hcell = new HtmlTableCell("th");
                 if (readonly2) hcell.Attributes["disabled"] = "disabled";
                 hcell.InnerText = f.Name;
-                if (!f.AllowNull && f.DataType != DataType.Boolean)
+                if (!f.AllowNull && f.DataType != DataType.YesNo)
                 {
                     hcell.Attributes["required"] = "1";
                     if (!readonly2) hcell.InnerHtml += "<span class='red'>*</span>";
@@ -846,7 +846,7 @@ namespace velleno
                 if (byBuild)
                 {
                     foreach (var key in items[0].Data.Keys)
-                        if (key.ID != fidAssigned && key.DataType != DataType.SourceRows && !fields.Contains(key)) gpFields.Add(key);
+                        if (key.ID != fidAssigned && key.DataType != DataType.Query && !fields.Contains(key)) gpFields.Add(key);
                     if (gpFields.Count > 0) ClientScript.RegisterStartupScript(this.GetType(), "hidefids",
                         "var hidefids = " + Util.ToJson(gpFields.ConvertAll(x => x.ID), false) + ";", true);
                 }
@@ -897,7 +897,7 @@ namespace velleno
                 ClientScript.RegisterClientScriptBlock(this.GetType(), "setScanVars", "var myscan=" + Util.ToJson(vars, false) + ";", true);
             }
             // 初始行数，自动生成和被请求更新的场合不设置
-            ui.SetVisible(tp.MainPower == OperatePower.EditDesign && !editMode && !Util.IsNumeric(Request["rows"]), sepInit, pInit);
+            ui.SetVisible(tp.MainPower == OperatePower.All && !editMode && !Util.IsNumeric(Request["rows"]), sepInit, pInit);
             string initCount = t.ViewSetting.EditSetting.RowsInitCount.ToString();
             initcount.Value = initCount;
             // 脚本全局变量
@@ -923,9 +923,9 @@ namespace velleno
                     var cf = Fields.getField(tid, rs.CountField);
                     var pf = Fields.getField(tid, rs.PriceField);
                     var df = Fields.getField(tid, rs.CoeffField);
-                    if (cf != null && cf.DataType == DataType.Number) ncol2 = cf.ID;
-                    if (df != null && df.DataType == DataType.Number) scol2 = df.ID;
-                    bool hasP = pf != null && pf.DataType == DataType.Number;
+                    if (cf != null && cf.DataType == DataType.Numeric) ncol2 = cf.ID;
+                    if (df != null && df.DataType == DataType.Numeric) scol2 = df.ID;
+                    bool hasP = pf != null && pf.DataType == DataType.Numeric;
                     var unit = hasP ? Fields.getNumFormat(pf).Unit : null;
                     if (hasP) ncol3 = pf.ID;
 
@@ -1018,7 +1018,7 @@ namespace velleno
                                 if (o.TryGetValue(field.ID.ToString(), out posted))
                                 {
                                     item.Data[field] = Util.IsNullOrEmpty(posted) ? null : posted;
-                                    uploaded.Add(new KeyValuePair<string, bool>(posted as string, (field.DataType == DataType.Image)));
+                                    uploaded.Add(new KeyValuePair<string, bool>(posted as string, (field.DataType == DataType.Photo)));
                                 }
                             }
                             fid = Data.saveObjItem(item, null, null, updateTime);
@@ -1026,7 +1026,7 @@ namespace velleno
                             if (cache)
                             {
                                 var indexes = new List<ObjIndex> { new ObjIndex(tid, fid), };
-                                Data.CacheObjIndexes(indexes, new getData_setting(GettingDataWay.ByRecordID, indexes) { Description = t.Name });
+                                Data.CacheObjIndexes(indexes, new getData_setting(GettingDataWay.Indexes, indexes) { Description = t.Name });
                             }
                             ScriptManager.RegisterStartupScript(upBtns, this.GetType(), "showResult", "Saved(true,'" + id + "',null," + cache.ToString().ToLower() + ");", true);
                             return;
@@ -1052,7 +1052,7 @@ namespace velleno
                             var maini = main2.Value.ObjIndex;
                             var pt = Templets.getTempletById(maini.TempletID);
                             if (pt != null && pt.Relations != null && pt.Relations.Exists(rel => rel.Required && rel.TempletTable == t.TableName))
-                                Data.delObjItems(maini.TempletID, new DataIndexCache(new getData_setting(GettingDataWay.ByRecordID, new List<ObjIndex> { maini }), new List<ObjIndex> { maini }),
+                                Data.delObjItems(maini.TempletID, new DataIndexCache(new getData_setting(GettingDataWay.Indexes, new List<ObjIndex> { maini }), new List<ObjIndex> { maini }),
                                     true, true, (DbTransaction)null, true);
                         }
                         catch { }
@@ -1065,7 +1065,7 @@ namespace velleno
                 var inds = results.ToIndexes();
                 if (inds.Count > 0)
                 {
-                    if (cache) Data.CacheObjIndexes(inds, new getData_setting(GettingDataWay.ByRecordID, results) { Description = t.Name });
+                    if (cache) Data.CacheObjIndexes(inds, new getData_setting(GettingDataWay.Indexes, results) { Description = t.Name });
                 }
                 else if (oriIDs == null) msg = "未保存任何数据！";
                 ScriptManager.RegisterStartupScript(upBtns, this.GetType(), "showResult", "Saved(" + (inds.Count > 0 ? "true" : "false") + ",'" + id + "','" + msg + "'," + cache.ToString().ToLower() + ");", true);
@@ -1096,9 +1096,9 @@ namespace velleno
             if (!IsPostBack || fs == null || fs.Count == 0 || fs[0].TempletId != tid)
             {
                 fs = Fields.getFields(tid, false, false);
-                if (fs.Count == 0) ToShowMsg("模板“" + t.Name + "”中尚未" + (Power.getTempletPower(tid).MainPower == OperatePower.EditDesign ? "<a href='templet.aspx?tid=" + tid + "'>添加字段</a>"
+                if (fs.Count == 0) ToShowMsg("模板“" + t.Name + "”中尚未" + (Power.getTempletPower(tid).MainPower == OperatePower.All ? "<a href='templet.aspx?tid=" + tid + "'>添加字段</a>"
                     : "添加字段") + "！", PromptType.Info);
-                Fields.SortFields(fs, LayoutType.RowsLayout);
+                Fields.SortFields(fs, LayoutType.MultiRowEdit);
                 Session["Rows_Fields"] = fs;
             }
             return fs;
@@ -1176,7 +1176,7 @@ namespace velleno
             {
                 var f = fs.Find(item => item.ID.ToString() == fid);
                 var writable = false; //子项目对应的字段总是只读
-                if (f != null && f.ID != fidAssigned && !f.IsDynamicType && f.DataType != DataType.SourceRows && f.DataType != DataType.Material)
+                if (f != null && f.ID != fidAssigned && !f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.File)
                     writable = isSubFromFlow || tp.WritableField(f.ID);
                 if (!writable) dictReadonly.Add(f.ID, null);
                 fs2.Add(f);

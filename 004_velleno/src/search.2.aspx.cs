@@ -16,7 +16,7 @@ namespace velleno
                 Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache);
                 bool fixedTid = int.TryParse(Request["tid"], out tid);
                 if (!fixedTid) tid = Profile.CommProfile.LastQFastTid;
-                var templets = Templets.getTemplets(OperatePower.Browse, true);
+                var templets = Templets.getTemplets(OperatePower.Read, true);
                 if (!ui.My.RolePower.SysAdmin) templets.RemoveAll(x => !Power.getTempletPower(x.ID).Visible);
                 Util.BindList(ddlts, templets, "Name", "ID");
                 if (ddlts.Items.Count == 0) ToShowMsg("没有可搜索的模板！", PromptType.Info);

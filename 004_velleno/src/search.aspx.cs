@@ -61,7 +61,7 @@ namespace velleno
                     ListItem tmp;
                     foreach (var sl in t.Search.Layouts)
                     {
-                        tmp = new ListItem(sl.Name, (sl.Mode == SearchMode.Select ? "s" : sl.Mode == SearchMode.Navigating ? "n" : "t") + sl.Name);
+                        tmp = new ListItem(sl.Name, (sl.Mode == SearchMode.Normal ? "s" : sl.Mode == SearchMode.NavLevely ? "n" : "t") + sl.Name);
                         tmp.Attributes["class"] = "special";
                         ddlFilter.Items.Add(tmp);
                     }
@@ -103,7 +103,7 @@ namespace velleno
                     Util.TrySetListValue(ddlCharts, ui.GetDefaultLayout(cs.DefaultLayoutRules, cs.DefaultChart));
                     // Users who may only see their own data can always switch charts; others only
                     // when the setting allows it.
-                    ddlCharts.Enabled = tp.MainPower == OperatePower.ViewSelfData ? true : cs.ChartChangable;
+                    ddlCharts.Enabled = tp.MainPower == OperatePower.Read ? true : cs.ChartChangable;
                     if (q.HasValue && q.Value.View == DataViews.Chart) Util.TrySetListValue(ddlCharts, q.Value.Layout);
                 }
                 else
@@ -116,7 +116,7 @@ namespace velleno
                 if (ddlReports.Items.Count > 0)
                 {
                     Util.TrySetListValue(ddlReports, ui.GetDefaultLayout(rs.DefaultLayoutRules, rs.DefaultReport));
-                    ddlReports.Enabled = tp.MainPower == OperatePower.ViewSelfData ? true : rs.ReportChangable;
+                    ddlReports.Enabled = tp.MainPower == OperatePower.Read ? true : rs.ReportChangable;
                     if (q.HasValue && q.Value.View == DataViews.Report) Util.TrySetListValue(ddlReports, q.Value.Layout);
                 }
                 else
@@ -162,7 +162,7 @@ namespace velleno
                 // placeholders means the layout no longer fits its filter.
                 if (filterCount < phCount) throw new Exception("搜索版式已失效");
                 TextBox txtBtw = null;
-                DateTimeType dtt = DateTimeType.Day;
+                DateTimeType dtt = DateTimeType.Date;
                 DateSpan dtSpan;
                 KeyValuePair<DateTime, DateTime> dtPair;
                 // A single placeholder is a simple search: choices search at once on click or
@@ -180,10 +180,10 @@ namespace velleno
                     Field field = Fields.getField(t.ID, f.FieldName);
                     if (field == null) throw new Exception("搜索版式已失效");
                     CondOperator fopt = f.Operator;
-                    bool isBtw = fopt == CondOperator.Between;
+                    bool isBtw = fopt == CondOperator.介于;
                     DataType rDataType = Fields.getDataType(field);
                     string fname = field.Name;
-                    if (rDataType == DataType.Security)
+                    if (rDataType == DataType.Attribute)
                         fname = fname.Trim("[]".ToCharArray());
                     HtmlGenericControl li = new HtmlGenericControl("li");
                     ul.Controls.Add(li);
@@ -195,7 +195,7 @@ namespace velleno
                     {
                         dtt = Fields.getDateTimeType(field);
                         // Year and untyped date fields are edited at day precision.
-                        if (dtt == DateTimeType.None || dtt == DateTimeType.Year) dtt = DateTimeType.Day;
+                        if (dtt == DateTimeType.DateTime || dtt == DateTimeType.Year) dtt = DateTimeType.Date;
                         format = Time.getFormat(dtt, false);
                         // A value starting with "{" is a JSON relative date span, expanded to a
                         // start and end shown in the field's format.
@@ -224,13 +224,13 @@ namespace velleno
                             btwValue = Data.ReplaceVarValue(f.Value2);
                     }
                     Field rInfolist = Fields.getRealField(field);
-                    if (rDataType == DataType.Boolean || rDataType == DataType.Enum ||
-                        rDataType == DataType.User ||
-                        rDataType == DataType.Security && (BaseAttribute)field.Argument == BaseAttribute.Security) {
+                    if (rDataType == DataType.YesNo || rDataType == DataType.SingleList ||
+                        rDataType == DataType.MultipleList ||
+                        rDataType == DataType.Attribute && (BaseAttribute)field.Argument == BaseAttribute.SecLevel) {
                         li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname'>" + Util.TrimStr(fname, 5) + "</span>"));
                         ICollection<string> list = rInfolist.Options;
-                        if (rDataType == DataType.Boolean) list = new string[] { "是", "否" };
-                        else if (rDataType == DataType.Security) list = Enum.GetNames(typeof(velleno.Model.SecLevels));
+                        if (rDataType == DataType.YesNo) list = new string[] { "是", "否" };
+                        else if (rDataType == DataType.Attribute) list = Enum.GetNames(typeof(velleno.Model.SecLevels));
                         if (simple) hasbtn = true; // now do find.
                         // Up to 8 options in a simple search show as buttons; more use a dropdown.
                         if (simple && list.Count <= 8)
@@ -268,10 +268,10 @@ namespace velleno
                     }
                     else
                     {
-                        bool isSuc = fopt == CondOperator.MaximumSest || fopt == CondOperator.MinimumSest;
+                        bool isSuc = fopt == CondOperator.最大的 || fopt == CondOperator.最小的;
                         string fname2 = fname;
                         if (isSuc) 
-                            fname2 += fopt == CondOperator.MaximumSest ? "最大" : "最小";
+                            fname2 += fopt == CondOperator.最大的 ? "最大" : "最小";
                         li.Controls.Add(new LiteralControl("<span title='" + fname + fopt.ToString() + "' class='fname" + (dbt == DbType.DateTime && isBtw ? " dateTrigger" : "") + "'>" + Util.TrimStr(fname2, 5) + "</span>"));
                         TextBox txt = new TextBox();
                         txt.Text = value;
@@ -311,10 +311,10 @@ namespace velleno
                             {
                                 // The autocomplete key is form ID and field, using the field name
                                 // for security fields and the field ID otherwise.
-                                string acfVal = t.ID.ToString() + "|" + (field.DataType == DataType.Security ? field.FieldName : field.ID.ToString());
+                                string acfVal = t.ID.ToString() + "|" + (field.DataType == DataType.Attribute ? field.FieldName : field.ID.ToString());
                                 txt.Attributes["acfid"] = acfVal;
                                 txt.Attributes["autocomplete"] = "off";
-                                if (fopt == CondOperator.ContainKeysWords)
+                                if (fopt == CondOperator.包含全部)
                                 {
                                     txt.Attributes["chars"] = "，,";
                                     txt.CssClass += filterCount > 1 ? " wider1" : " wider2";
@@ -373,7 +373,7 @@ namespace velleno
             {
                 //直接执行已有筛选器
                 Filter f = Data.MakeFilter(t.ID, target.Remove(0, 1));
-                p = new getData_setting(GettingDataWay.UserDefine, f);
+                p = new getData_setting(GettingDataWay.Filter, f);
                 p.SortSetting = t.ViewSetting.DefaultSort;
             }
             else
@@ -415,7 +415,7 @@ namespace velleno
                         HtmlGenericControl div = new HtmlGenericControl("div");
                         div.Attributes["class"] = "echart";
                         div.Attributes["data"] = Util.ToJson(o);
-                        bool export = !Power.Protected(t, Operate.ExportData);
+                        bool export = !Power.Protected(t, Operate.Export);
                         result.Controls.Clear();
                         result.Controls.Add(div);
                         result.Attributes["class"] = "chartdiv" + (export ? "" : " noselect");
@@ -453,7 +453,7 @@ namespace velleno
                     }
                     else
                         v = "<div class=\"msgarea\">" + js + "</div>";
-                    bool exportb = !Power.Protected(t, Operate.ExportData);
+                    bool exportb = !Power.Protected(t, Operate.Export);
                     result.InnerHtml = v;
                     result.Attributes["class"] = "hide" + (exportb ? "" : " noselect");
                     btnExport.Visible = exportb;
@@ -520,13 +520,13 @@ namespace velleno
                 DataType dt = Fields.getDataType(f);
                 switch (dt)
                 { 
-                    case DataType.Boolean:
-                    case DataType.Enum:
-                    case DataType.User:
+                    case DataType.YesNo:
+                    case DataType.SingleList:
+                    case DataType.MultipleList:
                         li.Attributes["type"] = "static";
                         break;
-                    case DataType.Security:
-                        if ((BaseAttribute)f.Argument == BaseAttribute.Security) li.Attributes["type"] = "static";
+                    case DataType.Attribute:
+                        if ((BaseAttribute)f.Argument == BaseAttribute.SecLevel) li.Attributes["type"] = "static";
                         break;
                 }
                 HtmlGenericControl b = new HtmlGenericControl("b");
@@ -537,7 +537,7 @@ namespace velleno
                 li.Controls.Add(span);
                 // Traditional mode loads all levels' keys now; navigating mode loads only the
                 // first level, the rest stay hidden until chosen.
-                if (searchMode == SearchMode.Traditional || ulLevel.Controls.Count == 0)
+                if (searchMode == SearchMode.Normal || ulLevel.Controls.Count == 0)
                     span.InnerHtml = getKeys(f.ID, null);
                 else li.Attributes["class"] = "hide";
                 #endregion
@@ -567,7 +567,7 @@ namespace velleno
             else if(hdr || trd)
             {
                 v = v.Remove(0, 1);
-                SearchMode sm = hdr ? SearchMode.Navigating : SearchMode.Traditional;
+                SearchMode sm = hdr ? SearchMode.NavLevely : SearchMode.Normal;
                 InitNavSearcher(t, v, sm);
                 btnDo.Attributes["class"] = "hide";
             }
@@ -597,7 +597,7 @@ namespace velleno
         {
             string finder = Util.NoneAs(ViewState["search"] as string, ddlFilter.SelectedValue);
             // No filter chosen means reading all records of the form.
-            if(string.IsNullOrEmpty(finder)) return new getData_setting(GettingDataWay.SelectAll, t.ID);
+            if(string.IsNullOrEmpty(finder)) return new getData_setting(GettingDataWay.Templet, t.ID);
             // Selector values carry a one-letter prefix: "f" for a saved filter, "s", "n" or "t"
             // for a search layout by mode; the rest is the name.
             bool searchMode = finder.StartsWith("f");
@@ -605,7 +605,7 @@ namespace velleno
             if (searchMode)
             {
                 Filter f = t.Filters.Find(x => x.Name == finder);
-                if (f != null) return new getData_setting(GettingDataWay.UserDefine, f);
+                if (f != null) return new getData_setting(GettingDataWay.Filter, f);
                 // ShowErr throws on postback, so the null return is only reached on the first
                 // request.
                 ShowErr("未找到指定的过滤器！"); return null;
@@ -631,13 +631,13 @@ namespace velleno
                 // A condition counts as empty when its first value is blank and, for Between, the
                 // second is blank too; a Between with only one end filled stays and is validated
                 // below.
-                if (string.IsNullOrEmpty(value[0] as string) && (f.Operator != CondOperator.Between || string.IsNullOrEmpty(value[1] as string)))
+                if (string.IsNullOrEmpty(value[0] as string) && (f.Operator != CondOperator.介于 || string.IsNullOrEmpty(value[1] as string)))
                 { empty.Add(p); continue; }
                 // "[Null]" is the value of the blank option added to nullable selectors; it
                 // becomes an empty string so the condition matches empty values instead of being
                 // dropped as unfilled.
                 if (value[0] as string == "[Null]") value[0] = "";
-                if (f.DataType == DataType.Boolean)
+                if (f.DataType == DataType.YesNo)
                 {
                     if (!Util.TryParseBool(value[0] as string, out f.BoolValue))
                         throw new Exception(simple ? "条件值超出预期。" : Fields.getField(t.ID, f.FieldName) + " 条件的值超出预期。");
@@ -646,41 +646,41 @@ namespace velleno
                 {
                     CondOperator opt = f.Operator;
                     f.Value1 = value[0] as string;
-                    if (opt == CondOperator.Between)
+                    if (opt == CondOperator.介于)
                         f.Value2 = value[1] as string;
-                    if (f.FieldName == ui.AttrName(velleno.Model.BaseAttribute.Security))
+                    if (f.FieldName == ui.AttrName(velleno.Model.BaseAttribute.SecLevel))
                     {
                         // Security values arrive as level names from the selector and are stored
                         // as their numeric byte value, e.g. the name of a level whose byte is 2
                         // becomes "2"; an unknown name throws from Enum.Parse.
                         f.Value1 = ((byte)(velleno.Model.SecLevels)Enum.Parse(typeof(velleno.Model.SecLevels), f.Value1)).ToString();
-                        if (opt == CondOperator.Between) f.Value2 = ((byte)(velleno.Model.SecLevels)Enum.Parse(typeof(velleno.Model.SecLevels), f.Value2)).ToString();
+                        if (opt == CondOperator.介于) f.Value2 = ((byte)(velleno.Model.SecLevels)Enum.Parse(typeof(velleno.Model.SecLevels), f.Value2)).ToString();
                     }
-                    if (opt == CondOperator.MaximumSest || opt == CondOperator.MinimumSest) 
+                    if (opt == CondOperator.最大的 || opt == CondOperator.最小的) 
                     {
                         int topV;
                         // Top/bottom row conditions need a whole number from 1 to 10000 rows.
                         if (string.IsNullOrEmpty(f.Value1) || !int.TryParse(f.Value1, out topV) || topV < 1 || topV > 10000)
                             throw new Exception((simple ? "" : Fields.getField(t.ID, f.FieldName) + " 条件") + "必须输入介于1到10000之间的数字！");
                     }
-                    else if (Util.Is(opt, CondOperator.StartWith, CondOperator.ContainKeyword, CondOperator.SoundsLike, CondOperator.EndWith) && string.IsNullOrEmpty(f.Value1))
+                    else if (Util.Is(opt, CondOperator.始于, CondOperator.包含, CondOperator.包含, CondOperator.止于) && string.IsNullOrEmpty(f.Value1))
                         throw new Exception(simple ? "必须输入搜索关键字。" : Fields.getField(t.ID, f.FieldName) + " 条件未输入！");
-                    if (f.DataType == DataType.Number)
+                    if (f.DataType == DataType.Numeric)
                     {
                         if(!Data.IsValidDecimal(opt, f.Value1)) throw
                                 new Exception(simple ? "只能输入数字！" : Fields.getField(t.ID, f.FieldName) + " 条件只能输入数字！");
-                        if(opt == CondOperator.Between && !Data.IsValidDecimal(opt, f.Value2)) throw
+                        if(opt == CondOperator.介于 && !Data.IsValidDecimal(opt, f.Value2)) throw
                                 new Exception(simple ? "只能输入数字！" : Fields.getField(t.ID, f.FieldName) + " 条件只能输入数字！");
                     }
                     else if (f.DataType == DataType.DateTime)
                     {
                         if (!Data.IsValidDatetime(opt, f.Value1)) throw
                             new Exception(simple ? "只能输入日期时间值！" : Fields.getField(t.ID, f.FieldName) + " 条件只能输入日期时间值！");
-                        if (opt == CondOperator.Between && !Data.IsValidDatetime(opt, f.Value2)) throw
+                        if (opt == CondOperator.介于 && !Data.IsValidDatetime(opt, f.Value2)) throw
                             new Exception(simple ? "只能输入日期时间值！" : Fields.getField(t.ID, f.FieldName) + " 条件只能输入日期时间值！");
                     }
-                    if (f.DataType != DataType.Number && f.DataType != DataType.DateTime
-                      && opt == CondOperator.Between && (f.Value1 == "" || f.Value2 == ""))
+                    if (f.DataType != DataType.Numeric && f.DataType != DataType.DateTime
+                      && opt == CondOperator.介于 && (f.Value1 == "" || f.Value2 == ""))
                         throw new Exception(simple ? "请完整输入条件！" : Fields.getField(t.ID, f.FieldName) + " 条件输入不完整！");
                 }
                 tar.Filters[p] = f;
@@ -704,7 +704,7 @@ namespace velleno
                         tar.LogicOperators.RemoveAt(0);
                 }
             }
-            return new getData_setting(GettingDataWay.UserDefine, tar) { SortSetting = t.ViewSetting.DefaultSort };
+            return new getData_setting(GettingDataWay.Filter, tar) { SortSetting = t.ViewSetting.DefaultSort };
         }
 
         /// <summary>

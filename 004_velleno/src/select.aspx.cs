@@ -27,11 +27,11 @@ namespace velleno
                 {
                     case "search":
                         title = "搜索"; baseUrl = "advSearch.aspx?tid=";
-                        templets = Templets.getTemplets(OperatePower.Browse, true);
+                        templets = Templets.getTemplets(OperatePower.Read, true);
                         break;
                     case "view":
                         title = "浏览"; baseUrl = "view.aspx?tid=";
-                        templets = Templets.getTemplets(OperatePower.Browse, true);
+                        templets = Templets.getTemplets(OperatePower.Read, true);
                         break;
                     case "addflow":
                         // ToShowMsg is called here and the branch still continues, so whether the
@@ -72,13 +72,13 @@ namespace velleno
                         break;
                     case "find":
                         title = "快搜"; baseUrl = "search.aspx?tid=";
-                        templets = Templets.getTemplets(OperatePower.Browse, true);
+                        templets = Templets.getTemplets(OperatePower.Read, true);
                         break;
                     default:
                         // The dirid value is URL-encoded because it is copied from the request
                         // into a link the client follows.
                         title = "添加"; baseUrl = Request["dirid"] == null ? "edit.aspx?tid=" : "edit.aspx?dirid=" + Server.UrlEncode(Request["dirid"]) + "&tid=";
-                        templets = Templets.getTemplets(OperatePower.Add, true);
+                        templets = Templets.getTemplets(OperatePower.Write, true);
                         break;
                 }
                 // Visibility filtering is skipped for addflow because flow start rights already

@@ -30,7 +30,7 @@ namespace velleno
 				TreeNode trootNode = dirTree.Nodes[0];
 				intiTree(trootNode.ChildNodes, 0);
 				OperatePower power = Power.getDirPower(0);
-				if (power >= OperatePower.AddRead) trootNode.Text = "<span class='w'>" + HttpUtility.HtmlEncode(Sys.RootDirName) + "</span>";
+				if (power >= OperatePower.Write) trootNode.Text = "<span class='w'>" + HttpUtility.HtmlEncode(Sys.RootDirName) + "</span>";
 				else if (!showAll && power == OperatePower.None) trootNode.Text = "<span class='gray'>***</span>";
 				else trootNode.Text = HttpUtility.HtmlEncode(Sys.RootDirName);
 				if (Sys.EnDirPower) ment.InnerText = "可直接双击选定目录；灰色星号项表示无权限，绿色字体表示有写入权限。";
@@ -45,9 +45,9 @@ namespace velleno
 			SortSetting ss = Dirs.getDirSort(ParentID, Profile.DirOrders);
 			// Name and description orders, or an empty saved order, are done by DataView sorting;
 			// a description order falls back to sorting by ID.
-			if (ss.According == SortAccording.PackageDescription || ss.According == SortAccording.PackageName || string.IsNullOrEmpty(ss.SortExpression))
+			if (ss.According == SortAccording.Code || ss.According == SortAccording.Name || string.IsNullOrEmpty(ss.SortExpression))
 			{
-				string extSort = (ss.According == SortAccording.PackageName) ? "DirName" : "ID";
+				string extSort = (ss.According == SortAccording.Name) ? "DirName" : "ID";
 				if (ss.SortDirection == SortDirection.Descending) extSort += " desc";
 				dv.Sort = extSort;
 				foreach (DataRowView drv in dv)
@@ -55,7 +55,7 @@ namespace velleno
 					int id = (int)drv["ID"];
 					OperatePower power = Power.getDirPower(id);
 					TreeNode node = new TreeNode(HttpUtility.HtmlEncode((string)drv["DirName"]), id + "");
-					if (power >= OperatePower.AddRead) node.Text = "<span class='w'>" + node.Text + "</span>";
+					if (power >= OperatePower.Write) node.Text = "<span class='w'>" + node.Text + "</span>";
 					else if (!showAll && power == OperatePower.None) node.Text = "<span class='gray'>***</span>";
 					node.SelectAction = TreeNodeSelectAction.Select;
 					// A click runs the client-side s() with the folder id instead of posting back.
@@ -98,7 +98,7 @@ namespace velleno
 					int id = pair.Key;
 					OperatePower power = Power.getDirPower(id);
 					TreeNode node = new TreeNode(HttpUtility.HtmlEncode(pair.Value), id + "");
-					if (power >= OperatePower.AddRead) node.Text = "<span class='w'>" + node.Text + "</span>";
+					if (power >= OperatePower.Write) node.Text = "<span class='w'>" + node.Text + "</span>";
 					else if (!showAll && power == OperatePower.None) node.Text = "<span class='gray'>***</span>";
 					node.SelectAction = TreeNodeSelectAction.Select;
 					node.NavigateUrl = "javascript:s(" + id + ")";

@@ -149,7 +149,7 @@ namespace velleno
                 if (cbSms.Checked)
                 {
                     foreach (string m in users)
-                        if (Util.RegexValidate(Util.ValidateType.Mobile, m, null, false) && !Users.ExistName(m, ""))
+                        if (Util.RegexValidate(Util.ValidateType.MobilePhone, m, null, false) && !Users.ExistName(m, ""))
                             smsUsers.Add(m);
                 }
             }
@@ -178,7 +178,7 @@ namespace velleno
                     throw new Exception("参数错误！");
                 return;
             }
-            bool multi = (executor.ExecutorMode == ExecutorMode.All || (executor.Roles != null && executor.Roles.Count > 0) || (executor.Units != null && executor.Units.Count > 0)) || (executor.RelatedUser != RelatedUser.None);
+            bool multi = (executor.ExecutorMode == ExecutorMode.AllButAssigned || (executor.Roles != null && executor.Roles.Count > 0) || (executor.Units != null && executor.Units.Count > 0)) || (executor.RelatedUser != RelatedUser.None);
             if (!multi)
                 multi = (executor.Users != null && executor.Users.Count > 1);
             RolePower power = ui.My.RolePower;
@@ -201,7 +201,7 @@ namespace velleno
                     throw new Exception("您没有邮件发送权限！");
                 if (multi && !power.MailPower.AllowBatchSend)
                     throw new Exception("您没有邮件群发权限！");
-                way |= NotifyWay.Mail;
+                way |= NotifyWay.Email;
             }
             if (cbSms.Checked)
             {
@@ -213,7 +213,7 @@ namespace velleno
                     throw new Exception("您没有短信发送权限！");
                 if (multi && !power.SmsPower.AllowBatchSend)
                     throw new Exception("您没有短信群发权限！");
-                way |= NotifyWay.SMS;
+                way |= NotifyWay.Sms;
             }
             if (cbWeixin.Checked)
             {
@@ -273,14 +273,14 @@ namespace velleno
             {
                 stmp = tbUser.Text.Trim();
                 tmps = stmp.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
-                e.ExecutorMode = ExecutorMode.Private;
+                e.ExecutorMode = ExecutorMode.Assigned;
                 e.Users = new System.Collections.Specialized.StringCollection();
                 foreach (string u in tmps)
                     e.Users.Add(u);
             }
             else
             {
-                e.ExecutorMode = rbAll.Checked ? ExecutorMode.All : ExecutorMode.Private;
+                e.ExecutorMode = rbAll.Checked ? ExecutorMode.AllButAssigned : ExecutorMode.Assigned;
                 if (cbUser.Checked)
                 {
                     stmp = tbUsers.Text.Trim();
@@ -344,7 +344,7 @@ namespace velleno
                     if (cbUnderling.Checked)
                         rc |= Colleague.Underling;
                     if (cbLevel.Checked)
-                        rc |= Colleague.DirectLevelMember;
+                        rc |= Colleague.DirectLevelRelative;
                     e.RelatedColleague = rc;
                     e.DirectLevelMember.LevelIndex = this.ddlLevels.SelectedIndex;
                     UnitMemberType lm = UnitMemberType.None;
@@ -361,7 +361,7 @@ namespace velleno
                 e.Excluded = RelatedUser.Other;
             if (cbFixed.Checked)
             {
-                e.Excluded |= RelatedUser.FixedUser;
+                e.Excluded |= RelatedUser.SpecifiedUser;
                 stmp = tbNoUsers.Text.Trim();
                 tmps = stmp.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
                 e.ExcludeAssigned = new StringCollection();

@@ -282,7 +282,7 @@ namespace velleno
         //开始任务
         if (Starts.Visible) ReloadStarts();
         //初始化每页的风格：
-        string css = Sys.SideStyle == SideStyle.eLight ? "" : Sys.SideStyle.ToString();
+        string css = Sys.SideStyle == SideStyle.Light ? "" : Sys.SideStyle.ToString();
         if (isLayoutMode)
         {
           Page.Title = "自定义左侧栏";
@@ -401,7 +401,7 @@ namespace velleno
     private void PreProcessForAddElement()
     {
       RolePower rp = ui.My.RolePower;
-      List<Templet> ts = Templets.getTemplets(OperatePower.Visible, false);
+      List<Templet> ts = Templets.getTemplets(OperatePower.Read, false);
       foreach (DropDownList ddl in new DropDownList[] { ddlts, ddlCldts, ddlTreeSrc })
       {
         ddl.DataSource = ts;
@@ -522,7 +522,7 @@ namespace velleno
         //绑定“绑定字段”：
         List<Field> fs = Fields.getFields(t.ID, true, false);
         foreach (BaseAttribute ba in Enum.GetValues(typeof(BaseAttribute)))
-          if (ba != BaseAttribute.Sequence)
+          if (ba != BaseAttribute.ID)
             fs.Add(Fields.getField(itid, ba.ToString()));
         List<Field> drivers = fs.FindAll(f => Fields.getDbtype(f) == System.Data.DbType.DateTime);
         Util.BindList(ddlDate, drivers, "Name", "FieldName");
@@ -613,7 +613,7 @@ namespace velleno
           FilterCondition fc = filter.Filters[cid];
           object[] input = ps[i];
           if (string.IsNullOrEmpty(input[0] as string) &&
-            (fc.Operator != CondOperator.Between || string.IsNullOrEmpty(input[1] as string)))
+            (fc.Operator != CondOperator.介于 || string.IsNullOrEmpty(input[1] as string)))
           {
             if (onlyOne) throw new Exception("必须输入搜索条件！");
             //由于有“忽略占位条件”的功能，单个占位条件为空属于正常情况：
@@ -622,7 +622,7 @@ namespace velleno
           }
 
           if (input[0] as string == "[Null]") input[0] = "";
-          if (fc.DataType == velleno.Model.DataType.Bool)
+          if (fc.DataType == velleno.Model.DataType.YesNo)
           {
             //对“是/否”字段不需要考虑操作符：
             if (!Util.TryParseBool(input[0] as string, out fc.BoolValue))
@@ -632,33 +632,33 @@ namespace velleno
           {
             CondOperator op = fc.Operator;
             fc.Value1 = input[0] as string;
-            if (op == CondOperator.Between) fc.Value2 = input[1] as string;
+            if (op == CondOperator.介于) fc.Value2 = input[1] as string;
             //特殊列“保密级别”要确保存的是数字：
-            if (fc.FieldName == BaseAttribute.SecretLevel.ToString())
+            if (fc.FieldName == BaseAttribute.SecLevel.ToString())
             {
               fc.Value1 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value1)).ToString();
-              if (op == CondOperator.Between) fc.Value2 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value2)).ToString();
+              if (op == CondOperator.介于) fc.Value2 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value2)).ToString();
             }
             //检查条件设置：
-            if (op == CondOperator.MaxRecords || op == CondOperator.MinRecords)
+            if (op == CondOperator.最大的 || op == CondOperator.最小的)
             {
               //整数设置项，对“前多少条”或“后多少条”的处理：
               int mr;
               if (string.IsNullOrEmpty(fc.Value1) || !int.TryParse(fc.Value1, out mr) || mr < 1 || mr > 10000)
                 throw new Exception((onlyOne ? "" : "条件" + (i + 1) + "中") + "必须输入介于1到10000之间的数字！");
             }
-            else if (Util.Is(op, CondOperator.In, CondOperator.NotIn, CondOperator.Like, CondOperator.NotLike) &&
+            else if (Util.Is(op, CondOperator.包含于, CondOperator.不包含于, CondOperator.包含, CondOperator.不包含) &&
               string.IsNullOrEmpty(fc.Value1))
               throw new Exception(onlyOne ? "必须输入搜索关键字。" : "第" + (i + 1) + "个条件未输入！");
-            if (fc.DataType == velleno.Model.DataType.Real)
+            if (fc.DataType == velleno.Model.DataType.Numeric)
             {
               decimal tmpValue;
               if (!string.IsNullOrEmpty(fc.Value1) && !decimal.TryParse(fc.Value1, out tmpValue))
                 throw new Exception(onlyOne ? "只能输入数字！" : "第" + (i + 1) + "个条件只能输入数字！");
-              if (op == CondOperator.Between && !string.IsNullOrEmpty(fc.Value2) && !decimal.TryParse(fc.Value2, out tmpValue))
+              if (op == CondOperator.介于 && !string.IsNullOrEmpty(fc.Value2) && !decimal.TryParse(fc.Value2, out tmpValue))
                 throw new Exception(onlyOne ? "只能输入数字！" : "第" + (i + 1) + "个条件只能输入数字！");
             }
-            if (fc.DataType != velleno.Model.DataType.Real && fc.DataType != velleno.Model.DataType.DateTime && op == CondOperator.Between)
+            if (fc.DataType != velleno.Model.DataType.Numeric && fc.DataType != velleno.Model.DataType.DateTime && op == CondOperator.介于)
               if (fc.Value1 == "" || fc.Value2 == "") throw new Exception(onlyOne ? "请完整输入条件！" : "第" + (i + 1) + "个条件输入不完整！");
           }
 
@@ -682,7 +682,7 @@ namespace velleno
             throw new Exception("必须输入搜索条件！");
         }
 
-        getData_setting gds = new getData_setting(GettingDataWay.easyFilter, filter);
+        getData_setting gds = new getData_setting(GettingDataWay.Filter, filter);
         gds.SortSetting = t.ViewSetting.DefaultSort;
         gds.Description = t.Name + " > 搜索结果";
         string applyArgument = "S" + Util.RanCode(5);
@@ -768,12 +768,12 @@ namespace velleno
       ui.SetVisible(ui.My.DataAdmin, add, liAdd, spanAdd);
       if (add.Visible)
       {
-        List<Templet> tsn = Templets.getTemplets(OperatePower.Insert, true);//有新建权限，自然就可浏览
+        List<Templet> tsn = Templets.getTemplets(OperatePower.Write, true);//有新建权限，自然就可浏览
         List<Templet> tsn2 = tsn.FindAll(t => (sysAdmin || Power.getTempletPower(t.ID).Visible) && (t.Relations != null && t.Relations.Count > 0 || t.DefaultDir > -1 || !children.Contains(t.TableName)));
         initTempletTree(tsn2, d1.Nodes, 0, "edit.aspx?tid=", sysAdmin);
       }
       //浏览
-      List<Templet> ts = Templets.getTemplets(OperatePower.Visible, true);
+      List<Templet> ts = Templets.getTemplets(OperatePower.Read, true);
       ts.RemoveAll(t => {
         bool rm = t.DefaultDir < 0 && (t.Relations == null || t.Relations.Count == 0) && children.Contains(t.TableName);
         if (!rm)rm = !sysAdmin && !Power.getTempletPower(t.ID).Visible;
@@ -899,7 +899,7 @@ namespace velleno
       nds.Clear();
       SortSetting ss = velleno.Dirs.getDirSort(ParentID, Profile.DirOrders);
       DataView dv = new DataView(velleno.Dirs.Table, "ParentID=" + ParentID, "ID", DataViewRowState.CurrentRows);
-      if (ss.According == SortAccording.DirID || ss.According == SortAccording.DirName || string.IsNullOrEmpty(ss.SortExpression))
+      if (ss.According == SortAccording.SortNumber || ss.According == SortAccording.DirName || string.IsNullOrEmpty(ss.SortExpression))
       {
         string sort = ss.According == SortAccording.DirName ? "DirName" : "ID";
         if (ss.SortDirection == SortDirection.Descending) sort += " desc";
@@ -907,7 +907,7 @@ namespace velleno
         foreach (DataRowView drv in dv)
         {
           int id = (int)drv["ID"];
-          if (Power.getDirPower(id) >= OperatePower.Visible)
+          if (Power.getDirPower(id) >= OperatePower.Read)
           {
             TreeNode newNode = new TreeNode((string)drv["DirName"]);
             newNode.NavigateUrl = newNode.Value = id.ToString();
@@ -922,7 +922,7 @@ namespace velleno
         foreach (DataRowView drv in dv)
         {
           int id = (int)drv["ID"];
-          if (Power.getDirPower(id) >= OperatePower.Visible)
+          if (Power.getDirPower(id) >= OperatePower.Read)
             items.Add(new KeyValuePair<int, string>(id, (string)drv["DirName"]));
         }
         string orders = "," + ss.SortExpression + ",";//将序列两端包裹起来，便于查找：
@@ -1034,7 +1034,7 @@ namespace velleno
       string searchLayoutName = sls.SelectedValue;
       SearchLayout sl = t.Search.FindLayout(searchLayoutName);
       if (sl == null) throw new Exception("指定的搜索版式不存在！");
-      if (sl.Mode != SearchMode.Simple)
+      if (sl.Mode != SearchMode.Normal)
         throw new Exception("只有紧凑型搜索版式可添加到左侧栏！");
 
       SearchBlock sb = new SearchBlock();
@@ -1151,16 +1151,16 @@ namespace velleno
         {
           switch (dv)
           {
-            case DataViews.eTable:
-              visible = t.ViewSetting.TableSetting.LayoutChangable || Power.getTempletPower(tid).MainPower == OperatePower.Maintain;
+            case DataViews.Table:
+              visible = t.ViewSetting.TableSetting.LayoutChangable || Power.getTempletPower(tid).MainPower == OperatePower.All;
               if (visible)
               {
                 Util.BindList(ddlVsLayouts, t.ViewSetting.TableSetting.Layouts, "Name", "Name");
                 ddlVsLayouts.Items.Insert(0, new ListItem("-版式-", ""));
               }
               break;
-            case DataViews.eDetails:
-              visible = t.ViewSetting.DetailSetting.LayoutChangable || Power.getTempletPower(tid).MainPower == OperatePower.Maintain;
+            case DataViews.Detail:
+              visible = t.ViewSetting.DetailSetting.LayoutChangable || Power.getTempletPower(tid).MainPower == OperatePower.All;
               if (visible)
               {
                 List<FreeLayout> layouts = t.ViewSetting.DetailSetting.HtmlTemplets;
@@ -1173,16 +1173,16 @@ namespace velleno
                 ddlVsLayouts.Items.Insert(0, new ListItem("-版式-", ""));
               }
               break;
-            case DataViews.eChart:
-              visible = t.ViewSetting.ChartSetting.ChartChangable || Power.getTempletPower(tid).MainPower == OperatePower.Maintain;
+            case DataViews.Chart:
+              visible = t.ViewSetting.ChartSetting.ChartChangable || Power.getTempletPower(tid).MainPower == OperatePower.All;
               if (visible)
               {
                 Util.BindList(ddlVsLayouts, t.ViewSetting.ChartSetting.Charts, "Name", "Name");
                 ddlVsLayouts.Items.Insert(0, new ListItem("-图表-", ""));
               }
               break;
-            case DataViews.eReport:
-              visible = t.ViewSetting.ReportSetting.ReportChangable || Power.getTempletPower(tid).MainPower == OperatePower.Maintain;
+            case DataViews.Report:
+              visible = t.ViewSetting.ReportSetting.ReportChangable || Power.getTempletPower(tid).MainPower == OperatePower.All;
               if (visible)
               {
                 Util.BindList(ddlVsLayouts, t.ViewSetting.ReportSetting.Reports, "Name", "Name");
@@ -1199,8 +1199,8 @@ namespace velleno
     {//搜索块
       if (Power.getTempletPower(b.TempletID).MainPower == OperatePower.None) return new LiteralControl("");
       Templet t = Templets.getTempletById(b.TempletID);
-      if (t == null || Power.Protected(t, Operate.Query)) return new LiteralControl("");
-      if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.None) return new LiteralControl("");
+      if (t == null || Power.Protected(t, Operate.Read)) return new LiteralControl("");
+      if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) return new LiteralControl("");
       HtmlGenericControl s = new HtmlGenericControl("div"); s.ID = b.ID;
       s.Attributes["class"] = "item";
       HtmlGenericControl s1 = new HtmlGenericControl("div");
@@ -1264,8 +1264,8 @@ namespace velleno
     {
       if (Power.getTempletPower(b.TempletID).MainPower == OperatePower.None) return null;
       Templet t = Templets.getTempletById(b.TempletID);
-      if (t == null || Power.Protected(t, Operate.Query)) return null;
-      if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.None) return null;
+      if (t == null || Power.Protected(t, Operate.Read)) return null;
+      if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) return null;
       HtmlGenericControl s = new HtmlGenericControl("div"); s.ID = b.ID;
       s.Attributes["class"] = "item";
       HtmlGenericControl s1 = new HtmlGenericControl("div");
@@ -1301,12 +1301,12 @@ namespace velleno
         //步骤1：过滤器
         getData_setting gds;
         if (string.IsNullOrEmpty(b.Filter))
-          gds = new getData_setting(GettingDataWay.All, tid);
+          gds = new getData_setting(GettingDataWay.Templet, tid);
         else
         {//要获取过滤器，如果过滤器已被删除，操作就失败了！
           Filter f = t.Filters.Find(x => x.Name == b.Filter);
           if (f == null) return "未找到过滤器\"" + b.Filter + "\"";
-          gds = new getData_setting(GettingDataWay.easyFilter, f);
+          gds = new getData_setting(GettingDataWay.Filter, f);
         }
         //步骤2：获取报表内容
         Report rp = t.ViewSetting.ReportSetting.FindReport(b.GroupBy);
@@ -1369,7 +1369,7 @@ namespace velleno
           if (gv is GroupInfo)
           {
             GroupInfo gInfo = (GroupInfo)gv;
-            string spt = gInfo.Location == ItemLocation.eEnd ? "{=}" : "{-}";
+            string spt = gInfo.Location == ItemLocation.Last ? "{=}" : "{-}";
             txt = Util.AsText(gInfo.StartValue) + spt + Util.AsText(gInfo.EndValue);
           }
           else txt = Util.AsText(gv);
@@ -1398,7 +1398,7 @@ namespace velleno
         if (filter == null || filter.Filters == null || sl.PlaceHolders == null || filter.Filters.Count < sl.PlaceHolders.Count)
           throw new Exception("搜索版式已失效");
         TextBox cb = null;
-        DateTimeType dtt = DateTimeType.DateOnly;
+        DateTimeType dtt = DateTimeType.Date;
         bool donot = sl.PlaceHolders.Count == 1; bool actived = false;
         string dateFmt = ""; string value2 = "";
         int count = filter.Filters.Count;
@@ -1408,10 +1408,10 @@ namespace velleno
           Field f = Fields.getField(t.ID, fc.FieldName);
           if (f == null) throw new Exception("搜索版式已失效");
           CondOperator op = fc.Operator;
-          bool bt = op == CondOperator.Between;
+          bool bt = op == CondOperator.介于;
           velleno.Model.DataType dtype = Fields.getDataType(f);
           string fname = f.Name;
-          if (dtype == velleno.Model.DataType.Registration)
+          if (dtype == velleno.Model.DataType.AutoNumber)
             fname = fname.Trim("[]".ToCharArray());
           bool input = sl.PlaceHolders.Contains(i);
           HtmlGenericControl li = new HtmlGenericControl("li");
@@ -1422,7 +1422,7 @@ namespace velleno
           if (ddt == DbType.DateTime)
           {
             dtt = Fields.getDateTimeType(f);
-            if (dtt == DateTimeType.Quarter || dtt == DateTimeType.HalfYear) dtt = DateTimeType.DateOnly;//季度、半年按日期显示即可。
+            if (dtt == DateTimeType.Quarter || dtt == DateTimeType.HalfYear) dtt = DateTimeType.Date;//季度、半年按日期显示即可。
             dateFmt = Time.getFormat(dtt, false);
             if (fc.Value1.StartsWith("{"))//说明指定的是动态的时段
             {
@@ -1447,17 +1447,17 @@ namespace velleno
           }
 
           //绑定控件1
-          bool byOptions = dtype == velleno.Model.DataType.Department || dtype == velleno.Model.DataType.Staff || dtype == velleno.Model.DataType.Bool
-            || dtype == velleno.Model.DataType.Registration && (BaseAttribute)f.Argument == BaseAttribute.SecretLevel;
+          bool byOptions = dtype == velleno.Model.DataType.SpecialText || dtype == velleno.Model.DataType.Variable || dtype == velleno.Model.DataType.YesNo
+            || dtype == velleno.Model.DataType.AutoNumber && (BaseAttribute)f.Argument == BaseAttribute.SecLevel;
           if (byOptions)
           {
             li.Controls.Add(new LiteralControl("<span title='" + fname + op.ToString() + "' class='fname'>" + fname + "</span>"));
             if (input)
             {
               ICollection<string> options = f.Options;
-              if (dtype == velleno.Model.DataType.Bool)
+              if (dtype == velleno.Model.DataType.YesNo)
                 options = new string[] { "是", "否" };
-              else if (dtype == velleno.Model.DataType.Registration)
+              else if (dtype == velleno.Model.DataType.AutoNumber)
                 options = Enum.GetNames(typeof(SecLevels));
               if (donot) actived = true;//只有一个占位块时强制按钮、文本框渲染
               if (donot && options.Count <= 8)
@@ -1496,9 +1496,9 @@ namespace velleno
           }
           else
           {//普通文本型的处理：
-              bool isb1 = op == CondOperator.MaxRecords || op == CondOperator.MinRecords;
+              bool isb1 = op == CondOperator.最大的 || op == CondOperator.最小的;
               string opTxt = fname;
-              if (isb1) opTxt += (op == CondOperator.MaxRecords ? "最大" : "最小");
+              if (isb1) opTxt += (op == CondOperator.最大的 ? "最大" : "最小");
               li.Controls.Add(new LiteralControl("<span title='" + fname + op.ToString() + "' class='fname"
                 + (ddt == DbType.DateTime && bt ? " dateTrigger" : "") + "'>" + opTxt + "</span>"));
               if (input)
@@ -1538,7 +1538,7 @@ namespace velleno
                   Field refF = Fields.getRealField(f);
                   if (refF.DataType != velleno.Model.DataType.Text || !refF.EnEditor && refF.ContentLen <= 50)
                   {
-                    string acfid = t.ID + "|" + (f.DataType == velleno.Model.DataType.Registration ? f.FieldName : f.ID.ToString());
+                    string acfid = t.ID + "|" + (f.DataType == velleno.Model.DataType.AutoNumber ? f.FieldName : f.ID.ToString());
                     tb.Attributes["acfid"] = acfid;
                     tb.Attributes["count"] = "20";
                     if (bt) cb.Attributes["acfid"] = acfid;
@@ -1550,7 +1550,7 @@ namespace velleno
           if (!input)
           {
             Label fcValue = new Label();
-            if (dtype == velleno.Model.DataType.Bool)
+            if (dtype == velleno.Model.DataType.YesNo)
               fcValue.Text = fc.BoolValue ? "是" : "否";
             else
               fcValue.Text = tryGetFieldName(value1, t.ID) + (bt ? " ～ " + tryGetFieldName(value2, t.ID) : "");

@@ -27,7 +27,7 @@ namespace velleno
                 if (int.TryParse(Request["tid"], out tid))
                 {
                     Templet t = Templets.getTempletById(tid);
-                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.OnlyCreate)
+                    if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Enable)
                         ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
                 }
 
@@ -180,7 +180,7 @@ namespace velleno
                     Carryover co = carryovers.Find(c => c.ID == carryover);
                     if (co == null) throw new Exception("未找到该结转设置，可能已被删除！");
 
-                    var requestSet = new getData_setting(GettingDataWay.PartialOfRecords, new Records(tid, new List<int> { rid }),
+                    var requestSet = new getData_setting(GettingDataWay.Indexes, new Records(tid, new List<int> { rid }),
                         null, true, int.MaxValue, 0, true);
                     if (co.Condition != null) requestSet.Filters = new List<Filter> { co.Condition };
 
@@ -250,17 +250,17 @@ namespace velleno
             StringBuilder sb = new StringBuilder();
             bool existsEditable = false;
             bool existsDelable = false;
-            OverViewFormat preFormat = OverViewFormat.Rich;
+            OverViewFormat preFormat = OverViewFormat.Default;
             foreach (ObjItem item in its)
             {
                 if (curTemplet == null || curTemplet.ID != item.TempletId) curTemplet = Templets.getTempletById(item.TempletId);
-                if (!existsEditable && Power.Protected(curTemplet, Operate.Update)) existsEditable = true;
+                if (!existsEditable && Power.Protected(curTemplet, Operate.Edit)) existsEditable = true;
                 if (!existsDelable && Power.Protected(curTemplet, Operate.Delete)) existsDelable = true;
                 TempletPower tPower = Power.getTempletPower(item.TempletId);
-                bool protectedT = tPower.MainPower == OperatePower.No;
+                bool protectedT = tPower.MainPower == OperatePower.None;
                 OverViewFormat format = curTemplet.ViewSetting.OverViewSetting.ViewFormat;
 
-                if (preFormat != OverViewFormat.Rich && format == OverViewFormat.Rich) sb.AppendLine("<div style='page-break-after:always'><span style='display:none'>&nbsp;</span></div>");  //便于打印，兼容webrdm
+                if (preFormat != OverViewFormat.Default && format == OverViewFormat.Default) sb.AppendLine("<div style='page-break-after:always'><span style='display:none'>&nbsp;</span></div>");  //便于打印，兼容webrdm
                 string idx = curTemplet.ID.ToString() + "," + item.ID.ToString();
                 string url, title;
                 switch (format)
@@ -312,7 +312,7 @@ namespace velleno
                         sb.Append("<a class='title' href='detail.aspx?tid=" + curTemplet.ID + "&rid=" + item.ID + "&serial=" + serial + "'>" + Util.TrimStr(Data.getIdenString(curTemplet, item), 50) + "</a>");
                         sb.AppendLine("<span class='attr'>" + item.LastModified.ToString("d") + "</span>");
                         break;
-                    case OverViewFormat.Rich:
+                    case OverViewFormat.Default:
                         string html = "<div class='item_rich'" + (protectedT ? " tid='" + curTemplet.ID + "'" : "") + " idx='" + idx + "'>";
                         string maxWidth = curTemplet.ViewSetting.DetailSetting.MaxWidth;
                         if (!string.IsNullOrEmpty(maxWidth))
@@ -324,7 +324,7 @@ namespace velleno
                         FreeLayout layout = getLayout(curTemplet, item);
                         sb.Append(ui.getDetailHtml(curTemplet, item, layout, tPower));
                         break;
-                    case OverViewFormat.Html:
+                    case OverViewFormat.DetailView:
                         string html3 = ui.getDetailHtml(curTemplet.ViewSetting.OverViewSetting.HtmlTemplet, item, null);
                         sb.AppendLine("<div class=" + ((html3.IndexOf("<p><a class=\"title\"") == 0) ? "'item_link'" : "'item_rich'") + (protectedT ? " tid='" + curTemplet.ID + "'" : "") + " idx='" + idx + "'>");
                         sb.AppendLine(html3);
@@ -333,7 +333,7 @@ namespace velleno
                         throw new Exception("意外的ViewFormat枚举值！");
                 }
                 sb.AppendLine("</div>");
-                if (format == OverViewFormat.Rich) sb.AppendLine("<div style='page-break-after:always'><span style='display:none'>&nbsp;</span></div>");  //便于打印，兼容webrdm
+                if (format == OverViewFormat.Default) sb.AppendLine("<div style='page-break-after:always'><span style='display:none'>&nbsp;</span></div>");  //便于打印，兼容webrdm
                 preFormat = format;
             }
 
@@ -372,9 +372,9 @@ namespace velleno
 
             Templet t = Templets.getTempletById(tid);
             rblMode.SelectedValue = ((int)t.ViewSetting.OverViewSetting.ViewFormat).ToString();
-            divHtml.Style["display"] = t.ViewSetting.OverViewSetting.ViewFormat == OverViewFormat.Html ? "" : "none";
+            divHtml.Style["display"] = t.ViewSetting.OverViewSetting.ViewFormat == OverViewFormat.DetailView ? "" : "none";
             List<Field> fs = Fields.getFields(tid, false, true);
-            Fields.SortFields(fs, LayoutType.Table);
+            Fields.SortFields(fs, LayoutType.DisplayTable);
             if (string.IsNullOrEmpty(t.ViewSetting.OverViewSetting.HtmlTemplet))
             {
                 string prom = "<div class='pmt infoico'>在这里，您可以像Word中那样使用图片、表格等任意元素排版，并在适当位置插入字段的代码（可在左下方查询。浏览时代码会替换为字段的值）。以下是代码列表：</div>";
@@ -399,11 +399,11 @@ namespace velleno
             ddlInit.Items.Add(new ListItem("链接格式", "Link"));
             ddlInit.Items.Insert(0, new ListItem("-初始化为-", ""));
             ddlInit.SelectedIndex = 0;
-            if (t.ViewSetting.OverViewSetting.ViewFormat == OverViewFormat.Rich) Util.TrySetListValue(ddlLayouts, t.ViewSetting.OverViewSetting.UsedDetailLayout);
+            if (t.ViewSetting.OverViewSetting.ViewFormat == OverViewFormat.Default) Util.TrySetListValue(ddlLayouts, t.ViewSetting.OverViewSetting.UsedDetailLayout);
 
             if (ddlTemplets.Items.Count == 0)
             {
-                ddlTemplets.DataSource = Templets.getTemplets(OperatePower.R, false);
+                ddlTemplets.DataSource = Templets.getTemplets(OperatePower.Read, false);
                 ddlTemplets.DataTextField = "Name";
                 ddlTemplets.DataValueField = "TableName";
                 ddlTemplets.DataBind();
@@ -411,9 +411,9 @@ namespace velleno
 
                 foreach (string s in Enum.GetNames(typeof(Variable)))
                 {
-                    if (s == Variable.SID.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) continue;
-                    if (s == Variable.IP.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) continue;
-                    if (s == Variable.HOST.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) continue;
+                    if (s == Variable.UserName.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) continue;
+                    if (s == Variable.UserIP.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) continue;
+                    if (s == Variable.UserIP.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) continue;
                     string tText = "$" + s + "$";
                     ddlVars.Items.Add(new ListItem(Data.ReplaceVarText(tText), tText));
                 }
@@ -467,7 +467,7 @@ namespace velleno
             ddlfs.DataValueField = "FieldName";
             ddlfs.DataBind();
             foreach (BaseAttribute a in ui.BaseAttributes)
-                if (a != BaseAttribute.SubmiterDept) ddlfs.Items.Add(new ListItem(Fields.getBaseAttrName(a), ui.AttrName(a)));
+                if (a != BaseAttribute.Builder) ddlfs.Items.Add(new ListItem(Fields.getBaseAttrName(a), ui.AttrName(a)));
             Util.LimitDdlWidth(ddlfs, 200);
         }
 
@@ -518,7 +518,7 @@ namespace velleno
             sb.AppendLine("<div class='pageTitle'>[" + t.FirstIdenField + "]</div>");
 
             List<Field> sourceFields = Fields.getFields(t.ID, false, true);
-            Fields.SortFields(sourceFields, LayoutType.Display);
+            Fields.SortFields(sourceFields, LayoutType.DisplayDetail);
             bool isLeft = true;
             bool nolayoutinfo = sourceFields.FindIndex(f => f.ColIndex_Display > -1 || f.RowIndex_Display > -1) == -1;
             List<Field> left = new List<Field>();
@@ -529,7 +529,7 @@ namespace velleno
                 int index;
                 if (nolayoutinfo)
                 {
-                    if (f.DataType == DataType.FreeText && f.EnEditor || f.DataType == DataType.ImagesText || f.DataType == DataType.TextOfFlow) index = 2;
+                    if (f.DataType == DataType.Text && f.EnEditor || f.DataType == DataType.Photo || f.DataType == DataType.Signature) index = 2;
                     else
                     {
                         index = isLeft ? 0 : 1;
@@ -579,7 +579,7 @@ namespace velleno
                     Field f = left[i];
                     keycell.InnerText = f.Name;
                     valcell.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.ParentIDRef && f.DataType != DataType.ChildIDRef)
+                    if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Query)
                         valcell.Attributes["fid"] = f.ID.ToString();
                 }
                 else  // empty
@@ -602,7 +602,7 @@ namespace velleno
                     Field f = right[i];
                     keycell.InnerText = f.Name;
                     valcell.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.ParentIDRef && f.DataType != DataType.ChildIDRef)
+                    if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Query)
                         valcell.Attributes["fid"] = f.ID.ToString();
                 }
                 else
@@ -629,7 +629,7 @@ namespace velleno
 
                 keycell.InnerText = f.Name;
                 valcell.InnerHtml = "[" + f.FieldName + "]";
-                if (!f.IsDynamicType && f.DataType != DataType.ParentIDRef && f.DataType != DataType.ChildIDRef)
+                if (!f.IsDynamicType && f.DataType != DataType.Query && f.DataType != DataType.Query)
                     valcell.Attributes["fid"] = f.ID.ToString();
             }
 
@@ -649,12 +649,12 @@ namespace velleno
                 if (newMode == OverViewFormat.Custom || newMode == OverViewFormat.Link) return;
             }
             t.ViewSetting.OverViewSetting.UsedDetailLayout = null;
-            if (newMode == OverViewFormat.Html)
+            if (newMode == OverViewFormat.DetailView)
             {
                 if (ckHtml.Text == "") throw new Exception("采用自由格式，必须在编辑器中输入内容！");
                 t.ViewSetting.OverViewSetting.HtmlTemplet = Util.ReplaceUnprintableChars(ckHtml.Text);
             }
-            else if (newMode == OverViewFormat.Rich) t.ViewSetting.OverViewSetting.UsedDetailLayout = ddlLayouts.SelectedValue;
+            else if (newMode == OverViewFormat.Default) t.ViewSetting.OverViewSetting.UsedDetailLayout = ddlLayouts.SelectedValue;
             t.ViewSetting.OverViewSetting.ViewFormat = newMode;
             Templets.Update(t);
 

@@ -40,7 +40,7 @@ namespace velleno
 
             //自定义操作列
             var oprids = new List<string>();
-            if (t.Operations != null && !Power.Protected(t, Operate.Deleting))
+            if (t.Operations != null && !Power.Protected(t, Operate.Delete))
             {
                 var roles = ui.My.Roles;
                 foreach (Operation op in t.Operations)
@@ -66,7 +66,7 @@ namespace velleno
 
             var curLayout = getLayout();
             SerializableDictionary<int, ColPosition> pos = ViewState["ColsStatus"] != null ? makeLayoutDict(ViewState["ColsStatus"] as string) : curLayout.Fields;
-            bool showThumbs = ShowThumbs() != PhotoDisplay.None;
+            bool showThumbs = ShowThumbs() != PhotoDisplay.Link;
             Func<string, bool> shown;
             if (!IsPostBack) shown = name => !curLayout.HiddenCols.Contains(name);
             else shown = name =>
@@ -232,7 +232,7 @@ namespace velleno
             GridViewRow r = gv.Rows[gv.EditIndex];
             ObjItem item = Data.getObjItem(t.ID, int.Parse(r.Attributes["rid"]), true);
             if (item == null) throw new Exception("要更新的记录已不存在！可能已被删除。");
-            if (!subOfFlow && !Power.AllowOperate(item, Operate.Editing, tp, t)) throw new Exception("没有权限！");
+            if (!subOfFlow && !Power.AllowOperate(item, Operate.Edit, tp, t)) throw new Exception("没有权限！");
             foreach (Field f in new List<Field>(item.Data.Keys))
             {
                 Control c = r.FindControl("C" + f.ID);
@@ -295,9 +295,9 @@ namespace velleno
             if (id < 0) return;
             Field f = id > 0 ? Fields.getFieldById(id) : Fields.getField(t.ID, ui.AttrName(BaseAttribute.SecLevel));
             if (f == null) return;
-            switch (id == 0 ? DataType.SecurityCodes : f.DataType)
+            switch (id == 0 ? DataType.Attribute : f.DataType)
             {
-                case DataType.SecurityCodes:
+                case DataType.Attribute:
                     _ddl.Visible = true;
                     for (byte i = 0; i <= 3; i++) _ddl.Items.Add(new ListItem(i.ToString(), i.ToString()));
                     break;

@@ -188,13 +188,13 @@ namespace velleno
                 }
                 t = Templets.getTempletById(tid);
                 if (t == null) ToShowMsg("相关模板已被删除！", PromptType.Alert);
-                if (Power.Protected(t, Operate.Reading))
+                if (Power.Protected(t, Operate.Read))
                     ToShowMsg("《" + t.Name + "》被设为禁止浏览！", PromptType.Alert);
-                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.FormViewOnly)
+                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Readonly)
                     ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
 
                 tp = Power.getTempletPower(tid);
-                if (tp.MainPower == OperatePower.NonVisible) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                if (tp.MainPower == OperatePower.None) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                 var roles = ui.My.Roles;
                 editProtectCondly = t.SecOptions.DisEdit && t.SecOptions.Condition != null
                     && !Users.InRoles(t.SecOptions.ExceptiveRoles, roles) && !Data.DiyActionNoProtect();
@@ -205,7 +205,7 @@ namespace velleno
                     if (g == null) ToShowMsg("操作已超时", PromptType.Alert);
                     if (g.Count > 0 && g[0].TempletID == tid)
                     {
-                        setting = new getData_setting(GettingDataWay.ByKeys, Data.ToRecords(tid, g));
+                        setting = new getData_setting(GettingDataWay.Indexes, Data.ToRecords(tid, g));
                         setting.Description = "生成的《" + t.Name + "》";
                     }
                     else ToShowMsg("当前没有生成任何记录！", PromptType.Alert);
@@ -226,7 +226,7 @@ namespace velleno
                                     var filter = Util.FullClone<Filter>(g.Condition);
                                     filter.TempletID = t.ID;
                                     ViewState["Limit"] = filter;
-                                    setting = new getData_setting(GettingDataWay.ByFilter, filter);
+                                    setting = new getData_setting(GettingDataWay.Filter, filter);
                                     setting.Description = t.Name;
                                 }
                             }
@@ -263,17 +263,17 @@ namespace velleno
                     if (Util.Have(t.Filters) && btnVisible)
                     {
                         List<string> hotFilters = new List<string>();
-                        if (setting.Way == GettingDataWay.ByFilter)
+                        if (setting.Way == GettingDataWay.Filter)
                         {
                             if (!Util.Have(setting.Filters))
                                 hotFilters.Add(((Filter)setting.Argument).Name);
                         }
-                        else if (setting.Way == GettingDataWay.FindResult)
+                        else if (setting.Way == GettingDataWay.Searching)
                         {
                             if (!Util.Have(setting.Filters))
                                 hotFilters.Add(((KeyValuePair<int, string>)setting.Argument).Value);
                         }
-                        else if (setting.Way == GettingDataWay.FromAll)
+                        else if (setting.Way == GettingDataWay.Templet)
                         {
                             if (Util.Have(setting.Filters))
                                 foreach (var f in setting.Filters)
@@ -325,7 +325,7 @@ namespace velleno
                 aAddToFav.Visible = Sys.EnFavorites;
                 saveSc.Visible = Request.IsAuthenticated;
                 toFilters.HRef = "filters.aspx?tid=" + tid;
-                bool fullPower = tp.MainPower == OperatePower.FullControl;
+                bool fullPower = tp.MainPower == OperatePower.All;
                 ui.SetVisible(fullPower, fmt, condfmt, manage, rule, toFilters);
                 if (fullPower || ts.LayoutChangable)
                     if (fullPower || Util.Have(ts.Layouts))
@@ -347,22 +347,22 @@ namespace velleno
                 if (curLayout.ShowOverflow)
                 {
                     cbell.Checked = true;
-                    formClass += curLayout.TableStyle == TableStyle.Half ? "newStyle noell" : "noell";
+                    formClass += curLayout.TableStyle == TableStyle.HorizontalGrid ? "newStyle noell" : "noell";
                 }
-                else if (curLayout.TableStyle == TableStyle.Half) formClass += "newStyle";
+                else if (curLayout.TableStyle == TableStyle.HorizontalGrid) formClass += "newStyle";
                 if (!string.IsNullOrEmpty(formClass)) form1.Attributes["class"] = formClass.Trim();
 
                 Items["tid"] = tid;
                 RolePower rp = ui.My.RolePower;
-                bool oprsPerm = (subOfFlow || tp.MainPower > OperatePower.Readable) &&
+                bool oprsPerm = (subOfFlow || tp.MainPower > OperatePower.Read) &&
                     (!(t.SecOptions.DisEdit && t.SecOptions.Condition == null) || Users.InRoles(t.SecOptions.ExceptiveRoles, roles));
-                bool delPerm = (subOfFlow || tp.MainPower > OperatePower.Readable) &&
+                bool delPerm = (subOfFlow || tp.MainPower > OperatePower.Read) &&
                     (!(t.SecOptions.DisDel && t.SecOptions.Condition == null) || Users.InRoles(t.SecOptions.ExceptiveRoles, roles));
                 bool smsBatch = Sys.SmsSetting.Enabled && rp.SmsPower.AllowBatchSend;
                 bool mailBatch = Sys.SmtpInfo.IsValid && rp.MailPower.AllowBatchSend;
                 bool btnRemoveVisible = tp.AllowAdd && t.DefaultDir >= 0;
-                var exportAllow = !Power.Protected(t, Operate.Exporting);
-                var printAllow = !Power.Protected(t, Operate.Printing);
+                var exportAllow = !Power.Protected(t, Operate.Export);
+                var printAllow = !Power.Protected(t, Operate.Print);
                 var colDbs = Profile.CommProfile.DblClickBehave;//用户设的默认双击命令
                 behave.Value = colDbs.ToString();
                 if (!oprsPerm)
@@ -392,7 +392,7 @@ namespace velleno
                 sendarea.Visible = sendbtns.Controls.Count > 0;
                 if (oprsPerm) InitBatchEdit(fields);
 
-                editTool.Visible = tp.MainPower > OperatePower.Readable;
+                editTool.Visible = tp.MainPower > OperatePower.Read;
 
                 todoc.Visible = exportAllow && Util.Have(t.DocTemplates);
                 if (todoc.Visible)
@@ -412,9 +412,9 @@ namespace velleno
 
                 if (!subOfFlow)
                 {
-                    if (tp.MainPower < OperatePower.Writable || Power.Protected(t, Operate.Editing))
+                    if (tp.MainPower < OperatePower.Write || Power.Protected(t, Operate.Edit))
                         ui.SetVisible(false, Edit_InPlace, Edit_Full, Edit_Save, Edit_Canel);
-                    if (tp.MainPower < OperatePower.Writable || Power.Protected(t, Operate.Deleting))
+                    if (tp.MainPower < OperatePower.Write || Power.Protected(t, Operate.Delete))
                         ui.SetVisible(false, Del);
                 }
 
@@ -504,7 +504,7 @@ namespace velleno
                 }
                 else navzone.Attributes["class"] = "hide";
 
-                if (tp.MainPower == OperatePower.FullControl)
+                if (tp.MainPower == OperatePower.All)
                 {
                     var tsNav = ts.NavReports;
                     foreach (var r in reports)
@@ -539,7 +539,7 @@ namespace velleno
         {
             var sl = string.IsNullOrEmpty(searchLayout) || t.Search == null ? null : t.Search.FindLayout(searchLayout);
             if (!IsPostBack)
-                if (tp.MainPower == OperatePower.FullControl || ts.LayoutChangable)
+                if (tp.MainPower == OperatePower.All || ts.LayoutChangable)
                 {
                     if (t.Search != null)
                         Util.BindList(sls, t.Search.Layouts, "Name", "Name");
@@ -554,7 +554,7 @@ namespace velleno
             if (sl != null)
             {
                 if (sls.Visible) Util.TrySetListValue(sls, sl.Name);
-                if (sl.Mode == SearchMode.Mode0)
+                if (sl.Mode == SearchMode.Normal)
                 {
                     searcher.ContentTemplateContainer.Controls.Add(new LiteralControl("<b id='ranger'></b>"));
                     try
@@ -581,10 +581,10 @@ namespace velleno
                                 Field f = Fields.getField(t.ID, fc.FieldName);
                                 if (f == null) throw new Exception("搜索版式已失效");
                                 CondOperator op = fc.Operator;
-                                bool isBetween = op == CondOperator.Between;
+                                bool isBetween = op == CondOperator.介于;
                                 DataType type = Fields.getDataType(f);
                                 string fName = f.Name;
-                                if (type == DataType.SecurityCodes)
+                                if (type == DataType.Attribute)
                                     fName = fName.Trim("[]".ToCharArray());
                                 HtmlGenericControl li = new HtmlGenericControl("li");
                                 ul.Controls.Add(li);
@@ -592,7 +592,7 @@ namespace velleno
                                 if (dbtype == DbType.DateTime)
                                 {
                                     dtType = Fields.getDateTimeType(f);
-                                    if (dtType == DateTimeType.CR || dtType == DateTimeType.EX)
+                                    if (dtType == DateTimeType.Date || dtType == DateTimeType.DateTime)
                                         dtType = DateTimeType.Date;
                                     dateFmt = Time.getFormat(dtType);
                                     if (fc.Value1.StartsWith("{"))
@@ -624,15 +624,15 @@ namespace velleno
                                 var real = Fields.getRealField(f);
                                 switch (type)
                                 {
-                                    case DataType.Options:
-                                    case DataType.MChoice:
+                                    case DataType.SingleList:
+                                    case DataType.MultipleList:
                                     case DataType.YesNo:
-                                    case DataType.SecurityCodes when (BaseAttribute)f.Argument == BaseAttribute.SecretLevel:
+                                    case DataType.Attribute when (BaseAttribute)f.Argument == BaseAttribute.SecLevel:
                                         li.Controls.Add(new LiteralControl("<span title='" + fName + op.ToString() + "' class='fname'>" + Util.TrimStr(fName, 5) + "</span>"));
                                         IEnumerable<string> ddlDataSource = real.Options;
                                         if (type == DataType.YesNo)
                                             ddlDataSource = new string[] { "是", "否" };
-                                        else if (type == DataType.SecurityCodes)
+                                        else if (type == DataType.Attribute)
                                             ddlDataSource = Enum.GetNames(typeof(SecLevels));
                                         if (isSinglePh)
                                             containsBtn = true;
@@ -673,9 +673,9 @@ namespace velleno
                                         }
                                         break;
                                     default:
-                                        var needRange = op == CondOperator.OnlyMax || op == CondOperator.OnlyMin;
+                                        var needRange = op == CondOperator.最大的 || op == CondOperator.最小的;
                                         var disname = fName;
-                                        if (needRange) disname += op == CondOperator.OnlyMax ? "最大" : "最小";
+                                        if (needRange) disname += op == CondOperator.最大的 ? "最大" : "最小";
                                         li.Controls.Add(new LiteralControl("<span title='" + fName + op.ToString() + "' class='fname"
                                             + (dbtype == DbType.DateTime && isBetween ? " dateTrigger" : "") + "'>" + Util.TrimStr(disname, 5) + "</span>"));
                                         var tb1 = new TextBox();
@@ -711,10 +711,10 @@ namespace velleno
                                             if (real.DataType != DataType.Text || (!real.EnEditor && real.ContentLen <= 100))
                                             {
                                                 //文本若开启了编辑器或长度超过100则不作自动完成
-                                                string acfid = t.ID + "|" + (f.DataType == DataType.SecurityCodes ? f.FieldName : f.ID.ToString());
+                                                string acfid = t.ID + "|" + (f.DataType == DataType.Attribute ? f.FieldName : f.ID.ToString());
                                                 tb1.Attributes["acfid"] = acfid;
                                                 tb1.Attributes["autocomplete"] = "off";
-                                                if (op == CondOperator.Various)
+                                                if (op == CondOperator.包含)
                                                 {
                                                     tb1.Attributes["chars"] = "，,";//设为多项输入
                                                     tb1.CssClass += (len > 1 ? " wider1" : " wider2");//防止搜索框太窄影响输入
@@ -755,7 +755,7 @@ namespace velleno
                 else
                 {
                     //导航树版式,地梯预算版式
-                    bool inline = sl.Mode == SearchMode.LadderPrice;
+                    bool inline = sl.Mode == SearchMode.Tile;
                     HtmlGenericControl divs = new HtmlGenericControl("div");
                     HtmlGenericControl divul = new HtmlGenericControl("div");
                     HtmlGenericControl divdo = new HtmlGenericControl("div");
@@ -772,10 +772,10 @@ namespace velleno
                             var type = Fields.getDataType(f);
                             switch (type)
                             {
-                                case DataType.Options:
-                                case DataType.MChoice:
+                                case DataType.SingleList:
+                                case DataType.MultipleList:
                                 case DataType.YesNo:
-                                case DataType.SecurityCodes when (BaseAttribute)f.Argument == BaseAttribute.SecretLevel:
+                                case DataType.Attribute when (BaseAttribute)f.Argument == BaseAttribute.SecLevel:
                                     li.Attributes["type"] = "static";
                                     break;
                             }
@@ -905,7 +905,7 @@ namespace velleno
                 else
                 {
                     var url = "edit.aspx?tid=" + t.ID;
-                    if (setting.Way == GettingDataWay.ByDir)//从目录中读取数据进行显示时
+                    if (setting.Way == GettingDataWay.Directory)//从目录中读取数据进行显示时
                         url += "&dirid=" + (int)setting.Argument;
                     aAdd.HRef = url;
                 }
@@ -928,7 +928,7 @@ namespace velleno
                 if (curLayout.HiddenCols.Contains(f.FieldName)) return false;
                 f = Fields.getRealField(f);
                 return f.DataType == DataType.SpecialText
-                && ((SpecialTexts)f.Argument).Type == SpecialText.Email;
+                && ((SpecialTexts)f.Argument).Type == SpecialText.EMail;
             });
             bool result = vl_email.Count > 0;
             if (result)
@@ -947,7 +947,7 @@ namespace velleno
             {
                 f = Fields.getRealField(f);
                 if (f.DataType == DataType.SpecialText)
-                    return ((SpecialTexts)f.Argument).Type == SpecialText.Mobile;
+                    return ((SpecialTexts)f.Argument).Type == SpecialText.MobilePhone;
                 return false;
             });
             bool result = sms.Count > 0;
@@ -978,12 +978,12 @@ namespace velleno
             List<Field> last = fields.FindAll(f =>
             {
                 if (f.IsAutoFill) afs.Add(f.ID);//收集自填字段
-                bool result = !(f.AllowRepeat && f.DataType != DataType.Reference && !f.IsDynamicType)
-                    || f.DataType == DataType.Timing && (!sysAdminable || !((VarSetting)f.Argument).UpdateOnEdit);
+                bool result = !(f.AllowRepeat && f.DataType != DataType.Query && !f.IsDynamicType)
+                    || f.DataType == DataType.Variable && (!sysAdminable || !((VarSetting)f.Argument).UpdateOnEdit);
                 result = result || !subOfFlow && !tp.WritableField(f.ID);
                 return !result;
             });
-            bool rf = tp.MainPower == OperatePower.FullControl && afs.Count > 0;
+            bool rf = tp.MainPower == OperatePower.All && afs.Count > 0;
             ViewState["ReFill"] = rf ? afs : null;
             fsUpdate.DataSource = last;
             fsUpdate.DataTextField = "Name";
@@ -1104,7 +1104,7 @@ namespace velleno
                             var ffk = Fields.getField(templet.ID, r.ForeignKeyField);
                             if (kf != null && ffk != null && Fields.MayasKey(kf) && Fields.MayasForeignKey(ffk))
                             {
-                                var addfk = t2.WorkFlow == null || t2.WorkFlow.DataOpera == DataOpera.FormFilling;
+                                var addfk = t2.WorkFlow == null || t2.WorkFlow.DataOpera == DataOpera.Enable;
                                 if (g.Target.Contains(t2.TableName))
                                 {
                                     var addable = canAddBy && Power.Addable(t2.ID, Power.getTempletPower(t2.ID), false, t2.WorkFlow);
@@ -1285,7 +1285,7 @@ namespace velleno
                 {
                     if (tp.RefFrom == fi.TempletID && tp.RefFrom != null)
                     {
-                        if (!Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.ViewFlowInfo)) return false;
+                        if (!Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Read)) return false;
                         FlowContext flowCtx = new FlowContext(fi, null, null);
                         return Power.SubTempletReadable(tp, t.TableName, flowCtx);//附属表单是否允许查看
                     }
@@ -1388,7 +1388,7 @@ namespace velleno
                     if (li.Selected)
                     {
                         var f = Fields.getField(t.ID, li.Value);
-                        if (f != null && f.DataType != DataType.SecurityCodes)//密级不参与行绑定
+                        if (f != null && f.DataType != DataType.Attribute)//密级不参与行绑定
                             list.Add(f);
                     }
                 AddFields(list);
@@ -1520,7 +1520,7 @@ namespace velleno
         private PhotoDisplay ShowThumbs()
         {
             if (ViewState["ShowThumbs"] is bool && (bool)ViewState["ShowThumbs"])
-                return PhotoDisplay.ImageSmall; return PhotoDisplay.None;
+                return PhotoDisplay.Photo; return PhotoDisplay.Link;
         }
 
         protected void GvRowCreated(object sender, GridViewRowEventArgs e)
@@ -1538,7 +1538,7 @@ namespace velleno
         private DataControlField getColumn(Field f)
         {
             if (f != null)
-                if (f.DataType == DataType.SecurityCodes)
+                if (f.DataType == DataType.Attribute)
                 {
                     foreach (DataControlField dc in gv.Columns)
                         if (dc.SortExpression == f.FieldName) return dc;
@@ -1587,8 +1587,8 @@ namespace velleno
                     }
                     string strObjItemID = objItemID.ToString();
                     bool editing = ViewState["editing"] as string == strObjItemID;
-                    bool opEditAllowed = subOfFlow || Power.AllowOperate(objItem, Operate.Editing, tp, t);
-                    bool opDelAllowed = subOfFlow || Power.AllowOperate(objItem, Operate.Deleting, tp, t);
+                    bool opEditAllowed = subOfFlow || Power.AllowOperate(objItem, Operate.Edit, tp, t);
+                    bool opDelAllowed = subOfFlow || Power.AllowOperate(objItem, Operate.Delete, tp, t);
                     gr.Attributes.Add("rid", strObjItemID);
                     string rowclass = editing ? "EditRow" : "dr";
                     string selected = Items["selected"] as string;
@@ -1723,19 +1723,19 @@ namespace velleno
             {
                 attrs["class"] = "right";
             }
-            else if (dt == DataType.File || dt == DataType.MChoice)
+            else if (dt == DataType.File || dt == DataType.MultipleList)
                 attrs["class"] = "left";
             else if (dt == DataType.Photo ||
                 (dt == DataType.Text &&
                 (f.EnEditor || f.ContentLen <= 0 || f.ContentLen > 15)))
                 attrs["class"] = editing ? "left" : "ell left";
-            else if (Fields.IsDateField(f) || dt == DataType.Hyperlink ||
+            else if (Fields.IsDateField(f) || dt == DataType.HyperLink ||
                 dt == DataType.SpecialText && ((SpecialTexts)f.Argument).Type == SpecialText.Url)
             {
                 if (editing) return;//日期时间 链接类型字段的编辑模式下文字居中
                 attrs["class"] = "ell";
             }
-            else if (dt == DataType.Various && (DbType)f.Argument == DbType.String)
+            else if (dt == DataType.Text && (DbType)f.Argument == DbType.String)
                 if (Fields.IsFormulaBtn(f)) //自定义公式 操作项
                     attrs["class"] = "btntd";
                 else attrs["class"] = editing ? "left" : "ell left";
@@ -1880,7 +1880,7 @@ namespace velleno
                 var ids = curObjItemId.Value;
                 var indexes = new Records(t.ID, Util.getInts(ids)).ToIndexes();
                 if (indexes.Count == 0) throw new Exception("当前没有选择任何记录！");
-                reader = new getData_setting(GettingDataWay.ByKeys, indexes, setting.SortSetting, true, int.MaxValue);
+                reader = new getData_setting(GettingDataWay.Indexes, indexes, setting.SortSetting, true, int.MaxValue);
                 reader.Description = t.Name + "(部分)";
             }
             var file = ExcelHelper.ExportExcel(t.ID, reader, exclude, false, false, total, getLayout());
@@ -1944,7 +1944,7 @@ namespace velleno
                     string id = curObjItemId.Value;
                     var idlist = Util.getInts(id);
                     if (idlist.Count == 0) throw new Exception("当前没有选择任何记录！");
-                    reader = new getData_setting(GettingDataWay.ByKeys, new Records(t.ID, idlist), setting.SortSetting, true, int.MaxValue);
+                    reader = new getData_setting(GettingDataWay.Indexes, new Records(t.ID, idlist), setting.SortSetting, true, int.MaxValue);
                 }
                 else reader = setting;
                 var rids = Data.getDistinctValues(toField, reader);
@@ -1968,7 +1968,7 @@ namespace velleno
                 var fil = Data.MakeFilter(t.ID, args.Remove(0, 1));
                 int pageSize = setting.PageSize;
                 SortSetting ss = setting.SortSetting ?? t.ViewSetting.DefaultSort;
-                setting = new getData_setting(GettingDataWay.ByFilter, fil)
+                setting = new getData_setting(GettingDataWay.Filter, fil)
                 {
                     SortSetting = ss,
                     PageSize = pageSize,
@@ -1988,7 +1988,7 @@ namespace velleno
                 if (tarTemplets.Items.Count == 0)
                 {
                     //不显示权限为不可见的模板项
-                    List<Templet> list = Templets.getTemplets(OperatePower.Readable, false);
+                    List<Templet> list = Templets.getTemplets(OperatePower.Read, false);
                     list.RemoveAll(item => !Power.getTempletPower(item.ID).Visible);
                     if (f.AutoComplete != null) //自动完成对应的模板优先
                     {
@@ -2044,7 +2044,7 @@ namespace velleno
                 var fc = fl.Filters[placeHolder];
                 var value = arr[i];
                 if (string.IsNullOrEmpty(value[0] as string)
-                    && (fc.Operator != CondOperator.Between || string.IsNullOrEmpty(value[1] as string)))
+                    && (fc.Operator != CondOperator.介于 || string.IsNullOrEmpty(value[1] as string)))
                 {
                     rl.Add(placeHolder);
                     continue;
@@ -2060,38 +2060,38 @@ namespace velleno
                 {
                     var op = fc.Operator;
                     fc.Value1 = value[0] as string;
-                    if (op == CondOperator.Between) fc.Value2 = value[1] as string;
-                    if (fc.FieldName == ui.AttrName(BaseAttribute.SecretLevel))
+                    if (op == CondOperator.介于) fc.Value2 = value[1] as string;
+                    if (fc.FieldName == ui.AttrName(BaseAttribute.SecLevel))
                     {
                         //转换为密级的值
                         fc.Value1 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value1)).ToString();
-                        if (op == CondOperator.Between)
+                        if (op == CondOperator.介于)
                             fc.Value2 = ((byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value2)).ToString();
                     }
-                    if (op == CondOperator.OnlyMax || op == CondOperator.OnlyMin)
+                    if (op == CondOperator.最大的 || op == CondOperator.最小的)
                     {
                         if (string.IsNullOrEmpty(fc.Value1) || !Int32.TryParse(fc.Value1, out int n) || n < 1 || n > 10000)
                             throw new Exception((isSinglePh ? "" : Fields.getField(t.ID, fc.FieldName) + " 条件")
                             + "必须输入介于1到10000之间的数字！");
                     }
-                    else if (op.Is(CondOperator.GreaterThan, CondOperator.GreaterOrEqual, CondOperator.LessThan, CondOperator.LessOrEqual)
+                    else if (op.Is(CondOperator.大于, CondOperator.大于等于, CondOperator.小于, CondOperator.小于等于)
                         && string.IsNullOrEmpty(fc.Value1))
                         throw new Exception(isSinglePh ? "必须输入搜索关键字。" : Fields.getField(t.ID, fc.FieldName) + " 条件未输入！");
                     if (fc.DataType == DataType.Numeric)
                     {
                         if (!Data.IsValidDecimal(op, fc.Value1))
                             throw new Exception(isSinglePh ? "只能输入数字！" : Fields.getField(t.ID, fc.FieldName) + " 条件只能输入数字！");
-                        if (op == CondOperator.Between && !Data.IsValidDecimal(op, fc.Value2))
+                        if (op == CondOperator.介于 && !Data.IsValidDecimal(op, fc.Value2))
                             throw new Exception(isSinglePh ? "只能输入数字！" : Fields.getField(t.ID, fc.FieldName) + " 条件只能输入数字！");
                     }
                     else if (fc.DataType == DataType.DateTime)
                     {
                         if (!Data.IsValidDatetime(op, fc.Value1))
                             throw new Exception(isSinglePh ? "只能输入日期时间值！" : Fields.getField(t.ID, fc.FieldName) + " 条件只能输入日期时间值！");
-                        if (op == CondOperator.Between && !Data.IsValidDatetime(op, fc.Value2))
+                        if (op == CondOperator.介于 && !Data.IsValidDatetime(op, fc.Value2))
                             throw new Exception(isSinglePh ? "只能输入日期时间值！" : Fields.getField(t.ID, fc.FieldName) + " 条件只能输入日期时间值！");
                     }
-                    if (fc.DataType != DataType.Numeric && fc.DataType != DataType.DateTime && op == CondOperator.Between)
+                    if (fc.DataType != DataType.Numeric && fc.DataType != DataType.DateTime && op == CondOperator.介于)
                         if (fc.Value1 == "" || fc.Value2 == "")
                             throw new Exception(isSinglePh ? "请完整输入条件！" : Fields.getField(t.ID, fc.FieldName) + " 条件输入不完整！");
                 }
@@ -2127,7 +2127,7 @@ namespace velleno
                 setting.Filters.Add(fl);
                 setting.Fresh = true;
             }
-            else setting = new getData_setting(GettingDataWay.ByFilter, fl);
+            else setting = new getData_setting(GettingDataWay.Filter, fl);
             ConsiderLimit(setting);
             setting.SortSetting = ss;
             setting.PageSize = pageSize;
@@ -2142,7 +2142,7 @@ namespace velleno
         {
             var templetid = int.Parse(tarTemplets.SelectedValue);
             List<Field> list = Fields.getFields(templetid, true, true);
-            list = list.FindAll(@field => @field.DataType == DataType.Reference || (@field.DataType == DataType.Text && !@field.EnEditor) || @field.DataType == DataType.SpecialText || @field.DataType == DataType.Timing);
+            list = list.FindAll(@field => @field.DataType == DataType.Query || (@field.DataType == DataType.Text && !@field.EnEditor) || @field.DataType == DataType.SpecialText || @field.DataType == DataType.Variable);
             int fid = int.Parse(curFieldId.Value);
             Field f = Fields.getFieldById(fid);
             if (f.AutoComplete != null && f.AutoComplete.Value.TempletTable == (string)(Templets.getAttribute(templetid, "TableName")))
@@ -2181,10 +2181,10 @@ namespace velleno
             }
             Records list = Data.ToRecords(templetid, Data.GetObjIndexes(fid, templetid, ftempletid, indexlist));
             if (list.Ids.Count == 0) throw new Exception("没有任何相关数据！");
-            var rs = new getData_setting(GettingDataWay.ByKeys, list);
+            var rs = new getData_setting(GettingDataWay.Indexes, list);
             rs.Description = "关联数据";
             Data.CacheObjIndexes(list.ToIndexes(), rs);
-            ui.ToViewPage(DataViews.Views);
+            ui.ToViewPage(DataViews.Overview);
         }
 
         /// <summary>
@@ -2210,7 +2210,7 @@ namespace velleno
                     ListItem li = fs.Items.FindByValue(f.FieldName);
                     if (li != null && li.Selected)
                     {
-                        string fn = f.DataType == DataType.SecurityCodes ? f.FieldName : f.ID.ToString();
+                        string fn = f.DataType == DataType.Attribute ? f.FieldName : f.ID.ToString();
                         Field realField = Fields.getRealField(f);
                         DataType dataType = realField.DataType;
                         DbType dbType = Fields.getDbtype(f);
@@ -2218,12 +2218,12 @@ namespace velleno
                         li2.ID = "li_" + fn;//FindControl特殊字段查找问题
                         CheckBox cb = new CheckBox();
                         cb.ID = "cb_" + fn;
-                        if (f.DataType == DataType.SecurityCodes)
+                        if (f.DataType == DataType.Attribute)
                             cb.Text = "<span class='gray'>" + f.Name.Trim('[', ']') + "：</span>";
                         else cb.Text = Util.TrimStr(f.Name, (dbType.Is(DbType.DateTime, DbType.Decimal) ? 8 : 20)) + "：";
                         li2.Controls.Add(cb);
-                        if (dataType == DataType.Options ||
-                            dataType == DataType.MChoice)
+                        if (dataType == DataType.SingleList ||
+                            dataType == DataType.MultipleList)
                         {
                             DropDownList ddl = new DropDownList();
                             ddl.ID = "ddl_" + fn;
@@ -2251,7 +2251,7 @@ namespace velleno
                         {
                             TextBox tbb = new TextBox();
                             tbb.ID = "tb1_" + fn;
-                            string acfid = fn == ui.AttrName(BaseAttribute.SecretLevel) ? fn : f.TempletId + "|" + fn;
+                            string acfid = fn == ui.AttrName(BaseAttribute.SecLevel) ? fn : f.TempletId + "|" + fn;
                             tbb.Attributes["acfid"] = acfid;
                             tbb.Attributes["enchars"] = "numeric({allow:'+-.'})";
                             li2.Controls.Add(tbb);
@@ -2311,7 +2311,7 @@ namespace velleno
             {
                 int pageSize = setting.PageSize;
                 SortSetting ss = setting.SortSetting ?? t.ViewSetting.DefaultSort;
-                setting = new getData_setting(GettingDataWay.FromAll, t.ID);
+                setting = new getData_setting(GettingDataWay.Templet, t.ID);
                 setting.Filters = new List<Filter>() { filter };
                 setting.SortSetting = ss;
                 setting.PageSize = pageSize;
@@ -2350,7 +2350,7 @@ namespace velleno
             SortSetting sorting = setting.SortSetting ?? t.ViewSetting.DefaultSort;
             if (string.IsNullOrEmpty(args))
             {
-                setting = new getData_setting(GettingDataWay.FromAll, t.ID);
+                setting = new getData_setting(GettingDataWay.Templet, t.ID);
                 setting.SortSetting = sorting;
                 setting.Description = t.Name;
             }
@@ -2361,7 +2361,7 @@ namespace velleno
                 if (list.Count > 0)
                 {
                     var recs = new Records(t.ID, list);
-                    setting = new getData_setting(GettingDataWay.ByKeys, recs);
+                    setting = new getData_setting(GettingDataWay.Indexes, recs);
                     setting.SortSetting = sorting;
                     setting.Description = t.Name;
                     Data.CacheObjIndexes(recs.ToIndexes(), setting);
@@ -2376,23 +2376,23 @@ namespace velleno
                     Filter filter = new Filter();
                     filter.TempletID = t.ID;
                     FilterCondition limitDateFC = new FilterCondition();
-                    limitDateFC.FieldName = ui.AttrName(BaseAttribute.LastMdfDate);
-                    limitDateFC.Operator = CondOperator.GreaterThan;
+                    limitDateFC.FieldName = ui.AttrName(BaseAttribute.LastModified);
+                    limitDateFC.Operator = CondOperator.大于;
                     limitDateFC.Value1 = new DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day).AddSeconds(-1).ToString();
                     filter.Filters.Add(limitDateFC);
-                    setting = new getData_setting(GettingDataWay.ByFilter, filter);
+                    setting = new getData_setting(GettingDataWay.Filter, filter);
                     setting.SortSetting = sorting;
                     setting.Description = "今天更新的《" + t.Name + "》";
                 }
                 else if (args == "_Last")
                 {
-                    setting = new getData_setting(GettingDataWay.FromAll, t.ID);
+                    setting = new getData_setting(GettingDataWay.Templet, t.ID);
                     setting.SortSetting = new SortSetting(SortAccording.ID, "ID", SortDirection.Descending);
                     setting.Description = "最近添加的《" + t.Name + "》";
                 }
                 else if (args == "_All")
                 {
-                    setting = new getData_setting(GettingDataWay.FromAll, t.ID);
+                    setting = new getData_setting(GettingDataWay.Templet, t.ID);
                     setting.SortSetting = sorting;
                     setting.Description = t.Name;
                 }
@@ -2402,17 +2402,17 @@ namespace velleno
                     filter.TempletID = t.ID;
                     FilterCondition limitDateFC = new FilterCondition();
                     limitDateFC.FieldName = ui.AttrName(BaseAttribute.Builder);
-                    limitDateFC.Operator = CondOperator.EqualsTo;
+                    limitDateFC.Operator = CondOperator.等于;
                     limitDateFC.Value1 = Util.getUserName();
                     filter.Filters.Add(limitDateFC);
-                    setting = new getData_setting(GettingDataWay.ByFilter, filter);
+                    setting = new getData_setting(GettingDataWay.Filter, filter);
                     setting.SortSetting = sorting;
                     setting.Description = "我添加的《" + t.Name + "》";
                 }
                 else
                 {
                     clientSelector = "#navbox";
-                    setting = new getData_setting(GettingDataWay.FromAll, t.ID);
+                    setting = new getData_setting(GettingDataWay.Templet, t.ID);
                     if (Util.Have(t.Filters))
                     {
                         setting.Filters = new List<Filter>();
@@ -2432,7 +2432,7 @@ namespace velleno
             setting.PageSize = pageSize;
             setting.PageIndex = 0;
             Items["UpdateFooter"] = true;
-            if (tp.MainPower != OperatePower.FullControl && !ts.LayoutChangable)
+            if (tp.MainPower != OperatePower.All && !ts.LayoutChangable)
             {
                 //非管理人员不能更改版式时 直接按照当前的默认版式浏览
                 var cy = ui.GetDefaultLayout(ts.DefaultLayoutRules, ts.DefaultLayout);
@@ -2514,33 +2514,33 @@ namespace velleno
                     TextBox value2 = (TextBox)li.FindControl("tb2_" + controlId);
                     fc.Value1 = value1.Text.Trim();
                     fc.Value2 = value2.Text.Trim();
-                    if (fc.Value1 == "" && fc.Value2 == "") fc.Operator = CondOperator.EqualsTo;
-                    else fc.Operator = CondOperator.Between;
+                    if (fc.Value1 == "" && fc.Value2 == "") fc.Operator = CondOperator.等于;
+                    else fc.Operator = CondOperator.介于;
                     break;
                 case DbType.Boolean:
-                    fc.Operator = CondOperator.EqualsTo;
+                    fc.Operator = CondOperator.等于;
                     var rbl = (RadioButtonList)li.FindControl("rbl_" + controlId);
                     fc.BoolValue = Boolean.Parse(rbl.SelectedValue);
                     break;
                 default:
                     switch (Fields.getDataType(field))
                     {
-                        case DataType.Options:
-                            fc.Operator = CondOperator.EqualsTo;
+                        case DataType.SingleList:
+                            fc.Operator = CondOperator.等于;
                             var ddl = (DropDownList)li.FindControl("ddl_" + controlId);
                             fc.Value1 = ddl.SelectedValue;
                             break;
-                        case DataType.MChoice:
+                        case DataType.MultipleList:
                             ddl = (DropDownList)li.FindControl("ddl_" + controlId);
                             fc.Value1 = ddl.SelectedValue;
-                            if (string.IsNullOrEmpty(fc.Value1)) fc.Operator = CondOperator.EqualsTo;
-                            else fc.Operator = CondOperator.Contains;
+                            if (string.IsNullOrEmpty(fc.Value1)) fc.Operator = CondOperator.等于;
+                            else fc.Operator = CondOperator.包含;
                             break;
                         default:
                             TextBox value = (TextBox)li.FindControl("tb_" + controlId);
                             fc.Value1 = value.Text.Trim();
-                            if (fc.Value1 == "") fc.Operator = CondOperator.EqualsTo;
-                            else fc.Operator = CondOperator.Contains;
+                            if (fc.Value1 == "") fc.Operator = CondOperator.等于;
+                            else fc.Operator = CondOperator.包含;
                             break;
                     }
                     break;
@@ -2753,7 +2753,7 @@ namespace velleno
             {
                 //必须用if防止fieldToUpdate=-1
                 if (fieldToUpdate > 0) f = Fields.getFieldById(fieldToUpdate);
-                else if (fieldToUpdate == 0) f = Fields.getField(t.ID, ui.AttrName(BaseAttribute.SecretLevel));
+                else if (fieldToUpdate == 0) f = Fields.getField(t.ID, ui.AttrName(BaseAttribute.SecLevel));
                 if (updateValue == 0 || fieldToUpdate == 0)
                 {
                     switch (f.DataType)
@@ -2790,11 +2790,11 @@ namespace velleno
                                 val = dt;
                             }
                             break;
-                        case DataType.Options:
+                        case DataType.SingleList:
                             if (f.Options.Count > 5) val = _ddl.SelectedValue;
                             else val = _rbl.SelectedValue;
                             break;
-                        case DataType.MChoice:
+                        case DataType.MultipleList:
                             data = "|";
                             foreach (ListItem li in _cbl.Items)
                                 if (li.Selected) data = data + li.Value + "|";
@@ -2808,7 +2808,7 @@ namespace velleno
                         case DataType.File:
                             val = Request.Form[postEventArgumentID];
                             break;
-                        case DataType.Hyperlink:
+                        case DataType.HyperLink:
                             string text = _tbText.Text.Trim();
                             string url = _tbUrl.Text.Trim();
                             text = Util.ReplaceUnprintableChars(text);
@@ -2821,10 +2821,10 @@ namespace velleno
                             ui.ValidateSpecialText(data, (SpecialTexts)f.Argument, f.Name, f.AllowNull);
                             val = data;
                             break;
-                        case DataType.SecurityCodes:
+                        case DataType.Attribute:
                             val = byte.Parse(_ddl.SelectedValue);
                             break;
-                        case DataType.Timing:
+                        case DataType.Variable:
                             data = _tb.Text.Trim();
                             if (string.IsNullOrEmpty(data)) throw new Exception("该字段必须输入一个值！");
                             VarSetting vs = (VarSetting)f.Argument;
@@ -2833,10 +2833,10 @@ namespace velleno
                                 case Variable.UserName:
                                     if (Users.getUserInfo(data, false).ID <= 0) throw new Exception("\"" + data + "\"不是一个有效的用户名！");
                                     break;
-                                case Variable.RealName:
+                                case Variable.UserRealName:
                                     if (Users.getUserInfo(data, true).ID <= 0) throw new Exception("\"" + data + "\"不是一个有效的用户名或用户实名！");
                                     break;
-                                case Variable.IPAddress:
+                                case Variable.UserIP:
                                     if (!Util.RegexValidate(Util.ValidateType.IP, data)) throw new Exception("\"" + data + "\"不是一个有效的IP地址！");
                                     break;
                                 case Variable.Now:
@@ -2902,7 +2902,7 @@ namespace velleno
                 var ids = curObjItemId.Value;
                 List<int> id = Util.getInts(ids);
                 if (id.Count == 0) throw new Exception("当前没有选择任何记录！");
-                reader = new getData_setting(GettingDataWay.ByKeys, new Records(tid, id), setting.SortSetting, true, int.MaxValue);
+                reader = new getData_setting(GettingDataWay.Indexes, new Records(tid, id), setting.SortSetting, true, int.MaxValue);
             }
             MembershipUser curUser = Membership.GetUser();
             var cemail = curUser == null ? null : curUser.Email;
@@ -2954,7 +2954,7 @@ namespace velleno
                 var ids = curObjItemId.Value;
                 List<int> id = Util.getInts(ids);
                 if (id.Count == 0) throw new Exception("当前没有选择任何记录！");
-                reader = new getData_setting(GettingDataWay.ByKeys, new Records(tid, id), setting.SortSetting, true, int.MaxValue);
+                reader = new getData_setting(GettingDataWay.Indexes, new Records(tid, id), setting.SortSetting, true, int.MaxValue);
             }
             if (Regs.HasFieldCode.IsMatch(content))
             {
@@ -3001,7 +3001,7 @@ namespace velleno
             url += "&layout=";
             var sb = new StringBuilder();
             string curLayoutName = ViewState["curLayoutName"] as string;
-            if (tp.MainPower == OperatePower.FullControl)
+            if (tp.MainPower == OperatePower.All)
             {
                 if (!string.IsNullOrEmpty(curLayoutName))
                     sb.Append("<a href=\"#\" onclick=\"return toSave();\" title=\"保存当前版式\">保存");
@@ -3010,7 +3010,7 @@ namespace velleno
             }
             if (ts.Layouts != null && ts.Layouts.Count > 0)
             {
-                if (tp.MainPower == OperatePower.FullControl)
+                if (tp.MainPower == OperatePower.All)
                     sb.AppendLine("<div></div>");
                 foreach (var l in ts.Layouts)
                 {
@@ -3080,7 +3080,7 @@ namespace velleno
 
         protected void SaveRule(object sender, EventArgs e)
         {
-            if (tp.MainPower != OperatePower.FullControl)
+            if (tp.MainPower != OperatePower.All)
                 throw new Exception("没有权限！");
             string id = ViewState["RuleID"] as string;
             bool n = string.IsNullOrEmpty(id);
@@ -3203,7 +3203,7 @@ namespace velleno
                 if (l == null) throw new Exception("未找到名为“" + strName + "”的版式！");
             }
             l.Fields = makeLayoutDict(strLayout);
-            l.TableStyle = isNewStyle ? TableStyle.Half : TableStyle.OneLine;
+            l.TableStyle = isNewStyle ? TableStyle.HorizontalGrid : TableStyle.BothGrid;
             l.ShowOverflow = showOverflow;
             l.ShowFilter = cbf.Checked;
             l.SearchLayout = searchLayout;
@@ -3214,7 +3214,7 @@ namespace velleno
             ComputeFunction? c = null;
             if (stats.SelectedValue != "Field") c = (ComputeFunction)Enum.Parse(typeof(ComputeFunction), stats.SelectedValue);
             l.FooterFunction = c;
-            l.ShowThumbs = ShowThumbs() == PhotoDisplay.None ? false : true;
+            l.ShowThumbs = ShowThumbs() == PhotoDisplay.Link ? false : true;
 
             frag = "版式保存成功！";
             if (isSaveas)
@@ -3260,7 +3260,7 @@ namespace velleno
                                 fl.Filters.Add(new FilterCondition()
                                 {
                                     FieldName = field.FieldName,
-                                    Operator = CondOperator.Between,
+                                    Operator = CondOperator.介于,
                                     Value1 = val.Substring(0, m.Index),
                                     Value2 = val.Substring(m.Index + m.Length)
                                 });
@@ -3269,14 +3269,14 @@ namespace velleno
                                 fl.Filters.Add(new FilterCondition()
                                 {
                                     FieldName = field.FieldName,
-                                    Operator = CondOperator.GreaterOrEqual,
+                                    Operator = CondOperator.大于等于,
                                     Value1 = val.Substring(0, m.Index)
                                 });
                                 fl.LogicOperators.Add(LogicOperator.And);
                                 fl.Filters.Add(new FilterCondition()
                                 {
                                     FieldName = field.FieldName,
-                                    Operator = CondOperator.LessThan,
+                                    Operator = CondOperator.小于,
                                     Value1 = val.Substring(m.Index + m.Length)
                                 });
                             }
@@ -3285,14 +3285,14 @@ namespace velleno
                             fl.Filters.Add(new FilterCondition()
                             {
                                 FieldName = field.FieldName,
-                                Operator = field.DataType == DataType.MChoice ? CondOperator.Contains : CondOperator.EqualsTo,
+                                Operator = field.DataType == DataType.MultipleList ? CondOperator.包含 : CondOperator.等于,
                                 Value1 = val
                             });
                         fl.LogicOperators.Add(LogicOperator.And);
                     }
                 }
             }
-            var reader = new getData_setting(GettingDataWay.ByFilter, fl);
+            var reader = new getData_setting(GettingDataWay.Filter, fl);
             reader.Description = t.Name;
             reader.SortSetting = setting.SortSetting;
             reader.PageSize = setting.PageSize;
@@ -3327,7 +3327,7 @@ namespace velleno
                     dataNav(argValue);
                     break;
                 case "switchThumb":
-                    ViewState["ShowThumbs"] = ShowThumbs() == PhotoDisplay.ImageSmall ? false : true;
+                    ViewState["ShowThumbs"] = ShowThumbs() == PhotoDisplay.Photo ? false : true;
                     Items["UpdateFooter"] = true;
                     showObjItems();
                     UpdatePagerBar(null, null);
@@ -3478,7 +3478,7 @@ namespace velleno
                 {
                     List<int> indexes = Util.getInts(target);
                     if (indexes.Count == 0) throw new Exception("当前没有选择任何记录！");
-                    reader = new getData_setting(GettingDataWay.ByKeys, new Records(t.ID, indexes), setting.SortSetting, true, int.MaxValue);
+                    reader = new getData_setting(GettingDataWay.Indexes, new Records(t.ID, indexes), setting.SortSetting, true, int.MaxValue);
                 }
                 var file = ExcelHelper.TemplatedExport(dt, t, reader);
                 ScriptManager.RegisterStartupScript(this, GetType(), Util.RanCode(4), "down('" + file.Name + "',null,'TempData');", true);
@@ -3514,14 +3514,14 @@ namespace velleno
                 var recno = temp[1];
                 var idlist = Util.getInts(recno);
                 if (idlist.Count == 0) throw new Exception("当前未选择任何记录！");
-                reader = new getData_setting(GettingDataWay.ByKeys, new Records(t.ID, idlist), setting.SortSetting, true, int.MaxValue);
+                reader = new getData_setting(GettingDataWay.Indexes, new Records(t.ID, idlist), setting.SortSetting, true, int.MaxValue);
             }
             else if (rbSelected.Checked)
             {
                 var ids = curObjItemId.Value;
                 List<int> id = Util.getInts(ids);
                 if (id.Count == 0) throw new Exception("当前未选择任何记录！");
-                reader = new getData_setting(GettingDataWay.ByKeys, new Records(t.ID, id), setting.SortSetting, true, int.MaxValue);
+                reader = new getData_setting(GettingDataWay.Indexes, new Records(t.ID, id), setting.SortSetting, true, int.MaxValue);
             }
             //else 按当前设定的条件结转
             var co = t.Carryovers.Find(c => c.ID == coid);
@@ -3563,8 +3563,8 @@ namespace velleno
                 if (report == null) return "未找到报表\"" + reportName + "\"";
                 var filterName = t.ViewSetting.TableSetting.NavFilter;
                 getData_setting reader;
-                if (string.IsNullOrEmpty(filterName)) reader = new getData_setting(GettingDataWay.FromAll, tid);
-                else reader = new getData_setting(GettingDataWay.ByFilter, t.Filters.Find(x => x.Name == filterName));
+                if (string.IsNullOrEmpty(filterName)) reader = new getData_setting(GettingDataWay.Templet, tid);
+                else reader = new getData_setting(GettingDataWay.Filter, t.Filters.Find(x => x.Name == filterName));
                 report = Util.FullClone(report);
                 report.ShowDetail = false;
                 report.ShowCount = false;
@@ -3606,7 +3606,7 @@ namespace velleno
                     if (val is GroupInfo)
                     {
                         var dgv = (GroupInfo)val;
-                        var handle = dgv.Location == ItemLocation.EndIncluded ? "{=}" : "{-}";
+                        var handle = dgv.Location == ItemLocation.Last ? "{=}" : "{-}";
                         text = Util.AsText(dgv.StartValue) + handle + Util.AsText(dgv.EndValue);
                     }
                     else text = Util.AsText(val);

@@ -21,7 +21,7 @@ namespace velleno
             this.contentLen.Text = f.ContentLen < 1 ? "" : f.ContentLen.ToString();
             this.defaultVal.Text = f.DefaultVal;
 
-            if (f.DataType ==  DataType.Date)
+            if (f.DataType ==  DataType.DateTime)
                 ddlDateTimeType.SelectedValue = f.DateTimeType.ToString();
             else if (f.DataType == DataType.SpecialText)
             {
@@ -93,7 +93,7 @@ namespace velleno
                 RadioButton rb;
                 switch (l.Target)
                 {
-                    case InnerLinkTarget.模板:
+                    case InnerLinkTarget.QueryResults:
                         rb = rbTarget1;
                         try
                         {
@@ -307,7 +307,7 @@ namespace velleno
                     rbResult1_Ac.Checked = rbResult2_Ac.Checked = rbResult3_Ac.Checked = false;
                     switch (ac.ResultMode)
                     {
-                        case QueryResultMode.数据记录:
+                        case QueryResultMode.Top1:
                             rbResult1_Ac.Checked = true;
                             TrySetValue(ddlResultSortFields_Ac, ac.SortField);
                             ddlSortDirection_Ac.SelectedValue = ac.SortDirection.ToString();
@@ -317,13 +317,13 @@ namespace velleno
 
                             TrySetValue(ddlResultFields1_Ac, ac.FieldName);
                             break;
-                        case QueryResultMode.数据统计:
+                        case QueryResultMode.Statistics:
                             rbResult2_Ac.Checked = true;
                             TrySetValue(ddlResultFields2_Ac, ac.FieldName);
                             setComputeFuns(ddlResultFields2_Ac, null);
                             TrySetValue(ddlCompute_Ac, ac.ComputeFunction.ToString());
                             break;
-                        case QueryResultMode.数量:
+                        case QueryResultMode.Count:
                             rbResult3_Ac.Checked = true;
                             break;
                     }
@@ -358,8 +358,8 @@ namespace velleno
             this.newItem.Text = "";
 
             NumberFormat nf;
-            if (f.DataType == DataType.Int
-                || (f.DataType == DataType.公式函数字段 && (DbType)f.Argument == DbType.Double))
+            if (f.DataType == DataType.Numeric
+                || (f.DataType == DataType.Formula && (DbType)f.Argument == DbType.Double))
                 nf = f.NumberFormat;
             else
                 nf = new NumberFormat();
@@ -377,12 +377,12 @@ namespace velleno
             cbCustom.Checked = nf.SpecialFormat == NumSpecialFormat.Custom;
             tbCustom.Text = nf.CustomFormat;
 
-            if (f.DataType == DataType.公式函数字段)
+            if (f.DataType == DataType.Formula)
             {
                 formula.Text = Regex.Replace(f.Formula, @"\[(?<fn>\w+)\]", m =>
                     {
                         Field t = Fields.getField(f.TempletId, m.Groups["fn"].Value);
-                        return t != null ? "[" + (t.DataType == DataType.BaseAttribute ? t.FieldName : t.ID.ToString()) + "]" : m.Value;
+                        return t != null ? "[" + (t.DataType == DataType.Attribute ? t.FieldName : t.ID.ToString()) + "]" : m.Value;
                     });
                 setSelectedItem(ddlValueType, ((DbType)f.Argument).ToString());
                 ValueTypeChanged(null, null);
@@ -392,9 +392,9 @@ namespace velleno
                 formula.Text = "";
 
             tbReg.Text = tbReg.Text = "";
-            if (f.DataType == DataType.单行文本)
+            if (f.DataType == DataType.Text)
                 tbReg.Text = f.Regex;
-            else if (f.DataType == DataType.Int)
+            else if (f.DataType == DataType.Numeric)
                 tbReg.Text = f.Regex;
 
             tbNote.Text = f.Note;
@@ -404,33 +404,33 @@ namespace velleno
         {
             DataType type = (DataType)Enum.Parse(typeof(DataType), dataType.SelectedItem.Value, true);
             ui.SetVisible(type == DataType.Variable, ddlVars, tr_enUpdate);
-            this.ddlUnitLevel.Visible = type == DataType.Variable && ddlVars.SelectedValue == Variable.当前机构.ToString();
-            tr_options.Visible = (type == DataType.CheckList || type == DataType.RadioList);
-            tr_enEditor.Visible = type == DataType.单行文本;
+            this.ddlUnitLevel.Visible = type == DataType.Variable && ddlVars.SelectedValue == Variable.UserUnit.ToString();
+            tr_options.Visible = (type == DataType.MultipleList || type == DataType.SingleList);
+            tr_enEditor.Visible = type == DataType.Text;
             setMutex(enEditor, null);
-            ui.SetVisible(type == DataType.单行文本, tr_contentLen, tr_regex_text);
-            tr_regex_text.Visible = type == DataType.Int;
-            tr_note.Visible = type != DataType.Query && type != DataType.公式函数字段 && type != DataType.AutoNumber && type != DataType.Variable;
+            ui.SetVisible(type == DataType.Text, tr_contentLen, tr_regex_text);
+            tr_regex_text.Visible = type == DataType.Numeric;
+            tr_note.Visible = type != DataType.Query && type != DataType.Formula && type != DataType.AutoNumber && type != DataType.Variable;
 
-            tr_autoComplete.Visible = (type == DataType.单行文本 
-                                        || type == DataType.Int 
-                                        || type == DataType.Date
+            tr_autoComplete.Visible = (type == DataType.Text 
+                                        || type == DataType.Numeric 
+                                        || type == DataType.DateTime
                                         || type == DataType.SpecialText && ddlSubType.SelectedValue != SpecialText.IDCard.ToString());
-            tr_allowNull.Visible = type != DataType.YesOrNo && type != DataType.公式函数字段 && type != DataType.Query && type != DataType.AutoNumber && type != DataType.Variable;
-            tr_allowRepeat.Visible = type == DataType.单行文本 || type == DataType.Int || type == DataType.Date || type == DataType.RadioList || type == DataType.SpecialText || type == DataType.Variable;
-            tr_defaultVal.Visible = type != DataType.File && type != DataType.Image && type != DataType.公式函数字段 && type != DataType.Query && type != DataType.AutoNumber && type != DataType.SpecialText && type != DataType.Variable;                            
-            tr_innerLink.Visible = type != DataType.LongText && type != DataType.Image
+            tr_allowNull.Visible = type != DataType.YesNo && type != DataType.Formula && type != DataType.Query && type != DataType.AutoNumber && type != DataType.Variable;
+            tr_allowRepeat.Visible = type == DataType.Text || type == DataType.Numeric || type == DataType.DateTime || type == DataType.SingleList || type == DataType.SpecialText || type == DataType.Variable;
+            tr_defaultVal.Visible = type != DataType.File && type != DataType.Photo && type != DataType.Formula && type != DataType.Query && type != DataType.AutoNumber && type != DataType.SpecialText && type != DataType.Variable;                            
+            tr_innerLink.Visible = type != DataType.SpecialText && type != DataType.Photo
                 && type != DataType.File
                 && type != DataType.SpecialText
-                && !(type == DataType.单行文本 && enEditor.Checked);
+                && !(type == DataType.Text && enEditor.Checked);
             
-            ui.SetVisible(type == DataType.公式函数字段, tr_formula, tr_valueType);
-            tr_DateTimeType.Visible = type == DataType.Date || ((type == DataType.公式函数字段) && ddlValueType.SelectedValue == DbType.DateTime.ToString());       
+            ui.SetVisible(type == DataType.Formula, tr_formula, tr_valueType);
+            tr_DateTimeType.Visible = type == DataType.DateTime || ((type == DataType.Formula) && ddlValueType.SelectedValue == DbType.DateTime.ToString());       
             tr_query.Visible = type == DataType.Query;
             ddlSubType.Visible = type == DataType.SpecialText;
             tr_autoNumber.Visible = type == DataType.AutoNumber;
 
-            if (type == DataType.公式函数字段)
+            if (type == DataType.Formula)
                 BindComputableItems();
             else if (type == DataType.Query)
             {
@@ -439,10 +439,10 @@ namespace velleno
                 InitQueryControls(f);
             }
 
-            tr_numformat.Visible = type == DataType.Int || 
-            (type == DataType.公式函数字段 && ddlValueType.SelectedValue==DbType.Double.ToString());
+            tr_numformat.Visible = type == DataType.Numeric || 
+            (type == DataType.Formula && ddlValueType.SelectedValue==DbType.Double.ToString());
 
-            if ((type == DataType.Query || type == DataType.公式函数字段) && ui.AllowPopHelp(type.ToString()))
+            if ((type == DataType.Query || type == DataType.Formula) && ui.AllowPopHelp(type.ToString()))
             {
                 pop.RegisterScript("ShowPopHelp('" + type.ToString() + "',1000);");
             }
@@ -460,7 +460,7 @@ namespace velleno
 
             DataType dataType = (DataType)Enum.Parse(typeof(DataType), this.dataType.SelectedItem.Value);
             tr_innerLink.Visible = dataType != DataType.Photo && dataType != DataType.File && dataType != DataType.SpecialText
-                && !(dataType == DataType.单行文本 && enEditor.Checked);
+                && !(dataType == DataType.Text && enEditor.Checked);
             if (!tr_innerLink.Visible)
             {
                 linkTo.Checked = false;

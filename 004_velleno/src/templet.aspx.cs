@@ -30,7 +30,7 @@ namespace velleno
                 if ((Sys.DesignProtector != null && Sys.DesignProtector.Enabled
                     && Sys.DesignProtector.Protected.Contains(t.TableName)
                     && Session["ProtectValidated"] == null)
-                    || Power.getTempletPower(t.ID).MainPower != OperatePower.ReadWrite)
+                    || Power.getTempletPower(t.ID).MainPower != OperatePower.All)
                     ToShowMsg(ui.getNoRightMsg());
             }
 
@@ -48,7 +48,7 @@ namespace velleno
                     return;
                 }
 
-                if (Power.getTempletPower(t.ID).MainPower != OperatePower.ReadWrite) ToShowMsg(ui.getNoRightMsg());
+                if (Power.getTempletPower(t.ID).MainPower != OperatePower.All) ToShowMsg(ui.getNoRightMsg());
 
                 Page.Title = t.Name;
 
@@ -82,26 +82,26 @@ namespace velleno
                 #region 时间格式
                 DateTime now = DateTime.Now;
                 foreach (DateTimeType type in new DateTimeType[] { DateTimeType.yyyy年MM月dd日, DateTimeType.yyyy年MM月, DateTimeType.MM月dd日,
-                    DateTimeType.HH时mm分ss秒, DateTimeType.HH时mm分, DateTimeType.default_, DateTimeType.ahh时mm分ss秒, DateTimeType.ahh时mm分 })
+                    DateTimeType.HH时mm分ss秒, DateTimeType.HH时mm分, DateTimeType.DateTime, DateTimeType.ahh时mm分ss秒, DateTimeType.ahh时mm分 })
                     ddlDateTimeType.Items.Add(new ListItem(now.ToString(Time.getDisplayFormat(type)), type.ToString()));
-                ddlDateTimeType.SelectedValue = DateTimeType.default_.ToString();
+                ddlDateTimeType.SelectedValue = DateTimeType.DateTime.ToString();
                 #endregion
 
                 RptFieldsBind();
 
                 ui.BindDataTypeList(dataType);
-                ListItem li = dataType.Items.FindByValue(DataType.引用父记录的值.ToString());
+                ListItem li = dataType.Items.FindByValue(DataType.Query.ToString());
                 if (li != null) dataType.Items.Remove(li);
 
                 #region 变量
-                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.当前用户), Variable.当前用户.ToString()));
-                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.当前用户姓名), Variable.当前用户姓名.ToString()));
-                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.当前机构), Variable.当前机构.ToString()));
-                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.当前日期), Variable.当前日期.ToString()));
-                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.用户属性1), Variable.用户属性1.ToString()));
-                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.用户属性2), Variable.用户属性2.ToString()));
-                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.用户属性3), Variable.用户属性3.ToString()));
-                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.当前时间), Variable.当前时间.ToString()));
+                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserName), Variable.UserName.ToString()));
+                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserRealName), Variable.UserRealName.ToString()));
+                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserUnit), Variable.UserUnit.ToString()));
+                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.Now), Variable.Now.ToString()));
+                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserAttr1), Variable.UserAttr1.ToString()));
+                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserAttr2), Variable.UserAttr2.ToString()));
+                if (!string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserAttr3), Variable.UserAttr3.ToString()));
+                ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.Now), Variable.Now.ToString()));
 
                 ddlUnitLevel.Items.Add(new ListItem("直属机构", ""));
                 var us = Sys.WorkFlow.UnitLevels;
@@ -112,13 +112,13 @@ namespace velleno
                 #endregion
 
                 #region 编号
-                ddlLoop.Items.Add(new ListItem("无", NumberPeriod.永久顺序号.ToString()));
-                ddlLoop.Items.Add(new ListItem("日", NumberPeriod.每日顺序号.ToString()));
-                ddlLoop.Items.Add(new ListItem("月", NumberPeriod.每月顺序号.ToString()));
-                ddlLoop.Items.Add(new ListItem("年", NumberPeriod.每年顺序号.ToString()));
+                ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
+                ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
+                ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
+                ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
                 #endregion
 
-                List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.读取, null);
+                List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.Read, null);
                 foreach (DropDownList ddl in new DropDownList[] { ddlLinkTemplets, acTemplets })
                 {
                     ddl.DataSource = ts;
@@ -199,17 +199,17 @@ namespace velleno
         {
             List<Field> fs = Fields.getFields(tid, false);
             fs.RemoveAll(f =>
-                    f.DataType == DataType.备注文本
-                    || (f.DataType == DataType.单行文本 && f.ContentLen > 255)
-                    || f.DataType == DataType.选择列表
-                    || f.DataType == DataType.多选列表
-                    || f.DataType == DataType.是否字段
-                    || f.DataType == DataType.公式函数字段
-                    || f.DataType == DataType.图片字段
-                    || f.DataType == DataType.附件字段
-                    || f.DataType == DataType.签名字段
-                    || f.DataType == DataType.自定义特殊字段
-                    || f.DataType == DataType.系统变量);
+                    f.DataType == DataType.Text
+                    || (f.DataType == DataType.Text && f.ContentLen > 255)
+                    || f.DataType == DataType.SingleList
+                    || f.DataType == DataType.MultipleList
+                    || f.DataType == DataType.YesNo
+                    || f.DataType == DataType.Formula
+                    || f.DataType == DataType.Photo
+                    || f.DataType == DataType.File
+                    || f.DataType == DataType.Signature
+                    || f.DataType == DataType.SpecialText
+                    || f.DataType == DataType.Variable);
             BindDdls(fs, true, true, ddlTarFields, ddlTarFields3, ddlTarFields4, ddlTarFields5, ddlCurFields);
         }
 
@@ -217,7 +217,7 @@ namespace velleno
         {
             List<Field> fs = Fields.getFields(tid, false);
 
-            Fields.SortFields(fs, LayoutType.编辑版式);
+            Fields.SortFields(fs, LayoutType.MultiColEdit);
 
             rpt.DataSource = fs;
             rpt.DataBind();
@@ -429,7 +429,7 @@ namespace velleno
                         }
                     }
 
-                    if (templet.ID == tid && f.DataType == DataType.公式函数字段 && f.Formula.IndexOf("[" + fieldName + "]") > -1)
+                    if (templet.ID == tid && f.DataType == DataType.Formula && f.Formula.IndexOf("[" + fieldName + "]") > -1)
                         AddRefItem(dict, curTplName, "字段“" + f.Name + "”的公式");
 
 
@@ -465,13 +465,13 @@ namespace velleno
 
                         if (templet.ID == tid)
                         {
-                            if (innerLink.Target == InnerLinkTarget.模板 && innerLink.DynConditions != null
+                            if (innerLink.Target == InnerLinkTarget.QueryResults && innerLink.DynConditions != null
                                 && innerLink.DynConditions.Exists(cond => cond.TargetField == fieldName))
                             {
                                 if (curName != curTplName) AddRefItem(dict, curTplName, "字段“" + f.Name + "”的链接设置");
                                 else AddRefItem(dict, curTplName, "字段“" + f.Name + "”的链接设置");
                             }
-                            if (innerLink.Target == InnerLinkTarget.指定网址 && innerLink.ArgField == fieldName)
+                            if (innerLink.Target == InnerLinkTarget.Url && innerLink.ArgField == fieldName)
                             {
                                 AddRefItem(dict, curTplName, "字段“" + f.Name + "”的链接设置");
                             }
@@ -651,7 +651,7 @@ namespace velleno
 
         private void InitQueryControls(Field f)
         {
-            List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.读取, null);
+            List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.Read, null);
             ddlTemplets.DataSource = ts;
             ddlTemplets.DataTextField = "Name";
             ddlTemplets.DataValueField = "TableName";
@@ -749,21 +749,21 @@ namespace velleno
 
                     switch (f.Query.Value.ResultMode)
                     {
-                        case QueryResultMode.数据记录:
+                        case QueryResultMode.Top1:
                             rbResult1.Checked = true;
                             TrySetValue(ddlResultSortFields, f.Query.Value.SortField);
                             ddlSortDirection.SelectedValue = f.Query.Value.SortDirection.ToString();
                             TrySetValue(ddlResultFields1, f.Query.Value.SourceField);
                             break;
 
-                        case QueryResultMode.数据统计:
+                        case QueryResultMode.Statistics:
                             rbResult2.Checked = true;
                             TrySetValue(ddlResultFields2, f.Query.Value.SourceField);
                             setComputeFuns(null, null);
                             TrySetValue(ddlCompute, f.Query.Value.ComputeFunction.ToString());
                             break;
 
-                        case QueryResultMode.数量:
+                        case QueryResultMode.Count:
                             rbResult3.Checked = true;
                             break;
                     }
@@ -856,12 +856,12 @@ namespace velleno
                 int curfid = int.Parse(curFieldId.Value);
                 List<Field> ls = fs.FindAll(f =>
                     {
-                        if (f.ID == curfid || f.DataType == DataType.签名字段) return false;
+                        if (f.ID == curfid || f.DataType == DataType.Signature) return false;
                         if (Sys.IsAccess)
                         {
                             var tempField = Fields.getRealField(f);
 
-                            if (tempField.DataType == DataType.单行文本) return tempField.ContentLen <= 255 && tempField.ContentLen >= 1;
+                            if (tempField.DataType == DataType.Text) return tempField.ContentLen <= 255 && tempField.ContentLen >= 1;
                             else return true;
                         }
                         return true;
@@ -873,20 +873,20 @@ namespace velleno
                         {
                             var tempField = Fields.getRealField(f);
 
-                            return tempField.DataType == DataType.附件字段 || tempField.DataType == DataType.图片字段
-                                || tempField.DataType == DataType.备注文本 || tempField.DataType == DataType.单行文本 && tempField.EnEditor;
+                            return tempField.DataType == DataType.File || tempField.DataType == DataType.Photo
+                                || tempField.DataType == DataType.Text || tempField.DataType == DataType.Text && tempField.EnEditor;
                         }
                         catch { return true; }
                     });
                 BindDdls(ls, false, true, ddlSourceFields, ddlSourceFields3, ddlSourceFields4,
                         ddlSourceFields5, ddlSourceFields6, ddlResultSortFields);
-                Util.TrySetListValue(ddlResultSortFields, BaseAttribute.创建时.ToString());
+                Util.TrySetListValue(ddlResultSortFields, BaseAttribute.LastModified.ToString());
                 ls = fs.FindAll(f => f.ID != curfid && Util.Is(Fields.getDbtype(f), System.Data.DbType.DateTime, System.Data.DbType.Decimal));
                 BindDdls(ls, false, false, ddlResultFields2);
 
                 #region 过滤用源字段
                 fs = Fields.getFields(tid, false);
-                fs.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.签名字段 || f.ID == curfid);
+                fs.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.Signature || f.ID == curfid);
                 BindDdls(fs, false, true, ddlTargetFields, ddlTargetFields3, ddlTargetFields4, ddlTargetFields5, ddlTargetFields6);
                 #endregion
 
@@ -937,8 +937,8 @@ namespace velleno
 
         private void BindDdls(List<Field> fields, bool addEmptyItem, bool appendAttrs, params DropDownList[] ddls)
         {
-            Field f = fields.Find(field => field.DataType == DataType.自动编号);
-            if (f == null) f = fields.Find(field => field.DataType == DataType.单行文本 && field.AllowRepeat && !field.AllowNull && !field.EnEditor && field.ContentLen > 0 && field.ContentLen < 256);
+            Field f = fields.Find(field => field.DataType == DataType.AutoNumber);
+            if (f == null) f = fields.Find(field => field.DataType == DataType.Text && field.AllowRepeat && !field.AllowNull && !field.EnEditor && field.ContentLen > 0 && field.ContentLen < 256);
             if (f != null)
             {
                 fields.Remove(f);
@@ -981,7 +981,7 @@ namespace velleno
             if (f == null)
             {
                 ddl.Items.Clear();
-                ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.记录数), ComputeFunction.记录数.ToString()));
+                ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.count), ComputeFunction.count.ToString()));
                 return;
             }
 
@@ -996,8 +996,8 @@ namespace velleno
 
                 case System.Data.DbType.DateTime:
                     ddl.Items.Clear();
-                    ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.最早), ComputeFunction.最早.ToString()));
-                    ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.最晚), ComputeFunction.最晚.ToString()));
+                    ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.EarliestDate), ComputeFunction.EarliestDate.ToString()));
+                    ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.LatestDate), ComputeFunction.LatestDate.ToString()));
                     break;
             }
         }
@@ -1012,7 +1012,7 @@ namespace velleno
             {
                 if (field.ID.ToString() == curFieldId.Value)
                     return true;
-                if (field.DataType == DataType.公式函数字段 && Fields.getDbtype(field) == System.Data.DbType.Decimal)
+                if (field.DataType == DataType.Formula && Fields.getDbtype(field) == System.Data.DbType.Decimal)
                 {
                     if (CheckLoopRef(int.Parse(curFieldId.Value), field))
                         return true;
@@ -1059,11 +1059,11 @@ namespace velleno
             List<Field> fs = new List<Field>();
             switch (q.ResultMode)
             {
-                case QueryResultMode.数据记录:
+                case QueryResultMode.Top1:
                     fs.Add(Fields.getField(qt.ID, q.SourceField));
                     fs.Add(Fields.getField(qt.ID, q.SortField));
                     break;
-                case QueryResultMode.数据统计:
+                case QueryResultMode.Statistics:
                     fs.Add(Fields.getField(qt.ID, q.SourceField));
                     break;
             }
@@ -1095,7 +1095,7 @@ namespace velleno
                 if (field == null) continue;
                 if (field.ID == fid) return true;
 
-                if (field.DataType == DataType.公式函数字段 &&
+                if (field.DataType == DataType.Formula &&
                     HasLoopRef(fid, field.TempletId, field.Formula)) return true;
 
                 if (field.DataType == DataType.Query &&
@@ -1217,20 +1217,20 @@ namespace velleno
             BindDdls(fs.FindAll(f =>
                         Util.Is(Fields.getDbtype(f), System.Data.DbType.DateTime, System.Data.DbType.Decimal, System.Data.DbType.String)
                         &&
-                        !f.IsFilePhoto && !f.IsRichText && f.DataType != DataType.下拉菜单), false, true, ddlSrcFields_Ac,
+                        !f.IsFilePhoto && !f.IsRichText && f.DataType != DataType.SingleList), false, true, ddlSrcFields_Ac,
                 ddlSrcFields3_Ac, ddlSrcFields4_Ac, ddlSrcFields5_Ac, ddlSrcFields6_Ac);
 
             var ls = Fields.getFields(tid, false);
-            ls.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.签名字段);
+            ls.RemoveAll(f => f.IsFilePhoto || f.IsRichText || f.DataType == DataType.Signature);
             BindDdls(ls, false, true, ddlTarFields_Ac, ddlTarFields3_Ac, ddlTarFields4_Ac, ddlTarFields5_Ac, ddlTarFields6_Ac);
 
             var fsSort = fs.FindAll(f =>
-                f.DataType != DataType.选择列表 && f.DataType != DataType.多选列表);
+                f.DataType != DataType.SingleList && f.DataType != DataType.MultipleList);
             Field idenField = fsSort.Find(f => f.FieldName == t.FirstIdenField);
             if (idenField != null && fsSort.Remove(idenField))
                 fsSort.Insert(0, idenField);
             BindDdls(fsSort, false, true, ddlResultSortFields_Ac, ddlResultFields1_Ac);
-            Util.TrySetListValue(ddlResultSortFields_Ac, BaseAttribute.创建时.ToString());
+            Util.TrySetListValue(ddlResultSortFields_Ac, BaseAttribute.LastModified.ToString());
             fs = fs.FindAll(f =>
                 {
                     try
@@ -1285,7 +1285,7 @@ namespace velleno
 
             switch (field.DataType)
             {
-                case DataType.单行文本:
+                case DataType.Text:
                     int len = 0;
                     if (!string.IsNullOrEmpty(contentLen.Text))
                         if (!int.TryParse(contentLen.Text, out len) || len < 0)
@@ -1297,21 +1297,21 @@ namespace velleno
                     field.Regex = tbReg.Text.Trim();
                     break;
 
-                case DataType.数值:
+                case DataType.Numeric:
                     if (strDefVal != "" && !Util.IsNumeric(strDefVal))
                         throw new Exception("所设置的默认值与选定的数据类型不匹配！");
                     field.NumberFormat = MakeNumberFormat();
                     field.Regex = tbReg.Text.Trim();
                     break;
 
-                case DataType.日期:
+                case DataType.DateTime:
                     field.DateTimeType = (DateTimeType)Enum.Parse(typeof(DateTimeType), ddlDateTimeType.SelectedValue);
                     if (strDefVal != "" && !Util.IsDateTime(strDefVal) && !Regs.Now.IsMatch(strDefVal))
                         if (strDefVal.Contains("("))
                         {
                             try
                             {
-                                Data.getDefaultValue(new Field { DataType = DataType.日期, DefaultVal = strDefVal });
+                                Data.getDefaultValue(new Field { DataType = DataType.DateTime, DefaultVal = strDefVal });
                             }
                             catch (Exception ex)
                             {
@@ -1322,7 +1322,7 @@ namespace velleno
                             throw new Exception("所设置的默认值与选定的数据类型不匹配！");
                     break;
 
-                case DataType.选择列表:
+                case DataType.SingleList:
                     field.Options = readOptions(options);
                     if (!Regs.CondVar.IsMatch(strDefVal) && strDefVal != ""
                         && !field.Options.Contains(strDefVal)) throw new Exception("所设置的默认值不在选项之内！");
@@ -1330,7 +1330,7 @@ namespace velleno
                     field.EnEditor = enTag.Checked;
                     break;
 
-                case DataType.多选列表:
+                case DataType.MultipleList:
                     field.Options = readOptions(options);
 
                     if (strDefVal != "" && !Regs.CondVar.IsMatch(strDefVal) && !field.Options.Contains(strDefVal))
@@ -1344,19 +1344,19 @@ namespace velleno
                     field.EnEditor = enTag.Checked;
                     break;
 
-                case DataType.是否字段:
+                case DataType.YesNo:
                     bool defVal;
                     if (strDefVal != "" && !Util.TryParseBool(strDefVal, out defVal))
                         throw new Exception("所设置的默认值与选定的数据类型不匹配！");
                     if (strDefVal == "") strDefVal = "否";
                     break;
 
-                case DataType.图片字段:
-                case DataType.附件字段:
+                case DataType.Photo:
+                case DataType.File:
                     strDefVal = "";
                     break;
 
-                case DataType.公式函数字段:
+                case DataType.Formula:
                     var formula = this.formula.Text.Trim();
 
                     if (formula == "") throw new Exception("请输入该字段的计算公式！");
@@ -1490,7 +1490,7 @@ namespace velleno
 
                     if (rbResult1.Checked)
                     {
-                        q.ResultMode = QueryResultMode.数据记录;
+                        q.ResultMode = QueryResultMode.Top1;
                         q.SortField = ddlResultSortFields.SelectedValue;
                         q.SortDirection = (System.Web.UI.WebControls.SortDirection)
                             Enum.Parse(typeof(System.Web.UI.WebControls.SortDirection), ddlSortDirection.SelectedValue);
@@ -1498,25 +1498,25 @@ namespace velleno
                     }
                     else if (rbResult3.Checked)
                     {
-                        q.ResultMode = QueryResultMode.数量;
+                        q.ResultMode = QueryResultMode.Count;
                     }
                     else
                     {
                         if (!rbResult2.Enabled) throw new Exception("查询结果设置无效！");
-                        q.ResultMode = QueryResultMode.数据统计;
+                        q.ResultMode = QueryResultMode.Statistics;
                         q.SourceField = ddlResultFields2.SelectedValue;
                         q.ComputeFunction = (ComputeFunction)
                             Enum.Parse(typeof(ComputeFunction), ddlCompute.SelectedValue);
                     }
 
-                    if (string.IsNullOrEmpty(q.SourceField) && q.ResultMode != QueryResultMode.数量)
+                    if (string.IsNullOrEmpty(q.SourceField) && q.ResultMode != QueryResultMode.Count)
                         throw new Exception("查询结果设置无效！");
 
                     if (fid > 0 && HasLoopRef(fid, tid, q)) throw new Exception("查询存在循环引用！");
                     field.Query = q;
                     break;
 
-                case DataType.自动编号:
+                case DataType.AutoNumber:
                     var rule = new AutoNumberRule();
                     if (cbPrefix.Checked)
                     {
@@ -1575,7 +1575,7 @@ namespace velleno
                     field.AutoNumberRule = rule;
                     break;
 
-                case DataType.特殊文本:
+                case DataType.SpecialText:
                     string tmpStr = Request.Form[postEventArgumentID];
                     Executor exec = Util.ParseJson<Executor>(tmpStr, false);
                     if (exec != null)
@@ -1585,11 +1585,11 @@ namespace velleno
                             emptyUnit = exec.Units == null || exec.Units.Count == 0;
                         if (emptyUser && emptyRole && emptyUnit)
                         {
-                            if (exec.Excluded == RelatedUser.指定用户 && exec.ExcludeAssigned != null && exec.ExcludeAssigned.Count > 0)
+                            if (exec.Excluded == RelatedUser.SpecifiedUser && exec.ExcludeAssigned != null && exec.ExcludeAssigned.Count > 0)
                             {
                                 exec = new Executor
                                 {
-                                    ExecutorMode = ExecutorMode.指定用户,
+                                    ExecutorMode = ExecutorMode.Assigned,
                                     Users = exec.ExcludeAssigned
                                 };
                             }
@@ -1602,7 +1602,7 @@ namespace velleno
                     field.Argument = tmpValue;
                     field.ContentLen = 255;
 
-                    if (!string.IsNullOrEmpty(strDefVal) && !(type == SpecialText.真实姓名 &&
+                    if (!string.IsNullOrEmpty(strDefVal) && !(type == SpecialText.UserName &&
                         Util.ContainsItem(new string[] { "$UserName$", "$UserRealName$" }, strDefVal)))
                     {
                         if (strDefVal.Length > 255)
@@ -1618,12 +1618,12 @@ namespace velleno
                     }
                     break;
 
-                case DataType.系统变量:
+                case DataType.Variable:
                     Variable v = (Variable)Enum.Parse(typeof(Variable), ddlVars.SelectedValue);
                     VarSetting vs = new VarSetting(v, updateVar.Checked);
-                    if (v == Variable.当前机构 && ddlUnitLevel.SelectedValue != "")
+                    if (v == Variable.UserUnit && ddlUnitLevel.SelectedValue != "")
                         vs.Argument = int.Parse(ddlUnitLevel.SelectedValue);
-                    if (v == Variable.当前时间)
+                    if (v == Variable.Now)
                     {
                         DateTimeType dateTimeType = 
                             (DateTimeType)Enum.Parse(typeof(DateTimeType), ddlDateTimeType.SelectedValue);
@@ -1637,7 +1637,7 @@ namespace velleno
                     field.AllowRepeat = true;
                     break;
 
-                case DataType.签名字段:
+                case DataType.Signature:
                     field.NoEdit = cbDisReSign.Checked;
                     break;
             }
@@ -1649,7 +1649,7 @@ namespace velleno
                 var l = new InnerLink { HostTempletID = t.ID, FieldID = field.ID };
                 if (rbTarget1.Checked)
                 {
-                    l.Target = InnerLinkTarget.模板;
+                    l.Target = InnerLinkTarget.QueryResults;
                     l.TempletTable = ddlLinkTemplets.SelectedValue;
                     l.DynConditions = new List<DynCondition>(4);
                     l.LogicOperators = new List<LogicOperator>(4);
@@ -1729,13 +1729,13 @@ namespace velleno
                 }
                 else if (rbTarget3.Checked)
                 {
-                    l.Target = InnerLinkTarget.指定网址;
+                    l.Target = InnerLinkTarget.Url;
                     l.BaseUrl = tbUrl.Text.Trim();
                     l.ArgField = ddlCurFields.SelectedValue;
                 }
                 else
                 {
-                    l.Target = InnerLinkTarget.静态页;
+                    l.Target = InnerLinkTarget.Url;
                     l.TargetDirID = int.Parse(selectedDir.Attributes["dirid"]);
                     if (l.TargetDirID < 0)
                         throw new Exception("链接设置错误：目标目录无效！");
@@ -1848,7 +1848,7 @@ namespace velleno
 
                 if (rbResult1_Ac.Checked)
                 {
-                    ac.ResultMode = QueryResultMode.数据记录;
+                    ac.ResultMode = QueryResultMode.Top1;
                     ac.SortField = ddlResultSortFields_Ac.SelectedValue;
                     ac.SortDirection = (System.Web.UI.WebControls.SortDirection)
                         Enum.Parse(typeof(System.Web.UI.WebControls.SortDirection), ddlSortDirection_Ac.SelectedValue);
@@ -1857,24 +1857,24 @@ namespace velleno
                 }
                 else if (rbResult2_Ac.Checked)
                 {
-                    ac.ResultMode = QueryResultMode.数据统计;
+                    ac.ResultMode = QueryResultMode.Statistics;
                     ac.FieldName = ddlResultFields2_Ac.SelectedValue;
                     ac.ComputeFunction = (ComputeFunction)
                         Enum.Parse(typeof(ComputeFunction), ddlCompute_Ac.SelectedValue);
                 }
                 else if (rbResult3_Ac.Checked)
-                    ac.ResultMode = QueryResultMode.数量;
+                    ac.ResultMode = QueryResultMode.Count;
                 else throw new Exception("输入提示设置无效：请指定一个“取值”选项!");
 
-                ac.AutoFill = (ac.ResultMode != QueryResultMode.数据记录 || ac.TopN <= 1) && cbAutoFill.Checked;
+                ac.AutoFill = (ac.ResultMode != QueryResultMode.Top1 || ac.TopN <= 1) && cbAutoFill.Checked;
                 ac.Editable = !ac.AutoFill || !cbDisEdit.Checked;
                 ac.Updatable = ac.AutoFill && cbSynUpdate.Checked;
-                if (ac.ResultMode == QueryResultMode.数据记录 && ac.TopN > 1 && cbEnMutiItems.Checked) ac.DelimiterChars = ddlChars.SelectedValue;
+                if (ac.ResultMode == QueryResultMode.Top1 && ac.TopN > 1 && cbEnMutiItems.Checked) ac.DelimiterChars = ddlChars.SelectedValue;
                 else ac.DelimiterChars = null;
 
                 ac.LimitInSource = cbLimit.Checked;
 
-                if (field.DataType == DataType.数值)
+                if (field.DataType == DataType.Numeric)
                 {
                     if (!string.IsNullOrEmpty(ac.FieldName))
                     {
@@ -1883,7 +1883,7 @@ namespace velleno
                             throw new Exception("输入提示的数据源类型与当前字段的类型不匹配！");
                     }
                 }
-                else if (field.DataType == DataType.日期)
+                else if (field.DataType == DataType.DateTime)
                 {
                     if (!string.IsNullOrEmpty(ac.FieldName))
                     {
@@ -1898,14 +1898,14 @@ namespace velleno
             }
             else field.AutoComplete = new AutoComplete?();
 
-            if (field.DataType != DataType.公式函数字段) field.Formula = "";
+            if (field.DataType != DataType.Formula) field.Formula = "";
             if (Fields.getDbtype(field) != System.Data.DbType.Decimal) field.NumberFormat = null;
 
             field.Visible = !cbVisible.Checked;
-            field.AllowNull = field.DataType != DataType.是否字段 && !required.Checked;
+            field.AllowNull = field.DataType != DataType.YesNo && !required.Checked;
             field.AllowRepeat = !distinct.Checked;
-            if (field.DataType != DataType.Query && field.DataType != DataType.公式函数字段
-                && field.DataType != DataType.自动编号 && field.DataType != DataType.系统变量)
+            if (field.DataType != DataType.Query && field.DataType != DataType.Formula
+                && field.DataType != DataType.AutoNumber && field.DataType != DataType.Variable)
                 field.Note = tbNote.Text.Trim();
             else field.Note = null;
             field.Remark = tbMent.Text.Trim();
@@ -1922,7 +1922,7 @@ namespace velleno
             {
                 if (fid == 0)
                 {
-                    if (field.DataType == DataType.自动编号)
+                    if (field.DataType == DataType.AutoNumber)
                     {
                         newId = Fields.addField(field, t.ID, false);
                         Field fTemp = Fields.getFieldById(newId);
@@ -1937,9 +1937,9 @@ namespace velleno
                             object defVal;
                             switch (f.DataType)
                             {
-                                case DataType.数值:
+                                case DataType.Numeric:
                                     defVal = decimal.Parse(field.DefaultVal); break;
-                                case DataType.是否字段:
+                                case DataType.YesNo:
                                     bool bVal;
                                     Util.TryParseBool(field.DefaultVal, out bVal);
                                     defVal = bVal; break;
@@ -1954,14 +1954,14 @@ namespace velleno
                 {
                     Field old = Fields.getFieldById(fid);
 
-                    if (field.DataType == DataType.自动编号)
+                    if (field.DataType == DataType.AutoNumber)
                     {
-                        if (old.DataType != DataType.自动编号)
+                        if (old.DataType != DataType.AutoNumber)
                         {
                             // d1：不是文本或其它可以转为数值的字段，或者文本字段也有数据
                             bool d1;
-                            if ((old.DataType == DataType.单行文本 && !old.EnEditor && old.ContentLen <= 255 || old.DataType == DataType.特殊文本)
-                                || (old.DataType == DataType.数值))
+                            if ((old.DataType == DataType.Text && !old.EnEditor && old.ContentLen <= 255 || old.DataType == DataType.SpecialText)
+                                || (old.DataType == DataType.Numeric))
                                 d1 = false;
                             else d1 = true;
                             d1 = d1 || Data.hasNullValue(t.ID,field.ID) || Data.hasRepeatedValue(t.ID,field.ID);
@@ -2031,7 +2031,7 @@ namespace velleno
 
             if (newId > 0)
             {
-                if (field.DataType == DataType.图片字段 && string.IsNullOrEmpty(t.ViewSetting.ThumbSetting.ThumbFieldName))
+                if (field.DataType == DataType.Photo && string.IsNullOrEmpty(t.ViewSetting.ThumbSetting.ThumbFieldName))
                 {
                     t.ViewSetting.ThumbSetting.ThumbFieldName = Fields.getFieldNameByID(newId);
                     Templets.Update(t);
@@ -2051,14 +2051,14 @@ namespace velleno
 
             if (cbCustom.Checked)
             {
-                result.SpecialFormat = NumSpecialFormat.自定义;
+                result.SpecialFormat = NumSpecialFormat.Custom;
             }
             else if (cbSpecial.Checked)
             {
                 result.SpecialFormat = (NumSpecialFormat)Enum.Parse(typeof(NumSpecialFormat), ddlSpecial.SelectedValue);
             }
             else
-                result.SpecialFormat = NumSpecialFormat.无;
+                result.SpecialFormat = NumSpecialFormat.None;
 
             string tmpStr = tbCustom.Text.Trim();
             if (cbCustom.Checked && tmpStr == "")
@@ -2124,23 +2124,23 @@ namespace velleno
 
         protected void VarChanged(object sender, EventArgs e)
         {
-            ddlUnitLevel.Visible = ddlVars.SelectedValue == Variable.当前机构.ToString();
+            ddlUnitLevel.Visible = ddlVars.SelectedValue == Variable.UserUnit.ToString();
             DataType dataType = (DataType)Enum.Parse(typeof(DataType), this.dataType.SelectedItem.Value, true);
             tr_DateTimeType.Visible =
-                dataType == DataType.日期
-                || (dataType == DataType.公式函数字段 && ddlValueType.SelectedValue == DbType.DateTime.ToString()
-                || dataType == DataType.系统变量 && ddlVars.SelectedValue == Variable.当前时间.ToString());
+                dataType == DataType.DateTime
+                || (dataType == DataType.Formula && ddlValueType.SelectedValue == DbType.DateTime.ToString()
+                || dataType == DataType.Variable && ddlVars.SelectedValue == Variable.Now.ToString());
         }
 
         protected void ValueTypeChanged(object sender, EventArgs e)
         {
             DataType dataType = (DataType)Enum.Parse(typeof(DataType), this.dataType.SelectedItem.Value, true);
             tr_DateTimeType.Visible =
-                dataType == DataType.日期
-                || (dataType == DataType.公式函数字段 && ddlValueType.SelectedValue == DbType.DateTime.ToString());
+                dataType == DataType.DateTime
+                || (dataType == DataType.Formula && ddlValueType.SelectedValue == DbType.DateTime.ToString());
 
-            tr_numformat.Visible = dataType == DataType.数值
-                || (dataType == DataType.公式函数字段 && ddlValueType.SelectedValue == DbType.Decimal.ToString());
+            tr_numformat.Visible = dataType == DataType.Numeric
+                || (dataType == DataType.Formula && ddlValueType.SelectedValue == DbType.Decimal.ToString());
         }
 
         protected void AddItem(object sender, EventArgs e)
@@ -2257,11 +2257,11 @@ namespace velleno
 
             switch (f.DataType)
             {
-                case DataType.自动编号:
+                case DataType.AutoNumber:
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.单行文本:
+                case DataType.Text:
                     items.Add("<b class='it'>长" + (f.ContentLen <= 0 ? "度不限" : f.ContentLen.ToString()) + "</b>");
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!f.AllowRepeat) items.Add("<b class='it it4'>不重复</b>");
@@ -2271,7 +2271,7 @@ namespace velleno
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.数值:
+                case DataType.Numeric:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!f.AllowRepeat) items.Add("<b class='it it4'>不重复</b>");
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal + "</b>");
@@ -2279,7 +2279,7 @@ namespace velleno
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.日期:
+                case DataType.DateTime:
                     ListItem li = ddlDateTimeType.Items.FindByValue(f.DateTimeType.ToString());
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!f.AllowRepeat) items.Add("<b class='it it4'>不重复</b>");
@@ -2289,25 +2289,25 @@ namespace velleno
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.选择列表:
+                case DataType.SingleList:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!f.AllowRepeat) items.Add("<b class='it it4'>不重复</b>");
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal + "</b>");
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.多选列表:
+                case DataType.MultipleList:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal.Replace("|", "、") + "</b>");
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.是否字段:
+                case DataType.YesNo:
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal + "</b>");
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.公式函数字段:
+                case DataType.Formula:
                     if (!string.IsNullOrEmpty(f.Formula))
                     {
                         var s = Regex.Replace(f.Formula, @"\[(?<fn>\w+)\]", delegate (Match m)
@@ -2342,19 +2342,19 @@ namespace velleno
 
                         switch (q.ResultMode)
                         {
-                            case QueryResultMode.数据记录:
-                            case QueryResultMode.数据统计:
+                            case QueryResultMode.Top1:
+                            case QueryResultMode.Statistics:
                                 Field f1 = Fields.getField(qt.ID, q.SourceField);
                                 if (f1 != null)
                                     desc += "\"" + f1.Name + "\"";
                                 else
                                     desc += "[" + q.SourceField + "]";
 
-                                if (q.ResultMode == QueryResultMode.数据统计)
+                                if (q.ResultMode == QueryResultMode.Statistics)
                                     desc += ui.getComputeFuncsText(q.ComputeFunction);
                                 break;
 
-                            case QueryResultMode.数量:
+                            case QueryResultMode.Count:
                                 desc += "数量";
                                 break;
 
@@ -2367,28 +2367,28 @@ namespace velleno
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;
 
-                case DataType.图片字段:
-                case DataType.附件字段:
+                case DataType.Photo:
+                case DataType.File:
                 case DataType.HyperLink:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!string.IsNullOrEmpty(f.DefaultVal)) items.Add("<b class='it it5'>默认: " + f.DefaultVal + "</b>");
                     break;
 
-                case DataType.特殊文本:
+                case DataType.SpecialText:
                     SpecialTexts tmpSt = (SpecialTexts)f.Argument;
                     items.Add("<b class='it it6'>" + ui.getSpecialText(tmpSt.Type) + "</b>");
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (!f.AllowRepeat) items.Add("<b class='it it4'>不重复</b>");
                     break;
 
-                case DataType.系统变量:
+                case DataType.Variable:
                     VarSetting tmp = (VarSetting)f.Argument;
                     items.Add("<b class='it it6'>" + Data.getVariableName(tmp.VariableType) + "</b>");
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     if (tmp.UpdateOnEdit) items.Add("<b class='it it3'>编辑时更新</b>");
                     break;
 
-                case DataType.签名字段:
+                case DataType.Signature:
                     if (!f.AllowNull) items.Add("<b class='it it1'>必填</b>");
                     if (f.InnerLink != null) items.Add("<b class='it it2 f-link f0' title='链接'></b>");
                     break;

@@ -44,7 +44,7 @@ namespace velleno
                 if (cbFullPower.Checked)
                 {
                     tp.WritableAllFields = true;
-                    tp.MainPower = OperatePower.Full;
+                    tp.MainPower = OperatePower.All;
                 }
                 else
                 {
@@ -54,7 +54,7 @@ namespace velleno
                     // a read level other than "-1" was picked.
                     if (rbAll.Checked || rbSome.Checked)
                     {
-                        tp.MainPower = OperatePower.Can;
+                        tp.MainPower = OperatePower.Write;
                         if (rbSome.Checked)
                             tp.WritableFieldIds = getWritableFieldIds();
 
@@ -76,9 +76,9 @@ namespace velleno
                     else
                     {
                         if (this.ddlReadPower.SelectedValue != "-1")
-                            tp.MainPower = OperatePower.Normal;
+                            tp.MainPower = OperatePower.Read;
                         else
-                            tp.MainPower = OperatePower.Deny;
+                            tp.MainPower = OperatePower.None;
 
                         tp.EditConditions = null;
                     }
@@ -145,14 +145,14 @@ namespace velleno
                     if (cbFullPower.Checked)
                     {
                         userPower.WritableAllFields = true;
-                        userPower.MainPower = OperatePower.Full;
+                        userPower.MainPower = OperatePower.All;
                     }
                     else
                     {
                         userPower.WritableAllFields = this.rbAll.Checked;
                         if (rbAll.Checked || rbSome.Checked)
                         {
-                            userPower.MainPower = OperatePower.Can;
+                            userPower.MainPower = OperatePower.Write;
                             if (rbSome.Checked)
                                 userPower.WritableFieldIds = getWritableFieldIds();
 
@@ -172,9 +172,9 @@ namespace velleno
                         else
                         {
                             if (this.ddlReadPower.SelectedValue != "-1")
-                                userPower.MainPower = OperatePower.Normal;
+                                userPower.MainPower = OperatePower.Read;
                             else
-                                userPower.MainPower = OperatePower.Deny;
+                                userPower.MainPower = OperatePower.None;
                         }
                         userPower.ReadPower = int.Parse(ddlReadPower.SelectedValue);
                         if (cbReadCond.Checked)
@@ -272,15 +272,15 @@ namespace velleno
             this.rCount.Text = Templets.Count(ct.TableName).ToString();
             // The creator and mender checkboxes are always written first. Template fields are not
             // added to this markup.
-            sbFields = new StringBuilder("<input type=\"checkbox\" id=\"cb1\" value=\"" + BaseAttribute.CreatorName + "\" /><label for=\"cb1\">创建者</label>");
-            sbFields.AppendLine("<input type=\"checkbox\" id=\"cb2\" value=\"" + BaseAttribute.MenderName + "\" /><label for=\"cb2\">更新人</label>");
+            sbFields = new StringBuilder("<input type=\"checkbox\" id=\"cb1\" value=\"" + BaseAttribute.Builder + "\" /><label for=\"cb1\">创建者</label>");
+            sbFields.AppendLine("<input type=\"checkbox\" id=\"cb2\" value=\"" + BaseAttribute.LastMender + "\" /><label for=\"cb2\">更新人</label>");
             // Only short (under 256), repeatable, non-file and non-dynamic fields can join a union
             // key. The creator is appended as an extra candidate.
             uKeys.DataSource = fields.FindAll(f => f.AllowRepeat && !f.IsDynamicType && !f.IsFilePhoto && f.ContentLen < 256);
             uKeys.DataTextField = "Name";
             uKeys.DataValueField = "FieldName";
             uKeys.DataBind();
-            uKeys.Items.Add(new ListItem(Fields.getBaseAttrName(BaseAttribute.CreatorName), BaseAttribute.CreatorName.ToString()));
+            uKeys.Items.Add(new ListItem(Fields.getBaseAttrName(BaseAttribute.Builder), BaseAttribute.Builder.ToString()));
 
             // Saved keys are ticked only when there are at least two of them, since a single
             // column on its own is not a combination.
@@ -333,7 +333,7 @@ namespace velleno
             #region "表单操作"
             List<Field> forOperas = fields.FindAll(f =>
             {
-                if (f.AllowRepeat && !f.IsDynamicType && !f.IsFilePhoto && f.DataType != DataType.MultiAttach && f.DataType != DataType.Signature)
+                if (f.AllowRepeat && !f.IsDynamicType && !f.IsFilePhoto && f.DataType != DataType.File && f.DataType != DataType.Signature)
                     return true;
                 return false;
             });
@@ -369,11 +369,11 @@ namespace velleno
             }
             string text;
             foreach (string name in Enum.GetNames(typeof(Variable)))
-                if (name == Variable.attr1.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) // $attr1$
+                if (name == Variable.UserAttr1.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr1)) // $attr1$
                     continue;
-                else if (name == Variable.attr2.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) // $attr2$
+                else if (name == Variable.UserAttr2.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr2)) // $attr2$
                     continue;
-                else if (name == Variable.attr3.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) // $attr3$
+                else if (name == Variable.UserAttr3.ToString() && string.IsNullOrEmpty(Sys.UserAttrs.Attr3)) // $attr3$
                     continue;
                 else
                 {
@@ -458,8 +458,8 @@ namespace velleno
                         bool not = f.EnEditor || Sys.DatabaseType == DatabaseType.Oracle && (f.ContentLen < 1 || f.ContentLen > 4000);
                         return !not;
                     case DataType.DateTime:
-                    case DataType.Integer:
-                    case DataType.Attach:
+                    case DataType.Numeric:
+                    case DataType.File:
                         return false;
                     default:
                         return true;
@@ -482,7 +482,7 @@ namespace velleno
             bool ok2;
             // A traditional sort stores a column expression; every other mode stores the mode
             // name. When neither matches an item, a "not set" entry is selected.
-            if (ct.ViewSetting.DefaultSort.According == SortAccording.Traditional)
+            if (ct.ViewSetting.DefaultSort.According == SortAccording.DefaultPosition)
                 ok2 = Util.TrySetListValue(this.ddlSort, ct.ViewSetting.DefaultSort.SortExpression);
             else
                 ok2 = Util.TrySetListValue(ddlSort, ct.ViewSetting.DefaultSort.According.ToString());
@@ -496,7 +496,7 @@ namespace velleno
             #endregion
             // The default-directory area is hidden when a workflow restricts data operations
             // outside the flow.
-            divDir.Attributes["class"] = (ct.WorkFlow != null && ct.WorkFlow.DataOpera != DataOpera.Common) ? "hide" : "mtop_s middle";
+            divDir.Attributes["class"] = (ct.WorkFlow != null && ct.WorkFlow.DataOpera != DataOpera.Enable) ? "hide" : "mtop_s middle";
             this.rbDir.Checked = ct.DefaultDir >= 0;
             this.rbNone.Checked = !rbDir.Checked;
             if (this.rbDir.Checked)
@@ -527,7 +527,7 @@ namespace velleno
             fieldList_m.DataBind();
             string bname;
             foreach (BaseAttribute baseName in Enum.GetValues(typeof(BaseAttribute)))
-                if (baseName != BaseAttribute.SecrecyLevel)
+                if (baseName != BaseAttribute.SecLevel)
                 {
                     bname = Fields.getBaseAttrName(baseName);
                     fieldList_m.Items.Add(new ListItem(bname, baseName.ToString()));
@@ -558,7 +558,7 @@ namespace velleno
             var hovShowing = ct.ViewSetting.ThumbSetting.HoverShowing ?? new StringCollection();
             foreach (Field f in fields)
                 if (f.Visible)
-                    if (Fields.getDataType(f) == DataType.Attach)
+                    if (Fields.getDataType(f) == DataType.File)
                         ddlThumb.Items.Add(new ListItem(f.Name, f.FieldName));
                     else
                     {
@@ -669,7 +669,7 @@ namespace velleno
                 cbCond.Checked = false;
             List<Field> fields = Fields.getFields(tid1, false, false);
             // Flow fields cannot be mapped. All base attributes are added as possible sources.
-            fields.RemoveAll(item => item.DataType == DataType.Flows);
+            fields.RemoveAll(item => item.DataType == DataType.Signature);
             foreach (string baseName in Enum.GetNames(typeof(BaseAttribute)))
                 fields.Add(Fields.getField(tid1, baseName));
             mapSrc.DataSource = fields;

@@ -20,7 +20,7 @@ public partial class templets : MyPage
     {
         String args = Request.Form[postEventArgumentID];
         Executor recver = Util.ParseJson<Executor>(args);
-        if (recver.ExecutorMode == ExecutorMode.CommonExecutor)
+        if (recver.ExecutorMode == ExecutorMode.Assigned)
         {
             // In common mode at least one of users, roles or units must be given. Each may be null
             // or empty on its own.
@@ -30,7 +30,7 @@ public partial class templets : MyPage
             if (empty_u && empty_r && empty_s)
                 throw new Exception("未指定提醒对象！");
         }
-        else if (recver.ExecutorMode == ExecutorMode.FieldUser)
+        else if (recver.ExecutorMode == ExecutorMode.AssignByFields)
         {
             // In field-user mode the receivers come from record fields, so at least one field is
             // required.
@@ -55,15 +55,15 @@ public partial class templets : MyPage
             timeUnit = (TimeSpanUnit)Enum.Parse(typeof(TimeSpanUnit), ddlTimeUnit.SelectedValue);
             // 180 seconds and 3 minutes are the same floor, so the lower limit holds whichever of
             // the two small units is chosen.
-            if ((timeUnit == TimeSpanUnit.Seconds && qy < 180) ||
-                (timeUnit == TimeSpanUnit.Minutes && qy < 3))
+            if ((timeUnit == TimeSpanUnit.Second && qy < 180) ||
+                (timeUnit == TimeSpanUnit.Minute && qy < 3))
                 throw new Exception("检查频率周期不能低于3分钟！");
             loop.TimeUnit = timeUnit;
             // 315360000 seconds is 3650 days × 86400, i.e. ten 365-day years, the upper limit on
             // the check interval after the unit is applied.
             if (loop.TotalSeconds > 315360000)
                 throw new Exception("检查频率周期不能大于10年！");
-            moment = CheckMoment.IntervalCheck;
+            moment = CheckMoment.Loop;
             loop.IgnoreUnchanged = cbIgnore.Checked;
         }
         else
@@ -92,7 +92,7 @@ public partial class templets : MyPage
             // With "skip records already reminded and unchanged", a record only re-triggers when
             // its data changes. A condition whose value is code or a variable can change without
             // the record changing, so that combination is refused.
-            if(loop.IgnoreUnchanged && moment == CheckMoment.IntervalCheck)
+            if(loop.IgnoreUnchanged && moment == CheckMoment.Loop)
             {
                 foreach (var flt in cond.Filters)
                 {
@@ -122,13 +122,13 @@ public partial class templets : MyPage
                 throw new Exception("当前尚未设置短信账号，不能使用短信提醒方式！");
             if (!ui.My.RolePower.SmsPower.AllowBatchSend || !ui.My.RolePower.SmsPower.AllowSend)
                 throw new Exception("您没有短信群发权限，不能使用短信提醒！");
-            way |= NotifyWay.SMS;
+            way |= NotifyWay.Sms;
         }
         if (use_mail)
         {
             if (!Sys.SmtpInfo.IsValid)
                 throw new Exception("当前系统未设置有效的邮件服务器信息，不能使用邮件提醒方式！");
-            way |= NotifyWay.Mail;
+            way |= NotifyWay.Email;
         }
         if (use_wx)
         {
@@ -168,7 +168,7 @@ public partial class templets : MyPage
                 throw new Exception("意外的附带发送类型！");
             String lay = ddlLays.SelectedValue;
             // Only non-data attachments name a report or chart layout.
-            if (sto != Incident.Data && string.IsNullOrWhiteSpace(lay))
+            if (sto != Incident.None && string.IsNullOrWhiteSpace(lay))
                 throw new Exception("必须选择有效的报表/图表名称！");
             
             r.Options = new RemindOption { Incident = sto, Incidented = lay };
@@ -285,7 +285,7 @@ public partial class templets : MyPage
                 case "Add":
                     this.ViewState["RemindEditing"] = null;
                     Templet t = Templets.getTempletById(tid);
-                    ddlTimeUnit.SelectedValue = TimeSpanUnit.Days.ToString();
+                    ddlTimeUnit.SelectedValue = TimeSpanUnit.Day.ToString();
                     ddlTime.SelectedIndex = 0;
                     // New reminders default to a daily check, starting today at 10:00, sent by
                     // internal message.
@@ -322,7 +322,7 @@ public partial class templets : MyPage
                     LoopCycle cle = r.LoopCycle;
                     if (cle == null)
                     {
-                        ddlTimeUnit.SelectedValue = TimeSpanUnit.Days.ToString();
+                        ddlTimeUnit.SelectedValue = TimeSpanUnit.Day.ToString();
                         tbFqcy.Text = "1";
                         cbIgnore.Checked = true;
                         cbCon.Checked = false;
@@ -351,7 +351,7 @@ public partial class templets : MyPage
                     NotifyWay way = r.RemindWay;
                     tbStart.Text = r.StartTime.ToString(Time.Normal);
                     tbRemindName.Text = r.Name;
-                    if (r.CheckMoment == CheckMoment.IntervalCheck)
+                    if (r.CheckMoment == CheckMoment.Loop)
                     {
                         rbLoop.Checked = true;
                         rbUpdate.Checked = false;
@@ -362,8 +362,8 @@ public partial class templets : MyPage
                         rbUpdate.Checked = true;
                     }
                     Util.TrySetListValue(ddlTime, ((Byte)r.CheckMoment).ToString());
-                    cbMail.Checked = (way & NotifyWay.Mail) > 0;
-                    cbSms.Checked = (way & NotifyWay.SMS) > 0;
+                    cbMail.Checked = (way & NotifyWay.Email) > 0;
+                    cbSms.Checked = (way & NotifyWay.Sms) > 0;
                     cbMsg.Checked = (way & NotifyWay.Message) > 0;
                     cbWx.Checked = (way & NotifyWay.Weixin) > 0;
                     cbFs.Checked = (way & NotifyWay.Feishu) > 0;
@@ -744,7 +744,7 @@ public partial class templets : MyPage
                     var rp = Power.getTempletPower(tp.ID);
                     // Only templates on which the user holds full power get a settings link.
                     // Others show their name as text.
-                    if (rp.MainPower == OperatePower.Reserve)
+                    if (rp.MainPower == OperatePower.None)
                         rto = "<a href=\"templets.aspx?folder=0&setting="
                             + tp.ID.ToString() + "\">" + rto + "</a>";
                     tsb.Append(rto + "、");

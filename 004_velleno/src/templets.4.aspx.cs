@@ -198,7 +198,7 @@ namespace velleno
                 newUDir = int.Parse(aDefaultDir.Attributes["dirid"]);
             // A workflow that only allows data operations inside the flow blocks changing the
             // default directory.
-            if (newUDir != oldUDir && t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.OperaInFlow) throw new Exception("不允许流程外操作数据，因此不能修改默认保存目录！");
+            if (newUDir != oldUDir && t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Readonly) throw new Exception("不允许流程外操作数据，因此不能修改默认保存目录！");
             t.DefaultDir = newUDir;
 
             SortSetting ss = t.ViewSetting.DefaultSort;
@@ -218,7 +218,7 @@ namespace velleno
             }
             else if (sortExp != "")
             {
-                ss.According = SortAccording.BySpecifiedField;
+                ss.According = SortAccording.Field;
                 ss.SortExpression = sortExp;
             }
             else
@@ -383,7 +383,7 @@ namespace velleno
             List<Field> fb = fs.FindAll(delegate(Field f)//第一批字段
                 {
                     DataType dt = Fields.getDataType(f);
-                    return dt == DataType.SelectOne || dt == DataType.PostBackSelectOne;
+                    return dt == DataType.SingleList || dt == DataType.MultipleList;
                 });
             // Sorting by DataType groups SelectOne and PostBackSelectOne fields together.
             fb.Sort(delegate(Field x, Field y)
@@ -468,7 +468,7 @@ namespace velleno
             fs.ForEach(delegate(Field f)
                 {
                     DataType dt = Fields.getDataType(f);
-                    if (dt == DataType.Boolean)
+                    if (dt == DataType.YesNo)
                     {
                         li = new HtmlGenericControl("li");
 
@@ -505,7 +505,7 @@ namespace velleno
                     else
                         return x.EnEditor.CompareTo(y.EnEditor);
                 }
-                else if (y.DataType == DataType.GetFromUnion) return 1;
+                else if (y.DataType == DataType.Query) return 1;
                 else if (y.DataType == DataType.Text) return 1;
                 else return 0;
             });
@@ -513,7 +513,7 @@ namespace velleno
             {
                 // Once 11 rows exist, rich-editor text and OneHeader fields are skipped to keep
                 // the form short. Other text kinds are still added.
-                if (count >= 11 && ((f.DataType == DataType.Text && f.EnEditor) || f.DataType == DataType.OneHeader))
+                if (count >= 11 && ((f.DataType == DataType.Text && f.EnEditor) || f.DataType == DataType.Attribute))
                     continue;
 
                 li = new HtmlGenericControl("li");
@@ -547,7 +547,7 @@ namespace velleno
             li.Controls.Add(cb);
             ddl = new DropDownList();
             ddl.ID = "ddl3_" + m;
-            ddl.Items.Add(new ListItem(Data.getDatePartText(DatePart.RelativeDate, DateSection.Day), DatePart.RelativeDate.ToString()));
+            ddl.Items.Add(new ListItem(Data.getDatePartText(DatePart.Current, DateSection.Day), DatePart.Current.ToString()));
             ddl.SelectedIndex = 0;
             ddl.Enabled = false;
             li.Controls.Add(ddl);
@@ -585,7 +585,7 @@ namespace velleno
                 TextBox tb = (TextBox)li.FindControl("tb3_m");
                 DropDownList ddl2 = (DropDownList)li.FindControl("ddl4_m");
                 DateSpan ds = new DateSpan();
-                ds.DatePart = DatePart.RelativeDate;
+                ds.DatePart = DatePart.Current;
                 ds.DateSection = (DateSection)System.Enum.Parse(typeof(DateSection), ddl2.SelectedValue);
                 ds.SectionNum = int.Parse(tb.Text.Trim());
                 if (ds.SectionNum < 1) throw new Exception("“更新时间”条件设置不合逻辑！");
@@ -593,7 +593,7 @@ namespace velleno
                 FilterCondition filterC = new FilterCondition();
                 filterC.FieldName = BaseAttribute.LastModified.ToString();
                 filterC.DataType = DataType.DateTime;
-                filterC.Operator = CondOperator.Bet;
+                filterC.Operator = CondOperator.介于;
                 filterC.Value1 = ds.ToJson();
                 filterC.CondIndex = 1;
                 filter.Filters.Add(filterC);
@@ -638,7 +638,7 @@ namespace velleno
                     if (string.IsNullOrEmpty(cutName))
                         throw new Exception("请输入有效的捷径名称！");
                     filter.Name = cutName;
-                    getData_setting gs = new getData_setting(GettingDataWay.ByFilter, filter);
+                    getData_setting gs = new getData_setting(GettingDataWay.Filter, filter);
                     gs.SortSetting = Templets.getDefaultSort(filter.TempletID);
                     gs.Description = "《" + Templets.getAttribute(filter.TempletID, "Name") + "》- " + cutName;
 
@@ -694,7 +694,7 @@ namespace velleno
                 TextBox tb2 = (TextBox)li2.FindControl("tb3_m");
                 DropDownList ddl3 = (DropDownList)li2.FindControl("ddl4_m");
                 DateSpan ds = new DateSpan();
-                ds.DatePart = DatePart.RelativeDate;
+                ds.DatePart = DatePart.Current;
                 ds.DateSection = (DateSection)System.Enum.Parse(typeof(DateSection), ddl3.SelectedValue);
                 ds.SectionNum = int.Parse(tb2.Text.Trim());
 
@@ -703,7 +703,7 @@ namespace velleno
                 FilterCondition filterC = new FilterCondition();
                 filterC.FieldName = BaseAttribute.LastModified.ToString();
                 filterC.DataType = DataType.DateTime;
-                filterC.Operator = CondOperator.Bet;
+                filterC.Operator = CondOperator.介于;
                 filterC.Value1 = ds.ToJson();
                 filterC.CondIndex = condIndex;
                 filter.Filters.Add(filterC);
@@ -712,13 +712,13 @@ namespace velleno
             // condIndex ends one past the last condition. With n conditions it equals n+1, so n-1
             // AND operators join them; no conditions gives none.
             for (byte j = 0; j < condIndex - 2; j++)
-                filter.LogicOperators.Add(LogicOperator.AND);
+                filter.LogicOperators.Add(LogicOperator.And);
 
             return filter;
         }
         private void ExecFilter(Filter filter)
         {
-            getData_setting gs = new getData_setting(GettingDataWay.ByFilter, filter);
+            getData_setting gs = new getData_setting(GettingDataWay.Filter, filter);
             gs.SortSetting = Templets.getDefaultSort(filter.TempletID);
             Templet curTemplet = Templets.getTempletById(filter.TempletID);
             gs.Description = "《" + curTemplet.Name + "》- " + "筛选结果";
@@ -758,17 +758,17 @@ namespace velleno
                     // These date kinds are always sent as a raw from/to text range. Other date
                     // kinds read the radio-button controls, and those controls must exist in the
                     // li.
-                    if (Util.Is<DateTimeType>(Fields.getDateTimeType(f), DateTimeType.YMD, DateTimeType.MD, DateTimeType.YD, DateTimeType.MDAndHMS))
+                    if (Util.Is<DateTimeType>(Fields.getDateTimeType(f), DateTimeType.Date, DateTimeType.MD, DateTimeType.Date, DateTimeType.MDAndHMS))
                     {
                         TextBox tb11 = (TextBox)li.FindControl("tb1_" + id);
                         TextBox tb22 = (TextBox)li.FindControl("tb2_" + id);
-                        filterC.Operator = CondOperator.Bet;
+                        filterC.Operator = CondOperator.介于;
                         filterC.Value1 = tb11.Text.Trim();
                         filterC.Value2 = tb22.Text.Trim();
                     }
                     else
                     {
-                        filterC.Operator = CondOperator.Bet;
+                        filterC.Operator = CondOperator.介于;
                         RadioButton rb1 = (RadioButton)li.FindControl("rb1_" + id);
                         RadioButton rb2 = (RadioButton)li.FindControl("rb2_" + id);
                         if (rb1.Checked)
@@ -779,7 +779,7 @@ namespace velleno
                             string v2 = tb2.Text.Trim();
                             // An empty range turns the condition off instead of failing.
                             if (v1 == "" && v2 == "")
-                            { filterC.Value1 = ""; filterC.Operator = CondOperator.None; }
+                            { filterC.Value1 = ""; filterC.Operator = CondOperator.等于; }
                             else
                             {
                                 DateTime dt;
@@ -824,48 +824,48 @@ namespace velleno
                         filterC.Value1 = tb1.Text.Trim();
                         filterC.Value2 = tb2.Text.Trim();
                         if (filterC.Value1 == "" && filterC.Value2 == "")
-                            filterC.Operator = CondOperator.None;
+                            filterC.Operator = CondOperator.等于;
                         else
-                            filterC.Operator = CondOperator.Bet;
+                            filterC.Operator = CondOperator.介于;
                     }
                     break;
                 case DbType.Boolean:
                     // Booleans use BoolValue, not Value1, so the operator stays None.
-                    filterC.Operator = CondOperator.None;
+                    filterC.Operator = CondOperator.等于;
                     RadioButtonList rbl = (RadioButtonList)li.FindControl("rbl_" + id);
                     filterC.BoolValue = bool.Parse(rbl.SelectedValue);
                     break;
                 default:
                     switch (Fields.getDataType(f))
                     {
-                        case DataType.SelectOne:
-                            filterC.Operator = CondOperator.None;
+                        case DataType.SingleList:
+                            filterC.Operator = CondOperator.等于;
                             DropDownList ddl = (DropDownList)li.FindControl("ddl_" + id);
                             filterC.Value1 = ddl.SelectedValue;
                             break;
-                        case DataType.PostBackSelectOne:
+                        case DataType.MultipleList:
                             ddl = (DropDownList)li.FindControl("ddl_" + id);
                             filterC.Value1 = ddl.SelectedValue;
                             if (string.IsNullOrEmpty(filterC.Value1))
-                                filterC.Operator = CondOperator.None;
+                                filterC.Operator = CondOperator.等于;
                             else
-                                filterC.Operator = CondOperator.Eq;
+                                filterC.Operator = CondOperator.等于;
                             break;
                         case DataType.Text:
-                        case DataType.OneHeader:
-                        case DataType.GetFromUnion:
+                        case DataType.Attribute:
+                        case DataType.Query:
                         case DataType.SpecialText:
-                        case DataType.NumberSN:
+                        case DataType.AutoNumber:
                             TextBox tb = (TextBox)li.FindControl("tb_" + id);
                             filterC.Value1 = tb.Text.Trim();
                             // GetFromUnion fields cannot match everything; an empty keyword is an
                             // error. Other text kinds just turn the condition off.
-                            if (f.DataType == DataType.GetFromUnion && filterC.Value1 == "")
+                            if (f.DataType == DataType.Query && filterC.Value1 == "")
                                 throw new Exception("字段“" + f.Name + "”中条件设置有误：需要输入关键字！");
                             if (filterC.Value1 == "")
-                                filterC.Operator = CondOperator.None;
+                                filterC.Operator = CondOperator.等于;
                             else
-                                filterC.Operator = CondOperator.Eq;
+                                filterC.Operator = CondOperator.等于;
                             break;
                         default:
                             throw new Exception("不支持筛选的字段类型！");

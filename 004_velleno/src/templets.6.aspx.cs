@@ -123,16 +123,16 @@ namespace velleno
                 // integer) or a "$Name" variable, parsed case-insensitively; the ID variable is
                 // treated as decimal and all others as text.
                 if (sf == "TID")
-                    field = new Field { Name = "模板ID", DataType = DataType.整数 };
+                    field = new Field { Name = "模板ID", DataType = DataType.Numeric };
                 else if (sf.StartsWith("$") && Enum.TryParse(sf.Trim('$'), true, out v))
-                    field = new Field { Name = Data.getVariableName(v), DataType = v == Variable.ID ? DataType.小数 : DataType.文本 };
+                    field = new Field { Name = Data.getVariableName(v), DataType = v == Variable.UserName ? DataType.Numeric : DataType.Text };
                 else
                     field = Fields.getField(tid, sf);
                 var sfs = Fields.getField(ltid, cols[1]);
                 if (field == null || sfs == null) throw new Exception("映射的字段之一已不存在，请重新进入该页面操作！");
                 // A template-typed field can only be mapped to another template-typed field,
                 // checked before the general database-type rule.
-                if ((field.DataType == DataType.模板 || sfs.DataType == DataType.模板) && field.DataType != sfs.DataType)
+                if ((field.DataType == DataType.Query || sfs.DataType == DataType.Query) && field.DataType != sfs.DataType)
                     throw new Exception("\"" + field.Name + "\"与目标字段\"" + sfs.Name + "\"数据类型不兼容！");
                 var dt1 = Fields.getDbtype(field);
                 var dt2 = Fields.getDbtype(sfs);
@@ -176,7 +176,7 @@ namespace velleno
             // applies only to the daily period with scheduling enabled.
             if (!Int32.TryParse(tbDays.Text.Trim(), out i2) || i2 < 1)
                 throw new Exception("结转时机中请填入正确且合理的数字！");
-            if (cbMoment.Checked && moment.Period == Period.每天的 && i2 < 5) throw new Exception("结转时机不能低于5分钟！");
+            if (cbMoment.Checked && moment.Period == Period.Day && i2 < 5) throw new Exception("结转时机不能低于5分钟！");
             moment.Days = i2;
             carryover.CarryMoment = moment;
             carryover.AutoRun = cbAuto.Checked;
@@ -265,8 +265,8 @@ namespace velleno
             if (carryover == null) throw new Exception("未找到该结转设置，可能已被删除！");
             // Without a condition all records of the template are used; with one, the stored
             // filter selects the records.
-            var setting = carryover.Condition == null ? new getData_setting(GettingDataWay.直接根据模板查找, tid) :
-                new getData_setting(GettingDataWay.使用过滤条件组合查找, carryover.Condition);
+            var setting = carryover.Condition == null ? new getData_setting(GettingDataWay.Templet, tid) :
+                new getData_setting(GettingDataWay.Filter, carryover.Condition);
             var msg = Data.Carryover(t, carryover, setting, ui.My.UserInfo.UserName);
             // An empty result message means nothing matched, and the fallback text is shown
             // instead.
@@ -284,13 +284,13 @@ namespace velleno
             if (!Enum.TryParse(ddlSend.SelectedValue, out event_type)) throw new Exception("意外的附带发送类型！");
             switch (event_type)
             {
-                case Incident.附带报表发送:
+                case Incident.Report:
                     Util.BindList(ddlLays, t.ViewSetting.ReportSetting.Reports, "Name", "Name");
                     break;
-                case Incident.附带图表发送:
+                case Incident.Chart:
                     Util.BindList(ddlLays, t.ViewSetting.ChartSetting.Charts, "Name", "Name");
                     break;
-                case Incident.附带明细发送:
+                case Incident.Detail:
                     ddlLays.Items.Clear();
                     foreach (var uiSetting in t.ViewSetting.DetailSetting.HtmlTemplets)
                         ddlLays.Items.Add(new ListItem(uiSetting.Name, uiSetting.Name));

@@ -31,7 +31,7 @@ namespace velleno
         /// </summary>
         private static bool IsTextSearchField(Field f)
         {
-            return f.DataType == DataType.Text || f.DataType == DataType.SpecialText || f.DataType == DataType.GetFromUnion || f.DataType == DataType.OneHeader;
+            return f.DataType == DataType.Text || f.DataType == DataType.SpecialText || f.DataType == DataType.Query || f.DataType == DataType.Attribute;
         }
 
         /// <summary>
@@ -57,7 +57,7 @@ namespace velleno
             Carryover c = coid == null || t.Carryovers == null ? null : t.Carryovers.Find(x => x.ID == coid);
             ViewState["CurCarryover"] = c == null ? null : c.ID;
 
-            List<Templet> ts = Templets.getTemplets(OperatePower.FullControl, false);
+            List<Templet> ts = Templets.getTemplets(OperatePower.All, false);
             foreach (DropDownList ddl in new[] { tsStat, tsList })
                 Util.BindList(ddl, ts, "Name", "ID");
             List<Field> fields = Fields.getFields(t.ID, false, false);
@@ -203,7 +203,7 @@ namespace velleno
 
                 // DataAdmin shows every right as full, with no level or condition links, whatever
                 // the stored read or comment settings are.
-                if (tp.MainPower == OperatePower.DataAdmin)
+                if (tp.MainPower == OperatePower.All)
                 {
                     cell.Attributes["class"] = "colorText bold";
                     cell.Attributes["title"] = "完全控制权限";
@@ -358,7 +358,7 @@ namespace velleno
             Field f = Fields.getFieldById(fid);
             switch (f.DataType)
             {
-                case DataType.单行文本:
+                case DataType.Text:
                     if (f.EnEditor)
                     {
                         _ck.Visible = true;
@@ -373,11 +373,11 @@ namespace velleno
                         if (f.ContentLen > 50 || f.ContentLen < 1) { _tb.TextMode = TextBoxMode.MultiLine; _tb.Rows = 4; }
                     }
                     break;
-                case DataType.日期时间:
+                case DataType.DateTime:
                     _tb.Visible = true;
                     _tb.Attributes["onclick"] = "WdatePicker({dateFmt:'" + Time.getFormat(f.DateTimeType, false) + "'});";
                     break;
-                case DataType.选择列表:
+                case DataType.SingleList:
                     if (f.Options.Count > 5)
                     {
                         _ddl.Visible = true;
@@ -389,7 +389,7 @@ namespace velleno
                         ui.InitDdlViaOptions(_rbl, f.Options, f.DefaultVal, false);
                     }
                     break;
-                case DataType.多选列表:
+                case DataType.MultipleList:
                     _cbl.Visible = true;
                     ui.InitDdlViaOptions(_cbl, f.Options, null, false);
                     foreach (string v in Util.SplitToList(f.DefaultVal, '|'))
@@ -398,17 +398,17 @@ namespace velleno
                         if (item != null) item.Selected = true;
                     }
                     break;
-                case DataType.是否字段:
+                case DataType.YesNo:
                     _cb.Visible = true;
                     _cb.Text = f.Name;
                     bool b;
                     _cb.Checked = Util.TryParseBool(f.DefaultVal, out b) && b;
                     break;
-                case DataType.链接:
+                case DataType.HyperLink:
                     ui.SetVisible(true, _tbUrl, _tbText);
                     break;
-                case DataType.图片字段:
-                case DataType.附件字段:
+                case DataType.Photo:
+                case DataType.File:
                     break; //文件由上传控件经回发参数提交
                 default: //数值、特定格式文本、变量值
                     _tb.Visible = true;

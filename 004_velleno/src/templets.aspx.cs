@@ -73,9 +73,9 @@ namespace velleno
                         = "setVisible();";
                     foreach (DropDownList ddl in new DropDownList[] { ddlViews, mViews })
                     {
-                        ddl.Items.Add(new ListItem("缩略视图", DataViews.Grid.ToString()));
+                        ddl.Items.Add(new ListItem("缩略视图", DataViews.Table.ToString()));
                         ddl.Items.Add(new ListItem("表格视图", DataViews.Table.ToString()));
-                        ddl.Items.Add(new ListItem("概要视图", DataViews.Browse.ToString()));
+                        ddl.Items.Add(new ListItem("概要视图", DataViews.Detail.ToString()));
                         ddl.Items.Add(new ListItem("详情视图", DataViews.Detail.ToString()));
                         ddl.Items.Add(new ListItem("图表视图", DataViews.Chart.ToString()));
                         ddl.Items.Add(new ListItem("报表视图", DataViews.Report.ToString()));
@@ -84,8 +84,8 @@ namespace velleno
                     //初始化时间单位的下拉框
                     var ddlitems = ddlTimeUnit.Items;
                     foreach (TimeSpanUnit tu in Enum.GetValues(typeof(TimeSpanUnit))) ddlitems.Add(new ListItem(ui.getTimeUnitName(tu), tu.ToString()));
-                    var _n = ddlitems.FindByValue(TimeSpanUnit.季.ToString());
-                    var _y = ddlitems.FindByValue(TimeSpanUnit.年.ToString());
+                    var _n = ddlitems.FindByValue(TimeSpanUnit.Quarter.ToString());
+                    var _y = ddlitems.FindByValue(TimeSpanUnit.Year.ToString());
                     if (_n != null && _y != null)
                     {
                         ddlitems.Remove(_y);
@@ -154,14 +154,14 @@ namespace velleno
             getData_setting getData;
             if (string.IsNullOrEmpty(rowId))
             {
-                getData = new getData_setting(GettingDataWay.排序, tid);
+                getData = new getData_setting(GettingDataWay.Templet, tid);
                 getData.SortSetting = Templets.getDefaultSort(tid);
                 getData.Description = (string)Templets.getAttribute(tid, "Name");
                 ui.AddShortcut(new Shortcut(getData.Description, getData));
             }
             else
             {
-                getData = new getData_setting(GettingDataWay.查看, new KeyValuePair<int, string>(tid, rowId));
+                getData = new getData_setting(GettingDataWay.Templet, new KeyValuePair<int, string>(tid, rowId));
                 getData.SortSetting = Templets.getDefaultSort(tid);
                 getData.Description = "《" + Templets.getAttribute(tid, "Name") + "》- " + rowId;
                 ui.AddShortcut(new Shortcut(rowId, getData));
@@ -186,10 +186,10 @@ namespace velleno
             }
             cbSuffix.Checked = !string.IsNullOrEmpty(r.Suffix);
             if (cbSuffix.Checked) tbSuffix.Text = r.Suffix.ToString();
-            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.none.ToString()));
-            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.day.ToString()));
-            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.month.ToString()));
-            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.year.ToString()));
+            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
+            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
+            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
+            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
 
             ui.SetAutoCheck(cbPrefix, tbPrefix);
             ui.SetAutoCheck(cbTime, tbTime);
@@ -257,12 +257,12 @@ namespace velleno
             Templet templet = Templets.getTempletById(tid);
             if (templet == null) throw new Exception("该模板已不存在！");
             TempletPower power = Power.getTempletPower(tid);
-            bool mainAllow = power.MainPower == OperatePower.可变;
+            bool mainAllow = power.MainPower == OperatePower.Write;
             dm.Title = templet.Name;
             ui.SetVisible(true, fsData, fsIO);
 
             //工作流是否允许直接操作数据
-            bool flowPassed = templet.WorkFlow == null || templet.WorkFlow.DataOpera == DataOpera.允许操作;
+            bool flowPassed = templet.WorkFlow == null || templet.WorkFlow.DataOpera == DataOpera.Enable;
             //是否可以删除当前显示的所有数据
             bool allowDel = flowPassed && (!templet.SecOptions.DisDel || templet.SecOptions.Condition != null || Users.InRoles(templet.SecOptions.ExceptiveRoles, ui.My.Roles));
             clearAll.Visible = allowDel;
@@ -271,7 +271,7 @@ namespace velleno
             ui.SetVisible(allowUpdate, uploadXls, excel);
 
             //备份
-            bool allowBackup = !Power.Protected(templet, Operate.ImportExport);
+            bool allowBackup = !Power.Protected(templet, Operate.Import);
             ui.SetVisible(allowBackup, backup);
 
             //xls导出
@@ -327,10 +327,10 @@ namespace velleno
             uf.RemoveAll(p =>
             {
                 if (p.IsFormul) { reFillFields.Add(p.ID); return true; }
-                return p.DataType == DataType.图片 || p.DataType == DataType.附件字段 || p.DataType == DataType.Query ||
-                    p.DataType == DataType.电子邮件 || p.DataType == DataType.财务金额自动大写 || p.DataType == DataType.财务金额手工填写 ||
-                    p.DataType == DataType.自由内容设定 || p.IfReadOnly || p.ContentLen > 100 || !_Fields(tid).Contains(p) ||
-                    p.DataType == DataType.指定用户唯一值;
+                return p.DataType == DataType.Photo || p.DataType == DataType.File || p.DataType == DataType.Query ||
+                    p.DataType == DataType.SpecialText || p.DataType == DataType.Formula || p.DataType == DataType.Numeric ||
+                    p.DataType == DataType.Text || p.IfReadOnly || p.ContentLen > 100 || !_Fields(tid).Contains(p) ||
+                    p.DataType == DataType.Variable;
             });
             bool admin = mainAllow; //拥有完全权限时可以看到自动填充的字段
             this.ViewState["ReFill"] = admin && reFillFields.Count > 0 ? reFillFields : null;
@@ -370,7 +370,7 @@ namespace velleno
             else
             {
                 int tid = int.Parse(btnUpdate.Attributes["tid"]);
-                if (id == 0) uf = Fields.getField(tid, BaseAttribute.Security.ToString());
+                if (id == 0) uf = Fields.getField(tid, BaseAttribute.SecLevel.ToString());
                 else//执行保留字段的重新填充操作
                 {
                     List<int> reFillFields = this.ViewState["ReFill"] as List<int>;
@@ -388,13 +388,13 @@ namespace velleno
             {
                 switch (uf.DataType)
                 {
-                    case DataType.单行文本:
-                        string text = (uf.DataType == DataType.单行文本 && uf.EnEditor) ? _ck.Text : _tb.Text.Trim();
+                    case DataType.Text:
+                        string text = (uf.DataType == DataType.Text && uf.EnEditor) ? _ck.Text : _tb.Text.Trim();
                         if (uf.ContentLen > 0 && text.Length > uf.ContentLen) throw new Exception("输入的内容长度超出了字段限制（" + uf.ContentLen + "）！");
-                        if (uf.DataType == DataType.单行文本 && !Comm.IsMatchRule(text, uf.Regex, uf.DataType)) throw new Exception(uf.Name + "字段的输入不符合规范！");
+                        if (uf.DataType == DataType.Text && !Comm.IsMatchRule(text, uf.Regex, uf.DataType)) throw new Exception(uf.Name + "字段的输入不符合规范！");
                         val = Util.ReplaceUnprintableChars(text);
                         break;
-                    case DataType.数值:
+                    case DataType.Numeric:
                         text = _tb.Text.Trim();
                         if (text != "")
                         {
@@ -403,31 +403,31 @@ namespace velleno
                             catch (Exception) { throw new Exception("输入无效！"); }
                         }
                         break;
-                    case DataType.日期时间:
+                    case DataType.DateTime:
                         if (_tb.Text != "")
                         {
                             if (!Util.TryParseDateTime(_tb.Text, out DateTime dt)) throw new Exception("输入无效！");
                             val = dt;
                         }
                         break;
-                    case DataType.选择列表:
+                    case DataType.SingleList:
                         if (uf.Options.Count > 5) val = _ddl.SelectedValue;
                         else val = _rbl.SelectedValue;
                         break;
-                    case DataType.多项选择:
+                    case DataType.MultipleList:
                         text = "|";
                         foreach (ListItem li in _cbl.Items) if (li.Selected) text += li.Value + "|";
                         if (text == "|") text = "";
                         val = text;
                         break;
-                    case DataType.是非:
+                    case DataType.YesNo:
                         val = _cb.Checked;
                         break;
-                    case DataType.图片:
-                    case DataType.附件字段:
+                    case DataType.Photo:
+                    case DataType.File:
                         val = Request.Form[postEventArgumentID];
                         break;
-                    case DataType.链接:
+                    case DataType.HyperLink:
                         string txt = _tbText.Text.Trim(), url = _tbUrl.Text.Trim();
                         if (txt == "" && url == "") val = "";
                         else
@@ -437,29 +437,29 @@ namespace velleno
                             val = url + "|" + txt;
                         }
                         break;
-                    case DataType.特定格式文本:
+                    case DataType.SpecialText:
                         text = _tb.Text.Trim();
                         ui.ValidateSpecialText(text, (SpecialTexts)uf.Argument, uf.Name, uf.AllowNull);
                         val = text;
                         break;
-                    case DataType.保密级别:
+                    case DataType.Attribute:
                         val = byte.Parse(_ddl.SelectedValue);
                         break;
-                    case DataType.变量值:
+                    case DataType.Variable:
                         text = _tb.Text.Trim();//取值范围不用验证，系统在设置值的时候会自动验证
                         if (text == "") throw new Exception("该字段必须输入一个值！");
                         switch (((VarSetting)uf.Argument).VariableType)
                         {
-                            case Variable.当前用户:
+                            case Variable.UserName:
                                 if (Users.getUserInfo(text, false).ID <= 0) throw new Exception("\"" + text + "\"不是一个有效的用户名！");
                                 break;
-                            case Variable.当前用户实名:
+                            case Variable.UserRealName:
                                 if (Users.getUserInfo(text, true).ID <= 0) throw new Exception("\"" + text + "\"不是一个有效的用户名或用户实名！");
                                 break;
-                            case Variable.当前IP:
-                                if (!Util.RegexValidate(Util.ValidateType.IPAddress, text)) throw new Exception("\"" + text + "\"不是一个有效的IP地址！");
+                            case Variable.UserIP:
+                                if (!Util.RegexValidate(Util.ValidateType.IP, text)) throw new Exception("\"" + text + "\"不是一个有效的IP地址！");
                                 break;
-                            case Variable.当前时间:
+                            case Variable.Now:
                                 if (!Util.IsDateTime(text)) throw new Exception("\"" + text + "\"不是一个有效的日期时间值！");
                                 break;
                         }
@@ -486,7 +486,7 @@ namespace velleno
                         if (its.Length == 2)
                         {
                             System.IO.FileInfo uploaded = new System.IO.FileInfo(Sys.AppPath + "Temp\\" + its[1]);
-                            if (uploaded.Exists) uploaded.MoveTo(Sys.AppPath + (uf.DataType == DataType.图片 ? "UploadPicts\\" : "UploadFiles\\") + Sys.DatabaseType.ToString() + "\\" + its[1]);
+                            if (uploaded.Exists) uploaded.MoveTo(Sys.AppPath + (uf.DataType == DataType.Photo ? "UploadPicts\\" : "UploadFiles\\") + Sys.DatabaseType.ToString() + "\\" + its[1]);
                         }
                     }
                 }
@@ -529,8 +529,8 @@ namespace velleno
             if (templet.WorkFlow != null) ddlDataOpera.SelectedValue = templet.WorkFlow.DataOpera.ToString();
             ddlReadPower.Attributes["onchange"] = "setReadCond();";
             List<Field> uf = Fields.getFields(tid, false, false);
-            uf.RemoveAll(f => f.IsDynamicType || f.DataType == DataType.份列 || f.DataType == DataType.变量值);
-            Fields.SortFields(uf, LayoutType.Upright);
+            uf.RemoveAll(f => f.IsDynamicType || f.DataType == DataType.Text || f.DataType == DataType.Variable);
+            Fields.SortFields(uf, LayoutType.SingleColEdit);
             cblFields.DataSource = uf;
             cblFields.DataTextField = "Name";
             cblFields.DataValueField = "ID";
@@ -564,7 +564,7 @@ namespace velleno
             if (rp.SysAdmin) cbFullPower.Checked = true;
             else
             {
-                cbFullPower.Checked = power.MainPower == OperatePower.可变;
+                cbFullPower.Checked = power.MainPower == OperatePower.Write;
                 if (power.ReadPower < 0) ddlReadPower.SelectedValue = "-1";
                 else if (power.ReadPower > 10) ddlReadPower.SelectedValue = int.MaxValue.ToString();
                 else ddlReadPower.SelectedValue = power.ReadPower.ToString();
@@ -573,9 +573,9 @@ namespace velleno
                 cbEditCond.Checked = power.EditConditions != null && power.EditConditions.Count > 0;
                 Session["ReadCond"] = cbReadCond.Checked ? power.ReadConditions[0] : null;
                 Session["EditCond"] = cbEditCond.Checked ? power.EditConditions[0] : null;
-                rbNo.Checked = power.MainPower < OperatePower.只读;
-                rbAll.Checked = power.MainPower == OperatePower.可变
-                    || power.MainPower >= OperatePower.只读 && power.WritableAllFields;
+                rbNo.Checked = power.MainPower < OperatePower.Read;
+                rbAll.Checked = power.MainPower == OperatePower.Write
+                    || power.MainPower >= OperatePower.Read && power.WritableAllFields;
                 rbSome.Checked = !(rbNo.Checked || rbAll.Checked);
                 cbProtOthers.Checked = !power.AdminMadeByOther;//将哪个角色的值赋给该控件将马上影响访问权限本身，在保存之前
                 foreach (ListItem li in cblFields.Items)

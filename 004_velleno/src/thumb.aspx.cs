@@ -31,12 +31,12 @@ namespace velleno {
                 int tid;
                 if (int.TryParse(Request["tid"], out tid)) {
                     TempletPower tpWgs = Power.getTempletPower(tid);
-                    if (tpWgs.MainPower == OperatePower.NoPower)
+                    if (tpWgs.MainPower == OperatePower.None)
                         ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                     Templet curTemplet= Templets.getTempletById(tid);
-                    if (curTemplet.WorkFlow != null && curTemplet.WorkFlow.DataOpera == DataOpera.AllowDirectly) 
+                    if (curTemplet.WorkFlow != null && curTemplet.WorkFlow.DataOpera == DataOpera.Enable) 
                         ToShowMsg("不允许直接浏览《" + curTemplet.Name + "》的流程表单数据！", PromptType.Alert);
-                } else if (setting.Way == GettingDataWay.FromDirInSide) {
+                } else if (setting.Way == GettingDataWay.Directory) {
                     if (setting.Filters == null || setting.Filters.Count == 0)
                         Response.Redirect("dir.aspx?id=" + (int)setting.Argument + "&admin=1");
                 }
@@ -44,7 +44,7 @@ namespace velleno {
                 Util.TrySetListValue(ddlPagesize, Profile.CommProfile.PagesizeInThumbnail.ToString());
                 setting.PageSize = int.Parse(ddlPagesize.SelectedValue);
 
-                if (setting.Way == GettingDataWay.OnlyOneTemplet) {
+                if (setting.Way == GettingDataWay.Templet) {
                     tid = ((int)setting.Argument);
                     if (Session["PasteSource"] != null) {
                         string[] sa = ((string)Session["PasteSource"]).Split('|');
@@ -184,10 +184,10 @@ namespace velleno {
                 ss.SortDirection = SortDirection.Ascending;
             if (sortWay == SortAccording.Name.ToString())
                 ss.According = SortAccording.Name;
-            else if (sortWay == SortAccording.DateTime.ToString())
-                ss.According = SortAccording.DateTime;
+            else if (sortWay == SortAccording.LastModified.ToString())
+                ss.According = SortAccording.LastModified;
             else
-                ss.According = SortAccording.Other;
+                ss.According = SortAccording.None;
             setting.SortSetting = ss;
             setting.Fresh= true;
             ToPage(btnFirst, null);
@@ -203,7 +203,7 @@ namespace velleno {
             sub_sort.Controls.Add(ha);
             
             ha = new HtmlAnchor();
-            ha.ID = "_" + SortAccording.DateTime.ToString();
+            ha.ID = "_" + SortAccording.LastModified.ToString();
             ha.InnerText = "更新时间";
             sub_sort.Controls.Add(ha);
 
@@ -211,10 +211,10 @@ namespace velleno {
             if (pairVar.Key) {
                 List<Field> fields = Fields.getFields(pairVar.Value,true,true);
                 fields.RemoveAll(f => 
-                    (f.DataType==DataType.String && (f.EnEditor
-                        || (Sys.DatabaseType==DatabaseType.MsSql && (f.ContentLen<1 || f.ContentLen>4000))))
-                    || f.DataType==DataType.Text || f.DataType==DataType.File || f.DataType==DataType.Blob
-                    || f.DataType==DataType.RefDetailes
+                    (f.DataType==DataType.Text && (f.EnEditor
+                        || (Sys.DatabaseType==DatabaseType.SQLServer && (f.ContentLen<1 || f.ContentLen>4000))))
+                    || f.DataType==DataType.Text || f.DataType==DataType.File || f.DataType==DataType.Signature
+                    || f.DataType==DataType.Query
                 );
                 if (fields.Count > 0) {
                     sub_sort.Controls.Add(new LiteralControl("<div></div>"));
@@ -284,7 +284,7 @@ namespace velleno {
                     sb.Append(">" + tpt.Name+"</td></tr></table>");
 
 
-                bool directBrowse = Power.AllowOperate(oi, Operate.Browse, wgsTpl.TempletPower,tpt);
+                bool directBrowse = Power.AllowOperate(oi, Operate.Read, wgsTpl.TempletPower,tpt);
                 bool directEdit= Power.AllowOperate(oi, Operate.Edit, wgsTpl.TempletPower, tpt);
                 bool objEdit = directBrowse && wgsTpl.AllowMainEdit;
                 bool enableEShop = Sys.EnableEShop && tpt.EShop;
@@ -364,7 +364,7 @@ namespace velleno {
                 }
                 Data.AddObjIndex(newOiItem.TempletId, newOiItem.ID,setting.PageIndex,setting.PageSize);
             } else {
-                if (setting.Way != GettingDataWay.OnlyOneTemplet)
+                if (setting.Way != GettingDataWay.Templet)
                     throw new Exception("不支持的操作！");
                 Data.AddObjIndex(fromTid, fromRid,setting.PageIndex,setting.PageSize);
                 ScriptManager.RegisterStartupScript(objsDiv, GetType(), "afterPaste", "$('#pasteSource').val('');", true);
@@ -398,7 +398,7 @@ namespace velleno {
 
             liDir.Visible = tp.DefaultDir >= 0;
             if (liDir.Visible) {
-                if (Power.chkDirPower(oi.DirId, OperatePower.Browse)) {
+                if (Power.chkDirPower(oi.DirId, OperatePower.Read)) {
                     Dir dir = Dirs.getDirById(oi.DirId);
                     hlDir.Text = dir.DirName;
                     hlDir.NavigateUrl = "dir.aspx?id=" + oi.DirId;

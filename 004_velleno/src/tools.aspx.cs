@@ -164,7 +164,7 @@ namespace velleno
             else this.ddlPage.Items[1].Text = "发布" + Sys.InfoType;
 
             //知识科目
-            var templets = Templets.getTemplets(OperatePower.Browse, false);
+            var templets = Templets.getTemplets(OperatePower.Read, false);
             // Without this filter, non-administrators would see templates they are not allowed to
             // view.
             if (!rolePower.SysAdmin)
@@ -183,7 +183,7 @@ namespace velleno
             
             // The add list uses Add rights and is not filtered by visibility, unlike the browse
             // lists above.
-            templets = Templets.getTemplets(OperatePower.Add, false);
+            templets = Templets.getTemplets(OperatePower.Write, false);
             ddlAdd.DataSource = templets;
             ddlAdd.DataTextField = "Name";
             ddlAdd.DataValueField = "ID";
@@ -211,7 +211,7 @@ namespace velleno
             Dir rootDir = Dirs.getDirById(0);
             // The root folder name is masked when the user cannot browse it, but its id is still
             // set as the starting choice.
-            if (!Power.chkDirPower(0, OperatePower.Browse))
+            if (!Power.chkDirPower(0, OperatePower.Read))
                 this.selectDir.InnerText = "***";
             else this.selectDir.InnerText = rootDir.DirName;
             this.selectDir.Attributes.Add("dirid", "0");
@@ -385,7 +385,7 @@ namespace velleno
 
             // Read rights are checked on the server, so a directory chosen on the client without
             // rights is refused.
-            if (!Power.chkDirPower(selected.ID, OperatePower.Browse))
+            if (!Power.chkDirPower(selected.ID, OperatePower.Read))
                 throw new Exception("您没有权限浏览选定的目录！请重新选择，或联系管理员授予权限。");
             HtmlAnchor anchor = (HtmlAnchor)sender;
             anchor.Attributes["dirid"] = id;

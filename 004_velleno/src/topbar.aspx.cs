@@ -231,7 +231,7 @@ namespace velleno
       ddlfs.Items.Add(new ListItem("-包含-", ""));
       foreach (Field f in fs)
       {
-        if (f.DataType == DataType.QuoteData)
+        if (f.DataType == DataType.Query)
           continue;//引用字段不可搜索
         // Defaults to the last required, non-repeating field; formula buttons still count here
         // even when they are not listed.
@@ -245,9 +245,9 @@ namespace velleno
       {
         // Managers is listed only for users with write power on the templet, and Stamps is never
         // listed.
-        if (st_edt || ba != BaseAttribute.Managers)
+        if (st_edt || ba != BaseAttribute.LastMender)
         {
-          if(ba != BaseAttribute.Stamps)
+          if(ba != BaseAttribute.LastModified)
             ddlfs.Items.Add(new ListItem(Fields.getBaseAttrName(ba), ba.ToString()));
         }
       }
@@ -267,7 +267,7 @@ namespace velleno
       string svalue = ddlts.SelectedValue;
 
       TopbarSearch ticket = new TopbarSearch();
-      ticket.CondOperator = CondOperator.StartWith;
+      ticket.CondOperator = CondOperator.始于;
       ticket.KeyWord = kw;
 
       bool isAll = svalue == SearchTarget.Data.ToString();
@@ -311,14 +311,14 @@ namespace velleno
             Field f = Fields.getField(tid, field);
             if (f == null)
               throw new Exception("指定字段已被删除，请重新指定搜索字段。");
-            CondOperator c = CondOperator.StartWith;
+            CondOperator c = CondOperator.始于;
             // Date fields are searched with Contains, all other fields with StartWith.
             if (Fields.getDbtype(f) == System.Data.DbType.DateTime)
-              c = CondOperator.Contains;
+              c = CondOperator.包含;
             ticket.FieldName = f.FieldName;
             ticket.CondOperator = c;
             // QuoteAttr fields are passed by field name, other fields by numeric ID.
-            url += "&fid=" + (f.DataType == DataType.QuoteAttr ? f.FieldName : f.ID.ToString())
+            url += "&fid=" + (f.DataType == DataType.Attribute ? f.FieldName : f.ID.ToString())
               + "&symbol=" + HttpUtility.UrlEncode(c.ToString())
               ;
           }

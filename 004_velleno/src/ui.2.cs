@@ -33,15 +33,15 @@ namespace velleno {
       switch(type) {
       case DataType.Text: return "文本";
       case DataType.Numeric: return "数字";
-      case DataType.Time: return "日期时间";
-      case DataType.RadioList: return "单选列表";
-      case DataType.CheckList: return "多选列表";
-      case DataType.TrueOrFalse: return "是/否";
+      case DataType.DateTime: return "日期时间";
+      case DataType.SingleList: return "单选列表";
+      case DataType.MultipleList: return "多选列表";
+      case DataType.YesNo: return "是/否";
       case DataType.Photo: return "图片";
       case DataType.File: return "文件";
       case DataType.HyperLink: return "链接";
       case DataType.Formula: return "公式";
-      case DataType.QueryBox: return "查询";
+      case DataType.Query: return "查询";
       case DataType.AutoNumber: return "自动编号";
       case DataType.SpecialText: return "特殊文本";
       case DataType.Variable: return "变量";
@@ -62,7 +62,7 @@ namespace velleno {
       case TimeSpanUnit.Week: return "周";
       case TimeSpanUnit.Month: return "月";
       case TimeSpanUnit.Year: return "年";
-      case TimeSpanUnit.Season: return "季度";
+      case TimeSpanUnit.Quarter: return "季度";
       default: throw new Exception("意外的TimeSpanUnit枚举值：" + spanUnit.ToString());
       }
     }
@@ -76,13 +76,13 @@ namespace velleno {
 
     public static string getComputeFuncsText(ComputeFunction cf) {
       switch(cf) {
-        case ComputeFunction.SUM: return "合计";
-        case ComputeFunction.AVG: return "平均值";
-        case ComputeFunction.MAX: return "最大值";
-        case ComputeFunction.MIN: return "最小值";
-        case ComputeFunction.VAR: return "方差";
-        case ComputeFunction.STDEV: return "标准偏差";
-        case ComputeFunction.COUNT: return "计数";
+        case ComputeFunction.sum: return "合计";
+        case ComputeFunction.avg: return "平均值";
+        case ComputeFunction.max: return "最大值";
+        case ComputeFunction.min: return "最小值";
+        case ComputeFunction.var: return "方差";
+        case ComputeFunction.stdev: return "标准偏差";
+        case ComputeFunction.count: return "计数";
         default: throw new Exception("意外的计算函数枚举值！");
       }
     }
@@ -102,7 +102,7 @@ namespace velleno {
     /// </summary>
     /// <param name="ddls"></param>
     public static void BindQueryCondOperators(params DropDownList[] ddls) {
-      List<CondOperator> ops = new List<CondOperator>() { CondOperator.Equal, CondOperator.Like, CondOperator.Begin, CondOperator.End, CondOperator.BeginStr, CondOperator.EndStr, CondOperator.Less, CondOperator.More, CondOperator.NumLess, CondOperator.NumMore, CondOperator.Empty, CondOperator.NotEmpty };
+      List<CondOperator> ops = new List<CondOperator>() { CondOperator.等于, CondOperator.包含, CondOperator.始于, CondOperator.止于, CondOperator.始于, CondOperator.止于, CondOperator.小于, CondOperator.大于, CondOperator.小于, CondOperator.大于, CondOperator.等于, CondOperator.不等于 };
       foreach(DropDownList ddl in ddls) {
         ddl.DataSource = ops;
         ddl.DataBind();
@@ -110,7 +110,7 @@ namespace velleno {
     }
 
     public static void BindSearchCondOperators(params DropDownList[] ddls) {
-      List<CondOperator> ops = new List<CondOperator>() { CondOperator.Less, CondOperator.KeyOr, CondOperator.More, CondOperator.Equal, CondOperator.Like, CondOperator.Begin, CondOperator.End, CondOperator.BeginStr, CondOperator.EndStr, CondOperator.KeyAnd, CondOperator.Empty, CondOperator.NotEmpty };
+      List<CondOperator> ops = new List<CondOperator>() { CondOperator.小于, CondOperator.包含, CondOperator.大于, CondOperator.等于, CondOperator.包含, CondOperator.始于, CondOperator.止于, CondOperator.始于, CondOperator.止于, CondOperator.包含全部, CondOperator.等于, CondOperator.不等于 };
       foreach(DropDownList ddl in ddls) {
         ddl.DataSource = ops;
         ddl.DataBind();
@@ -202,7 +202,7 @@ namespace velleno {
       return files;
     }
 
-    public static string makeValueHtml(Field f, int rid, object val, PhotoDisplay photoView= PhotoDisplay.All) {
+    public static string makeValueHtml(Field f, int rid, object val, PhotoDisplay photoView= PhotoDisplay.Photo) {
       string strVal = "";
       if(!Util.IsNullOrEmpty(val)) {
         switch(f.DataType) {
@@ -210,7 +210,7 @@ namespace velleno {
           case DataType.Text:
             strVal = (string)val;
             break;
-          case DataType.RadioList:
+          case DataType.SingleList:
             strVal = (string)val;
             if(f.EnEditor) {
               strVal = "<b class=\"it its" + f.ID + " it" + (f.Options.IndexOf(strVal) + 1) + "\">" + HttpUtility.HtmlEncode(strVal) + "</b>";
@@ -219,7 +219,7 @@ namespace velleno {
               strVal = HttpUtility.HtmlEncode(strVal);
             }
             break;
-          case DataType.Time:
+          case DataType.DateTime:
             strVal = Time.getTimeText((DateTime)val, f.DateTimeType);
             break;
           case DataType.Numeric:
@@ -258,9 +258,9 @@ namespace velleno {
               }
             }
             break;
-          case DataType.QueryBox:
+          case DataType.Query:
             return makeValueHtml(Fields.MergeQuerySource(f), rid, val, photoView);
-          case DataType.CheckList:
+          case DataType.MultipleList:
             StringBuilder sb = new StringBuilder();
             string[] states = ((string)val).Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
             string baseClass = "it its" + f.ID + " it";
@@ -285,7 +285,7 @@ namespace velleno {
                   }
                 }
               }
-              else if(link.Target == InnerLinkTarget.ExternalPage && (string.IsNullOrEmpty(link.ArgField) || link.ArgField == f.FieldName)) {
+              else if(link.Target == InnerLinkTarget.Url && (string.IsNullOrEmpty(link.ArgField) || link.ArgField == f.FieldName)) {
                 //将每个选项的相应值转移为URL参数放在URL最后。
                 if(IsOutLink(link.BaseUrl)) {
                   string href = MakeAbsOutLink(link.BaseUrl);
@@ -322,7 +322,7 @@ namespace velleno {
               strVal = HttpUtility.HtmlEncode(((string)val).Trim(new char[] { '|' }).Replace('|', '、'));
             }
             break;
-          case DataType.TrueOrFalse:
+          case DataType.YesNo:
             bool blVal;
             if(val is bool)
               blVal = (bool)val;
@@ -333,8 +333,8 @@ namespace velleno {
           case DataType.Photo:
             List<FileItem> pics = ToFiles((string)val);
             if(pics.Count > 0) {
-              bool makeImage = photoView != PhotoDisplay.Line;
-              if(pics.Count > 1 && photoView == PhotoDisplay.First) {
+              bool makeImage = photoView != PhotoDisplay.Link;
+              if(pics.Count > 1 && photoView == PhotoDisplay.FirstPhoto) {
                 pics = new List<FileItem>() { pics[0] };
               }
               sb = new StringBuilder();
@@ -407,12 +407,12 @@ namespace velleno {
             SpecialTexts svt = (SpecialTexts)f.Argument;
             string spText = HttpUtility.HtmlEncode(Convert.ToString(val));
             switch(svt.Type) {
-              case SpecialText.Mail:
+              case SpecialText.EMail:
                 if(My.RolePower.MailPower.AllowSend)
                     return "<a href='#' title='点击发送邮件' onclick=\"return toSend('mail', '" + JsArg(val) + "');\">" + spText + "</a>";
                 return Util.GetEmailDisplayValue((string)val);
 
-              case SpecialText.Mobile:
+              case SpecialText.MobilePhone:
                 if(Util.IsMobile())
                   return "<a href='tel:" + HttpUtility.HtmlAttributeEncode(Convert.ToString(val)) + "'>" + spText + "</a>";
                 if(My.IsCaller)
@@ -430,11 +430,11 @@ namespace velleno {
               case SpecialText.Telephone:
                 return spText;
 
-              case SpecialText.Taobao:
+              case SpecialText.Ali:
                 string wwid = HttpUtility.UrlEncode(val as string);
                 return "<a href='https://www.taobao.com/webww/ww.php?ver=3&touid=" + wwid + "&siteid=cntaobao&status=2&charset=utf-8' title='发送消息' class='middle' target='_blank'><img src='https://amos.im.alisoft.com/online.aw?v=2&uid=" + wwid + "&site=cntaobao&s=2&charset=utf-8' onerror='this.className=\"hide\";' />" + spText + "</a>";
 
-              case SpecialText.Alibaba:
+              case SpecialText.AliChina:
                 wwid = HttpUtility.UrlEncode(val as string);
                 return "<a href='https://amos.alicdn.com/msg.aw?v=2&site=cnalichn&s=11&charset=UTF-8&uid=" + wwid + "' title='发送消息' class='middle' target='_blank'><img src='https://amos.alicdn.com/online.aw?v=2&site=cnalichn&s=11&charset=UTF-8&uid=" + wwid + "' onerror='this.className=\"hide\";' />" + spText + "</a>";
 
@@ -456,17 +456,17 @@ namespace velleno {
             break;
           case DataType.Attribute:
             switch((Model.BaseAttribute)f.Argument) {
-              case velleno.Model.BaseAttribute.CreateTime:
-                strVal = Time.getTimeText((DateTime)val, DateTimeType.Full);
+              case velleno.Model.BaseAttribute.LastModified:
+                strVal = Time.getTimeText((DateTime)val, DateTimeType.DateTime);
                 break;
-              case velleno.Model.BaseAttribute.CreatorID:
-              case velleno.Model.BaseAttribute.ModifierID:
+              case velleno.Model.BaseAttribute.Builder:
+              case velleno.Model.BaseAttribute.LastMender:
                 strVal = Users.getDisplayName((string)val);
                 break;
-              case velleno.Model.BaseAttribute.SecLev:
+              case velleno.Model.BaseAttribute.SecLevel:
                 strVal = "<i class='seclev sec" + Convert.ToByte(val) + "'></i>";
                 break;
-              case velleno.Model.BaseAttribute.Modifier:
+              case velleno.Model.BaseAttribute.ID:
                 strVal = val.ToString();
                 break;
               default:
@@ -499,10 +499,10 @@ namespace velleno {
     /// <returns></returns>
     public static string getLinkHtml(Field f, string innerHtml, object value, int?rid) {
       InnerLink innerLink = f.InnerLink.Value;
-      if(innerLink.Target == InnerLinkTarget.Catalog)
+      if(innerLink.Target == InnerLinkTarget.Directory)
         return "<a href='dir.aspx?id=" + innerLink.TargetDirID + "' title='" + getLinkTip(innerLink) + "'>" + innerHtml + "</a>";
       bool isDynValue = innerLink.OneConditionTo(f.FieldName);
-      bool DataUrl = innerLink.Target == InnerLinkTarget.ExternalPage && (string.IsNullOrEmpty(innerLink.ArgField) || innerLink.ArgField == f.FieldName);
+      bool DataUrl = innerLink.Target == InnerLinkTarget.Url && (string.IsNullOrEmpty(innerLink.ArgField) || innerLink.ArgField == f.FieldName);
       bool outLink = false;
       string link;
       string strVal = Util.AsText(value);
@@ -539,7 +539,7 @@ namespace velleno {
 
       if(isDynValue)
         link = "view.aspx?fid=" + f.ID + "&value=" + HttpUtility.UrlEncode(strVal);
-      else if(innerLink.Target == InnerLinkTarget.ExternalPage) {
+      else if(innerLink.Target == InnerLinkTarget.Url) {
         if(!DataUrl) {
           if(rid == null)//需要数据记录id才能取得链接键值。
             return innerHtml;
@@ -601,13 +601,13 @@ namespace velleno {
     /// <param name="innerLink"></param>
     /// <returns></returns>
     public static string getLinkTip(InnerLink innerLink) {
-      if(innerLink.Target == InnerLinkTarget.Templet) {
+      if(innerLink.Target == InnerLinkTarget.QueryResults) {
         Templet tmp = Templets.getTemplet(innerLink.TempletTable);
         if(tmp != null) {
           return "↪ " + tmp.Name;
         }
       }
-      else if(innerLink.Target == InnerLinkTarget.Catalog) {
+      else if(innerLink.Target == InnerLinkTarget.Directory) {
         Dir dir = Dirs.getDirById(innerLink.TargetDirID);
         if(dir != null)
           return "目录\"" + dir.DirName + "\"";

@@ -83,11 +83,11 @@ namespace velleno
                                 TempletPower tp = Power.getTempletPower(source.ID);
                                 if (flowContext != null && tp.RefFrom == objItem.TempletId && tp.RefFrom != null)
                                 {
-                                    bool draftBiteInHand = (flowContext.FlowInstance.State == FlowState.Draft && flowContext.FlowInstance.Creator.UserName == ui.My.UserInfo.UserName);
-                                    editable = draftBiteInHand || ((flowContext.NodeProcessing != null) && flowContext.NodeProcessing.Power.SubTempletWritable(source.TableName) && !Power.Protected(source, Operate.Write));
+                                    bool draftBiteInHand = (flowContext.FlowInstance.State == FlowState.None && flowContext.FlowInstance.Creator.UserName == ui.My.UserInfo.UserName);
+                                    editable = draftBiteInHand || ((flowContext.NodeProcessing != null) && flowContext.NodeProcessing.Power.SubTempletWritable(source.TableName) && !Power.Protected(source, Operate.Edit));
                                 }
                                 else
-                                    editable = tp.MainPower > OperatePower.Read && !Power.RefedSourceDisabled(source, tp, flowContext, Operate.Write) && !Power.Protected(source, Operate.Write);
+                                    editable = tp.MainPower > OperatePower.Read && !Power.RefedSourceDisabled(source, tp, flowContext, Operate.Edit) && !Power.Protected(source, Operate.Edit);
                                 qFields = null;
                                 List<Filter> filters = new List<Filter>();
                                 HashSet<string> qFieldNames = new HashSet<string>();
@@ -275,7 +275,7 @@ namespace velleno
                                                             if (fm.Groups["field"].Success)
                                                             {
                                                                 Field f = Fields.getField(source.ID, Regexes.FieldFormatCode.Replace(fm.Groups["field"].Value, ""));
-                                                                if (f != null && f.DataType != DataType.LongText && Power.FieldEditable(f, tp, flowContext))
+                                                                if (f != null && f.DataType != DataType.SpecialText && Power.FieldEditable(f, tp, flowContext))
                                                                     fid = f.ID;
                                                             }
                                                             fids.Append(fid + ",");
@@ -413,7 +413,7 @@ namespace velleno
             string urlPrefix = "detail.aspx?tid=" + t.ID + "&rid=";
             Field previewField = Templets.getPreviewField(t);
 
-            TempletPower tp = (viewFormat == OverViewFormat.Phoyo) ? Power.getTempletPower(t.ID) : null;
+            TempletPower tp = (viewFormat == OverViewFormat.DetailView) ? Power.getTempletPower(t.ID) : null;
 
             foreach (var item in objItems)
             {
@@ -421,7 +421,7 @@ namespace velleno
 
                 switch (viewFormat)
                 {
-                    case OverViewFormat.DescWithPhoto:
+                    case OverViewFormat.Default:
                         string link = urlPrefix + item.ID;
                         string title = "<a class='title' href='" + link + "'>" + Util.TrimStr(Data.getIdenString(t, item, true, true), 50) + "</a>";
                         object oFirstFile;
@@ -460,7 +460,7 @@ namespace velleno
                         sb.Append("<a class='title' href='" + urlPrefix + item.ID + "'>" + Util.TrimStr(Data.getIdenString(t, item, true, true), 50) + "</a>");
                         sb.AppendLine("<span class='attr'>" + item.LastModified.ToString("yyyy-MM-dd") + "</span>");
                         break;
-                    case OverViewFormat.Phoyo:
+                    case OverViewFormat.DetailView:
                         sb.AppendLine("<div class='item_rich' idx='" + idx + "'>");
                         FreeLayout layout = getDetailLayout(t, item);
                         sb.Append(getDetailHtml(t, item, layout, tp));
@@ -613,7 +613,7 @@ namespace velleno
 
             StringBuilder sb = new StringBuilder("<span class='nocheck' code='" + (vertical ? "|" : "_") + "'>");
 
-            if (f.DataType == DataType.Option)
+            if (f.DataType == DataType.SingleList)
             {
                 foreach (string item in f.Options)
                 {
@@ -623,7 +623,7 @@ namespace velleno
                         sb.Append("<br />");
                 }
             }
-            else if (f.DataType == DataType.MultiOption)
+            else if (f.DataType == DataType.MultipleList)
             {
                 List<string> opts = Util.SplitToList(value, new char[] { '|' }, false);
                 foreach (string item in f.Options)
@@ -644,11 +644,11 @@ namespace velleno
             {
                 var il = f.InnerLink.Value;
                 bool outLink = false;
-                if (il.OneConditionTo(f.FieldName) || il.Target == InnerLinkTarget.FilterByField && (string.IsNullOrEmpty(il.ArgField) || il.ArgField == f.FieldName))
+                if (il.OneConditionTo(f.FieldName) || il.Target == InnerLinkTarget.QueryResults && (string.IsNullOrEmpty(il.ArgField) || il.ArgField == f.FieldName))
                     return ret;
 
                 string href;
-                if (il.Target == InnerLinkTarget.FilterByField)
+                if (il.Target == InnerLinkTarget.QueryResults)
                 {
                     if (string.IsNullOrEmpty(il.BaseUrl))
                         href = value;
@@ -662,7 +662,7 @@ namespace velleno
                         }
                     }
                 }
-                else if (il.Target == InnerLinkTarget.Templet)
+                else if (il.Target == InnerLinkTarget.QueryResults)
                     href = "view.aspx?fid=" + f.ID + "&rid=" + rid;
                 else
                     href = "dir.aspx?id=" + il.TargetDirID;
@@ -687,7 +687,7 @@ namespace velleno
                     string popInfo = getPopLink();
                     return "<a href='" + href + "'" + popInfo + ">" + Util.ToHtml(value) + "</a>";
                 }
-                else if (iLink.Target == InnerLinkTarget.FilterByField)
+                else if (iLink.Target == InnerLinkTarget.QueryResults)
                 {
                     if (string.IsNullOrEmpty(iLink.ArgField) || iLink.ArgField == f.FieldName)
                     {
@@ -770,19 +770,19 @@ namespace velleno
         {
             switch (specialText)
             {
-                case SpecialText.Email:
+                case SpecialText.EMail:
                     return "电子邮箱";
-                case SpecialText.Phone:
+                case SpecialText.MobilePhone:
                     return "电话号码";
                 case SpecialText.QQ:
                     return "QQ号码";
-                case SpecialText.TaoBao:
+                case SpecialText.Ali:
                     return "淘宝帐号";
-                case SpecialText.A1688:
+                case SpecialText.AliChina:
                     return "阿里巴巴帐号";
                 case SpecialText.UserName:
                     return "用户名";
-                case SpecialText.OrgName:
+                case SpecialText.UnitName:
                     return "机构名";
                 case SpecialText.MSN:
                     return "MSN帐号";

@@ -123,7 +123,7 @@ namespace velleno
         {
             // Only general-user and unit texts get settings; any other SpecialText type leaves the
             // text box unchanged.
-            if (special.Type == SpecialText.GeneralUser)
+            if (special.Type == SpecialText.UserName)
             {
                 tb.Attributes["chars"] = Comm.Spliter;
                 // With no user range, every user may be chosen, so the shared "UserName" key and
@@ -142,7 +142,7 @@ namespace velleno
                     tb.ToolTip = "输入用户名。多个用户以逗号或分号分隔";
                 }
             }
-            else if (special.Type == SpecialText.Unit)
+            else if (special.Type == SpecialText.UnitName)
             {
                 tb.Attributes["acfid"] = "UnitName";
                 tb.Attributes["chars"] = Comm.Spliter;
@@ -163,11 +163,11 @@ namespace velleno
                 // acfid is set when the lookup does not depend on related fields. This is the case
                 // when the box is not auto-filled, when it lists records, or when no dynamic
                 // filter is in use. Otherwise acfid is left to whatever set it before.
-                if (!ac.AutoFill || ac.ResultMode == QueryResultMode.Records || !dynFilter) //属性值是自动填充单一值的，无论是否动态Filter都无需检查相关字段
+                if (!ac.AutoFill || ac.ResultMode == QueryResultMode.Top1 || !dynFilter) //属性值是自动填充单一值的，无论是否动态Filter都无需检查相关字段
                     tb.Attributes["acfid"] = f.ID.ToString();
                 // Auto-fill boxes always ask for 40 suggestions. Record mode asks for TopN, and
                 // single-value mode asks for 1.
-                if (ac.AutoFill) tb.Attributes["count"] = "40"; else tb.Attributes["count"] = ac.ResultMode == QueryResultMode.Records ? ac.TopN.ToString() : "1"; //咨询值个数，为0表示不检查输入。改为默认显示40个记录
+                if (ac.AutoFill) tb.Attributes["count"] = "40"; else tb.Attributes["count"] = ac.ResultMode == QueryResultMode.Top1 ? ac.TopN.ToString() : "1"; //咨询值个数，为0表示不检查输入。改为默认显示40个记录
                 if (!string.IsNullOrEmpty(ac.DelimiterChars)) tb.Attributes["chars"] = ac.DelimiterChars;
 
                 if (dynFilter) //动态条件
@@ -243,7 +243,7 @@ namespace velleno
             if (f == null) return;
             // Master (relation) fields are stored by FieldName, while other fields are stored by
             // numeric ID. The resulting list can therefore mix names and IDs.
-            if (f.DataType == DataType.Master)
+            if (f.DataType == DataType.Query)
             {
                 if (fids.Contains(f.FieldName)) return; //已将关联字段自动添加过
                 fids.Add(f.FieldName); //特点：关联字段必须加入到自动完成关联字段集合中，确保关联字段修改时会触发相关自动完成控件的更新。因为有可能已改变自动完成的Filter
@@ -251,7 +251,7 @@ namespace velleno
             }
             else if (f.DataType == DataType.Formula)
                 addFieldInFormula(fids, f);
-            else if (f.DataType == DataType.SubTable)
+            else if (f.DataType == DataType.Query)
             {
                 // A sub-table contributes the fields used in its query's dynamic conditions. A
                 // sub-table with no query contributes nothing.
@@ -329,7 +329,7 @@ namespace velleno
             // The order-number column is added only when there are fewer than 5 data columns,
             // keeping wide lists narrower.
             render.ShowOrderNumber = fs.Count < 5;
-            if (render.ShowOrderNumber) lqrf.Add(new QueryRenderField(BaseAttribute.No.ToString(), "序号", 30, Alignment.Center));
+            if (render.ShowOrderNumber) lqrf.Add(new QueryRenderField(BaseAttribute.ID.ToString(), "序号", 30, Alignment.Center));
             foreach (Field f in fs) {
                 lqrf.Add(new QueryRenderField(f.FieldName, f.Name, Fields.getFieldWidth(f, true, tcm), Alignment.Center));
             }
@@ -351,30 +351,30 @@ namespace velleno
             switch (span)
             {
                 case LastTimeSpan.Today:
-                    currSpan = new DateSpan(DatePart.Today, 1, DateSection.Day);
+                    currSpan = new DateSpan(DatePart.Current, 1, DateSection.Day);
                     filter.Name = "今天更新的《" + t.Name + "》";
                     break;
                 case LastTimeSpan.Yesterday:
                     // The "last" periods are anchored on yesterday with a length of one unit. The
                     // actual range depends on how Time.getDatePoints interprets DatePart and
                     // DateSection.
-                    currSpan = new DateSpan(DatePart.Yesterday, 1, DateSection.Day);
+                    currSpan = new DateSpan(DatePart.Previous, 1, DateSection.Day);
                     filter.Name = "昨天更新的《" + t.Name + "》";
                     break;
                 case LastTimeSpan.ThisWeek:
-                    currSpan = new DateSpan(DatePart.Today, 1, DateSection.Week);
+                    currSpan = new DateSpan(DatePart.Current, 1, DateSection.Week);
                     filter.Name = "本周更新的《" + t.Name + "》";
                     break;
                 case LastTimeSpan.LastWeek:
-                    currSpan = new DateSpan(DatePart.Yesterday, 1, DateSection.Week);
+                    currSpan = new DateSpan(DatePart.Previous, 1, DateSection.Week);
                     filter.Name = "上周更新的《" + t.Name + "》";
                     break;
                 case LastTimeSpan.ThisMonth:
-                    currSpan = new DateSpan(DatePart.Today, 1, DateSection.Month);
+                    currSpan = new DateSpan(DatePart.Current, 1, DateSection.Month);
                     filter.Name = "本月更新的《" + t.Name + "》";
                     break;
                 case LastTimeSpan.LastMonth:
-                    currSpan = new DateSpan(DatePart.Yesterday, 1, DateSection.Month);
+                    currSpan = new DateSpan(DatePart.Previous, 1, DateSection.Month);
                     filter.Name = "上月更新的《" + t.Name + "》";
                     break;
                 default:
@@ -383,9 +383,9 @@ namespace velleno
 
             KeyValuePair<DateTime, DateTime> rang = Data.getDatePoints(currSpan);
             FilterCondition cond = new FilterCondition();
-            cond.FieldName = BaseAttribute.DateTime.ToString();
+            cond.FieldName = BaseAttribute.LastModified.ToString();
             cond.DataType = DataType.DateTime;
-            cond.Operator = CondOperator.Between;
+            cond.Operator = CondOperator.介于;
             // Both ends of the range are written in the Time.Default format so the filter can
             // parse them back.
             cond.Value1 = rang.Key.ToString(Time.Default);
@@ -770,7 +770,7 @@ namespace velleno
                 if (hasMob)
                 {
                     // AND requires both a matching device and a matching role. OR accepts either.
-                    if (rule.MobOperator == LogicOperator.AND)
+                    if (rule.MobOperator == LogicOperator.And)
                     {
                         if (isMob) return Users.InRoles(rule.Roles, roles);
                         else return false;
@@ -801,10 +801,10 @@ namespace velleno
             {
                 bool matched = Data.MatchFilter(objItem, rule.Condition);
                 if (hasRole)
-                    if (rule.Operator == LogicOperator.AND) matched = matched && Users.InRoles(rule.Roles, roles);
+                    if (rule.Operator == LogicOperator.And) matched = matched && Users.InRoles(rule.Roles, roles);
                     else matched = matched || Users.InRoles(rule.Roles, roles);
                 if (hasMob)
-                    if (rule.MobOperator == LogicOperator.AND) matched = matched ? isMob : false;
+                    if (rule.MobOperator == LogicOperator.And) matched = matched ? isMob : false;
                     else matched = matched ? true : isMob;
                 return matched;
             }
@@ -813,7 +813,7 @@ namespace velleno
             {
                 if (hasMob)
                 {
-                    if (rule.MobOperator == LogicOperator.AND)
+                    if (rule.MobOperator == LogicOperator.And)
                     {
                         if (isMob) return Users.InRoles(rule.Roles, roles);
                         else return false;

@@ -46,7 +46,7 @@ namespace velleno
                     {
                         buf.Append("<div style='color:#47AFFF'>▍ ");
                         var ff = Fields.getField(tid, fc.FieldName);
-                        if (fc.Operator == CondOperator.In && Fields.getDbtype(ff) == DbType.DateTime && fc.Value1.StartsWith("{"))
+                        if (fc.Operator == CondOperator.包含于 && Fields.getDbtype(ff) == DbType.DateTime && fc.Value1.StartsWith("{"))
                             buf.Append(ff.Name + "在 …");
                         else
                             buf.Append(ff.Name + fc.Operator + " …");
@@ -55,7 +55,7 @@ namespace velleno
                     {
                         buf.Append("<div style='color:#fff'>▍ ");
                         var ff = Fields.getField(tid, fc.FieldName);
-                        if (fc.Operator == CondOperator.In)
+                        if (fc.Operator == CondOperator.包含于)
                         {
                             if (Fields.getDbtype(ff) == DbType.DateTime && fc.Value1.StartsWith("{")) //动态日期
                             {
@@ -63,28 +63,28 @@ namespace velleno
                                 switch (datespan.DatePart)
                                 {
                                     case DatePart.Last: buf.Append(ff.Name + "在“上" + getDateSectionText(datespan.DateSection) + "”"); break;
-                                    case DatePart.This: buf.Append(ff.Name + "在“本" + getDateSectionText(datespan.DateSection) + "”"); break;
+                                    case DatePart.Current: buf.Append(ff.Name + "在“本" + getDateSectionText(datespan.DateSection) + "”"); break;
                                     case DatePart.Next: buf.Append(ff.Name + "在“下" + getDateSectionText(datespan.DateSection) + "”"); break;
-                                    case DatePart.Past: buf.Append(ff.Name + "在“过去" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
+                                    case DatePart.Previous: buf.Append(ff.Name + "在“过去" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
                                     case DatePart.Future: buf.Append(ff.Name + "在“未来" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
-                                    case DatePart.SectionBefore: buf.Append(ff.Name + "在“之前" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
-                                    case DatePart.SectionAfter: buf.Append(ff.Name + "在“之后" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
+                                    case DatePart.Before: buf.Append(ff.Name + "在“之前" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
+                                    case DatePart.After: buf.Append(ff.Name + "在“之后" + datespan.SectionNum + getDateSectionText(datespan.DateSection) + "”"); break;
                                 }
                             }
                             else buf.Append(ff.Name + fc.Operator + " \"" + Util.ToHtml(fc.Value1) + " ～ " + Util.ToHtml(fc.Value2) + "\"");
                         }
-                        else if (fc.DataType == DataType.Bool)
+                        else if (fc.DataType == DataType.YesNo)
                             buf.Append(ff.Name + fc.Operator + " \"" + (fc.BoolValue ? "是" : "否") + "\"");
-                        else if (fc.DataType == DataType.Int || fc.DataType == DataType.Num)
+                        else if (fc.DataType == DataType.Numeric || fc.DataType == DataType.Numeric)
                             buf.Append(ff.Name + fc.Operator + " " + Util.ToHtml(fc.Value1) + " ");
                         else
                             buf.Append(ff.Name + fc.Operator + " \"" + Util.ToHtml(fc.Value1) + "\"");
-                        if (fc.Operator == CondOperator.Top || fc.Operator == CondOperator.Tail)
+                        if (fc.Operator == CondOperator.最大的 || fc.Operator == CondOperator.最小的)
                             buf.Append("条记录");
                     }
                     buf.Append("</div>");
                     if (i < count - 1)
-                        buf.Append("<div style='color:#fff'>　<input type='radio' checked='checked' />" + (filter.LogicOperators[i] == LogicOperator.AND ? "并且" : "或者") + "</div>");
+                        buf.Append("<div style='color:#fff'>　<input type='radio' checked='checked' />" + (filter.LogicOperators[i] == LogicOperator.And ? "并且" : "或者") + "</div>");
                 }
                 return buf.ToString() + "</div>";
             }
@@ -235,7 +235,7 @@ namespace velleno
                     {
                         var app = Sys.Weixin.getQyApp(state) ?? Sys.Weixin.getDefaultQyApp();
                         if (app == null) return;
-                        if (app.Type == WeixinAppType.Qy)
+                        if (app.Type == WeixinAppType.Work)
                         {
                             appid = app.CorpID;
                             var accessToken = Senparc.Weixin.Work.Containers.AccessTokenContainer.TryGetToken(app.CorpID, app.Secret);
@@ -316,7 +316,7 @@ namespace velleno
             List<Field> fields = new List<Field>(objItem.Data.Count);
             foreach (Field f in objItem.Data.Keys)
                 if (f.Visible) fields.Add(f);
-            Fields.SortFields(fields, LayoutType.Edit);
+            Fields.SortFields(fields, LayoutType.MultiColEdit);
 
             bool isLeft = true, allHide;
             allHide = fields.FindIndex(f => f.ColIndex_Display > -1 || f.RowIndex_Display > -1) == -1;
@@ -348,7 +348,7 @@ namespace velleno
             }
             int maxCount = Math.Max(leftCol.Count, rightCol.Count);
             html.AppendLine("<div class='detailTitle'>" + Data.getIdenString(t, objItem, true, false));
-            html.AppendLine("<div class='attr'>" + Users.getDisplayName(objItem.Builder) + " · " + Time.getTimeText(objItem.LastModified, DateTimeType.Detail) + " 更新"
+            html.AppendLine("<div class='attr'>" + Users.getDisplayName(objItem.Builder) + " · " + Time.getTimeText(objItem.LastModified, DateTimeType.DateTime) + " 更新"
                 + (objItem.Builder == objItem.LastMender ? "" : " by " + Users.getDisplayName(objItem.LastMender)) + "</div>");
             html.AppendLine("</div>");
             var dataId = objItem.ID;
@@ -376,7 +376,7 @@ namespace velleno
                     if (Power.FieldReadable(f, tp))
                     {
                         td2.InnerText = f.Name;
-                        td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Normal);
+                        td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Photo);
                     }
                     else
                         setHiddenField(td2, td3);
@@ -396,7 +396,7 @@ namespace velleno
                     if (Power.FieldReadable(f, tp))
                     {
                         td2.InnerText = f.Name;
-                        td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Normal);
+                        td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Photo);
                     }
                     else
                         setHiddenField(td2, td3);
@@ -421,7 +421,7 @@ namespace velleno
                 if (Power.FieldReadable(f, tp))
                 {
                     td2.InnerText = f.Name;
-                    td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Normal);
+                    td3.InnerHtml = makeValueHtml(f, dataId, objData[f], PhotoDisplay.Photo);
                 }
                 else
                     setHiddenField(td2, td3);
@@ -450,7 +450,7 @@ namespace velleno
 
             try
             {
-                if (Sys.PublicUrls.TryGetValue(UrlType.Internet, out baseUrl)) return baseUrl;
+                if (Sys.PublicUrls.TryGetValue(UrlType.Public, out baseUrl)) return baseUrl;
                 var req = HttpContext.Current.Request;
                 if (Util.IsLocalRequest(req) || Util.IsPrivateIp(req.Url.Host))
                 {
@@ -576,7 +576,7 @@ namespace velleno
         /// </summary>
         public static bool HasAdminableFlow()
         {
-            return My.TempletAdmin && Templets.getTemplets().Exists(t => t.WorkFlow != null && Power.getTempletPower(t.ID).MainPower == OperatePower.Adminable);
+            return My.TempletAdmin && Templets.getTemplets().Exists(t => t.WorkFlow != null && Power.getTempletPower(t.ID).MainPower == OperatePower.All);
         }
 
         public static string toTitle(string title)
@@ -620,34 +620,34 @@ namespace velleno
                 if (String.IsNullOrWhiteSpace(mode))
                 {
                     if (Fields.getDbtype(f) == DbType.DateTime)
-                        ss.CondOperator = CondOperator.Equal;
+                        ss.CondOperator = CondOperator.等于;
                     else
-                        ss.CondOperator = CondOperator.Like;
+                        ss.CondOperator = CondOperator.包含;
                 }
                 else if (mode == "=" || mode == "＝")
-                    ss.CondOperator = CondOperator.Equal;
+                    ss.CondOperator = CondOperator.等于;
                 else if (mode == "-")
-                    ss.CondOperator = CondOperator.In;
+                    ss.CondOperator = CondOperator.包含于;
                 else if (Regex.IsMatch(mode, @"^[!！][=＝]$"))
-                    ss.CondOperator = CondOperator.NotEquals;
+                    ss.CondOperator = CondOperator.不等于;
                 else if (Regex.IsMatch(mode, @"^[!！]$"))
-                    ss.CondOperator = CondOperator.NotLike;
+                    ss.CondOperator = CondOperator.不包含;
                 else if (mode == ">")
-                    ss.CondOperator = CondOperator.MoreThan;
+                    ss.CondOperator = CondOperator.大于;
                 else if (Regex.IsMatch(mode, @"^\>[=＝]$"))
-                    ss.CondOperator = CondOperator.NotLessThan;
+                    ss.CondOperator = CondOperator.大于等于;
                 else if (mode == "<")
-                    ss.CondOperator = CondOperator.LessThan;
+                    ss.CondOperator = CondOperator.小于;
                 else if (Regex.IsMatch(mode, @"^\<[=＝]$"))
-                    ss.CondOperator = CondOperator.NotMoreThan;
+                    ss.CondOperator = CondOperator.小于等于;
                 else if (Regex.IsMatch(mode, @"^max\d+$", RegexOptions.IgnoreCase))
                 {
-                    ss.CondOperator = CondOperator.Top;
+                    ss.CondOperator = CondOperator.最大的;
                     ss.KeyWord = mode.Substring(3);
                 }
                 else if (Regex.IsMatch(mode, @"^min\d+$", RegexOptions.IgnoreCase))
                 {
-                    ss.CondOperator = CondOperator.Tail;
+                    ss.CondOperator = CondOperator.最小的;
                     ss.KeyWord = mode.Substring(3);
                 }
                 else
@@ -669,7 +669,7 @@ namespace velleno
                     int tid = Int32.Parse(gTid.Value);
                     t = Templets.getTempletById(tid);
                     ss.KeyWord = keyword;
-                    ss.CondOperator = CondOperator.Like;
+                    ss.CondOperator = CondOperator.包含;
                     ss.RestrictField = false;
                 }
                 else
@@ -680,11 +680,11 @@ namespace velleno
 
             ss.TempletId = t.ID;
             ss.RestrictTemplet = true;
-            getData_setting gds = new getData_setting(GettingDataWay.Auto, ss);
+            getData_setting gds = new getData_setting(GettingDataWay.Templet, ss);
             gds.SortSetting = Templets.getDefaultSort(ss.TempletId);
             gds.Description = t.Name;
 
-            uniquedEquals = (ss.CondOperator == CondOperator.Equal && f != null && !f.AllowRepeat);
+            uniquedEquals = (ss.CondOperator == CondOperator.等于 && f != null && !f.AllowRepeat);
             return gds;
         }
 
@@ -695,7 +695,7 @@ namespace velleno
             var filters = filter.Filters;
             if (filters.Count == 1) //只有一个条件的情况
             {
-                if (filters[0].Operator == CondOperator.Equal)//等于某一个值
+                if (filters[0].Operator == CondOperator.等于)//等于某一个值
                 {
                     var f = Fields.getField(t.ID, filters[0].FieldName);
                     if (f != null && !f.AllowRepeat)//唯一索引
@@ -704,9 +704,9 @@ namespace velleno
             }
             else if (filters.Count > 1 && t.UnionKeys != null && t.UnionKeys.Count == filters.Count)//多个条件的情况
             {
-                if (!filter.LogicOperators.Exists(l => l != LogicOperator.AND))//条件之间都是“与”关系
+                if (!filter.LogicOperators.Exists(l => l != LogicOperator.And))//条件之间都是“与”关系
                 {
-                    return !filters.Exists(fc => fc.Operator != CondOperator.Equal);//条件都是等于的关系
+                    return !filters.Exists(fc => fc.Operator != CondOperator.等于);//条件都是等于的关系
                 }
             }
             return false;
@@ -714,14 +714,14 @@ namespace velleno
 
         public static bool UniquedMatch(Templet t, InnerLink innerLink)
         {
-            if (String.IsNullOrEmpty(innerLink.Filter) && innerLink.Target == InnerLinkTarget.Master)
+            if (String.IsNullOrEmpty(innerLink.Filter) && innerLink.Target == InnerLinkTarget.QueryResults)
             {
                 var dynConditions = innerLink.DynConditions;
                 if (dynConditions == null)
                     return false;
                 if (dynConditions.Count == 1) //只有一个条件的情况
                 {
-                    if (dynConditions[0].Operator == CondOperator.Equal)//等于某一个值
+                    if (dynConditions[0].Operator == CondOperator.等于)//等于某一个值
                     {
                         var f = Fields.getField(t.ID, dynConditions[0].SourceField);
                         if (f != null && !f.AllowRepeat)//唯一索引
@@ -730,9 +730,9 @@ namespace velleno
                 }
                 else if (dynConditions.Count > 1 && t.UnionKeys != null && t.UnionKeys.Count == dynConditions.Count)//多个条件的情况
                 {
-                    if (!innerLink.LogicOperators.Exists(l => l != LogicOperator.AND))//条件之间都是“与”关系
+                    if (!innerLink.LogicOperators.Exists(l => l != LogicOperator.And))//条件之间都是“与”关系
                     {
-                        return !dynConditions.Exists(fc => fc.Operator != CondOperator.Equal);//条件都是等于的关系
+                        return !dynConditions.Exists(fc => fc.Operator != CondOperator.等于);//条件都是等于的关系
                     }
                 }
             }

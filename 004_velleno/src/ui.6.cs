@@ -33,7 +33,7 @@ namespace velleno
 			string acf = templetId + "|" + fid;
 
 			DbType dbType = Fields.getDbtype(f);
-			if (dataType == DataType.Options || dataType == DataType.MultipleList || dataType == DataType.YesNo || (dataType == DataType.Attribute && (BaseAttribute)f.Argument == BaseAttribute.SecLevel))
+			if (dataType == DataType.SingleList || dataType == DataType.MultipleList || dataType == DataType.YesNo || (dataType == DataType.Attribute && (BaseAttribute)f.Argument == BaseAttribute.SecLevel))
 			{
 				List<string> opts;
 				if (dataType == DataType.YesNo) opts = new List<string> { "是", "否" };

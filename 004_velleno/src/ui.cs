@@ -559,9 +559,9 @@ namespace velleno
                             fc.DataType = Fields.getDataType(f);
                             CondOperator op;
                             if (!Enum.TryParse<CondOperator>(request["symbol"], true, out op))
-                                op = CondOperator.Equal;
+                                op = CondOperator.等于;
                             fc.Operator = op;
-                            if (fc.DataType == DataType.Bool)
+                            if (fc.DataType == DataType.YesNo)
                             {
                                 if (!Util.TryParseBool(request["value"], out fc.BoolValue)) fc.BoolValue = false;
                             }
@@ -605,20 +605,20 @@ namespace velleno
                                 {
                                     if (value == bm.Value) continue;  //仅有分隔符，无任何数据
                                     if (bm.Groups["mode"].Value == "=")   //两端含有
-                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.Between, Value1 = value.Substring(0, bm.Index), Value2 = value.Substring(bm.Index + bm.Length) });
+                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.介于, Value1 = value.Substring(0, bm.Index), Value2 = value.Substring(bm.Index + bm.Length) });
                                     else  //不含
                                     {
-                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.GreaterThan, Value1 = value.Substring(0, bm.Index) });
+                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.大于, Value1 = value.Substring(0, bm.Index) });
                                         filter.LogicOperators.Add(LogicOperator.And);
-                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.LessThan, Value1 = value.Substring(bm.Index + bm.Length) });
+                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.小于, Value1 = value.Substring(bm.Index + bm.Length) });
                                     }
                                 }
                                 else
                                 {
                                     FilterCondition fc = new FilterCondition();
                                     fc.FieldName = f.FieldName;
-                                    fc.Operator = f.DataType == DataType.Text ? CondOperator.Contain : CondOperator.Equal;
-                                    if (Fields.getDataType(f) == DataType.Bool)
+                                    fc.Operator = f.DataType == DataType.Text ? CondOperator.包含 : CondOperator.等于;
+                                    if (Fields.getDataType(f) == DataType.YesNo)
                                     {
                                         if (!Util.TryParseBool(value, out fc.BoolValue)) fc.BoolValue = false;
                                     }
@@ -632,12 +632,12 @@ namespace velleno
                     #endregion
                     if (filter == null)
                     {
-                        setting = new getData_setting(GettingDataWay.Records, tid);
+                        setting = new getData_setting(GettingDataWay.Templet, tid);
                         setting.Description = templet.Name;
                     }
                     else
                     {
-                        setting = new getData_setting(GettingDataWay.Filtering, filter);
+                        setting = new getData_setting(GettingDataWay.Filter, filter);
                         if (string.IsNullOrEmpty(filter.Name))
                             setting.Description = templet.Name;
                         else

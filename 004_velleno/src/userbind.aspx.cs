@@ -153,15 +153,15 @@ namespace velleno
             }
             string unitId = Users.getInitData(UserFields.UnitId);
             string group = Users.getInitData(UserFields.UserGroup);
-            string gender = Users.getInitData(UserFields.Gender);
+            string gender = Users.getInitData(UserFields.Sex);
             bool enable = true;
             try
             {
                 enable = bool.Parse(Users.getInitData(UserFields.Enable));
             }
             catch { }
-            string tel = Users.getInitData(UserFields.Tel);
-            string mobiTel = Users.getInitData(UserFields.MobiTel);
+            string tel = Users.getInitData(UserFields.Phone);
+            string mobiTel = Users.getInitData(UserFields.Phone);
             string email = Users.getInitData(UserFields.Email);
 
             string realName = null;

@@ -679,7 +679,7 @@ namespace velleno
                 tbAddr.Text = uss.Address;
                 tbAddr.Enabled = isNeverUsed;
             }
-            liZip.Visible = v.ContainsKey(UserFields.ZipCode);
+            liZip.Visible = v.ContainsKey(UserFields.Zip);
             if (liZip.Visible)
             {
                 tbZip.Text = uss.Zip;
@@ -818,7 +818,7 @@ namespace velleno
             if (liZip.Visible && tbZip.Enabled)
             {
                 zip = tbZip.Text.Trim();
-                if (string.IsNullOrEmpty(zip) && Sys.UserFieldRequired(UserFields.ZipCode))
+                if (string.IsNullOrEmpty(zip) && Sys.UserFieldRequired(UserFields.Zip))
                     throw new Exception("必须填写邮编！");
             }
             UserMore more = us.UserMore;
@@ -839,7 +839,7 @@ namespace velleno
                 {
                     if (string.IsNullOrEmpty(mail))
                         throw new Exception("必须填写邮箱！");
-                    if (!Util.RegexValidate(Util.ValidateType.邮箱, mail, null, true))
+                    if (!Util.RegexValidate(Util.ValidateType.Email, mail, null, true))
                         throw new Exception("邮箱输入不正确！");
                     mu.Email = mail;
                     Membership.UpdateUser(mu);
@@ -1149,13 +1149,13 @@ namespace velleno
             }
             if (cbRel.Checked)
             {
-                ex.RelatedUser = RelatedUser.RelatedCreator;
+                ex.RelatedUser = RelatedUser.Creator;
                 Colleague co = Colleague.None;
-                if (cbLateral.Checked) co |= Colleague.PeerLevel;
-                if (cbSuperior.Checked) co |= Colleague.SuperiorLevel;
-                if (cbDirectUnderling.Checked) co |= Colleague.DirectLevel;
-                if (cbUnderling.Checked) co |= Colleague.InferiorOrDescendant;
-                if (cbLevel.Checked) co |= Colleague.UnitLevel;
+                if (cbLateral.Checked) co |= Colleague.Lateral;
+                if (cbSuperior.Checked) co |= Colleague.DirectSuperior;
+                if (cbDirectUnderling.Checked) co |= Colleague.DirectLevelRelative;
+                if (cbUnderling.Checked) co |= Colleague.Underling;
+                if (cbLevel.Checked) co |= Colleague.DirectLevelRelative;
                 ex.RelatedColleague = co;
                 ex.DirectLevelMember.LevelIndex = ddlLevels.SelectedIndex;
                 UnitMemberType mn = UnitMemberType.None;

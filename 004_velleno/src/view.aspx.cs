@@ -29,7 +29,7 @@ namespace velleno
                 Templet t = Templets.getTempletById(tempId);
                 if (t == null) ToShowMsg("指定的模板不存在，可能已被删除！", PromptType.Alert);
                 // Templates whose workflow is set to flow-only cannot be browsed directly.
-                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.FlowOnly) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
+                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
                 String filterName = Request["filter"];
                 int fieldId;
                 bool byFieldId = Int32.TryParse(Request["fid"], out fieldId);
@@ -56,7 +56,7 @@ namespace velleno
                     url = System.Text.RegularExpressions.Regex.Replace(rawUrl, @"\bview\.aspx", url, RegexOptions.IgnoreCase);
                     // A short random "v" parameter is added for the card view, so each redirect
                     // gets a different address.
-                    if (viewMode == DataViews.Card) url = Util.AddUrlParam(url, "v", Util.RanCode(3));
+                    if (viewMode == DataViews.Thumbnail) url = Util.AddUrlParam(url, "v", Util.RanCode(3));
                     Response.Redirect(url);
                 }
                 getData_setting g;
@@ -114,19 +114,19 @@ namespace velleno
 
                             s.RestrictField = true;
                             s.FieldName = hostField.FieldName;
-                            CondOperator oper = CondOperator.EqualsTo;
+                            CondOperator oper = CondOperator.等于;
                             if (bySymbol && !Enum.TryParse<CondOperator>(Request["symbol"], true, out oper))
-                                oper = CondOperator.EqualsTo;
+                                oper = CondOperator.等于;
                             s.CondOperator = oper;
                             // An equals match on a field that allows no repeats can only hit one
                             // record, so a single hit opens the detail page directly.
-                            if (!hostField.AllowRepeat && oper == CondOperator.EqualsTo)
+                            if (!hostField.AllowRepeat && oper == CondOperator.等于)
                                 uniquedEquals = true;
                         }
                         else
-                            s.CondOperator = CondOperator.Contains;
+                            s.CondOperator = CondOperator.包含;
 
-                        g = new getData_setting(GettingDataWay.SearchAmong, s);
+                        g = new getData_setting(GettingDataWay.Searching, s);
                         g.Description = t.Name + " > " + "搜索结果";
                         searchInfo = "搜索";
                     }
@@ -138,12 +138,12 @@ namespace velleno
                             f = t.Filters.Find(delegate(Filter item) { return item.Name == t.ViewSetting.DefaultFilter; });
                         if (f == null)
                         {
-                            g = new getData_setting(GettingDataWay.ApplyToTemplet, tempId);
+                            g = new getData_setting(GettingDataWay.FilterReference, tempId);
                             g.Description = t.Name;
                         }
                         else
                         {
-                            g = new getData_setting(GettingDataWay.ByFilter, f);
+                            g = new getData_setting(GettingDataWay.Filter, f);
                             g.Description = t.Name + "-" + f.Name;
                         }
                         searchInfo = "打开";
@@ -195,7 +195,7 @@ namespace velleno
                 switch (sl.Target)
                 {
                     #region 跳转到数据记录
-                    case InnerLinkTarget.Templet:
+                    case InnerLinkTarget.QueryResults:
                         Templet t = Templets.getTemplet(sl.TempletTable);
                         if (t == null) ToShowMsg("链接的目标已不存在!", PromptType.Alert);
                         if (sl.DynConditions == null || sl.DynConditions.Count <= 0)
@@ -249,7 +249,7 @@ namespace velleno
                                 }
                             }
                         }
-                        getData_setting s = new getData_setting(GettingDataWay.ByInnerLink, iLink);
+                        getData_setting s = new getData_setting(GettingDataWay.InnerLink, iLink);
                         s.SortSetting = t.ViewSetting.DefaultSort;
                         s.Description = "链接的\"" + t.Name + "\"";
                         // The final true marks this as an inner link, so the result is stored in
@@ -258,7 +258,7 @@ namespace velleno
                         return;
                     #endregion
                     #region 链接到地址(旧版)
-                    case InnerLinkTarget.Address:
+                    case InnerLinkTarget.Url:
                         if (!Int32.TryParse(Request["rid"], out src_rid))
                             ToShowMsg("参数错误!", PromptType.Error);
                         String arg_fn = String.IsNullOrEmpty(sl.ArgField) ? f.FieldName : sl.ArgField;
@@ -284,7 +284,7 @@ namespace velleno
                         return;
                     #endregion
                     #region 外部链接(新版)
-                    case InnerLinkTarget.DireLink:
+                    case InnerLinkTarget.Directory:
                         Response.Redirect("dir.aspx?id=" + sl.TargetDirID);
                         return;
                     #endregion
@@ -310,9 +310,9 @@ namespace velleno
                 {
                     FilterCondition fc = new FilterCondition()
                     {
-                        FieldName = ui.AttrName(BaseAttribute.CreateTime),
+                        FieldName = ui.AttrName(BaseAttribute.LastModified),
                         DataType = DataType.DateTime,
-                        Operator = CondOperator.Later,
+                        Operator = CondOperator.大于,
                         Value1 = dateTime,
                         CondIndex = Convert.ToByte(f.Filters.Count + 1)
                     };
@@ -321,11 +321,11 @@ namespace velleno
                 }
 
                 Templet t = Templets.getTempletById(r.TempletID);
-                getData_setting g = new getData_setting(GettingDataWay.ByFilter, f);
+                getData_setting g = new getData_setting(GettingDataWay.Filter, f);
                 g.SortSetting = t.ViewSetting.DefaultSort;
                 g.Description = Regs.HasFieldCode.IsMatch(r.Name) ? t.Name : r.Name; //如果提醒名称包含字段代码则显示模板名称
                 //如果通知方式为模板字段，则默认设置查询条件，否则会因为没有可见权限而提示无权限访问
-                if (r.Receiver.ExecutorMode == ExecutorMode.Field && r.Receiver.Fields != null)
+                if (r.Receiver.ExecutorMode == ExecutorMode.AssignByFields && r.Receiver.Fields != null)
                 {
                     Filter extf = new Filter();
                     extf.TempletID = t.ID;
@@ -341,12 +341,12 @@ namespace velleno
                         bool isuser = Fields.IsUserField(ff);
                         FilterCondition fc = new FilterCondition();
                         fc.FieldName = fn;
-                        fc.Operator = CondOperator.Contains;
+                        fc.Operator = CondOperator.包含;
                         if (isuser) fc.Value1 = ui.My.UserInfo.UserName;
                         else if (Fields.IsUnitField(ff)) fc.Value1 = Users.getUnitName(ui.My.UserInfo.UnitID);
-                        else if (ff.DataType == DataType.MultiText && ((SpecialTexts) ff.Argument).Type == SpecialText.Email)
+                        else if (ff.DataType == DataType.SpecialText && ((SpecialTexts) ff.Argument).Type == SpecialText.EMail)
                         {
-                            fc.Operator = CondOperator.EqualsTo;
+                            fc.Operator = CondOperator.等于;
                             MembershipUser user = Membership.GetUser();
                             fc.Value1 = user.Email;
                         }
@@ -363,7 +363,7 @@ namespace velleno
                             {
                                 fc = new FilterCondition();
                                 fc.FieldName = fn;
-                                fc.Operator = CondOperator.Contains;
+                                fc.Operator = CondOperator.包含;
                                 fc.Value1 = ui.My.UserInfo.RealName;
                                 fc.DataType = DataType.Text;
                                 fc.CondIndex = Convert.ToByte(extf.Filters.Count + 1);
@@ -451,8 +451,8 @@ namespace velleno
                 ToShowMsg("搜索整个" + Sys.DataCenterText + "可能会很慢，请指定具体的搜索范围！", PromptType.Info);
             SearchSetting sf = new SearchSetting();
             sf.KeyWord = sv;
-            sf.CondOperator = CondOperator.Contains;
-            getData_setting wg = new getData_setting(GettingDataWay.SearchAmong, sf);
+            sf.CondOperator = CondOperator.包含;
+            getData_setting wg = new getData_setting(GettingDataWay.Searching, sf);
             wg.Description = "搜索结果";
             doSearch(wg, false, null, null, "搜索“" + Sys.DataCenterText + "”");
         }
@@ -486,13 +486,13 @@ namespace velleno
                     String go = ui.getRequestedRelUrl();
                     ret += " <a href='login.aspx?ReturnUrl=" + Server.UrlEncode(go) + "'>登录查看</a>";
                 }
-                else if (set.Way == GettingDataWay.ApplyToTemplet) tid = (int)set.Argument;
-                else if (set.Way == GettingDataWay.ByFilter)
+                else if (set.Way == GettingDataWay.FilterReference) tid = (int)set.Argument;
+                else if (set.Way == GettingDataWay.Filter)
                 {
                     Filter filter = (Filter)set.Argument;
                     tid = filter.TempletID;
                 }
-                else if (set.Way == GettingDataWay.SearchAmong)
+                else if (set.Way == GettingDataWay.Searching)
                 {
                     SearchSetting ss = (SearchSetting)set.Argument;
                     if (ss.RestrictTemplet) tid = ss.TempletId;
@@ -510,7 +510,7 @@ namespace velleno
             // View choice order: a view given by the caller wins, then a single unique match opens
             // the detail page, then the default view, then the template's default view when all
             // results come from one template, else the list view.
-            DataViews dataView = DataViews.ListView;
+            DataViews dataView = DataViews.Table;
             //如果上级为了搜索指定了视图，则优先使用，并锁定在此视图下显示结果
             if (viewSpecified.HasValue) dataView = viewSpecified.Value;
             else if (records.Count == 1 && uniquedEquals)

@@ -47,7 +47,7 @@ namespace velleno
                     string timestamp = this.Request["timestamp"];
                     string nonce = this.Request["nonce"];
 
-                    if (app.Type == WeixinAppType.QyWechat)
+                    if (app.Type == WeixinAppType.Work)
                     {
                         // Enterprise callbacks always sign with msg_signature, so all three values
                         // must be present before any verification is tried.

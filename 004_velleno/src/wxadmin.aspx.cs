@@ -156,7 +156,7 @@ namespace velleno {
       this.ViewState["CurAppID"] = null;
       app.Title = "添加应用";
       // A new app starts as a WeCom app, the type that needs a numeric agent ID.
-      ddlType.SelectedValue = ((int)WeixinAppType.企业微信).ToString();
+      ddlType.SelectedValue = ((int)WeixinAppType.Work).ToString();
       tbID.Text = "";
       tbAccount.Text = "";
       tbCorpid.Text = "";
@@ -171,7 +171,7 @@ namespace velleno {
       var name = tbName.Text.Trim();
       if (String.IsNullOrEmpty(name)) throw new Exception("必须输入应用名称！");
       var type = (WeixinAppType)Enum.Parse(typeof(WeixinAppType), ddlType.SelectedValue);
-      var isQyWx = type == WeixinAppType.企业微信;
+      var isQyWx = type == WeixinAppType.Work;
       // Only WeCom apps carry an agent ID. For other types it stays -1, and that value is what
       // gets stored.
       Int32 appId = -1;
@@ -311,7 +311,7 @@ namespace velleno {
       // WeCom apps get a WeCom OAuth2 code link that includes the agent ID; other apps get an
       // official-account authorize link with snsapi_base scope. The app ID is passed as the state
       // value.
-      var url = app.Type == WeixinAppType.企业微信 ? OAuth2Api.GetCode(app.CorpID, link, app.ID, app.AgentID.ToString()) : OAuthApi.GetAuthorizeUrl(app.CorpID, link, app.ID, OAuthScope.snsapi_base);
+      var url = app.Type == WeixinAppType.Work ? OAuth2Api.GetCode(app.CorpID, link, app.ID, app.AgentID.ToString()) : OAuthApi.GetAuthorizeUrl(app.CorpID, link, app.ID, OAuthScope.snsapi_base);
       divLink.Visible = true;
       divLink.InnerText = url;
       ml.Update();

@@ -69,7 +69,7 @@ namespace WebPlatform.Tests
             // GET api/{tid}/compute: the sum of a number field over all records, and the count of a text field.
             var sum = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: qty.ToString())).data;
             Assert.Equal(8m, decimal.Parse(sum[qty.ToString()]));
-            var count = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: title.ToString(), function: ComputeFunction.求记录数)).data;
+            var count = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: title.ToString(), function: ComputeFunction.count)).data;
             Assert.Equal("2", count[title.ToString()]);
 
             // DELETE api/{tid}/{rid}

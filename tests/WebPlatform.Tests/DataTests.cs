@@ -60,7 +60,7 @@ namespace WebPlatform.Tests
             Data.saveObjItem(read, null, null, DateTime.Now, null, null);
             Assert.Equal(10m, Convert.ToDecimal(Data.getObjItem(t.ID, id1, true).Data[qty]));
 
-            var big = new getData_setting(GettingDataWay.Filter, Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.GreaterThan, "6"));
+            var big = new getData_setting(GettingDataWay.Filter, Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "6"));
             Assert.Equal(1, Data.delObjItems(t.ID, new DataIndexCache(big, null), true));
             Assert.Equal(1, Data.getCount(t.ID, All(t)));
             Assert.Null(Data.getObjItem(t.ID, id1, true));
@@ -75,13 +75,13 @@ namespace WebPlatform.Tests
             int id = Save(t, title, "乙", qty, 2);
             Save(t, title, "丙", qty, 3);
 
-            Filter byName = Data.BuildFilter(t.ID, title.FieldName, DataType.Text, CondOperator.Contains, "乙");
+            Filter byName = Data.BuildFilter(t.ID, title.FieldName, DataType.Text, CondOperator.包含, "乙");
             int total;
             var items = Data.getObjItems(t, new getData_setting(GettingDataWay.Filter, byName), null, false, true, out total, true);
             Assert.Equal(id, Assert.Single(items).ID);
             Assert.True(Data.MatchFilter(items[0], byName));
 
-            Filter over1 = Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.GreaterThan, "1");
+            Filter over1 = Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "1");
             Assert.Equal(2, Data.getCount(t.ID, new getData_setting(GettingDataWay.Filter, over1)));
             Assert.False(Data.MatchFilter(Data.getObjItem(t.ID, id - 1, true), over1));
         }

@@ -71,7 +71,7 @@ namespace WebPlatform.Tests
             }
 
             // The data management's update, limited by a filter (state = 新), then over all records.
-            Filter onlyNew = Data.BuildFilter(t.ID, state.FieldName, DataType.Text, CondOperator.Equal, "新");
+            Filter onlyNew = Data.BuildFilter(t.ID, state.FieldName, DataType.Text, CondOperator.等于, "新");
             Assert.Equal(2, Data.BatchUpdate(state, "已处理", onlyNew, false));
             string count = "select count(*) from [" + t.TableName + "] where [" + state.FieldName + "] = '已处理'";
             Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));

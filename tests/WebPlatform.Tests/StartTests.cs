@@ -26,7 +26,7 @@ namespace WebPlatform.Tests
         public void TheFreeEditionsLimitsHoldAndNoCodeIsAccepted()
         {
             Site.Ready();
-            Assert.Equal(RightType.未注册, Data.ProcessByID("ANY-REGISTRATION-CODE"));
+            Assert.Equal(RightType.Base, Data.ProcessByID("ANY-REGISTRATION-CODE"));
             Sys.LicenseType = Data.ProcessByID("ANY-REGISTRATION-CODE");
             Assert.Equal(License.UsersLimitOnFree, Data.getTouts());
             Assert.False(Data.RightExpired());

@@ -29,7 +29,7 @@ namespace WebPlatform.Tests
                 CheckMoment = CheckMoment.Loop,
                 StartTime = DateTime.Now.AddMinutes(-5),
                 LoopCycle = new LoopCycle { Quantity = 1, TimeUnit = TimeSpanUnit.Day },
-                Receiver = new Executor { ExecutorMode = ExecutorMode.CommonExecutor, Roles = new StringCollection { "admin" } },
+                Receiver = new Executor { ExecutorMode = ExecutorMode.Assigned, Roles = new StringCollection { "admin" } },
                 Enabled = true,
                 RemindWay = NotifyWay.Message,
             });
@@ -57,7 +57,7 @@ namespace WebPlatform.Tests
             string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
             Templet source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
             Templet target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
-            Field from = new Field { Name = "数量", DataType = DataType.Number }, to = new Field { Name = "数量", DataType = DataType.Number };
+            Field from = new Field { Name = "数量", DataType = DataType.Numeric }, to = new Field { Name = "数量", DataType = DataType.Numeric };
             Fields.addField(from, source.ID, false);
             Fields.addField(to, target.ID, false);
             for (int i = 1; i <= 2; i++)

@@ -143,7 +143,7 @@ namespace velleno.WeixinHandler
             var responseMessage = base.CreateResponseMessage<ResponseMessageText>();
             // Licences below the advanced tier get the same upgrade notice for every unhandled
             // message.
-            if (Sys.LicenseType == RightType.None || Sys.LicenseType == RightType.Basic || Sys.LicenseType == RightType.Standard)
+            if (Sys.LicenseType == RightType.Base || Sys.LicenseType == RightType.Base || Sys.LicenseType == RightType.Compact)
                 responseMessage.Content = "系统当前的授权不支持微信高级功能，请联系管理员升级授权！";
             else if (requestMessage is Senparc.Weixin.MP.Entities.IRequestMessageEventBase) //响应其它不支持的事件，目前仅支持菜单事件，其它如CLICK、VIEW不要响应，以免出问题。
                 responseMessage.Content = null;

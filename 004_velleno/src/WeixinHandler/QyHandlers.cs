@@ -143,7 +143,7 @@ namespace velleno.WeixinHandler
             string[] roles = System.Web.Security.Roles.GetRolesForUser(userName);
             foreach (string role in roles)
             {
-                List<Templet> ts = Templets.getTemplets(role, OperatePower.read); //获取所有在模板权限表里有记录的模板
+                List<Templet> ts = Templets.getTemplets(role, OperatePower.Read); //获取所有在模板权限表里有记录的模板
                 foreach (Templet t in ts)
                 {
                     sd[t.Name] = t;
@@ -157,15 +157,15 @@ namespace velleno.WeixinHandler
             List<Templet> ts3 = new List<Templet>(sd.Values);
             ts3.RemoveAll(t =>
             {
-                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.只新建)
+                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Enable)
                     return true;
-                if (Power.Protected(t, Operate.修改)) return true;
+                if (Power.Protected(t, Operate.Edit)) return true;
                 int? pid = Templets.PowerAs(t);
                 if (pid != null)
                 {
                     Templet pt = Templets.getTempletById(pid.Value);
                     if(pt != null)
-                        if(pt.PowerAs == null && pt.WorkFlow != null && pt.WorkFlow.DataOpera == DataOpera.只新建) return true;
+                        if(pt.PowerAs == null && pt.WorkFlow != null && pt.WorkFlow.DataOpera == DataOpera.Enable) return true;
                 }
                 return false;
             });

@@ -19,7 +19,7 @@ namespace velleno.WeixinHandler
   {
     internal static string getUrl(QyApp app, string url)
     {
-      if (app.Type == WeixinAppType.CorpApp)
+      if (app.Type == WeixinAppType.Work)
         return OAuth2Api.GetCode(app.CorpID, Comm.getFullUrl(url, true), app.ID, app.AgentID.ToString(), "code", "snsapi_base");
       return Comm.getFullUrl(url, true);
     }
@@ -36,7 +36,7 @@ namespace velleno.WeixinHandler
 
     internal static string toResponse(string input, string userName, QyApp app, string openid)
     {
-      if (Util.Is(Sys.LicenseType, RightType.None, RightType.Trial, RightType.Basic))
+      if (Util.Is(Sys.LicenseType, RightType.Base, RightType.Middle, RightType.Base))
         return "系统当前的授权不支持微信高级功能，请联系管理员升级授权！";
 
       string replyMsg;
@@ -166,7 +166,7 @@ namespace velleno.WeixinHandler
           HttpRuntime.Cache["cmd_" + openid] = new KeyValuePair<string, DateTime>(input, DateTime.Now);
           var dict = new Dictionary<string, string>();
           field = Fields.getRealField(field);
-          if (field.DataType == DataType.SingleChoice || field.DataType == DataType.MultiChoice)
+          if (field.DataType == DataType.SingleList || field.DataType == DataType.MultipleList)
           {
             foreach (var opt in field.Options)
               dict[opt] = opt;
@@ -315,7 +315,7 @@ namespace velleno.WeixinHandler
       var offset = Encoding.UTF8.GetByteCount(ending);
       if (record != null)
       {
-        Fields.SortFields(fs, LayoutType.Detail);
+        Fields.SortFields(fs, LayoutType.DisplayDetail);
         var sb = new StringBuilder();
         foreach (var f in fs)
         {
@@ -324,7 +324,7 @@ namespace velleno.WeixinHandler
             var str = Data.getValueString(f, value);
             if (!string.IsNullOrWhiteSpace(str))
             {
-              if(Fields.getDataType(f) == DataType.Url)
+              if(Fields.getDataType(f) == DataType.HyperLink)
                 str = str.Replace(" target='_blank'", "");
               str = f.Name + ": " + str + "\n";
               offset += Encoding.UTF8.GetByteCount(str);
@@ -353,7 +353,7 @@ namespace velleno.WeixinHandler
       var sd = new SortedDictionary<int, Templet>();
       var roles = System.Web.Security.Roles.GetRolesForUser(userName);
       foreach (var role in roles)
-        foreach (var tid in Templets.getTemplets(role, OperatePower.Readable))
+        foreach (var tid in Templets.getTemplets(role, OperatePower.Read))
           sd[tid.ID] = tid;
 
       foreach (var t in Templets.getNewTemplets(userName))
@@ -362,14 +362,14 @@ namespace velleno.WeixinHandler
       var result = new List<Templet>(sd.Values);
       result.RemoveAll(t =>
       {
-        if ((t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Role) || Power.Protected(t, Operate.Readable))
+        if ((t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Enable) || Power.Protected(t, Operate.Read))
           return true;
         var tidPow = Templets.PowerAs(t);
         if (tidPow != null)
         {
           var t2 = Templets.getTempletById(tidPow.Value);
           if (t2 != null && !t2.PowerAs.HasValue)
-            if (t2.WorkFlow != null && t2.WorkFlow.DataOpera == DataOpera.Role)
+            if (t2.WorkFlow != null && t2.WorkFlow.DataOpera == DataOpera.Enable)
               return true;
         }
         return false;
@@ -379,7 +379,7 @@ namespace velleno.WeixinHandler
 
     internal static string ProcessFile(RequestMessageBase req, string mediaid)
     {
-      if (Sys.LicenseType == RightType.None || Sys.LicenseType == RightType.Trial)
+      if (Sys.LicenseType == RightType.Base || Sys.LicenseType == RightType.Middle)
         return "系统当前的授权不支持微信高级功能，请联系管理员升级授权！";
       
       if (!Sys.Weixin.AcceptFiles)

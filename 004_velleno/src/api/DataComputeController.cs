@@ -13,7 +13,7 @@ namespace velleno.api {
     [PreventReplay]
     [CompressionAttribute]
     public class DataComputeController : ApiController {
-        public HttpResponseMessage Get(int tid, string filter = null, string search = null, string fields = null, string key = null,ComputeFunction function = ComputeFunction.求和) {
+        public HttpResponseMessage Get(int tid, string filter = null, string search = null, string fields = null, string key = null,ComputeFunction function = ComputeFunction.sum) {
             HttpResponseMessage hrm = Helper.CheckPower(this);
             if (hrm != null) return hrm;
             Templet tmp = Templets.getTempletById(tid);
@@ -24,7 +24,7 @@ namespace velleno.api {
             getData_setting gds = null;
             if (string.IsNullOrEmpty(filter))
                 if (string.IsNullOrEmpty(search) && string.IsNullOrEmpty(key))
-                    gds = new getData_setting(GettingDataWay._全部, tid);
+                    gds = new getData_setting(GettingDataWay.Templet, tid);
                 else {
                     if (string.IsNullOrEmpty(search))
                         search = ui.GetDefaultLayout(tmp.Search.DefaultLayoutRules, tmp.Search.DefaultLayout);
@@ -57,29 +57,29 @@ namespace velleno.api {
                         f1 = new Filter();
                         f1.TempletID = tid;
                         f1.Filters.Add(new FilterCondition {
-                            FieldName = BaseAttribute.创建人.ToString(),
-                            DataType = DataType.文本,
+                            FieldName = BaseAttribute.Builder.ToString(),
+                            DataType = DataType.Text,
                             Operator = CondOperator.等于,
                             Value1 = ui.My.UserInfo.UserName,
                             CondIndex = 1
                         });
                         f1.Filters.Add(new FilterCondition {
-                            FieldName = BaseAttribute.创建时间.ToString(),
-                            DataType = DataType.日期,
+                            FieldName = BaseAttribute.LastModified.ToString(),
+                            DataType = DataType.DateTime,
                             Operator = CondOperator.等于,
                             Value1 = dt,
                             CondIndex = 2
                         });
-                        f1.LogicOperators.Add(LogicOperator.与);
+                        f1.LogicOperators.Add(LogicOperator.And);
                     }
                     else
                         return Helper.getResponse(this, ErrCode.找不到指定的定义, "《" + tmp.Name + "》中不存在名为“" + filter + "”的过滤器！");
                     if (f1 == null) {
                         if (oids.Count == 0) return Helper.getResponse(this, oids);
-                        gds = new getData_setting(GettingDataWay._指定对象, oids);
+                        gds = new getData_setting(GettingDataWay.Indexes, oids);
                     }
                 }
-                if (gds == null) gds = new getData_setting(GettingDataWay._执行过滤器, f1);
+                if (gds == null) gds = new getData_setting(GettingDataWay.Filter, f1);
             }
             Dictionary<string, string> result = new Dictionary<string, string>();
             List<string> fieldsList1 = new List<string>(), fieldsList2 = new List<string>();
@@ -107,17 +107,17 @@ namespace velleno.api {
                 var fValues1 = Data.ComputeFields(tmp, tp, gds, fieldsList1, function);
                 foreach (var fv in fValues1) {
                     NumberFormat nf;
-                    if (function == ComputeFunction.求记录数 || !fieldNF.TryGetValue(fv.Key, out nf)) 
+                    if (function == ComputeFunction.count || !fieldNF.TryGetValue(fv.Key, out nf)) 
                         nf = new NumberFormat(2, false);
                     string vt = Comm.getDoubleTxt(Convert.ToDecimal(fv.Value), nf, false);
-                    if (function != ComputeFunction.求记录数) vt = nf.CurrencySymbol + vt + nf.Unit;
+                    if (function != ComputeFunction.count) vt = nf.CurrencySymbol + vt + nf.Unit;
                     string onm;
                     if (!fieldIds.TryGetValue(fv.Key, out onm)) onm = fv.Key;
                     result.Add(onm, vt);
                 }
             }
             if (fieldsList2.Count > 0)
-                if (Util.Is(function, ComputeFunction.求最大值, ComputeFunction.求最小值, ComputeFunction.求记录数)) {
+                if (Util.Is(function, ComputeFunction.max, ComputeFunction.min, ComputeFunction.count)) {
                     var fValues2 = Data.ComputeFields2(tmp, tp, gds, fieldsList2, function);
                     foreach (var fv in fValues2) {
                         string onm;

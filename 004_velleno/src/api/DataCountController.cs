@@ -24,8 +24,8 @@ namespace velleno.api
             if (templet == null) return this.getResponse(HttpStatusCode.NotFound);
 
             var gettingDataSetting = string.IsNullOrEmpty(filter) ?
-                new getData_setting(GettingDataWay.所有可查看, (object)tid) :
-                new getData_setting(GettingDataWay.筛选器, new KeyValuePair<int, string>(tid, filter));
+                new getData_setting(GettingDataWay.Templet, (object)tid) :
+                new getData_setting(GettingDataWay.Filter, new KeyValuePair<int, string>(tid, filter));
             var count = Data.getCount(tid, gettingDataSetting);
             return this.getResponse(count);
         }

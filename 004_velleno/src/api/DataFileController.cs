@@ -45,7 +45,7 @@ namespace velleno.api
             object value;
             FileItem item;
             if (!o.Data.TryGetValue(f, out value) || !TryFindFile(value as string, file, out item)) return Helper.getResponse(this, HttpStatusCode.NotFound);
-            var path = Path.Combine(Sys.AppPath, f.DataType == DataType.UploadPicture ? "UploadPicts" : "UploadFiles", Sys.DatabaseType.ToString(), item.File);
+            var path = Path.Combine(Sys.AppPath, f.DataType == DataType.Photo ? "UploadPicts" : "UploadFiles", Sys.DatabaseType.ToString(), item.File);
             if (!File.Exists(path)) return Helper.getResponse(this, HttpStatusCode.NotFound);
 
             var name = string.IsNullOrEmpty(item.Name) ? item.File : item.Name;

@@ -35,18 +35,18 @@ namespace velleno.api
 			{
 				TaskInstance task = wf.getTaskInstance(id);
 				if (task == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
-                if (!Power.FlowOperable(task.TempletID, task.FormID, ui.My.UserInfo, FlowOperate.审批)) return Helper.getResponse(this, ErrCode.没有权限);
+                if (!Power.FlowOperable(task.TempletID, task.FormID, ui.My.UserInfo, FlowOperate.Submit)) return Helper.getResponse(this, ErrCode.没有权限);
 				return Helper.getResponse(this, new TaskInfo(task, true), null, HttpStatusCode.OK);
 			}
 
-			TransType tp = TransType.待办;
+			TransType tp = TransType.Pending;
 			// On failure Enum.TryParse sets tp to the enum default, so it is reset to 待办 here. An
 			// unknown type therefore lists pending tasks.
-			if (!string.IsNullOrEmpty(type) && !Enum.TryParse(type, out tp)) tp = TransType.待办;
+			if (!string.IsNullOrEmpty(type) && !Enum.TryParse(type, out tp)) tp = TransType.Pending;
 
 			CommProfile profile = HttpContext.Current.Profile.GetPropertyValue("CommProfile") as CommProfile;
 			// With no saved profile, the default view shows pending tasks, 15 per page.
-			TransView tv = profile == null ? new TransView(TransType.待办, 15) : profile.TransView;
+			TransView tv = profile == null ? new TransView(TransType.Pending, 15) : profile.TransView;
 
 			// A pagesize of zero or less takes the page size from the user's view. A positive
 			// value is passed through Helper.fixPagesize.
@@ -66,17 +66,17 @@ namespace velleno.api
 				// types sort by 到达时间, newest first.
 				switch (tp)
 				{
-					case TransType.参与: trsort = tv.FlowSort; break;
-					case TransType.待办: trsort = tv.PendingSort; break;
-					case TransType.已办: trsort = tv.FinishedSort; break;
-					default: trsort = new TransSort(TransSortField.到达时间, SortDirection.Descending); break; 
+					case TransType.Flow: trsort = tv.FlowSort; break;
+					case TransType.Pending: trsort = tv.PendingSort; break;
+					case TransType.Finished: trsort = tv.FinishedSort; break;
+					default: trsort = new TransSort(TransSortField.SendTime, SortDirection.Descending); break; 
 				}
 			}
 
 			TaskFinder ts = new TaskFinder();
             NodeState ns;
 			// The state filter only applies to finished (已办) tasks.
-			if (tp == TransType.已办 && Enum.TryParse(state, out ns)) ts.State = ns;
+			if (tp == TransType.Finished && Enum.TryParse(state, out ns)) ts.State = ns;
 			bool b;
 			if (Util.TryParseBool(overdue, out b)) ts.IsExceed = b;
 			ts.SubjectKey = key;
@@ -137,8 +137,8 @@ namespace velleno.api
 
 			// With no action given, 参与 tasks default to 参考 and all others to 同意. A 参与 task may not
 			// veto.
-			ProcessAction pa = process.action.HasValue ? process.action.Value : task.TaskType == TaskType.参与 ? ProcessAction.参考 : ProcessAction.同意;
-			if (task.TaskType == TaskType.参与 && pa == ProcessAction.否决) return Helper.getResponse(this, ErrCode.调用方法或参数错误, null, HttpStatusCode.OK);
+			ProcessAction pa = process.action.HasValue ? process.action.Value : task.TaskType == TaskType.CC ? ProcessAction.Any : ProcessAction.Pass;
+			if (task.TaskType == TaskType.CC && pa == ProcessAction.Reject) return Helper.getResponse(this, ErrCode.调用方法或参数错误, null, HttpStatusCode.OK);
 
 			//检查必填数据项和子表记录
 			if (task.Power.EditableFields != Range.None)
@@ -179,7 +179,7 @@ namespace velleno.api
 			List<FlowNode> tos = null;
 			Dictionary<string, Executor> exers = new Dictionary<string, Executor>();
 			Dictionary<string, DateTime> dues = new Dictionary<string, DateTime>();
-			if (wf.TaskPassable(id, task, fi, me.UserName, pa != ProcessAction.否决))
+			if (wf.TaskPassable(id, task, fi, me.UserName, pa != ProcessAction.Reject))
 			{
 				// The client picks next steps only when the node allows it and has more than one
 				// successor. Names may be split by ASCII or full-width commas, and unknown names
@@ -193,7 +193,7 @@ namespace velleno.api
 						FlowNode fn = fi.FlowDefine.FindNode(nxt);
 						if (fn != null) tos.Add(fn);
 					}
-					bool vetoing = task.TaskType == TaskType.审批 && task.RejectToVeto && pa == ProcessAction.否决;
+					bool vetoing = task.TaskType == TaskType.Approve && task.RejectToVeto && pa == ProcessAction.Reject;
 					if (tos.Count == 0 && !vetoing) return Helper.getResponse(this, ErrCode.操作失败, "必须指定下一步！", HttpStatusCode.OK);
 				}
 				else
@@ -206,11 +206,11 @@ namespace velleno.api
 				{
 					string value;
 					//检查处理人
-					if (to.Executor.ExecutorMode == ExecutorMode.待定人员 || to.Executor.ExecutorMode == ExecutorMode.动态)
+					if (to.Executor.ExecutorMode == ExecutorMode.AssignByPrev || to.Executor.ExecutorMode == ExecutorMode.AssignByFields)
 						if (MakeDict(process.nextexers).TryGetValue(to.ID, out value) && !string.IsNullOrEmpty(value))
 						{
 							Executor exer = new Executor();
-							exer.ExecutorMode = ExecutorMode.固定人员;
+							exer.ExecutorMode = ExecutorMode.Assigned;
 							StringCollection users = new StringCollection();
 							foreach (string user in Util.SplitToList(value, ",，".ToCharArray(), false))
 								users.Add(user);
@@ -221,7 +221,7 @@ namespace velleno.api
 							undefinedNexter[to.ID] = to.Name;
 
 					//检查时限
-					if (to.TimeLimit.TimeLimitMode == TimeLimitMode.指定)
+					if (to.TimeLimit.TimeLimitMode == TimeLimitMode.AbsoluteTime)
 						if (MakeDict(process.timelimits).TryGetValue(to.ID, out value) && !string.IsNullOrEmpty(value))
 						{
 							DateTime result;
@@ -253,7 +253,7 @@ namespace velleno.api
 				if (result.FlowFinished) return Helper.getResponse(this, ErrCode.操作成功, "操作成功！流程已结束。", HttpStatusCode.OK);
 				// "\\n" is a backslash followed by n, not a newline character.
 				if (result.TransferedNexts != null && result.TransferedNexts.Count > 0) return Helper.getResponse(this, ErrCode.操作成功, "操作成功！已提交：" + Util.ListToString(result.TransferedNexts, "、", false) + "\\n" + result.Message, HttpStatusCode.OK);
-				if (!result.Message.Contains("否决") && tos != null && tos.Count > 0 && !tos.Exists(n => n.Type == NodeType.审批))
+				if (!result.Message.Contains("否决") && tos != null && tos.Count > 0 && !tos.Exists(n => n.Type == NodeType.Normal))
 					return Helper.getResponse(this, ErrCode.操作成功, "操作成功！因任务状态变化或没有找到有效的处理者，未提交给指定的步骤。\\n" + result.Message, HttpStatusCode.OK);
 				return Helper.getResponse(this, ErrCode.操作成功, "操作成功！" + result.Message, HttpStatusCode.OK);
 			}
@@ -293,12 +293,12 @@ namespace velleno.api
 			if (fi == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
 			// Only running flows can be sent back. Non-admins also need the step's AllowBack
 			// power. The mode defaults to 全部重置.
-			if (fi.State != FlowState.运行) return Helper.getResponse(this, ErrCode.操作失败, "只有运行中的流程允许退回任务！", HttpStatusCode.OK);
+			if (fi.State != FlowState.Running) return Helper.getResponse(this, ErrCode.操作失败, "只有运行中的流程允许退回任务！", HttpStatusCode.OK);
             if (!wf.TaskProcessable(id, fi.State, ui.My.UserInfo)) return Helper.getResponse(this, ErrCode.没有权限);
             if (!ui.My.RolePower.SysAdmin && !task.Power.AllowBack) return Helper.getResponse(this, ErrCode.没有权限);
 			try
 			{
-				wf.BackFlow(fi, backing.backtarget, task.ID, backing.mode ?? BackMode.全部重置, backing.comment, ui.My.UserInfo);
+				wf.BackFlow(fi, backing.backtarget, task.ID, backing.mode ?? BackMode.TimeBack, backing.comment, ui.My.UserInfo);
 			}
 			catch (Exception ex)
 			{

@@ -105,12 +105,12 @@ namespace velleno.api
 
             var sortmode = new MsgsSort(MsgsSortField.SendTime, SortDirection.Descending);
 
-            var vtype = velleno.Model.MsgType.All;
+            var vtype = velleno.Model.MsgType.Received;
             if (!String.IsNullOrEmpty(type))
             {
                 // The name is matched ignoring case. An unknown name lists all types rather than
                 // failing.
-                if (!Enum.TryParse<velleno.Model.MsgType>(type, true, out vtype)) vtype = velleno.Model.MsgType.All;
+                if (!Enum.TryParse<velleno.Model.MsgType>(type, true, out vtype)) vtype = velleno.Model.MsgType.Received;
             }
 
             // An explicit page size goes through fixPagesize. Zero or a negative value uses the
@@ -187,7 +187,7 @@ namespace velleno.api
             if (string.IsNullOrEmpty(ids)) return Helper.getResponse(this, System.Net.HttpStatusCode.BadRequest);
 
             var insendbox = string.Equals("true", request["insendbox"], StringComparison.OrdinalIgnoreCase);
-            var type = insendbox ? velleno.Model.MsgType.SendBox : velleno.Model.MsgType.Active;
+            var type = insendbox ? velleno.Model.MsgType.Sendbox : velleno.Model.MsgType.Unread;
             int count = Messages.DelMsgs(type, ids, user);
             // Success means at least one message was deleted. Zero deleted counts as a failure,
             // even when ids were given.
@@ -231,7 +231,7 @@ namespace velleno.api
             if (!isMutiSend && usernames.Length > 1) return Helper.getResponse(this, ErrCode.操作失败, "没有群发权限，不能同时给多人发送消息！");
 
             var exer = new Executor();
-            exer.ExecutorMode = ExecutorMode.CustomUser;
+            exer.ExecutorMode = ExecutorMode.Assigned;
             exer.Users = new System.Collections.Specialized.StringCollection();
             foreach (var u in usernames) exer.Users.Add(u.Trim());
 
@@ -307,21 +307,21 @@ namespace velleno.api
                 pagesize = (profile == null) ? 20 : profile.PageSize;
             }
 
-            var sortmode = InfoSortMode.PublishTimeDesc;
+            var sortmode = InfoSortMode.PublishTime;
             if (!string.IsNullOrEmpty(orderby))
             {
                 // This parse is case-sensitive, unlike the range and message type parses. An
                 // unknown name quietly falls back to newest-first instead of failing.
-                if (!Enum.TryParse<InfoSortMode>(orderby, out sortmode)) sortmode = InfoSortMode.PublishTimeDesc;
+                if (!Enum.TryParse<InfoSortMode>(orderby, out sortmode)) sortmode = InfoSortMode.PublishTime;
             }
 
             var setting = new InfoListSetting() { SortMode = sortmode, PageSize = pagesize };
 
-            var command = InfoReadEnum.RecentlyPublish;
+            var command = InfoReadEnum.Default;
             if (!string.IsNullOrEmpty(range))
             {
                 // An unknown range name falls back to recently published, not to an error.
-                if (!Enum.TryParse<InfoReadEnum>(range, true, out command)) command = InfoReadEnum.RecentlyPublish;
+                if (!Enum.TryParse<InfoReadEnum>(range, true, out command)) command = InfoReadEnum.Default;
             }
 
             var readCmd = new InfoReadCommand() { Command = command };
@@ -331,18 +331,18 @@ namespace velleno.api
             switch (command)
             {
                 case InfoReadEnum.ByYearMonth:
-                case InfoReadEnum.ByCategoryId:
+                case InfoReadEnum.Category:
                     if (string.IsNullOrEmpty(argument)) return Helper.getResponse(this, ErrCode.调用方法或参数错误);
                     readCmd.Argument = argument;
                     break;
-                case InfoReadEnum.ByAuthor:
-                case InfoReadEnum.MyApproval:
-                case InfoReadEnum.MyMarkup:
+                case InfoReadEnum.Own:
+                case InfoReadEnum.UnAudit:
+                case InfoReadEnum.Comment:
                     readCmd.Argument = ui.My.UserInfo.UserName;
                     break;
-                case InfoReadEnum.BySearch:
+                case InfoReadEnum.Search:
                     if (string.IsNullOrEmpty(argument))
-                        readCmd.Command = InfoReadEnum.RecentlyPublish;
+                        readCmd.Command = InfoReadEnum.Default;
                     else
                     {
                         // The search looks at titles only, and public articles only, over any

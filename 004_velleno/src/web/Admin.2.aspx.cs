@@ -405,7 +405,7 @@ namespace velleno.web
             {
                 throw new Exception("必须输入链接的文字和URL地址！");
             }
-            if(!Util.RegexValidate(Util.ValidateType.URL, v, null, true))
+            if(!Util.RegexValidate(Util.ValidateType.Url, v, null, true))
             {
                 throw new Exception("URL地址输入无效！");
             }

@@ -25,7 +25,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
             {
                 ToShowMsg("指定的模板不存在，可能已被删除！", PromptType.Alert);
             }
-            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.None)
+            if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable)
             {
                 ToShowMsg("不允许直接浏览《"+t.Name+"》的流程表单数据！", PromptType.Alert);
             }
@@ -90,7 +90,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                 InnerLink ol = il.Value;
                 switch (ol.Target)
                 {
-                    case InnerLinkTarget.Templet:
+                    case InnerLinkTarget.QueryResults:
                         Templet td = Templets.getTemplet(ol.TempletTable);
 
                         if (td == null)
@@ -174,7 +174,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                                 break;
                             case 1:
                                 // 如果使用了链接唯一规则，且只有一个链接条件，直接跳转到详细应用视图
-                                if (neo.UseOneDynCondition && neo.DynConditions[0].Operator == CondOperator.Equal)
+                                if (neo.UseOneDynCondition && neo.DynConditions[0].Operator == CondOperator.等于)
                                 {
                                     Field f = Fields.getField(td.ID, neo.DynConditions[0].SourceField);
                                     if (f != null && !f.AllowRepeat)
@@ -296,9 +296,9 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                         fc.Value1 = Users.getUnitName(ui.UserContext.UserInfo.UnitID);
                     }
                     else if (f.DataType == DataType.Text
-                        && ((SpecialText)f.Argument == SpecialText.Email))
+                        && ((SpecialText)f.Argument == SpecialText.EMail))
                     {
-                        fc.Operator = CondOperator.Equal;
+                        fc.Operator = CondOperator.等于;
                         MembershipUser u = Membership.GetUser();
                         fc.Value1 = u.Email;
                     }
@@ -421,7 +421,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                 setting.KeyWord = val;
                 if (mode == "=" || mode == "＝")
                 {
-                    setting.CondOperator = CondOperator.Equal;
+                    setting.CondOperator = CondOperator.等于;
                 }
                 else if (mode == ":" || mode == "：")
                 {
@@ -429,11 +429,11 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                 }
                 else if (mode == "-")
                 {
-                    setting.CondOperator = CondOperator.Between;
+                    setting.CondOperator = CondOperator.介于;
                 }
                 else if (System.Text.RegularExpressions.Regex.IsMatch(mode, "^[!！][=＝]$"))
                 {
-                    setting.CondOperator = CondOperator.NotEqual;
+                    setting.CondOperator = CondOperator.不等于;
                 }
                 else if (System.Text.RegularExpressions.Regex.IsMatch(mode, "^[!！][:：]$"))
                 {
@@ -441,19 +441,19 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                 }
                 else if (mode == ">")
                 {
-                    setting.CondOperator = CondOperator.GreaterThan;
+                    setting.CondOperator = CondOperator.大于;
                 }
                 else if (System.Text.RegularExpressions.Regex.IsMatch(mode, @"^\>[=＝]$"))
                 {
-                    setting.CondOperator = CondOperator.GreaterThanOrEqual;
+                    setting.CondOperator = CondOperator.大于等于;
                 }
                 else if (mode == "<")
                 {
-                    setting.CondOperator = CondOperator.LessThan;
+                    setting.CondOperator = CondOperator.小于;
                 }
                 else if (System.Text.RegularExpressions.Regex.IsMatch(mode, @"^\<[=＝]$"))
                 {
-                    setting.CondOperator = CondOperator.LessThanOrEqual;
+                    setting.CondOperator = CondOperator.小于等于;
                 }
                 else if (System.Text.RegularExpressions.Regex.IsMatch(mode, @"^max\d+$",
                     System.Text.RegularExpressions.RegexOptions.IgnoreCase))
@@ -487,7 +487,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
             setting.TempletId = m_td.ID;
             setting.RestrictTemplet = true;
             setting.RestrictLastModified = false;
-            getData_setting s = new getData_setting(GettingDataWay.Search,setting);
+            getData_setting s = new getData_setting(GettingDataWay.Searching,setting);
             s.SortSetting = Templets.getDefaultSort(setting.TempletId);
             s.Description = "《" + m_td.Name + "》- 搜索结果";
 

@@ -131,7 +131,7 @@ namespace velleno.web
                         break;
                     }
                     string str5;
-                    if (condition.Operator == CondOperator.Between)
+                    if (condition.Operator == CondOperator.介于)
                     {
                         if (str3.StartsWith("{"))
                         {
@@ -151,7 +151,7 @@ namespace velleno.web
                     else
                     {
                         str5 = fieldText + condition.Operator + "“";
-                        if (condition.DataType == DataType.BoolType)
+                        if (condition.DataType == DataType.YesNo)
                         {
                             str5 = str5 + (condition.BoolValue ? "是" : "否");
                         }

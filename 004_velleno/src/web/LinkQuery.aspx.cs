@@ -32,7 +32,7 @@ namespace velleno.web
             //通过链接类型来进行相关处理
             switch (link.Target)
             {
-                case InnerLinkTarget.Templet: 
+                case InnerLinkTarget.QueryResults: 
                     velleno.Model.Templet templet = velleno.DAL.Templet.getTemplet(link.TempletTable);
                     if (templet == null) base.ToShowMsg("链接的目标已不存在!", PromptType.Notice);
 
@@ -117,13 +117,13 @@ namespace velleno.web
                             break;
                         case 1:
                             //仅当里面只有一个动态条件，并且条件的对比方式时等于(即精确查寻)时才进行此项检测
-                            if (ilink.UseOneDynCondition && ilink.DynConditions[0].Operator == CondOperator.Equal)
+                            if (ilink.UseOneDynCondition && ilink.DynConditions[0].Operator == CondOperator.等于)
                             {
                                 velleno.Model.Field fd = velleno.DAL.Field.getField(templet.ID, ilink.DynConditions[0].SourceField);
                                 if (fd != null)
                                 {
                                     //如果是文档或者内容字段，不存在多值
-                                    if (fd.DataType == DataType.UploadFile || ((fd.DataType == DataType.Document || fd.DataType == DataType.Literal) && !fd.AllowRepeat))
+                                    if (fd.DataType == DataType.File || ((fd.DataType == DataType.Document || fd.DataType == DataType.Literal) && !fd.AllowRepeat))
                                     {
                                         Response.Redirect("detail.aspx?tid=" + res[0].TempletID + "&rid=" + res[0].RecordID);
                                     }

@@ -101,7 +101,7 @@ namespace velleno.web
                 throw new Exception("用户名或密码错误！");
             if (Membership.ValidateUser(userName, password))
             {
-                if (password == Users.getInitData(UserFields.PASSWORD) && !Sys.IsDemo && !Sys.IsDeveloping && !Roles.IsUserInRole(userName, ui.PublicAccountRoleName))
+                if (password == Users.getInitData(UserFields.Password) && !Sys.IsDemo && !Sys.IsDeveloping && !Roles.IsUserInRole(userName, ui.PublicAccountRoleName))
                 { //用户使用初始化的密码登录并非演示模式，要求修改密码
                     this.ViewState["uid"] = userName;
                     this.box.Hide();
@@ -302,7 +302,7 @@ namespace velleno.web
                 throw new Exception(exp);
             }
             string uid = ViewState["uid"] as string;
-            string iniPass = Users.getInitData(UserFields.PASSWORD);
+            string iniPass = Users.getInitData(UserFields.Password);
             if (string.IsNullOrEmpty(uid))
                 throw new Exception("操作已过期，请重新登录操作！");
             if (newPassword == iniPass)

@@ -34,7 +34,7 @@ namespace velleno.web
                         ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
                     }
 
-                    setting = new getData_setting(GettingDataWay.ByTempletID, tid);
+                    setting = new getData_setting(GettingDataWay.Templet, tid);
 
                     setting.SortSetting = t.ViewSetting.DefaultSort;
                     setting.Description = "《" + t.Name + "》";
@@ -152,7 +152,7 @@ namespace velleno.web
                     t = Templets.getTempletById(o.TempletId);
                 }
 
-                if (!any_CanModify && Power.Protected(t, Operate.Modify)) { any_CanModify = true; }
+                if (!any_CanModify && Power.Protected(t, Operate.Edit)) { any_CanModify = true; }
 
                 TempletPower tp = Power.getTempletPower(o.TempletId);
                 bool self = (Power.getTempletPower(o.TempletId).MainPower == OperatePower.SelfVariety);
@@ -220,7 +220,7 @@ namespace velleno.web
                             List<Field> cols = new List<Field>(o.Data.Count);
                             foreach (Field field in o.Data.Keys) { if (field.Visible) { cols.Add(field); } }
 
-                            Fields.SortFields(cols, LayoutType.Detail);
+                            Fields.SortFields(cols, LayoutType.DisplayDetail);
 
                             bool col_l = true;
                             bool autoPos = (cols.FindIndex(delegate(Field f2) { return f2.ColIndex_Display > -1 || f2.RowIndex_Display > -1; }) == -1);
@@ -430,7 +430,7 @@ namespace velleno.web
 
             if (ddlTemplets.Items.Count == 0)
             {
-                ddlTemplets.DataSource = Templets.getTemplets(OperatePower.Readable);
+                ddlTemplets.DataSource = Templets.getTemplets(OperatePower.Read);
                 ddlTemplets.DataTextField = "Name";
                 ddlTemplets.DataValueField = "TableName";
                 ddlTemplets.DataBind();
@@ -566,7 +566,7 @@ namespace velleno.web
 
             // 获取字段并排序
             List<Field> cols = Fields.getFields(t.ID, false, true);
-            Fields.SortFields(cols, LayoutType.Detail);
+            Fields.SortFields(cols, LayoutType.DisplayDetail);
 
             bool col_l = true;
             bool autoPos = (cols.FindIndex(delegate(Field f) { return f.ColIndex_Display > -1 || f.RowIndex_Display > -1; }) == -1);
@@ -640,7 +640,7 @@ namespace velleno.web
                     Field f = cols_l[i];
                     tdKey.InnerText = f.Name;
                     tdVal.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.Attachment && f.DataType != DataType.Picture)
+                    if (!f.IsDynamicType && f.DataType != DataType.File && f.DataType != DataType.Photo)
                     {
                         tdVal.Attributes["fid"] = f.ID.ToString();  // 添加column属性用于查询时帮助更新语句
                     }
@@ -665,7 +665,7 @@ namespace velleno.web
                     Field f = cols_r[i];
                     tdKey.InnerText = f.Name;
                     tdVal.InnerHtml = "[" + f.FieldName + "]";
-                    if (!f.IsDynamicType && f.DataType != DataType.Attachment && f.DataType != DataType.Picture)
+                    if (!f.IsDynamicType && f.DataType != DataType.File && f.DataType != DataType.Photo)
                     {
                         tdVal.Attributes["fid"] = f.ID.ToString();  // 添加column属性用于查询时帮助更新语句
                     }
@@ -693,7 +693,7 @@ namespace velleno.web
 
                 tdKey.InnerText = colField.Name;
                 tdVal.InnerHtml = "[" + colField.FieldName + "]";
-                if (!colField.IsDynamicType && colField.DataType != DataType.Attachment && colField.DataType != DataType.Picture)
+                if (!colField.IsDynamicType && colField.DataType != DataType.File && colField.DataType != DataType.Photo)
                 {
                     tdVal.Attributes["fid"] = colField.ID.ToString();  // 添加column属性用于查询时帮助更新语句
                 }

@@ -249,7 +249,7 @@ namespace velleno.web {
 				v.EnabledUserFields.Add( UserFields.Zip, cbZip_r.Checked );
 			}
 			if ( cbRealName.Checked ) {
-				v.EnabledUserFields.Add( UserFields.Realname, cbRealName_r.Checked );
+				v.EnabledUserFields.Add( UserFields.RealName, cbRealName_r.Checked );
 			}
 
 			if ( cbPasswordAnswer.Checked != cbPasswordQuestion.Checked ) {
@@ -471,7 +471,7 @@ namespace velleno.web {
 			cbZip_r.Checked = Sys.UserFieldRequired( UserFields.Zip );
 			cbZip_r.Enabled = cbZip.Checked;
 			cbRealName.Checked = Sys.EnRealName;
-			cbRealName_r.Checked = Sys.UserFieldRequired( UserFields.Realname );
+			cbRealName_r.Checked = Sys.UserFieldRequired( UserFields.RealName );
 			cbRealName_r.Enabled = cbEnChange.Enabled = cbRealName.Checked;
 			cbEnChange.Checked = Sys.AllowChangeRealNameBySelf;
 
@@ -633,7 +633,7 @@ namespace velleno.web {
 			phItems.Controls.Clear();
 			StringBuilder sb = new StringBuilder();
 			foreach ( WorkDayAdjust item in AdjustItems ) {
-				sb.Append( "<tr subject='" + Util.EncodeBase64( item.Subject ) + "'><td class='left'>" + item.Subject + "</td><td>" + Time.getTimeText( item.StartDate, DateTimeType.ShortDate ) + "～" + Time.getTimeText( item.EndDate, DateTimeType.ShortDate ) + "</td><td>" + ( item.IsWorkday ? "工作日" : "非工作日" ) + "</td><td><a href='###' onclick='delAdjust();'>删除</a></td></tr>" );
+				sb.Append( "<tr subject='" + Util.EncodeBase64( item.Subject ) + "'><td class='left'>" + item.Subject + "</td><td>" + Time.getTimeText( item.StartDate, DateTimeType.Date ) + "～" + Time.getTimeText( item.EndDate, DateTimeType.Date ) + "</td><td>" + ( item.IsWorkday ? "工作日" : "非工作日" ) + "</td><td><a href='###' onclick='delAdjust();'>删除</a></td></tr>" );
 			}
 			phItems.Controls.Add( new LiteralControl( sb.ToString() ) );
 			if ( IsPostBack ) {

@@ -485,11 +485,11 @@ namespace velleno.web
             //运算符列表
             dplArray = new DropDownList[5] { dplOper1, dplOper2, dplOper3, dplOper4, dplOper5 };
             List<CondOperator> lc = new List<CondOperator>();
-            lc.Add(CondOperator.Like); lc.Add(CondOperator.NotLike); lc.Add(CondOperator.Equal);
-            lc.Add(CondOperator.NonEqual); lc.Add(CondOperator.More); lc.Add(CondOperator.NonMore);
-            lc.Add(CondOperator.Less); lc.Add(CondOperator.NonLess); lc.Add(CondOperator.DateSpanIs);
+            lc.Add(CondOperator.包含); lc.Add(CondOperator.不包含); lc.Add(CondOperator.等于);
+            lc.Add(CondOperator.NonEqual); lc.Add(CondOperator.大于); lc.Add(CondOperator.NonMore);
+            lc.Add(CondOperator.小于); lc.Add(CondOperator.NonLess); lc.Add(CondOperator.DateSpanIs);
             lc.Add(CondOperator.SectionName); lc.Add(CondOperator.Value);
-            lc.Add(CondOperator.Top); lc.Add(CondOperator.Bottom);
+            lc.Add(CondOperator.最大的); lc.Add(CondOperator.Bottom);
 
             foreach (DropDownList dpl in dplArray)
             {
@@ -547,11 +547,11 @@ namespace velleno.web
                         c.FieldName = dplFileds.SelectedValue;
                         if (c.FieldName == "LastModified")
                         {
-                            c.DataType = DataType.System;
+                            c.DataType = DataType.Attribute;
                         }
                         else if (c.FieldName == "SecLevel")
                         {
-                            c.DataType = DataType.Number;
+                            c.DataType = DataType.Numeric;
                         }
                         else
                         {
@@ -626,7 +626,7 @@ namespace velleno.web
                     {
                         c.Operator = (CondOperator)Enum.Parse(typeof(CondOperator), op);
                         //设置数据
-                        if (c.Operator == CondOperator.Top || c.Operator == CondOperator.Bottom)
+                        if (c.Operator == CondOperator.最大的 || c.Operator == CondOperator.Bottom)
                         {
                             c.Value1 = ((TextBox)this.FindControl("tb1_" + i)).Text.Trim();
                             int j;

@@ -127,9 +127,9 @@ namespace velleno.web
                 ui.SetVisibility(canManage, m, this.btnManage);
 
                 if (m.Visible) BindChartsTable(t);
-                ddlTimeSpan.Items.Add(new ListItem("按月", TimeSpanUnit.month.ToString()));
-                ddlTimeSpan.Items.Add(new ListItem("按日", TimeSpanUnit.day.ToString()));
-                ddlTimeSpan.Items.Add(new ListItem("按年", TimeSpanUnit.year.ToString()));
+                ddlTimeSpan.Items.Add(new ListItem("按月", TimeSpanUnit.Month.ToString()));
+                ddlTimeSpan.Items.Add(new ListItem("按日", TimeSpanUnit.Day.ToString()));
+                ddlTimeSpan.Items.Add(new ListItem("按年", TimeSpanUnit.Year.ToString()));
                 ddlTimeSpan.Items.Add(new ListItem("自动", ""));
 
                 BindChartList(t);
@@ -414,7 +414,7 @@ namespace velleno.web
                                 // and the first rule wins, so a single bucket is labelled First.
                                 if (i == 0) loc = ItemLocation.First;
                                 else if (i >= c - 2) loc = ItemLocation.Last;
-                                else loc = ItemLocation.Middle;
+                                else loc = ItemLocation.Betwixt;
 
                                 r["catValue"] = splitValues[i];
                                 r["cat"] = ui.getTimeSpanText(splitValues[i], splitValues[i + 1], loc);

@@ -73,11 +73,11 @@ namespace velleno.web
 
                     switch (Fields.getDataType(f))
                     {
-                        case DataType.文本:
+                        case DataType.Text:
                             if (f.ContentLen > 0 && f.ContentLen <= MaxGroups) return f.EnEditor;
                             return true;
-                        case DataType.图片:
-                        case DataType.附件:
+                        case DataType.Photo:
+                        case DataType.Variable:
                         case DataType.签名:
                             return true;
                         default:
@@ -93,13 +93,13 @@ namespace velleno.web
                 List<DataType> orderedTypes = new List<DataType>(12) { //对字段按指定类型排序
                         DataType.单选项,
 					    DataType.多选项,
-					    DataType.数值,
-					    DataType.下拉菜单,
+					    DataType.Numeric,
+					    DataType.SingleList,
 					    DataType.Email,
-					    DataType.时间,
+					    DataType.DateTime,
 					    DataType.备忘,
-					    DataType.是否,
-					    DataType.文本,					    
+					    DataType.YesNo,
+					    DataType.Text,					    
 					    DataType.金额,			                                            
 					    DataType.百分比
                 };
@@ -117,11 +117,11 @@ namespace velleno.web
                     DbType ftype = Fields.getDbtype(f);
                     if (ftype == DbType.Double)
                     {
-                        li.Attributes["type"] = DataType.数值.ToString();
+                        li.Attributes["type"] = DataType.Numeric.ToString();
                     }
                     else if (ftype == DbType.DateTime)
                     {
-                        li.Attributes["type"] = DataType.时间.ToString();
+                        li.Attributes["type"] = DataType.DateTime.ToString();
                     }
                     this.ddlXs.Items.Add(li);
                 }
@@ -134,7 +134,7 @@ namespace velleno.web
                     DbType ftype = Fields.getAttrDbType(attr);
                     if (ftype == DbType.DateTime)
                     {
-                        li.Attributes.Add("type", DataType.时间.ToString());
+                        li.Attributes.Add("type", DataType.DateTime.ToString());
                     }
                     this.ddlXs.Items.Add(li);
                 }
@@ -160,9 +160,9 @@ namespace velleno.web
                 ui.SetVisibility(hasPower, m, btnSave);
                 this.btnManage.Visible = hasPower && t.ViewSetting.ChartSetting.Charts.Count > 0;
 
-                this.ddlTimeSpan.Items.Add(new ListItem("按月", TimeSpanUnit.月.ToString()));
-                this.ddlTimeSpan.Items.Add(new ListItem("按日", TimeSpanUnit.日.ToString()));
-                this.ddlTimeSpan.Items.Add(new ListItem("按年", TimeSpanUnit.年.ToString()));
+                this.ddlTimeSpan.Items.Add(new ListItem("按月", TimeSpanUnit.Month.ToString()));
+                this.ddlTimeSpan.Items.Add(new ListItem("按日", TimeSpanUnit.Day.ToString()));
+                this.ddlTimeSpan.Items.Add(new ListItem("按年", TimeSpanUnit.Year.ToString()));
                 this.ddlTimeSpan.Items.Add(new ListItem("自动", ""));       
 
                 BindChartList(t);
@@ -497,7 +497,7 @@ namespace velleno.web
                     break;
                 case DbType.DateTime:
                     #region 处理时间
-                    DateTimeType dtt = f == null ? DateTimeType.日期分钟 : f.DateTimeType;
+                    DateTimeType dtt = f == null ? DateTimeType.DateMinute : f.DateTimeType;
                     try
                     {
                         maxDate = Convert.ToDateTime(dataTable.Compute("max(" + xFieldName + ")", ""));
@@ -568,10 +568,10 @@ namespace velleno.web
                                 string catName;
                                 switch (dtt)
                                 {
-                                    case DateTimeType.日期时间:
+                                    case DateTimeType.DateMinute:
                                         catName = ((DateTime)dr[xFieldName]).ToString("yy-M-d H:mm:ss");
                                         break;
-                                    case DateTimeType.日期分钟:
+                                    case DateTimeType.DateMinute:
                                         catName = ((DateTime)dr[xFieldName]).ToString("yy-M-d HH:mm");
                                         break;
                                     default:

@@ -171,7 +171,7 @@ namespace velleno.web
 
                 //绑定上台模板的系统字段
 
-                bool canVisitAll = (Power.getTempletPower(templet.ID).MainPower == OperatePower.Manage);
+                bool canVisitAll = (Power.getTempletPower(templet.ID).MainPower == OperatePower.All);
 
                 string[] names = Enum.GetNames(typeof(BaseAttribute));
                 foreach (string name in names)
@@ -263,7 +263,7 @@ namespace velleno.web
             string kw = this.kw.Text.Trim();
             string s = ddlts.SelectedValue;
 
-            SearchProfile setting = new SearchProfile() { CondOperator = CondOperator.Include, KeyWord = kw };
+            SearchProfile setting = new SearchProfile() { CondOperator = CondOperator.包含, KeyWord = kw };
             if (Enum.IsDefined(typeof(SearchTarget), s) && s != SearchTarget.Data.ToString())
             {
                 SearchTarget target = (SearchTarget)Enum.Parse(typeof(SearchTarget), s);

@@ -101,9 +101,9 @@
     <uc1:pop ID="rule" runat="server" Title="默认版式规则" OnOkClick="SaveRule">
         <ContentTemplate>
             <div><asp:CheckBox ID="cbFilter" runat="server" Text="记录符合条件" /></div>
-            <asp:RadioButtonList ID="rblOpera" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="或者" Selected="True">或者</asp:ListItem><asp:ListItem Value="并且">并且</asp:ListItem></asp:RadioButtonList>
+            <asp:RadioButtonList ID="rblOpera" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="Or" Selected="True">或者</asp:ListItem><asp:ListItem Value="And">并且</asp:ListItem></asp:RadioButtonList>
             <div><asp:CheckBox ID="cbRoles" runat="server" Text="角色：" /><asp:TextBox ID="tbRoles" runat="server" Width="240px" /></div>
-            <asp:RadioButtonList ID="rblOpera2" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="或者" Selected="True">或者</asp:ListItem><asp:ListItem Value="并且">并且</asp:ListItem></asp:RadioButtonList>
+            <asp:RadioButtonList ID="rblOpera2" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="Or" Selected="True">或者</asp:ListItem><asp:ListItem Value="And">并且</asp:ListItem></asp:RadioButtonList>
             <div><asp:CheckBox ID="cbDevice" runat="server" Text="设备：" /><asp:DropDownList ID="ddlDevice" runat="server"><asp:ListItem Value="PC" Text="电脑" /><asp:ListItem Value="Mobile" Text="手机" /></asp:DropDownList></div>
             <div>使用版式：<asp:DropDownList ID="ddlAll" runat="server" /></div>
         </ContentTemplate>

@@ -130,7 +130,7 @@ namespace velleno.web
                     #region 初始化表格版式Editor的内容
                     // 取得可用的模板
                     List<Field> fields = Fields.getFields(tid, false, false);
-                    Fields.SortFields(fields, LayoutType.Detail);
+                    Fields.SortFields(fields, LayoutType.DisplayDetail);
 
                     List<Templet> enableTemplets = Templets.getTempletsIgnoreSecOptions(OperatePower.OnlyView, tid);
                     this.ddlTemplets.DataSource = enableTemplets;
@@ -265,12 +265,12 @@ namespace velleno.web
                 if (tFlow == null)
                     useFlow = false;
 
-                if (!Power.FlowOperable(tid, rid, ui.UserContext.UserInfo, FlowOperate.Readable))
+                if (!Power.FlowOperable(tid, rid, ui.UserContext.UserInfo, FlowOperate.Read))
                 {
                     ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
                 }
             }
-            else if (!Power.AllowOperate(objItem, Operate.Readable, tp, t))
+            else if (!Power.AllowOperate(objItem, Operate.Read, tp, t))
             {
                 ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
             }
@@ -283,7 +283,7 @@ namespace velleno.web
             this.pageTitle.InnerText = this.Page.Title = "《" + t.Name + "》版式";
 
             List<Field> fl = new List<Field>(objItem.Data.Keys);
-            Fields.SortFields(fl, LayoutType.Table);
+            Fields.SortFields(fl, LayoutType.DisplayTable);
 
             bool fixLeft = true;
             bool nullCol = (fl.FindIndex(delegate(Field f)
@@ -1098,7 +1098,7 @@ namespace velleno.web
             sb.AppendLine("<div class='pageTitle'>[" + t.FirstIdenField + "]</div>");
 
             List<Field> visibleFields = Fields.getFields(this.tid, false, true);
-            Fields.SortFields(visibleFields, LayoutType.Table);
+            Fields.SortFields(visibleFields, LayoutType.DisplayTable);
 
             bool fixLeft = true;
             bool nullCol = (visibleFields.FindIndex(delegate(Field f)
@@ -1184,7 +1184,7 @@ namespace velleno.web
                     k.InnerText = curF.Name;
                     v.InnerHtml = "[" + curF.FieldName + "]";
                     if (!curF.IsDynamicType 
-                        && curF.DataType != DataType.Boolean 
+                        && curF.DataType != DataType.YesNo 
                         && curF.DataType != DataType.FilePhoto)
                         v.Attributes["fid"] = curF.ID.ToString();
                 }
@@ -1208,7 +1208,7 @@ namespace velleno.web
                     k.InnerText = curF.Name;
                     v.InnerHtml = "[" + curF.FieldName + "]";
                     if (!curF.IsDynamicType 
-                        && curF.DataType != DataType.Boolean 
+                        && curF.DataType != DataType.YesNo 
                         && curF.DataType != DataType.FilePhoto)
                         v.Attributes["fid"] = curF.ID.ToString();
                 }
@@ -1235,7 +1235,7 @@ namespace velleno.web
                 k.InnerText = field.Name;
                 v.InnerHtml = "[" + field.FieldName + "]";
                 if (!field.IsDynamicType 
-                    && field.DataType != DataType.Boolean 
+                    && field.DataType != DataType.YesNo 
                     && field.DataType != DataType.FilePhoto)
                     v.Attributes["fid"] = field.ID.ToString();
                 r.Cells.Add(k);
@@ -1546,7 +1546,7 @@ namespace velleno.web
                     List<Field> refFields = Fields.getFields(this.tid, false, false);
                     refFields.RemoveAll(delegate(Field f)
                     {
-                        if (f.IsDynamicType && Sys.DatabaseType == DatabaseType.SqlServer)
+                        if (f.IsDynamicType && Sys.DatabaseType == DatabaseType.SQLServer)
                             return this.RefDynFields(f);
                         if ((f.DataType == DataType.DefinedType)
                             || (f.DataType == DataType.IdentityInfo)
@@ -1867,7 +1867,7 @@ namespace velleno.web
                 throw new Exception("条件设置错误：条件中所引用的字段之间数据类型不兼容！");
             }
 
-            if (t1 == DbType.Boolean && cond.Operator != CondOperator.Equal && cond.Operator != CondOperator.NotEqual)
+            if (t1 == DbType.Boolean && cond.Operator != CondOperator.等于 && cond.Operator != CondOperator.不等于)
             {
                 throw new Exception("条件设置错误：根据组成条件的字段的数据类型，条件匹配方式只能选择“等于”或“不等于”！");
             }
@@ -1878,7 +1878,7 @@ namespace velleno.web
             #region - 列表排序 -
             Predicate<Field> fm = delegate(Field field)
                 {
-                    return field.DataType == DataType.Boolean;
+                    return field.DataType == DataType.YesNo;
                 };
 
             // 类型优先
@@ -2000,7 +2000,7 @@ namespace velleno.web
         {
             #region 生成相应的自动版式
             List<Field> visibleFields = Fields.getFields(tid, false, true);
-            Fields.SortFields(visibleFields, LayoutType.Detail);
+            Fields.SortFields(visibleFields, LayoutType.DisplayDetail);
 
             HtmlTable tb = new HtmlTable();
             tb.Attributes["class"] = "hr";
@@ -2129,7 +2129,7 @@ namespace velleno.web
 
                         rq.HostTempletId = t.ID;
                         rq.Name = curT.Name;
-                        rq.SortField = BaseAttribute.CreateTime.ToString();
+                        rq.SortField = BaseAttribute.LastModified.ToString();
                         rq.SortDirection = SortDirection.Ascending;
 
                         rq.DynConditions = new List<DynCondition>();
@@ -2137,7 +2137,7 @@ namespace velleno.web
                         DynCondition dc = new DynCondition();
                         dc.SourceField = rel.ForeignKeyField;
                         dc.TargetField = rel.KeyField;
-                        dc.Operator = CondOperator.Equal;
+                        dc.Operator = CondOperator.等于;
                         rq.DynConditions.Add(dc);
 
                         rq.TableRender = null;

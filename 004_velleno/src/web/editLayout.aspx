@@ -57,7 +57,7 @@
         <ContentTemplate>
             <div><asp:CheckBox ID="cbRoles" runat="server" Text="角色：" /><asp:TextBox ID="tbRoles" runat="server" Width="240px" /></div>
             <div><asp:RadioButtonList ID="rblOpera" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
-                <asp:ListItem Value="或者" Text="或者" Selected="True" /><asp:ListItem Value="并且" Text="并且" />
+                <asp:ListItem Value="Or" Text="或者" Selected="True" /><asp:ListItem Value="And" Text="并且" />
             </asp:RadioButtonList></div>
             <div><asp:CheckBox ID="cbDevice" runat="server" Text="设备：" /><asp:DropDownList ID="ddlDevice" runat="server">
                 <asp:ListItem Value="PC" Text="电脑" /><asp:ListItem Value="Mobile" Text="手机" />

@@ -41,7 +41,7 @@ namespace velleno.web
                     {
                         divLogin.Visible = false;
                         myinfo.Visible = ChangPwd.Visible = MyCart.Visible = MyOrders.Visible = OrderAdmin.Visible = sms.Visible = true; 
-                        phDirs.Visible = Power.getDirPower(0) > OperatePower.No;//系统设置
+                        phDirs.Visible = Power.getDirPower(0) > OperatePower.None;//系统设置
                         phTemplets.Visible = u.TempletAdmin;//设计开发
                         phBrowse.Visible = phAdd.Visible = phFavs.Visible = phSearch.Visible = phShortcuts.Visible = true;//用户使用
 
@@ -105,7 +105,7 @@ namespace velleno.web
                 }
                 
                 //Templets
-                if (tp.MainPower == OperatePower.Manage)
+                if (tp.MainPower == OperatePower.All)
                 {
                     Literal myitem2 = new Literal()
                     {

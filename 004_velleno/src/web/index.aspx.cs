@@ -39,8 +39,8 @@ namespace velleno.web
                 }
                 t = Templets.getTempletById(tid);
                 if (t == null) { ToShowMsg("相关模板已被删除！", PromptType.Alert); }
-                if (Power.Protected(t, Operate.View)) ToShowMsg("《" + t.Name + "》被设为禁止查看记录！", PromptType.Alert);
-                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.None) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
+                if (Power.Protected(t, Operate.Read)) ToShowMsg("《" + t.Name + "》被设为禁止查看记录！", PromptType.Alert);
+                if (t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！", PromptType.Alert);
                 tp = Power.getTempletPower(t.ID);
                 if (tp.MainPower == OperatePower.无权) { ToShowMsg(ui.getNoRightMsg(), PromptType.Alert); }
                 if (Request["range"] == "generated")
@@ -141,8 +141,8 @@ namespace velleno.web
                 // Editing needs at least more than read-only rights, or workflow access. It is
                 // then blocked only when DisEdit is set with no condition and the user is not in
                 // an exceptive role.
-                bool enEdit = (subFromFlow || tp.MainPower > OperatePower.只读) ? ((!t.SecOptions.DisEdit || t.SecOptions.Condition != null) || Users.InRoles(t.SecOptions.ExceptiveRoles, uc.Roles)) : false;
-                bool enDel = (subFromFlow || tp.MainPower > OperatePower.只读) ? ((!t.SecOptions.DisDel || t.SecOptions.Condition != null) || Users.InRoles(t.SecOptions.ExceptiveRoles, uc.Roles)) : false;
+                bool enEdit = (subFromFlow || tp.MainPower > OperatePower.Read) ? ((!t.SecOptions.DisEdit || t.SecOptions.Condition != null) || Users.InRoles(t.SecOptions.ExceptiveRoles, uc.Roles)) : false;
+                bool enDel = (subFromFlow || tp.MainPower > OperatePower.Read) ? ((!t.SecOptions.DisDel || t.SecOptions.Condition != null) || Users.InRoles(t.SecOptions.ExceptiveRoles, uc.Roles)) : false;
                 bool enSMS = Sys.SmsSetting.Enabled && uc.RolePower.SmsPower.AllowBatchSend;
                 bool enMail = Sys.SmtpInfo.IsValid && uc.RolePower.MailPower.AllowBatchSend;
                 bool showBtnAddTo = tp.AllowAdd && t.DefaultDir >= 0;

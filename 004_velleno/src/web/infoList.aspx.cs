@@ -219,7 +219,7 @@ namespace velleno.web
                         pageTitle.InnerText = Page.Title = "我发布的" + Sys.InfoType;
                     }
                     break;
-                case InfoReadEnum.Private:
+                case InfoReadEnum.My:
                     command.Argument = Page.User.Identity.Name;
                     pageTitle.InnerText = Page.Title = "我的私人记录";
                     break;
@@ -247,7 +247,7 @@ namespace velleno.web
                     pageTitle.InnerText = Page.Title = "搜索结果";
                     s.Hide();
                     break;
-                case InfoReadEnum.PublicList:
+                case InfoReadEnum.Default:
                     if (fargs.Length < 2) throw new Exception("意外的操作参数！");
                     dir = fargs[1];
                     command.Argument = dir;
@@ -275,7 +275,7 @@ namespace velleno.web
                     case InfoReadEnum.Tag:
                         str = "该标签下没有可浏览的" + Sys.InfoType + "！";
                         break;
-                    case InfoReadEnum.PublicList:
+                    case InfoReadEnum.Default:
                         str = "该栏目下没有内容！";
                         break;
                     default:
@@ -314,7 +314,7 @@ namespace velleno.web
                 pager.InnerHtml = "&nbsp;";
             }
 
-            if (itemsSource == InfoReadEnum.Category || itemsSource == InfoReadEnum.PublicList)
+            if (itemsSource == InfoReadEnum.Category || itemsSource == InfoReadEnum.Default)
                 BindCategories(dir);
             else {
                 children.Visible = false;

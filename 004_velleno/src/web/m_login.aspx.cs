@@ -75,7 +75,7 @@ namespace velleno.web
 
             if (Membership.ValidateUser(user, pwd))
             {
-                if (pwd == Users.getInitData(velleno.Model.UserFields.password) && !(Sys.IsDemo || Sys.IsDeveloping || Roles.IsUserInRole(user, ui.PublicAccountRoleName)))
+                if (pwd == Users.getInitData(velleno.Model.UserFields.Password) && !(Sys.IsDemo || Sys.IsDeveloping || Roles.IsUserInRole(user, ui.PublicAccountRoleName)))
                 {
                     //验证成功，但是输入的是初始密码,引导用户修改初始密码 
                     ViewState["uid"] = user;
@@ -117,7 +117,7 @@ namespace velleno.web
                 }
                 else
                 {
-                    if (Sys.DatabaseType == velleno.Model.DatabaseType.SqlServer && Power.getRolePowerForUser(user).SysAdmin)
+                    if (Sys.DatabaseType == velleno.Model.DatabaseType.SQLServer && Power.getRolePowerForUser(user).SysAdmin)
                     {
                         if (Session["loginTried"] != null)
                         {
@@ -343,7 +343,7 @@ namespace velleno.web
             }
 
             string uid = ViewState["uid"] as string;
-            string init = Users.getInitData(velleno.Model.UserFields.password);
+            string init = Users.getInitData(velleno.Model.UserFields.Password);
             if (string.IsNullOrEmpty(uid))
                 throw new Exception("操作已过期，请重新登录操作！");
             if (newPwd == init)

@@ -54,7 +54,7 @@ namespace velleno.web
                         }
                         break;
                     case "formula":
-                        string dbType = Sys.DatabaseType == DatabaseType.SqlServer ? "SQLServer" : "Access";
+                        string dbType = Sys.DatabaseType == DatabaseType.SQLServer ? "SQLServer" : "Access";
                         aFunction.Attributes["onclick"] = "return showHelp('" + dbType + "');";
                         break;
                     case "colleague":

@@ -43,13 +43,13 @@ namespace velleno.web
 				t = Templets.getTempletById(tid);
 				if(t == null)
 					ToShowMsg("指定的模板不存在！",PromptType.Alert);
-				if(t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.FlowOnly) //流程表单
+				if(t.WorkFlow != null && t.WorkFlow.DataOpera == DataOpera.Disable) //流程表单
 					ToShowMsg("不允许直接浏览《" + t.Name + "》的流程表单数据！",PromptType.Alert);
 
 				setting = ui.getReader(Request);
 				this.ViewState["tid"] = tid;
 				tp = Power.getTempletPower(tid);
-				ui.SetVisible(tp.MainPower == OperatePower.FullControl, m);
+				ui.SetVisible(tp.MainPower == OperatePower.All, m);
 				ui.SetVisible(!Power.Protected(t, Operate.Export), btnExport, btnPrint);
 
 				#region 生成报表区
@@ -61,7 +61,7 @@ namespace velleno.web
 				{
 					try
 					{
-						if(tp.MainPower != OperatePower.FullControl && sender == null)
+						if(tp.MainPower != OperatePower.All && sender == null)
 						{
 							rs.Groups.RemoveAll(g=>(!Power.FieldReadable(Fields.getField(tid, g.GroupBy))));
 
@@ -124,7 +124,7 @@ namespace velleno.web
 				#endregion
 
 				#region 报表管理
-				if(tp.MainPower == OperatePower.FullControl)
+				if(tp.MainPower == OperatePower.All)
 				{
 					btnManage.Visible = !EmptyPrompt.Visible;
 					UpdateLayoutMenu();
@@ -277,7 +277,7 @@ namespace velleno.web
 				DbType dbt = Fields.getDbtype(f);
                 if (dbt == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat == NumSpecialFormat.Score)
                     dbt = DbType.String;
-                if (f.DataType == DataType.Option)
+                if (f.DataType == DataType.SingleList)
                 {
                     BaseAttribute att = (BaseAttribute)f.Argument;
                     if (att == BaseAttribute.Builder || att == BaseAttribute.LastMender)
@@ -291,7 +291,7 @@ namespace velleno.web
 					formats.Add(Fields.getNumFormat(f));
 					fieldsNum.Add(f);
 				}
-				else if(f.DataType == DataType.Option)
+				else if(f.DataType == DataType.SingleList)
 					fieldsNormal.Add(f);
 				else
 					fields.Add(f);
@@ -406,7 +406,7 @@ namespace velleno.web
 				ViewState["curReportName"] = rs.Name;
 			up.Update();
 
-			if(this.IsPostBack && this.tp.MainPower == OperatePower.FullControl)
+			if(this.IsPostBack && this.tp.MainPower == OperatePower.All)
 			{
 				this.btnManage.Visible = true;
 				this.upBtns.Update();
@@ -422,17 +422,17 @@ namespace velleno.web
 			getFields(true).ForEach(f => 
 		    {
 				DataType dt = Fields.getDataType(f);
-				if (dt == DataType.Attachment || dt == DataType.Enum ||
-					(dt == DataType.String && !f.EnEditor && f.ContentLen > 0 && f.ContentLen <= 50) ||
-					dt == DataType.Boolean || dt == DataType.Numeric || dt == DataType.DateTime ||
-					dt == DataType.Integer || dt == DataType.Variable || dt == DataType.Relation)
+				if (dt == DataType.File || dt == DataType.SingleList ||
+					(dt == DataType.Text && !f.EnEditor && f.ContentLen > 0 && f.ContentLen <= 50) ||
+					dt == DataType.YesNo || dt == DataType.Numeric || dt == DataType.DateTime ||
+					dt == DataType.Numeric || dt == DataType.Variable || dt == DataType.Query)
 					forGroup.Add(f);
-				if(dt != DataType.String || (f.ContentLen > 0 && f.ContentLen <= 255))
+				if(dt != DataType.Text || (f.ContentLen > 0 && f.ContentLen <= 255))
 					colFields.Add(f);
 			});
 
 			//有附件字段，则必须置顶
-			Field af = forGroup.Find(f => f.DataType == DataType.Attachment);
+			Field af = forGroup.Find(f => f.DataType == DataType.File);
 			if(af != null)
 			{
 				forGroup.Remove(af);
@@ -452,7 +452,7 @@ namespace velleno.web
 					ListItem li = new ListItem(f.Name, f.FieldName);
 					DbType dt = Fields.getDbtype(f);
 					if(dt == DbType.Decimal)
-						li.Attributes["type"] = DataType.Integer.ToString();
+						li.Attributes["type"] = DataType.Numeric.ToString();
 					else if(dt == DbType.DateTime)
 						li.Attributes["type"] = DataType.DateTime.ToString();
 					group.Items.Add(li);
@@ -505,7 +505,7 @@ namespace velleno.web
 			}
 
 			ui.BindComputeFuncsList(ddlCompute);
-			ListItem li1 = ddlCompute.Items.FindByValue(ComputeFunction.Count.ToString());
+			ListItem li1 = ddlCompute.Items.FindByValue(ComputeFunction.count.ToString());
 			ddlCompute.Items.Remove(li1);
 			ddlCompute.Items.Add(new ListItem("无",""));
 			
@@ -661,19 +661,19 @@ namespace velleno.web
 		{
 			switch (computeFunction)
 			{
-				case ComputeFunction.Sum:
+				case ComputeFunction.sum:
 					return "合计：";
-				case ComputeFunction.Avg:
+				case ComputeFunction.avg:
 					return "平均：";
-				case ComputeFunction.Max:
+				case ComputeFunction.max:
 					return "最大：";
-				case ComputeFunction.Min:
+				case ComputeFunction.min:
 					return "最小：";
-				case ComputeFunction.Var:
+				case ComputeFunction.var:
 					return "方差：";
-				case ComputeFunction.StDev:
+				case ComputeFunction.stdev:
 					return "标准偏差：";
-				case ComputeFunction.Count:
+				case ComputeFunction.count:
 					return "计数：";
 				default:
 					throw new Exception("意外的ComputeFunction枚举值！");
@@ -713,14 +713,14 @@ namespace velleno.web
 					}
 					else if(!Util.IsDbNullOrNull(value))
 					{
-						if(f.DataType == DataType.Option)
+						if(f.DataType == DataType.SingleList)
 							td.InnerHtml = "<img src='images/sec" + Convert.ToByte(value) + ".gif' />";
 						else
 							td.InnerText = Util.ObjectToString(value);
 					}
 					break;
 				case DbType.String:
-					if(f.DataType == DataType.Enum)
+					if(f.DataType == DataType.SingleList)
 						td.InnerHtml = ((string)value).Trim('|').Replace('|','、');
 					else
 						td.InnerText = (string)value;
@@ -745,11 +745,11 @@ namespace velleno.web
 			{
 				HtmlTableCell td1 = new HtmlTableCell();
 				if(Power.FieldReadable(f))
-                     td1.InnerHtml = ui.makeValueHtml(f, (int)rowDetail["ID"], rowDetail[f.FieldName], PhotoDisplay.None);
+                     td1.InnerHtml = ui.makeValueHtml(f, (int)rowDetail["ID"], rowDetail[f.FieldName], PhotoDisplay.Link);
 				else
 					td1.InnerHtml = "<div class='hideValue'>******</div>";
                 Field realF = Fields.getRealField(f);
-				if(realF.DataType == DataType.Blob || realF.DataType == DataType.Number || (realF.DataType == DataType.String &&
+				if(realF.DataType == DataType.Signature || realF.DataType == DataType.Numeric || (realF.DataType == DataType.Text &&
 					(realF.EnEditor || realF.ContentLen <= 0 || realF.ContentLen > 20) || realF.DataType == DataType.MultipleList))
 					td1.Attributes.Add("class", "left");
 				trDetail.Cells.Add(td1);
@@ -864,7 +864,7 @@ namespace velleno.web
 
 			rs.DontStatistics = string.IsNullOrEmpty(ddlCompute.SelectedValue);
 			if(rs.DontStatistics)
-				rs.ComputeFunction = ComputeFunction.Sum;
+				rs.ComputeFunction = ComputeFunction.sum;
 			else
 				rs.ComputeFunction = (ComputeFunction)Enum.Parse(typeof(ComputeFunction), ddlCompute.SelectedValue);
 
@@ -1017,7 +1017,7 @@ namespace velleno.web
 			strCur = new System.Text.RegularExpressions.Regex("\\&").Replace(strCur, "?", 1);
 			StringBuilder sb = new StringBuilder();
 			string curReportName = this.ViewState["curReportName"] as string;
-			if(tp.MainPower == OperatePower.FullControl)
+			if(tp.MainPower == OperatePower.All)
 			{
 				if(!string.IsNullOrEmpty(curReportName))
 				{
@@ -1029,7 +1029,7 @@ namespace velleno.web
 
 			if(t.ViewSetting.ReportSetting.Reports != null && t.ViewSetting.ReportSetting.Reports.Count > 0)
 			{
-				if(tp.MainPower == OperatePower.FullControl)
+				if(tp.MainPower == OperatePower.All)
 					sb.AppendLine("<div></div>");
 				foreach(Report r in t.ViewSetting.ReportSetting.Reports)
 				{

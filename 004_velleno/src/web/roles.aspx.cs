@@ -261,7 +261,7 @@ namespace velleno.web
                     to = new HtmlTableCell();
                     to.Attributes["class"] = "middle";
                     str1 = "";
-                    if (tp.MainPower>OperatePower.ReadOnly)
+                    if (tp.MainPower>OperatePower.Read)
                     {
                         if (tp.AllowAdd) str1 += "<img src=\"images/data_add.gif\" title=\"添加记录\" />";
                         if (tp.AdminMadeByOther) str1 += "<img src=\"images/edit_wf.gif\" title=\"编辑\" />";

@@ -16,7 +16,7 @@ namespace velleno.web
             Context.Response.Cache.SetCacheability(HttpCacheability.NoCache);
             Response.Cache.SetNoStore();
             Response.ContentType = "html";
-            LayoutType layoutType = LayoutType.AddForm;
+            LayoutType layoutType = LayoutType.MultiColEdit;
             string layout;
             try
             {

@@ -52,7 +52,7 @@ namespace velleno.web {
                 // Only managers, or templates whose layout may be changed, get the layout list;
                 // the empty-value "高级搜索" item is what makes SwitchLayout redirect to the advanced
                 // page.
-                if(tp.MainPower == OperatePower.Manage || t.Search.LayoutChangable) {
+                if(tp.MainPower == OperatePower.All || t.Search.LayoutChangable) {
                     ddlLayouts.DataSource = t.Search.Layouts;
                     ddlLayouts.DataTextField = "Name";
                     ddlLayouts.DataValueField = "Name";
@@ -101,7 +101,7 @@ namespace velleno.web {
                     ToShowMsg("搜索版式“" + sl.Name + "”已失效（占位条件字段已被删除）！", PromptType.Info);
                 }
                 CondOperator cop = fc.Operator;
-                bool twoValue = cop == CondOperator.Between; // 二值条件
+                bool twoValue = cop == CondOperator.介于; // 二值条件
                 DataType fdt = Fields.getDataType(f);
                 string fieldName = f.Name;
                 if(fdt == DataType.Attachments) {
@@ -132,15 +132,15 @@ namespace velleno.web {
 
                 bool isOptions;
                 switch(fdt) {
-                    case DataType.Option:
-                    case DataType.MultiOption:
-                    case DataType.Bool:
+                    case DataType.SingleList:
+                    case DataType.MultipleList:
+                    case DataType.YesNo:
                         isOptions = true;
                         break;
                     default:
                         // An attachment field whose argument is SecretLevel is offered as an
                         // option list built from the SecLevels names.
-                        isOptions = fdt == DataType.Attachments && (BaseAttribute)f.Argument == BaseAttribute.SecretLevel;
+                        isOptions = fdt == DataType.Attachments && (BaseAttribute)f.Argument == BaseAttribute.SecLevel;
                         break;
                 }
 
@@ -148,7 +148,7 @@ namespace velleno.web {
                     cLi.Controls.Add(new LiteralControl("<span class='fname' title='" + cop.ToString() + "'>" + fieldName + "：</span>"));
                     if(isplay) {
                         ICollection<string> ss = f.Options;
-                        if(fdt == DataType.Bool) {
+                        if(fdt == DataType.YesNo) {
                             ss = new[] { "是", "否" };
                         } else if(fdt == DataType.Attachments) {
                             ss = Enum.GetNames(typeof(SecLevels));
@@ -183,7 +183,7 @@ namespace velleno.web {
                         }
                     }
                 } else {
-                    if(Util.Is(cop, new[] { CondOperator.Between, CondOperator.Is, CondOperator.Equal })) {
+                    if(Util.Is(cop, new[] { CondOperator.介于, CondOperator.Is, CondOperator.等于 })) {
                         cLi.Controls.Add(new LiteralControl("<span class='fname' title='" + cop.ToString() + "'>" + fieldName + "：</span>"));
                     } else {
                         cLi.Controls.Add(new LiteralControl("<span class='fname'>" + fieldName + cop.ToString() + "：</span>"));
@@ -228,7 +228,7 @@ namespace velleno.web {
                             // Long texts shown with an editor or longer than 50 characters get no
                             // acfid attribute; other text and number boxes carry
                             // "templateID|fieldID" in it.
-                            bool longText = rf.DataType == DataType.LongText && (rf.EnEditor || rf.ContentLen > 50);
+                            bool longText = rf.DataType == DataType.SpecialText && (rf.EnEditor || rf.ContentLen > 50);
                             if(!longText) {
                                 string fid = f.DataType != DataType.Attachments ? f.ID.ToString() : f.FieldName;
                                 tb1.Attributes["acfid"] = t.ID + "|" + fid;
@@ -242,7 +242,7 @@ namespace velleno.web {
 
                 if(!isplay) {
                     Literal ltl = new Literal();
-                    ltl.Text = v1 + (cop != CondOperator.Between ? "" : " ～ " + v2);
+                    ltl.Text = v1 + (cop != CondOperator.介于 ? "" : " ～ " + v2);
                     cLi.Controls.Add(ltl);
                 }
                 if(i < count - 1) {
@@ -304,30 +304,30 @@ namespace velleno.web {
                     // is empty too; a single empty placeholder is an error, otherwise the
                     // condition is dropped.
                     if(  string.IsNullOrEmpty(item[0] as string)  &&
-                       (fc.Operator != CondOperator.Between || string.IsNullOrEmpty(item[1] as string))) { // 不输入的话，移除这个条件
+                       (fc.Operator != CondOperator.介于 || string.IsNullOrEmpty(item[1] as string))) { // 不输入的话，移除这个条件
                         if(onlyOnePlaceholders) {
                             throw new Exception("必须输入搜索条件！");
                         }
                         removed.Add(index);
                     } else {
                         // 布尔及密级类型，是单选项，目前的输入框肯定是裁剪过的
-                        if(fc.DataType == DataType.Bool) {
+                        if(fc.DataType == DataType.YesNo) {
                             if(!Util.TryParseBool(item[0] as string, out fc.BoolValue)) {
                                 throw new Exception(!onlyOnePlaceholders ? "第" + (i + 1) + "个条件的值超出预期。" : "条件值超出预期。");
                             }
                         } else {
                             CondOperator cop = fc.Operator;
                             fc.Value1 = item[0] as string;
-                            if(cop == CondOperator.Between) {
+                            if(cop == CondOperator.介于) {
                                 fc.Value2 = item[1] as string;
                             }
-                            if(fc.FieldName == BaseAttribute.SecretLevel.ToString()) {
+                            if(fc.FieldName == BaseAttribute.SecLevel.ToString()) {
                                 // The security level arrives as a SecLevels name and is stored as
                                 // its byte value; a name that does not parse throws and is
                                 // reported through the catch.
                                 byte tmp = (byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value1);
                                 fc.Value1 = tmp.ToString();
-                                if(cop == CondOperator.Between) {
+                                if(cop == CondOperator.介于) {
                                     tmp = (byte)(SecLevels)Enum.Parse(typeof(SecLevels), fc.Value2);
                                     fc.Value2 = tmp.ToString();
                                 }
@@ -343,23 +343,23 @@ namespace velleno.web {
                             }
 
                             // 检查搜索关键字
-                            if((cop == CondOperator.Similar || cop == CondOperator.StartWith || cop == CondOperator.EndWith || cop == CondOperator.Excluded) && string.IsNullOrEmpty(fc.Value1)) {
+                            if((cop == CondOperator.Similar || cop == CondOperator.始于 || cop == CondOperator.止于 || cop == CondOperator.Excluded) && string.IsNullOrEmpty(fc.Value1)) {
                                 throw new Exception(!onlyOnePlaceholders ? "第" + (i + 1) + "个条件未输入！" : "必须输入搜索关键字。");
                             }
 
                             // 检查数值类型数据
-                            if(fc.DataType == DataType.Number) {
+                            if(fc.DataType == DataType.Numeric) {
                                 double tmp;
                                 if(!string.IsNullOrEmpty(fc.Value1) && !Double.TryParse(fc.Value1, out tmp)) {
                                     throw new Exception(!onlyOnePlaceholders ? "第" + (i + 1) + "个条件只能输入数字！" : "只能输入数字！");
                                 }
-                                if(cop == CondOperator.Between && !string.IsNullOrEmpty(fc.Value2) && !Double.TryParse(fc.Value2, out tmp)) {
+                                if(cop == CondOperator.介于 && !string.IsNullOrEmpty(fc.Value2) && !Double.TryParse(fc.Value2, out tmp)) {
                                     throw new Exception(!onlyOnePlaceholders ? "第" + (i + 1) + "个条件只能输入数字！" : "只能输入数字！");
                                 }
                             }
 
                             // 检查输入是否完整
-                            if(fc.DataType != DataType.Number && fc.DataType != DataType.DateTime && cop == CondOperator.Between) {
+                            if(fc.DataType != DataType.Numeric && fc.DataType != DataType.DateTime && cop == CondOperator.介于) {
                                 // Text Between conditions need both bounds; number and date ranges
                                 // may leave one bound open.
                                 if(fc.Value1 == "" || fc.Value2 == "")
@@ -391,7 +391,7 @@ namespace velleno.web {
                     }
                 }
 
-                getData_setting gds = new getData_setting(GettingDataWay.ByFilter, filter);
+                getData_setting gds = new getData_setting(GettingDataWay.Filter, filter);
                 gds.SortSetting = t.ViewSetting.DefaultSort;
                 gds.Description = sl.Name + " - 搜索结果";
 

@@ -75,7 +75,7 @@ namespace velleno.web
                         // dirid is URL-encoded because it is copied from the request into the link
                         // that the client builds.
                         url = Request["dirid"] == null ? "edit.aspx?tid=" : "edit.aspx?dirid=" + HttpUtility.UrlEncode(Request["dirid"]) + "&tid=";
-                        templets = Templets.getTemplets(OperatePower.Add, true);
+                        templets = Templets.getTemplets(OperatePower.Write, true);
                         break;
                 }
 

@@ -15,7 +15,7 @@ namespace velleno.web
         {
             if(!IsPostBack)
             {
-                this.rblTemplets.DataSource = Templets.getTemplets(OperatePower.编辑, true);
+                this.rblTemplets.DataSource = Templets.getTemplets(OperatePower.Write, true);
                 this.rblTemplets.DataTextField = "Name";
                 this.rblTemplets.DataValueField = "ID";
                 this.rblTemplets.DataBind();

@@ -274,7 +274,7 @@ namespace velleno.web
                 if (item.Items.Count == 0) item.Items.Add(new ListItem("-无-", ""));
             }
 
-            templets = Templets.getTemplets(OperatePower.Add, false);
+            templets = Templets.getTemplets(OperatePower.Write, false);
             ddlAdd.DataSource = templets; ddlAdd.DataTextField = "Name"; ddlAdd.DataValueField = "ID"; ddlAdd.DataBind();
             if (ddlAdd.Items.Count == 0) ddlAdd.Items.Add(new ListItem("-无-", ""));
 
@@ -430,7 +430,7 @@ namespace velleno.web
 
             if (add.Visible)
             {
-                templets = Templets.getTemplets(OperatePower.Add, true);
+                templets = Templets.getTemplets(OperatePower.Write, true);
                 var t_h = templets.FindAll(
                     t => (sysAdmin || Power.getTempletPower(t.ID).Visible) &&
                         ((t.Relations != null && t.Relations.Count > 0) || t.DefaultDir > -1 || !children.ContainsKey(t.TableName)));

@@ -57,7 +57,7 @@ namespace velleno.web
 		
 		protected void ShowStatus(object sender, EventArgs e)
 		{			
-			SmsPlatform plat = SmsPlatform.中信;
+			SmsPlatform plat = SmsPlatform.B;
 			string entCode = tbCorpCode.Text.Trim();
 			string uid = tbUserID.Text.Trim();
 			string pass = tbPass.Text.Trim();
@@ -69,7 +69,7 @@ namespace velleno.web
 			{
 				switch(plat)
 				{
-					case SmsPlatform.中信: {
+					case SmsPlatform.B: {
 						String sPwd = FormsAuthentication.HashPasswordForStoringInConfigFile(entCode + pass, "MD5").ToLower();
 						String sURL = (ConfigurationManager.AppSettings["SmsGateway"] ?? "http://203.0.113.31/") + "hy/m?uid=" + HttpUtility.UrlEncode(uid, System.Text.Encoding.GetEncoding("GBK"));
 						sURL = sURL + "&auth=" + HttpUtility.UrlEncode(sPwd, System.Text.Encoding.GetEncoding("GBK")) + "&encode=GBK";
@@ -122,7 +122,7 @@ namespace velleno.web
 		
 		protected void Save(object sender, EventArgs e)
 		{
-			SmsPlatform plat = SmsPlatform.中信;
+			SmsPlatform plat = SmsPlatform.B;
 			string entCode = tbCorpCode.Text.Trim();
 			string uid = tbUserID.Text.Trim();
 			string pass = tbPass.Text.Trim();
@@ -143,7 +143,7 @@ namespace velleno.web
 			
 			ScriptManager.RegisterStartupScript(up1, this.GetType(), "SaveOK", "setTimeout('getStatus();',0);ShowMsgPop('账户设置已保存！');", true);
 
-			ui.SetVisible(plat == SmsPlatform.容联云, liPwd, chgpwd);
+			ui.SetVisible(plat == SmsPlatform.C, liPwd, chgpwd);
 			up.Update();
 		}
 		

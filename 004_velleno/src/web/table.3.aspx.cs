@@ -146,7 +146,7 @@ namespace velleno.web
                 // Rich-text short text is never sortable. On Sql2000, short text with no length
                 // set or a length over 4000 is not sortable either. Example: ContentLen 8000 on
                 // Sql2000 gives no SortExpression.
-                bool noSort = rf.DataType == DataType.简短文本 && (rf.EnEditor == true || Sys.DatabaseType == DatabaseType.Sql2000 && (rf.ContentLen < 1 || rf.ContentLen > 4000));//大文本不是顶级单行不是排序的, 有的数据库需要4000以下才支持排序
+                bool noSort = rf.DataType == DataType.简短文本 && (rf.EnEditor == true || Sys.DatabaseType == DatabaseType.SQLServer2000 && (rf.ContentLen < 1 || rf.ContentLen > 4000));//大文本不是顶级单行不是排序的, 有的数据库需要4000以下才支持排序
                 if (!noSort)
                     bf.SortExpression = f.FieldName; //指定排序字段
 
@@ -242,7 +242,7 @@ namespace velleno.web
                             Field f = Fields.getField(t.ID, dcf.SortExpression);
 				            // Only plain short text, special text, auto-number and image fields
 				            // get the count icon; its fid attribute names the field to count.
-				            if (f != null && (f.DataType == DataType.简短文本 && f.EnEditor == false || f.DataType == DataType.特殊文本 || f.DataType == DataType.自动编号 || f.DataType == DataType.图片))//需要计算数量的字段
+				            if (f != null && (f.DataType == DataType.简短文本 && f.EnEditor == false || f.DataType == DataType.SpecialText || f.DataType == DataType.AutoNumber || f.DataType == DataType.Photo))//需要计算数量的字段
                                 dcf.FooterText = "<img src='images/contain.gif' fid='" + f.ID + "' />";
 					        else
 						        dcf.FooterText = dcf.HeaderText;
@@ -268,7 +268,7 @@ namespace velleno.web
                             NumberFormat nf;
                             // A count is shown as a whole number; other functions use the field's
                             // own number format.
-                            if (cf == ComputeFunction.计数)
+                            if (cf == ComputeFunction.count)
                                 nf = new NumberFormat(0, false);
                             else
                                 nf = Fields.getNumFormat(f);
@@ -276,9 +276,9 @@ namespace velleno.web
                             used.Add(dcf);
                             switch (cf)
                             {
-                                case ComputeFunction.计数:
-                                case ComputeFunction.求非空个数:
-                                case ComputeFunction.求不相同数据项个数:
+                                case ComputeFunction.count:
+                                case ComputeFunction.CountData:
+                                case ComputeFunction.DistinctCount:
                                     // Counts have no unit or currency symbol; every other function
                                     // adds the symbol in front and the field's unit after.
                                     break;//这几项不用计算单位
@@ -360,7 +360,7 @@ namespace velleno.web
                     object fv = Data.getFieldValue(o, f);
                     TableCell tc = row.Cells[fi];
                     //不仅有权限还要有填写条件,增加子表在流程环节中仍可修改编辑
-                    bool readOnly = !(subFromFlow || tp.WritableField(f.ID)) || f.DataType == DataType.图片 || f.DataType == DataType.照片 || f.DataType == DataType.文件 || f.DataType == DataType.表格 || f.DataType == DataType.手写签名 || f.IsDynamicType || f.DataType == DataType.自动编号 || f.DataType == DataType.简短文本 && f.EnEditor;
+                    bool readOnly = !(subFromFlow || tp.WritableField(f.ID)) || f.DataType == DataType.Photo || f.DataType == DataType.照片 || f.DataType == DataType.文件 || f.DataType == DataType.表格 || f.DataType == DataType.手写签名 || f.IsDynamicType || f.DataType == DataType.AutoNumber || f.DataType == DataType.简短文本 && f.EnEditor;
                     if (!readOnly && f.AutoComplete != null && f.AutoComplete.Value.AutoFill)
                         readOnly = !f.AutoComplete.Value.Editable;//自动填充的字段
                     if (!readOnly && ViewState["ForeKeyFieldId"] != null)
@@ -403,7 +403,7 @@ namespace velleno.web
                             tc.Controls.Add(tb);
                             ui.SetAutoComplete(tb, f, true);
                         }
-                        else if (f.DataType == DataType.数字)
+                        else if (f.DataType == DataType.Numeric)
                         {
                             TextBox tb = new TextBox();
                             tb.ID = "C" + f.ID;
@@ -418,7 +418,7 @@ namespace velleno.web
                             tb.Attributes["enchars"] = "+-.";
                             ui.SetAutoComplete(tb, f, true);
                         }
-                        else if (f.DataType == DataType.日期时间)
+                        else if (f.DataType == DataType.DateTime)
                         {
                             TextBox tb = new TextBox();
                             tb.ID = "C" + f.ID;
@@ -466,7 +466,7 @@ namespace velleno.web
                                 cb.ToolTip = f.Note;
                             tc.Controls.Add(cb);
                         }
-                        else if (f.DataType == DataType.特殊文本)
+                        else if (f.DataType == DataType.SpecialText)
                         {
                             TextBox tb = new TextBox();
                             tb.ID = "C" + f.ID;
@@ -489,7 +489,7 @@ namespace velleno.web
                                 ui.SetAutoCompleteNames(tb, st);
                             ui.SetAutoComplete(tb, f, true);
                         }
-                        else if (f.DataType == DataType.自动编号)
+                        else if (f.DataType == DataType.AutoNumber)
                         {
                             continue;//自动编号 不可修改
                         }

@@ -70,9 +70,9 @@ namespace velleno.web
                                     c.Text = valHtml;
 
                                     fld = Fields.getRealField(fld);
-                                    if (fld.IsFilePhoto || fld.DataType == DataType.Link || fld.DataType == DataType.Text && ((fld.EnEditor || (fld.ContentLen <= 0 || fld.ContentLen > 20))))
+                                    if (fld.IsFilePhoto || fld.DataType == DataType.Query || fld.DataType == DataType.Text && ((fld.EnEditor || (fld.ContentLen <= 0 || fld.ContentLen > 20))))
                                     {
-                                        if (fld.DataType == DataType.Image)
+                                        if (fld.DataType == DataType.Photo)
                                             c.Attributes.Add("class", "ell tdimg");
                                         else
                                             c.Attributes.Add("align", "left");
@@ -350,7 +350,7 @@ namespace velleno.web
 
                     Control c = r.FindControl("C" + f.ID);
                     if (c == null 
-                        && f.DataType != DataType.Link 
+                        && f.DataType != DataType.Query 
                         && f.DataType != DataType.Variable)
                         continue;
 
@@ -365,7 +365,7 @@ namespace velleno.web
 
                             objVal = Util.ReplaceUnprintableChars(tVal);
                             break;
-                        case DataType.Number:
+                        case DataType.Numeric:
                             TextBox tbNum = (TextBox)c;
                             tVal = tbNum.Text.Trim();
                             if (tVal != "")
@@ -397,11 +397,11 @@ namespace velleno.web
                                 }
                             }
                             break;
-                        case DataType.SingleChoice:
+                        case DataType.SingleList:
                             DropDownList ddl = (DropDownList)c;
                             objVal = ddl.SelectedValue;
                             break;
-                        case DataType.MultiChoice:
+                        case DataType.MultipleList:
                             CheckBoxList cbl = (CheckBoxList)c;
                             tVal = "";
                             foreach (ListItem li in cbl.Items)
@@ -414,12 +414,12 @@ namespace velleno.web
                             CheckBox cb = (CheckBox)c;
                             objVal = cb.Checked;
                             break;
-                        case DataType.Image:
-                        case DataType.Attachment:
+                        case DataType.Photo:
+                        case DataType.File:
                         case DataType.ExtendText:
                         case DataType.Encrypt:
                             break;
-                        case DataType.Link:
+                        case DataType.Query:
                             Control textCtl = r.FindControl("textBox" + f.ID);
                             Control urlCtl = r.FindControl("urlBox" + f.ID);
                             if (textCtl == null || urlCtl == null)
@@ -530,7 +530,7 @@ namespace velleno.web
 
             if (this.tarTemplets.Items.Count == 0)
             {
-                List<Templet> ts = Templets.getTemplets(OperatePower.Readable, false);
+                List<Templet> ts = Templets.getTemplets(OperatePower.Read, false);
                 if (f.AutoComplete != null)
                 {
                     Templet tFirst = ts.Find(delegate(Templet tt) { return tt.ID == f.AutoComplete.Value.RelatedTempletID; });
@@ -563,7 +563,7 @@ namespace velleno.web
             fs = fs.FindAll(delegate(Field f) {
                 return f.DataType != DataType.Auto
                     && f.DataType != DataType.SysFixed
-                    && f.DataType != DataType.Link
+                    && f.DataType != DataType.Query
                     && f.DataType != DataType.Variable;
             });
 

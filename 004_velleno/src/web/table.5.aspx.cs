@@ -162,11 +162,11 @@ namespace velleno.web {
                         ui.SetAutoComplete(_tb, f, false);
                     }
                     break;
-                    case DataType.数值:
+                    case DataType.Numeric:
                     _tb.Visible = true;
                     _tb.Text = f.DefaultVal;
                     break;
-                    case DataType.日期时间:
+                    case DataType.DateTime:
                     _tb.Visible = true;
                     if (!String.IsNullOrEmpty(f.DefaultVal)) {
                         // The "now" default is matched case-insensitively and formatted with the
@@ -211,7 +211,7 @@ namespace velleno.web {
                         }
                     }
                     break;
-                    case DataType.多选:
+                    case DataType.MultipleList:
                     _cbl.Visible = true;
                     _cbl.DataSource = f.Options;
                     _cbl.DataBind();
@@ -230,7 +230,7 @@ namespace velleno.web {
                         _cbl.ClearSelection();
                     }
                     break;
-                    case DataType.是非:
+                    case DataType.YesNo:
                     _cb.Visible = true;
                     _cb.Text = f.Name;
                     if (!String.IsNullOrEmpty(f.DefaultVal)) {
@@ -248,7 +248,7 @@ namespace velleno.web {
                     case DataType.窗体计算:
                     break;
                     case DataType.网络图片:
-                    case DataType.附件:
+                    case DataType.Variable:
                     _uploader.Visible = true;
                     _uploader.ClearFiles();
                     _uploader.OnlyPhotos = (dt == DataType.网络图片);
@@ -269,7 +269,7 @@ namespace velleno.web {
                     break;
                     case DataType.地理坐标:
                     break;
-                    case DataType.变量:
+                    case DataType.Variable:
                     _tb.Visible = true;
                     VarSetting sp = (VarSetting)f.Argument;
                     // Variable fields are prefilled with the variable's current value.
@@ -362,7 +362,7 @@ namespace velleno.web {
                     }
                     nv = Util.ReplaceUnprintableChars(sv);
                     break;
-                    case DataType.数值:
+                    case DataType.Numeric:
                     sv = _tb.Text.Trim();
                     if (sv != "") {
                         if (!Comm.IsMatchRule(sv, f.Regex, f.DataType)) {
@@ -378,7 +378,7 @@ namespace velleno.web {
                         }
                     }
                     break;
-                    case DataType.日期时间:
+                    case DataType.DateTime:
                     if (!String.IsNullOrEmpty(_tb.Text)) {
                         try {
                             nv = DateTime.Parse(_tb.Text);
@@ -396,7 +396,7 @@ namespace velleno.web {
                         nv = _rbl.SelectedValue;
                     }
                     break;
-                    case DataType.多选:
+                    case DataType.MultipleList:
                     // Multi-select values are stored delimited on both sides, as in "|a|b|". When
                     // nothing is selected the value becomes "", so the AllowNull check below can
                     // catch it.
@@ -409,7 +409,7 @@ namespace velleno.web {
                     if (sv == "|") { sv = ""; }
                     nv = sv;
                     break;
-                    case DataType.是非:
+                    case DataType.YesNo:
                     nv = _cb.Checked;
                     break;
                     case DataType.数学公式:
@@ -417,7 +417,7 @@ namespace velleno.web {
                     case DataType.窗体计算:
                     throw new Exception("意外的数据类型！");
                     case DataType.网络图片:
-                    case DataType.附件:
+                    case DataType.Variable:
                     sv = "";
                     foreach (UploadedFileInfo info in _uploader.Files) {
                         sv += info.OriName + "#" + info.FullName + "|";
@@ -449,7 +449,7 @@ namespace velleno.web {
                     ui.ValidateSpecialText(sv, (SpecialText)f.Argument, f.Name, f.AllowNull);
                     nv = sv;
                     break;
-                    case DataType.变量:
+                    case DataType.Variable:
                     sv = _tb.Text.Trim();
                     if (sv == "") {
                         throw new Exception("该字段必须输入一个值！");
@@ -469,12 +469,12 @@ namespace velleno.web {
                         break;
                         case Variable.当前用户角色:
                         break;
-                        case Variable.当前IP:
-                        if (!Util.RegexValidate(Util.ValidateType.IPAddress, sv, null, true)) {
+                        case Variable.UserIP:
+                        if (!Util.RegexValidate(Util.ValidateType.IP, sv, null, true)) {
                             throw new Exception("\"" + sv + "\"不是一个有效的IP地址！");
                         }
                         break;
-                        case Variable.当前时间:
+                        case Variable.Now:
                         if (!Util.IsDateTime(sv)) {
                             throw new Exception("\"" + sv + "\"不是一个有效的日期时间值！");
                         }
@@ -482,7 +482,7 @@ namespace velleno.web {
                     }
                     nv = sv;
                     break;
-                    case DataType.保密级别:
+                    case DataType.Attribute:
                     nv = byte.Parse(_ddl.SelectedValue);
                     break;
                     default:
@@ -508,7 +508,7 @@ namespace velleno.web {
                 // Uploaded files are moved out of Temp only after at least one record was updated.
                 // A failed move is ignored, and the file is still marked non-temporary so it is
                 // not moved again.
-                if (affected > 0 && (f.DataType == DataType.网络图片 || f.DataType == DataType.附件)) {
+                if (affected > 0 && (f.DataType == DataType.网络图片 || f.DataType == DataType.Variable)) {
                     string mapPath = Server.MapPath("~");
                     foreach (UploadedFileInfo info in _uploader.Files) {
                         if (info.Temp) {
@@ -539,7 +539,7 @@ namespace velleno.web {
             if (affected > 0) {
                 Items["UpdateFooter"] = true;
             }
-            if (f.DataType != DataType.保密级别) {
+            if (f.DataType != DataType.Attribute) {
                 // When sorting is by initial letter or by the field just updated, rows may have
                 // moved, so the view returns to the first page and the pager is rebuilt.
                 if (t.ViewSetting.DefaultSort.According == SortAccording.首字母 ||

@@ -33,7 +33,7 @@ namespace velleno.web
             List<Field> all = getFields(false);
             // Long text and multi-language fields get no filter input at all. Every later group
             // takes its fields from this list.
-            List<Field> fields = all.FindAll(delegate(Field field) { return field.DataType != DataType.LongText && field.DataType != DataType.MultiLanguage; });
+            List<Field> fields = all.FindAll(delegate(Field field) { return field.DataType != DataType.SpecialText && field.DataType != DataType.MultiLanguage; });
 
             // Counts the items added so far. The integer-type loop below reads it to drop some
             // fields once the list is long, so the order of the groups decides which fields
@@ -76,7 +76,7 @@ namespace velleno.web
             {
                 // String and short-text fields only get an input when they have an argument. Their
                 // choices are the table's saved filters whose Name equals the field name.
-                if (field.DataType >= DataType.String && field.DataType <= DataType.ShortText && field.Argument != null && field.Argument.Length > 0)
+                if (field.DataType >= DataType.Text && field.DataType <= DataType.Text && field.Argument != null && field.Argument.Length > 0)
                 {
                     HtmlGenericControl li = new HtmlGenericControl("li");
                     CheckBox cb = new CheckBox();
@@ -113,7 +113,7 @@ namespace velleno.web
 
             fields.ForEach(delegate(Field field)
             {
-                if (field.DataType == DataType.Bool)
+                if (field.DataType == DataType.YesNo)
                 {
                     HtmlGenericControl li = new HtmlGenericControl("li");
                     CheckBox cb = new CheckBox();
@@ -143,7 +143,7 @@ namespace velleno.web
 
             fields.ForEach(delegate(Field field)
             {
-                if (field.DataType != DataType.Date && field.DataType != DataType.DateTime && field.DataType != DataType.Double)
+                if (field.DataType != DataType.DateTime && field.DataType != DataType.DateTime && field.DataType != DataType.Double)
                     return;
 
                 HtmlGenericControl li = new HtmlGenericControl("li");
@@ -214,14 +214,14 @@ namespace velleno.web
 
             // The last group takes Integer and the TinyInt..Url range of types, in DisplayIndex
             // order.
-            fields = fields.FindAll(delegate(Field field) { return field.DataType == DataType.Integer || (field.DataType >= DataType.TinyInt && field.DataType <= DataType.Url); });
+            fields = fields.FindAll(delegate(Field field) { return field.DataType == DataType.Numeric || (field.DataType >= DataType.TinyInt && field.DataType <= DataType.HyperLink); });
             fields.Sort(delegate(Field fx, Field fy) { return fx.DisplayIndex.CompareTo(fy.DisplayIndex); });
             foreach(Field field in fields)
             {
                 // Once 11 items exist, editor-enabled integers and TinyInt fields get no input.
                 // Other types in this group are still added.
                 if (count >= 11
-                    && ((field.DataType == DataType.Integer && field.EnEditor)
+                    && ((field.DataType == DataType.Numeric && field.EnEditor)
                     || field.DataType == DataType.TinyInt))
                     continue;
 
@@ -423,7 +423,7 @@ namespace velleno.web
             switch (selectedValue)
             {
                 case "_All":
-                    this.setting = new getData_setting(GettingDataWay.All, t.ID);
+                    this.setting = new getData_setting(GettingDataWay.Templet, t.ID);
                     this.setting.SortSetting = t.ViewSetting.DefaultSort;
                     this.setting.Description = "《" + t.Name + "》";
                     break;
@@ -432,7 +432,7 @@ namespace velleno.web
                     f.TempletID = t.ID;
                     FilterCondition fc = new FilterCondition();
                     fc.FieldName = BaseAttribute.LastModified.ToString();
-                    fc.Operator = CondOperator.LessThan;
+                    fc.Operator = CondOperator.小于;
                     DateTime now = DateTime.Now;
                     // Midnight of the current local day. One second is taken off before it is used
                     // as Value1.
@@ -445,7 +445,7 @@ namespace velleno.web
                     this.setting.Description = "今天更新的《" + t.Name + "》";
                     break;
                 case "_Last":
-                    this.setting = new getData_setting(GettingDataWay.All, t.ID);
+                    this.setting = new getData_setting(GettingDataWay.Templet, t.ID);
                     this.setting.SortSetting = new SortSetting(SortAccording.ID, "ID", SortDirection.Descending);
                     this.setting.Description = "最近添加的《" + t.Name + "》";
                     break;
@@ -486,8 +486,8 @@ namespace velleno.web
                     f = new Filter();
                     f.TempletID = t.ID;
                     fc = new FilterCondition();
-                    fc.FieldName = BaseAttribute.Creator.ToString();
-                    fc.Operator = CondOperator.Equal;
+                    fc.FieldName = BaseAttribute.Builder.ToString();
+                    fc.Operator = CondOperator.等于;
                     fc.Value1 = Util.getUserName();
                     f.Filters.Add(fc);
                     this.setting = new getData_setting(GettingDataWay.Filter, f);
@@ -617,7 +617,7 @@ namespace velleno.web
             switch (dbType)
             {
                 case System.Data.DbType.Boolean:
-                    filter.Operator = CondOperator.Equal;
+                    filter.Operator = CondOperator.等于;
                     RadioButtonList rbl = (RadioButtonList)li.FindControl("rbl_" + fieldId);
                     // Reads back the "True"/"False" values set when the list was built.
                     filter.BoolValue = bool.Parse(rbl.SelectedValue);
@@ -636,7 +636,7 @@ namespace velleno.web
                         if (value1 == "" && value2 == "")
                         {
                             filter.Value1 = "";
-                            filter.Operator = CondOperator.Equal;
+                            filter.Operator = CondOperator.等于;
                             break;
                         }
                         
@@ -719,7 +719,7 @@ namespace velleno.web
                     // Only when both are empty does it become Equal.
                     if (filter.Value1 == "" && filter.Value2 == "")
                     {
-                        filter.Operator = CondOperator.Equal;
+                        filter.Operator = CondOperator.等于;
                     }
                     else
                     {
@@ -730,11 +730,11 @@ namespace velleno.web
                 default:
                     switch (Fields.getDataType(field))
                     {
-                        case DataType.Integer:
+                        case DataType.Numeric:
                         case DataType.TinyInt:
                         case DataType.Guid:
                         case DataType.SpecialText:
-                        case DataType.Url:
+                        case DataType.HyperLink:
                             TextBox tb = (TextBox)li.FindControl("tb_" + fieldId);
                             filter.Value1 = tb.Text.Trim();
                             // A Guid field needs a keyword. The other text-box types accept an
@@ -744,21 +744,21 @@ namespace velleno.web
                                 throw new Exception("字段“" + field.Name + "”中条件设置有误：需要输入关键字！");
                             }
 
-                            if (filter.Value1 == "") filter.Operator = CondOperator.Equal;
-                            else filter.Operator = CondOperator.Include;
+                            if (filter.Value1 == "") filter.Operator = CondOperator.等于;
+                            else filter.Operator = CondOperator.包含;
                             break;
-                        case DataType.String:
+                        case DataType.Text:
                             // String always matches exactly, while ShortText below uses Include
                             // when a value is chosen.
-                            filter.Operator = CondOperator.Equal;
+                            filter.Operator = CondOperator.等于;
                             DropDownList ddlString = (DropDownList)li.FindControl("ddl_" + fieldId);
                             filter.Value1 = ddlString.SelectedValue;
                             break;
-                        case DataType.ShortText:
+                        case DataType.Text:
                             DropDownList ddl = (DropDownList)li.FindControl("ddl_" + fieldId);
                             filter.Value1 = ddl.SelectedValue;
-                            if (String.IsNullOrEmpty(filter.Value1)) filter.Operator = CondOperator.Equal;
-                            else filter.Operator = CondOperator.Include;
+                            if (String.IsNullOrEmpty(filter.Value1)) filter.Operator = CondOperator.等于;
+                            else filter.Operator = CondOperator.包含;
                             break;
                         default:
                             // Any other type throws here, so a new type shown in the list needs a

@@ -225,7 +225,7 @@ namespace velleno.web
                     Templet t = Templets.getTempletById(Convert.ToInt32(tid));
                     if (t == null)
                         ToShowMsg("该模板不存在，可能已被删除。", PromptType.Info);
-                    if (Power.getTempletPower(t.ID).MainPower != OperatePower.Full)
+                    if (Power.getTempletPower(t.ID).MainPower != OperatePower.All)
                         ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
 
                     pageTitle.InnerText = Page.Title = "《" + t.Name + "》模板设计";
@@ -235,7 +235,7 @@ namespace velleno.web
                     RptFieldsBind();
 
                     ui.BindDataTypeList(dataType);
-                    ListItem item = dataType.Items.FindByValue(DataType.BaseAttribute.ToString());
+                    ListItem item = dataType.Items.FindByValue(DataType.Attribute.ToString());
                     if (item != null)
                         dataType.Items.Remove(item);
 
@@ -261,7 +261,7 @@ namespace velleno.web
                     ddlLoop.Items.Add(new ListItem("月", NumberPeriod.EachMonth.ToString()));
                     ddlLoop.Items.Add(new ListItem("年", NumberPeriod.EachYear.ToString()));
 
-                    List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.View, null);
+                    List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.Read, null);
                     DropDownList[] ddls = new DropDownList[] { ddlLinkTemplets, acTemplets };
                     foreach (DropDownList ddl in ddls)
                     {
@@ -334,9 +334,9 @@ namespace velleno.web
             fTemps.RemoveAll(f =>
             {
                 f = Fields.getRealField(f);
-                return f.DataType == DataType.Image
+                return f.DataType == DataType.Photo
                     || f.DataType == DataType.File
-                    || f.DataType == DataType.LongText
+                    || f.DataType == DataType.SpecialText
                     || (f.DataType == DataType.SimpleText && !f.IsSimpleText);
             });
 
@@ -374,8 +374,8 @@ namespace velleno.web
 
 
             DataType dataType = (DataType)Enum.Parse(typeof(DataType), this.dataType.SelectedItem.Value);
-            tr_innerLink.Visible = dataType != DataType.LongText
-                && dataType != DataType.Image
+            tr_innerLink.Visible = dataType != DataType.SpecialText
+                && dataType != DataType.Photo
                 && dataType != DataType.File
                 && dataType != DataType.SpecialText
                 && !(dataType == DataType.SimpleText && enEditor.Checked);
@@ -434,7 +434,7 @@ namespace velleno.web
             this.contentLen.Text = f.ContentLen < 1 ? "" : f.ContentLen.ToString();
             this.defaultVal.Text = f.DefaultVal;
 
-            if (f.DataType ==  DataType.Date)
+            if (f.DataType ==  DataType.DateTime)
                 ddlDateTimeType.SelectedValue = f.DateTimeType.ToString();
             else if (f.DataType == DataType.SpecialText)
             {
@@ -771,7 +771,7 @@ namespace velleno.web
             this.newItem.Text = "";
 
             NumberFormat nf;
-            if (f.DataType == DataType.Int
+            if (f.DataType == DataType.Numeric
                 || (f.DataType == DataType.ComputeField && (DbType)f.Argument == DbType.Double))
                 nf = f.NumberFormat;
             else
@@ -795,7 +795,7 @@ namespace velleno.web
                 formula.Text = Regex.Replace(f.Formula, @"\[(?<fn>\w+)\]", m =>
                     {
                         Field t = Fields.getField(f.TempletId, m.Groups["fn"].Value);
-                        return t != null ? "[" + (t.DataType == DataType.BaseAttribute ? t.FieldName : t.ID.ToString()) + "]" : m.Value;
+                        return t != null ? "[" + (t.DataType == DataType.Attribute ? t.FieldName : t.ID.ToString()) + "]" : m.Value;
                     });
                 setSelectedItem(ddlValueType, ((DbType)f.Argument).ToString());
                 ValueTypeChanged(null, null);
@@ -807,7 +807,7 @@ namespace velleno.web
             tbRange.Text = tbReg.Text = "";
             if (f.DataType == DataType.SimpleText)
                 tbReg.Text = f.Regex;
-            else if (f.DataType == DataType.Int)
+            else if (f.DataType == DataType.Numeric)
                 tbRange.Text = f.Regex;
 
             tbNote.Text = f.Note;
@@ -821,7 +821,7 @@ namespace velleno.web
 
         private void InitQueryControls(Field f)
         {
-            List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.View, null);
+            List<Templet> ts = Templets.getTempletsIgnoreSecOptions(OperatePower.Read, null);
             ddlTemplets.DataSource = ts;
             ddlTemplets.DataTextField = "Name";
             ddlTemplets.DataValueField = "TableName";
@@ -1022,8 +1022,8 @@ namespace velleno.web
                             {
                                 Field tempField = Fields.getRealField(f);
                                 return tempField.DataType == DataType.File
-                                    || tempField.DataType == DataType.Image
-                                    || tempField.DataType == DataType.LongText
+                                    || tempField.DataType == DataType.Photo
+                                    || tempField.DataType == DataType.SpecialText
                                     || (tempField.DataType == DataType.SimpleText && tempField.EnEditor);
                             }
                             catch { return true; }
@@ -1047,7 +1047,7 @@ namespace velleno.web
                             return RefDynFields(f);
 
                         return f.DataType == DataType.File
-                        || f.DataType == DataType.Image
+                        || f.DataType == DataType.Photo
                         || f.ID == curfid
                         || (f.DataType == DataType.SimpleText && f.EnEditor);
                     });
@@ -1178,7 +1178,7 @@ namespace velleno.web
             if (f == null)
             {
                 ddl.Items.Clear();
-                ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.Getraw), ComputeFunction.Getraw.ToString()));
+                ddl.Items.Add(new ListItem(ui.getComputeFuncsText(ComputeFunction.Raw), ComputeFunction.Raw.ToString()));
                 return;
             }
             switch (Fields.getDbtype(f))
@@ -1221,8 +1221,8 @@ namespace velleno.web
                     {
                         DataType dt = Fields.getDataType(field);
                         if (dbt == DbType.String
-                            && (dt == DataType.LongText
-                                || dt == DataType.Image
+                            && (dt == DataType.SpecialText
+                                || dt == DataType.Photo
                                 || dt == DataType.File))
                         { }
                         else
@@ -1365,7 +1365,7 @@ namespace velleno.web
             List<Field> fields = Fields.getFields(t.ID, true, false);
             fields.RemoveAll(f => 
             {
-                return f.DataType == DataType.Image
+                return f.DataType == DataType.Photo
                 || f.DataType == DataType.File
                 || (f.DataType == DataType.SimpleText && f.EnEditor);
             });
@@ -1409,9 +1409,9 @@ namespace velleno.web
                 try
                 {
                     Field tempField = Fields.getRealField(f);
-                    return tempField.DataType != DataType.Image
+                    return tempField.DataType != DataType.Photo
                     && tempField.DataType != DataType.File
-                    && tempField.DataType != DataType.LongText
+                    && tempField.DataType != DataType.SpecialText
                     && (tempField.DataType != DataType.SimpleText || !tempField.EnEditor);
                 }
                 catch
@@ -1427,7 +1427,7 @@ namespace velleno.web
                 return (f.DataType == DataType.NewLine
                 || f.DataType == DataType.PageBreakPoint
                 || f.DataType == DataType.SpecialText
-                || f.DataType == DataType.Image
+                || f.DataType == DataType.Photo
                 || f.DataType == DataType.File
                 || (f.DataType == DataType.SimpleText && f.EnEditor));
             });
@@ -1510,7 +1510,7 @@ namespace velleno.web
                     f.Regex = tbReg.Text.Trim();
                     break;
 
-                case DataType.Int:
+                case DataType.Numeric:
                     if (defaultVal != "" && !Util.IsNumeric(defaultVal))
                         throw new Exception("所设置的默认值与选定的数据类型不匹配！");
 
@@ -1521,14 +1521,14 @@ namespace velleno.web
                         throw new Exception("数值范围设置有误！");
                     break;
 
-                case DataType.Date:
+                case DataType.DateTime:
                     f.DateTimeType = (DateTimeType)Enum.Parse(typeof(DateTimeType), ddlDateTimeType.SelectedValue);
                     defaultVal = defaultVal.ToLower();
                     if (defaultVal != "" && !Util.IsDateTime(defaultVal) && defaultVal != "now")
                         throw new Exception("所设置的默认值与选定的数据类型不匹配！");
                     break;
 
-                case DataType.RadioList:
+                case DataType.SingleList:
                     f.Options = readOptions(this.options);
                     if (defaultVal != "" && !f.Options.Contains(defaultVal))
                         throw new Exception("所设置的默认值不在可选选项范围内！");
@@ -1536,7 +1536,7 @@ namespace velleno.web
                         throw new Exception("单选或多选列表类型的字段至少需要设置一个选项！");
                     break;
 
-                case DataType.CheckList:
+                case DataType.MultipleList:
                     f.Options = readOptions(this.options);
                     if (defaultVal != "" && !f.Options.Contains(defaultVal))
                     {
@@ -1548,7 +1548,7 @@ namespace velleno.web
                         throw new Exception("必须为列表类型的字段至少设置一个选项！");
                     break;
 
-                case DataType.YesOrNo:
+                case DataType.YesNo:
                     bool boolVal;
                     if (defaultVal != "" && !Util.TryParseBool(defaultVal, out boolVal))
                         throw new Exception("所设置的默认值与选定的数据类型不匹配！");
@@ -1708,12 +1708,12 @@ namespace velleno.web
                     f.Query = q;
                     break;
 
-                case DataType.Image:
+                case DataType.Photo:
                 case DataType.File:
                     defaultVal = "";
                     break;
 
-                case DataType.LongText:
+                case DataType.SpecialText:
                     break;
 
                 case DataType.AutoNumber:
@@ -1795,7 +1795,7 @@ namespace velleno.web
                     if (type2 == Variable.CurrentUnit && ddlUnitLevel.SelectedValue != "")
                         vs.Argument = int.Parse(ddlUnitLevel.SelectedValue);
                     f.Argument = vs;
-                    f.DateTimeType = DateTimeType.DateAndTime;
+                    f.DateTimeType = DateTimeType.DateTime;
                     f.ContentLen = 255;
                     f.AllowNull = true;
                     f.AllowRepeat = true;
@@ -2007,7 +2007,7 @@ namespace velleno.web
                     && ac.TopN > 1 && cbEnMutiItems.Checked) ? ddlChars.SelectedValue : null;
                 ac.LimitInSource = cbLimit.Checked;
 
-                if (f.DataType == DataType.Int && !string.IsNullOrEmpty(ac.FieldName))
+                if (f.DataType == DataType.Numeric && !string.IsNullOrEmpty(ac.FieldName))
                 {
                     Field field = Fields.getField(t2.ID,ac.FieldName);
                     
@@ -2015,7 +2015,7 @@ namespace velleno.web
                         throw new Exception("输入提示的数据源类型与当前字段的类型不匹配！");
                 }
                 
-                if (f.DataType == DataType.Date)
+                if (f.DataType == DataType.DateTime)
                 {
                     if (!string.IsNullOrEmpty(ac.FieldName))
                     {
@@ -2036,7 +2036,7 @@ namespace velleno.web
             if (Fields.getDbtype(f) != DbType.Double) f.NumberFormat = null;
 
             f.Visible = !this.cbVisible.Checked;
-            f.AllowNull = f.DataType != DataType.YesOrNo ? !this.required.Checked : false;
+            f.AllowNull = f.DataType != DataType.YesNo ? !this.required.Checked : false;
             f.AllowRepeat = !this.distinct.Checked;
             if (f.DataType != DataType.Query 
                 && f.DataType != DataType.ComputeField
@@ -2046,7 +2046,7 @@ namespace velleno.web
             else
                 f.Note = null;
 
-            if (Sys.DatabaseType == DatabaseType.SqlServer
+            if (Sys.DatabaseType == DatabaseType.SQLServer
                 && f.DataType == DataType.SimpleText
                 && !f.AllowRepeat)
             {
@@ -2085,13 +2085,13 @@ namespace velleno.web
                             object ds = null;
                             switch (nf.DataType)
                             {
-                                case DataType.Int:
+                                case DataType.Numeric:
                                     ds = double.Parse(f.DefaultVal);
                                     break;
-                                case DataType.Date:
+                                case DataType.DateTime:
                                     ds = "now".Equals(f.DefaultVal, StringComparison.OrdinalIgnoreCase) ? DateTime.Now : DateTime.Parse(f.DefaultVal);
                                     break;
-                                case DataType.YesOrNo:
+                                case DataType.YesNo:
                                     bool temp;
                                     Util.TryParseBool(f.DefaultVal, out temp);
                                     ds = temp;
@@ -2118,7 +2118,7 @@ namespace velleno.web
                             && !fo.EnEditor
                             && fo.ContentLen <= 255)
                             || fo.DataType == DataType.SpecialText
-                            || fo.DataType == DataType.Int)
+                            || fo.DataType == DataType.Numeric)
                             && !Data.hasNullValue(t.ID, f.ID) && !Data.hasRepeatedValue(t.ID, f.ID);
 
                             if (converted)
@@ -2182,7 +2182,7 @@ namespace velleno.web
 
             //缩略图字段不经预览设置，直接影响模板视图
             if (newFieldID > 0
-                && f.DataType == DataType.Image
+                && f.DataType == DataType.Photo
                 && string.IsNullOrEmpty(t.ViewSetting.ThumbSetting.ThumbFieldName))
             {
                 t.ViewSetting.ThumbSetting.ThumbFieldName = Fields.getFieldNameByID(newFieldID);
@@ -2278,28 +2278,28 @@ namespace velleno.web
             DataType type = (DataType)Enum.Parse(typeof(DataType), dataType.SelectedItem.Value, true);
             ui.SetVisibility(type == DataType.Variable, ddlVars, tr_enUpdate);
             this.ddlUnitLevel.Visible = type == DataType.Variable && ddlVars.SelectedValue == Variable.CurrentUnit.ToString();
-            tr_options.Visible = (type == DataType.CheckList || type == DataType.RadioList);
+            tr_options.Visible = (type == DataType.MultipleList || type == DataType.SingleList);
             tr_enEditor.Visible = type == DataType.SimpleText;
             setMutex(enEditor, null);
             ui.SetVisibility(type == DataType.SimpleText, tr_contentLen, tr_regex_text);
-            tr_regex_numeric.Visible = type == DataType.Int;
+            tr_regex_numeric.Visible = type == DataType.Numeric;
             tr_note.Visible = type != DataType.Query && type != DataType.ComputeField && type != DataType.AutoNumber && type != DataType.Variable;
 
             tr_autoComplete.Visible = (type == DataType.SimpleText 
-                                        || type == DataType.Int 
-                                        || type == DataType.Date
+                                        || type == DataType.Numeric 
+                                        || type == DataType.DateTime
                                         || ((type == DataType.SpecialText) && ddlSubType.SelectedValue != SpecialText.Money.ToString()) 
                                             && ddlSubType.SelectedValue != SpecialText.IDCard.ToString());
-            tr_allowNull.Visible = type != DataType.YesOrNo && type != DataType.ComputeField && type != DataType.Query && type != DataType.AutoNumber && type != DataType.Variable;
-            tr_allowRepeat.Visible = type == DataType.SimpleText || type == DataType.Int || type == DataType.Date || type == DataType.RadioList || type == DataType.SpecialText || type == DataType.Variable;
-            tr_defaultVal.Visible = type != DataType.File && type != DataType.Image && type != DataType.ComputeField && type != DataType.Query && type != DataType.AutoNumber && type != DataType.SpecialText && type != DataType.Variable;                            
-            tr_innerLink.Visible = type != DataType.LongText && type != DataType.Image
+            tr_allowNull.Visible = type != DataType.YesNo && type != DataType.ComputeField && type != DataType.Query && type != DataType.AutoNumber && type != DataType.Variable;
+            tr_allowRepeat.Visible = type == DataType.SimpleText || type == DataType.Numeric || type == DataType.DateTime || type == DataType.SingleList || type == DataType.SpecialText || type == DataType.Variable;
+            tr_defaultVal.Visible = type != DataType.File && type != DataType.Photo && type != DataType.ComputeField && type != DataType.Query && type != DataType.AutoNumber && type != DataType.SpecialText && type != DataType.Variable;                            
+            tr_innerLink.Visible = type != DataType.SpecialText && type != DataType.Photo
                 && type != DataType.File
                 && type != DataType.SpecialText
                 && !(type == DataType.SimpleText && enEditor.Checked);
             
             ui.SetVisibility(type == DataType.ComputeField, tr_formula, tr_valueType);
-            tr_DateTimeType.Visible = type == DataType.Date || ((type == DataType.ComputeField) && ddlValueType.SelectedValue == DbType.DateTime.ToString());       
+            tr_DateTimeType.Visible = type == DataType.DateTime || ((type == DataType.ComputeField) && ddlValueType.SelectedValue == DbType.DateTime.ToString());       
             tr_query.Visible = type == DataType.Query;
             ddlSubType.Visible = type == DataType.SpecialText;
             tr_autoNumber.Visible = type == DataType.AutoNumber;
@@ -2313,7 +2313,7 @@ namespace velleno.web
                 InitQueryControls(f);
             }
 
-            tr_numformat.Visible = type == DataType.Int || 
+            tr_numformat.Visible = type == DataType.Numeric || 
             (type == DataType.ComputeField && ddlValueType.SelectedValue==DbType.Double.ToString());
 
             if ((type == DataType.Query || type == DataType.ComputeField) && ui.AllowShowPopHelp(type.ToString()))
@@ -2326,8 +2326,8 @@ namespace velleno.web
         protected void ValueTypeChanged(object sender, EventArgs e)
         {
             DataType type = (DataType)Enum.Parse(typeof(DataType), dataType.SelectedItem.Value, true);
-            tr_DateTimeType.Visible = type == DataType.Date || ((type == DataType.ComputeField) && ddlValueType.SelectedValue == DbType.DateTime.ToString());
-            tr_numformat.Visible = type == DataType.Int || (type == DataType.ComputeField && ddlValueType.SelectedValue == DbType.Double.ToString());
+            tr_DateTimeType.Visible = type == DataType.DateTime || ((type == DataType.ComputeField) && ddlValueType.SelectedValue == DbType.DateTime.ToString());
+            tr_numformat.Visible = type == DataType.Numeric || (type == DataType.ComputeField && ddlValueType.SelectedValue == DbType.Double.ToString());
         }
 
         protected void AddItem(object sender, EventArgs e)
@@ -2485,8 +2485,8 @@ namespace velleno.web
                     if (f.DefaultVal != "")
                         items.Add("默认值：" + f.DefaultVal);
                     break;
-                case DataType.Int:
-                case DataType.Date:
+                case DataType.Numeric:
+                case DataType.DateTime:
                     if (f.InnerLink != null)
                         items.Add("启用链接");
 
@@ -2502,7 +2502,7 @@ namespace velleno.web
                     if (f.DefaultVal != "")
                         items.Add("默认值：" + f.DefaultVal);
                     break;
-                case DataType.RadioList:
+                case DataType.SingleList:
                     if (f.InnerLink != null)
                         items.Add("启用链接");
 
@@ -2515,7 +2515,7 @@ namespace velleno.web
                     if (f.DefaultVal != "")
                         items.Add("默认值：" + f.DefaultVal);
                     break;
-                case DataType.CheckList:
+                case DataType.MultipleList:
                     if (f.InnerLink != null)
                         items.Add("启用链接");
 
@@ -2525,7 +2525,7 @@ namespace velleno.web
                     if (f.DefaultVal != "")
                         items.Add("默认值：" + f.DefaultVal.Replace("|", "、"));
                     break;
-                case DataType.YesOrNo:
+                case DataType.YesNo:
                     if (f.InnerLink != null)
                         items.Add("启用链接");
                     if (f.DefaultVal != "")
@@ -2547,9 +2547,9 @@ namespace velleno.web
                     if (f.InnerLink != null)
                         items.Add("启用链接");
                     break;
-                case DataType.Image:
+                case DataType.Photo:
                 case DataType.File:
-                case DataType.LongText:
+                case DataType.SpecialText:
                     if (!f.AllowNull)
                         items.Add("必填字段");
                     if (f.DefaultVal != "")

@@ -39,7 +39,7 @@ namespace velleno.web
 			int fqcy;
 			if (!int.TryParse(tbFqcy.Text, out fqcy)) throw new Exception("请输入有效的检查频率周期数字！");
 			TimeSpanUnit unit = (TimeSpanUnit)Enum.Parse(typeof(TimeSpanUnit), ddlTimeUnit.SelectedValue);
-			if ((unit == TimeSpanUnit.Milliseconds && fqcy < 300) || (unit == TimeSpanUnit.Second && fqcy < 3))
+			if ((unit == TimeSpanUnit.Millisecond && fqcy < 300) || (unit == TimeSpanUnit.Second && fqcy < 3))
 				throw new Exception("检查频率周期不能低于3分钟！");
 			if (Session["RemindCond"] == null) throw new Exception("未设置提醒条件，或会话超时！");
 			velleno.Model.Filter cond = (velleno.Model.Filter)Session["RemindCond"];
@@ -79,7 +79,7 @@ namespace velleno.web
 					throw new Exception("当前尚未设置短信账号，不能使用短信提醒方式！");
 				if (!ui.UserContext.RolePower.SmsPower.AllowBatchSend || !ui.UserContext.RolePower.SmsPower.AllowSend)
 					throw new Exception("您没有短信群发权限，不能使用短信提醒！");
-				way = way | NotifyWay.SMS;
+				way = way | NotifyWay.Sms;
 			}
 			if (mail)
 			{
@@ -277,7 +277,7 @@ namespace velleno.web
 						sb.Append("消息、");
 					if ((int)NotifyWay.Email == ((int)rem.RemindWay & (int)NotifyWay.Email))
 						sb.Append("邮件、");
-					if ((int)NotifyWay.SMS == ((int)rem.RemindWay & (int)NotifyWay.SMS))
+					if ((int)NotifyWay.Sms == ((int)rem.RemindWay & (int)NotifyWay.Sms))
 						sb.Append("短信、");
 					if ((int)NotifyWay.Weixin == ((int)rem.RemindWay & (int)NotifyWay.Weixin))
 						sb.Append("微信");
@@ -304,7 +304,7 @@ namespace velleno.web
 					sb = new StringBuilder("<br />");
 					if (rem.CheckMoment == CheckMoment.Continuous && rem.LoopCycle != null)
 						sb.Append("检查时机： 从 " + rem.StartTime.ToString(Time.NormalShort) + " 起，每" + rem.LoopCycle.Quantity.ToString() + ui.getTimeUnitName(rem.LoopCycle.TimeUnit) + "检查一次");
-					else if (rem.CheckMoment == CheckMoment.AddOrUpdate)
+					else if (rem.CheckMoment == CheckMoment.Add)
 						sb.Append("检查时机： 添加或更新数据时");
 					else if (rem.CheckMoment == CheckMoment.AddOnly)
 						sb.Append("检查时机： 添加数据时");

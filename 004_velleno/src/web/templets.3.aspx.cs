@@ -277,7 +277,7 @@ namespace velleno.web
             // Only plain memo fields without an editor, and image fields, are kept, and
             // auto-attached fields (whose FieldName equals Name) are dropped. Every other data
             // type is excluded here, even though getFilterCondition can handle more.
-            List<Field> cs = fields.FindAll(item => (((item.DataType == DataType.MEmo && !item.EnEditor) || item.DataType == DataType.Image) && item.FieldName != item.Name));
+            List<Field> cs = fields.FindAll(item => (((item.DataType == DataType.MEmo && !item.EnEditor) || item.DataType == DataType.Photo) && item.FieldName != item.Name));
             // This compares one field's FieldName with the other's Name, not like with like, so
             // the order it produces comes from those mixed keys.
             cs.Sort(delegate(Field f1, Field f2) { return f1.FieldName.CompareTo(f2.Name); });                  //自动附加字段在后
@@ -287,7 +287,7 @@ namespace velleno.web
                 // For the first 11 fields the count test passes on its own. After that, a field is
                 // added only when it is not an editor memo and not an image. Because of the filter
                 // above, later image fields are skipped and memo fields still get through.
-                if (count < 11 || (f.DataType != DataType.MEmo || !f.EnEditor) && f.DataType != DataType.Image)
+                if (count < 11 || (f.DataType != DataType.MEmo || !f.EnEditor) && f.DataType != DataType.Photo)
                 {
                     HtmlGenericControl li = new HtmlGenericControl("li");
                     CheckBox cb = new CheckBox();
@@ -389,7 +389,7 @@ namespace velleno.web
                     throw new Exception("“更新时间”条件设置不合逻辑！");
                 fc = new FilterCondition();
                 fc.FieldName = BaseAttribute.LastModified.ToString();
-                fc.DataType = DataType.Datetime;
+                fc.DataType = DataType.DateTime;
                 fc.Operator = CondOperator.Included;
                 fc.Value1 = Util.JsonSerialiaze(ds);
             }
@@ -421,11 +421,11 @@ namespace velleno.web
                 case ("SaveSc"):
                     Filter filter = BuildFilter();
                     string scname = arg;
-                    scname = Util.SpecificCharsProcess(scname, Util.SpecificChars.SingleTextLine, Util.SpecificCharsProcessMode.DelChars);
+                    scname = Util.SpecificCharsProcess(scname, Util.SpecificChars.SingleTextLine, Util.SpecificCharsProcessMode.None);
                     if (string.IsNullOrEmpty(scname))
                         throw new Exception("请输入有效的快捷方式名称！");
                     filter.Name = scname;
-                    getData_setting d2s = new getData_setting(GettingDataWay.ByFilter, filter);
+                    getData_setting d2s = new getData_setting(GettingDataWay.Filter, filter);
                     d2s.SortSetting = Templets.getDefaultSort(filter.TempletID);
                     d2s.Description = "《" + Templets.getAttribute(filter.TempletID, "Name") + "》- " + scname;
                     try
@@ -548,12 +548,12 @@ namespace velleno.web
                     DataType dt2;
                     switch (dt2 = Fields.getDataType(f))
                     {
-                        case DataType.YesOrNo:
+                        case DataType.YesNo:
                             cond.Operator = CondOperator.Nop;
                             DropDownList ddl = (DropDownList)li.FindControl("ddl_" + fid);
                             cond.Value1 = ddl.SelectedValue;
                             break;
-                        case DataType.Options:
+                        case DataType.SingleList:
                             DropDownList ddl1 = (DropDownList)li.FindControl("ddl_" + fid);
                             cond.Value1 = ddl1.SelectedValue;
                             if (string.IsNullOrEmpty(cond.Value1))
@@ -562,10 +562,10 @@ namespace velleno.web
                                 cond.Operator = CondOperator.NotNullOrEmpty;
                             break;
                         case DataType.MEmo:
-                        case DataType.Image:
+                        case DataType.Photo:
                         case DataType.SpecPath:
                         case DataType.SpecialText:
-                        case DataType.Url:
+                        case DataType.HyperLink:
                             TextBox tbe1 = (TextBox)li.FindControl("tb_" + fid);
                             cond.Value1 = tbe1.Text.Trim();
                             // A special-path field requires a keyword. For the other text-like
@@ -635,7 +635,7 @@ namespace velleno.web
                     throw new Exception("“更新时间”条件设置不合逻辑！");
                 FilterCondition fc = new FilterCondition();
                 fc.FieldName = BaseAttribute.LastModified.ToString();
-                fc.DataType = DataType.Datetime;
+                fc.DataType = DataType.DateTime;
                 fc.Operator = CondOperator.Included;
                 fc.Value1 = Util.JsonSerialiaze(ds);
                 fc.CondIndex = ci;
@@ -657,7 +657,7 @@ namespace velleno.web
         /// <param name="filter"></param>
         private void ExecFilter(Filter filter)
         {
-            getData_setting gs = new getData_setting(GettingDataWay.ByFilter, filter);
+            getData_setting gs = new getData_setting(GettingDataWay.Filter, filter);
             gs.SortSetting = Templets.getDefaultSort(filter.TempletID);
             Templet t = Templets.getTempletById(filter.TempletID);
             gs.Description = "《" + t.Name + "》- 筛选结果";

@@ -29,12 +29,12 @@ namespace velleno.web
                 {
                     int templetId = int.Parse(tid);
                     TempletPower p = Power.getTempletPower(templetId);
-                    if (p.MainPower != OperatePower.Admin)
+                    if (p.MainPower != OperatePower.All)
                         throw new Exception("对选中的模板之一没有权限！");
 
                     Templet templet = Templets.getTempletById(templetId);
                     List<Field> fs = Fields.getFields(templetId, false, false);
-                    Fields.SortFields(fs, LayoutType.Edit);
+                    Fields.SortFields(fs, LayoutType.MultiColEdit);
 
                     if (templet.WorkFlow != null)
                         wf.UpdateFieldMaps(templet.WorkFlow);
@@ -47,14 +47,14 @@ namespace velleno.web
             //--------导出所有模板
             else if (sender == operaAll)
             {
-                List<Templet> tmps = Templets.getTemplets(OperatePower.Admin, false);
+                List<Templet> tmps = Templets.getTemplets(OperatePower.All, false);
                 if (tmps.Count == 0)
                     throw new Exception("当前没有任何可供导出的模板！");
 
                 foreach (Templet templet in tmps)
                 {
                     List<Field> fs = Fields.getFields(templet.ID, false, false);
-                    Fields.SortFields(fs, LayoutType.Edit);
+                    Fields.SortFields(fs, LayoutType.MultiColEdit);
 
                     if (templet.WorkFlow != null)
                         wf.UpdateFieldMaps(templet.WorkFlow);
@@ -69,7 +69,7 @@ namespace velleno.web
             {
                 Templet templet = Templets.getTempletById(int.Parse(curTempletId.Value));
                 List<Field> fs = Fields.getFields(templet.ID, false, false);
-                Fields.SortFields(fs, LayoutType.Edit);
+                Fields.SortFields(fs, LayoutType.MultiColEdit);
 
                 if (templet.WorkFlow != null)
                     wf.UpdateFieldMaps(templet.WorkFlow);
@@ -96,7 +96,7 @@ namespace velleno.web
             if (sender == backup)
             {
                 int tid = int.Parse(backup.Attributes["tid"]);
-                if (!Power.Protected(tid, Operate.Write))
+                if (!Power.Protected(tid, Operate.Edit))
                     ids.Add(tid);
             }
             else if (sender == backupSelected)
@@ -105,16 +105,16 @@ namespace velleno.web
                 foreach (string strid in strids)
                 {
                     int id = int.Parse(strid);
-                    if (!Power.Protected(id, Operate.Write))
+                    if (!Power.Protected(id, Operate.Edit))
                         ids.Add(id);
                 }
             }
             else if (sender == operaAll)
             {
-                List<Templet> tmps = Templets.getTemplets(OperatePower.Admin, false);
+                List<Templet> tmps = Templets.getTemplets(OperatePower.All, false);
                 foreach (Templet t in tmps)
                 {
-                    if (!Power.Protected(t, Operate.Write))
+                    if (!Power.Protected(t, Operate.Edit))
                         ids.Add(t.ID);
                 }
             }
@@ -335,7 +335,7 @@ namespace velleno.web
                     int tableId;
                     if (curTemplet != null && overWrite)
                     {
-                        if (Power.getTempletPower(curTemplet.ID).MainPower != OperatePower.Admin)
+                        if (Power.getTempletPower(curTemplet.ID).MainPower != OperatePower.All)
                             return "{complete:0,msg:'恢复《" + curTemplet.Name + "》时出错：没有权限！'}";
                         if (curTemplet.ID != templet.ID)
                         {
@@ -562,7 +562,7 @@ namespace velleno.web
             OperatePower op;
             //--------数据管理 和 可管理的模板
             if (curPageMode != PageMode.DataAdmin)
-                op = OperatePower.Admin;
+                op = OperatePower.All;
             else
                 op = OperatePower.Write;
             List<Templet> tmps = Templets.getTemplets(op, true);

@@ -31,7 +31,7 @@ namespace velleno.web
         protected void BindTemplets(string keyword)
         {
             StringBuilder sb = new StringBuilder();
-            OperatePower op = (curPageMode == PageMode.DataAdmin) ? OperatePower.Read : OperatePower.Admin;
+            OperatePower op = (curPageMode == PageMode.DataAdmin) ? OperatePower.Read : OperatePower.All;
             List<Templet> tps = Templets.getTemplets(op, true);
             if (keyword != null)
             {
@@ -202,7 +202,7 @@ namespace velleno.web
             if (Power.getTempletPower(tid).MainPower < OperatePower.Edit) return "没有权限！";
             if (License.OutofRecordLimit())
             {
-                if (Sys.LicenseType == LicenseType.Plagiarized)
+                if (Sys.LicenseType == LicenseType.违规使用)
                 {
                     return "经检查发现，本系统为盗版，不能继续使用！请访问http://www.vendor.example购买正版，获取注册码后进入“系统管理-关于本系统”重新注册。";
                 }
@@ -342,7 +342,7 @@ namespace velleno.web
             string result;
             try
             {
-                if (Power.getTempletPower(tid).MainPower != OperatePower.Admin)
+                if (Power.getTempletPower(tid).MainPower != OperatePower.All)
                 {
                     result = "操作失败：没有权限！"; return result;
                 }
@@ -376,7 +376,7 @@ namespace velleno.web
                         int id;
                         //从旧版升级来的，排序编号如果不是纯数字形式，跳过即可
                         if (int.TryParse(_id, out id))
-                            if (Power.getTempletPower(id).MainPower != OperatePower.Admin)
+                            if (Power.getTempletPower(id).MainPower != OperatePower.All)
                                 throw new Exception("操作失败：对所操作的模板之一没有足够的权限！");
                     }
                     Templets.moveTemplets(tmpls, folderid); BindTemplets(null);
@@ -399,7 +399,7 @@ namespace velleno.web
                         throw new Exception("粘贴失败：无效的粘贴源！");
                     Templet tp = Templets.getTempletById(_tid);
                     if (tp == null) throw new Exception("粘贴失败：找不到要粘贴的源模板！");
-                    if (Power.getTempletPower(_tid).MainPower != OperatePower.Admin)
+                    if (Power.getTempletPower(_tid).MainPower != OperatePower.All)
                         throw new Exception("操作失败：没有权限！");
                     if (tp.FolderID != folderid)
                     {
@@ -449,7 +449,7 @@ namespace velleno.web
             SortSetting sort = Templets.getTempletSort(folderid, Profile.TempletOrders, ui.UserContext.RolePower.SysAdmin);
             if (sender == byCustom)
             {
-                sort.According = SortAccording.Custom;
+                sort.According = SortAccording.Field;
                 sort.SortDirection = SortDirection.Ascending;
             }
             else
@@ -476,7 +476,7 @@ namespace velleno.web
             else
             {
                 Profile.TempletOrders.SetOrders(folderid, sort);
-                OperatePower ops = (curPageMode == PageMode.DataAdmin) ? OperatePower.Read : OperatePower.Admin;
+                OperatePower ops = (curPageMode == PageMode.DataAdmin) ? OperatePower.Read : OperatePower.All;
                 Session.Remove("Templets_" + ops + "_" + true);
             }
             MarkSortBy(sort);
@@ -520,7 +520,7 @@ namespace velleno.web
             string main = tbMain.Text.Trim();
             string children = tbChildren.Text.Trim();
             string keyname = tbKeyName.Text.Trim();
-            DataType keyType = DataType.String;
+            DataType keyType = DataType.Text;
             AutoNumberRule rule = null;
             if (this.keyType.SelectedValue == DataType.AutoID.ToString())
             {
@@ -639,9 +639,9 @@ namespace velleno.web
                 {
                     if (!Fields.ValidateValue(fld, act.Value))
                         throw new Exception("字段“" + fld.Name + "”所设定的值无效！");
-                    if (fld.DataType == DataType.String && fld.ContentLen > 0 && act.Value.Length > fld.ContentLen)
+                    if (fld.DataType == DataType.Text && fld.ContentLen > 0 && act.Value.Length > fld.ContentLen)
                         throw new Exception("字段“" + fld.Name + "”所设定的值超过了允许的长度！");
-                    if (fld.DataType == DataType.Url && act.Value.Length > 255)
+                    if (fld.DataType == DataType.HyperLink && act.Value.Length > 255)
                         throw new Exception("字段“" + fld.Name + "”所设定的值超过了允许的长度！");
                 }
                 usedFields[act.Field] = null;

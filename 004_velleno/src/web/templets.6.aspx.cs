@@ -86,14 +86,14 @@ namespace velleno.web
         //路由条件字段过滤器
         private static bool valField_routeKey(Field f)
         {
-            if (f.DataType == DataType.多行文本)
+            if (f.DataType == DataType.MultipleList)
             {
                 // Rich-editor text can never be a route key. On Oracle, long text is allowed only
                 // with a declared length of 1 to 4000.
                 return !(f.EnEditor || Sys.DatabaseType == DatabaseType.Oracle && (f.ContentLen < 1 || f.ContentLen > 4000));
             }
             if (f.DataType == DataType.下拉选择 || f.DataType == DataType.记录标识
-                || f.DataType == DataType.Date || f.DataType == DataType.整数)
+                || f.DataType == DataType.DateTime || f.DataType == DataType.Numeric)
             {
                 return false;
             }
@@ -127,7 +127,7 @@ namespace velleno.web
         private static bool valField_DateRange(Field f)
         {
             DataType dt = Fields.getDataType(f);
-            return dt == DataType.DateTime || dt == DataType.Date;
+            return dt == DataType.DateTime || dt == DataType.DateTime;
         }
         /// <summary>
         /// Orders fields by the numeric order of their DataType values only.
@@ -145,16 +145,16 @@ namespace velleno.web
                 VarSetting vs = (VarSetting)f.Argument;
                 return vs.VariableType != Variable.Attachment;
             }
-            return f.DataType == DataType.多行文本 || f.DataType == DataType.StaticFlow || f.DataType == DataType.KeyTable || f.DataType == DataType.记录标识;
+            return f.DataType == DataType.MultipleList || f.DataType == DataType.StaticFlow || f.DataType == DataType.KeyTable || f.DataType == DataType.记录标识;
         }
         // 对字段进行比较
         private static int sortField_idkt(Field x, Field y)
         {
             // A positive result places x after y.
             const int yPrior = 1;
-            if (x.DataType == DataType.多行文本)
+            if (x.DataType == DataType.MultipleList)
             {
-                if (y.DataType != DataType.多行文本)
+                if (y.DataType != DataType.MultipleList)
                 {
                     return -1;
                 }
@@ -167,7 +167,7 @@ namespace velleno.web
             {
                 return yPrior;
             }
-            if (y.DataType == DataType.多行文本)
+            if (y.DataType == DataType.MultipleList)
             {
                 return yPrior;
             }
@@ -255,7 +255,7 @@ namespace velleno.web
 
                 // DataAdmin shows every right as full, with no level or condition links, whatever
                 // the stored read or comment settings are.
-                if (tp.MainPower == OperatePower.DataAdmin)
+                if (tp.MainPower == OperatePower.All)
                 {
                     cell.Attributes["class"] = "colorText bold";
                     cell.Attributes["title"] = "完全控制权限";
@@ -613,7 +613,7 @@ namespace velleno.web
                 span.Controls.Add(rb);
                 ddl = new DropDownList();
                 ddl.ID = "ddl1_" + f.ID;
-                ddl.Items.Add(new ListItem(ui.getDatePartDisplayText(DatePart.This), DatePart.This.ToString()));
+                ddl.Items.Add(new ListItem(ui.getDatePartDisplayText(DatePart.Current), DatePart.Current.ToString()));
                 ddl.Items.Add(new ListItem(ui.getDatePartDisplayText(DatePart.Last), DatePart.Last.ToString()));
                 ddl.Items.Add(new ListItem(ui.getDatePartDisplayText(DatePart.Next), DatePart.Next.ToString()));
                 span.Controls.Add(ddl);

@@ -181,7 +181,7 @@ namespace velleno.web
 
             List<Templet> ts = Templets.getTemplets();
             List<Field> dateFields = fields.FindAll(field =>
-                Fields.getDataType(field) == DataType.Date || Fields.getDataType(field) == DataType.DateTime);
+                Fields.getDataType(field) == DataType.DateTime || Fields.getDataType(field) == DataType.DateTime);
             bool hasBuild = dateFields.Count > 0 && ts.Count > 0;
             ui.SetVisibility(hasBuild, liBuild, build);
             if (hasBuild)
@@ -202,8 +202,8 @@ namespace velleno.web
 
             List<Field> ofs = fields.FindAll(field => 
                 Fields.getDataType(field) != DataType.File 
-                && Fields.getDataType(field) != DataType.LongText
-                && Fields.getDataType(field) != DataType.Image);
+                && Fields.getDataType(field) != DataType.SpecialText
+                && Fields.getDataType(field) != DataType.Photo);
             bool hasOpr = ofs.Count > 0;
             ui.SetVisibility(hasOpr, liOpr, divOpr);
             if (hasOpr)
@@ -376,7 +376,7 @@ namespace velleno.web
             {
                 if (f.Visible)
                 {
-                    if (Fields.getDataType(f) == DataType.Image)
+                    if (Fields.getDataType(f) == DataType.Photo)
                         ddlThumb.Items.Add(new ListItem(f.Name, f.FieldName));
                     else
                     {

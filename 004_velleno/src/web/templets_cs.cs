@@ -29,7 +29,7 @@ namespace velleno.web
                 
 
             bool btnUpdateVisible = (templet.WorkFlow == null || templet.WorkFlow.DataOpera == DataOpera.Flow)
-                && (Power.Protected(templet, Operate.Modify)
+                && (Power.Protected(templet, Operate.Edit)
                     ? (templet.SecOptions.DisEdit ? Users.InRoles(templet.SecOptions.ExceptiveRoles, ui.UserContext.Roles) : true)
                     : true);
             // 获取下列变量的含义：是否可以删除？可否禁止导出此类记录？
@@ -82,8 +82,8 @@ namespace velleno.web
             fields.RemoveAll(delegate(Field field)
             {
                 return field.DataType == DataType.Photo 
-                    || field.DataType == DataType.Attach 
-                    || field.DataType == DataType.Link
+                    || field.DataType == DataType.File 
+                    || field.DataType == DataType.Query
                     || field.DataType == DataType.FormulaText
                     || field.DataType == DataType.Phone
                     || field.DataType == DataType.InnerLink
@@ -134,9 +134,9 @@ namespace velleno.web
                 Field field = Fields.getFieldById(fid);
                 switch (field.DataType)
                 {
-                    case DataType.LongText:
+                    case DataType.SpecialText:
                     case DataType.Text:
-                        if (field.DataType == DataType.LongText && field.EnEditor)
+                        if (field.DataType == DataType.SpecialText && field.EnEditor)
                         {
                             _ck.Visible = true;
                             _ck.Text = field.DefaultVal;
@@ -146,7 +146,7 @@ namespace velleno.web
                         else
                         {
                             _tb.Visible = true;
-                            if (field.DataType == DataType.LongText)
+                            if (field.DataType == DataType.SpecialText)
                             {
                                 _tb.Text = field.DefaultVal;
                                 if (field.ContentLen > 0)
@@ -189,7 +189,7 @@ namespace velleno.web
 
                         }
                         break;
-                    case DataType.Number:
+                    case DataType.Numeric:
                         _tb.Visible = true;
                         _tb.Text = field.DefaultVal;
                         break;
@@ -247,7 +247,7 @@ namespace velleno.web
                             }
                         }
                         break;
-                    case DataType.MultiChoice:
+                    case DataType.MultipleList:
                         _cbl.Visible = true;
                         _cbl.DataSource = field.Options;
                         _cbl.DataBind();
@@ -289,18 +289,18 @@ namespace velleno.web
                     case DataType.Formula:
                     case DataType.FormulaText:
                     case DataType.ID:
-                    case DataType.Manual:
+                    case DataType.Attribute:
                     case DataType.Relative:
                     case DataType.IPRegion:
                     case DataType.Section:
                         break; 
                     case DataType.Photo:
-                    case DataType.Attach:
+                    case DataType.File:
                         _uploader.Visible = true;
                         _uploader.ClearFiles();
                         _uploader.OnlyPhotos = (field.DataType == DataType.Photo);
                         break;
-                    case DataType.Link:
+                    case DataType.Query:
                          _hl.Visible = true;
                         if (!string.IsNullOrEmpty(field.DefaultVal))
                         {
@@ -320,7 +320,7 @@ namespace velleno.web
                         break;
                     case DataType.Phone:
                         break;
-                    case DataType.Special:
+                    case DataType.SpecialText:
                         _tb.Visible = true;
                         VarSetting varinfo = (VarSetting)field.Argument;
                         _tb.Text = Data.getVariableValue(varinfo.VariableType, varinfo.Argument);
@@ -328,7 +328,7 @@ namespace velleno.web
                         {
                             case Variable.CurUser:
                                 _tb.Attributes["acfid"] = "UserIdenName"; break;
-                            case Variable.RealName:
+                            case Variable.UserRealName:
                                 _tb.Attributes["acfid"] = "UserRealName"; break;
                         }
                         break;
@@ -384,9 +384,9 @@ namespace velleno.web
                 object val = null;
                 switch (field.DataType)
                 {
-                    case DataType.LongText:
+                    case DataType.SpecialText:
                         string text;
-                        if (field.DataType == DataType.LongText && field.EnEditor)
+                        if (field.DataType == DataType.SpecialText && field.EnEditor)
                         {
                             text = _ck.Text;
                         } 
@@ -398,13 +398,13 @@ namespace velleno.web
                         {
                             throw new Exception("输入的内容长度超出了字段限制（" + field.ContentLen + "）！");
                         }
-                        if (field.DataType == DataType.LongText && !Comm.IsMatchRule(text, field.Regex, field.DataType))
+                        if (field.DataType == DataType.SpecialText && !Comm.IsMatchRule(text, field.Regex, field.DataType))
                         {
                             throw new Exception(field.Name + "字段的输入不符合规范！");
                         }
                         val = Util.ReplaceUnprintableChars(text);
                         break;
-                    case DataType.Number:
+                    case DataType.Numeric:
                         text = _tb.Text.Trim();
                         if (text != "")
                         { 
@@ -445,7 +445,7 @@ namespace velleno.web
                             val = _rbl.SelectedValue;
                         }
                         break;
-                    case DataType.MultiChoice:
+                    case DataType.MultipleList:
                         text = "|";
                         foreach (ListItem item in _cbl.Items)
                         {
@@ -464,7 +464,7 @@ namespace velleno.web
                         val = _cb.Checked;
                         break;
                     case DataType.Photo:
-                    case DataType.Attach:
+                    case DataType.File:
                         text = "";
                         foreach (UploadedFileInfo info in _uploader.Files)
                         {
@@ -472,7 +472,7 @@ namespace velleno.web
                         }
                         val = text.TrimEnd(new char[] { '|' });
                         break;
-                    case DataType.Link:
+                    case DataType.Query:
                         string linkText = _tbText.Text.Trim();
                         string linkUrl = _tbUrl.Text.Trim();
                         if (linkText == "" && linkUrl == "")
@@ -494,7 +494,7 @@ namespace velleno.web
                         ui.ValidateSpecialText(text, (SpecialText)field.Argument, field.Name, field.AllowNull);
                         val = text;
                         break;
-                    case DataType.Special:
+                    case DataType.SpecialText:
                         text = _tb.Text.Trim();
                         if (text == "")
                         {
@@ -509,19 +509,19 @@ namespace velleno.web
                                     throw new Exception("\"" + text + "\"不是一个有效的用户名！");
                                 }
                                 break;
-                            case Variable.RealName:
+                            case Variable.UserRealName:
                                 if (Users.getUserInfo(text, true).ID <= 0)
                                 {
                                     throw new Exception("\"" + text + "\"不是一个有效的用户名或用户实名！");
                                 }
                                 break;
-                            case Variable.IP:
+                            case Variable.UserIP:
                                 if (!Util.RegexValidate(Util.ValidateType.IP, text, null, true))
                                 {
                                     throw new Exception("\"" + text + "\"不是一个有效的IP地址！");
                                 }
                                 break;
-                            case Variable.Time:
+                            case Variable.Now:
                                 if (!Util.IsDateTime(text))
                                 {
                                     throw new Exception("\"" + text + "\"不是一个有效的日期时间值！");
@@ -530,13 +530,13 @@ namespace velleno.web
                         }
                         val = text;
                         break;
-                    case DataType.Security:
+                    case DataType.Attribute:
                         val = byte.Parse(_ddl.SelectedValue);
                         break;
                     case DataType.Formula:
                     case DataType.FormulaText:
                     case DataType.ID:
-                    case DataType.Manual:
+                    case DataType.Attribute:
                     case DataType.Relative:
                     case DataType.Phone:
                     default:
@@ -563,7 +563,7 @@ namespace velleno.web
                 count = Data.BatchUpdate(field, val, filter, false);
 
                 // 处理临时文件
-                if (count > 0 && (field.DataType == DataType.Photo || field.DataType == DataType.Attach))
+                if (count > 0 && (field.DataType == DataType.Photo || field.DataType == DataType.File))
                 {
                     string uploadPath = Server.MapPath("~");
 
@@ -646,7 +646,7 @@ namespace velleno.web
             List<Field> fields = Fields.getFields(tid, false, false);
             fields.RemoveAll(delegate(Field field)
             {
-                return field.DataType == DataType.Photo || field.DataType == DataType.Attach || field.DataType == DataType.Link;
+                return field.DataType == DataType.Photo || field.DataType == DataType.File || field.DataType == DataType.Query;
             });
             Fields.SortFields(fields, LayoutType.Details);
 
@@ -711,7 +711,7 @@ namespace velleno.web
             }
             else
             {
-                cbFullPower.Checked = tpower.MainPower == OperatePower.Admin;
+                cbFullPower.Checked = tpower.MainPower == OperatePower.All;
 
                 if (tpower.ReadPower < 0)
                 {
@@ -731,8 +731,8 @@ namespace velleno.web
                 Session["ReadCond"] = (cbReadCond.Checked ? tpower.ReadConditions[0] : null);
                 Session["EditCond"] = (cbEditCond.Checked ? tpower.EditConditions[0] : null);
 
-                rbNo.Checked = tpower.MainPower < OperatePower.Maintain;
-                rbAll.Checked = tpower.MainPower == OperatePower.Admin || (tpower.MainPower > OperatePower.Read && tpower.WritableAllFields);
+                rbNo.Checked = tpower.MainPower < OperatePower.All;
+                rbAll.Checked = tpower.MainPower == OperatePower.All || (tpower.MainPower > OperatePower.Read && tpower.WritableAllFields);
                 rbSome.Checked = !rbNo.Checked && !rbAll.Checked;
 
                 cbProtOthers.Checked = !tpower.AdminMadeByOther;
@@ -785,14 +785,14 @@ namespace velleno.web
                 if (cbFullPower.Checked)
                 {
                     tpower.WritableAllFields = true;
-                    tpower.MainPower = OperatePower.Admin;
+                    tpower.MainPower = OperatePower.All;
                 }
                 else
                 {
                     tpower.WritableAllFields = rbAll.Checked;
                     if (rbAll.Checked || rbSome.Checked)
                     {
-                        tpower.MainPower = OperatePower.Maintain;
+                        tpower.MainPower = OperatePower.All;
                         if (rbSome.Checked)
                         {
                             tpower.WritableFieldIds = getWritableFieldIds();
@@ -816,7 +816,7 @@ namespace velleno.web
                     }
                     else if (ddlReadPower.SelectedValue == "-1")
                     {
-                        tpower.MainPower = OperatePower.No;
+                        tpower.MainPower = OperatePower.None;
                     }
                     else
                     {

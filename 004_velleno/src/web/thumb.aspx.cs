@@ -50,7 +50,7 @@ namespace velleno.web
                         }
                     }
                 }
-                else if (setting.Way == GettingDataWay.ByFilter)
+                else if (setting.Way == GettingDataWay.Filter)
                 {
                     if (setting.Filters == null || setting.Filters.Count == 0)
                     {
@@ -59,7 +59,7 @@ namespace velleno.web
                 }
                 Util.TrySetListValue(ddlPagesize, Profile.CommProfile.PagesizeInThumbnail.ToString());
                 setting.PageSize = int.Parse(ddlPagesize.SelectedValue);
-                if (setting.Way == GettingDataWay.ByTemplet)
+                if (setting.Way == GettingDataWay.Templet)
                 {
                     tid = (int)setting.Argument;
                     if (Session["PasteSource"] != null)
@@ -280,7 +280,7 @@ namespace velleno.web
             }
             else
             {
-                lastSetting.According = SortAccording.Other;
+                lastSetting.According = SortAccording.None;
             }
             setting.SortSetting = lastSetting;
             setting.Fresh = true;
@@ -306,12 +306,12 @@ namespace velleno.web
             {
                 List<Field> fields = Fields.getFields(inSameTemplet.Value, true, true);
                 fields.RemoveAll(f => {
-                    if (f.DataType == DataType.String)
+                    if (f.DataType == DataType.Text)
                     {
                         return f.EnEditor ||
-                              (Sys.DatabaseType == DatabaseType.MSSQL && (f.ContentLen < 1 || f.ContentLen > 4000));
+                              (Sys.DatabaseType == DatabaseType.SQLServer && (f.ContentLen < 1 || f.ContentLen > 4000));
                     }
-                    return f.DataType == DataType.Image ||
+                    return f.DataType == DataType.Photo ||
                            f.DataType == DataType.Video ||
                            f.DataType == DataType.Text ||
                            f.DataType == DataType.File;
@@ -401,8 +401,8 @@ namespace velleno.web
                     sb.Append(">" + aboutTemplet.Templet.Name + "</td></tr></table>");
                 }
 
-                bool allowViewOwnData = Power.AllowOperate(blah, Operate.View, aboutTemplet.TempletPower, aboutTemplet.Templet);
-                bool allowModifyOwnData = Power.AllowOperate(blah, Operate.Modify, aboutTemplet.TempletPower, aboutTemplet.Templet);
+                bool allowViewOwnData = Power.AllowOperate(blah, Operate.Read, aboutTemplet.TempletPower, aboutTemplet.Templet);
+                bool allowModifyOwnData = Power.AllowOperate(blah, Operate.Edit, aboutTemplet.TempletPower, aboutTemplet.Templet);
                 bool allowModifyOwnMainData = allowViewOwnData && aboutTemplet.AllowMainEdit;
                 bool allowOrderOnline = Sys.EnableEShop && aboutTemplet.Templet.EShop;
 
@@ -504,7 +504,7 @@ namespace velleno.web
                 }
                 Data.AddObjIndex(aObjItem.TempletId, aObjItem.ID, setting.PageIndex, setting.PageSize);
             }
-            else if (setting.Way == GettingDataWay.ByTemplet)
+            else if (setting.Way == GettingDataWay.Templet)
             {
                 Data.AddObjIndex(tid, rid, setting.PageIndex, setting.PageSize);
                 ScriptManager.RegisterStartupScript(upObjs, GetType(), "afterPaste", "$('#pasteSource').val('');", true);

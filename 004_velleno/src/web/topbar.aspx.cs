@@ -251,12 +251,12 @@ namespace velleno.web
                 BaseAttribute baseAttr = (BaseAttribute)Enum.Parse(typeof(BaseAttribute), attrName);
                 // Creator and LastModified are offered as search fields only to users who may do
                 // every operation on this template.
-                if (!allPower && (baseAttr == BaseAttribute.Creator || baseAttr == BaseAttribute.LastModified)) continue;
+                if (!allPower && (baseAttr == BaseAttribute.Builder || baseAttr == BaseAttribute.LastModified)) continue;
 
                 item = new ListItem(Fields.getBaseAttrName(baseAttr), attrName);
                 // CreateTime is the only base attribute typed as a date; the "type" attribute lets
                 // the page script match operators to the field type.
-                item.Attributes["type"] = baseAttr == BaseAttribute.CreateTime ? "DateTime" : "String";
+                item.Attributes["type"] = baseAttr == BaseAttribute.LastModified ? "DateTime" : "String";
                 this.ddlfs.Items.Add(item);
             }
             this.ddlfs.SelectedIndex = 0;
@@ -441,7 +441,7 @@ namespace velleno.web
             {
                 // The mobile URL is used first, then the access URL; if either is set it gives the
                 // QR target directly.
-                if (!Sys.PublicUrls.TryGetValue(UrlType.Mobile, out url))
+                if (!Sys.PublicUrls.TryGetValue(UrlType.Inner, out url))
                 {
                     Sys.PublicUrls.TryGetValue(UrlType.Access, out url);
                 }

@@ -360,7 +360,7 @@ namespace velleno.web
                 string imgTag, stateDesc;
                 switch (flow.State)
                 {
-                    case FlowState.Draft:
+                    case FlowState.None:
                         imgTag = "<img src='images/draft.gif' title='尚未提交' />";
                         stateDesc = "尚未提交";
                         break;
@@ -383,7 +383,7 @@ namespace velleno.web
                                 stateDesc = "<a href='#'>" + Util.TrimStr(nodeNames, 12) + "</a>";
                         }
                         break;
-                    case FlowState.Suspended:
+                    case FlowState.Paused:
                         imgTag = "<img src='images/pause.gif' title='已暂停' />";
                         stateDesc = "<a href='#'>暂停</a>";
                         break;
@@ -429,7 +429,7 @@ namespace velleno.web
                           "<td class='ell hide1'>");
                 // 流程进行中时，计算用时使用当前系统时间，已完成的使用完成时间。
                 DateTime endTime = (flow.State != FlowState.Running && flow.FinishTime.HasValue) ? flow.FinishTime.Value : DateTime.Now;
-                bool startedFlow = flow.State != FlowState.Draft && flow.StartTime != null && (endTime - flow.StartTime.Value >= new TimeSpan(0, 1, 0));
+                bool startedFlow = flow.State != FlowState.None && flow.StartTime != null && (endTime - flow.StartTime.Value >= new TimeSpan(0, 1, 0));
                 if (flow.EndTime != null)
                 {
                     sb.Append("<span title='" + flow.EndTime.Value.ToString(dTimeFormat) + "'>");
@@ -552,7 +552,7 @@ namespace velleno.web
                     case NodeState.Rejected:
                         imgTag = "<img src='images/reject" + (taskInstance.IsExceed ? "_red" : "") + ".gif' title='未通过" + (taskInstance.IsExceed ? "（超期）" : "") + "' />";
                         break;
-                    case NodeState.Finished:
+                    case NodeState.Completed:
                         imgTag = "<img src='images/finished" + (taskInstance.IsExceed ? "_red" : "") + ".gif' title='完成" + (taskInstance.IsExceed ? "（超期）" : "") + "' />";
                         break;
                     case NodeState.Abort:
@@ -688,7 +688,7 @@ namespace velleno.web
                 {
                     case NodeState.Free:
                     case NodeState.InExec:
-                        if (flow.State == FlowState.Suspended)
+                        if (flow.State == FlowState.Paused)
                             description = "<img src='images/pause.gif' />" + exerDesc + "暂停";
                         else if (task.State != NodeState.Free && finished > 0 && finished < exerCount)
                             description = "<img src='images/ing" + (task.IsExceed ? "_red" : "") + ".gif' />进行中（" + finished.ToString() + "人完成，共" + exerCount.ToString() + "人）" + (task.IsExceed ? "，已超期" : "");
@@ -703,7 +703,7 @@ namespace velleno.web
                         if (flow.State == FlowState.Vetoed && flow.FlowDefine.FindNode(task.NodeID).RejectToVeto)
                             description += "，否决了流程";
                         break;
-                    case NodeState.Finished:
+                    case NodeState.Completed:
                         description = "<img src='images/finished" + (task.IsExceed ? "_red" : "") + ".gif' />" + exerDesc + Time.getTimeText(task.FinishTime, Time.CN_Short) + "完成" + (task.IsExceed ? "(超期)" : "");
                         break;
                     case NodeState.Abort:
@@ -766,7 +766,7 @@ namespace velleno.web
                     case NodeState.Rejected:
                         statusDesc = "<img src='images/reject" + (exec.IsExceed ? "_red" : "") + ".gif' />" + (exec.ExecTime == null ? "" : Time.getShortTimeText(exec.ExecTime.Value)) + "拒绝" + (exec.IsExceed ? "(超期处理)" : "");
                         break;
-                    case NodeState.Finished:
+                    case NodeState.Completed:
                         statusDesc = "<img src='images/finished" + (exec.IsExceed ? "_red" : "") + ".gif' />" + (exec.ExecTime == null ? "" : Time.getShortTimeText(exec.ExecTime.Value)) + "完成" + (exec.IsExceed ? "(超期)" : "");
                         break;
                     default:
@@ -798,7 +798,7 @@ namespace velleno.web
                 case NodeState.Rejected:
                     sb_ov.Append("<img src='images/reject" + (task.IsExceed ? "_red" : "") + ".gif' />" + time + "拒绝" + (task.IsExceed ? "(超期)" : ""));
                     break;
-                case NodeState.Finished:
+                case NodeState.Completed:
                     sb_ov.Append("<img src='images/finished" + (task.IsExceed ? "_red" : "") + ".gif' />" + time + "完成" + (task.IsExceed ? "(超期)" : ""));
                     break;
                 case NodeState.Abort:
@@ -851,7 +851,7 @@ namespace velleno.web
                 }
                 sb_ov.AppendLine("</li>");
             }
-            if (task.State != NodeState.Finished && task.EndTime != null)
+            if (task.State != NodeState.Completed && task.EndTime != null)
             {
                 // 此刻*不*考虑是否超期。
                 int usedPercent = wf.getTimeUsed(task.StartTime, task.EndTime.Value, DateTime.Now);
@@ -958,7 +958,7 @@ namespace velleno.web
                         else
                         {
                             currentSort.SortField = sortField;
-                            currentSort.SortDirection = cmdArg.Contains("Time") && sortField != TransSortField.StartTime ? SortDirection.Descending : SortDirection.Ascending;
+                            currentSort.SortDirection = cmdArg.Contains("Time") && sortField != TransSortField.SendTime ? SortDirection.Descending : SortDirection.Ascending;
                         }
                         ViewState["Sort"] = currentSort;
                         if (viewType == TransType.AllFlows)

@@ -147,10 +147,10 @@ namespace velleno.web {
                 exec.RelatedUser = velleno.Model.RelatedUser.PartUsers;
                 velleno.Model.Colleague col = velleno.Model.Colleague.None;
                 if (cbLateral.Checked) col |= velleno.Model.Colleague.Lateral;
-                if (cbSuperior.Checked) col |= velleno.Model.Colleague.Superior;
+                if (cbSuperior.Checked) col |= velleno.Model.Colleague.DirectSuperior;
                 if (cbDirectUnderling.Checked) col |= velleno.Model.Colleague.DirectUnderling;
                 if (cbUnderling.Checked) col |= velleno.Model.Colleague.Underling;
-                if (cbLevel.Checked) col |= velleno.Model.Colleague.Level;
+                if (cbLevel.Checked) col |= velleno.Model.Colleague.DirectLevelRelative;
                 exec.RelatedColleague = col;
                 // The level is stored as a dropdown index, so it relies on UnitLevels keeping the
                 // order in which it was bound.

@@ -882,7 +882,7 @@ namespace velleno.web
                 }
                 if (cbIndirect.Checked)
                 {
-                    mt |= UnitMemberType.Indirect;
+                    mt |= UnitMemberType.Indirectly;
                 }
                 if (mt == UnitMemberType.None)
                 {
@@ -900,11 +900,11 @@ namespace velleno.web
                 }
                 if (cbSuperior.Checked)
                 {
-                    c |= Colleague.Superior;
+                    c |= Colleague.DirectSuperior;
                 }
                 if (cbDirectUnderling.Checked)
                 {
-                    c |= Colleague.Subordinates;
+                    c |= Colleague.Underling;
                 }
                 if (cbUnderling.Checked)
                 {
@@ -912,7 +912,7 @@ namespace velleno.web
                 }
                 if (cbLevel.Checked)
                 {
-                    c |= Colleague.UnitLevel;
+                    c |= Colleague.DirectLevelRelative;
                 }
 
                 ex.RelatedColleague = c;

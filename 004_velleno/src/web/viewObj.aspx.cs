@@ -89,7 +89,7 @@ namespace velleno.web
                 {
                     setting = ObjItems.GetLastReader();
                     setting.Fresh = false;
-                    if ((setting.Way == GettingDataWay.ByDir)
+                    if ((setting.Way == GettingDataWay.Directory)
                         && (setting.Filters == null || setting.Filters.Count == 0))
                     {
                         Response.Redirect("dir.aspx?id=" + setting.Argument + "&admin=1");
@@ -331,7 +331,7 @@ namespace velleno.web
                 List<Field> fields = Fields.getFields(inSameTemplet.Value, true, true);
                 // 过滤掉不能用于排序的字段
                 fields.RemoveAll(f => (f.DataType == DataType.Text && (f.EnEditor || (Comm.Vars.DatabaseType == DatabaseType.Access && (f.ContentLen < 1 || f.ContentLen > 4000)))) // 编辑器文本或大文本字段
-                    || f.DataType == DataType.Box || f.DataType == DataType.MultiBox || f.DataType == DataType.Image || f.DataType == DataType.File); // 或者是选择框等
+                    || f.DataType == DataType.Box || f.DataType == DataType.MultiBox || f.DataType == DataType.Photo || f.DataType == DataType.File); // 或者是选择框等
                 if (fields.Count > 0)
                 {
                     sub_sort.Controls.Add(new LiteralControl("<div></div>"));

@@ -79,7 +79,7 @@ namespace velleno.work
 
         private Executor makeExecutor()
         {
-            Executor exer = new Executor() { ExecutorMode = ExecutorMode.Member };
+            Executor exer = new Executor() { ExecutorMode = ExecutorMode.Assigned };
             string value;
             string[] vals;
             if (cbUser.Checked)
@@ -121,34 +121,34 @@ namespace velleno.work
                             exer.Units.Add(uid);
                     }
                 }
-                UnitMemberType members = UnitMemberType.Empty;
+                UnitMemberType members = UnitMemberType.None;
                 if (cbRector.Checked)
                     members |= UnitMemberType.Rector;
                 if (cbDirectly.Checked)
                     members |= UnitMemberType.Directly;
                 if (cbIndirect.Checked)
                     members |= UnitMemberType.Indirectly;
-                if (members == UnitMemberType.Empty)
+                if (members == UnitMemberType.None)
                     throw new Exception("指定了机构，但未指定机构成员！");
                 exer.MemberOfUnit = members;
             }
             if (cbRel.Checked)
             {
-                exer.RelatedUser = RelatedUser.CrtRelated;
-                Colleague cleagues = Colleague.Empty;
+                exer.RelatedUser = RelatedUser.Creator;
+                Colleague cleagues = Colleague.None;
                 if (cbLateral.Checked)
                     cleagues |= Colleague.Lateral;
                 if (cbSuperior.Checked)
-                    cleagues |= Colleague.Superior;
+                    cleagues |= Colleague.DirectSuperior;
                 if (cbDirectUnderling.Checked)
                     cleagues |= Colleague.DirectUnderling;
                 if (cbUnderling.Checked)
                     cleagues |= Colleague.Underling;
                 if (cbLevel.Checked)
-                    cleagues |= Colleague.DirectLevel;
+                    cleagues |= Colleague.DirectLevelRelative;
                 exer.RelatedColleague = cleagues;
                 exer.DirectLevelMember.LevelIndex = ddlLevels.SelectedIndex;
-                UnitMemberType members = UnitMemberType.Empty;
+                UnitMemberType members = UnitMemberType.None;
                 if (cbLevelRector.Checked)
                     members |= UnitMemberType.Rector;
                 if (cbLevelDirectly.Checked)

@@ -35,7 +35,7 @@ namespace velleno.web.WeixinHandler
         public override IResponseMessageBase OnTextRequest(RequestMessageText requestMessage)
         {
             ResponseMessageText textResponseMessage = CreateFromRequestMessage<ResponseMessageText>(requestMessage);
-            if (Sys.LicenseType == LicenseType.Single || Sys.LicenseType == LicenseType.Student || Sys.LicenseType == LicenseType.Foundation)
+            if (Sys.LicenseType == LicenseType.永久个人注册 || Sys.LicenseType == LicenseType.免费 || Sys.LicenseType == LicenseType.标准版注册)
             {
                 textResponseMessage.Content = "系统当前的授权类型不支持微信高级功能，请联系管理员升级授权！";
             }
@@ -204,7 +204,7 @@ namespace velleno.web.WeixinHandler
         public override IResponseMessageBase DefaultResponseMessage(IRequestMessageBase requestMessage)
         {
             var responseMessage = CreateResponseMessage<ResponseMessageText>();
-            if (Sys.LicenseType == LicenseType.Single || Sys.LicenseType == LicenseType.Student || Sys.LicenseType == LicenseType.Foundation)
+            if (Sys.LicenseType == LicenseType.永久个人注册 || Sys.LicenseType == LicenseType.免费 || Sys.LicenseType == LicenseType.标准版注册)
             {
                 responseMessage.Content = "系统当前的授权类型不支持微信高级功能，请联系管理员升级授权！";
             }
@@ -221,7 +221,7 @@ namespace velleno.web.WeixinHandler
 
         private string ProcessFile(string corpid, int agentid, string from, string mediaid)
         {
-            if (Sys.LicenseType == LicenseType.Single || Sys.LicenseType == LicenseType.Student)
+            if (Sys.LicenseType == LicenseType.永久个人注册 || Sys.LicenseType == LicenseType.免费)
             {
                 return "系统当前的授权类型不支持微信高级功能，请联系管理员升级授权！";
             }
