@@ -280,7 +280,8 @@ namespace velleno
                 if (!ignorePower && !editSubFromFlow && !Power.Addable(t.ID, false)) throw new Exception("没有权限！");
                 List<ObjIndex> saved = saveObjItems(t.ID, keyFieldValue, news, dirid, out msg, now);
                 if (saved == null || saved.Count == 0) return new Records();
-                ids.AddRange(saved.ConvertAll(i => i.RecordID));
+                // The new records are found by their builder and save time, which the records updated above share.
+                ids.AddRange(saved.ConvertAll(i => i.RecordID).FindAll(i => !ids.Contains(i)));
             }
             return ids.Count == 0 ? new Records() : new Records(t.ID, ids);
         }
