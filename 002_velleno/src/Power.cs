@@ -61,6 +61,8 @@ namespace velleno
                     rp.WeixinPower.AllowBatchSend = true;
                     rp.FeishuPower.AllowSend = true;
                     rp.FeishuPower.AllowBatchSend = true;
+                    rp.DownloadPower = new DownloadPower { Attach = true, DirFiles = true };
+                    rp.AiPower = new AiPower { AiDesign = true, AiLayout = true, ArtHelper = true, AiChat = true };
                     return rp;
                 }
                 else
@@ -249,6 +251,8 @@ namespace velleno
                     MailPower = { AllowSend = true, AllowBatchSend = true },
                     WeixinPower = { AllowSend = true, AllowBatchSend = true },
                     FeishuPower = { AllowSend = true, AllowBatchSend = true },
+                    DownloadPower = new DownloadPower { Attach = true, DirFiles = true },
+                    AiPower = new AiPower { AiDesign = true, AiLayout = true, ArtHelper = true, AiChat = true },
                 };
             }
             RolePower rp = new RolePower();
@@ -286,6 +290,10 @@ namespace velleno
 
                 rp.FeishuPower.AllowSend |= rp.FeishuPower.AllowSend || temp.FeishuPower.AllowSend;
                 rp.FeishuPower.AllowBatchSend |= rp.FeishuPower.AllowBatchSend || temp.FeishuPower.AllowBatchSend;
+                DownloadPower d = rp.DownloadPower, td = temp.DownloadPower;
+                rp.DownloadPower = new DownloadPower { Attach = d.Attach || td.Attach, DirFiles = d.DirFiles || td.DirFiles };
+                AiPower a = rp.AiPower, ta = temp.AiPower;
+                rp.AiPower = new AiPower { AiDesign = a.AiDesign || ta.AiDesign, AiLayout = a.AiLayout || ta.AiLayout, ArtHelper = a.ArtHelper || ta.ArtHelper, AiChat = a.AiChat || ta.AiChat };
             }
             return rp;
         }
@@ -342,7 +350,7 @@ namespace velleno
             // other level is read-only with none.
             switch (tp.MainPower)
             {
-                case OperatePower.edit:
+                case OperatePower.Write:
                     tp.AdminMadeByOther = (bool)dr["AdminMadeByOther"];
                     tp.AllowAdd = (bool)dr["AllowAdd"];
                     tp.WritableAllFields = (bool)dr["WritableAllFields"];
@@ -352,7 +360,7 @@ namespace velleno
                     if (f != null)
                         tp.EditConditions = new List<Filter>(new Filter[] { f });
                     break;
-                case OperatePower.admin:
+                case OperatePower.All:
                     tp.AllowAdd = true;
                     tp.AdminMadeByOther = true;
                     tp.WritableAllFields = true;

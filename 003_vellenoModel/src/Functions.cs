@@ -12,7 +12,7 @@ namespace velleno.Model
     {
         public int Tid { get; set; }
 
-        public Filter DtoFilter { get; set; }
+        public velleno.Dto.Filter DtoFilter { get; set; }
 
         public DataViews View { get; set; }
     }
@@ -42,7 +42,7 @@ namespace velleno.Model
     {
         public int Tid { get; set; }
 
-        public Filter DtoFilter { get; set; }
+        public velleno.Dto.Filter DtoFilter { get; set; }
 
         public string PhoneField { get; set; }
 
@@ -66,7 +66,7 @@ namespace velleno.Model
     {
         public int Tid { get; set; }
 
-        public Filter DtoFilter { get; set; }
+        public velleno.Dto.Filter DtoFilter { get; set; }
 
         public string EmailField { get; set; }
 
@@ -104,7 +104,7 @@ namespace velleno.Model
     {
         public int Tid { get; set; }
 
-        public Filter DtoFilter { get; set; }
+        public velleno.Dto.Filter DtoFilter { get; set; }
 
         public Dictionary<string, object> Values { get; set; }
     }

@@ -67,6 +67,8 @@ namespace velleno
         public bool FilterInAll;
         /// <summary> 已记录的签章（签名和签章可以多存储几个备用） </summary>
         public List<SignItem> SignFavs;
+        /// <summary> 默认的 AI 应用 </summary>
+        public string DefaultAi;
 
 
         public CommProfile()

@@ -17,7 +17,7 @@ namespace velleno
 {
     public partial class aichat : MyPage, System.Web.SessionState.IRequiresSessionState
     {
-        protected new global::ProfileCommon Profile { get { return (global::ProfileCommon)Context.Profile; } }
+        protected new ProfileCommon Profile { get { return (ProfileCommon)Context.Profile; } }
         protected new ASP.global_asax ApplicationInstance { get { return (ASP.global_asax)this.Context.ApplicationInstance; } }
 
         const string KbTargetPrefix = "kb:";
@@ -289,7 +289,7 @@ namespace velleno
                 tryTimes = ViewState["tryTimes"] is int ? (int)ViewState["tryTimes"] : 0;
                 if (tryTimes >= 3)
                 {
-                    RegScript("appendMessage(" + Util.ToJson(new cj<string, string>("system", "多次尝试未得到有效回复，请更换表达方式或换个话题！")) + ");", "updateMsgs");
+                    RegScript("appendMessage(" + Util.ToJson(new AiMessage { Role = "system", Content = "多次尝试未得到有效回复，请更换表达方式或换个话题！" }) + ");", "updateMsgs");
                     return;
                 }
                 var list = Util.getInts(responseId, ',');
@@ -337,7 +337,7 @@ namespace velleno
                     var kbRes = KbKnowledge.Ask(kbService, input, kbUserName, ui.My.RolePower.SysAdmin, out var kbRaw);
                     Ais.SaveTalk(GetKbAppId(kbService), input, Util.ToJson(kbRes), "chat", kbUserName, askTime, false);
                     reply = RenderKbReply(kbRes.reply, kbRes.reply_format, kbService);
-                    RegScript("appendMessage(" + Util.ToJson(new ck<string, string, string>(role, reply, extra)) + ");", "updateMsgs");
+                    RegScript("appendMessage(" + Util.ToJson(new { Role = role, Content = reply, Extra = extra }) + ");", "updateMsgs");
                     return;
                 }
                 var app = Sys.Ai.getApp(ddlAis.SelectedValue) ?? throw new Exception("未找到 AI 应用！");
@@ -481,7 +481,7 @@ namespace velleno
                 role = "system";
                 reply = ex.Message;
             }
-            RegScript("appendMessage(" + Util.ToJson(new ck<string, string, string>(role, reply, extra)) + ");", "updateMsgs");
+            RegScript("appendMessage(" + Util.ToJson(new { Role = role, Content = reply, Extra = extra }) + ");", "updateMsgs");
         }
 
         AiMessage RenderMessage(AiChatResponse res, int msgid)
@@ -875,14 +875,14 @@ namespace velleno
         static string RenderKbReference(string service, string kind, int rid, int index)
         {
             FileItem item = default(FileItem);
-            if (!KbKnowledge.TryGetKnowledgeFile(service, kind, rid, index, ref item)) return "";
+            if (!KbKnowledge.TryGetKnowledgeFile(service, kind, rid, index, out item)) return "";
             return RenderKbReferenceItem(rid, item);
         }
 
         static string RenderKbReference(string service, string kind, int rid, string fileName)
         {
             FileItem item = default(FileItem);
-            if (!KbKnowledge.TryGetKnowledgeFile(service, kind, rid, fileName, ref item)) return "";
+            if (!KbKnowledge.TryGetKnowledgeFile(service, kind, rid, fileName, out item)) return "";
             return RenderKbReferenceItem(rid, item);
         }
 

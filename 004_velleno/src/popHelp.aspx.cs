@@ -7,7 +7,6 @@ namespace velleno
     using System.Web.UI.HtmlControls;
     using System.Web.UI.WebControls;
     using System.Web.UI.WebControls.WebParts;
-    using velleno.DAL;
     using velleno.Model;
     using velleno.Utility;
 

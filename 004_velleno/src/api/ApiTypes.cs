@@ -195,6 +195,35 @@ namespace velleno.api
         }
     }
 
+    /// <summary>A record as the AI API hands it out (api/ai getdata): the attributes asked for, the fields the caller
+    /// may read (field id -> value) and whether the caller may edit or delete it.</summary>
+    public class Record
+    {
+        public int id;
+        public string creator;
+        public string modifier;
+        public string modified;
+        public byte? seclevel;
+        public Dictionary<int, object> fields;
+        public bool deletable;
+        public bool editable;
+
+        public Record(Templet t, TempletPower tp, ObjItem o, List<BaseAttribute> attrs)
+        {
+            id = o.ID;
+            if (attrs.Contains(BaseAttribute.Builder)) creator = o.Builder;
+            if (attrs.Contains(BaseAttribute.LastMender)) modifier = o.LastMender;
+            if (attrs.Contains(BaseAttribute.LastModified)) modified = o.LastModified.ToString("yyyy-MM-dd HH:mm:ss");
+            if (attrs.Contains(BaseAttribute.SecLevel)) seclevel = o.SecLevel;
+            fields = new Dictionary<int, object>();
+            if (o.Data != null)
+                foreach (var kv in o.Data)
+                    if (Power.FieldReadable(kv.Key, tp)) fields[kv.Key.ID] = kv.Value is DBNull ? null : kv.Value;
+            editable = Power.AllowOperate(o, Operate.Edit, tp, t);
+            deletable = Power.AllowOperate(o, Operate.Delete, tp, t);
+        }
+    }
+
     public class FieldInfo
     {
         public int id;

@@ -66,7 +66,7 @@ namespace velleno.api
 
         static bool TryGetCall(JObject body, string function, out Function func, out JObject args)
         {
-            func = Function.None;
+            func = Function.none;
             args = body ?? new JObject();
             string name = function;
             JToken callToken;
@@ -87,7 +87,7 @@ namespace velleno.api
             // Underscores and dashes are stripped and matching ignores case, so "get_data",
             // "get-data" and "GetData" all resolve to getdata.
             name = (name ?? "").Trim().Replace("_", "").Replace("-", "");
-            return !string.IsNullOrEmpty(name) && Enum.TryParse(name, true, out func) && func != Function.None;
+            return !string.IsNullOrEmpty(name) && Enum.TryParse(name, true, out func) && func != Function.none;
         }
 
         static AiCallRes ExecuteCall(Function func, JObject arg)
@@ -180,7 +180,7 @@ namespace velleno.api
                     if (metric == null || metric.Tid <= 0) return "缺失必备参数: metric.Tid";
                     tid = metric.Tid;
                     filter = metric.Filter;
-                    if (metric.ResultMode != Dto.QueryResultMode.Count && string.IsNullOrWhiteSpace(metric.TargetField))
+                    if (metric.ResultMode != QueryResultMode.Count && string.IsNullOrWhiteSpace(metric.TargetField))
                         return "缺失必备参数: metric.TargetField";
                     if (!string.IsNullOrWhiteSpace(metric.TargetField) && Fields.getField(tid, metric.TargetField) == null)
                         return "无效的字段: " + metric.TargetField;
@@ -247,7 +247,7 @@ namespace velleno.api
         {
             if (Templets.getTempletById(tid) == null) return "无效的模板 ID。";
             TempletPower tp = Power.getTempletPower(tid);
-            return !tp.Visible || tp.MainPower < Operate.Read ? "没有该模板的浏览权限！" : null;
+            return !tp.Visible || tp.MainPower < OperatePower.Read ? "没有该模板的浏览权限！" : null;
         }
 
         static string ValidateAddPower(int tid)
@@ -255,7 +255,7 @@ namespace velleno.api
             Templet templet = Templets.getTempletById(tid);
             if (templet == null) return "无效的模板 ID。";
             TempletPower tp = Power.getTempletPower(tid);
-            return tp.MainPower < Operate.Edit || !Power.Addable(tid, tp, true, templet.WorkFlow) ? "没有该模板的添加记录权限！" : null;
+            return tp.MainPower < OperatePower.Write || !Power.Addable(tid, tp, true, templet.WorkFlow) ? "没有该模板的添加记录权限！" : null;
         }
 
         static string ValidateFilterFields(int tid, Dto.Filter filter)
@@ -326,7 +326,7 @@ namespace velleno.api
             List<string> fieldCodes = GetFieldCodes(arg);
                 Dto.Filter filter = Util.Get<Dto.Filter>(arg, "filter", "Filter");
                 Filter f = Templets.MapFilterByDto(filter, tid);
-                ds = f == null ? new getData_setting(GettingDataWay.ByTid, tid) : new getData_setting(GettingDataWay.ByFilter, f) { Description = f.Name };
+                ds = f == null ? new getData_setting(GettingDataWay.Templet, tid) : new getData_setting(GettingDataWay.Filter, f) { Description = f.Name };
 
 
                 Dto.Sort sort = Util.Get<Dto.Sort>(arg, "sort", "Sort");
@@ -337,11 +337,11 @@ namespace velleno.api
                 // A single equality condition that finds nothing is retried once as a contains
                 // match, keeping the chosen sort. Any other filter shape returns the empty result
                 // as it is.
-                if (indexes.Count == 0 && filter != null && filter.Filters != null && filter.Filters.Count == 1 && filter.Filters[0].Operator == Dto.CondOperator.等于)
+                if (indexes.Count == 0 && filter != null && filter.Filters != null && filter.Filters.Count == 1 && filter.Filters[0].Operator == CondOperator.等于)
                 {
-                    filter.Filters[0].Operator = Dto.CondOperator.包含;
+                    filter.Filters[0].Operator = CondOperator.包含;
                     f = Templets.MapFilterByDto(filter, tid);
-                    ds = new getData_setting(GettingDataWay.ByFilter, f) { Description = f.Name, SortSetting = ds.SortSetting };
+                    ds = new getData_setting(GettingDataWay.Filter, f) { Description = f.Name, SortSetting = ds.SortSetting };
                     indexes = Data.GetObjIndexes(ds);
             }
                 // The query is cached with the final index list and the field codes of this call,
@@ -352,7 +352,7 @@ namespace velleno.api
             // The read check runs again here because queryId calls pass validation without any
             // template permission check.
             TempletPower tp = Power.getTempletPower(tid);
-            if (tp.MainPower < Operate.Read) return MakeDataResponse(false, "无权读取此模板。", tid, queryId, page, pagesize, 0, new List<AiDataRecord>());
+            if (tp.MainPower < OperatePower.Read) return MakeDataResponse(false, "无权读取此模板。", tid, queryId, page, pagesize, 0, new List<AiDataRecord>());
 
 
             int total = indexes.Count;

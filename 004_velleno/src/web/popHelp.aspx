@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" CodeFile="popHelp.aspx.cs" Inherits="velleno.web.popHelp" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.popHelp" EnableViewStateMac="false" EnableEventValidation="false" %>
 
 <html>
 <head>
@@ -11,6 +11,7 @@
             <p id="promptLogin" runat="server">欢迎使用本系统！</p>
             <p>在任何时候，可点击左侧栏的“动态帮助”来查看与当前操作相关的帮助信息。</p>
             <p>要扩大视区，请点击顶栏的<img src="images/l.gif" />或<img src="images/u.gif" style="margin-bottom:-1px" />图标以隐藏左侧栏或顶栏。</p>
+            <p id="pmtLayout" runat="server"></p>
         </div>
         <div id="dir" runat="server">
         <p class="item">双击可打开目录。</p>
@@ -19,7 +20,7 @@
         </div>
         <div id="datahome" runat="server">
             <p class="item">在搜索框中输入搜索关键字进行搜索。可设置限定范围，以使搜索更精确和快速。</p>
-            <p class="item" id="p1" runat="server">要添加和设计模板，请进入“<a href="templets.aspx">设计中心</a>”；要录入和管理数据，请进入“<a href="templets.aspx?mode=DataAdmin"><%=velleno.web.comm.Vars.DataCenterText %></a>”。</p>
+            <p class="item" id="p1" runat="server">要添加和设计模板，请进入“<a href="templets.aspx">设计中心</a>”；要录入和管理数据，请进入“<a href="templets.aspx?mode=DataAdmin"><%=velleno.Sys.DataCenterText %></a>”。</p>
         </div>
         <div id="detail" runat="server">
             <p>对于可以编辑的字段，可双击单元格就地编辑。</p>
@@ -98,7 +99,7 @@
             <p>副标识，类似于文章副标题的作用。当没有图片字段被列入预览时，在缩略视图的图框中会显示副标识字段的内容。</p>
         </div>
         <div id="Login" runat="server">
-            <p>初始密码为“<span class='red'>valberex</span>”，请登录后修改为自己易记的密码。</p>
+            <p>初始密码为“<span class="red" id="initpwd" runat="server"></span>”，请登录后修改为自己易记的密码。</p>
         </div>
         <div id="Import" runat="server">
             <p><b class="red">应谨慎使用导入到模式</b>，所有相关的公式字段，自动编号字段，选择来源的关系可能会被丢失或无效。最关键的是一旦操作失误，将无法撤销，或匆忙之间恢复备份，造成无法恢复的灾难性后果（因为客户端的交互频率较高，而ftp方式备份数据库一般则只有定时进行，广而告之）。所以，已经建立关联关系的目录，不推荐使用此操作。</p>
@@ -127,6 +128,10 @@
         <div id="numberformat" runat="server">
             <p>可以使用自定义的格式字符串，来让数值按自己想要的格式进行显示。详见：<a href="http://msdn.microsoft.com/zh-cn/library/0c899ak8.aspx" target="_blank">自定义数字格式字符串</a>。</p>
         </div>
+        <div id="Colleague" runat="server"><p id="subDirectly" runat="server"></p></div>
+        <div id="HideTemplet" runat="server"><asp:Literal ID="dataCenter" runat="server" /></div>
+        <div id="infoAudit" runat="server"><asp:Label ID="infoText" runat="server" /></div>
+        <div id="cldInitDate" runat="server"></div>
     </form>
 </body>
 </html>
