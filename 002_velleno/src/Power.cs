@@ -350,7 +350,7 @@ namespace velleno
             // other level is read-only with none.
             switch (tp.MainPower)
             {
-                case OperatePower.edit:
+                case OperatePower.Write:
                     tp.AdminMadeByOther = (bool)dr["AdminMadeByOther"];
                     tp.AllowAdd = (bool)dr["AllowAdd"];
                     tp.WritableAllFields = (bool)dr["WritableAllFields"];
@@ -360,7 +360,7 @@ namespace velleno
                     if (f != null)
                         tp.EditConditions = new List<Filter>(new Filter[] { f });
                     break;
-                case OperatePower.admin:
+                case OperatePower.All:
                     tp.AllowAdd = true;
                     tp.AdminMadeByOther = true;
                     tp.WritableAllFields = true;

@@ -66,7 +66,7 @@ namespace velleno.api
 
         static bool TryGetCall(JObject body, string function, out Function func, out JObject args)
         {
-            func = Function.None;
+            func = Function.none;
             args = body ?? new JObject();
             string name = function;
             JToken callToken;
@@ -87,7 +87,7 @@ namespace velleno.api
             // Underscores and dashes are stripped and matching ignores case, so "get_data",
             // "get-data" and "GetData" all resolve to getdata.
             name = (name ?? "").Trim().Replace("_", "").Replace("-", "");
-            return !string.IsNullOrEmpty(name) && Enum.TryParse(name, true, out func) && func != Function.None;
+            return !string.IsNullOrEmpty(name) && Enum.TryParse(name, true, out func) && func != Function.none;
         }
 
         static AiCallRes ExecuteCall(Function func, JObject arg)
@@ -326,7 +326,7 @@ namespace velleno.api
             List<string> fieldCodes = GetFieldCodes(arg);
                 Dto.Filter filter = Util.Get<Dto.Filter>(arg, "filter", "Filter");
                 Filter f = Templets.MapFilterByDto(filter, tid);
-                ds = f == null ? new getData_setting(GettingDataWay.ByTid, tid) : new getData_setting(GettingDataWay.ByFilter, f) { Description = f.Name };
+                ds = f == null ? new getData_setting(GettingDataWay.Templet, tid) : new getData_setting(GettingDataWay.Filter, f) { Description = f.Name };
 
 
                 Dto.Sort sort = Util.Get<Dto.Sort>(arg, "sort", "Sort");
@@ -341,7 +341,7 @@ namespace velleno.api
                 {
                     filter.Filters[0].Operator = CondOperator.包含;
                     f = Templets.MapFilterByDto(filter, tid);
-                    ds = new getData_setting(GettingDataWay.ByFilter, f) { Description = f.Name, SortSetting = ds.SortSetting };
+                    ds = new getData_setting(GettingDataWay.Filter, f) { Description = f.Name, SortSetting = ds.SortSetting };
                     indexes = Data.GetObjIndexes(ds);
             }
                 // The query is cached with the final index list and the field codes of this call,
