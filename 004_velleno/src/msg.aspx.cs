@@ -167,14 +167,14 @@ namespace velleno
                 if (!blnAllowSendMutiUsers && strs.Length > 1)
                     throw new Exception("您没有群发权限，不能同时给多人发送消息！");
 
-                actors.ExecutorMode = ExecutorMode.EachOne;
+                actors.ExecutorMode = ExecutorMode.Assigned;
                 actors.Users = new StringCollection();
                 foreach (string x in strs)
                     actors.Users.Add(x);
             }
             else
             {
-                actors.ExecutorMode = rbAll.Checked ? ExecutorMode.AllMembers : ExecutorMode.EachOne;
+                actors.ExecutorMode = rbAll.Checked ? ExecutorMode.AllButAssigned : ExecutorMode.Assigned;
                 if (cbUser.Checked)
                 {
                     str = tbUsers.Text.Trim();
@@ -218,8 +218,8 @@ namespace velleno
 
                     UnitMemberType umt = UnitMemberType.None;
                     if (cbRector.Checked) umt = umt | UnitMemberType.Rector;
-                    if (cbDirectly.Checked) umt = umt | UnitMemberType.Direct;
-                    if (cbIndirect.Checked) umt = umt | UnitMemberType.Indirect;
+                    if (cbDirectly.Checked) umt = umt | UnitMemberType.Directly;
+                    if (cbIndirect.Checked) umt = umt | UnitMemberType.Indirectly;
                     if (umt == UnitMemberType.None)
                         throw new Exception("指定了机构，但未指定机构成员！");
                     actors.MemberOfUnit = umt;
@@ -227,27 +227,27 @@ namespace velleno
 
                 if (cbRel.Checked)
                 {
-                    actors.RelatedUser = RelatedUser.Creater;
+                    actors.RelatedUser = RelatedUser.Creator;
                     Colleague c = Colleague.None;
                     if (cbLateral.Checked) c = c | Colleague.Lateral;
-                    if (cbSuperior.Checked) c = c | Colleague.DirectSuperiors;
-                    if (cbDirectUnderling.Checked) c = c | Colleague.DirectUnderlings;
-                    if (cbUnderling.Checked) c = c | Colleague.AllUnderlings;
-                    if (cbLevel.Checked) c = c | Colleague.Level;
+                    if (cbSuperior.Checked) c = c | Colleague.DirectSuperior;
+                    if (cbDirectUnderling.Checked) c = c | Colleague.DirectUnderling;
+                    if (cbUnderling.Checked) c = c | Colleague.Underling;
+                    if (cbLevel.Checked) c = c | Colleague.DirectLevelRelative;
                     actors.RelatedColleague = c;
                     actors.DirectLevelMember.LevelIndex = ddlLevels.SelectedIndex;
                     UnitMemberType umt = UnitMemberType.None;
                     if (cbLevelRector.Checked) umt = umt | UnitMemberType.Rector;
-                    if (cbLevelDirectly.Checked) umt = umt | UnitMemberType.Direct;
+                    if (cbLevelDirectly.Checked) umt = umt | UnitMemberType.Directly;
                     actors.DirectLevelMember.Member = umt;
                 }
             }
 
             actors.Excluded = RelatedUser.None;
-            if (cbStarter.Checked) actors.Excluded = actors.Excluded | RelatedUser.Creater;
+            if (cbStarter.Checked) actors.Excluded = actors.Excluded | RelatedUser.Creator;
             if (cbFixed.Checked)
             {
-                actors.Excluded = actors.Excluded | RelatedUser.Assigned;
+                actors.Excluded = actors.Excluded | RelatedUser.SpecifiedUser;
                 str = tbNoUsers.Text.Trim();
                 strs = str.Split(Comm.SplitChrs, StringSplitOptions.RemoveEmptyEntries);
                 actors.ExcludeAssigned = new StringCollection();

@@ -89,7 +89,7 @@ namespace velleno
         if (state != null && state.Ver == Request["v"])
         {
           targetView = state.TransType;
-          if (targetView == TransType.Flows && state.Finder is FlowFinder)
+          if (targetView == TransType.Flow && state.Finder is FlowFinder)
             this.ViewState["FlowFinder"] = (FlowFinder)state.Finder;
           else if (state.Finder is TaskFinder)
             this.ViewState["TaskFinder"] = (TaskFinder)state.Finder;
@@ -120,7 +120,7 @@ namespace velleno
         if (templets.Count > 0)
         {
           //工作类型的查找条件只显示用户有发起新工作权力的类型。
-          List<Templet> startable = Templets.getTemplets(OperatePower.CanStart, false);
+          List<Templet> startable = Templets.getTemplets(OperatePower.Write, false);
           templets.RemoveAll(t => !startable.Exists(x => x.ID == t.ID));
 
           if (templets.Count > 0)
@@ -175,7 +175,7 @@ namespace velleno
         switch (targetView)
         {
           case TransType.Pending: tabIndex = 1; break;
-          case TransType.Flows: tabIndex = 0; break;
+          case TransType.Flow: tabIndex = 0; break;
           default: break;
         }
         if (tabIndex != 0)
@@ -275,7 +275,7 @@ namespace velleno
     {
       switch (tabId)
       {
-        case "flows": return TransType.Flows;
+        case "flows": return TransType.Flow;
         case "pending": return TransType.Pending;
         case "finished": return TransType.Finished;
         default: throw new Exception("意外的Tab标签ID：" + tabId);
@@ -323,7 +323,7 @@ namespace velleno
     protected void BindList()
     {
       TransType targetView = getCurTransView();
-      if (targetView == TransType.Flows)
+      if (targetView == TransType.Flow)
       {
         this.BindCurrentFlows();
         return;
@@ -350,7 +350,7 @@ namespace velleno
       UserInfo user = ui.My.UserInfo;
       FlowFinder finder = (FlowFinder)this.ViewState["FlowFinder"];
       TransView view = Profile.CommProfile.TransView;
-      var sort = getCurrentSort(TransType.Flows);
+      var sort = getCurrentSort(TransType.Flow);
       int pageIndex = getCurPageIndex();
       int pageCount, total;
 
@@ -369,11 +369,11 @@ namespace velleno
         string ico, btnText;
         switch (f.State)
         {
-          case FlowState.Draft:
+          case FlowState.None:
             ico = "<i class='wait' title='尚未提交'></i>";
             btnText = "尚未提交";
             break;
-          case FlowState.Progressing:
+          case FlowState.Running:
             var current = wf.getCurrentNodeNames(f.ID);
             if (f.IsExceed)
             {
@@ -392,7 +392,7 @@ namespace velleno
                 btnText = "<a href='#'>" + current + "</a>";
             }
             break;
-          case FlowState.Completed:
+          case FlowState.Finished:
             if (f.IsExceed)
             {
               ico = "<i class='donex' title='已完成（超期）'></i>";
@@ -404,11 +404,11 @@ namespace velleno
               btnText = "<a href='#'>完成于" + Time.getShortTimeText(f.FinishTime.Value, false) + "</a>";
             }
             break;
-          case FlowState.Suspend:
+          case FlowState.Paused:
             ico = "<i class='pause' title='已暂停'></i>";
             btnText = "<a href='#'>暂停</a>";
             break;
-          case FlowState.Rejected:
+          case FlowState.Vetoed:
             ico = "<i class='veto' title='已否决'></i>";
             btnText = "<a href='#' class='vetoed'>已否决</a>";
             break;
@@ -416,7 +416,7 @@ namespace velleno
             throw new Exception("意外的FlowState枚举值：" + f.State.ToString());
         }
         string cls = "";
-        if (f.State == FlowState.Rejected)
+        if (f.State == FlowState.Vetoed)
           cls = " class='vetoed'";
         else if (f.IsExceed)
           cls = " class='exceed'";
@@ -442,12 +442,12 @@ namespace velleno
 
         sb.Append("<td class='ell hide1'>");
         DateTime useUntil;
-        if (f.State != FlowState.Progressing && f.FinishTime.HasValue)
+        if (f.State != FlowState.Running && f.FinishTime.HasValue)
           useUntil = f.FinishTime.Value;
         else
           useUntil = DateTime.Now;
 
-        bool canProgress = f.State != FlowState.Draft && f.StartTime.HasValue;
+        bool canProgress = f.State != FlowState.None && f.StartTime.HasValue;
 
         if (f.EndTime.HasValue)
         {
@@ -488,10 +488,10 @@ namespace velleno
         sb.Append("<td class='opera'>");
         sb.Append("<i class='f-huan orange' title='查看图示化进度' onclick='viewFlow(" + tid + "," + fid + ");'></i>");
 
-        if (f.State != FlowState.Completed)
+        if (f.State != FlowState.Finished)
         {
           FlowOperate operability = Power.FlowOperability(f, user);
-          if (f.State == FlowState.Progressing && ((ui.My.RolePower.UserAdmin) || Power.getTempletPower(tid).MainPower == OperatePower.Admin))
+          if (f.State == FlowState.Running && ((ui.My.RolePower.UserAdmin) || Power.getTempletPower(tid).MainPower == OperatePower.All))
             sb.Append("<i class='f-zhuanban blue' title='转办' onclick='operaTran(" + flowidStr + ",\"Transfer\");'></i>");
           if ((operability & FlowOperate.Resume) > 0)
             sb.Append("<i class='f-play greenish' title='继续运行流程' onclick='operaTran(" + flowidStr + ",\"Resume\");'></i>");
@@ -561,7 +561,7 @@ namespace velleno
       TransType targetView = getCurTransView();
 
       upPager.Update();
-      object finder = targetView == TransType.Flows ? this.ViewState["FlowFinder"] : this.ViewState["TaskFinder"];
+      object finder = targetView == TransType.Flow ? this.ViewState["FlowFinder"] : this.ViewState["TaskFinder"];
       Session["PageState_Trans"] = new TransViewState(targetView, Request["v"],
         pageIndex, finder, sort, curUsers, this.ViewState["OnlyTid"],
         this.ViewState["InSearch"] != null);
@@ -599,14 +599,14 @@ namespace velleno
         string ico;
         switch (ti.State)
         {
-          case NodeState.Waiting:
-          case NodeState.Running:
+          case NodeState.Partially:
+          case NodeState.Received:
             if (ti.IsExceed)
               ico = "<i class='doingx' title='已超期，未完成' onclick='showTask(" + taskid + ");'></i>";
             else
               ico = "<i class='doing' title='进行中' onclick='showTask(" + taskid + ");'></i>";
             break;
-          case NodeState.Finished:
+          case NodeState.Completed:
             if (ti.IsExceed)
               ico = "<i class='donex' title='" + node.PassText + "（超期）' onclick='showTask(" + taskid + ");'></i>";
             else
@@ -624,7 +624,7 @@ namespace velleno
             else
               ico = "<i class='cancel' title='" + node.RejectText + "' onclick='showTask(" + taskid + ");'></i>";
             break;
-          case NodeState.Aborted:
+          case NodeState.Abort:
             ico = "<i class='abort' title='中止' onclick='showTask(" + taskid + ");'></i>";
             break;
           default:
@@ -634,7 +634,7 @@ namespace velleno
         string cur, state;
         switch (ti.FlowState)
         {
-          case FlowState.Progressing:
+          case FlowState.Running:
             cur = wf.getCurrentNodeNames(ti.FlowID);
             if (ti.FlowExceed)
             {
@@ -651,19 +651,19 @@ namespace velleno
                 state = "<a href='#' class='sta'>" + cur + "</a>";
             }
             break;
-          case FlowState.Completed:
+          case FlowState.Finished:
             if (ti.FlowExceed)
               state = "<a href='#' class='exceed sta'>已完成</a>";
             else
               state = "<a href='#' class='sta'>已完成</a>";
             break;
-          case FlowState.Suspend:
+          case FlowState.Paused:
             state = "<a href='#' class='sta'>暂停</a>";
             break;
-          case FlowState.Rejected:
+          case FlowState.Vetoed:
             state = "<a href='#' class='vetoed sta'>已否决</a>";
             break;
-          case FlowState.Draft:
+          case FlowState.None:
             state = "尚未提交";
             break;
           default:
@@ -740,7 +740,7 @@ namespace velleno
             percent = 99;
           else
           {
-            if (ti.Node.TaskType == TaskType.Handle)
+            if (ti.Node.TaskType == TaskType.Transaction)
               percent = (int)Math.Round((ti.Passed + ti.Rejected) / atLeast * 100, MidpointRounding.AwayFromZero);
             else
               percent = (int)Math.Round(ti.TotalPercent / atLeast, MidpointRounding.AwayFromZero);
@@ -748,7 +748,7 @@ namespace velleno
               percent = 99;
           }
 
-          if (ti.Node.TaskType == TaskType.Handle)
+          if (ti.Node.TaskType == TaskType.Transaction)
           {
             if (ti.Passed > 0)
               tooltip = ti.Passed.ToString() + "人已通过";
@@ -815,16 +815,16 @@ namespace velleno
         string st;
         switch (task.State)
         {
-          case NodeState.Waiting:
-            if (flow.State == FlowState.Suspend)
+          case NodeState.Partially:
+            if (flow.State == FlowState.Paused)
               st = "<i class='pause'></i>" + person + "暂停";
             else if (task.IsExceed)
               st = "<i class='doingx'></i>" + person + "进行中，已超期";
             else
               st = "<i class='doing'></i>" + person + "进行中";
             break;
-          case NodeState.Running:
-            if (flow.State == FlowState.Suspend)
+          case NodeState.Received:
+            if (flow.State == FlowState.Paused)
               st = "<i class='pause'></i>" + person + "暂停";
             else if (finished > 0 && finished < total)
               if (task.IsExceed)
@@ -836,7 +836,7 @@ namespace velleno
             else
               st = "<i class='doing'></i>" + person + "进行中";
             break;
-          case NodeState.Finished:
+          case NodeState.Completed:
             if (task.IsExceed)
               st = "<i class='donex'></i>" + person + Time.getTimeText(task.FinishTime, Time.CN_Short) + " - " + node.PassText + "(超期)";
             else
@@ -854,11 +854,11 @@ namespace velleno
               st = "<i class='cancelx'></i>" + person + Time.getTimeText(task.FinishTime, Time.CN_Short) + " - " + node.RejectText + "(超期)";
             else
               st = "<i class='cancel'></i>" + person + Time.getTimeText(task.FinishTime, Time.CN_Short) + " - " + node.RejectText;
-            if (flow.State == FlowState.Rejected
+            if (flow.State == FlowState.Vetoed
               && flow.FlowDefine.FindNode(task.NodeID).RejectToVeto)
               st += "，否决了流程";
             break;
-          case NodeState.Aborted:
+          case NodeState.Abort:
             st = "<i class='abort'></i>" + person + Time.getTimeText(task.FinishTime, Time.CN_Short) + "中止";
             break;
           default:
@@ -911,19 +911,19 @@ namespace velleno
         string statusText;
         switch (status1.ExecStatus)
         {
-          case NodeState.Waiting:
+          case NodeState.Partially:
             if (status1.IsExceed)
               statusText = "<i class='doingx'></i>" + (taskCompleted ? "未处理" : "待办");
             else
               statusText = "<i class='doing'></i>" + (taskCompleted ? "未处理" : "待办");
             break;
-          case NodeState.Running:
+          case NodeState.Received:
             if (status1.IsExceed)
               statusText = "<i class='partx'></i>已完成 " + status1.Percent + "%";
             else
               statusText = "<i class='part'></i>已完成 " + status1.Percent + "%";
             break;
-          case NodeState.Finished:
+          case NodeState.Completed:
             if (status1.IsExceed)
               statusText = "<i class='donex'></i>" + (status1.ExecTime == null ? "" : 
                 Time.getShortTimeText(status1.ExecTime.Value, false))
@@ -955,7 +955,7 @@ namespace velleno
                 Time.getShortTimeText(status1.ExecTime.Value, false))
                   + " - " + node.RejectText;
             break;
-          case NodeState.Aborted:
+          case NodeState.Abort:
             statusText = "<i class='abort'></i>已终止";
             break;
           default:
@@ -985,14 +985,14 @@ namespace velleno
       sb.Append("任务状态：");
       switch (ad.State)
       {
-        case NodeState.Running:
-        case NodeState.Waiting:
+        case NodeState.Received:
+        case NodeState.Partially:
           if (ad.IsExceed)
             sb.Append("<i class='doingx'></i>进行中，已超期");
           else
             sb.Append("<i class='doing'></i>进行中");
           break;
-        case NodeState.Finished:
+        case NodeState.Completed:
           if (ad.IsExceed)
             sb.Append("<i class='donex'></i>" + finishedTime + " - " + node.PassText + "(超期)");
           else if (draftApproved)
@@ -1012,7 +1012,7 @@ namespace velleno
           else
             sb.Append("<i class='cancel'></i>" + finishedTime + " - " + node.RejectText);
           break;
-        case NodeState.Aborted:
+        case NodeState.Abort:
           sb.Append("<i class='abort'></i>" + finishedTime + "中止");
           break;
         default:
@@ -1023,13 +1023,13 @@ namespace velleno
       //执行人数
       int exc = ad.ExerCount;
       sb.AppendLine("<li>执行人数： " + exc.ToString() + "人");
-      if (ad.Finished > 0 && ad.State == NodeState.Running)
+      if (ad.Finished > 0 && ad.State == NodeState.Received)
         sb.Append("（" + ad.Finished.ToString() + "人已处理）");
       sb.Append("</li>");
       //显示发起人
 
       bool isdoneBySponsor = false;
-      if (getCurTransView() != TransType.Flows)
+      if (getCurTransView() != TransType.Flow)
       {
         string sponsor = f.Creator.UserName;
         isdoneBySponsor = ad.Handover.Value.UserName == sponsor && f.StartTime == ad.StartTime;
@@ -1049,7 +1049,7 @@ namespace velleno
       if (ad.ExerCount > 1)
       {
         sb.AppendLine("<li class='mtop_s'>处理情况： <div class='progressBar' title='共" + exc + "名执行人'>");
-        if (node.TaskType == TaskType.Handle)
+        if (node.TaskType == TaskType.Transaction)
         {
           int y = ad.Finished - ad.Rejected;
           int n = ad.Rejected;
@@ -1066,7 +1066,7 @@ namespace velleno
         sb.AppendLine("</li>");
       }
 
-      if (ad.State != NodeState.Finished && ad.EndTime.HasValue)
+      if (ad.State != NodeState.Completed && ad.EndTime.HasValue)
       {
         int p = wf.getTimeUsed(ad.StartTime, ad.EndTime.Value, DateTime.Now);
         sb.Append("<li class='mtop_s'>已用时间： <div class='progressBar'><div class='" + (p >= 100 ? "reject" : "finish") + "'");
@@ -1099,10 +1099,10 @@ namespace velleno
       else
         translog.Visible = false;
 
-      bool okToTran = f.State == FlowState.Progressing
+      bool okToTran = f.State == FlowState.Running
         && !wf.InCommunicate(taskid)
         && node.Power.AllowTransfer
-        || Power.getTempletPower(f.TempletID).MainPower == OperatePower.Admin;
+        || Power.getTempletPower(f.TempletID).MainPower == OperatePower.All;
 
       step.Title = ad.NodeName;
       step.ShowOkButton = okToTran;
@@ -1139,7 +1139,7 @@ namespace velleno
       if (f == null)
         throw new Exception("该流程不存在，可能已被删除。");
 
-      List<FlowNode> nodes = f.FlowDefine.FlowNodes.FindAll(n => n.Type == NodeType.Common);
+      List<FlowNode> nodes = f.FlowDefine.FlowNodes.FindAll(n => n.Type == NodeType.Normal);
       if (nodes.Count == 0)
         throw new Exception("该流程没有可以转办的步骤！");
 
@@ -1179,12 +1179,12 @@ namespace velleno
     private static string getBtnText(FlowNode node, NodeState state, int percent)
     {
       string btnText = node.PassText;
-      if (node.TaskType == TaskType.Handle && state == NodeState.Rejected)
+      if (node.TaskType == TaskType.Transaction && state == NodeState.Rejected)
         btnText = node.RejectText;
-      else if (state == NodeState.Running)
+      else if (state == NodeState.Received)
       {
         if (percent == 100)
-          state = NodeState.Finished;
+          state = NodeState.Completed;
         else
           btnText = "完成 " + percent + "%";
       }
@@ -1333,7 +1333,7 @@ namespace velleno
               this.ViewState["OnlyTid"] = null;
             this.ViewState["InSearch"] = null;
             TransType view = getCurTransView();
-            if (view == TransType.Flows)
+            if (view == TransType.Flow)
             {
               FlowFinder finder = (FlowFinder)this.ViewState["FlowFinder"];
               if (finder == null)
@@ -1410,7 +1410,7 @@ namespace velleno
             else
             {
               sort.SortField = field;
-              sort.SortDirection = param.Contains("Time") && field != TransSortField.UsedTime
+              sort.SortDirection = param.Contains("Time") && field != TransSortField.ReceiveTime
                 ? SortDirection.Descending : SortDirection.Ascending;
             }
             this.ViewState["Sort"] = sort;
