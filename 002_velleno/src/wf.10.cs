@@ -370,8 +370,8 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans = null)
         {
-            //流程起草者直接发布的情况
-            if (instance.State == FlowState.Running && instance.Creator.UserName == userName)
+            //流程起草者直接发布的情况（草稿由起草者从开始步骤提交）
+            if ((instance.State == FlowState.None || instance.State == FlowState.Running) && instance.Creator.UserName == userName)
                 return true;
 
             // With PassByOne, one action is enough to pass the task.

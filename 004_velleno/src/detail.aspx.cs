@@ -1411,7 +1411,7 @@ namespace velleno
 
                 if (op == FlowOperate.Edit)
                 {
-                    Response.Redirect("edit.aspx?mode=flow&tid=" + flow.TempletID + "&rid=" + flow.ID);
+                    Response.Redirect("edit.aspx?mode=flow&tid=" + flow.TempletID + "&rid=" + flow.FormID);
                     return;
                 }
                 else if (op == FlowOperate.Back)

@@ -1,2 +1,2 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.rows" EnableViewStateMac="true" EnableEventValidation="false" ValidateRequest="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.edit" EnableViewStateMac="true" EnableEventValidation="false" ValidateRequest="false" %>
 <!-- #include file="rows.inc" -->

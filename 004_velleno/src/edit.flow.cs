@@ -1,0 +1,52 @@
+using System;
+using System.Collections.Generic;
+using velleno.Model;
+
+namespace velleno
+{
+    /// <summary>
+    /// edit.aspx: the rows page, which with mode=flow on a form that has a flow starts the flow instead: the record
+    /// (src: a copy of an earlier flow's record; srctid+gensrcrid: generated from that record; else a new one with the
+    /// fields' default values; rid: that record, saved again only when its flow was withdrawn) is saved with a draft
+    /// of the form's flow, and detail.aspx, where its creator fills it in, passes it from the start node.
+    /// </summary>
+    public class edit : rows
+    {
+        protected override void OnLoad(EventArgs e)
+        {
+            int tid, rid, srctid;
+            Templet t = int.TryParse(Request["tid"], out tid) ? Templets.getTempletById(tid) : null;
+            if (IsPostBack || Request["mode"] != "flow" || t == null || t.WorkFlow == null)
+            {
+                base.OnLoad(e);
+                return;
+            }
+            if (!Sys.WorkFlow.Enabled) ToShowMsg("系统已禁用工作流功能！", PromptType.Info);
+            if (!wf.Startable(t.WorkFlow, ui.My.UserInfo)) ToShowMsg("您没有发起该流程的权限！", PromptType.Alert);
+
+            ObjItem item;
+            ObjIndex? buildFrom = null;
+            string user = Util.getUserName();
+            if (int.TryParse(Request["rid"], out rid) || int.TryParse(Request["src"], out rid))
+            {
+                item = Data.getObjItem(tid, rid);
+                if (Request["rid"] == null) { item.ID = 0; item.Builder = item.LastMender = user; }
+            }
+            else if (int.TryParse(Request["srctid"], out srctid) && int.TryParse(Request["gensrcrid"], out rid))
+            {
+                buildFrom = new ObjIndex(srctid, rid);
+                item = Data.MapRecords(t, new GeneratorContext { SourceTempletID = srctid, SourceData = new List<ObjIndex> { buildFrom.Value } })[0];
+            }
+            else
+            {
+                item = new ObjItem(tid, 0, t.DefaultDir, t.DefaultSecLevel, user, user, DateTime.Now, 0);
+                foreach (Field f in Fields.getFields(tid, false))
+                    item.Data[f] = Data.ParseFieldValue(f, Data.getDefaultValue(f));
+            }
+            var flow = item.ID > 0 ? wf.getFlowInstance(tid, item.ID) : null;
+            if (flow == null || flow.State == FlowState.Canceled) // a record's flow starts again as a draft once it was withdrawn
+                rid = Data.saveObjItem(item, t.WorkFlow, new FormFlowAttrs { Subject = flow?.Subject ?? "" }, DateTime.Now, null, buildFrom);
+            Response.Redirect("detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow");
+        }
+    }
+}
