@@ -1,0 +1,92 @@
+/* templets.js: the script of the forms page templets.aspx (missing from the first commit), in its plainest working form.
+   A click on a form (<span tid>) chooses it (hidden field curTempletId) and opens its menu objMenu, whose server links
+   act on it; a click on a folder (<span id="D<id>">) opens the folder. Renaming and deleting a form go through the page
+   methods renameTemplet and delTemplet. */
+
+function curTid() {
+    return $f('curTempletId').value;
+}
+
+function hideMenus() {
+    var menus = ['objMenu', 'folderMenu', 'bodyMenu'];
+    for (var i = 0; i < menus.length; i++) if ($f(menus[i])) $f(menus[i]).style.display = 'none';
+}
+
+/** The forms and folders of the container answer clicks. */
+function attMouseEvent(id) {
+    var box = $f(id);
+    if (!box) return;
+    box.onclick = function (e) {
+        var t = e.target;
+        hideMenus();
+        if (t.tagName == 'SPAN' && t.getAttribute('tid')) {
+            $f('curTempletId').value = t.getAttribute('tid');
+            var menu = $f('objMenu');
+            menu.style.position = 'absolute';
+            menu.style.left = e.pageX + 'px';
+            menu.style.top = e.pageY + 'px';
+            menu.style.display = 'block';
+            return CanelEvent(e);
+        }
+        if (t.tagName == 'SPAN' && /^D\d+$/.test(t.id)) {
+            location.href = 'templets.aspx?folder=' + t.id.substring(1) + location.search.replace(/^\?/, '&').replace(/&folder=\d*/, '');
+            return false;
+        }
+    };
+    document.onclick = hideMenus;
+}
+
+/** The answer of a page method: empty when done, else the reason. */
+function done(msg) {
+    if (msg == 'PasswordRequired') return toPassword();
+    if (msg) alert(msg);
+    else location.reload();
+}
+
+function renameTemplet() {
+    var name = prompt('新名称：', '');
+    if (name) PageMethods.renameTemplet(parseInt(curTid(), 10), name, done);
+    return false;
+}
+
+function delTemplet() {
+    if (confirm('确定要删除该模板吗？模板中的数据也将全部删除！')) PageMethods.delTemplet(curTid(), done);
+    return false;
+}
+
+/** The design is protected: asks for its password (page method CheckPassword). */
+function toPassword() {
+    var pwd = prompt('设计中心受密码保护，请输入密码：', '');
+    if (pwd) PageMethods.CheckPassword(pwd, function (ok) { if (ok) location.reload(); else alert('密码错误！'); });
+    return false;
+}
+
+function design() {
+    location.href = 'templet.aspx?tid=' + curTid();
+    return false;
+}
+
+function toAddData() {
+    location.href = 'edit.aspx?tid=' + curTid();
+    return false;
+}
+
+function Search() {
+    location.href = 'advSearch.aspx?tid=' + curTid();
+    return false;
+}
+
+function filtersAdmin() {
+    location.href = 'Filters.aspx?tid=' + curTid();
+    return false;
+}
+
+function addFlow() {
+    location.href = 'flow.aspx?tid=' + curTid();
+    return false;
+}
+
+/* Called when the new-form panel and the power box load: the panel's markup holds nothing to set up, and the power box's
+   choices (full power, none, all, some) need no showing or hiding without the style sheet. */
+function initBuild() { }
+function setVisible() { }
