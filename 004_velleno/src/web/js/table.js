@@ -1,0 +1,59 @@
+/* table.js: the script of the records page table.aspx (missing from the first commit), in its plainest working form:
+   choosing records in the list (the grid's rows <tr rid>, a checkbox in the first cell) into the hidden field
+   curObjItemId ("rid,rid,..."), which the page's delete and batch operations read; opening, editing and deleting them. */
+
+var curRid = null; // the record clicked last
+
+/** The list's rows answer clicks (called when the buttons' area loads). */
+function initBtns() {
+    var gv = $f('gv');
+    if (!gv) return;
+    gv.onclick = function (e) {
+        var tr = e.target;
+        while (tr && tr.tagName != 'TR') tr = tr.parentNode;
+        if (!tr || !tr.getAttribute('rid')) return;
+        curRid = tr.getAttribute('rid');
+        if (e.target.type == 'checkbox') showSelected();
+    };
+}
+
+/** The checked records go into curObjItemId. */
+function showSelected() {
+    var ids = [], rows = document.querySelectorAll('#gv tr[rid]');
+    for (var i = 0; i < rows.length; i++) {
+        var cb = rows[i].querySelector('input[type=checkbox]');
+        if (cb && cb.checked) ids.push(rows[i].getAttribute('rid'));
+    }
+    $f('curObjItemId').value = ids.join(',');
+    return false;
+}
+
+function chosenRid() {
+    var rid = curRid || $f('curObjItemId').value.split(',')[0];
+    if (!rid) alert('请先选择一条记录！');
+    return rid;
+}
+
+function detail() {
+    var rid = chosenRid();
+    if (rid) location.href = 'detail.aspx?tid=' + tid + '&rid=' + rid;
+    return false;
+}
+
+function toEdit() {
+    var rid = chosenRid();
+    if (rid) location.href = 'edit.aspx?tid=' + tid + '&rid=' + rid;
+    return false;
+}
+
+/** Asks before the chosen (or all listed) records are deleted. */
+function beforeDel() {
+    showSelected();
+    var sel = $f('rbSelected');
+    if (sel && sel.checked && !$f('curObjItemId').value) { alert('请先选择要删除的记录！'); return false; }
+    return confirm(sel && !sel.checked ? '确定要删除当前所有记录吗？' : '确定要删除选中的记录吗？');
+}
+
+/* Called when the batch box and the format box load: their markup holds nothing more to set up. */
+function setBatchPop() { }
+function fmtUpdated() { }
