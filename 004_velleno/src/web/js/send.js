@@ -17,9 +17,9 @@ function setSendArg(e) {
     if (e.target && e.target.id == 'btnSend') $f('__EVENTARGUMENT').value = mutiMode ? 'true' : '';
 }
 
-/** Sent; err holds what could not be sent. */
+/** Sent; err holds the report of each way (Reminds.Send). */
 function sent(err) {
-    ShowMsgPop(err ? '发送完毕，但：' + err : '发送成功！');
+    ShowMsgPop(err || '发送成功！');
 }
 
 /** The communication of a workflow task is started: back to the task. */
