@@ -1,4 +1,5 @@
 <%@ Control Language="C#" AutoEventWireup="true" Inherits="velleno.pop" %>
+<script type="text/javascript" src="<%= ResolveUrl("~/js/comm.js") %>"></script>
 <div id="popup" runat="server" class="pop" style="display:none;">
     <asp:UpdatePanel ID="upPop" runat="server" UpdateMode="Conditional" RenderMode="Inline" OnPreRender="UpdatePanel_PreRender">
     <ContentTemplate>
