@@ -6,6 +6,7 @@ Public Class LIMS
 
   Private Sub LIMS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+    AddHandler Controls.OfType(Of MdiClient)().Single().ControlAdded, AddressOf ScreenAdded
 
     ' The main screen is shown before the backup and stock checks run.
     Dim h As New HS
@@ -155,6 +156,26 @@ Public Class LIMS
 
 
     
+  End Sub
+
+  ''' <summary>
+  ''' A screen's Load fills the tables that its grids show. Mono's grid, bound while they are filled, shows none of
+  ''' the rows, takes its new row for the user's entry (an empty record that the next save writes) and, in an
+  ''' edit-on-enter grid, misses a second fill. The grids of a screen opened here are unbound and without their new
+  ''' row while its Load runs, and get both back after it, so they show the filled rows, as on Windows.
+  ''' </summary>
+  Private Sub ScreenAdded(ByVal sender As Object, ByVal e As ControlEventArgs)
+    Dim sources As Dictionary(Of DataGridView, Object) = e.Control.Controls.OfType(Of DataGridView)().Where(Function(g) g.AllowUserToAddRows AndAlso g.DataSource IsNot Nothing).ToDictionary(Function(g) g, Function(g) g.DataSource)
+    For Each g As DataGridView In sources.Keys
+      g.AllowUserToAddRows = False
+      g.DataSource = Nothing
+    Next
+    AddHandler CType(e.Control, Form).Load, Sub()
+                                              For Each s As KeyValuePair(Of DataGridView, Object) In sources
+                                                s.Key.DataSource = s.Value
+                                                s.Key.AllowUserToAddRows = True
+                                              Next
+                                            End Sub
   End Sub
 
   Private lastActivated As Form

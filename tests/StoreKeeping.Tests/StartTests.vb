@@ -64,6 +64,22 @@ Public Class StartTests
         End Using
     End Sub
     <Fact>
+    Public Sub A_screen_shows_the_rows_its_Load_fills_and_adds_no_empty_one()
+        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
+        db.Item("Paracetamol", 10)
+        db.Item("Zinc", 4)
+        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
+            Start(lims)
+            ' Opening Balance fills its table twice in Load, in an edit-on-enter grid.
+            lims.MdiChildren.OfType(Of HS)().Single().Button8.PerformClick()
+            Dim balances As Form7 = lims.MdiChildren.OfType(Of Form7)().Single()
+            Dim rows = balances.OpeningBalance1DataGridView.Rows.Cast(Of DataGridViewRow)()
+            Assert.Equal({"Paracetamol", "Zinc"}, rows.Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("itemname").Value))
+            Assert.Null(balances.HsDataSet.GetChanges())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Each_entry_of_the_menu_opens_its_screen()
         db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
         db.Item("Paracetamol", 10)
