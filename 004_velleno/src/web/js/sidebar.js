@@ -1,0 +1,114 @@
+/* sidebar.js: the script of the side bar sidebar.aspx (missing from the first commit), in its plainest working form:
+   the start block's lists shown and hidden, the "more" lists, the search blocks (through the hidden button btnExe,
+   argument "blockid|[[value1,value2],...]"), deleting and editing blocks (btnOperaBlock), and in the layout mode
+   (sidebar.aspx?layout=) moving blocks between the preview area inMain and the candidate area inOther by a click on
+   them, saved through the buttons btnSave/btnSaveas (argument "[new name}]blocks|unused blocks"). */
+
+/** Shows or hides one of the start block's lists. */
+function toggleSub(id) {
+    var el = $f(id);
+    if (el) el.style.display = el.style.display == 'none' ? '' : 'none';
+    return false;
+}
+
+function showAdd() { return toggleSub('add'); }
+function showFav() { return toggleSub('fav'); }
+function showShortcut() { return toggleSub('shortcut'); }
+function showViews() { return toggleSub('muViews'); }
+
+/** A "more" list's choice: a favourite ("tid|rid"; tid 0: a bulletin) or baseUrl followed by the value. */
+function ddlChanged(ddl, baseUrl) {
+    var v = ddl.value;
+    if (!v) return;
+    if (baseUrl) toLoad(baseUrl + v);
+    else {
+        var p = v.split('|');
+        toLoad(p[0] > 0 ? 'detail.aspx?tid=' + p[0] + '&rid=' + p[1] : 'info.aspx?id=' + p[1]);
+    }
+    ddl.selectedIndex = 0;
+}
+
+/** The values of a search block's conditions that take input: [[value1, value2], ...]. */
+function blockInputs(blockid, btn) {
+    var blk = $f(blockid), ps = [];
+    if (!blk) return ps;
+    var lis = blk.getElementsByTagName('li');
+    for (var i = 0; i < lis.length; i++) {
+        var els = lis[i].querySelectorAll('input[type=text],select,input[type=button]');
+        if (!els.length) continue;
+        if (els[0].type == 'button') ps.push([btn && lis[i].contains(btn) ? btn.value : '', '']);
+        else ps.push([els[0].value, els.length > 1 ? els[1].value : '']);
+    }
+    return ps;
+}
+
+/** Searches with a search block's conditions (the server loads the result in the main frame). */
+function doSearch(blockid, btn) {
+    __doPostBack($f('btnExe').name, blockid + '|' + JSON.stringify(blockInputs(blockid, btn)));
+    return false;
+}
+
+/** Whether every condition of the block (a jQuery set) that takes input has its value. */
+function CondFull(conds) {
+    var els = $(conds).find('li').find('input[type=text]:first,select:first');
+    for (var i = 0; i < els.length; i++) if (!els[i].value) return false;
+    return true;
+}
+
+function delBlock(id) {
+    if (confirm('确定要删除该版块吗？')) __doPostBack($f('btnOperaBlock').name, id);
+    return false;
+}
+
+function editBlock(id) {
+    __doPostBack($f('btnOperaBlock').name, 'edit_' + id);
+    return false;
+}
+
+/* ---- the layout mode ---- */
+
+/** The ids of the blocks in an area. */
+function areaBlocks(id) {
+    var a = $f(id), ids = [];
+    if (a) for (var el = a.firstChild; el; el = el.nextSibling) if (el.nodeType == 1 && el.id) ids.push(el.id);
+    return ids;
+}
+
+/** Sets up the layout mode: a click on a block's title moves it to the other area; the save buttons post the areas. */
+function InitForLayout(layout) {
+    var main = $f('inMain'), other = $f('inOther');
+    function move(e) {
+        var el = e.target;
+        while (el && el.parentNode != main && el.parentNode != other) el = el.parentNode;
+        if (!el || !el.id || e.target.tagName == 'A' || e.target.tagName == 'INPUT' || e.target.tagName == 'SELECT') return;
+        (el.parentNode == main ? other : main).appendChild(el);
+    }
+    if (main) main.onclick = move;
+    if (other) other.onclick = move;
+    var save = $f('btnSave'), saveas = $f('btnSaveas');
+    function arrangement() { return areaBlocks('inMain').join(',') + '|' + areaBlocks('inOther').join(','); }
+    if (save) save.onclick = function () { __doPostBack(save.name, arrangement()); return false; };
+    if (saveas) saveas.onclick = function () {
+        var name = prompt('新版式的名称：', '');
+        if (name) __doPostBack(saveas.name, name + '}' + arrangement());
+        return false;
+    };
+}
+
+/** A layout was saved under a new name (base64). */
+function savedAs(name64) {
+    ShowMsgPop('已另存为版式“' + decodeURIComponent(escape(atob(name64))) + '”。');
+}
+
+/** A block was added (or edited): the server sends the page anew to show it. */
+function BlockAdded(id, isNew) {
+    location.reload();
+}
+function SearchBlockAdded(html) { location.reload(); }
+function TreeBlockAdded(html) { location.reload(); }
+
+/* Called at start-up and after the start and folder blocks post back: the trees the server renders need nothing more. */
+function InitDirs() { }
+function InitStarts() { }
+/* Called when a search block holds dates: its boxes take the date as typed. */
+function LoadDatePicker() { }
