@@ -291,3 +291,15 @@ function UpdateEditorElement(id) {
     for (var name in CKEDITOR.instances)
         if (!id || name == id) CKEDITOR.instances[name].updateElement();
 }
+
+/** Opens a choosing page made as a modal dialog (it hands its choice to window.dialogArguments.ChildValue) in a
+    window, and calls back with the choice when it is made. */
+function openDialog(url, done) {
+    var w = window.open(url, '_blank', 'width=420,height=520,resizable=yes,scrollbars=yes'), args = {};
+    Object.defineProperty(args, 'ChildValue', { set: function (v) { w.close(); done(v); } });
+    var t = setInterval(function () {
+        if (w.closed) return clearInterval(t);
+        try { if (w.document.readyState == 'complete' && !w.dialogArguments) w.dialogArguments = args; } catch (e) { }
+    }, 200);
+    return false;
+}
