@@ -438,6 +438,7 @@ namespace velleno
                     order.ID = (string)orderReader["ID"];
                     // These direct casts throw if a column is NULL; only PriceUnit and the blob
                     // columns tolerate NULL here.
+                    order.SumPrice = (double)orderReader["SumPrice"];
                     order.TotalPrice = (double)orderReader["TotalPrice"];
                     order.PriceUnit = orderReader["PriceUnit"].AsText();
                     order.SendWay = (string)orderReader["SendWay"];

@@ -14,6 +14,8 @@ namespace velleno.Model
         {
             OrderItems = new List<OrderItem>();
             OperaLog = new List<OrderLogItem>();
+            BusinessMent = new NameValueCollection();
+            AdminComment = "";
         }
 
         public string ID { get; set; }

@@ -13,6 +13,7 @@ namespace velleno.Model
         {
             PayWays = new Dictionary<string, string>();
             SendWays = new List<string>();
+            BusinessRules = new List<BusinessRule>();
         }
 
         /// <summary>

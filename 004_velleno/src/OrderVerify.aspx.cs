@@ -278,7 +278,7 @@ namespace velleno
 
         protected void ToCart(object sender, EventArgs e)
         {
-            Response.Redirect("Cart.aspx");
+            Response.Redirect("cart.aspx");
         }
 
         protected void rblSendWays_Changed(object sender, EventArgs e)
@@ -318,7 +318,7 @@ namespace velleno
                 ScriptManager.RegisterStartupScript(UpdatePanel1, GetType(), "ErrorPrompt", "setButtonVisible(true);alert('选择需要发票，必须填写发票抬头!');", true);
                 return;
             }
-            order.OrderStatus = OrderStatus.客户下单;
+            order.OrderStatus = OrderStatus.待审核;
             string pw = "";
             foreach (Control ctl in divPayWays.Controls)
                 if (ctl is RadioButton)
@@ -338,6 +338,7 @@ namespace velleno
             order.Submiter = Util.getUserName();
             order.SubmitTime = DateTime.Now;
             order.TotalPrice = (double)ViewState["TotalCost"];
+            order.SumPrice = cart.TotalPrice;
             order.PriceUnit = cart.PriceUnit;
             order.Zip = tbZip.Text;
             // The cart items are stamped with the new order ID and handed to the order itself, not
@@ -368,7 +369,7 @@ namespace velleno
             }
             string msg = "<p>您的订单已成功提交！</p>";
             msg += "<p>订单编号：<span class='red'>" + order.ID + "</span></p>";
-            msg += "<p>订单金额：<span class='red'>" + order.TotalPrice.ToString("F2") + order.PriceUnit + "</span>，<a href='OrderAdmin.aspx?owner=my'>查看订单</a></p>";
+            msg += "<p>订单金额：<span class='red'>" + order.TotalPrice.ToString("F2") + order.PriceUnit + "</span>，<a href='orderAdmin.aspx?owner=my'>查看订单</a></p>";
             
             ToShowMsg(msg, PromptType.Success);
         }

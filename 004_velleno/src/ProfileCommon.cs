@@ -167,6 +167,19 @@ public class ProfileCommon : ProfileBase
     /// Creates the profile for another user name; the cast only succeeds when ProfileCommon is the
     /// configured profile class.
     /// </summary>
+    /// <summary>
+    /// Saves the profile. The pages change the objects they read (the cart, the favourites) in place and then call Save,
+    /// which ASP.NET's profile counts as a change of every class-typed value that was read; Mono's saves only after a
+    /// property was set, so each such value is set again first.
+    /// </summary>
+    public override void Save()
+    {
+        foreach (System.Configuration.SettingsProperty p in Properties)
+            if (!p.PropertyType.IsPrimitive && p.PropertyType != typeof(string) && (!IsAnonymous || (bool)(p.Attributes["AllowAnonymous"] ?? true)))
+                SetPropertyValue(p.Name, GetPropertyValue(p.Name));
+        base.Save();
+    }
+
     public virtual ProfileCommon GetProfile(string username)
     {
         return ((ProfileCommon)(ProfileBase.Create(username)));

@@ -57,6 +57,7 @@ namespace velleno.web
                 if (cart.Exist(tid, rid))
                 {
                     cart.Add(tid, rid);
+                    Profile.Save();
                     Response.Write("已添加到购物车！ <a href='cart.aspx'>查看购物车</a>");
                 }
                 else
@@ -100,6 +101,7 @@ namespace velleno.web
                         }
 
                         cart.Add(tid, rid, sIden, sPrice, sPriceUnit);
+                        Profile.Save();
                         Response.Write("已添加到购物车！ <a href='cart.aspx'>查看购物车</a>");
                     }
                     else

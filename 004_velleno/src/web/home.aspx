@@ -35,8 +35,8 @@
             <a href="cart.aspx">我的购物车</a>
         </div>
         <div class="item" id="MyOrders" runat="server">
-            <a href="OrderAdmin.aspx?owner=my"><img src="images/myorders.png" alt="我的订单" /></a>
-            <a href="OrderAdmin.aspx?owner=my">我的订单</a>
+            <a href="orderAdmin.aspx?owner=my"><img src="images/myorders.png" alt="我的订单" /></a>
+            <a href="orderAdmin.aspx?owner=my">我的订单</a>
         </div>
         <div class="item" id="OrderAdmin" runat="server">
             <a href="orderAdmin.aspx"><img src="images/orderadmin.png" alt="订单管理" /></a>

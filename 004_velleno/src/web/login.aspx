@@ -47,7 +47,7 @@
         </div>
         <asp:CheckBox ID="RememberMe" runat="server" Text="下次自动登录" />
         <div class="sep"></div>
-        <div id="skip" runat="server"><asp:HyperLink ID="toOrderVerify" runat="server" NavigateUrl="~/orderVerify.aspx">我不想登录，希望直接提交订单</asp:HyperLink></div>
+        <div id="skip" runat="server"><asp:HyperLink ID="toOrderVerify" runat="server" NavigateUrl="~/OrderVerify.aspx">我不想登录，希望直接提交订单</asp:HyperLink></div>
         <div id="more" runat="server" class="more"></div>
     </ContentTemplate>
     </uc1:pop>

@@ -55,7 +55,7 @@
                 <asp:BoundField HeaderText="订单金额" DataField="TotalPrice" DataFormatString="{0:F2}" HtmlEncode="false" SortExpression="TotalPrice" HeaderStyle-Width="80px" />
                 <asp:BoundField HeaderText="下单人" DataField="Submiter" HeaderStyle-Width="72px" HeaderStyle-Wrap="false" />
                 <asp:TemplateField HeaderText="送货地址" ItemStyle-HorizontalAlign="Left">
-                    <ItemTemplate><%#: velleno.Utility.Util.TrimStr((string)velleno.Utility.Util.ToNotNull(Eval("Address"), ""), 15) %></ItemTemplate>
+                    <ItemTemplate><%# HttpUtility.HtmlEncode(velleno.Utility.Util.TrimStr((string)velleno.Utility.Util.ToNotNull(Eval("Address"), ""), 15)) %></ItemTemplate>
                 </asp:TemplateField>
                 <asp:TemplateField HeaderText="下单时间" SortExpression="SubmitTime" ItemStyle-HorizontalAlign="Center" HeaderStyle-Width="68px">
                     <ItemTemplate><span title="<%# ((DateTime)Eval("SubmitTime")).ToString() %>"><%# ((DateTime)Eval("SubmitTime")).ToString("yyyy-MM-dd") %></span></ItemTemplate>

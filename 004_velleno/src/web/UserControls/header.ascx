@@ -16,8 +16,8 @@
                 <li id="liFav" runat="server"><a href="m_page.aspx?src=dataHome.aspx%3fArea%3dfavs">我的收藏</a></li>
                 <li id="liSc" runat="server"><a href="m_page.aspx?src=dataHome.aspx%3fArea%3dshortcuts">快捷方式</a></li>
                 <li id="liCart" runat="server"><a href="m_page.aspx?src=cart.aspx">购物车</a></li>
-                <li id="liOrders" runat="server"><a href="m_page.aspx?src=OrderAdmin.aspx%3fowner%3dmy">我的订单</a></li>
-                <li id="liOrderAdmin" runat="server"><a href="m_page.aspx?src=OrderAdmin.aspx">订单管理</a></li>
+                <li id="liOrders" runat="server"><a href="m_page.aspx?src=orderAdmin.aspx%3fowner%3dmy">我的订单</a></li>
+                <li id="liOrderAdmin" runat="server"><a href="m_page.aspx?src=orderAdmin.aspx">订单管理</a></li>
                 <li id="liAdmin" runat="server"><a href="adminHome.aspx">系统管理</a></li>
                 <li id="liUsers" runat="server"><a href="m_page.aspx?src=users.aspx">用户管理</a></li>
             </ul>
