@@ -126,7 +126,7 @@
                         <li title="勾选后，将可以控制用户的目录操作权限（创建、删除等）"><asp:CheckBox ID="cbEnDirPower" runat="server" Text="启用目录权限控制" /></li>
                         <li title="勾选以启用电子商务功能，从而允许用户选购商品并提交订单">
                         <asp:CheckBox ID="eShop" runat="server" Text="启用电子商务功能" />
-                            <asp:HyperLink ID="toEShopSetting" runat="server" NavigateUrl="~/eshopsetting.aspx">电子商务选项设置</asp:HyperLink>
+                            <asp:HyperLink ID="toEShopSetting" runat="server" NavigateUrl="~/eShopSetting.aspx">电子商务选项设置</asp:HyperLink>
                         </li>
                         <li><asp:CheckBox ID="cbMsg" runat="server" Text="启用系统内部消息功能" /></li>
                         <li><asp:CheckBox ID="cbWeixin" runat="server" Text="启用微信功能" />
