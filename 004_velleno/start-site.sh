@@ -14,7 +14,11 @@ SQLSERVER=$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe
 stop() {
     [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c 004_velleno/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
     for p in fastcgi sqlserver; do
-        if [ -f "$RUN/$p.pid" ]; then kill "$(cat "$RUN/$p.pid")" 2>/dev/null || true; rm -f "$RUN/$p.pid"; fi
+        if [ -f "$RUN/$p.pid" ]; then
+            pid=$(cat "$RUN/$p.pid"); kill "$pid" 2>/dev/null || true; rm -f "$RUN/$p.pid"
+            # gone before its port is taken again
+            for i in $(seq 1 50); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
+        fi
     done
 }
 

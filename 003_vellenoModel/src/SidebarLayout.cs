@@ -13,6 +13,7 @@ namespace velleno.Model
         {
             BlockIds = new List<string>();
             UnusedBlockIds = new List<string>();
+            CustomBlocks = new List<CustomBlock>();
         }
 
         public string Name { get; set; }
