@@ -192,6 +192,31 @@
                 </asp:UpdatePanel>
                 </ContentTemplate>
             </atk:TabPanel>
+
+            <atk:TabPanel ID="tabapi" runat="server" HeaderText="API接口">
+                <ContentTemplate>
+                    <ul style="margin-top:1em">
+                        <li><asp:CheckBox ID="cbApi" runat="server" Text="启用API接口" /></li>
+                        <li title="签发访问令牌所用的密钥，留空则随机生成">令牌密钥：<asp:TextBox ID="tbApiSecret" runat="server" Width="200px" /></li>
+                        <li title="客户端计算请求签名所用的密钥">签名密钥：<asp:TextBox ID="tbApiKey" runat="server" Width="200px" /></li>
+                        <li title="允许跨域调用API的域名（以逗号分隔，*表示所有域名）">允许的域名：<asp:TextBox ID="tbApiDomains" runat="server" Width="300px" /></li>
+                        <li title="允许调用API的角色（以逗号分隔）">允许的角色：<asp:TextBox ID="tbApiRoles" runat="server" Width="300px" /></li>
+                    </ul>
+                </ContentTemplate>
+            </atk:TabPanel>
+
+            <atk:TabPanel ID="tabai" runat="server" HeaderText="AI">
+                <ContentTemplate>
+                    <ul style="margin-top:1em">
+                        <li><asp:CheckBox ID="cbAi" runat="server" Text="启用AI功能" /></li>
+                        <li>应用名称：<asp:TextBox ID="tbAiName" runat="server" Width="200px" /></li>
+                        <li>接口类型：<asp:DropDownList ID="ddlAiType" runat="server" /></li>
+                        <li>接口地址：<asp:TextBox ID="tbAiEndpoint" runat="server" Width="300px" /></li>
+                        <li>API&nbsp;Key：<asp:TextBox ID="tbAiKey" runat="server" Width="300px" /></li>
+                        <li>模型名称：<asp:TextBox ID="tbAiModel" runat="server" Width="200px" /></li>
+                    </ul>
+                </ContentTemplate>
+            </atk:TabPanel>
         </atk:TabContainer>
         <asp:UpdatePanel ID="up4" runat="server" ChildrenAsTriggers="true" UpdateMode="Conditional" RenderMode="Inline">
         <ContentTemplate>

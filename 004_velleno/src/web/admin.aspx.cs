@@ -104,6 +104,18 @@ namespace velleno.web {
 		protected Button btnDelAdjust;
 		protected pop days;
 		protected HtmlForm form1;
+		protected AjaxControlToolkit.TabContainer tabs;
+		protected CheckBox cbApi;
+		protected TextBox tbApiSecret;
+		protected TextBox tbApiKey;
+		protected TextBox tbApiDomains;
+		protected TextBox tbApiRoles;
+		protected CheckBox cbAi;
+		protected TextBox tbAiName;
+		protected DropDownList ddlAiType;
+		protected TextBox tbAiEndpoint;
+		protected TextBox tbAiKey;
+		protected TextBox tbAiModel;
 
 		protected void Page_Load( object sender, EventArgs e ) {
 			if ( !IsPostBack ) {
@@ -112,6 +124,10 @@ namespace velleno.web {
 				}
 				initEditControls();
 				forWorkflow.ContentTemplateContainer.Visible = Sys.WorkFlow.Enabled;
+				Control target = FindControl( "tab" + Request.QueryString[ "target" ] );
+				if ( target != null ) {
+					tabs.ActiveTabIndex = tabs.Controls.IndexOf( target );
+				}
 			} 
 			else {
 				BindLinks();
@@ -295,6 +311,12 @@ namespace velleno.web {
 			}
 			#endregion
 
+			v.Api = new Api { Enabled = cbApi.Checked, Secret = tbApiSecret.Text.Trim().NoneAs( Util.RanCode( 12 ) ), Key = tbApiKey.Text.Trim(), AllowDomains = tbApiDomains.Text.Trim(), AllowRoles = tbApiRoles.Text.Trim() };
+			AiApp aiApp = null;
+			if ( cbAi.Checked ) {
+				aiApp = new AiApp( tbAiName.Text.Trim(), (AiType)Enum.Parse( typeof( AiType ), ddlAiType.SelectedValue ), tbAiEndpoint.Text.Trim(), tbAiKey.Text.Trim(), tbAiModel.Text.Trim() );
+			}
+
 			bool needUpdateTemplet = !Sys.WorkFlow.Enabled.Equals( v.WorkFlow.Enabled );
 
 			lock ( objLock ) {
@@ -344,7 +366,23 @@ namespace velleno.web {
 				Sys.EnFavorites = v.EnFavorites;
 				Sys.PhotoLimit = v.PhotoLimit;
 				Sys.Introduction = v.Introduction;
+				Sys.Api = v.Api;
 				Sys.Save();
+
+				Sys.Ai.Enabled = cbAi.Checked;
+				if ( aiApp != null ) {
+					AiApp app = Sys.Ai.getApp( null );
+					if ( app == null ) {
+						Sys.Ai.Apps[ aiApp.ID ] = app = aiApp;
+						Sys.Ai.DefaultApp = aiApp.ID;
+					}
+					app.Name = aiApp.Name;
+					app.ModelType = aiApp.ModelType;
+					app.Endpoint = aiApp.Endpoint;
+					app.ApiKey = aiApp.ApiKey;
+					app.Model = aiApp.Model;
+				}
+				Sys.Ai.Save();
 
 				if ( changeAnonymous ) {
 					Configuration cfg = WebConfigurationManager.OpenWebConfiguration( "~" );
@@ -506,6 +544,24 @@ namespace velleno.web {
 
 			authInfo.Visible = cbNeedAuth.Checked;
 			#endregion
+
+			cbApi.Checked = Sys.Api.Enabled;
+			tbApiSecret.Text = Sys.Api.Secret;
+			tbApiKey.Text = Sys.Api.Key;
+			tbApiDomains.Text = Sys.Api.AllowDomains;
+			tbApiRoles.Text = Sys.Api.AllowRoles;
+
+			cbAi.Checked = Sys.Ai.Enabled;
+			ddlAiType.DataSource = Enum.GetNames( typeof( AiType ) );
+			ddlAiType.DataBind();
+			AiApp aiApp = Sys.Ai.getApp( null );
+			if ( aiApp != null ) {
+				tbAiName.Text = aiApp.Name;
+				ddlAiType.SelectedValue = aiApp.ModelType.ToString();
+				tbAiEndpoint.Text = aiApp.Endpoint;
+				tbAiKey.Text = aiApp.ApiKey;
+				tbAiModel.Text = aiApp.Model;
+			}
 		}
 
 		protected void cbNeedAuth_changed( object sender, EventArgs e ) {
