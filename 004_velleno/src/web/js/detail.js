@@ -1,0 +1,246 @@
+/* detail.js: the script of the record page detail.aspx (missing from the first commit), in its plainest working form.
+   The page's hidden buttons take their argument in __EVENTARGUMENT: btnOpera (DoOpera: an operation's id,
+   "showDocTemplates", "export_<template>", "delete_<tid>,<rid>", "generate_<tid>,<rid>_<dest tid>"), btnShow (a task's
+   id), btnDelMent (a comment's id, 0: all), btnMentPage (curPageIndex); the flow's buttons (ProcessTask) take the
+   button's id, the progress box (ReportPercent) the percent. Page methods: getHistory, getCommList, CheckPassword. */
+
+var tid = +(/[?&]tid=(\d+)/i.exec(location.search) || [0, 0])[1],
+    rid = +(/[?&]rid=(\d+)/i.exec(location.search) || [0, 0])[1];
+
+function arg(target, value) {
+    __doPostBack(target, value == null ? '' : '' + value);
+    return false;
+}
+
+/* ---- the record ---- */
+
+/** Back to where the record was opened from. */
+function MarkAndBack() {
+    return back();
+}
+
+/** The record's layouts menu, or the layout designer when there is none. */
+function showLayouts() {
+    var m = $f('layouts');
+    if (!m) return toLayout();
+    m.style.display = m.style.display == 'block' ? 'none' : 'block';
+    return false;
+}
+
+function toLayout() {
+    location.href = 'detailLayout.aspx?tid=' + tid;
+    return false;
+}
+
+/** Export: the form's document templates (each exports the record through it). */
+function toExport() {
+    return ShowPop('tsm_popup');
+}
+
+function exportDocs(id) {
+    HideDialog('tsm_popup');
+    return arg('btnOpera', 'export_' + id.replace(/^.*tsm_/, ''));
+}
+
+function showDocTemplates() {
+    return arg('btnOpera', 'showDocTemplates');
+}
+
+/** A custom operation's button (its attribute confirm: the question asked first). */
+function doOpera(btn, id) {
+    var q = btn.getAttribute('confirm');
+    if (q && !confirm(q)) return false;
+    return arg('btnOpera', id);
+}
+
+function OperaComplete() {
+    location.reload();
+}
+
+/** Records of another form generated from this one. */
+function generate(dest) {
+    return arg('btnOpera', 'generate_' + tid + ',' + rid + '_' + dest);
+}
+
+function generated(html, deleted, selfDest) {
+    ShowMsgPop(html);
+    if (deleted && !selfDest) setTimeout(back, 3000);
+}
+
+/** Deletes the record with its flow. */
+function delFlow() {
+    if (confirm('确定要删除该记录及其流程吗？')) arg('btnOpera', 'delete_' + tid + ',' + rid);
+}
+
+/** A record was deleted: this one (back), or a sub-form's row. */
+function rowDeleted(t, r) {
+    if (t == tid && r == rid) { winalert('删除成功！'); return back(); }
+    var row = document.querySelector('tr[rid="' + r + '"]');
+    if (row) row.parentNode.removeChild(row);
+}
+
+function RowDeleted(r) {
+    rowDeleted(0, r);
+}
+
+/* The field box p: its text goes in the field before Save; after Save the field shows its new value. */
+function updateEditor() {
+    UpdateEditorElement();
+}
+
+function update(fid, r, b64) {
+    HideDialog('p_popup');
+    var el = document.querySelector((r ? '[rid="' + r + '"] ' : '') + '[fid="' + fid + '"]');
+    if (!el) return location.reload();
+    var bin = atob(b64), bytes = [];
+    for (var i = 0; i < bin.length; i++) bytes.push('%' + ('0' + bin.charCodeAt(i).toString(16)).slice(-2));
+    el.innerHTML = decodeURIComponent(bytes.join(''));
+}
+
+function reloadPage(fid) {
+    location.reload();
+}
+
+/** A protected record: its password (or the named field's value) through CheckPassword. */
+function chkPassword(msg, parm) {
+    var pwd = prompt(msg, '');
+    if (pwd == null) return back();
+    PageMethods.CheckPassword(pwd, parm, function (ans) {
+        if (ans) { alert(ans); chkPassword(msg, parm); }
+        else location.reload();
+    });
+}
+
+/* ---- the flow ---- */
+
+function viewFlow() {
+    return toPopup('flow.aspx?tid=' + tid + '&rid=' + rid);
+}
+
+function showTask(id) {
+    return arg('btnShow', id);
+}
+
+function getHistory(code) {
+    PageMethods.getHistory(code, function (html) { ShowMsgPop(html, '历史'); });
+    return false;
+}
+
+function showBack() {
+    return ShowPop('backto_popup');
+}
+
+function showTransfer() {
+    return ShowPop('tfer_popup');
+}
+
+/** The progress box: the percent reported (0-100). */
+function showPercent() {
+    var box = document.querySelector('#prog_popup .progress'), now = $f('btnPercent').getAttribute('percent') || 0;
+    if (box && !$f('tbPercent')) box.innerHTML = '进度：<input id="tbPercent" type="number" min="0" max="100" style="width:60px" value="' + now + '" />%';
+    return ShowPop('prog_popup');
+}
+
+function toggleFlowBtns() { } // the server renders the buttons the task allows
+
+function backSuccessed() {
+    TaskProcessed('to.htm?trans.aspx', '已退回！三秒后转到待办事项。');
+}
+
+/** The task is done: the message, then the next page after three seconds. */
+function TaskProcessed(url, msg) {
+    ShowMsgPop(msg);
+    setTimeout(function () { location.href = url; }, 3000);
+}
+
+function updateComms() {
+    PageMethods.getCommList(taskId, function (html) { $f('talk_commlist').innerHTML = html; $f('talk_tbTalk').value = ''; });
+}
+
+function commEnded() {
+    location.reload();
+}
+
+/* ---- comments (tables rid=<id> in divMent; the comment edited in editId) ---- */
+
+function mentOf(el) {
+    while (el && el.tagName != 'TABLE') el = el.parentNode;
+    return el;
+}
+
+function mentText(t) {
+    var b = t.querySelector('.inbubble') || t.querySelector('td.con');
+    return b ? b.innerHTML : '';
+}
+
+function mentAuthor(t) {
+    var a = t.querySelector('tr.attr a, tr.attr b');
+    return a ? (a.textContent || a.innerText) : '';
+}
+
+function writeMent(text) {
+    var tb = $f('ckMent');
+    tb.value = text;
+    tb.focus();
+    return false;
+}
+
+function reply(el) {
+    return writeMent('回复 ' + mentAuthor(mentOf(el)) + '：\n');
+}
+
+function quote(el) {
+    var t = mentOf(el);
+    return writeMent('<blockquote>' + mentAuthor(t) + '：' + mentText(t) + '</blockquote>\n');
+}
+
+function edit(el) {
+    var t = mentOf(el);
+    $f('editId').value = t.getAttribute('rid');
+    return writeMent(mentText(t));
+}
+
+function del(el) {
+    return delComment(mentOf(el).getAttribute('rid'));
+}
+
+function delComment(id) {
+    if (confirm(id == 0 ? '确定要删除全部评论吗？' : '确定要删除这条评论吗？')) arg('btnDelMent', id);
+    return false;
+}
+
+function toPage(i) {
+    $f('curPageIndex').value = i;
+    return arg('btnMentPage');
+}
+
+function hideLoading() { }
+
+function SaveOkPrompt(type) {
+    $f('editId').value = '';
+    $f('ckMent').value = '';
+    ShowMsgPop(type == 'edit' ? '评论已修改！' : '评论已发表！');
+}
+
+/* The buttons that hand an argument to the server, once the page is loaded. */
+(function () {
+    function init() {
+        var ids = ['btnPass', 'btnReject', 'btnComplete'];
+        for (var i = 0; i < ids.length; i++) if ($f(ids[i])) $f(ids[i]).onclick = function () {
+            window.taskAction = this.id;
+            $f('__EVENTARGUMENT').value = this.id;
+        };
+        // the next step's box answers for the action chosen
+        if ($f('au_btnOK')) $f('au_btnOK').onclick = function () { $f('__EVENTARGUMENT').value = window.taskAction || ''; };
+        if ($f('prog_btnOK')) $f('prog_btnOK').onclick = function () {
+            var v = +($f('tbPercent') || {}).value;
+            if (!(v >= 0 && v <= 100)) { alert('请输入0到100之间的数字！'); return false; }
+            $f('__EVENTARGUMENT').value = v;
+        };
+        if ($f('btnMent')) $f('btnMent').onclick = function () {
+            UpdateEditorElement();
+            if (!$f('ckMent').value.replace(/\s/g, '')) { alert('必须输入评论内容！'); return false; }
+        };
+    }
+    if (window.addEventListener) window.addEventListener('load', init);
+})();
