@@ -1,0 +1,334 @@
+/* rows.js: the script of the records entry page (edit.aspx / rows.aspx, markup rows.inc; missing from the first commit),
+   in its plainest working form. The server renders the grid into <tbody id="tbody">: a head row (th[fid]) and data rows
+   <tr class="dr" [rid]> whose cells <td fid dt [val] [disabled]> hold a field's value as text in "val". A click on a cell
+   edits that text in an input. The save buttons post, in __EVENTARGUMENT, the rows as a JSON array of objects
+   { "ID": rid (loaded records only), "<fid>": value or null, ... }, which rows.Save parses as Dictionary<string,object>[];
+   its answer comes back as Saved(ok, buttonId, msg, cache) or showErr(msg). */
+
+var dirty = false, saving = false, blankRow = null, editing = null;
+
+function tbodyEl() { return $f('tbody'); }
+
+/** The data rows (tr.dr) of the grid. */
+function dataRows() {
+    var tb = tbodyEl();
+    return tb ? tb.querySelectorAll('tr.dr') : [];
+}
+
+function pageArg(name) {
+    var m = new RegExp('[?&]' + name + '=([^&#]*)', 'i').exec(location.search);
+    return m ? decodeURIComponent(m[1].replace(/\+/g, ' ')) : '';
+}
+
+/** Renumbers the rows' first cells. */
+function renumber() {
+    var rows = dataRows();
+    for (var i = 0; i < rows.length; i++) rows[i].cells[0].innerHTML = String(i + 1);
+}
+
+/* ---- editing a cell ---- */
+
+/** Puts the input's text back into its cell (attribute val and the shown text). */
+function endEdit() {
+    if (!editing) return;
+    var td = editing.parentNode, v = editing.value;
+    editing = null;
+    if (!td) return;
+    if ((td.getAttribute('val') || '') != v) dirty = true;
+    if (v === '') td.removeAttribute('val'); else td.setAttribute('val', v);
+    td.textContent = v;
+}
+
+function beginEdit(td) {
+    if (!td || td.getAttribute('disabled') || editing && editing.parentNode == td) return;
+    endEdit();
+    var input = document.createElement('input');
+    input.type = 'text';
+    input.value = td.getAttribute('val') || '';
+    input.style.width = '95%';
+    input.onblur = endEdit;
+    input.onkeydown = function (e) { if (e.keyCode == 13) { endEdit(); return false; } };
+    td.innerHTML = '';
+    td.appendChild(input);
+    editing = input;
+    input.focus();
+}
+
+function gridClick(e) {
+    var td = e.target;
+    while (td && td.tagName != 'TD' && td.tagName != 'TH') td = td.parentNode;
+    if (!td || td.tagName != 'TD') return;
+    if (td.className == 'deltd') {
+        var tr = td.parentNode;
+        tr.parentNode.removeChild(tr);
+        dirty = true;
+        if (dataRows().length == 0) addRows(1);
+        renumber();
+    }
+    else if (td.getAttribute('fid')) beginEdit(td);
+}
+
+/* ---- the rows ---- */
+
+function newRow() {
+    return blankRow ? blankRow.cloneNode(true) : null;
+}
+
+/** Adds n (or the page's default number of) empty rows at the end. */
+function addRows(n) {
+    var tb = tbodyEl();
+    if (!tb || !blankRow) return false;
+    n = n || window.defaultRows || 1;
+    for (var i = 0; i < n; i++) tb.appendChild(newRow());
+    renumber();
+    return false;
+}
+
+function selectedRows() {
+    var rows = dataRows(), r = [];
+    for (var i = 0; i < rows.length; i++) if (/\bsel\b/.test(rows[i].className)) r.push(rows[i]);
+    return r;
+}
+
+/** A click on a row's number selects it (with Ctrl, adds to the selection). */
+function selectRow(cell, e) {
+    var tr = cell.parentNode, on = !/\bsel\b/.test(tr.className);
+    if (!(e && (e.ctrlKey || e.shiftKey))) {
+        var rows = selectedRows();
+        for (var i = 0; i < rows.length; i++) rows[i].className = rows[i].className.replace(/\s*\bsel\b/g, '');
+    }
+    tr.className = tr.className.replace(/\s*\bsel\b/g, '') + (on ? ' sel' : '');
+    tr.style.background = on ? '#dde8ff' : '';
+    if (!on) tr.style.background = '';
+}
+
+function selectAllRows() {
+    var rows = dataRows(), all = selectedRows().length < rows.length;
+    for (var i = 0; i < rows.length; i++) {
+        rows[i].className = rows[i].className.replace(/\s*\bsel\b/g, '') + (all ? ' sel' : '');
+        rows[i].style.background = all ? '#dde8ff' : '';
+    }
+}
+
+/** Inserts an empty row before the first selected row (or at the end). */
+function insertRow() {
+    var sel = selectedRows(), tb = tbodyEl();
+    if (!tb || !blankRow) return false;
+    if (sel.length) tb.insertBefore(newRow(), sel[0]); else tb.appendChild(newRow());
+    renumber();
+    return false;
+}
+
+function delRows() {
+    var sel = selectedRows();
+    if (!sel.length) { alert('请先点击行号选择要删除的行！'); return false; }
+    for (var i = 0; i < sel.length; i++) sel[i].parentNode.removeChild(sel[i]);
+    dirty = true;
+    if (dataRows().length == 0) addRows(1);
+    renumber();
+    return false;
+}
+
+/* Cutting: in this plain form the selected rows are taken away, as by delRows (no clipboard to paste them). */
+function cutRows() { return delRows(); }
+
+/** Copies the values of the first selected row (or the first row) into the empty cells of the rows below it. */
+function fillDown() {
+    endEdit();
+    var rows = dataRows(), sel = selectedRows(), src = sel.length ? sel[0] : rows[0], below = false;
+    if (!src) return false;
+    for (var i = 0; i < rows.length; i++) {
+        if (rows[i] == src) { below = true; continue; }
+        if (!below) continue;
+        var cells = src.querySelectorAll('td[fid]');
+        for (var j = 0; j < cells.length; j++) {
+            var v = cells[j].getAttribute('val'), td = rows[i].querySelector('td[fid="' + cells[j].getAttribute('fid') + '"]');
+            if (v && td && !td.getAttribute('disabled') && !td.getAttribute('val')) {
+                td.setAttribute('val', v); td.innerHTML = cells[j].innerHTML; dirty = true;
+            }
+        }
+    }
+    return false;
+}
+
+/* ---- saving ---- */
+
+/** The rows as rows.Save reads them: loaded records carry "ID"; rows left wholly empty are left out. */
+function collectRows() {
+    var rows = dataRows(), list = [];
+    for (var i = 0; i < rows.length; i++) {
+        var tr = rows[i], o = {}, any = false, rid = tr.getAttribute('rid');
+        var cells = tr.querySelectorAll('td[fid]');
+        for (var j = 0; j < cells.length; j++) {
+            var td = cells[j];
+            if (td.getAttribute('disabled')) continue;
+            var v = td.getAttribute('val');
+            if (v === null || v === '') o[td.getAttribute('fid')] = null;
+            else { o[td.getAttribute('fid')] = v; if (!blankRow || !isDefault(td, v)) any = true; }
+        }
+        // fields carried by generated rows but not shown (var hidefids, attributes f<fid>)
+        if (window.hidefids) for (var k = 0; k < hidefids.length; k++) {
+            var hv = tr.getAttribute('f' + hidefids[k]);
+            if (hv !== null) o[String(hidefids[k])] = hv;
+        }
+        if (rid) { o.ID = rid; any = true; }
+        if (any) list.push(o);
+    }
+    return list;
+}
+
+/** Whether the cell's value is only the default value of the empty row. */
+function isDefault(td, v) {
+    var b = blankRow.querySelector('td[fid="' + td.getAttribute('fid') + '"]');
+    return b != null && b.getAttribute('val') === v;
+}
+
+/** Checks the required columns (th[required]) of the rows to be saved. */
+function checkRequired(list) {
+    var ths = tbodyEl().querySelectorAll('th[required][fid]');
+    for (var i = 0; i < list.length; i++)
+        for (var j = 0; j < ths.length; j++) {
+            var fid = ths[j].getAttribute('fid');
+            if (!ths[j].getAttribute('disabled') && fid in list[i] && (list[i][fid] === null || list[i][fid] === '')) {
+                alert('第' + (i + 1) + '行的“' + ths[j].textContent.replace(/\*$/, '') + '”不能为空！');
+                return false;
+            }
+        }
+    return true;
+}
+
+function argField() {
+    var a = document.getElementsByName('__EVENTARGUMENT')[0];
+    if (!a) {
+        a = document.createElement('input');
+        a.type = 'hidden'; a.name = a.id = '__EVENTARGUMENT';
+        $f('form1').appendChild(a);
+    }
+    return a;
+}
+
+/** The save buttons: the rows into __EVENTARGUMENT, then the button posts (rows.Save). */
+function toSave(btn) {
+    if (saving) return false;
+    endEdit();
+    var list = collectRows();
+    if (list.length == 0 && !window.editMode) { alert('请先填写要保存的数据！'); return false; }
+    if (!checkRequired(list)) return false;
+    argField().value = JSON.stringify(list);
+    saving = true;
+    return true;
+}
+
+/** The server's answer to saving: ok, the button's ID, a message, whether the saved records were cached for the table. */
+function Saved(ok, id, msg, cache) {
+    saving = false;
+    if (!ok) { ShowMsgPop(msg || '未保存任何数据！'); return; }
+    dirty = false;
+    var tid = pageArg('tid');
+    if (id == 'btnSave_Back') {
+        if (history.length > 1 && document.referrer) history.go(-1);
+        else location.href = 'table.aspx?tid=' + tid;
+    }
+    else if (id == 'btnSave_New') location.href = location.href.replace(/[?&]rid=\d+/, '');
+    else {
+        // the new rows are saved: emptied, so that saving again does not add them twice
+        if (!window.editMode) clearNewRows();
+        ShowMsgPop((msg ? msg + '<br />' : '') + '已保存！<a href="table.aspx?tid=' + enc(tid) + '">查看记录</a>');
+    }
+}
+
+/** Empties the rows that are not loaded records (and the row that new rows are copied from). */
+function clearNewRows() {
+    var rows = [].slice.call(dataRows());
+    if (blankRow) rows.push(blankRow);
+    for (var i = 0; i < rows.length; i++) {
+        if (rows[i].getAttribute('rid')) continue;
+        var cs = rows[i].querySelectorAll('td[fid]');
+        for (var j = 0; j < cs.length; j++) if (!cs[j].getAttribute('disabled')) { cs[j].removeAttribute('val'); cs[j].innerHTML = ''; }
+    }
+}
+
+function showErr(msg) {
+    saving = false;
+    ShowMsgPop(msg, '错误');
+}
+
+function beforeLeave() {
+    if (dirty && !saving) return '填写的数据尚未保存，确定要离开吗？';
+}
+
+/* ---- choosing records of another form (pop "ff"), import, scanning ---- */
+
+function getRecords() { return ShowPop('ff_popup') || ShowPop('ff'); }
+
+/** The pop's OK: the checked source records become new rows (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
+function selectValues() {
+    var cbs = document.querySelectorAll('#valList input[type=checkbox]'), rids = [];
+    for (var i = 0; i < cbs.length; i++) if (cbs[i].checked && cbs[i].value) rids.push(cbs[i].value);
+    if (!rids.length) { alert('请先选择数据！'); return false; }
+    var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];
+    for (var j = 0; j < ths.length; j++) fids.push(ths[j].getAttribute('fid'));
+    var dd = document.querySelector('select[id$=ddlTemplets]');
+    argField().value = (dd ? dd.value : '') + ':' + rids.join(',') + ':' + fids.join(',');
+    var b = document.querySelector('input[id$=btnLoad]');
+    if (b) b.click();
+    return false;
+}
+
+/** The rows made by LoadOrImport came in with the panel: numbered again (the sheet's numbers are shown by the server). */
+function appendSelected(maxOrderBy, sourceCount, errOrderBy) {
+    HideDialog('ff_popup');
+    initGrid();
+    renumber();
+    dirty = true;
+    if (errOrderBy > 0) ShowMsgPop('第' + errOrderBy + '行的数据有误，请检查！');
+}
+
+/* Generated rows (bybuild): nothing to ask here; saving them is the user's choice. */
+function ignoreBuild(tid) { dirty = true; }
+
+/* The scanning settings (window.myscan) are only held; scanning by camera is not part of this plain form. */
+function UpdateColIndex() { }
+function initScan() { }
+function startScan() { return ShowPop('scan_popup') || ShowPop('scan'); }
+
+/* Layouts of the page: the menu "layouts" is filled by the server; nothing more to show. */
+function showLayouts() {
+    var l = $f('layouts');
+    if (l) l.style.display = l.style.display == 'block' ? '' : 'block';
+    return false;
+}
+
+/* ---- start-up ---- */
+
+function initGrid() {
+    var tb = tbodyEl();
+    if (!tb) return;
+    tb.onclick = gridClick;
+    if (!blankRow) {
+        var first = tb.querySelector('tr.dr:not([rid])');
+        if (first) { blankRow = first.cloneNode(true); blankRow.className = 'dr'; }
+        if (!blankRow && (first = tb.querySelector('tr.dr'))) {
+            blankRow = first.cloneNode(true);
+            blankRow.removeAttribute('rid');
+            var cs = blankRow.querySelectorAll('td[fid]');
+            for (var i = 0; i < cs.length; i++) { cs[i].removeAttribute('val'); cs[i].innerHTML = ''; }
+        }
+    }
+}
+
+(function () {
+    function start() {
+        document.body.className = (document.body.className || '').replace(/\bwaiting\b/, '');
+        initGrid();
+        var tb = tbodyEl();
+        if (!tb) return;
+        // the template row is followed by the loaded records: editing them, it goes; otherwise the default count
+        var rows = dataRows();
+        if (window.editMode && rows.length > 1 && !rows[0].getAttribute('rid')) rows[0].parentNode.removeChild(rows[0]);
+        else if (!window.editMode && rows.length < (window.defaultRows || 1)) addRows((window.defaultRows || 1) - rows.length);
+        renumber();
+    }
+    if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', start);
+    else start();
+})();
