@@ -5,14 +5,16 @@
 # and nginx in front of it. Build first (dotnet build VELLENO.sln). Runtime files go to run/site/.
 #   004_velleno/start-site.sh          start (the servers keep running in the background)
 #   004_velleno/start-site.sh stop     stop what this script started
+# SITE_PORT, FASTCGI_PORT and BOOKING_SQL_PORT (8080, 9000, 1433) run a second copy beside the first.
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 SITE=$ROOT/004_velleno/src/web
 RUN=$ROOT/run/site
 SQLSERVER=$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe
+SITE_PORT=${SITE_PORT:-8080}; FASTCGI_PORT=${FASTCGI_PORT:-9000}; BOOKING_SQL_PORT=${BOOKING_SQL_PORT:-1433}
 
 stop() {
-    [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c 004_velleno/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
+    [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
     for p in fastcgi sqlserver; do
         if [ -f "$RUN/$p.pid" ]; then
             pid=$(cat "$RUN/$p.pid"); kill "$pid" 2>/dev/null || true; rm -f "$RUN/$p.pid"
@@ -40,18 +42,19 @@ mono "$SITE/bin/Jet.exe" "$SITE/App_Data/velleno.mdb" "$SITE/App_Data/velleno.ac
 mono "$SITE/bin/Jet.exe" "$SITE/App_Data/ASPNetDB.mdb" "$SITE/App_Data/ASPNetDB.sql"
 
 # the booking service's database on the SQL Server stand-in, unless a server already answers on 1433
-if ! listening 1433; then
-    nohup mono "$SQLSERVER" --data "$RUN/sqlserver" --port 1433 --browser-port 0 \
+if ! listening $BOOKING_SQL_PORT; then
+    nohup mono "$SQLSERVER" --data "$RUN/sqlserver" --port $BOOKING_SQL_PORT --browser-port 0 \
         --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
     echo $! > "$RUN/sqlserver.pid"
     for i in $(seq 1 60); do grep -q "listening" "$RUN/sqlserver.log" && break; sleep 0.5; done
 fi
 
 cd "$SITE"
-MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:9000 \
+MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:$FASTCGI_PORT \
     --logfile="$RUN/fastcgi.log" --loglevels=Standard > "$RUN/fastcgi.out" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 cd "$ROOT"
-nginx -p "$ROOT/" -c 004_velleno/site.nginx.conf -e run/site/nginx-error.log
-for i in $(seq 1 60); do listening 9000 && break; sleep 0.5; done
-echo "site: http://127.0.0.1:8080/login.aspx (booking service: http://127.0.0.1:8080/ProcessParamManager.asmx)"
+sed "s/127.0.0.1:8080/127.0.0.1:$SITE_PORT/; s/127.0.0.1:9000/127.0.0.1:$FASTCGI_PORT/" 004_velleno/site.nginx.conf > "$RUN/site.nginx.conf"
+nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log
+for i in $(seq 1 60); do listening $FASTCGI_PORT && break; sleep 0.5; done
+echo "site: http://127.0.0.1:$SITE_PORT/login.aspx (booking service: http://127.0.0.1:$SITE_PORT/ProcessParamManager.asmx)"
