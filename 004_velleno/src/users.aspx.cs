@@ -149,19 +149,16 @@ namespace velleno
 
                 tv.Nodes[0].Text = Users.getRootName();
                 // the root is selected here, not in the markup: Mono raises SelectedNodeChanged for a node selected
-                // while the tree is being built, before the page's other controls exist
-                tv.Nodes[0].Selected = true;
-
+                // while the tree is being built, before the page's other controls exist. Only one node is selected:
+                // each selection shows its unit, and the first shown unit's curUnitId is the one the browser keeps
                 string keyUnitId = Request["unitid"];
-                if (keyUnitId != null)
+                TreeNode node = keyUnitId != null ? FindByValue(keyUnitId) : null;
+                if (node != null)
                 {
-                    TreeNode node = FindByValue(keyUnitId);
-                    if (node != null)
-                    {
-                        node.Selected = true;
-                        ExpandParent(node);
-                    }
+                    node.Selected = true;
+                    ExpandParent(node);
                 }
+                else tv.Nodes[0].Selected = true;
 
                 ShowUnit(null, null);
 
