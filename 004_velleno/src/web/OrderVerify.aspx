@@ -74,7 +74,7 @@ function setButtonVisible(visible)
                 
                 <div class="footBtnArea">
                     <div id="submiting" class="gray hide">正在提交，请稍候…</div>
-                    <asp:Button ID="btnSubmit" runat="server" CssClass="btn" Width="120px" 
+                    <asp:Button ID="btnSubmit" runat="server" CssClass="btn" Width="120px" UseSubmitBehavior="false" 
                         OnClientClick="setButtonVisible(false);" onclick="OrderSubmit" Text="确认无误，提交订单" />
                 </div>
                 <br />

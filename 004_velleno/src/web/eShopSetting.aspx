@@ -4,6 +4,15 @@
 <html xmlns="http://www.w3.org/1999/xhtml" id="eShopSetting">
 <head runat="server">
     <title>电子商务选项设置</title>
+    <script src="js/comm.js" type="text/javascript"></script>
+    <script type="text/javascript">
+        // empties the new payment way's name and its description (a CKEditor when loaded) after it is added
+        function ClearInput(tbId, ckId) {
+            $f(tbId).value = '';
+            if (window.CKEDITOR && CKEDITOR.instances[ckId]) CKEDITOR.instances[ckId].setData('');
+            else $f(ckId).value = '';
+        }
+    </script>
 </head>
 <body>
     <form id="form1" runat="server">
