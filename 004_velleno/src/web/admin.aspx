@@ -24,6 +24,7 @@
                     <ul>
                         <li title="本公司或单位的全称或简称">单位简称：<asp:TextBox ID="orgName" runat="server" MaxLength="255" Width="200px" /></li>
                         <li title="本软件系统的自定义名称">系统名称：<asp:TextBox runat="server" ID="sysName" MaxLength="255" Width="200px" /></li>
+                        <li title="从互联网访问本系统的地址，如 https://www.example.com/ ；微信、飞书等外部平台的回调和链接以它开头">系统互联网访问地址：<asp:TextBox runat="server" ID="tbInternetUrl" MaxLength="255" Width="300px" /></li>
                         <li>数据中心自定义名称：<asp:TextBox runat="server" ID="dataCenter" Width="140px" /></li>
                         <li>根目录的自定义名称：<asp:TextBox runat="server" ID="rootDir" Width="140px" /></li>
                         <li>事务中心自定义名称：<asp:TextBox runat="server" ID="transCenter" Width="140px" /></li>

@@ -29,6 +29,7 @@ namespace velleno.web {
 		protected RadioButtonList rblLoginMode;
 		protected DropDownList ddlRoles;
 		protected TextBox transCenter;
+		protected TextBox tbInternetUrl;
 		protected CheckBoxList cblViewTask;
 		protected CheckBox cbAsDirectly;
 		protected HtmlAnchor aWorkday;
@@ -146,6 +147,11 @@ namespace velleno.web {
 				throw new Exception( "必须输入单位名称！" );
 			}
 			v.SysName = sysName.Text.Trim();
+			// the pages join paths straight onto it (InternetUrl + "userbind.aspx")
+			v.InternetUrl = tbInternetUrl.Text.Trim();
+			if ( v.InternetUrl != "" && !v.InternetUrl.EndsWith( "/" ) ) {
+				v.InternetUrl += "/";
+			}
 			v.LoginMode = (LoginMode)Enum.Parse( typeof( LoginMode ), rblLoginMode.SelectedValue );
 			v.AllowPopHelp = !cbDisPophelp.Checked;
 			v.DenyAnonymous = !cbEnAnons.Checked;
@@ -321,6 +327,7 @@ namespace velleno.web {
 
 			lock ( objLock ) {
 				Sys.SysName = v.SysName;
+				Sys.InternetUrl = v.InternetUrl;
 				Sys.OrgName = v.OrgName;
 				Sys.LoginMode = v.LoginMode;
 				Sys.AllowPopHelp = v.AllowPopHelp;
@@ -427,6 +434,7 @@ namespace velleno.web {
 		protected void initEditControls() {
 			orgName.Text = Sys.OrgName;
 			sysName.Text = Sys.SysName;
+			tbInternetUrl.Text = Sys.InternetUrl;
 			rblLoginMode.SelectedValue = Sys.LoginMode.ToString();
 			cbDisPophelp.Checked = !Sys.AllowPopHelp;
 			cbEnAnons.Checked = !Sys.DenyAnonymous;

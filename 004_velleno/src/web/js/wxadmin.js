@@ -1,0 +1,29 @@
+/* wxadmin.js: the script of the WeChat settings page wxadmin.aspx (missing from the first commit), in its plainest
+   working form: the apps' list (edit, default, delete) posts back through btnOpera with "operation_key" (OperaApp),
+   the keyword replies' rows (edit, delete) through btnReplies with "command|key" (OperaReplies). */
+
+function operaApp(op, key) {
+    __doPostBack('btnOpera', op + '_' + key);
+    return false;
+}
+
+function editApp(key) { return operaApp('edit', key); }
+
+function setDefault(key) { return operaApp('default', key); }
+
+function delApp(key) {
+    if (confirm('确定要删除该应用吗？')) operaApp('delete', key);
+    return false;
+}
+
+function editReply(a) {
+    var tr = $(a).closest('tr');
+    __doPostBack('btnReplies', 'edit' + tr.attr('mode') + '|' + tr.attr('key'));
+    return false;
+}
+
+function delReply(td) {
+    var tr = $(td).closest('tr');
+    if (confirm('确定要删除该关键词回复吗？')) __doPostBack('btnReplies', 'del' + tr.attr('mode') + '|' + tr.attr('key'));
+    return false;
+}
