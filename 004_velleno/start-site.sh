@@ -5,7 +5,7 @@
 # and nginx in front of it. Build first (dotnet build VELLENO.sln). Runtime files go to run/site/.
 #   004_velleno/start-site.sh          start (the servers keep running in the background)
 #   004_velleno/start-site.sh stop     stop what this script started
-# SITE_PORT, FASTCGI_PORT and BOOKING_SQL_PORT (8080, 9000, 1433) run a second copy beside the first.
+# SITE_PORT, FASTCGI_PORT, BOOKING_SQL_PORT and AI_PORT (8080, 9000, 1433, 8703) run a second copy beside the first.
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 SITE=$ROOT/004_velleno/src/web
@@ -15,7 +15,7 @@ SITE_PORT=${SITE_PORT:-8080}; FASTCGI_PORT=${FASTCGI_PORT:-9000}; BOOKING_SQL_PO
 
 stop() {
     [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
-    for p in fastcgi sqlserver; do
+    for p in fastcgi sqlserver aihost; do
         if [ -f "$RUN/$p.pid" ]; then
             pid=$(cat "$RUN/$p.pid"); kill "$pid" 2>/dev/null || true; rm -f "$RUN/$p.pid"
             # gone before its port is taken again
@@ -47,6 +47,13 @@ if ! listening $BOOKING_SQL_PORT; then
         --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
     echo $! > "$RUN/sqlserver.pid"
     for i in $(seq 1 60); do grep -q "listening" "$RUN/sqlserver.log" && break; sleep 0.5; done
+fi
+
+# the AI host stand-in (an OpenAI-type API) that the AI settings in admin.aspx can point at: http://127.0.0.1:8703/v1
+AIHOST=$ROOT/stubs/AiHost/bin/Debug/AiHost.exe; AI_PORT=${AI_PORT:-8703}
+if [ -f "$AIHOST" ] && ! listening $AI_PORT; then
+    nohup mono "$AIHOST" --port $AI_PORT > "$RUN/aihost.log" 2>&1 &
+    echo $! > "$RUN/aihost.pid"
 fi
 
 cd "$SITE"
