@@ -1,0 +1,44 @@
+/* tools.js: the script of the tools page tools.aspx (missing from the first commit), in its plainest working form.
+   The server shows its results (the QR code made by BuildQrcode) with showContent; the page-address tool (tool=coder,
+   geturl, gethtml) calls InitUrlQuery each time its choices are drawn. */
+
+/** Shows HTML in a box over the page, with its title; width in pixels (optional). */
+function showContent(html, title, modal, width) {
+    ShowMsgPop(html, title);
+    if (width) {
+        var box = $f('msgPop');
+        box.style.width = width + 'px';
+        box.style.marginLeft = -(width / 2) + 'px';
+    }
+    return false;
+}
+
+/** The page-address tool: the address of the chosen page (and its chosen form and view) and its HTML link, kept up to
+    date as the choices change. */
+function InitUrlQuery() {
+    var lists = document.querySelectorAll('#upQuery select');
+    function build() {
+        var page = $f('ddlPage').value, type = $f('ddlTypes') ? $f('ddlTypes').value : '';
+        var tidList = { Table: 'ddlBrowse', Add: 'ddlAdd', Search: 'ddlSearch', Start: 'ddlStart', Scan: 'ddlScan' }[type];
+        var url = page;
+        if (tidList && $f(tidList) && $f(tidList).value) {
+            var tid = $f(tidList).value;
+            url = { Table: 'table.aspx', Add: 'edit.aspx', Search: 'search.aspx', Start: 'edit.aspx', Scan: 'tools.aspx' }[type]
+                + '?tid=' + enc(tid) + (type == 'Scan' ? '&tool=scan&field=' + enc($f('ddlScanFields').value) : '');
+            if (type == 'Table' && $f('ddlFilters') && $f('ddlFilters').value) url += '&filter=' + enc($f('ddlFilters').value);
+        }
+        if ($f('url')) $f('url').value = url;
+        if ($f('html')) $f('html').value = '<a href="' + url + '">' + url + '</a>';
+    }
+    for (var i = 0; i < lists.length; i++) lists[i].onchange = (function (old) {
+        return function (e) { build(); if (old) return old.call(this, e); };
+    })(lists[i].onchange);
+    if ($f('btnOk')) $f('btnOk').onclick = function () {
+        var target = (location.search.match(/[?&]target=([^&]*)/) || [])[1];
+        var opener = window.opener || window.parent;
+        if (target && opener && opener.document.getElementById(decodeURIComponent(target)))
+            opener.document.getElementById(decodeURIComponent(target)).value = $f('url') ? $f('url').value : $f('html').value;
+        if (window.opener) window.close();
+    };
+    build();
+}
