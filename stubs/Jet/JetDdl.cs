@@ -57,12 +57,12 @@ namespace Jet
 
         public bool HasColumn(string table, string column) => Columns(table).Any(c => c.Name.Equals(column, StringComparison.OrdinalIgnoreCase));
 
-        /// <summary>'D' for a date column, 'B' for a Yes/No column, else '\0'.</summary>
+        /// <summary>'D' for a date column, 'B' for a Yes/No column, 'N' for a number column, else '\0'.</summary>
         public char ColumnKind(string table, string column)
         {
             var c = Columns(table).FirstOrDefault(x => x.Name.Equals(column, StringComparison.OrdinalIgnoreCase));
             Type t = c == null ? null : JetValues.ClrType(c.Type);
-            return t == typeof(DateTime) ? 'D' : t == typeof(bool) ? 'B' : '\0';
+            return t == typeof(DateTime) ? 'D' : t == typeof(bool) ? 'B' : t != null && t.IsPrimitive || t == typeof(decimal) ? 'N' : '\0';
         }
 
         public SqliteCommand Command(string sql)

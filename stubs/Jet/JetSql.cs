@@ -18,7 +18,7 @@ namespace Jet
         public K Kind;
         public string Text;
         public List<Node> Kids;
-        public char Coerce;   // 'D' date, 'B' yes/no: the column this literal or parameter is compared with or stored in
+        public char Coerce;   // 'D' date, 'B' yes/no, 'N' number (stored only): the column this literal or parameter is compared with or stored in
         public bool Storage;  // stored by INSERT or UPDATE (numbers into yes/no become -1)
 
         public Node(K kind, string text, List<Node> kids = null) { Kind = kind; Text = text; Kids = kids; }
@@ -307,7 +307,7 @@ namespace Jet
 
         static void Mark(Node n, char kind, bool storage)
         {
-            if (kind == '\0') return;
+            if (kind == '\0' || kind == 'N' && !storage) return;
             n.Coerce = kind;
             n.Storage = storage;
         }
@@ -331,7 +331,7 @@ namespace Jet
                     foreach (var t in tables)
                     {
                         char kind = schema.ColumnKind(t, prev.Text);
-                        if (kind != '\0') { Mark(next, kind, false); break; }
+                        if (kind != '\0' && kind != 'N') { Mark(next, kind, false); break; }
                     }
                 }
                 if (n.Kind == K.Group)
@@ -453,6 +453,7 @@ namespace Jet
         {
             if (n.Coerce == 'D' && JetValues.TryParseDate(n.Text, out DateTime d)) n.Text = JetValues.DateText(d);
             else if (n.Coerce == 'B' && JetValues.TryParseBool(n.Text, out bool b)) { n.Kind = K.Num; n.Text = b ? "-1" : "0"; }
+            else if (n.Coerce == 'N' && !JetValues.IsNumber(n.Text)) throw JetValues.Mismatch();
         }
 
         static List<Node> JetCall(string name, IEnumerable<List<Node>> args)

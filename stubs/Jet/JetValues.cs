@@ -40,6 +40,12 @@ namespace Jet
             return false;
         }
 
+        /// <summary>Whether text can go into a number column: a number, or empty (Jet refuses "12x" or "abc" there).</summary>
+        public static bool IsNumber(string s) =>
+            s.Trim().Length == 0 || double.TryParse(s, NumberStyles.Float | NumberStyles.AllowThousands, Inv, out double _);
+
+        public static OleDbException Mismatch() => new OleDbException("Data type mismatch in criteria expression.");
+
         public static bool TryParseBool(string s, out bool b)
         {
             switch ((s ?? "").Trim().ToLowerInvariant())
@@ -158,6 +164,7 @@ namespace Jet
             {
                 if ((coerce == 'D' || dateParam) && TryParseDate(s, out DateTime d)) return DateText(d);
                 if ((coerce == 'B' || boolParam) && TryParseBool(s, out bool sb)) return sb ? -1L : 0L;
+                if (coerce == 'N' && !IsNumber(s)) throw Mismatch();
                 return s;
             }
             if (v is byte[]) return v;
