@@ -484,8 +484,8 @@ namespace velleno
                 int from = Math.Max(0, curIndex - 10);
                 // Near the end the window is cut short. curIndex 95 in 100 gives 85..99.
                 int to = Math.Min(indexes.Count - 1, from + 20);
-                const string objItemsSortField = "MainIdentification";
-                var sortSetting = new SortSetting(SortAccording.Field, objItemsSortField, SortDirection.Ascending);
+                // each record's identifying field (the first, else the second) in the order of the list
+                var sortSetting = new SortSetting(SortAccording.DefaultPosition, null, SortDirection.Ascending);
                 return getCompactObjsByIndexes(indexes.GetRange(from, to - from + 1), sortSetting);
             }
             firstObjIndex = lastObjIndex = null;

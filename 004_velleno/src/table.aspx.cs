@@ -233,7 +233,7 @@ namespace velleno
                         }
 
                     var ps = Session["PageState_Table"] as PageState;
-                    if (ps != null && ps.Ver == Request["v"])
+                    if (ps != null && Request["v"] != null && ps.Ver == Request["v"])
                     {
                         setting = ps.Reader;
                         setting.PageSize = ps.PageSize;

@@ -51,9 +51,9 @@ namespace velleno
                     DataViews viewMode = spc ?? defaultView;
                     String url = ui.getViewPage(viewMode, false);
                     String rawUrl = Request.RawUrl.Replace("?view=" + viewName + "&", "?").Replace("&view=" + viewName, "");
-                    // Only the page name "view.aspx" is swapped for the view page; the rest of the
-                    // query string is kept as is.
-                    url = System.Text.RegularExpressions.Regex.Replace(rawUrl, @"\bview\.aspx", url, RegexOptions.IgnoreCase);
+                    // Only this page's name (view.aspx, or linkQuery.aspx which this class also serves) is
+                    // swapped for the view page; the rest of the query string is kept as is.
+                    url = System.Text.RegularExpressions.Regex.Replace(rawUrl, @"\b" + Regex.Escape(System.IO.Path.GetFileName(Request.Path)), url, RegexOptions.IgnoreCase);
                     // A short random "v" parameter is added for the card view, so each redirect
                     // gets a different address.
                     if (viewMode == DataViews.Thumbnail) url = Util.AddUrlParam(url, "v", Util.RanCode(3));
@@ -138,7 +138,7 @@ namespace velleno
                             f = t.Filters.Find(delegate(Filter item) { return item.Name == t.ViewSetting.DefaultFilter; });
                         if (f == null)
                         {
-                            g = new getData_setting(GettingDataWay.FilterReference, tempId);
+                            g = new getData_setting(GettingDataWay.Templet, tempId);
                             g.Description = t.Name;
                         }
                         else
@@ -486,7 +486,7 @@ namespace velleno
                     String go = ui.getRequestedRelUrl();
                     ret += " <a href='login.aspx?ReturnUrl=" + Server.UrlEncode(go) + "'>登录查看</a>";
                 }
-                else if (set.Way == GettingDataWay.FilterReference) tid = (int)set.Argument;
+                else if (set.Way == GettingDataWay.Templet) tid = (int)set.Argument;
                 else if (set.Way == GettingDataWay.Filter)
                 {
                     Filter filter = (Filter)set.Argument;
