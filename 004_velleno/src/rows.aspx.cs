@@ -750,7 +750,7 @@ namespace velleno
             bool hasPower;
             fields.RemoveAll(field =>
             {
-                if (field.ID == fidAssigned || field.IsDynamicType || field.DataType == DataType.Query || field.DataType == DataType.File)
+                if (field.ID == fidAssigned || field.IsDynamicType || field.DataType == DataType.Query)
                     return true;
                 hasPower = subFromFlow || tp.WritableField(field.ID);
                 if (hasPower && !hasFile && field.DataType == DataType.File) hasFile = true;
@@ -1063,6 +1063,14 @@ namespace velleno
                     return;
                 }
                 var inds = results.ToIndexes();
+                // the files uploaded into photo and file cells go from Temp to their folders, as for the one-to-one record
+                var uploadedFiles = new List<KeyValuePair<string, bool>>();
+                foreach (Field field in getFields())
+                    if (field.IsFilePhoto)
+                        foreach (var o in objs)
+                            if (o.TryGetValue(field.ID.ToString(), out object posted))
+                                uploadedFiles.Add(new KeyValuePair<string, bool>(posted as string, field.DataType == DataType.Photo));
+                ProcessFiles(uploadedFiles);
                 if (inds.Count > 0)
                 {
                     if (cache) Data.CacheObjIndexes(inds, new getData_setting(GettingDataWay.Indexes, results) { Description = t.Name });

@@ -65,7 +65,77 @@ function gridClick(e) {
         if (dataRows().length == 0) addRows(1);
         renumber();
     }
+    else if (td.getAttribute('dt') == '8' || td.getAttribute('dt') == '9') { if (!td.getAttribute('disabled')) chooseFiles(td); }
     else if (td.getAttribute('fid')) beginEdit(td);
+}
+
+/* ---- photo (dt 8) and file (dt 9) cells: the chosen files go to Temp through get.aspx?action=upload&mode=edit, whose
+   answer names them; the cell's value is "name#file|name#file", which the save moves to UploadPicts/UploadFiles ---- */
+
+/** The upload handler's answer ({'error':..,'files':[..],'names':[..]}, written in single quotes) as an object. */
+function uploadAnswer(text) {
+    try { return (new Function('return ' + text))(); }
+    catch (e) { return { error: text }; }
+}
+
+/** Posts the input's files to get.aspx?action=upload (query: the handler's arguments); done(files, names). */
+function postFiles(input, query, done) {
+    var data = new FormData();
+    for (var i = 0; i < input.files.length; i++) data.append('file' + i, input.files[i]);
+    $.ajax({ url: 'get.aspx?action=upload' + query, type: 'POST', data: data, processData: false, contentType: false, dataType: 'text',
+        success: function (text) {
+            var ans = uploadAnswer(text);
+            if (ans.error) alert(ans.error);
+            if (ans.files && ans.files.length) done(ans.files, ans.names || []);
+        },
+        error: function (x) { alert('上传失败：' + x.status); }
+    });
+}
+
+function chooseFiles(td) {
+    endEdit();
+    var photo = td.getAttribute('dt') == '8', input = document.createElement('input');
+    input.type = 'file';
+    input.multiple = true;
+    if (photo) input.accept = 'image/*';
+    input.style.display = 'none';
+    input.onchange = function () {
+        if (!input.files.length) return;
+        postFiles(input, '&mode=edit&photo=' + photo, function (files, names) {
+            var v = td.getAttribute('val') ? td.getAttribute('val').split('|') : [];
+            for (var i = 0; i < files.length; i++) v.push((names[i] || files[i]).replace(/[#|]/g, '') + '#' + files[i]);
+            td.setAttribute('val', v.join('|'));
+            showFiles(td);
+            dirty = true;
+        });
+        input.parentNode.removeChild(input);
+    };
+    document.body.appendChild(input);
+    input.click();
+}
+
+/** The cell's files by name (photos as thumbnails of the uploaded file); a click on × takes one away. */
+function showFiles(td) {
+    var v = (td.getAttribute('val') || '').split('|'), photo = td.getAttribute('dt') == '8', html = '';
+    for (var i = 0; i < v.length; i++) {
+        var kv = v[i].split('#');
+        if (kv.length != 2) continue;
+        html += '<span class="' + (photo ? 'imgBlock' : 'fileItem') + '" file="' + kv[1] + '">'
+            + (photo ? '<img src="thumb.ashx?src=' + enc(kv[1]) + '" alt="" /> ' : '') + $('<b/>').text(kv[0]).html()
+            + ' <a href="#" title="删除" onclick="return delFile(this, event);">×</a></span> ';
+    }
+    td.innerHTML = html;
+}
+
+/** Takes a file out of its cell's value. */
+function delFile(a, e) {
+    if (e) e.stopPropagation();
+    var span = a.parentNode, td = span.parentNode, file = span.getAttribute('file');
+    var v = (td.getAttribute('val') || '').split('|').filter(function (x) { return x && x.split('#')[1] != file; });
+    if (v.length) td.setAttribute('val', v.join('|')); else td.removeAttribute('val');
+    showFiles(td);
+    dirty = true;
+    return false;
 }
 
 /* ---- the rows ---- */
@@ -279,9 +349,30 @@ function selectValues() {
 function appendSelected(maxOrderBy, sourceCount, errOrderBy) {
     HideDialog('ff_popup');
     initGrid();
+    // the rows come in the hidden tbody1: they take the place of the grid's empty new rows
+    var tb = tbodyEl(), rows = dataRows(), made = $f('tbody1') ? $f('tbody1').querySelectorAll('tr.dr') : [];
+    if (made.length) {
+        for (var i = 0; i < rows.length; i++)
+            if (!rows[i].getAttribute('rid') && !rows[i].querySelector('td[val]')) rows[i].parentNode.removeChild(rows[i]);
+        for (var j = 0; j < made.length; j++) tb.appendChild(made[j]);
+    }
     renumber();
     dirty = true;
     if (errOrderBy > 0) ShowMsgPop('第' + errOrderBy + '行的数据有误，请检查！');
+}
+
+/** Import from a sheet: the file chosen in xlsToUpload goes to Temp (get.aspx?action=upload), then btnLoad -> LoadOrImport
+    ("_max:file:colfids") reads its rows (at most 500) into tbody1, and appendSelected puts them in the grid. */
+function importXlsFile(input) {
+    if (!input.files.length) return;
+    postFiles(input, '', function (files) {
+        var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];
+        for (var j = 0; j < ths.length; j++) fids.push(ths[j].getAttribute('fid'));
+        argField().value = '_500:' + files[0] + ':' + fids.join(',');
+        input.value = '';
+        var b = document.querySelector('input[id$=btnLoad]');
+        if (b) b.click();
+    });
 }
 
 /* Generated rows (bybuild): nothing to ask here; saving them is the user's choice. */
@@ -321,6 +412,8 @@ function initGrid() {
     function start() {
         document.body.className = (document.body.className || '').replace(/\bwaiting\b/, '');
         initGrid();
+        var x = $f('xlsToUpload');
+        if (x) x.onchange = function () { importXlsFile(this); };
         var tb = tbodyEl();
         if (!tb) return;
         // the template row is followed by the loaded records: editing them, it goes; otherwise the default count
