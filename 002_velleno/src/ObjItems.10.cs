@@ -429,6 +429,7 @@ namespace velleno
                 // is never paired with a new reader.
                 ClearObjIndexCache();
                 HttpContext.Current.Profile["DataReadingSetting"] = setting;
+                HttpContext.Current.Profile.Save();   // the site saves profiles only when asked (automaticSaveEnabled off)
             }
         }
 

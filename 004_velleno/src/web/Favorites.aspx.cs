@@ -63,6 +63,7 @@ namespace velleno.web
                         if (Profile.Favorites.ContainsKey(oi)) Profile.Favorites.Remove(oi);
                         //再添加
                         Profile.Favorites.Add(oi, title);
+                        Profile.Save();
 
 
                         OutputMessage("已添加到收藏夹！ <a href='dataHome.aspx?Area=favs'>查看我的收藏</a>");
