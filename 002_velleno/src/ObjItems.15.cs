@@ -19,7 +19,8 @@ namespace velleno
             if (int.TryParse(srcId, out fid))
             {
                 Field f = Fields.getFieldById(fid);
-                if (f == null)
+                // a field without an autocomplete setting has nothing to complete from, as a missing field
+                if (f == null || f.AutoComplete == null)
                     return null;
 
                 AutoComplete ac = (AutoComplete)f.AutoComplete;
