@@ -1885,6 +1885,7 @@ namespace velleno
             }
             var file = ExcelHelper.ExportExcel(t.ID, reader, exclude, false, false, total, getLayout());
             batch.RegisterScript("down('" + file.Name + "',null,'TempData');");
+            batch.Update();   // the box's scripts go out with its panel, which the button's own inner panel does not update
         }
 
         private void UpdateLayoutMenu()

@@ -57,3 +57,18 @@ function beforeDel() {
 /* Called when the batch box and the format box load: their markup holds nothing more to set up. */
 function setBatchPop() { }
 function fmtUpdated() { }
+
+/** 批量操作: the box of the batch operations, on the checked records (or, chosen there, on all listed ones). */
+function showBatchPop() {
+    showSelected();
+    return ShowPop('batch_popup');
+}
+
+/** 导出… opens the batch box, whose 导出到Excel calls this again before it posts (toExcel): the checked records go
+    into curObjItemId for 选中的记录 (当前所有记录 exports the whole list). */
+function toXls() {
+    showSelected();
+    var pop = $f('batch_popup');
+    if (pop && pop.style.display != 'block') return ShowPop('batch_popup');
+    return true;
+}
