@@ -90,3 +90,12 @@ function addFlow() {
    choices (full power, none, all, some) need no showing or hiding without the style sheet. */
 function initBuild() { }
 function setVisible() { }
+
+// issue 18: importXls (数据管理 → 从Excel导入)
+/** The built page has no import method of its own: the chosen form's records entry page (edit.aspx) imports a sheet
+    (its file box xlsToUpload reads the rows into the grid, where they are checked and saved). */
+function importXls() {
+    var tid = curTid();
+    if (tid) location.href = 'edit.aspx?tid=' + tid;
+    return false;
+}
