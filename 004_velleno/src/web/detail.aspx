@@ -182,13 +182,13 @@
                 <asp:TextBox ID="tbTalk" runat="server" TextMode="MultiLine" Width="98%"></asp:TextBox>
             </ContentTemplate>
         </uc2:pop>
-        <uc2:pop ID="tsm" runat="server" Title="文档模板" OnOkClick="SaveDocTemplates" Width="450">
+        <uc2:pop ID="tsm" runat="server" Title="文档模板" OnOkClick="SaveDocTemplates" OnOkClientClick="setDocTemplates();" Width="450">
             <ContentTemplate>
                 <div id="todocs" runat="server">
                 <asp:UpdatePanel ID="upts" runat="server" UpdateMode="Conditional" RenderMode="Block">
                     <ContentTemplate><div id="divts" runat="server"></div></ContentTemplate>
                 </asp:UpdatePanel>
-                <div id="docManage" runat="server"><div id="tszone" runat="server"></div></div>
+                <div id="docManage" runat="server"><div id="tszone" runat="server"><div id="tsfiles" runat="server" class="files"></div></div><div class="icon"><input id="tszone_f" type="file" multiple="multiple" accept=".doc,.docx,.xls,.xlsx" title="上传(可多选)" onchange="return toUpload(this);" /></div></div>
                 </div>
             </ContentTemplate>
         </uc2:pop>

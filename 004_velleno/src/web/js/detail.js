@@ -244,3 +244,48 @@ function SaveOkPrompt(type) {
     }
     if (window.addEventListener) window.addEventListener('load', init);
 })();
+
+/* ---- uploaders (ui.MakeUploader / InitUploader: div.filer[.photo] holding div.files of span[name][file], and a file
+   box that calls toUpload): the chosen files go to Temp through get.aspx?action=upload&mode=edit, which names them ---- */
+
+function uploaderOf(input) {
+    return $(input).closest('.filer')[0] || $(input).parent().parent().find('.filer')[0];
+}
+
+function toUpload(input) {
+    var up = uploaderOf(input);
+    if (!up || !input.files.length) return false;
+    var photo = /\bphoto\b/.test(up.className), data = new FormData();
+    for (var i = 0; i < input.files.length; i++) data.append('file' + i, input.files[i]);
+    $.ajax({ url: 'get.aspx?action=upload&mode=edit&photo=' + photo, type: 'POST', data: data, processData: false, contentType: false, dataType: 'text',
+        success: function (text) {
+            var ans;
+            try { ans = (new Function('return ' + text))(); } catch (e) { ans = { error: text }; }
+            if (ans.error) alert(ans.error);
+            var box = up.querySelector('.files') || up;
+            for (var j = 0; ans.files && j < ans.files.length; j++) {
+                var file = ans.files[j], name = ans.names[j] || file, ext = file.replace(/^[^.]*/, '');
+                box.insertAdjacentHTML('beforeend', '<span class="' + (photo ? 'imgBlock' : 'fileItem') + '" name="' + $('<i/>').text(name).html()
+                    + '" file="' + file + '">' + (photo ? '<img src="thumb.ashx?src=' + enc(file) + '" />' : '<b>' + $('<i/>').text(name + ext).html() + '</b>')
+                    + '<span title="删除" class="delFile" onclick="delFile(this, event);">×</span></span> ');
+            }
+            input.value = '';
+        },
+        error: function (x) { alert('上传失败：' + x.status); }
+    });
+    return false;
+}
+
+/** Takes a file out of its uploader. */
+function delFile(el, e) {
+    if (e) CanelEvent(e);
+    el.parentNode.parentNode.removeChild(el.parentNode);
+    return false;
+}
+
+/** The document templates box (tsm): its files ("name#file|...") go in __EVENTARGUMENT for SaveDocTemplates. */
+function setDocTemplates() {
+    var spans = document.querySelectorAll('[id$=tszone] span[file]'), v = [];
+    for (var i = 0; i < spans.length; i++) v.push(spans[i].getAttribute('name') + '#' + spans[i].getAttribute('file'));
+    document.getElementsByName('__EVENTARGUMENT')[0].value = v.join('|');
+}
