@@ -303,3 +303,37 @@ function openDialog(url, done) {
     }, 200);
     return false;
 }
+
+// issue 18: ajaxUpload (the file boxes of UserControls/FileUploader and dir.aspx) and AttachSorting (FileUploader's start-up)
+/** Uploads the input's files to the upload handler (get.aspx?action=upload...), whose answer ({'error':..,'files':[..],
+    'names':[..]}, in single quotes) names them. Called in two forms: (input, button id, url, extensions), as
+    FileUploader does, then the control's hidden button posts (showFiles takes the files the handler noted under the
+    UploadID); or (input, url, extensions, done), as dir.aspx does, then done(answer). */
+function ajaxUpload(input, a, b, c) {
+    var btnId, url, exts, done;
+    if (typeof c == 'function' || /\.as[hp]x/i.test(a)) { url = a; exts = b; done = c; }
+    else { btnId = a; url = b; exts = c; }
+    if (!input.files || !input.files.length) return false;
+    var re = exts ? new RegExp(exts, 'i') : null, data = new FormData(), bad = [];
+    for (var i = 0; i < input.files.length; i++) {
+        if (re && !re.test(input.files[i].name)) bad.push(input.files[i].name);
+        else data.append('file' + i, input.files[i]);
+    }
+    if (bad.length) { alert('不允许的文件类型：' + bad.join('，')); if (bad.length == input.files.length) return false; }
+    $.ajax({ url: url, type: 'POST', data: data, processData: false, contentType: false, dataType: 'text',
+        success: function (text) {
+            var ans;
+            try { ans = (new Function('return ' + text))(); } catch (e) { ans = { error: text }; }
+            if (ans.error) alert(ans.error);
+            input.value = '';
+            if (btnId && $f(btnId)) $f(btnId).click();
+            else if (done) done(ans);
+        },
+        error: function (x) { alert('上传失败：' + x.status); }
+    });
+    return false;
+}
+
+/* The uploader's files are kept in the order they were added: dragging them into another order is not part of this
+   plain form. */
+function AttachSorting(panelId) { }

@@ -184,26 +184,13 @@ function renameFile() {
     return false;
 }
 
-/** 上传文件: the chosen files go into this folder (get.aspx?action=upload&dirid=). */
-function uploadFiles(input) {
-    if (!input.files.length) return;
-    var data = new FormData();
-    for (var i = 0; i < input.files.length; i++) data.append('file' + i, input.files[i]);
-    $.ajax({ url: 'get.aspx?action=upload&dirid=' + curDirId, type: 'POST', data: data, processData: false, contentType: false, dataType: 'text',
-        success: function (text) {
-            var ans;
-            try { ans = (new Function('return ' + text))(); } catch (e) { ans = { error: text }; }
-            if (ans.error) alert(ans.error);
-            location.reload();
-        },
-        error: function (x) { alert('上传失败：' + x.status); }
-    });
+/** 上传文件 (the file box that dir.aspx hands to ajaxUpload): the folder is shown again with the files uploaded. */
+function uploaded(ans) {
+    location.reload();
 }
 
 (function () {
     function start() {
-        var f = $f('fileToUpload');
-        if (f) f.onchange = function () { uploadFiles(this); };
         document.onclick = hideMenus;
         var area = $f('conArea');
         if (area) area.oncontextmenu = function (e) { return showMenu($f('bodyMenu'), e); };
