@@ -1,0 +1,127 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Net.Http;
+using System.Security.Principal;
+using System.Web;
+using System.Web.Http;
+using System.Web.Http.Routing;
+using velleno;
+using velleno.api;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// Records entered, found and counted (issue 18: W8, W24, W28): the rows page's save refusing a letter in a number
+    /// field as Access does, the detail page's pager over the records found, autocomplete on a plain field and the
+    /// API's count asked for a filter the form lacks.
+    /// </summary>
+    public class RecordsViewsTests
+    {
+        public RecordsViewsTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        static Templet NewForm(out Field name, out Field amount)
+        {
+            int tid = Templets.addTemplet("客户 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, tid, false);
+            List<Field> fs = Fields.getFields(tid, false, false);
+            name = fs.First(f => f.Name == "名称");
+            amount = fs.First(f => f.Name == "数量");
+            Templet t = Templets.getTempletById(tid);
+            t.FirstIdenField = name.FieldName;   // as the designer makes the first text field the form's identifying field
+            Templets.Update(t);
+            return Templets.getTempletById(tid);
+        }
+
+        static Records Save(Templet t, Field name, Field amount, string n, string a)
+        {
+            bool prompted = false;
+            string msg;
+            var rows = new[] { new Dictionary<string, object> { { name.ID.ToString(), n }, { amount.ID.ToString(), a } } };
+            return Data.saveObjItems(t, null, rows, null, null, null, null, false, ref prompted, out msg, DateTime.Now, false);
+        }
+
+        [Fact]
+        public void ARowWithALetterInANumberIsRefusedAndTheOthersAreFoundAgain()
+        {
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + t.ID), new HttpResponse(TextWriter.Null))
+            {
+                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
+            };
+            try
+            {
+                int first = Save(t, name, amount, "甲公司", "12").Ids.Single();
+                // Access refuses the text: the record is not stored as 12 or as "12x".
+                var refused = Xunit.Record.Exception(() => Save(t, name, amount, "乙公司", "12x"));
+                Assert.NotNull(refused);
+                Assert.Contains("Data type mismatch", refused.Message);
+                Save(t, name, amount, "丙公司", "30");
+
+                var found = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true);
+                Assert.Equal(2, found.Count);
+                int third = found.Max(x => x.RecordID);
+                Assert.Equal(12m, Convert.ToDecimal(Data.getObjItem(t.ID, first, true).Data[amount]));
+
+                // detail.aspx's pager: each record found by its identifying value.
+                int cur;
+                ObjIndex? head, tail;
+                var pager = Data.getContextCompactObjs(found, new ObjIndex(t.ID, third), out cur, out head, out tail);
+                Assert.True(cur >= 0);
+                Assert.Equal(new[] { "丙公司", "甲公司" }.OrderBy(v => v, StringComparer.Ordinal), pager.Select(o => Util.AsText(o.Value)).OrderBy(v => v, StringComparer.Ordinal));
+            }
+            finally { HttpContext.Current = null; }
+        }
+
+        [Fact]
+        public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
+        {
+            Field name, amount;
+            NewForm(out name, out amount);
+            Assert.Null(Data.GetCompletionList("甲", 10, name.ID.ToString(), null));
+        }
+
+        [Fact]
+        public void TheApiCountAnswers113ForAFilterTheFormLacks()
+        {
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + t.ID), new HttpResponse(TextWriter.Null))
+            {
+                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
+            };
+            try
+            {
+                Save(t, name, amount, "甲公司", "12");
+                Save(t, name, amount, "乙公司", "30");
+            }
+            finally { HttpContext.Current = null; }
+            Assert.Equal(2, (int)Count(t.ID, null).data);
+            var unknown = Count(t.ID, "没有这个");
+            Assert.Equal(113, (int)unknown.code);
+        }
+
+        /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller: the admin signed in, the API on.</summary>
+        static ApiResult Count(int tid, string filter)
+        {
+            Sys.Api.Enabled = true;
+            string url = "http://127.0.0.1/api/" + tid + "/count" + (filter == null ? "" : "?filter=" + Uri.EscapeDataString(filter));
+            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/api/" + tid + "/count", filter == null ? "" : "filter=" + filter), new HttpResponse(new StringWriter()));
+            try
+            {
+                Util.SetPrincipal("admin");
+                var c = new DataCountController { Request = new HttpRequestMessage(HttpMethod.Get, url), Configuration = new HttpConfiguration() };
+                c.RequestContext.RouteData = new HttpRouteData(new HttpRoute());
+                c.RequestContext.RouteData.Values["Token"] = null;
+                return (ApiResult)((ObjectContent)c.Get(tid, filter).Content).Value;
+            }
+            finally { HttpContext.Current = null; }
+        }
+    }
+}
