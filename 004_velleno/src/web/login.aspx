@@ -9,6 +9,7 @@
         if (self != parent && location.href.indexOf("top=1") > -1) top.location = location;
     </script>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/login.js" type="text/javascript"></script>
 </head>
 <body onload="$('#box_tbUser, #box_tbPassword').eq(0).focus();">
     <form id="form1" runat="server">

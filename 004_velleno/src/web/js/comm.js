@@ -303,3 +303,9 @@ function openDialog(url, done) {
     }, 200);
     return false;
 }
+
+// issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
+// site's start page, as its other return addresses do after 3.5 seconds.
+function AfterReged() {
+    setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
+}
