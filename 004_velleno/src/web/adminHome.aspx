@@ -6,10 +6,12 @@
 <head runat="server">
     <title>系统管理</title>
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
+    <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/adminHome.js" type="text/javascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">
-    <asp:ScriptManager ID="s1" runat="server">
+    <asp:ScriptManager ID="s1" runat="server" EnablePageMethods="true">
         <Scripts>
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
@@ -65,6 +67,8 @@
                     <li>系统使用的数据库类型：<asp:Literal ID="lDbType" runat="server" /></li>
                     <li>系统运行帐户：<asp:Literal ID="lAspnetUser" runat="server" /></li>
                     <li>系统最近一次启动时间：<asp:Literal ID="lStartAt" runat="server" /></li>
+                    <li>系统数据：<span id="statis"></span></li>
+                    <li>系统占用空间：<span id="appSize"></span></li>
                     <li id="liPath" runat="server">系统所在的路径：<asp:Literal ID="lPath" runat="server" /></li>
                     <li id="urls" runat="server">从网络访问的可用地址：<asp:PlaceHolder ID="phUrls" runat="server" /></li>
                 </ul>
