@@ -910,7 +910,8 @@ namespace velleno
           if (Power.getDirPower(id) >= OperatePower.Read)
           {
             TreeNode newNode = new TreeNode((string)drv["DirName"]);
-            newNode.NavigateUrl = newNode.Value = id.ToString();
+            newNode.Value = id.ToString();
+            newNode.NavigateUrl = "dir.aspx?id=" + id;
             initTree(newNode.ChildNodes, id);
             nds.Add(newNode);
           }
@@ -937,7 +938,7 @@ namespace velleno
         foreach (KeyValuePair<int, string> item in items)
         {
           TreeNode newNode = new TreeNode(item.Value, item.Key.ToString());
-          newNode.NavigateUrl = item.Key.ToString();
+          newNode.NavigateUrl = "dir.aspx?id=" + item.Key;
           initTree(newNode.ChildNodes, item.Key);
           nds.Add(newNode);
         }

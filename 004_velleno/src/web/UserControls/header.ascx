@@ -22,7 +22,7 @@
                 <li id="liUsers" runat="server"><a href="m_page.aspx?src=users.aspx">用户管理</a></li>
             </ul>
         </li>
-        <li class="nav-item"><a id="aMsg" runat="server" href="m_page.aspx?src=msg.aspx">消息</a></li>
+        <li class="nav-item"><a id="aMsg" runat="server" href="~/m_page.aspx?src=msg.aspx">消息</a></li>
         <li class="nav-item"><asp:LinkButton ID="lbLogout" runat="server" CausesValidation="false" OnClick="logout">退出</asp:LinkButton></li>
     </ul>
 </nav>
