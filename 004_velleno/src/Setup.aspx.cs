@@ -308,7 +308,6 @@ namespace velleno
         {
             ScriptManager sm = sender as ScriptManager;
             sm.AsyncPostBackErrorMessage = e.Exception.Message;
-            Server.ClearError();
         }
     }
 }

@@ -4,6 +4,8 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server">
     <title>配置数据库</title>
+    <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/setup.js" type="text/javascript"></script>
 </head>
 <body style="margin:3em 8%;font-size:9pt;font-family:Arial;">
     <form id="form1" runat="server">
