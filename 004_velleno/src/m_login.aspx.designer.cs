@@ -10,7 +10,7 @@ namespace velleno
         protected global::System.Web.UI.HtmlControls.HtmlInputCheckBox remb;
         protected global::System.Web.UI.HtmlControls.HtmlAnchor forgetPwd;
         protected global::System.Web.UI.HtmlControls.HtmlGenericControl toOrderVerify;
-        protected global::System.Web.UI.HtmlControls.HtmlButton btnLogin;
+        protected global::System.Web.UI.WebControls.Button btnLogin;
         protected global::System.Web.UI.HtmlControls.HtmlAnchor aReg;
         protected global::System.Web.UI.WebControls.Button resetPwdRecovery;
         protected global::System.Web.UI.WebControls.TextBox tbUserName;

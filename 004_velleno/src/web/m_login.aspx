@@ -20,7 +20,7 @@
             <img src="vcode.aspx" alt="验证码" onclick="this.src='vcode.aspx?time='+new Date().getTime();" />
         </div>
         <label><input type="checkbox" id="remb" runat="server" />下次自动登录</label>
-        <button id="btnLogin" runat="server" type="submit" class="btn" onserverclick="toLogin">登 录</button>
+        <asp:Button ID="btnLogin" runat="server" CssClass="btn" Text="登 录" OnClick="toLogin" />
         <div>
             <a id="forgetPwd" runat="server" href="#" onclick="return ShowPop('pop_popup',true);">忘记密码</a>
             <a id="aReg" runat="server" href="reg.aspx">用户注册</a>
