@@ -337,3 +337,9 @@ function ajaxUpload(input, a, b, c) {
 /* The uploader's files are kept in the order they were added: dragging them into another order is not part of this
    plain form. */
 function AttachSorting(panelId) { }
+
+// issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
+// site's start page, as its other return addresses do after 3.5 seconds.
+function AfterReged() {
+    setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
+}
