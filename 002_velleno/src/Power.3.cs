@@ -18,12 +18,12 @@ namespace velleno
 			dr["Role"] = role;
 			dr["Power"] = (byte)tp.MainPower;
 			dr["ReadPower"] = tp.ReadMode;
-			if (tp.ReadConditions.Any())
-				dr["ReadCondition"] = tp.ReadConditions[0].ToHanziString();
+			if (tp.ReadConditions != null && tp.ReadConditions.Any())
+				dr["ReadCondition"] = Util.XmlSerialiaze(tp.ReadConditions[0]);
 			else
 				dr["ReadCondition"] = DBNull.Value;
 			dr["ReadComment"] = tp.Comment.Read;
-			if (tp.EditConditions.Any())
+			if (tp.EditConditions != null && tp.EditConditions.Any())
 				dr["EditCondition"] = Util.XmlSerialiaze(tp.EditConditions[0]);
 			else
 				dr["EditCondition"] = DBNull.Value;

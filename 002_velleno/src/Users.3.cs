@@ -330,6 +330,17 @@ namespace velleno
             }
 			if (Roles.DeleteRole(roleName, true))
 			{
+				// The role's rights go with it, so a new role of the same name starts without them.
+				Database db = Sys.db;
+				string[] tables = new string[] { "RolePower", "DirPower", "TempletPower" };
+				foreach (string table in tables)
+				{
+					DbCommand cmd = db.GetSqlStringCommand("DELETE FROM " + table + " WHERE [Role] = @Role");
+					Comm.AddInParameter(db, cmd, "Role", DbType.String, roleName);
+					db.ExecuteNonQuery(cmd);
+				}
+				Comm.RefreshGlobalDs(tables);
+				Power.ClearPowerCache();
 				// The cached directory role power is dropped so it gets rebuilt without the
 				// deleted role.
 				if (Util.Cache["Dir_RolePower"] != null)

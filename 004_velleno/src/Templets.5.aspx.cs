@@ -89,7 +89,8 @@ namespace velleno
 			string fullName = Server.MapPath( "." ) + "\\App_Data\\Temp\\" + fileName;
 			Util.BinSerialiaze( pack, fullName );
 
-			dm.RegisterScript( "down('" + fileName + "',null,'TempData');" );
+			// The data box (dm) is not drawn in design mode: the page itself carries the script.
+			ScriptManager.RegisterStartupScript( this, GetType(), "down", "down('" + fileName + "',null,'TempData');", true );
 		}
 
 		[WebMethod]

@@ -416,5 +416,39 @@ namespace velleno
                     break;
             }
         }
+
+        /// <summary>
+        /// 粘贴复制或剪切的模板（Session["SourceTemplet"]：copy|tid 或 cut|tid）到当前文件夹
+        /// </summary>
+        protected void Paste(object sender, EventArgs e)
+        {
+            if (Session["SourceTemplet"] == null)
+                throw new Exception("粘贴失败：找不到粘贴源！");
+            string[] objs = ((string)Session["SourceTemplet"]).Split('|');
+            int _tid;
+            if (!int.TryParse(objs[1], out _tid))
+                throw new Exception("粘贴失败：无效的粘贴源！");
+            Templet tp = Templets.getTempletById(_tid);
+            if (tp == null) throw new Exception("粘贴失败：找不到要粘贴的源模板！");
+            if (objs[0].StartsWith("cut"))
+            {
+                if (Power.getTempletPower(_tid).MainPower != OperatePower.All)
+                    throw new Exception("操作失败：没有权限！");
+                if (tp.FolderID != folderid)
+                {
+                    tp.FolderID = folderid;
+                    Templets.Update(tp);
+                }
+                Session.Remove("SourceTemplet");
+                pasteSource.Value = "";
+            }
+            else
+            {
+                tp = Util.FullClone(tp);
+                List<Field> fs = Util.FullClone(Fields.getFields(_tid, false, false));
+                Templets.AddTempletSchema(tp, fs, folderid, false);
+            }
+            BindTemplets(null);
+        }
     }
 }

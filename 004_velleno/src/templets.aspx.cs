@@ -558,13 +558,14 @@ namespace velleno
             {
                 power = new TempletPower();
                 power.WritableAllFields = true;
+                power.Visible = true;
                 powers.Add(role, power);
             }
             RolePower rp = Power.getRolePower(role);
             if (rp.SysAdmin) cbFullPower.Checked = true;
             else
             {
-                cbFullPower.Checked = power.MainPower == OperatePower.Write;
+                cbFullPower.Checked = power.MainPower == OperatePower.All;
                 if (power.ReadPower < 0) ddlReadPower.SelectedValue = "-1";
                 else if (power.ReadPower > 10) ddlReadPower.SelectedValue = int.MaxValue.ToString();
                 else ddlReadPower.SelectedValue = power.ReadPower.ToString();
@@ -574,7 +575,7 @@ namespace velleno
                 Session["ReadCond"] = cbReadCond.Checked ? power.ReadConditions[0] : null;
                 Session["EditCond"] = cbEditCond.Checked ? power.EditConditions[0] : null;
                 rbNo.Checked = power.MainPower < OperatePower.Read;
-                rbAll.Checked = power.MainPower == OperatePower.Write
+                rbAll.Checked = power.MainPower == OperatePower.All
                     || power.MainPower >= OperatePower.Read && power.WritableAllFields;
                 rbSome.Checked = !(rbNo.Checked || rbAll.Checked);
                 cbProtOthers.Checked = !power.AdminMadeByOther;//将哪个角色的值赋给该控件将马上影响访问权限本身，在保存之前

@@ -29,12 +29,13 @@
 
     <uc1:pop ID="attr" runat="server" OnOkClick="saveAttributes">
         <ContentTemplate>
-        <div id="commPower" runat="server">
+        <div>
             <asp:CheckBox ID="cbSysAdmin" runat="server" Text="系统管理员" AutoPostBack="true" OnCheckedChanged="cbSysAdmin_changed" />
             <asp:CheckBox ID="cbUserAdmin" runat="server" Text="用户管理" />
             <asp:CheckBox ID="cbTempletAdmin" runat="server" Text="模板管理" />
             <asp:CheckBox ID="cbOrderAdmin" runat="server" Text="订单管理" />
         </div>
+        <div id="commPower" runat="server">
         <div id="infoPower" runat="server">信息：
             <asp:CheckBox ID="cbPublish" runat="server" Text="发布" />
             <asp:CheckBox ID="cbRead" runat="server" Text="浏览" />
@@ -62,6 +63,7 @@
         <div id="fsPower" runat="server">飞书：
             <asp:CheckBox ID="cbFsSend" runat="server" Text="发送" />
             <span id="spanFsBatch" runat="server"><asp:CheckBox ID="cbFsBatchSend" runat="server" Text="群发" /></span>
+        </div>
         </div>
         <div id="info" runat="server"></div>
         </ContentTemplate>

@@ -18,7 +18,7 @@ INSERT INTO [Vars] ([Key], Remark) VALUES ('UpgradeMark', '4');
 -- Forms (templets) and their fields. EShop and PriceField are folded into ExtSetting by the upgrade.
 CREATE TABLE [Templets] ([ID] AUTOINCREMENT PRIMARY KEY, [Name] TEXT(255) NOT NULL, TableName TEXT(50) NOT NULL,
   DefaultDir INTEGER DEFAULT -1, DefaultSecLevel BYTE DEFAULT 0, FirstIdenField TEXT(255), LastMender TEXT(255),
-  Filters MEMO, ViewSetting MEMO, EShop YESNO DEFAULT false, PriceField TEXT(255));
+  Filters IMAGE, ViewSetting MEMO, EShop YESNO DEFAULT false, PriceField TEXT(255));
 
 CREATE TABLE [Fields] ([ID] AUTOINCREMENT PRIMARY KEY, [Name] TEXT(255) NOT NULL, FieldName TEXT(255) NOT NULL,
   DataType BYTE DEFAULT 0, ContentLen INTEGER DEFAULT 0, EnEditor YESNO DEFAULT false, AllowNull YESNO DEFAULT true,

@@ -90,3 +90,93 @@ function addFlow() {
    choices (full power, none, all, some) need no showing or hiding without the style sheet. */
 function initBuild() { }
 function setVisible() { }
+
+// issue 17: the new-form entry (page method addTemplet), copy/cut/paste of a form (Session SourceTemplet, read by the
+// server's Paste), the form import (uploaded through ajaxUpload.aspx into Temp/, then the page methods CheckFile and,
+// for a pack with a password, ProcessPack), and the right-click menu of the page's free area (bodyMenu).
+
+/** A new form in the current folder (asks its name), then its design page, where its fields are added. */
+function addTemplet() {
+    var name = prompt('新模板的名称：', '');
+    if (!name) return false;
+    PageMethods.addTemplet(name, folderid, function (ret) {
+        if (ret && ret.charAt(0) == '_') location.href = 'templet.aspx?tid=' + ret.substring(1);
+        else alert(ret);
+    });
+    return false;
+}
+
+/** Keeps the chosen form as the paste source ("copy|tid" or "cut|tid") in the session. */
+function setPasteSource(kind) {
+    var v = kind + '|' + curTid();
+    getText('ajaxSession.aspx?SourceTemplet=' + enc(v), function () {
+        $f('pasteSource').value = v;
+        hideMenus();
+    });
+    return false;
+}
+
+function copyTemplet() {
+    return setPasteSource('copy');
+}
+
+function cutTemplet() {
+    return setPasteSource('cut');
+}
+
+/** Pastes (the server's Paste) when a form was copied or cut. */
+function pasteTemplet() {
+    if ($f('pasteSource').value) return true;
+    alert('请先复制或剪切一个模板！');
+    return false;
+}
+
+/** Chooses a .templet file to import into the current folder. */
+function importTemplet() {
+    $f('templetFile').value = '';
+    $f('templetFile').click();
+    return false;
+}
+
+/** The answer of CheckFile/ProcessPack ({complete:n,msg:'...'}): 1 imported, 3 a password is asked. */
+function templetImported(ret) {
+    var r = eval('(' + ret + ')');
+    if (r.complete == 3) {
+        var pwd = prompt('该模板文件设有密码，请输入密码：', '');
+        if (pwd != null) PageMethods.ProcessPack(folderid, pwd, templetImported);
+        return;
+    }
+    alert(r.msg);
+    if (r.complete == 1) location.reload();
+}
+
+/** Uploads the chosen file (ajaxUpload.aspx keeps it in Temp/) and imports it. */
+function uploadTemplet(input) {
+    if (!input.files || !input.files.length) return false;
+    var data = new FormData();
+    data.append('file', input.files[0]);
+    var xhr = new XMLHttpRequest();
+    xhr.open('POST', 'ajaxUpload.aspx', true);
+    xhr.onreadystatechange = function () {
+        if (xhr.readyState != 4) return;
+        var r = xhr.status == 200 ? eval('(' + xhr.responseText + ')') : { error: '上传失败！', files: [] };
+        if (r.error || !r.files.length) return alert(r.error || '上传失败！');
+        PageMethods.CheckFile(folderid, r.files[0], 'templet', templetImported);
+    };
+    xhr.send(data);
+    return false;
+}
+
+/* The free area's right click opens the page's menu (bodyMenu) where it was clicked. */
+document.oncontextmenu = function (e) {
+    if (e.target.tagName == 'SPAN' && e.target.getAttribute('tid')) return true;
+    var menu = $f('bodyMenu');
+    if (!menu) return true;
+    hideMenus();
+    menu.style.position = 'absolute';
+    menu.style.left = e.pageX + 'px';
+    menu.style.top = e.pageY + 'px';
+    menu.style.background = '#fff';
+    menu.style.display = 'block';
+    return false;
+};
