@@ -18,6 +18,7 @@
     </asp:ScriptManager>
     <div class="pageTitle"><a id="pageTitle" runat="server"></a>
         版式：<asp:DropDownList ID="ddlLayouts" runat="server" AutoPostBack="true" OnSelectedIndexChanged="ddlLayoutsChanged" />
+        <a href="#" onclick="return ShowPop('add_popup');">新建版式</a> <a href="#" onclick="return ShowPop('manage_popup');">版式管理</a>
         <asp:Button ID="btnManage" runat="server" CssClass="hide" OnClick="OperaLayout" />
     </div>
 
@@ -29,7 +30,7 @@
             <td id="zone2" runat="server" class="zone"></td>
             <td id="recycle" runat="server" class="recycle"></td>
         </tr></table>
-        <input type="button" id="btnSaveTable" runat="server" class="btn" value="保存表格版式" onserverclick="SaveLayout" />
+        <input type="button" id="btnSaveTable" runat="server" class="btn" value="保存表格版式" onclick="if(!beforeSave())return;" onserverclick="SaveLayout" />
         </ContentTemplate>
     </asp:UpdatePanel>
 

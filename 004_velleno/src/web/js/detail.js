@@ -28,7 +28,7 @@ function showLayouts() {
 }
 
 function toLayout() {
-    location.href = 'detailLayout.aspx?tid=' + tid;
+    location.href = 'detailLayout.aspx?tid=' + tid + '&rid=' + rid;
     return false;
 }
 

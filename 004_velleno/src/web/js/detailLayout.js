@@ -1,0 +1,94 @@
+/* detailLayout.js: the script of the record page's layout page detailLayout.aspx (missing from the first commit), in its
+   plainest working form. The table layout: the fields of the record stand in the columns zone0, zone1, zone2 and the
+   recycle column (not shown); a click on a field moves it to the next column, and 保存表格版式 first hands the positions
+   to saveLayout.aspx (layoutType DisplayTable: "fid,column,row|...", the recycle column as -1), then the server saves
+   the rest. The free layouts are edited as HTML in the box ckHtml (the rich-text editor is not in the site). The
+   layouts' list (版式管理), rules and queries post to btnManage, btnDel and lbAddQuery ("operation_argument", layout
+   names in Base64). */
+
+var defTab = 0, tableDirty = false;
+// the editor the server's scripts name (CKEDITOR.instances.ckHtml) is the plain box
+if (!window.CKEDITOR) var CKEDITOR = { instances: { ckHtml: { resetDirty: function () { }, updateElement: function () { } } } };
+
+var zones = ['zone0', 'zone1', 'zone2', 'recycle'];
+
+function zoneOf(el) {
+    while (el && el.nodeType == 1) {
+        for (var i = 0; i < zones.length; i++) if (el.id == zones[i]) return i;
+        el = el.parentNode;
+    }
+    return -1;
+}
+
+/** A click on a field of the table layout moves it to the next column. */
+document.onclick = function (e) {
+    var t = e.target;
+    while (t && t.nodeType == 1 && !(t.tagName == 'TABLE' && t.getAttribute('fid'))) t = t.parentNode;
+    if (!t || t.nodeType != 1 || e.target.tagName == 'A') return;
+    var z = zoneOf(t);
+    if (z < 0) return;
+    $f(zones[(z + 1) % zones.length]).appendChild(t);
+    tableDirty = true;
+};
+
+/** Before 保存表格版式: the fields' columns and rows to saveLayout.aspx. */
+function beforeSave() {
+    var parts = [];
+    for (var i = 0; i < zones.length; i++) {
+        var items = $f(zones[i]) ? $f(zones[i]).querySelectorAll('table[fid]') : [];
+        for (var j = 0; j < items.length; j++) parts.push(items[j].getAttribute('fid') + ',' + (i == 3 ? -1 : i) + ',' + j);
+    }
+    var xhr = new XMLHttpRequest();
+    xhr.open('GET', 'saveLayout.aspx?layoutType=4&layout=' + enc(parts.join('|')), false);
+    xhr.send(null);
+    if (xhr.responseText.indexOf('成功') < 0) { alert(xhr.responseText); return false; }
+    return true;
+}
+
+/* The server's callbacks. */
+function InitEditor() { }
+function layoutAdded() { HideDialog('add_popup'); }
+function deleted(name) { ShowMsgPop('已删除版式“' + name + '”！'); }
+function fieldsUpdated() { }
+function AutoWidth() { }
+function filterChanged() { }
+function SortableLayouts() { }
+
+/* ---- the layouts' list (版式管理), rules and queries ---- */
+
+function layoutId(el) {
+    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
+    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
+}
+
+function post(id, arg) {
+    __doPostBack($f(id).name || $f(id).id, arg);
+    return false;
+}
+
+function setDefault(radio) { return post('btnManage', 'default_' + layoutId(radio)); }
+
+function rename(a) {
+    var name = prompt('新名称：', '');
+    return name ? post('btnManage', layoutId(a) + '_' + btoa(unescape(encodeURIComponent(name)))) : false;
+}
+
+function edit(td) {
+    var ddl = $f('ddlLayouts'), name = decodeURIComponent(escape(atob(layoutId(td))));
+    HideDialog('manage_popup');
+    for (var i = 0; i < ddl.options.length; i++)
+        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
+    return false;
+}
+
+function toTableLayout() {
+    HideDialog('manage_popup');
+    $f('zone0').scrollIntoView();
+    return false;
+}
+
+function delLayout(td) { return confirm('确定要删除该版式吗？') ? post('btnManage', 'delete_' + layoutId(td)) : false; }
+function editRule(id) { return post('btnManage', 'editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? post('btnManage', 'delRule_' + id) : false; }
+function editQuery(id) { return post('lbAddQuery', id); }
+function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
