@@ -1,0 +1,107 @@
+/* advSearch.js: the script of the advanced search page advSearch.aspx (missing from the first commit), in its plainest
+   working form. The conditions Cond1..Cond8 are built by the server (BuildFilter reads cb<i>, dplFileds<i>, dplOper<i>,
+   tb1_<i>, tb2_<i>, tb3_<i>, d_<i>, dplYN<i>); addCond shows and ticks the next one. Saving: as a filter (the box
+   filterAttr, whose OK is the server's SaveFilter; toSaveFilter opens it where the page sets or edits a filter), as a
+   shortcut (ibSavesc with the name in __EVENTARGUMENT) and as a search layout (the box addl; its OK reads the layout's
+   placeholder conditions, the ticked ones, from __EVENTARGUMENT). The layouts' list through btnOpera
+   ("operation_argument", names in Base64). */
+
+/** Shows and ticks the next hidden condition. */
+function addCond() {
+    for (var i = 2; i <= 8; i++) {
+        var li = $f('Cond' + i);
+        if (li && (li.style.display == 'none' || /\bhide\b/.test(li.className))) {
+            li.className = li.className.replace(/\bhide\b/, '');
+            li.style.display = '';
+            $f('cb' + i).checked = true;
+            return false;
+        }
+    }
+    alert('最多只能设置8个条件！');
+    return false;
+}
+
+/* Called by the server and the lists: the inputs stay as the server draws them. */
+function setAutoCheck() { }
+function InitFilter() { }
+function FiledsChged(ddl) { tick(ddl); }
+function symChged(ddl) { tick(ddl); }
+
+/** A condition whose field or operator is chosen is ticked. */
+function tick(ddl) {
+    var m = /(\d+)$/.exec(ddl.id);
+    if (m && $f('cb' + m[1])) $f('cb' + m[1]).checked = true;
+}
+
+/** Asks for a text and hands it on. */
+function toPrompt(msg, callback) {
+    var v = prompt(msg, '');
+    if (v) callback(v);
+    return false;
+}
+
+/** Saves the conditions as a shortcut of the given name. */
+function toSavesc(name) {
+    __doPostBack($f('ibSavesc').name, name);
+}
+
+function shortcutAdded() {
+    ShowMsgPop('已保存为快捷方式！');
+}
+
+/** Saves the conditions as a filter: its name and visibility in the box filterAttr. */
+function toSaveFilter() {
+    ShowPop('filterAttr_popup');
+    $f('filterAttr_tbFilterName').focus();
+    return false;
+}
+
+/** Saves the conditions as a search layout; the ticked conditions are the ones its users fill in. */
+function saveAsLayout() {
+    var idx = [];
+    for (var i = 1; i <= 8; i++) if ($f('cb' + i) && $f('cb' + i).checked) idx.push(i - 1);
+    if (!idx.length) { alert('请先设置条件！'); return false; }
+    $f('__EVENTARGUMENT').value = idx.join(',');
+    return ShowPop('addl_popup');
+}
+
+/** The search layouts' menu (the panel "layouts"). */
+function showLayouts() {
+    var m = $f('layouts');
+    if (m) m.style.display = m.style.display == 'block' ? 'none' : 'block';
+    return false;
+}
+
+/** A temporary condition was kept in the session: back to the page that asked for it. */
+function filterSetted(sessionName) {
+    try { if (window.opener && window.opener.filterSetted) window.opener.filterSetted(sessionName); } catch (e) { }
+    if (window.opener) window.close();
+    else history.back();
+}
+
+function CancelFilter() {
+    if (window.opener) window.close();
+    else history.back();
+}
+
+/* ---- the search layouts' list (版式管理) ---- */
+
+function opera(arg) {
+    __doPostBack($f('btnOpera').name, arg);
+    return false;
+}
+
+function layoutId(el) {
+    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
+    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
+}
+
+function manageLayout() { return opera('manage_'); }
+function setDefault(radio) { return opera('default_' + layoutId(radio)); }
+function rename(a) {
+    var name = prompt('新名称：', '');
+    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+}
+function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
+function editRule(id) { return opera('editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
