@@ -1,0 +1,97 @@
+using System;
+using System.Collections.Generic;
+using System.Web.Security;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+using Power = velleno.Power;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// A form's filters (W9) and the rights of roles on forms (W7) through the business layer as the design centre's
+    /// pages call it: advSearch's SaveFilter, the rights box's save (Power.saveTempletPowers with the roles' rights the
+    /// box keeps) and roles.aspx's deleting of a role.
+    /// </summary>
+    public class FormRightsTests
+    {
+        public FormRightsTests() { Site.Ready(); }
+
+        static string Tag() { return Guid.NewGuid().ToString("N").Substring(0, 6); }
+
+        [Fact]
+        public void ASavedFilterIsReadBackAndASecondOfItsNameIsRefused()
+        {
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("客户 " + Tag(), 0));
+            Field city = new Field { Name = "城市", DataType = DataType.Text, ContentLen = 20 };
+            Fields.addField(city, t.ID, false);
+            Filter beijing = Data.BuildFilter(t.ID, city.FieldName, DataType.Text, CondOperator.等于, "北京");
+            beijing.Name = "北京客户";
+            beijing.Visible = true;
+            Templets.SaveFilter(beijing, null, false);
+
+            // Read back from the database (Templets.Filters is binary), as Filters.aspx and search.aspx list it.
+            Templets.RemoveFromCache(t.ID);
+            List<Filter> filters = Templets.getTempletById(t.ID).Filters;
+            Assert.Single(filters);
+            Assert.Equal("北京客户", filters[0].Name);
+            Assert.Equal("北京", filters[0].Filters[0].Value1);
+
+            Filter again = Data.BuildFilter(t.ID, city.FieldName, DataType.Text, CondOperator.等于, "上海");
+            again.Name = "北京客户";
+            Exception ex = Assert.Throws<Exception>(() => Templets.SaveFilter(again, null, false));
+            Assert.Equal("已存在该名称的过滤器！", ex.Message);
+        }
+
+        [Fact]
+        public void ARoleGivenRightsWithoutConditionsGivesThemToItsUserOnThatFormOnly()
+        {
+            Util.SetPrincipal("admin");
+            string tag = Tag(), role = "销售" + tag, user = "u" + tag;
+            Templet granted = Templets.getTempletById(Templets.addTemplet("客户 " + tag, 0));
+            Templet other = Templets.getTempletById(Templets.addTemplet("合同 " + tag, 0));
+            Users.AddRole(role);
+            Membership.CreateUser(user, "pass1234", user + "@example.com");
+            Roles.AddUserToRole(user, role);
+
+            // The rights box for a role with no rights yet: all fields writable, the highest reading level, no
+            // condition ticked (the box leaves the conditions empty), and a read condition for a second role.
+            var powers = Power.getTempletPowers(granted.ID);
+            powers[role] = new TempletPower
+            {
+                MainPower = OperatePower.Write, WritableAllFields = true, ReadPower = int.MaxValue,
+                ReadConditions = null, EditConditions = null, Visible = true,
+            };
+            Filter cond = Data.BuildFilter(granted.ID, "Builder", DataType.Text, CondOperator.等于, "admin");
+            powers["admin"] = new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, ReadConditions = new List<Filter> { cond }, Visible = true };
+            Power.saveTempletPowers(granted.ID, powers);
+
+            TempletPower has = Power.getFreshTempletPower(granted.ID, user);
+            Assert.Equal(OperatePower.Write, has.MainPower);
+            Assert.True(has.Visible);
+            Assert.Equal(OperatePower.None, Power.getFreshTempletPower(other.ID, user).MainPower);
+            // The read condition is kept in the form it is read back in.
+            Assert.Equal(cond.Filters[0].Value1, Power.getTempletPowers(granted.ID)["admin"].ReadConditions[0].Filters[0].Value1);
+        }
+
+        [Fact]
+        public void ADeletedRolesRightsAreNotInheritedByANewRoleOfItsName()
+        {
+            Util.SetPrincipal("admin");
+            string role = "临时" + Tag();
+            Templet t = Templets.getTempletById(Templets.addTemplet("表 " + role, 0));
+            Users.AddRole(role);
+            RolePower rp = new RolePower { EnCreatTemplet = true };
+            Power.setPower(role, rp);
+            Power.saveTempletPowers(t.ID, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, Visible = true } } });
+
+            Users.DelRole(role);
+            Users.AddRole(role);
+
+            Assert.False(Power.getRolePower(role).EnCreatTemplet);
+            Assert.False(Power.getTempletPowers(t.ID).ContainsKey(role));
+        }
+    }
+}
