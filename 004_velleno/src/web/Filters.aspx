@@ -6,6 +6,7 @@
 <head runat="server">
     <title>过滤器管理</title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/Filters.js" type="text/javascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">

@@ -92,3 +92,21 @@ function editRule(id) { return post('btnManage', 'editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? post('btnManage', 'delRule_' + id) : false; }
 function editQuery(id) { return post('lbAddQuery', id); }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
+
+/** The tag of the field chosen in ddlfs, to be written into the free layout: [field] or the $variable$ itself. */
+function fsChanged() {
+    var ddl = $f('ddlfs'), tag = $f('fieldTag');
+    if (!ddl) return;
+    if (!tag) {
+        ddl.insertAdjacentHTML('afterend', ' <input type="text" id="fieldTag" readonly="readonly" title="复制到版式中" />');
+        tag = $f('fieldTag');
+    }
+    var v = ddl.value;
+    tag.value = v.charAt(0) == '$' ? v : '[' + v + ']';
+}
+
+/** A click on the tag selects it for copying. */
+function bindCopy(id) {
+    var el = $f(id);
+    if (el) el.onclick = function () { this.select(); };
+}
