@@ -457,7 +457,7 @@ namespace VELLENO.Forms
             buttonColumn.Name = "Calculate";
             dgvSalaryDetails.Columns.Add(buttonColumn);
             dgvSalaryDetails.Columns["SalaryType1"].ReadOnly = true;
-            dgvSalaryDetails.Columns["BatchId1"].Visible = false;
+            dgvSalaryDetails.Columns["BatchID1"].Visible = false;
             dgvSalaryDetails.Columns["BatchName1"].ReadOnly = true;
             dgvSalaryDetails.Columns["NetFees1"].ReadOnly = false;
             // Recalculation per batch is hidden when editing a stored payment.
@@ -465,7 +465,7 @@ namespace VELLENO.Forms
                 dgvSalaryDetails.Columns["Calculate"].Visible = false;
 
             dgvSalaryDetails.Columns["SalaryType1"].DataPropertyName = "SalaryType1";
-            dgvSalaryDetails.Columns["BatchId1"].DataPropertyName = "BatchId1";
+            dgvSalaryDetails.Columns["BatchID1"].DataPropertyName = "BatchID1";
             dgvSalaryDetails.Columns["BatchName1"].DataPropertyName = "BatchName1";
             dgvSalaryDetails.Columns["NetFees1"].DataPropertyName = "NetFees1";
             dgvSalaryDetails.Columns["Calculate"].DataPropertyName = "Calculate";
@@ -1028,7 +1028,7 @@ namespace VELLENO.Forms
                                 // When updating, the existing PaymentBatchWise ID for this
                                 // payment, staff member and batch is reused, so that row is
                                 // updated rather than duplicated.
-                                iPaymentBatchId = GetData.getIntergerValue("ID", "PaymentBatchWise", "PayId=" + MaxPayID + " AND TrainerId=" + ddlTrainerName.SelectedValue + " AND BatchId=" + Convert.ToInt32(dgvSalaryDetails.Rows[i].Cells["BatchId1"].FormattedValue));
+                                iPaymentBatchId = GetData.getIntergerValue("ID", "PaymentBatchWise", "PayId=" + MaxPayID + " AND TrainerId=" + ddlTrainerName.SelectedValue + " AND BatchId=" + Convert.ToInt32(dgvSalaryDetails.Rows[i].Cells["BatchID1"].FormattedValue));
                                 MaxID = iPaymentBatchId;
                             }
                             else
@@ -1036,7 +1036,7 @@ namespace VELLENO.Forms
                             PBWObj[0] = MaxID;
                             PBWObj[1] = MaxPayID;
                             PBWObj[2] = ddlTrainerName.SelectedValue;
-                            PBWObj[3] = dgvSalaryDetails.Rows[i].Cells["BatchId1"].Value;
+                            PBWObj[3] = dgvSalaryDetails.Rows[i].Cells["BatchID1"].Value;
                             // The type code written to PaymentType follows the same 1..6 numbering
                             // used when the grid is filled and when the receipt is printed.
                             if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Fixed Salary")
