@@ -5,7 +5,7 @@
 -- Settings: one row. Column 0 is the institute name, 22 the backup reminder days, 23 the last backup date (read by position).
 CREATE TABLE Configuration (InstituteName TEXT(255), address TEXT(255), Phone TEXT(50), logo TEXT(255), logoimg OLEOBJECT, Tax DOUBLE,
   DateFormat TEXT(50), FinancialYear TEXT(20), CurrentReceiptNo LONG, SmsMode TEXT(20), SmsString MEMO, SmsUserID TEXT(100),
-  SmsPassword TEXT(100), SmsSender TEXT(50), ComPort TEXT(20), BaudRate LONG, EmailServer TEXT(100), EmailPortNo LONG,
+  SmsPassword TEXT(100), SmsSender TEXT(50), ComPort LONG, BaudRate LONG, EmailServer TEXT(100), EmailPortNo LONG,
   EmailUserID TEXT(100), EmailPassword TEXT(100), SSL YESNO, SetBackUpReminder YESNO, BackupReminderDays LONG, BckRemSetDate DATETIME,
   StudentBirthdayReminder YESNO, StaffBirthdayReminder YESNO, EnquiryFollowupReminder YESNO, DuePaymentReminder YESNO,
   PF DOUBLE, ESIC DOUBLE, MobileExpenses DOUBLE, StudentDeleteStatus YESNO, CourseDeleteStatus YESNO);
@@ -128,7 +128,7 @@ INSERT INTO Configuration (InstituteName, address, Phone, logo, Tax, DateFormat,
   BackupReminderDays, BckRemSetDate, StudentBirthdayReminder, StaffBirthdayReminder, EnquiryFollowupReminder, DuePaymentReminder,
   PF, ESIC, MobileExpenses, StudentDeleteStatus, CourseDeleteStatus)
   VALUES ('Institute', '', '', '', 0, 'dd/MM/yyyy', IIf(Month(Date()) >= 4, Year(Date()) & '-' & (Year(Date()) + 1), (Year(Date()) - 1) & '-' & Year(Date())),
-  1, 'ServerString', '', '', '', '', 'COM1', 9600, '', 25, '', '', False, False, 7, Now(), False, False, False, False, 0, 0, 0, False, False);
+  1, 'ServerString', '', '', '', '', 1, 9600, '', 25, '', '', False, False, 7, Now(), False, False, False, False, 0, 0, 0, False, False);
 INSERT INTO Role_Master (Role_Id, Role, UserId, Status, Predefined, SetBackUpReminder, StudentBirthdayReminder, StaffBirthdayReminder,
   EnquiryFollowupReminder, DuePaymentReminder) VALUES (1, 'Admin', 1, 0, True, True, True, True, True, True);
 INSERT INTO Users (UserID, UserName, Password1, admin, Role_Id) VALUES (1, 'admin', 'wqtjf', True, 1);
