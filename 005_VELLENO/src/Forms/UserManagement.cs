@@ -1026,6 +1026,8 @@ namespace VELLENO.Forms
             DataSet ds = new DataSet();
             string s = "SELECT u.UserId,u.UserName AS [User Name],u.Password1,admin AS Admin,u.Role_Id,IIF(ISNULL(r.Role) AND u.Admin=true,'Admin',r.Role)AS Role FROM Users u LEFT JOIN Role_Master r ON r.Role_Id=u.Role_Id ";
             ds = GetData.getInfo(s, "Users");
+            // Unbound first: Mono's grid drops the old columns against the new DataSet's own list and throws.
+            dgvUser.DataSource = null;
             dgvUser.DataSource = ds;
             dgvUser.DataMember = ds.Tables[0].ToString();
             dgvUser.Columns[0].Visible = false;
