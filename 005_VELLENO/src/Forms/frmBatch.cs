@@ -288,6 +288,10 @@ namespace VELLENO.Forms
             this.txtRoomNo.MaxLength = 20;
             this.txtRoomNo.Size = new System.Drawing.Size(80, 20);
             this.grdDays.AllowUserToAddRows = false;
+            // The grid control is read-only by default; the days are ticked and their times typed here.
+            this.grdDays.ReadOnly = false;
+            this.grdDays.RowTemplate.ReadOnly = false;
+            this.grdDays.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter;
             this.grdDays.Columns.Add(new System.Windows.Forms.DataGridViewCheckBoxColumn() { HeaderText = "", Width = 30, FillWeight = 15 });
             this.grdDays.Columns.Add(new System.Windows.Forms.DataGridViewTextBoxColumn() { HeaderText = "Day", ReadOnly = true });
             this.grdDays.Columns.Add(new System.Windows.Forms.DataGridViewTextBoxColumn() { HeaderText = "Start" });
