@@ -75,6 +75,7 @@ namespace VELLENO.Forms
                     worker.WorkerSupportsCancellation = true;
                     worker.DoWork += new System.ComponentModel.DoWorkEventHandler(worker_DoWork1);
                     worker.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
+                    GlobalClass.showProcess = true;
                     worker.RunWorkerAsync();
               
 
@@ -384,10 +385,10 @@ namespace VELLENO.Forms
         private void worker_DoWork1(object sender, System.ComponentModel.DoWorkEventArgs e)
         {
             VELLENO.Forms.processing pro = new processing();
-            // This flag is set before the dialog opens. The report code clears it once the report
-            // is shown.
-            GlobalClass.showProcess = true;
-            pro.ShowDialog();
+            // The flag is set before the worker starts. The report code clears it once the report
+            // is shown; a report already shown needs no dialog.
+            if (GlobalClass.showProcess)
+                pro.ShowDialog();
         }
 
         private void worker_RunWorkerCompleted(object sender, System.ComponentModel.RunWorkerCompletedEventArgs e)
