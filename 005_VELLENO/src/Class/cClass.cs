@@ -92,10 +92,15 @@ namespace VELLENO.Class
                 getSettings.LoadUserPermissions();
         }
 
+        /// <summary>A tick as the form counts it (Convert.ToBoolean): a role without rights lists its
+        /// modules with the number False, whose ticked cells Mono formats as numbers.</summary>
         static bool Checked(DataGridViewCell cell)
         {
+            object v = cell.FormattedValue;
             bool b;
-            return bool.TryParse(Convert.ToString(cell.FormattedValue), out b) && b;
+            if (v is string)
+                return bool.TryParse((string)v, out b) && b;
+            return v != null && v != DBNull.Value && Convert.ToBoolean(v);
         }
 
         /// <summary>

@@ -419,7 +419,7 @@ namespace VELLENO.Forms
             // 
             this.module_id.Frozen = true;
             this.module_id.HeaderText = "Module_Id";
-            this.module_id.Name = "module_id";
+            this.module_id.Name = "Module_Id";
             this.module_id.ReadOnly = true;
             this.module_id.Visible = false;
             this.module_id.Width = 105;
@@ -428,7 +428,7 @@ namespace VELLENO.Forms
             // 
             this.ismodule.Frozen = true;
             this.ismodule.HeaderText = "";
-            this.ismodule.Name = "ismodule";
+            this.ismodule.Name = "IsModule";
             this.ismodule.Width = 5;
             // 
             // module_name
@@ -437,48 +437,48 @@ namespace VELLENO.Forms
             dataGridViewCellStyle11.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.module_name.DefaultCellStyle = dataGridViewCellStyle11;
             this.module_name.HeaderText = "Module Name";
-            this.module_name.Name = "module_name";
+            this.module_name.Name = "Module_Name";
             this.module_name.ReadOnly = true;
             // 
             // view
             // 
             this.view.FillWeight = 60F;
             this.view.HeaderText = "View";
-            this.view.Name = "view";
+            this.view.Name = "View";
             this.view.Width = 47;
             // 
             // add
             // 
             this.add.FillWeight = 60F;
             this.add.HeaderText = "Add";
-            this.add.Name = "add";
+            this.add.Name = "Add";
             this.add.Width = 42;
             // 
             // edit
             // 
             this.edit.FillWeight = 60F;
             this.edit.HeaderText = "Edit";
-            this.edit.Name = "edit";
+            this.edit.Name = "Edit";
             this.edit.Width = 41;
             // 
             // delete
             // 
             this.delete.FillWeight = 65F;
             this.delete.HeaderText = "Delete";
-            this.delete.Name = "delete";
+            this.delete.Name = "Delete";
             this.delete.Width = 60;
             // 
             // print
             // 
             this.print.FillWeight = 70F;
             this.print.HeaderText = "Reports";
-            this.print.Name = "print";
+            this.print.Name = "Print";
             this.print.Width = 69;
             // 
             // module
             // 
             this.module.HeaderText = "Module";
-            this.module.Name = "module";
+            this.module.Name = "Module";
             this.module.ReadOnly = true;
             this.module.Visible = false;
             this.module.Width = 84;
@@ -1329,7 +1329,7 @@ namespace VELLENO.Forms
 
 
 
-                    if (Convert.ToBoolean(dgv.Rows[i].Cells["ismodule"].FormattedValue))
+                    if (Convert.ToBoolean(dgv.Rows[i].Cells["IsModule"].FormattedValue))
                         count = count + 1;
 
                 }
@@ -1451,14 +1451,14 @@ namespace VELLENO.Forms
                     view.ReadOnly = true;
                 }
                 dgvCheckList.Columns["Module_Id"].DataPropertyName = "Module_Id";
-                dgvCheckList.Columns["ismodule"].DataPropertyName = "IsModule";
+                dgvCheckList.Columns["IsModule"].DataPropertyName = "IsModule";
                 dgvCheckList.Columns["Module_Name"].DataPropertyName = "Module_Name";
                 dgvCheckList.Columns["View"].DataPropertyName = "IsView";
                 dgvCheckList.Columns["Add"].DataPropertyName = "IsAdd";
                 dgvCheckList.Columns["Edit"].DataPropertyName = "IsEdit";
                 dgvCheckList.Columns["Delete"].DataPropertyName = "IsDelete";
                 dgvCheckList.Columns["Print"].DataPropertyName = "IsPrint";
-                dgvCheckList.Columns["module"].DataPropertyName = "Module";
+                dgvCheckList.Columns["Module"].DataPropertyName = "Module";
 
                 dgvCheckList.DataSource = dschk.Tables[0];
                 for (int i = 0; i < dschk.Tables[0].Rows.Count; i++)
@@ -1507,14 +1507,14 @@ namespace VELLENO.Forms
                 txtRoleRM.Enabled = true;
                 txtRoleRM.Clear();
                 dgvCheckList.Columns["Module_Id"].DataPropertyName = "";
-                dgvCheckList.Columns["ismodule"].DataPropertyName = "";
+                dgvCheckList.Columns["IsModule"].DataPropertyName = "";
                 dgvCheckList.Columns["Module_Name"].DataPropertyName = "";
                 dgvCheckList.Columns["View"].DataPropertyName = "";
                 dgvCheckList.Columns["Add"].DataPropertyName = "";
                 dgvCheckList.Columns["Edit"].DataPropertyName = "";
                 dgvCheckList.Columns["Delete"].DataPropertyName = "";
                 dgvCheckList.Columns["Print"].DataPropertyName = "";
-                dgvCheckList.Columns["module"].DataPropertyName = "";
+                dgvCheckList.Columns["Module"].DataPropertyName = "";
 
                 dgvCheckList.DataSource = null;
             }
@@ -1571,7 +1571,7 @@ namespace VELLENO.Forms
                             bBySystem = false;
 
                             for (int i = 0; i < dgvCheckList.Rows.Count; i++)
-                                if (Convert.ToBoolean(dgvCheckList.Rows[i].Cells["ismodule"].FormattedValue))
+                                if (Convert.ToBoolean(dgvCheckList.Rows[i].Cells["IsModule"].FormattedValue))
                                     count = count + 1;
                         }
                         else if (Convert.ToBoolean(dgvCheckList.Rows[e.RowIndex].Cells["IsModule"].FormattedValue))
