@@ -345,6 +345,8 @@ namespace VELLENO.Forms
                                 // Any earlier Upgrade.txt on the desktop is replaced with this
                                 // run's log.
                                 if (System.IO.File.Exists(sFilePath)) System.IO.File.Delete(sFilePath);
+                                // A desktop without its folder (Mono's XDG desktop) gets it, as Windows always has one.
+                                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(sFilePath));
 
                                 sProgressmsg = "Upgradation Log:-\n" + sProgressmsg + "\n\n\nCIMS Bellaro Solution.";
 
