@@ -6,8 +6,8 @@ namespace VELLENO.Forms
 {
     /// <summary>
     /// The "please wait" box shown while a worker builds a report or sends messages. The caller
-    /// closes it when the work completes; opened while GlobalClass.showProcess is true, it also
-    /// closes itself once the flag turns false.
+    /// closes it when the work completes; made or opened while GlobalClass.showProcess is true, it
+    /// also closes itself once the flag turns false.
     /// </summary>
     public partial class processing : Form
     {
@@ -20,11 +20,14 @@ namespace VELLENO.Forms
         public processing()
         {
             InitializeComponent();
+            // Made by a worker while the flag is up, it watches the flag even if the work ends
+            // before the box loads.
+            watchFlag = GlobalClass.showProcess;
         }
 
         private void processing_Load(object sender, EventArgs e)
         {
-            watchFlag = GlobalClass.showProcess;
+            watchFlag = watchFlag || GlobalClass.showProcess;
             timer1.Start();
         }
 
