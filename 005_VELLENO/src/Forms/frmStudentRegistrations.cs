@@ -653,6 +653,9 @@ namespace VELLENO.Forms
             dtpFromDate.CustomFormat = Class.getSettings.s_sDateFormat;
             dtpToDate.CustomFormat = Class.getSettings.s_sDateFormat;
             dtpSubmissionDate.CustomFormat = Class.getSettings.s_sDateFormat;
+            // The Document tab's lists: the registered students and the document types of the settings.
+            fillstudentnamesCombo(cboStudentName);
+            GetData.Fillcombo_Distinct(cboDocumentType, "SELECT Doc_Type, Doc_Id FROM Document_Type WHERE Status=0 ORDER BY Doc_Type", "Doc_Type", "Doc_Id", true);
             // fees, tax and totalamt are static and shared with other forms, so they are zeroed
             // here for each new instance.
             fees = 0;
