@@ -1,0 +1,178 @@
+using System;
+using System.Data;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using VELLENO;
+using VELLENO.Class;
+using VELLENO.Forms;
+using Xunit;
+
+namespace Institute.Tests
+{
+    /// <summary>
+    /// Pay salary, GSM settings, users and permissions, batches, the timetable, documents and the
+    /// upgrade's blank database (I2, I5, I6, I10, I13-I16), through the forms as the user fills them.
+    /// </summary>
+    public class AdminStaffTests : Institute
+    {
+        public AdminStaffTests()
+        {
+            Assert.True(SignIn("admin", "admin"));
+            Assert.Equal(1, Sync.SaveData("Course", new object[] { "CourseID", "Name", "Fees", "MonthlyFees", "IsCourseLevel" }, new object[] { 1, "Computer", 6000, 0, false }, 4));
+            Assert.Equal(1, Sync.SaveData("SubjectCourse", new object[] { "CourseID", "Name", "Fees", "Course", "MonthlyFees" }, new object[] { 10, "Tally", 6000, 1, 0 }, 4));
+        }
+
+        [Fact]
+        public void I10_ChoosingAStaffMemberPaidByBatchListsTheBatches()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "M_Name", "L_Name", "DOJ", "Teaching", "SalaryType" },
+                new object[] { 1, "Meena", "", "Iyer", new DateTime(2020, 1, 6), true, "Other" }, 6));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("SalaryType", new object[] { "TrainerID", "SalaryTypeID", "BatchID" }, new object[] { 1, 2, 3 }, 2));
+            using (frmTrainerSalary frm = new frmTrainerSalary())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlTrainerName")).SelectedIndex = 1;
+                DataGridViewRow row = ((DataGridView)Field(frm, "dgvSalaryDetails")).Rows.Cast<DataGridViewRow>().Single(r => !r.IsNewRow);
+                Assert.Equal(3, Convert.ToInt32(row.Cells["BatchID1"].Value));
+                Assert.Equal("Morning", row.Cells["BatchName1"].Value);
+                Assert.Equal("Hourly", row.Cells["SalaryType1"].Value);
+            }
+        }
+
+        [Fact]
+        public void I13_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
+        {
+            using (frmSettings frm = new frmSettings())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "cboComPort")).Text = "3";
+                ((ComboBox)Field(frm, "cboBaudRate")).Text = "9600";
+                Call(frm, "btnOk_Click", frm, EventArgs.Empty);
+            }
+            Assert.Contains("GSM settings saved successfully.", Messages);
+            DataRow config = Query("SELECT SmsMode, ComPort, BaudRate FROM Configuration").Rows[0];
+            Assert.Equal("GSM", config["SmsMode"]);
+            Assert.Equal(3, Convert.ToInt32(config["ComPort"]));
+            CreateSMS sms = new CreateSMS();
+            Call(sms, "GetConfiguration");
+            Assert.Equal(3, (int)Field(sms, "port"));
+        }
+
+        [Fact]
+        public void I2_AUserIsSavedAndARoleIsGivenItsPermissions()
+        {
+            using (UserManagement frm = new UserManagement())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "cboRole")).SelectedIndex = 1;
+                Set(frm, "txtusername", "clerk1");
+                Set(frm, "txtpassword", "secret1");
+                Set(frm, "txtconfirmpass", "secret1");
+                Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                Assert.Contains("User Saved Successfully.", Messages);
+                Assert.Contains(((DataGridView)Field(frm, "dgvUser")).Rows.Cast<DataGridViewRow>(), r => "clerk1".Equals(r.Cells[1].Value));
+
+                Set(frm, "txtRoleRM", "Clerk");
+                Call(frm, "btnSaveRM_Click", frm, EventArgs.Empty);
+                ComboBox roles = (ComboBox)Field(frm, "cboRoleAP");
+                roles.SelectedIndex = roles.FindStringExact("Clerk");
+                ((CheckBox)Field(frm, "chkModuleAll")).Checked = true;
+                Call(frm, "btnSaveAP_Click", frm, EventArgs.Empty);
+            }
+            Assert.Contains("Permissions saved successfully.", Messages);
+            int role = Convert.ToInt32(Scalar("SELECT Role_Id FROM Role_Master WHERE Role='Clerk'"));
+            DataTable rights = Query("SELECT IsModule, IsView, IsAdd, IsEdit, IsDelete, IsPrint FROM Role_Assign WHERE Role_Id=" + role);
+            Assert.Equal(Query("SELECT Module_Id FROM Module_Master").Rows.Count, rights.Rows.Count);
+            Assert.All(rights.Rows.Cast<DataRow>(), r => Assert.All(r.ItemArray, v => Assert.True(Convert.ToBoolean(v))));
+        }
+
+        [Fact]
+        public void I5_ABatchIsSavedWithTheDaysTickedAndTimesTyped()
+        {
+            using (frmBatch frm = new frmBatch())
+            {
+                frm.Show();
+                Set(frm, "txtBatchName", "Evening");
+                ((ComboBox)Field(frm, "cmbSubject")).SelectedIndex = 1;
+                DataGridView days = (DataGridView)Field(frm, "grdDays");
+                DataGridViewRow wednesday = days.Rows[2];
+                Assert.False(wednesday.Cells[0].ReadOnly);
+                Assert.False(wednesday.Cells[2].ReadOnly);
+                Assert.True(wednesday.Cells[1].ReadOnly);
+                wednesday.Cells[0].Value = true;
+                wednesday.Cells[2].Value = "17:00";
+                wednesday.Cells[3].Value = "18:30";
+                Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+            }
+            Assert.Contains("Batch saved successfully.", Messages);
+            DataRow day = Query("SELECT bd.nDay, bd.startTime, bd.endTime FROM BatchDays bd INNER JOIN Batch b ON b.nBatchID=bd.dBatchID WHERE b.BatchName='Evening'").Rows.Cast<DataRow>().Single();
+            Assert.Equal(3, Convert.ToInt32(day["nDay"]));
+            Assert.Equal("17:00-18:30", Convert.ToDateTime(day["startTime"]).ToString("HH:mm") + "-" + Convert.ToDateTime(day["endTime"]).ToString("HH:mm"));
+        }
+
+        [Fact]
+        public void I6_TheTimetableShowsAndItsWaitBoxCloses()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 1, new DateTime(1899, 12, 30, 9, 0, 0), new DateTime(1899, 12, 30, 10, 0, 0) }, 3));
+            using (TimeTable frm = new TimeTable())
+            {
+                frm.Show();
+                Call(frm, "funShowBatchTimeTable");
+                Stopwatch wait = Stopwatch.StartNew();
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 10000)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                Assert.False(GlobalClass.showProcess);
+                Assert.DoesNotContain(OpenForms(), f => f is processing);
+                foreach (Form report in OpenForms().Where(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).ToList())
+                    report.Close();
+            }
+        }
+
+        static Form[] OpenForms()
+        {
+            return Application.OpenForms.Cast<Form>().ToArray();
+        }
+
+        /// <summary>
+        /// The blank database the upgrade copies holds every table an older CIMSDB.mdb brings, empty
+        /// but for those frmUpgrade lets stand, so the upgrade goes ahead; an older database's
+        /// rows copy into it.
+        /// </summary>
+        [Fact]
+        public void I15_TheBlankMigrationDatabaseTakesAnOlderDatabase()
+        {
+            string schema = Path.Combine(Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath), "CIMSDB_Blank_Migration.sql");
+            string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");
+            Assert.Equal(0, Jet.Program.Main(new[] { blank, schema }));
+            Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { 1, "Ravi", "Kumar", 1, 1, "12" }, 5));
+            string older = Path.Combine(Folder, "CIMSDB.mdb");
+            using (OleDbConnection source = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + older))
+            using (OleDbConnection destination = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + blank))
+            {
+                source.Open();
+                string[] tables = source.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, new object[] { null, null, null, "TABLE" }).Rows.Cast<DataRow>().Select(r => r[2].ToString()).ToArray();
+                source.Close();
+                string[] standing = { "Module_Master", "Role_Master", "FollowupStatus", "ExpenseTypes" };
+                foreach (string table in tables)
+                {
+                    DataSet ds = cCopyTable.getInfo(destination, "SELECT * FROM " + table, "TempTable");
+                    Assert.True(ds.Tables.Count == 1, table + " is missing from the blank database");
+                    Assert.True(ds.Tables[0].Rows.Count == 0 || standing.Contains(table), table + " is not empty in the blank database");
+                }
+                Assert.Equal(1, cCopyTable.CopyTable(source, destination, "SELECT * FROM StudentReg", "StudentReg"));
+                Assert.Equal(1, cCopyTable.CopyTable(source, destination, "SELECT * FROM Users", "Users"));
+                Assert.True(cCopyTable.update_RegNoFormat(destination));
+                Assert.Equal("0000012", cCopyTable.getInfo(destination, "SELECT RegistrationNumber FROM StudentReg", "T").Tables[0].Rows[0][0]);
+            }
+        }
+    }
+}
