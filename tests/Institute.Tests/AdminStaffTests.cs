@@ -48,8 +48,12 @@ namespace Institute.Tests
             using (frmSettings frm = new frmSettings())
             {
                 frm.Show();
+                ((TabControl)Field(frm, "t")).SelectedIndex = 1;
+                ((RadioButton)Field(frm, "rdbGsm")).Checked = true;
+                Assert.Equal("1", ((ComboBox)Field(frm, "cboComPort")).Text);
+                Call(frm, "btnOk_Click", frm, EventArgs.Empty);
+                ((TabControl)Field(frm, "t")).SelectedIndex = 0;
                 ((ComboBox)Field(frm, "cboComPort")).Text = "3";
-                ((ComboBox)Field(frm, "cboBaudRate")).Text = "9600";
                 Call(frm, "btnOk_Click", frm, EventArgs.Empty);
             }
             Assert.Contains("GSM settings saved successfully.", Messages);
@@ -134,6 +138,18 @@ namespace Institute.Tests
                 Assert.DoesNotContain(OpenForms(), f => f is processing);
                 foreach (Form report in OpenForms().Where(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).ToList())
                     report.Close();
+            }
+            // the worker's box made while the report is built, which is shown before the box loads
+            GlobalClass.showProcess = true;
+            using (processing box = new processing())
+            using (Timer guard = new Timer { Interval = 5000 })
+            {
+                GlobalClass.showProcess = false;
+                bool closedByGuard = false;
+                guard.Tick += delegate { closedByGuard = true; box.Close(); };
+                guard.Start();
+                box.ShowDialog();
+                Assert.False(closedByGuard);
             }
         }
 
