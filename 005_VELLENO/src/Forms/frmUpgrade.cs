@@ -205,8 +205,8 @@ namespace VELLENO.Forms
             String sDestRecords = "", sSourceRecords = "";
 
             // The file-existence test and the warning text disagree: the name checked here is
-            // CIMS_Temp.mdb, while CreateBlankDataBase writes CIMSDB_TEMP.mdb and the connection
-            // opens CIMSDB_Temp.mdb. So this branch is taken only if a file with that other name
+            // CIMS_Temp.mdb, while CreateBlankDataBase writes and the connection opens
+            // CIMSDB_Temp.mdb. So this branch is taken only if a file with that other name
             // is present, and the table checks run otherwise.
             if (System.IO.File.Exists(ControlClass.s_getDBPath + @"CIMS_Temp.mdb") == true)
             {
@@ -434,7 +434,7 @@ namespace VELLENO.Forms
             string sBlank = ControlClass.s_getDBPath + "\\CIMSDB_Blank_Migration.mdb";
             // This local shadows the sDestination field; it names the temp file itself, not a
             // folder.
-            string sDestination = ControlClass.s_getDBPath + "\\CIMSDB_TEMP.mdb";
+            string sDestination = ControlClass.s_getDBPath + "\\CIMSDB_Temp.mdb";
 
             if (System.IO.File.Exists(sBlank))
             {
