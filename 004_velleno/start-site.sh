@@ -15,7 +15,7 @@ SITE_PORT=${SITE_PORT:-8080}; FASTCGI_PORT=${FASTCGI_PORT:-9000}; BOOKING_SQL_PO
 
 stop() {
     [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
-    for p in fastcgi sqlserver; do
+    for p in fastcgi sqlserver dochost; do
         if [ -f "$RUN/$p.pid" ]; then
             pid=$(cat "$RUN/$p.pid"); kill "$pid" 2>/dev/null || true; rm -f "$RUN/$p.pid"
             # gone before its port is taken again
@@ -47,6 +47,14 @@ if ! listening $BOOKING_SQL_PORT; then
         --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
     echo $! > "$RUN/sqlserver.pid"
     for i in $(seq 1 60); do grep -q "listening" "$RUN/sqlserver.log" && break; sleep 0.5; done
+fi
+
+# the document host's stand-in (the booking service's HostElma, 127.0.0.1:8702 in Web.config), keeping the uploaded
+# files in App_Data/ElmaFiles, the service's ElmaFilesFolder; unless one already answers there
+if ! listening 8702; then
+    nohup mono "$ROOT/stubs/DocumentHost/bin/Debug/DocumentHost.exe" --port 8702 --files "$SITE/App_Data/ElmaFiles" \
+        --token booking > "$RUN/dochost.log" 2>&1 &
+    echo $! > "$RUN/dochost.pid"
 fi
 
 cd "$SITE"

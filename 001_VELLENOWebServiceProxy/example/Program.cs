@@ -23,6 +23,20 @@ static class Program
         return text;
     }
 
+    /// <summary>A small PNG picture (a stand's sketch).</summary>
+    static byte[] Picture()
+    {
+        using (var bitmap = new System.Drawing.Bitmap(32, 24))
+        using (var g = System.Drawing.Graphics.FromImage(bitmap))
+        using (var stream = new System.IO.MemoryStream())
+        {
+            g.Clear(System.Drawing.Color.White);
+            g.FillRectangle(System.Drawing.Brushes.SteelBlue, 4, 4, 24, 16);
+            bitmap.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+            return stream.ToArray();
+        }
+    }
+
     static int Main()
     {
         var client = new ProcessParamManagerSoapClient();
@@ -82,11 +96,14 @@ static class Program
         client.DeleteProcessAsync(id);
         Show<DeleteProcessCompletedEventArgs>("DeleteProcess(" + id + ")", e => e.Result);
 
-        // Pictures: GetPicture reads the document host's file folder; UploadPicture posts to the document host.
-        client.GetPictureAsync(Guid.NewGuid().ToString(), 0);
-        Show<GetPictureCompletedEventArgs>("GetPicture", e => "image " + (e.image == null ? "none" : e.image.Length + " bytes") + ", name " + e.imageName);
-        client.UploadPictureAsync(new byte[] { 137, 80, 78, 71 }, (string)settings.Element("HostElma"), (string)settings.Element("ApplicationToken"), "auth");
-        Show<UploadPictureCompletedEventArgs>("UploadPicture", e => e.Result);
+        // Pictures: UploadPicture posts a picture to the document host, which answers the file's name; GetPicture reads
+        // it back by that name from the host's file folder.
+        byte[] picture = Picture();
+        client.UploadPictureAsync(picture, (string)settings.Element("HostElma"), (string)settings.Element("ApplicationToken"), "auth");
+        string name = Show<UploadPictureCompletedEventArgs>("UploadPicture(" + picture.Length + " bytes)", e => e.Result);
+        client.GetPictureAsync(name, 0);
+        Show<GetPictureCompletedEventArgs>("GetPicture(" + name + ")", e => "image " + (e.image == null ? "none" : e.image.Length + " bytes")
+            + (e.image != null && System.Linq.Enumerable.SequenceEqual(e.image, picture) ? ", the same bytes as uploaded" : ", not the uploaded bytes"));
 
         // Delete the reservation with its placements, and list again
         client.DeleteBronRazmAsync(id);

@@ -1,8 +1,8 @@
 using System;
-using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Imaging;
 using System.IO;
-using System.Net;
-using System.Threading.Tasks;
+using DocumentHostStandIn;
 using VELLENO.WebServiceProxy;
 using Xunit;
 
@@ -14,46 +14,32 @@ namespace Booking.Tests
         readonly ServedSite site;
         public PictureTests(ServedSite site) => this.site = site;
 
-        // B4: UploadPicture posts the bytes to the document host named by GetHost and answers its reply; when that host
-        // can't be reached the fault comes back to the client.
+        // B4: UploadPicture posts the picture to the document host named by GetHost (its stand-in here, keeping the files
+        // in the service's ElmaFilesFolder) and answers the host's reply, the file's name; GetPicture by that name gives
+        // the same bytes back. When the host can't be reached the fault comes back to the client.
         [Fact]
-        public void UploadPicturePostsToTheDocumentHost()
+        public void AnUploadedPictureComesBackByItsName()
         {
-            // The picture folder is a Windows one (C:\ELMA3-Standart\UserConfig\Files\); here GetPicture stops at its folder
-            // check and answers no picture, with the name handed back.
-            var got = site.Call<GetPictureCompletedEventArgs>("GetPicture", "17", 0);
-            Assert.Null(got.Error);
-            Assert.Equal("17", got.imageName);
-            Assert.Null(got.image);
-
-            var host = new HttpListener();
-            host.Prefixes.Add($"http://127.0.0.1:{site.DocumentHostPort}/");
-            host.Start();
-            try
+            byte[] picture;
+            using (var bitmap = new Bitmap(8, 6))
+            using (var stream = new MemoryStream())
             {
-                var posted = Task.Run(() =>
-                {
-                    var context = host.GetContext();
-                    var body = new MemoryStream();
-                    context.Request.InputStream.CopyTo(body);
-                    var seen = new Dictionary<string, string> { ["path"] = context.Request.Url.AbsolutePath, ["token"] = context.Request.Headers["ApplicationToken"],
-                        ["auth"] = context.Request.Headers["AuthToken"], ["name"] = context.Request.Headers["FileName"], ["body"] = Convert.ToBase64String(body.ToArray()) };
-                    var reply = System.Text.Encoding.UTF8.GetBytes("{\"Id\":\"5\"}");
-                    context.Response.OutputStream.Write(reply, 0, reply.Length);
-                    context.Response.Close();
-                    return seen;
-                });
-                var hostXml = System.Xml.Linq.XDocument.Parse(site.Result("GetHost")).Root;
-                string answer = site.Result("UploadPicture", new byte[] { 1, 2, 3 }, (string)hostXml.Element("HostElma"), (string)hostXml.Element("ApplicationToken"), "user-auth");
-                Assert.Equal("{\"Id\":\"5\"}", answer);
-                var seenBy = posted.Result;
-                Assert.Equal("/API/REST/Files/Upload", seenBy["path"]);
-                Assert.Equal("test-token", seenBy["token"]);
-                Assert.Equal("user-auth", seenBy["auth"]);
-                Assert.Equal("Stend.png", seenBy["name"]);
-                Assert.Equal(Convert.ToBase64String(new byte[] { 1, 2, 3 }), seenBy["body"]);
+                bitmap.SetPixel(2, 3, Color.Red);
+                bitmap.Save(stream, ImageFormat.Png);
+                picture = stream.ToArray();
             }
-            finally { host.Stop(); }
+            var hostXml = System.Xml.Linq.XDocument.Parse(site.Result("GetHost")).Root;
+            using (var host = new DocumentHost(site.DocumentHostPort, site.FilesFolder, "test-token"))
+            {
+                host.Start();
+                string name = site.Result("UploadPicture", picture, (string)hostXml.Element("HostElma"), (string)hostXml.Element("ApplicationToken"), "user-auth");
+                Assert.True(Guid.TryParse(name, out _), name);
+
+                var got = site.Call<GetPictureCompletedEventArgs>("GetPicture", name, 0);
+                Assert.Null(got.Error);
+                Assert.Equal(name, got.imageName);
+                Assert.Equal(picture, got.image);
+            }
 
             // With the document host away the service's call fails, and the client hands that fault on.
             var failed = site.Call<UploadPictureCompletedEventArgs>("UploadPicture", new byte[] { 1 }, $"http://127.0.0.1:{ServedSite.FreePort()}/", "t", "a");

@@ -23,6 +23,8 @@ namespace Booking.Tests
         public static readonly string Repo = RepoRoot();
         public readonly string Folder = Path.Combine(Path.GetTempPath(), "booking-site-" + Guid.NewGuid().ToString("N"));
         public readonly int DocumentHostPort = FreePort();
+        /// <summary>The document host's files folder (the service's setting ElmaFilesFolder).</summary>
+        public string FilesFolder => Path.Combine(Folder, "files") + "/";
         public readonly ProcessParamManagerSoapClient Client;
         readonly Process fastCgi, nginx;
 
@@ -40,6 +42,7 @@ namespace Booking.Tests
   <appSettings>
     <add key=""HostElma"" value=""http://127.0.0.1:{DocumentHostPort}/"" />
     <add key=""ApplicationToken"" value=""test-token"" />
+    <add key=""ElmaFilesFolder"" value=""{FilesFolder}"" />
   </appSettings>
 </configuration>");
             File.WriteAllText(Path.Combine(Folder, "nginx.conf"), $@"daemon off; worker_processes 1; pid {Folder}/nginx.pid; error_log {Folder}/nginx-error.log;

@@ -194,6 +194,9 @@ namespace VELLENO.Web
             return (byte[])converter.ConvertTo(img, typeof(byte[]));
         }
 
+        // The document host's files folder (setting ElmaFilesFolder; the host's own folder where none is set).
+        static readonly string FilesFolder = ConfigurationManager.AppSettings["ElmaFilesFolder"] ?? "C:\\ELMA3-Standart\\UserConfig\\Files\\";
+
         [WebMethod]
         public string GetPicture(ref string imageName, int length, out byte[] image)
         {
@@ -215,10 +218,10 @@ namespace VELLENO.Web
                     strBuffer = dr[0].ToString();
                 }
             }
-            string strPathPicture = "C:\\ELMA3-Standart\\UserConfig\\Files\\" + strBuffer +".jpg";
+            string strPathPicture = FilesFolder + strBuffer +".jpg";
             Image imageSource = null;
             image = null;
-            if (!IsInsideFolder(strPathPicture, "C:\\ELMA3-Standart\\UserConfig\\Files\\"))
+            if (!IsInsideFolder(strPathPicture, FilesFolder))
                 return string.Empty;
             if (File.Exists(strPathPicture))
             {
@@ -232,8 +235,8 @@ namespace VELLENO.Web
             }
             else
             {
-                strPathPicture = "C:\\ELMA3-Standart\\UserConfig\\Files\\" + strBuffer + ".png";
-                if (IsInsideFolder(strPathPicture, "C:\\ELMA3-Standart\\UserConfig\\Files\\") && File.Exists(strPathPicture))
+                strPathPicture = FilesFolder + strBuffer + ".png";
+                if (IsInsideFolder(strPathPicture, FilesFolder) && File.Exists(strPathPicture))
                 {
                     if (length == new FileInfo(strPathPicture).Length)
                         return string.Empty;
