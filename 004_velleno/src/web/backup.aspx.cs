@@ -86,8 +86,9 @@ namespace velleno.web
             }
             catch (Exception ex)
             {
+                File.Delete(tempPath);
                 ScriptManager.RegisterStartupScript(upBackup, GetType(), "hideupg",
-                    "alert('" + ex.Message + "');setUpg(false,'loading2',backupArea);", true);
+                    "alert('" + ui.ProcessMsgForJs(ex.Message) + "');setUpg(false,'loading2',backupArea);", true);
             }
         }
 
@@ -123,7 +124,7 @@ namespace velleno.web
             catch (Exception ex)
             {
                 ScriptManager.RegisterStartupScript(upBackup, GetType(), "hideupg",
-                    "alert('" + ex.Message + "');setUpg(false,'loading3','btns3');", true);
+                    "alert('" + ui.ProcessMsgForJs(ex.Message) + "');setUpg(false,'loading3','btns3');", true);
             }
         }
 
@@ -145,7 +146,7 @@ namespace velleno.web
                     if (!isUltiDev)
                         Util.DeleteFolder(unzipPath);
                     ZipClass.UnZip(sourceFile.FullName, unzipPath);
-                    if (!File.Exists(tempPath + "Temp\\UnZip\\web.config") || !Directory.Exists(tempPath + "Temp\\UnZip\\bin\\"))
+                    if (!File.Exists(tempPath + "Temp\\UnZip\\Web.config") || !Directory.Exists(tempPath + "Temp\\UnZip\\bin\\"))
                         throw new Exception("该文件不是有效的系统备份文件！");
                     bakupDb = true;
                     File.Copy(tempPath + "offlineFile.htm", tempPath + "app_offline.htm", true);
