@@ -90,3 +90,73 @@ function addFlow() {
    choices (full power, none, all, some) need no showing or hiding without the style sheet. */
 function initBuild() { }
 function setVisible() { }
+
+// issue 20: the backup of the chosen forms' data (selectedTids) and the restore of a form backup (toRestore)
+
+/* A click on a form chooses it: with Ctrl (or Shift) held it is added to (or taken from) the chosen forms, which the
+   hidden field selectedTids holds ("tid,tid"), for 备份选中的数据; a plain click chooses that form alone. */
+document.addEventListener('click', function (e) {
+    var t = e.target, field = $f('selectedTids');
+    if (!field || t.tagName != 'SPAN' || !t.getAttribute('tid')) return;
+    var tid = t.getAttribute('tid'), tids = field.value ? field.value.split(',') : [], i = tids.indexOf(tid);
+    if (e.ctrlKey || e.shiftKey) {
+        if (i >= 0) tids.splice(i, 1); else tids.push(tid);
+    }
+    else tids = [tid];
+    field.value = tids.join(',');
+    var spans = document.querySelectorAll('span[tid]');
+    for (var j = 0; j < spans.length; j++)
+        spans[j].style.backgroundColor = tids.indexOf(spans[j].getAttribute('tid')) >= 0 ? '#cde' : '';
+}, true);
+
+/** The answer of CheckFile, ProcessPack and RestoreBackup: {complete, msg} (1: done, 2: the form exists, overwrite it?,
+    3: a password is needed, 4: a wrong password, 0/false: failed). */
+function restoreAnswer(text) {
+    var r = eval('(' + text + ')'), folder = $f('curFolderId').value || 0;
+    switch (r.complete) {
+        case 1:
+            alert(r.msg);
+            location.reload();
+            break;
+        case 2:
+            PageMethods.RestoreBackup(folder, confirm(r.msg), restoreAnswer, restoreFailed);
+            break;
+        case 3:
+        case 4:
+            var pwd = prompt(r.msg + '\n请输入备份的密码：', '');
+            if (pwd != null) PageMethods.ProcessPack(folder, pwd, restoreAnswer, restoreFailed);
+            break;
+        default:
+            alert(r.msg);
+    }
+}
+
+function restoreFailed(err) {
+    alert(err && err.get_message ? err.get_message() : err);
+}
+
+/** 从备份中恢复: a backup (.zip made by 备份选中的数据 or 全部导出/备份) is chosen, uploaded to Temp (ajaxUpload.aspx), and
+    restored into the current folder through the page methods. */
+function toRestore() {
+    var input = document.createElement('input');
+    input.type = 'file';
+    input.id = 'restoreFile';
+    input.accept = '.zip';
+    input.style.display = 'none';
+    input.onchange = function () {
+        if (!input.files.length) return;
+        var form = new FormData(), xhr = new XMLHttpRequest();
+        form.append('file', input.files[0]);
+        xhr.open('POST', 'ajaxUpload.aspx');
+        xhr.onload = function () {
+            var r = eval('(' + xhr.responseText + ')');
+            if (r.error) return alert(r.error);
+            PageMethods.CheckFile($f('curFolderId').value || 0, r.files[0], 'data', restoreAnswer, restoreFailed);
+        };
+        xhr.send(form);
+        document.body.removeChild(input);
+    };
+    document.body.appendChild(input);
+    input.click();
+    return false;
+}
