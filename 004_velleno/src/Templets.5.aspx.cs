@@ -171,6 +171,7 @@ namespace velleno
 			Templets.GenerateTempletBackup( ids, pwd, ref fileName );
 
 			dm.RegisterScript( "down('" + Path.GetFileName(fileName) + "',null,'TempData');" );
+			dm.Update(); // the box's panel carries the script in this asynchronous postback
 		}
 
 		[WebMethod]
