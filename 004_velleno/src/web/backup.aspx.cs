@@ -253,7 +253,7 @@ namespace velleno.web
 
                     foreach (string dir in oldDirs)
                     {
-                        if (!dir.Equals(tempPath + "Temp", StringComparison.CurrentCultureIgnoreCase))
+                        if (!Path.GetFullPath(dir).Equals(Path.GetFullPath(tempPath + "Temp"), StringComparison.CurrentCultureIgnoreCase))
                             chkOriDir(dir);
                     }
 
