@@ -1,0 +1,91 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Security.Principal;
+using System.Web;
+using Newtonsoft.Json.Linq;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// A form's chart and overview (W10) as chart.aspx and thumb.aspx's getOverview.aspx ask them, and the site's bin as
+    /// the build leaves it for the backups' zips (W17).
+    /// </summary>
+    public class ChartsAndBackupsTests
+    {
+        public ChartsAndBackupsTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        static Templet NewForm(out Field kind, out Field amount, out int rid)
+        {
+            int tid = Templets.addTemplet("销售 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "类别", DataType = DataType.Text, ContentLen = 20, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Fields.addField(new Field { Name = "金额", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, tid, false);
+            var fs = Fields.getFields(tid, false, false);
+            kind = fs.First(f => f.Name == "类别");
+            amount = fs.First(f => f.Name == "金额");
+            Templet t = Templets.getTempletById(tid);
+            rid = 0;
+            foreach (var (k, a) in new[] { ("甲", 12m), ("乙", 25.5m), ("甲", 30m) })
+            {
+                var o = new ObjItem(tid, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+                o.Data[kind] = k;
+                o.Data[amount] = a;
+                int id = Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+                if (rid == 0) rid = id;
+            }
+            return t;
+        }
+
+        static T InRequest<T>(string page, Func<T> call)
+        {
+            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/" + page, ""), new HttpResponse(TextWriter.Null))
+            {
+                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
+            };
+            try { return call(); }
+            finally { HttpContext.Current = null; }
+        }
+
+        // chart.aspx's Build sends this as chartData, which js/chart.js draws: the records grouped by the X field.
+        [Fact]
+        public void AChartsDataSumsTheRecordsByCategoryInTheChartScriptsShape()
+        {
+            Templet t = NewForm(out Field kind, out Field amount, out _);
+            var chart = new Chart { Name = "类别统计", ChartType = ChartType.bar, ComputeFunction = ComputeFunction.sum, FieldX = kind.FieldName, FieldY = amount.FieldName, GroupMode = GroupMode.All };
+            var data = JObject.Parse(Util.ToJson(InRequest("chart.aspx", () => Analyst.getData(t.ID, new getData_setting(GettingDataWay.Templet, t.ID), chart, chart.Name)), false));
+            Assert.Equal("bar", (string)data["type"]);
+            var cats = data["categories"].Select(c => (string)c).ToList();
+            var sums = data["series"][0].Select(v => decimal.Parse(v.Type == JTokenType.Object ? (string)v["v"] : (string)v)).ToList();
+            Assert.Equal(42m, sums[cats.IndexOf("甲")]);
+            Assert.Equal(25.5m, sums[cats.IndexOf("乙")]);
+            Assert.Equal("金额", (string)data["serNames"][0]);
+        }
+
+        // getOverview.aspx answers the form's hover fields (its 属性, 缩略图's fields) of a record; none chosen, nothing.
+        [Fact]
+        public void AnOverviewListsTheHoverFieldsOfTheRecord()
+        {
+            Templet t = NewForm(out Field kind, out Field amount, out int rid);
+            Assert.Equal("", InRequest("getOverview.aspx", () => Data.getOverView(t.ID, rid, false)));
+
+            t.ViewSetting.ThumbSetting.HoverShowing = new System.Collections.Specialized.StringCollection { kind.FieldName, amount.FieldName };
+            Templets.Update(t);
+            string overview = InRequest("getOverview.aspx", () => Data.getOverView(t.ID, rid, false));
+            Assert.Equal("类别：甲<br />金额：12", overview);
+        }
+
+        // The System.Text.Encoding.CodePages package asks Windows for the system code page once AngleSharp registers it,
+        // which broke every zip the site makes (ZipStrings' type initializer); the build leaves it out of the site's bin.
+        [Fact]
+        public void TheSitesBinLeavesOutTheWindowsCodePagesPackage()
+        {
+            string bin = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../004_velleno/src/web/bin"));
+            Assert.True(File.Exists(Path.Combine(bin, "velleno.site.dll")), bin);
+            Assert.False(File.Exists(Path.Combine(bin, "System.Text.Encoding.CodePages.dll")));
+        }
+    }
+}
