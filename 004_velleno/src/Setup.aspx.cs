@@ -223,12 +223,17 @@ namespace velleno
                 connectionStrings.ConnectionStrings["SqlProviderDB"].ConnectionString = csb.ToString();
             }
 
-            RoleManagerSection rms = (RoleManagerSection)config.GetSection("system.web/roleManager");
-            ProfileSection ps = (ProfileSection)config.GetSection("system.web/profile");
-            MembershipSection ms = (MembershipSection)config.GetSection("system.web/membership");
-            rms.DefaultProvider = defDb == "AccessDB" ? "AccessRoleProvider" : "AspNetSqlRoleProvider";
-            ps.DefaultProvider = defDb == "AccessDB" ? "AccessProfileProvider" : "AspNetSqlProfileProvider";
-            ms.DefaultProvider = defDb == "AccessDB" ? "AccessMembershipProvider" : "AspNetSqlMembershipProvider";
+            // A section taken from config is written back whole, and Mono writes it without its providers' settings: a
+            // section is taken only when its default provider changes (the running site's one tells)
+            string rp = defDb == "AccessDB" ? "AccessRoleProvider" : "AspNetSqlRoleProvider";
+            string pp = defDb == "AccessDB" ? "AccessProfileProvider" : "AspNetSqlProfileProvider";
+            string mp = defDb == "AccessDB" ? "AccessMembershipProvider" : "AspNetSqlMembershipProvider";
+            if (((RoleManagerSection)WebConfigurationManager.GetSection("system.web/roleManager")).DefaultProvider != rp)
+                ((RoleManagerSection)config.GetSection("system.web/roleManager")).DefaultProvider = rp;
+            if (((ProfileSection)WebConfigurationManager.GetSection("system.web/profile")).DefaultProvider != pp)
+                ((ProfileSection)config.GetSection("system.web/profile")).DefaultProvider = pp;
+            if (((MembershipSection)WebConfigurationManager.GetSection("system.web/membership")).DefaultProvider != mp)
+                ((MembershipSection)config.GetSection("system.web/membership")).DefaultProvider = mp;
 
             config.AppSettings.Settings["Setup"].Value = "True";
             ConfigurationManager.AppSettings.Set("Setup", "True");
