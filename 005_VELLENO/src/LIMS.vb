@@ -165,6 +165,7 @@ Public Class LIMS
   ''' row while its Load runs, and get both back after it, so they show the filled rows, as on Windows.
   ''' </summary>
   Private Sub ScreenAdded(ByVal sender As Object, ByVal e As ControlEventArgs)
+    MonoGrid.Mend(CType(e.Control, Form))
     Dim sources As Dictionary(Of DataGridView, Object) = e.Control.Controls.OfType(Of DataGridView)().Where(Function(g) g.AllowUserToAddRows AndAlso g.DataSource IsNot Nothing).ToDictionary(Function(g) g, Function(g) g.DataSource)
     For Each g As DataGridView In sources.Keys
       g.AllowUserToAddRows = False

@@ -1,0 +1,194 @@
+Imports System.ComponentModel
+Imports System.Reflection
+
+Namespace VELLENO
+''' <summary>
+''' The data-entry grids of a screen, made to take what a user types under Mono's WinForms as the screens' code expects
+''' of them (LIMS gives every screen opened in it to Mend). Mono's DataGridView differs from Windows' in these points:
+''' a drop-down cell neither shows its list's DisplayMember for the bound value nor parses the chosen text back into the
+''' ValueMember (typed text was parsed into the bound column's type: "Condom is not a valid value for Int32", and the
+''' cell kept the cursor); entering the row for new records adds it to the list and the first committed cell then adds
+''' a second one (duplicate rows); DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
+''' with every cell move, so the screens that save on RowLeave wrote a new row before its values; a new row left
+''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving from a tool
+''' bar, does nothing, so the cell being typed in was not committed.
+''' </summary>
+Friend NotInheritable Class MonoGrid
+
+    Private Shared ReadOnly OnMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Private ReadOnly grid As DataGridView
+    Private ReadOnly enterHandlers, leaveHandlers As [Delegate]
+    Private left As DataGridViewRow
+    Private leftArgs As DataGridViewCellEventArgs
+    ' The row for new records once Mono added it to the list, until the user leaves it; touched once typed in.
+    Private pending As DataGridViewRow
+    Private pendingItem As DataRowView
+    Private touched, defaulting As Boolean
+
+    ''' <summary>Mends the grids of a screen about to be loaded.</summary>
+    Public Shared Sub Mend(ByVal screen As Form)
+        If Not OnMono Then Return
+        Dim mended As New List(Of MonoGrid)
+        For Each g As DataGridView In screen.Controls.OfType(Of DataGridView)()
+            For Each c As DataGridViewComboBoxColumn In g.Columns.OfType(Of DataGridViewComboBoxColumn)()
+                Dim t As DataGridViewComboBoxCell = CType(c.CellTemplate, DataGridViewComboBoxCell)
+                Dim cell As New ListCell
+                cell.DataSource = t.DataSource
+                cell.ValueMember = t.ValueMember
+                cell.DisplayMember = t.DisplayMember
+                cell.DisplayStyle = t.DisplayStyle
+                cell.FlatStyle = t.FlatStyle
+                cell.Style = t.Style
+                If t.DataSource Is Nothing Then cell.Items.AddRange(t.Items.Cast(Of Object).ToArray())
+                c.CellTemplate = cell
+            Next
+            If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
+        Next
+        ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell.
+        For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
+            AddHandler bar.MouseDown, Sub() mended.ForEach(Sub(m) m.Settle())
+        Next
+    End Sub
+
+    Private Sub New(ByVal g As DataGridView)
+        grid = g
+        enterHandlers = Take("RowEnterEvent")
+        leaveHandlers = Take("RowLeaveEvent")
+        AddHandler g.RowLeave, AddressOf RowLeft
+        AddHandler g.RowEnter, AddressOf RowEntered
+        AddHandler g.UserAddedRow, AddressOf RowAdded
+        AddHandler g.CellBeginEdit, Sub(s, e) Touch(e.RowIndex)
+        AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
+        AddHandler g.Leave, Sub() Settle()
+    End Sub
+
+    ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>
+    Private Function Take(ByVal key As String) As [Delegate]
+        Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(grid, Nothing), EventHandlerList)
+        Dim k As Object = GetType(DataGridView).GetField(key, BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim handlers As [Delegate] = events(k)
+        If handlers IsNot Nothing Then events.RemoveHandler(k, handlers)
+        Return handlers
+    End Function
+
+    Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
+        GetType(DataGridView).GetMethod(name, Hidden).Invoke(grid, New Object() {e})
+    End Sub
+
+    Private Sub Touch(ByVal rowIndex As Integer)
+        If Not defaulting AndAlso pending IsNot Nothing AndAlso rowIndex >= 0 AndAlso rowIndex = pending.Index Then touched = True
+    End Sub
+
+    ''' <summary>Mono has added the row for new records to the list: it gets its defaults, and a new-records row below.</summary>
+    Private Sub RowAdded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs)
+        ' Mono showed the added item twice: the grid keeps one row an item.
+        Dim items As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        Do While grid.Rows.Count > items.Count
+            grid.Rows.GetType().GetMethod("RemoveAtInternal", Hidden).Invoke(grid.Rows, New Object() {grid.Rows.Count - 1})
+        Loop
+        pending = grid.Rows(items.Position)
+        pendingItem = TryCast(pending.DataBoundItem, DataRowView)
+        touched = False
+        GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
+        GetType(DataGridView).GetMethod("PrepareEditingRow", Hidden).Invoke(grid, New Object() {False, False})
+        defaulting = True
+        Try
+            Raise("OnDefaultValuesNeeded", New DataGridViewRowEventArgs(pending))
+        Finally
+            defaulting = False
+        End Try
+    End Sub
+
+    Private Sub RowLeft(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        If e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
+            left = grid.Rows(e.RowIndex)
+            leftArgs = e
+        End If
+    End Sub
+
+    ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped.</summary>
+    Private Sub RowEntered(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Dim entered As DataGridViewRow = grid.Rows(e.RowIndex)
+        Dim was As DataGridViewRow = left
+        left = Nothing
+        If was Is entered Then Return
+        If was IsNot Nothing AndAlso was.Index >= 0 Then
+            If was Is pending AndAlso Not touched Then
+                Drop()
+            Else
+                If was Is pending Then pending = Nothing
+                Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, was.Index)
+                Raise("OnRowValidating", check)
+                If Not check.Cancel AndAlso leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, was.Index))
+            End If
+        End If
+        If enterHandlers IsNot Nothing AndAlso entered.Index >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, entered.Index))
+    End Sub
+
+    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save.</summary>
+    Private Sub Settle()
+        grid.EndEdit()
+        If pending IsNot Nothing AndAlso Not touched AndAlso grid.CurrentRow Is pending Then
+            grid.CurrentCell = Nothing
+            left = Nothing
+            Drop()
+        End If
+    End Sub
+
+    Private Sub Drop()
+        Dim item As DataRowView = pendingItem
+        pending = Nothing
+        pendingItem = Nothing
+        If item Is Nothing Then Return
+        If item.IsNew Then
+            item.CancelEdit()
+        ElseIf item.Row.RowState = DataRowState.Added Then
+            item.Row.Delete()
+        End If
+    End Sub
+
+    ''' <summary>A drop-down cell that shows its list's DisplayMember for the bound value and parses the chosen text
+    ''' back into the ValueMember, as on Windows.</summary>
+    Private Class ListCell
+        Inherits DataGridViewComboBoxCell
+
+        Private Function List() As IList
+            If DataGridView Is Nothing OrElse DataSource Is Nothing OrElse String.IsNullOrEmpty(ValueMember) OrElse String.IsNullOrEmpty(DisplayMember) Then Return Nothing
+            Return CType(DataGridView.BindingContext(DataSource), CurrencyManager).List
+        End Function
+
+        Private Shared Function Member(ByVal item As Object, ByVal name As String) As Object
+            Dim p As PropertyDescriptor = TypeDescriptor.GetProperties(item)(name)
+            Return If(p Is Nothing, Nothing, p.GetValue(item))
+        End Function
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Dim items As IList = List()
+            If items IsNot Nothing AndAlso value IsNot Nothing AndAlso Not IsDBNull(value) Then
+                For Each item As Object In items
+                    If Convert.ToString(Member(item, ValueMember)) = Convert.ToString(value) Then Return Convert.ToString(Member(item, DisplayMember))
+                Next
+            End If
+            Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            Dim items As IList = List()
+            If items IsNot Nothing Then
+                For Each item As Object In items
+                    If Convert.ToString(Member(item, DisplayMember)) = Convert.ToString(formattedValue) Then Return Member(item, ValueMember)
+                Next
+                If Convert.ToString(formattedValue) = "" Then Return DBNull.Value
+            End If
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            If List() IsNot Nothing Then CType(DataGridView.EditingControl, ComboBox).Text = Convert.ToString(initialFormattedValue)
+        End Sub
+    End Class
+End Class
+End Namespace
