@@ -10,8 +10,8 @@ Namespace VELLENO
 ''' cell kept the cursor); entering the row for new records adds it to the list and the first committed cell then adds
 ''' a second one (duplicate rows); DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
 ''' with every cell move, so the screens that save on RowLeave wrote a new row before its values; a new row left
-''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving from a tool
-''' bar, does nothing, so the cell being typed in was not committed.
+''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving, does
+''' nothing, so neither the cell being typed in nor a bound box's new value reached the data.
 ''' </summary>
 Friend NotInheritable Class MonoGrid
 
@@ -46,10 +46,42 @@ Friend NotInheritable Class MonoGrid
             Next
             If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
         Next
+        AddHandler screen.Load, Sub() BindOnChange(screen)
         ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell.
         For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
             AddHandler bar.MouseDown, Sub() mended.ForEach(Sub(m) m.Settle())
         Next
+    End Sub
+
+    ''' <summary>Mono's EndCurrentEdit does not pull the bound controls' values (Windows' does, so a value set in code or
+    ''' typed into a box still focused is saved there): the boxes of a loaded screen write to their row as they change.</summary>
+    Private Shared Sub BindOnChange(ByVal parent As Control)
+        For Each c As Control In parent.Controls
+            For Each b As Binding In c.DataBindings
+                If b.DataSourceUpdateMode = DataSourceUpdateMode.OnValidation Then
+                    b.DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+                    BindingFirst(c, b.PropertyName & "ChangedEvent")
+                End If
+            Next
+            BindOnChange(c)
+        Next
+    End Sub
+
+    ''' <summary>The binding writes the new value before the screen's own handlers of the change save the row.</summary>
+    Private Shared Sub BindingFirst(ByVal c As Control, ByVal key As String)
+        Dim field As FieldInfo = Nothing
+        Dim t As Type = c.GetType()
+        Do While field Is Nothing AndAlso t IsNot Nothing
+            field = t.GetField(key, BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        Loop
+        If field Is Nothing Then Return
+        Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(c, Nothing), EventHandlerList)
+        Dim k As Object = field.GetValue(Nothing)
+        Dim handlers As [Delegate] = events(k)
+        If handlers Is Nothing Then Return
+        events.RemoveHandler(k, handlers)
+        events.AddHandler(k, [Delegate].Combine(handlers.GetInvocationList().OrderBy(Function(d) If(TypeOf d.Target Is Binding, 0, 1)).ToArray()))
     End Sub
 
     Private Sub New(ByVal g As DataGridView)

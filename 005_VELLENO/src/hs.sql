@@ -376,6 +376,18 @@ CREATE TABLE defNepaliCalendar (
 
 INSERT INTO officeName (districtcode, officename, address) VALUES (N'27', N'District Health Office', N'Kathmandu');
 INSERT INTO fiscalYear (year, currentfy, closed) VALUES (N'83/84', 1, 0);
+-- The signatories' row that the personal form edits and every new receipt copies (receivedetails reads its first row).
+INSERT INTO personaldetails (field1, field2, field3, field4, field5, field6, dates) VALUES (N'', N'', N'', N'', N'', N'', N'');
+-- The programs (commodity groups) that items belong to: reference data like the districts, which no form adds.
+INSERT INTO groupName (groupName) VALUES (N'Family Planning');
+INSERT INTO groupName (groupName) VALUES (N'Safe Motherhood');
+INSERT INTO groupName (groupName) VALUES (N'Child Health');
+INSERT INTO groupName (groupName) VALUES (N'Nutrition');
+INSERT INTO groupName (groupName) VALUES (N'Immunization');
+INSERT INTO groupName (groupName) VALUES (N'Tuberculosis and Leprosy');
+INSERT INTO groupName (groupName) VALUES (N'Malaria and Kala-azar');
+INSERT INTO groupName (groupName) VALUES (N'HIV/AIDS and STI');
+INSERT INTO groupName (groupName) VALUES (N'Essential Drugs');
 INSERT INTO district (id, districtName, currentDistrict) VALUES (1, N'Taplejung', 0);
 INSERT INTO district (id, districtName, currentDistrict) VALUES (2, N'Panchthar', 0);
 INSERT INTO district (id, districtName, currentDistrict) VALUES (3, N'Ilam', 0);
