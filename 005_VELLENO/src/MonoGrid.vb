@@ -8,7 +8,8 @@ Namespace VELLENO
 ''' a drop-down cell neither shows its list's DisplayMember for the bound value nor parses the chosen text back into the
 ''' ValueMember (typed text was parsed into the bound column's type: "Condom is not a valid value for Int32", and the
 ''' cell kept the cursor); entering the row for new records adds it to the list and the first committed cell then adds
-''' a second one (duplicate rows); DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
+''' a second one (duplicate rows), and the screens that save on RowsRemoved saved the item before its values when Mono
+''' took its new-records row away; DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
 ''' with every cell move, so the screens that save on RowLeave wrote a new row before its values; a new row left
 ''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving, does
 ''' nothing, so neither the cell being typed in nor a bound box's new value reached the data.
@@ -19,13 +20,15 @@ Friend NotInheritable Class MonoGrid
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     Private ReadOnly grid As DataGridView
-    Private ReadOnly enterHandlers, leaveHandlers As [Delegate]
+    Private ReadOnly enterHandlers, leaveHandlers, removedHandlers As [Delegate]
+    Private items As Integer
+    Private list As CurrencyManager
     Private left As DataGridViewRow
     Private leftArgs As DataGridViewCellEventArgs
     ' The row for new records once Mono added it to the list, until the user leaves it; touched once typed in.
     Private pending As DataGridViewRow
     Private pendingItem As DataRowView
-    Private touched, defaulting As Boolean
+    Private touched, defaulting, adding As Boolean
 
     ''' <summary>Mends the grids of a screen about to be loaded.</summary>
     Public Shared Sub Mend(ByVal screen As Form)
@@ -88,9 +91,11 @@ Friend NotInheritable Class MonoGrid
         grid = g
         enterHandlers = Take("RowEnterEvent")
         leaveHandlers = Take("RowLeaveEvent")
+        removedHandlers = Take("RowsRemovedEvent")
+        AddHandler g.DataBindingComplete, AddressOf Bound
+        AddHandler g.RowsRemoved, AddressOf RowsRemoved
         AddHandler g.RowLeave, AddressOf RowLeft
         AddHandler g.RowEnter, AddressOf RowEntered
-        AddHandler g.UserAddedRow, AddressOf RowAdded
         AddHandler g.CellBeginEdit, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
@@ -105,36 +110,93 @@ Friend NotInheritable Class MonoGrid
         Return handlers
     End Function
 
+    ''' <summary>The grid, bound to a list, shows each item once: Mono's DataView told of a new item again when it was
+    ''' committed, and the grid showed it twice.</summary>
+    Private Sub Bound(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs)
+        Dim shows As ListChangedEventHandler = CType([Delegate].CreateDelegate(GetType(ListChangedEventHandler), grid, "OnListChanged"), ListChangedEventHandler)
+        If list IsNot Nothing Then RemoveHandler list.ListChanged, AddressOf ListChanged
+        list = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        RemoveHandler list.ListChanged, shows
+        AddHandler list.ListChanged, AddressOf ListChanged
+        items = list.Count
+    End Sub
+
+    Private Sub ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+        Dim placeholder As DataGridViewRow = CType(GetType(DataGridView).GetField("editing_row", Hidden).GetValue(grid), DataGridViewRow)
+        If e.ListChangedType = ListChangedType.ItemAdded AndAlso grid.Rows.Count - If(grid.Rows.Contains(placeholder), 1, 0) >= list.Count Then Return
+        GetType(DataGridView).GetMethod("OnListChanged", Hidden).Invoke(grid, New Object() {sender, e})
+    End Sub
+
+    Private Function Count() As Integer
+        Return CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Count
+    End Function
+
+    ''' <summary>RowsRemoved, raised when an item left the list: Mono raised it too when it took its new-records row away,
+    ''' and the screens that save on it wrote the row being added before its values.</summary>
+    Private Sub RowsRemoved(ByVal sender As Object, ByVal e As DataGridViewRowsRemovedEventArgs)
+        Dim was As Integer = items
+        items = Count()
+        If items < was AndAlso removedHandlers IsNot Nothing Then removedHandlers.DynamicInvoke(grid, e)
+    End Sub
+
     Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
         GetType(DataGridView).GetMethod(name, Hidden).Invoke(grid, New Object() {e})
     End Sub
 
     Private Sub Touch(ByVal rowIndex As Integer)
-        If Not defaulting AndAlso pending IsNot Nothing AndAlso rowIndex >= 0 AndAlso rowIndex = pending.Index Then touched = True
+        If Not defaulting AndAlso pending IsNot Nothing AndAlso rowIndex >= 0 AndAlso rowIndex = grid.Rows.IndexOf(pending) Then touched = True
     End Sub
 
-    ''' <summary>Mono has added the row for new records to the list: it gets its defaults, and a new-records row below.</summary>
-    Private Sub RowAdded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs)
-        ' Mono showed the added item twice: the grid keeps one row an item.
-        Dim items As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
-        Do While grid.Rows.Count > items.Count
-            grid.Rows.GetType().GetMethod("RemoveAtInternal", Hidden).Invoke(grid.Rows, New Object() {grid.Rows.Count - 1})
-        Loop
-        pending = grid.Rows(items.Position)
-        pendingItem = TryCast(pending.DataBoundItem, DataRowView)
+    ''' <summary>The row for new records is entered: the list gets its new item here, with the new-records row kept
+    ''' below it (Mono took that row away first, lost its current cell to its own moves and added the item twice). The
+    ''' screen's DefaultValuesNeeded gives the item its defaults, and the current cell moves onto it once Mono is done
+    ''' with the move (till then Mono is told that a row is being added, so it adds none of its own).</summary>
+    Private Sub AddItem()
+        Dim list As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        Dim editing As FieldInfo = GetType(DataGridView).GetField("new_row_editing", Hidden)
+        ' The current cell stays on the new-records row.
+        Quietly(Sub()
+                    list.EndCurrentEdit()
+                    list.AddNew()
+                End Sub)
+        editing.SetValue(grid, True)
+        pending = grid.Rows(list.Position)
+        pendingItem = TryCast(list.Current, DataRowView)
         touched = False
-        GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
-        GetType(DataGridView).GetMethod("PrepareEditingRow", Hidden).Invoke(grid, New Object() {False, False})
         defaulting = True
         Try
             Raise("OnDefaultValuesNeeded", New DataGridViewRowEventArgs(pending))
         Finally
             defaulting = False
         End Try
+        Dim column As Integer = grid.CurrentCell.ColumnIndex
+        grid.BeginInvoke(New MethodInvoker(Sub()
+                                               editing.SetValue(grid, False)
+                                               If pending Is Nothing OrElse grid.CurrentRow Is Nothing OrElse grid.Rows.IndexOf(grid.CurrentRow) < Count() Then Return
+                                               adding = True
+                                               Try
+                                                   grid.CurrentCell = pending.Cells(column)
+                                               Finally
+                                                   adding = False
+                                               End Try
+                                           End Sub))
+    End Sub
+
+    ''' <summary>Runs what changes the list without the grid following the list's position with its current cell
+    ''' (Mono moved it while the grid was moving it elsewhere, and lost the move).</summary>
+    Private Sub Quietly(ByVal change As Action)
+        Dim list As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        Dim follow As EventHandler = CType([Delegate].CreateDelegate(GetType(EventHandler), grid, "OnListPositionChanged"), EventHandler)
+        RemoveHandler list.PositionChanged, follow
+        Try
+            change()
+        Finally
+            AddHandler list.PositionChanged, follow
+        End Try
     End Sub
 
     Private Sub RowLeft(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        If e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
+        If Not adding AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
             left = grid.Rows(e.RowIndex)
             leftArgs = e
         End If
@@ -142,21 +204,37 @@ Friend NotInheritable Class MonoGrid
 
     ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped.</summary>
     Private Sub RowEntered(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        If adding Then Return
         Dim entered As DataGridViewRow = grid.Rows(e.RowIndex)
         Dim was As DataGridViewRow = left
         left = Nothing
         If was Is entered Then Return
-        If was IsNot Nothing AndAlso was.Index >= 0 Then
+        ' A row Mono took away keeps its Index.
+        Dim at As Integer = If(was Is Nothing, -1, grid.Rows.IndexOf(was))
+        If at >= 0 Then
             If was Is pending AndAlso Not touched Then
                 Drop()
             Else
                 If was Is pending Then pending = Nothing
-                Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, was.Index)
-                Raise("OnRowValidating", check)
-                If Not check.Cancel AndAlso leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, was.Index))
+                ' IsCurrentRowDirty, which the screens ask while the row is validated, is Mono's IsCurrentCellDirty: here
+                ' it tells whether the row left has changes not yet saved, as on Windows.
+                Dim item As DataRowView = TryCast(was.DataBoundItem, DataRowView)
+                Dim dirty As FieldInfo = GetType(DataGridView).GetField("isCurrentCellDirty", Hidden)
+                Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, at)
+                dirty.SetValue(grid, item IsNot Nothing AndAlso (item.IsNew OrElse item.IsEdit OrElse item.Row.RowState <> DataRowState.Unchanged))
+                Quietly(Sub()
+                            Try
+                                Raise("OnRowValidating", check)
+                            Finally
+                                dirty.SetValue(grid, False)
+                            End Try
+                            If Not check.Cancel AndAlso leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, at))
+                            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = grid.Rows.IndexOf(entered)
+                        End Sub)
             End If
         End If
-        If enterHandlers IsNot Nothing AndAlso entered.Index >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, entered.Index))
+        If grid.AllowUserToAddRows AndAlso grid.Rows.IndexOf(entered) >= Count() Then AddItem()
+        If enterHandlers IsNot Nothing AndAlso grid.Rows.IndexOf(entered) >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, grid.Rows.IndexOf(entered)))
     End Sub
 
     ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save.</summary>
