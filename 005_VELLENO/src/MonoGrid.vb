@@ -96,7 +96,7 @@ Friend NotInheritable Class MonoGrid
         AddHandler g.RowsRemoved, AddressOf RowsRemoved
         AddHandler g.RowLeave, AddressOf RowLeft
         AddHandler g.RowEnter, AddressOf RowEntered
-        AddHandler g.CellBeginEdit, Sub(s, e) Touch(e.RowIndex)
+        AddHandler g.CellBeginEdit, AddressOf BeginEdit
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
     End Sub
@@ -141,6 +141,15 @@ Friend NotInheritable Class MonoGrid
 
     Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
         GetType(DataGridView).GetMethod(name, Hidden).Invoke(grid, New Object() {e})
+    End Sub
+
+    ''' <summary>Nothing is typed into the new-records row itself: the current cell moves onto the new item.</summary>
+    Private Sub BeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
+        If grid.Rows.Count - 1 = e.RowIndex AndAlso e.RowIndex >= Count() Then
+            e.Cancel = True
+        Else
+            Touch(e.RowIndex)
+        End If
     End Sub
 
     Private Sub Touch(ByVal rowIndex As Integer)
