@@ -47,6 +47,9 @@ Friend NotInheritable Class MonoGrid
                 If t.DataSource Is Nothing Then cell.Items.AddRange(t.Items.Cast(Of Object).ToArray())
                 c.CellTemplate = cell
             Next
+            For Each c As DataGridViewTextBoxColumn In g.Columns.OfType(Of DataGridViewTextBoxColumn)()
+                c.CellTemplate = New TextCell With {.MaxInputLength = CType(c.CellTemplate, DataGridViewTextBoxCell).MaxInputLength, .Style = c.CellTemplate.Style}
+            Next
             If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
         Next
         AddHandler screen.Load, Sub() BindOnChange(screen)
@@ -268,6 +271,17 @@ Friend NotInheritable Class MonoGrid
         End If
     End Sub
 
+    ''' <summary>A text cell left empty holds the style's DataSourceNullValue, as on Windows (Mono wrote an empty text,
+    ''' which a number column refused and the screens took for a changed value).</summary>
+    Private Class TextCell
+        Inherits DataGridViewTextBoxCell
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+    End Class
+
     ''' <summary>A drop-down cell that shows its list's DisplayMember for the bound value and parses the chosen text
     ''' back into the ValueMember, as on Windows.</summary>
     Private Class ListCell
@@ -299,7 +313,7 @@ Friend NotInheritable Class MonoGrid
                 For Each item As Object In items
                     If Convert.ToString(Member(item, DisplayMember)) = Convert.ToString(formattedValue) Then Return Member(item, ValueMember)
                 Next
-                If Convert.ToString(formattedValue) = "" Then Return DBNull.Value
+                If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             End If
             Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
         End Function
