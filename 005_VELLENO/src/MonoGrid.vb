@@ -320,7 +320,17 @@ Friend NotInheritable Class MonoGrid
 
         Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
             MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-            If List() IsNot Nothing Then CType(DataGridView.EditingControl, ComboBox).Text = Convert.ToString(initialFormattedValue)
+            Dim items As IList = List()
+            If items Is Nothing Then Return
+            ' The drop-down lists the texts the cell parses (Mono's ComboBox missed the DisplayMember of a list from a
+            ' BindingSource over another one), with the cell's own text chosen.
+            Dim box As ComboBox = CType(DataGridView.EditingControl, ComboBox)
+            box.DataSource = Nothing
+            box.DisplayMember = ""
+            box.ValueMember = ""
+            box.Items.Clear()
+            box.Items.AddRange(items.Cast(Of Object).Select(Function(item) Convert.ToString(Member(item, DisplayMember))).ToArray())
+            box.Text = Convert.ToString(initialFormattedValue)
         End Sub
     End Class
 End Class

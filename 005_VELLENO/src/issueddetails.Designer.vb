@@ -363,7 +363,7 @@ Partial Class issueddetails
         'UnitrateBindingSource
         '
         Me.UnitrateBindingSource.DataMember = "unitrate"
-        Me.UnitrateBindingSource.DataSource = Me.HsDataSetBindingSource
+        Me.UnitrateBindingSource.DataSource = Me.HsDataSet
         '
         'HsDataSetBindingSource
         '
