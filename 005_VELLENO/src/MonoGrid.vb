@@ -122,12 +122,21 @@ Friend NotInheritable Class MonoGrid
         RemoveHandler list.ListChanged, shows
         AddHandler list.ListChanged, AddressOf ListChanged
         items = list.Count
+        Unedit()
+    End Sub
+
+    ''' <summary>Mono's CurrencyManager began an edit of the first item a filled list gets, so what the screens wrote
+    ''' into that row stayed proposed and their saves left it out: no edit is begun there, as on Windows.</summary>
+    Private Sub Unedit()
+        Dim item As DataRowView = If(list.Position >= 0 AndAlso list.Position < list.Count, TryCast(list.List(list.Position), DataRowView), Nothing)
+        If item IsNot Nothing AndAlso item.IsEdit AndAlso Not item.IsNew Then item.CancelEdit()
     End Sub
 
     Private Sub ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
         Dim placeholder As DataGridViewRow = CType(GetType(DataGridView).GetField("editing_row", Hidden).GetValue(grid), DataGridViewRow)
         If e.ListChangedType = ListChangedType.ItemAdded AndAlso grid.Rows.Count - If(grid.Rows.Contains(placeholder), 1, 0) >= list.Count Then Return
         GetType(DataGridView).GetMethod("OnListChanged", Hidden).Invoke(grid, New Object() {sender, e})
+        If e.ListChangedType = ListChangedType.Reset Then Unedit()
     End Sub
 
     Private Function Count() As Integer
@@ -280,7 +289,17 @@ Friend NotInheritable Class MonoGrid
             If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
         End Function
+
+        Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+            Return Unchanged(Me, rowIndex, value) OrElse MyBase.SetValue(rowIndex, value)
+        End Function
     End Class
+
+    ''' <summary>A cell given the value it holds keeps it without CellValueChanged, as on Windows (Mono raised it
+    ''' again, and a screen that ends the edit from CellValueChanged recursed without end).</summary>
+    Private Shared Function Unchanged(ByVal cell As DataGridViewCell, ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+        Return cell.DataGridView IsNot Nothing AndAlso rowIndex >= 0 AndAlso Object.Equals(cell.Value, value)
+    End Function
 
     ''' <summary>A drop-down cell that shows its list's DisplayMember for the bound value and parses the chosen text
     ''' back into the ValueMember, as on Windows.</summary>
@@ -316,6 +335,10 @@ Friend NotInheritable Class MonoGrid
                 If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             End If
             Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+
+        Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+            Return Unchanged(Me, rowIndex, value) OrElse MyBase.SetValue(rowIndex, value)
         End Function
 
         Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
