@@ -252,7 +252,6 @@ Partial Class ItemExpire
         Me.DataGridViewTextBoxColumn1.DataPropertyName = "id"
         Me.DataGridViewTextBoxColumn1.HeaderText = "id"
         Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
-        Me.DataGridViewTextBoxColumn1.Visible = False
         '
         'DataGridViewTextBoxColumn2
         '
