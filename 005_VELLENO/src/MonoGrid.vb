@@ -50,6 +50,14 @@ Friend NotInheritable Class MonoGrid
             For Each c As DataGridViewTextBoxColumn In g.Columns.OfType(Of DataGridViewTextBoxColumn)()
                 c.CellTemplate = New TextCell With {.MaxInputLength = CType(c.CellTemplate, DataGridViewTextBoxCell).MaxInputLength, .Style = c.CellTemplate.Style}
             Next
+            ' Mono's column never raised Disposed, which screens save on when they close.
+            Dim columns As DataGridViewColumn() = g.Columns.Cast(Of DataGridViewColumn)().ToArray()
+            AddHandler g.Disposed, Sub()
+                                       For Each c As DataGridViewColumn In columns
+                                           Dim handlers As [Delegate] = CType(GetType(DataGridViewColumn).GetField("Disposed", Hidden).GetValue(c), [Delegate])
+                                           If handlers IsNot Nothing Then handlers.DynamicInvoke(c, EventArgs.Empty)
+                                       Next
+                                   End Sub
             If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
         Next
         AddHandler screen.Load, Sub() BindOnChange(screen)
@@ -57,6 +65,8 @@ Friend NotInheritable Class MonoGrid
         For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
             AddHandler bar.MouseDown, Sub() mended.ForEach(Sub(m) m.Settle())
         Next
+        ' Nor did the grid lose the focus to the button that closes the screen, whose saves on closing missed the cell.
+        AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle())
     End Sub
 
     ''' <summary>Mono's EndCurrentEdit does not pull the bound controls' values (Windows' does, so a value set in code or

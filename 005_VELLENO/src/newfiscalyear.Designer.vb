@@ -252,7 +252,6 @@ Partial Class newfiscalyear
         Me.FiscalYearDataGridView.ColumnHeadersVisible = False
         Me.FiscalYearDataGridView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewCheckBoxColumn1, Me.DataGridViewCheckBoxColumn2})
         Me.FiscalYearDataGridView.DataSource = Me.FiscalYearBindingSource
-        Me.FiscalYearDataGridView.Enabled = False
         Me.FiscalYearDataGridView.Location = New System.Drawing.Point(11, 36)
         Me.FiscalYearDataGridView.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
         Me.FiscalYearDataGridView.Name = "FiscalYearDataGridView"
