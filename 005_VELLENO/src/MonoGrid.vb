@@ -60,7 +60,10 @@ Friend NotInheritable Class MonoGrid
                                    End Sub
             If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
         Next
-        AddHandler screen.Load, Sub() BindOnChange(screen)
+        AddHandler screen.Load, Sub()
+                                    Follow(screen)
+                                    BindOnChange(screen)
+                                End Sub
         ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell.
         For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
             AddHandler bar.MouseDown, Sub() mended.ForEach(Sub(m) m.Settle())
@@ -80,6 +83,19 @@ Friend NotInheritable Class MonoGrid
                 End If
             Next
             BindOnChange(c)
+        Next
+    End Sub
+
+    ''' <summary>A bound drop-down of a loaded screen has its list's current item chosen, as on Windows (Mono showed it
+    ''' and chose none, so SelectedValue was Nothing).</summary>
+    Private Shared Sub Follow(ByVal parent As Control)
+        For Each c As Control In parent.Controls
+            Dim box As ComboBox = TryCast(c, ComboBox)
+            If box IsNot Nothing AndAlso box.DataSource IsNot Nothing AndAlso box.SelectedIndex = -1 Then
+                Dim list As CurrencyManager = CType(box.BindingContext(box.DataSource), CurrencyManager)
+                If list.Position >= 0 AndAlso list.Position < box.Items.Count Then box.SelectedIndex = list.Position
+            End If
+            Follow(c)
         Next
     End Sub
 
