@@ -41,7 +41,8 @@ Public Class SetupTests
         Dim ds As New hsDataSet()
         Dim adapter As New personaldetailsTableAdapter()
         adapter.Fill(ds.personaldetails)
-        ds.personaldetails.AddpersonaldetailsRow("Store keeper", "Officer", "Accountant", "Chief", "", "", "2083/05/01")
+        ' The database ships the one row the forms read; the personal form edits it.
+        ds.personaldetails(0).ItemArray = New Object() {Nothing, "Store keeper", "Officer", "Accountant", "Chief", "", "", "2083/05/01"}
         Call New TableAdapterManager With {.personaldetailsTableAdapter = adapter}.UpdateAll(ds)
 
         Assert.Equal("Officer", New personalBLL().personaldetail()(0).field2)

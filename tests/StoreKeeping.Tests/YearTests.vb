@@ -54,6 +54,8 @@ Public Class YearTests
             lims.Show()
             Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
             menu.ComboBox2.SelectedItem = "05"
+            ' The database ships its programs before the one made here.
+            menu.ComboBox6.SelectedIndex = menu.ComboBox6.FindStringExact("Program of Zinc")
             menu.Button21.PerformClick()
 
             Dim report As Report11 = lims.MdiChildren.OfType(Of Report11)().Single()

@@ -1,0 +1,114 @@
+Imports System.Windows.Forms
+
+''' <summary>Typing into the screens under Mono (issue 23): the editable grids as MonoGrid mends them for LIMS's screens,
+''' a bound box set in code (S2), the new fiscal year (S14).</summary>
+Public Class EntryGridTests
+    Implements IDisposable
+
+    Private ReadOnly db As New HsServer()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        db.Dispose()
+    End Sub
+
+    ''' <summary>Shows LIMS with its menu, closing the message boxes its Load raises.</summary>
+    Private Function Start() As LIMS
+        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
+        Dim lims As LIMS = Global.My.MyProject.Forms.LIMS
+        lims.Show()
+        Application.DoEvents()
+        Return lims
+    End Function
+
+    Private Shared Function Menu(ByVal lims As LIMS) As HS
+        Return lims.MdiChildren.OfType(Of HS)().Single()
+    End Function
+
+    ''' <summary>Moves to a cell, as a click does, and types the text into it.</summary>
+    Private Shared Sub Type(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal text As String)
+        Application.DoEvents()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        Application.DoEvents()
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+    End Sub
+
+    Private Shared Sub Go(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String)
+        Application.DoEvents()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        Application.DoEvents()
+    End Sub
+
+    Private Function Rows(ByVal sql As String) As List(Of String)
+        Dim found As New List(Of String)
+        Using connection As New SqlClient.SqlConnection(db.ConnectionString)
+            connection.Open()
+            Using reader = New SqlClient.SqlCommand(sql, connection).ExecuteReader()
+                While reader.Read()
+                    found.Add(String.Join("|", Enumerable.Range(0, reader.FieldCount).Select(Function(i) Convert.ToString(reader(i)))))
+                End While
+            End Using
+        End Using
+        Return found
+    End Function
+
+    <Fact>
+    Public Sub A_donor_typed_into_the_new_row_is_saved_once_with_its_values_and_an_untouched_new_row_is_not()
+        Using lims As LIMS = Start()
+            Menu(lims).Button6.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of donors)().Single().DonorsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn2", "UNICEF")
+            Type(grid, 0, "pan", "301")
+            ' donors saves the row it leaves.
+            Go(grid, 1, "DataGridViewTextBoxColumn2")
+            Go(grid, 0, "pan")
+
+            Assert.Equal({"UNICEF|301"}, Rows("SELECT name, pan FROM donors"))
+            Assert.Equal({"UNICEF", Nothing}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("DataGridViewTextBoxColumn2").Value).Select(Function(v) If(IsDBNull(v), Nothing, v)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_opening_balance_takes_the_item_chosen_by_its_name_with_the_fiscal_year_the_screen_gives_a_new_row()
+        Dim group As Integer = db.Insert("INSERT INTO groupName (groupName) VALUES ('Family Planning')")
+        Dim pills As Integer = db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000002', @p0, 'Pills', 'Cycle', 47, 0, 0)", group)
+        db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000001', @p0, 'Condom', 'Pcs', 52, 0, 0)", group)
+        Using lims As LIMS = Start()
+            Menu(lims).Button8.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of Form7)().Single().OpeningBalance1DataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn3", "Pills")
+            Type(grid, 0, "DataGridViewTextBoxColumn4", "50")
+            Type(grid, 0, "DataGridViewTextBoxColumn5", "20")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "SB-2")
+            ' The row is checked and saved when it is left.
+            Go(grid, 1, "DataGridViewTextBoxColumn4")
+
+            Assert.Equal({"83/84|" & pills & "|50.00|20.00|SB-2|Cycle"}, Rows("SELECT fiscalYear, itemId, openingBal, rate, stockBookNo, unit FROM openingBalance"))
+            Assert.Equal("Pills", grid.Rows(0).Cells("DataGridViewTextBoxColumn3").FormattedValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_district_chosen_in_the_office_screen_is_saved()
+        Using lims As LIMS = Start()
+            Menu(lims).Button1.PerformClick()
+            Dim office As officename = lims.MdiChildren.OfType(Of officename)().Single()
+            office.ComboBox1.SelectedIndex = 24
+            office.Button2.PerformClick()
+
+            Assert.Equal({"25|Lalitpur"}, Rows("SELECT id, districtname FROM currentDistrict"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_new_fiscal_year_typed_is_saved_when_its_screen_closes()
+        Using lims As LIMS = Start()
+            Menu(lims).Button16.PerformClick()
+            Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
+            Type(years.FiscalYearDataGridView, 1, "DataGridViewTextBoxColumn1", "84/85")
+            years.Close()
+
+            Assert.Equal({"83/84", "84/85"}, Rows("SELECT year FROM fiscalYear ORDER BY year"))
+        End Using
+    End Sub
+End Class
