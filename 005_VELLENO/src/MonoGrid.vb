@@ -64,9 +64,18 @@ Friend NotInheritable Class MonoGrid
                                     Follow(screen)
                                     BindOnChange(screen)
                                 End Sub
-        ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell.
+        ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell:
+        ' the grids are settled before the button's own Click handlers run.
         For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
-            AddHandler bar.MouseDown, Sub() mended.ForEach(Sub(m) m.Settle())
+            For Each item As ToolStripItem In bar.Items
+                Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(item, Nothing), EventHandlerList)
+                Dim k As Object = GetType(ToolStripItem).GetField("ClickEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                Dim handlers As [Delegate] = events(k)
+                If handlers Is Nothing Then Continue For
+                events.RemoveHandler(k, handlers)
+                events.AddHandler(k, New EventHandler(Sub() mended.ForEach(Sub(m) m.Settle())))
+                events.AddHandler(k, handlers)
+            Next
         Next
         ' Nor did the grid lose the focus to the button that closes the screen, whose saves on closing missed the cell.
         AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle())

@@ -101,6 +101,25 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub An_expired_item_typed_with_its_id_is_saved_from_the_tool_bar()
+        Dim condom As Integer = db.Item("Condom", 100)
+        db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
+        Using lims As LIMS = Start()
+            ' ItemExpire's Details hands the entry's id on in form4_id.
+            form4_id = "1"
+            Dim details As New ItemExpireDetails With {.MdiParent = lims}
+            details.Show()
+            Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn1", "7")
+            Type(grid, 0, "DataGridViewTextBoxColumn3", "Condom")
+            Type(grid, 0, "DataGridViewTextBoxColumn4", "3")
+            details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+
+            Assert.Equal({"7|1|" & condom & "|3"}, Rows("SELECT id, itemExpireId, itemName, expireQty FROM itemExpireDetails"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_new_fiscal_year_typed_is_saved_when_its_screen_closes()
         Using lims As LIMS = Start()
             Menu(lims).Button16.PerformClick()
