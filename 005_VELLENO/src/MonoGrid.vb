@@ -1,0 +1,395 @@
+Imports System.ComponentModel
+Imports System.Reflection
+
+Namespace VELLENO
+''' <summary>
+''' The data-entry grids of a screen, made to take what a user types under Mono's WinForms as the screens' code expects
+''' of them (LIMS gives every screen opened in it to Mend). Mono's DataGridView differs from Windows' in these points:
+''' a drop-down cell neither shows its list's DisplayMember for the bound value nor parses the chosen text back into the
+''' ValueMember (typed text was parsed into the bound column's type: "Condom is not a valid value for Int32", and the
+''' cell kept the cursor); entering the row for new records adds it to the list and the first committed cell then adds
+''' a second one (duplicate rows), and the screens that save on RowsRemoved saved the item before its values when Mono
+''' took its new-records row away; DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
+''' with every cell move, so the screens that save on RowLeave wrote a new row before its values; a new row left
+''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving, does
+''' nothing, so neither the cell being typed in nor a bound box's new value reached the data.
+''' </summary>
+Friend NotInheritable Class MonoGrid
+
+    Private Shared ReadOnly OnMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+    Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Private ReadOnly grid As DataGridView
+    Private ReadOnly enterHandlers, leaveHandlers, removedHandlers As [Delegate]
+    Private items As Integer
+    Private list As CurrencyManager
+    Private left As DataGridViewRow
+    Private leftArgs As DataGridViewCellEventArgs
+    ' The row for new records once Mono added it to the list, until the user leaves it; touched once typed in.
+    Private pending As DataGridViewRow
+    Private pendingItem As DataRowView
+    Private touched, defaulting, adding As Boolean
+
+    ''' <summary>Mends the grids of a screen about to be loaded.</summary>
+    Public Shared Sub Mend(ByVal screen As Form)
+        If Not OnMono Then Return
+        Dim mended As New List(Of MonoGrid)
+        For Each g As DataGridView In screen.Controls.OfType(Of DataGridView)()
+            For Each c As DataGridViewComboBoxColumn In g.Columns.OfType(Of DataGridViewComboBoxColumn)()
+                Dim t As DataGridViewComboBoxCell = CType(c.CellTemplate, DataGridViewComboBoxCell)
+                Dim cell As New ListCell
+                cell.DataSource = t.DataSource
+                cell.ValueMember = t.ValueMember
+                cell.DisplayMember = t.DisplayMember
+                cell.DisplayStyle = t.DisplayStyle
+                cell.FlatStyle = t.FlatStyle
+                cell.Style = t.Style
+                If t.DataSource Is Nothing Then cell.Items.AddRange(t.Items.Cast(Of Object).ToArray())
+                c.CellTemplate = cell
+            Next
+            For Each c As DataGridViewTextBoxColumn In g.Columns.OfType(Of DataGridViewTextBoxColumn)()
+                c.CellTemplate = New TextCell With {.MaxInputLength = CType(c.CellTemplate, DataGridViewTextBoxCell).MaxInputLength, .Style = c.CellTemplate.Style}
+            Next
+            ' Mono's column never raised Disposed, which screens save on when they close.
+            Dim columns As DataGridViewColumn() = g.Columns.Cast(Of DataGridViewColumn)().ToArray()
+            AddHandler g.Disposed, Sub()
+                                       For Each c As DataGridViewColumn In columns
+                                           Dim handlers As [Delegate] = CType(GetType(DataGridViewColumn).GetField("Disposed", Hidden).GetValue(c), [Delegate])
+                                           If handlers IsNot Nothing Then handlers.DynamicInvoke(c, EventArgs.Empty)
+                                       Next
+                                   End Sub
+            If g.DataSource IsNot Nothing AndAlso g.AllowUserToAddRows AndAlso Not g.ReadOnly Then mended.Add(New MonoGrid(g))
+        Next
+        AddHandler screen.Load, Sub()
+                                    Follow(screen)
+                                    BindOnChange(screen)
+                                End Sub
+        ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell:
+        ' the grids are settled before the button's own Click handlers run.
+        For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
+            For Each item As ToolStripItem In bar.Items
+                Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(item, Nothing), EventHandlerList)
+                Dim k As Object = GetType(ToolStripItem).GetField("ClickEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+                Dim handlers As [Delegate] = events(k)
+                If handlers Is Nothing Then Continue For
+                events.RemoveHandler(k, handlers)
+                events.AddHandler(k, New EventHandler(Sub() mended.ForEach(Sub(m) m.Settle())))
+                events.AddHandler(k, handlers)
+            Next
+        Next
+        ' Nor did the grid lose the focus to the button that closes the screen, whose saves on closing missed the cell.
+        AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle())
+    End Sub
+
+    ''' <summary>Mono's EndCurrentEdit does not pull the bound controls' values (Windows' does, so a value set in code or
+    ''' typed into a box still focused is saved there): the boxes of a loaded screen write to their row as they change.</summary>
+    Private Shared Sub BindOnChange(ByVal parent As Control)
+        For Each c As Control In parent.Controls
+            For Each b As Binding In c.DataBindings
+                If b.DataSourceUpdateMode = DataSourceUpdateMode.OnValidation Then
+                    b.DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+                    BindingFirst(c, b.PropertyName & "ChangedEvent")
+                End If
+            Next
+            BindOnChange(c)
+        Next
+    End Sub
+
+    ''' <summary>A bound drop-down of a loaded screen has its list's current item chosen, as on Windows (Mono showed it
+    ''' and chose none, so SelectedValue was Nothing).</summary>
+    Private Shared Sub Follow(ByVal parent As Control)
+        For Each c As Control In parent.Controls
+            Dim box As ComboBox = TryCast(c, ComboBox)
+            If box IsNot Nothing AndAlso box.DataSource IsNot Nothing AndAlso box.SelectedIndex = -1 Then
+                Dim list As CurrencyManager = CType(box.BindingContext(box.DataSource), CurrencyManager)
+                If list.Position >= 0 AndAlso list.Position < box.Items.Count Then box.SelectedIndex = list.Position
+            End If
+            Follow(c)
+        Next
+    End Sub
+
+    ''' <summary>The binding writes the new value before the screen's own handlers of the change save the row.</summary>
+    Private Shared Sub BindingFirst(ByVal c As Control, ByVal key As String)
+        Dim field As FieldInfo = Nothing
+        Dim t As Type = c.GetType()
+        Do While field Is Nothing AndAlso t IsNot Nothing
+            field = t.GetField(key, BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        Loop
+        If field Is Nothing Then Return
+        Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(c, Nothing), EventHandlerList)
+        Dim k As Object = field.GetValue(Nothing)
+        Dim handlers As [Delegate] = events(k)
+        If handlers Is Nothing Then Return
+        events.RemoveHandler(k, handlers)
+        events.AddHandler(k, [Delegate].Combine(handlers.GetInvocationList().OrderBy(Function(d) If(TypeOf d.Target Is Binding, 0, 1)).ToArray()))
+    End Sub
+
+    Private Sub New(ByVal g As DataGridView)
+        grid = g
+        enterHandlers = Take("RowEnterEvent")
+        leaveHandlers = Take("RowLeaveEvent")
+        removedHandlers = Take("RowsRemovedEvent")
+        AddHandler g.DataBindingComplete, AddressOf Bound
+        AddHandler g.RowsRemoved, AddressOf RowsRemoved
+        AddHandler g.RowLeave, AddressOf RowLeft
+        AddHandler g.RowEnter, AddressOf RowEntered
+        AddHandler g.CellBeginEdit, AddressOf BeginEdit
+        AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
+        AddHandler g.Leave, Sub() Settle()
+    End Sub
+
+    ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>
+    Private Function Take(ByVal key As String) As [Delegate]
+        Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(grid, Nothing), EventHandlerList)
+        Dim k As Object = GetType(DataGridView).GetField(key, BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim handlers As [Delegate] = events(k)
+        If handlers IsNot Nothing Then events.RemoveHandler(k, handlers)
+        Return handlers
+    End Function
+
+    ''' <summary>The grid, bound to a list, shows each item once: Mono's DataView told of a new item again when it was
+    ''' committed, and the grid showed it twice.</summary>
+    Private Sub Bound(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs)
+        Dim shows As ListChangedEventHandler = CType([Delegate].CreateDelegate(GetType(ListChangedEventHandler), grid, "OnListChanged"), ListChangedEventHandler)
+        If list IsNot Nothing Then RemoveHandler list.ListChanged, AddressOf ListChanged
+        list = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        RemoveHandler list.ListChanged, shows
+        AddHandler list.ListChanged, AddressOf ListChanged
+        items = list.Count
+        Unedit()
+    End Sub
+
+    ''' <summary>Mono's CurrencyManager began an edit of the first item a filled list gets, so what the screens wrote
+    ''' into that row stayed proposed and their saves left it out: no edit is begun there, as on Windows.</summary>
+    Private Sub Unedit()
+        Dim item As DataRowView = If(list.Position >= 0 AndAlso list.Position < list.Count, TryCast(list.List(list.Position), DataRowView), Nothing)
+        If item IsNot Nothing AndAlso item.IsEdit AndAlso Not item.IsNew Then item.CancelEdit()
+    End Sub
+
+    Private Sub ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+        Dim placeholder As DataGridViewRow = CType(GetType(DataGridView).GetField("editing_row", Hidden).GetValue(grid), DataGridViewRow)
+        If e.ListChangedType = ListChangedType.ItemAdded AndAlso grid.Rows.Count - If(grid.Rows.Contains(placeholder), 1, 0) >= list.Count Then Return
+        GetType(DataGridView).GetMethod("OnListChanged", Hidden).Invoke(grid, New Object() {sender, e})
+        If e.ListChangedType = ListChangedType.Reset Then Unedit()
+    End Sub
+
+    Private Function Count() As Integer
+        Return CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Count
+    End Function
+
+    ''' <summary>RowsRemoved, raised when an item left the list: Mono raised it too when it took its new-records row away,
+    ''' and the screens that save on it wrote the row being added before its values.</summary>
+    Private Sub RowsRemoved(ByVal sender As Object, ByVal e As DataGridViewRowsRemovedEventArgs)
+        Dim was As Integer = items
+        items = Count()
+        If items < was AndAlso removedHandlers IsNot Nothing Then removedHandlers.DynamicInvoke(grid, e)
+    End Sub
+
+    Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
+        GetType(DataGridView).GetMethod(name, Hidden).Invoke(grid, New Object() {e})
+    End Sub
+
+    ''' <summary>Nothing is typed into the new-records row itself: the current cell moves onto the new item.</summary>
+    Private Sub BeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
+        If grid.Rows.Count - 1 = e.RowIndex AndAlso e.RowIndex >= Count() Then
+            e.Cancel = True
+        Else
+            Touch(e.RowIndex)
+        End If
+    End Sub
+
+    Private Sub Touch(ByVal rowIndex As Integer)
+        If Not defaulting AndAlso pending IsNot Nothing AndAlso rowIndex >= 0 AndAlso rowIndex = grid.Rows.IndexOf(pending) Then touched = True
+    End Sub
+
+    ''' <summary>The row for new records is entered: the list gets its new item here, with the new-records row kept
+    ''' below it (Mono took that row away first, lost its current cell to its own moves and added the item twice). The
+    ''' screen's DefaultValuesNeeded gives the item its defaults, and the current cell moves onto it once Mono is done
+    ''' with the move (till then Mono is told that a row is being added, so it adds none of its own).</summary>
+    Private Sub AddItem()
+        Dim list As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        Dim editing As FieldInfo = GetType(DataGridView).GetField("new_row_editing", Hidden)
+        ' The current cell stays on the new-records row.
+        Quietly(Sub()
+                    list.EndCurrentEdit()
+                    list.AddNew()
+                End Sub)
+        editing.SetValue(grid, True)
+        pending = grid.Rows(list.Position)
+        pendingItem = TryCast(list.Current, DataRowView)
+        touched = False
+        defaulting = True
+        Try
+            Raise("OnDefaultValuesNeeded", New DataGridViewRowEventArgs(pending))
+        Finally
+            defaulting = False
+        End Try
+        Dim column As Integer = grid.CurrentCell.ColumnIndex
+        grid.BeginInvoke(New MethodInvoker(Sub()
+                                               editing.SetValue(grid, False)
+                                               If pending Is Nothing OrElse grid.CurrentRow Is Nothing OrElse grid.Rows.IndexOf(grid.CurrentRow) < Count() Then Return
+                                               adding = True
+                                               Try
+                                                   grid.CurrentCell = pending.Cells(column)
+                                               Finally
+                                                   adding = False
+                                               End Try
+                                           End Sub))
+    End Sub
+
+    ''' <summary>Runs what changes the list without the grid following the list's position with its current cell
+    ''' (Mono moved it while the grid was moving it elsewhere, and lost the move).</summary>
+    Private Sub Quietly(ByVal change As Action)
+        Dim list As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
+        Dim follow As EventHandler = CType([Delegate].CreateDelegate(GetType(EventHandler), grid, "OnListPositionChanged"), EventHandler)
+        RemoveHandler list.PositionChanged, follow
+        Try
+            change()
+        Finally
+            AddHandler list.PositionChanged, follow
+        End Try
+    End Sub
+
+    Private Sub RowLeft(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        If Not adding AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
+            left = grid.Rows(e.RowIndex)
+            leftArgs = e
+        End If
+    End Sub
+
+    ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped.</summary>
+    Private Sub RowEntered(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        If adding Then Return
+        Dim entered As DataGridViewRow = grid.Rows(e.RowIndex)
+        Dim was As DataGridViewRow = left
+        left = Nothing
+        If was Is entered Then Return
+        ' A row Mono took away keeps its Index.
+        Dim at As Integer = If(was Is Nothing, -1, grid.Rows.IndexOf(was))
+        If at >= 0 Then
+            If was Is pending AndAlso Not touched Then
+                Drop()
+            Else
+                If was Is pending Then pending = Nothing
+                ' IsCurrentRowDirty, which the screens ask while the row is validated, is Mono's IsCurrentCellDirty: here
+                ' it tells whether the row left has changes not yet saved, as on Windows.
+                Dim item As DataRowView = TryCast(was.DataBoundItem, DataRowView)
+                Dim dirty As FieldInfo = GetType(DataGridView).GetField("isCurrentCellDirty", Hidden)
+                Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, at)
+                dirty.SetValue(grid, item IsNot Nothing AndAlso (item.IsNew OrElse item.IsEdit OrElse item.Row.RowState <> DataRowState.Unchanged))
+                Quietly(Sub()
+                            Try
+                                Raise("OnRowValidating", check)
+                            Finally
+                                dirty.SetValue(grid, False)
+                            End Try
+                            If Not check.Cancel AndAlso leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, at))
+                            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = grid.Rows.IndexOf(entered)
+                        End Sub)
+            End If
+        End If
+        If grid.AllowUserToAddRows AndAlso grid.Rows.IndexOf(entered) >= Count() Then AddItem()
+        If enterHandlers IsNot Nothing AndAlso grid.Rows.IndexOf(entered) >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, grid.Rows.IndexOf(entered)))
+    End Sub
+
+    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save.</summary>
+    Private Sub Settle()
+        grid.EndEdit()
+        If pending IsNot Nothing AndAlso Not touched AndAlso grid.CurrentRow Is pending Then
+            grid.CurrentCell = Nothing
+            left = Nothing
+            Drop()
+        End If
+    End Sub
+
+    Private Sub Drop()
+        Dim item As DataRowView = pendingItem
+        pending = Nothing
+        pendingItem = Nothing
+        If item Is Nothing Then Return
+        If item.IsNew Then
+            item.CancelEdit()
+        ElseIf item.Row.RowState = DataRowState.Added Then
+            item.Row.Delete()
+        End If
+    End Sub
+
+    ''' <summary>A text cell left empty holds the style's DataSourceNullValue, as on Windows (Mono wrote an empty text,
+    ''' which a number column refused and the screens took for a changed value).</summary>
+    Private Class TextCell
+        Inherits DataGridViewTextBoxCell
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+
+        Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+            Return Unchanged(Me, rowIndex, value) OrElse MyBase.SetValue(rowIndex, value)
+        End Function
+    End Class
+
+    ''' <summary>A cell given the value it holds keeps it without CellValueChanged, as on Windows (Mono raised it
+    ''' again, and a screen that ends the edit from CellValueChanged recursed without end).</summary>
+    Private Shared Function Unchanged(ByVal cell As DataGridViewCell, ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+        Return cell.DataGridView IsNot Nothing AndAlso rowIndex >= 0 AndAlso Object.Equals(cell.Value, value)
+    End Function
+
+    ''' <summary>A drop-down cell that shows its list's DisplayMember for the bound value and parses the chosen text
+    ''' back into the ValueMember, as on Windows.</summary>
+    Private Class ListCell
+        Inherits DataGridViewComboBoxCell
+
+        Private Function List() As IList
+            If DataGridView Is Nothing OrElse DataSource Is Nothing OrElse String.IsNullOrEmpty(ValueMember) OrElse String.IsNullOrEmpty(DisplayMember) Then Return Nothing
+            Return CType(DataGridView.BindingContext(DataSource), CurrencyManager).List
+        End Function
+
+        Private Shared Function Member(ByVal item As Object, ByVal name As String) As Object
+            Dim p As PropertyDescriptor = TypeDescriptor.GetProperties(item)(name)
+            Return If(p Is Nothing, Nothing, p.GetValue(item))
+        End Function
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Dim items As IList = List()
+            If items IsNot Nothing AndAlso value IsNot Nothing AndAlso Not IsDBNull(value) Then
+                For Each item As Object In items
+                    If Convert.ToString(Member(item, ValueMember)) = Convert.ToString(value) Then Return Convert.ToString(Member(item, DisplayMember))
+                Next
+            End If
+            Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            Dim items As IList = List()
+            If items IsNot Nothing Then
+                For Each item As Object In items
+                    If Convert.ToString(Member(item, DisplayMember)) = Convert.ToString(formattedValue) Then Return Member(item, ValueMember)
+                Next
+                If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
+            End If
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+
+        Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
+            Return Unchanged(Me, rowIndex, value) OrElse MyBase.SetValue(rowIndex, value)
+        End Function
+
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            Dim items As IList = List()
+            If items Is Nothing Then Return
+            ' The drop-down lists the texts the cell parses (Mono's ComboBox missed the DisplayMember of a list from a
+            ' BindingSource over another one), with the cell's own text chosen.
+            Dim box As ComboBox = CType(DataGridView.EditingControl, ComboBox)
+            box.DataSource = Nothing
+            box.DisplayMember = ""
+            box.ValueMember = ""
+            box.Items.Clear()
+            box.Items.AddRange(items.Cast(Of Object).Select(Function(item) Convert.ToString(Member(item, DisplayMember))).ToArray())
+            box.Text = Convert.ToString(initialFormattedValue)
+        End Sub
+    End Class
+End Class
+End Namespace
