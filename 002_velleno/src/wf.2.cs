@@ -597,14 +597,14 @@ namespace velleno
                 }
                 // The marker is matched ignoring case, so [title] and [Title] both get this
                 // field's value.
-                subjectTemplate = Regex.Replace(subjectTemplate, @"\[" + field.ID + @"\]", val, RegexOptions.IgnoreCase);
+                subjectTemplate = Regex.Replace(subjectTemplate, @"\[" + field.FieldName + @"\]", val, RegexOptions.IgnoreCase);
             }
 
             subjectTemplate = Regex.Replace(subjectTemplate, @"\$\w+\$", delegate(Match match)
             {
                 // Tokens are upper-cased first, so $nextnode$ and $NextNode$ resolve the same way.
                 string v = match.Value.ToUpperInvariant();
-                return word2var(v, v);
+                return v == "$TEMPLET$" ? templetName : word2var(v, v);
             });
 
             return Util.NoneAs(subjectTemplate, templetName + "｜" + Users.getDisplayName(Util.getUserName()) + Time.getTimeText(DateTime.Now, ",M月d日"));

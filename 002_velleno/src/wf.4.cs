@@ -268,7 +268,7 @@ namespace velleno
                 db.AddInParameter(transferTaskCmd, "NodeID", DbType.String, null);
                 db.AddInParameter(transferTaskCmd, "NodeName", DbType.String, null);
                 db.AddInParameter(transferTaskCmd, "PrevNodeID", DbType.String, curNode.ID);
-                db.AddInParameter(transferTaskCmd, "State", DbType.Byte, (byte)TaskState.Waiting);
+                db.AddInParameter(transferTaskCmd, "State", DbType.Byte, (byte)TaskState.Working);
                 db.AddInParameter(transferTaskCmd, "StartTime", DbType.DateTime, stNow);
                 db.AddInParameter(transferTaskCmd, "EndTime", DbType.DateTime, Time.MaxTime.ToString(Time.Default));
                 db.AddInParameter(transferTaskCmd, "Executor", DbType.String, null);

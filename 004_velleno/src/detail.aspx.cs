@@ -2120,7 +2120,7 @@ namespace velleno
                     action = ProcessAction.Complete; break;
             }
 
-            ObjItem objItem = Data.getObjItem(tid, rid);
+            ObjItem objItem = Data.getObjItem(tid, rid, true);
             bool needMust = true;
             if (curNode.TaskType == TaskType.Transaction && action == ProcessAction.Reject)
                 if (curNode.RejectToVeto || curNode.RejectToReturn)
@@ -2292,7 +2292,7 @@ namespace velleno
             }
 
             ProcessAction action = (ProcessAction)ViewState["ProcessAction"];
-            ObjItem objItem = Data.getObjItem(tid, rid);
+            ObjItem objItem = Data.getObjItem(tid, rid, true);
             List<FlowNode> nextNodes = getNextSteps(curNode, flow, objItem, taskId, action);
 
             ProcessResult result = wf.ProcessTask(taskId, curNode, objItem, nextNodes, users, times, getProcesserIdentity()
@@ -2345,7 +2345,7 @@ namespace velleno
                                 {
                                     Next next = node.Nexts[nextIndex];
                                     if (next.FlowCondition != null && next.FlowCondition.Filter != null
-                                        && !Data.MatchFilter(Data.getObjItem(tid, rid), next.FlowCondition.Filter))
+                                        && !Data.MatchFilter(Data.getObjItem(tid, rid, true), next.FlowCondition.Filter))
                                         continue;
                                 }
                                 chosens.Add(nodeItem);

@@ -3,7 +3,7 @@
    its paths; its paths as <a nextid condition="action|logic|filter name"> in div.nexts; start and end first and last);
    in design mode (the save button shown) a step is added before the end (the paths that led to the end lead to it),
    and a click on a step renames it, sets its handlers (users, roles) or deletes it (its paths pass on to its next
-   steps). beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
+   steps), or sets its powers (returning, transferring). beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
 
 var newNodeId = 0;
 
@@ -71,14 +71,24 @@ function setHandlers(el) {
     setObj(el, o);
 }
 
+/** The step's powers that the flow model holds beside its handlers: returning and transferring its task. */
+function setPower(el) {
+    var o = nodeObj(el);
+    o.Power = o.Power || {};
+    o.Power.AllowBack = confirm('“' + o.Name + '”的处理者可以退回吗？（确定：可以，取消：不可以）');
+    o.Power.AllowTransfer = confirm('“' + o.Name + '”的处理者可以转交吗？（确定：可以，取消：不可以）');
+    setObj(el, o);
+}
+
 function clickNode(el) {
     var o = nodeObj(el);
     if (o.Type == 2) return;
-    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除' : ''), '2');
+    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交）' : ''), '2');
     if (act == '1') {
         var name = prompt('步骤名称：', o.Name);
         if (name) { o.Name = name; setObj(el, o); }
     } else if (act == '2') setHandlers(el);
+    else if (act == '4' && o.Type == 1) setPower(el);
     else if (act == '3' && o.Type == 1 && confirm('确定要删除步骤“' + o.Name + '”吗？')) {
         var ids = [], as = el.querySelectorAll('a[nextid]');
         for (var i = 0; i < as.length; i++) ids.push(as[i].getAttribute('nextid'));
