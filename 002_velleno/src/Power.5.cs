@@ -279,6 +279,14 @@ namespace velleno
                 var nodes = wflow.FlowNodes.FindAll(n => n.Power.AllowLayout);
                 return wf.IsRealExecutor(flow, user, nodes);
             }
+            if (op == FlowOperate.Back)
+            {
+                // As the detail page offers 退回: full control, or a handler of a step that allows returning.
+                if (getFreshTempletPower(flow.TempletID, user.UserName).MainPower == OperatePower.All) return true;
+
+                var nodes = wflow.FlowNodes.FindAll(n => n.Power.AllowBack);
+                return wf.IsRealExecutor(flow, user, nodes);
+            }
             if (op == FlowOperate.Edit)
             {
                 //对于非流程发起者而言，如果不是流程模板管理员也不是流程的当前参与者，则不能编辑整个流程。

@@ -126,8 +126,9 @@ function getHistory(code) {
     return false;
 }
 
+/** 退回: the server lists the steps that can be returned to (their snapshots) and shows the box. */
 function showBack() {
-    return ShowPop('backto_popup');
+    return arg('btnAttrs', 'Back');
 }
 
 function showTransfer() {
