@@ -57,7 +57,7 @@
         <div id="Views" runat="server" class="item" title="最近浏览"></div>
         <div id="Online" runat="server" class="item" title="在线用户"></div>
         <div id="InfoTree" runat="server" class="item" title="信息分类"><ul id="ulInfoTree" runat="server" class="ztree"></ul></div>
-        <div id="MsgCenter" runat="server" class="item" title="消息中心"><a href="msg.aspx">收件箱</a> <span id="sendMsg" runat="server"><a href="send.aspx">发消息</a></span></div>
+        <div id="MsgCenter" runat="server" class="item" title="消息中心"><a href="msgs.aspx">收件箱</a> <span id="sendMsg" runat="server"><a href="send.aspx">发消息</a></span></div>
         <div id="Worktable" runat="server" class="item" title="工作台"><a href="trans.aspx">我的任务</a></div>
         <asp:UpdatePanel ID="Dirs" runat="server" UpdateMode="Conditional">
         <ContentTemplate>

@@ -27,7 +27,7 @@
             <div id="data" runat="server" class="nav" onclick="load('templets.aspx?mode=DataAdmin');"><div></div>数据中心</div>
             <div id="find" runat="server" class="nav" onclick="load('dataHome.aspx');"><div></div>查 找</div>
             <div id="tran" runat="server" class="nav" onclick="load('trans.aspx');"><div></div>工作流</div>
-            <div id="msg" runat="server" class="nav" onclick="load('msg.aspx');"><div></div>消 息</div>
+            <div id="msg" runat="server" class="nav" onclick="load('msgs.aspx');"><div></div>消 息</div>
             <asp:PlaceHolder ID="phIcons" runat="server"></asp:PlaceHolder>
             <div id="sousuo" runat="server" class="search">
                 <asp:UpdatePanel ID="upRange" runat="server" RenderMode="Inline" OnLoad="AddScript">
