@@ -11,11 +11,12 @@ ROOT=$(cd "$(dirname "$0")/.." && pwd)
 SITE=$ROOT/004_velleno/src/web
 RUN=$ROOT/run/site
 SQLSERVER=$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe
+SMSGATEWAY=$ROOT/stubs/SmsGateway/bin/Debug/SmsGateway.exe
 SITE_PORT=${SITE_PORT:-8080}; FASTCGI_PORT=${FASTCGI_PORT:-9000}; BOOKING_SQL_PORT=${BOOKING_SQL_PORT:-1433}
 
 stop() {
     [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
-    for p in fastcgi sqlserver; do
+    for p in fastcgi sqlserver smsgateway; do
         if [ -f "$RUN/$p.pid" ]; then
             pid=$(cat "$RUN/$p.pid"); kill "$pid" 2>/dev/null || true; rm -f "$RUN/$p.pid"
             # gone before its port is taken again
@@ -47,6 +48,12 @@ if ! listening $BOOKING_SQL_PORT; then
         --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
     echo $! > "$RUN/sqlserver.pid"
     for i in $(seq 1 60); do grep -q "listening" "$RUN/sqlserver.log" && break; sleep 0.5; done
+fi
+
+# the SMS platform's gateway stand-in on 127.0.0.1:8701 (the setting SmsGateway), its accounts and log in run/site/sms
+if [ -f "$SMSGATEWAY" ] && ! listening 8701; then
+    nohup mono "$SMSGATEWAY" --port 8701 --data "$RUN/sms" > "$RUN/smsgateway.log" 2>&1 &
+    echo $! > "$RUN/smsgateway.pid"
 fi
 
 cd "$SITE"
