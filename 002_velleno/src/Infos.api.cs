@@ -147,7 +147,7 @@ namespace velleno
             int size = Math.Max(1, setting.PageSize);
             total = list.Count;
             pageCount = (total + size - 1) / size;
-            return list.Skip(Math.Max(0, pageIndex) * size).Take(size).ToList();
+            return list.Skip(Math.Max(0, Math.Min(pageIndex, pageCount - 1)) * size).Take(size).ToList();
         }
 
         public static int saveInfo(Info info, bool toWeixin)
@@ -231,7 +231,8 @@ namespace velleno
                 return r.Read() ? ReadComment(r) : (InfoComment?)null;
         }
 
-        /// <summary>One page of the bulletin's comments, oldest first: the audited ones, the caller's own, all for an admin.</summary>
+        /// <summary>One page of the bulletin's comments, oldest first: the audited ones, the caller's own, all for an admin.
+        /// A page past the last gives the last (info.aspx asks for int.MaxValue to show a new comment).</summary>
         public static List<InfoComment> getComments(int infoId, int pageIndex, int pageSize, out int pageCount, out int total, string userName, InfoPower power)
         {
             var list = new List<InfoComment>();
@@ -242,7 +243,7 @@ namespace velleno
             int size = Math.Max(1, pageSize);
             total = list.Count;
             pageCount = (total + size - 1) / size;
-            return list.Skip(Math.Max(0, pageIndex) * size).Take(size).ToList();
+            return list.Skip(Math.Max(0, Math.Min(pageIndex, pageCount - 1)) * size).Take(size).ToList();
         }
 
         /// <summary>Adds a comment; it needs auditing where the system audits comments and the writer is no admin.</summary>
