@@ -65,15 +65,15 @@ namespace velleno
                             try
                             {
                                 //首先检查是否有更新的数据
-                                Filter filter = Util.XmlDeserialize<Filter>(reader.GetString(2)) ?? new Filter(templet.ID);
+                                Filter filter = Util.XmlDeserialize<Filter>(reader[2] as string) ?? new Filter(templet.ID);
                                 filter.TempletID = templet.ID;
                                 string options = reader[7] as string;
                                 bool withData = !string.IsNullOrEmpty(options) && (options.IndexOf("<WithData>true</WithData>") > -1);
 
-                                // This adds "updated after updateTime" to the rule's saved
-                                // conditions. The matching And operator is added next, so the two
-                                // lists keep one operator for each join.
-                                filter.Filters.Add(Data.BuildCondition(BaseAttribute.LastModified.ToString(), CondOperator.大于,
+                                // This adds "updated at or after updateTime" (the saves pass their own time, which
+                                // the records they write carry) to the rule's saved conditions. The matching And
+                                // operator is added next, so the two lists keep one operator for each join.
+                                filter.Filters.Add(Data.BuildCondition(BaseAttribute.LastModified.ToString(), CondOperator.大于等于,
                                     updateTime.ToString(Time.Default), DataType.DateTime));
                                 filter.LogicOperators.Add(LogicOperator.And);
                                 Command command = Data.getCommand(templet, null, filter, true, false, null, null);

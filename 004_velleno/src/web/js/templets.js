@@ -90,3 +90,58 @@ function addFlow() {
    choices (full power, none, all, some) need no showing or hiding without the style sheet. */
 function initBuild() { }
 function setVisible() { }
+
+// issue 19: the form's reminders (addRemind, editRemind, delRemind, toggleEnabled and the reminder box's receivers),
+// sub-forms and unique combinations (toAddRel, editRel, delRelation, sync, addUq) and custom operations (addOpr,
+// editOpr, delOpr) of the attributes box. The box's hidden buttons take "Action|argument" in __EVENTARGUMENT: btnRem
+// (OperaRemind), btnSub (toAddRel), btnRel and btnUq (RelationOpera); the reminder box's OK posts its receivers (an
+// Executor as JSON, kept in aExer's attribute exer) in __EVENTARGUMENT, which AddRemind reads.
+
+function remOpera(cmd, id) {
+    __doPostBack('attr$btnRem', cmd + '|' + (id || 0));
+    return false;
+}
+
+function addRemind() {
+    return remOpera('Add');
+}
+
+function editRemind(id) {
+    return remOpera('Edit', id);
+}
+
+function delRemind(id) {
+    if (confirm('确定要删除该提醒吗？')) remOpera('Del', id);
+    return false;
+}
+
+function toggleEnabled(id) {
+    return remOpera('Toggle', id);
+}
+
+/** The reminder's receivers: users and roles, separated by commas. */
+function setRemindReceivers(a) {
+    var ex = JSON.parse(a.getAttribute('exer') || '{}');
+    var users = prompt('提醒的接收用户（逗号分隔）：', (ex.Users || []).join(','));
+    if (users == null) return false;
+    var roles = prompt('提醒的接收角色（逗号分隔）：', (ex.Roles || []).join(','));
+    if (roles == null) return false;
+    ex.ExecutorMode = 1;
+    ex.Users = users.split(/[,，;；\s]+/).filter(function (s) { return s; });
+    ex.Roles = roles.split(/[,，;；\s]+/).filter(function (s) { return s; });
+    a.setAttribute('exer', JSON.stringify(ex));
+    showRemindReceivers(a);
+    return false;
+}
+
+function showRemindReceivers(a) {
+    var ex = JSON.parse(a.getAttribute('exer') || '{}'), names = [].concat(ex.Users || [], ex.Roles || []);
+    a.textContent = names.length ? names.join('，') : '（点击设置）';
+}
+
+// The reminder box is redrawn by its panel: its receivers' link and OK button are answered from the document.
+document.addEventListener('click', function (e) {
+    var el = e.target;
+    if (el.id == 'rem_aExer') { e.preventDefault(); setRemindReceivers(el); }
+    else if (el.id == 'rem_btnOK') theForm.__EVENTARGUMENT.value = $f('rem_aExer').getAttribute('exer') || '{}';
+}, true);
