@@ -405,7 +405,7 @@ namespace velleno
                         auto = Util.XmlDeserialize<AutoProcess>((string)row["Auto"]);
                         tid = (int)row["TempletID"];
                         fid = (int)row["FormID"];
-                        if (auto.Mode == AutoMode.OnRepeat)
+                        if (auto.Mode == AutoMode.ByTime)
                         {
                             //自动处理超时
                             DateTime etime = (DateTime)row["EndTime"];

@@ -367,7 +367,7 @@ namespace velleno
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "Executor"].Value = t.ExecutorXML;
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "ExersCount"].Value = t.DictExers.Count;
                             transferTaskCmd.Parameters[Comm.ParamPrefix + "Exers"].Value = t.Exers;
-                            transferTaskCmd.Parameters[Comm.ParamPrefix + "Auto"].Value = autoProcess == null || autoProcess.Mode == AutoMode.ByTime
+                            transferTaskCmd.Parameters[Comm.ParamPrefix + "Auto"].Value = autoProcess == null || autoProcess.Mode == AutoMode.OnRepeat
                                 ? (object)DBNull.Value : Util.XmlSerialiaze(autoProcess);
 
                             db.ExecuteNonQuery(transferTaskCmd, tran);
@@ -384,7 +384,7 @@ namespace velleno
                             }
                             #endregion
 
-                            if (autoProcess != null && autoProcess.Mode == AutoMode.ByTime)
+                            if (autoProcess != null && autoProcess.Mode == AutoMode.OnRepeat)
                             {
                                 // 自己有权处理的任务，随后自动处理
                                 if (t.DictExers.ContainsKey(uid.UserName))

@@ -3,7 +3,7 @@
    its paths; its paths as <a nextid condition="action|logic|filter name"> in div.nexts; start and end first and last);
    in design mode (the save button shown) a step is added before the end (the paths that led to the end lead to it),
    and a click on a step renames it, sets its handlers (users, roles) or deletes it (its paths pass on to its next
-   steps), or sets its powers (returning, transferring). beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
+   steps), or sets its powers (returning, transferring) or its time limit and automatic handling. beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
 
 var newNodeId = 0;
 
@@ -80,15 +80,33 @@ function setPower(el) {
     setObj(el, o);
 }
 
+/** The step's time limit (minutes after its task arrives; empty: none) and its automatic handling when the limit
+    passes (AutoProcess by time: pass, or complete for a step that is not an approval), which the timer does. */
+function setAuto(el) {
+    var o = nodeObj(el), tl = o.TimeLimit || {};
+    var min = prompt('“' + o.Name + '”的处理时限（分钟，空为不限）：', tl.TimeLimitMode == 2 && tl.TimeUnit == 4 ? tl.Number : '');
+    if (min == null) return;
+    if (!/^\d+$/.test(min)) {
+        o.TimeLimit = { TimeLimitMode: 0 };
+        o.AutoProcess = null;
+    } else {
+        o.TimeLimit = { TimeLimitMode: 2, Number: +min, TimeUnit: 4 };
+        o.AutoProcess = confirm('超过时限仍未处理时，自动' + (o.TaskType == 1 ? '通过' : '完成') + '吗？')
+            ? { Mode: 0, Action: o.TaskType == 1 ? 1 : 0 } : null;
+    }
+    setObj(el, o);
+}
+
 function clickNode(el) {
     var o = nodeObj(el);
     if (o.Type == 2) return;
-    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交）' : ''), '2');
+    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交），5 时限与自动处理' : ''), '2');
     if (act == '1') {
         var name = prompt('步骤名称：', o.Name);
         if (name) { o.Name = name; setObj(el, o); }
     } else if (act == '2') setHandlers(el);
     else if (act == '4' && o.Type == 1) setPower(el);
+    else if (act == '5' && o.Type == 1) setAuto(el);
     else if (act == '3' && o.Type == 1 && confirm('确定要删除步骤“' + o.Name + '”吗？')) {
         var ids = [], as = el.querySelectorAll('a[nextid]');
         for (var i = 0; i < as.length; i++) ids.push(as[i].getAttribute('nextid'));

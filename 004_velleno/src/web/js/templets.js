@@ -139,6 +139,41 @@ function showRemindReceivers(a) {
     a.textContent = names.length ? names.join('，') : '（点击设置）';
 }
 
+/** 添加子模板: the sub-form box (toAddRel on the server). */
+function toAddRel() {
+    __doPostBack('attr$btnSub', '');
+    return false;
+}
+
+function relOpera(cmd, table) {
+    __doPostBack('attr$btnRel', cmd + '|' + table);
+    return false;
+}
+
+function editRel(table) {
+    return relOpera('Show', table);
+}
+
+function delRelation(table) {
+    if (confirm('确定要删除该子模板关系吗？')) relOpera('Del', table);
+    return false;
+}
+
+function sync(el, table) {
+    return relOpera('Sync', table == null ? el : table);
+}
+
+/** 添加组合 and 添加自定义操作: their boxes, which work through their own lists. */
+function addUq() {
+    ShowPop('adduq_popup');
+    return false;
+}
+
+function addOpr() {
+    ShowPop('opr_popup');
+    return false;
+}
+
 // The reminder box is redrawn by its panel: its receivers' link and OK button are answered from the document.
 document.addEventListener('click', function (e) {
     var el = e.target;

@@ -1,0 +1,187 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.Data;
+using System.Threading;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// Issue 19 through the business layer as the pages call it: a flow handled by users other than its creator
+    /// (W11: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
+    /// new comment on the page asked for after posting (W14), a reminder on add (W25).
+    /// </summary>
+    public class FlowMessagesTests
+    {
+        static FlowMessagesTests()
+        {
+            Site.Ready();
+            Util.SetPrincipal("admin");
+            foreach (var u in new[] { "fm_bob", "fm_carl" })
+                if (Users.getUserID(u, false) <= 0)
+                    Users.CreateUser(u, "", 0, u + "#2026", false, "", "", "", "q", "a", u + "@velleno.test", false, null);
+        }
+
+        static UserInfo As(string user)
+        {
+            Util.SetPrincipal(user);
+            return Users.getUserInfo(user, false);
+        }
+
+        /// <summary>A form with a text field 事由 and the flow start (admin) -> 一 (fm_bob) -> 二 (fm_carl) -> end.</summary>
+        static WorkFlow MakeFlow(out int tid, Action<FlowNode> second = null)
+        {
+            As("admin");
+            tid = Templets.addTemplet("请假 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "事由", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            var n1 = new FlowNode { ID = "n1", Name = "一", Type = NodeType.Normal, TaskType = TaskType.Approve, Executor = new Executor { Users = new StringCollection { "fm_bob" } } };
+            var n2 = new FlowNode { ID = "n2", Name = "二", Type = NodeType.Normal, TaskType = TaskType.Approve, Executor = new Executor { Users = new StringCollection { "fm_carl" } } };
+            n1.Power.AllowBack = true;
+            second?.Invoke(n2);
+            var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
+            start.Nexts.Add(new Next { NextID = "n1" });
+            n1.Nexts.Add(new Next { NextID = "n2" });
+            n2.Nexts.Add(new Next { NextID = "end" });
+            var flow = new WorkFlow { TempletID = tid, FlowNodes = new List<FlowNode> { start, n1, n2, end }, LastMender = "admin" };
+            wf.Save(flow);
+            return wf.getTempletWorkFlow(tid);
+        }
+
+        /// <summary>Starts the flow on a new record as admin; the instance after the start.</summary>
+        static FlowInstance Start(int tid, WorkFlow flow, string reason)
+        {
+            var me = As("admin").Identities[0];
+            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
+            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = reason;
+            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "", Identity = me }, DateTime.Now, null);
+            item = Data.getObjItem(tid, rid, true);
+            var instance = wf.getFlowInstance(tid, rid);
+            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
+            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+            return wf.getFlowInstance(instance.ID);
+        }
+
+        /// <summary>The user's pending task of the flow passed as the detail page does.</summary>
+        static void Pass(string user, FlowInstance instance)
+        {
+            var u = As(user);
+            int pageCount, total;
+            var ti = wf.getTasks(u, false, user, null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
+                .Find(t => t.FlowID == instance.ID);
+            Assert.NotNull(ti);
+            instance = wf.getFlowInstance(instance.ID);
+            var node = instance.FlowDefine.FindNode(ti.Node.ID);
+            var item = Data.getObjItem(instance.TempletID, instance.FormID, true);
+            var me = u.Identities[0];
+            Assert.True(wf.TaskPassable(ti.TaskID, node, instance, user, true));
+            wf.ProcessTask(ti.TaskID, node, item, wf.getNextSteps(instance, node, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
+        }
+
+        [Fact]
+        public void AFlowPassedByTwoOtherHandlersIsWithdrawnOnceAndEndsWithItsSubjectFilled()
+        {
+            int tid;
+            var flow = MakeFlow(out tid);
+            var t = Templets.getTempletById(tid);
+            string fieldName = Fields.getFields(tid, false, false).Find(f => f.Name == "事由").FieldName;
+            flow.Options = new FlowOptions { AutoSubject = true, SubjectTemplate = "$Templet$：[" + fieldName + "]" };
+            wf.Save(flow);
+            var instance = Start(tid, wf.getTempletWorkFlow(tid), "回家");
+            Assert.Equal(t.Name + "：回家", instance.Subject);
+            Pass("fm_bob", instance);
+
+            // fm_bob handed the task to 二 and may take it back while fm_carl has not acted.
+            instance = wf.getFlowInstance(instance.ID);
+            Assert.Equal("n1", wf.getWithdrawable(instance, t, "fm_bob"));
+            Assert.Null(wf.getWithdrawable(instance, t, "fm_carl"));
+            Assert.Equal("n1", wf.Withdraw(instance, t, "fm_bob", "", NotifyWay.None));
+
+            // The return right of 一 is offered to its handler, not to others.
+            instance = wf.getFlowInstance(instance.ID);
+            Assert.True(velleno.Power.FlowOperable(instance, As("fm_bob"), FlowOperate.Back));
+            Assert.False(velleno.Power.FlowOperable(instance, As("fm_carl"), FlowOperate.Back));
+
+            Pass("fm_bob", instance);
+            Pass("fm_carl", instance);
+            Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
+        }
+
+        [Fact]
+        public void TheAutomaticSubjectFillsTheFormsNameAndTheFieldByItsName()
+        {
+            int tid;
+            var flow = MakeFlow(out tid);
+            string fieldName = Fields.getFields(tid, false, false).Find(f => f.Name == "事由").FieldName;
+            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
+            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = "回家";
+            string subject = wf.MakeFlowSubject(new FlowOptions { AutoSubject = true, SubjectTemplate = "$Templet$：[" + fieldName + "]" }, item, "", "请假单");
+            Assert.Equal("请假单：回家", subject);
+        }
+
+        [Fact]
+        public void AStepLeftPastItsTimeLimitIsPassedByTheTimer()
+        {
+            int tid;
+            // 二 passes by itself when its limit (0 minutes: at once) has passed.
+            var flow = MakeFlow(out tid, n2 =>
+            {
+                n2.TimeLimit = new TimeLimit { TimeLimitMode = TimeLimitMode.RelatedTime, Number = 0, TimeUnit = TimeUnit.Minute };
+                n2.AutoProcess = new AutoProcess { Mode = AutoMode.ByTime, Action = AutoAction.Pass };
+            });
+            var instance = Start(tid, flow, "出差");
+            Pass("fm_bob", instance);
+            Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
+            Thread.Sleep(1100);
+            Util.SetPrincipal(null);
+            wf.AutoFlow();
+            Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
+        }
+
+        [Fact]
+        public void ANewCommentIsOnThePageAskedForAfterPosting()
+        {
+            As("admin");
+            var power = new InfoPower { AllowRead = true, ReadLevel = 255, AllowComment = true, AllowAdmin = true, AllowPublish = true };
+            int id = Infos.saveInfo(new Info { Title = "年会", Content = "下周五", Author = "admin", AllowComment = true, Audited = true }, false);
+            Infos.AddComment(id, "收到", "admin", power);
+            int pageCount, total;
+            // info.aspx asks for the last page as int.MaxValue after adding.
+            var page = Infos.getComments(id, int.MaxValue, 15, out pageCount, out total, "admin", power);
+            Assert.Equal(1, total);
+            Assert.Equal("收到", Assert.Single(page).Content);
+        }
+
+        [Fact]
+        public void AReminderOnAddFiresWhenARecordIsAdded()
+        {
+            As("admin");
+            int tid = Templets.addTemplet("提醒 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Reminds.AddRemind(new Reminder
+            {
+                TempletID = tid, Name = "新记录", Enabled = true, CheckMoment = CheckMoment.Add, StartTime = DateTime.Now,
+                LoopCycle = new LoopCycle { Quantity = 1, TimeUnit = TimeSpanUnit.Day }, RemindWay = NotifyWay.Message,
+                Receiver = new Executor { ExecutorMode = ExecutorMode.Assigned, Users = new StringCollection { "fm_bob" } },
+                Options = new RemindOption()
+            });
+            int before = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from Message where Subject = '新记录'"));
+
+            // The record is added as a page adds it; the check follows the save a few seconds later.
+            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
+            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "名称")] = "一条";
+            Data.saveObjItem(item, null, null, DateTime.Now, null);
+            int after = before;
+            for (int i = 0; i < 60 && after == before; i++)
+            {
+                Thread.Sleep(500);
+                after = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from Message where Subject = '新记录'"));
+            }
+            Assert.Equal(before + 1, after);
+        }
+    }
+}
