@@ -87,13 +87,16 @@ function setAuto(el) {
     var min = prompt('“' + o.Name + '”的处理时限（分钟，空为不限）：', tl.TimeLimitMode == 2 && tl.TimeUnit == 4 ? tl.Number : '');
     if (min == null) return;
     if (!/^\d+$/.test(min)) {
-        o.TimeLimit = { TimeLimitMode: 0 };
-        o.AutoProcess = null;
+        tl.TimeLimitMode = 0;
+        delete o.AutoProcess;
     } else {
-        o.TimeLimit = { TimeLimitMode: 2, Number: +min, TimeUnit: 4 };
+        tl.TimeLimitMode = 2;
+        tl.Number = +min;
+        tl.TimeUnit = 4;
         o.AutoProcess = confirm('超过时限仍未处理时，自动' + (o.TaskType == 1 ? '通过' : '完成') + '吗？')
             ? { Mode: 0, Action: o.TaskType == 1 ? 1 : 0 } : null;
     }
+    o.TimeLimit = tl;
     setObj(el, o);
 }
 
