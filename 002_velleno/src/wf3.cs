@@ -269,7 +269,8 @@ namespace velleno
         public static KeyValuePair<TaskIndex?, TaskIndex?> getNearTasks(UserInfo user, bool isAdmin, TransViewState ps, int taskId)
         {
             DbCommand cmd;
-            if (ps != null) {
+            // The list of one's flows (TransType.Flow) has no tasks to step through.
+            if (ps != null && ps.TransType != global::velleno.Model.TransType.Flow) {
                 // The finder may not be a TaskFinder. In that case null is passed on, and a null
                 // command gives back an empty pair.
                 cmd = getTaskCommand(user, isAdmin, ps.Whose, ps.Finder as TaskFinder, ps.TransType, "b.ID, a.TempletID, a.FormID");
