@@ -107,6 +107,9 @@ namespace WebPlatform.Tests
             Assert.False(velleno.Power.FlowOperable(instance, As("fm_carl"), FlowOperate.Back));
 
             Pass("fm_bob", instance);
+            // The task page after viewing one's flows (trans.aspx's 我发起的事务) finds no neighbouring tasks there.
+            var fromFlows = new TransViewState(TransType.Flow, null, 0, null, wf.getViewDefaultSort(TransType.Flow), "fm_carl", null, false);
+            Assert.Null(wf.getNearTasks(As("fm_carl"), false, fromFlows, 0).Value);
             Pass("fm_carl", instance);
             Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
         }
