@@ -2,7 +2,7 @@
 -- Written from the typed DataSet hsDataSet (its DataTables, columns and relations), the TableAdapters'
 -- SQL and the SQL in balance.vb, upload.vb, synchronize.vb, webbased.vb and LIMS.vb. Column order follows
 -- synchronize.vb, which copies "select *" rows by position. Seed rows: the office, the current fiscal year,
--- the districts with the current one, the health facility types and the Bikram Sambat calendar.
+-- the programs and their LMIS items, the districts with the current one, the health facility types and the Bikram Sambat calendar.
 
 CREATE TABLE officeName (
     id int IDENTITY(1,1) PRIMARY KEY,
@@ -388,6 +388,16 @@ INSERT INTO groupName (groupName) VALUES (N'Tuberculosis and Leprosy');
 INSERT INTO groupName (groupName) VALUES (N'Malaria and Kala-azar');
 INSERT INTO groupName (groupName) VALUES (N'HIV/AIDS and STI');
 INSERT INTO groupName (groupName) VALUES (N'Essential Drugs');
+-- The LMIS items: the health commodities the monthly LMIS report covers (upload sends only these), reference data
+-- that no form adds (groupdetails shows lmisItem read-only). itemId is the item's code in the central LMIS
+-- (tbl_itemdetails.codenumber in lmis.sql, which upload matches), lmisSN its serial number on the report, refNo
+-- its stock reference number (a receipt's or purchase's new line copies it).
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'FP001', N'1', 1, N'Male Condom', N'Pcs', 1, 1, 0);
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'FP002', N'2', 1, N'Oral Contraceptive Pills', N'Cycle', 2, 1, 0);
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'FP003', N'3', 1, N'Depo-Provera Injection', N'Vial', 3, 1, 0);
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'SM001', N'4', 2, N'Misoprostol Tablet', N'Tab', 4, 1, 0);
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'CH001', N'5', 3, N'Oral Rehydration Salt', N'Packet', 5, 1, 0);
+INSERT INTO groupDetails (itemId, lmisSN, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES (N'CH002', N'6', 3, N'Amoxicillin Dispersible Tablet', N'Tab', 6, 1, 0);
 INSERT INTO district (id, districtName, currentDistrict) VALUES (1, N'Taplejung', 0);
 INSERT INTO district (id, districtName, currentDistrict) VALUES (2, N'Panchthar', 0);
 INSERT INTO district (id, districtName, currentDistrict) VALUES (3, N'Ilam', 0);

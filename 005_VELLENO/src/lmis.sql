@@ -34,3 +34,10 @@ CREATE TABLE tbl_itemdetails (codenumber nvarchar(50) NOT NULL PRIMARY KEY);
 CREATE TABLE tbl_itemusedetails (id int IDENTITY(1,1) PRIMARY KEY, codenumber nvarchar(50), pastmedicine decimal(18,2), currentMedicine decimal(18,2),
   currentUse decimal(18,2), notUseable decimal(18,2), remarks nvarchar(255), userid nvarchar(50), entrydate datetime, dataplace nvarchar(255),
   categoryname nvarchar(255), entrymonth int);
+-- The items the central LMIS knows (its codes: the LMIS items' itemId in hs.sql).
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'FP001');
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'FP002');
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'FP003');
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'SM001');
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'CH001');
+INSERT INTO tbl_itemdetails (codenumber) VALUES (N'CH002');
