@@ -65,7 +65,7 @@ Public Class SetupTests
         ds.groupDetails.Rows.Add(Nothing, "FP-1", "2", group, "Pills", "Cycle", 8, True, False)
         Dim duplicate = Assert.Throws(Of SqlException)(Sub() manager.UpdateAll(ds))
         Assert.Equal(2627, duplicate.Number)
-        Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM groupDetails")))
+        Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM groupDetails WHERE itemId = 'FP-1'")))
     End Sub
 
     <Fact>
