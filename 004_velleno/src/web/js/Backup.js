@@ -20,8 +20,15 @@ function initRestore() {
     area.parentNode.appendChild(div);
 }
 
-/** Uploads the chosen backup and restores the system from it. */
-function toRestore() {
+/** Uploads the chosen backup and restores the system from it; given a backup file's name (the auto backups' list of
+    maint.aspx), restores from that file on the server. */
+function toRestore(fileName) {
+    if (typeof fileName == 'string') {
+        if (!confirm('还原后系统当前的数据和设置将被备份中的替换，确定要还原吗？')) return false;
+        setUpg(true, 'loading2', 'restoreArea');
+        PageMethods.SysRestore(fileName, restored, restoreFailed);
+        return false;
+    }
     var input = $f('restoreFile');
     if (!input.files.length) { alert('请选择备份文件！'); return false; }
     if (!confirm('还原后系统当前的数据和设置将被备份中的替换，确定要还原吗？')) return false;
@@ -32,10 +39,7 @@ function toRestore() {
     xhr.onload = function () {
         var r = eval('(' + xhr.responseText + ')');
         if (r.error) { setUpg(false, 'loading2', 'restoreArea'); return alert(r.error); }
-        PageMethods.SysRestore(r.files[0], restored, function (err) {
-            setUpg(false, 'loading2', 'restoreArea');
-            alert(err && err.get_message ? err.get_message() : err);
-        });
+        PageMethods.SysRestore(r.files[0], restored, restoreFailed);
     };
     xhr.send(form);
     return false;
@@ -47,6 +51,11 @@ function restored(text) {
     setUpg(false, 'loading2', 'restoreArea');
     alert(r.msg);
     if (r.complete) getTop().location = 'login.aspx';
+}
+
+function restoreFailed(err) {
+    setUpg(false, 'loading2', 'restoreArea');
+    alert(err && err.get_message ? err.get_message() : err);
 }
 
 (function () {
