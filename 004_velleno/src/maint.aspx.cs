@@ -397,7 +397,7 @@ namespace velleno
                     ZipClass.UnZip(ffile.FullName, unzipPath);
 
                     DatabaseType oldDbType = DatabaseType.Access;
-                    if (!File.Exists(wwwPath + @"Temp\UnZip\web.config")
+                    if (!File.Exists(wwwPath + @"Temp\UnZip\Web.config")
                         || !Directory.Exists(wwwPath + @"Temp\UnZip\bin\"))
                     {
                         //只有数据库还原
@@ -587,7 +587,7 @@ namespace velleno
                     string[] dirs = Directory.GetDirectories(wwwPath);
                     foreach (string dir in dirs)
                     {
-                        if(!dir.Equals(wwwPath + "Temp", StringComparison.CurrentCultureIgnoreCase))
+                        if(!Path.GetFullPath(dir).Equals(Path.GetFullPath(wwwPath + "Temp"), StringComparison.CurrentCultureIgnoreCase))
                             chkOriDir(dir);
                     }
 
@@ -868,8 +868,10 @@ namespace velleno
                     }
                 }
 
-                foreach (string d in Directory.GetDirectories(dir))
-                    chkOriDir(d);
+                //App_Data 的子目录不在备份中（同 Temp），保留
+                if (!Path.GetFullPath(dir).Equals(Path.GetFullPath(wwwPath + "App_Data"), StringComparison.CurrentCultureIgnoreCase))
+                    foreach (string d in Directory.GetDirectories(dir))
+                        chkOriDir(d);
             }
             else//清除没用的旧目录
             {

@@ -351,7 +351,8 @@ namespace velleno.web
                         { }
 
                 }
-                string[] dirs = Directory.GetDirectories(dir);
+                //App_Data 的子目录不在备份中（同 Temp），保留
+                string[] dirs = Path.GetFullPath(dir).Equals(Path.GetFullPath(tempPath + "App_Data"), StringComparison.CurrentCultureIgnoreCase) ? new string[0] : Directory.GetDirectories(dir);
                 for (int i = 0; i < dirs.Length; i++)
                 {
                     string nDir = dirs[i];
