@@ -12,6 +12,23 @@
             if (window.CKEDITOR && CKEDITOR.instances[ckId]) CKEDITOR.instances[ckId].setData('');
             else $f(ckId).value = '';
         }
+        // the note of PageBuilding.ascx (PageBuilding.htm) stays over the page until the page is loaded
+        function setPageBuilding() {
+            var hide = function () { $f('Building').style.display = 'none'; };
+            if (document.readyState == 'complete') hide(); else window.addEventListener('load', hide);
+        }
+        // a new rule's condition: the operator and value boxes for amounts and times, the roles or send ways for those
+        function BasisChanged(ddl, condId, tb1Id, tb2Id, rolesId, sendWaysId) {
+            var b = ddl.value, num = b == '订单金额' || b == '下单时间' || b == '消费总额';
+            $f(condId).style.display = $f(tb1Id).style.display = num ? 'inline' : 'none';
+            $f('input2').style.display = num && $f(condId).value == '介于' ? 'inline' : 'none';
+            $f(rolesId).style.display = b == '用户角色' ? 'inline' : 'none';
+            $f(sendWaysId).style.display = b == '送货方式' ? 'inline' : 'none';
+        }
+        // the mail notices: the address, subject and letter of each show when it is to be sent
+        function cbAdminChanged() { $('#spanEmail, #adminNotifyTemplet').toggle($f(cbAdmin).checked); }
+        function cbCustomerChanged() { $('#customerNotityTemplet').toggle($f(cbCustomer).checked); }
+        window.addEventListener('load', function () { cbAdminChanged(); cbCustomerChanged(); });
     </script>
 </head>
 <body>
@@ -100,7 +117,7 @@
             <ContentTemplate>
             <asp:UpdatePanel ID="pricerule" runat="server" RenderMode="Inline" ChildrenAsTriggers="true" UpdateMode="Conditional">
             <ContentTemplate>
-            <asp:GridView ID="GvRules" runat="server" 
+            <asp:GridView ID="GvRules" runat="server" ClientIDMode="AutoID" 
                     GridLines="None" DataKeyNames="RuleName" ShowFooter="True" 
                     AutoGenerateColumns="False" CellSpacing="1" CellPadding="0" 
                     BorderWidth="0px" CssClass="normal" 
