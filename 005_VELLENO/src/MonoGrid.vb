@@ -34,7 +34,17 @@ Friend NotInheritable Class MonoGrid
     Public Shared Sub Mend(ByVal screen As Form)
         If Not OnMono Then Return
         Dim mended As New List(Of MonoGrid)
+        ' Mono scales a screen for its font (DejaVu Sans is wider than the designer's Microsoft Sans Serif) as its
+        ' InitializeComponent ends, but not its grids' columns and row headers, which then drift off the labels set above
+        ' them as their headers: they are scaled here by the screen's factor.
+        Dim factor As Single = screen.CurrentAutoScaleDimensions.Width / Designed(screen).Width
         For Each g As DataGridView In screen.Controls.OfType(Of DataGridView)()
+            If factor <> 1 Then
+                g.RowHeadersWidth = CInt(g.RowHeadersWidth * factor)
+                For Each c As DataGridViewColumn In g.Columns
+                    c.Width = CInt(c.Width * factor)
+                Next
+            End If
             For Each c As DataGridViewComboBoxColumn In g.Columns.OfType(Of DataGridViewComboBoxColumn)()
                 Dim t As DataGridViewComboBoxCell = CType(c.CellTemplate, DataGridViewComboBoxCell)
                 Dim cell As New ListCell
@@ -80,6 +90,23 @@ Friend NotInheritable Class MonoGrid
         ' Nor did the grid lose the focus to the button that closes the screen, whose saves on closing missed the cell.
         AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle())
     End Sub
+
+    ''' <summary>The AutoScaleDimensions the screen's InitializeComponent sets (Me.AutoScaleDimensions = New SizeF(w, h)),
+    ''' which Mono replaced by the current ones as it scaled the screen.</summary>
+    Private Shared Function Designed(ByVal screen As Form) As SizeF
+        Dim init As MethodInfo = screen.GetType().GetMethod("InitializeComponent", Hidden Or BindingFlags.Public)
+        If init Is Nothing Then Return screen.AutoScaleDimensions
+        Dim il As Byte() = init.GetMethodBody().GetILAsByteArray()
+        Dim setter As MethodInfo = GetType(ContainerControl).GetProperty("AutoScaleDimensions").GetSetMethod()
+        ' ldc.r4 w, ldc.r4 h, newobj SizeF::.ctor, callvirt set_AutoScaleDimensions
+        For i As Integer = 0 To il.Length - 20
+            If il(i) = &H22 AndAlso il(i + 5) = &H22 AndAlso il(i + 10) = &H73 AndAlso (il(i + 15) = &H6F OrElse il(i + 15) = &H28) _
+                AndAlso setter.Equals(init.Module.ResolveMethod(BitConverter.ToInt32(il, i + 16))) Then
+                Return New SizeF(BitConverter.ToSingle(il, i + 1), BitConverter.ToSingle(il, i + 6))
+            End If
+        Next
+        Return screen.AutoScaleDimensions
+    End Function
 
     ''' <summary>Mono's EndCurrentEdit does not pull the bound controls' values (Windows' does, so a value set in code or
     ''' typed into a box still focused is saved there): the boxes of a loaded screen write to their row as they change.</summary>
