@@ -37,7 +37,8 @@ Friend NotInheritable Class MonoGrid
         ' Mono scales a screen for its font (DejaVu Sans is wider than the designer's Microsoft Sans Serif) as its
         ' InitializeComponent ends, but not its grids' columns and row headers, which then drift off the labels set above
         ' them as their headers: they are scaled here by the screen's factor.
-        Dim factor As Single = screen.CurrentAutoScaleDimensions.Width / Designed(screen).Width
+        Dim factor As Single = 1
+        If screen.AutoScaleMode = AutoScaleMode.Font Then factor = screen.CurrentAutoScaleDimensions.Width / Designed(screen).Width
         For Each g As DataGridView In screen.Controls.OfType(Of DataGridView)()
             If factor <> 1 Then
                 g.RowHeadersWidth = CInt(g.RowHeadersWidth * factor)
