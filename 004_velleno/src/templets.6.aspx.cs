@@ -49,7 +49,10 @@ namespace velleno
                 carryover.Enabled = oldData.Enabled;
             }
             else
+            {
+                carryover.ID = Guid.NewGuid().ToString("N");
                 carryover.Enabled = true;
+            }
             carryover.DelSource = delCoSrc.Checked;
             // 统计结果结转
             var stat = new StatMap { Enabled = cbStat.Checked, Target = tStat.TableName };

@@ -104,8 +104,14 @@ namespace velleno
             cbAuto.Checked = c != null && c.AutoRun;
             coBtnText.Text = c == null ? "结转" : c.ButtonText;
 
+            // The box's mapping rows are drawn by initCarryover from the fields (field name, name) of this form and of the
+            // forms it may carry over to; its body, hidden when the design centre opens, shows now.
+            var fieldLists = new Dictionary<int, List<string[]>>();
+            foreach (Templet x in ts.Exists(x => x.ID == t.ID) ? ts : new List<Templet>(ts) { t })
+                fieldLists[x.ID] = Fields.getFields(x.ID, false, false).ConvertAll(f => new[] { f.FieldName, f.Name });
+            co.FindControl("Body").Visible = true;
             co.Title = t.Name + (c == null ? " > 添加结转" : " > 结转：" + c.ButtonText);
-            co.RegisterScript("initCarryover(" + Util.ToJson(c == null ? null : new object[] { stat == null ? null : stat.Maps, list == null ? null : list.Maps }) + ");");
+            co.RegisterScript("initCarryover(" + Util.ToJson(c == null ? null : new object[] { stat == null ? null : stat.Maps, list == null ? null : list.Maps }) + ", " + Util.ToJson(fieldLists) + ");");
             co.Show();
         }
 

@@ -343,9 +343,96 @@ function addOpr() {
     return false;
 }
 
-// The reminder box is redrawn by its panel: its receivers' link and OK button are answered from the document.
+/* The form's carry-overs (结转) in the attributes box: 添加结转, editCo, delCo and toggleCoEnabled post "Action|id" to
+   btnCo (OperaCo), which opens the carry-over box (ShowCarryover) or deletes / switches one. The box's script
+   initCarryover(maps, fields) draws its mapping rows: for 结转统计结果 a source field, the target field of the form in
+   tsStat and the statistic; for 结转源数据 a source field and the target field of the form in tsList. Its OK posts the
+   rows in __EVENTARGUMENT as SaveCarryover reads them: [["source,target,function", ...], ["source,target", ...]]. */
+
+function coOpera(cmd, id) {
+    __doPostBack('attr$btnCo', cmd + '|' + (id || 0));
+    return false;
+}
+
+function addCo() {
+    return coOpera('Add');
+}
+
+function editCo(id) {
+    return coOpera('Edit', id);
+}
+
+function delCo(id) {
+    if (confirm('确定要删除该结转吗？')) coOpera('Del', id);
+    return false;
+}
+
+function toggleCoEnabled(id) {
+    return coOpera('CoSwitch', id);
+}
+
+var coFields = {}, coFunctions = [['sum', '求和'], ['avg', '平均值'], ['max', '最大值'], ['min', '最小值'], ['count', '计数'],
+    ['DistinctCount', '不同值个数'], ['CountData', '非空个数']];
+
+function coOptions(list, value) {
+    var html = '<option value=""></option>';
+    for (var i = 0; i < (list || []).length; i++)
+        html += '<option value="' + list[i][0] + '"' + (list[i][0] == value ? ' selected="selected"' : '') + '>' + list[i][1] + '</option>';
+    return html;
+}
+
+/** One mapping row: source field, target field (of the form chosen in the list ts) and, for statistics, the function. */
+function addCoMap(box, ts, src, tar, fun) {
+    var row = document.createElement('div');
+    row.className = 'coMap';
+    row.innerHTML = '<select class="src">' + coOptions(coFields[curTid()], src) + '</select> → <select class="tar">'
+        + coOptions(coFields[$f(ts).value], tar) + '</select>'
+        + (box == 'coStatMaps' ? ' <select class="fun">' + coOptions(coFunctions, fun).replace('<option value=""></option>', '') + '</select>' : '')
+        + ' <a href="#" onclick="this.parentNode.parentNode.removeChild(this.parentNode);return false;">删除</a>';
+    $f(box).appendChild(row);
+    return false;
+}
+
+/** The mapping rows of a carry-over part, after the line of its target form's list. */
+function coMapBox(box, ts, maps, stat) {
+    var line = $f(ts).parentNode, div = document.createElement('div');
+    div.innerHTML = '映射： <span id="' + box + '"></span><a href="#" onclick="return addCoMap(\'' + box + '\', \'' + ts + '\');">添加映射</a>';
+    line.parentNode.insertBefore(div, line.nextSibling);
+    var n = 0;
+    for (var tar in maps || {}) {
+        var m = maps[tar];
+        addCoMap(box, ts, stat ? m.Source : m, tar, stat ? (typeof m.Compute == 'number' ? coFunctions[m.Compute][0] : m.Compute) : null);
+        n++;
+    }
+    if (!n) addCoMap(box, ts);
+    // another target form: its fields in the rows' target lists
+    $f(ts).onchange = function () {
+        var rows = $f(box).getElementsByTagName('select');
+        for (var i = 0; i < rows.length; i++) if (rows[i].className == 'tar') rows[i].innerHTML = coOptions(coFields[this.value]);
+    };
+}
+
+function initCarryover(maps, fields) {
+    coFields = fields || {};
+    coMapBox('coStatMaps', 'co_tsStat', maps && maps[0], true);
+    coMapBox('coListMaps', 'co_tsList', maps && maps[1], false);
+}
+
+function coMapRows(box) {
+    var rows = [], divs = $f(box) ? $f(box).childNodes : [];
+    for (var i = 0; i < divs.length; i++) {
+        var sel = divs[i].getElementsByTagName('select'), cols = [];
+        for (var k = 0; k < sel.length; k++) cols.push(sel[k].value);
+        rows.push(cols.join(','));
+    }
+    return rows;
+}
+
+// The reminder box and the carry-over box are redrawn by their panels: the reminder's receivers' link and both boxes'
+// OK buttons are answered from the document.
 document.addEventListener('click', function (e) {
     var el = e.target;
     if (el.id == 'rem_aExer') { e.preventDefault(); setRemindReceivers(el); }
     else if (el.id == 'rem_btnOK') theForm.__EVENTARGUMENT.value = $f('rem_aExer').getAttribute('exer') || '{}';
+    else if (el.id == 'co_btnOK') theForm.__EVENTARGUMENT.value = JSON.stringify([coMapRows('coStatMaps'), coMapRows('coListMaps')]);
 }, true);
