@@ -1,0 +1,136 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Reflection;
+using System.Security.Principal;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.HtmlControls;
+using System.Web.UI.WebControls;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// A carry-over (W26) set up in the design centre's carry-over box and run by its timer: the box's OK through the
+    /// page's own SaveCarryover, with the mapping rows posted as the box's script posts them, then the 42-second tick.
+    /// </summary>
+    public class CarryoverSetupTests
+    {
+        public CarryoverSetupTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        static void Set(object o, string field, object value)
+        {
+            Type type = o.GetType();
+            System.Reflection.FieldInfo f = null;
+            for (; f == null && type != null; type = type.BaseType)
+                f = type.GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public);
+            f.SetValue(o, value);
+        }
+
+        static DropDownList List(string selected, params string[] values)
+        {
+            var ddl = new DropDownList();
+            foreach (string v in values) ddl.Items.Add(v);
+            ddl.SelectedValue = selected;
+            return ddl;
+        }
+
+        /// <summary>An update panel that redraws when told (System.Web.Extensions, which the test project does not reference: by name).</summary>
+        static object Panel()
+        {
+            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
+            object panel = Activator.CreateInstance(type);
+            PropertyInfo mode = type.GetProperty("UpdateMode");
+            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
+            return panel;
+        }
+
+        /// <summary>The carry-over box as the user leaves it, and its OK clicked.</summary>
+        static void SaveBox(int source, int target, string buttonText, bool auto, string posted)
+        {
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
+            // the posted form: the mapping rows in __EVENTARGUMENT
+            object form = Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
+            ((System.Collections.Specialized.NameValueCollection)form).Add("__EVENTARGUMENT", posted);
+            Set(ctx.Request, "form", form);
+            Set(ctx.Request, "checked_form", true);
+            HttpContext.Current = ctx;
+
+            var page = new templets();
+            Set(page, "_context", ctx);
+            Set(page, "_request", ctx.Request);
+            Set(page, "curTempletId", new HiddenField { Value = source.ToString() });
+            Set(page, "tsStat", List(target.ToString(), target.ToString()));
+            Set(page, "tsList", List(target.ToString(), target.ToString()));
+            Set(page, "cbStat", new CheckBox());
+            Set(page, "cbList", new CheckBox { Checked = true });
+            Set(page, "cbGroup", new CheckBox());
+            foreach (string name in new[] { "cbDelStat", "cbDelList", "delCoSrc", "cbCocond" }) Set(page, name, new CheckBox());
+            Set(page, "ddlDelStat", List("All", "All", "Period"));
+            Set(page, "ddlDelList", List("All", "All", "Period"));
+            Set(page, "cblSyns", new CheckBoxList());
+            Set(page, "cbMoment", new CheckBox { Checked = true });
+            Set(page, "ddlMoment", List("Minute", "OnChange", "Day", "Minute"));
+            Set(page, "ddlTimepos", List("Front", "Front", "Back"));
+            Set(page, "tbDays", new TextBox { Text = "1" });
+            Set(page, "cbAuto", new CheckBox { Checked = auto });
+            Set(page, "coBtnText", new TextBox { Text = buttonText });
+            Set(page, "ulCos", new HtmlGenericControl("ul"));
+            Set(page, "coSrcs", new HtmlGenericControl("div"));
+            Set(page, "build", Panel());
+            var co = new pop();
+            Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
+            Set(co, "upPop", Panel());
+            Set(page, "co", co);
+            try
+            {
+                typeof(templets).GetMethod("SaveCarryover", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
+            }
+            finally { HttpContext.Current = null; }
+        }
+
+        [Fact]
+        public void ACarryoverSavedInTheBoxIsRunByTheTimer()
+        {
+            // Two records of a form to carry over, record by record, into another form.
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
+            Templet target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
+            Field from = new Field { Name = "数量", DataType = DataType.Numeric }, to = new Field { Name = "数量", DataType = DataType.Numeric };
+            Fields.addField(from, source.ID, false);
+            Fields.addField(to, target.ID, false);
+            for (int i = 1; i <= 2; i++)
+            {
+                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
+                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
+                Data.saveObjItem(item, null, null, DateTime.Now);
+            }
+
+            // The form's settings as the design page leaves them (a form whose settings were never saved has no list
+            // of carry-overs, and the box's 添加结转 refuses it).
+            source = Templets.getTempletById(source.ID);
+            source.Carryovers = new System.Collections.Generic.List<Carryover>();
+            Templets.UpdateExtSetting(source);
+
+            // Two carry-overs added in the box (the second not automatic): each is kept, under its own ID.
+            string rows = "[[\",,sum\"],[\"" + from.FieldName + "," + to.FieldName + "\"]]";
+            SaveBox(source.ID, target.ID, "每分钟结转", true, rows);
+            SaveBox(source.ID, target.ID, "手动结转", false, rows);
+            var saved = Templets.getTempletById(source.ID).Carryovers;
+            Assert.Equal(new[] { "每分钟结转", "手动结转" }, saved.ConvertAll(c => c.ButtonText).ToArray());
+            Assert.False(string.IsNullOrEmpty(saved[0].ID));
+            Assert.NotEqual(saved[0].ID, saved[1].ID);
+
+            // The timer's tick carries the records over in the background.
+            Data.AutoCarryover(null, null);
+            string count = "select count(*) from [" + target.TableName + "]";
+            for (int i = 0; i < 100 && Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)) < 2; i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select sum([" + to.FieldName + "]) from [" + target.TableName + "]")));
+        }
+    }
+}
