@@ -538,7 +538,8 @@ namespace velleno
             t.CommentSetting = es.CommentSetting;
             t.Validator = es.Validator;
             t.ValidatorMsg = es.ValidatorMsg;
-            t.Carryovers = es.Carryovers;
+            // A form whose settings hold no carry-overs gets an empty list, never null, as a new form has.
+            t.Carryovers = es.Carryovers ?? new List<Carryover>();
 
             t.DocTemplates = es.DocTemplates;
             t.BrokenAccess = es.BrokenAccess;

@@ -111,13 +111,8 @@ namespace WebPlatform.Tests
                 Data.saveObjItem(item, null, null, DateTime.Now);
             }
 
-            // The form's settings as the design page leaves them (a form whose settings were never saved has no list
-            // of carry-overs, and the box's 添加结转 refuses it).
-            source = Templets.getTempletById(source.ID);
-            source.Carryovers = new System.Collections.Generic.List<Carryover>();
-            Templets.UpdateExtSetting(source);
-
-            // Two carry-overs added in the box (the second not automatic): each is kept, under its own ID.
+            // Two carry-overs added in the box (the second not automatic) to a form whose settings were never saved:
+            // each is kept, under its own ID.
             string rows = "[[\",,sum\"],[\"" + from.FieldName + "," + to.FieldName + "\"]]";
             SaveBox(source.ID, target.ID, "每分钟结转", true, rows);
             SaveBox(source.ID, target.ID, "手动结转", false, rows);
