@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Public Class UploadTests
     Implements IDisposable
 
-    Private ReadOnly db As New HsServer("ns3cpaccess1_june132011LMIS=central.sql")
+    Private ReadOnly db As New HsServer("ns3cpaccess1_june132011LMIS=lmis.sql")
 
     Public Sub Dispose() Implements IDisposable.Dispose
         db.Dispose()
