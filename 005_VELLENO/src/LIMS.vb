@@ -166,6 +166,24 @@ Public Class LIMS
   ''' </summary>
   Private Sub ScreenAdded(ByVal sender As Object, ByVal e As ControlEventArgs)
     MonoGrid.Mend(CType(e.Control, Form))
+    ' Mono hands a closed screen's place to the main screen behind (which the screen's opener disabled), not to the
+    ' screen last active before it, as Windows does: that one is brought back, unless the closing opened a new one.
+    Dim screen As Form = CType(e.Control, Form), inFront As Boolean, screens As Control.ControlCollection = CType(sender, MdiClient).Controls
+    AddHandler screen.FormClosing, Sub()
+                                     closing += 1
+                                     inFront = screens(0) Is screen
+                                   End Sub
+    AddHandler screen.FormClosed, Sub()
+                                    closing -= 1
+                                    recent.Remove(screen)
+                                    If Not inFront OrElse screens.Count = 0 Then Return
+                                    Dim front As Form = CType(screens(0), Form)
+                                    If Not recent.Contains(front) Then
+                                      recent.Add(front)
+                                    ElseIf recent.Last() IsNot front Then
+                                      recent.Last().Activate()
+                                    End If
+                                  End Sub
     Dim sources As Dictionary(Of DataGridView, Object) = e.Control.Controls.OfType(Of DataGridView)().Where(Function(g) g.AllowUserToAddRows AndAlso g.DataSource IsNot Nothing).ToDictionary(Function(g) g, Function(g) g.DataSource)
     For Each g As DataGridView In sources.Keys
       g.AllowUserToAddRows = False
@@ -180,9 +198,16 @@ Public Class LIMS
   End Sub
 
   Private lastActivated As Form
+  ' The screens from the least to the most lately activated, but for Mono's activations while a screen closes.
+  Private recent As New List(Of Form)
+  Private closing As Integer
 
   Private Sub LIMS_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
     lastActivated = MyBase.ActiveMdiChild
+    If closing = 0 AndAlso lastActivated IsNot Nothing Then
+      recent.Remove(lastActivated)
+      recent.Add(lastActivated)
+    End If
   End Sub
 
   ''' <summary>
