@@ -171,7 +171,7 @@ Public Class LIMS
     Dim screen As Form = CType(e.Control, Form), inFront As Boolean, screens As Control.ControlCollection = CType(sender, MdiClient).Controls
     AddHandler screen.FormClosing, Sub()
                                      closing += 1
-                                     inFront = screens(0) Is screen
+                                     inFront = screens.Count > 0 AndAlso screens(0) Is screen
                                    End Sub
     AddHandler screen.FormClosed, Sub()
                                     closing -= 1
