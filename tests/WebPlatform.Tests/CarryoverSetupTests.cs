@@ -98,18 +98,7 @@ namespace WebPlatform.Tests
         public void ACarryoverSavedInTheBoxIsRunByTheTimer()
         {
             // Two records of a form to carry over, record by record, into another form.
-            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
-            Templet source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
-            Templet target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
-            Field from = new Field { Name = "数量", DataType = DataType.Numeric }, to = new Field { Name = "数量", DataType = DataType.Numeric };
-            Fields.addField(from, source.ID, false);
-            Fields.addField(to, target.ID, false);
-            for (int i = 1; i <= 2; i++)
-            {
-                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
-                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
-                Data.saveObjItem(item, null, null, DateTime.Now);
-            }
+            TimerTests.TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
 
             // Two carry-overs added in the box (the second not automatic) to a form whose settings were never saved:
             // each is kept, under its own ID.

@@ -54,18 +54,7 @@ namespace WebPlatform.Tests
         {
             // Two records of a form carried over, record by record, into another form every minute.
             Util.SetPrincipal("admin");
-            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
-            Templet source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
-            Templet target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
-            Field from = new Field { Name = "数量", DataType = DataType.Numeric }, to = new Field { Name = "数量", DataType = DataType.Numeric };
-            Fields.addField(from, source.ID, false);
-            Fields.addField(to, target.ID, false);
-            for (int i = 1; i <= 2; i++)
-            {
-                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
-                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
-                Data.saveObjItem(item, null, null, DateTime.Now);
-            }
+            TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
             var carryover = new Carryover { ID = "c", Name = "每分钟", Enabled = true, AutoRun = true, TargetTempletID = target.ID };
             carryover.CarryMoment = new CarryMoment { Enabled = true, Period = Period.Minute, Days = 1 };
             carryover.DetailMap.Enabled = true;
@@ -84,6 +73,24 @@ namespace WebPlatform.Tests
             Data.AutoCarryover(null, null);
             System.Threading.Thread.Sleep(1000);
             Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from [" + target.TableName + "]")));
+        }
+
+        /// <summary>A form with two records (数量 1 and 2) and a form to carry them into, each with a numeric field 数量.</summary>
+        internal static void TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to)
+        {
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
+            target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
+            from = new Field { Name = "数量", DataType = DataType.Numeric };
+            to = new Field { Name = "数量", DataType = DataType.Numeric };
+            Fields.addField(from, source.ID, false);
+            Fields.addField(to, target.ID, false);
+            for (int i = 1; i <= 2; i++)
+            {
+                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
+                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
+                Data.saveObjItem(item, null, null, DateTime.Now);
+            }
         }
     }
 }
