@@ -1,7 +1,8 @@
 // Stand-in for the Jet/OleDb provider over SQLite: the command that makes a database file from a schema script
 // where the file is missing (the programs' start commands run it). The script is Access SQL, statements ended by
 // ';' and lines starting with '--' ignored; it runs through the stand-in, so Access DDL and seed rows work as in Jet.
-//   mono Jet.exe <file.mdb> <schema.sql>
+// Several scripts run one after the other.
+//   mono Jet.exe <file.mdb> <schema.sql> [<script.sql> ...]
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -14,9 +15,9 @@ namespace Jet
     {
         public static int Main(string[] args)
         {
-            if (args.Length != 2)
+            if (args.Length < 2)
             {
-                Console.Error.WriteLine("usage: mono Jet.exe <file.mdb> <schema.sql>");
+                Console.Error.WriteLine("usage: mono Jet.exe <file.mdb> <schema.sql> [<script.sql> ...]");
                 return 2;
             }
             string file = Path.GetFullPath(args[0]);
@@ -38,7 +39,8 @@ namespace Jet
                     using (var tx = conn.BeginTransaction())
                     {
                         int n = 0;
-                        foreach (string sql in Statements(File.ReadAllText(args[1])))
+                        for (int a = 1; a < args.Length; a++)
+                        foreach (string sql in Statements(File.ReadAllText(args[a])))
                         {
                             n++;
                             try { new OleDbCommand(sql, conn, tx).ExecuteNonQuery(); }
@@ -54,7 +56,7 @@ namespace Jet
             catch (Exception e)
             {
                 if (File.Exists(temp)) File.Delete(temp);
-                Console.Error.WriteLine(args[1] + ": " + e.Message);
+                Console.Error.WriteLine(string.Join(" ", args, 1, args.Length - 1) + ": " + e.Message);
                 return 1;
             }
         }

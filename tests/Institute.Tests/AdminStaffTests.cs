@@ -166,9 +166,9 @@ namespace Institute.Tests
         [Fact]
         public void I15_TheBlankMigrationDatabaseTakesAnOlderDatabase()
         {
-            string schema = Path.Combine(Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath), "CIMSDB_Blank_Migration.sql");
+            string scripts = Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath);
             string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");
-            Assert.Equal(0, Jet.Program.Main(new[] { blank, schema }));
+            Assert.Equal(0, Jet.Program.Main(new[] { blank, Path.Combine(scripts, "CIMSDB.sql"), Path.Combine(scripts, "CIMSDB_Blank_Migration.sql") }));
             Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { 1, "Ravi", "Kumar", 1, 1, "12" }, 5));
             string older = Path.Combine(Folder, "CIMSDB.mdb");
             using (OleDbConnection source = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + older))
