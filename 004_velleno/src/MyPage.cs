@@ -51,6 +51,11 @@ namespace velleno
             var sm = sender as ScriptManager;
             sm.AsyncPostBackErrorMessage = e.Exception.Message;
             Server.ClearError();
+            // Mono's ScriptManager writes the error answer only for an error left standing, which the site's
+            // Application_Error would turn into a redirect: the answer (length|error|code|message|) is written here
+            string msg = sm.AsyncPostBackErrorMessage;
+            Response.Clear();
+            Response.Write(msg.Length + "|error|500|" + msg + "|");
         }
 
         protected override void OnPreInit(EventArgs e)

@@ -42,7 +42,7 @@
         <asp:HyperLink ID="hlReg" runat="server" Text="用户注册" NavigateUrl="~/reg.aspx"></asp:HyperLink>
         <div class="sep"></div>
         密　码：<asp:TextBox ID="tbPassword" runat="server" Width="120px" TextMode="Password"></asp:TextBox>
-        <a id="forgetPwd" runat="server" href="#" onclick="ShowPop('pop_popup');">忘记密码</a><br />
+        <a id="forgetPwd" runat="server" href="#" onclick="return ShowPop('pop_popup');">忘记密码</a><br />
         <div id="divVcode" runat="server">
         验证码：<asp:TextBox ID="tbVcode" runat="server" Width="120px"></asp:TextBox> <img src="vcode.aspx" alt="验证码。若看不清楚，请点击以刷新。" style="cursor:pointer;height:19px" align="absMiddle" onclick="this.src='vcode.aspx?time='+new Date().getTime();" /><br />
         </div>

@@ -81,6 +81,19 @@ function ShowMsgPop(html, title) {
     return ShowPop(box);
 }
 
+/* the server's error of a partial update (an exception of the page's event) is shown as its message */
+if (!window.asyncErrorShown) {
+    window.asyncErrorShown = true;
+    window.addEventListener('load', function () {
+        if (!window.Sys || !Sys.WebForms || !Sys.WebForms.PageRequestManager) return;
+        Sys.WebForms.PageRequestManager.getInstance().add_endRequest(function (sender, args) {
+            if (!args.get_error()) return;
+            ShowMsgPop('<span style="color:red">' + args.get_error().message.replace(/^Sys\.WebForms\.\w+: /, '') + '</span>');
+            args.set_errorHandled(true);
+        });
+    });
+}
+
 /** An alert in the top window. */
 function winalert(msg) {
     getTop().alert(msg);
