@@ -18,7 +18,7 @@
     <div id="attr" runat="server">
     <div id="EmptyPrompt" runat="server" class="prompt" visible="false">该模板还没有字段，点击“添加字段”开始设计。</div>
     <asp:UpdatePanel ID="upRpt" runat="server" UpdateMode="Conditional" OnLoad="AttMouseEvent"><ContentTemplate><asp:Repeater ID="rpt" runat="server" OnItemDataBound="RptItemBound" OnItemCommand="RptItemCommand"><HeaderTemplate><table class="normal" cellspacing="1" id="tblFields"><tr><th>字段</th><th>属性</th><th></th></tr></HeaderTemplate><ItemTemplate><tr fid='<%# Eval("ID") %>'><td><%# Eval("Name") %></td><td><asp:Literal ID="lMent" runat="server" /></td><td><asp:LinkButton ID="ibDel" runat="server" CommandName="del" Text="删除" /></td></tr></ItemTemplate><FooterTemplate></table></FooterTemplate></asp:Repeater></ContentTemplate></asp:UpdatePanel>
-    <div id="btns" runat="server"><input type="button" id="btnAddItem" runat="server" class="btn" value="添加字段" onserverclick="showAttributes" /></div>
+    <div id="btns" runat="server"><input type="button" id="btnAddItem" runat="server" class="btn" value="添加字段" onclick="$f('curFieldId').value = 0;" onserverclick="showAttributes" /></div>
     </div>
     <uc1:pop ID="pop" runat="server" OnOkClick="saveAttributes" OnPreRender="Pop_PreRender">
         <ContentTemplate>

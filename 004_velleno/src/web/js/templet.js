@@ -48,10 +48,20 @@ function AutoWidth(selector) {
     for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
 }
 
-/* The page's layout aids that its panels call when they load (dragging the field rows and options into order, the
-   marks between conditions, the auto-complete's and the operators' dependent boxes): the site has no jQuery UI and no
-   style sheet for them, so they have nothing to do; they are defined so that the scripts after them still run. */
-function InitTable() { }
+/** The field rows (tr fid, drawn anew by each update of the list): a click or double-click on a row opens that field's
+    box (the server's showAttributes, through btnAddItem, edits the field of curFieldId); 添加字段 sets it to 0. */
+function InitTable() {
+    var rows = document.querySelectorAll('#tblFields tr[fid]');
+    for (var i = 0; i < rows.length; i++) rows[i].onclick = rows[i].ondblclick = function (e) {
+        if (e.target.tagName == 'A') return;
+        $f('curFieldId').value = this.getAttribute('fid');
+        __doPostBack('btnAddItem', '');
+    };
+}
+
+/* The page's layout aids that its panels call when they load (dragging the options into order, the marks between
+   conditions, the auto-complete's and the operators' dependent boxes): the site has no jQuery UI and no style sheet
+   for them, so they have nothing to do; they are defined so that the scripts after them still run. */
 function attrShown() { }
 function setCondlogic(selector) { }
 function setAcOptions() { }
