@@ -1106,6 +1106,10 @@ namespace velleno
                 fs = Fields.getFields(tid, false, false);
                 if (fs.Count == 0) ToShowMsg("模板“" + t.Name + "”中尚未" + (Power.getTempletPower(tid).MainPower == OperatePower.All ? "<a href='templet.aspx?tid=" + tid + "'>添加字段</a>"
                     : "添加字段") + "！", PromptType.Info);
+                // a layout chosen from the menu (layout=name) draws the fields it places, as [FieldName,block,width,height]
+                var layout = string.IsNullOrEmpty(Request["layout"]) ? null : t.ViewSetting.EditSetting.FindLayout(Request["layout"]);
+                if (layout != null && !string.IsNullOrEmpty(layout.Html))
+                    fs.RemoveAll(f => layout.Html.IndexOf("[" + f.FieldName + ",", StringComparison.OrdinalIgnoreCase) < 0);
                 Fields.SortFields(fs, LayoutType.MultiRowEdit);
                 Session["Rows_Fields"] = fs;
             }
