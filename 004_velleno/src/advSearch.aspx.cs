@@ -159,7 +159,7 @@ namespace velleno
                 if (mode == "applyFilter") // 应用过滤器
                 {
                     string fName = Request["FilterName"];
-                    getData_setting a = new getData_setting(GettingDataWay.Filter, new KeyValuePair<int, string>(tid, fName))
+                    getData_setting a = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(tid, fName))
                     { SortSetting = t.ViewSetting.DefaultSort, Description = a0 + fName };
                     List<ObjIndex> qResults = null; //搜索结果
                     try

@@ -119,7 +119,7 @@
                 <asp:Button ID="btnLayout" runat="server" Text="版式" CssClass="btn" OnClientClick="return showLayouts();" />
                 <input type="button" id="btnBack" runat="server" onclick="history.go(-1);" value="返回" class="btn" />
                 <span id="menuSave" runat="server" class="menu">
-                    <a href="#" onclick="return ShowPop('<%=filterAttr.ClientID %>',true);">保存为过滤器</a>
+                    <a href="#" onclick="return ShowPop('<%=filterAttr.ClientID %>_popup',true);">保存为过滤器</a>
                     <a href="#" onclick="return toPrompt('保存为快捷方式：', toSavesc);">保存为快捷方式</a>
                     <a href="#" onclick="return saveAsLayout();">保存为搜索版式</a>
                 </span>
