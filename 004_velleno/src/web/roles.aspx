@@ -7,6 +7,8 @@
     <title>角色管理</title>
     <script type="text/javascript" src="js/comm.js"></script>
     <script type="text/javascript" src="js/roles.js"></script>
+    <%-- the roles as tiles in a list that keeps a free area, where a right click adds a role (roles.js) --%>
+    <style type="text/css">#objsDiv{min-height:240px;border:1px solid #ddd}#objsDiv .obj{display:inline-block;margin:4px 12px 4px 0;cursor:pointer}</style>
 </head>
 <body>
     <form id="form1" runat="server">
