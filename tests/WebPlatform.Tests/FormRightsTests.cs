@@ -11,8 +11,9 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// A form's filters (W9) and the rights of roles on forms (W7) through the business layer as the design centre's
-    /// pages call it: advSearch's SaveFilter, the rights box's save (Power.saveTempletPowers with the roles' rights the
-    /// box keeps) and roles.aspx's deleting of a role.
+    /// pages call it: advSearch's SaveFilter and its list of a filter's records by name (the side bar's filter links,
+    /// W3), the rights box's save (Power.saveTempletPowers with the roles' rights the box keeps) and roles.aspx's
+    /// deleting of a role.
     /// </summary>
     public class FormRightsTests
     {
@@ -43,6 +44,20 @@ namespace WebPlatform.Tests
             again.Name = "北京客户";
             Exception ex = Assert.Throws<Exception>(() => Templets.SaveFilter(again, null, false));
             Assert.Equal("已存在该名称的过滤器！", ex.Message);
+
+            // The side bar's filter link (advSearch.aspx mode=applyFilter) lists the records by the form and the name.
+            Field cityField = Fields.getFields(t.ID, false, false).Find(f => f.Name == "城市");
+            foreach (string c in new[] { "北京", "上海" })
+            {
+                var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+                o.Data[cityField] = c;
+                Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            }
+            var byName = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(t.ID, "北京客户"));
+            ObjIndex found = Assert.Single(Data.GetObjIndexes(byName, false));
+            Assert.Equal("北京", Data.getObjItem(t.ID, found.RecordID, true).Data[cityField]);
+            var unknown = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(t.ID, "上海客户"));
+            Assert.Contains("不存在名为“上海客户”的过滤器", Assert.Throws<Exception>(() => Data.GetObjIndexes(unknown, false)).Message);
         }
 
         [Fact]
