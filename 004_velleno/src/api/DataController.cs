@@ -39,7 +39,7 @@ namespace velleno.api
             // The same readers as api/{tid}/count: every viewable record, or those of the named filter.
             var setting = string.IsNullOrEmpty(filter) ?
                 new getData_setting(GettingDataWay.Templet, (object)tid) :
-                new getData_setting(GettingDataWay.Filter, new KeyValuePair<int, string>(tid, filter));
+                new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(tid, filter));
             pagesize = Helper.fixPagesize(pagesize);
             // Read without the page's session cache, which the API has none of.
             var indexes = Data.GetObjIndexes(setting, false);
