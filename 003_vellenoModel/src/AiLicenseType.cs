@@ -1,12 +1,10 @@
 namespace velleno.Model
 {
     /// <summary>
-    /// AI 功能的授权
+    /// AI 功能的授权：未授权的 AI 按试用次数（TryTimes）使用
     /// </summary>
     public enum AiLicenseType
     {
-        未申请ai功能 = 0,
-        试用 = 1,
-        未授权 = 2,
+        试用 = 0,
     }
 }

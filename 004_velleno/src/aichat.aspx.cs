@@ -343,7 +343,7 @@ namespace velleno
                 var app = Sys.Ai.getApp(ddlAis.SelectedValue) ?? throw new Exception("未找到 AI 应用！");
                 if (!Sys.Ai.Enabled || !Sys.Ai.Options.AiChat) throw new Exception("系统未启用 AI 对话功能！");
                 if (!ui.My.RolePower.AiPower.AiChat) throw new Exception("没有权限使用 AI 对话功能！");
-                if (Sys.Ai.License == AiLicenseType.未授权 && Sys.Ai.TryTimes < 1) throw new Exception("AI 功能试用额度已用完！");
+                if (Sys.Ai.License == AiLicenseType.试用 && Sys.Ai.TryTimes < 1) throw new Exception("AI 功能试用额度已用完！");
                 var username = ui.My.UserInfo.UserName;
                 if (tidsClarify == null) tidsClarify = new List<int>();
                 var url = curUrl.Value;

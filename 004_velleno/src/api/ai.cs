@@ -26,7 +26,7 @@ namespace velleno.api
             HttpResponseMessage power = Helper.CheckPower(this);
             if (power != null) return power;
             // Without an AI licence, calls are refused once the trial count drops below 1.
-            if (Sys.Ai.License == AiLicenseType.未申请ai功能 && Sys.Ai.TryTimes < 1) return Helper.getResponse(this, ErrCode.操作失败, "系统 AI 功能试用额度已用完，请购买授权以解除限制！", HttpStatusCode.OK);
+            if (Sys.Ai.License == AiLicenseType.试用 && Sys.Ai.TryTimes < 1) return Helper.getResponse(this, ErrCode.操作失败, "系统 AI 功能试用额度已用完，请购买授权以解除限制！", HttpStatusCode.OK);
 
             try
             {

@@ -1,0 +1,130 @@
+using System;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Security.Principal;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Threading;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using Newtonsoft.Json;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// The AI chat (W22) on its trial: aichat.aspx's send button (AskAI) spends a trial use a question, and refuses once none is
+    /// left.
+    /// </summary>
+    public class AiTrialTests
+    {
+        public AiTrialTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        static void Set(object o, string field, object value)
+        {
+            Type type = o.GetType();
+            System.Reflection.FieldInfo f = null;
+            for (; f == null && type != null; type = type.BaseType)
+                f = type.GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public);
+            f.SetValue(o, value);
+        }
+
+        /// <summary>A question typed into aichat.aspx and sent; what the page answers (its start-up script).</summary>
+        static string Ask(string appId, string question)
+        {
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/aichat.aspx", ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
+            Set(ctx.Request, "form", Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true));
+            Set(ctx.Request, "checked_form", true);
+            HttpContext.Current = ctx;
+            try
+            {
+                var page = new aichat();
+                Set(page, "_context", ctx);
+                Set(page, "_request", ctx.Request);
+                var ais = new DropDownList();
+                ais.Items.Add(appId);
+                Set(page, "ddlAis", ais);
+                foreach (string hidden in new[] { "curUrl", "curContent", "curSelection", "kbAnonId" }) Set(page, hidden, new HiddenField());
+                // the page's ScriptManager, as its start makes it the page's current one (System.Web.Extensions, which
+                // the test project does not reference: by name)
+                Type sm = Type.GetType("System.Web.UI.ScriptManager, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
+                sm.GetMethod("SetCurrent", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new[] { page, Activator.CreateInstance(sm) });
+                // The send button's AskAI, with no forms matched (the matching reads the user's profile, which the
+                // ASP.NET host compiles).
+                typeof(aichat).GetMethod("AskAI", BindingFlags.Instance | BindingFlags.NonPublic)
+                    .Invoke(page, new object[] { question, new System.Collections.Generic.List<int>(), DateTime.Now });
+                // the scripts registered for the browser (Mono's ClientScriptManager keeps them in a list)
+                var answer = new StringBuilder();
+                for (object entry = typeof(ClientScriptManager).GetField("startupScriptBlocks", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page.ClientScript);
+                     entry != null; entry = entry.GetType().GetField("Next").GetValue(entry))
+                    answer.Append(entry.GetType().GetField("Script").GetValue(entry));
+                return Regex.Unescape(answer.ToString());
+            }
+            finally { HttpContext.Current = null; }
+        }
+
+        [Fact]
+        public void TwoTrialUsesAnswerTwoQuestionsAndTheThirdIsRefused()
+        {
+            string ai = Path.Combine(Site.Root, "App_Data", "AI");
+            Directory.CreateDirectory(ai);
+            foreach (string f in new[] { "basic.css", "artJson.ai", "design.ai", "article.ai", "layoutEdit.ai", "chat.ai", "kb.ai" })
+                if (!File.Exists(Path.Combine(ai, f))) File.WriteAllText(Path.Combine(ai, f), f);
+
+            // An OpenAI-style chat completions service on this machine that answers each question.
+            var free = new TcpListener(IPAddress.Loopback, 0);
+            free.Start();
+            int port = ((IPEndPoint)free.LocalEndpoint).Port;
+            free.Stop();
+            int asked = 0;
+            var listener = new HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            listener.Start();
+            new Thread(() =>
+            {
+                try
+                {
+                    while (true)
+                    {
+                        HttpListenerContext c = listener.GetContext();
+                        Interlocked.Increment(ref asked);
+                        string content = JsonConvert.SerializeObject(new { intent = "chat", reply = "答复" + asked });
+                        byte[] b = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(new { choices = new[] { new { message = new { role = "assistant", content } } } }));
+                        c.Response.ContentType = "application/json";
+                        c.Response.OutputStream.Write(b, 0, b.Length);
+                        c.Response.Close();
+                    }
+                }
+                catch (HttpListenerException) { }
+                catch (ObjectDisposedException) { }
+            }) { IsBackground = true }.Start();
+            try
+            {
+                // The AI turned on in admin.aspx with a chat app; two trial uses given.
+                Sys.Ai.Enabled = true;
+                Sys.Ai.Apps["trial"] = new AiApp { ID = "trial", Name = "trial", Endpoint = "http://127.0.0.1:" + port + "/v1/chat/completions", ApiKey = "k", Model = "m", ModelType = AiType.Ollama };
+                Sys.Ai.TryTimes = 2;
+
+                string first = Ask("trial", "你好"); Assert.True(first.Contains("答复1"), first);
+                Assert.Equal(1, Sys.Ai.TryTimes);
+                Assert.Contains("答复2", Ask("trial", "再问一次"));
+                Assert.Equal(0, Sys.Ai.TryTimes);
+                string refused = Ask("trial", "第三次");
+                Assert.Contains("AI 功能试用额度已用完！", refused);
+                Assert.Equal(2, asked);
+            }
+            finally
+            {
+                listener.Stop();
+                Sys.Ai.Enabled = false;
+            }
+        }
+    }
+}
