@@ -65,7 +65,7 @@ namespace velleno
 
                 if (t.WorkFlow != null && Request["mode"] == "flow") ToShowMsg("不允许以多行录入模式发起流程！", PromptType.Alert);
                 if (Data.RightExpired() || Data.RightRout())
-                    if (Sys.LicenseType == RightType.Reserved)
+                    if (Sys.LicenseType == RightType.盗版)
                         ToShowMsg("经检查，本系统为盗版，不能继续使用！<br />请访问https://valberex.example购买正版，获取注册码后进入“系统管理-关于本系统”重新注册。", PromptType.Info);
                     else ToShowMsg("根据系统授权状态，不能添加更多数据！请注册或升级授权以解除此限制。", PromptType.Info);
 
