@@ -98,7 +98,7 @@ namespace WebPlatform.Tests
         public void ACarryoverSavedInTheBoxIsRunByTheTimer()
         {
             // Two records of a form to carry over, record by record, into another form.
-            TimerTests.TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
+            TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
 
             // Two carry-overs added in the box (the second not automatic) to a form whose settings were never saved:
             // each is kept, under its own ID.
@@ -115,6 +115,28 @@ namespace WebPlatform.Tests
             string count = "select count(*) from [" + target.TableName + "]";
             for (int i = 0; i < 100 && Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)) < 2; i++) System.Threading.Thread.Sleep(100);
             Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select sum([" + to.FieldName + "]) from [" + target.TableName + "]")));
+            // The next tick, within the minute, leaves it.
+            Data.AutoCarryover(null, null);
+            System.Threading.Thread.Sleep(1000);
+            Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+        }
+
+        /// <summary>A form with two records (数量 1 and 2) and a form to carry them into, each with a numeric field 数量.</summary>
+        static void TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to)
+        {
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            source = Templets.getTempletById(Templets.addTemplet("结转源 " + tag, 0));
+            target = Templets.getTempletById(Templets.addTemplet("结转目标 " + tag, 0));
+            from = new Field { Name = "数量", DataType = DataType.Numeric };
+            to = new Field { Name = "数量", DataType = DataType.Numeric };
+            Fields.addField(from, source.ID, false);
+            Fields.addField(to, target.ID, false);
+            for (int i = 1; i <= 2; i++)
+            {
+                var item = new ObjItem { TempletId = source.ID, Builder = "admin", LastMender = "admin" };
+                item.Data[Fields.getField(source.ID, from.FieldName)] = (double)i;
+                Data.saveObjItem(item, null, null, DateTime.Now);
+            }
         }
     }
 }

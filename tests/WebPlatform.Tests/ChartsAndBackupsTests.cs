@@ -12,8 +12,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A form's chart and overview (W10) as chart.aspx and thumb.aspx's getOverview.aspx ask them, and the site's bin as
-    /// the build leaves it for the backups' zips (W17).
+    /// A form's chart and overview (W10) as chart.aspx and thumb.aspx's getOverview.aspx ask them, and the whole
+    /// backup (W17).
     /// </summary>
     public class ChartsAndBackupsTests
     {
@@ -78,14 +78,19 @@ namespace WebPlatform.Tests
             Assert.Equal("类别：甲<br />金额：12", overview);
         }
 
-        // The System.Text.Encoding.CodePages package asks Windows for the system code page once AngleSharp registers it,
-        // which broke every zip the site makes (ZipStrings' type initializer); the build leaves it out of the site's bin.
+        // backup.aspx's 系统备份 zips the site through ui.Backup: its files, and App_Data's databases.
         [Fact]
-        public void TheSitesBinLeavesOutTheWindowsCodePagesPackage()
+        public void AWholeBackupZipsTheSiteWithItsDatabases()
         {
-            string bin = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../004_velleno/src/web/bin"));
-            Assert.True(File.Exists(Path.Combine(bin, "velleno.site.dll")), bin);
-            Assert.False(File.Exists(Path.Combine(bin, "System.Text.Encoding.CodePages.dll")));
+            string zip = Path.Combine(Site.Root, "App_Data", "Temp", "backup.zip");
+            Directory.CreateDirectory(Path.GetDirectoryName(zip));
+            Assert.True(InRequest("backup.aspx", () => ui.Backup(ref zip, false)));
+            using (var z = new ICSharpCode.SharpZipLib.Zip.ZipFile(zip))
+            {
+                Assert.NotNull(z.GetEntry("Web.config"));
+                Assert.NotNull(z.GetEntry("App_Data/velleno.mdb"));
+                Assert.NotNull(z.GetEntry("App_Data/ASPNetDB.mdb"));
+            }
         }
     }
 }

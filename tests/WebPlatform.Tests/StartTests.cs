@@ -17,9 +17,9 @@ namespace WebPlatform.Tests
             Assert.Contains("admin", Users.getAdminRoles().Cast<string>());
             Assert.True(Sys.IsAccess);
             Assert.Equal(DatabaseType.Access, Sys.DatabaseType);
-            // The upgrade added what the base lacks, and recorded the version that upgraded it.
-            // (the API's tests may have written tokens into it already)
-            Assert.True(System.Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from Tokens")) >= 0);
+            // The upgrade added what the base lacks (the API's table Tokens), and recorded the version that upgraded it.
+            DataColumnCollection tokens = Sys.db.ExecuteDataSet(CommandType.Text, "select * from Tokens where 1 <> 1").Tables[0].Columns;
+            Assert.Equal(new[] { "ID", "User", "Valid", "From", "To" }, tokens.Cast<DataColumn>().Select(c => c.ColumnName));
             Assert.Equal(Sys.Version, Sys.getVars().Version);
         }
 

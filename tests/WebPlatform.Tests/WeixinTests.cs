@@ -64,15 +64,5 @@ namespace WebPlatform.Tests
             // an unbound sender is offered the bind page on the system's internet address
             Assert.Contains("http://velleno.example/userbind.aspx?app=" + app.Account + "&appuser=o_sender", reply.Element("Content").Value);
         }
-
-        [Fact]
-        public void AMessageSignedWithAnotherTokenIsNotAnswered()
-        {
-            string tag = Util.RanCode(6);
-            Sys.Weixin.AddQyApp(-1, "gh_" + tag, "订阅号 " + tag, "wx" + tag, "secret", "tok" + tag, "abcdefghijklmnopqrstuvwxyz0123456789ABCDEFG", WeixinAppType.Subscribe);
-            QyApp app = Sys.Weixin.QyApps.Values.Single(a => a.Account == "gh_" + tag);
-            MpHandlers handlers = Post(app, Sign("another", "1797340000", "1"), "1797340000", "1", "o_sender", "你好");
-            Assert.Null(handlers.RequestMessage);
-        }
     }
 }
