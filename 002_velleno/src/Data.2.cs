@@ -336,7 +336,8 @@ namespace velleno
                                     // ">" and "<=" compare with the end of the named period and
                                     // ">=" and "<" with its start, so a day is handled as a whole.
                                     DateTime dt1 = Time.getTimePoint(keyword, co == CondOperator.大于 || co == CondOperator.小于等于);
-                                    fName = fName + getQueryOperator(co) + Time.getSqlTime(dt1);
+                                    fName = fName + getQueryOperator(co) + "@" + p;
+                                    db.AddInParameter(dbc, p, DbType.DateTime, dt1);
                                 }
                                 else if (type == DbType.Decimal)
                                 {

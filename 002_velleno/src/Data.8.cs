@@ -882,8 +882,9 @@ namespace velleno
             {
                 int rid = index.RecordID;
                 Dictionary<string, string> condValues = new Dictionary<string, string>();
-                string sql = "select * from [" + t.TableName + "] where ID = " + rid.ToString();
-                using (IDataReader reader = trans == null ? db.ExecuteReader(CommandType.Text, sql) : db.ExecuteReader(trans, CommandType.Text, sql))
+                DbCommand read = db.GetSqlStringCommand("select * from [" + t.TableName + "] where ID = @ID");
+                db.AddInParameter(read, "ID", DbType.Int32, rid);
+                using (IDataReader reader = trans == null ? db.ExecuteReader(read) : db.ExecuteReader(read, trans))
                 {
                     if (!reader.Read())
                         continue;
@@ -909,7 +910,8 @@ namespace velleno
                     sets.Append("[" + f.FieldName + "] = @" + f.FieldName + ",");
                     db.AddInParameter(cmd, f.FieldName, Fields.getDbtype(f), value ?? Convert.DBNull);
                 }
-                cmd.CommandText = "update [" + t.TableName + "] set " + sets.ToString().TrimEnd(',') + " where ID = " + rid.ToString();
+                cmd.CommandText = "update [" + t.TableName + "] set " + sets.ToString().TrimEnd(',') + " where ID = @ID";
+                db.AddInParameter(cmd, "ID", DbType.Int32, rid);
                 if ((trans == null ? db.ExecuteNonQuery(cmd) : db.ExecuteNonQuery(cmd, trans)) > 0)
                     done.Add(rid.ToString());
             }
@@ -967,9 +969,10 @@ namespace velleno
         {
             Database db = Sys.db;
             List<string> ids = new List<string>();
-            using (DbCommand cmd = db.GetSqlStringCommand("select ID from [" + t.TableName + "] where LastMender = @LastMender and LastModified = " + Time.getSqlTime(now)))
+            using (DbCommand cmd = db.GetSqlStringCommand("select ID from [" + t.TableName + "] where LastMender = @LastMender and LastModified = @LastModified"))
             {
                 db.AddInParameter(cmd, "LastMender", DbType.String, userName);
+                db.AddInParameter(cmd, "LastModified", DbType.DateTime, now);
                 using (IDataReader reader = trans == null ? db.ExecuteReader(cmd) : db.ExecuteReader(cmd, trans))
                     while (reader.Read())
                         ids.Add(reader.GetInt32(0).ToString());
@@ -995,8 +998,9 @@ namespace velleno
             }
             if (sets.Length > 0)
             {
-                cmd.CommandText = "update [" + t.TableName + "] set " + sets.ToString().TrimEnd(',') + " where LastMender = @LastMender and LastModified = " + Time.getSqlTime(lastModified);
+                cmd.CommandText = "update [" + t.TableName + "] set " + sets.ToString().TrimEnd(',') + " where LastMender = @LastMender and LastModified = @LastModified";
                 db.AddInParameter(cmd, "LastMender", DbType.String, updator);
+                db.AddInParameter(cmd, "LastModified", DbType.DateTime, lastModified);
                 db.ExecuteNonQuery(cmd, trans);
             }
             reAutoFillRelated(t, changedFields, updator, lastModified, trans);

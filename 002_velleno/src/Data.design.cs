@@ -42,8 +42,15 @@ namespace velleno
             int count = 0;
             for (int i = 0; i < indexes.Count; i += 500)
             {
-                var ids = indexes.GetRange(i, Math.Min(500, indexes.Count - i)).ConvertAll(index => index.RecordID.ToString());
-                count += Sys.db.ExecuteNonQuery(CommandType.Text, "update [" + table + "] set [" + f.FieldName + "] = [" + source.FieldName + "] where ID in (" + string.Join(",", ids) + ")");
+                DbCommand cmd = Sys.db.GetSqlStringCommand("null");
+                var ids = new List<string>();
+                foreach (ObjIndex index in indexes.GetRange(i, Math.Min(500, indexes.Count - i)))
+                {
+                    ids.Add("@ID" + ids.Count);
+                    Sys.db.AddInParameter(cmd, "ID" + (ids.Count - 1), DbType.Int32, index.RecordID);
+                }
+                cmd.CommandText = "update [" + table + "] set [" + f.FieldName + "] = [" + source.FieldName + "] where ID in (" + string.Join(",", ids) + ")";
+                count += Sys.db.ExecuteNonQuery(cmd);
             }
             if (count > 0) Time.SetLastUpdatedTime();
             return count;

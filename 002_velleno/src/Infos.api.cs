@@ -105,14 +105,14 @@ namespace velleno
                 case InfoReadEnum.Tag: where.Add("ID in (select InfoID from Tags where Tag = " + p(arg) + ")"); break;
                 case InfoReadEnum.Own: where.Add("Author = " + p(arg)); break;
                 case InfoReadEnum.Comment: where.Add("ID in (select InfoID from InfoComment where [UserName] = " + p(arg) + ")"); break;
-                case InfoReadEnum.UnAudit: where.Add("Audited = " + Comm.DbFalse); break;
-                case InfoReadEnum.Today: where.Add("[Time] >= " + Time.getSqlTime(today)); break;
-                case InfoReadEnum.Yesterday: where.Add("[Time] >= " + Time.getSqlTime(today.AddDays(-1)) + " and [Time] < " + Time.getSqlTime(today)); break;
+                case InfoReadEnum.UnAudit: where.Add("Audited = " + p(false)); break;
+                case InfoReadEnum.Today: where.Add("[Time] >= " + p(today)); break;
+                case InfoReadEnum.Yesterday: where.Add("[Time] >= " + p(today.AddDays(-1)) + " and [Time] < " + p(today)); break;
                 case InfoReadEnum.ByYearMonth:
                     DateTime month;
                     if (!DateTime.TryParse(arg + (arg != null && arg.Length <= 7 ? "-01" : ""), out month)) throw new Exception("年月“" + arg + "”无效！");
                     month = new DateTime(month.Year, month.Month, 1);
-                    where.Add("[Time] >= " + Time.getSqlTime(month) + " and [Time] < " + Time.getSqlTime(month.AddMonths(1)));
+                    where.Add("[Time] >= " + p(month) + " and [Time] < " + p(month.AddMonths(1)));
                     break;
                 case InfoReadEnum.Search:
                     var s = command.Argument is InfoSearchSetting ? (InfoSearchSetting)command.Argument : new InfoSearchSetting { Keyword = arg };
@@ -123,12 +123,12 @@ namespace velleno
                     }
                     if (!string.IsNullOrEmpty(s.Category)) where.Add("Category = " + p(s.Category));
                     if (!string.IsNullOrEmpty(s.Author)) where.Add("Author = " + p(s.Author));
-                    if (s.LimitPublishTime && s.StartTime.HasValue) where.Add("[Time] >= " + Time.getSqlTime(s.StartTime.Value));
-                    if (s.LimitPublishTime && s.EndTime.HasValue) where.Add("[Time] <= " + Time.getSqlTime(s.EndTime.Value));
+                    if (s.LimitPublishTime && s.StartTime.HasValue) where.Add("[Time] >= " + p(s.StartTime.Value));
+                    if (s.LimitPublishTime && s.EndTime.HasValue) where.Add("[Time] <= " + p(s.EndTime.Value));
                     break;
             }
-            where.Add("SecLevel <= " + Math.Max(-1, Math.Min(power.ReadLevel, 255)));
-            if (!power.AllowAdmin) where.Add("(Audited = " + Comm.DbTrue + " or Author = " + p(Util.getUserName()) + ")");
+            where.Add("SecLevel <= " + p(Math.Max(-1, Math.Min(power.ReadLevel, 255))));
+            if (!power.AllowAdmin) where.Add("(Audited = " + p(true) + " or Author = " + p(Util.getUserName()) + ")");
 
             string order;
             switch (setting.SortMode)
@@ -236,8 +236,8 @@ namespace velleno
         public static List<InfoComment> getComments(int infoId, int pageIndex, int pageSize, out int pageCount, out int total, string userName, InfoPower power)
         {
             var list = new List<InfoComment>();
-            string sql = "select * from InfoComment where InfoID = @P0" + (power.AllowAdmin ? "" : " and (Audited = " + Comm.DbTrue + " or [UserName] = @P1)") + " order by [Time], ID";
-            using (var cmd = Command(sql, infoId, userName))
+            string sql = "select * from InfoComment where InfoID = @P0" + (power.AllowAdmin ? "" : " and (Audited = @P1 or [UserName] = @P2)") + " order by [Time], ID";
+            using (var cmd = Command(sql, infoId, true, userName))
             using (var r = Sys.db.ExecuteReader(cmd))
                 while (r.Read()) list.Add(ReadComment(r));
             int size = Math.Max(1, pageSize);

@@ -128,7 +128,7 @@ namespace velleno
         {
             int n = 0;
             foreach (int id in ToIds(ids))
-                using (var cmd = Command("update Info set Audited = " + Comm.DbTrue + " where ID = @P0", id)) n += Sys.db.ExecuteNonQuery(cmd);
+                using (var cmd = Command("update Info set Audited = @P0 where ID = @P1", true, id)) n += Sys.db.ExecuteNonQuery(cmd);
             return n > 0;
         }
 
@@ -137,7 +137,7 @@ namespace velleno
         {
             int n = 0;
             foreach (int id in ToIds(ids))
-                using (var cmd = Command("update InfoComment set Audited = " + Comm.DbTrue + " where ID = @P0", id)) n += Sys.db.ExecuteNonQuery(cmd);
+                using (var cmd = Command("update InfoComment set Audited = @P0 where ID = @P1", true, id)) n += Sys.db.ExecuteNonQuery(cmd);
             return n > 0;
         }
 
@@ -146,7 +146,7 @@ namespace velleno
         {
             int infoId;
             if (!int.TryParse(id, out infoId)) return false;
-            using (var cmd = Command("select count(*) from Info where ID = @P0 and Audited = " + Comm.DbFalse, infoId))
+            using (var cmd = Command("select count(*) from Info where ID = @P0 and Audited = @P1", infoId, false))
                 if (Convert.ToInt32(Sys.db.ExecuteScalar(cmd)) == 0) return false;
             foreach (var sql in new[] { "delete from InfoComment where InfoID = @P0", "delete from Tags where InfoID = @P0", "delete from Info where ID = @P0" })
                 using (var cmd = Command(sql, infoId)) Sys.db.ExecuteNonQuery(cmd);
@@ -158,7 +158,7 @@ namespace velleno
         {
             int cid;
             if (!int.TryParse(id, out cid)) return false;
-            using (var cmd = Command("delete from InfoComment where ID = @P0 and Audited = " + Comm.DbFalse, cid))
+            using (var cmd = Command("delete from InfoComment where ID = @P0 and Audited = @P1", cid, false))
                 return Sys.db.ExecuteNonQuery(cmd) > 0;
         }
     }

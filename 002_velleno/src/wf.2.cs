@@ -662,7 +662,8 @@ namespace velleno
                 db.AddInParameter(cmd, field.FieldName, value is Field ? DbType.String : Fields.getDbtype(field), value);
             }
             if (sets.Length == 0) return null;
-            cmd.CommandText += sets + " where ID = " + objItem.ID;
+            cmd.CommandText += sets + " where ID = @ID";
+            db.AddInParameter(cmd, "ID", DbType.Int32, objItem.ID);
             return cmd;
         }
 }
