@@ -65,21 +65,23 @@ namespace Jet
             return t == typeof(DateTime) ? 'D' : t == typeof(bool) ? 'B' : t != null && t.IsPrimitive || t == typeof(decimal) ? 'N' : '\0';
         }
 
-        public SqliteCommand Command(string sql)
+        /// <summary>A command on the file; the values are its parameters @p0, @p1, ...</summary>
+        public SqliteCommand Command(string sql, params object[] values)
         {
             var cmd = conn.CreateCommand();
             cmd.CommandText = sql;
             cmd.Transaction = Transaction;
+            for (int i = 0; i < values.Length; i++) cmd.Parameters.Add(new SqliteParameter("@p" + i, values[i]));
             return cmd;
         }
 
-        public object Scalar(string sql) { using (var cmd = Command(sql)) return cmd.ExecuteScalar(); }
+        public object Scalar(string sql, params object[] values) { using (var cmd = Command(sql, values)) return cmd.ExecuteScalar(); }
         public int Exec(string sql) { using (var cmd = Command(sql)) return cmd.ExecuteNonQuery(); }
 
-        public List<string> Strings(string sql)
+        public List<string> Strings(string sql, params object[] values)
         {
             var list = new List<string>();
-            using (var cmd = Command(sql))
+            using (var cmd = Command(sql, values))
             using (var r = cmd.ExecuteReader())
                 while (r.Read()) list.Add(r.IsDBNull(0) ? null : r.GetString(0));
             return list;
@@ -136,7 +138,7 @@ namespace Jet
 
         static int DropIndex(string table, string index, JetSchema schema)
         {
-            if (Convert.ToInt64(schema.Scalar("SELECT count(*) FROM sqlite_master WHERE type = 'index' AND name = '" + (table + "." + index).Replace("'", "''") + "'")) == 0)
+            if (Convert.ToInt64(schema.Scalar("SELECT count(*) FROM sqlite_master WHERE type = 'index' AND name = @p0", table + "." + index)) == 0)
                 throw JetSql.Error("Cannot find index '" + index + "' on table '" + table + "'.");
             return schema.Exec("DROP INDEX " + IndexName(table, index));
         }
@@ -307,7 +309,7 @@ namespace Jet
         static int Rebuild(string table, JetSchema schema, ColumnDef col, string replace)
         {
             var old = schema.Columns(table);
-            string create = (string)schema.Scalar("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = '" + table.Replace("'", "''") + "'");
+            string create = (string)schema.Scalar("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @p0", table);
             bool autoinc = create.IndexOf("AUTOINCREMENT", StringComparison.OrdinalIgnoreCase) >= 0;
             var pks = old.Where(c => c.Pk > 0).OrderBy(c => c.Pk).ToList();
             var defs = new List<string>();
@@ -327,7 +329,7 @@ namespace Jet
             }
             if (replace == null) defs.Add(col.Sql());
             if (pks.Count > 1) defs.Add("PRIMARY KEY (" + string.Join(", ", pks.Select(c => Q(c.Name))) + ")");
-            var others = schema.Strings("SELECT sql FROM sqlite_master WHERE type IN ('index','trigger') AND tbl_name = '" + table.Replace("'", "''") + "' AND sql IS NOT NULL");
+            var others = schema.Strings("SELECT sql FROM sqlite_master WHERE type IN ('index','trigger') AND tbl_name = @p0 AND sql IS NOT NULL", table);
             schema.Atomic(() =>
             {
                 schema.Exec("CREATE TABLE \"jet_rebuild\" (" + string.Join(", ", defs) + ")");

@@ -248,14 +248,13 @@ namespace Jet
                 if (Match(r, 2, "PrimaryKey"))
                     foreach (var c in s.Columns(table).Where(c => c.Pk > 0).OrderBy(c => c.Pk))
                         t.Rows.Add(null, null, table, "PrimaryKey", true, true, c.Name, c.Pk);
-                string q = table.Replace("'", "''");
-                foreach (string index in s.Strings("SELECT name FROM sqlite_master WHERE type = 'index' AND tbl_name = '" + q + "' AND sql IS NOT NULL"))
+                foreach (string index in s.Strings("SELECT name FROM sqlite_master WHERE type = 'index' AND tbl_name = @p0 AND sql IS NOT NULL", table))
                 {
                     string shown = index.StartsWith(table + ".", StringComparison.OrdinalIgnoreCase) ? index.Substring(table.Length + 1) : index;
                     if (!Match(r, 2, shown)) continue;
-                    bool unique = s.Strings("SELECT sql FROM sqlite_master WHERE name = '" + index.Replace("'", "''") + "'")[0].StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase);
+                    bool unique = s.Strings("SELECT sql FROM sqlite_master WHERE name = @p0", index)[0].StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase);
                     int pos = 1;
-                    foreach (string col in s.Strings("SELECT name FROM pragma_index_info('" + index.Replace("'", "''") + "')"))
+                    foreach (string col in s.Strings("SELECT name FROM pragma_index_info(@p0)", index))
                         t.Rows.Add(null, null, table, shown, false, unique, col, pos++);
                 }
             }
