@@ -19,7 +19,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The AI chat (W22) on its trial: aichat.aspx's send button (AskAI) spends a trial use a question, and refuses once none is
+    /// The AI chat (W22) on its trial: aichat.aspx's send button spends a trial use a question, and refuses once none is
     /// left.
     /// </summary>
     public class AiTrialTests
@@ -56,10 +56,8 @@ namespace WebPlatform.Tests
                 // the test project does not reference: by name)
                 Type sm = Type.GetType("System.Web.UI.ScriptManager, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
                 sm.GetMethod("SetCurrent", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new[] { page, Activator.CreateInstance(sm) });
-                // The send button's AskAI, with no forms matched (the matching reads the user's profile, which the
-                // ASP.NET host compiles).
-                typeof(aichat).GetMethod("AskAI", BindingFlags.Instance | BindingFlags.NonPublic)
-                    .Invoke(page, new object[] { question, new System.Collections.Generic.List<int>(), DateTime.Now });
+                Set(page, "tbInput", new System.Web.UI.HtmlControls.HtmlTextArea { Value = question });
+                typeof(aichat).GetMethod("btnSend_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
                 // the scripts registered for the browser (Mono's ClientScriptManager keeps them in a list)
                 var answer = new StringBuilder();
                 for (object entry = typeof(ClientScriptManager).GetField("startupScriptBlocks", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page.ClientScript);
