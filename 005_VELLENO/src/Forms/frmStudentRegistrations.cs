@@ -605,6 +605,7 @@ namespace VELLENO.Forms
         /// </summary>
         private void frmStudentRegistrations_Load(object sender, EventArgs e)
         {
+            val.SetFrmSize(this);
             funOnPageLoad();
             dgvCheckList.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 10, FontStyle.Bold);
             dgSubject.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 8, FontStyle.Bold);
