@@ -413,6 +413,7 @@ namespace VELLENO.Forms
             this.dgvCheckList.TabIndex = 28;
             this.dgvCheckList.CellValueChanged += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvCheckList_CellValueChanged);
             this.dgvCheckList.CurrentCellDirtyStateChanged += new System.EventHandler(this.dgvCheckList_CurrentCellDirtyStateChanged);
+            this.dgvCheckList.CellContentClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvCheckList_CellContentClick);
             this.dgvCheckList.DataError += new System.Windows.Forms.DataGridViewDataErrorEventHandler(this.dgvCheckList_DataError);
             // 
             // module_id
@@ -1460,7 +1461,23 @@ namespace VELLENO.Forms
                 dgvCheckList.Columns["Print"].DataPropertyName = "IsPrint";
                 dgvCheckList.Columns["Module"].DataPropertyName = "Module";
 
-                dgvCheckList.DataSource = dschk.Tables[0];
+                // Mono's check box cells read and toggle only true and false, not the numbers Jet
+                // gives for False AS [IsView]: the rights are bound as yes/no.
+                DataTable rights = dschk.Tables[0].Clone();
+                foreach (DataColumn c in rights.Columns)
+                    if (c.ColumnName.StartsWith("Is"))
+                        c.DataType = typeof(bool);
+                rights.Load(dschk.Tables[0].CreateDataReader());
+                dgvCheckList.DataSource = rights;
+                // Mono edits no cell of a read-only column, whatever the cell's own ReadOnly that a
+                // module's tick clears: a right's column passes its read-only to its cells, as .NET does.
+                foreach (string right in new string[] { "View", "Add", "Edit", "Delete", "Print" })
+                    if (dgvCheckList.Columns[right].ReadOnly)
+                    {
+                        dgvCheckList.Columns[right].ReadOnly = false;
+                        foreach (DataGridViewRow row in dgvCheckList.Rows)
+                            row.Cells[right].ReadOnly = true;
+                    }
                 for (int i = 0; i < dschk.Tables[0].Rows.Count; i++)
                     if (Convert.ToBoolean(dschk.Tables[0].Rows[i]["IsModule"]))
                         count = count + 1;
@@ -1651,6 +1668,12 @@ namespace VELLENO.Forms
             {
                 dgvCheckList.CommitEdit(DataGridViewDataErrorContexts.Commit);
             }
+        }
+
+        /// <summary>Mono raises no CurrentCellDirtyStateChanged for a check box: a tick is committed here.</summary>
+        private void dgvCheckList_CellContentClick(object sender, DataGridViewCellEventArgs e)
+        {
+            dgvCheckList.EndEdit();
         }
 
         private void btnSaveAP_Click(object sender, EventArgs e)
