@@ -56,6 +56,8 @@ namespace VELLENO.Forms
             System.Data.DataSet ds = new System.Data.DataSet();
 
             ds = GetData.getInfo("select e.ID,et.ID, et.Type,e.Amount,e.ExpenseDate, e.Remarks from Expenses e inner join ExpenseTypes et on e.ExpenseTypeID=et.ID", "Expenses");
+            // Unbound first: Mono's grid drops the old columns against the new DataSet's own list and throws.
+            grdExpenses.DataSource = null;
             grdExpenses.DataSource = ds;
             grdExpenses.DataMember = ds.Tables[0].ToString();
             grdExpenses.Columns[0].Visible = false;
