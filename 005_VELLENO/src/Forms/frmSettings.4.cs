@@ -344,13 +344,19 @@ namespace VELLENO.Forms
         #region GSM modem
         private void rdbGsm_CheckedChanged_1(object sender, EventArgs e)
         {
+            // The two modes share one place on the tab, as the SMS tab's load places them.
             if (rdbGsm.Checked)
             {
                 gbGsm.Show();
+                grpSMSDetails.Hide();
                 gbGsm.Location = new System.Drawing.Point(65, 73);
             }
             else
+            {
                 gbGsm.Hide();
+                grpSMSDetails.Show();
+                grpSMSDetails.Location = new System.Drawing.Point(65, 73);
+            }
         }
 
         /// <summary>Saves the GSM mode with its port and baud rate.</summary>
