@@ -38,7 +38,7 @@ CREATE TABLE FollowupDetails (CallID COUNTER PRIMARY KEY, StudID LONG, CallDate 
 CREATE TABLE FollowupStatus (ID COUNTER PRIMARY KEY, Status TEXT(100), Productive YESNO);
 CREATE TABLE Document_Type (Doc_Id LONG PRIMARY KEY, Doc_Type TEXT(100), Status LONG DEFAULT 0);
 CREATE TABLE Attached_Documents (Attach_Id LONG PRIMARY KEY, StudId LONG, Doc_Id LONG, SubmissionDate DATETIME, Image_Name TEXT(255),
-  Image_Document OLEOBJECT, Image_Size LONG);
+  Image_Document OLEOBJECT, Image_Size TEXT(50));
 
 -- Courses (a Course holds SubjectCourse rows), batches and timetable
 CREATE TABLE Course (CourseID LONG PRIMARY KEY, [Name] TEXT(255), Fees CURRENCY, Duration LONG, MonthlyFees CURRENCY, DurationType TEXT(20),
