@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
@@ -202,7 +203,13 @@ namespace Institute.Tests
                 ((ComboBox)Field(frm, "cmbTest")).SelectedIndex = 1;
                 Call(frm, "btnView_Click", frm, EventArgs.Empty);
                 ObjectClass obj = (ObjectClass)Field(frm, "obj");
-                Assert.NotNull(obj.studReceipt.crystalReport);
+                // the viewer shows each table the report was given in a grid
+                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                DataTable marks = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "TestResults");
+                Assert.Equal("Uma Iyer", marks.Rows[0]["StudentName"]);
+                Assert.Equal("42", marks.Rows[0]["MarksObtained"].ToString());
                 obj.studReceipt.Dispose();
             }
         }
