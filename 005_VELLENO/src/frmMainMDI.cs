@@ -289,12 +289,11 @@ namespace VELLENO
             DataRow role = null;
             if (!getSettings.isAdmin)
             {
-                DataSet ds = GetData.getInfo("SELECT * FROM Role_Master WHERE Role_Id=" + getSettings.currentRoleID, "Role_Master");
+                DataSet ds = GetData.getInfo("SELECT * FROM Role_Master WHERE Role_Id=?", "Role_Master", getSettings.currentRoleID);
                 if (ds.Tables[0].Rows.Count == 0)
                     return;
                 role = ds.Tables[0].Rows[0];
             }
-            string today = getSettings.get_set_Date_MMddyyyy(DateTime.Now.Date);
             if (On(config, role, "SetBackUpReminder"))
             {
                 int days;
@@ -304,20 +303,20 @@ namespace VELLENO
                     getSettings.Message_Warning("It is time to take the backup of the database (Admin > Backup).");
             }
             if (On(config, role, "StudentBirthdayReminder") &&
-                GetData.getInfo("SELECT StudID FROM StudentReg WHERE Month(DOB)=" + DateTime.Now.Month + " AND Day(DOB)=" + DateTime.Now.Day, "B").Tables[0].Rows.Count > 0)
+                GetData.getInfo("SELECT StudID FROM StudentReg WHERE Month(DOB)=? AND Day(DOB)=?", "B", DateTime.Now.Month, DateTime.Now.Day).Tables[0].Rows.Count > 0)
                 ShowChild(new birthdayPopUp(new DataSet()));
             if (On(config, role, "StaffBirthdayReminder") &&
-                GetData.getInfo("SELECT TrainerID FROM TrainerDetails WHERE Month(DOB)=" + DateTime.Now.Month + " AND Day(DOB)=" + DateTime.Now.Day, "B").Tables[0].Rows.Count > 0)
+                GetData.getInfo("SELECT TrainerID FROM TrainerDetails WHERE Month(DOB)=? AND Day(DOB)=?", "B", DateTime.Now.Month, DateTime.Now.Day).Tables[0].Rows.Count > 0)
             {
                 birthdayPopUp staff = new birthdayPopUp(new DataSet());
                 staff.bStaff = true;
                 ShowChild(staff);
             }
             if (On(config, role, "EnquiryFollowupReminder") &&
-                GetData.getInfo("SELECT CallId FROM FollowupDetails WHERE DateValue(CallBackDateTime)=#" + today + "#", "F").Tables[0].Rows.Count > 0)
+                GetData.getInfo("SELECT CallId FROM FollowupDetails WHERE DateValue(CallBackDateTime)=?", "F", DateTime.Now.Date).Tables[0].Rows.Count > 0)
                 ShowChild(new Follow_Up(new DataSet()));
             if (On(config, role, "DuePaymentReminder") &&
-                GetData.getInfo("SELECT InstID FROM InstallmentDetails WHERE InstallmentDate=#" + today + "# AND StudPay=0 AND InstallmentAmount>0", "P").Tables[0].Rows.Count > 0)
+                GetData.getInfo("SELECT InstID FROM InstallmentDetails WHERE InstallmentDate=? AND StudPay=0 AND InstallmentAmount>0", "P", DateTime.Now.Date).Tables[0].Rows.Count > 0)
                 ShowChild(new PaymentReminder(new DataSet()));
         }
 

@@ -88,7 +88,7 @@ namespace Institute.Tests
             }
             Assert.Contains("Permissions saved successfully.", Messages);
             int role = Convert.ToInt32(Scalar("SELECT Role_Id FROM Role_Master WHERE Role='Clerk'"));
-            DataTable rights = Query("SELECT IsModule, IsView, IsAdd, IsEdit, IsDelete, IsPrint FROM Role_Assign WHERE Role_Id=" + role);
+            DataTable rights = Query("SELECT IsModule, IsView, IsAdd, IsEdit, IsDelete, IsPrint FROM Role_Assign WHERE Role_Id=?", role);
             Assert.Equal(Query("SELECT Module_Id FROM Module_Master").Rows.Count, rights.Rows.Count);
             Assert.All(rights.Rows.Cast<DataRow>(), r => Assert.All(r.ItemArray, v => Assert.True(Convert.ToBoolean(v))));
         }

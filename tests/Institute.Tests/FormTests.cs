@@ -52,7 +52,7 @@ namespace Institute.Tests
                 DataGridView grid = (DataGridView)Field(frm, "dgvOutstanding");
                 Assert.Equal("0001002", grid.Rows.Cast<DataGridViewRow>().Single(r => !r.IsNewRow).Cells["RegistrationNumber"].Value);
             }
-            Sync.Myquery("INSERT INTO Refund (StudID, RefundAmount, RefundDate) VALUES (1, 500, #" + getSettings.get_set_Date_MMddyyyy(DateTime.Now.Date) + "#)");
+            Sync.Myquery("INSERT INTO Refund (StudID, RefundAmount, RefundDate) VALUES (1, 500, ?)", DateTime.Now.Date);
             using (DateWiseRefund frm = new DateWiseRefund())
             {
                 frm.Show();

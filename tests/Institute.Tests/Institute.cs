@@ -111,9 +111,9 @@ namespace Institute.Tests
             }
         }
 
-        protected DataTable Query(string sql)
+        protected DataTable Query(string sql, params object[] values)
         {
-            return GetData.getInfo(sql, "T").Tables[0];
+            return GetData.getInfo(sql, "T", values).Tables[0];
         }
 
         protected object Scalar(string sql)

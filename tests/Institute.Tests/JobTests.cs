@@ -67,7 +67,7 @@ namespace Institute.Tests
             DataSet found = new cClass().Fetch_EnquiryFollowup("Ash", "", 0, 0, 1, false, DateTime.Now, DateTime.Now, "");
             Assert.Equal(id, Convert.ToInt32(found.Tables[0].Rows.Cast<DataRow>().Single()["StudID"]));
             Assert.Equal(1, Sync.deleteenquiry(id.ToString()));
-            Assert.Empty(Query("SELECT StudID FROM StudentReg WHERE StudID=" + id).Rows);
+            Assert.Empty(Query("SELECT StudID FROM StudentReg WHERE StudID=?", id).Rows);
         }
 
         [Fact]

@@ -122,10 +122,13 @@ namespace VELLENO.Class
             }
         }
 
-        /// <summary>Runs one statement of the caller's; returns the rows it touched.</summary>
-        public int Myquery(string sql)
+        /// <summary>Runs one statement of the caller's, its ? marks taking the values; returns the rows it touched.</summary>
+        public int Myquery(string sql, params object[] values)
         {
-            return Execute(NewCommand(sql));
+            OleDbCommand cmd = NewCommand(sql);
+            foreach (object value in values)
+                AddParameter(cmd, value);
+            return Execute(cmd);
         }
 
         /// <summary>Runs one DELETE of the caller's; returns the rows it removed.</summary>
@@ -265,7 +268,7 @@ namespace VELLENO.Class
         public int deletecourse(string courseId)
         {
             clsGetData GetData = new clsGetData();
-            DataSet ds = GetData.getInfo("SELECT CourseID FROM SubjectCourse WHERE Course=" + Convert.ToInt32(courseId), "SubjectCourse");
+            DataSet ds = GetData.getInfo("SELECT CourseID FROM SubjectCourse WHERE Course=?", "SubjectCourse", Convert.ToInt32(courseId));
             foreach (DataRow dr in ds.Tables[0].Rows)
                 deletesubject(dr["CourseID"].ToString());
             DeleteWhere("DELETE FROM StudentCourse WHERE CourseID=?", courseId);

@@ -21,7 +21,9 @@ namespace VELLENO.Class
         /// </summary>
         public int sendEmail(string studIds, string message, string subject, string attachmentPath)
         {
-            DataSet ds = GetData.getInfo("SELECT EMailID FROM StudentReg WHERE StudID IN (" + studIds.TrimEnd(',') + ")", "StudentReg");
+            string[] ids = studIds.TrimEnd(',').Split(',');
+            DataSet ds = GetData.getInfo("SELECT EMailID FROM StudentReg WHERE StudID IN (" + string.Join(",", Array.ConvertAll(ids, id => "?")) + ")", "StudentReg",
+                Array.ConvertAll(ids, id => (object)Convert.ToInt32(id)));
             MailMessage mail = new MailMessage();
             foreach (DataRow dr in ds.Tables[0].Rows)
             {

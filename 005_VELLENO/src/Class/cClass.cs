@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Data.OleDb;
 using System.Windows.Forms;
@@ -40,8 +41,8 @@ namespace VELLENO.Class
         public bool DiscountOnAllInstallmentT(int iRemaining, int iDiscount, bool bMultiSubject, int iPayId, int iStudId, bool bUpdatePayment)
         {
             string sql = "SELECT InstID, InstallmentAmount FROM InstallmentDetails WHERE StudPay=0 AND " +
-                (bMultiSubject ? "StudID=" + iStudId : "PayID=" + iPayId) + " ORDER BY InstalmentNo";
-            DataSet ds = GetData.getInfo(sql, "InstallmentDetails");
+                (bMultiSubject ? "StudID=?" : "PayID=?") + " ORDER BY InstalmentNo";
+            DataSet ds = GetData.getInfo(sql, "InstallmentDetails", bMultiSubject ? iStudId : iPayId);
             int count = ds.Tables[0].Rows.Count;
             if (count == 0)
                 return false;
@@ -72,7 +73,7 @@ namespace VELLENO.Class
         public void Insert_Role_Assign(DataGridView dgv, int iRoleId, bool bNew)
         {
             if (!bNew)
-                dbsync.Myquery("DELETE FROM Role_Assign WHERE Role_Id=" + iRoleId);
+                dbsync.Myquery("DELETE FROM Role_Assign WHERE Role_Id=?", iRoleId);
             int id = maxID.MaxID("Role_Assign", "Role_Assign_Id");
             int saved = 0;
             object[] names = { "Role_Assign_Id", "Role_Id", "Module_Id", "IsModule", "IsView", "IsAdd", "IsEdit", "IsDelete", "IsPrint", "Status" };
@@ -111,18 +112,24 @@ namespace VELLENO.Class
         public void Fill_StudentForICard(DataGridView dgv, int iWise, int iId, DateTimePicker dtpFrom, DateTimePicker dtpTo, CheckBox chkDate)
         {
             string sql = "SELECT sr.StudID, sr.RegistrationNumber, sr.FName, sr.MName, sr.LName FROM StudentReg sr WHERE sr.Reg=1";
-            if (iId > 0)
+            List<object> values = new List<object>();
+            if (iId > 0 && iWise >= 1 && iWise <= 3)
             {
                 if (iWise == 1)
-                    sql += " AND sr.StudID=" + iId;
+                    sql += " AND sr.StudID=?";
                 else if (iWise == 2)
-                    sql += " AND sr.StudID IN (SELECT nStudentID FROM StudentBatch WHERE nBatchID=" + iId + ")";
-                else if (iWise == 3)
-                    sql += " AND sr.StudID IN (SELECT StudID FROM StudentCourse WHERE CourseID=" + iId + ")";
+                    sql += " AND sr.StudID IN (SELECT nStudentID FROM StudentBatch WHERE nBatchID=?)";
+                else
+                    sql += " AND sr.StudID IN (SELECT StudID FROM StudentCourse WHERE CourseID=?)";
+                values.Add(iId);
             }
             if (chkDate.Checked)
-                sql += " AND sr.JoinDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtpFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtpTo.Value.Date) + "#";
-            DataSet ds = GetData.getInfo(sql + " ORDER BY sr.FName, sr.LName", "StudentReg");
+            {
+                sql += " AND sr.JoinDate BETWEEN ? AND ?";
+                values.Add(dtpFrom.Value.Date);
+                values.Add(dtpTo.Value.Date);
+            }
+            DataSet ds = GetData.getInfo(sql + " ORDER BY sr.FName, sr.LName", "StudentReg", values.ToArray());
             dgv.Rows.Clear();
             foreach (DataRow dr in ds.Tables[0].Rows)
                 dgv.Rows.Add(false, (dr["FName"] + " " + dr["MName"] + " " + dr["LName"]).Replace("  ", " "), dr["StudID"], dr["RegistrationNumber"]);
@@ -159,16 +166,24 @@ namespace VELLENO.Class
                 "id.BankName, id.PayDate, id.InstallmentDate, id.ReceiptNo, id.ProvReceipt " +
                 "FROM ((((InstallmentDetails id INNER JOIN StudentReg sr ON sr.StudID=id.StudID) LEFT JOIN PaymentDetails pd ON pd.PayID=id.PayID) " +
                 "LEFT JOIN SubjectCourse sc ON sc.CourseID=pd.CourseID) LEFT JOIN Course c ON c.CourseID=sc.Course) WHERE id.StudPay>0";
+            List<object> values = new List<object>();
             if (iStudId > 0)
-                sql += " AND id.StudID=" + iStudId;
+            {
+                sql += " AND id.StudID=?";
+                values.Add(iStudId);
+            }
             if (iStatus > 0)
-                sql += " AND sr.StudStatus=" + iStatus;
+            {
+                sql += " AND sr.StudStatus=?";
+                values.Add(iStatus);
+            }
             if (sDateCondition.Trim() != "")
                 sql += " AND id.PayDate " + sDateCondition;
+            if (sRegNo != "")
+                values.Add(sRegNo);
             DataManager.GetConnection();
             OleDbDataAdapter da = new OleDbDataAdapter(sql + (sRegNo != "" ? " AND sr.RegistrationNumber=?" : "") + " ORDER BY id.PayDate", DataManager.conn);
-            if (sRegNo != "")
-                da.SelectCommand.Parameters.AddWithValue("@p0", sRegNo);
+            clsGetData.AddValues(da.SelectCommand, values.ToArray());
             DataSet ds = new DataSet();
             da.Fill(ds, "StudentPayment");
             return ds;
@@ -187,7 +202,12 @@ namespace VELLENO.Class
             DataManager.GetConnection();
             OleDbCommand cmd = new OleDbCommand("", DataManager.conn);
             if (!string.IsNullOrEmpty(sStudIds))
-                sql += " AND sr.StudID IN (" + sStudIds.TrimEnd(',') + ")";
+            {
+                string[] ids = sStudIds.TrimEnd(',').Split(',');
+                sql += " AND sr.StudID IN (" + string.Join(",", Array.ConvertAll(ids, id => "?")) + ")";
+                foreach (string id in ids)
+                    cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, Convert.ToInt32(id));
+            }
             if (sFName != "")
             {
                 sql += " AND sr.FName LIKE ?";
@@ -198,16 +218,28 @@ namespace VELLENO.Class
                 sql += " AND sr.LName LIKE ?";
                 cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, sLName + "%");
             }
-            string enqCourse = "sr.StudID IN (SELECT StudID FROM StudentEnquiryCourse WHERE CourseID=" + iCourseId + ")";
-            string regCourse = "sr.StudID IN (SELECT StudID FROM StudentCourse WHERE CourseID=" + iCourseId + ")";
-            string enqSubject = "sr.StudID IN (SELECT StudID FROM StudentEnquirySubject WHERE CourseID=" + iSubjectId + ")";
-            string regSubject = "sr.StudID IN (SELECT StudID FROM StudentSubject WHERE CourseID=" + iSubjectId + ")";
+            string enqCourse = "sr.StudID IN (SELECT StudID FROM StudentEnquiryCourse WHERE CourseID=?)";
+            string regCourse = "sr.StudID IN (SELECT StudID FROM StudentCourse WHERE CourseID=?)";
+            string enqSubject = "sr.StudID IN (SELECT StudID FROM StudentEnquirySubject WHERE CourseID=?)";
+            string regSubject = "sr.StudID IN (SELECT StudID FROM StudentSubject WHERE CourseID=?)";
             if (iCourseId > 0)
+            {
                 sql += " AND " + (iSearch == 2 ? enqCourse : iSearch == 3 ? regCourse : "(" + enqCourse + " OR " + regCourse + ")");
+                for (int i = iSearch == 2 || iSearch == 3 ? 1 : 2; i > 0; i--)
+                    cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, iCourseId);
+            }
             if (iSubjectId > 0)
+            {
                 sql += " AND " + (iSearch == 2 ? enqSubject : iSearch == 3 ? regSubject : "(" + enqSubject + " OR " + regSubject + ")");
+                for (int i = iSearch == 2 || iSearch == 3 ? 1 : 2; i > 0; i--)
+                    cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, iSubjectId);
+            }
             if (bDate)
-                sql += " AND sr.JoinDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Date) + "#";
+            {
+                sql += " AND sr.JoinDate BETWEEN ? AND ?";
+                cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, dtFrom.Date);
+                cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, dtTo.Date);
+            }
             cmd.CommandText = sql;
             DataSet ds = new DataSet();
             new OleDbDataAdapter(cmd).Fill(ds, "StudentReg");
@@ -216,7 +248,7 @@ namespace VELLENO.Class
             dt.Columns["Subjects"].MaxLength = -1;
             foreach (DataRow dr in dt.Rows)
             {
-                DataSet dsSub = GetData.getInfo("SELECT sc.Name FROM StudentEnquirySubject ses INNER JOIN SubjectCourse sc ON sc.CourseID=ses.CourseID WHERE ses.StudID=" + dr["StudID"], "Subjects");
+                DataSet dsSub = GetData.getInfo("SELECT sc.Name FROM StudentEnquirySubject ses INNER JOIN SubjectCourse sc ON sc.CourseID=ses.CourseID WHERE ses.StudID=?", "Subjects", dr["StudID"]);
                 string s = "";
                 foreach (DataRow drs in dsSub.Tables[0].Rows)
                     s += drs["Name"] + ", ";

@@ -150,7 +150,7 @@ namespace VELLENO.Class
             Cmb.DisplayMember = DisplayMember;
         }
         
-        public void Fillcombo_Distinct(ComboBox Cmb, string sQuery, string sDisplayMember, string sValueMember, bool IsSelectOpt)
+        public void Fillcombo_Distinct(ComboBox Cmb, string sQuery, string sDisplayMember, string sValueMember, bool IsSelectOpt, params object[] values)
         {
             DataManager.GetConnection();
             cmd = DataManager.getCommand();
@@ -167,6 +167,7 @@ namespace VELLENO.Class
             ds.Tables.Add(dt);
            
             ad = new OleDbDataAdapter(sQuery, DataManager.conn);
+            AddValues(ad.SelectCommand, values);
             ad.Fill(ds, "Temp");
            
             Cmb.DataSource = ds.Tables[0];
@@ -806,12 +807,13 @@ namespace VELLENO.Class
             return dt;
         }
 
-        public DataSet getInfo(string str, string tbl)
+        public DataSet getInfo(string str, string tbl, params object[] values)
         {
             DataManager.GetConnection();
             cmd = DataManager.getCommand();
             DataSet ds = new DataSet();
             OleDbDataAdapter da = new OleDbDataAdapter(str, DataManager.conn);
+            AddValues(da.SelectCommand, values);
             da.Fill(ds, tbl);
             conn.Close();
             return ds;
@@ -825,6 +827,22 @@ namespace VELLENO.Class
             cmd.CommandText = str;
             obj = cmd.ExecuteScalar();
             return Convert.ToString(obj);
+        }
+
+        /// <summary>The first value of a query whose ? marks take the values, in their order.</summary>
+        public string getInfo(string str, object[] values)
+        {
+            DataManager.GetConnection();
+            OleDbCommand command = new OleDbCommand(str, DataManager.conn);
+            AddValues(command, values);
+            return Convert.ToString(command.ExecuteScalar());
+        }
+
+        /// <summary>The values of a query's ? marks as OleDb parameters, in their order.</summary>
+        public static void AddValues(OleDbCommand command, object[] values)
+        {
+            foreach (object value in values)
+                command.Parameters.AddWithValue("@p" + command.Parameters.Count, value ?? DBNull.Value);
         }
 
         public string funGetNetworkPath()
@@ -850,12 +868,12 @@ namespace VELLENO.Class
             return sNetworkPath;
         }
 
-        public bool IsAlreadyExist(string sFieldNm, string sTableNm, string sCond)
+        public bool IsAlreadyExist(string sFieldNm, string sTableNm, string sCond, params object[] values)
         {
             bool IsExist = false;
             string sSql = "SELECT " + sFieldNm + " FROM " + sTableNm + " WHERE " + sCond;
             DataSet ds = new DataSet() ;
-            ds = getInfo(sSql,sTableNm);
+            ds = getInfo(sSql,sTableNm, values);
 
             if (ds.Tables[sTableNm].Rows.Count > 0)
                 IsExist = true;

@@ -96,7 +96,7 @@ namespace VELLENO.Class
         public static void LoadUserPermissions()
         {
             clsGetData GetData = new clsGetData();
-            DataSet ds = GetData.getInfo("SELECT mm.Module_Id, mm.[Module], mm.[Name], ra.IsModule, ra.IsView, ra.IsAdd, ra.IsEdit, ra.IsDelete, ra.IsPrint FROM Module_Master mm INNER JOIN Role_Assign ra ON ra.Module_Id=mm.Module_Id WHERE ra.Status=0 AND ra.Role_Id=" + currentRoleID, "Role_Assign");
+            DataSet ds = GetData.getInfo("SELECT mm.Module_Id, mm.[Module], mm.[Name], ra.IsModule, ra.IsView, ra.IsAdd, ra.IsEdit, ra.IsDelete, ra.IsPrint FROM Module_Master mm INNER JOIN Role_Assign ra ON ra.Module_Id=mm.Module_Id WHERE ra.Status=0 AND ra.Role_Id=?", "Role_Assign", currentRoleID);
             dtUserPermission_DML = ds.Tables[0];
         }
 

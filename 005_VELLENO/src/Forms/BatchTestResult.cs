@@ -20,7 +20,7 @@ namespace VELLENO.Forms
         private void cmbBatch_SelectedIndexChanged(object sender, EventArgs e)
         {
             if (cmbBatch.SelectedIndex > 0)
-                GetData.Fillcombo_Distinct(cmbTest, "SELECT TestName, TestID FROM Tests WHERE BatchID=" + Convert.ToInt32(cmbBatch.SelectedValue) + " ORDER BY TestName", "TestName", "TestID", true);
+                GetData.Fillcombo_Distinct(cmbTest, "SELECT TestName, TestID FROM Tests WHERE BatchID=? ORDER BY TestName", "TestName", "TestID", true, Convert.ToInt32(cmbBatch.SelectedValue));
         }
 
         public BatchTestResult()
@@ -51,7 +51,7 @@ namespace VELLENO.Forms
             DataSet repds = new DataSet();
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
             DataTable dt = GetData.getInfo("SELECT tr.TestID, tr.BatchID, tr.TestDate, tr.StudID, (sr.FName & ' ' & sr.LName) AS StudentName, sr.RegistrationNumber, IIF(tr.StudAbsent=True, 'Absent', tr.MarksObtained) AS MarksObtained, t.TestName, t.MaximumMarks " +
-                "FROM (TestResults tr INNER JOIN Tests t ON t.TestID=tr.TestID) INNER JOIN StudentReg sr ON sr.StudID=tr.StudID WHERE tr.TestID=" + Convert.ToInt32(cmbTest.SelectedValue) + " ORDER BY sr.FName", "TestResults").Tables[0].Copy();
+                "FROM (TestResults tr INNER JOIN Tests t ON t.TestID=tr.TestID) INNER JOIN StudentReg sr ON sr.StudID=tr.StudID WHERE tr.TestID=? ORDER BY sr.FName", "TestResults", Convert.ToInt32(cmbTest.SelectedValue)).Tables[0].Copy();
             if (dt.Rows.Count == 0)
             {
                 getSettings.Message_Warning("No results found for the selected test.");

@@ -50,7 +50,7 @@ namespace VELLENO.Forms
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
             DataTable dt = GetData.getInfo("SELECT id.PayDate, (sr.FName & ' ' & sr.LName) AS StudentName, sr.RegistrationNumber AS EnrollmentNo, sc.Name AS CourseName, b.BatchName, id.StudPay AS PaidAmount, id.ReceiptNo " +
                 "FROM (((InstallmentDetails id INNER JOIN StudentReg sr ON sr.StudID=id.StudID) INNER JOIN StudentBatch sb ON sb.nStudentID=id.StudID) INNER JOIN Batch b ON b.nBatchID=sb.nBatchID) LEFT JOIN SubjectCourse sc ON sc.CourseID=b.nCourseID " +
-                "WHERE id.StudPay>0 AND b.nBatchID=" + Convert.ToInt32(cmbBatch.SelectedValue) + " AND id.PayDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "# ORDER BY id.PayDate", "tblDateWisePayment").Tables[0].Copy();
+                "WHERE id.StudPay>0 AND b.nBatchID=? AND id.PayDate BETWEEN ? AND ? ORDER BY id.PayDate", "tblDateWisePayment", Convert.ToInt32(cmbBatch.SelectedValue), dtFrom.Value.Date, dtTo.Value.Date).Tables[0].Copy();
             if (dt.Rows.Count == 0)
             {
                 getSettings.Message_Warning("No payments found for the selected batch within the selected dates.");

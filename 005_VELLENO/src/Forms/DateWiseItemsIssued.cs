@@ -39,9 +39,9 @@ namespace VELLENO.Forms
                 return;
             }
             DataSet ds = GetData.getInfo("SELECT sim.IssueDate AS [Issue Date], im.Name AS Item, (sr.FName & ' ' & sr.LName) AS [Student Name], sim.IssueQuantity AS Quantity, sim.Remarks " +
-                "FROM (StudentIssuedMaterials sim INNER JOIN IssueMaterial im ON im.ID=sim.MaterialID) INNER JOIN StudentReg sr ON sr.StudID=sim.StudID WHERE sim.IssueDate BETWEEN #" +
-                getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "#" +
-                (cmbItem.SelectedIndex > 0 ? " AND sim.MaterialID=" + Convert.ToInt32(cmbItem.SelectedValue) : "") + " ORDER BY sim.IssueDate", "StudentIssuedMaterials");
+                "FROM (StudentIssuedMaterials sim INNER JOIN IssueMaterial im ON im.ID=sim.MaterialID) INNER JOIN StudentReg sr ON sr.StudID=sim.StudID WHERE sim.IssueDate BETWEEN ? AND ?" +
+                (cmbItem.SelectedIndex > 0 ? " AND sim.MaterialID=?" : "") + " ORDER BY sim.IssueDate", "StudentIssuedMaterials",
+                cmbItem.SelectedIndex > 0 ? new object[] { dtFrom.Value.Date, dtTo.Value.Date, Convert.ToInt32(cmbItem.SelectedValue) } : new object[] { dtFrom.Value.Date, dtTo.Value.Date });
             grdReport.DataSource = ds.Tables[0];
             if (ds.Tables[0].Rows.Count == 0)
                 getSettings.Message_Warning("No items issued within the selected dates.");

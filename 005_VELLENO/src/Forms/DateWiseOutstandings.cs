@@ -43,7 +43,7 @@ namespace VELLENO.Forms
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
             DataTable dt = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS StudentName, sr.RegistrationNumber AS EnrollmentNo, c.Name AS CourseName, sc.Name AS subjectname, id.InstallmentDate, sr.Contact AS Phone, id.InstallmentAmount " +
                 "FROM (((InstallmentDetails id INNER JOIN StudentReg sr ON sr.StudID=id.StudID) LEFT JOIN PaymentDetails pd ON pd.PayID=id.PayID) LEFT JOIN SubjectCourse sc ON sc.CourseID=pd.CourseID) LEFT JOIN Course c ON c.CourseID=sc.Course " +
-                "WHERE id.StudPay=0 AND id.InstallmentAmount>0 AND id.InstallmentDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "# ORDER BY id.InstallmentDate", "tblDateWiseOutstanding").Tables[0].Copy();
+                "WHERE id.StudPay=0 AND id.InstallmentAmount>0 AND id.InstallmentDate BETWEEN ? AND ? ORDER BY id.InstallmentDate", "tblDateWiseOutstanding", dtFrom.Value.Date, dtTo.Value.Date).Tables[0].Copy();
             if (dt.Rows.Count == 0)
             {
                 getSettings.Message_Warning("No outstanding instalments found within the selected dates.");

@@ -38,7 +38,7 @@ namespace VELLENO.Forms
                 return;
             }
             DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg. No.], r.RefundAmount AS [Refund Amount], r.RefundDate AS [Refund Date] " +
-                "FROM Refund r INNER JOIN StudentReg sr ON sr.StudID=r.StudID WHERE r.RefundDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "# ORDER BY r.RefundDate", "Refund");
+                "FROM Refund r INNER JOIN StudentReg sr ON sr.StudID=r.StudID WHERE r.RefundDate BETWEEN ? AND ? ORDER BY r.RefundDate", "Refund", dtFrom.Value.Date, dtTo.Value.Date);
             grdReport.DataSource = ds.Tables[0];
             if (ds.Tables[0].Rows.Count == 0)
                 getSettings.Message_Warning("No refunds found within the selected dates.");

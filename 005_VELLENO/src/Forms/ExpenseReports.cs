@@ -42,7 +42,8 @@ namespace VELLENO.Forms
 
             DataSet repds = new DataSet();
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
-            DataTable dt = GetData.getInfo("SELECT e.ID, e.ExpenseTypeID, t.Type, e.Amount, e.ExpenseDate, e.UserID, e.Remarks FROM Expenses e INNER JOIN ExpenseTypes t ON t.ID=e.ExpenseTypeID WHERE e.ExpenseDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFrom.Value.Date) + "# AND #" + getSettings.get_set_Date_MMddyyyy(dtTo.Value.Date) + "#" + (cmbCategory.SelectedIndex > 0 ? " AND e.ExpenseTypeID=" + Convert.ToInt32(cmbCategory.SelectedValue) : "") + " ORDER BY e.ExpenseDate", "Expenses").Tables[0].Copy();
+            DataTable dt = GetData.getInfo("SELECT e.ID, e.ExpenseTypeID, t.Type, e.Amount, e.ExpenseDate, e.UserID, e.Remarks FROM Expenses e INNER JOIN ExpenseTypes t ON t.ID=e.ExpenseTypeID WHERE e.ExpenseDate BETWEEN ? AND ?" + (cmbCategory.SelectedIndex > 0 ? " AND e.ExpenseTypeID=?" : "") + " ORDER BY e.ExpenseDate", "Expenses",
+                cmbCategory.SelectedIndex > 0 ? new object[] { dtFrom.Value.Date, dtTo.Value.Date, Convert.ToInt32(cmbCategory.SelectedValue) } : new object[] { dtFrom.Value.Date, dtTo.Value.Date }).Tables[0].Copy();
             if (dt.Rows.Count == 0)
             {
                 getSettings.Message_Warning("No expenses found within the selected dates.");

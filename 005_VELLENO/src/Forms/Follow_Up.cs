@@ -31,9 +31,8 @@ namespace VELLENO.Forms
         private void getFollowupDetails()
         {
             string sql = "SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.Contact, fd.CallBackDateTime AS [Call Back], fd.Remarks " +
-                "FROM FollowupDetails fd INNER JOIN StudentReg sr ON sr.StudID=fd.StudID WHERE DateValue(fd.CallBackDateTime)=#" +
-                getSettings.get_set_Date_MMddyyyy(dtpDate.Value.Date) + "# ORDER BY fd.CallBackDateTime";
-            ds = GetData.getInfo(sql, "FollowupDetails");
+                "FROM FollowupDetails fd INNER JOIN StudentReg sr ON sr.StudID=fd.StudID WHERE DateValue(fd.CallBackDateTime)=? ORDER BY fd.CallBackDateTime";
+            ds = GetData.getInfo(sql, "FollowupDetails", dtpDate.Value.Date);
             grdFollowup.DataSource = ds.Tables[0];
             if (dtpDate.Value.Date == DateTime.Now.Date)
                 lblHeading.Text = "Today's Call Backs";

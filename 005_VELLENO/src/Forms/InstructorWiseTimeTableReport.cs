@@ -38,7 +38,7 @@ namespace VELLENO.Forms
             }
             string[] days = { "", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday" };
             DataSet ds = GetData.getInfo("SELECT bd.*, b.BatchName, b.RoomNo, sc.Name AS Subject FROM (BatchDays bd INNER JOIN Batch b ON b.nBatchID=bd.dBatchID) LEFT JOIN SubjectCourse sc ON sc.CourseID=b.nCourseID " +
-                "WHERE b.nInstructorID=" + Convert.ToInt32(cmbInstructor.SelectedValue), "BatchDays");
+                "WHERE b.nInstructorID=?", "BatchDays", Convert.ToInt32(cmbInstructor.SelectedValue));
             DataTable dt = new DataTable("TimeTable");
             dt.Columns.Add("Day");
             dt.Columns.Add("Time");

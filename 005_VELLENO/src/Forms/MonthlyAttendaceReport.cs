@@ -48,12 +48,12 @@ namespace VELLENO.Forms
             }
             DateTime from = new DateTime(Convert.ToInt32(cmbYear.Text), cmbMonth.SelectedIndex, 1);
             DateTime to = from.AddMonths(1).AddDays(-1);
-            string period = " AND am.AttendanceDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(from) + "# AND #" + getSettings.get_set_Date_MMddyyyy(to) + "#";
+            string period = " AND am.AttendanceDate BETWEEN ? AND ?";
             int batch = Convert.ToInt32(cmbBatch.SelectedValue);
-            string taken = GetData.getInfo("SELECT COUNT(*) FROM AttendanceMaster am WHERE am.BatchID=" + batch + period);
+            string taken = GetData.getInfo("SELECT COUNT(*) FROM AttendanceMaster am WHERE am.BatchID=?" + period, new object[] { batch, from, to });
             DataSet ds = GetData.getInfo("SELECT (sr.FName & ' ' & sr.LName) AS [Student Name], sr.RegistrationNumber AS [Reg. No.], " +
-                "(SELECT COUNT(*) FROM AttendanceTransaction tr INNER JOIN AttendanceMaster am ON am.AttendanceID=tr.AttendanceID WHERE tr.StudentID=sr.StudID AND am.BatchID=" + batch + period + ") AS [Days Present] " +
-                "FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID WHERE sb.nStatus=0 AND sb.nBatchID=" + batch + " ORDER BY sr.FName", "Attendance");
+                "(SELECT COUNT(*) FROM AttendanceTransaction tr INNER JOIN AttendanceMaster am ON am.AttendanceID=tr.AttendanceID WHERE tr.StudentID=sr.StudID AND am.BatchID=?" + period + ") AS [Days Present] " +
+                "FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID WHERE sb.nStatus=0 AND sb.nBatchID=? ORDER BY sr.FName", "Attendance", batch, from, to, batch);
             grdReport.DataSource = ds.Tables[0];
             gbReport.Text = "Monthly Attendance Report (attendance taken on " + taken + " day(s))";
             if (ds.Tables[0].Rows.Count == 0)

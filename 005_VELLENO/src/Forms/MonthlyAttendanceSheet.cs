@@ -51,17 +51,17 @@ namespace VELLENO.Forms
             int batch = Convert.ToInt32(cmbBatch.SelectedValue);
             DataSet repds = new DataSet();
             DataSet ds = GetData.getInfo("SELECT sr.StudID, sr.FName, sr.LName, sr.Contact, sr.RegistrationNumber FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID " +
-                "WHERE sb.nBatchID=" + batch + " AND (sb.nStatus=0 OR sb.nStatus IS NULL) AND sr.StudStatus=1 ORDER BY sr.FName, sr.LName", "StudentReg");
+                "WHERE sb.nBatchID=? AND (sb.nStatus=0 OR sb.nStatus IS NULL) AND sr.StudStatus=1 ORDER BY sr.FName, sr.LName", "StudentReg", batch);
             if (ds.Tables[0].Rows.Count == 0)
             {
                 getSettings.Message_Warning("No student in selected batch.");
                 return;
             }
             repds.Tables.Add(ds.Tables[0].Copy());
-            ds = GetData.getInfo("SELECT nBatchID, nInstructorID, BatchName FROM Batch WHERE nBatchID=" + batch, "Batch");
+            ds = GetData.getInfo("SELECT nBatchID, nInstructorID, BatchName FROM Batch WHERE nBatchID=?", "Batch", batch);
             repds.Tables.Add(ds.Tables[0].Copy());
             string trainer = ds.Tables[0].Rows.Count > 0 ? ds.Tables[0].Rows[0]["nInstructorID"].ToString() : "0";
-            repds.Tables.Add(GetData.getInfo("SELECT TrainerID, F_Name, L_Name FROM TrainerDetails WHERE TrainerID=" + (trainer == "" ? "0" : trainer), "TrainerDetails").Tables[0].Copy());
+            repds.Tables.Add(GetData.getInfo("SELECT TrainerID, F_Name, L_Name FROM TrainerDetails WHERE TrainerID=?", "TrainerDetails", trainer == "" ? 0 : Convert.ToInt32(trainer)).Tables[0].Copy());
             CrystalDecisions.CrystalReports.Engine.ReportClass report;
             int days = DateTime.DaysInMonth(Convert.ToInt32(cmbYear.Text), cmbMonth.SelectedIndex);
             if (days == 28)

@@ -26,8 +26,8 @@ namespace VELLENO.Forms
             int instId = Convert.ToInt32(grdReport.Rows[e.RowIndex].Cells[0].Value);
             DataSet repds = new DataSet();
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
-            repds.Tables.Add(GetData.getInfo("SELECT * FROM InstallmentDetails WHERE InstID=" + instId, "InstallmentDetails").Tables[0].Copy());
-            repds.Tables.Add(GetData.getInfo("SELECT * FROM StudentReg WHERE StudID=" + Convert.ToInt32(cmbStudent.SelectedValue), "StudentReg").Tables[0].Copy());
+            repds.Tables.Add(GetData.getInfo("SELECT * FROM InstallmentDetails WHERE InstID=?", "InstallmentDetails", instId).Tables[0].Copy());
+            repds.Tables.Add(GetData.getInfo("SELECT * FROM StudentReg WHERE StudID=?", "StudentReg", Convert.ToInt32(cmbStudent.SelectedValue)).Tables[0].Copy());
             TwoPagePaymentReceiptWithoutCheque rpt = new TwoPagePaymentReceiptWithoutCheque();
             rpt.Database.Tables["Images"].SetDataSource(GetLogo.ImageTable());
             rpt.SetDataSource(repds);
@@ -55,7 +55,7 @@ namespace VELLENO.Forms
                 cmbStudent.Focus();
                 return;
             }
-            DataSet ds = GetData.getInfo("SELECT InstID, PayDate AS [Pay Date], StudPay AS [Paid Amount], IIF(ReceiptNo IS NULL, ProvReceipt, ReceiptNo) AS [Receipt No.] FROM InstallmentDetails WHERE StudPay>0 AND StudID=" + Convert.ToInt32(cmbStudent.SelectedValue) + " ORDER BY PayDate", "InstallmentDetails");
+            DataSet ds = GetData.getInfo("SELECT InstID, PayDate AS [Pay Date], StudPay AS [Paid Amount], IIF(ReceiptNo IS NULL, ProvReceipt, ReceiptNo) AS [Receipt No.] FROM InstallmentDetails WHERE StudPay>0 AND StudID=? ORDER BY PayDate", "InstallmentDetails", Convert.ToInt32(cmbStudent.SelectedValue));
             grdReport.DataSource = ds.Tables[0];
             grdReport.Columns[0].Visible = false;
             if (ds.Tables[0].Rows.Count == 0)

@@ -39,7 +39,7 @@ namespace VELLENO.Forms
             DataSet repds = new DataSet();
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
             DataTable dt = GetData.getInfo("SELECT sr.StudID AS StudId, (sr.FName & ' ' & sr.LName) AS Name, sr.RegistrationNumber AS RegNo, sr.JoinDate AS [Date], sr.Contact, sr.Address, sr.Reg, '' AS Subject, sr.City, sr.Pincode, sr.State " +
-                "FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID WHERE sb.nStatus=0 AND sb.nBatchID=" + Convert.ToInt32(cmbBatch.SelectedValue) + " ORDER BY sr.FName", "StudentSearch").Tables[0].Copy();
+                "FROM StudentReg sr INNER JOIN StudentBatch sb ON sb.nStudentID=sr.StudID WHERE sb.nStatus=0 AND sb.nBatchID=? ORDER BY sr.FName", "StudentSearch", Convert.ToInt32(cmbBatch.SelectedValue)).Tables[0].Copy();
             if (dt.Rows.Count == 0)
             {
                 getSettings.Message_Warning("No students found in the selected batch.");

@@ -62,7 +62,7 @@ namespace VELLENO.Forms
             dgvSalary.DataSource = null;
             if (ddlMonth.SelectedIndex <= 0 || ddlYear.SelectedIndex <= 0)
                 return;
-            DataSet ds = GetData.getInfo("SELECT * FROM FixedSalPlusComm WHERE TrainerID=" + trainerID + " AND BatchID=" + batchID, "FixedSalPlusComm");
+            DataSet ds = GetData.getInfo("SELECT * FROM FixedSalPlusComm WHERE TrainerID=? AND BatchID=?", "FixedSalPlusComm", trainerID, batchID);
             if (ds.Tables[0].Rows.Count == 0)
             {
                 getSettings.Message_Warning("Please set up the fixed plus commission salary of this staff member in staff salary setup.");
@@ -73,8 +73,8 @@ namespace VELLENO.Forms
             double percent = dr["PerOfStudFee"] == DBNull.Value ? 0 : Convert.ToDouble(dr["PerOfStudFee"]);
             DateTime from = new DateTime(Convert.ToInt32(ddlYear.Text), ddlMonth.SelectedIndex, 1);
             DateTime to = from.AddMonths(1).AddDays(-1);
-            string collected = GetData.getInfo("SELECT SUM(id.StudPay) FROM InstallmentDetails id WHERE id.StudID IN (SELECT nStudentID FROM StudentBatch WHERE nBatchID=" + batchID +
-                ") AND id.PayDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(from) + "# AND #" + getSettings.get_set_Date_MMddyyyy(to) + "#");
+            string collected = GetData.getInfo("SELECT SUM(id.StudPay) FROM InstallmentDetails id WHERE id.StudID IN (SELECT nStudentID FROM StudentBatch WHERE nBatchID=?" +
+                ") AND id.PayDate BETWEEN ? AND ?", new object[] { batchID, from, to });
             int fees = collected == "" ? 0 : Convert.ToInt32(Convert.ToDouble(collected));
             int commission = Convert.ToInt32(Math.Round(fees * percent / 100));
             netFees = fixedAmount + commission;

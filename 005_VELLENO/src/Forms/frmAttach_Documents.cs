@@ -35,7 +35,7 @@ namespace VELLENO.Forms
             dgvAttachment.Rows.Clear();
             if (cboStudent.SelectedIndex <= 0)
                 return;
-            DataSet ds = GetData.getInfo("SELECT ad.*, dt.Doc_Type FROM Attached_Documents ad INNER JOIN Document_Type dt ON dt.Doc_Id=ad.Doc_Id WHERE ad.StudId=" + Convert.ToInt32(cboStudent.SelectedValue), "Attached_Documents");
+            DataSet ds = GetData.getInfo("SELECT ad.*, dt.Doc_Type FROM Attached_Documents ad INNER JOIN Document_Type dt ON dt.Doc_Id=ad.Doc_Id WHERE ad.StudId=?", "Attached_Documents", Convert.ToInt32(cboStudent.SelectedValue));
             foreach (DataRow dr in ds.Tables[0].Rows)
                 dgvAttachment.Rows.Add(dr["Doc_Id"], dr["Doc_Type"], Convert.ToDateTime(dr["SubmissionDate"]), dr["Image_Name"], dr["Image_Document"] as byte[], dr["Image_Size"]);
         }

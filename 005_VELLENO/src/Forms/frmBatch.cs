@@ -45,7 +45,7 @@ namespace VELLENO.Forms
 
         private void SetFields()
         {
-            DataSet ds = GetData.getInfo("SELECT * FROM Batch WHERE nBatchID=" + BatchID, "Batch");
+            DataSet ds = GetData.getInfo("SELECT * FROM Batch WHERE nBatchID=?", "Batch", BatchID);
             if (ds.Tables[0].Rows.Count == 0)
                 return;
             DataRow dr = ds.Tables[0].Rows[0];
@@ -54,7 +54,7 @@ namespace VELLENO.Forms
             if (dr["nInstructorID"] != DBNull.Value)
                 cmbInstructor.SelectedValue = Convert.ToInt32(dr["nInstructorID"]);
             txtRoomNo.Text = dr["RoomNo"].ToString();
-            DataSet dsDays = GetData.getInfo("SELECT * FROM BatchDays WHERE dBatchID=" + BatchID, "BatchDays");
+            DataSet dsDays = GetData.getInfo("SELECT * FROM BatchDays WHERE dBatchID=?", "BatchDays", BatchID);
             foreach (DataRow d in dsDays.Tables[0].Rows)
             {
                 int day = Convert.ToInt32(d[1]);
@@ -76,8 +76,8 @@ namespace VELLENO.Forms
             if (cmbSubject.SelectedIndex <= 0)
                 return;
             int subject = Convert.ToInt32(cmbSubject.SelectedValue);
-            DataSet ds = GetData.getInfo("SELECT sr.StudID, (sr.FName & ' ' & sr.LName) AS Name FROM StudentReg sr INNER JOIN StudentSubject ss ON ss.StudID=sr.StudID WHERE sr.Reg=1 AND ss.CourseID=" + subject + " ORDER BY sr.FName", "Students");
-            DataSet inBatch = GetData.getInfo("SELECT nStudentID FROM StudentBatch WHERE nStatus=0 AND nBatchID=" + BatchID, "StudentBatch");
+            DataSet ds = GetData.getInfo("SELECT sr.StudID, (sr.FName & ' ' & sr.LName) AS Name FROM StudentReg sr INNER JOIN StudentSubject ss ON ss.StudID=sr.StudID WHERE sr.Reg=1 AND ss.CourseID=? ORDER BY sr.FName", "Students", subject);
+            DataSet inBatch = GetData.getInfo("SELECT nStudentID FROM StudentBatch WHERE nStatus=0 AND nBatchID=?", "StudentBatch", BatchID);
             foreach (DataRow dr in ds.Tables[0].Rows)
             {
                 ListViewItem item = new ListViewItem(dr["Name"].ToString());
@@ -106,8 +106,7 @@ namespace VELLENO.Forms
                 cmbSubject.Focus();
                 return;
             }
-            string cond = "BatchName='" + txtBatchName.Text.Trim().Replace("'", "''") + "' AND nBatchID<>" + BatchID;
-            if (GetData.IsAlreadyExist("BatchName", "Batch", cond))
+            if (GetData.IsAlreadyExist("BatchName", "Batch", "BatchName=? AND nBatchID<>?", txtBatchName.Text.Trim(), BatchID))
             {
                 getSettings.Message_Warning("This batch name already exists.");
                 txtBatchName.Focus();

@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.Data;
 using System.Windows.Forms;
 using VELLENO.Class;
@@ -49,10 +50,14 @@ namespace VELLENO.Forms
             provreceipt.Clear();
             isallreadysave = false;
             m_PaymentID = 0;
+            string[] courseIds = CourseIds.TrimEnd(',').Split(',');
             string payCond = rdbYes.Checked
-                ? "StudID=" + m_Studid + " AND MultipleCourseIds=True AND PaymentMode<>2 AND PaymentMode<>3"
-                : "StudID=" + m_Studid + " AND CourseID IN (" + CourseIds.TrimEnd(',') + ") AND PaymentMode<>2 AND PaymentMode<>3";
-            DataSet dsPay = GetData.getInfo("SELECT PayID, RemainingAmount, NoOfInst, Remark FROM PaymentDetails WHERE " + payCond + " ORDER BY PayID", "PaymentDetails");
+                ? "StudID=? AND MultipleCourseIds=True AND PaymentMode<>2 AND PaymentMode<>3"
+                : "StudID=? AND CourseID IN (" + string.Join(",", Array.ConvertAll(courseIds, id => "?")) + ") AND PaymentMode<>2 AND PaymentMode<>3";
+            List<object> payValues = new List<object> { m_Studid };
+            if (!rdbYes.Checked)
+                payValues.AddRange(Array.ConvertAll(courseIds, id => (object)(id == "" ? 0 : Convert.ToInt32(id))));
+            DataSet dsPay = GetData.getInfo("SELECT PayID, RemainingAmount, NoOfInst, Remark FROM PaymentDetails WHERE " + payCond + " ORDER BY PayID", "PaymentDetails", payValues.ToArray());
             if (m_Studid == 0 || dsPay.Tables[0].Rows.Count == 0)
             {
                 remainingAmount = fees;
@@ -61,17 +66,17 @@ namespace VELLENO.Forms
                 btnRecipt.Enabled = false;
                 return;
             }
-            string payIds = "";
+            List<object> payIds = new List<object>();
             remainingAmount = 0;
             foreach (DataRow dr in dsPay.Tables[0].Rows)
             {
-                payIds += dr["PayID"] + ",";
+                payIds.Add(dr["PayID"]);
                 remainingAmount += dr["RemainingAmount"] == DBNull.Value ? 0 : Convert.ToInt32(dr["RemainingAmount"]);
             }
             m_PaymentID = Convert.ToInt32(dsPay.Tables[0].Rows[0]["PayID"]);
             txtRemarks.Text = dsPay.Tables[0].Rows[0]["Remark"].ToString();
             DataSet ds = GetData.getInfo("SELECT StudPay, PayID, StudID, ChequeNo, BankName, BankAddress, PayDate, InstallmentAmount, InstID, currentInstallment, InstallmentDate, taxAmount, ProvReceipt, InstalmentNo " +
-                "FROM InstallmentDetails WHERE PayID IN (" + payIds.TrimEnd(',') + ") ORDER BY InstalmentNo", "InstallmentDetails");
+                "FROM InstallmentDetails WHERE PayID IN (" + string.Join(",", payIds.ConvertAll(id => "?")) + ") ORDER BY InstalmentNo", "InstallmentDetails", payIds.ToArray());
             totalInstallments = ds.Tables[0].Rows.Count;
             if (totalInstallments == 0)
             {
@@ -112,7 +117,7 @@ namespace VELLENO.Forms
         /// <summary>The PayID of the student's monthly payment, 0 when there is none yet.</summary>
         private void GetPaymentID()
         {
-            string payId = GetData.getInfo("SELECT MAX(PayID) FROM PaymentDetails WHERE StudID=" + m_Studid + " AND PaymentMode=2");
+            string payId = GetData.getInfo("SELECT MAX(PayID) FROM PaymentDetails WHERE StudID=? AND PaymentMode=2", new object[] { m_Studid });
             m_PaymentID = payId == "" ? 0 : Convert.ToInt32(payId);
         }
 
@@ -195,9 +200,9 @@ namespace VELLENO.Forms
                 int total = Convert.ToInt32(txtRegNo1.Text == "" ? "0" : txtRegNo1.Text);
                 foreach (string course in courses)
                 {
-                    DataSet dsFee = GetData.getInfo("SELECT Fees FROM SubjectCourse WHERE CourseID=" + Convert.ToInt32(course), "SubjectCourse");
+                    DataSet dsFee = GetData.getInfo("SELECT Fees FROM SubjectCourse WHERE CourseID=?", "SubjectCourse", Convert.ToInt32(course));
                     int courseFee = dsFee.Tables[0].Rows.Count > 0 && dsFee.Tables[0].Rows[0][0] != DBNull.Value ? Convert.ToInt32(dsFee.Tables[0].Rows[0][0]) : 0;
-                    string batch = GetData.getInfo("SELECT MIN(sb.nBatchID) FROM StudentBatch sb INNER JOIN Batch b ON b.nBatchID=sb.nBatchID WHERE sb.nStudentID=" + m_Studid + " AND b.nCourseID=" + Convert.ToInt32(course));
+                    string batch = GetData.getInfo("SELECT MIN(sb.nBatchID) FROM StudentBatch sb INNER JOIN Batch b ON b.nBatchID=sb.nBatchID WHERE sb.nStudentID=? AND b.nCourseID=?", new object[] { m_Studid, Convert.ToInt32(course) });
                     int payId = maxID.MaxID("PaymentDetails", "PayID");
                     if (firstPayId == 0) firstPayId = payId;
                     object[] names = { "PayID", "StudID", "CourseID", "Fees", "TaxAmount", "CourseFee", "NoOfInst", "RemainingAmount", "BatchID", "MultipleCourseIds", "PaymentMode", "Active", "Completed", "Remark" };
@@ -243,8 +248,8 @@ namespace VELLENO.Forms
         /// </summary>
         private void PayCurrentInstallment()
         {
-            DataSet ds = GetData.getInfo("SELECT InstID, InstalmentNo, PayID FROM InstallmentDetails WHERE StudID=" + m_Studid + " AND PayID=" + m_PaymentID +
-                " AND StudPay=0 AND InstallmentAmount>0 ORDER BY InstalmentNo", "InstallmentDetails");
+            DataSet ds = GetData.getInfo("SELECT InstID, InstalmentNo, PayID FROM InstallmentDetails WHERE StudID=? AND PayID=?" +
+                " AND StudPay=0 AND InstallmentAmount>0 ORDER BY InstalmentNo", "InstallmentDetails", m_Studid, m_PaymentID);
             if (ds.Tables[0].Rows.Count == 0)
                 return;
             int no = Convert.ToInt32(ds.Tables[0].Rows[0]["InstalmentNo"]);
@@ -259,14 +264,14 @@ namespace VELLENO.Forms
                 return;
             installmentIdForReceipt = ds.Tables[0].Rows[0]["InstID"].ToString();
             if (ds.Tables[0].Rows.Count > 1)
-                dbsync.Myquery("UPDATE InstallmentDetails SET currentInstallment=True WHERE InstID=" + ds.Tables[0].Rows[1]["InstID"]);
+                dbsync.Myquery("UPDATE InstallmentDetails SET currentInstallment=True WHERE InstID=?", ds.Tables[0].Rows[1]["InstID"]);
             int paidFee = pay - tax;
             if (rdbYes.Checked)
             {
                 // Subjects paid together share the payment out (DistributePayments): each subject's
                 // share and its lower remaining amount.
                 string subjects = "";
-                foreach (DataRow dr in GetData.getInfo("SELECT CourseID FROM PaymentDetails WHERE StudID=" + m_Studid + " AND MultipleCourseIds=True AND PaymentMode<>2 AND PaymentMode<>3", "PaymentDetails").Tables[0].Rows)
+                foreach (DataRow dr in GetData.getInfo("SELECT CourseID FROM PaymentDetails WHERE StudID=? AND MultipleCourseIds=True AND PaymentMode<>2 AND PaymentMode<>3", "PaymentDetails", m_Studid).Tables[0].Rows)
                     subjects += dr["CourseID"] + ",";
                 DistributePayments share = new DistributePayments();
                 share.job = "Payment";
@@ -277,16 +282,16 @@ namespace VELLENO.Forms
                 share.istallmentid = Convert.ToInt32(ds.Tables[0].Rows[0]["InstID"]);
                 share.paymentdate = payDate;
                 share.ShowDialog(this);
-                dbsync.Myquery("UPDATE PaymentDetails SET TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
-                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND MultipleCourseIds=True AND StudID=" + m_Studid);
+                dbsync.Myquery("UPDATE PaymentDetails SET TaxAmount=TaxAmount+? WHERE PayID=?", tax, m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND MultipleCourseIds=True AND StudID=?", m_Studid);
             }
             else
             {
                 // The subject's share of the payment, which the subject-wise reports and changePayment read.
                 dbsync.SaveData("SubjectWisePaymentDistrinbution", new object[] { "InstID", "SubjectID", "RemainingAmount", "PaidAmount", "Discount" },
                     new object[] { ds.Tables[0].Rows[0]["InstID"], Convert.ToInt32(cmbCourseName.SelectedValue), remainingAmount, paidFee, 0 }, 4);
-                dbsync.Myquery("UPDATE PaymentDetails SET RemainingAmount=RemainingAmount-" + paidFee + ", TaxAmount=TaxAmount+" + tax + " WHERE PayID=" + m_PaymentID);
-                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND PayID=" + m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET RemainingAmount=RemainingAmount-?, TaxAmount=TaxAmount+? WHERE PayID=?", paidFee, tax, m_PaymentID);
+                dbsync.Myquery("UPDATE PaymentDetails SET Completed=True WHERE RemainingAmount<=0 AND PayID=?", m_PaymentID);
             }
             object[] cfgNames = { "1", "CurrentReceiptNo" };
             object[] cfgValues = { "1", getSettings.currentReceiptNo + 1 };
@@ -302,7 +307,7 @@ namespace VELLENO.Forms
         {
             if (installmentIdForReceipt == "")
             {
-                string last = GetData.getInfo("SELECT MAX(InstID) FROM InstallmentDetails WHERE StudPay>0 AND StudID=" + m_Studid);
+                string last = GetData.getInfo("SELECT MAX(InstID) FROM InstallmentDetails WHERE StudPay>0 AND StudID=?", new object[] { m_Studid });
                 if (last == "")
                 {
                     getSettings.Message_Warning("No payment found for the receipt.");
@@ -312,11 +317,11 @@ namespace VELLENO.Forms
             }
             DataSet repds = new DataSet();
             repds.Tables.Add(GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration").Tables[0].Copy());
-            DataTable inst = GetData.getInfo("SELECT * FROM InstallmentDetails WHERE InstID=" + Convert.ToInt32(installmentIdForReceipt), "InstallmentDetails").Tables[0].Copy();
+            DataTable inst = GetData.getInfo("SELECT * FROM InstallmentDetails WHERE InstID=?", "InstallmentDetails", Convert.ToInt32(installmentIdForReceipt)).Tables[0].Copy();
             repds.Tables.Add(inst);
             int studId = inst.Rows.Count > 0 ? Convert.ToInt32(inst.Rows[0]["StudID"]) : m_Studid;
-            repds.Tables.Add(GetData.getInfo("SELECT * FROM StudentReg WHERE StudID=" + studId, "StudentReg").Tables[0].Copy());
-            repds.Tables.Add(GetData.getInfo("SELECT * FROM PaymentDetails WHERE StudID=" + studId, "PaymentDetails").Tables[0].Copy());
+            repds.Tables.Add(GetData.getInfo("SELECT * FROM StudentReg WHERE StudID=?", "StudentReg", studId).Tables[0].Copy());
+            repds.Tables.Add(GetData.getInfo("SELECT * FROM PaymentDetails WHERE StudID=?", "PaymentDetails", studId).Tables[0].Copy());
             TwoPagePaymentReceiptWithoutCheque rpt = new TwoPagePaymentReceiptWithoutCheque();
             rpt.Database.Tables["Images"].SetDataSource(GetLogo.ImageTable());
             rpt.SetDataSource(repds);

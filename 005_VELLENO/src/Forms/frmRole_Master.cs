@@ -40,7 +40,7 @@ namespace VELLENO.Forms
                 txtRole.Focus();
                 return;
             }
-            if (GetData.IsAlreadyExist("Role", "Role_Master", "Role='" + role.Replace("'", "''") + "'"))
+            if (GetData.IsAlreadyExist("Role", "Role_Master", "Role=?", role))
             {
                 getSettings.Message_Warning("This role is already exists.");
                 txtRole.Focus();

@@ -32,7 +32,7 @@ namespace VELLENO.Forms
                 return;
             }
             bool update = btnSaveOptionalFees.Text == "Update" && feestypeid > 0;
-            if (GetData.IsAlreadyExist("Discription", "OptionalFees", "Discription='" + type.Replace("'", "''") + "' AND FeesID<>" + (update ? feestypeid : 0)))
+            if (GetData.IsAlreadyExist("Discription", "OptionalFees", "Discription=? AND FeesID<>?", type, update ? feestypeid : 0))
             {
                 getSettings.Message_Warning("This fees type already exists.");
                 txtFeesType.Focus();
@@ -72,7 +72,7 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("Please select fees type.");
                 return;
             }
-            if (GetData.IsAlreadyExist("FeesID", "StudentsOtherFees", "FeesID=" + feestypeid))
+            if (GetData.IsAlreadyExist("FeesID", "StudentsOtherFees", "FeesID=?", feestypeid))
             {
                 getSettings.Message_Warning("This fees type is paid by students and can not be deleted.");
                 return;
@@ -121,7 +121,7 @@ namespace VELLENO.Forms
                 return;
             }
             bool update = btnSaveMaterial.Text == "Update" && MaterialID > 0;
-            if (GetData.IsAlreadyExist("Name", "IssueMaterial", "Name='" + name.Replace("'", "''") + "' AND ID<>" + (update ? MaterialID : 0)))
+            if (GetData.IsAlreadyExist("Name", "IssueMaterial", "Name=? AND ID<>?", name, update ? MaterialID : 0))
             {
                 getSettings.Message_Warning("This item already exists.");
                 txtDiscription.Focus();
@@ -148,7 +148,7 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("Please select item.");
                 return;
             }
-            if (GetData.IsAlreadyExist("MaterialID", "StudentIssuedMaterials", "MaterialID=" + MaterialID))
+            if (GetData.IsAlreadyExist("MaterialID", "StudentIssuedMaterials", "MaterialID=?", MaterialID))
             {
                 getSettings.Message_Warning("This item is issued to students and can not be deleted.");
                 return;
@@ -197,7 +197,7 @@ namespace VELLENO.Forms
                 return;
             }
             bool update = btnSaveExpence.Text == "Update" && ExpenseID > 0;
-            if (GetData.IsAlreadyExist("Type", "ExpenseTypes", "Type='" + type.Replace("'", "''") + "' AND ID<>" + (update ? ExpenseID : 0)))
+            if (GetData.IsAlreadyExist("Type", "ExpenseTypes", "Type=? AND ID<>?", type, update ? ExpenseID : 0))
             {
                 getSettings.Message_Warning("This expense type already exists.");
                 txtExpenseType.Focus();
@@ -222,7 +222,7 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("Please select expense type.");
                 return;
             }
-            if (GetData.IsAlreadyExist("ExpenseTypeID", "Expenses", "ExpenseTypeID=" + ExpenseID))
+            if (GetData.IsAlreadyExist("ExpenseTypeID", "Expenses", "ExpenseTypeID=?", ExpenseID))
             {
                 getSettings.Message_Warning("Expenses of this type are recorded; it can not be deleted.");
                 return;

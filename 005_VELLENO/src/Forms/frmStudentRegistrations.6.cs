@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Data.OleDb;
 using System.Windows.Forms;
@@ -68,7 +69,7 @@ namespace VELLENO.Forms
             if (int.TryParse(regNo, out num))
                 regNo = regNo.PadLeft(7, '0');
             int self = m_Isupdate ? studID : 0;
-            repeatRegNo = GetData.IsAlreadyExist("RegistrationNumber", "StudentReg", "RegistrationNumber='" + regNo.Replace("'", "''") + "' AND StudID<>" + self);
+            repeatRegNo = GetData.IsAlreadyExist("RegistrationNumber", "StudentReg", "RegistrationNumber=? AND StudID<>?", regNo, self);
             if (repeatRegNo)
             {
                 getSettings.Message_Warning("This registration number is already given to another student.");
@@ -160,7 +161,7 @@ namespace VELLENO.Forms
             // The batches of the student are those of the batch list when it lists any; frmBatch sets them otherwise.
             if (lstbatch.Items.Count == 0)
                 return 1;
-            dbsync.Myquery("DELETE FROM StudentBatch WHERE nStudentID=" + ID);
+            dbsync.Myquery("DELETE FROM StudentBatch WHERE nStudentID=?", ID);
             object[] batchNames = { "nBatchID", "nStudentID", "nStatus" };
             foreach (ListViewItem item in lstbatch.CheckedItems)
                 dbsync.SaveData("StudentBatch", batchNames, new object[] { Convert.ToInt32(item.Name), ID, 0 }, 2);
@@ -201,7 +202,7 @@ namespace VELLENO.Forms
             }
             else
             {
-                DataSet ds = GetData.getInfo("select PayID from PaymentDetails where StudID=" + ID + " and CourseID in (select CourseID from SubjectCourse where Course=" + gdvCourse.Rows[row].Cells[1].Value + ")", "PaymentDetails");
+                DataSet ds = GetData.getInfo("select PayID from PaymentDetails where StudID=? and CourseID in (select CourseID from SubjectCourse where Course=?)", "PaymentDetails", ID, Convert.ToInt32(gdvCourse.Rows[row].Cells[1].Value));
                 if (ds.Tables[0].Rows.Count == 0)
                 {
                     gdvCourse.Rows[row].Cells[0].Value = false;
@@ -212,10 +213,14 @@ namespace VELLENO.Forms
                 else
                     getSettings.Message_Warning("Can not remove the course because student is doing payment for this course.");
             }
-            string courses = "0";
+            string courses = "?";
+            List<object> courseIds = new List<object> { 0 };
             foreach (DataGridViewRow r in gdvCourse.Rows)
                 if (Convert.ToBoolean(r.Cells[0].Value))
-                    courses += "," + r.Cells[1].Value;
+                {
+                    courses += ",?";
+                    courseIds.Add(Convert.ToInt32(r.Cells[1].Value));
+                }
             DataTable dtSub = new DataTable();
             dtSub.Columns.Add("CourseID", typeof(int));
             dtSub.Columns.Add("Name", typeof(string));
@@ -225,7 +230,7 @@ namespace VELLENO.Forms
             dtSub.Columns.Add("MonthlyFees", typeof(int));
             dtSub.Columns.Add("DurationType", typeof(string));
             DataSet dsSub = GetData.getInfo("SELECT sc.CourseID, sc.Name, sc.Fees, sc.Duration, sc.Course, sc.MonthlyFees, sc.DurationType, c.Name AS CourseName FROM SubjectCourse sc INNER JOIN Course c ON c.CourseID=sc.Course " +
-                "WHERE sc.CourseID>0 AND sc.Course IN (" + courses + ") ORDER BY sc.Name", "SubjectCourse");
+                "WHERE sc.CourseID>0 AND sc.Course IN (" + courses + ") ORDER BY sc.Name", "SubjectCourse", courseIds.ToArray());
             foreach (DataRow dr in dsSub.Tables[0].Rows)
                 dtSub.Rows.Add(dr["CourseID"], dr["Name"] + " (" + dr["CourseName"] + ")", dr["Fees"], dr["Duration"], dr["Course"], dr["MonthlyFees"], dr["DurationType"]);
             dgSubject.DataSource = dtSub;
