@@ -231,6 +231,24 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void I12_TwoExpensesAreSavedOneAfterTheOther()
+        {
+            getSettings.isAdmin = true;
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
+            using (frmExpenses frm = new frmExpenses())
+            {
+                frm.Show();
+                foreach (string amount in new[] { "500", "250" })
+                {
+                    ((ComboBox)Field(frm, "cmbExpenses")).SelectedIndex = 1;
+                    Set(frm, "txtExpenseAmount", amount);
+                    Call(frm, "cmbSaveExpense_Click", frm, EventArgs.Empty);
+                }
+                Assert.Equal(2, ((DataGridView)Field(frm, "grdExpenses")).Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
+            }
+        }
+
+        [Fact]
         public void I13_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
         {
             int id = NewStudent("Lata", "Roy", 1);
@@ -255,7 +273,7 @@ namespace Institute.Tests
                 grid.Columns.Add(new DataGridViewImageColumn { Name = "image" });
                 grid.Columns.Add("size", "");
                 grid.AllowUserToAddRows = false;
-                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "3");
+                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "0 KB");
                 Assert.True(new cClass().Attached_Document_I(grid, 9));
                 Assert.True(new cClass().Attached_Document_I(grid, 9));
             }
