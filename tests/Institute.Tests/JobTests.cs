@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Windows.Forms;
@@ -66,7 +67,7 @@ namespace Institute.Tests
             DataSet found = new cClass().Fetch_EnquiryFollowup("Ash", "", 0, 0, 1, false, DateTime.Now, DateTime.Now, "");
             Assert.Equal(id, Convert.ToInt32(found.Tables[0].Rows.Cast<DataRow>().Single()["StudID"]));
             Assert.Equal(1, Sync.deleteenquiry(id.ToString()));
-            Assert.Empty(Query("SELECT StudID FROM StudentReg WHERE StudID=" + id).Rows);
+            Assert.Empty(Query("SELECT StudID FROM StudentReg WHERE StudID=?", id).Rows);
         }
 
         [Fact]
@@ -202,7 +203,13 @@ namespace Institute.Tests
                 ((ComboBox)Field(frm, "cmbTest")).SelectedIndex = 1;
                 Call(frm, "btnView_Click", frm, EventArgs.Empty);
                 ObjectClass obj = (ObjectClass)Field(frm, "obj");
-                Assert.NotNull(obj.studReceipt.crystalReport);
+                // the viewer shows each table the report was given in a grid
+                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                DataTable marks = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "TestResults");
+                Assert.Equal("Uma Iyer", marks.Rows[0]["StudentName"]);
+                Assert.Equal("42", marks.Rows[0]["MarksObtained"].ToString());
                 obj.studReceipt.Dispose();
             }
         }
@@ -221,6 +228,24 @@ namespace Institute.Tests
             }
             Assert.Equal("1", Scalar("SELECT COUNT(*) FROM ExpenseTypes WHERE Type='Rent'"));
             Assert.Contains("This expense type already exists.", Messages);
+        }
+
+        [Fact]
+        public void I12_TwoExpensesAreSavedOneAfterTheOther()
+        {
+            getSettings.isAdmin = true;
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
+            using (frmExpenses frm = new frmExpenses())
+            {
+                frm.Show();
+                foreach (string amount in new[] { "500", "250" })
+                {
+                    ((ComboBox)Field(frm, "cmbExpenses")).SelectedIndex = 1;
+                    Set(frm, "txtExpenseAmount", amount);
+                    Call(frm, "cmbSaveExpense_Click", frm, EventArgs.Empty);
+                }
+                Assert.Equal(2, ((DataGridView)Field(frm, "grdExpenses")).Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
+            }
         }
 
         [Fact]
@@ -248,7 +273,7 @@ namespace Institute.Tests
                 grid.Columns.Add(new DataGridViewImageColumn { Name = "image" });
                 grid.Columns.Add("size", "");
                 grid.AllowUserToAddRows = false;
-                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "3");
+                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "0 KB");
                 Assert.True(new cClass().Attached_Document_I(grid, 9));
                 Assert.True(new cClass().Attached_Document_I(grid, 9));
             }
