@@ -6,8 +6,8 @@ using VELLENO.Class;
 namespace VELLENO.UserComponents
 {
     /// <summary>
-    /// Text box that takes letters, digits, spaces and control keys, and the few marks of
-    /// names and addresses (. , - / ( ) &amp;); quotes and other symbols are refused.
+    /// Text box for names, addresses, e-mail addresses and the SMS server string: every key but
+    /// quotes, which would end the text in the SQL that the forms join.
     /// </summary>
     public class clsAlphaNumTbx : TextBox
     {
@@ -56,7 +56,7 @@ namespace VELLENO.UserComponents
             base.OnKeyPress(e);
             char c = e.KeyChar;
             if (!e.Handled)
-                e.Handled = !(char.IsLetterOrDigit(c) || char.IsControl(c) || c == ' ' || c == '.' || c == ',' || c == '-' || c == '/' || c == '(' || c == ')' || c == '&');
+                e.Handled = c == '\'' || c == '"';
         }
     }
 }
