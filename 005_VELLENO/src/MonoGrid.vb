@@ -11,8 +11,9 @@ Namespace VELLENO
 ''' a second one (duplicate rows), and the screens that save on RowsRemoved saved the item before its values when Mono
 ''' took its new-records row away; DefaultValuesNeeded and RowValidating are never raised; RowEnter and RowLeave come
 ''' with every cell move, so the screens that save on RowLeave wrote a new row before its values; a new row left
-''' untouched stayed in the list and was saved empty; and Validate(), which the screens call before saving, does
-''' nothing, so neither the cell being typed in nor a bound box's new value reached the data.
+''' untouched stayed in the list and was saved empty; a row deleted from the grid stayed in the list; and Validate(),
+''' which the screens call before saving, does nothing, so neither the cell being typed in nor a bound box's new value
+''' reached the data.
 ''' </summary>
 Friend NotInheritable Class MonoGrid
 
@@ -21,7 +22,6 @@ Friend NotInheritable Class MonoGrid
 
     Private ReadOnly grid As DataGridView
     Private ReadOnly enterHandlers, leaveHandlers, removedHandlers As [Delegate]
-    Private items As Integer
     Private list As CurrencyManager
     Private left As DataGridViewRow
     Private leftArgs As DataGridViewCellEventArgs
@@ -29,6 +29,11 @@ Friend NotInheritable Class MonoGrid
     Private pending As DataGridViewRow
     Private pendingItem As DataRowView
     Private touched, defaulting, adding As Boolean
+    ' While the grid follows the list, while a row the user deleted is taken from the list, and once an item left it.
+    Private relaying, removing, deleted As Boolean
+    ' The current cell's move onto the new item or back to a row kept, once Mono is done with its own move.
+    Private moveTo As DataGridViewCell
+    Private moveFrom As DataGridViewRow
 
     ''' <summary>Mends the grids of a screen about to be loaded.</summary>
     Public Shared Sub Mend(ByVal screen As Form)
@@ -184,7 +189,6 @@ Friend NotInheritable Class MonoGrid
         list = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
         RemoveHandler list.ListChanged, shows
         AddHandler list.ListChanged, AddressOf ListChanged
-        items = list.Count
         Unedit()
     End Sub
 
@@ -196,9 +200,16 @@ Friend NotInheritable Class MonoGrid
     End Sub
 
     Private Sub ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+        If e.ListChangedType = ListChangedType.ItemDeleted Then deleted = True
+        If removing Then Return
         Dim placeholder As DataGridViewRow = CType(GetType(DataGridView).GetField("editing_row", Hidden).GetValue(grid), DataGridViewRow)
         If e.ListChangedType = ListChangedType.ItemAdded AndAlso grid.Rows.Count - If(grid.Rows.Contains(placeholder), 1, 0) >= list.Count Then Return
-        GetType(DataGridView).GetMethod("OnListChanged", Hidden).Invoke(grid, New Object() {sender, e})
+        relaying = True
+        Try
+            GetType(DataGridView).GetMethod("OnListChanged", Hidden).Invoke(grid, New Object() {sender, e})
+        Finally
+            relaying = False
+        End Try
         If e.ListChangedType = ListChangedType.Reset Then Unedit()
     End Sub
 
@@ -207,23 +218,42 @@ Friend NotInheritable Class MonoGrid
     End Function
 
     ''' <summary>RowsRemoved, raised when an item left the list: Mono raised it too when it took its new-records row away,
-    ''' and the screens that save on it wrote the row being added before its values.</summary>
+    ''' and the screens that save on it wrote the row being added before its values. A row the user deleted (the Delete
+    ''' key, a screen's Rows.Remove) takes its item out of the list, as on Windows (Mono left the item there).</summary>
     Private Sub RowsRemoved(ByVal sender As Object, ByVal e As DataGridViewRowsRemovedEventArgs)
-        Dim was As Integer = items
-        items = Count()
-        If items < was AndAlso removedHandlers IsNot Nothing Then removedHandlers.DynamicInvoke(grid, e)
+        Dim list As IList = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).List
+        Dim placeholder As DataGridViewRow = CType(GetType(DataGridView).GetField("editing_row", Hidden).GetValue(grid), DataGridViewRow)
+        ' One row at a time, as the user deletes them (the grid's rows all go at once as it is cleared or closed).
+        If Not relaying AndAlso e.RowCount = 1 AndAlso Not grid.Disposing AndAlso Not grid.IsDisposed AndAlso grid.Rows.Count - If(grid.Rows.Contains(placeholder), 1, 0) < list.Count AndAlso e.RowIndex < list.Count Then
+            removing = True
+            Try
+                If list(e.RowIndex) Is pendingItem Then
+                    pending = Nothing
+                    pendingItem = Nothing
+                End If
+                list.RemoveAt(e.RowIndex)
+            Finally
+                removing = False
+            End Try
+        End If
+        If Not deleted Then Return
+        deleted = False
+        If removedHandlers IsNot Nothing Then removedHandlers.DynamicInvoke(grid, e)
     End Sub
 
     Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
         GetType(DataGridView).GetMethod(name, Hidden).Invoke(grid, New Object() {e})
     End Sub
 
-    ''' <summary>Nothing is typed into the new-records row itself: the current cell moves onto the new item.</summary>
+    ''' <summary>Nothing is typed into the new-records row itself: the current cell moves onto the new item, at once
+    ''' where a key was typed before the move, and the edit begins there (the key then goes to it).</summary>
     Private Sub BeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
         If grid.Rows.Count - 1 = e.RowIndex AndAlso e.RowIndex >= Count() Then
             e.Cancel = True
-        Else
-            Touch(e.RowIndex)
+            If moveTo IsNot Nothing Then
+                Move()
+                grid.BeginEdit(True)
+            End If
         End If
     End Sub
 
@@ -235,15 +265,15 @@ Friend NotInheritable Class MonoGrid
     ''' below it (Mono took that row away first, lost its current cell to its own moves and added the item twice). The
     ''' screen's DefaultValuesNeeded gives the item its defaults, and the current cell moves onto it once Mono is done
     ''' with the move (till then Mono is told that a row is being added, so it adds none of its own).</summary>
-    Private Sub AddItem()
+    Private Sub AddItem(ByVal column As Integer)
         Dim list As CurrencyManager = CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager)
-        Dim editing As FieldInfo = GetType(DataGridView).GetField("new_row_editing", Hidden)
         ' The current cell stays on the new-records row.
+        Dim added As Boolean
         Quietly(Sub()
-                    list.EndCurrentEdit()
-                    list.AddNew()
+                    added = Commit(list.Position, column)
+                    If added Then list.AddNew()
                 End Sub)
-        editing.SetValue(grid, True)
+        If Not added Then Return
         pending = grid.Rows(list.Position)
         pendingItem = TryCast(list.Current, DataRowView)
         touched = False
@@ -253,18 +283,47 @@ Friend NotInheritable Class MonoGrid
         Finally
             defaulting = False
         End Try
-        Dim column As Integer = grid.CurrentCell.ColumnIndex
-        grid.BeginInvoke(New MethodInvoker(Sub()
-                                               editing.SetValue(grid, False)
-                                               If pending Is Nothing OrElse grid.CurrentRow Is Nothing OrElse grid.Rows.IndexOf(grid.CurrentRow) < Count() Then Return
-                                               adding = True
-                                               Try
-                                                   grid.CurrentCell = pending.Cells(column)
-                                               Finally
-                                                   adding = False
-                                               End Try
-                                           End Sub))
+        MoveLater(pending.Cells(column))
     End Sub
+
+    ''' <summary>The current cell moves to the cell once Mono is done with its own move (till then Mono is told that a
+    ''' row is being added, so it adds none of its own).</summary>
+    Private Sub MoveLater(ByVal cell As DataGridViewCell)
+        GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, True)
+        moveTo = cell
+        moveFrom = grid.CurrentRow
+        grid.BeginInvoke(New MethodInvoker(AddressOf Move))
+    End Sub
+
+    Private Sub Move()
+        Dim cell As DataGridViewCell = moveTo
+        If cell Is Nothing Then Return
+        moveTo = Nothing
+        GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
+        ' Unless the user moved on meanwhile.
+        If cell.RowIndex < 0 OrElse grid.CurrentRow Is cell.OwningRow Then Return
+        If grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow IsNot moveFrom AndAlso grid.CurrentRow.Index < Count() Then Return
+        adding = True
+        Try
+            grid.CurrentCell = cell
+            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = cell.RowIndex
+        Finally
+            adding = False
+        End Try
+    End Sub
+
+    ''' <summary>Commits the current item of the list, as Windows' grid does when the row is left; an item the data
+    ''' refuses (a column that allows no nulls) raises DataError, as on Windows, where Mono's exception ended the app.</summary>
+    Private Function Commit(ByVal row As Integer, ByVal column As Integer) As Boolean
+        Try
+            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).EndCurrentEdit()
+            Return True
+        Catch ex As Exception When TypeOf ex Is DataException OrElse TypeOf ex Is ArgumentException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException
+            GetType(DataGridView).GetMethod("OnDataError", Hidden, Nothing, New Type() {GetType(Boolean), GetType(DataGridViewDataErrorEventArgs)}, Nothing) _
+                .Invoke(grid, New Object() {True, New DataGridViewDataErrorEventArgs(ex, column, row, DataGridViewDataErrorContexts.Commit)})
+            Return False
+        End Try
+    End Function
 
     ''' <summary>Runs what changes the list without the grid following the list's position with its current cell
     ''' (Mono moved it while the grid was moving it elsewhere, and lost the move).</summary>
@@ -280,13 +339,15 @@ Friend NotInheritable Class MonoGrid
     End Sub
 
     Private Sub RowLeft(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        If Not adding AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
+        ' Not the moves Mono makes as the grid follows the list.
+        If Not adding AndAlso Not relaying AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < grid.Rows.Count AndAlso left Is Nothing Then
             left = grid.Rows(e.RowIndex)
             leftArgs = e
         End If
     End Sub
 
-    ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped.</summary>
+    ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped, and a row the screen's
+    ''' check refuses or the data can't take keeps the current cell, as on Windows.</summary>
     Private Sub RowEntered(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
         If adding Then Return
         Dim entered As DataGridViewRow = grid.Rows(e.RowIndex)
@@ -298,31 +359,48 @@ Friend NotInheritable Class MonoGrid
         If at >= 0 Then
             If was Is pending AndAlso Not touched Then
                 Drop()
+                left = Nothing
             Else
-                If was Is pending Then pending = Nothing
                 ' IsCurrentRowDirty, which the screens ask while the row is validated, is Mono's IsCurrentCellDirty: here
                 ' it tells whether the row left has changes not yet saved, as on Windows.
                 Dim item As DataRowView = TryCast(was.DataBoundItem, DataRowView)
                 Dim dirty As FieldInfo = GetType(DataGridView).GetField("isCurrentCellDirty", Hidden)
                 Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, at)
                 dirty.SetValue(grid, item IsNot Nothing AndAlso (item.IsNew OrElse item.IsEdit OrElse item.Row.RowState <> DataRowState.Unchanged))
+                Dim kept As Boolean
                 Quietly(Sub()
                             Try
                                 Raise("OnRowValidating", check)
                             Finally
                                 dirty.SetValue(grid, False)
                             End Try
-                            If Not check.Cancel AndAlso leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, at))
-                            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = grid.Rows.IndexOf(entered)
+                            kept = check.Cancel
+                            If kept Then Return
+                            If leaveHandlers IsNot Nothing Then leaveHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(leftArgs.ColumnIndex, at))
+                            kept = Not Commit(at, leftArgs.ColumnIndex)
+                            If Not kept Then CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = grid.Rows.IndexOf(entered)
                         End Sub)
+                If kept Then
+                    MoveLater(was.Cells(leftArgs.ColumnIndex))
+                    Return
+                End If
+                If was Is pending Then pending = Nothing
             End If
         End If
-        If grid.AllowUserToAddRows AndAlso grid.Rows.IndexOf(entered) >= Count() Then AddItem()
+        If grid.AllowUserToAddRows AndAlso grid.Rows.IndexOf(entered) >= Count() Then
+            If relaying Then
+                ' Mono moved the current cell as the grid followed the list: the item is added once it is done.
+                grid.BeginInvoke(New MethodInvoker(Sub() If pending Is Nothing AndAlso grid.CurrentRow Is entered AndAlso entered.Index >= Count() Then AddItem(e.ColumnIndex)))
+            Else
+                AddItem(e.ColumnIndex)
+            End If
+        End If
         If enterHandlers IsNot Nothing AndAlso grid.Rows.IndexOf(entered) >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, grid.Rows.IndexOf(entered)))
     End Sub
 
     ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save.</summary>
     Private Sub Settle()
+        Move()
         grid.EndEdit()
         If pending IsNot Nothing AndAlso Not touched AndAlso grid.CurrentRow Is pending Then
             grid.CurrentCell = Nothing
@@ -350,7 +428,13 @@ Friend NotInheritable Class MonoGrid
 
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
             If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
-            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+            ' Text that is not of the column's type goes to CellValidating as typed, as on Windows, where the screens'
+            ' checks refuse it with their message (Mono parsed it first and raised DataError, so they never ran).
+            Try
+                Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+            Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex.InnerException Is FormatException OrElse TypeOf ex Is OverflowException OrElse TypeOf ex.InnerException Is OverflowException
+                Return formattedValue
+            End Try
         End Function
 
         Protected Overrides Function SetValue(ByVal rowIndex As Integer, ByVal value As Object) As Boolean
@@ -395,8 +479,9 @@ Friend NotInheritable Class MonoGrid
                 For Each item As Object In items
                     If Convert.ToString(Member(item, DisplayMember)) = Convert.ToString(formattedValue) Then Return Member(item, ValueMember)
                 Next
-                If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             End If
+            ' Nothing chosen leaves the cell empty (Mono wrote an empty text, and a new row opened and left so was saved).
+            If cellStyle IsNot Nothing AndAlso Convert.ToString(formattedValue) = Convert.ToString(cellStyle.NullValue) Then Return cellStyle.DataSourceNullValue
             Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
         End Function
 
