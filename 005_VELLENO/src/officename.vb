@@ -25,9 +25,15 @@ Public Class officename
 
     End Sub
 
+    ' While the district list loads, it shows the saved district without its SelectedIndexChanged writing another.
+    Private loading As Boolean
+
     Private Sub officename_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        loading = True
         Me.CurrentDistrict1TableAdapter.Fill(Me.HsDataSet.currentDistrict1)
         Me.DistrictTableAdapter.Fill(Me.HsDataSet.district)
+        If Me.HsDataSet.currentDistrict1.Count > 0 Then ComboBox1.SelectedValue = Me.HsDataSet.currentDistrict1(0).id
+        loading = False
         Me.OfficeNameTableAdapter.Fill(Me.HsDataSet.officeName)
         Try
             Dim frm As Form
@@ -104,6 +110,7 @@ Public Class officename
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+        If loading Then Return
         ' Setting the name raises DistrictnameTextBox_TextChanged, which saves straight away.
         ' SelectedValue is the district id because ValueMember is "id".
         DistrictnameTextBox.Text = ComboBox1.Text
