@@ -143,7 +143,7 @@ Partial Class healthfacilitydetails
         'HealthFacilityDetailsBindingNavigator
         '
         Me.HealthFacilityDetailsBindingNavigator.AddNewItem = Me.BindingNavigatorAddNewItem
-        Me.HealthFacilityDetailsBindingNavigator.BindingSource = Me.HealthFacilityDetails1BindingSource
+        Me.HealthFacilityDetailsBindingNavigator.BindingSource = Me.HealthFacilityDetailsBindingSource
         Me.HealthFacilityDetailsBindingNavigator.CountItem = Me.BindingNavigatorCountItem
         Me.HealthFacilityDetailsBindingNavigator.DeleteItem = Me.BindingNavigatorDeleteItem
         Me.HealthFacilityDetailsBindingNavigator.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BindingNavigatorMoveFirstItem, Me.BindingNavigatorMovePreviousItem, Me.BindingNavigatorSeparator, Me.BindingNavigatorPositionItem, Me.BindingNavigatorCountItem, Me.BindingNavigatorSeparator1, Me.BindingNavigatorMoveNextItem, Me.BindingNavigatorMoveLastItem, Me.BindingNavigatorSeparator2, Me.BindingNavigatorAddNewItem, Me.BindingNavigatorDeleteItem, Me.HealthFacilityDetailsBindingNavigatorSaveItem})
@@ -324,7 +324,7 @@ Partial Class healthfacilitydetails
         Me.HealthFacilityDetails1DataGridView.AutoGenerateColumns = False
         Me.HealthFacilityDetails1DataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.HealthFacilityDetails1DataGridView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.HealthFacilityTypesDataGridViewTextBoxColumn, Me.HealthFacilityNameDataGridViewTextBoxColumn})
-        Me.HealthFacilityDetails1DataGridView.DataSource = Me.HealthFacilityDetails1BindingSource
+        Me.HealthFacilityDetails1DataGridView.DataSource = Me.HealthFacilityDetailsBindingSource
         Me.HealthFacilityDetails1DataGridView.Location = New System.Drawing.Point(56, 65)
         Me.HealthFacilityDetails1DataGridView.Margin = New System.Windows.Forms.Padding(4)
         Me.HealthFacilityDetails1DataGridView.Name = "HealthFacilityDetails1DataGridView"
