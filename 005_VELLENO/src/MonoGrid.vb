@@ -319,8 +319,15 @@ Friend NotInheritable Class MonoGrid
             CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).EndCurrentEdit()
             Return True
         Catch ex As Exception When TypeOf ex Is DataException OrElse TypeOf ex Is ArgumentException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException
-            GetType(DataGridView).GetMethod("OnDataError", Hidden, Nothing, New Type() {GetType(Boolean), GetType(DataGridViewDataErrorEventArgs)}, Nothing) _
-                .Invoke(grid, New Object() {True, New DataGridViewDataErrorEventArgs(ex, column, row, DataGridViewDataErrorContexts.Commit)})
+            Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(grid, Nothing), EventHandlerList)
+            If events(GetType(DataGridView).GetField("DataErrorEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)) Is Nothing Then
+                ' Windows' dialog where the screen handles no DataError (Mono's showed only the event's type name).
+                MessageBox.Show("The following exception occurred in the DataGridView:" & vbCrLf & vbCrLf & ex.ToString() & vbCrLf & vbCrLf &
+                                "To replace this default dialog please handle the DataError event.", "DataGridView Default Error Dialog")
+            Else
+                GetType(DataGridView).GetMethod("OnDataError", Hidden, Nothing, New Type() {GetType(Boolean), GetType(DataGridViewDataErrorEventArgs)}, Nothing) _
+                    .Invoke(grid, New Object() {False, New DataGridViewDataErrorEventArgs(ex, column, row, DataGridViewDataErrorContexts.Commit)})
+            End If
             Return False
         End Try
     End Function
