@@ -59,8 +59,9 @@ Public Class EntryGridTests
             Dim grid As DataGridView = lims.MdiChildren.OfType(Of donors)().Single().DonorsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn2", "UNICEF")
             Type(grid, 0, "pan", "301")
-            ' donors saves the row it leaves.
+            ' donors saves the row it leaves; the new row is only clicked into (an edit begun, nothing typed).
             Go(grid, 1, "DataGridViewTextBoxColumn2")
+            grid.BeginEdit(True)
             Go(grid, 0, "pan")
 
             Assert.Equal({"UNICEF|301"}, Rows("SELECT name, pan FROM donors"))
@@ -95,8 +96,78 @@ Public Class EntryGridTests
             Dim office As officename = lims.MdiChildren.OfType(Of officename)().Single()
             office.ComboBox1.SelectedIndex = 24
             office.Button2.PerformClick()
+            ' Reopened, the screen shows the saved district (its list, loading, wrote the first one).
+            office.Close()
+            Menu(lims).Button1.PerformClick()
+            office = lims.MdiChildren.OfType(Of officename)().Single()
 
+            Assert.Equal({"25", "Lalitpur", "Lalitpur"}, {office.IdTextBox.Text, office.DistrictnameTextBox.Text, office.ComboBox1.Text})
             Assert.Equal({"25|Lalitpur"}, Rows("SELECT id, districtname FROM currentDistrict"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Health_facilities_details_lists_the_facilities_entered()
+        db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Tokha Health Post')")
+        Using lims As LIMS = Start()
+            Menu(lims).Button5.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of healthfacilitydetails)().Single().HealthFacilityDetails1DataGridView
+
+            Assert.Equal({"Tokha Health Post"}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("HealthFacilityNameDataGridViewTextBoxColumn").Value).OfType(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_item_row_the_screens_check_refuses_keeps_the_cursor_and_is_not_saved()
+        Using lims As LIMS = Start()
+            Menu(lims).Button2.PerformClick()
+            lims.MdiChildren.OfType(Of groupitems)().Single().Button1.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of groupdetails)().Single().GroupDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn2", "SM003")
+            Type(grid, 0, "DataGridViewTextBoxColumn5", "Gauze")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "Pcs")
+            Type(grid, 0, "DataGridViewTextBoxColumn7", "8")
+            Go(grid, 1, "DataGridViewTextBoxColumn5")
+
+            Assert.Equal(0, grid.CurrentCell.RowIndex)
+            Assert.Equal("Item Code must be of 8 digit", grid.Rows(0).ErrorText)
+            Assert.Empty(Rows("SELECT id FROM groupDetails WHERE itemName = 'Gauze'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_purchase_order_deleted_with_Yes_is_deleted_from_the_database()
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        Using lims As LIMS = Start()
+            Menu(lims).Button10.PerformClick()
+            Dim screen As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
+            Go(screen.ItemPurchaseDataGridView, 0, "DataGridViewTextBoxColumn2")
+            screen.ItemPurchaseDataGridView.Rows(0).Selected = True
+            LmisUploadTests.AnsweringYes(Sub() screen.ToolStripLabel1.PerformClick())
+
+            Assert.Empty(Rows("SELECT id FROM itemPurchase"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_quantity_typed_wrong_gets_the_screens_message_and_keeps_the_cell()
+        Dim ob As Integer = db.Item("Gloves", 0)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        db.Scalar("INSERT INTO itemPurchaseDetails (itemPurchaseId, itemName, purchaseQty, unitRate, total) VALUES (@p0, @p1, 5, 2, 10)", order, ob)
+        Using lims As LIMS = Start()
+            ' A purchase order's Details reads the order in form4_id and its donor in form4_dohs.
+            form4_id = CStr(order)
+            form4_dohs = CStr(donor)
+            Dim details As New purchaseDetails With {.MdiParent = lims}
+            details.Show()
+            Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "6x")
+
+            Assert.Equal({"Please specify the numeric value"}, LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn8")).Distinct())
+            Assert.True(grid.IsCurrentCellInEditMode)
+            Assert.Equal({"5"}, Rows("SELECT purchaseQty FROM itemPurchaseDetails"))
         End Using
     End Sub
 
@@ -110,12 +181,32 @@ Public Class EntryGridTests
             Dim details As New ItemExpireDetails With {.MdiParent = lims}
             details.Show()
             Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
-            Type(grid, 0, "DataGridViewTextBoxColumn1", "7")
+            ' The id is typed at once, before the current cell has moved onto the new item.
+            grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells("DataGridViewTextBoxColumn1")
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "7"
             Type(grid, 0, "DataGridViewTextBoxColumn3", "Condom")
             Type(grid, 0, "DataGridViewTextBoxColumn4", "3")
             details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
 
             Assert.Equal({"7|1|" & condom & "|3"}, Rows("SELECT id, itemExpireId, itemName, expireQty FROM itemExpireDetails"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_expired_item_without_its_id_is_refused_with_a_message_and_the_app_goes_on()
+        db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
+        Using lims As LIMS = Start()
+            form4_id = "1"
+            Dim details As New ItemExpireDetails With {.MdiParent = lims}
+            details.Show()
+            Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn4", "3")
+
+            Assert.Contains("Column 'id' does not allow nulls", LmisUploadTests.AnsweringYes(Sub() Go(grid, 1, "DataGridViewTextBoxColumn4")).First())
+            Application.DoEvents()
+            Assert.Equal(0, grid.CurrentCell.RowIndex)
+            Assert.Empty(Rows("SELECT id FROM itemExpireDetails"))
         End Using
     End Sub
 

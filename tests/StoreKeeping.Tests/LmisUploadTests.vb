@@ -12,12 +12,17 @@ Public Class LmisUploadTests
         db.Dispose()
     End Sub
 
-    ''' <summary>Runs an action, answering Yes to each question box it raises and closing the other boxes.</summary>
-    Private Shared Sub AnsweringYes(ByVal action As Action)
+    ''' <summary>Runs an action, answering Yes to each question box it raises and closing the other boxes; returns the
+    ''' boxes' messages.</summary>
+    Friend Shared Function AnsweringYes(ByVal action As Action) As List(Of String)
+        Dim shown As New List(Of String)
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                         If f.Modal Then
+                                            ' Mono's message box draws its text, kept in msgbox_text.
+                                            Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                            If text IsNot Nothing Then shown.Add(CStr(text.GetValue(f)))
                                             Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
                                             If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
                                         End If
@@ -26,7 +31,8 @@ Public Class LmisUploadTests
         closer.Start()
         action()
         closer.Stop()
-    End Sub
+        Return shown
+    End Function
 
     <Fact>
     Public Sub The_monthly_upload_sends_last_months_figures_of_an_LMIS_item_to_the_central_server()
