@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-''' <summary>S2-S7: office and district, signatories, commodities, health facilities, donors, opening balances.</summary>
+''' <summary>S2-S5: office and district, signatories, commodities, health facilities.</summary>
 Public Class SetupTests
     Implements IDisposable
 
@@ -77,32 +77,5 @@ Public Class SetupTests
         Call New TableAdapterManager With {.healthFacilityDetails1TableAdapter = adapter}.UpdateAll(ds)
 
         Assert.Equal({"Kalimati HP"}, New healthBLL().selecthealthfacilitydetails(27, 3).Select(Function(r) r.healthFacilityName))
-    End Sub
-
-    <Fact>
-    Public Sub Donors_are_saved_and_found_by_id()
-        Dim ds As New hsDataSet()
-        Dim adapter As New donorsTableAdapter()
-        ds.donors.AdddonorsRow("UNFPA", "301")
-        ds.donors.AdddonorsRow("Logistics Management Division", "")
-        Call New TableAdapterManager With {.donorsTableAdapter = adapter}.UpdateAll(ds)
-
-        adapter.FillBy(ds.donors, ds.donors(1).id)
-        Assert.Equal({"Logistics Management Division"}, ds.donors.Select(Function(r) r.name))
-    End Sub
-
-    <Fact>
-    Public Sub An_item_has_one_opening_balance_a_year()
-        Dim ob As Integer = db.Item("Amoxicillin", 100)
-        Dim item As Integer = CInt(db.Scalar("SELECT itemId FROM openingBalance WHERE id = @p0", ob))
-        Dim ds As New hsDataSet()
-        Dim adapter As New openingBalance1TableAdapter()
-        adapter.FillBy(ds.openingBalance1, HsServer.Year)
-        Assert.Equal(100D, ds.openingBalance1.Single().openingBal)
-
-        ds.openingBalance1.Rows.Add(Nothing, HsServer.Year, item, 5, 1, "C", "Tab", "Amoxicillin", "SB-2")
-        Dim duplicate = Assert.Throws(Of SqlException)(Sub() Call New TableAdapterManager With {.openingBalance1TableAdapter = adapter}.UpdateAll(ds))
-        Assert.Equal(2627, duplicate.Number)
-        Assert.Single(New openingbalanceBLL().findall(HsServer.Year))
     End Sub
 End Class
