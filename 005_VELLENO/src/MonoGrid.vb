@@ -274,6 +274,7 @@ Friend NotInheritable Class MonoGrid
                     If added Then list.AddNew()
                 End Sub)
         If Not added Then Return
+        GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, True)
         pending = grid.Rows(list.Position)
         pendingItem = TryCast(list.Current, DataRowView)
         touched = False
