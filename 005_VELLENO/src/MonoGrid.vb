@@ -231,10 +231,25 @@ Friend NotInheritable Class MonoGrid
                     pending = Nothing
                     pendingItem = Nothing
                 End If
-                list.RemoveAt(e.RowIndex)
+                ' The item's row is deleted, as Windows' grid does (the list's RemoveAt cancelled the new item being added
+                ' too), and the grid, taking its row away, keeps its current cell.
+                Dim item As DataRowView = TryCast(list(e.RowIndex), DataRowView)
+                Quietly(Sub()
+                            If item IsNot Nothing AndAlso Not item.IsNew Then item.Row.Delete() Else list.RemoveAt(e.RowIndex)
+                        End Sub)
             Finally
                 removing = False
             End Try
+            ' The list cancels its new item as its last row goes: the grid's row for that item goes too, and a new item is
+            ' added once the grid is done.
+            If pendingItem IsNot Nothing AndAlso Not pendingItem.IsNew AndAlso pendingItem.Row.RowState = DataRowState.Detached Then
+                Dim at As Integer = grid.Rows.IndexOf(pending)
+                pending = Nothing
+                pendingItem = Nothing
+                If at >= 0 Then ListChanged(grid.BindingContext(grid.DataSource, grid.DataMember), New ListChangedEventArgs(ListChangedType.ItemDeleted, at))
+                Dim column As Integer = If(grid.CurrentCell Is Nothing, 0, grid.CurrentCell.ColumnIndex)
+                grid.BeginInvoke(New MethodInvoker(Sub() If pending Is Nothing AndAlso grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow.Index >= Count() Then AddItem(column)))
+            End If
         End If
         If Not deleted Then Return
         deleted = False
