@@ -268,6 +268,10 @@ Friend NotInheritable Class MonoGrid
             If moveTo IsNot Nothing Then
                 Move()
                 grid.BeginEdit(True)
+            ElseIf pending Is Nothing Then
+                ' The row was left current with no new item (one dropped before a save): the item is added after.
+                Dim column As Integer = e.ColumnIndex
+                grid.BeginInvoke(New MethodInvoker(Sub() If pending Is Nothing AndAlso moveTo Is Nothing AndAlso grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow.Index >= Count() Then AddItem(column)))
             End If
         End If
     End Sub
