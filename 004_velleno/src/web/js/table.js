@@ -14,7 +14,14 @@ function initBtns() {
         if (!tr || !tr.getAttribute('rid')) return;
         curRid = tr.getAttribute('rid');
         if (e.target.type == 'checkbox') showSelected();
+        else $f('curObjItemId').value = curRid; // the row menu's 删除 (DelObjItem) and 就地编辑 act on the clicked record
     };
+}
+
+/** After a postback has drawn the list again (TablePreRender): its new rows answer clicks. */
+function InitTable() {
+    curRid = null;
+    initBtns();
 }
 
 /** The checked records go into curObjItemId. */
