@@ -279,6 +279,7 @@ namespace velleno
             ddlTemplets.DataTextField = "Name";
             ddlTemplets.DataValueField = "ID";
             ddlTemplets.DataBind();
+            ddlTemplets.Items.Insert(0, new ListItem("-来源-", "")); // the source chosen loads its fields and records (ddlTempletsChanged)
         }
 
         protected void ShowAdvAc(object sender, EventArgs e)

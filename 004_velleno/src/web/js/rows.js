@@ -331,10 +331,19 @@ function beforeLeave() {
 
 function getRecords() { return ShowPop('ff_popup') || ShowPop('ff'); }
 
-/** The pop's OK: the checked source records become new rows (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
+/** A click on a source record in the pop (the server's rows tr[rid] of #ff_values) picks it or lets it go. */
+document.addEventListener('click', function (e) {
+    var tr = e.target.closest ? e.target.closest('table.values tr[rid]') : null;
+    if (!tr || e.target.tagName == 'A') return;
+    var on = tr.getAttribute('picked') != '1';
+    tr.setAttribute('picked', on ? '1' : '0');
+    tr.style.background = on ? '#cde' : '';
+});
+
+/** The pop's OK: the picked source records become new rows (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
 function selectValues() {
-    var cbs = document.querySelectorAll('#valList input[type=checkbox]'), rids = [];
-    for (var i = 0; i < cbs.length; i++) if (cbs[i].checked && cbs[i].value) rids.push(cbs[i].value);
+    var trs = document.querySelectorAll('table.values tr[picked="1"]'), rids = [];
+    for (var i = 0; i < trs.length; i++) rids.push(trs[i].getAttribute('rid'));
     if (!rids.length) { alert('请先选择数据！'); return false; }
     var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];
     for (var j = 0; j < ths.length; j++) fids.push(ths[j].getAttribute('fid'));
