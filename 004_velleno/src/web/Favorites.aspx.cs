@@ -23,7 +23,7 @@ namespace velleno.web
                     {
                         Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache);
                         Response.Cache.SetNoStore();
-                        Response.ContentType = "html";
+                        Response.ContentType = "text/html";
 
                         int tempid, recordid;
                         if (!int.TryParse(Request["tid"], out tempid) || !int.TryParse(Request["rid"], out recordid))

@@ -32,7 +32,7 @@ namespace velleno.web
         {
             Context.Response.Cache.SetCacheability(HttpCacheability.NoCache); //禁止浏览器缓存
             Response.Cache.SetNoStore(); //禁止缓存
-            Response.ContentType = "html"; //请求的响应内容为html代码
+            Response.ContentType = "text/html"; //请求的响应内容为html代码
 
             int tid = 0; //检索用户选择的商品ID，行项目ID
             int rid = 0;

@@ -13,7 +13,7 @@ namespace velleno.web
         {
             Response.Cache.SetCacheability(System.Web.HttpCacheability.NoCache);
             Response.Cache.SetNoStore();
-            Response.ContentType = "html";
+            Response.ContentType = "text/html";
 
             if (Request["action"] == "getProgress")
             {

@@ -31,7 +31,7 @@ namespace velleno.web
         {
             Context.Response.Cache.SetCacheability(HttpCacheability.NoCache); //禁止浏览器缓存
             Response.Cache.SetNoStore(); //禁止缓存
-            Response.ContentType = "html"; //请求的响应内容为html代码
+            Response.ContentType = "text/html"; //请求的响应内容为html代码
             int iId, iRoot;
             if (int.TryParse(Request["tid"], out iId) && int.TryParse(Request["rid"], out iRoot))
             {

@@ -15,7 +15,7 @@ namespace velleno.web
         {
             Context.Response.Cache.SetCacheability(HttpCacheability.NoCache);
             Response.Cache.SetNoStore();
-            Response.ContentType = "html";
+            Response.ContentType = "text/html";
             LayoutType layoutType = LayoutType.MultiColEdit;
             string layout;
             try

@@ -24,7 +24,8 @@ function InitUrlQuery() {
         if (tidList && $f(tidList) && $f(tidList).value) {
             var tid = $f(tidList).value;
             url = { Table: 'table.aspx', Add: 'edit.aspx', Search: 'search.aspx', Start: 'edit.aspx', Scan: 'tools.aspx' }[type]
-                + '?tid=' + enc(tid) + (type == 'Scan' ? '&tool=scan&field=' + enc($f('ddlScanFields').value) : '');
+                + '?tid=' + enc(tid) + (type == 'Scan' ? '&tool=scan&field=' + enc($f('ddlScanFields').value) : '')
+                + (type == 'Start' ? '&mode=flow' : ''); // edit.aspx starts the form's flow only in mode=flow
             if (type == 'Table' && $f('ddlFilters') && $f('ddlFilters').value) url += '&filter=' + enc($f('ddlFilters').value);
         }
         if ($f('url')) $f('url').value = url;
