@@ -1252,12 +1252,12 @@ namespace velleno
         }
 
         /// <summary>
-        /// 结转前清除目标模板中的数据：range 为目标模板中过滤器的名称，为空时清除全部
+        /// 结转前清除目标模板中的数据：range 为目标模板中过滤器的名称，为空或 All（结转设置的“全部”）时清除全部
         /// </summary>
         private static void ClearCarryTarget(Templet target, string range, DbTransaction trans)
         {
             getData_setting setting;
-            if (string.IsNullOrEmpty(range))
+            if (string.IsNullOrEmpty(range) || range == "All")
                 setting = new getData_setting(GettingDataWay.Templet, target.ID);
             else
             {

@@ -754,7 +754,7 @@ namespace velleno
             cmd.Dispose();
 
             //更新目录索引缓存
-            UpdateDirIndex(new List<Templet> { templet });
+            UpdateDirIndex(new List<Templet> { templet }, outerTrans);
             Time.SetLastUpdatedTime();
             Users.OperaLog("删除" + count + "条《" + templet.Name + "》记录");
             return count;

@@ -564,7 +564,7 @@ namespace velleno
         /// 更新模板目录索引表。
         /// </summary>
         /// <param name="templets">模板集合。</param>
-        public static void UpdateDirIndex(List<Templet> templets)
+        public static void UpdateDirIndex(List<Templet> templets, System.Data.Common.DbTransaction trans = null)
         {
             if (templets != null && templets.Count > 0)
             {
@@ -574,10 +574,13 @@ namespace velleno
                     );
                 // The index rows for these templates are removed and then rebuilt from the current
                 // DirID values. Rows with DirID below 0 are left out.
-                db.ExecuteNonQuery(CommandType.Text, "delete from DirIndex where TempletID in (" + Util.IntsToString(tids, ",", false) + ")");
+                // In a caller's transaction (trans) the index is rebuilt inside it: another connection would wait on its locks.
+                string del = "delete from DirIndex where TempletID in (" + Util.IntsToString(tids, ",", false) + ")";
+                if (trans == null) db.ExecuteNonQuery(CommandType.Text, del); else db.ExecuteNonQuery(trans, CommandType.Text, del);
                 foreach (Templet t in templets)
                 {
-                    db.ExecuteNonQuery(CommandType.Text, "insert into DirIndex (TempletID,DirID) select DISTINCT " + t.ID.ToString() + ",DirID from [" + t.TableName + "] where DirID > -1");
+                    string ins = "insert into DirIndex (TempletID,DirID) select DISTINCT " + t.ID.ToString() + ",DirID from [" + t.TableName + "] where DirID > -1";
+                    if (trans == null) db.ExecuteNonQuery(CommandType.Text, ins); else db.ExecuteNonQuery(trans, CommandType.Text, ins);
                 }
             }
         }

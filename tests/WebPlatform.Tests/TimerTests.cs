@@ -75,6 +75,32 @@ namespace WebPlatform.Tests
             Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from [" + target.TableName + "]")));
         }
 
+        [Fact]
+        public void ATimedCarryoverClearingAllEmptiesItsTargetFirst()
+        {
+            // The box's 结转前清空 = 全部 (All) on a record-by-record carry-over into a form that holds an older record.
+            Util.SetPrincipal("admin");
+            TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
+            var old = new ObjItem { TempletId = target.ID, Builder = "admin", LastMender = "admin" };
+            old.Data[Fields.getField(target.ID, to.FieldName)] = 10.0;
+            Data.saveObjItem(old, null, null, DateTime.Now);
+            var carryover = new Carryover { ID = "c", Name = "每分钟", Enabled = true, AutoRun = true, TargetTempletID = target.ID };
+            carryover.CarryMoment = new CarryMoment { Enabled = true, Period = Period.Minute, Days = 1 };
+            carryover.DetailMap.Enabled = true;
+            carryover.DetailMap.Target = target.TableName;
+            carryover.DetailMap.Maps[to.FieldName] = from.FieldName;
+            carryover.DetailMap.ClearData = true;
+            carryover.DetailMap.ClearRange = "All";
+            source = Templets.getTempletById(source.ID);
+            source.Carryovers = new System.Collections.Generic.List<Carryover> { carryover };
+            Templets.UpdateExtSetting(source);
+
+            Data.AutoCarryover(null, null);
+            string sum = "select sum([" + to.FieldName + "]) from [" + target.TableName + "]";
+            for (int i = 0; i < 100 && Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, sum)) == 10; i++) System.Threading.Thread.Sleep(100);
+            Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, sum)));
+        }
+
         /// <summary>A form with two records (数量 1 and 2) and a form to carry them into, each with a numeric field 数量.</summary>
         internal static void TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to)
         {
