@@ -5,6 +5,8 @@
 <head runat="server">
     <title>发送短信</title>
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
+    <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/sms.js" type="text/javascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">
