@@ -8,7 +8,8 @@ namespace velleno
     /// edit.aspx: the rows page, which with mode=flow on a form that has a flow starts the flow instead: the record
     /// (src: a copy of an earlier flow's record; srctid+gensrcrid: generated from that record; else a new one with the
     /// fields' default values; rid: that record, saved again only when its flow was withdrawn) is saved with a draft
-    /// of the form's flow, and detail.aspx, where its creator fills it in, passes it from the start node.
+    /// of the form's flow; its creator fills it in on this page (edit.aspx?rid=..&amp;mode=flow, the entry of that record,
+    /// which after saving goes on to detail.aspx), and detail.aspx passes it from the start node.
     /// </summary>
     public class edit : rows
     {
@@ -27,7 +28,8 @@ namespace velleno
             ObjItem item;
             ObjIndex? buildFrom = null;
             string user = Util.getUserName();
-            if (int.TryParse(Request["rid"], out rid) || int.TryParse(Request["src"], out rid))
+            bool filling = int.TryParse(Request["rid"], out rid);
+            if (filling || int.TryParse(Request["src"], out rid))
             {
                 item = Data.getObjItem(tid, rid);
                 if (Request["rid"] == null) { item.ID = 0; item.Builder = item.LastMender = user; }
@@ -46,7 +48,12 @@ namespace velleno
             var flow = item.ID > 0 ? wf.getFlowInstance(tid, item.ID) : null;
             if (flow == null || flow.State == FlowState.Canceled) // a record's flow starts again as a draft once it was withdrawn
                 rid = Data.saveObjItem(item, t.WorkFlow, new FormFlowAttrs { Subject = flow?.Subject ?? "" }, DateTime.Now, null, buildFrom);
-            Response.Redirect("detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow");
+            if (filling)
+            {
+                base.OnLoad(e); // the entry of the draft's record
+                return;
+            }
+            Response.Redirect("edit.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow");
         }
     }
 }

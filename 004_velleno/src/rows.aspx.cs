@@ -63,7 +63,7 @@ namespace velleno
 
                 keyValue.Value = getValueOfArg();
 
-                if (t.WorkFlow != null && Request["mode"] == "flow") ToShowMsg("不允许以多行录入模式发起流程！", PromptType.Alert);
+                if (t.WorkFlow != null && Request["mode"] == "flow" && !(this is edit)) ToShowMsg("不允许以多行录入模式发起流程！", PromptType.Alert); // edit.aspx: a flow's record
                 if (Data.RightExpired() || Data.RightRout())
                     if (Sys.LicenseType == RightType.Reserved)
                         ToShowMsg("经检查，本系统为盗版，不能继续使用！<br />请访问https://valberex.example购买正版，获取注册码后进入“系统管理-关于本系统”重新注册。", PromptType.Info);
@@ -172,6 +172,12 @@ namespace velleno
 
         private bool EditSubFromFlow()
         {
+            int frid;
+            if (this is edit && Request["mode"] == "flow" && int.TryParse(Request["rid"], out frid)) // edit.aspx: the flow's own record
+            {
+                var fi = wf.getFlowInstance(tid, frid);
+                return fi != null && Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit);
+            }
             if (tp.RefFrom != null) // 子模板
             {
                 int ftid;
@@ -697,7 +703,7 @@ namespace velleno
                 {
                     var item = Data.getObjItem(t.ID, rid, true);
                     if (item == null) ToShowMsg("该记录已被删除！", PromptType.Info);
-                    if (!Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info);
+                    if (!subFromFlow && !Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info);
                     string bn;
                     if (Data.RelationProtected(t, item, out bn)) ToShowMsg("根据相应《" + bn + "》的状态，此记录已锁定，禁止编辑！", PromptType.Info);
                     objItems = new List<ObjItem> { item };

@@ -295,6 +295,8 @@ function Saved(ok, id, msg, cache) {
     if (!ok) { ShowMsgPop(msg || '未保存任何数据！'); return; }
     dirty = false;
     var tid = pageArg('tid');
+    // a flow's record (edit.aspx?mode=flow) filled in: its flow is submitted in detail.aspx
+    if (pageArg('mode') == 'flow') { location.href = 'detail.aspx?tid=' + enc(tid) + '&rid=' + enc(pageArg('rid')) + '&mode=flow'; return; }
     if (id == 'btnSave_Back') {
         if (history.length > 1 && document.referrer) history.go(-1);
         else location.href = 'table.aspx?tid=' + tid;
