@@ -2740,7 +2740,7 @@ namespace velleno
                 throw new Exception("仅任务处理状态下可执行转办！");
             string userNames = tbUser.Text.Trim();
             wf.Transfer(flow, curNode.ID, ui.My.UserInfo.UserName, userNames, ui.My.UserInfo, taskId);
-            tfer.RegisterScript("TaskProcessed('trans.aspx','已提交转办！三秒后转到" + Sys.TransCenterText + "。')");
+            tfer.RegisterScript("TaskProcessed('trans.aspx','已提交转办！三秒后转到" + Sys.TransCenterText + "。');");
             tfer.Hide();
             #endregion
         }

@@ -8,6 +8,7 @@
     <meta http-equiv="X-UA-Compatible" content="IE=7" /><!-- FF10正常使用，IE8变为IE7模式 -->
     <link href="css/detail.css?v=0.3.0" rel="stylesheet" type="text/css" />
     <script type="text/javascript" src="js/comm.js"></script>
+    <script type="text/javascript" src="js/detail.js"></script>
 </head>
 <body id="pageBody" runat="server">
     <form id="form1" runat="server" defaultbutton="" >
@@ -199,6 +200,5 @@
             </ContentTemplate>
         </uc2:pop>
     </form>
-    <script type="text/javascript" src="js/detail.js"></script>
 </body>
 </html>

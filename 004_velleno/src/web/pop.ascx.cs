@@ -162,10 +162,12 @@ namespace velleno
             if (OkClick != null) OkClick(this, e);
         }
 
-        /// <summary>Runs the script in the browser when the box is rendered, or with its next update.</summary>
+        /// <summary>Runs the script in the browser when the box is rendered: in an asynchronous postback the box is redrawn
+        /// to carry it (the scripts go out as the box's startup scripts, which a panel not redrawn doesn't send).</summary>
         public void RegisterScript(string script)
         {
             scripts.Add(script);
+            upPop.Update();
         }
 
         /// <summary>Redraws the box in an asynchronous postback.</summary>
@@ -217,7 +219,7 @@ namespace velleno
             }
             if (!string.IsNullOrEmpty(OnClientUpdated)) scripts.Add(OnClientUpdated);
             if (scripts.Count > 0)
-                ScriptManager.RegisterStartupScript(upPop, typeof(pop), ClientID + "_scripts", string.Join("", scripts), true);
+                ScriptManager.RegisterStartupScript(upPop, typeof(pop), ClientID + "_scripts", string.Join(";", scripts), true); // each script may end without ";"
         }
     }
 }
