@@ -50,7 +50,7 @@
 <div id="wfArea" runat="server"><a id="aFlow" runat="server" href="#">aFlow</a> <img id="imgDel" runat="server" src="images/del.gif" alt="" /></div>
 <asp:UpdatePanel ID="divFields" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
 <asp:UpdatePanel ID="relation" runat="server" UpdateMode="Conditional"><ContentTemplate><div id="parent" runat="server">父模板：<ul id="ulParent" runat="server"></ul></div><div id="subArea" runat="server">子模板：<ul id="ulSub" runat="server"></ul></div><div id="divAddSub" runat="server"><a href="#" onclick="return toAddRel();">添加子模板</a></div><div id="divAddUq" runat="server"><a href="#" onclick="return addUq();">添加组合</a></div></ContentTemplate></asp:UpdatePanel>
-<div>生成： <ul id="ulGeners" runat="server"></ul></div>
+<div>生成： <ul id="ulGeners" runat="server"></ul> <div><a href="#" onclick="return addGener();">添加生成</a></div></div>
 <div>结转： <ul id="ulCos" runat="server"></ul> <div id="coSrcs" runat="server"></div> <div><a href="#" onclick="return addCo();">添加结转</a></div></div>
 <div>提醒： <ul id="ulReminds" runat="server"></ul> <div id="divAddRem" runat="server"><a href="#" onclick="return addRemind();">添加提醒</a></div></div>
 <asp:Button ID="btnRel" runat="server" CssClass="hide" OnClick="RelationOpera" /><asp:Button ID="btnSub" runat="server" CssClass="hide" OnClick="toAddRel" /><asp:Button ID="btnRem" runat="server" CssClass="hide" OnClick="OperaRemind" /><asp:Button ID="btnGen" runat="server" CssClass="hide" OnClick="OperaBuilder" /><asp:Button ID="btnCo" runat="server" CssClass="hide" OnClick="OperaCo" />
@@ -72,7 +72,7 @@
 </ContentTemplate></uc1:pop>
 <uc1:pop ID="gen" runat="server" OnOkClick="AddGenerator" Title="生成"><ContentTemplate>
 <div>来源： <asp:DropDownList ID="ddlSource" runat="server" AutoPostBack="true" OnSelectedIndexChanged="GenerSourceChanged"></asp:DropDownList>  生成到： <asp:DropDownList ID="apply" runat="server"></asp:DropDownList></div>
-<div>映射： <asp:DropDownList ID="mapSrc" runat="server"></asp:DropDownList> <asp:DropDownList ID="mapTarget" runat="server"></asp:DropDownList></div>
+<div>映射： <asp:DropDownList ID="mapSrc" runat="server"></asp:DropDownList> <asp:DropDownList ID="mapTarget" runat="server"></asp:DropDownList> <a href="#" onclick="return addGenMap();">添加映射</a></div>
 <div id="maps" runat="server"></div>
 <div id="mapMsg" runat="server"></div>
 <div><asp:CheckBox ID="cbCond" runat="server" Text="条件" /> <asp:CheckBox ID="cbDelsrc" runat="server" Text="删除源记录" /> <asp:CheckBox ID="cbToedit" runat="server" Text="生成后编辑" /></div>

@@ -436,3 +436,50 @@ document.addEventListener('click', function (e) {
     else if (el.id == 'rem_btnOK') theForm.__EVENTARGUMENT.value = $f('rem_aExer').getAttribute('exer') || '{}';
     else if (el.id == 'co_btnOK') theForm.__EVENTARGUMENT.value = JSON.stringify([coMapRows('coStatMaps'), coMapRows('coListMaps')]);
 }, true);
+
+/* The form's generators (生成, which edit.aspx's 选取 and the 生成 menus use) in the attributes box: 添加生成, editGener
+   and delGener post "Action|source table" to btnGen (OperaBuilder), which opens the box gen or deletes one. In the box a
+   source field (mapSrc) and a target field (mapTarget) make a mapping row <li mapsrc maptar> in its list maps by 添加映射
+   (a click on a row takes it away); its OK posts the rows in __EVENTARGUMENT as AddGenerator reads them: ["source,target", ...]. */
+
+function generOpera(cmd, src) {
+    __doPostBack('attr$btnGen', cmd + '|' + (src || 0));
+    return false;
+}
+
+function addGener() {
+    return generOpera('Add');
+}
+
+function editGener(src) {
+    return generOpera('Edit', src);
+}
+
+function delGener(src) {
+    if (confirm('确定要删除该生成设置吗？')) generOpera('Del', src);
+    return false;
+}
+
+function setMapMsg() { } // the server writes the box's note (mapMsg)
+function InitMaps(box) { } // the rows drawn by the server answer clicks from the document
+
+function addGenMap() {
+    var src = $f('gen_mapSrc'), tar = $f('gen_mapTarget');
+    if (!src.value || !tar.value) return false;
+    var li = document.createElement('li');
+    li.setAttribute('mapsrc', src.value);
+    li.setAttribute('maptar', tar.value);
+    li.textContent = src.options[src.selectedIndex].text + ' ➜ ' + tar.options[tar.selectedIndex].text;
+    $f('gen_maps').appendChild(li);
+    return false;
+}
+
+document.addEventListener('click', function (e) {
+    var li = e.target.closest ? e.target.closest('#gen_maps li[mapsrc]') : null;
+    if (li) li.parentNode.removeChild(li);
+    else if (e.target.id == 'gen_btnOK') {
+        var rows = [], lis = document.querySelectorAll('#gen_maps li[mapsrc]');
+        for (var i = 0; i < lis.length; i++) rows.push(lis[i].getAttribute('mapsrc') + ',' + lis[i].getAttribute('maptar'));
+        theForm.__EVENTARGUMENT.value = JSON.stringify(rows);
+    }
+}, true);
