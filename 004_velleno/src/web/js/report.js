@@ -1,0 +1,132 @@
+/* report.js: the script of the report page report.aspx (missing from the first commit), in its plainest working form.
+   The settings box (p): a group level (ddlG1..5) of a number or a date offers its grouping mode (ddlP, a span after
+   the list), 手动分组 its separators (tbSep), 增加下级分组 shows the next level (group2..5). The report's buttons post
+   through btnSave (ManageReports) with __EVENTARGUMENT: save, saveas_<name>, manage, editRule_<id>, delRule_<id>,
+   default_<base64 name>, delete_<base64 name>, <base64 new name>_<base64 old name> (renaming); the report's columns and
+   widths go in the hidden field layout ("field,width|..."), which a saved report keeps. */
+
+function b64(s) { return btoa(unescape(encodeURIComponent(s))); }
+
+function manage(arg) {
+    __doPostBack('btnSave', arg);
+    return false;
+}
+
+function show(el, on) {
+    if (!el) return;
+    el.className = (el.className || '').replace(/\bhide\b/g, '').replace(/^\s+|\s+$/g, '') + (on ? '' : ' hide');
+    el.style.display = on ? '' : 'none';
+}
+
+/** After the box is drawn: each level's mode and separators as its choices say; the detail sort chosen (sortField). */
+function InitSettingCtl(sortField) {
+    for (var i = 1; i <= 5; i++) if ($f('p_ddlG' + i)) SetGroup($f('p_ddlG' + i));
+    if (sortField && $f('p_ddlDetailSort')) $f('p_ddlDetailSort').value = sortField;
+    SetTitleDiv();
+    setDetailSort();
+}
+
+/** A level's field: a number or a date can be grouped by its values, automatically or by separators. */
+function SetGroup(ddl) {
+    var opt = ddl.options[ddl.selectedIndex], type = opt ? opt.getAttribute('type') : null;
+    var span = ddl.nextElementSibling;
+    show(span, !!type);
+    var span2 = span ? span.querySelector('span') : null, mode = span ? span.querySelector('select') : null;
+    if (mode) toggleSpes(mode);
+    else show(span2, false);
+}
+
+/** 手动分组: the separators' box. */
+function toggleSpes(ddl) {
+    var span = ddl.parentNode.querySelector('span');
+    show(span, ddl.value == 'Specified');
+    var unit = ddl.nextElementSibling; // the date unit (按月/按日/按年) for a date
+    var opt = ddl.parentNode.previousElementSibling, type = opt && opt.options ? opt.options[opt.selectedIndex].getAttribute('type') : null;
+    if (unit && unit.tagName == 'SELECT') show(unit, type == 'DateTime' && ddl.value == 'Auto');
+}
+
+/** 增加下级分组: the next hidden level. */
+function addGroup() {
+    for (var i = 2; i <= 5; i++) {
+        var g = $f('p_group' + i);
+        if (g && (/\bhide\b/.test(g.className) || g.style.display == 'none')) { show(g, true); break; }
+    }
+    return false;
+}
+
+function setSortItems() { }
+
+function SetTitleDiv() {
+    show($f('divTitle'), $f('p_cbTitle') && $f('p_cbTitle').checked);
+}
+
+function setDetailSort() {
+    show($f('divDetailSort'), $f('p_cbDetail') && $f('p_cbDetail').checked);
+}
+
+function PreMakeReport() {
+    show($f('loading'), true);
+}
+
+/** After the report is drawn: its columns (th[f]) and widths into layout. */
+function InitTable() {
+    show($f('loading'), false);
+    var ths = document.querySelectorAll('#dataArea th[f], table.normal th[f]'), list = [];
+    for (var i = 0; i < ths.length; i++) list.push(ths[i].getAttribute('f') + ',' + (ths[i].offsetWidth || parseInt(ths[i].getAttribute('width')) || 80));
+    if ($f('layout')) $f('layout').value = list.join('|');
+}
+
+/** 保存设置: saved under a name asked for. */
+function PreSave() {
+    var name = prompt('报表名称：', document.title || '');
+    $f('__EVENTARGUMENT').value = name ? 'saveas_' + name : 'saveas_';
+}
+
+function toSave() { return manage('save'); }
+
+function toSaveAs() {
+    var name = prompt('报表名称：', '');
+    return name ? manage('saveas_' + name) : false;
+}
+
+function toManage() { return manage('manage'); }
+function showManage() { return manage('manage'); }
+function editRule(id) { return manage('editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? manage('delRule_' + id) : false; }
+
+/** The report of the clicked row in the box 报表管理 (tr[reportid]: its name in base64). */
+function reportOf() {
+    var el = window.event ? window.event.target : null;
+    while (el && !(el.getAttribute && el.getAttribute('reportid'))) el = el.parentNode;
+    return el;
+}
+
+function setDefault() {
+    var tr = reportOf();
+    return tr ? manage('default_' + tr.getAttribute('reportid')) : false;
+}
+
+function rename() {
+    var tr = reportOf();
+    if (!tr) return false;
+    var name = prompt('新名称：', tr.cells[0].textContent);
+    return name ? manage(b64(name) + '_' + tr.getAttribute('reportid')) : false;
+}
+
+function delReport() {
+    var tr = reportOf();
+    return tr && confirm('确定要删除该报表吗？') ? manage('delete_' + tr.getAttribute('reportid')) : false;
+}
+
+/** 导出: the report's table as a sheet (HTML that Excel opens). */
+function exportReport() {
+    var area = document.querySelector('table.normal');
+    if (!area) { alert('请先生成报表！'); return; }
+    var html = '<html><head><meta charset="utf-8" /></head><body>' + ($f('reportTitle') ? $f('reportTitle').outerHTML : '') + area.outerHTML + '</body></html>';
+    var a = document.createElement('a');
+    a.href = URL.createObjectURL(new Blob([html], { type: 'application/vnd.ms-excel' }));
+    a.download = (document.title || '报表') + '.xls';
+    document.body.appendChild(a);
+    a.click();
+    document.body.removeChild(a);
+}
