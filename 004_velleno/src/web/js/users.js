@@ -59,12 +59,14 @@ function checkedUsers() {
     return ids;
 }
 
-/** Opens a unit (the chosen one, or the one given): its tree node posts back. */
+/** Opens a unit (the chosen one, or the one given): its tree node posts back; the unit shown now, whose node is
+    selected already and would not post, is opened anew. */
 function ShowUnit(id) {
     if (id == null) id = $f('curUnit').value;
-    var as = $f('tv').getElementsByTagName('a');
+    id = String(id);
+    var as = id == String(curUnitId) ? [] : $f('tv').getElementsByTagName('a');
     for (var i = 0; i < as.length; i++)
-        if (as[i].title == id || (id == '0' && /'s0'\)$/.test(as[i].href))) { location.href = as[i].href; return false; }
+        if (as[i].title === id || (id == '0' && /'s0'\)$/.test(as[i].href))) { location.href = as[i].href; return false; }
     location.href = 'users.aspx?unitid=' + id;
     return false;
 }
