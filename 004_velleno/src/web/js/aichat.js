@@ -85,8 +85,3 @@ function batch_update_confirm(msgid, btn) {
     if (confirm('确定要批量更新这些记录吗？')) function_call(msgid, btn);
     return false;
 }
-
-function closeWin() {
-    if (window.parent && window.parent != window && window.parent.closeAiChat) window.parent.closeAiChat();
-    else window.close();
-}

@@ -138,6 +138,12 @@ function back() {
     return false;
 }
 
+/** Closes the page: the AI chat shown in a frame of its opener, or this window (userbind.aspx after binding). */
+function closeWin() {
+    if (window.parent && window.parent != window && window.parent.closeAiChat) window.parent.closeAiChat();
+    else window.close();
+}
+
 /** Signs out and goes to the sign-in page. */
 function logout() {
     if (!confirm('确定要退出吗？')) return false;
