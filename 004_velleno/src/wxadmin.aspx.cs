@@ -26,6 +26,8 @@ namespace velleno {
 
     protected global::System.Web.UI.WebControls.Button btnOpera;
 
+    protected global::System.Web.UI.WebControls.Button btnReplies;
+
     protected global::System.Web.UI.UpdatePanel upApps;
 
     protected global::System.Web.UI.WebControls.Button btnAdd;
@@ -110,6 +112,7 @@ namespace velleno {
       s1.RegisterAsyncPostBackControl(btnSave);
       s1.RegisterAsyncPostBackControl(btnSubscribe);
       s1.RegisterAsyncPostBackControl(btnMl);
+      s1.RegisterAsyncPostBackControl(btnReplies);
     }
 
     protected void BindQyApps() {

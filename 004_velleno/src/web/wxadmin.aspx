@@ -31,11 +31,11 @@
 
     <div class="pageTitle">关键词回复</div>
     <asp:Button ID="btnReplies" runat="server" CssClass="hide" OnClick="OperaReplies" />
-    <div>全匹配：</div>
+    <div>全匹配：<a href="#" onclick="return addReply('Strict');">添加</a></div>
     <asp:UpdatePanel ID="strict" runat="server" UpdateMode="Conditional">
     <ContentTemplate><table class="normal" cellspacing="1"><asp:PlaceHolder ID="phStrict" runat="server" /></table></ContentTemplate>
     </asp:UpdatePanel>
-    <div>半匹配：</div>
+    <div>半匹配：<a href="#" onclick="return addReply('Fuzzy');">添加</a></div>
     <asp:UpdatePanel ID="fuzzy" runat="server" UpdateMode="Conditional">
     <ContentTemplate><table class="normal" cellspacing="1"><asp:PlaceHolder ID="phFuzzy" runat="server" /></table></ContentTemplate>
     </asp:UpdatePanel>

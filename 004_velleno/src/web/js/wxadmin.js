@@ -16,6 +16,13 @@ function delApp(key) {
     return false;
 }
 
+/** 添加 beside 全匹配 or 半匹配 opens the reply box empty, its title naming the match that the save (OperaReplies) takes. */
+function addReply(mode) {
+    $f('ar_title').innerHTML = '添加关键词回复|' + (mode == 'Fuzzy' ? '半匹配' : '全匹配');
+    $f('ar_tbKey').value = $f('ar_tbReply').value = '';
+    return ShowPop('ar_popup');
+}
+
 function editReply(a) {
     var tr = $(a).closest('tr');
     __doPostBack('btnReplies', 'edit' + tr.attr('mode') + '|' + tr.attr('key'));
