@@ -6,6 +6,7 @@
    its answer comes back as Saved(ok, buttonId, msg, cache) or showErr(msg). */
 
 var dirty = false, saving = false, blankRow = null, editing = null;
+var tempFiles = {}; // the files picked on this page, still in Temp until the save (thumb.ashx reads them with temp=1)
 
 function tbodyEl() { return $f('tbody'); }
 
@@ -103,7 +104,10 @@ function chooseFiles(td) {
         if (!input.files.length) return;
         postFiles(input, '&mode=edit&photo=' + photo, function (files, names) {
             var v = td.getAttribute('val') ? td.getAttribute('val').split('|') : [];
-            for (var i = 0; i < files.length; i++) v.push((names[i] || files[i]).replace(/[#|]/g, '') + '#' + files[i]);
+            for (var i = 0; i < files.length; i++) {
+                v.push((names[i] || files[i]).replace(/[#|]/g, '') + '#' + files[i]);
+                tempFiles[files[i]] = true;
+            }
             td.setAttribute('val', v.join('|'));
             showFiles(td);
             dirty = true;
@@ -121,7 +125,7 @@ function showFiles(td) {
         var kv = v[i].split('#');
         if (kv.length != 2) continue;
         html += '<span class="' + (photo ? 'imgBlock' : 'fileItem') + '" file="' + kv[1] + '">'
-            + (photo ? '<img src="thumb.ashx?src=' + enc(kv[1]) + '" alt="" /> ' : '') + $('<b/>').text(kv[0]).html()
+            + (photo ? '<img src="thumb.ashx?src=' + enc(kv[1]) + (tempFiles[kv[1]] ? '&temp=1' : '') + '" alt="" /> ' : '') + $('<b/>').text(kv[0]).html()
             + ' <a href="#" title="删除" onclick="return delFile(this, event);">×</a></span> ';
     }
     td.innerHTML = html;
