@@ -64,6 +64,16 @@ function showBatchPop() {
     return ShowPop('batch_popup');
 }
 
+/** 导出到文档: a document template's button in the batch box exports the checked records (or, chosen there, all listed
+    ones) through btnOpera ("export:<template>_<rid,rid,..> or Current", DoOpera), which answers with the file to download. */
+function exportDocs(name) {
+    showSelected();
+    var sel = document.querySelector('[id$=rbSelected]'), ids = $f('curObjItemId').value;
+    if (sel && sel.checked && !ids) { alert('请先选择要导出的记录！'); return false; }
+    __doPostBack('btnOpera', 'export:' + name + '_' + (sel && !sel.checked ? 'Current' : ids));
+    return false;
+}
+
 /** 导出… opens the batch box, whose 导出到Excel calls this again before it posts (toExcel): the checked records go
     into curObjItemId for 选中的记录 (当前所有记录 exports the whole list). */
 function toXls() {
