@@ -9,6 +9,12 @@ function setButtonVisible(visible)
     var btnSubmit = document.getElementById("btnSubmit");
     btnSubmit.disabled = !visible;
 }
+// the chosen pay way's note (the div <radio id>_ment) shows, the others' hide
+function showPayMent(rb)
+{
+    var ments = document.getElementById("divPayWays").querySelectorAll("div.PayMent");
+    for (var i = 0; i < ments.length; i++) ments[i].style.display = ments[i].id == rb.id + "_ment" ? "block" : "none";
+}
 </script>
 </head>
 <body>
