@@ -367,6 +367,34 @@ namespace velleno
         #region 页面方法
 
         /// <summary>
+        /// Under Mono the application restarts at once when HttpRuntime.UnloadAppDomain is called or a file that Mono
+        /// watches changes (the backup's Web.config unzipped into Temp, the restored bin and Web.config), and the
+        /// restore's request, which holds its session, then fails ("Failed to acquire lock") without its answer. Mono's
+        /// watchers rest while a restore runs (HoldRestarts); once the request has answered, AfterAnswer restarts the
+        /// application on the restored files, or watches again.
+        /// </summary>
+        internal static void HoldRestarts()
+        {
+            MonoWatchers("DisableWatchers");
+        }
+
+        internal static void AfterAnswer(bool restart)
+        {
+            new Thread(() =>
+            {
+                Thread.Sleep(500);
+                if (restart) System.Web.HttpRuntime.UnloadAppDomain();
+                else MonoWatchers("EnableWatchers");
+            }).Start();
+        }
+
+        static void MonoWatchers(string method)
+        {
+            typeof(System.Web.HttpRuntime).Assembly.GetType("System.Web.HttpApplicationFactory")
+                ?.GetMethod(method, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static)?.Invoke(null, null);
+        }
+
+        /// <summary>
         /// 恢复系统数据、库及文件
         /// </summary>
         /// <param name="fileName">备份文件名</param>
@@ -390,8 +418,10 @@ namespace velleno
             bool keepFile = HttpContext.Current.Request.ServerVariables["Server_SoftWare"].IndexOf("UltiDev") > -1;//不允许删除和重命名文件的服务器型号，如：UltiDev Cassini Web Server
             if (ffile.Exists)
             {
+                bool restart = false;
                 try
                 {
+                    HoldRestarts();
                     if (!keepFile)
                         Util.DeleteFolder(unzipPath, false);
                     ZipClass.UnZip(ffile.FullName, unzipPath);
@@ -410,7 +440,7 @@ namespace velleno
                             File.Copy(newFile1, Sys.AppPath + "App_Data\\aspnetdb.mdb", true);
                             File.Copy(newFile2, Sys.AppPath + "App_Data\\velleno.mdb", true);
                             System.Web.Security.FormsAuthentication.SignOut();
-                            System.Web.HttpRuntime.UnloadAppDomain();
+                            restart = true;
                             return "{complete:true,msg:'成功还原系统数据库！'}";
                         }
                         else if (Sys.DatabaseType != DatabaseType.Access && File.Exists(newDb1) && File.Exists(newDb2))
@@ -626,7 +656,7 @@ namespace velleno
                     Users.OperaLog("系统还原");
 
                     System.Web.Security.FormsAuthentication.SignOut();
-                    System.Web.HttpRuntime.UnloadAppDomain();
+                    restart = true;
                     if (backuped)
                         return "{complete:true,msg:'系统还原成功！建议所有用户清空浏览器缓存。'}";
                     else
@@ -653,6 +683,7 @@ namespace velleno
                     else
                         Util.DeleteFolder(unzipPath, false);
                     File.Delete(wwwPath + "app_offline.htm");
+                    AfterAnswer(restart);
                 }
             }
 

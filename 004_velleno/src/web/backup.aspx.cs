@@ -141,8 +141,10 @@ namespace velleno.web
             bool isUltiDev = HttpContext.Current.Request.ServerVariables["Server_SoftWare"].IndexOf("UltiDev") > -1;
             if (sourceFile.FullName.StartsWith(uploadDir, StringComparison.OrdinalIgnoreCase) && sourceFile.Exists)
             {
+                bool restart = false;
                 try
                 {
+                    maint.HoldRestarts();
                     if (!isUltiDev)
                         Util.DeleteFolder(unzipPath);
                     ZipClass.UnZip(sourceFile.FullName, unzipPath);
@@ -272,7 +274,7 @@ namespace velleno.web
 
                     Users.OperaLog("系统还原");
                     FormsAuthentication.SignOut();
-                    HttpRuntime.UnloadAppDomain();
+                    restart = true;
 
                     if (bakupDb)
                         return "{complete:true,msg:'系统还原成功！'}";
@@ -296,6 +298,7 @@ namespace velleno.web
                     else
                         Util.DeleteFolder(unzipPath);
                     File.Delete(tempPath + "app_offline.htm");
+                    maint.AfterAnswer(restart);
                 }
             }
             else
