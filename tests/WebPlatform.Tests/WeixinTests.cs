@@ -66,6 +66,37 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AKeywordReplyAnswersItsKeywordBehindTheLicence()
+        {
+            string tag = Util.RanCode(6);
+            Sys.Weixin.AddQyApp(-1, "gh_" + tag, "服务号 " + tag, "wx" + tag, "secret", "tok" + tag, "abcdefghijklmnopqrstuvwxyz0123456789ABCDEFG", WeixinAppType.Service);
+            QyApp app = Sys.Weixin.QyApps.Values.Single(a => a.Account == "gh_" + tag);
+            // as wxadmin's OperaReplies saves a reply of each match
+            Sys.Weixin.StrictReplies = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["营业时间" + tag] = "每天9点到18点" };
+            Sys.Weixin.FuzzyReplies = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["停车" + tag] = "可免费停车" };
+            Sys.Save();
+            string Answer(string text)
+            {
+                MpHandlers handlers = Post(app, Sign(app.Token, "1797340000", "7"), "1797340000", "7", "o_sender", text);
+                handlers.Execute();
+                return handlers.FinalResponseDocument.Root.Element("Content").Value;
+            }
+
+            RightType edition = Sys.LicenseType;
+            try
+            {
+                // the free edition answers WeChat's advanced functions, keyword replies among them, with its licence note
+                Sys.LicenseType = RightType.Base;
+                Assert.StartsWith("系统当前的授权不支持微信高级功能", Answer("营业时间" + tag));
+                // behind the licence: the whole keyword, and a message holding a fuzzy one
+                Sys.LicenseType = RightType.Best;
+                Assert.StartsWith("每天9点到18点", Answer("营业时间" + tag));
+                Assert.StartsWith("可免费停车", Answer("请问哪里停车" + tag + "？"));
+            }
+            finally { Sys.LicenseType = edition; }
+        }
+
+        [Fact]
         public void AMessageSignedWithAnotherTokenIsNotAnswered()
         {
             string tag = Util.RanCode(6);
