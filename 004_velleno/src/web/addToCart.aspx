@@ -1,1 +1,1 @@
-<%@ Page Language="C#" Inherits="velleno.web.addToCart"%>
+<%@ Page Language="C#" Inherits="velleno.web.addToCart" Theme="" %>

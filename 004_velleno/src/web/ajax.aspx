@@ -1,1 +1,1 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.ajax" EnableEventValidation="false" EnableViewState="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.ajax" EnableEventValidation="false" EnableViewState="false" Theme="" %>

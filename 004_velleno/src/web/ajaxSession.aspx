@@ -1,1 +1,1 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.ajaxSession" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.ajaxSession" EnableEventValidation="false" Theme="" %>

@@ -1,1 +1,1 @@
-<%@ Page Language="C#" Inherits="velleno.web.AjaxUpload"%>
+<%@ Page Language="C#" Inherits="velleno.web.AjaxUpload" Theme="" %>

@@ -1,1 +1,1 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.Favorites" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.Favorites" EnableViewStateMac="false" EnableEventValidation="false" Theme="" %>

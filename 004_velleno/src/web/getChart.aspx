@@ -1,1 +1,1 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.getChart" EnableViewState="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.getChart" EnableViewState="false" Theme="" %>

@@ -1,1 +1,1 @@
-<%@ Page Language="C#" Inherits="velleno.web.getOverview"%>
+<%@ Page Language="C#" Inherits="velleno.web.getOverview" Theme="" %>

@@ -1,4 +1,4 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.popHelp" EnableViewStateMac="false" EnableEventValidation="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.popHelp" EnableViewStateMac="false" EnableEventValidation="false" Theme="" %>
 
 <html>
 <head>

@@ -1,1 +1,1 @@
-<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.saveLayout" EnableViewState="false" %>
+<%@ Page Language="C#" AutoEventWireup="true" Inherits="velleno.web.saveLayout" EnableViewState="false" Theme="" %>
