@@ -623,7 +623,7 @@ namespace velleno
                     this.aFlow.InnerText = "查看或修改流程";
                     aFlow.Title = "点击查看或修改流程";
                 }
-                this.aFlow.HRef = "flow.aspx?tid=" + tid.ToString();
+                this.aFlow.HRef = "~/flow.aspx?tid=" + tid.ToString();
                 this.imgDel.Style["display"] = flow == null ? "none" : "";
             }
             #endregion

@@ -267,7 +267,7 @@ function toUpload(input) {
             for (var j = 0; ans.files && j < ans.files.length; j++) {
                 var file = ans.files[j], name = ans.names[j] || file, ext = file.replace(/^[^.]*/, '');
                 box.insertAdjacentHTML('beforeend', '<span class="' + (photo ? 'imgBlock' : 'fileItem') + '" name="' + $('<i/>').text(name).html()
-                    + '" file="' + file + '">' + (photo ? '<img src="thumb.ashx?src=' + enc(file) + '" />' : '<b>' + $('<i/>').text(name + ext).html() + '</b>')
+                    + '" file="' + file + '">' + (photo ? '<img src="thumb.ashx?src=' + enc(file) + '&temp=1" />' : '<b>' + $('<i/>').text(name + ext).html() + '</b>')
                     + '<span title="删除" class="delFile" onclick="delFile(this, event);">×</span></span> ');
             }
             input.value = '';

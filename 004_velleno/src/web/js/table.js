@@ -56,7 +56,7 @@ function toEdit() {
 /** Asks before the chosen (or all listed) records are deleted. */
 function beforeDel() {
     showSelected();
-    var sel = $f('rbSelected');
+    var sel = document.querySelector('[id$=rbSelected]');
     if (sel && sel.checked && !$f('curObjItemId').value) { alert('请先选择要删除的记录！'); return false; }
     return confirm(sel && !sel.checked ? '确定要删除当前所有记录吗？' : '确定要删除选中的记录吗？');
 }
@@ -69,6 +69,20 @@ function fmtUpdated() { }
 function showBatchPop() {
     showSelected();
     return ShowPop('batch_popup');
+}
+
+/** A custom operation (DoOpera through btnOpera, "<operation>_<rid,rid,..> or Current"): a link in a record's row acts on
+    that record; a button of the batch box on the checked records (or, chosen there, on all listed ones). */
+function doOpera(a, id) {
+    if (typeof a == 'string') {
+        showSelected();
+        var sel = document.querySelector('[id$=rbSelected]'), ids = $f('curObjItemId').value;
+        if (sel && sel.checked && !ids) { alert('请先选择记录！'); return false; }
+        return __doPostBack('btnOpera', a + '_' + (sel && !sel.checked ? 'Current' : ids));
+    }
+    var tr = a;
+    while (tr && tr.tagName != 'TR') tr = tr.parentNode;
+    __doPostBack('btnOpera', id + '_' + tr.getAttribute('rid'));
 }
 
 /** 导出到文档: a document template's button in the batch box exports the checked records (or, chosen there, all listed
