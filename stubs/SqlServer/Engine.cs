@@ -77,6 +77,13 @@ namespace SqlServerStandIn
 
         public void Changed(string db) { lock (gate) schemas.Remove(db); }
 
+        readonly HashSet<string> offline = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>ALTER DATABASE ... SET OFFLINE / ONLINE (a restore brings a database online).</summary>
+        public void SetOnline(string db, bool online) { lock (gate) { if (online) offline.Remove(db); else offline.Add(db); } }
+
+        public bool IsOffline(string db) { lock (gate) return offline.Contains(db); }
+
         /// <summary>table -> column -> SQL Server type, read from the file and kept until a DDL statement runs.</summary>
         public Dictionary<string, Dictionary<string, string>> Schema(string db, SqliteConnection conn)
         {
@@ -86,7 +93,7 @@ namespace SqlServerStandIn
             }
             var tables = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
             var names = new List<string>();
-            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'", conn))
             using (var r = cmd.ExecuteReader()) while (r.Read()) names.Add(r.GetString(0));
             foreach (var t in names)
             {
@@ -116,7 +123,7 @@ namespace SqlServerStandIn
     }
 
     /// <summary>One client session: its current database, its SQLite connections and its transaction.</summary>
-    sealed class SqlSession : ISqlContext, IDisposable
+    sealed partial class SqlSession : ISqlContext, IDisposable
     {
         readonly Catalog cat;
         readonly bool verbose;
@@ -152,6 +159,7 @@ namespace SqlServerStandIn
         {
             var found = cat.Find(name);
             if (found == null) throw new SqlError(911, "Database '" + name + "' does not exist. Make sure that the name is entered correctly.");
+            if (cat.IsOffline(found)) throw new SqlError(942, "Database '" + found + "' cannot be opened because it is offline.", 14);
             string old = Db;
             Db = found;
             sink.Database(found, old);
@@ -216,7 +224,7 @@ namespace SqlServerStandIn
             public List<Node> Then, Else, Block;
         }
 
-        sealed class ReturnSignal : Exception { }
+        sealed class ReturnSignal : Exception { public object Value; }
 
         /// <summary>Runs a batch (statements separated by ';' or by the start of the next statement) with its parameters.</summary>
         public void Execute(string sql, Dictionary<string, object> parameters, ISink sink)
@@ -225,15 +233,23 @@ namespace SqlServerStandIn
             ps = parameters ?? new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
             if (verbose) Console.WriteLine("[" + Spid + "] " + Db + "> " + sql.Replace("\r", " ").Replace("\n", " ") + (ps.Count > 0 ? "  {" + string.Join(", ", ps.Select(p => p.Key + "=" + Values.ToText(p.Value))) + "}" : ""));
             var toks = Lexer.Lex(sql);
+            if (IsCreateProcedure(toks)) { CreateProcedure(sql, toks); sink.Done(0, 0, false); return; }
+            RunBody(toks);
+        }
+
+        /// <summary>Runs the statements of a batch or a procedure's body; the value of its RETURN, if any.</summary>
+        object RunBody(List<Tok> toks)
+        {
             int i = 0;
             var nodes = ParseList(toks, ref i, false);
             try { Run(nodes); }
-            catch (ReturnSignal) { }
+            catch (ReturnSignal r) { return r.Value; }
+            return null;
         }
 
         static readonly HashSet<string> AlwaysNew = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
         {
-            "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "DECLARE", "PRINT", "IF", "EXEC", "EXECUTE", "GO", "COMMIT", "ROLLBACK", "RAISERROR", "RETURN", "BEGIN", "SAVE",
+            "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "DECLARE", "PRINT", "IF", "EXEC", "EXECUTE", "GO", "COMMIT", "ROLLBACK", "RAISERROR", "RETURN", "BEGIN", "SAVE", "BACKUP", "RESTORE",
         };
         static readonly HashSet<string> Starts = new HashSet<string>(AlwaysNew, StringComparer.OrdinalIgnoreCase) { "INSERT", "UPDATE", "DELETE", "SELECT", "SET" };
 
@@ -303,6 +319,7 @@ namespace SqlServerStandIn
         {
             var prev = cur[cur.Count - 1];
             var first = cur[0];
+            if (first.Is("ALTER") && cur.Count > 1 && cur[1].Is("DATABASE") || first.Is("BACKUP") || first.Is("RESTORE")) return false;   // ... WITH ROLLBACK IMMEDIATE
             if (x.Is("BEGIN") || x.Is("COMMIT") || x.Is("ROLLBACK") || x.Is("SAVE")) return !(first.Is("BEGIN") || first.Is("COMMIT") || first.Is("ROLLBACK") || first.Is("SAVE")) || prev.IsName && !(prev.Is("TRAN") || prev.Is("TRANSACTION") || prev.Is("WORK") || prev.Is("BEGIN") || prev.Is("COMMIT") || prev.Is("ROLLBACK"));
             if (AlwaysNew.Contains(x.Text)) return true;
             bool ddl = first.Is("CREATE") || first.Is("ALTER");   // ON DELETE CASCADE, FOR INSERT, ON DELETE SET NULL
@@ -356,7 +373,7 @@ namespace SqlServerStandIn
                     sink.Done(0, 0, false);
                     return;
                 case "SET":
-                    if (t.Count > 1 && t[1].Kind == K.Var) throw new SqlError(137, "Must declare the scalar variable \"" + t[1].Text + "\".", 15);
+                    if (t.Count > 1 && t[1].Kind == K.Var) { SetVariable(t); return; }
                     sink.Done(0, 0, false);   // SET options are ignored
                     return;
                 case "BEGIN":
@@ -375,7 +392,7 @@ namespace SqlServerStandIn
                     sink.Done(0, 0, false);
                     return;
                 case "RETURN":
-                    throw new ReturnSignal();
+                    throw new ReturnSignal { Value = t.Count > 1 ? Scalar(t.Skip(1).ToList()) : null };
                 case "PRINT":
                     sink.Info(0, t.Count > 1 ? string.Concat(t.Skip(1).Select(x => x.Text)) : "");
                     sink.Done(0, 0, false);
@@ -389,14 +406,25 @@ namespace SqlServerStandIn
                     throw new SqlError(50000, msg, (byte)severity);
                 }
                 case "DECLARE":
-                    throw new SqlError(50000, "DECLARE is not supported by the SQL Server stand-in.");
+                    Declare(t);
+                    return;
+                case "BACKUP":
+                    BackupDatabase(t);
+                    return;
+                case "RESTORE":
+                    RestoreDatabase(t);
+                    return;
+                case "SELECT":
+                    if (t.Count > 2 && t[1].Kind == K.Var && t[2].IsSym("=")) { SelectIntoVariables(t); return; }
+                    break;
                 case "EXEC":
                 case "EXECUTE":
                     throw new SqlError(2812, "Could not find stored procedure '" + (t.Count > 1 ? t[1].Text : "") + "'.");
             }
             if (verb == "CREATE" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Create(t[2].Text); sink.Done(0, 0, false); return; }
             if (verb == "DROP" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Drop(t[t.Count - 1].Text); sink.Done(0, 0, false); return; }
-            if (verb == "CREATE" && t.Count > 1 && (t[1].Is("PROCEDURE") || t[1].Is("PROC") || t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
+            if (verb == "ALTER" && t.Count > 3 && t[1].Is("DATABASE")) { AlterDatabase(t); return; }
+            if (verb == "CREATE" && t.Count > 1 && (t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
                 throw new SqlError(50000, "CREATE " + t[1].Text.ToUpperInvariant() + " is not supported by the SQL Server stand-in.");
             if (verb == "CREATE" && t.Count > 3 && t[1].Is("VIEW")) { CreateView(t); return; }
             if (verb == "DROP" && t.Count > 2 && (t[1].Is("TABLE") || t[1].Is("VIEW") || t[1].Is("INDEX"))) { Drop(t); return; }
@@ -582,7 +610,7 @@ namespace SqlServerStandIn
         {
             var schema = cat.Schema(Db, conn);
             var objects = new List<object[]>();
-            using (var cmd = new SqliteCommand("SELECT rowid, name, type FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var cmd = new SqliteCommand("SELECT rowid, name, type FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'", conn))
             using (var r = cmd.ExecuteReader()) while (r.Read()) objects.Add(new object[] { r.GetInt64(0), r.GetString(1), r.GetString(2) == "table" ? "U" : "V" });
             foreach (var name in names)
             {
@@ -594,6 +622,11 @@ namespace SqlServerStandIn
                         cols = "name, database_id, dbid, state, compatibility_level";
                         var dbs = cat.Names();
                         for (int i = 0; i < dbs.Count; i++) rows.Add(new object[] { dbs[i], i + 1, i + 1, 0, 110 });
+                        break;
+                    case "sys_master_files":
+                        cols = "database_id, file_id, type, type_desc, data_space_id, name, physical_name, state, size";
+                        var all = cat.Names();
+                        for (int i = 0; i < all.Count; i++) rows.Add(new object[] { i + 1, 1, 0, "ROWS", 1, all[i], cat.PathOf(all[i]), 0, Pages(cat.PathOf(all[i])) });
                         break;
                     case "sys_objects":
                         cols = "name, object_id, id, type, xtype, type_desc, schema_id, uid, parent_obj, parent_object_id";
@@ -607,6 +640,11 @@ namespace SqlServerStandIn
                     case "information_schema_tables":
                         cols = "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE";
                         foreach (var o in objects) rows.Add(new object[] { Db, "dbo", o[1], (string)o[2] == "U" ? "BASE TABLE" : "VIEW" });
+                        break;
+                    case var f when f.StartsWith("sys_sysfiles", StringComparison.Ordinal):   // sys_sysfiles@db: a named database's
+                        cols = "fileid, groupid, size, maxsize, growth, status, name, filename";
+                        string of = f.Contains("@") ? cat.Find(f.Substring(f.IndexOf('@') + 1)) ?? Db : Db;
+                        rows.Add(new object[] { 1, 1, Pages(cat.PathOf(of)), -1, 0, 2, of, cat.PathOf(of) });
                         break;
                     default:   // sys_columns, information_schema_columns
                         bool info = name == "information_schema_columns";
@@ -641,6 +679,9 @@ namespace SqlServerStandIn
                     }
             }
         }
+
+        /// <summary>A file's size in 8 KB pages, as sys.master_files counts it.</summary>
+        static long Pages(string path) => File.Exists(path) ? (new FileInfo(path).Length + 8191) / 8192 : 0;
 
         // ---------------------------------------------------------------- ISqlContext
 
@@ -694,6 +735,7 @@ namespace SqlServerStandIn
                     case "instancename": return Program.Instances.FirstOrDefault();
                     case "collation": return "SQL_Latin1_General_CP1_CI_AS";
                     case "isintegratedsecurityonly": return 0;
+                    case "instancedefaultdatapath": case "instancedefaultlogpath": return cat.Dir + Path.DirectorySeparatorChar;
                     default: return null;
                 }
             }

@@ -426,6 +426,18 @@ namespace SqlServerStandIn
     }
 
     [SqliteFunction(Name = "concat", Arguments = -1, FuncType = FunctionType.Scalar)]
+    [SqliteFunction(Name = "datalength", Arguments = 1, FuncType = FunctionType.Scalar)]
+    sealed class FnDataLength : TsqlFn
+    {
+        protected override object Call(object[] a)
+        {
+            if (TsqlFunctions.Null(a)) return DBNull.Value;
+            if (a[0] is byte[] b) return (long)b.Length;
+            if (a[0] is string s) return (long)s.Length * 2;   // nvarchar: two bytes a character
+            return (long)Values.ToText(a[0]).Length;
+        }
+    }
+
     sealed class FnConcat : TsqlFn { protected override object Call(object[] a) { var sb = new System.Text.StringBuilder(); foreach (var x in a) sb.Append(Values.ToText(x)); return sb.ToString(); } }
 
     [SqliteFunction(Name = "isnumeric", Arguments = 1, FuncType = FunctionType.Scalar)]

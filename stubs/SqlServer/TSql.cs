@@ -268,6 +268,7 @@ namespace SqlServerStandIn
             { "sys.tables", "sys_tables" }, { "sys.views", "sys_views" },
             { "sys.columns", "sys_columns" }, { "syscolumns", "sys_columns" }, { "sys.syscolumns", "sys_columns" },
             { "information_schema.tables", "information_schema_tables" }, { "information_schema.columns", "information_schema_columns" },
+            { "sys.master_files", "sys_master_files" }, { "sys.sysfiles", "sys_sysfiles" }, { "sysfiles", "sys_sysfiles" },
         };
 
         /// <summary>Collapses db.schema.table.column names; maps the catalogue views to temporary tables.</summary>
@@ -291,7 +292,12 @@ namespace SqlServerStandIn
                 }
                 i = j - 1;
                 string db = null;
-                if (parts.Count == 4 || (parts.Count == 3 && (parts[1] == null || (!SchemaNames.Contains(parts[0].Text) && parts[1].Text.Equals("dbo", StringComparison.OrdinalIgnoreCase)))))
+                if (parts.Count == 3 && parts[1] != null && parts[1].Text.Equals("sys", StringComparison.OrdinalIgnoreCase) && !SchemaNames.Contains(parts[0].Text))
+                {
+                    db = parts[0].Text;   // master.sys.sysfiles: a catalogue view of a named database
+                    parts.RemoveAt(0);
+                }
+                else if (parts.Count == 4 || (parts.Count == 3 && (parts[1] == null || (!SchemaNames.Contains(parts[0].Text) && parts[1].Text.Equals("dbo", StringComparison.OrdinalIgnoreCase)))))
                 {
                     db = parts[0].Text;
                     parts.RemoveAt(0);
@@ -303,6 +309,7 @@ namespace SqlServerStandIn
                 else if (parts[0] != null && parts.Count <= 2 && SysMap.TryGetValue(parts[0].Text, out sys) && ctx.IsTable(parts[0].Text)) sys = null;   // sysobjects unless a table has that name
                 if (sys != null)
                 {
+                    if (sys == "sys_sysfiles" && db != null) sys += "@" + db;
                     result.SysTables.Add(sys);
                     o.Add(new Tok(K.Word, "temp")); o.Add(new Tok(K.Sym, ".")); o.Add(new Tok(K.Name, sys));
                     for (int p = 1; p < parts.Count; p++) { o.Add(new Tok(K.Sym, ".")); o.Add(parts[p]); }

@@ -398,7 +398,7 @@ namespace SqlServerStandIn
                 if (more) r.Pos++;
                 inProc = true;
                 if (verbose) Console.WriteLine("[" + sql.Spid + "] rpc " + proc);
-                try { Call(proc.ToLowerInvariant(), ps); }
+                try { Call(proc, ps); }
                 catch (SqlError e) { Fail(e); inProc = false; return; }
                 inProc = false;
                 Token(0xFE); o.Write((ushort)(more ? 0x0001 : 0)); o.Write((ushort)0x00E0); o.Write(0L);
@@ -409,7 +409,8 @@ namespace SqlServerStandIn
         {
             string Text(int i) => ps.Count > i && ps[i].Value is string s ? s : "";
             var outputs = new List<KeyValuePair<int, RpcParam>>();
-            switch (proc)
+            int status = 0;
+            switch (proc.ToLowerInvariant())
             {
                 case "sp_executesql":
                     if (ps.Count == 0) throw new SqlError(201, "Procedure or function 'sp_executesql' expects parameter '@statement', which was not supplied.");
@@ -436,9 +437,20 @@ namespace SqlServerStandIn
                     if (ps.Count > 0 && ps[0].Value is int u) prepared.Remove(u);
                     break;
                 default:
-                    throw new SqlError(2812, "Could not find stored procedure '" + proc + "'.");
+                {
+                    // a stored procedure of the database: its OUTPUT parameters answer the variables' last values
+                    status = sql.CallProcedure(proc, ps.Select(p => new KeyValuePair<string, object>(p.Name, p.Value)).ToList(), this, out var vars);
+                    for (int i = 0; i < ps.Count; i++)
+                    {
+                        if (!ps[i].Output) continue;
+                        string n = ps[i].Name.StartsWith("@") ? ps[i].Name : "@" + ps[i].Name;
+                        if (vars.TryGetValue(n, out var v)) ps[i].Value = v ?? DBNull.Value;
+                        outputs.Add(new KeyValuePair<int, RpcParam>(i, ps[i]));
+                    }
+                    break;
+                }
             }
-            Token(0x79); o.Write(0);
+            Token(0x79); o.Write(status);
             foreach (var kv in outputs)
             {
                 var w = WireType.Parse(kv.Value.Type);
