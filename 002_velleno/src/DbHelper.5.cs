@@ -19,7 +19,7 @@ namespace velleno
 			DbCommand cmd = db.GetSqlStringCommand(
 				"update Templets set ViewSetting = @ViewSetting where ID = @ID");
 			db.AddInParameter(cmd, "ViewSetting", DbType.String, "");
-			DbParameter xml = cmd.Parameters["ViewSetting"];
+			DbParameter xml = cmd.Parameters[db.BuildParameterName("ViewSetting")];
 			// The column is added after the update command is built but before any row is updated.
 			// The command text never references Validator, so this order is harmless.
 			if (Sys.IsAccess)
@@ -27,7 +27,7 @@ namespace velleno
 			else
 				TryExecute(db, "ALTER TABLE [Templets] ADD [Validator] nvarchar(2000)");
 			db.AddInParameter(cmd, "ID", DbType.Int32, 0);
-			DbParameter id = cmd.Parameters["ID"];
+			DbParameter id = cmd.Parameters[db.BuildParameterName("ID")];
 			// The LIKE '%gram%' filter only narrows the rows. The Replace calls below change just
 			// the exact Histogram and ParetoDiagram ChartType elements, and any other row matching
 			// "gram" is written back unchanged.

@@ -304,7 +304,8 @@ namespace SqlServerStandIn
                 var x = t[i];
                 if (d == 0 && x.IsSym(";")) { i++; break; }
                 if (d == 0 && cases == 0 && stmt.Count > 0 && (x.Is("END") || x.Is("ELSE"))) break;
-                if (d == 0 && cases == 0 && stmt.Count > 0 && x.Kind == K.Word && StartsNew(stmt, x, selectSeen)) break;
+                if (d == 0 && cases == 0 && stmt.Count > 0 && x.Kind == K.Word && StartsNew(stmt, x, selectSeen)
+                    && !(stmt[0].Is("ALTER") && (x.Is("DROP") || x.Is("ALTER")) && i + 1 < t.Count && (t[i + 1].Is("COLUMN") || t[i + 1].Is("CONSTRAINT")))) break;   // ALTER TABLE t DROP COLUMN c
                 if (x.IsSym("(")) d++;
                 else if (x.IsSym(")")) d--;
                 else if (x.Is("CASE")) cases++;
@@ -424,6 +425,7 @@ namespace SqlServerStandIn
             if (verb == "CREATE" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Create(t[2].Text); sink.Done(0, 0, false); return; }
             if (verb == "DROP" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Drop(t[t.Count - 1].Text); sink.Done(0, 0, false); return; }
             if (verb == "ALTER" && t.Count > 3 && t[1].Is("DATABASE")) { AlterDatabase(t); return; }
+            if (verb == "ALTER" && t.Count > 4 && t[1].Is("TABLE") && t.Any(x => x.Is("ADD")) && t.Any(x => x.Is("IDENTITY"))) { AddIdentityColumn(t); return; }
             if (verb == "CREATE" && t.Count > 1 && (t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
                 throw new SqlError(50000, "CREATE " + t[1].Text.ToUpperInvariant() + " is not supported by the SQL Server stand-in.");
             if (verb == "CREATE" && t.Count > 3 && t[1].Is("VIEW")) { CreateView(t); return; }
@@ -441,6 +443,44 @@ namespace SqlServerStandIn
             var name = t.Take(at).Last(x => x.IsName).Text;
             var head = new List<Tok> { new Tok(K.Word, "CREATE"), new Tok(K.Word, "VIEW"), new Tok(K.Name, name), new Tok(K.Word, "AS") };
             Ddl(Lexer.Render(head) + " " + select.Sql);
+        }
+
+        /// <summary>ALTER TABLE t ADD col int IDENTITY: SQLite adds no key column, so the table is made again with the
+        /// column as its row id (numbering the rows in their order) and its former primary key kept as UNIQUE.</summary>
+        void AddIdentityColumn(List<Tok> t)
+        {
+            int add = t.FindIndex(x => x.Is("ADD"));
+            string table = t.Take(add).Last(x => x.IsName).Text;
+            var conn = Conn(Db);
+            var schema = cat.Schema(Db, conn);
+            string name = schema.Keys.FirstOrDefault(k => k.Equals(table, StringComparison.OrdinalIgnoreCase));
+            if (name == null) throw new SqlError(4902, "Cannot find the object \"" + table + "\" because it does not exist or you do not have permissions.");
+            string column = t[add + 1].Text;
+            if (schema[name].ContainsKey(column)) throw new SqlError(2705, "Column names in each table must be unique. Column name '" + column + "' in table '" + name + "' is specified more than once.");
+            string sql, q = "\"" + name.Replace("\"", "\"\"") + "\"";
+            var indexes = new List<string>();
+            using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @n", conn)) { cmd.Parameters.Add(new SqliteParameter("@n", name)); sql = (string)cmd.ExecuteScalar(); }
+            using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'index' AND tbl_name = @n AND sql IS NOT NULL", conn))
+            {
+                cmd.Parameters.Add(new SqliteParameter("@n", name));
+                using (var r = cmd.ExecuteReader()) while (r.Read()) indexes.Add(r.GetString(0));
+            }
+            var toks = Lexer.Lex(sql);
+            int open = toks.FindIndex(x => x.IsSym("("));
+            var elements = Lexer.Args(toks, open, out _);
+            int cols = elements.FindIndex(e => e.Count > 0 && (e[0].Is("PRIMARY") || e[0].Is("UNIQUE") || e[0].Is("CONSTRAINT") || e[0].Is("FOREIGN") || e[0].Is("CHECK")));
+            if (cols < 0) cols = elements.Count;
+            var body = new List<string>();
+            foreach (var e in elements.Take(cols)) body.Add(Lexer.Render(e).Replace("PRIMARY KEY", "UNIQUE"));
+            body.Add("\"" + column.Replace("\"", "\"\"") + "\" INTEGER PRIMARY KEY AUTOINCREMENT");
+            foreach (var e in elements.Skip(cols)) body.Add(Lexer.Render(e).Replace("PRIMARY KEY", "UNIQUE"));
+            string names = string.Join(", ", schema[name].Keys.Select(k => "\"" + k.Replace("\"", "\"\"") + "\""));
+            Ddl("CREATE TABLE \"" + name.Replace("\"", "\"\"") + "__new\" (" + string.Join(", ", body) + ")");
+            Ddl("INSERT INTO \"" + name.Replace("\"", "\"\"") + "__new\" (" + names + ") SELECT " + names + " FROM " + q + " ORDER BY rowid");
+            Ddl("DROP TABLE " + q);
+            Ddl("ALTER TABLE \"" + name.Replace("\"", "\"\"") + "__new\" RENAME TO " + q);
+            foreach (var ix in indexes) Ddl(ix);
+            sink.Done(0, 0, false);
         }
 
         void Drop(List<Tok> t)
@@ -646,10 +686,14 @@ namespace SqlServerStandIn
                         string of = f.Contains("@") ? cat.Find(f.Substring(f.IndexOf('@') + 1)) ?? Db : Db;
                         rows.Add(new object[] { 1, 1, Pages(cat.PathOf(of)), -1, 0, 2, of, cat.PathOf(of) });
                         break;
+                    case "sys_types":
+                        cols = "name, xtype, xusertype, system_type_id, user_type_id, length";
+                        foreach (var ty in TypeIds) rows.Add(new object[] { ty.Key, ty.Value, ty.Value, ty.Value, ty.Value, FixedLength(ty.Key) });
+                        break;
                     default:   // sys_columns, information_schema_columns
                         bool info = name == "information_schema_columns";
                         cols = info ? "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE"
-                                    : "object_id, id, name, column_id, colid, max_length, is_nullable";
+                                    : "object_id, id, name, column_id, colid, max_length, is_nullable, length, xtype, xusertype, prec";
                         foreach (var o in objects)
                         {
                             if (!schema.TryGetValue((string)o[1], out var tc)) continue;
@@ -663,7 +707,13 @@ namespace SqlServerStandIn
                                 string args = paren < 0 ? null : type.Substring(paren + 1).TrimEnd(')');
                                 object len = args != null && !baseType.StartsWith("dec") && !baseType.StartsWith("num") ? (object)(args == "max" ? -1 : int.Parse(args.Split(',')[0], CultureInfo.InvariantCulture)) : DBNull.Value;
                                 if (info) rows.Add(new object[] { Db, "dbo", o[1], c.Key, pos, "YES", baseType, len, baseType.StartsWith("dec") || baseType.StartsWith("num") ? (object)int.Parse(args?.Split(',')[0] ?? "18", CultureInfo.InvariantCulture) : DBNull.Value, DBNull.Value });
-                                else rows.Add(new object[] { o[0], o[0], c.Key, pos, pos, len, 1 });
+                                else
+                                {
+                                    TypeIds.TryGetValue(baseType, out int xtype);
+                                    int prec = baseType.StartsWith("dec") || baseType.StartsWith("num") ? int.Parse(args?.Split(',')[0] ?? "18", CultureInfo.InvariantCulture) : len is int n ? n : FixedLength(baseType);
+                                    int bytes = len is int l ? (l < 0 ? -1 : baseType.StartsWith("n") ? 2 * l : l) : FixedLength(baseType);
+                                    rows.Add(new object[] { o[0], o[0], c.Key, pos, pos, bytes, 1, bytes, xtype, xtype, prec });
+                                }
                             }
                         }
                         break;
@@ -677,6 +727,30 @@ namespace SqlServerStandIn
                         for (int k = 0; k < count; k++) cmd.Parameters.Add(new SqliteParameter("@p" + k, row[k]));
                         cmd.ExecuteNonQuery();
                     }
+            }
+        }
+
+        /// <summary>The system type ids (systypes.xtype) of the SQL Server types.</summary>
+        static readonly Dictionary<string, int> TypeIds = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase)
+        {
+            { "image", 34 }, { "text", 35 }, { "uniqueidentifier", 36 }, { "date", 40 }, { "datetime2", 42 }, { "tinyint", 48 }, { "smallint", 52 },
+            { "int", 56 }, { "smalldatetime", 58 }, { "real", 59 }, { "money", 60 }, { "datetime", 61 }, { "float", 62 }, { "ntext", 99 },
+            { "bit", 104 }, { "decimal", 106 }, { "numeric", 108 }, { "bigint", 127 }, { "varbinary", 165 }, { "varchar", 167 },
+            { "binary", 173 }, { "char", 175 }, { "nvarchar", 231 }, { "nchar", 239 },
+        };
+
+        /// <summary>The bytes a value of a fixed-size type takes (16 for the pointer of text and image).</summary>
+        static int FixedLength(string type)
+        {
+            switch (type.ToLowerInvariant())
+            {
+                case "tinyint": case "bit": return 1;
+                case "smallint": return 2;
+                case "int": case "real": case "smalldatetime": case "date": return 4;
+                case "bigint": case "float": case "money": case "datetime": case "datetime2": return 8;
+                case "decimal": case "numeric": return 17;
+                case "uniqueidentifier": case "image": case "text": case "ntext": return 16;
+                default: return 0;
             }
         }
 
