@@ -223,22 +223,24 @@ namespace velleno
                 connectionStrings.ConnectionStrings["SqlProviderDB"].ConnectionString = csb.ToString();
             }
 
-            // A section taken from config is written back whole, and Mono writes it without its providers' settings: a
-            // section is taken only when its default provider changes (the running site's one tells)
             string rp = defDb == "AccessDB" ? "AccessRoleProvider" : "AspNetSqlRoleProvider";
             string pp = defDb == "AccessDB" ? "AccessProfileProvider" : "AspNetSqlProfileProvider";
             string mp = defDb == "AccessDB" ? "AccessMembershipProvider" : "AspNetSqlMembershipProvider";
-            if (((RoleManagerSection)WebConfigurationManager.GetSection("system.web/roleManager")).DefaultProvider != rp)
-                ((RoleManagerSection)config.GetSection("system.web/roleManager")).DefaultProvider = rp;
-            if (((ProfileSection)WebConfigurationManager.GetSection("system.web/profile")).DefaultProvider != pp)
-                ((ProfileSection)config.GetSection("system.web/profile")).DefaultProvider = pp;
-            if (((MembershipSection)WebConfigurationManager.GetSection("system.web/membership")).DefaultProvider != mp)
-                ((MembershipSection)config.GetSection("system.web/membership")).DefaultProvider = mp;
 
             config.AppSettings.Settings["Setup"].Value = "True";
             ConfigurationManager.AppSettings.Set("Setup", "True");
 
             config.Save();
+
+            // A section taken from config is written back whole, and Mono writes it without its providers' settings: the
+            // default providers are set in the saved file itself
+            System.Xml.XmlDocument xml = new System.Xml.XmlDocument();
+            xml.PreserveWhitespace = true;
+            xml.Load(config.FilePath);
+            ((System.Xml.XmlElement)xml.SelectSingleNode("/configuration/system.web/roleManager")).SetAttribute("defaultProvider", rp);
+            ((System.Xml.XmlElement)xml.SelectSingleNode("/configuration/system.web/profile")).SetAttribute("defaultProvider", pp);
+            ((System.Xml.XmlElement)xml.SelectSingleNode("/configuration/system.web/membership")).SetAttribute("defaultProvider", mp);
+            xml.Save(config.FilePath);
 
             FormsAuthentication.SignOut();
             HttpRuntime.UnloadAppDomain();
