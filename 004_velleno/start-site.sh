@@ -72,7 +72,9 @@ if [ -f "$SMSGATEWAY" ] && ! listening 8701; then
 fi
 
 cd "$SITE"
-MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:$FASTCGI_PORT \
+# MONO_ASPNET_INHIBIT_SETTINGSMAP: Mono's settings.map would put its SQLite providers in place of Web.config's SQL Server
+# membership and role providers (AspNetSql*), which the site's SQL Server mode (setup.aspx) uses
+MONO_IOMAP=all MONO_ASPNET_INHIBIT_SETTINGSMAP=1 nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:$FASTCGI_PORT \
     --logfile="$RUN/fastcgi.log" --loglevels=Standard > "$RUN/fastcgi.out" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 cd "$ROOT"
