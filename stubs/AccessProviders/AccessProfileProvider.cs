@@ -67,8 +67,14 @@ namespace AccessProviders
                         AccessDb.Execute(conn, "UPDATE aspnet_Users SET LastActivityDate = ? WHERE UserId = ?", AccessDb.Now, r[3]);
                     }
                 }
-            // A value never stored and without a default is a new object of its class, as ASP.NET gives a property
-            // whose default is empty (a string is empty).
+            NewObjects(values, stored);
+            return values;
+        }
+
+        /// <summary>A value never stored and without a default is a new object of its class, as ASP.NET gives a property
+        /// whose default is empty (a string is empty).</summary>
+        internal static void NewObjects(SettingsPropertyValueCollection values, HashSet<string> stored)
+        {
             foreach (SettingsPropertyValue v in values)
             {
                 Type type = v.Property.PropertyType;
@@ -78,7 +84,6 @@ namespace AccessProviders
                 else continue;
                 v.IsDirty = false;
             }
-            return values;
         }
 
         static void Parse(string names, string text, byte[] binary, SettingsPropertyValueCollection values, HashSet<string> stored)

@@ -13,6 +13,8 @@ namespace SqlServerStandIn
     {
         public string Name;
         public string Type;   // the SQL Server type: int, nvarchar(50), decimal(18,2), datetime...
+        public string BaseTable, BaseColumn;   // where the column comes from (browse mode: SET NO_BROWSETABLE ON)
+        public bool IsKey, NotNull;
     }
 
     sealed class ResultSet
@@ -131,6 +133,7 @@ namespace SqlServerStandIn
         public string Db;
         public string LoginDb;
         public string User = "dbo";
+        public bool BrowseInfo;   // SET NO_BROWSETABLE ON: results say their columns' tables and keys
         public string App = "";
         readonly Dictionary<string, SqliteConnection> conns = new Dictionary<string, SqliteConnection>(StringComparer.OrdinalIgnoreCase);
         readonly Dictionary<SqliteConnection, HashSet<string>> attached = new Dictionary<SqliteConnection, HashSet<string>>();
@@ -375,6 +378,7 @@ namespace SqlServerStandIn
                     return;
                 case "SET":
                     if (t.Count > 1 && t[1].Kind == K.Var) { SetVariable(t); return; }
+                    if (t.Count > 2 && t[1].Is("NO_BROWSETABLE")) BrowseInfo = t[2].Is("ON");
                     sink.Done(0, 0, false);   // SET options are ignored
                     return;
                 case "BEGIN":
@@ -445,41 +449,23 @@ namespace SqlServerStandIn
             Ddl(Lexer.Render(head) + " " + select.Sql);
         }
 
-        /// <summary>ALTER TABLE t ADD col int IDENTITY: SQLite adds no key column, so the table is made again with the
-        /// column as its row id (numbering the rows in their order) and its former primary key kept as UNIQUE.</summary>
+        /// <summary>ALTER TABLE t ADD col int IDENTITY: SQLite adds no row-id column to a table that has its key, so the
+        /// column numbers the rows in their order and a trigger numbers each new row (the table keeps its primary key).</summary>
         void AddIdentityColumn(List<Tok> t)
         {
             int add = t.FindIndex(x => x.Is("ADD"));
             string table = t.Take(add).Last(x => x.IsName).Text;
-            var conn = Conn(Db);
-            var schema = cat.Schema(Db, conn);
+            var schema = cat.Schema(Db, Conn(Db));
             string name = schema.Keys.FirstOrDefault(k => k.Equals(table, StringComparison.OrdinalIgnoreCase));
             if (name == null) throw new SqlError(4902, "Cannot find the object \"" + table + "\" because it does not exist or you do not have permissions.");
             string column = t[add + 1].Text;
             if (schema[name].ContainsKey(column)) throw new SqlError(2705, "Column names in each table must be unique. Column name '" + column + "' in table '" + name + "' is specified more than once.");
-            string sql, q = "\"" + name.Replace("\"", "\"\"") + "\"";
-            var indexes = new List<string>();
-            using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @n", conn)) { cmd.Parameters.Add(new SqliteParameter("@n", name)); sql = (string)cmd.ExecuteScalar(); }
-            using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'index' AND tbl_name = @n AND sql IS NOT NULL", conn))
-            {
-                cmd.Parameters.Add(new SqliteParameter("@n", name));
-                using (var r = cmd.ExecuteReader()) while (r.Read()) indexes.Add(r.GetString(0));
-            }
-            var toks = Lexer.Lex(sql);
-            int open = toks.FindIndex(x => x.IsSym("("));
-            var elements = Lexer.Args(toks, open, out _);
-            int cols = elements.FindIndex(e => e.Count > 0 && (e[0].Is("PRIMARY") || e[0].Is("UNIQUE") || e[0].Is("CONSTRAINT") || e[0].Is("FOREIGN") || e[0].Is("CHECK")));
-            if (cols < 0) cols = elements.Count;
-            var body = new List<string>();
-            foreach (var e in elements.Take(cols)) body.Add(Lexer.Render(e).Replace("PRIMARY KEY", "UNIQUE"));
-            body.Add("\"" + column.Replace("\"", "\"\"") + "\" INTEGER PRIMARY KEY AUTOINCREMENT");
-            foreach (var e in elements.Skip(cols)) body.Add(Lexer.Render(e).Replace("PRIMARY KEY", "UNIQUE"));
-            string names = string.Join(", ", schema[name].Keys.Select(k => "\"" + k.Replace("\"", "\"\"") + "\""));
-            Ddl("CREATE TABLE \"" + name.Replace("\"", "\"\"") + "__new\" (" + string.Join(", ", body) + ")");
-            Ddl("INSERT INTO \"" + name.Replace("\"", "\"\"") + "__new\" (" + names + ") SELECT " + names + " FROM " + q + " ORDER BY rowid");
-            Ddl("DROP TABLE " + q);
-            Ddl("ALTER TABLE \"" + name.Replace("\"", "\"\"") + "__new\" RENAME TO " + q);
-            foreach (var ix in indexes) Ddl(ix);
+            string q = "\"" + name.Replace("\"", "\"\"") + "\"", c = "\"" + column.Replace("\"", "\"\"") + "\"";
+            Ddl("ALTER TABLE " + q + " ADD COLUMN " + c + " \"mssql:int\"");
+            Ddl("UPDATE " + q + " SET " + c + " = (SELECT count(*) FROM " + q + " x WHERE x.rowid <= " + q + ".rowid)");
+            Ddl("CREATE UNIQUE INDEX \"" + (name + "_" + column).Replace("\"", "\"\"") + "\" ON " + q + " (" + c + ")");
+            Ddl("CREATE TRIGGER \"" + (name + "_" + column + "_identity").Replace("\"", "\"\"") + "\" AFTER INSERT ON " + q + " WHEN NEW." + c + " IS NULL BEGIN UPDATE " + q
+                + " SET " + c + " = (SELECT ifnull(max(" + c + "), 0) + 1 FROM " + q + ") WHERE rowid = NEW.rowid; END");
             sink.Done(0, 0, false);
         }
 
@@ -582,6 +568,22 @@ namespace SqlServerStandIn
                 if (type == null && tr != null) tr.Hints.TryGetValue(name, out type);
                 rs.Columns.Add(new Column { Name = name.StartsWith(Translator.NoName, StringComparison.Ordinal) ? "" : name, Type = type });
             }
+            if (BrowseInfo && tr != null && SingleTable(tr.Sql) is string table)
+            {
+                // the key information a client asks for with CommandBehavior.KeyInfo (DataAdapter's AddWithKey): the
+                // columns of a query of one table, and its primary key
+                var keys = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                var cols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                using (var cmd = new SqliteCommand("PRAGMA table_info(\"" + table.Replace("\"", "\"\"") + "\")", Conn(Db)))
+                using (var pr = cmd.ExecuteReader())
+                    while (pr.Read())
+                    {
+                        cols.Add(pr.GetString(1));
+                        if (Convert.ToInt64(pr.GetValue(5)) > 0 || Convert.ToInt64(pr.GetValue(3)) > 0) keys.Add(pr.GetString(1) + (Convert.ToInt64(pr.GetValue(5)) > 0 ? "" : "\n"));
+                    }
+                foreach (var c in rs.Columns)
+                    if (cols.Contains(c.Name)) { c.BaseTable = table; c.BaseColumn = c.Name; c.IsKey = keys.Contains(c.Name); c.NotNull = c.IsKey || keys.Contains(c.Name + "\n"); }
+            }
             try
             {
                 while (r.Read())
@@ -601,6 +603,24 @@ namespace SqlServerStandIn
                 foreach (var row in rs.Rows) row[i] = Wire.Coerce(col.Type, row[i]);
             }
             return rs;
+        }
+
+        /// <summary>The table a query reads when it reads one table alone (FROM t [alias] without joins), else null.</summary>
+        string SingleTable(string sql)
+        {
+            var t = Lexer.Lex(sql);
+            if (t.Count == 0 || !t[0].Is("SELECT")) return null;
+            int depth = 0, from = -1;
+            for (int i = 0; i < t.Count; i++)
+            {
+                if (t[i].IsSym("(")) depth++;
+                else if (t[i].IsSym(")")) depth--;
+                else if (depth == 0 && t[i].Is("FROM")) { if (from >= 0) return null; from = i; }
+                else if (depth == 0 && from >= 0 && (t[i].Is("JOIN") || t[i].IsSym(",") || t[i].Is("UNION"))) return null;
+            }
+            if (from < 0 || from + 1 >= t.Count || !t[from + 1].IsName || from + 2 < t.Count && t[from + 2].IsSym(".")) return null;
+            string name = t[from + 1].Text;
+            return cat.Schema(Db, Conn(Db)).Keys.FirstOrDefault(k => k.Equals(name, StringComparison.OrdinalIgnoreCase));
         }
 
         static string Infer(IEnumerable<object> values)

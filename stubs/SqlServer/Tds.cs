@@ -185,6 +185,7 @@ namespace SqlServerStandIn
         public void Result(ResultSet rs)
         {
             var types = new List<WireType>();
+            var fixedTypes = new List<byte>();
             Token(0x81);
             o.Write((ushort)rs.Columns.Count);
             for (int i = 0; i < rs.Columns.Count; i++)
@@ -196,14 +197,42 @@ namespace SqlServerStandIn
                     if (longest > 8000) w.Length = -1; else if (longest > w.Length) w.Length = Math.Max(longest, 2);
                 }
                 types.Add(w);
-                o.Write(0); o.Write((ushort)0x0001);
-                Wire.TypeInfo(o, w);
+                // a NOT NULL column: the client reads the fixed-length form of a number, bit or date (INT4 for INTN ...)
+                byte fixedType = !rs.Columns[i].NotNull || rs.Rows.Any(r => r[i] == null || r[i] is DBNull) ? (byte)0 : Wire.FixedType(w);
+                bool notNull = rs.Columns[i].NotNull && (fixedType != 0 || !Wire.HasFixedType(w));
+                fixedTypes.Add(fixedType);
+                o.Write(0); o.Write((ushort)((notNull ? 0x0000 : 0x0001) | (rs.Columns[i].BaseTable != null ? 0x0008 : 0)));   // updatable: unknown
+                if (fixedType != 0) o.Write(fixedType); else Wire.TypeInfo(o, w);
                 BVarChar(rs.Columns[i].Name);
+            }
+            var tables = rs.Columns.Where(c => c.BaseTable != null).Select(c => c.BaseTable).Distinct(StringComparer.OrdinalIgnoreCase).ToList();
+            if (tables.Count > 0)
+            {
+                // TABNAME and COLINFO: each column's table, its name there, and whether it is part of the key
+                Sized(0xA4, w => { foreach (var tn in tables) { w.Write((byte)1); w.Write((ushort)tn.Length); w.Write(Encoding.Unicode.GetBytes(tn)); } });
+                Sized(0xA5, w =>
+                {
+                    for (int i = 0; i < rs.Columns.Count; i++)
+                    {
+                        var c = rs.Columns[i];
+                        w.Write((byte)(i + 1));
+                        w.Write((byte)(c.BaseTable == null ? 0 : tables.FindIndex(x => x.Equals(c.BaseTable, StringComparison.OrdinalIgnoreCase)) + 1));
+                        bool renamed = c.BaseTable != null && c.BaseColumn != null && c.BaseColumn != c.Name;
+                        w.Write((byte)((c.BaseTable == null ? 0x04 : 0) | (c.IsKey ? 0x08 : 0) | (renamed ? 0x20 : 0)));
+                        if (renamed) B(w, c.BaseColumn);
+                    }
+                });
             }
             foreach (var row in rs.Rows)
             {
                 Token(0xD1);
-                for (int i = 0; i < row.Length; i++) Wire.Value(o, types[i], row[i]);
+                for (int i = 0; i < row.Length; i++)
+                {
+                    if (fixedTypes[i] == 0) { Wire.Value(o, types[i], row[i]); continue; }
+                    var ms = new MemoryStream();
+                    Wire.Value(new BinaryWriter(ms), types[i], row[i]);
+                    o.Write(ms.ToArray(), 1, (int)ms.Length - 1);   // without the length byte
+                }
             }
         }
 

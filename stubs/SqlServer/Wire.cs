@@ -78,6 +78,23 @@ namespace SqlServerStandIn
             }
         }
 
+        /// <summary>Whether the type has a fixed-length form (INT4 ...) that a NOT NULL column is sent in.</summary>
+        public static bool HasFixedType(WireType w) => w.Kind == WK.Int || w.Kind == WK.Bit || w.Kind == WK.Float || w.Kind == WK.Money || w.Kind == WK.DateTime;
+
+        /// <summary>The fixed-length type token of a number, bit, money or date type; 0 for the others.</summary>
+        public static byte FixedType(WireType w)
+        {
+            switch (w.Kind)
+            {
+                case WK.Int: return w.Length == 1 ? (byte)0x30 : w.Length == 2 ? (byte)0x34 : w.Length == 4 ? (byte)0x38 : (byte)0x7F;
+                case WK.Bit: return 0x32;
+                case WK.Float: return w.Length == 4 ? (byte)0x3B : (byte)0x3E;
+                case WK.Money: return 0x3C;
+                case WK.DateTime: return 0x3D;
+                default: return 0;
+            }
+        }
+
         public static void TypeInfo(BinaryWriter o, WireType w)
         {
             switch (w.Kind)
