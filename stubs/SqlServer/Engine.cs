@@ -421,6 +421,7 @@ namespace SqlServerStandIn
                     return;
                 case "SELECT":
                     if (t.Count > 2 && t[1].Kind == K.Var && t[2].IsSym("=")) { SelectIntoVariables(t); return; }
+                    if (t.FindIndex(x => x.Is("INTO")) is int into && into > 0 && into + 1 < t.Count && t.Skip(into + 2).Any(x => x.Is("FROM"))) { SelectIntoTable(t, into); return; }
                     break;
                 case "EXEC":
                 case "EXECUTE":
@@ -467,6 +468,36 @@ namespace SqlServerStandIn
             Ddl("CREATE TRIGGER \"" + (name + "_" + column + "_identity").Replace("\"", "\"\"") + "\" AFTER INSERT ON " + q + " WHEN NEW." + c + " IS NULL BEGIN UPDATE " + q
                 + " SET " + c + " = (SELECT ifnull(max(" + c + "), 0) + 1 FROM " + q + ") WHERE rowid = NEW.rowid; END");
             sink.Done(0, 0, false);
+        }
+
+        /// <summary>SELECT ... INTO t FROM ...: a new table of the selected columns and rows. SELECT * from one table makes
+        /// the new table as that one is (its column types and identity), else the columns take the types SQLite gives.</summary>
+        void SelectIntoTable(List<Tok> t, int into)
+        {
+            string target = t[into + 1].Text;
+            if (IsTable(target)) throw new SqlError(2714, "There is already an object named '" + target + "' in the database.");
+            var select = t.Take(into).Concat(t.Skip(into + 2)).ToList();
+            var tr = Translator.Translate(select, this);
+            string q = "\"" + target.Replace("\"", "\"\"") + "\"";
+            string source = select.Count > 3 && select[1].IsSym("*") && select[2].Is("FROM") ? SingleTable(tr.Sql) : null;
+            string sql = null;
+            if (source != null)
+                using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @n", Conn(Db)))
+                {
+                    cmd.Parameters.Add(new SqliteParameter("@n", source));
+                    sql = cmd.ExecuteScalar() as string;
+                }
+            if (sql != null)
+            {
+                var toks = Lexer.Lex(sql);
+                int open = toks.FindIndex(x => x.IsSym("("));
+                Ddl("CREATE TABLE " + q + " " + Lexer.Render(toks.Skip(open).ToList()));
+                tr.Sql = "INSERT INTO " + q + " " + tr.Sql;
+            }
+            else tr.Sql = "CREATE TABLE " + q + " AS " + tr.Sql;
+            tr.Verb = "INSERT";
+            cat.Changed(Db);
+            Run(tr);
         }
 
         void Drop(List<Tok> t)
@@ -705,6 +736,23 @@ namespace SqlServerStandIn
                         cols = "fileid, groupid, size, maxsize, growth, status, name, filename";
                         string of = f.Contains("@") ? cat.Find(f.Substring(f.IndexOf('@') + 1)) ?? Db : Db;
                         rows.Add(new object[] { 1, 1, Pages(cat.PathOf(of)), -1, 0, 2, of, cat.PathOf(of) });
+                        break;
+                    case "sys_sysindexes":   // the heap entry of each table (indid 0, status 0) with its row count, then its indexes
+                        cols = "id, indid, status, name, rowcnt";
+                        foreach (var ob in objects.Where(x => (string)x[2] == "U"))
+                        {
+                            string tq = "\"" + ((string)ob[1]).Replace("\"", "\"\"") + "\"";
+                            using (var cmd = new SqliteCommand("SELECT count(*) FROM " + tq, conn)) rows.Add(new object[] { ob[0], 0, 0, ob[1], cmd.ExecuteScalar() });
+                            int indid = 1;
+                            var ixs = new List<string>();
+                            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type = 'index' AND tbl_name = @t AND name NOT LIKE 'sqlite_%'", conn))
+                            {
+                                cmd.Parameters.Add(new SqliteParameter("@t", ob[1]));
+                                using (var r = cmd.ExecuteReader()) while (r.Read()) ixs.Add(r.GetString(0));
+                            }
+                            foreach (var ix in ixs)   // CREATE INDEX i ON t is kept as t_i
+                                rows.Add(new object[] { ob[0], ++indid, 2, ix.StartsWith(ob[1] + "_", StringComparison.OrdinalIgnoreCase) ? ix.Substring(((string)ob[1]).Length + 1) : ix, 0 });
+                        }
                         break;
                     case "sys_types":
                         cols = "name, xtype, xusertype, system_type_id, user_type_id, length";

@@ -268,7 +268,7 @@ namespace SqlServerStandIn
             { "sys.tables", "sys_tables" }, { "sys.views", "sys_views" },
             { "sys.columns", "sys_columns" }, { "syscolumns", "sys_columns" }, { "sys.syscolumns", "sys_columns" },
             { "information_schema.tables", "information_schema_tables" }, { "information_schema.columns", "information_schema_columns" },
-            { "sys.types", "sys_types" }, { "systypes", "sys_types" }, { "sys.systypes", "sys_types" }, { "sys.master_files", "sys_master_files" }, { "sys.sysfiles", "sys_sysfiles" }, { "sysfiles", "sys_sysfiles" },
+            { "sys.types", "sys_types" }, { "sysindexes", "sys_sysindexes" }, { "sys.sysindexes", "sys_sysindexes" }, { "systypes", "sys_types" }, { "sys.systypes", "sys_types" }, { "sys.master_files", "sys_master_files" }, { "sys.sysfiles", "sys_sysfiles" }, { "sysfiles", "sys_sysfiles" },
         };
 
         /// <summary>Collapses db.schema.table.column names; maps the catalogue views to temporary tables.</summary>
@@ -434,6 +434,14 @@ namespace SqlServerStandIn
                             o.AddRange(Lexer.Lex("(SELECT rowid FROM sqlite_master WHERE type IN ('table','view') AND name = "));
                             o.Add(new Tok(K.Str, name));
                             o.AddRange(Lexer.Lex("COLLATE NOCASE)"));
+                            i = close;
+                            continue;
+                        }
+                        if (a.Count == 1)
+                        {
+                            o.AddRange(Lexer.Lex("(SELECT rowid FROM sqlite_master WHERE type IN ('table','view') AND name = ("));
+                            o.AddRange(Functions(a[0]));
+                            o.AddRange(Lexer.Lex(") COLLATE NOCASE)"));
                             i = close;
                             continue;
                         }
