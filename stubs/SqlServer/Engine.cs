@@ -13,6 +13,8 @@ namespace SqlServerStandIn
     {
         public string Name;
         public string Type;   // the SQL Server type: int, nvarchar(50), decimal(18,2), datetime...
+        public string BaseTable, BaseColumn;   // where the column comes from (browse mode: SET NO_BROWSETABLE ON)
+        public bool IsKey, NotNull;
     }
 
     sealed class ResultSet
@@ -77,6 +79,13 @@ namespace SqlServerStandIn
 
         public void Changed(string db) { lock (gate) schemas.Remove(db); }
 
+        readonly HashSet<string> offline = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>ALTER DATABASE ... SET OFFLINE / ONLINE (a restore brings a database online).</summary>
+        public void SetOnline(string db, bool online) { lock (gate) { if (online) offline.Remove(db); else offline.Add(db); } }
+
+        public bool IsOffline(string db) { lock (gate) return offline.Contains(db); }
+
         /// <summary>table -> column -> SQL Server type, read from the file and kept until a DDL statement runs.</summary>
         public Dictionary<string, Dictionary<string, string>> Schema(string db, SqliteConnection conn)
         {
@@ -86,7 +95,7 @@ namespace SqlServerStandIn
             }
             var tables = new Dictionary<string, Dictionary<string, string>>(StringComparer.OrdinalIgnoreCase);
             var names = new List<string>();
-            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'", conn))
             using (var r = cmd.ExecuteReader()) while (r.Read()) names.Add(r.GetString(0));
             foreach (var t in names)
             {
@@ -116,7 +125,7 @@ namespace SqlServerStandIn
     }
 
     /// <summary>One client session: its current database, its SQLite connections and its transaction.</summary>
-    sealed class SqlSession : ISqlContext, IDisposable
+    sealed partial class SqlSession : ISqlContext, IDisposable
     {
         readonly Catalog cat;
         readonly bool verbose;
@@ -124,6 +133,7 @@ namespace SqlServerStandIn
         public string Db;
         public string LoginDb;
         public string User = "dbo";
+        public bool BrowseInfo;   // SET NO_BROWSETABLE ON: results say their columns' tables and keys
         public string App = "";
         readonly Dictionary<string, SqliteConnection> conns = new Dictionary<string, SqliteConnection>(StringComparer.OrdinalIgnoreCase);
         readonly Dictionary<SqliteConnection, HashSet<string>> attached = new Dictionary<SqliteConnection, HashSet<string>>();
@@ -152,6 +162,7 @@ namespace SqlServerStandIn
         {
             var found = cat.Find(name);
             if (found == null) throw new SqlError(911, "Database '" + name + "' does not exist. Make sure that the name is entered correctly.");
+            if (cat.IsOffline(found)) throw new SqlError(942, "Database '" + found + "' cannot be opened because it is offline.", 14);
             string old = Db;
             Db = found;
             sink.Database(found, old);
@@ -216,7 +227,7 @@ namespace SqlServerStandIn
             public List<Node> Then, Else, Block;
         }
 
-        sealed class ReturnSignal : Exception { }
+        sealed class ReturnSignal : Exception { public object Value; }
 
         /// <summary>Runs a batch (statements separated by ';' or by the start of the next statement) with its parameters.</summary>
         public void Execute(string sql, Dictionary<string, object> parameters, ISink sink)
@@ -225,15 +236,23 @@ namespace SqlServerStandIn
             ps = parameters ?? new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
             if (verbose) Console.WriteLine("[" + Spid + "] " + Db + "> " + sql.Replace("\r", " ").Replace("\n", " ") + (ps.Count > 0 ? "  {" + string.Join(", ", ps.Select(p => p.Key + "=" + Values.ToText(p.Value))) + "}" : ""));
             var toks = Lexer.Lex(sql);
+            if (IsCreateProcedure(toks)) { CreateProcedure(sql, toks); sink.Done(0, 0, false); return; }
+            RunBody(toks);
+        }
+
+        /// <summary>Runs the statements of a batch or a procedure's body; the value of its RETURN, if any.</summary>
+        object RunBody(List<Tok> toks)
+        {
             int i = 0;
             var nodes = ParseList(toks, ref i, false);
             try { Run(nodes); }
-            catch (ReturnSignal) { }
+            catch (ReturnSignal r) { return r.Value; }
+            return null;
         }
 
         static readonly HashSet<string> AlwaysNew = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
         {
-            "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "DECLARE", "PRINT", "IF", "EXEC", "EXECUTE", "GO", "COMMIT", "ROLLBACK", "RAISERROR", "RETURN", "BEGIN", "SAVE",
+            "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "DECLARE", "PRINT", "IF", "EXEC", "EXECUTE", "GO", "COMMIT", "ROLLBACK", "RAISERROR", "RETURN", "BEGIN", "SAVE", "BACKUP", "RESTORE",
         };
         static readonly HashSet<string> Starts = new HashSet<string>(AlwaysNew, StringComparer.OrdinalIgnoreCase) { "INSERT", "UPDATE", "DELETE", "SELECT", "SET" };
 
@@ -288,7 +307,8 @@ namespace SqlServerStandIn
                 var x = t[i];
                 if (d == 0 && x.IsSym(";")) { i++; break; }
                 if (d == 0 && cases == 0 && stmt.Count > 0 && (x.Is("END") || x.Is("ELSE"))) break;
-                if (d == 0 && cases == 0 && stmt.Count > 0 && x.Kind == K.Word && StartsNew(stmt, x, selectSeen)) break;
+                if (d == 0 && cases == 0 && stmt.Count > 0 && x.Kind == K.Word && StartsNew(stmt, x, selectSeen)
+                    && !(stmt[0].Is("ALTER") && (x.Is("DROP") || x.Is("ALTER")) && i + 1 < t.Count && (t[i + 1].Is("COLUMN") || t[i + 1].Is("CONSTRAINT")))) break;   // ALTER TABLE t DROP COLUMN c
                 if (x.IsSym("(")) d++;
                 else if (x.IsSym(")")) d--;
                 else if (x.Is("CASE")) cases++;
@@ -303,6 +323,7 @@ namespace SqlServerStandIn
         {
             var prev = cur[cur.Count - 1];
             var first = cur[0];
+            if (first.Is("ALTER") && cur.Count > 1 && cur[1].Is("DATABASE") || first.Is("BACKUP") || first.Is("RESTORE")) return false;   // ... WITH ROLLBACK IMMEDIATE
             if (x.Is("BEGIN") || x.Is("COMMIT") || x.Is("ROLLBACK") || x.Is("SAVE")) return !(first.Is("BEGIN") || first.Is("COMMIT") || first.Is("ROLLBACK") || first.Is("SAVE")) || prev.IsName && !(prev.Is("TRAN") || prev.Is("TRANSACTION") || prev.Is("WORK") || prev.Is("BEGIN") || prev.Is("COMMIT") || prev.Is("ROLLBACK"));
             if (AlwaysNew.Contains(x.Text)) return true;
             bool ddl = first.Is("CREATE") || first.Is("ALTER");   // ON DELETE CASCADE, FOR INSERT, ON DELETE SET NULL
@@ -356,7 +377,8 @@ namespace SqlServerStandIn
                     sink.Done(0, 0, false);
                     return;
                 case "SET":
-                    if (t.Count > 1 && t[1].Kind == K.Var) throw new SqlError(137, "Must declare the scalar variable \"" + t[1].Text + "\".", 15);
+                    if (t.Count > 1 && t[1].Kind == K.Var) { SetVariable(t); return; }
+                    if (t.Count > 2 && t[1].Is("NO_BROWSETABLE")) BrowseInfo = t[2].Is("ON");
                     sink.Done(0, 0, false);   // SET options are ignored
                     return;
                 case "BEGIN":
@@ -375,7 +397,7 @@ namespace SqlServerStandIn
                     sink.Done(0, 0, false);
                     return;
                 case "RETURN":
-                    throw new ReturnSignal();
+                    throw new ReturnSignal { Value = t.Count > 1 ? Scalar(t.Skip(1).ToList()) : null };
                 case "PRINT":
                     sink.Info(0, t.Count > 1 ? string.Concat(t.Skip(1).Select(x => x.Text)) : "");
                     sink.Done(0, 0, false);
@@ -389,14 +411,27 @@ namespace SqlServerStandIn
                     throw new SqlError(50000, msg, (byte)severity);
                 }
                 case "DECLARE":
-                    throw new SqlError(50000, "DECLARE is not supported by the SQL Server stand-in.");
+                    Declare(t);
+                    return;
+                case "BACKUP":
+                    BackupDatabase(t);
+                    return;
+                case "RESTORE":
+                    RestoreDatabase(t);
+                    return;
+                case "SELECT":
+                    if (t.Count > 2 && t[1].Kind == K.Var && t[2].IsSym("=")) { SelectIntoVariables(t); return; }
+                    if (t.FindIndex(x => x.Is("INTO")) is int into && into > 0 && into + 1 < t.Count && t.Skip(into + 2).Any(x => x.Is("FROM"))) { SelectIntoTable(t, into); return; }
+                    break;
                 case "EXEC":
                 case "EXECUTE":
                     throw new SqlError(2812, "Could not find stored procedure '" + (t.Count > 1 ? t[1].Text : "") + "'.");
             }
             if (verb == "CREATE" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Create(t[2].Text); sink.Done(0, 0, false); return; }
             if (verb == "DROP" && t.Count > 2 && t[1].Is("DATABASE")) { cat.Drop(t[t.Count - 1].Text); sink.Done(0, 0, false); return; }
-            if (verb == "CREATE" && t.Count > 1 && (t[1].Is("PROCEDURE") || t[1].Is("PROC") || t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
+            if (verb == "ALTER" && t.Count > 3 && t[1].Is("DATABASE")) { AlterDatabase(t); return; }
+            if (verb == "ALTER" && t.Count > 4 && t[1].Is("TABLE") && t.Any(x => x.Is("ADD")) && t.Any(x => x.Is("IDENTITY"))) { AddIdentityColumn(t); return; }
+            if (verb == "CREATE" && t.Count > 1 && (t[1].Is("FUNCTION") || t[1].Is("TRIGGER")))
                 throw new SqlError(50000, "CREATE " + t[1].Text.ToUpperInvariant() + " is not supported by the SQL Server stand-in.");
             if (verb == "CREATE" && t.Count > 3 && t[1].Is("VIEW")) { CreateView(t); return; }
             if (verb == "DROP" && t.Count > 2 && (t[1].Is("TABLE") || t[1].Is("VIEW") || t[1].Is("INDEX"))) { Drop(t); return; }
@@ -413,6 +448,56 @@ namespace SqlServerStandIn
             var name = t.Take(at).Last(x => x.IsName).Text;
             var head = new List<Tok> { new Tok(K.Word, "CREATE"), new Tok(K.Word, "VIEW"), new Tok(K.Name, name), new Tok(K.Word, "AS") };
             Ddl(Lexer.Render(head) + " " + select.Sql);
+        }
+
+        /// <summary>ALTER TABLE t ADD col int IDENTITY: SQLite adds no row-id column to a table that has its key, so the
+        /// column numbers the rows in their order and a trigger numbers each new row (the table keeps its primary key).</summary>
+        void AddIdentityColumn(List<Tok> t)
+        {
+            int add = t.FindIndex(x => x.Is("ADD"));
+            string table = t.Take(add).Last(x => x.IsName).Text;
+            var schema = cat.Schema(Db, Conn(Db));
+            string name = schema.Keys.FirstOrDefault(k => k.Equals(table, StringComparison.OrdinalIgnoreCase));
+            if (name == null) throw new SqlError(4902, "Cannot find the object \"" + table + "\" because it does not exist or you do not have permissions.");
+            string column = t[add + 1].Text;
+            if (schema[name].ContainsKey(column)) throw new SqlError(2705, "Column names in each table must be unique. Column name '" + column + "' in table '" + name + "' is specified more than once.");
+            string q = "\"" + name.Replace("\"", "\"\"") + "\"", c = "\"" + column.Replace("\"", "\"\"") + "\"";
+            Ddl("ALTER TABLE " + q + " ADD COLUMN " + c + " \"mssql:int\"");
+            Ddl("UPDATE " + q + " SET " + c + " = (SELECT count(*) FROM " + q + " x WHERE x.rowid <= " + q + ".rowid)");
+            Ddl("CREATE UNIQUE INDEX \"" + (name + "_" + column).Replace("\"", "\"\"") + "\" ON " + q + " (" + c + ")");
+            Ddl("CREATE TRIGGER \"" + (name + "_" + column + "_identity").Replace("\"", "\"\"") + "\" AFTER INSERT ON " + q + " WHEN NEW." + c + " IS NULL BEGIN UPDATE " + q
+                + " SET " + c + " = (SELECT ifnull(max(" + c + "), 0) + 1 FROM " + q + ") WHERE rowid = NEW.rowid; END");
+            sink.Done(0, 0, false);
+        }
+
+        /// <summary>SELECT ... INTO t FROM ...: a new table of the selected columns and rows. SELECT * from one table makes
+        /// the new table as that one is (its column types and identity), else the columns take the types SQLite gives.</summary>
+        void SelectIntoTable(List<Tok> t, int into)
+        {
+            string target = t[into + 1].Text;
+            if (IsTable(target)) throw new SqlError(2714, "There is already an object named '" + target + "' in the database.");
+            var select = t.Take(into).Concat(t.Skip(into + 2)).ToList();
+            var tr = Translator.Translate(select, this);
+            string q = "\"" + target.Replace("\"", "\"\"") + "\"";
+            string source = select.Count > 3 && select[1].IsSym("*") && select[2].Is("FROM") ? SingleTable(tr.Sql) : null;
+            string sql = null;
+            if (source != null)
+                using (var cmd = new SqliteCommand("SELECT sql FROM sqlite_master WHERE type = 'table' AND name = @n", Conn(Db)))
+                {
+                    cmd.Parameters.Add(new SqliteParameter("@n", source));
+                    sql = cmd.ExecuteScalar() as string;
+                }
+            if (sql != null)
+            {
+                var toks = Lexer.Lex(sql);
+                int open = toks.FindIndex(x => x.IsSym("("));
+                Ddl("CREATE TABLE " + q + " " + Lexer.Render(toks.Skip(open).ToList()));
+                tr.Sql = "INSERT INTO " + q + " " + tr.Sql;
+            }
+            else tr.Sql = "CREATE TABLE " + q + " AS " + tr.Sql;
+            tr.Verb = "INSERT";
+            cat.Changed(Db);
+            Run(tr);
         }
 
         void Drop(List<Tok> t)
@@ -514,6 +599,22 @@ namespace SqlServerStandIn
                 if (type == null && tr != null) tr.Hints.TryGetValue(name, out type);
                 rs.Columns.Add(new Column { Name = name.StartsWith(Translator.NoName, StringComparison.Ordinal) ? "" : name, Type = type });
             }
+            if (BrowseInfo && tr != null && SingleTable(tr.Sql) is string table)
+            {
+                // the key information a client asks for with CommandBehavior.KeyInfo (DataAdapter's AddWithKey): the
+                // columns of a query of one table, and its primary key
+                var keys = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                var cols = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+                using (var cmd = new SqliteCommand("PRAGMA table_info(\"" + table.Replace("\"", "\"\"") + "\")", Conn(Db)))
+                using (var pr = cmd.ExecuteReader())
+                    while (pr.Read())
+                    {
+                        cols.Add(pr.GetString(1));
+                        if (Convert.ToInt64(pr.GetValue(5)) > 0 || Convert.ToInt64(pr.GetValue(3)) > 0) keys.Add(pr.GetString(1) + (Convert.ToInt64(pr.GetValue(5)) > 0 ? "" : "\n"));
+                    }
+                foreach (var c in rs.Columns)
+                    if (cols.Contains(c.Name)) { c.BaseTable = table; c.BaseColumn = c.Name; c.IsKey = keys.Contains(c.Name); c.NotNull = c.IsKey || keys.Contains(c.Name + "\n"); }
+            }
             try
             {
                 while (r.Read())
@@ -533,6 +634,24 @@ namespace SqlServerStandIn
                 foreach (var row in rs.Rows) row[i] = Wire.Coerce(col.Type, row[i]);
             }
             return rs;
+        }
+
+        /// <summary>The table a query reads when it reads one table alone (FROM t [alias] without joins), else null.</summary>
+        string SingleTable(string sql)
+        {
+            var t = Lexer.Lex(sql);
+            if (t.Count == 0 || !t[0].Is("SELECT")) return null;
+            int depth = 0, from = -1;
+            for (int i = 0; i < t.Count; i++)
+            {
+                if (t[i].IsSym("(")) depth++;
+                else if (t[i].IsSym(")")) depth--;
+                else if (depth == 0 && t[i].Is("FROM")) { if (from >= 0) return null; from = i; }
+                else if (depth == 0 && from >= 0 && (t[i].Is("JOIN") || t[i].IsSym(",") || t[i].Is("UNION"))) return null;
+            }
+            if (from < 0 || from + 1 >= t.Count || !t[from + 1].IsName || from + 2 < t.Count && t[from + 2].IsSym(".")) return null;
+            string name = t[from + 1].Text;
+            return cat.Schema(Db, Conn(Db)).Keys.FirstOrDefault(k => k.Equals(name, StringComparison.OrdinalIgnoreCase));
         }
 
         static string Infer(IEnumerable<object> values)
@@ -582,7 +701,7 @@ namespace SqlServerStandIn
         {
             var schema = cat.Schema(Db, conn);
             var objects = new List<object[]>();
-            using (var cmd = new SqliteCommand("SELECT rowid, name, type FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%'", conn))
+            using (var cmd = new SqliteCommand("SELECT rowid, name, type FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite_%' AND name NOT LIKE '\\_\\_%' ESCAPE '\\'", conn))
             using (var r = cmd.ExecuteReader()) while (r.Read()) objects.Add(new object[] { r.GetInt64(0), r.GetString(1), r.GetString(2) == "table" ? "U" : "V" });
             foreach (var name in names)
             {
@@ -594,6 +713,11 @@ namespace SqlServerStandIn
                         cols = "name, database_id, dbid, state, compatibility_level";
                         var dbs = cat.Names();
                         for (int i = 0; i < dbs.Count; i++) rows.Add(new object[] { dbs[i], i + 1, i + 1, 0, 110 });
+                        break;
+                    case "sys_master_files":
+                        cols = "database_id, file_id, type, type_desc, data_space_id, name, physical_name, state, size";
+                        var all = cat.Names();
+                        for (int i = 0; i < all.Count; i++) rows.Add(new object[] { i + 1, 1, 0, "ROWS", 1, all[i], cat.PathOf(all[i]), 0, Pages(cat.PathOf(all[i])) });
                         break;
                     case "sys_objects":
                         cols = "name, object_id, id, type, xtype, type_desc, schema_id, uid, parent_obj, parent_object_id";
@@ -608,10 +732,36 @@ namespace SqlServerStandIn
                         cols = "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE";
                         foreach (var o in objects) rows.Add(new object[] { Db, "dbo", o[1], (string)o[2] == "U" ? "BASE TABLE" : "VIEW" });
                         break;
+                    case var f when f.StartsWith("sys_sysfiles", StringComparison.Ordinal):   // sys_sysfiles@db: a named database's
+                        cols = "fileid, groupid, size, maxsize, growth, status, name, filename";
+                        string of = f.Contains("@") ? cat.Find(f.Substring(f.IndexOf('@') + 1)) ?? Db : Db;
+                        rows.Add(new object[] { 1, 1, Pages(cat.PathOf(of)), -1, 0, 2, of, cat.PathOf(of) });
+                        break;
+                    case "sys_sysindexes":   // the heap entry of each table (indid 0, status 0) with its row count, then its indexes
+                        cols = "id, indid, status, name, rowcnt";
+                        foreach (var ob in objects.Where(x => (string)x[2] == "U"))
+                        {
+                            string tq = "\"" + ((string)ob[1]).Replace("\"", "\"\"") + "\"";
+                            using (var cmd = new SqliteCommand("SELECT count(*) FROM " + tq, conn)) rows.Add(new object[] { ob[0], 0, 0, ob[1], cmd.ExecuteScalar() });
+                            int indid = 1;
+                            var ixs = new List<string>();
+                            using (var cmd = new SqliteCommand("SELECT name FROM sqlite_master WHERE type = 'index' AND tbl_name = @t AND name NOT LIKE 'sqlite_%'", conn))
+                            {
+                                cmd.Parameters.Add(new SqliteParameter("@t", ob[1]));
+                                using (var r = cmd.ExecuteReader()) while (r.Read()) ixs.Add(r.GetString(0));
+                            }
+                            foreach (var ix in ixs)   // CREATE INDEX i ON t is kept as t_i
+                                rows.Add(new object[] { ob[0], ++indid, 2, ix.StartsWith(ob[1] + "_", StringComparison.OrdinalIgnoreCase) ? ix.Substring(((string)ob[1]).Length + 1) : ix, 0 });
+                        }
+                        break;
+                    case "sys_types":
+                        cols = "name, xtype, xusertype, system_type_id, user_type_id, length";
+                        foreach (var ty in TypeIds) rows.Add(new object[] { ty.Key, ty.Value, ty.Value, ty.Value, ty.Value, FixedLength(ty.Key) });
+                        break;
                     default:   // sys_columns, information_schema_columns
                         bool info = name == "information_schema_columns";
                         cols = info ? "TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE"
-                                    : "object_id, id, name, column_id, colid, max_length, is_nullable";
+                                    : "object_id, id, name, column_id, colid, max_length, is_nullable, length, xtype, xusertype, prec";
                         foreach (var o in objects)
                         {
                             if (!schema.TryGetValue((string)o[1], out var tc)) continue;
@@ -625,7 +775,13 @@ namespace SqlServerStandIn
                                 string args = paren < 0 ? null : type.Substring(paren + 1).TrimEnd(')');
                                 object len = args != null && !baseType.StartsWith("dec") && !baseType.StartsWith("num") ? (object)(args == "max" ? -1 : int.Parse(args.Split(',')[0], CultureInfo.InvariantCulture)) : DBNull.Value;
                                 if (info) rows.Add(new object[] { Db, "dbo", o[1], c.Key, pos, "YES", baseType, len, baseType.StartsWith("dec") || baseType.StartsWith("num") ? (object)int.Parse(args?.Split(',')[0] ?? "18", CultureInfo.InvariantCulture) : DBNull.Value, DBNull.Value });
-                                else rows.Add(new object[] { o[0], o[0], c.Key, pos, pos, len, 1 });
+                                else
+                                {
+                                    TypeIds.TryGetValue(baseType, out int xtype);
+                                    int prec = baseType.StartsWith("dec") || baseType.StartsWith("num") ? int.Parse(args?.Split(',')[0] ?? "18", CultureInfo.InvariantCulture) : len is int n ? n : FixedLength(baseType);
+                                    int bytes = len is int l ? (l < 0 ? -1 : baseType.StartsWith("n") ? 2 * l : l) : FixedLength(baseType);
+                                    rows.Add(new object[] { o[0], o[0], c.Key, pos, pos, bytes, 1, bytes, xtype, xtype, prec });
+                                }
                             }
                         }
                         break;
@@ -641,6 +797,33 @@ namespace SqlServerStandIn
                     }
             }
         }
+
+        /// <summary>The system type ids (systypes.xtype) of the SQL Server types.</summary>
+        static readonly Dictionary<string, int> TypeIds = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase)
+        {
+            { "image", 34 }, { "text", 35 }, { "uniqueidentifier", 36 }, { "date", 40 }, { "datetime2", 42 }, { "tinyint", 48 }, { "smallint", 52 },
+            { "int", 56 }, { "smalldatetime", 58 }, { "real", 59 }, { "money", 60 }, { "datetime", 61 }, { "float", 62 }, { "ntext", 99 },
+            { "bit", 104 }, { "decimal", 106 }, { "numeric", 108 }, { "bigint", 127 }, { "varbinary", 165 }, { "varchar", 167 },
+            { "binary", 173 }, { "char", 175 }, { "nvarchar", 231 }, { "nchar", 239 },
+        };
+
+        /// <summary>The bytes a value of a fixed-size type takes (16 for the pointer of text and image).</summary>
+        static int FixedLength(string type)
+        {
+            switch (type.ToLowerInvariant())
+            {
+                case "tinyint": case "bit": return 1;
+                case "smallint": return 2;
+                case "int": case "real": case "smalldatetime": case "date": return 4;
+                case "bigint": case "float": case "money": case "datetime": case "datetime2": return 8;
+                case "decimal": case "numeric": return 17;
+                case "uniqueidentifier": case "image": case "text": case "ntext": return 16;
+                default: return 0;
+            }
+        }
+
+        /// <summary>A file's size in 8 KB pages, as sys.master_files counts it.</summary>
+        static long Pages(string path) => File.Exists(path) ? (new FileInfo(path).Length + 8191) / 8192 : 0;
 
         // ---------------------------------------------------------------- ISqlContext
 
@@ -694,6 +877,7 @@ namespace SqlServerStandIn
                     case "instancename": return Program.Instances.FirstOrDefault();
                     case "collation": return "SQL_Latin1_General_CP1_CI_AS";
                     case "isintegratedsecurityonly": return 0;
+                    case "instancedefaultdatapath": case "instancedefaultlogpath": return cat.Dir + Path.DirectorySeparatorChar;
                     default: return null;
                 }
             }

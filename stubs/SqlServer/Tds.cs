@@ -185,6 +185,7 @@ namespace SqlServerStandIn
         public void Result(ResultSet rs)
         {
             var types = new List<WireType>();
+            var fixedTypes = new List<byte>();
             Token(0x81);
             o.Write((ushort)rs.Columns.Count);
             for (int i = 0; i < rs.Columns.Count; i++)
@@ -196,14 +197,42 @@ namespace SqlServerStandIn
                     if (longest > 8000) w.Length = -1; else if (longest > w.Length) w.Length = Math.Max(longest, 2);
                 }
                 types.Add(w);
-                o.Write(0); o.Write((ushort)0x0001);
-                Wire.TypeInfo(o, w);
+                // a NOT NULL column: the client reads the fixed-length form of a number, bit or date (INT4 for INTN ...)
+                byte fixedType = !rs.Columns[i].NotNull || rs.Rows.Any(r => r[i] == null || r[i] is DBNull) ? (byte)0 : Wire.FixedType(w);
+                bool notNull = rs.Columns[i].NotNull && (fixedType != 0 || !Wire.HasFixedType(w));
+                fixedTypes.Add(fixedType);
+                o.Write(0); o.Write((ushort)((notNull ? 0x0000 : 0x0001) | (rs.Columns[i].BaseTable != null ? 0x0008 : 0)));   // updatable: unknown
+                if (fixedType != 0) o.Write(fixedType); else Wire.TypeInfo(o, w);
                 BVarChar(rs.Columns[i].Name);
+            }
+            var tables = rs.Columns.Where(c => c.BaseTable != null).Select(c => c.BaseTable).Distinct(StringComparer.OrdinalIgnoreCase).ToList();
+            if (tables.Count > 0)
+            {
+                // TABNAME and COLINFO: each column's table, its name there, and whether it is part of the key
+                Sized(0xA4, w => { foreach (var tn in tables) { w.Write((byte)1); w.Write((ushort)tn.Length); w.Write(Encoding.Unicode.GetBytes(tn)); } });
+                Sized(0xA5, w =>
+                {
+                    for (int i = 0; i < rs.Columns.Count; i++)
+                    {
+                        var c = rs.Columns[i];
+                        w.Write((byte)(i + 1));
+                        w.Write((byte)(c.BaseTable == null ? 0 : tables.FindIndex(x => x.Equals(c.BaseTable, StringComparison.OrdinalIgnoreCase)) + 1));
+                        bool renamed = c.BaseTable != null && c.BaseColumn != null && c.BaseColumn != c.Name;
+                        w.Write((byte)((c.BaseTable == null ? 0x04 : 0) | (c.IsKey ? 0x08 : 0) | (renamed ? 0x20 : 0)));
+                        if (renamed) B(w, c.BaseColumn);
+                    }
+                });
             }
             foreach (var row in rs.Rows)
             {
                 Token(0xD1);
-                for (int i = 0; i < row.Length; i++) Wire.Value(o, types[i], row[i]);
+                for (int i = 0; i < row.Length; i++)
+                {
+                    if (fixedTypes[i] == 0) { Wire.Value(o, types[i], row[i]); continue; }
+                    var ms = new MemoryStream();
+                    Wire.Value(new BinaryWriter(ms), types[i], row[i]);
+                    o.Write(ms.ToArray(), 1, (int)ms.Length - 1);   // without the length byte
+                }
             }
         }
 
@@ -398,7 +427,7 @@ namespace SqlServerStandIn
                 if (more) r.Pos++;
                 inProc = true;
                 if (verbose) Console.WriteLine("[" + sql.Spid + "] rpc " + proc);
-                try { Call(proc.ToLowerInvariant(), ps); }
+                try { Call(proc, ps); }
                 catch (SqlError e) { Fail(e); inProc = false; return; }
                 inProc = false;
                 Token(0xFE); o.Write((ushort)(more ? 0x0001 : 0)); o.Write((ushort)0x00E0); o.Write(0L);
@@ -409,7 +438,8 @@ namespace SqlServerStandIn
         {
             string Text(int i) => ps.Count > i && ps[i].Value is string s ? s : "";
             var outputs = new List<KeyValuePair<int, RpcParam>>();
-            switch (proc)
+            int status = 0;
+            switch (proc.ToLowerInvariant())
             {
                 case "sp_executesql":
                     if (ps.Count == 0) throw new SqlError(201, "Procedure or function 'sp_executesql' expects parameter '@statement', which was not supplied.");
@@ -436,9 +466,20 @@ namespace SqlServerStandIn
                     if (ps.Count > 0 && ps[0].Value is int u) prepared.Remove(u);
                     break;
                 default:
-                    throw new SqlError(2812, "Could not find stored procedure '" + proc + "'.");
+                {
+                    // a stored procedure of the database: its OUTPUT parameters answer the variables' last values
+                    status = sql.CallProcedure(proc, ps.Select(p => new KeyValuePair<string, object>(p.Name, p.Value)).ToList(), this, out var vars);
+                    for (int i = 0; i < ps.Count; i++)
+                    {
+                        if (!ps[i].Output) continue;
+                        string n = ps[i].Name.StartsWith("@") ? ps[i].Name : "@" + ps[i].Name;
+                        if (vars.TryGetValue(n, out var v)) ps[i].Value = v ?? DBNull.Value;
+                        outputs.Add(new KeyValuePair<int, RpcParam>(i, ps[i]));
+                    }
+                    break;
+                }
             }
-            Token(0x79); o.Write(0);
+            Token(0x79); o.Write(status);
             foreach (var kv in outputs)
             {
                 var w = WireType.Parse(kv.Value.Type);
