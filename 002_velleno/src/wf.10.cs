@@ -371,7 +371,7 @@ namespace velleno
         public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans = null)
         {
             //流程起草者直接发布的情况（草稿由起草者从开始步骤提交）
-            if ((instance.State == FlowState.None || instance.State == FlowState.Running) && instance.Creator.UserName == userName)
+            if ((instance.State == FlowState.None || instance.State == FlowState.Inited || instance.State == FlowState.Running) && instance.Creator.UserName == userName)
                 return true;
 
             // With PassByOne, one action is enough to pass the task.

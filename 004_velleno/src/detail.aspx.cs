@@ -114,7 +114,7 @@ namespace velleno
                     isFlowMode = false;
                     isProcessMode = false;
                 }
-                else if (flow.State == FlowState.None)
+                else if (Util.Is(flow.State, FlowState.None, FlowState.Inited))
                 {
                     curNode = flow.FlowDefine.StartNode;
                     isProcessMode = flow.Creator.UserName == userBase.UserName;
@@ -125,7 +125,7 @@ namespace velleno
                 !wf.IsRealExecutor(flow, userBase, new List<FlowNode>() { curNode });
 
             myDraftFlow = isFlowMode
-                && flow.State == FlowState.None && flow.Creator.UserName == userBase.UserName;
+                && Util.Is(flow.State, FlowState.None, FlowState.Inited) && flow.Creator.UserName == userBase.UserName;
 
             commnuicating = onlyDiscussor || isProcessMode && wf.InCommunicate(taskId);
             #endregion
@@ -1449,6 +1449,7 @@ namespace velleno
                 case FlowState.Finished:
                     return "<div class='done'" + clk + ">已完成</div>";
                 case FlowState.None:
+                case FlowState.Inited:
                     return "<div class='wait'" + clk + ">尚未提交</div>";
                 case FlowState.Paused:
                     return "<div class='pause'" + clk + ">已暂停</div>";
@@ -1472,6 +1473,7 @@ namespace velleno
                 case FlowState.Finished:
                     return "done";
                 case FlowState.None:
+                case FlowState.Inited:
                     return "wait";
                 case FlowState.Paused:
                     return "pause";
@@ -2833,6 +2835,7 @@ namespace velleno
                     else html.Append("完成于 " + Time.getTimeText(inst.FinishTime, Time.NormalShort));
                     break;
                 case FlowState.None:
+                case FlowState.Inited:
                     html.Append("尚未提交");
                     break;
                 case FlowState.Paused:

@@ -370,6 +370,7 @@ namespace velleno
         switch (f.State)
         {
           case FlowState.None:
+          case FlowState.Inited:
             ico = "<i class='wait' title='尚未提交'></i>";
             btnText = "尚未提交";
             break;
@@ -664,6 +665,7 @@ namespace velleno
             state = "<a href='#' class='vetoed sta'>已否决</a>";
             break;
           case FlowState.None:
+          case FlowState.Inited:
             state = "尚未提交";
             break;
           default:
