@@ -115,6 +115,31 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFlowReturnedToItsStartWaitsForItsStarterWhoSubmitsItAgain()
+        {
+            int tid;
+            var flow = MakeFlow(out tid);
+            var instance = Start(tid, flow, "出差");
+            var u = As("fm_bob");
+            int pageCount, total;
+            var ti = wf.getTasks(u, false, "fm_bob", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
+                .Find(t => t.FlowID == instance.ID);
+            var node = instance.FlowDefine.FindNode(ti.Node.ID);
+            var toStart = wf.getSnapshots(instance, node).Find(sn => sn.NodeID == wf.StartNodeID);
+            wf.BackFlow(instance, toStart.ID, node.ID, BackMode.MinAffect, "请补充", u);
+            instance = wf.getFlowInstance(instance.ID);
+            Assert.Equal(FlowState.Inited, instance.State);
+
+            // 提交 on detail.aspx: the starter passes the start step again and the flow runs.
+            var me = As("admin").Identities[0];
+            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
+            Assert.True(wf.TaskPassable(0, start, instance, "admin", true));
+            var item = Data.getObjItem(tid, instance.FormID, true);
+            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+            Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
+        }
+
+        [Fact]
         public void TheAutomaticSubjectFillsTheFormsNameAndTheFieldByItsName()
         {
             int tid;
