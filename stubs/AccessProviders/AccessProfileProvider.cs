@@ -39,6 +39,13 @@ namespace AccessProviders
 
         #region values
 
+        internal static void SerializeAs(SettingsProperty p)
+        {
+            if (p.SerializeAs == SettingsSerializeAs.ProviderSpecific)
+                p.SerializeAs = p.PropertyType.IsPrimitive || p.PropertyType == typeof(string) ? SettingsSerializeAs.String
+                    : p.PropertyType.IsSerializable ? SettingsSerializeAs.Binary : SettingsSerializeAs.Xml;
+        }
+
         public override SettingsPropertyValueCollection GetPropertyValues(SettingsContext context, SettingsPropertyCollection collection)
         {
             var values = new SettingsPropertyValueCollection();
@@ -48,9 +55,7 @@ namespace AccessProviders
                 // The properties of a profile class carry no allowAnonymous: they follow anonymous identification, as
                 // the site sets each property's allowAnonymous (ui's start).
                 if (!(p.Attributes["AllowAnonymous"] is bool allow) || !allow) p.Attributes["AllowAnonymous"] = System.Web.Security.AnonymousIdentificationModule.Enabled;
-                if (p.SerializeAs == SettingsSerializeAs.ProviderSpecific)
-                    p.SerializeAs = p.PropertyType.IsPrimitive || p.PropertyType == typeof(string) ? SettingsSerializeAs.String
-                        : p.PropertyType.IsSerializable ? SettingsSerializeAs.Binary : SettingsSerializeAs.Xml;
+                SerializeAs(p);
                 values.Add(new SettingsPropertyValue(p));
             }
             string userName = context["UserName"] as string;
