@@ -36,7 +36,8 @@ namespace WebPlatform.Tests
             AppDomain.CurrentDomain.SetData("DataDirectory", appData);
         }
 
-        /// <summary>Makes the site before the first use of the platform's classes.</summary>
-        public static void Ready() { }
+        /// <summary>Makes the site before the first use of the platform's classes, and starts the platform as the site's
+        /// first request does (Comm's start upgrades the database before any setting is saved).</summary>
+        public static void Ready() { System.Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(typeof(velleno.Comm).TypeHandle); }
     }
 }
