@@ -26,37 +26,28 @@ namespace WebPlatform.Tests
     {
         public AiTrialTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        static void Set(object o, string field, object value)
-        {
-            Type type = o.GetType();
-            System.Reflection.FieldInfo f = null;
-            for (; f == null && type != null; type = type.BaseType)
-                f = type.GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public);
-            f.SetValue(o, value);
-        }
-
         /// <summary>A question typed into aichat.aspx and sent; what the page answers (its start-up script).</summary>
         static string Ask(string appId, string question)
         {
             var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/aichat.aspx", ""), new HttpResponse(TextWriter.Null));
             ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            Set(ctx.Request, "form", Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true));
-            Set(ctx.Request, "checked_form", true);
+            Site.Set(ctx.Request, "form", Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true));
+            Site.Set(ctx.Request, "checked_form", true);
             HttpContext.Current = ctx;
             try
             {
                 var page = new aichat();
-                Set(page, "_context", ctx);
-                Set(page, "_request", ctx.Request);
+                Site.Set(page, "_context", ctx);
+                Site.Set(page, "_request", ctx.Request);
                 var ais = new DropDownList();
                 ais.Items.Add(appId);
-                Set(page, "ddlAis", ais);
-                foreach (string hidden in new[] { "curUrl", "curContent", "curSelection", "kbAnonId" }) Set(page, hidden, new HiddenField());
+                Site.Set(page, "ddlAis", ais);
+                foreach (string hidden in new[] { "curUrl", "curContent", "curSelection", "kbAnonId" }) Site.Set(page, hidden, new HiddenField());
                 // the page's ScriptManager, as its start makes it the page's current one (System.Web.Extensions, which
                 // the test project does not reference: by name)
                 Type sm = Type.GetType("System.Web.UI.ScriptManager, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
                 sm.GetMethod("SetCurrent", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new[] { page, Activator.CreateInstance(sm) });
-                Set(page, "tbInput", new System.Web.UI.HtmlControls.HtmlTextArea { Value = question });
+                Site.Set(page, "tbInput", new System.Web.UI.HtmlControls.HtmlTextArea { Value = question });
                 typeof(aichat).GetMethod("btnSend_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
                 // the scripts registered for the browser (Mono's ClientScriptManager keeps them in a list)
                 var answer = new StringBuilder();

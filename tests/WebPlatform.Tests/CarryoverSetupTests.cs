@@ -22,15 +22,6 @@ namespace WebPlatform.Tests
     {
         public CarryoverSetupTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        static void Set(object o, string field, object value)
-        {
-            Type type = o.GetType();
-            System.Reflection.FieldInfo f = null;
-            for (; f == null && type != null; type = type.BaseType)
-                f = type.GetField(field, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public);
-            f.SetValue(o, value);
-        }
-
         static DropDownList List(string selected, params string[] values)
         {
             var ddl = new DropDownList();
@@ -57,36 +48,36 @@ namespace WebPlatform.Tests
             // the posted form: the mapping rows in __EVENTARGUMENT
             object form = Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
             ((System.Collections.Specialized.NameValueCollection)form).Add("__EVENTARGUMENT", posted);
-            Set(ctx.Request, "form", form);
-            Set(ctx.Request, "checked_form", true);
+            Site.Set(ctx.Request, "form", form);
+            Site.Set(ctx.Request, "checked_form", true);
             HttpContext.Current = ctx;
 
             var page = new templets();
-            Set(page, "_context", ctx);
-            Set(page, "_request", ctx.Request);
-            Set(page, "curTempletId", new HiddenField { Value = source.ToString() });
-            Set(page, "tsStat", List(target.ToString(), target.ToString()));
-            Set(page, "tsList", List(target.ToString(), target.ToString()));
-            Set(page, "cbStat", new CheckBox());
-            Set(page, "cbList", new CheckBox { Checked = true });
-            Set(page, "cbGroup", new CheckBox());
-            foreach (string name in new[] { "cbDelStat", "cbDelList", "delCoSrc", "cbCocond" }) Set(page, name, new CheckBox());
-            Set(page, "ddlDelStat", List("All", "All", "Period"));
-            Set(page, "ddlDelList", List("All", "All", "Period"));
-            Set(page, "cblSyns", new CheckBoxList());
-            Set(page, "cbMoment", new CheckBox { Checked = true });
-            Set(page, "ddlMoment", List("Minute", "OnChange", "Day", "Minute"));
-            Set(page, "ddlTimepos", List("Front", "Front", "Back"));
-            Set(page, "tbDays", new TextBox { Text = "1" });
-            Set(page, "cbAuto", new CheckBox { Checked = auto });
-            Set(page, "coBtnText", new TextBox { Text = buttonText });
-            Set(page, "ulCos", new HtmlGenericControl("ul"));
-            Set(page, "coSrcs", new HtmlGenericControl("div"));
-            Set(page, "build", Panel());
+            Site.Set(page, "_context", ctx);
+            Site.Set(page, "_request", ctx.Request);
+            Site.Set(page, "curTempletId", new HiddenField { Value = source.ToString() });
+            Site.Set(page, "tsStat", List(target.ToString(), target.ToString()));
+            Site.Set(page, "tsList", List(target.ToString(), target.ToString()));
+            Site.Set(page, "cbStat", new CheckBox());
+            Site.Set(page, "cbList", new CheckBox { Checked = true });
+            Site.Set(page, "cbGroup", new CheckBox());
+            foreach (string name in new[] { "cbDelStat", "cbDelList", "delCoSrc", "cbCocond" }) Site.Set(page, name, new CheckBox());
+            Site.Set(page, "ddlDelStat", List("All", "All", "Period"));
+            Site.Set(page, "ddlDelList", List("All", "All", "Period"));
+            Site.Set(page, "cblSyns", new CheckBoxList());
+            Site.Set(page, "cbMoment", new CheckBox { Checked = true });
+            Site.Set(page, "ddlMoment", List("Minute", "OnChange", "Day", "Minute"));
+            Site.Set(page, "ddlTimepos", List("Front", "Front", "Back"));
+            Site.Set(page, "tbDays", new TextBox { Text = "1" });
+            Site.Set(page, "cbAuto", new CheckBox { Checked = auto });
+            Site.Set(page, "coBtnText", new TextBox { Text = buttonText });
+            Site.Set(page, "ulCos", new HtmlGenericControl("ul"));
+            Site.Set(page, "coSrcs", new HtmlGenericControl("div"));
+            Site.Set(page, "build", Panel());
             var co = new pop();
-            Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
-            Set(co, "upPop", Panel());
-            Set(page, "co", co);
+            Site.Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
+            Site.Set(co, "upPop", Panel());
+            Site.Set(page, "co", co);
             try
             {
                 typeof(templets).GetMethod("SaveCarryover", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });

@@ -36,6 +36,16 @@ namespace WebPlatform.Tests
             AppDomain.CurrentDomain.SetData("DataDirectory", appData);
         }
 
+        /// <summary>Sets a page's control or field, as the page's markup would, through its own or a base class's field.</summary>
+        public static void Set(object o, string field, object value)
+        {
+            Type type = o.GetType();
+            System.Reflection.FieldInfo f = null;
+            for (; f == null && type != null; type = type.BaseType)
+                f = type.GetField(field, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Public);
+            f.SetValue(o, value);
+        }
+
         /// <summary>Makes the site before the first use of the platform's classes, and starts the platform as the site's
         /// first request does (Comm's start upgrades the database before any setting is saved).</summary>
         public static void Ready() { System.Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(typeof(velleno.Comm).TypeHandle); }
