@@ -11,15 +11,6 @@ Public Class EntryGridTests
         db.Dispose()
     End Sub
 
-    ''' <summary>Shows LIMS with its menu, closing the message boxes its Load raises.</summary>
-    Private Function Start() As LIMS
-        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
-        Dim lims As LIMS = Global.My.MyProject.Forms.LIMS
-        lims.Show()
-        Application.DoEvents()
-        Return lims
-    End Function
-
     Private Shared Function Menu(ByVal lims As LIMS) As HS
         Return lims.MdiChildren.OfType(Of HS)().Single()
     End Function
@@ -54,7 +45,7 @@ Public Class EntryGridTests
 
     <Fact>
     Public Sub A_donor_typed_into_the_new_row_is_saved_once_with_its_values_and_an_untouched_new_row_is_not()
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button6.PerformClick()
             Dim grid As DataGridView = lims.MdiChildren.OfType(Of donors)().Single().DonorsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn2", "UNICEF")
@@ -74,7 +65,7 @@ Public Class EntryGridTests
         Dim group As Integer = db.Insert("INSERT INTO groupName (groupName) VALUES ('Family Planning')")
         Dim pills As Integer = db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000002', @p0, 'Pills', 'Cycle', 47, 0, 0)", group)
         db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000001', @p0, 'Condom', 'Pcs', 52, 0, 0)", group)
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button8.PerformClick()
             Dim grid As DataGridView = lims.MdiChildren.OfType(Of Form7)().Single().OpeningBalance1DataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn3", "Pills")
@@ -91,7 +82,7 @@ Public Class EntryGridTests
 
     <Fact>
     Public Sub The_district_chosen_in_the_office_screen_is_saved()
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button1.PerformClick()
             Dim office As officename = lims.MdiChildren.OfType(Of officename)().Single()
             office.ComboBox1.SelectedIndex = 24
@@ -109,7 +100,7 @@ Public Class EntryGridTests
     <Fact>
     Public Sub Health_facilities_details_lists_the_facilities_entered()
         db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Tokha Health Post')")
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button5.PerformClick()
             Dim grid As DataGridView = lims.MdiChildren.OfType(Of healthfacilitydetails)().Single().HealthFacilityDetails1DataGridView
 
@@ -119,7 +110,7 @@ Public Class EntryGridTests
 
     <Fact>
     Public Sub An_item_row_the_screens_check_refuses_keeps_the_cursor_and_is_not_saved()
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button2.PerformClick()
             lims.MdiChildren.OfType(Of groupitems)().Single().Button1.PerformClick()
             Dim grid As DataGridView = lims.MdiChildren.OfType(Of groupdetails)().Single().GroupDetailsDataGridView
@@ -139,7 +130,7 @@ Public Class EntryGridTests
     Public Sub A_purchase_order_deleted_with_Yes_is_deleted_from_the_database()
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button10.PerformClick()
             Dim screen As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
             Go(screen.ItemPurchaseDataGridView, 0, "DataGridViewTextBoxColumn2")
@@ -156,7 +147,7 @@ Public Class EntryGridTests
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
         db.Scalar("INSERT INTO itemPurchaseDetails (itemPurchaseId, itemName, purchaseQty, unitRate, total) VALUES (@p0, @p1, 5, 2, 10)", order, ob)
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             ' A purchase order's Details reads the order in form4_id and its donor in form4_dohs.
             form4_id = CStr(order)
             form4_dohs = CStr(donor)
@@ -175,7 +166,7 @@ Public Class EntryGridTests
     Public Sub An_expired_item_typed_with_its_id_is_saved_from_the_tool_bar()
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             ' ItemExpire's Details hands the entry's id on in form4_id.
             form4_id = "1"
             Dim details As New ItemExpireDetails With {.MdiParent = lims}
@@ -196,7 +187,7 @@ Public Class EntryGridTests
     <Fact>
     Public Sub An_expired_item_without_its_id_is_refused_with_a_message_and_the_app_goes_on()
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             form4_id = "1"
             Dim details As New ItemExpireDetails With {.MdiParent = lims}
             details.Show()
@@ -212,7 +203,7 @@ Public Class EntryGridTests
 
     <Fact>
     Public Sub A_new_fiscal_year_typed_is_saved_when_its_screen_closes()
-        Using lims As LIMS = Start()
+        Using lims As LIMS = db.StartLims()
             Menu(lims).Button16.PerformClick()
             Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
             Type(years.FiscalYearDataGridView, 1, "DataGridViewTextBoxColumn1", "84/85")

@@ -14,10 +14,7 @@ Public Class HeaderTests
 
     <Fact>
     Public Sub The_issue_screens_day_and_district_labels_stand_over_their_columns()
-        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
-        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
-            lims.Show()
-            Application.DoEvents()
+        Using lims As LIMS = db.StartLims()
             lims.MdiChildren.OfType(Of HS)().Single().Button12.PerformClick()
             Application.DoEvents()
             Dim issued As Form5 = lims.MdiChildren.OfType(Of Form5)().Single()

@@ -111,6 +111,15 @@ Public Class HsServer
                       Year, itemId, opening, "SB-1", "C-" & name, "Tab", name)
     End Function
 
+    ''' <summary>Shows the application's LIMS with its menu, a backup made today (so its Load raises no backup reminder).</summary>
+    Public Function StartLims() As LIMS
+        Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
+        Dim lims As LIMS = Global.My.MyProject.Forms.LIMS
+        lims.Show()
+        System.Windows.Forms.Application.DoEvents()
+        Return lims
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             If Not server.HasExited Then server.Kill()

@@ -13,10 +13,7 @@ Public Class ScreenCloseTests
 
     <Fact>
     Public Sub Closing_a_purchase_orders_details_brings_the_purchase_order_back_and_closing_that_the_main_screen()
-        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
-        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
-            lims.Show()
-            Application.DoEvents()
+        Using lims As LIMS = db.StartLims()
             Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
             menu.Button10.PerformClick()
             Application.DoEvents()

@@ -48,10 +48,8 @@ Public Class YearTests
     <Fact>
     Public Sub The_menu_hands_the_period_and_program_to_the_program_report()
         db.Item("Zinc", 5)
-        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
         ' The menu opens its forms inside the application's LIMS, its default instance.
-        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
-            lims.Show()
+        Using lims As LIMS = db.StartLims()
             Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
             menu.ComboBox2.SelectedItem = "05"
             ' The database ships its programs before the one made here.
