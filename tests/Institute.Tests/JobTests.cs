@@ -283,6 +283,44 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void I14_ASecondDocumentIsListedInTheDocumentTabAndSaved()
+        {
+            Assert.True(SignIn("admin", "admin"));
+            NewStudent("Asha", "Rai", 1);
+            Assert.Equal(1, Sync.SaveData("Document_Type", new object[] { "Doc_Id", "Doc_Type", "Status" }, new object[] { 1, "Marksheet", 0 }, 2));
+            // The form loads DefaultPhoto.jpg beside the running program, here the test host.
+            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
+            bool copied = !System.IO.File.Exists(photo);
+            if (copied)
+                System.IO.File.Copy("DefaultPhoto.jpg", photo);
+            try
+            {
+                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                {
+                    frm.Show();
+                    ((ComboBox)Field(frm, "cboStudentName")).SelectedIndex = 1;
+                    foreach (string file in new[] { "first.jpg", "second.jpg" })
+                    {
+                        ((ComboBox)Field(frm, "cboDocumentType")).SelectedIndex = 1;
+                        Set(frm, "txtSourcePath", file);
+                        SetField(frm, "sImageName", file);
+                        SetField(frm, "bImgDoc", new byte[] { 1, 2, 3 });
+                        Call(frm, "btnAdd_Click", frm, EventArgs.Empty);
+                    }
+                    Assert.Equal(2, ((DataGridView)Field(frm, "dgvAttachment")).Rows.Count);
+                    Call(frm, "btnSave_Attachment_Click", frm, EventArgs.Empty);
+                }
+            }
+            finally
+            {
+                if (copied)
+                    System.IO.File.Delete(photo);
+            }
+            Assert.Contains("Document Images Saved Successfully.", Messages);
+            Assert.Equal(new object[] { "first.jpg", "second.jpg" }, Query("SELECT Image_Name FROM Attached_Documents ORDER BY Attach_Id").Rows.Cast<DataRow>().Select(r => r[0]));
+        }
+
+        [Fact]
         public void I15_ABackupCopiesTheDatabaseIntoADatedFolder()
         {
             string target = System.IO.Path.Combine(Folder, "backup");

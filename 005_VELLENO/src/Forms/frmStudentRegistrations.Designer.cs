@@ -2102,6 +2102,8 @@ namespace VELLENO.Forms
             this.image.Name = "image";
             this.image.HeaderText = "image";
             this.image.Visible = false;
+            this.image.ValueType = typeof(byte[]);
+            this.image.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None;
             // 
             // size
             // 
