@@ -363,13 +363,15 @@ namespace VELLENO.Forms
         private void btnOk_Click(object sender, EventArgs e)
         {
             if (!getSettings.bIsAdd_UP && !getSettings.bIsEdit_UP) { getSettings.Message_UserPermission("Add And Edit"); return; }
-            if (cboComPort.Text.Trim() == "" || cboBaudRate.Text.Trim() == "")
+            // The port is its number (COM4 is 4), as the list offers it and CreateSMS reads ComPort.
+            int port, baud;
+            if (!int.TryParse(cboComPort.Text.Trim().ToUpper().Replace("COM", ""), out port) || !int.TryParse(cboBaudRate.Text.Trim(), out baud))
             {
                 getSettings.Message_Warning("Please select com port and baud rate.");
                 return;
             }
             object[] names = { "1", "SmsMode", "ComPort", "BaudRate" };
-            object[] values = { "1", "GSM", Convert.ToInt32(cboComPort.Text), Convert.ToInt32(cboBaudRate.Text) };
+            object[] values = { "1", "GSM", port, baud };
             if (dbsync.UpdateTable("Configuration", names, values, 3) == 1)
                 getSettings.Message_Success_Info("GSM settings saved successfully.");
         }
@@ -389,11 +391,12 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("Please select com port.");
                 return;
             }
-            SMSCOMMS modem = new SMSCOMMS("COM" + cboComPort.Text.Trim());
+            string port = "COM" + cboComPort.Text.Trim().ToUpper().Replace("COM", "");
+            SMSCOMMS modem = new SMSCOMMS(port);
             try
             {
                 modem.Open();
-                getSettings.Message_Success_Info("The modem answers on COM" + cboComPort.Text.Trim() + ".");
+                getSettings.Message_Success_Info("The modem answers on " + port + ".");
             }
             catch (Exception ex)
             {
