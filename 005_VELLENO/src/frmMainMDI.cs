@@ -84,7 +84,6 @@ namespace VELLENO
         private Mycontrol navigationPane;
         private StatusStrip statusStrip1;
         private ToolStripStatusLabel lblUser;
-        private ToolStripStatusLabel lblLicence;
         private System.ComponentModel.IContainer components = null;
 
         public frmMainMDI()
@@ -113,7 +112,6 @@ namespace VELLENO
             lblUser.Text = "User: " + getSettings.currentUserName;
             BuildMenu();
             BuildNavigation();
-            ShowLicenceState();
             ShowReminders();
         }
 
@@ -148,17 +146,6 @@ namespace VELLENO
                 item.Click += delegate { OpenForm(e.Make); };
                 group.DropDownItems.Add(item);
             }
-            ToolStripMenuItem help = new ToolStripMenuItem("Help");
-            ToolStripMenuItem lic = new ToolStripMenuItem("Licence");
-            lic.Click += new EventHandler(mnuLicence_Click);
-            help.DropDownItems.Add(lic);
-            ToolStripMenuItem exit = new ToolStripMenuItem("Exit");
-            exit.Click += delegate { Close(); };
-            help.DropDownItems.Add(exit);
-            menuStrip1.Items.Add(help);
-            ToolStripMenuItem window = new ToolStripMenuItem("Window");
-            menuStrip1.Items.Add(window);
-            menuStrip1.MdiWindowListItem = window;
         }
 
         /// <summary>
@@ -251,31 +238,6 @@ namespace VELLENO
             frm.Show();
         }
 
-        /// <summary>Shows in the status bar whether a premium or a trial licence is in force.</summary>
-        private void ShowLicenceState()
-        {
-            CheckLicenseExpiry chk = new CheckLicenseExpiry();
-            if (chk.chkLicense())
-                lblLicence.Text = "Premium";
-            else if (chk.chkTrialLicense())
-                lblLicence.Text = "Trial Version";
-            else
-                lblLicence.Text = "Not Licensed";
-        }
-
-        /// <summary>
-        /// The licence dialog. On a trial only the premium licence can be entered; a premium
-        /// licence in force is shown, not replaced.
-        /// </summary>
-        private void mnuLicence_Click(object sender, EventArgs e)
-        {
-            license lic = new license();
-            if (lblLicence.Text == "Trial Version")
-                lic.TrialVersion = "trialversion";
-            lic.ShowDialog(this);
-            ShowLicenceState();
-        }
-
         /// <summary>
         /// The reminders that Configuration switches on and the user's role keeps: backup,
         /// birthdays of students and staff, enquiry call-backs and due payments of today.
@@ -366,7 +328,6 @@ namespace VELLENO
             this.navigationPane = new VELLENO.UserComponents.Mycontrol();
             this.statusStrip1 = new System.Windows.Forms.StatusStrip();
             this.lblUser = new System.Windows.Forms.ToolStripStatusLabel();
-            this.lblLicence = new System.Windows.Forms.ToolStripStatusLabel();
             this.pnlNavigation.SuspendLayout();
             this.statusStrip1.SuspendLayout();
             this.SuspendLayout();
@@ -396,13 +357,12 @@ namespace VELLENO
             // 
             // statusStrip1
             // 
-            this.statusStrip1.Items.AddRange(new System.Windows.Forms.ToolStripItem[] { this.lblUser, this.lblLicence });
+            this.statusStrip1.Items.AddRange(new System.Windows.Forms.ToolStripItem[] { this.lblUser });
             this.statusStrip1.Name = "statusStrip1";
             this.statusStrip1.TabIndex = 2;
             this.lblUser.Name = "lblUser";
             this.lblUser.Spring = true;
             this.lblUser.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
-            this.lblLicence.Name = "lblLicence";
             // 
             // frmMainMDI
             // 
