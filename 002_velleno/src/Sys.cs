@@ -181,16 +181,6 @@ namespace velleno
         }
 
         /// <summary>
-        /// 生效的注册码：开发时以 App_Data\info.txt 为准
-        /// </summary>
-        public static string GetLicenseCode()
-        {
-            string infoPath = AppPath + "App_Data\\info.txt";
-            if (IsDeveloping && File.Exists(infoPath)) return File.ReadAllText(infoPath);
-            return RegCode;
-        }
-
-        /// <summary>
         /// 服务器当前时间
         /// </summary>
         public static DateTime Now { get { return DateTime.Now; } }

@@ -1,4 +1,4 @@
-// The SQL Server profile provider that Web.config names for SQL Server mode (setup.aspx): System.Web's
+// Stand-in for the SQL Server profile provider that Web.config names for SQL Server mode (setup.aspx): System.Web's
 // SqlProfileProvider, whose Mono version leaves a property never stored null where ASP.NET gives a new object of its
 // class (an empty string), as the Access profile provider beside it does (the site reads PopHelper and the like so),
 // and keeps a property that leaves the form to the provider as that provider does (Mono's would take XML, which
