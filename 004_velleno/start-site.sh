@@ -40,7 +40,7 @@ mkdir -p "$SITE/App_Data/Temp" "$SITE/Logs" "$SITE/Temp/UnZip" "$SITE/UploadFile
 
 # the platform's databases (Access mode), made where missing
 mono "$SITE/bin/Jet.exe" "$SITE/App_Data/velleno.mdb" "$SITE/App_Data/velleno.access.sql"
-mono "$SITE/bin/Jet.exe" "$SITE/App_Data/ASPNetDB.mdb" "$SITE/App_Data/ASPNetDB.sql"
+mono "$SITE/bin/Jet.exe" "$SITE/App_Data/ASPNetDB.mdb" "$SITE/App_Data/ASPNetDB.access.sql"
 
 # the booking service's database on the SQL Server stand-in, unless a server already answers on 1433
 if ! listening $BOOKING_SQL_PORT; then

@@ -1,6 +1,6 @@
 // Stand-in for the Access providers' data access: the OleDb connection to the membership database that a provider's
 // connectionStringName names (Web.config), commands with positional parameters, and the user rows the three
-// providers share (table aspnet_Users; the schema is App_Data/ASPNetDB.sql).
+// providers share (table aspnet_Users; the schema is App_Data/ASPNetDB.access.sql).
 using System;
 using System.Collections.Specialized;
 using System.Configuration;

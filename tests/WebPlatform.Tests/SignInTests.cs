@@ -15,8 +15,8 @@ namespace WebPlatform.Tests
         {
             Site.Ready();
             string here = System.AppDomain.CurrentDomain.BaseDirectory;
-            if (Jet.Program.Main(new[] { Path.Combine(Site.Root, "App_Data", "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.sql") }) != 0)
-                throw new System.InvalidOperationException("the membership database could not be made from ASPNetDB.sql");
+            if (Jet.Program.Main(new[] { Path.Combine(Site.Root, "App_Data", "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.access.sql") }) != 0)
+                throw new System.InvalidOperationException("the membership database could not be made from ASPNetDB.access.sql");
         }
 
         [Fact]

@@ -27,8 +27,8 @@ namespace WebPlatform.Tests
             File.Copy(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile, Path.Combine(Root, "Web.config"));
             if (Jet.Program.Main(new[] { Path.Combine(appData, "velleno.mdb"), Path.Combine(here, "velleno.access.sql") }) != 0)
                 throw new InvalidOperationException("the database could not be made from velleno.access.sql");
-            if (Jet.Program.Main(new[] { Path.Combine(appData, "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.sql") }) != 0)
-                throw new InvalidOperationException("the membership database could not be made from ASPNetDB.sql");
+            if (Jet.Program.Main(new[] { Path.Combine(appData, "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.access.sql") }) != 0)
+                throw new InvalidOperationException("the membership database could not be made from ASPNetDB.access.sql");
             AppDomain.CurrentDomain.SetData(".appPath", Root);
             AppDomain.CurrentDomain.SetData(".appVPath", "/");
             // As under the site's host, Mono's System.Web then reads its configuration from the site's Web.config.

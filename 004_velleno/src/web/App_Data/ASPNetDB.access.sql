@@ -3,7 +3,7 @@
 -- with the password as passwordFormat="Hashed" keeps it, roles, users in roles, profiles). The site's own code also
 -- reads and writes aspnet_Membership (Password, PasswordFormat, PasswordSalt, PasswordQuestion, PasswordAnswer,
 -- LastPasswordChangedDate, Email) and renames roles in aspnet_Roles.
--- Make the file: mono Jet.exe App_Data/ASPNetDB.mdb App_Data/ASPNetDB.sql
+-- Make the file: mono Jet.exe App_Data/ASPNetDB.mdb App_Data/ASPNetDB.access.sql
 
 CREATE TABLE aspnet_Users (UserId TEXT(38) NOT NULL PRIMARY KEY, UserName TEXT(255) NOT NULL, IsAnonymous YESNO DEFAULT false,
   LastActivityDate DATETIME);
