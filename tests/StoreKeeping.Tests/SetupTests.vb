@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 
 ''' <summary>S2-S5: office and district, signatories, commodities, health facilities.</summary>
 Public Class SetupTests
@@ -11,15 +12,13 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub Office_name_is_filled_and_saved_through_its_TableAdapter()
-        Dim ds As New hsDataSet()
-        Dim adapter As New officeNameTableAdapter()
-        adapter.Fill(ds.officeName)
-        ds.officeName(0).officename = "District Health Office Lalitpur"
-        Dim manager As New TableAdapterManager With {.officeNameTableAdapter = adapter}
-
-        Assert.Equal(1, manager.UpdateAll(ds))
-        Assert.Equal("District Health Office Lalitpur", New officeNameTableAdapter().GetData()(0).officename)
+    Public Sub The_office_screen_saves_the_office_name_as_it_is_typed()
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button1.PerformClick()
+            Application.DoEvents()
+            lims.MdiChildren.OfType(Of officename)().Single().OfficenameTextBox.Text = "District Health Office Lalitpur"
+        End Using
+        Assert.Equal("District Health Office Lalitpur", db.Scalar("SELECT officename FROM officeName"))
     End Sub
 
     <Fact>

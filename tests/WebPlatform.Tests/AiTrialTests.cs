@@ -62,11 +62,6 @@ namespace WebPlatform.Tests
         [Fact]
         public void TwoTrialUsesAnswerTwoQuestionsAndTheThirdIsRefused()
         {
-            string ai = Path.Combine(Site.Root, "App_Data", "AI");
-            Directory.CreateDirectory(ai);
-            foreach (string f in new[] { "basic.css", "artJson.ai", "design.ai", "article.ai", "layoutEdit.ai", "chat.ai", "kb.ai" })
-                if (!File.Exists(Path.Combine(ai, f))) File.WriteAllText(Path.Combine(ai, f), f);
-
             // An OpenAI-style chat completions service on this machine that answers each question.
             var free = new TcpListener(IPAddress.Loopback, 0);
             free.Start();

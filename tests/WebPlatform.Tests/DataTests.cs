@@ -193,12 +193,6 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheAiDesignsFormsFromItsReply()
         {
-            // The prompts that Ais reads from the site (App_Data/AI); the site does not hold them yet.
-            string ai = Path.Combine(Site.Root, "App_Data", "AI");
-            Directory.CreateDirectory(ai);
-            foreach (string f in new[] { "basic.css", "artJson.ai", "design.ai", "article.ai", "layoutEdit.ai", "chat.ai", "kb.ai" })
-                if (!File.Exists(Path.Combine(ai, f))) File.WriteAllText(Path.Combine(ai, f), f);
-
             // The AI's design: customers and their orders, related by the customer's name.
             string tag = Guid.NewGuid().ToString("N").Substring(0, 6), customers = "客户 " + tag, orders = "订单 " + tag;
             string design = JsonConvert.SerializeObject(new

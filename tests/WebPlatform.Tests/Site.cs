@@ -9,7 +9,7 @@ namespace WebPlatform.Tests
     /// <summary>
     /// The site folder that the platform's classes start in: the application path and virtual path that ASP.NET would
     /// give (HttpRuntime reads them from the AppDomain), bin/velleno.Utility.dll.config that Comm requires, and
-    /// App_Data/velleno.mdb and ASPNetDB.mdb (membership, roles) made from their schemas. Made once: the platform keeps its state in static classes.
+    /// App_Data/velleno.mdb and ASPNetDB.mdb (membership, roles) made from their schemas, and the AI's prompts. Made once: the platform keeps its state in static classes.
     /// </summary>
     public static class Site
     {
@@ -29,6 +29,10 @@ namespace WebPlatform.Tests
                 throw new InvalidOperationException("the database could not be made from velleno.access.sql");
             if (Jet.Program.Main(new[] { Path.Combine(appData, "ASPNetDB.mdb"), Path.Combine(here, "ASPNetDB.access.sql") }) != 0)
                 throw new InvalidOperationException("the membership database could not be made from ASPNetDB.access.sql");
+            // The prompts that Ais reads from the site, as the repository ships them (App_Data/AI).
+            Directory.CreateDirectory(Path.Combine(appData, "AI"));
+            foreach (string f in Directory.GetFiles(Path.Combine(here, "AI")))
+                File.Copy(f, Path.Combine(appData, "AI", Path.GetFileName(f)));
             AppDomain.CurrentDomain.SetData(".appPath", Root);
             AppDomain.CurrentDomain.SetData(".appVPath", "/");
             // As under the site's host, Mono's System.Web then reads its configuration from the site's Web.config.
