@@ -94,7 +94,7 @@
 	        <asp:Button ID="btnSave" runat="server" CssClass="btn" 
                 Width="66px" Text="保存设置" OnClick="ManageReports" OnClientClick="PreSave();" />
             <input type="button" runat="server" class="btn" id="btnManage" value="报表管理" onclick="showManage();" />
-            <input type="button" runat="server" class="btn" id="btnExport" value="导出" onclick="exportReport();" />
+            <input type="button" runat="server" class="btn" id="btnExport" value="导出" onclick="toExport('up');" />
 	        <input type="button" onclick="history.go(-1);" value="返回" class="btn" />
             <input type="button" runat="server" class="btn" id="btnPrint" value="打印" onclick="self.print();" 
                 accesskey="P" />

@@ -357,6 +357,19 @@ function ajaxUpload(input, a, b, c) {
    plain form. */
 function AttachSorting(panelId) { }
 
+/** 导出 (search.aspx, report.aspx): the shown result (the element of the given id; none: search.aspx's result) as an
+    Excel sheet (an HTML table that Excel opens). */
+function toExport(id) {
+    var r = $f(id || 'result');
+    var html = '<html><head><meta charset="utf-8" /></head><body>' + r.innerHTML + '</body></html>';
+    var a = document.createElement('a');
+    a.href = URL.createObjectURL(new Blob([html], { type: 'application/vnd.ms-excel' }));
+    a.download = (document.title || '导出') + '.xls';
+    document.body.appendChild(a);
+    a.click();
+    document.body.removeChild(a);
+}
+
 // issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
 // site's start page, as its other return addresses do after 3.5 seconds.
 function AfterReged() {

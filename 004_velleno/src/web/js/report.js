@@ -117,16 +117,3 @@ function delReport() {
     var tr = reportOf();
     return tr && confirm('确定要删除该报表吗？') ? manage('delete_' + tr.getAttribute('reportid')) : false;
 }
-
-/** 导出: the report's table as a sheet (HTML that Excel opens). */
-function exportReport() {
-    var area = document.querySelector('table.normal');
-    if (!area) { alert('请先生成报表！'); return; }
-    var html = '<html><head><meta charset="utf-8" /></head><body>' + ($f('reportTitle') ? $f('reportTitle').outerHTML : '') + area.outerHTML + '</body></html>';
-    var a = document.createElement('a');
-    a.href = URL.createObjectURL(new Blob([html], { type: 'application/vnd.ms-excel' }));
-    a.download = (document.title || '报表') + '.xls';
-    document.body.appendChild(a);
-    a.click();
-    document.body.removeChild(a);
-}

@@ -1,7 +1,8 @@
 /* search.js: the script of the search page search.aspx (missing from the first commit), in its plainest working form:
    the search layout's conditions (the li of #searcher, one a placeholder) go to the server's Exec through btnDo's
    event argument, a JSON array of [value, second value] pairs in placeholder order ("_<filter>" runs a filter); the
-   result (an iframe of the records' view page, a report, a chart's data) is shown; export, print and open-as links. */
+   result (an iframe of the records' view page, a report, a chart's data) is shown; print and open-as links (导出 is
+   comm.js's toExport). */
 
 /** Sets up the conditions' boxes (called by the server after each search box is made). */
 function initFind(isPostBack) {
@@ -66,18 +67,6 @@ function RenderResult() {
 /** The records' view in the result's frame grows with its content. */
 function autoHeight(frame) {
     try { frame.style.height = frame.contentWindow.document.documentElement.scrollHeight + 'px'; } catch (e) { }
-}
-
-/** Exports the shown report or chart data as an Excel sheet (an HTML table that Excel opens). */
-function toExport() {
-    var r = $f('result');
-    var html = '<html><head><meta charset="utf-8" /></head><body>' + r.innerHTML + '</body></html>';
-    var a = document.createElement('a');
-    a.href = URL.createObjectURL(new Blob([html], { type: 'application/vnd.ms-excel' }));
-    a.download = (document.title || '搜索结果') + '.xls';
-    document.body.appendChild(a);
-    a.click();
-    document.body.removeChild(a);
 }
 
 function toPrint() {
