@@ -98,6 +98,7 @@ namespace velleno
     /// <summary>
     /// By default Layout and Searcher are null, so readers must allow for a missing value.
     /// </summary>
+    [Serializable]
     public struct QFast
     {
         public DataViews View;
