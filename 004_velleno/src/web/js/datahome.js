@@ -37,11 +37,38 @@ function selectDir() {
     return false;
 }
 
-/** Enter in the key box searches. */
-function kwKeyup(e) { }
+/** As the key word is typed, the field list keeps the fields it can be sought in: a number in a number field, a date
+    (2024, 2024-3, 2024-03-05 10:00 ...) in a date field; each word of it (two for 介于) must fit. */
+function kwKeyup() {
+    var ddl = $f('ddlfs'), kw = $.trim($f('kw').value);
+    if (!ddl) return;
+    var words = kw ? kw.split(/\s+/) : [];
+    function fits(type) {
+        for (var i = 0; i < words.length; i++)
+            if (type == 'Decimal' && isNaN(words[i]) || type == 'DateTime' && !/^\d{4}[\d\-\/.:]*$/.test(words[i])) return false;
+        return true;
+    }
+    for (var i = 1; i < ddl.options.length; i++) {
+        var o = ddl.options[i], ok = fits(o.getAttribute('type'));
+        o.disabled = !ok;
+        o.style.display = ok ? '' : 'none';
+    }
+    if (ddl.selectedIndex > 0 && ddl.options[ddl.selectedIndex].disabled) ddl.selectedIndex = 0;
+}
 
-/* Called at start-up and after the form list posts back: the server sizes the lists; nothing more to set up. */
-function InitDdl() { }
+/** The lists are as wide as their chosen text, as the server sizes them (a Chinese character 16px, others 8px, and 28px
+    for the arrow); called at start-up and after the form list posts back, it keeps that when another field or mode is
+    chosen. */
+function InitDdl() {
+    $('#ddlfs, #modes').off('change.fit').on('change.fit', fitDdl);
+    if ($f('kw')) kwKeyup();
+}
+
+function fitDdl() {
+    var o = this.options[this.selectedIndex], w = 52;
+    if (o) { w = 28; for (var i = 0; i < o.text.length; i++) w += o.text.charCodeAt(i) > 0xFF ? 16 : 8; }
+    this.style.width = w + 'px';
+}
 
 window.addEventListener('load', function () {
     var tabs = ['search', 'tabShortcuts', 'tabFavs'];
