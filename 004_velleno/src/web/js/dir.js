@@ -129,13 +129,32 @@ function Search(all) {
     return false;
 }
 
-function shortcutAdded() { }
+/** 添加快捷方式 (before the page posts it to AddShortcut): once it is saved, the side bar's start block, which lists the
+    shortcuts, is drawn again (its btnExe, "reloadStarts|"). */
+function shortcutAdded() {
+    try {
+        var side = getTop().frames['leftFrame'];
+        if (side && side.$f && side.$f('btnExe'))
+            side.setTimeout(function () { side.__doPostBack(side.$f('btnExe').name, 'reloadStarts|'); }, 1500);
+    } catch (e) { }
+}
 
 function sortFiles() { return true; }
 
-/* The server's scripts after sorting, after a page change and after pasting a record with related records. */
-function SaveDirOrder(order) { }
-function setContentHeight() { }
+/** After the folders are sorted by name or time ("Name|Ascending" ...): the order is kept for this folder (ajax.aspx's
+    updateDirOrder, in the user's profile, or the system's for an administrator). */
+function SaveDirOrder(order) {
+    getText('ajax.aspx?action=updateDirOrder&dir=' + curDirId + '&orders=' + enc(order), function (text) { ShowMsgPop(text); });
+}
+
+/** The content area fills the window above the pager bar (and scrolls), also when the bar comes or goes. */
+function setContentHeight() {
+    var area = $f('conArea'), bar = $f('PagerBar');
+    if (!area) return;
+    var h = document.documentElement.clientHeight - area.getBoundingClientRect().top - (bar ? bar.offsetHeight : 0);
+    area.style.height = Math.max(h, 60) + 'px';
+    area.style.overflow = 'auto';
+}
 function askCopySubRecords(tid, rid, newRid, ask) {
     if (confirm(ask)) pageMethod('CopySubRecords', { tid: tid, rid: rid, newRid: newRid }, function (r) { if (r) alert(r); });
 }
@@ -191,6 +210,8 @@ function uploaded(ans) {
 
 (function () {
     function start() {
+        setContentHeight();
+        window.onresize = setContentHeight;
         document.onclick = hideMenus;
         var area = $f('conArea');
         if (area) area.oncontextmenu = function (e) { return showMenu($f('bodyMenu'), e); };
