@@ -61,8 +61,14 @@ function beforeDel() {
     return confirm(sel && !sel.checked ? '确定要删除当前所有记录吗？' : '确定要删除选中的记录吗？');
 }
 
-/* Called when the batch box and the format box load: their markup holds nothing more to set up. */
-function setBatchPop() { }
+/** When the batch box is drawn and when its 选中的记录 / 所有记录 is chosen: the records checked now go into curObjItemId,
+    which the batch's operations read with 选中的记录 (所有记录: the whole list). */
+function setBatchPop() {
+    showSelected();
+}
+
+/* The format box's colour boxes (class iColorPicker) take the colour picker iColorPicker, which no registry serves: the
+   colour is typed. */
 function fmtUpdated() { }
 
 /** 批量操作: the box of the batch operations, on the checked records (or, chosen there, on all listed ones). */
