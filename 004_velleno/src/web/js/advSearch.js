@@ -21,13 +21,43 @@ function addCond() {
     return false;
 }
 
-/* Called by the server and the lists: the inputs stay as the server draws them. */
-function setAutoCheck() { }
-function InitFilter() { }
-function FiledsChged(ddl) { tick(ddl); }
-function symChged(ddl) { tick(ddl); }
+/** Called at each start: typing a condition's value ticks the condition, as choosing its field or operator does; each
+    condition shows the inputs its field and operator take. */
+function setAutoCheck() {
+    for (var i = 1; i <= 8; i++) {
+        var els = ['tb1_' + i, 'tb2_' + i, 'tb3_' + i, 'd_' + i, 'dplYN' + i];
+        for (var j = 0; j < els.length; j++) if ($f(els[j])) $f(els[j]).onchange = $f(els[j]).oninput = function () { tick(this); };
+    }
+    InitFilter();
+}
 
-/** A condition whose field or operator is chosen is ticked. */
+/** After a filter is loaded: each condition shows the inputs of its field and operator. */
+function InitFilter() {
+    for (var i = 1; i <= 8; i++) if ($f('dplOper' + i)) setInputs(i);
+}
+
+/** The inputs of condition i: 是/否 for a yes/no field, the second value for 介于, the time unit (and how many) for
+    在上… ~ 在之后…, which the server reads by the operator (BuildFilter). */
+function setInputs(i) {
+    var f = $f('dplFileds' + i), op = $f('dplOper' + i).value, o = f.options[f.selectedIndex];
+    var part = /^(Previous|Current|Next|Last|Future|Before|After)$/.test(op), yn = !part && o && o.getAttribute('dbType') == 'Boolean';
+    showInput('dplYN' + i, yn);
+    showInput('tb1_' + i, !part && !yn);
+    showInput('span' + i, !part && !yn && op == '介于');
+    showInput('tb3_' + i, /^(Last|Future|Before|After)$/.test(op));
+    showInput('d_' + i, part);
+}
+
+function showInput(id, on) {
+    var el = $f(id);
+    el.className = el.className.replace(/\s*\bhide\b/, '') + (on ? '' : ' hide');
+    el.style.display = on ? '' : 'none';
+}
+
+function FiledsChged(ddl) { tick(ddl); setInputs(/(\d+)$/.exec(ddl.id)[1]); }
+function symChged(ddl) { tick(ddl); setInputs(/(\d+)$/.exec(ddl.id)[1]); }
+
+/** A condition whose field, operator or value is chosen is ticked. */
 function tick(ddl) {
     var m = /(\d+)$/.exec(ddl.id);
     if (m && $f('cb' + m[1])) $f('cb' + m[1]).checked = true;
