@@ -353,8 +353,8 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
-/* The uploader's files are kept in the order they were added: dragging them into another order is not part of this
-   plain form. */
+/* Its work is dragging the uploader's files into another order (posted in the hidden field arg), a drag-sorting look
+   whose library is not in the repository: the files keep the order they were added in. */
 function AttachSorting(panelId) { }
 
 // issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the

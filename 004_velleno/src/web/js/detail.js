@@ -142,7 +142,9 @@ function showPercent() {
     return ShowPop('prog_popup');
 }
 
-function toggleFlowBtns() { } // the server renders the buttons the task allows
+/* Called after the server redraws the button area: the server's Visible settings already leave only the buttons the
+   record and its task allow, so nothing in the area is left for it to switch. */
+function toggleFlowBtns() { }
 
 function backSuccessed() {
     TaskProcessed('to.htm?trans.aspx', '已退回！三秒后转到待办事项。');
@@ -215,6 +217,7 @@ function toPage(i) {
     return arg('btnMentPage');
 }
 
+/* Called after a page of comments is drawn: nothing in detail.aspx shows a loading note for it to hide. */
 function hideLoading() { }
 
 function SaveOkPrompt(type) {

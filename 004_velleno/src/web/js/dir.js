@@ -129,13 +129,12 @@ function Search(all) {
     return false;
 }
 
-/** 添加快捷方式 (before the page posts it to AddShortcut): once it is saved, the side bar's start block, which lists the
-    shortcuts, is drawn again (its btnExe, "reloadStarts|"). */
+/** 添加快捷方式 (before the page posts it to AddShortcut): once it is saved, the side bar, whose start block lists the
+    shortcuts, is loaded again. */
 function shortcutAdded() {
     try {
         var side = getTop().frames['leftFrame'];
-        if (side && side.$f && side.$f('btnExe'))
-            side.setTimeout(function () { side.__doPostBack(side.$f('btnExe').name, 'reloadStarts|'); }, 1500);
+        if (side) side.setTimeout(function () { side.location.reload(); }, 1500);
     } catch (e) { }
 }
 

@@ -126,7 +126,8 @@ function delRule(id) {
     return false;
 }
 
-/** The list is kept in its order (no dragging without a sorting library). */
+/* Its work is dragging the layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library
+   is not in the repository: the layouts keep the order they were made in. */
 function SortableLayouts() { }
 
 function b64(s) {

@@ -87,7 +87,7 @@ function auditCmnt(id) {
     });
 }
 
-/* Called by the server after the comments are bound, and after a comment is saved. */
+/* Called after the comments are drawn: nothing in info.aspx shows a loading note for it to hide. */
 function hideLoading() { }
 
 function SaveOkPrompt(type, audited) {

@@ -393,7 +393,9 @@ function importXlsFile(input) {
 /* Generated rows (bybuild): nothing to ask here; saving them is the user's choice. */
 function ignoreBuild(tid) { dirty = true; }
 
-/* The scanning settings (window.myscan) are only held; scanning by camera is not part of this plain form. */
+/* After the scan settings are saved (window.myscan: the scan, count, price and factor fields): their work is the camera
+   scanning that 扫码 starts (shown on https or this machine only), which needs a barcode-reading library not in the
+   repository; the settings are kept and the fields are filled by typing. */
 function UpdateColIndex() { }
 function initScan() { }
 function startScan() { return ShowPop('scan_popup') || ShowPop('scan'); }

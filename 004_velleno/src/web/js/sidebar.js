@@ -107,8 +107,10 @@ function BlockAdded(id, isNew) {
 function SearchBlockAdded(html) { location.reload(); }
 function TreeBlockAdded(html) { location.reload(); }
 
-/* Called at start-up and after the start and folder blocks post back: the trees the server renders need nothing more. */
+/* Called after the folder tree and the start block are drawn again: their trees (ASP.NET's TreeView, with its own script)
+   and lists (their links' onclick) bring what they do with them, so nothing is left for these to set up. */
 function InitDirs() { }
 function InitStarts() { }
-/* Called when a search block holds dates: its boxes take the date as typed. */
+/* Called when search blocks are shown: its work is the date picker (js/datepicker, My97 WdatePicker, which no registry
+   serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }
