@@ -114,3 +114,7 @@ function InitStarts() { }
 /* Called when search blocks are shown: its work is the date picker (js/datepicker, My97 WdatePicker, which no registry
    serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }
+
+/* After the layouts' box (管理版式) is drawn: its work is dragging the layouts' rows into an order, a drag-sorting look whose
+   library is not in the repository; the layouts keep the order they were made in. */
+function SortableLayouts() { }
