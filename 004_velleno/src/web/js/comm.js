@@ -353,6 +353,11 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
+/** A shortcut was saved (table.aspx after 保存为捷径; advSearch.js and dir.js have their own). */
+function shortcutAdded() {
+    ShowMsgPop('已保存为快捷方式！');
+}
+
 /* Its work is dragging the uploader's files into another order (posted in the hidden field arg), a drag-sorting look
    whose library is not in the repository: the files keep the order they were added in. */
 function AttachSorting(panelId) { }
