@@ -18,10 +18,12 @@ function show(el, on) {
     el.style.display = on ? '' : 'none';
 }
 
-/** After the box is drawn: each level's mode and separators as its choices say; the detail sort chosen (sortField). */
+/** After the box is drawn: each level's mode and separators as its choices say; the detail sort chosen (the saved
+    report's sortField until one is chosen here). */
 function InitSettingCtl(sortField) {
     for (var i = 1; i <= 5; i++) if ($f('p_ddlG' + i)) SetGroup($f('p_ddlG' + i));
-    if (sortField && $f('p_ddlDetailSort')) $f('p_ddlDetailSort').value = sortField;
+    if (sortField && $f('p_detail_sort') && !$f('p_detail_sort').value) $f('p_detail_sort').value = sortField;
+    setSortItems();
     SetTitleDiv();
     setDetailSort();
 }
@@ -54,7 +56,23 @@ function addGroup() {
     return false;
 }
 
-function setSortItems() { }
+/** 明细记录如何排序: the fields ticked in 字段 (cblFields) are ddlDetailSort's choices; the one chosen goes into the
+    hidden detail_sort, which the server saves as the detail rows' sort field. */
+function setSortItems() {
+    var ddl = $f('p_ddlDetailSort'), hf = $f('p_detail_sort');
+    if (!ddl || !hf) return;
+    var cur = ddl.value || hf.value, cbs = document.querySelectorAll('#p_cblFields input[type=checkbox]');
+    ddl.options.length = 0;
+    for (var i = 0; i < cbs.length; i++) {
+        if (!cbs[i].checked) continue;
+        var label = document.querySelector('label[for="' + cbs[i].id + '"]');
+        ddl.options.add(new Option(label ? label.textContent : cbs[i].value, cbs[i].parentNode.getAttribute('v') || cbs[i].value));
+    }
+    ddl.value = cur;
+    if (ddl.selectedIndex < 0 && ddl.options.length) ddl.selectedIndex = 0;
+    hf.value = ddl.value;
+    ddl.onchange = function () { hf.value = this.value; };
+}
 
 function SetTitleDiv() {
     show($f('divTitle'), $f('p_cbTitle') && $f('p_cbTitle').checked);
