@@ -9,6 +9,7 @@
     <title>系统设置</title>
     <meta http-equiv="Content-Type" content="text/html; charset=gb2312" />
     <meta http-equiv="X-UA-Compatible" content="IE=EmulateIE7" />
+    <script type="text/javascript" src="ckeditor/ckeditor.js"></script>
 </head>
 <body>
     <form id="form1" runat="server">

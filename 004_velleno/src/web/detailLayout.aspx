@@ -39,6 +39,7 @@
             <asp:TextBox ID="ckHtml" runat="server" TextMode="MultiLine" CssClass="ck" />
         </ContentTemplate>
     </asp:UpdatePanel>
+    <script type="text/javascript">InitEditor();</script>
     <input type="button" id="saveLayout" runat="server" class="btn" value="保存版式" onserverclick="SaveLayout" />
 
     <div id="tools">

@@ -53,7 +53,7 @@
     <div id="writeMent" runat="server">
         <div class="blockTitle">发表评论：</div>
         <div id="mentArea">
-            <asp:TextBox ID="ckMent" runat="server" TextMode="MultiLine"></asp:TextBox><br />
+            <asp:TextBox ID="ckMent" runat="server" TextMode="MultiLine" CssClass="ckeditor"></asp:TextBox><br />
             <input type="button" value="取消修改" style="width:66px" id="btnCanel" class="hide btn" onclick="canelEdit();" />
             <asp:Button ID="btnMent" runat="server" CssClass="btn" OnClientClick="return PreSubmit();" Text="发表评论" Width="66px" OnClick="SubmitComment" />
         </div>

@@ -2,13 +2,11 @@
    plainest working form. The table layout: the fields of the record stand in the columns zone0, zone1, zone2 and the
    recycle column (not shown); a click on a field moves it to the next column, and 保存表格版式 first hands the positions
    to saveLayout.aspx (layoutType DisplayTable: "fid,column,row|...", the recycle column as -1), then the server saves
-   the rest. The free layouts are edited as HTML in the box ckHtml (the rich-text editor is not in the site). The
-   layouts' list (版式管理), rules and queries post to btnManage, btnDel and lbAddQuery ("operation_argument", layout
-   names in Base64). */
+   the rest. The free layouts are edited in the rich-text editor (ckeditor/) made on the box ckHtml. The layouts' list
+   (版式管理), rules and queries post to btnManage, btnDel and lbAddQuery ("operation_argument", layout names in
+   Base64). */
 
 var defTab = 0, tableDirty = false;
-// the editor the server's scripts name (CKEDITOR.instances.ckHtml) is the plain box
-if (!window.CKEDITOR) var CKEDITOR = { instances: { ckHtml: { resetDirty: function () { }, updateElement: function () { } } } };
 
 var zones = ['zone0', 'zone1', 'zone2', 'recycle'];
 
@@ -46,12 +44,37 @@ function beforeSave() {
 }
 
 /* The server's callbacks. */
-function InitEditor() { }
+
+/** The rich-text editor on the box ckHtml (read-only where the box says onlyread), made anew when the panel has drawn
+    a new box; each change goes back into the box, which the postbacks send. */
+function InitEditor() {
+    var box = $f('ckHtml'), ed = CKEDITOR.instances.ckHtml;
+    if (!box || ed && ed.element.$ == box) return;
+    if (ed) ed.destroy(true);
+    CKEDITOR.replace(box, { readOnly: box.getAttribute('onlyread') == '1' }).on('change', function () { this.updateElement(); });
+}
+
 function layoutAdded() { HideDialog('add_popup'); }
 function deleted(name) { ShowMsgPop('已删除版式“' + name + '”！'); }
-function fieldsUpdated() { }
-function AutoWidth() { }
-function filterChanged() { }
+
+/** After the query's fields box is drawn (whether the form has condition formats, operations): the box (divFields)
+    holds no choice for either, so there is nothing to show or hide. */
+function fieldsUpdated(hasCondFormats, hasOperations) { }
+
+/** The lists of the query box take the width of their text. */
+function AutoWidth(selector) {
+    var els = document.querySelectorAll(selector);
+    for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
+}
+
+/** 过滤器: "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the list) to add one. */
+function filterChanged(ddl) {
+    if (ddl.value != '-add-') return;
+    ddl.selectedIndex = 0;
+    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
+}
+
+/** The layouts' list (版式管理): dragging them into order needs jQuery UI's sortable, which the site does not load. */
 function SortableLayouts() { }
 
 /* ---- the layouts' list (版式管理), rules and queries ---- */
