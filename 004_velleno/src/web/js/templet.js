@@ -59,10 +59,54 @@ function InitTable() {
     };
 }
 
-/* The page's layout aids that its panels call when they load (dragging the options into order, the marks between
-   conditions, the auto-complete's and the operators' dependent boxes): the site has no jQuery UI and no style sheet
-   for them, so they have nothing to do; they are defined so that the scripts after them still run. */
+/** The options' list (upOptions) after it is drawn: dragging the options into order needs jQuery UI's sortable, which
+    the site does not load; the list keeps the order the server gives it. */
 function attrShown() { }
-function setCondlogic(selector) { }
-function setAcOptions() { }
-function checkCondMode(ddl) { }
+
+/** A condition zone (the query's, the link's, the auto-complete's): the rows and "+" links the server marks hide are
+    hidden; a "+" after a condition shows the next one (its box ticked), which the server reads back as a condition. */
+function setCondlogic(selector) {
+    $(selector).find('.hide').hide();
+    $(selector).find('a[id*="add"]').each(function () {
+        var a = this;
+        a.onclick = function () {
+            var next = $(selector).find('div.hide').filter(function () {
+                return (a.compareDocumentPosition(this) & 4) && $(this).find('input[type=checkbox]').length;
+            }).first();
+            next.removeClass('hide').show().find('input[type=checkbox]').first().prop('checked', true);
+            $(a).addClass('hide').hide();
+            return false;
+        };
+    });
+}
+
+/** The auto-complete's options (up_Ac) as the server reads them: 返回记录 of more than one record (ddlTopn) offers 多项
+    and its separator, else 自动填充, with which 禁止修改 and 同步更新 go. */
+function setAcOptions() {
+    var r1 = $f('pop_rbResult1_Ac'), topn = $f('pop_ddlTopn'), fill = $f('pop_cbAutoFill');
+    if (!r1 || !topn || !fill) return;
+    var update = function () {
+        var many = r1.checked && parseInt(topn.value, 10) > 1;
+        $('#pop_cbEnMutiItems,#pop_ddlChars').prop('disabled', !many);
+        fill.disabled = many;
+        $('#pop_cbDisEdit,#pop_cbSynUpdate').prop('disabled', many || !fill.checked);
+    };
+    $('#pop_up_Ac').find('input[type=radio],#pop_ddlTopn,#pop_cbAutoFill').off('.ac').on('click.ac change.ac', update);
+    update();
+}
+
+/** A condition's operator (only while the pop help "containmode" is still to be shown, tr_query pop="1"): choosing a
+    contain-kind operator shows that help once. */
+function checkCondMode(ddl) {
+    var tr = $f('pop_tr_query');
+    if (!tr || tr.getAttribute('pop') != '1' || !/^(包含|始于|止于)$/.test(ddl.value)) return;
+    tr.removeAttribute('pop');
+    ShowPopHelp('containmode');
+}
+
+/** 过滤器 lists: "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the list) to add one. */
+function filterChanged(ddl) {
+    if (ddl.value != '-add-') return;
+    ddl.selectedIndex = 0;
+    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
+}
