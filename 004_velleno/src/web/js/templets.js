@@ -86,10 +86,23 @@ function addFlow() {
     return false;
 }
 
-/* Called when the new-form panel and the power box load: the panel's markup holds nothing to set up, and the power box's
-   choices (full power, none, all, some) need no showing or hiding without the style sheet. */
+/** Called when the new-form panel (build) loads: the panel holds nothing (an empty span) to set up. */
 function initBuild() { }
-function setVisible() { }
+
+/** The power box (权限) as the server reads it: 完全控制 leaves the rest unused; the edit options go with 全部字段 or
+    部分字段, the fields' list with 部分字段. */
+function setVisible() {
+    var full = $f('power_cbFullPower').checked, edit = !full && ($f('power_rbAll').checked || $f('power_rbSome').checked);
+    $('#power_rbNo,#power_rbAll,#power_rbSome').prop('disabled', full);
+    $('#power_cbProtOthers,#power_cbEnAdd,#power_cbEditCond').prop('disabled', !edit);
+    $('#power_cblFields').toggle(!full && $f('power_rbSome').checked);
+    setReadCond();
+}
+
+/** 浏览保密级别: with 无 (-1) the role reads nothing, so no 浏览条件. */
+function setReadCond() {
+    $('#power_cbReadCond').prop('disabled', $f('power_ddlReadPower').value == '-1');
+}
 
 // issue 18: importXls (数据管理 → 从Excel导入)
 /** The built page has no import method of its own: the chosen form's records entry page (edit.aspx) imports a sheet
@@ -460,8 +473,8 @@ function delGener(src) {
     return false;
 }
 
-function setMapMsg() { } // the server writes the box's note (mapMsg)
-function InitMaps(box) { } // the rows drawn by the server answer clicks from the document
+function setMapMsg() { } // the new generator's box: the server writes its note (mapMsg) itself, nothing is left to set
+function InitMaps(box) { } // the rows drawn by the server answer clicks from the document; ordering them by dragging needs jQuery UI
 
 function addGenMap() {
     var src = $f('gen_mapSrc'), tar = $f('gen_mapTarget');
