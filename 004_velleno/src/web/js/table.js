@@ -109,3 +109,45 @@ function toXls() {
     if (pop && pop.style.display != 'block') return ShowPop('batch_popup');
     return true;
 }
+
+/** 保存为捷径: the list shown now (its reader) is kept as a shortcut under the name asked for (SaveasSc reads it from
+    __EVENTARGUMENT, then calls shortcutAdded). */
+function saveAsShortcut() {
+    var name = prompt('保存为捷径：', document.title);
+    if (name) __doPostBack('saveSc', name);
+    return false;
+}
+
+/** 在结果中查找: the form's search box (advSearch.aspx in its fixedFinder mode, which keeps the last conditions of the
+    form) in a frame over the list; its search shows the records found in this page (parent.location). */
+function showFinder(tid, name) {
+    var url = 'advSearch.aspx?tid=' + tid + '&mode=fixedFinder' + (/[?&]mode=select\b/.test(location.search) ? '&srcmode=select' : '');
+    ShowMsgPop('<iframe src="' + url + '" style="width:100%;height:360px;border:0"></iframe>', '在《' + name + '》中查找');
+    return false;
+}
+
+/* ---- 版式管理: the box manage, through btnOpr (OperaLayout, "<command>_<argument>"; a layout by its name in Base64) ---- */
+
+function opera(arg) {
+    __doPostBack('btnOpr', arg);
+    return false;
+}
+
+function layoutId(el) {
+    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
+    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
+}
+
+function manageLayout() { return opera('manage'); }
+function setDefault(radio) { return opera('default_' + layoutId(radio)); }
+function rename(a) {
+    var name = prompt('新名称：', '');
+    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+}
+function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
+function editRule(id) { return opera('editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
+
+/* Its work is dragging the layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library
+   is not in the repository: the layouts keep the order they were made in. */
+function SortableLayouts() { }
