@@ -280,8 +280,10 @@ function doConfirm() {
     return confirm('确定要执行该操作吗？');
 }
 
-/** The condition (kept in the session under key) edited or shown in the search page. */
+/** The condition (kept in the session under key) edited or shown in the search page; ShowFilter(key): a condition on
+    the page's form (tid), as table.aspx's conditional formats. */
 function ShowFilter(tid, key, readonly) {
+    if (arguments.length == 1) { key = tid; tid = window.tid; }
     return toPopup('advSearch.aspx?mode=temp' + (tid ? '&tid=' + tid : '') + '&SessionName=' + enc(key) + (readonly ? '&readonly=true' : ''));
 }
 

@@ -68,8 +68,15 @@ function setBatchPop() {
 }
 
 /* The format box's colour boxes (class iColorPicker) take the colour picker iColorPicker, which no registry serves: the
-   colour is typed. */
-function fmtUpdated() { }
+   colour is typed. When the box is drawn, the formats not 启用 are greyed. */
+function fmtUpdated() { setStatus(); }
+
+/** 条件格式: a format's options are set while its 启用 is ticked. */
+function setStatus() {
+    $('#fmt_popup fieldset').each(function () {
+        $(this).find('.options select, .options input').prop('disabled', !$(this).find('input[id*=cbFmt]').prop('checked'));
+    });
+}
 
 /** 批量操作: the box of the batch operations, on the checked records (or, chosen there, on all listed ones). */
 function showBatchPop() {
