@@ -6,7 +6,13 @@ var curRid = null; // the record clicked last
 
 /** The list's rows answer clicks (called when the buttons' area loads). */
 function initBtns() {
-    var gv = $f('gv');
+    var gv = $f('gv'), st = document.querySelector('select[name$="$stats"]');
+    // the footer's list: a view (its page, chart.aspx ...) shows the records listed here, which it reads as the list
+    // browsed last; a statistic posts back
+    if (st) {
+        var post = st.onchange;
+        st.onchange = function () { if (/\.aspx$/.test(this.value)) location.href = this.value; else post.call(this); };
+    }
     if (!gv) return;
     gv.onclick = function (e) {
         var tr = e.target;
