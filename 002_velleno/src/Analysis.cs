@@ -172,7 +172,7 @@ namespace velleno
 				dbTypes.Add(Fields.getDbtype(groupField));
 				if (groupField.IsDynamicType)
 					AddOrNewField(subReportFields, groupField);
-				else
+				else if (groupField.FieldName != "ID" || groupField.TempletId != tid) // t.ID is selected anyway
 					selectfields.Append("," + Fields.getLimitedName(hasUnions, tid, groupField));
 			}
 
@@ -204,7 +204,7 @@ namespace velleno
 				fieldItems.Add(new FieldItem(field, ty));
 				if (viewField.IsDynamicType)
 					AddOrNewField(subReportFields, viewField);
-				else
+				else if (viewField.FieldName != "ID" || viewField.TempletId != tid)
 					selectfields.Append("," + Fields.getLimitedName(hasUnions, tid, viewField));
 			}
 
