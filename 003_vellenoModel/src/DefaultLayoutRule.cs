@@ -10,7 +10,8 @@ namespace velleno.Model
     [Serializable]
     public class DefaultLayoutRule
     {
-        public string ID { get; set; }
+        /// <summary>A new rule's own id, by which the layout pages edit and delete it</summary>
+        public string ID { get; set; } = Util.RanCode(6);
 
         public string[] Roles { get; set; }
 

@@ -161,6 +161,9 @@ function delLayout(td) { return confirm('确定要删除该版式吗？') ? oper
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
 
-/* Its work is dragging the layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library
-   is not in the repository: the layouts keep the order they were made in. */
-function SortableLayouts() { }
+/* The box's start-up script: 禁止用户更改版式 is kept when clicked (SwitchChange). Its other work is dragging the
+   layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library is not in the repository:
+   the layouts keep the order they were made in. */
+function SortableLayouts() {
+    $('#manage_cbDisChange').off('click').on('click', function () { opera('SwitchChange'); });
+}
