@@ -25,7 +25,7 @@ namespace velleno
             // Without a sort setting the rows stay in ascending ID order.
             if (sort != null)
             {
-                if (sort.According == SortAccording.DirName)
+                if (sort.According == SortAccording.DirName || sort.According == SortAccording.Name)
                     orderBy = "DirName";
                 if (sort.SortDirection == SortDirection.Descending)
                     orderBy += " desc";

@@ -134,6 +134,9 @@ namespace WebPlatform.Tests
             int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             int sub = Dirs.addDir("子目录", root);
             Assert.Contains(Dirs.getSubDirs(root, null), d => d.ID == sub);
+            Dirs.addDir("乙", root);
+            // dir.aspx's 名称 sort.
+            Assert.Equal(new[] { "乙", "子目录" }, Dirs.getSubDirs(root, new SortSetting(SortAccording.Name, null)).Select(d => d.DirName));
             Dirs.RenameDir(sub, "子目录2");
             Assert.Equal("子目录2", Dirs.getDirName(sub));
             Dirs.delDir(sub);
