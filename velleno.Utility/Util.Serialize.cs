@@ -114,10 +114,21 @@ namespace velleno.Utility
         /// </summary>
         public static string JsonSerialiaze(object o) => o == null ? null : JsonConvert.SerializeObject(o, o.GetType().IsArray || o is System.Collections.ICollection ? JsonSettings(false) : new JsonSerializerSettings { TypeNameHandling = TypeNameHandling.Objects });
 
-        public static object JsonDeserialize(string json)
+        /// <summary>
+        /// JSON written without its type name (ToJson(o, false)) becomes the type the caller casts it to.
+        /// </summary>
+        public static dynamic JsonDeserialize(string json)
         {
             if (string.IsNullOrWhiteSpace(json)) return null;
-            return JsonConvert.DeserializeObject(json, new JsonSerializerSettings { TypeNameHandling = TypeNameHandling.Objects });
+            object o = JsonConvert.DeserializeObject(json, new JsonSerializerSettings { TypeNameHandling = TypeNameHandling.Objects });
+            return o is JObject j ? new UntypedJson(j) : o;
+        }
+
+        private class UntypedJson : System.Dynamic.DynamicObject
+        {
+            private readonly JObject json;
+            public UntypedJson(JObject json) { this.json = json; }
+            public override bool TryConvert(System.Dynamic.ConvertBinder binder, out object result) { result = json.ToObject(binder.Type); return true; }
         }
 
         public static T JsonDeserialize<T>(string json) => ParseJson<T>(json, true);

@@ -87,6 +87,19 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ASearchInTheLastYearsFindsTheRecordsOfThatTime()
+        {
+            Field title, qty;
+            Templet t = NewForm("近期", out title, out qty);
+            int id = Save(t, title, "甲", qty, 1);
+            // advSearch.aspx's 在过去… 2 年 on the update time: the span goes into Value1 as JSON.
+            Filter last2Years = new Filter(t.ID);
+            last2Years.Filters.Add(new FilterCondition { FieldName = "LastModified", DataType = DataType.DateTime, Operator = CondOperator.介于,
+                Value1 = Util.ToJson(new DateSpan(DatePart.Last, 2, DateSection.Year), false) });
+            Assert.Equal(id, Assert.Single(Data.GetObjIndexes(new getData_setting(GettingDataWay.Filter, last2Years), false, false)).RecordID);
+        }
+
+        [Fact]
         public void AReportGroupsAndTotalsTheRecords()
         {
             Field title, qty;
