@@ -22,7 +22,7 @@
         <a id="aLogout" runat="server" href="#" onclick="return logout();">退出</a>
     </div>
 
-    <asp:UpdatePanel ID="main" runat="server" UpdateMode="Conditional">
+    <asp:UpdatePanel ID="main" runat="server" UpdateMode="Conditional" ChildrenAsTriggers="false">
     <ContentTemplate>
     <b id="b1" runat="server" class="area" visible="false"></b>
     <div id="inMain" runat="server" class="blocks">

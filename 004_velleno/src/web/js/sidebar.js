@@ -107,10 +107,18 @@ function BlockAdded(id, isNew) {
 function SearchBlockAdded(html) { location.reload(); }
 function TreeBlockAdded(html) { location.reload(); }
 
-/* Called after the folder tree and the start block are drawn again: their trees (ASP.NET's TreeView, with its own script)
-   and lists (their links' onclick) bring what they do with them, so nothing is left for these to set up. */
-function InitDirs() { }
-function InitStarts() { }
+/* Called after the folder tree and the start block are drawn (again): their trees (ASP.NET's TreeView) open and close a
+   node through a javascript: link, which the page's <base target="mainFrame"> would run in the main frame, where the
+   TreeView's script is not: these links run in the side bar. */
+function InitDirs() { $('a[href^="javascript:"]').attr('target', '_self'); }
+function InitStarts() { InitDirs(); }
+if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', InitDirs);
+else InitDirs();
+
+/** A folder was added or renamed in the main frame (dir.aspx): the folder tree is drawn again (btnExe, "reloadDirs"). */
+function reloadTree(dirid) {
+    __doPostBack($f('btnExe').name, 'reloadDirs|' + dirid);
+}
 /* Called when search blocks are shown: its work is the date picker (js/datepicker, My97 WdatePicker, which no registry
    serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }
