@@ -901,7 +901,7 @@ namespace velleno
       DataView dv = new DataView(velleno.Dirs.Table, "ParentID=" + ParentID, "ID", DataViewRowState.CurrentRows);
       if (ss.According == SortAccording.SortNumber || ss.According == SortAccording.DirName || string.IsNullOrEmpty(ss.SortExpression))
       {
-        string sort = ss.According == SortAccording.DirName ? "DirName" : "ID";
+        string sort = ss.According == SortAccording.DirName || ss.According == SortAccording.Name ? "DirName" : "ID";
         if (ss.SortDirection == SortDirection.Descending) sort += " desc";
         dv.Sort = sort;
         foreach (DataRowView drv in dv)
