@@ -203,8 +203,8 @@ namespace velleno
         }
 
         /// <summary>
-        /// Code, Standard, Creator and Modify use the enum name itself as the field name. Any other
-        /// value throws.
+        /// Code, Standard, Creator and Modify use the enum name itself as the field name; CreationTime sorts
+        /// by the LastModified column, as the folder listing does. Any other value throws.
         /// </summary>
         static Field getSortField(SortSetting sort, Templet t)
         {
@@ -219,6 +219,8 @@ namespace velleno
                 case SortAccording.Creator:
                 case SortAccording.LastMender:
                     return Fields.getField(t.ID, sort.According.ToString());
+                case SortAccording.CreationTime:
+                    return Fields.getField(t.ID, SortAccording.LastModified.ToString());
                 default:
                     throw new Exception("意外的SortAccording枚举值！");
             }

@@ -100,6 +100,21 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AnAutoFillOfOneRecordSortedByAFieldTakesTheLastChangedRecord()
+        {
+            Field title, qty;
+            Templet t = NewForm("填充", out title, out qty);
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[title] = "甲";
+            Data.saveObjItem(o, null, null, DateTime.Now.AddDays(-1), null, null);
+            Save(t, title, "乙", qty, 2);
+            // templet.aspx's 输入提示: 返回记录 (one) sorted by 数量, a field that is not an attribute.
+            var ac = new AutoComplete { TempletTable = t.TableName, FieldName = title.FieldName, SortField = qty.FieldName,
+                SortDirection = System.Web.UI.WebControls.SortDirection.Descending, ResultMode = QueryResultMode.Top1 };
+            Assert.Equal("乙", Assert.Single(Data.getAutoCompleteValues(new Filter(t.ID), ac)));
+        }
+
+        [Fact]
         public void AReportGroupsAndTotalsTheRecords()
         {
             Field title, qty;
