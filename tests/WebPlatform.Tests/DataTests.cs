@@ -87,6 +87,34 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ASearchInTheLastYearsFindsTheRecordsOfThatTime()
+        {
+            Field title, qty;
+            Templet t = NewForm("近期", out title, out qty);
+            int id = Save(t, title, "甲", qty, 1);
+            // advSearch.aspx's 在过去… 2 年 on the update time: the span goes into Value1 as JSON.
+            Filter last2Years = new Filter(t.ID);
+            last2Years.Filters.Add(new FilterCondition { FieldName = "LastModified", DataType = DataType.DateTime, Operator = CondOperator.介于,
+                Value1 = Util.ToJson(new DateSpan(DatePart.Last, 2, DateSection.Year), false) });
+            Assert.Equal(id, Assert.Single(Data.GetObjIndexes(new getData_setting(GettingDataWay.Filter, last2Years), false, false)).RecordID);
+        }
+
+        [Fact]
+        public void AnAutoFillOfOneRecordSortedByAFieldTakesTheLastChangedRecord()
+        {
+            Field title, qty;
+            Templet t = NewForm("填充", out title, out qty);
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[title] = "甲";
+            Data.saveObjItem(o, null, null, DateTime.Now.AddDays(-1), null, null);
+            Save(t, title, "乙", qty, 2);
+            // templet.aspx's 输入提示: 返回记录 (one) sorted by 数量, a field that is not an attribute.
+            var ac = new AutoComplete { TempletTable = t.TableName, FieldName = title.FieldName, SortField = qty.FieldName,
+                SortDirection = System.Web.UI.WebControls.SortDirection.Descending, ResultMode = QueryResultMode.Top1 };
+            Assert.Equal("乙", Assert.Single(Data.getAutoCompleteValues(new Filter(t.ID), ac)));
+        }
+
+        [Fact]
         public void AReportGroupsAndTotalsTheRecords()
         {
             Field title, qty;
@@ -149,6 +177,9 @@ namespace WebPlatform.Tests
             int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             int sub = Dirs.addDir("子目录", root);
             Assert.Contains(Dirs.getSubDirs(root, null), d => d.ID == sub);
+            Dirs.addDir("乙", root);
+            // dir.aspx's 名称 sort.
+            Assert.Equal(new[] { "乙", "子目录" }, Dirs.getSubDirs(root, new SortSetting(SortAccording.Name, null)).Select(d => d.DirName));
             Dirs.RenameDir(sub, "子目录2");
             Assert.Equal("子目录2", Dirs.getDirName(sub));
             Dirs.delDir(sub);
