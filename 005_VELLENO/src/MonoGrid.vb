@@ -31,6 +31,9 @@ Friend NotInheritable Class MonoGrid
     Private touched, defaulting, adding As Boolean
     ' While the grid follows the list, while a row the user deleted is taken from the list, and once an item left it.
     Private relaying, removing, deleted As Boolean
+    ' While a new item is kept from the commit Mono's grid makes as the row changes.
+    Private parked As Boolean
+    Private Shared ReadOnly listPosition As FieldInfo = GetType(CurrencyManager).GetField("listposition", Hidden)
     ' The current cell's move onto the new item or back to a row kept, once Mono is done with its own move.
     Private moveTo As DataGridViewCell
     Private moveFrom As DataGridViewRow
@@ -253,7 +256,15 @@ Friend NotInheritable Class MonoGrid
         End If
         If Not deleted Then Return
         deleted = False
-        If removedHandlers IsNot Nothing Then removedHandlers.DynamicInvoke(grid, e)
+        If removedHandlers Is Nothing Then Return
+        ' A new row left untouched is kept out of the screen's save on RowsRemoved (its EndEdit committed it: a blank row).
+        Dim position As Integer = If(pending IsNot Nothing AndAlso Not touched, CInt(listPosition.GetValue(Me.list)), -1)
+        If position <> -1 Then listPosition.SetValue(Me.list, -1)
+        Try
+            removedHandlers.DynamicInvoke(grid, e)
+        Finally
+            If position <> -1 Then listPosition.SetValue(Me.list, position)
+        End Try
     End Sub
 
     Private Sub Raise(ByVal name As String, ByVal e As EventArgs)
@@ -326,6 +337,9 @@ Friend NotInheritable Class MonoGrid
         adding = True
         Try
             grid.CurrentCell = cell
+            ' A screen that moves on to a hidden cell from SelectionChanged (Form7 after Enter) left Mono's grid with no
+            ' current cell, and the key being handled then ended the app (Windows refuses that move): the cell stays.
+            If grid.CurrentCell Is Nothing Then grid.CurrentCell = cell
             CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = cell.RowIndex
         Finally
             adding = False
@@ -371,11 +385,27 @@ Friend NotInheritable Class MonoGrid
             left = grid.Rows(e.RowIndex)
             leftArgs = e
         End If
+        ' Mono's grid commits the list's current item as the row changes, before RowEnter, where the new row is checked and
+        ' committed or, left untouched, dropped (that commit ended the app where a column allows no nulls): the new item is
+        ' kept from it, and the grid from following the list's position, till the row is entered.
+        If Not adding AndAlso Not relaying AndAlso Not parked AndAlso pending IsNot Nothing AndAlso e.RowIndex = grid.Rows.IndexOf(pending) Then
+            parked = True
+            RemoveHandler list.PositionChanged, CType([Delegate].CreateDelegate(GetType(EventHandler), grid, "OnListPositionChanged"), EventHandler)
+            listPosition.SetValue(list, -1)
+        End If
+    End Sub
+
+    Private Sub Unpark()
+        If Not parked Then Return
+        parked = False
+        AddHandler list.PositionChanged, CType([Delegate].CreateDelegate(GetType(EventHandler), grid, "OnListPositionChanged"), EventHandler)
+        If CInt(listPosition.GetValue(list)) = -1 AndAlso pending IsNot Nothing Then listPosition.SetValue(list, grid.Rows.IndexOf(pending))
     End Sub
 
     ''' <summary>The row events, raised when the row changes: a new row left untouched is dropped, and a row the screen's
     ''' check refuses or the data can't take keeps the current cell, as on Windows.</summary>
     Private Sub RowEntered(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Unpark()
         If adding Then Return
         Dim entered As DataGridViewRow = grid.Rows(e.RowIndex)
         Dim was As DataGridViewRow = left
@@ -391,6 +421,8 @@ Friend NotInheritable Class MonoGrid
                 ' IsCurrentRowDirty, which the screens ask while the row is validated, is Mono's IsCurrentCellDirty: here
                 ' it tells whether the row left has changes not yet saved, as on Windows.
                 Dim item As DataRowView = TryCast(was.DataBoundItem, DataRowView)
+                ' The new item is the list's current one while it is checked and committed.
+                If was Is pending Then listPosition.SetValue(list, at)
                 Dim dirty As FieldInfo = GetType(DataGridView).GetField("isCurrentCellDirty", Hidden)
                 Dim check As New DataGridViewCellCancelEventArgs(leftArgs.ColumnIndex, at)
                 dirty.SetValue(grid, item IsNot Nothing AndAlso (item.IsNew OrElse item.IsEdit OrElse item.Row.RowState <> DataRowState.Unchanged))
@@ -429,8 +461,10 @@ Friend NotInheritable Class MonoGrid
     Private Sub Settle()
         Move()
         grid.EndEdit()
-        If pending IsNot Nothing AndAlso Not touched AndAlso grid.CurrentRow Is pending Then
-            grid.CurrentCell = Nothing
+        ' Current or not (the cursor may have landed on another row while the item was added).
+        If pending IsNot Nothing AndAlso Not touched Then
+            If grid.CurrentRow Is pending Then grid.CurrentCell = Nothing
+            Unpark()
             left = Nothing
             Drop()
         End If

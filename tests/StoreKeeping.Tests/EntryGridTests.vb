@@ -81,6 +81,22 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub Enter_in_the_last_cell_of_a_new_opening_balance_saves_it_and_the_app_goes_on()
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button8.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of Form7)().Single().OpeningBalance1DataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn3", "Male Condom")
+            Type(grid, 0, "DataGridViewTextBoxColumn4", "100")
+            Type(grid, 0, "DataGridViewTextBoxColumn5", "5")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "SB-1")
+            GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {Keys.Enter})
+            Application.DoEvents()
+
+            Assert.Equal({"100.00|5.00|SB-1|Male Condom"}, Rows("SELECT openingBal, rate, stockBookNo, itemname FROM openingBalance"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_district_chosen_in_the_office_screen_is_saved()
         Using lims As LIMS = db.StartLims()
             Menu(lims).Button1.PerformClick()
@@ -127,17 +143,18 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
-    Public Sub A_purchase_order_deleted_with_Yes_is_deleted_from_the_database()
+    Public Sub The_last_purchase_order_deleted_with_Yes_is_deleted_from_the_database_with_no_blank_one_saved()
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-2', '2083', '01', '03', @p0, 'P-8', @p1)", donor, HsServer.Year)
         Using lims As LIMS = db.StartLims()
             Menu(lims).Button10.PerformClick()
             Dim screen As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
-            Go(screen.ItemPurchaseDataGridView, 0, "DataGridViewTextBoxColumn2")
-            screen.ItemPurchaseDataGridView.Rows(0).Selected = True
+            Go(screen.ItemPurchaseDataGridView, 1, "DataGridViewTextBoxColumn2")
+            screen.ItemPurchaseDataGridView.Rows(1).Selected = True
             LmisUploadTests.AnsweringYes(Sub() screen.ToolStripLabel1.PerformClick())
 
-            Assert.Empty(Rows("SELECT id FROM itemPurchase"))
+            Assert.Equal({"PO-1"}, Rows("SELECT doNo FROM itemPurchase"))
         End Using
     End Sub
 
@@ -185,19 +202,40 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
-    Public Sub An_expired_item_without_its_id_is_refused_with_a_message_and_the_app_goes_on()
+    Public Sub An_expired_item_without_its_id_is_refused_and_not_saved_and_the_app_goes_on()
+        Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
+        db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
         Using lims As LIMS = db.StartLims()
             form4_id = "1"
             Dim details As New ItemExpireDetails With {.MdiParent = lims}
             details.Show()
             Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
-            Type(grid, 0, "DataGridViewTextBoxColumn4", "3")
-
-            Assert.Contains("Column 'id' does not allow nulls", LmisUploadTests.AnsweringYes(Sub() Go(grid, 1, "DataGridViewTextBoxColumn4")).First())
+            Type(grid, 1, "DataGridViewTextBoxColumn4", "4")
+            ' A click on the row above.
+            LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn4"))
             Application.DoEvents()
-            Assert.Equal(0, grid.CurrentCell.RowIndex)
-            Assert.Empty(Rows("SELECT id FROM itemExpireDetails"))
+
+            Assert.Equal(1, grid.CurrentCell.RowIndex)
+            Assert.Equal({"7|3"}, Rows("SELECT id, expireQty FROM itemExpireDetails"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub An_expired_items_new_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
+        Dim condom As Integer = db.Item("Condom", 100)
+        db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
+        db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
+        Using lims As LIMS = db.StartLims()
+            form4_id = "1"
+            Dim details As New ItemExpireDetails With {.MdiParent = lims}
+            details.Show()
+            Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
+            Go(grid, 1, "DataGridViewTextBoxColumn4")
+            Go(grid, 0, "DataGridViewTextBoxColumn4")
+            details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+
+            Assert.Equal({"7|3"}, Rows("SELECT id, expireQty FROM itemExpireDetails"))
         End Using
     End Sub
 
@@ -210,6 +248,20 @@ Public Class EntryGridTests
             years.Close()
 
             Assert.Equal({"83/84", "84/85"}, Rows("SELECT year FROM fiscalYear ORDER BY year"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_new_fiscal_year_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button16.PerformClick()
+            Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
+            Go(years.FiscalYearDataGridView, 1, "DataGridViewTextBoxColumn1")
+            Go(years.FiscalYearDataGridView, 0, "DataGridViewTextBoxColumn1")
+            Go(years.FiscalYearDataGridView, 1, "DataGridViewTextBoxColumn1")
+            years.Close()
+
+            Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub
 End Class
