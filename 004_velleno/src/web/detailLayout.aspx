@@ -6,6 +6,7 @@
 <head runat="server">
     <title>详细页版式</title>
     <script type="text/javascript" src="js/comm.js"></script>
+    <script type="text/javascript" src="js/jquery-ui.js"></script>
     <script type="text/javascript" src="ckeditor/ckeditor.js"></script>
     <script type="text/javascript" src="js/detailLayout.js"></script>
 </head>
@@ -94,7 +95,7 @@
 
     <uc1:pop ID="manage" runat="server" Title="版式管理" ShowOkButton="false">
         <ContentTemplate>
-            <asp:PlaceHolder ID="phLayouts" runat="server" />
+            <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server" /></table>
             <div>默认版式规则：<ol id="olRules" runat="server"></ol><a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加规则</a></div>
             <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" />
         </ContentTemplate>

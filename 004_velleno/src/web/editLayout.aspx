@@ -6,6 +6,7 @@
 <head runat="server">
     <title>表单版式</title>
     <script type="text/javascript" src="js/comm.js"></script>
+    <script type="text/javascript" src="js/jquery-ui.js"></script>
     <script type="text/javascript" src="js/editLayout.js"></script>
 </head>
 <body>
@@ -22,7 +23,7 @@
         <div class="toolbar">
             <span id="spanddl" runat="server">版式：<asp:DropDownList ID="ddlLayouts" runat="server" AutoPostBack="true" OnSelectedIndexChanged="ddlLayoutsChanged" /></span>
             <asp:Button ID="btnSave" runat="server" CssClass="btn" Text="保存" OnClientClick="return beforeSave();" OnClick="Save" />
-            <asp:Button ID="btnAdd" runat="server" CssClass="btn" Text="另存为" OnClick="AddNew" />
+            <asp:Button ID="btnAdd" runat="server" CssClass="btn" Text="另存为" OnClientClick="return saveAs();" OnClick="AddNew" />
             <asp:LinkButton ID="lbManage" runat="server" OnClick="toManage">版式管理</asp:LinkButton>
             <asp:Button ID="btnOpera" runat="server" CssClass="hide" OnClick="OperaLayout" />
         </div>
@@ -42,7 +43,7 @@
         <ContentTemplate>
             <asp:UpdatePanel ID="layoutList" runat="server" UpdateMode="Conditional">
                 <ContentTemplate>
-                    <asp:PlaceHolder ID="phLayouts" runat="server" />
+                    <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server" /></table>
                     <div>默认版式规则：<ol id="olRules" runat="server"></ol>
                         <asp:LinkButton ID="lbAddRule" runat="server" OnClick="ToAddRule">添加规则</asp:LinkButton></div>
                     <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" />

@@ -6,6 +6,7 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/jquery-ui.js" type="text/javascript"></script>
     <script src="js/sidebar.js" type="text/javascript"></script>
     <base target="mainFrame" />
 </head>
@@ -112,12 +113,12 @@
     </uc1:pop>
     <uc1:pop ID="addNode" runat="server" Title="添加节点" Visible="false">
     <ContentTemplate>
-        名称：<input type="text" id="nodeName" />　链接：<input type="text" id="nodeUrl" />
+        名称：<input type="text" id="nodeText" />　链接：<input type="text" id="nodeUrl" />
     </ContentTemplate>
     </uc1:pop>
     <uc1:pop ID="manage" runat="server" Title="管理版式" ShowOkButton="false" Width="520" Visible="false">
     <ContentTemplate>
-        <asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder>
+        <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table>
         <div id="dftrules" runat="server">默认版式规则：<ol id="olRules" runat="server"></ol><a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加规则</a></div>
         <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户自定义左侧栏" />
         <asp:Button ID="btnOpera" runat="server" CssClass="hide" OnClick="OperaLayout" />

@@ -6,6 +6,7 @@
 <head runat="server">
     <title>模板设计</title>
     <script type="text/javascript" src="js/comm.js"></script>
+    <script type="text/javascript" src="js/jquery-ui.js"></script>
     <script type="text/javascript" src="js/templet.js"></script>
 </head>
 <body>

@@ -74,8 +74,15 @@ function filterChanged(ddl) {
     toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
 }
 
-/** The layouts' list (版式管理): dragging them into order needs jQuery UI's sortable, which the site does not load. */
-function SortableLayouts() { }
+/** The layouts' list (版式管理): its rows are dragged into an order (jQuery UI's sortable), posted as "Sort_<names>" (the
+    free layouts' Base64 names; the table layout is the system's). */
+function SortableLayouts() {
+    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+        var ids = [];
+        $(this).find('tr').each(function () { if (layoutId(this) != 'Table') ids.push(layoutId(this)); });
+        post('btnManage', 'Sort_' + ids.join(','));
+    } });
+}
 
 /* ---- the layouts' list (版式管理), rules and queries ---- */
 

@@ -76,6 +76,14 @@ function beforeSave() {
     return true;
 }
 
+/** 另存为: a new layout under the name asked for (AddNew reads it from the event argument). */
+function saveAs() {
+    var name = prompt('版式名称：', '');
+    if (!name) return false;
+    $f('__EVENTARGUMENT').value = name;
+    return true;
+}
+
 /** The server saved the layout. */
 function saved() {
     isDirty = false;
@@ -126,9 +134,18 @@ function delRule(id) {
     return false;
 }
 
-/* Its work is dragging the layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library
-   is not in the repository: the layouts keep the order they were made in. */
-function SortableLayouts() { }
+/** After the layouts' list is drawn: its rows are dragged into an order (jQuery UI's sortable), posted as "Sort_<names>"
+    (the made layouts' Base64 names; 经典版式 and 多行录入 are the system's). */
+function SortableLayouts() {
+    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+        var ids = [];
+        $(this).find('tr').each(function () {
+            var id = layoutId(this);
+            if (id && id != 'MutliRows') ids.push(id);
+        });
+        opera('Sort_' + ids.join(','));
+    } });
+}
 
 function b64(s) {
     return btoa(unescape(encodeURIComponent(s)));

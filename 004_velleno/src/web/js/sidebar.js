@@ -115,6 +115,12 @@ function InitStarts() { }
    serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }
 
-/* After the layouts' box (管理版式) is drawn: its work is dragging the layouts' rows into an order, a drag-sorting look whose
-   library is not in the repository; the layouts keep the order they were made in. */
-function SortableLayouts() { }
+/** After the layouts' box (管理版式) is drawn: its rows are dragged into an order (jQuery UI's sortable), posted to the box's
+    btnOpera as "sort_<names>" (Base64). */
+function SortableLayouts() {
+    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+        var ids = [];
+        $(this).find('tr').each(function () { ids.push(this.getAttribute('layoutid')); });
+        __doPostBack($f('manage_btnOpera').name, 'sort_' + ids.join(','));
+    } });
+}
