@@ -18,9 +18,13 @@ function toConfirm(isDynamic) {
     return confirm(isDynamic ? '确定要删除该字段吗？' : '确定要删除该字段吗？该字段中的数据也将被删除！');
 }
 
-/** The form holds records: asks before the field's data type changes, else keeps the type. */
+/** The form holds records: asks before the field's data type changes (then posts the change itself: the list's
+    onchange returns what this returns, before its own postback), else keeps the type. */
 function confirmChg(ddl) {
-    if (confirm('模板中已有数据，更改数据类型可能使该字段的数据丢失。确定更改吗？')) return true;
+    if (confirm('模板中已有数据，更改数据类型可能使该字段的数据丢失。确定更改吗？')) {
+        __doPostBack(ddl.name, '');
+        return true;
+    }
     for (var i = 0; i < ddl.options.length; i++) if (ddl.options[i].defaultSelected) ddl.selectedIndex = i;
     return false;
 }
@@ -59,9 +63,16 @@ function InitTable() {
     };
 }
 
-/** The options' list (upOptions) after it is drawn: dragging the options into order needs jQuery UI's sortable, which
-    the site does not load; the list keeps the order the server gives it. */
-function attrShown() { }
+/** The options' list (upOptions) after it is drawn: the options are dragged into an order (jQuery UI's sortable), which
+    the event argument carries to the next postback as their hash codes joined by "|" (readOptions at 确定,
+    correctOrder at 添加 and 删除选中). */
+function attrShown() {
+    $('#pop_options').sortable({ items: '> span', update: function () {
+        theForm.__EVENTARGUMENT.value = $(this).children('span').map(function () {
+            return this.getAttribute('hash') || $(this).children('input').val();
+        }).get().join('|');
+    } });
+}
 
 /** A condition zone (the query's, the link's, the auto-complete's): the rows and "+" links the server marks hide are
     hidden; a "+" after a condition shows the next one (its box ticked), which the server reads back as a condition. */
