@@ -551,9 +551,19 @@ namespace velleno
                     return "操作者真实姓名";
                 case Variable.UserIP:
                     return "操作者的IP地址";
+                case Variable.UserPhone:
+                    return "操作者的联系电话";
+                case Variable.UserMail:
+                    return "操作者的电子邮箱";
+                case Variable.UserAttr1:
+                    return "操作者的" + Util.NoneAs(Sys.UserAttrs.Attr1, "扩展属性1");
+                case Variable.UserAttr2:
+                    return "操作者的" + Util.NoneAs(Sys.UserAttrs.Attr2, "扩展属性2");
+                case Variable.UserAttr3:
+                    return "操作者的" + Util.NoneAs(Sys.UserAttrs.Attr3, "扩展属性3");
+                case Variable.自增数字:
+                    return "自增数字";
                 default:
-                    // This switch lists the same members as getVariableValue; a member added to
-                    // one should be added to both.
                     throw new Exception("意外的Variable枚举值！");
             }
         }

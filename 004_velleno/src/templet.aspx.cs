@@ -90,8 +90,6 @@ namespace velleno
                 RptFieldsBind();
 
                 ui.BindDataTypeList(dataType);
-                ListItem li = dataType.Items.FindByValue(DataType.Query.ToString());
-                if (li != null) dataType.Items.Remove(li);
 
                 #region 变量
                 ddlVars.Items.Add(new ListItem(Data.getVariableName(Variable.UserName), Variable.UserName.ToString()));

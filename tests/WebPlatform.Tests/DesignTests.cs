@@ -56,6 +56,14 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheSummaryFormatBoxNamesEveryVariable()
+        {
+            // summary.aspx's 版式 (ShowEditFormat) lists each variable's code under its name.
+            foreach (Variable v in Enum.GetValues(typeof(Variable)))
+                Assert.False(string.IsNullOrEmpty(Data.getVariableName(v)), v.ToString());
+        }
+
+        [Fact]
         public void ABatchUpdateSetsTheFieldOfTheRecordsThatMatch()
         {
             Util.SetPrincipal("admin");

@@ -6,6 +6,7 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="ckeditor/ckeditor.js" type="text/javascript"></script>
     <script src="js/summary.js" type="text/javascript"></script>
 </head>
 <body>
