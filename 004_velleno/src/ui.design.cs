@@ -35,15 +35,15 @@ namespace velleno
 
         /// <summary>
         /// Checks the box (or radio button) in the browser as soon as one of the controls that belong to it is
-        /// changed.
+        /// changed, ahead of what the control already does then (templet.aspx's checkCondMode).
         /// </summary>
         public static void SetAutoCheck(CheckBox cb, params Control[] controls)
         {
             string js = "document.getElementById('" + cb.ClientID + "').checked=true;";
             foreach (Control c in controls)
             {
-                if (c is WebControl) ((WebControl)c).Attributes["onchange"] = js;
-                else if (c is HtmlControl) ((HtmlControl)c).Attributes["onchange"] = js;
+                if (c is WebControl) ((WebControl)c).Attributes["onchange"] = js + ((WebControl)c).Attributes["onchange"];
+                else if (c is HtmlControl) ((HtmlControl)c).Attributes["onchange"] = js + ((HtmlControl)c).Attributes["onchange"];
             }
         }
 

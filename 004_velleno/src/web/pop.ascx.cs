@@ -157,6 +157,16 @@ namespace velleno
                 contentTemplate.InstantiateIn(this.Body);
         }
 
+        /// <summary>A postback from a panel inside the box's content redraws the whole box: Mono sends nothing for an inner
+        /// panel whose outer one (upPop) is not redrawn.</summary>
+        protected override void OnPreRender(EventArgs e)
+        {
+            base.OnPreRender(e);
+            ScriptManager sm = ScriptManager.GetCurrent(Page);
+            if (sm != null && sm.IsInAsyncPostBack && (sm.AsyncPostBackSourceElementID ?? "").StartsWith(UniqueID + "$"))
+                upPop.Update();
+        }
+
         protected void Ok_Click(object sender, EventArgs e)
         {
             if (OkClick != null) OkClick(this, e);
