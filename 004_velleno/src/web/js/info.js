@@ -18,8 +18,20 @@ function PreSubmit() {
     return true;
 }
 
+/** The comment box's editor (CKEditor makes it on the box, class ckeditor), if it is made. */
+function mentEditor() {
+    return window.CKEDITOR && CKEDITOR.instances.ckMent;
+}
+
+/** Writes the comment box: through its editor where it is made. */
+function setMent(html) {
+    if (mentEditor()) mentEditor().setData(html);
+    else mentBox().value = html;
+}
+
 function toWrite() {
-    mentBox().focus();
+    if (mentEditor()) mentEditor().focus();
+    else mentBox().focus();
     return false;
 }
 
@@ -41,13 +53,13 @@ function mentAuthor(t) {
 
 function reply(el) {
     var t = mentOf(el);
-    mentBox().value = '回复 ' + t.querySelector('tr.attr td').firstChild.nodeValue + ' ' + mentAuthor(t) + '：\n';
+    setMent('回复 ' + t.querySelector('tr.attr td').firstChild.nodeValue + ' ' + mentAuthor(t) + '：\n');
     return toWrite();
 }
 
 function quote(el) {
     var t = mentOf(el);
-    mentBox().value = '<blockquote>' + mentAuthor(t) + '：' + mentText(t) + '</blockquote>\n';
+    setMent('<blockquote>' + mentAuthor(t) + '：' + mentText(t) + '</blockquote>\n');
     return toWrite();
 }
 
@@ -55,14 +67,14 @@ function quote(el) {
 function edit(el) {
     var t = mentOf(el);
     $f('editId').value = t.getAttribute('rid');
-    mentBox().value = mentText(t);
+    setMent(mentText(t));
     $f('btnCanel').className = 'btn';
     return toWrite();
 }
 
 function canelEdit() {
     $f('editId').value = '';
-    mentBox().value = '';
+    setMent('');
     $f('btnCanel').className = 'hide btn';
 }
 

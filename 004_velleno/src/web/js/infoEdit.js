@@ -5,6 +5,11 @@
 
 var submitting = false; // the page is being published: leaving it needs no question
 
+/* The content (ckContent, the bulletin's HTML) is written in the rich-text editor. */
+$(function () {
+    if (window.CKEDITOR && $f('ckContent')) CKEDITOR.replace('ckContent');
+});
+
 function editorText() {
     UpdateEditorElement();
     var tb = $f('ckContent');
