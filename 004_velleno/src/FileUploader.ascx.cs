@@ -24,7 +24,7 @@ namespace velleno
                         var newFiles = new List<UploadedFileInfo>();
                         foreach (var i in indexes)
                             newFiles.Add(files[int.Parse(i)]);
-                        files = newFiles;
+                        this.ViewState["Files"] = files = newFiles;
                         arg.Value = "";
                     }
                     catch { }

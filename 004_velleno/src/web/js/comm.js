@@ -358,9 +358,16 @@ function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
 }
 
-/* Its work is dragging the uploader's files into another order (posted in the hidden field arg), a drag-sorting look
-   whose library is not in the repository: the files keep the order they were added in. */
-function AttachSorting(panelId) { }
+/** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:
+    the pages with the uploader load js/jquery-ui.js): their first indexes, in the new order, go in the hidden field arg, which
+    the control's Files reads back at the next postback. */
+function AttachSorting(panelId) {
+    var list = $('#' + panelId.replace(/fuPanel$/, 'cblFiles')), arg = $f(panelId.replace(/fuPanel$/, 'arg'));
+    list.children('input').each(function () { $(this).next('label').addBack().wrapAll('<span class="file"></span>'); });
+    list.sortable({ items: '> span', update: function () {
+        arg.value = list.find('input').map(function () { return this.id.replace(/^.*_/, ''); }).get().join(',');
+    } });
+}
 
 /** 导出 (search.aspx, report.aspx): the shown result (the element of the given id; none: search.aspx's result) as an
     Excel sheet (an HTML table that Excel opens). */
