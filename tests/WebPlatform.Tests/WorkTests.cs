@@ -35,6 +35,21 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheUploadersFilesKeepTheOrderDraggedForEveryRead()
+        {
+            // m_infoEdit's 发布 reads the uploader's files three times; the order dragged comes in its hidden field arg.
+            var up = new FileUploader();
+            var page = new System.Web.UI.Page();
+            Site.Set(page, "isPostBack", true);
+            up.Page = page;
+            Site.Set(up, "arg", new System.Web.UI.WebControls.HiddenField { Value = "2,0,1" });
+            var state = (System.Web.UI.StateBag)typeof(System.Web.UI.Control).GetProperty("ViewState", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(up);
+            state["Files"] = new System.Collections.Generic.List<UploadedFileInfo> { new UploadedFileInfo(true, "a1", "Fa.txt"), new UploadedFileInfo(true, "b2", "Fb.txt"), new UploadedFileInfo(true, "c3", "Fc.txt") };
+            Assert.Equal(new[] { "c3", "a1", "b2" }, up.Files.Select(f => f.OriName));
+            Assert.Equal(new[] { "c3", "a1", "b2" }, up.Files.Select(f => f.OriName));
+        }
+
+        [Fact]
         public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
         {
             // sms.aspx: the platform's form post, to the gateway that the test's configuration points at this machine.

@@ -474,7 +474,7 @@ function delGener(src) {
 }
 
 function setMapMsg() { } // the new generator's box: the server writes its note (mapMsg) itself, nothing is left to set
-function InitMaps(box) { } // the rows drawn by the server answer clicks from the document; ordering them by dragging needs jQuery UI
+function InitMaps(box) { } // the edited generator's rows (a click takes one away, from the document) need no order: Maps is keyed by target field
 
 function addGenMap() {
     var src = $f('gen_mapSrc'), tar = $f('gen_mapTarget');
