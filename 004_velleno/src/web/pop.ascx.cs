@@ -206,11 +206,6 @@ namespace velleno
         protected void UpdatePanel_PreRender(object sender, EventArgs e)
         {
             string hide = "HideDialog('" + popup.ClientID + "');";
-            // Mono writes a panel inside the box's body (table.aspx's 批量更新) into the box's panel, which goes out
-            // only when redrawn: a partial postback from the body redraws the box
-            var sm = ScriptManager.GetCurrent(Page);
-            for (Control c = sm != null && sm.IsInAsyncPostBack ? Page.FindControl(sm.AsyncPostBackSourceElementID) : null; c != null; c = c.Parent)
-                if (c == Body) { upPop.Update(); break; }
             if (Title != null) title.InnerHtml = Title;
             if (OkButtonText != null) btnOK.Text = OkButtonText;
             if (CanelButtonText != null) btnCanel.Value = CanelButtonText;
