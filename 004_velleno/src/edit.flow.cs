@@ -31,7 +31,8 @@ namespace velleno
             bool filling = int.TryParse(Request["rid"], out rid);
             if (filling || int.TryParse(Request["src"], out rid))
             {
-                item = Data.getObjItem(tid, rid);
+                var own = filling ? wf.getFlowInstance(tid, rid) : null; // the draft is the flow's own record: its starter reads it
+                item = Data.getObjItem(tid, rid, own != null && own.Creator.UserName == user);
                 if (Request["rid"] == null) { item.ID = 0; item.Builder = item.LastMender = user; }
             }
             else if (int.TryParse(Request["srctid"], out srctid) && int.TryParse(Request["gensrcrid"], out rid))

@@ -703,7 +703,7 @@ namespace velleno
                 {
                     var item = Data.getObjItem(t.ID, rid, true);
                     if (item == null) ToShowMsg("该记录已被删除！", PromptType.Info);
-                    if (!subFromFlow && !Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info);
+                    if (!(subFromFlow && this is edit && Request["mode"] == "flow") && !Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info); // edit.aspx: the flow's own record
                     string bn;
                     if (Data.RelationProtected(t, item, out bn)) ToShowMsg("根据相应《" + bn + "》的状态，此记录已锁定，禁止编辑！", PromptType.Info);
                     objItems = new List<ObjItem> { item };
