@@ -529,7 +529,7 @@ namespace velleno
             if (templet.WorkFlow != null) ddlDataOpera.SelectedValue = templet.WorkFlow.DataOpera.ToString();
             ddlReadPower.Attributes["onchange"] = "setReadCond();";
             List<Field> uf = Fields.getFields(tid, false, false);
-            uf.RemoveAll(f => f.IsDynamicType || f.DataType == DataType.Text || f.DataType == DataType.Variable);
+            uf.RemoveAll(f => f.IsDynamicType || f.DataType == DataType.Variable);
             Fields.SortFields(uf, LayoutType.SingleColEdit);
             cblFields.DataSource = uf;
             cblFields.DataTextField = "Name";
