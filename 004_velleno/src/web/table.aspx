@@ -53,7 +53,7 @@
             <a id="aAddToCart" runat="server" accesskey="A" href="#" onclick="return addToCart(tid, curRid);">加入购物车 Alt+A</a>
             <a id="Edit_InPlace" runat="server" accesskey="I" href="#" onserverclick="InPlaceEdit">就地编辑　 Alt+I</a>
             <a id="Edit_Full" runat="server" accesskey="E" href="#" onclick="return toEdit();">编辑　　　 Alt+E</a>
-            <a id="Del" runat="server" accesskey="D" href="#" onserverclick="DelObjItem" onclick="return confirm('确定删除该记录吗？');">删除 　　　Alt+D</a>
+            <a id="Del" runat="server" accesskey="D" href="#" onserverclick="DelObjItem" onclick="return beforeDelOne();">删除 　　　Alt+D</a>
             <a id="aOpr" runat="server" visible="false" href="#" onclick="return showOprs();">操作</a>
         </div>
         <div class="menu" id="editTool" runat="server">

@@ -53,6 +53,11 @@ function toEdit() {
     return false;
 }
 
+/** The menu's 删除 (DelObjItem): a record is chosen first, then asked for. */
+function beforeDelOne() {
+    return !!chosenRid() && confirm('确定删除该记录吗？');
+}
+
 /** Asks before the chosen (or all listed) records are deleted. */
 function beforeDel() {
     showSelected();
