@@ -79,7 +79,7 @@ namespace velleno.api {
                         gds = new getData_setting(GettingDataWay.Indexes, oids);
                     }
                 }
-                if (gds == null) gds = new getData_setting(GettingDataWay.Filter, f1);
+                if (gds == null) gds = new getData_setting(GettingDataWay.Filter, f1) { Filters = new List<Filter> { f1 } }; // ComputeFields reads a filter way's Filters
             }
             Dictionary<string, string> result = new Dictionary<string, string>();
             List<string> fieldsList1 = new List<string>(), fieldsList2 = new List<string>();

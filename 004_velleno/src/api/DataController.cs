@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Http;
@@ -99,6 +100,10 @@ namespace velleno.api
                     var f = int.TryParse(kv.Key, out fid) ? Fields.getFieldById(fid) : null;
                     if (f == null || f.TempletId != tid) return Helper.getResponse(this, ErrCode.找不到指定的定义, "找不到字段“" + kv.Key + "”！");
                     Data.Update(f, t, Data.ParseFieldValue(f, kv.Value), rid, null);
+                    if (f.IsFilePhoto) // as on adding: the uploads the value names move out of Temp
+                        foreach (var file in ui.ToFiles(kv.Value))
+                            if (DataFileController.IsSafeFileName(file.File) && File.Exists(Sys.AppPath + "Temp\\" + file.File))
+                                File.Move(Sys.AppPath + "Temp\\" + file.File, Path.Combine(Sys.AppPath, f.DataType == DataType.Photo ? "UploadPicts" : "UploadFiles", Sys.DatabaseType.ToString(), file.File));
                 }
                 return Helper.getResponse(this);
             }

@@ -72,7 +72,7 @@ namespace velleno.api
             return false;
         }
 
-        private static bool IsSafeFileName(string fileName)
+        internal static bool IsSafeFileName(string fileName)
         {
             if (string.IsNullOrWhiteSpace(fileName))
                 return false;
