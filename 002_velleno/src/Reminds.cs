@@ -447,7 +447,7 @@ namespace velleno
         /// </summary>
         public static RemindContent MakeRemindInfo(string title, string message, string sms, string mail, string weixin)
         {
-            return new RemindContent(title, message, sms, mail, weixin);
+            return new RemindContent(title, sms, message, mail, weixin);
         }
 
         /// <summary>

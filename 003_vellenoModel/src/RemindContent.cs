@@ -13,9 +13,9 @@ namespace velleno.Model
         }
 
         /// <summary>
-        /// 飞书消息与微信消息的内容相同
+        /// 飞书消息与微信消息的内容相同；短信（纯文本）在标题之后
         /// </summary>
-        public RemindContent(string title, string msgContent, string smsContent, string mailContent, string weixinContent)
+        public RemindContent(string title, string smsContent, string msgContent, string mailContent, string weixinContent)
         {
             Title = title;
             MsgContent = msgContent;

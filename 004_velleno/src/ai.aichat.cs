@@ -207,7 +207,7 @@ namespace velleno
             if (args.Way == NotifyWay.None) return MakeCallResponse(false, "没有指定通知方式！", Function.sendnotify);
             string subject = Util.NoneAs(args.Subject, "通知");
             string html = Ais.RenderReply(args.Content, ReplyFormat.markdown);
-            Reminds.Notify(args.Way, new RemindTo(users), subject, new RemindContent(subject, html, args.Content, html, args.Content), null, Util.getUserName());
+            Reminds.Notify(args.Way, new RemindTo(users), subject, new RemindContent(subject, args.Content, html, html, args.Content), null, Util.getUserName());
             return MakeCallResponse(true, "已通知 " + users.Count + " 位用户。", Function.sendnotify);
         }
 
