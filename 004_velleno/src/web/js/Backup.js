@@ -45,12 +45,14 @@ function toRestore(fileName) {
     return false;
 }
 
-/** SysRestore's answer; the system restarts: sign in again. */
+/** SysRestore's answer, once the restarted system answers: sign in again. */
 function restored(text) {
     var r = eval('(' + text + ')');
-    setUpg(false, 'loading2', 'restoreArea');
-    alert(r.msg);
-    if (r.complete) getTop().location = 'login.aspx';
+    whenRestarted(function () {
+        setUpg(false, 'loading2', 'restoreArea');
+        alert(r.msg);
+        if (r.complete) getTop().location = 'login.aspx';
+    });
 }
 
 function restoreFailed(err) {

@@ -299,6 +299,18 @@ function setUpg(show, loadingId, area) {
     if (a) a.style.display = show ? 'none' : '';
 }
 
+/** After the system restarts (a restore, the database setup): go() once the restarted site answers. A request that
+    reaches the site while it restarts ends on an error page or hangs: it is tried again. */
+function whenRestarted(go) {
+    setTimeout(function () {
+        var xhr = new XMLHttpRequest();
+        xhr.open('GET', 'login.aspx?t=' + new Date().getTime(), true);
+        xhr.timeout = 5000;
+        xhr.onloadend = function () { if (xhr.status == 200) go(); else whenRestarted(go); };
+        xhr.send(null);
+    }, 1000);
+}
+
 /** The cleaning's report. */
 function doCleanComplete(msg) {
     ShowMsgPop(msg);

@@ -22,11 +22,11 @@ function setSqlServer(ddl) {
     if (ddl.value) $f('tbServer').value = ddl.value;
 }
 
-/** The settings are saved and the site restarts: the page goes on to the site. */
+/** The settings are saved and the site restarts: once it answers, the page goes on to the site. */
 function toRedirect() {
     $('#form1 > div').not('#loading2').hide();
     $('#loading2').show();
-    setTimeout(function () { location.href = 'default.aspx'; }, 3000);
+    whenRestarted(function () { location.href = 'default.aspx'; });
 }
 
 $(function () {
