@@ -443,9 +443,9 @@ namespace velleno
         static bool AutoChecking;
 
         /// <summary>
-        /// 提醒内容：标题，以及站内消息、短信、邮件、微信各自的正文
+        /// 提醒内容：标题，以及短信（纯文本）、站内消息、邮件、微信各自的正文
         /// </summary>
-        public static RemindContent MakeRemindInfo(string title, string message, string sms, string mail, string weixin)
+        public static RemindContent MakeRemindInfo(string title, string sms, string message, string mail, string weixin)
         {
             return new RemindContent(title, sms, message, mail, weixin);
         }
