@@ -78,6 +78,41 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFilePutIntoARecordIsGivenBackThroughTheApi()
+        {
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("附件 " + System.Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "附件", DataType = DataType.File, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            int fid = Fields.getFields(tid, false, false).Find(f => f.Name == "附件").ID;
+            var res = Result(Controller<DataController>("http://127.0.0.1/api/" + tid).Post(tid, new Dictionary<string, string> { { fid.ToString(), "" } }), HttpStatusCode.Created);
+            int rid = ((ae<int, string>)res.data).id;
+
+            // api/upload left the file in Temp under its saved name; PUT names it in the record.
+            File.WriteAllText(Sys.AppPath + "Temp\\Fput01.txt", "合同");
+            Result(Controller<DataController>("http://127.0.0.1/api/" + tid + "/" + rid).Put(tid, rid, new Dictionary<string, string> { { fid.ToString(), "合同#Fput01.txt" } }));
+            var file = Controller<DataFileController>("http://127.0.0.1/api/datafile").Get(tid, rid, fid, "Fput01.txt");
+            Assert.Equal(HttpStatusCode.OK, file.StatusCode);
+            Assert.Equal("合同", file.Content.ReadAsStringAsync().Result);
+        }
+
+        [Fact]
+        public void TheComputeApiSumsOverANamedFilter()
+        {
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("过滤 " + System.Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, tid, false);
+            Field qty = Fields.getFields(tid, false, false).Find(f => f.Name == "数量");
+            foreach (var v in new[] { "3", "5", "7" })
+                Controller<DataController>("http://127.0.0.1/api/" + tid).Post(tid, new Dictionary<string, string> { { qty.ID.ToString(), v } });
+            Filter big = Data.BuildFilter(tid, qty.FieldName, DataType.Numeric, CondOperator.大于, "4");
+            big.Name = "大单";
+            Templets.SaveFilter(big, null, false);
+
+            var sum = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute?filter=大单").Get(tid, filter: "大单", fields: qty.ID.ToString())).data;
+            Assert.Equal(12m, decimal.Parse(sum[qty.ID.ToString()]));
+        }
+
+        [Fact]
         public void TheFieldsOfAFormAreListedThroughTheApi()
         {
             Util.SetPrincipal("admin");

@@ -42,6 +42,8 @@ namespace WebPlatform.Tests
             DbCommand sent = Sys.db.GetSqlStringCommand("select count(*) from Message where Subject = '新记录待处理' and Reader like @Reader");
             Sys.db.AddInParameter(sent, "Reader", DbType.String, "%|" + admin + "|%");
             Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(sent)));
+            // The message is the reminder's page with its link; the plain text (名称，请及时查看处理。) is its SMS.
+            Assert.Contains("点击查看", (string)Sys.db.ExecuteScalar(CommandType.Text, "select [Content] from Message where Subject = '新记录待处理'"));
             DbCommand due = Sys.db.GetSqlStringCommand("select NextTime, RemindTimes from Remind where TempletID = @TempletID");
             Sys.db.AddInParameter(due, "TempletID", DbType.Int32, tid);
             DataRow remind = Sys.db.ExecuteDataSet(due).Tables[0].Rows[0];
