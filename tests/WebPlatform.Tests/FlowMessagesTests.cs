@@ -140,6 +140,32 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AStarterWithoutRightsOnTheFormOpensTheFlowsDraftToFillIt()
+        {
+            // The start step names fm_carl, who holds no rights on the form.
+            int tid;
+            var flow = MakeFlow(out tid);
+            flow.FlowNodes.Find(n => n.ID == wf.StartNodeID).Executor.Users = new StringCollection { "fm_carl" };
+            wf.Save(flow);
+            flow = wf.getTempletWorkFlow(tid);
+            As("fm_carl");
+            // 发起: edit.aspx?mode=flow saves the draft, then opens its record (edit.aspx?rid=..&mode=flow) to be filled.
+            int rid = Data.saveObjItem(new ObjItem(tid, 0, 0, 0, "fm_carl", "fm_carl", DateTime.Now, 0), flow, new FormFlowAttrs { Subject = "" }, DateTime.Now, null, null);
+            var ctx = new System.Web.HttpContext(new System.Web.HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + tid + "&rid=" + rid + "&mode=flow"), new System.Web.HttpResponse(new System.IO.StringWriter()));
+            System.Web.HttpContext.Current = ctx;
+            try
+            {
+                As("fm_carl");
+                var page = new edit();
+                Site.Set(page, "_context", ctx);
+                Site.Set(page, "_request", ctx.Request);
+                typeof(edit).GetMethod("OnLoad", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { EventArgs.Empty });
+            }
+            finally { System.Web.HttpContext.Current = null; }
+            Assert.Equal(FlowState.None, wf.getFlowInstance(tid, rid).State); // the draft, left for its starter
+        }
+
+        [Fact]
         public void TheAutomaticSubjectFillsTheFormsNameAndTheFieldByItsName()
         {
             int tid;
