@@ -1,6 +1,12 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Web;
 using System.Web.Security;
+using System.Web.SessionState;
+using System.Web.UI.HtmlControls;
+using System.Web.UI.WebControls;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -89,6 +95,48 @@ namespace WebPlatform.Tests
             Assert.Equal(OperatePower.None, Power.getFreshTempletPower(other.ID, user).MainPower);
             // The read condition is kept in the form it is read back in.
             Assert.Equal(cond.Filters[0].Value1, Power.getTempletPowers(granted.ID)["admin"].ReadConditions[0].Filters[0].Value1);
+        }
+
+        [Fact]
+        public void TheRightsBoxListsTextFieldsForRightsOnSomeFields()
+        {
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("字段权限 " + Tag(), 0));
+            Fields.addField(new Field { Name = "备注", DataType = DataType.Text, ContentLen = 50 }, t.ID, false);
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric }, t.ID, false);
+
+            // 权限 in the design centre (ShowPower) on that form, for the role chosen in the box.
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(System.IO.TextWriter.Null));
+            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            HttpContext.Current = ctx;
+            var fields = new CheckBoxList();
+            try
+            {
+                var page = new templets();
+                Site.Set(page, "_context", ctx);
+                Site.Set(page, "_request", ctx.Request);
+                Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
+                Site.Set(page, "cblFields", fields);
+                var roles = new DropDownList();
+                roles.Items.Add("admin");
+                Site.Set(page, "roles", roles);
+                foreach (string name in new[] { "ddlPowerFrom", "ddlDataOpera", "ddlReadPower" }) Site.Set(page, name, new DropDownList());
+                foreach (string name in new[] { "cbPowerAs", "cbFullPower", "cbApplyToAll" }) Site.Set(page, name, new CheckBox());
+                foreach (string name in new[] { "powerAs", "dataOpera", "divMent" }) Site.Set(page, name, new HtmlGenericControl("div"));
+                Site.Set(page, "rbSome", new RadioButton());
+                var box = new pop();
+                Site.Set(box, "popup", new HtmlGenericControl("div") { ID = "power_popup" });
+                // its update panel, redrawn when told (System.Web.Extensions, not referenced here: by name)
+                Type panel = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
+                object upPop = Activator.CreateInstance(panel);
+                panel.GetProperty("UpdateMode").SetValue(upPop, Enum.Parse(panel.GetProperty("UpdateMode").PropertyType, "Conditional"));
+                Site.Set(box, "upPop", upPop);
+                Site.Set(page, "power", box);
+                typeof(templets).GetMethod("ShowPower", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
+            }
+            finally { HttpContext.Current = null; }
+            // 部分字段: the text field can be given alone.
+            Assert.Contains("备注", fields.Items.Cast<ListItem>().Select(i => i.Text));
         }
 
         [Fact]
