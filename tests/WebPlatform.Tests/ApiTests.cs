@@ -87,7 +87,8 @@ namespace WebPlatform.Tests
             var res = Result(Controller<DataController>("http://127.0.0.1/api/" + tid).Post(tid, new Dictionary<string, string> { { fid.ToString(), "" } }), HttpStatusCode.Created);
             int rid = ((ae<int, string>)res.data).id;
 
-            // api/upload left the file in Temp under its saved name; PUT names it in the record.
+            // api/upload left the file in the site's Temp under its saved name; PUT names it in the record.
+            Directory.CreateDirectory(Sys.AppPath + "Temp");
             File.WriteAllText(Sys.AppPath + "Temp\\Fput01.txt", "合同");
             Result(Controller<DataController>("http://127.0.0.1/api/" + tid + "/" + rid).Put(tid, rid, new Dictionary<string, string> { { fid.ToString(), "合同#Fput01.txt" } }));
             var file = Controller<DataFileController>("http://127.0.0.1/api/datafile").Get(tid, rid, fid, "Fput01.txt");
