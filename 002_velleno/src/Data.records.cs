@@ -259,7 +259,7 @@ namespace velleno
                 int id;
                 if (oriIDs != null && rec.TryGetValue("ID", out idValue) && int.TryParse(Util.AsText(idValue), out id) && oriIDs.Contains(id))
                 {
-                    ObjItem item = getObjItem(t.ID, id, false);
+                    ObjItem item = getObjItem(t.ID, id, editSubFromFlow); // a flow's record its flow lets be edited: whatever the form's rights
                     if (item == null) continue;
                     if (!ignorePower && !editSubFromFlow && !Power.AllowOperate(item, Operate.Edit, Power.getTempletPower(t.ID), t))
                         throw new Exception("没有权限编辑该记录！");

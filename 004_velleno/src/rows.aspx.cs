@@ -176,7 +176,8 @@ namespace velleno
             if (this is edit && Request["mode"] == "flow" && int.TryParse(Request["rid"], out frid)) // edit.aspx: the flow's own record
             {
                 var fi = wf.getFlowInstance(tid, frid);
-                return fi != null && Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit);
+                return fi != null && ((fi.State == FlowState.None || fi.State == FlowState.Inited) && fi.Creator.UserName == ui.My.UserInfo.UserName // its draft, filled by its starter
+                    || Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit));
             }
             if (tp.RefFrom != null) // 子模板
             {
