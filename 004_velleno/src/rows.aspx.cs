@@ -176,7 +176,8 @@ namespace velleno
             if (this is edit && Request["mode"] == "flow" && int.TryParse(Request["rid"], out frid)) // edit.aspx: the flow's own record
             {
                 var fi = wf.getFlowInstance(tid, frid);
-                return fi != null && Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit);
+                return fi != null && ((fi.State == FlowState.None || fi.State == FlowState.Inited) && fi.Creator.UserName == ui.My.UserInfo.UserName // its draft, filled by its starter
+                    || Power.FlowOperable(fi, ui.My.UserInfo, FlowOperate.Edit));
             }
             if (tp.RefFrom != null) // 子模板
             {
@@ -703,7 +704,7 @@ namespace velleno
                 {
                     var item = Data.getObjItem(t.ID, rid, true);
                     if (item == null) ToShowMsg("该记录已被删除！", PromptType.Info);
-                    if (!subFromFlow && !Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info);
+                    if (!(subFromFlow && this is edit && Request["mode"] == "flow") && !Power.AllowOperate(item, Operate.Edit, tp, t)) ToShowMsg("没有权限编辑该记录！", PromptType.Info); // edit.aspx: the flow's own record
                     string bn;
                     if (Data.RelationProtected(t, item, out bn)) ToShowMsg("根据相应《" + bn + "》的状态，此记录已锁定，禁止编辑！", PromptType.Info);
                     objItems = new List<ObjItem> { item };
