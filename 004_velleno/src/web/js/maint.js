@@ -10,7 +10,7 @@ document.write('<script type="text/javascript" src="js/Backup.js"><\/script>');
 function dbRestored(msg) {
     if (msg) return alert(msg);
     alert('成功还原系统数据库！');
-    getTop().location = 'login.aspx';
+    whenRestarted(function () { getTop().location = 'login.aspx'; });
 }
 
 /** 压缩数据库's answer. */
