@@ -167,3 +167,169 @@ function delRule(id) { return confirm('确定要删除该规则吗？') ? opera(
 function SortableLayouts() {
     $('#manage_cbDisChange').off('click').on('click', function () { opera('SwitchChange'); });
 }
+
+/* ---- the list's own tools (the markup's and the page code's calls) ---- */
+
+/** The header's box: every row of the page is checked or unchecked with it; the checked ones go into curObjItemId. */
+function selectAll() {
+    var on = $('#headRow input[type=checkbox]').prop('checked');
+    $('#gv tr[rid] > :first-child input[type=checkbox]').prop('checked', on);
+    showSelected();
+}
+
+/** 我的数据: the records I added (DoGlq, "_My"). */
+function myData() {
+    __doPostBack('btnGlq', '_My');
+    return false;
+}
+
+/** 显示全部内容: the cells show their whole text (the form's class noell, kept by a layout saved as its ShowOverflow). */
+function setEll(on) {
+    $('#form1').toggleClass('noell', on);
+}
+
+/** 版式 and 更多: the layouts' menu and the tools' menu (搜索栏, 我的数据, 选择列, 导出, 打印 ...) under their button,
+    shown or hidden. */
+function menuUnder(menu, btn) {
+    var m = $(menu), b = $(btn), o = b.offset();
+    if (m.css('position') == 'absolute' && m.is(':visible')) m.hide();
+    else m.css({ position: 'absolute', zIndex: 999, background: '#fff', border: '1px solid #999', left: o.left,
+        top: o.top + b.outerHeight() }).show();
+    return false;
+}
+
+function showLayouts() { return menuUnder('#layouts', '#btnLayout'); }
+
+function showMore() { return menuUnder('#tools', '#btnMore'); }
+
+/** 选择列: the box of the columns' boxes (its 确定 posts colsChanged); 取消 puts the boxes back as they were. */
+var fieldsShown = null;
+function selectFields() {
+    fieldsShown = $('#p_popup input[type=checkbox]').map(function () { return this.checked; }).get();
+    return ShowPop('p_popup');
+}
+
+function restoreFieldsPanel() {
+    if (fieldsShown) $('#p_popup input[type=checkbox]').each(function (i) { this.checked = fieldsShown[i]; });
+}
+
+/** 打印: the box asks the title, whose 确定 prints the list under it. */
+function toPrint() {
+    return ShowPop('prn_popup');
+}
+
+function doPrint() {
+    var h = $('<h2 id="prnTitle"></h2>').text($f('prn_tbTitle').value);
+    $('#form1').prepend(h);
+    window.print();
+    h.remove();
+}
+
+/* 保存 / 保存为… of the layouts' menu (OperaLayout: "saveCurLayout_}<columns>" or "saveAsLayout_<name>}<columns>",
+   Hr in the command for the form's newStyle, a leading "_" keeps 显示全部内容). The columns' positions and widths are
+   changed only by dragging them (no library here), so none are sent: the layout keeps the fields' own order. */
+function layoutCommand(cmd, name) {
+    var hr = $('#form1').hasClass('newStyle') ? 'Hr' : '';
+    return opera(($f('cbell').checked ? '_' : '') + cmd.replace('Layout', hr + 'Layout') + '_' + name + '}');
+}
+
+function toSave() { return layoutCommand('saveCurLayout', ''); }
+
+function saveLayout() {
+    var name = prompt('版式名称：', '');
+    return name ? layoutCommand('saveAsLayout', name) : false;
+}
+
+/** 操作 of a record's menu: the batch box's operations act on the record clicked (checked with the others checked). */
+function showOprs() {
+    if (curRid) $('#gv tr[rid="' + curRid + '"] > :first-child input[type=checkbox]').prop('checked', true);
+    return showBatchPop();
+}
+
+/** 选取 (mode=select): the checked records ("tid:rid,rid") go back to the page that opened this one. */
+function selectRows() {
+    showSelected();
+    var ids = $f('curObjItemId').value;
+    if (!ids) { alert('请先选择记录！'); return; }
+    if (window.dialogArguments) window.dialogArguments.ChildValue = tid + ':' + ids;
+    else window.close();
+}
+
+/** After a record's row was drawn for editing (InPlaceEdit): its first box takes the typing. */
+function InPlaceEdited() {
+    $('#gv tr.EditRow').find('input[type=text], select, textarea').first().focus();
+}
+
+/** After the list was chosen otherwise (a filter, the quick filter, a data navigation): the marks of the choice before
+    (the filter buttons of the head zone, the node of the navigation) go. */
+function removeActives(sel) {
+    $(sel || '#headzone').find('.cur').removeClass('cur');
+}
+
+/** 批量发送: the users named in the field of the checked records (or, chosen there, all listed ones) get a message
+    (ToQuery, "sending:<field>", answers toSend with them). */
+function toBatchSend(field) {
+    showSelected();
+    __doPostBack('btnQuery', 'sending:' + field);
+}
+
+/** 移到指定目录: the folder chosen in selectDir.aspx takes the checked records (or, chosen there, all listed ones). */
+function moveToDir() {
+    showSelected();
+    var btn = document.querySelector('input[id$=btnRemove]');
+    openDialog('selectDir.aspx', function (id) {
+        if (id != null) __doPostBack(btn.name, id);
+    });
+    return false;
+}
+
+/** A picture column's footer icon: the pictures are shown as thumbnails or as links. */
+function switchThumb() { return opera('switchThumb'); }
+
+/* The quick search's 在结果中搜索: the search reads the box when it posts (searchinres:), ticking it does nothing more. */
+function switchRange() { }
+
+/* ---- data navigation: a report's groups as a tree (getDataTree) over the list; a node lists its records ---- */
+
+function showDnSet() { return ShowPop('dnSet_popup'); }
+
+function dataNav(report) {
+    var box = $('#navbox');
+    if (!box.length) box = $('<div id="navbox"></div>').insertAfter('#headzone');
+    if (!report) return box.empty();
+    $.ajax({ type: 'POST', url: 'table.aspx/getDataTree', contentType: 'application/json; charset=utf-8', dataType: 'json',
+        data: JSON.stringify({ tid: tid, reportName: report }),
+        success: function (r) {
+            var d = r && r.d;
+            if (!/^\[/.test(d)) return box.text(d || '');
+            box.empty().append(navNodes(JSON.parse(d)));
+        }
+    });
+}
+
+function navNodes(ns) {
+    var ul = $('<ul></ul>');
+    $.each(ns, function (i, n) {
+        var a = $('<a href="#"></a>').text(n.name).click(function () {
+            $('#navbox .cur').removeClass('cur');
+            $(this).addClass('cur');
+            return opera('dataNav_' + n.url);
+        });
+        var li = $('<li></li>').append(a).appendTo(ul);
+        if (n.children) li.append(navNodes(n.children).toggle(!!n.open));
+        if (n.children) a.before($('<span class="pointer">± </span>').click(function () { li.children('ul').toggle(); }));
+    });
+    return ul;
+}
+
+/** The navigation's settings were saved: its list of reports ({reports, def}) is drawn again, the default shown. */
+function dataNavSeted(arg) {
+    var s = JSON.parse(arg), dd = $('#ddlRs').empty();
+    $.each(s.reports, function (i, r) { dd.append($('<option></option>').val(r).text(r)); });
+    dd.val(s.def || s.reports[0]);
+    $('#navzone').toggleClass('hide', !s.reports.length);
+    dataNav(dd.val());
+}
+
+/* the default navigation is shown with the list */
+$(function () { if ($('#ddlRs option').length && !$('#navzone').hasClass('hide')) dataNav($f('ddlRs').value); });
