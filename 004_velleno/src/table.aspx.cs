@@ -460,6 +460,8 @@ namespace velleno
             else
             {
                 var tid = (int)ViewState["tid"];
+                // the page's scripts name the form after a full postback too (the first answer's scripts are not sent again)
+                ScriptManager.RegisterStartupScript(this, GetType(), "pageInit", "var tid=" + tid + ";", true);
                 t = Templets.getTempletById(tid);
                 tp = Power.getTempletPower(tid);
                 editProtectCondly = t.SecOptions.DisEdit && t.SecOptions.Condition != null

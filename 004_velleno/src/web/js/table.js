@@ -189,12 +189,14 @@ function setEll(on) {
 }
 
 /** 版式 and 更多: the layouts' menu and the tools' menu (搜索栏, 我的数据, 选择列, 导出, 打印 ...) under their button,
-    shown or hidden. */
+    shown or hidden; an item chosen hides it. */
 function menuUnder(menu, btn) {
     var m = $(menu), b = $(btn), o = b.offset();
     if (m.css('position') == 'absolute' && m.is(':visible')) m.hide();
     else m.css({ position: 'absolute', zIndex: 999, background: '#fff', border: '1px solid #999', left: o.left,
-        top: o.top + b.outerHeight() }).show();
+        top: o.top + b.outerHeight() }).show().off('click.menu').on('click.menu', 'a', function (e) {
+            if (e.target == this && !$(this).find('select').length) m.hide(); // an item chosen
+        });
     return false;
 }
 
