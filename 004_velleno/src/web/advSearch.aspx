@@ -153,7 +153,7 @@
         </uc1:pop>
         <uc1:pop ID="manage" runat="server" Title="版式管理" ShowOkButton="False" CanelButtonText="关闭" Width="450">
             <ContentTemplate>
-                <fieldset><legend>版式</legend><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></fieldset>
+                <fieldset><legend>版式</legend><table><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table></fieldset>
                 <fieldset><legend>默认版式规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
                 <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户更改版式" />
             </ContentTemplate>
