@@ -288,7 +288,42 @@ function moveToDir() {
 /** A picture column's footer icon: the pictures are shown as thumbnails or as links. */
 function switchThumb() { return opera('switchThumb'); }
 
-/* The quick search's 在结果中搜索: the search reads the box when it posts (searchinres:), ticking it does nothing more. */
+/* ---- the quick search (搜索栏: a search layout's conditions, li by li, over the list) ---- */
+
+/** Enter in a condition's box searches. */
+function initFind(isPostBack) {
+    $('#searcher input[type=text]').keydown(function (e) {
+        if (e.keyCode != 13) return true;
+        doFind();
+        return false;
+    });
+}
+
+/** Searches (ToQuery, "searching:" or, with 在结果中搜索, "searchinres:" + the layout's name in Base64 + ":" + each
+    condition's [value, value2]); an option button (btn) is its condition's value. */
+function doFind(btn) {
+    if (btn && btn.id != 'btnFind') $(btn).addClass('cur').siblings('input.btn').removeClass('cur');
+    var vals = $('#searcher ul > li').map(function () {
+        var cur = $(this).find('input.btn.cur'), els = $(this).find('input[type=text], select');
+        return [cur.length ? [cur.val(), ''] : [els.eq(0).val() || '', els.eq(1).val() || '']];
+    }).get();
+    var name = btoa(unescape(encodeURIComponent($('#sls').val() || '')));
+    __doPostBack('btnQuery', ($('#inres').prop('checked') ? 'searchinres:' : 'searching:') + name + ':' + JSON.stringify(vals));
+    return false;
+}
+
+/** The list is the search's result now: the marks of the filter buttons and of the navigation's node go. */
+function afterSearch() { removeActives('#headzone, #navbox'); }
+
+/** Whether every condition of the search has its value. */
+function CondFull(el) {
+    return !$(el).closest('ul').find('li').filter(function () {
+        var box = $(this).find('input[type=text], select').first();
+        return box.length && !box.val();
+    }).length;
+}
+
+/* 在结果中搜索: the search reads the box when it posts (searchinres:); ticking it alone has nothing to do. */
 function switchRange() { }
 
 /* ---- data navigation: a report's groups as a tree (getDataTree) over the list; a node lists its records ---- */
