@@ -470,6 +470,9 @@ namespace velleno
                 total = (int)ViewState["Total"];
                 setting = ui.ParseReader(ViewState["r"] as string);
                 ts = t.ViewSetting.TableSetting;
+                // the layouts' menu is made on the first answer only: a whole-page postback (a box's 确定) draws it again
+                if (!s1.IsInAsyncPostBack && (tp.MainPower == OperatePower.All || ts.LayoutChangable && Util.Have(ts.Layouts)))
+                    layouts.ContentTemplateContainer.Controls.Add(new LiteralControl(getLayoutsMenuHtml()));
                 if (gv.EditIndex > -1)
                     BindEditingRow(gv.Rows[gv.EditIndex]);
                 if (Request.Form[postEventSourceID] == "ft$btnOK")
