@@ -460,6 +460,8 @@ namespace velleno
             else
             {
                 var tid = (int)ViewState["tid"];
+                // the page's scripts name the form after a full postback too (the first answer's scripts are not sent again)
+                ScriptManager.RegisterStartupScript(this, GetType(), "pageInit", "var tid=" + tid + ";", true);
                 t = Templets.getTempletById(tid);
                 tp = Power.getTempletPower(tid);
                 editProtectCondly = t.SecOptions.DisEdit && t.SecOptions.Condition != null
@@ -468,6 +470,9 @@ namespace velleno
                 total = (int)ViewState["Total"];
                 setting = ui.ParseReader(ViewState["r"] as string);
                 ts = t.ViewSetting.TableSetting;
+                // the layouts' menu is made on the first answer only: a whole-page postback (a box's 确定) draws it again
+                if (!s1.IsInAsyncPostBack && (tp.MainPower == OperatePower.All || ts.LayoutChangable && Util.Have(ts.Layouts)))
+                    layouts.ContentTemplateContainer.Controls.Add(new LiteralControl(getLayoutsMenuHtml()));
                 if (gv.EditIndex > -1)
                     BindEditingRow(gv.Rows[gv.EditIndex]);
                 if (Request.Form[postEventSourceID] == "ft$btnOK")
