@@ -360,6 +360,17 @@ function selectValues() {
     return false;
 }
 
+/** 选取 <form> (a generator's source, phGen): the records checked in its list (table.aspx?mode=select, whose selectRows
+    hands back "ttid:rids") become new rows, as the pop's OK makes them (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
+function tryOpen(url) {
+    return openDialog(url, function (v) {
+        var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];
+        for (var j = 0; j < ths.length; j++) fids.push(ths[j].getAttribute('fid'));
+        argField().value = v + ':' + fids.join(',');
+        document.querySelector('input[id$=btnLoad]').click();
+    });
+}
+
 /** The rows made by LoadOrImport came in with the panel: numbered again (the sheet's numbers are shown by the server). */
 function appendSelected(maxOrderBy, sourceCount, errOrderBy) {
     HideDialog('ff_popup');
