@@ -25,7 +25,7 @@ namespace velleno
                 ddlDateTimeType.SelectedValue = f.DateTimeType.ToString();
             else if (f.DataType == DataType.SpecialText)
             {
-                this.ddlSubType.SelectedValue = ((SpecialText)f.Argument).ToString();
+                this.ddlSubType.SelectedValue = ((SpecialTexts)f.Argument).Type.ToString();
                 SubTypeChanged(null, null);
             }
             else if (f.DataType == DataType.Variable)
