@@ -67,7 +67,7 @@ function gridClick(e) {
         renumber();
     }
     else if (td.getAttribute('dt') == '8' || td.getAttribute('dt') == '9') { if (!td.getAttribute('disabled')) chooseFiles(td); }
-    else if (td.getAttribute('fid')) beginEdit(td);
+    else if (td.getAttribute('fid') && td.getAttribute('dt') != '13') beginEdit(td);
 }
 
 /* ---- photo (dt 8) and file (dt 9) cells: the chosen files go to Temp through get.aspx?action=upload&mode=edit, whose
@@ -235,7 +235,7 @@ function collectRows() {
         var cells = tr.querySelectorAll('td[fid]');
         for (var j = 0; j < cells.length; j++) {
             var td = cells[j];
-            if (td.getAttribute('disabled')) continue;
+            if (td.getAttribute('disabled') || td.getAttribute('dt') == '13') continue; // a variable (dt 13): the save fills it
             var v = td.getAttribute('val');
             if (v === null || v === '') o[td.getAttribute('fid')] = null;
             else { o[td.getAttribute('fid')] = v; if (!blankRow || !isDefault(td, v)) any = true; }
