@@ -86,5 +86,43 @@ namespace WebPlatform.Tests
             Assert.Equal(3, Data.BatchUpdate(state, "已处理"));
             Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
         }
+
+        const System.Reflection.BindingFlags Flags = System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic;
+
+        static object Control(object o, string name) { return o.GetType().GetField(name, Flags).GetValue(o); }
+
+        /// <summary>A page's (and its user controls') controls, made and placed as the markup would; update panels redraw when told.</summary>
+        static void Controls(object o)
+        {
+            foreach (var c in o.GetType().GetFields(Flags))
+                if (typeof(System.Web.UI.Control).IsAssignableFrom(c.FieldType) && c.GetValue(o) == null)
+                {
+                    object control = Activator.CreateInstance(c.FieldType);
+                    var mode = c.FieldType.GetProperty("UpdateMode");
+                    if (mode != null) mode.SetValue(control, Enum.Parse(mode.PropertyType, "Conditional"));
+                    c.SetValue(o, control);
+                    ((System.Web.UI.Control)o).Controls.Add((System.Web.UI.Control)control);
+                    if (c.FieldType.Assembly == typeof(templet).Assembly) Controls(control);
+                }
+        }
+
+        [Fact]
+        public void ASpecialTextFieldOpensAgainInTheFieldBoxWithItsKind()
+        {
+            // A 特殊文本 field of kind 用户名, saved as templet.aspx saves it (its Argument a SpecialTexts).
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("特殊 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field user = new Field { Name = "客户", DataType = DataType.SpecialText, ContentLen = 255, Argument = new SpecialTexts(SpecialText.UserName, null) };
+            Fields.addField(user, t.ID, false);
+
+            // The field box of templet.aspx, its controls as the markup makes them, opens the field (a click on its row).
+            var page = new templet();
+            Controls(page);
+            ui.BindDataTypeList((System.Web.UI.WebControls.DropDownList)Control(page, "dataType"));
+            var kinds = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType");
+            foreach (string kind in Enum.GetNames(typeof(SpecialText))) kinds.Items.Add(kind);
+            typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
+            Assert.Equal("UserName", kinds.SelectedValue);
+        }
     }
 }
