@@ -67,7 +67,7 @@ function gridClick(e) {
         renumber();
     }
     else if (td.getAttribute('dt') == '8' || td.getAttribute('dt') == '9') { if (!td.getAttribute('disabled')) chooseFiles(td); }
-    else if (td.getAttribute('fid')) beginEdit(td);
+    else if (td.getAttribute('fid') && td.getAttribute('dt') != '13') beginEdit(td);
 }
 
 /* ---- photo (dt 8) and file (dt 9) cells: the chosen files go to Temp through get.aspx?action=upload&mode=edit, whose
@@ -235,7 +235,7 @@ function collectRows() {
         var cells = tr.querySelectorAll('td[fid]');
         for (var j = 0; j < cells.length; j++) {
             var td = cells[j];
-            if (td.getAttribute('disabled')) continue;
+            if (td.getAttribute('disabled') || td.getAttribute('dt') == '13') continue; // a variable (dt 13): the save fills it
             var v = td.getAttribute('val');
             if (v === null || v === '') o[td.getAttribute('fid')] = null;
             else { o[td.getAttribute('fid')] = v; if (!blankRow || !isDefault(td, v)) any = true; }
@@ -358,6 +358,17 @@ function selectValues() {
     var b = document.querySelector('input[id$=btnLoad]');
     if (b) b.click();
     return false;
+}
+
+/** 选取 <form> (a generator's source, phGen): the records checked in its list (table.aspx?mode=select, whose selectRows
+    hands back "ttid:rids") become new rows, as the pop's OK makes them (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
+function tryOpen(url) {
+    return openDialog(url, function (v) {
+        var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];
+        for (var j = 0; j < ths.length; j++) fids.push(ths[j].getAttribute('fid'));
+        argField().value = v + ':' + fids.join(',');
+        document.querySelector('input[id$=btnLoad]').click();
+    });
 }
 
 /** The rows made by LoadOrImport came in with the panel: numbered again (the sheet's numbers are shown by the server). */
