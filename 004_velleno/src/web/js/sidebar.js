@@ -85,14 +85,18 @@ function InitForLayout(layout) {
     }
     if (main) main.onclick = move;
     if (other) other.onclick = move;
-    var save = $f('btnSave'), saveas = $f('btnSaveas');
     function arrangement() { return areaBlocks('inMain').join(',') + '|' + areaBlocks('inOther').join(','); }
-    if (save) save.onclick = function () { __doPostBack(save.name, arrangement()); return false; };
-    if (saveas) saveas.onclick = function () {
-        var name = prompt('新版式的名称：', '');
-        if (name) __doPostBack(saveas.name, name + '}' + arrangement());
-        return false;
-    };
+    function bindSaves() {//again after each partial update, which draws the buttons anew
+        var save = $f('btnSave'), saveas = $f('btnSaveas');
+        if (save) save.onclick = function () { __doPostBack(save.name, arrangement()); return false; };
+        if (saveas) saveas.onclick = function () {
+            var name = prompt('新版式的名称：', '');
+            if (name) __doPostBack(saveas.name, name + '}' + arrangement());
+            return false;
+        };
+    }
+    bindSaves();
+    if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(bindSaves);
 }
 
 /** A layout was saved under a new name (base64). */
@@ -109,11 +113,15 @@ function TreeBlockAdded(html) { location.reload(); }
 
 /* Called after the folder tree and the start block are drawn (again): their trees (ASP.NET's TreeView) open and close a
    node through a javascript: link, which the page's <base target="mainFrame"> would run in the main frame, where the
-   TreeView's script is not: these links run in the side bar. */
+   TreeView's script is not: these links run in the side bar (so do the postback links that the boxes' partial updates
+   bring, 管理版式's 添加规则). */
 function InitDirs() { $('a[href^="javascript:"]').attr('target', '_self'); }
 function InitStarts() { InitDirs(); }
 if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', InitDirs);
 else InitDirs();
+window.addEventListener('load', function () {
+    if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(InitDirs);
+});
 
 /** A folder was added or renamed in the main frame (dir.aspx): the folder tree is drawn again (btnExe, "reloadDirs"). */
 function reloadTree(dirid) {
@@ -131,4 +139,42 @@ function SortableLayouts() {
         $(this).find('tr').each(function () { ids.push(this.getAttribute('layoutid')); });
         __doPostBack($f('manage_btnOpera').name, 'sort_' + ids.join(','));
     } });
+}
+
+/* ---- the layouts' box (管理版式): each row's layoutid is its layout's Base64 name; the box's btnOpera takes
+   "default_<id>", "<Base64 new name>_<id>" (更名), "delete_<id>", "editRule_<rule>", "delRule_<rule>" ---- */
+
+function layoutOpera(arg) {
+    __doPostBack($f('manage_btnOpera').name, arg);
+    return false;
+}
+
+function layoutId(el) {
+    return $(el).closest('tr').attr('layoutid');
+}
+
+function setDefault(radio) { return layoutOpera('default_' + layoutId(radio)); }
+
+function rename(a) {
+    var name = prompt('新名称：', $(a).closest('tr').find('td:first').text());
+    return name ? layoutOpera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+}
+
+/** Opens the layout in the layout mode (sidebar.aspx?layout=<name>). */
+function edit(td) {
+    location = 'sidebar.aspx?layout=' + encodeURIComponent(decodeURIComponent(escape(atob(layoutId(td)))));
+    return false;
+}
+
+function delLayout(td) {
+    return confirm('确定要删除该版式吗？') ? layoutOpera('delete_' + layoutId(td)) : false;
+}
+
+function editRule(id) { return layoutOpera('editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? layoutOpera('delRule_' + id) : false; }
+
+/** The layout being edited was renamed: the areas' titles name it anew. */
+function changeTitle(name) {
+    $('#b1').text(name + ' 预览区：');
+    $('#b2').text(name + ' 候选区：');
 }
