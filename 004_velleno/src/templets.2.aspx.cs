@@ -659,6 +659,160 @@ namespace velleno
             this.divOpr.Update();
         }
 
+        // The custom operations' box (自定义操作), taken over from the older copy (web/templets.5.aspx.cs and .6): 添加自定义操作
+        // opens it empty, btnOpr takes "Edit|name" and "Del|name" (Base64 names), its OK saves the operation.
+        protected void ShowOpr(object sender, EventArgs e)
+        {
+            ViewState["OprName"] = null;
+            this.InitOpr();
+            opr.RegisterScript("InitOpr();");
+            opr.Show();
+        }
+
+        private void InitOpr()
+        {
+            tbOprName.Text = "";
+            foreach (DropDownList ddl in new DropDownList[] { fs1, fs2, fs3, fs4, fs5 })
+                ddl.SelectedIndex = 0;
+            foreach (TextBox tb in new TextBox[] { tbValue1, tbValue2, tbValue3, tbValue4, tbValue5 })
+                tb.Text = "";
+            foreach (HtmlGenericControl li in new HtmlGenericControl[] { li2, li3, li4, li5 })
+                li.Attributes["class"] = "hide";
+            addopr.Attributes["class"] = "";
+            oprRoles.Text = "";
+            cbOprOnly.Checked = false;
+            Session["OprCond"] = null;
+        }
+
+        protected void SaveOpr(object sender, EventArgs e)
+        {
+            string name = tbOprName.Text.Trim();
+            if (name == "") throw new Exception("请输入自定义操作的名称！");
+            Operation opn = new Operation();
+            opn.Name = name;
+
+            ListControl[] fieldLists = new ListControl[] { fs1, fs2, fs3, fs4, fs5 };
+            ITextControl[] valueBoxes = new ITextControl[] { tbValue1, tbValue2, tbValue3, tbValue4, tbValue5 };
+            for (int i = 0; i < fieldLists.Length; i++)
+            {
+                if (fieldLists[i].SelectedValue != "")
+                {
+                    velleno.Model.Action act = new velleno.Model.Action();
+                    act.Field = fieldLists[i].SelectedValue;
+                    act.Value = valueBoxes[i].Text.Trim();
+                    opn.Actions.Add(act);
+                }
+            }
+            if (opn.Actions.Count == 0) throw new Exception("至少需要设置一个动作！");
+
+            int tid = Convert.ToInt32(curTempletId.Value);
+            Dictionary<string, string> usedFields = new Dictionary<string, string>();
+            foreach (velleno.Model.Action act in opn.Actions)
+            {
+                if (act.Field == "-refill-") { usedFields[act.Field] = null; continue; }
+                Field fld = Fields.getField(tid, act.Field);
+                if (!fld.AllowRepeat)
+                    throw new Exception("字段“" + fld.Name + "”不允许重复值，不能用于操作！");
+                if (!Regs.CondVar.IsMatch(act.Value) && !System.Text.RegularExpressions.Regex.IsMatch(act.Value, @"\[\w{2,20}\]"))
+                {
+                    if (!Fields.ValidateValue(fld, act.Value))
+                        throw new Exception("字段“" + fld.Name + "”所设定的值无效！");
+                    if (fld.DataType == DataType.Text && fld.ContentLen > 0 && act.Value.Length > fld.ContentLen)
+                        throw new Exception("字段“" + fld.Name + "”所设定的值超过了允许的长度！");
+                    if (fld.DataType == DataType.HyperLink && act.Value.Length > 255)
+                        throw new Exception("字段“" + fld.Name + "”所设定的值超过了允许的长度！");
+                }
+                usedFields[act.Field] = null;
+            }
+            if (usedFields.Count < opn.Actions.Count) throw new Exception("设置了重复的动作！");
+
+            opn.Roles = oprRoles.Text.Trim().Split(";；,，、".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+            if (opn.Roles == null || opn.Roles.Length == 0)
+                throw new Exception("必须至少指定一个授权执行该操作的角色！");
+
+            if (cbOprOnly.Checked)
+            {
+                Filter cond = (Filter)Session["OprCond"];
+                if (cond == null) throw new Exception("请设置条件！");
+                opn.Condition = cond;
+            }
+
+            Templet tp = Templets.getTempletById(tid);
+            if (tp.Operations == null)
+                tp.Operations = new List<Operation>();
+            string oldName = ViewState["OprName"] as string;
+            if (string.IsNullOrEmpty(oldName))
+            {
+                if (tp.Operations.Exists(o => o.Name == name))
+                    throw new Exception("已存在名为“" + name + "”自定义操作！");
+                tp.Operations.Add(opn);
+            }
+            else
+            {
+                Operation old = tp.Operations.Find(o => o.Name == oldName);
+                if (name != oldName && tp.Operations.Exists(o => o.Name == name))
+                    throw new Exception("已存在名为“" + name + "”自定义操作！");
+                if (old == null)
+                    throw new Exception("意外错误：名为“" + oldName + "”的自定义操作已不存在！");
+                tp.Operations[tp.Operations.IndexOf(old)] = opn;
+            }
+            Templets.Update(tp);
+            BindOprs(tp.Operations);
+            opr.Hide();
+        }
+
+        protected void OperaOpr(object sender, EventArgs e)
+        {
+            string arg = Request.Form[postEventArgumentID];
+            string[] args = arg.Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
+            if (args.Length != 2) throw new Exception("参数错误！");
+            string cmd = args[0];
+            string name = Util.DecodeBase64(args[1]);
+            int tid = Convert.ToInt32(curTempletId.Value);
+            Templet tp = Templets.getTempletById(tid);
+            if (tp == null || tp.Operations == null)
+                throw new Exception("意外错误：找不到该自定义操作！");
+
+            switch (cmd)
+            {
+                case "Edit":
+                    Operation opn = tp.Operations.Find(o => o.Name == name);
+                    if (opn == null) throw new Exception("意外错误：找不到该自定义操作！");
+                    InitOpr();
+                    tbOprName.Text = opn.Name;
+                    bool invalid = false;
+                    ListControl[] fieldLists = new ListControl[] { fs1, fs2, fs3, fs4, fs5 };
+                    ITextControl[] valueBoxes = new ITextControl[] { tbValue1, tbValue2, tbValue3, tbValue4, tbValue5 };
+                    IAttributeAccessor[] items = new IAttributeAccessor[] { null, li2, li3, li4, li5 };
+                    for (int i = 0; i < fieldLists.Length && i < opn.Actions.Count; i++)
+                    {
+                        if (!Util.TrySetListValue(fieldLists[i], opn.Actions[i].Field))
+                            invalid = true;
+                        valueBoxes[i].Text = opn.Actions[i].Value;
+                        if (i > 0)
+                            items[i].SetAttribute("class", "");
+                    }
+                    if (opn.Actions.Count > 4)
+                        addopr.Attributes["class"] = "hide";
+                    if (invalid)
+                        opr.RegisterScript("alert('该自定义操作的动作设置已失效，请重新设置！');");
+                    oprRoles.Text = Util.ListToString((ICollection<string>)opn.Roles, ",", false, false);
+                    cbOprOnly.Checked = opn.Condition != null;
+                    Session["OprCond"] = opn.Condition;
+                    ViewState["OprName"] = name;
+                    opr.RegisterScript("InitOpr();");
+                    opr.Show();
+                    break;
+                case "Del":
+                    tp.Operations.RemoveAll(o => o.Name == name);
+                    BindOprs(tp.Operations);
+                    Templets.Update(tp);
+                    break;
+                default:
+                    throw new Exception("参数错误！");
+            }
+        }
+
         protected void GenerSourceChanged(object sender, EventArgs e)
         {
             // Mapping the template onto itself can be left empty, in which case all fields are

@@ -38,7 +38,7 @@
 <div>唯一键： <asp:CheckBoxList ID="uKeys" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
 <div><asp:CheckBox ID="cbValidator" runat="server" Text="数据校验" /> <asp:TextBox ID="tbErr" runat="server" /></div>
 <div id="liOpr" runat="server"></div>
-<asp:UpdatePanel ID="divOpr" runat="server" UpdateMode="Conditional"><ContentTemplate><div id="oprs" runat="server"></div><div id="divAddOpr" runat="server"><a href="#" onclick="return addOpr();">添加自定义操作</a></div></ContentTemplate></asp:UpdatePanel>
+<asp:UpdatePanel ID="divOpr" runat="server" UpdateMode="Conditional"><ContentTemplate><div id="oprs" runat="server"></div><div id="divAddOpr" runat="server"><a id="aAddOpr" runat="server" href="#" onserverclick="ShowOpr">添加自定义操作</a></div></ContentTemplate></asp:UpdatePanel>
 <div>默认排序： <asp:DropDownList ID="ddlSort" runat="server"></asp:DropDownList> <asp:DropDownList ID="ddlfx" runat="server"><asp:ListItem Value="ASC">升序</asp:ListItem><asp:ListItem Value="DESC">降序</asp:ListItem></asp:DropDownList></div>
 <div id="divDir" runat="server"><asp:RadioButton ID="rbNone" runat="server" Text="不保存到目录" GroupName="dir" /> <asp:RadioButton ID="rbDir" runat="server" Text="保存到目录：" GroupName="dir" /> <a id="aDefaultDir" runat="server" href="#" onserverclick="DirChanged">选择目录</a></div>
 <div>手机列表字段： <asp:DropDownList ID="fieldList_m" runat="server"></asp:DropDownList></div>
@@ -53,7 +53,7 @@
 <div>生成： <ul id="ulGeners" runat="server"></ul> <div><a href="#" onclick="return addGener();">添加生成</a></div></div>
 <div>结转： <ul id="ulCos" runat="server"></ul> <div id="coSrcs" runat="server"></div> <div><a href="#" onclick="return addCo();">添加结转</a></div></div>
 <div>提醒： <ul id="ulReminds" runat="server"></ul> <div id="divAddRem" runat="server"><a href="#" onclick="return addRemind();">添加提醒</a></div></div>
-<asp:Button ID="btnRel" runat="server" CssClass="hide" OnClick="RelationOpera" /><asp:Button ID="btnSub" runat="server" CssClass="hide" OnClick="toAddRel" /><asp:Button ID="btnRem" runat="server" CssClass="hide" OnClick="OperaRemind" /><asp:Button ID="btnGen" runat="server" CssClass="hide" OnClick="OperaBuilder" /><asp:Button ID="btnCo" runat="server" CssClass="hide" OnClick="OperaCo" />
+<asp:Button ID="btnRel" runat="server" CssClass="hide" OnClick="RelationOpera" /><asp:Button ID="btnSub" runat="server" CssClass="hide" OnClick="toAddRel" /><asp:Button ID="btnRem" runat="server" CssClass="hide" OnClick="OperaRemind" /><asp:Button ID="btnGen" runat="server" CssClass="hide" OnClick="OperaBuilder" /><asp:Button ID="btnCo" runat="server" CssClass="hide" OnClick="OperaCo" /><asp:Button ID="btnOpr" runat="server" CssClass="hide" OnClick="OperaOpr" />
 </ContentTemplate></uc1:pop>
 <uc1:pop ID="sub" runat="server" OnOkClick="AddRelation" Title="子模板"><ContentTemplate>
 <div>子模板： <asp:DropDownList ID="ddlChildren" runat="server" AutoPostBack="true" OnSelectedIndexChanged="FillRelatedFields"></asp:DropDownList></div>
@@ -66,9 +66,17 @@
 <div id="uqZone" runat="server"><asp:DropDownList ID="curfs" runat="server"></asp:DropDownList> <asp:DropDownList ID="curfs2" runat="server"></asp:DropDownList> <asp:DropDownList ID="curfs3" runat="server"></asp:DropDownList></div>
 <div id="uqMsg" runat="server"></div>
 </ContentTemplate></uc1:pop>
-<uc1:pop ID="opr" runat="server" ShowOkButton="false" Title="自定义操作"><ContentTemplate>
-<div><asp:DropDownList ID="fs1" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs2" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs3" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs4" runat="server"></asp:DropDownList> <asp:DropDownList ID="fs5" runat="server"></asp:DropDownList></div>
+<uc1:pop ID="opr" runat="server" OnOkClick="SaveOpr" HideOnOkClientClick="false" Title="自定义操作"><ContentTemplate>
+<div>名称： <asp:TextBox ID="tbOprName" runat="server" /></div>
+<ul id="oprActs"><li><asp:DropDownList ID="fs1" runat="server"></asp:DropDownList> = <asp:TextBox ID="tbValue1" runat="server" /></li>
+<li id="li2" runat="server"><asp:DropDownList ID="fs2" runat="server"></asp:DropDownList> = <asp:TextBox ID="tbValue2" runat="server" /></li>
+<li id="li3" runat="server"><asp:DropDownList ID="fs3" runat="server"></asp:DropDownList> = <asp:TextBox ID="tbValue3" runat="server" /></li>
+<li id="li4" runat="server"><asp:DropDownList ID="fs4" runat="server"></asp:DropDownList> = <asp:TextBox ID="tbValue4" runat="server" /></li>
+<li id="li5" runat="server"><asp:DropDownList ID="fs5" runat="server"></asp:DropDownList> = <asp:TextBox ID="tbValue5" runat="server" /></li></ul>
+<a id="addopr" runat="server" href="#" onclick="return addOprAct(this);">添加动作</a>
 <div>变量： <asp:DropDownList ID="ddlVars" runat="server"></asp:DropDownList></div>
+<div>授权角色： <asp:TextBox ID="oprRoles" runat="server" /></div>
+<div><asp:CheckBox ID="cbOprOnly" runat="server" Text="仅用于符合条件的记录" /> <a href="#" onclick="return ShowFilter($f('curTempletId').value, 'OprCond');">设置条件</a></div>
 </ContentTemplate></uc1:pop>
 <uc1:pop ID="gen" runat="server" OnOkClick="AddGenerator" Title="生成"><ContentTemplate>
 <div>来源： <asp:DropDownList ID="ddlSource" runat="server" AutoPostBack="true" OnSelectedIndexChanged="GenerSourceChanged"></asp:DropDownList>  生成到： <asp:DropDownList ID="apply" runat="server"></asp:DropDownList></div>
@@ -105,7 +113,7 @@
 <uc1:pop ID="dm" runat="server" ShowOkButton="false" Title="数据管理"><ContentTemplate>
 <div id="fsData" runat="server"><asp:Button ID="backup" runat="server" Text="备份数据" OnClick="DataBackup" /> <asp:Button ID="removeTo" runat="server" Text="移动到默认目录" OnClick="RemoveTo" /><asp:Literal ID="phCos" runat="server" /><asp:Button ID="btnDoCo" runat="server" CssClass="hide" OnClick="DoCarryover" /><asp:Button ID="clearAll" runat="server" Text="清空" OnClick="ClearAll" OnClientClick="return confirm('该操作将会清空所有基于此模板的数据，且不可恢复。确定要全部清空吗？');" /></div>
 <div id="fsIO" runat="server"><div id="uploadXls" runat="server"><a href="#" onclick="return importXls();">从Excel导入</a></div><asp:Button ID="excel" runat="server" Text="下载Excel模板" OnClick="MakeExcelTemplet" /> <asp:Button ID="btnToExcel" runat="server" Text="导出到Excel" OnClick="ToExcel" /></div>
-<div id="update" runat="server">更新：<asp:DropDownList ID="forUpdate" runat="server" AutoPostBack="true" OnSelectedIndexChanged="SetEditControls"></asp:DropDownList> 为 <asp:DropDownList ID="ddlValue" runat="server"></asp:DropDownList> <asp:TextBox ID="_tb" runat="server" /> <asp:TextBox ID="_ck" runat="server" /> <asp:DropDownList ID="_ddl" runat="server"></asp:DropDownList> <asp:RadioButtonList ID="_rbl" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"></asp:RadioButtonList> <asp:CheckBoxList ID="_cbl" runat="server" RepeatLayout="Flow"></asp:CheckBoxList> <asp:CheckBox ID="_cb" runat="server" Text="" /> <asp:TextBox ID="_tbUrl" runat="server" /> <asp:TextBox ID="_tbText" runat="server" /><table id="updateFilter" runat="server"><tr><td><asp:CheckBox ID="cbFilter" runat="server" Text="仅更新符合条件的记录" /></td></tr></table><asp:Button ID="btnUpdate" runat="server" Text="更新" OnClick="BatchUpdate" /></div>
+<div id="update" runat="server">更新：<asp:DropDownList ID="forUpdate" runat="server" AutoPostBack="true" OnSelectedIndexChanged="SetEditControls"></asp:DropDownList> 为 <asp:DropDownList ID="ddlValue" runat="server"></asp:DropDownList> <asp:TextBox ID="_tb" runat="server" /> <asp:TextBox ID="_ck" runat="server" TextMode="MultiLine" /> <asp:DropDownList ID="_ddl" runat="server"></asp:DropDownList> <asp:RadioButtonList ID="_rbl" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"></asp:RadioButtonList> <asp:CheckBoxList ID="_cbl" runat="server" RepeatLayout="Flow"></asp:CheckBoxList> <asp:CheckBox ID="_cb" runat="server" Text="" /> <asp:TextBox ID="_tbUrl" runat="server" /> <asp:TextBox ID="_tbText" runat="server" /><table id="updateFilter" runat="server"><tr><td><asp:CheckBox ID="cbFilter" runat="server" Text="仅更新符合条件的记录" /></td></tr></table><asp:Button ID="btnUpdate" runat="server" Text="更新" OnClick="BatchUpdate" /></div>
 </ContentTemplate></uc1:pop>
 <uc1:pop ID="ff" runat="server" OnOkClick="doFilter" Title="快速筛选"><ContentTemplate>
 <asp:Button ID="btnSc" runat="server" CssClass="hide" OnClick="AddShortcut" /><ul id="ulFilter" runat="server"></ul>

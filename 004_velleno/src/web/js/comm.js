@@ -389,3 +389,18 @@ function toExport(id) {
 function AfterReged() {
     setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
 }
+
+// fix-f5: MakeEditor (templets.aspx's 数据管理 更新 of a field with the editor, templets.8.aspx.cs and templets.aspx.cs;
+// table.aspx's batch box, table.aspx.cs and table.2.aspx.cs)
+/** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, height in pixels, 'Min': a
+    small toolbar; the text goes back to the box as it is typed. The two flags after the height (false from every
+    caller) change nothing. */
+function MakeEditor(selector, toolbar, height) {
+    if (!window.CKEDITOR) return;
+    $(selector).each(function () {
+        var ed = CKEDITOR.instances[this.id];
+        if (ed) try { ed.destroy(true); } catch (e) { }
+        CKEDITOR.replace(this, toolbar == 'Min' ? { height: height, toolbar: [['Bold', 'Italic', 'Strike', '-', 'NumberedList',
+            'BulletedList', '-', 'Link', 'Unlink', '-', 'Undo', 'Redo']] } : { height: height }).on('change', function () { this.updateElement(); });
+    });
+}

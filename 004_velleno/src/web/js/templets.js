@@ -274,9 +274,8 @@ function toRestore() {
 }
 
 // issue 19: the form's reminders (addRemind, editRemind, delRemind, toggleEnabled and the reminder box's receivers),
-// sub-forms and unique combinations (toAddRel, editRel, delRelation, sync, addUq) and custom operations (addOpr,
-// editOpr, delOpr) of the attributes box. The box's hidden buttons take "Action|argument" in __EVENTARGUMENT: btnRem
-// (OperaRemind), btnSub (toAddRel), btnRel and btnUq (RelationOpera); the reminder box's OK posts its receivers (an
+// sub-forms and unique combinations (toAddRel, editRel, delRelation, sync, addUq) of the attributes box. The box's
+// hidden buttons take "Action|argument" in __EVENTARGUMENT: btnRem (OperaRemind), btnSub (toAddRel), btnRel and btnUq (RelationOpera); the reminder box's OK posts its receivers (an
 // Executor as JSON, kept in aExer's attribute exer) in __EVENTARGUMENT, which AddRemind reads.
 
 function remOpera(cmd, id) {
@@ -345,14 +344,41 @@ function sync(el, table) {
     return relOpera('Sync', table == null ? el : table);
 }
 
-/** 添加组合 and 添加自定义操作: their boxes, which work through their own lists. */
+/** 添加组合: its box, which works through its own lists. */
 function addUq() {
     ShowPop('adduq_popup');
     return false;
 }
 
-function addOpr() {
-    ShowPop('opr_popup');
+/* The custom operations (自定义操作): each <li oprid> holds an operation's Base64 name; btnOpr (OperaOpr) takes
+   "Edit|name" (the box opened with it) and "Del|name"; 添加自定义操作 opens the box empty (ShowOpr), its OK saves (SaveOpr). */
+
+function oprOpera(cmd, el) {
+    __doPostBack('attr$btnOpr', cmd + '|' + $(el).closest('li').attr('oprid'));
+    return false;
+}
+
+function editOpr(a) { return oprOpera('Edit', a); }
+
+function delOpr(i) {
+    if (confirm('确定要删除该自定义操作吗？')) oprOpera('Del', i);
+    return false;
+}
+
+/* After the operations' list is drawn: the server keeps no order of operations (no command takes one), so there is
+   nothing to sort. */
+function oprSortable() { }
+
+/** The operation box drawn: the action rows and the 添加动作 link the server marks hide are hidden. */
+function InitOpr() {
+    $('#opr_popup').find('.hide').hide();
+    $('#opr_popup').find('li,a').not('.hide').show();
+}
+
+/** 添加动作: shows the next hidden action row; the link goes when the fifth is shown. */
+function addOprAct(a) {
+    $('#oprActs li:hidden').first().removeClass('hide').show();
+    if (!$('#oprActs li:hidden').length) $(a).addClass('hide').hide();
     return false;
 }
 
