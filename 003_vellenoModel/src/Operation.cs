@@ -9,7 +9,7 @@ namespace velleno.Model
     [Serializable]
     public class Operation
     {
-        public string ID { get; set; }
+        public string ID { get; set; } = Util.RanCode(6);
 
         public string Name { get; set; }
 
