@@ -522,3 +522,14 @@ document.addEventListener('click', function (e) {
         theForm.__EVENTARGUMENT.value = JSON.stringify(rows);
     }
 }, true);
+
+/** 数据管理: a carry-over's button (its ButtonText) carries the form's records over now (btnDoCo, DoCarryover, with its id). */
+function carryover(btn, id) {
+    __doPostBack('dm$btnDoCo', id);
+    return false;
+}
+
+/** After a data operation (清空, a carry-over): the forms' list is drawn again (刷新, BindAll), its record counts anew. */
+function refreshTemplets() {
+    __doPostBack($f('Updater').name, '');
+}
