@@ -71,6 +71,7 @@
     <asp:UpdatePanel ID="btns" runat="server" UpdateMode="Conditional" Visible="false">
     <ContentTemplate>
         <div class="btns">
+            <input type="button" class="btn" value="添加版块" onclick="return ShowPop('addb_popup',true);" />
             <input type="button" id="btnSave" runat="server" class="btn" value="保存" onserverclick="SaveLayout" />
             <input type="button" id="btnSaveas" runat="server" class="btn" value="另存为" onserverclick="SaveLayout" />
             <input type="button" id="btnSelect" runat="server" class="btn" value="选择版式" onserverclick="SelectLayout" />
@@ -96,6 +97,7 @@
         <a href="#" onclick="return ShowPop('asb_popup',true);">搜索版块</a>
         <a href="#" onclick="return ShowPop('cld_popup',true);">数据日历</a>
         <a href="#" onclick="return ShowPop('dnb_popup',true);">数据树</a>
+        <a href="#" onclick="return ShowPop('im_popup',true);">导入版块</a>
     </ContentTemplate>
     </uc1:pop>
     <uc1:pop ID="ab" runat="server" Title="添加版块" Width="560" HideOnOkClientClick="false" OnOkClick="SaveBlock" Visible="false">

@@ -104,12 +104,14 @@ function savedAs(name64) {
     ShowMsgPop('已另存为版式“' + decodeURIComponent(escape(atob(name64))) + '”。');
 }
 
-/** A block was added (or edited): the server sends the page anew to show it. */
+/** A block was added (or edited): the page is asked for anew (a GET: reloading the answer to the box's OK would post it again). */
 function BlockAdded(id, isNew) {
-    location.reload();
+    location.replace(location.href);
 }
-function SearchBlockAdded(html) { location.reload(); }
-function TreeBlockAdded(html) { location.reload(); }
+function SearchBlockAdded(html) { location.replace(location.href); }
+function TreeBlockAdded(html) { location.replace(location.href); }
+/** Blocks were imported from another layout (导入版块, saved with the layout): the page is sent anew to show them. */
+function BlockImported() { location.replace(location.href); }
 
 /* Called after the folder tree and the start block are drawn (again): their trees (ASP.NET's TreeView) open and close a
    node through a javascript: link, which the page's <base target="mainFrame"> would run in the main frame, where the
