@@ -1,0 +1,83 @@
+using System;
+using System.IO;
+using System.Reflection;
+using System.Security.Principal;
+using System.Web;
+using System.Web.UI.HtmlControls;
+using System.Web.UI.WebControls;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// A custom operation (W6/W8) made in the design centre's 自定义操作 box, through the page's own SaveOpr, then run on
+    /// the form's records as table.aspx's operation button runs it (found by its ID).
+    /// </summary>
+    public class OperationsTests
+    {
+        public OperationsTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        static object Panel()
+        {
+            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
+            object panel = Activator.CreateInstance(type);
+            PropertyInfo mode = type.GetProperty("UpdateMode");
+            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
+            return panel;
+        }
+
+        [Fact]
+        public void AnOperationSavedInTheBoxRunsOnTheRecords()
+        {
+            Templet t = Templets.getTempletById(Templets.addTemplet("操作 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            var qty = new Field { Name = "数量", DataType = DataType.Numeric };
+            Fields.addField(qty, t.ID, false);
+            var item = new ObjItem { TempletId = t.ID, Builder = "admin", LastMender = "admin" };
+            item.Data[Fields.getField(t.ID, qty.FieldName)] = 5.0;
+            Data.saveObjItem(item, null, null, DateTime.Now);
+
+            // the box as the user leaves it: 清零, 数量 = 0, for the role admin; its OK
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
+            HttpContext.Current = ctx;
+            var page = new templets();
+            Site.Set(page, "_context", ctx);
+            Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
+            Site.Set(page, "tbOprName", new TextBox { Text = "清零" });
+            for (int i = 1; i <= 5; i++)
+            {
+                var fs = new DropDownList();
+                fs.Items.Add(new ListItem("", ""));
+                fs.Items.Add(new ListItem("数量", qty.FieldName));
+                if (i == 1) fs.SelectedIndex = 1;
+                Site.Set(page, "fs" + i, fs);
+                Site.Set(page, "tbValue" + i, new TextBox { Text = i == 1 ? "0" : "" });
+            }
+            Site.Set(page, "oprRoles", new TextBox { Text = "admin" });
+            Site.Set(page, "cbOprOnly", new CheckBox());
+            Site.Set(page, "oprs", new HtmlGenericControl("div"));
+            Site.Set(page, "divAddOpr", new HtmlGenericControl("div"));
+            Site.Set(page, "divOpr", Panel());
+            var opr = new pop();
+            Site.Set(opr, "popup", new HtmlGenericControl("div") { ID = "opr_popup" });
+            Site.Set(opr, "upPop", Panel());
+            Site.Set(page, "opr", opr);
+            try
+            {
+                typeof(templets).GetMethod("SaveOpr", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(page, new object[] { null, EventArgs.Empty });
+            }
+            finally { HttpContext.Current = null; }
+
+            // table.aspx's button names the operation by its ID
+            t = Templets.getTempletById(t.ID);
+            string id = t.Operations[0].ID;
+            Assert.False(string.IsNullOrEmpty(id));
+            Operation o = t.Operations.Find(x => x.ID == id);
+            Assert.Equal(1, Data.BatchOpera(t, o, new getData_setting(GettingDataWay.Templet, t.ID)));
+            Assert.Equal(0, Convert.ToInt32(Sys.db.ExecuteScalar(System.Data.CommandType.Text, "select [" + qty.FieldName + "] from [" + t.TableName + "]")));
+        }
+    }
+}
