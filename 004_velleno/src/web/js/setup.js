@@ -1,7 +1,7 @@
 /* setup.js: the script of the database setup page setup.aspx (missing from the first commit), in its plainest
    working form: the SQL Server settings take input only when SQL Server is chosen, the user name and password rows
    show for SQL Server authentication, a server picked from the found ones goes into the server box; once the settings are saved
-   (the site restarts) the page goes on to the site. */
+   (the site restarts) the page goes on to the sign-in page. */
 
 /** The SQL Server settings take input only when SQL Server is chosen. */
 function setSqlArea() {
@@ -22,11 +22,11 @@ function setSqlServer(ddl) {
     if (ddl.value) $f('tbServer').value = ddl.value;
 }
 
-/** The settings are saved and the site restarts: once it answers, the page goes on to the site. */
+/** The settings are saved (the setup signs the user out) and the site restarts: once it answers, the page goes on to the sign-in page. */
 function toRedirect() {
     $('#form1 > div').not('#loading2').hide();
     $('#loading2').show();
-    whenRestarted(function () { location.href = 'default.aspx'; });
+    whenRestarted(function () { location.href = 'login.aspx'; });
 }
 
 $(function () {
