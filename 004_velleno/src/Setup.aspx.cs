@@ -230,6 +230,7 @@ namespace velleno
             config.AppSettings.Settings["Setup"].Value = "True";
             ConfigurationManager.AppSettings.Set("Setup", "True");
 
+            maint.HoldRestarts();
             config.Save();
 
             // A section taken from config is written back whole, and Mono writes it without its providers' settings: the
@@ -243,7 +244,7 @@ namespace velleno
             xml.Save(config.FilePath);
 
             FormsAuthentication.SignOut();
-            HttpRuntime.UnloadAppDomain();
+            maint.AfterAnswer(true);
             ScriptManager.RegisterStartupScript(up, this.GetType(), "Redirect", "toRedirect();", true);
         }
 
