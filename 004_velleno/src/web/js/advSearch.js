@@ -121,17 +121,4 @@ function opera(arg) {
     return false;
 }
 
-function layoutId(el) {
-    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
-    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
-}
-
 function manageLayout() { return opera('manage_'); }
-function setDefault(radio) { return opera('default_' + layoutId(radio)); }
-function rename(a) {
-    var name = prompt('新名称：', '');
-    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
-}
-function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
-function editRule(id) { return opera('editRule_' + id); }
-function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }

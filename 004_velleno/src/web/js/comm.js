@@ -416,3 +416,20 @@ function MakeEditor(selector, toolbar, height) {
             'BulletedList', '-', 'Link', 'Unlink', '-', 'Undo', 'Redo']] } : { height: height }).on('change', function () { this.updateElement(); });
     });
 }
+
+/* ---- 版式管理 of table.aspx and advSearch.aspx: a row of the layouts' list carries its layoutid; the page's opera(arg)
+   posts the command ("default_<id>", "<name in Base64>_<id>", "delete_<id>", "editRule_<id>", "delRule_<id>") ---- */
+
+function layoutId(el) {
+    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
+    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
+}
+
+function setDefault(radio) { return opera('default_' + layoutId(radio)); }
+function rename(a) {
+    var name = prompt('新名称：', '');
+    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+}
+function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
+function editRule(id) { return opera('editRule_' + id); }
+function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }

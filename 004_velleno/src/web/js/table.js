@@ -151,20 +151,7 @@ function opera(arg) {
     return false;
 }
 
-function layoutId(el) {
-    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
-    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
-}
-
 function manageLayout() { return opera('manage'); }
-function setDefault(radio) { return opera('default_' + layoutId(radio)); }
-function rename(a) {
-    var name = prompt('新名称：', '');
-    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
-}
-function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
-function editRule(id) { return opera('editRule_' + id); }
-function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
 
 /* The box's start-up script: 禁止用户更改版式 is kept when clicked (SwitchChange). Its other work is dragging the
    layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library is not in the repository:
