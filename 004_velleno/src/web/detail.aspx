@@ -92,7 +92,7 @@
             <asp:Button ID="toDel" runat="server" CssClass="btn" Text="删除" OnClientClick="return confirm('确定要删除吗？');" OnClick="ToDel" ToolTip="删除&#13;快捷键：Alt+D" AccessKey="D"  />
             <input type="button" id="delFlow" runat="server" class="btn" value="删除流程" onclick="delFlow();" />
             <input type="button" id="btnLayout" runat="server" class="btn" value="版式" onclick="return showLayouts();" />
-            <input type="button" id="btnExport" runat="server" class="btn" value="导出" onclick="toExport();" />
+            <input type="button" id="btnExport" runat="server" class="btn" value="导出" onclick="toExportDoc();" />
             <input type="button" id="btnPrint" value="打印" onclick="self.print();" runat="server" class="btn" />
             <input type="button" id="btnBack" runat="server" onclick="MarkAndBack();" value="返回" class="btn" />
             <span id="phOprs"><asp:PlaceHolder ID="phOprs" runat="server"></asp:PlaceHolder></span>

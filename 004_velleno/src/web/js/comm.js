@@ -287,8 +287,9 @@ function ShowFilter(tid, key, readonly) {
     return toPopup('advSearch.aspx?mode=temp' + (tid ? '&tid=' + tid : '') + '&SessionName=' + enc(key) + (readonly ? '&readonly=true' : ''));
 }
 
-/** The drawn progress of a record's workflow. */
+/** The drawn progress of a record's workflow; viewFlow(): the page's record (tid, rid), as detail.aspx's. */
 function viewFlow(tid, rid) {
+    if (!arguments.length) { tid = window.tid; rid = window.rid; }
     return toPopup('flow.aspx?tid=' + tid + '&rid=' + rid);
 }
 

@@ -33,7 +33,7 @@ function toLayout() {
 }
 
 /** Export: the form's document templates (each exports the record through it). */
-function toExport() {
+function toExportDoc() {
     return ShowPop('tsm_popup');
 }
 
@@ -112,10 +112,6 @@ function chkPassword(msg, parm) {
 }
 
 /* ---- the flow ---- */
-
-function viewFlow() {
-    return toPopup('flow.aspx?tid=' + tid + '&rid=' + rid);
-}
 
 function showTask(id) {
     return arg('btnShow', id);
