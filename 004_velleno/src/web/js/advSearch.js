@@ -75,10 +75,6 @@ function toSavesc(name) {
     __doPostBack($f('ibSavesc').name, name);
 }
 
-function shortcutAdded() {
-    ShowMsgPop('已保存为快捷方式！');
-}
-
 /** Saves the conditions as a filter: its name and visibility in the box filterAttr. */
 function toSaveFilter() {
     ShowPop('filterAttr_popup');

@@ -131,7 +131,7 @@ function Search(all) {
 
 /** 添加快捷方式 (before the page posts it to AddShortcut): once it is saved, the side bar, whose start block lists the
     shortcuts, is loaded again. */
-function shortcutAdded() {
+function reloadSidebar() {
     try {
         var side = getTop().frames['leftFrame'];
         if (side) side.setTimeout(function () { side.location.reload(); }, 1500);
