@@ -122,7 +122,7 @@
     <ContentTemplate>
         <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table>
         <div id="dftrules" runat="server">默认版式规则：<ol id="olRules" runat="server"></ol><a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加规则</a></div>
-        <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户自定义左侧栏" onclick="layoutOpera('SwitchChange');" />
+        <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户自定义左侧栏" onclick="opera('SwitchChange');" />
         <asp:Button ID="btnOpera" runat="server" CssClass="hide" OnClick="OperaLayout" />
     </ContentTemplate>
     </uc1:pop>

@@ -8,6 +8,7 @@
     <title></title>
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/jquery-ui.js" type="text/javascript"></script>
     <script src="ckeditor/ckeditor.js" type="text/javascript"></script>
     <script src="js/table.js" type="text/javascript"></script>
 	<style type="text/css" media="print">#btnArea,a#addRecord{display:none !important}</style>
@@ -288,9 +289,9 @@
         </uc:pop>
         <uc:pop ID="manage" runat="server" Title="版式管理" ShowOkButton="False" CanelButtonText="关闭" Width="450">
             <ContentTemplate>
-                <fieldset><legend>版式</legend><table><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table></fieldset>
+                <fieldset><legend>版式</legend><table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table></fieldset>
                 <fieldset><legend>默认版式规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
-                <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户更改版式" />
+                <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户更改版式" onclick="opera('SwitchChange');" />
             </ContentTemplate>
         </uc:pop>
         <uc:pop ID="rule" runat="server" Title="默认版式规则" OnOkClick="SaveRule" Width="400">

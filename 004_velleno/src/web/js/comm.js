@@ -368,7 +368,7 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
-/** A shortcut was saved (table.aspx after 保存为捷径; advSearch.js and dir.js have their own). */
+/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径). */
 function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
 }
@@ -418,8 +418,10 @@ function MakeEditor(selector, toolbar, height) {
     });
 }
 
-/* ---- 版式管理 of table.aspx and advSearch.aspx: a row of the layouts' list carries its layoutid; the page's opera(arg)
-   posts the command ("default_<id>", "<name in Base64>_<id>", "delete_<id>", "editRule_<id>", "delRule_<id>") ---- */
+/* ---- 版式管理 (sidebar.aspx, detailLayout.aspx, editLayout.aspx, table.aspx, advSearch.aspx): a row of the layouts' list
+   (the box manage's table.layouts) carries its layoutid, the layout's name in Base64 (a system layout's: '', Table or
+   MutliRows); the page's opera(arg) posts the command ("default_<id>", "<new name in Base64>_<id>", "delete_<id>",
+   "editRule_<rule>", "delRule_<rule>", "Sort_<ids>") ---- */
 
 function layoutId(el) {
     while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
@@ -428,9 +430,19 @@ function layoutId(el) {
 
 function setDefault(radio) { return opera('default_' + layoutId(radio)); }
 function rename(a) {
-    var name = prompt('新名称：', '');
-    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+    var old = $(a).closest('tr').children('td:first').text(), name = prompt('新名称：', old);
+    return name && name != old ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
 }
 function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
+
+/** After the layouts' box is drawn: its rows are dragged into an order (jQuery UI's sortable: the pages load
+    js/jquery-ui.js), posted as "Sort_<ids>" (sidebar.aspx's command is "sort", its layoutSort) with the ids of the made
+    layouts, the rows that can be renamed (the system's layouts keep their places). */
+function SortableLayouts() {
+    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+        var ids = $(this).find('tr').has('a[onclick^="rename"]').map(function () { return layoutId(this); }).get();
+        opera((window.layoutSort || 'Sort') + '_' + ids.join(','));
+    } });
+}

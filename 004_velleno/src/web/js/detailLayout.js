@@ -74,34 +74,14 @@ function filterChanged(ddl) {
     toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
 }
 
-/** The layouts' list (版式管理): its rows are dragged into an order (jQuery UI's sortable), posted as "Sort_<names>" (the
-    free layouts' Base64 names; the table layout is the system's). */
-function SortableLayouts() {
-    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
-        var ids = [];
-        $(this).find('tr').each(function () { if (layoutId(this) != 'Table') ids.push(layoutId(this)); });
-        post('btnManage', 'Sort_' + ids.join(','));
-    } });
-}
-
-/* ---- the layouts' list (版式管理), rules and queries ---- */
-
-function layoutId(el) {
-    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
-    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
-}
+/* ---- the layouts' list (版式管理: its rows' commands and their order, comm.js), rules and queries ---- */
 
 function post(id, arg) {
     __doPostBack($f(id).name || $f(id).id, arg);
     return false;
 }
 
-function setDefault(radio) { return post('btnManage', 'default_' + layoutId(radio)); }
-
-function rename(a) {
-    var name = prompt('新名称：', '');
-    return name ? post('btnManage', layoutId(a) + '_' + btoa(unescape(encodeURIComponent(name)))) : false;
-}
+function opera(arg) { return post('btnManage', arg); }
 
 function edit(td) {
     var ddl = $f('ddlLayouts'), name = decodeURIComponent(escape(atob(layoutId(td))));
@@ -117,9 +97,6 @@ function toTableLayout() {
     return false;
 }
 
-function delLayout(td) { return confirm('确定要删除该版式吗？') ? post('btnManage', 'delete_' + layoutId(td)) : false; }
-function editRule(id) { return post('btnManage', 'editRule_' + id); }
-function delRule(id) { return confirm('确定要删除该规则吗？') ? post('btnManage', 'delRule_' + id) : false; }
 function editQuery(id) { return post('lbAddQuery', id); }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
 

@@ -90,26 +90,11 @@ function saved() {
     ShowMsgPop('版式已保存！');
 }
 
-/* ---- the layouts' list (版式管理) ---- */
-
-function layoutId(el) {
-    while (el && !el.getAttribute('layoutid') && el.getAttribute('layoutid') !== '') el = el.parentNode;
-    return el ? el.getAttribute('layoutid') : '';
-}
+/* ---- the layouts' list (版式管理: its rows' commands and their order, comm.js) ---- */
 
 function opera(arg) {
     __doPostBack($f('btnOpera').name, arg);
     return false;
-}
-
-function setDefault(radio) {
-    return opera('default_' + layoutId(radio));
-}
-
-function rename(a) {
-    var id = layoutId(a), name = prompt('新名称：', '');
-    if (!name) return false;
-    return opera(b64(name) + '_' + id);
 }
 
 function edit(td) {
@@ -118,37 +103,6 @@ function edit(td) {
     for (var i = 0; i < ddl.options.length; i++)
         if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
     return false;
-}
-
-function delLayout(td) {
-    if (confirm('确定要删除该版式吗？')) opera('delete_' + layoutId(td));
-    return false;
-}
-
-function editRule(id) {
-    return opera('editRule_' + id);
-}
-
-function delRule(id) {
-    if (confirm('确定要删除该规则吗？')) opera('delRule_' + id);
-    return false;
-}
-
-/** After the layouts' list is drawn: its rows are dragged into an order (jQuery UI's sortable), posted as "Sort_<names>"
-    (the made layouts' Base64 names; 经典版式 and 多行录入 are the system's). */
-function SortableLayouts() {
-    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
-        var ids = [];
-        $(this).find('tr').each(function () {
-            var id = layoutId(this);
-            if (id && id != 'MutliRows') ids.push(id);
-        });
-        opera('Sort_' + ids.join(','));
-    } });
-}
-
-function b64(s) {
-    return btoa(unescape(encodeURIComponent(s)));
 }
 
 function unb64(s) {

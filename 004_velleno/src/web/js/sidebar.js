@@ -133,33 +133,14 @@ function reloadTree(dirid) {
    serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }
 
-/** After the layouts' box (管理版式) is drawn: its rows are dragged into an order (jQuery UI's sortable), posted to the box's
-    btnOpera as "sort_<names>" (Base64). */
-function SortableLayouts() {
-    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
-        var ids = [];
-        $(this).find('tr').each(function () { ids.push(this.getAttribute('layoutid')); });
-        __doPostBack($f('manage_btnOpera').name, 'sort_' + ids.join(','));
-    } });
-}
+/* ---- the layouts' box (管理版式): its rows' commands and their order (comm.js) post to the box's btnOpera; the order as
+   "sort_<names>" ---- */
 
-/* ---- the layouts' box (管理版式): each row's layoutid is its layout's Base64 name; the box's btnOpera takes
-   "default_<id>", "<Base64 new name>_<id>" (更名), "delete_<id>", "editRule_<rule>", "delRule_<rule>" ---- */
+var layoutSort = 'sort';
 
-function layoutOpera(arg) {
+function opera(arg) {
     __doPostBack($f('manage_btnOpera').name, arg);
     return false;
-}
-
-function layoutId(el) {
-    return $(el).closest('tr').attr('layoutid');
-}
-
-function setDefault(radio) { return layoutOpera('default_' + layoutId(radio)); }
-
-function rename(a) {
-    var name = prompt('新名称：', $(a).closest('tr').find('td:first').text());
-    return name ? layoutOpera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
 }
 
 /** Opens the layout in the layout mode (sidebar.aspx?layout=<name>). */
@@ -167,13 +148,6 @@ function edit(td) {
     location = 'sidebar.aspx?layout=' + encodeURIComponent(decodeURIComponent(escape(atob(layoutId(td)))));
     return false;
 }
-
-function delLayout(td) {
-    return confirm('确定要删除该版式吗？') ? layoutOpera('delete_' + layoutId(td)) : false;
-}
-
-function editRule(id) { return layoutOpera('editRule_' + id); }
-function delRule(id) { return confirm('确定要删除该规则吗？') ? layoutOpera('delRule_' + id) : false; }
 
 /** The layout being edited was renamed: the areas' titles name it anew. */
 function changeTitle(name) {

@@ -144,7 +144,8 @@ function showFinder(tid, name) {
     return false;
 }
 
-/* ---- 版式管理: the box manage, through btnOpr (OperaLayout, "<command>_<argument>"; a layout by its name in Base64) ---- */
+/* ---- 版式管理: the box manage, through btnOpr (OperaLayout, "<command>_<argument>"; a layout by its name in Base64); its
+   rows' commands and their order (dragged) are comm.js's, 禁止用户更改版式 posts SwitchChange ---- */
 
 function opera(arg) {
     __doPostBack('btnOpr', arg);
@@ -152,13 +153,6 @@ function opera(arg) {
 }
 
 function manageLayout() { return opera('manage'); }
-
-/* The box's start-up script: 禁止用户更改版式 is kept when clicked (SwitchChange). Its other work is dragging the
-   layouts' rows into an order (posted as "Sort_<names>"), a drag-sorting look whose library is not in the repository:
-   the layouts keep the order they were made in. */
-function SortableLayouts() {
-    $('#manage_cbDisChange').off('click').on('click', function () { opera('SwitchChange'); });
-}
 
 /* ---- the list's own tools (the markup's and the page code's calls) ---- */
 
