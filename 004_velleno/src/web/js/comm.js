@@ -405,17 +405,48 @@ function AfterReged() {
 
 // fix-f5: MakeEditor (templets.aspx's 数据管理 更新 of a field with the editor, templets.8.aspx.cs and templets.aspx.cs;
 // table.aspx's batch box, table.aspx.cs and table.2.aspx.cs)
-/** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, height in pixels, 'Min': a
-    small toolbar; the text goes back to the box as it is typed. The two flags after the height (false from every
-    caller) change nothing. */
+/** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, made anew where a partial
+    update has drawn a new box (a box that has its editor keeps it); height in pixels (none: the editor's own), 'Min': a
+    small toolbar; read-only over a box marked onlyread="1"; the text goes back to the box as it is typed. The two flags
+    after the height (false from every caller) change nothing. The pages' InitEditor, which their servers call, names
+    their box. */
 function MakeEditor(selector, toolbar, height) {
     if (!window.CKEDITOR) return;
     $(selector).each(function () {
-        var ed = CKEDITOR.instances[this.id];
+        var ed = CKEDITOR.instances[this.id], cfg = { readOnly: this.getAttribute('onlyread') == '1' };
+        if (ed && ed.element.$ == this) return;
         if (ed) try { ed.destroy(true); } catch (e) { }
-        CKEDITOR.replace(this, toolbar == 'Min' ? { height: height, toolbar: [['Bold', 'Italic', 'Strike', '-', 'NumberedList',
-            'BulletedList', '-', 'Link', 'Unlink', '-', 'Undo', 'Redo']] } : { height: height }).on('change', function () { this.updateElement(); });
+        if (height) cfg.height = height;
+        if (toolbar == 'Min') cfg.toolbar = [['Bold', 'Italic', 'Strike', '-', 'NumberedList', 'BulletedList', '-', 'Link', 'Unlink',
+            '-', 'Undo', 'Redo']];
+        CKEDITOR.replace(this, cfg).on('change', function () { this.updateElement(); });
     });
+}
+
+/** A list as wide as its chosen text, as the server sizes the lists (a Chinese character 16px, others 8px, and 28px for
+    the arrow): the search's lists of dataHome.aspx and topbar.aspx (this: the list). */
+function fitDdl() {
+    var o = this.options[this.selectedIndex], w = 52;
+    if (o) { w = 28; for (var i = 0; i < o.text.length; i++) w += o.text.charCodeAt(i) > 0xFF ? 16 : 8; }
+    this.style.width = w + 'px';
+}
+
+/** The content area (.conArea of dir.aspx and thumb.aspx) fills the window above the pager bar (and scrolls), also when
+    the bar comes or goes. */
+function setContentHeight() {
+    var area = document.querySelector('.conArea'), bar = $f('PagerBar');
+    if (!area) return;
+    var h = document.documentElement.clientHeight - area.getBoundingClientRect().top - (bar ? bar.offsetHeight : 0);
+    area.style.height = Math.max(h, 60) + 'px';
+    area.style.overflow = 'auto';
+}
+
+/** 过滤器 lists (templet.aspx, detailLayout.aspx): "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the
+    list) to add one. */
+function filterChanged(ddl) {
+    if (ddl.value != '-add-') return;
+    ddl.selectedIndex = 0;
+    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
 }
 
 /* ---- 版式管理 (sidebar.aspx, detailLayout.aspx, editLayout.aspx, table.aspx, advSearch.aspx): a row of the layouts' list

@@ -56,18 +56,11 @@ function kwKeyup() {
     if (ddl.selectedIndex > 0 && ddl.options[ddl.selectedIndex].disabled) ddl.selectedIndex = 0;
 }
 
-/** The lists are as wide as their chosen text, as the server sizes them (a Chinese character 16px, others 8px, and 28px
-    for the arrow); called at start-up and after the form list posts back, it keeps that when another field or mode is
-    chosen. */
+/** The lists are as wide as their chosen text, as the server sizes them (comm.js fitDdl); called at start-up and after
+    the form list posts back, it keeps that when another field or mode is chosen. */
 function InitDdl() {
     $('#ddlfs, #modes').off('change.fit').on('change.fit', fitDdl);
     if ($f('kw')) kwKeyup();
-}
-
-function fitDdl() {
-    var o = this.options[this.selectedIndex], w = 52;
-    if (o) { w = 28; for (var i = 0; i < o.text.length; i++) w += o.text.charCodeAt(i) > 0xFF ? 16 : 8; }
-    this.style.width = w + 'px';
 }
 
 window.addEventListener('load', function () {

@@ -45,14 +45,8 @@ function beforeSave() {
 
 /* The server's callbacks. */
 
-/** The rich-text editor on the box ckHtml (read-only where the box says onlyread), made anew when the panel has drawn
-    a new box; each change goes back into the box, which the postbacks send. */
-function InitEditor() {
-    var box = $f('ckHtml'), ed = CKEDITOR.instances.ckHtml;
-    if (!box || ed && ed.element.$ == box) return;
-    if (ed) ed.destroy(true);
-    CKEDITOR.replace(box, { readOnly: box.getAttribute('onlyread') == '1' }).on('change', function () { this.updateElement(); });
-}
+/** The rich-text editor on the box ckHtml (read-only where the box says onlyread), which the postbacks send. */
+function InitEditor() { MakeEditor('#ckHtml'); }
 
 function layoutAdded() { HideDialog('add_popup'); }
 function deleted(name) { ShowMsgPop('已删除版式“' + name + '”！'); }
@@ -65,13 +59,6 @@ function fieldsUpdated(hasCondFormats, hasOperations) { }
 function AutoWidth(selector) {
     var els = document.querySelectorAll(selector);
     for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
-}
-
-/** 过滤器: "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the list) to add one. */
-function filterChanged(ddl) {
-    if (ddl.value != '-add-') return;
-    ddl.selectedIndex = 0;
-    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
 }
 
 /* ---- the layouts' list (版式管理: its rows' commands and their order, comm.js), rules and queries ---- */

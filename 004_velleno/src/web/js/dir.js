@@ -146,14 +146,6 @@ function SaveDirOrder(order) {
     getText('ajax.aspx?action=updateDirOrder&dir=' + curDirId + '&orders=' + enc(order), function (text) { ShowMsgPop(text); });
 }
 
-/** The content area fills the window above the pager bar (and scrolls), also when the bar comes or goes. */
-function setContentHeight() {
-    var area = $f('conArea'), bar = $f('PagerBar');
-    if (!area) return;
-    var h = document.documentElement.clientHeight - area.getBoundingClientRect().top - (bar ? bar.offsetHeight : 0);
-    area.style.height = Math.max(h, 60) + 'px';
-    area.style.overflow = 'auto';
-}
 function askCopySubRecords(tid, rid, newRid, ask) {
     if (confirm(ask)) pageMethod('CopySubRecords', { tid: tid, rid: rid, newRid: newRid }, function (r) { if (r) alert(r); });
 }

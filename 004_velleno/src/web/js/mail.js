@@ -1,13 +1,8 @@
 /* mail.js: the script of the mail page mail.aspx (missing from the first commit), in its plainest working form. */
 
-/** Called at start-up and after the panel posts back: the rich-text editor (ckeditor/) on the body's box ckContent, made
-    anew when the panel has drawn a new box; each change goes back into the box, which the send posts. */
-function InitEditor() {
-    var box = $f('ckContent'), ed = CKEDITOR.instances.ckContent;
-    if (!box || ed && ed.element.$ == box) return;
-    if (ed) ed.destroy(true);
-    CKEDITOR.replace(box).on('change', function () { this.updateElement(); });
-}
+/** Called at start-up and after the panel posts back: the rich-text editor (ckeditor/) on the body's box ckContent, which
+    the send posts. */
+function InitEditor() { MakeEditor('#ckContent'); }
 
 /** The user picker (ddlUsers): a user's address (or [AllUsers]) goes into the address box; 下一页>/<上一页 (a page
     number) loads that page of users (btnTrigger -> UpdateUsers). */

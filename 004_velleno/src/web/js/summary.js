@@ -50,13 +50,10 @@ function setHtmlArea() {
     $('#fmt_divHtml').toggle(mode == '2');
 }
 
-/** The rich-text editor on ckHtml, made anew when the panel has drawn a new box; each change goes back into the box. */
+/** The rich-text editor on ckHtml. */
 function InitEditor() {
-    var box = $f('fmt_ckHtml'), ed = CKEDITOR.instances.fmt_ckHtml;
     setHtmlArea();
-    if (!box || ed && ed.element.$ == box) return;
-    if (ed) ed.destroy(true);
-    CKEDITOR.replace(box).on('change', function () { this.updateElement(); });
+    MakeEditor('#fmt_ckHtml');
 }
 
 /** A field ([FieldName]), variable ($name$) or query chosen from its list goes into the editor. */

@@ -114,10 +114,3 @@ function checkCondMode(ddl) {
     tr.removeAttribute('pop');
     ShowPopHelp('containmode');
 }
-
-/** 过滤器 lists: "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the list) to add one. */
-function filterChanged(ddl) {
-    if (ddl.value != '-add-') return;
-    ddl.selectedIndex = 0;
-    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
-}

@@ -83,15 +83,6 @@ function InitObjs(dbType) {
 /* The records are all of one form (its id): thumb.aspx holds no finder (search box) for it to set up. */
 function setFinder(tid) { }
 
-/** The content area fills the window above the pager bar (and scrolls), also when the bar comes or goes. */
-function setContentHeight() {
-    var area = document.querySelector('.conArea'), bar = $f('PagerBar');
-    if (!area) return;
-    var h = document.documentElement.clientHeight - area.getBoundingClientRect().top - (bar ? bar.offsetHeight : 0);
-    area.style.height = Math.max(h, 60) + 'px';
-    area.style.overflow = 'auto';
-}
-
 window.addEventListener('load', function () {
     setContentHeight();
     window.addEventListener('resize', setContentHeight);

@@ -20,14 +20,8 @@ function leftright() {
     getText('ajax.aspx?action=setProfile&key=LeftBarClosed&value=' + closed);
 }
 
-/** Called at start-up and after the form list posts back: the search's lists are as wide as their chosen text (a Chinese
-    character 16px, others 8px, and 28px for the arrow, as data home's server sizes them), also when another is chosen. */
+/** Called at start-up and after the form list posts back: the search's lists are as wide as their chosen text (comm.js
+    fitDdl), also when another is chosen. */
 function InitDdl() {
     $('#ddlts, #ddlfs').each(fitDdl).off('change.fit').on('change.fit', fitDdl);
-}
-
-function fitDdl() {
-    var o = this.options[this.selectedIndex], w = 52;
-    if (o) { w = 28; for (var i = 0; i < o.text.length; i++) w += o.text.charCodeAt(i) > 0xFF ? 16 : 8; }
-    this.style.width = w + 'px';
 }
