@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Typing into the screens under Mono (issue 23): the editable grids as MonoGrid mends them for LIMS's screens,
+''' <summary>Typing into the screens under Mono: the editable grids as MonoGrid mends them for LIMS's screens,
 ''' a bound box set in code (S2), the new fiscal year (S14).</summary>
 Public Class EntryGridTests
     Implements IDisposable

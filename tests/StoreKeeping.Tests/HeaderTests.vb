@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Windows.Forms
 
 ''' <summary>The labels that the screens set above their grids, whose own column headers are hidden, as the columns'
-''' headers (issue 23: Form5 showed the district id under "Day").</summary>
+''' headers (Form5 showed the district id under "Day").</summary>
 Public Class HeaderTests
     Implements IDisposable
 

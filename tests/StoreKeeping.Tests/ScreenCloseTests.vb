@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Closing a screen under Mono (issue 23): the purchase order's Details, closed, gives its place back to the
+''' <summary>Closing a screen under Mono: the purchase order's Details, closed, gives its place back to the
 ''' purchase order that opened it, which its Load had disabled and its closing enabled, not to the main screen behind.</summary>
 Public Class ScreenCloseTests
     Implements IDisposable

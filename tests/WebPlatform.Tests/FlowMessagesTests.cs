@@ -11,7 +11,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Issue 19 through the business layer as the pages call it: a flow handled by users other than its creator
+    /// Flows, bulletins and reminders through the business layer as the pages call it: a flow handled by users other than its creator
     /// (W11: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
     /// new comment on the page asked for after posting (W14), a reminder on add (W25).
     /// </summary>

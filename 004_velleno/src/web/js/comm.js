@@ -338,7 +338,7 @@ function openDialog(url, done) {
     return false;
 }
 
-// issue 18: ajaxUpload (the file boxes of UserControls/FileUploader and dir.aspx) and AttachSorting (FileUploader's start-up)
+// ajaxUpload (the file boxes of UserControls/FileUploader and dir.aspx) and AttachSorting (FileUploader's start-up)
 /** Uploads the input's files to the upload handler (get.aspx?action=upload...), whose answer ({'error':..,'files':[..],
     'names':[..]}, in single quotes) names them. Called in two forms: (input, button id, url, extensions), as
     FileUploader does, then the control's hidden button posts (showFiles takes the files the handler noted under the
@@ -397,19 +397,19 @@ function toExport(id) {
     document.body.removeChild(a);
 }
 
-// issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
+// The prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
 // site's start page, as its other return addresses do after 3.5 seconds.
 function AfterReged() {
     setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
 }
 
-// fix-f5: MakeEditor (templets.aspx's 数据管理 更新 of a field with the editor, templets.8.aspx.cs and templets.aspx.cs;
-// table.aspx's batch box, table.aspx.cs and table.2.aspx.cs)
+// MakeEditor's callers: templets.aspx's 数据管理 更新 of a field with the editor (templets.8.aspx.cs, templets.aspx.cs),
+// table.aspx's batch box (table.aspx.cs, table.2.aspx.cs) and the InitEditor of detailLayout.aspx, mail.aspx and
+// summary.aspx, which their servers call, over their box.
 /** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, made anew where a partial
     update has drawn a new box (a box that has its editor keeps it); height in pixels (none: the editor's own), 'Min': a
     small toolbar; read-only over a box marked onlyread="1"; the text goes back to the box as it is typed. The two flags
-    after the height (false from every caller) change nothing. The pages' InitEditor, which their servers call, names
-    their box. */
+    after the height (false from every caller) change nothing. */
 function MakeEditor(selector, toolbar, height) {
     if (!window.CKEDITOR) return;
     $(selector).each(function () {

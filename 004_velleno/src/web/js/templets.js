@@ -104,7 +104,7 @@ function setReadCond() {
     $('#power_cbReadCond').prop('disabled', $f('power_ddlReadPower').value == '-1');
 }
 
-// issue 18: importXls (数据管理 → 从Excel导入)
+// importXls (数据管理 → 从Excel导入)
 /** The built page has no import method of its own: the chosen form's records entry page (edit.aspx) imports a sheet
     (its file box xlsToUpload reads the rows into the grid, where they are checked and saved). */
 function importXls() {
@@ -113,7 +113,7 @@ function importXls() {
     return false;
 }
 
-// issue 17: the new-form entry (page method addTemplet), copy/cut/paste of a form (Session SourceTemplet, read by the
+// The new-form entry (page method addTemplet), copy/cut/paste of a form (Session SourceTemplet, read by the
 // server's Paste), the form import (uploaded through ajaxUpload.aspx into Temp/, then the page methods CheckFile and,
 // for a pack with a password, ProcessPack), and the right-click menu of the page's free area (bodyMenu).
 
@@ -203,7 +203,7 @@ document.oncontextmenu = function (e) {
     return false;
 };
 
-// issue 20: the backup of the chosen forms' data (selectedTids) and the restore of a form backup (toRestore)
+// The backup of the chosen forms' data (selectedTids) and the restore of a form backup (toRestore)
 
 /* A click on a form chooses it: with Ctrl (or Shift) held it is added to (or taken from) the chosen forms, which the
    hidden field selectedTids holds ("tid,tid"), for 备份选中的数据; a plain click chooses that form alone. */
@@ -273,7 +273,7 @@ function toRestore() {
     return false;
 }
 
-// issue 19: the form's reminders (addRemind, editRemind, delRemind, toggleEnabled and the reminder box's receivers),
+// The form's reminders (addRemind, editRemind, delRemind, toggleEnabled and the reminder box's receivers),
 // sub-forms and unique combinations (toAddRel, editRel, delRelation, sync, addUq) of the attributes box. The box's
 // hidden buttons take "Action|argument" in __EVENTARGUMENT: btnRem (OperaRemind), btnSub (toAddRel), btnRel and btnUq (RelationOpera); the reminder box's OK posts its receivers (an
 // Executor as JSON, kept in aExer's attribute exer) in __EVENTARGUMENT, which AddRemind reads.
