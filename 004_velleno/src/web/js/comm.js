@@ -287,8 +287,9 @@ function ShowFilter(tid, key, readonly) {
     return toPopup('advSearch.aspx?mode=temp' + (tid ? '&tid=' + tid : '') + '&SessionName=' + enc(key) + (readonly ? '&readonly=true' : ''));
 }
 
-/** The drawn progress of a record's workflow. */
+/** The drawn progress of a record's workflow; viewFlow(): the page's record (tid, rid), as detail.aspx's. */
 function viewFlow(tid, rid) {
+    if (!arguments.length) { tid = window.tid; rid = window.rid; }
     return toPopup('flow.aspx?tid=' + tid + '&rid=' + rid);
 }
 
@@ -337,7 +338,7 @@ function openDialog(url, done) {
     return false;
 }
 
-// issue 18: ajaxUpload (the file boxes of UserControls/FileUploader and dir.aspx) and AttachSorting (FileUploader's start-up)
+// ajaxUpload (the file boxes of UserControls/FileUploader and dir.aspx) and AttachSorting (FileUploader's start-up)
 /** Uploads the input's files to the upload handler (get.aspx?action=upload...), whose answer ({'error':..,'files':[..],
     'names':[..]}, in single quotes) names them. Called in two forms: (input, button id, url, extensions), as
     FileUploader does, then the control's hidden button posts (showFiles takes the files the handler noted under the
@@ -367,7 +368,7 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
-/** A shortcut was saved (table.aspx after 保存为捷径; advSearch.js and dir.js have their own). */
+/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径). */
 function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
 }
@@ -396,29 +397,62 @@ function toExport(id) {
     document.body.removeChild(a);
 }
 
-// issue 16: the prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
+// The prompt page after registering and signing in (prompt.aspx?returnUrl=AfterReged) goes on to the
 // site's start page, as its other return addresses do after 3.5 seconds.
 function AfterReged() {
     setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
 }
 
-// fix-f5: MakeEditor (templets.aspx's 数据管理 更新 of a field with the editor, templets.8.aspx.cs and templets.aspx.cs;
-// table.aspx's batch box, table.aspx.cs and table.2.aspx.cs)
-/** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, height in pixels, 'Min': a
-    small toolbar; the text goes back to the box as it is typed. The two flags after the height (false from every
-    caller) change nothing. */
+// MakeEditor's callers: templets.aspx's 数据管理 更新 of a field with the editor (templets.8.aspx.cs, templets.aspx.cs),
+// table.aspx's batch box (table.aspx.cs, table.2.aspx.cs) and the InitEditor of detailLayout.aspx, mail.aspx and
+// summary.aspx, which their servers call, over their box.
+/** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, made anew where a partial
+    update has drawn a new box (a box that has its editor keeps it); height in pixels (none: the editor's own), 'Min': a
+    small toolbar; read-only over a box marked onlyread="1"; the text goes back to the box as it is typed. The two flags
+    after the height (false from every caller) change nothing. */
 function MakeEditor(selector, toolbar, height) {
     if (!window.CKEDITOR) return;
     $(selector).each(function () {
-        var ed = CKEDITOR.instances[this.id];
+        var ed = CKEDITOR.instances[this.id], cfg = { readOnly: this.getAttribute('onlyread') == '1' };
+        if (ed && ed.element.$ == this) return;
         if (ed) try { ed.destroy(true); } catch (e) { }
-        CKEDITOR.replace(this, toolbar == 'Min' ? { height: height, toolbar: [['Bold', 'Italic', 'Strike', '-', 'NumberedList',
-            'BulletedList', '-', 'Link', 'Unlink', '-', 'Undo', 'Redo']] } : { height: height }).on('change', function () { this.updateElement(); });
+        if (height) cfg.height = height;
+        if (toolbar == 'Min') cfg.toolbar = [['Bold', 'Italic', 'Strike', '-', 'NumberedList', 'BulletedList', '-', 'Link', 'Unlink',
+            '-', 'Undo', 'Redo']];
+        CKEDITOR.replace(this, cfg).on('change', function () { this.updateElement(); });
     });
 }
 
-/* ---- 版式管理 of table.aspx and advSearch.aspx: a row of the layouts' list carries its layoutid; the page's opera(arg)
-   posts the command ("default_<id>", "<name in Base64>_<id>", "delete_<id>", "editRule_<id>", "delRule_<id>") ---- */
+/** A list as wide as its chosen text, as the server sizes the lists (a Chinese character 16px, others 8px, and 28px for
+    the arrow): the search's lists of dataHome.aspx and topbar.aspx (this: the list). */
+function fitDdl() {
+    var o = this.options[this.selectedIndex], w = 52;
+    if (o) { w = 28; for (var i = 0; i < o.text.length; i++) w += o.text.charCodeAt(i) > 0xFF ? 16 : 8; }
+    this.style.width = w + 'px';
+}
+
+/** The content area (.conArea of dir.aspx and thumb.aspx) fills the window above the pager bar (and scrolls), also when
+    the bar comes or goes. */
+function setContentHeight() {
+    var area = document.querySelector('.conArea'), bar = $f('PagerBar');
+    if (!area) return;
+    var h = document.documentElement.clientHeight - area.getBoundingClientRect().top - (bar ? bar.offsetHeight : 0);
+    area.style.height = Math.max(h, 60) + 'px';
+    area.style.overflow = 'auto';
+}
+
+/** 过滤器 lists (templet.aspx, detailLayout.aspx): "- 添加过滤器 -" opens the source form's filters (Filters.aspx, tid on the
+    list) to add one. */
+function filterChanged(ddl) {
+    if (ddl.value != '-add-') return;
+    ddl.selectedIndex = 0;
+    toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
+}
+
+/* ---- 版式管理 (sidebar.aspx, detailLayout.aspx, editLayout.aspx, table.aspx, advSearch.aspx): a row of the layouts' list
+   (the box manage's table.layouts) carries its layoutid, the layout's name in Base64 (a system layout's: '', Table or
+   MutliRows); the page's opera(arg) posts the command ("default_<id>", "<new name in Base64>_<id>", "delete_<id>",
+   "editRule_<rule>", "delRule_<rule>", "Sort_<ids>") ---- */
 
 function layoutId(el) {
     while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
@@ -427,9 +461,19 @@ function layoutId(el) {
 
 function setDefault(radio) { return opera('default_' + layoutId(radio)); }
 function rename(a) {
-    var name = prompt('新名称：', '');
-    return name ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+    var old = $(a).closest('tr').children('td:first').text(), name = prompt('新名称：', old);
+    return name && name != old ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
 }
 function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
+
+/** After the layouts' box is drawn: its rows are dragged into an order (jQuery UI's sortable: the pages load
+    js/jquery-ui.js), posted as "Sort_<ids>" (sidebar.aspx's command is "sort", its layoutSort) with the ids of the made
+    layouts, the rows that can be renamed (the system's layouts keep their places). */
+function SortableLayouts() {
+    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+        var ids = $(this).find('tr').has('a[onclick^="rename"]').map(function () { return layoutId(this); }).get();
+        opera((window.layoutSort || 'Sort') + '_' + ids.join(','));
+    } });
+}
