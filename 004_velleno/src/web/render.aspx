@@ -6,6 +6,8 @@
     <meta charset="utf-8" />
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/echarts.min.js" type="text/javascript"></script>
+    <script src="js/chart.js" type="text/javascript"></script>
     <script src="js/render.js" type="text/javascript"></script>
 </head>
 <body>

@@ -6,6 +6,8 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/echarts.min.js" type="text/javascript"></script>
+    <script src="js/chart.js" type="text/javascript"></script>
     <script src="js/search.js" type="text/javascript"></script>
 </head>
 <body>

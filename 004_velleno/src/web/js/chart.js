@@ -9,7 +9,11 @@ var chartData = null;
 
 /** The chart of div#main (called by the server's start-up script: var myChart = initChart(tid)). */
 function initChart(tid) {
-    var el = $f('main');
+    return makeChart($f('main'));
+}
+
+/** An ECharts chart in the element (420px high unless it has a height); a click on a category opens its records. */
+function makeChart(el) {
     if (!el.style.height) el.style.height = '420px';
     var c = echarts.init(el);
     window.addEventListener('resize', function () { c.resize(); });
@@ -24,8 +28,13 @@ function initChart(tid) {
 function updateChart() {
     if (!chartData || !window.myChart) return;
     myChart.hideLoading();
-    var d = chartData, types = ['bar', 'line', 'pie', 'area'], ddl = $f('ddlType');
-    var type = ddl ? types[parseInt(ddl.value, 10)] || d.type : d.type;
+    var types = ['bar', 'line', 'pie', 'area'], ddl = $f('ddlType');
+    drawChart(myChart, chartData, ddl ? types[parseInt(ddl.value, 10)] || chartData.type : chartData.type);
+}
+
+/** Draws the server's chart data d (chartData's form) in chart c as the type (bar, line, pie or area); search.aspx's
+    and render.aspx's div.echart draw theirs with it too (drawECharts). */
+function drawChart(c, d, type) {
     var series = [];
     for (var i = 0; i < d.series.length; i++) {
         var data = [];
@@ -58,7 +67,16 @@ function updateChart() {
         option.yAxis = { type: 'value' };
     }
     else option.legend.data = d.categories;
-    myChart.setOption(option, true);
+    c.setOption(option, true);
+}
+
+/** Draws each div.echart in the element (its attribute "data": the chart's data as JSON) as the type it came with. */
+function drawECharts(area) {
+    var divs = (area || document).querySelectorAll('div.echart');
+    for (var i = 0; i < divs.length; i++) {
+        var d = JSON.parse(divs[i].getAttribute('data') || 'null');
+        if (d) drawChart(makeChart(divs[i]), d, d.type);
+    }
 }
 
 /** An error message of the server. */

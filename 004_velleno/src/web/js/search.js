@@ -1,8 +1,8 @@
 /* search.js: the script of the search page search.aspx (missing from the first commit), in its plainest working form:
    the search layout's conditions (the li of #searcher, one a placeholder) go to the server's Exec through btnDo's
    event argument, a JSON array of [value, second value] pairs in placeholder order ("_<filter>" runs a filter); the
-   result (an iframe of the records' view page, a report, a chart's data) is shown; print and open-as links (导出 is
-   comm.js's toExport). */
+   result (an iframe of the records' view page, a report, a chart drawn by chart.js's drawECharts) is shown; print and
+   open-as links (导出 is comm.js's toExport). */
 
 /** Sets up the conditions' boxes (called by the server after each search box is made). */
 function initFind(isPostBack) {
@@ -52,16 +52,12 @@ function focusNext() {
     for (var i = 0; i < tbs.length - 1; i++) if (tbs[i] == document.activeElement) return tbs[i + 1].focus();
 }
 
-/** Shows the result: a report (made hidden), a chart's data (as a table: no chart library in the site). */
+/** Shows the result: a report (made hidden), a chart (div.echart, drawn with ECharts by chart.js). */
 function RenderResult() {
     var r = $f('result');
     if (!r) return;
     r.className = r.className.replace(/\bhide\b/, '');
-    var charts = r.querySelectorAll('div.echart');
-    for (var i = 0; i < charts.length; i++) {
-        var data = JSON.parse(charts[i].getAttribute('data') || 'null');
-        charts[i].innerHTML = '<pre>' + JSON.stringify(data, null, 1).replace(/</g, '&lt;') + '</pre>';
-    }
+    drawECharts(r);
 }
 
 /** The records' view in the result's frame grows with its content. */
