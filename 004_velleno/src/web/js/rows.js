@@ -29,12 +29,16 @@ function renumber() {
 
 /* ---- editing a cell ---- */
 
-/** Puts the input's text back into its cell (attribute val and the shown text). */
+/** Puts the input's text back into its cell. */
 function endEdit() {
     if (!editing) return;
     var td = editing.parentNode, v = editing.value;
     editing = null;
-    if (!td) return;
+    if (td) setCell(td, v);
+}
+
+/** A typed text as the cell's value (attribute val and the shown text). */
+function setCell(td, v) {
     if ((td.getAttribute('val') || '') != v) dirty = true;
     if (v === '') td.removeAttribute('val'); else td.setAttribute('val', v);
     td.textContent = v;
@@ -404,12 +408,92 @@ function importXlsFile(input) {
 /* Generated rows (bybuild): nothing to ask here; saving them is the user's choice. */
 function ignoreBuild(tid) { dirty = true; }
 
-/* After the scan settings are saved (window.myscan: the scan, count, price and factor fields): their work is the camera
-   scanning that 扫码 starts (shown on https or this machine only), which needs a barcode-reading library not in the
-   repository; the settings are kept and the fields are filled by typing. */
-function UpdateColIndex() { }
-function initScan() { }
-function startScan() { return ShowPop('scan_popup') || ShowPop('scan'); }
+/* ---- scanning: 扫码设置 saves window.myscan (the fields' ids: scol the scan field, ncol2 the count, ncol3 the price,
+   scol2 the factor, null where none is set; nofocus: 默认开启扫码 is off), which the page also starts with. 扫码 (shown on
+   https or this machine) reads codes with the camera through ZXing (js/zxing-browser.min.js, npm @zxing/browser). ---- */
+
+var scanCols = null, scanner = null, lastCode = '', lastCodeTime = 0;
+
+/** The grid's column (cell index) of each of myscan's fields, -1 where the grid does not show it. */
+function UpdateColIndex() {
+    scanCols = null;
+    if (!window.myscan || !tbodyEl()) return;
+    var ths = tbodyEl().querySelectorAll('th[fid]');
+    function col(fid) {
+        for (var i = 0; i < ths.length; i++) if (fid != null && ths[i].getAttribute('fid') == String(fid)) return ths[i].cellIndex;
+        return -1;
+    }
+    scanCols = { scan: col(myscan.scol), count: col(myscan.ncol2), price: col(myscan.ncol3), factor: col(myscan.scol2) };
+}
+
+/** After the settings (and at the start): scanning starts unless nofocus (where 扫码 is shown); none set stops it. */
+function initScan() {
+    if (!window.myscan) stopScan();
+    else if (!myscan.nofocus && !scanner && $f('btnScan')) startScan();
+}
+
+/** 扫码: the camera's picture under the tools, each code it reads going into the grid (scanned); again stops it. */
+function startScan() {
+    if (!window.myscan) return ShowPop('scan_popup');
+    if (scanner) return stopScan();
+    if (!scanCols) UpdateColIndex();
+    var box = $f('scanBox');
+    if (!box) {
+        box = document.createElement('div');
+        box.id = 'scanBox';
+        box.innerHTML = '<video id="scanVideo" style="width:320px;max-width:100%"></video>';
+        $f('helper').parentNode.insertBefore(box, $f('helper').nextSibling);
+    }
+    box.style.display = '';
+    scanner = true; // the camera opening
+    new ZXingBrowser.BrowserMultiFormatReader().decodeFromVideoDevice(undefined, 'scanVideo', function (result) {
+        if (result) scanned(result.getText());
+    }).then(function (controls) {
+        if (scanner) scanner = controls; else controls.stop();
+    }, function (e) {
+        stopScan();
+        ShowMsgPop('无法打开摄像头：' + (e.message || e));
+    });
+    return false;
+}
+
+function stopScan() {
+    if (scanner && scanner.stop) scanner.stop();
+    scanner = null;
+    var box = $f('scanBox');
+    if (box) box.style.display = 'none';
+    return false;
+}
+
+/** A code read (the same code held before the camera counts once): a row that has it already counts one more in the
+    count column; otherwise it goes into the scan column of the first row whose scan cell is empty (a new row where none
+    is), as typing it would, with count 1, factor 1 and the price of an earlier row of the code. */
+function scanned(code) {
+    var now = new Date().getTime(), held = code == lastCode && now - lastCodeTime < 3000;
+    lastCode = code; lastCodeTime = now;
+    var c = scanCols;
+    if (held || !c || c.scan < 0) return;
+    endEdit();
+    var rows = dataRows(), tr = null, same = null;
+    function fill(row, col, v) {
+        if (col >= 0 && !row.cells[col].getAttribute('disabled')) setCell(row.cells[col], v);
+    }
+    for (var i = 0; i < rows.length; i++) {
+        var v = rows[i].cells[c.scan].getAttribute('val');
+        if (v == code) same = rows[i];
+        else if (!v && !tr && !rows[i].getAttribute('rid')) tr = rows[i];
+    }
+    if (same && c.count >= 0) return fill(same, c.count, String((parseFloat(same.cells[c.count].getAttribute('val')) || 0) + 1));
+    if (!tr) {
+        addRows(1);
+        rows = dataRows();
+        tr = rows[rows.length - 1];
+    }
+    fill(tr, c.scan, code);
+    fill(tr, c.count, '1');
+    if (c.factor >= 0 && !tr.cells[c.factor].getAttribute('val')) fill(tr, c.factor, same ? same.cells[c.factor].getAttribute('val') || '1' : '1');
+    if (c.price >= 0 && same && same.cells[c.price].getAttribute('val')) fill(tr, c.price, same.cells[c.price].getAttribute('val'));
+}
 
 /* Layouts of the page: the menu "layouts" is filled by the server; nothing more to show. */
 function showLayouts() {
@@ -449,6 +533,10 @@ function initGrid() {
         if (window.editMode && rows.length > 1 && !rows[0].getAttribute('rid')) rows[0].parentNode.removeChild(rows[0]);
         else if (!window.editMode && rows.length < (window.defaultRows || 1)) addRows((window.defaultRows || 1) - rows.length);
         renumber();
+        if (window.myscan) {
+            UpdateColIndex();
+            initScan();
+        }
     }
     if (document.readyState == 'loading') document.addEventListener('DOMContentLoaded', start);
     else start();
