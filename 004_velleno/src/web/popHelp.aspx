@@ -65,6 +65,7 @@
         <div id="buildchart" runat="server">
         </div>
         <div id="query" runat="server">
+            <p>查询类型的字段，其值是按设定的条件从另一个模板中查出的：可以是符合条件的记录中某个字段的值、某个字段的统计值或记录数。浏览时自动得出，不需要录入。</p>
         </div>
         <div id="innerlink" runat="server">
             <p>勾选并设置链接后，在浏览数据时，此字段的值会显示为一个链接，点击该链接，将显示出符合链接设置的数据，或者转到指定的链接目标。</p>
@@ -132,6 +133,51 @@
         <div id="HideTemplet" runat="server"><asp:Literal ID="dataCenter" runat="server" /></div>
         <div id="infoAudit" runat="server"><asp:Label ID="infoText" runat="server" /></div>
         <div id="cldInitDate" runat="server"></div>
+        <div id="ContainMode" runat="server">
+            <p>“包含”按文字的一部分查找：字段的值含有所设的文字即为符合；“始于”要求以该文字开头，“止于”要求以该文字结尾。要求完全相同时，请选择“等于”。</p>
+        </div>
+        <div id="autoComplete" runat="server">
+            <p>启用输入提示后，录入此字段时会从所选模板的字段中列出相符的值供选择，可用条件限定列出哪些记录。</p>
+            <p>勾选“自动填充”时，选中的来源记录中的值会自动填入本字段；勾选“限定在数据源内”时，只能填写数据源中有的值。</p>
+        </div>
+        <div id="FieldAdded" runat="server">
+            <p>字段已添加。本模板设有默认的详情版式或编辑版式，新字段不会自动出现在这些版式中，如需要，请在“版式管理”中把它排入版式。</p>
+        </div>
+        <div id="aboutDirPower" runat="server">
+            <p>先在左侧选择一个角色（或匿名用户），再为其选择对该目录的权限：浏览、写入或完全控制。勾选“应用于所有下级目录”时，下级目录也设为同样的权限。</p>
+            <p>目录权限只决定能否在目录中浏览、添加数据或建立子目录，对其中数据的具体权限由模板权限决定。</p>
+        </div>
+        <div id="freeLayout" runat="server">
+            <p>自由版式可以像编辑文档一样排列字段：字段以“[字段名,…]”的标记放在版式中，浏览详情时会显示为该记录中的值。</p>
+        </div>
+        <div id="rows" runat="server">
+            <p>在这里可一次录入多条记录：点击单元格即可输入；“新行”添加空行，点击行号选中行后可插入或删除行，“填充”将第一行（或选中的行）的值填入下面各行的空单元格。</p>
+            <p>填写完毕后点击“保存”，全空的行不会保存。</p>
+        </div>
+        <div id="EditRow" runat="server">
+            <p>正在表格中修改记录，改完后请点击“保存”，否则修改不会保存。</p>
+        </div>
+        <div id="saveTableLayout" runat="server">
+            <p>已切换搜索栏。要让当前版式以后打开时也使用这个搜索栏，请在“版式”菜单中点击“保存”（或“保存为…”另存为新的版式）。</p>
+        </div>
+        <div id="sidebar" runat="server">
+            <p>在这里设定左侧栏的布局：点击预览区中的版块可将其移到候选区，点击候选区中的版块可将其移回左侧栏。设好后点击“保存”或“另存为”。</p>
+        </div>
+        <div id="templets_m" runat="server">
+            <p>点击模板会列出可对它进行的操作，如“打开”（查看其数据）和“添加”（录入新记录）。</p>
+        </div>
+        <div id="table_m" runat="server">
+            <p>表格较宽时，可左右滑动查看其他列。</p>
+        </div>
+        <div id="noTemplets" runat="server">
+            <p>当前目录中还没有模板。可点击“新建模板”创建一个，或点击“导入模板”导入已有的模板。</p>
+        </div>
+        <div id="addFlow" runat="server">
+            <p>进入“设计中心”，选中要使用流程的模板，点击菜单中的“工作流”，在流程页面中添加各个步骤并指定每一步的处理者，保存后即可发起流程。</p>
+        </div>
+        <div id="anonyUser" runat="server">
+            <p>匿名用户是没有登录而访问过本系统的访客，系统为每个这样的访客保存其个人设置，因此计为一个匿名用户。</p>
+        </div>
     </form>
 </body>
 </html>
