@@ -564,6 +564,8 @@ namespace velleno
                 case Variable.自增数字:
                     return "自增数字";
                 default:
+                    // This switch lists the same members as getVariableValue; a member added to
+                    // one should be added to both.
                     throw new Exception("意外的Variable枚举值！");
             }
         }
