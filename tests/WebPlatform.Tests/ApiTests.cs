@@ -132,6 +132,29 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AUsersMessagesArePagedThroughTheApi()
+        {
+            // A user with 7 messages; GET api/messages?pagesize=2 as that user.
+            string reader = "api_" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
+            Util.SetPrincipal("admin");
+            Users.CreateUser(reader, "", 0, reader + "#2026", false, "", "", "", "q", "a", reader + "@velleno.test", false, null);
+            for (int i = 0; i < 7; i++)
+                Messages.SendMsg(new Message { Subject = "第" + i, Content = "<p>" + i + "</p>", Sender = "admin", SendTime = System.DateTime.Now },
+                    new Executor { ExecutorMode = ExecutorMode.EachOne, Users = new System.Collections.Specialized.StringCollection { reader } });
+            var c = Controller<MessagesController>("http://127.0.0.1/api/messages?pagesize=2");
+            Util.SetPrincipal(reader);
+            Paging first = Result(c.Get(page: 0, pagesize: 2)).paging;
+            Assert.Equal(7, first.total);
+            Assert.Equal(4, first.pages);
+            Assert.NotNull(first.next);
+            c = Controller<MessagesController>("http://127.0.0.1/api/messages?pagesize=2&page=3");
+            Util.SetPrincipal(reader);
+            ApiResult last = Result(c.Get(page: 3, pagesize: 2));
+            Assert.Equal(3, last.paging.page);
+            Assert.Null(last.paging.next);
+        }
+
+        [Fact]
         public void ASignedInTokenIsReadBackUntilItIsRefreshedAndATamperedOneIsRefused()
         {
             // Sign-in (LoginController): a token is made for the user and recorded.

@@ -125,7 +125,7 @@ namespace velleno.api
 
             int total;
             int totalpages;
-            var list = Messages.getMsgs(user, finder, vtype, pagesize, page, sortmode, out totalpages, out total);
+            var list = Messages.getMsgs(user, finder, vtype, pagesize, page, sortmode, out total, out totalpages);
 
             //添加paging标头：类型、id、Items、TotalItems、TotalPages
             string url = Helper.baseUrl + "api/messages";
