@@ -872,7 +872,7 @@ namespace velleno
                             var tempField = Fields.getRealField(f);
 
                             return tempField.DataType == DataType.File || tempField.DataType == DataType.Photo
-                                || tempField.DataType == DataType.Text || tempField.DataType == DataType.Text && tempField.EnEditor;
+                                || tempField.DataType == DataType.Text && tempField.EnEditor;
                         }
                         catch { return true; }
                     });

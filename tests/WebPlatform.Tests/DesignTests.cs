@@ -107,6 +107,27 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AQueryFieldsSourceListOffersTheSourceFormsTextFields()
+        {
+            Util.SetPrincipal("admin");
+            Templet src = Templets.getTempletById(Templets.addTemplet("客户 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowRepeat = true, AllowNull = true }, src.ID, false);
+            Fields.addField(new Field { Name = "介绍", DataType = DataType.Text, ContentLen = 50, EnEditor = true }, src.ID, false);
+
+            // templet.aspx's 查询: the source form chosen in its list (InitByTemplet) fills the condition's source fields.
+            var page = new templet();
+            Controls(page);
+            ((System.Web.UI.WebControls.HiddenField)Control(page, "curFieldId")).Value = "0";
+            var forms = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlTemplets");
+            forms.Items.Add(src.TableName);
+            typeof(templet).GetMethod("InitByTemplet", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            var sources = new List<string>();
+            foreach (System.Web.UI.WebControls.ListItem i in ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlSourceFields")).Items) sources.Add(i.Text);
+            Assert.Contains("名称", sources);
+            Assert.DoesNotContain("介绍", sources);
+        }
+
+        [Fact]
         public void ASpecialTextFieldOpensAgainInTheFieldBoxWithItsKind()
         {
             // A 特殊文本 field of kind 用户名, saved as templet.aspx saves it (its Argument a SpecialTexts).
