@@ -533,3 +533,13 @@ function carryover(btn, id) {
 function refreshTemplets() {
     __doPostBack($f('Updater').name, '');
 }
+
+/** 属性's 选择目录 (DirChanged) and 数据管理's 移到指定目录 (RemoveTo): the folder chosen in selectDir.aspx is posted back as
+    the event argument of the control clicked. */
+function showDirTree() {
+    var el = window.event.currentTarget, target = el.name || el.href.match(/__doPostBack\('([^']*)'/)[1];
+    openDialog('selectDir.aspx', function (id) {
+        if (id != null) __doPostBack(target, id);
+    });
+    return false;
+}
