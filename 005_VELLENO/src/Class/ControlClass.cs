@@ -94,6 +94,7 @@ namespace VELLENO.Class
                 // of getSettings.ver.
                 string root = Environment.SystemDirectory != "" ? Path.GetPathRoot(Environment.SystemDirectory) : Environment.GetFolderPath(Environment.SpecialFolder.UserProfile);
                 s_getDBPath = Path.Combine(Path.Combine(root, "BELLARO SOLUTIONS"), "CIMS " + getSettings.ver[0] + "." + getSettings.ver[1]);
+                getStudentPhotosPath = s_getDBPath;
                 s_Version = 1;
             }
 

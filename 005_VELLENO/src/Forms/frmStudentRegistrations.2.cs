@@ -325,11 +325,12 @@ namespace VELLENO.Forms
                     return;
                 }
             }
-            if (imgSource == "WebCam")
+            if (imgSource == "WebCam" || imgSource == "Browse" || this.strClearPhoto == "ClearPhoto")
             {
-                string photopath1 = Class.ControlClass.getStudentPhotosPath + "\\";
-                // The webcam image is copied into a new Bitmap before saving. The file is named
-                // after the student id.
+                string photopath1 = Class.ControlClass.getStudentPhotosPath + System.IO.Path.DirectorySeparatorChar;
+                // The shown image (from the webcam, the file or, once cleared, the default) is copied
+                // into a new Bitmap before saving. The file is named after the student id; the
+                // identity card (IdentityForm) reads it.
                 System.Drawing.Bitmap bmap = new System.Drawing.Bitmap(this.pb_snap.Image);
                 bmap.Save(photopath1 + studID + ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg);
                 bmap.Dispose();

@@ -708,6 +708,46 @@ namespace VELLENO.Forms
             oType.ShowDialog(this);
             return oType.imgSource;
         }
+
+        void label33_Click(object sender, EventArgs e)
+        {
+            if (label33.Text == "Add Photo")
+            {
+                imgSource = showImageDialog();
+                if (imgSource == "Browse")
+                {
+                    if (openStudPhoto.ShowDialog() == DialogResult.OK)
+                    {
+                        pb_snap.Image = Image.FromFile(openStudPhoto.FileName);
+                        defaltImage = false;
+                        strClearPhoto = "";
+                        label33.Text = "Clear Photo";
+                    }
+                }
+                else if (imgSource == "WebCam")
+                {
+                    WebCamCapture obj = new WebCamCapture();
+                    obj.ShowDialog(this);
+                    if (obj.WebCamImage != null)
+                    {
+                        pb_snap.Image = obj.WebCamImage;
+                        defaltImage = false;
+                        strClearPhoto = "";
+                        label33.Text = "Clear Photo";
+                    }
+                }
+            }
+            else
+            {
+                pb_snap.Image = Image.FromFile(Application.StartupPath + "/DefaultPhoto.jpg");
+                defaltImage = true;
+                openStudPhoto.FileName = "";
+                strClearPhoto = "ClearPhoto";
+                label33.Text = "Add Photo";
+            }
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+        }
         /// <summary>
         /// Encodes an image as PNG bytes. MemoryStream.ToArray still works after Close, so the
         /// bytes are read after the stream is closed.

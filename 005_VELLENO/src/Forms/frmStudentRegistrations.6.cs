@@ -272,7 +272,9 @@ namespace VELLENO.Forms
 
         private void Clear()
         {
-            pb_snap.Image = null;
+            pb_snap.Image = new System.Drawing.Bitmap(Application.StartupPath + "/DefaultPhoto.jpg");
+            label33.Text = "Add Photo";
+            strClearPhoto = "";
             defaltImage = true;
             imgSource = "";
             content = null;

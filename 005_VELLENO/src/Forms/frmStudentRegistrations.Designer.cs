@@ -694,6 +694,7 @@ namespace VELLENO.Forms
             this.label33.Location = new System.Drawing.Point(670, 142);
             this.label33.Size = new System.Drawing.Size(110, 23);
             this.label33.Text = "Add Photo";
+            this.label33.Click += new System.EventHandler(this.label33_Click);
             // 
             // txtHomeNo
             // 

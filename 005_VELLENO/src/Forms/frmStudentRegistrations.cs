@@ -470,6 +470,7 @@ namespace VELLENO.Forms
                 val = saveStudent();
                 if (val == 1)
                 {
+                    savePhoto(ID);
                     Class.getSettings.Message_Success_Info("Student details updated successfully.");
 
                     // This only applies when a subject was cancelled during the update, because
@@ -552,6 +553,7 @@ namespace VELLENO.Forms
                     val = registerStudent();
                 if (val == 1)
                 {
+                    savePhoto(ID);
                     DialogResult dialogResult = Class.getSettings.Message_Confirmation("Student Registered Successfully.\n Do you want to go for payment?");
                     if (dialogResult == DialogResult.Yes)
                     {
