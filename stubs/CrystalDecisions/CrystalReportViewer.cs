@@ -1,6 +1,7 @@
 // Stand-in for Crystal Reports' Windows Forms viewer (CrystalDecisions.Windows.Forms): a plain replacement that lets
 // the programs' code run. It renders no layout: it shows the report's name, says when its .rpt layout is not in this
-// build, lists the parameter values and shows the rows of each data table the report was given, one grid under another.
+// build, lists the parameter values and shows the rows of each data table the report was given, one grid under another,
+// with the pictures a table holds under its grid.
 using System.Collections.Generic;
 using System.Windows.Forms;
 using CrystalDecisions.CrystalReports.Engine;
@@ -79,6 +80,13 @@ namespace CrystalDecisions.Windows.Forms
                 var grid = new DataGridView { Dock = DockStyle.Top, ReadOnly = true, AllowUserToAddRows = false, DataSource = table.Source, Height = System.Math.Min(320, 48 + 22 * rows) };
                 grid.DataError += (s, e) => e.ThrowException = false;
                 shown.Add(grid);
+                // The pictures a table holds (photos, logos: byte[] columns) are shown under its grid.
+                if (table.Source is System.Data.DataTable pictures)
+                    foreach (System.Data.DataRow row in pictures.Rows)
+                        foreach (System.Data.DataColumn column in pictures.Columns)
+                            if (row[column] is byte[] bytes && bytes.Length > 0)
+                                try { shown.Add(new PictureBox { Dock = DockStyle.Top, Height = 120, SizeMode = PictureBoxSizeMode.Zoom, Image = System.Drawing.Image.FromStream(new System.IO.MemoryStream(bytes)) }); }
+                                catch (System.ArgumentException) { }
             }
             // The last control added docks first, so the list goes in from its end.
             for (int i = shown.Count - 1; i >= 0; i--) tables.Controls.Add(shown[i]);
