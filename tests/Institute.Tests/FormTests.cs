@@ -1,5 +1,7 @@
 using System;
 using System.Data;
+using System.Drawing;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using VELLENO.Class;
@@ -59,6 +61,75 @@ namespace Institute.Tests
                 Call(frm, "btnView_Click", frm, EventArgs.Empty);
                 DataTable refunds = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
                 Assert.Equal("0001002", refunds.Rows.Cast<DataRow>().Single()["Reg. No."]);
+            }
+        }
+
+        [Fact]
+        public void I4_APhotoAddedFromAFileIsSavedWithTheStudentAndOnItsIdentityCard()
+        {
+            string photo = Path.Combine(Folder, "anita.png");
+            using (Bitmap red = new Bitmap(30, 36))
+            {
+                using (Graphics g = Graphics.FromImage(red))
+                    g.Clear(Color.Red);
+                red.Save(photo, System.Drawing.Imaging.ImageFormat.Png);
+            }
+            // The form loads DefaultPhoto.jpg beside the running program, here the test host.
+            string empty = Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
+            bool copied = !File.Exists(empty);
+            if (copied)
+                File.Copy("DefaultPhoto.jpg", empty);
+            try
+            {
+                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                using (Timer user = new Timer { Interval = 50 })
+                {
+                    // The form's licence check sets the paths again: the database and its photos are in the test's folder
+                    ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;
+                    frm.Show();
+                    Set(frm, "txtFName", "Anita");
+                    Set(frm, "txtLName", "Sharma");
+                    Set(frm, "txtContactNo", "9812345678");
+                    Set(frm, "txtRegistrationNo", "101");
+                    Call(frm, "gdvCourse_CellClick", Field(frm, "gdvCourse"), new DataGridViewCellEventArgs(0, 0));
+                    Call(frm, "dgCourse_CellClick", Field(frm, "dgSubject"), new DataGridViewCellEventArgs(0, 0));
+                    // Add Photo: the user takes Browse, then opens the file in the file dialog.
+                    object files = Field(frm, "openStudPhoto");
+                    user.Tick += delegate
+                    {
+                        foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is ImageOption && f.Visible).ToList())
+                            ((Button)Field(f, "btnBrowse")).PerformClick();
+                        if (((Form)Field(files, "form")).Visible)
+                        {
+                            ((ComboBox)Field(files, "fileNameComboBox")).Text = photo;
+                            ((Button)Field(files, "openSaveButton")).PerformClick();
+                        }
+                    };
+                    user.Start();
+                    Label addPhoto = (Label)Field(frm, "label33");
+                    typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(addPhoto, new object[] { EventArgs.Empty });
+                    user.Stop();
+                    Assert.Equal("Clear Photo", addPhoto.Text);
+                    Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                }
+            }
+            finally
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is frmPayment).ToList())
+                    f.Dispose();
+                if (copied)
+                    File.Delete(empty);
+            }
+            Assert.Contains("Student Registered Successfully.\n Do you want to go for payment?", Messages);
+            DataRow student = Query("SELECT StudID, Picture FROM StudentReg WHERE FName='Anita'").Rows[0];
+            using (Bitmap saved = new Bitmap(new MemoryStream((byte[])student["Picture"])))
+                Assert.True(saved.GetPixel(15, 18).R > 200 && saved.GetPixel(15, 18).G < 60);
+            // The identity card takes the photo file of the student.
+            using (IdentityForm card = new IdentityForm())
+            {
+                SetField(card, "studid", student["StudID"].ToString());
+                using (Bitmap shown = new Bitmap(new MemoryStream((byte[])card.StudImage().Rows.Cast<DataRow>().Single()["img"])))
+                    Assert.True(shown.GetPixel(15, 18).R > 200 && shown.GetPixel(15, 18).G < 60);
             }
         }
     }
