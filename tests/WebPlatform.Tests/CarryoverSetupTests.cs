@@ -30,16 +30,6 @@ namespace WebPlatform.Tests
             return ddl;
         }
 
-        /// <summary>An update panel that redraws when told (System.Web.Extensions, which the test project does not reference: by name).</summary>
-        static object Panel()
-        {
-            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
-            object panel = Activator.CreateInstance(type);
-            PropertyInfo mode = type.GetProperty("UpdateMode");
-            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
-            return panel;
-        }
-
         /// <summary>The carry-over box as the user leaves it, and its OK clicked.</summary>
         static void SaveBox(int source, int target, string buttonText, bool auto, string posted)
         {
@@ -73,10 +63,10 @@ namespace WebPlatform.Tests
             Site.Set(page, "coBtnText", new TextBox { Text = buttonText });
             Site.Set(page, "ulCos", new HtmlGenericControl("ul"));
             Site.Set(page, "coSrcs", new HtmlGenericControl("div"));
-            Site.Set(page, "build", Panel());
+            Site.Set(page, "build", Site.Panel());
             var co = new pop();
             Site.Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
-            Site.Set(co, "upPop", Panel());
+            Site.Set(co, "upPop", Site.Panel());
             Site.Set(page, "co", co);
             try
             {

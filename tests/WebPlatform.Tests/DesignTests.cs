@@ -91,21 +91,6 @@ namespace WebPlatform.Tests
 
         static object Control(object o, string name) { return o.GetType().GetField(name, Flags).GetValue(o); }
 
-        /// <summary>A page's (and its user controls') controls, made and placed as the markup would; update panels redraw when told.</summary>
-        static void Controls(object o)
-        {
-            foreach (var c in o.GetType().GetFields(Flags))
-                if (typeof(System.Web.UI.Control).IsAssignableFrom(c.FieldType) && c.GetValue(o) == null)
-                {
-                    object control = Activator.CreateInstance(c.FieldType);
-                    var mode = c.FieldType.GetProperty("UpdateMode");
-                    if (mode != null) mode.SetValue(control, Enum.Parse(mode.PropertyType, "Conditional"));
-                    c.SetValue(o, control);
-                    ((System.Web.UI.Control)o).Controls.Add((System.Web.UI.Control)control);
-                    if (c.FieldType.Assembly == typeof(templet).Assembly) Controls(control);
-                }
-        }
-
         [Fact]
         public void ASpecialTextFieldOpensAgainInTheFieldBoxWithItsKind()
         {
@@ -117,7 +102,7 @@ namespace WebPlatform.Tests
 
             // The field box of templet.aspx, its controls as the markup makes them, opens the field (a click on its row).
             var page = new templet();
-            Controls(page);
+            Site.Controls(page);
             ui.BindDataTypeList((System.Web.UI.WebControls.DropDownList)Control(page, "dataType"));
             var kinds = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType");
             foreach (string kind in Enum.GetNames(typeof(SpecialText))) kinds.Items.Add(kind);

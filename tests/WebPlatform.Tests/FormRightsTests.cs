@@ -126,11 +126,7 @@ namespace WebPlatform.Tests
                 Site.Set(page, "rbSome", new RadioButton());
                 var box = new pop();
                 Site.Set(box, "popup", new HtmlGenericControl("div") { ID = "power_popup" });
-                // its update panel, redrawn when told (System.Web.Extensions, not referenced here: by name)
-                Type panel = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
-                object upPop = Activator.CreateInstance(panel);
-                panel.GetProperty("UpdateMode").SetValue(upPop, Enum.Parse(panel.GetProperty("UpdateMode").PropertyType, "Conditional"));
-                Site.Set(box, "upPop", upPop);
+                Site.Set(box, "upPop", Site.Panel());
                 Site.Set(page, "power", box);
                 typeof(templets).GetMethod("ShowPower", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
             }

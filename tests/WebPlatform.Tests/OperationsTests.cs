@@ -20,15 +20,6 @@ namespace WebPlatform.Tests
     {
         public OperationsTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        static object Panel()
-        {
-            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
-            object panel = Activator.CreateInstance(type);
-            PropertyInfo mode = type.GetProperty("UpdateMode");
-            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
-            return panel;
-        }
-
         [Fact]
         public void AnOperationSavedInTheBoxRunsOnTheRecords()
         {
@@ -60,10 +51,10 @@ namespace WebPlatform.Tests
             Site.Set(page, "cbOprOnly", new CheckBox());
             Site.Set(page, "oprs", new HtmlGenericControl("div"));
             Site.Set(page, "divAddOpr", new HtmlGenericControl("div"));
-            Site.Set(page, "divOpr", Panel());
+            Site.Set(page, "divOpr", Site.Panel());
             var opr = new pop();
             Site.Set(opr, "popup", new HtmlGenericControl("div") { ID = "opr_popup" });
-            Site.Set(opr, "upPop", Panel());
+            Site.Set(opr, "upPop", Site.Panel());
             Site.Set(page, "opr", opr);
             try
             {

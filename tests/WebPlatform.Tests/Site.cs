@@ -50,6 +50,30 @@ namespace WebPlatform.Tests
             f.SetValue(o, value);
         }
 
+        /// <summary>An update panel that redraws when told, as the pages' markup makes theirs (System.Web.Extensions, which the
+        /// test project does not reference: by name).</summary>
+        public static object Panel()
+        {
+            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
+            object panel = Activator.CreateInstance(type);
+            System.Reflection.PropertyInfo mode = type.GetProperty("UpdateMode");
+            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
+            return panel;
+        }
+
+        /// <summary>A page's (and its user controls') controls, made and placed as the markup would.</summary>
+        public static void Controls(object o)
+        {
+            foreach (var c in o.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic))
+                if (typeof(System.Web.UI.Control).IsAssignableFrom(c.FieldType) && c.GetValue(o) == null)
+                {
+                    object control = c.FieldType.Name == "UpdatePanel" ? Panel() : Activator.CreateInstance(c.FieldType);
+                    c.SetValue(o, control);
+                    ((System.Web.UI.Control)o).Controls.Add((System.Web.UI.Control)control);
+                    if (c.FieldType.Assembly == typeof(velleno.rows).Assembly) Controls(control);
+                }
+        }
+
         /// <summary>Makes the site before the first use of the platform's classes, and starts the platform as the site's
         /// first request does (Comm's start upgrades the database before any setting is saved).</summary>
         public static void Ready() { System.Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(typeof(velleno.Comm).TypeHandle); }
