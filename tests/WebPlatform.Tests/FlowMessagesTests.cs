@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.Data;
 using System.Threading;
+using System.Web;
+using System.Web.SessionState;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -151,18 +153,25 @@ namespace WebPlatform.Tests
             As("fm_carl");
             // 发起: edit.aspx?mode=flow saves the draft, then opens its record (edit.aspx?rid=..&mode=flow) to be filled.
             int rid = Data.saveObjItem(new ObjItem(tid, 0, 0, 0, "fm_carl", "fm_carl", DateTime.Now, 0), flow, new FormFlowAttrs { Subject = "" }, DateTime.Now, null, null);
-            var ctx = new System.Web.HttpContext(new System.Web.HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + tid + "&rid=" + rid + "&mode=flow"), new System.Web.HttpResponse(new System.IO.StringWriter()));
-            System.Web.HttpContext.Current = ctx;
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + tid + "&rid=" + rid + "&mode=flow"), new HttpResponse(new System.IO.StringWriter()));
+            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            HttpContext.Current = ctx;
+            var page = new edit();
             try
             {
                 As("fm_carl");
-                var page = new edit();
                 Site.Set(page, "_context", ctx);
                 Site.Set(page, "_request", ctx.Request);
+                Site.Set(page, "_response", ctx.Response);
+                Site.Controls(page);
+                page.Load += (EventHandler)Delegate.CreateDelegate(typeof(EventHandler), page, "Page_Load"); // AutoEventWireup
                 typeof(edit).GetMethod("OnLoad", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { EventArgs.Empty });
             }
-            finally { System.Web.HttpContext.Current = null; }
-            Assert.Equal(FlowState.None, wf.getFlowInstance(tid, rid).State); // the draft, left for its starter
+            finally { HttpContext.Current = null; }
+            // no prompt page: the form edits the draft's record
+            Assert.Null(ctx.Response.RedirectLocation);
+            var state = (System.Web.UI.StateBag)typeof(System.Web.UI.Control).GetProperty("ViewState", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
+            Assert.Equal(new List<int> { rid }, state["OriRids"]);
         }
 
         [Fact]
