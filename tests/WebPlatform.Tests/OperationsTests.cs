@@ -3,6 +3,7 @@ using System.IO;
 using System.Reflection;
 using System.Security.Principal;
 using System.Web;
+using System.Web.SessionState;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using velleno;
@@ -14,14 +15,14 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// A custom operation (W6/W8) made in the design centre's 自定义操作 box, through the page's own SaveOpr, then run on
-    /// the form's records as table.aspx's operation button runs it (found by its ID).
+    /// a record through table.aspx's own DoOpera, as the operation's link in the record's row posts it (by its ID).
     /// </summary>
     public class OperationsTests
     {
         public OperationsTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
         [Fact]
-        public void AnOperationSavedInTheBoxRunsOnTheRecords()
+        public void AnOperationSavedInTheBoxRunsOnTheRecordFromTheTable()
         {
             Templet t = Templets.getTempletById(Templets.addTemplet("操作 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
             var qty = new Field { Name = "数量", DataType = DataType.Numeric };
@@ -62,12 +63,31 @@ namespace WebPlatform.Tests
             }
             finally { HttpContext.Current = null; }
 
-            // table.aspx's button names the operation by its ID
+            // table.aspx: the operation's link in the record's row posts "<operation>_<record>" to DoOpera
             t = Templets.getTempletById(t.ID);
-            string id = t.Operations[0].ID;
-            Assert.False(string.IsNullOrEmpty(id));
-            Operation o = t.Operations.Find(x => x.ID == id);
-            Assert.Equal(1, Data.BatchOpera(t, o, new getData_setting(GettingDataWay.Templet, t.ID)));
+            ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/table.aspx", ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
+            var form = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
+            form.Add("__EVENTARGUMENT", t.Operations[0].ID + "_" + item.ID);
+            Site.Set(ctx.Request, "form", form);
+            Site.Set(ctx.Request, "checked_form", true);
+            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            HttpContext.Current = ctx;
+            var table = new table();
+            Site.Set(table, "_context", ctx);
+            Site.Set(table, "_request", ctx.Request);
+            Site.Controls(table);
+            // as its Page_Load leaves a postback
+            Site.Set(table, "isPostBack", true);
+            Site.Set(table, "t", t);
+            Site.Set(table, "ts", t.ViewSetting.TableSetting);
+            Site.Set(table, "tp", velleno.Power.getTempletPower(t.ID));
+            Site.Set(table, "setting", new getData_setting(GettingDataWay.Templet, t.ID));
+            try
+            {
+                typeof(table).GetMethod("DoOpera", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(table, new object[] { null, EventArgs.Empty });
+            }
+            finally { HttpContext.Current = null; }
             Assert.Equal(0, Convert.ToInt32(Sys.db.ExecuteScalar(System.Data.CommandType.Text, "select [" + qty.FieldName + "] from [" + t.TableName + "]")));
         }
     }
