@@ -201,8 +201,9 @@ Public Class EntryGridTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub An_expired_item_without_its_id_is_refused_and_not_saved_and_the_app_goes_on()
+    ''' <summary>Expiry entry 1 with its item 7 (3 condoms), its details screen opened as ItemExpire's Details opens it
+    ''' (form4_id): the work done there, then the details saved (id|expireQty).</summary>
+    Private Function OnExpiredItem7(ByVal work As Action(Of ItemExpireDetails)) As List(Of String)
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
         db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
@@ -210,33 +211,32 @@ Public Class EntryGridTests
             form4_id = "1"
             Dim details As New ItemExpireDetails With {.MdiParent = lims}
             details.Show()
-            Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
-            Type(grid, 1, "DataGridViewTextBoxColumn4", "4")
-            ' A click on the row above.
-            LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn4"))
-            Application.DoEvents()
-
-            Assert.Equal(1, grid.CurrentCell.RowIndex)
-            Assert.Equal({"7|3"}, Rows("SELECT id, expireQty FROM itemExpireDetails"))
+            work(details)
+            Return Rows("SELECT id, expireQty FROM itemExpireDetails")
         End Using
+    End Function
+
+    <Fact>
+    Public Sub An_expired_item_without_its_id_is_refused_and_not_saved_and_the_app_goes_on()
+        Assert.Equal({"7|3"}, OnExpiredItem7(
+            Sub(details)
+                Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
+                Type(grid, 1, "DataGridViewTextBoxColumn4", "4")
+                ' A click on the row above.
+                LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn4"))
+                Application.DoEvents()
+                Assert.Equal(1, grid.CurrentCell.RowIndex)
+            End Sub))
     End Sub
 
     <Fact>
     Public Sub An_expired_items_new_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
-        Dim condom As Integer = db.Item("Condom", 100)
-        db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
-        db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
-        Using lims As LIMS = db.StartLims()
-            form4_id = "1"
-            Dim details As New ItemExpireDetails With {.MdiParent = lims}
-            details.Show()
-            Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
-            Go(grid, 1, "DataGridViewTextBoxColumn4")
-            Go(grid, 0, "DataGridViewTextBoxColumn4")
-            details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
-
-            Assert.Equal({"7|3"}, Rows("SELECT id, expireQty FROM itemExpireDetails"))
-        End Using
+        Assert.Equal({"7|3"}, OnExpiredItem7(
+            Sub(details)
+                Go(details.ItemExpireDetailsDataGridView, 1, "DataGridViewTextBoxColumn4")
+                Go(details.ItemExpireDetailsDataGridView, 0, "DataGridViewTextBoxColumn4")
+                details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+            End Sub))
     End Sub
 
     <Fact>
