@@ -101,7 +101,7 @@ namespace WebPlatform.Tests
 
             // templet.aspx's 查询: the source form chosen in its list (InitByTemplet) fills the condition's source fields.
             var page = new templet();
-            Controls(page);
+            Site.Controls(page);
             ((System.Web.UI.WebControls.HiddenField)Control(page, "curFieldId")).Value = "0";
             var forms = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlTemplets");
             forms.Items.Add(src.TableName);
