@@ -173,6 +173,10 @@ Friend NotInheritable Class MonoGrid
         AddHandler g.CellBeginEdit, AddressOf BeginEdit
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
+        ' Mono's Delete key took the selected rows' items from the list, and the grid, following the list, lost its current
+        ' cell (one row off: what was typed next went to the row below): the key takes the rows from the grid, as Windows'
+        ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected.
+        AddHandler g.KeyDown, Sub(s, e) If e.KeyCode = Keys.Delete AndAlso g.AllowUserToDeleteRows Then g.SelectedRows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList().ForEach(AddressOf g.Rows.Remove)
     End Sub
 
     ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>

@@ -159,6 +159,29 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub The_last_purchase_order_deleted_with_the_Delete_key_is_deleted_and_the_next_one_typed_is_saved_with_its_fiscal_year()
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-2', '2083', '01', '03', @p0, 'P-8', @p1)", donor, HsServer.Year)
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button10.PerformClick()
+            Dim screen As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
+            Dim grid As DataGridView = screen.ItemPurchaseDataGridView
+            Go(grid, 1, "DataGridViewTextBoxColumn2")
+            grid.Rows(1).Selected = True
+            LmisUploadTests.AnsweringYes(Sub()
+                                             GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)})
+                                             Type(grid, 1, "DataGridViewTextBoxColumn2", "PO-3")
+                                             Type(grid, 1, "DataGridViewTextBoxColumn7", "P-9")
+                                             Go(grid, 0, "DataGridViewTextBoxColumn2")
+                                             screen.ItemPurchaseBindingNavigatorSaveItem.PerformClick()
+                                         End Sub)
+
+            Assert.Equal({"PO-1|P-7|83/84", "PO-3|P-9|83/84"}, Rows("SELECT doNo, purchaseNo, fiscalyear FROM itemPurchase ORDER BY id"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub A_quantity_typed_wrong_gets_the_screens_message_and_keeps_the_cell()
         Dim ob As Integer = db.Item("Gloves", 0)
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
