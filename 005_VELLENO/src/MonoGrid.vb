@@ -253,7 +253,12 @@ Friend NotInheritable Class MonoGrid
                 Dim at As Integer = grid.Rows.IndexOf(pending)
                 pending = Nothing
                 pendingItem = Nothing
+                ' Mono, moving the current cell onto the new-records row as it takes that row away, adds no row of its own
+                ' (its own took the new-records row away under the move: ArgumentOutOfRange ended the app, as the Delete
+                ' key took an opening balance with a new row below).
+                GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, True)
                 If at >= 0 Then ListChanged(grid.BindingContext(grid.DataSource, grid.DataMember), New ListChangedEventArgs(ListChangedType.ItemDeleted, at))
+                GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
                 Dim column As Integer = If(grid.CurrentCell Is Nothing, 0, grid.CurrentCell.ColumnIndex)
                 grid.BeginInvoke(New MethodInvoker(Sub() If pending Is Nothing AndAlso grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow.Index >= Count() Then AddItem(column)))
             End If
