@@ -168,14 +168,14 @@ Public Class EntryGridTests
             Dim screen As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
             Dim grid As DataGridView = screen.ItemPurchaseDataGridView
             Go(grid, 1, "DataGridViewTextBoxColumn2")
+            ' The row header of the last order, then the Delete key.
             grid.Rows(1).Selected = True
-            LmisUploadTests.AnsweringYes(Sub()
-                                             GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)})
-                                             Type(grid, 1, "DataGridViewTextBoxColumn2", "PO-3")
-                                             Type(grid, 1, "DataGridViewTextBoxColumn7", "P-9")
-                                             Go(grid, 0, "DataGridViewTextBoxColumn2")
-                                             screen.ItemPurchaseBindingNavigatorSaveItem.PerformClick()
-                                         End Sub)
+            LmisUploadTests.AnsweringYes(Sub() GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)}))
+            ' The next order is typed into the new row and saved.
+            Type(grid, 1, "DataGridViewTextBoxColumn2", "PO-3")
+            Type(grid, 1, "DataGridViewTextBoxColumn7", "P-9")
+            Go(grid, 0, "DataGridViewTextBoxColumn2")
+            screen.ItemPurchaseBindingNavigatorSaveItem.PerformClick()
 
             Assert.Equal({"PO-1|P-7|83/84", "PO-3|P-9|83/84"}, Rows("SELECT doNo, purchaseNo, fiscalyear FROM itemPurchase ORDER BY id"))
         End Using
