@@ -173,6 +173,10 @@ Friend NotInheritable Class MonoGrid
         AddHandler g.CellBeginEdit, AddressOf BeginEdit
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
+        ' Mono's Delete key took the selected rows' items from the list, and the grid, following the list, lost its current
+        ' cell (one row off: what was typed next went to the row below): the key takes the rows from the grid, as Windows'
+        ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected.
+        AddHandler g.KeyDown, Sub(s, e) If e.KeyCode = Keys.Delete AndAlso g.AllowUserToDeleteRows Then g.SelectedRows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList().ForEach(AddressOf g.Rows.Remove)
     End Sub
 
     ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>
@@ -249,7 +253,12 @@ Friend NotInheritable Class MonoGrid
                 Dim at As Integer = grid.Rows.IndexOf(pending)
                 pending = Nothing
                 pendingItem = Nothing
+                ' Mono, moving the current cell onto the new-records row as it takes that row away, adds no row of its own
+                ' (its own took the new-records row away under the move: ArgumentOutOfRange ended the app, as the Delete
+                ' key took an opening balance with a new row below).
+                GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, True)
                 If at >= 0 Then ListChanged(grid.BindingContext(grid.DataSource, grid.DataMember), New ListChangedEventArgs(ListChangedType.ItemDeleted, at))
+                GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
                 Dim column As Integer = If(grid.CurrentCell Is Nothing, 0, grid.CurrentCell.ColumnIndex)
                 grid.BeginInvoke(New MethodInvoker(Sub() If pending Is Nothing AndAlso grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow.Index >= Count() Then AddItem(column)))
             End If
