@@ -14,7 +14,7 @@ namespace velleno
     {
         protected void Page_Load(object sender, EventArgs e)
         {
-            designMode = !String.Equals(Request["mode"], "data", StringComparison.OrdinalIgnoreCase);
+            designMode = !String.Equals(Request["mode"], "data", StringComparison.OrdinalIgnoreCase) && !String.Equals(Request["mode"], "DataAdmin", StringComparison.OrdinalIgnoreCase);
             int.TryParse(Request["folder"], out folderid);
 
             //构建导航条

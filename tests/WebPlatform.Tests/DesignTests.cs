@@ -130,5 +130,30 @@ namespace WebPlatform.Tests
             typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
             Assert.Equal("UserName", kinds.SelectedValue);
         }
+
+        [Fact]
+        public void TheDataCentreLinksOpenTheFormsForTheirData()
+        {
+            // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
+            Util.SetPrincipal("admin");
+            var ctx = new System.Web.HttpContext(new System.Web.HttpRequest("", "http://127.0.0.1/templets.aspx", "mode=DataAdmin"), new System.Web.HttpResponse(System.IO.TextWriter.Null));
+            ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
+            var profile = new ProfileCommon();
+            profile.Initialize("admin", true);
+            Site.Set(ctx, "profile", profile);
+            System.Web.SessionState.SessionStateUtility.AddHttpSessionStateToContext(ctx, new System.Web.SessionState.HttpSessionStateContainer("s", new System.Web.SessionState.SessionStateItemCollection(), new System.Web.HttpStaticObjectsCollection(), 20, true, System.Web.HttpCookieMode.UseCookies, System.Web.SessionState.SessionStateMode.InProc, false));
+            System.Web.HttpContext.Current = ctx;
+            try
+            {
+                var page = new templets();
+                Site.Controls(page);
+                Site.Set(page, "_context", ctx);
+                Site.Set(page, "_request", ctx.Request);
+                Site.Set(page, "_response", ctx.Response);
+                typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+                Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+            }
+            finally { System.Web.HttpContext.Current = null; }
+        }
     }
 }
