@@ -6,6 +6,7 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/jquery-ui.js" type="text/javascript"></script>
     <script src="js/echarts.min.js" type="text/javascript"></script>
     <script src="js/chart.js" type="text/javascript"></script>
 </head>
@@ -66,9 +67,9 @@
     <asp:UpdatePanel ID="chartList" runat="server" UpdateMode="Conditional" RenderMode="Block"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
     <uc:pop ID="m" runat="server" Title="图表管理" ShowOkButton="False" CanelButtonText="关闭" Width="450">
         <ContentTemplate>
-            <div id="allCharts" runat="server"><asp:PlaceHolder ID="phCharts" runat="server"></asp:PlaceHolder></div>
+            <div id="allCharts" runat="server"><table class="layouts"><asp:PlaceHolder ID="phCharts" runat="server"></asp:PlaceHolder></table></div>
             <fieldset><legend>默认图表规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
-            <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换图表" />
+            <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换图表" onclick="opera('SwitchChange');" />
             <asp:Button ID="btnManageDo" runat="server" CssClass="hide" OnClick="ManageCharts" />
         </ContentTemplate>
     </uc:pop>

@@ -105,7 +105,7 @@
     <asp:UpdatePanel ID="reportList" runat="server" UpdateMode="Conditional" RenderMode="Block"><ContentTemplate></ContentTemplate></asp:UpdatePanel>
     <uc:pop ID="m" runat="server" Title="报表管理" ShowOkButton="False" CanelButtonText="关闭" Width="450">
         <ContentTemplate>
-            <div id="allReports" runat="server"><asp:PlaceHolder ID="phReports" runat="server"></asp:PlaceHolder></div>
+            <div id="allReports" runat="server"><table class="layouts"><asp:PlaceHolder ID="phReports" runat="server"></asp:PlaceHolder></table></div>
             <fieldset><legend>默认报表规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
         </ContentTemplate>
     </uc:pop>

@@ -119,8 +119,6 @@ function sortedYs() {
 function Init() {
     ddlXsChanged(false);
     StatModeChanged();
-    var cb = $f('cbDisChange');
-    if (cb) cb.onclick = function () { manage('SwitchChange'); };
 }
 
 function show(id, visible) {
@@ -177,16 +175,19 @@ function printChart() {
     setTimeout(function () { w.print(); }, 500);
 }
 
-/* ---- chart management (ManageCharts: "action_argument") ---- */
+/* ---- chart management (ManageCharts: "action_argument"); the box's rows (更名, default, 删除, the rules, the order) are
+   comm.js's, posting through opera ---- */
 
-function b64(s) {
-    return btoa(unescape(encodeURIComponent(s)));
+var layoutSort = 'sort';
+
+function opera(arg) {
+    var btn = $f('m_btnManageDo');
+    __doPostBack(btn ? btn.name : 'm$btnManageDo', arg);
+    return false;
 }
 
 function manage(action, arg) {
-    var btn = $f('m_btnManageDo');
-    __doPostBack(btn ? btn.name : 'm$btnManageDo', action + (arg != null ? '_' + arg : ''));
-    return false;
+    return opera(action + (arg != null ? '_' + arg : ''));
 }
 
 function showManage() {
@@ -217,53 +218,7 @@ function switchChart(id) {
     return manage('switchChart', id);
 }
 
-function chartId(el) {
-    while (el && !el.getAttribute('chartid')) el = el.parentNode;
-    return el ? el.getAttribute('chartid') : '';
-}
-
-function setDefault(radio) {
-    return manage('default', chartId(radio));
-}
-
-function rename(a) {
-    var tr = a, old;
-    while (tr && tr.tagName != 'TR') tr = tr.parentNode;
-    old = tr ? tr.cells[0].textContent : '';
-    var name = prompt('新名称：', old);
-    if (!name || name == old) return false;
-    return manage(b64(name), chartId(a));
-}
-
 function delChart(td) {
     if (!confirm('确定要删除该图表吗？')) return false;
-    return manage('delete', chartId(td));
-}
-
-function editRule(id) {
-    return manage('editRule', id);
-}
-
-function delRule(id) {
-    if (!confirm('确定要删除该规则吗？')) return false;
-    return manage('delRule', id);
-}
-
-/** The charts' rows can be dragged into another order, which the server keeps. */
-function SortableLayouts() {
-    var rows = document.querySelectorAll('tr[chartid]'), dragged = null;
-    for (var i = 0; i < rows.length; i++) {
-        var tr = rows[i];
-        tr.draggable = true;
-        tr.ondragstart = function () { dragged = this; };
-        tr.ondragover = function (e) { e.preventDefault(); };
-        tr.ondrop = function (e) {
-            e.preventDefault();
-            if (!dragged || dragged == this) return;
-            this.parentNode.insertBefore(dragged, this);
-            var ids = [], all = document.querySelectorAll('tr[chartid]');
-            for (var j = 0; j < all.length; j++) ids.push(all[j].getAttribute('chartid'));
-            manage('sort', ids.join(','));
-        };
-    }
+    return manage('delete', layoutId(td));
 }

@@ -449,30 +449,34 @@ function filterChanged(ddl) {
     toPopup('Filters.aspx?tid=' + ddl.getAttribute('tid'));
 }
 
-/* ---- 版式管理 (sidebar.aspx, detailLayout.aspx, editLayout.aspx, table.aspx, advSearch.aspx): a row of the layouts' list
-   (the box manage's table.layouts) carries its layoutid, the layout's name in Base64 (a system layout's: '', Table or
-   MutliRows); the page's opera(arg) posts the command ("default_<id>", "<new name in Base64>_<id>", "delete_<id>",
-   "editRule_<rule>", "delRule_<rule>", "Sort_<ids>") ---- */
+/* ---- 版式管理 (sidebar.aspx, detailLayout.aspx, editLayout.aspx, table.aspx, advSearch.aspx), 图表管理 (chart.aspx) and
+   报表管理 (report.aspx): a row of the list (table.layouts) carries its layoutid (chartid, reportid), the layout's name in
+   Base64 (a system layout's: '', Table or MutliRows); the page's opera(arg) posts the command ("default_<id>", "<new
+   name in Base64>_<id>", "delete_<id>", "editRule_<rule>", "delRule_<rule>", "Sort_<ids>"). report.aspx's rows call
+   without the element (the clicked one is taken), wxadmin.aspx's apps give their id ---- */
+
+function b64(s) { return btoa(unescape(encodeURIComponent(s))); }
 
 function layoutId(el) {
-    while (el && el.getAttribute && el.getAttribute('layoutid') == null) el = el.parentNode;
-    return el && el.getAttribute ? el.getAttribute('layoutid') : '';
+    if (typeof el == 'string') return el;
+    var tr = $(el || window.event.target).closest('[layoutid],[chartid],[reportid]');
+    return tr.attr('layoutid') || tr.attr('chartid') || tr.attr('reportid') || '';
 }
 
 function setDefault(radio) { return opera('default_' + layoutId(radio)); }
 function rename(a) {
-    var old = $(a).closest('tr').children('td:first').text(), name = prompt('新名称：', old);
-    return name && name != old ? opera(btoa(unescape(encodeURIComponent(name))) + '_' + layoutId(a)) : false;
+    var old = $(a || window.event.target).closest('tr').children('td:first').text(), name = prompt('新名称：', old);
+    return name && name != old ? opera(b64(name) + '_' + layoutId(a)) : false;
 }
 function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
 
 /** After the layouts' box is drawn: its rows are dragged into an order (jQuery UI's sortable: the pages load
-    js/jquery-ui.js), posted as "Sort_<ids>" (sidebar.aspx's command is "sort", its layoutSort) with the ids of the made
-    layouts, the rows that can be renamed (the system's layouts keep their places). */
+    js/jquery-ui.js), posted as "Sort_<ids>" (sidebar.aspx's and chart.aspx's command is "sort", their layoutSort) with the
+    ids of the made layouts, the rows that can be renamed (the system's layouts keep their places). */
 function SortableLayouts() {
-    $('#manage_popup table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
+    $('table.layouts tbody').sortable({ items: 'tr', axis: 'y', update: function () {
         var ids = $(this).find('tr').has('a[onclick^="rename"]').map(function () { return layoutId(this); }).get();
         opera((window.layoutSort || 'Sort') + '_' + ids.join(','));
     } });

@@ -5,9 +5,7 @@
    default_<base64 name>, delete_<base64 name>, <base64 new name>_<base64 old name> (renaming); the report's columns and
    widths go in the hidden field layout ("field,width|..."), which a saved report keeps. */
 
-function b64(s) { return btoa(unescape(encodeURIComponent(s))); }
-
-function manage(arg) {
+function opera(arg) {
     __doPostBack('btnSave', arg);
     return false;
 }
@@ -100,38 +98,17 @@ function PreSave() {
     $f('__EVENTARGUMENT').value = name ? 'saveas_' + name : 'saveas_';
 }
 
-function toSave() { return manage('save'); }
+function toSave() { return opera('save'); }
 
 function toSaveAs() {
     var name = prompt('报表名称：', '');
-    return name ? manage('saveas_' + name) : false;
+    return name ? opera('saveas_' + name) : false;
 }
 
-function toManage() { return manage('manage'); }
-function showManage() { return manage('manage'); }
-function editRule(id) { return manage('editRule_' + id); }
-function delRule(id) { return confirm('确定要删除该规则吗？') ? manage('delRule_' + id) : false; }
+function toManage() { return opera('manage'); }
+function showManage() { return opera('manage'); }
 
-/** The report of the clicked row in the box 报表管理 (tr[reportid]: its name in base64). */
-function reportOf() {
-    var el = window.event ? window.event.target : null;
-    while (el && !(el.getAttribute && el.getAttribute('reportid'))) el = el.parentNode;
-    return el;
-}
-
-function setDefault() {
-    var tr = reportOf();
-    return tr ? manage('default_' + tr.getAttribute('reportid')) : false;
-}
-
-function rename() {
-    var tr = reportOf();
-    if (!tr) return false;
-    var name = prompt('新名称：', tr.cells[0].textContent);
-    return name ? manage(b64(name) + '_' + tr.getAttribute('reportid')) : false;
-}
-
+/** 报表管理's rows (更名, default, 删除) and rules are comm.js's, posting through opera. */
 function delReport() {
-    var tr = reportOf();
-    return tr && confirm('确定要删除该报表吗？') ? manage('delete_' + tr.getAttribute('reportid')) : false;
+    return confirm('确定要删除该报表吗？') ? opera('delete_' + layoutId()) : false;
 }

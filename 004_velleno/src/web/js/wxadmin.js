@@ -2,14 +2,16 @@
    working form: the apps' list (edit, default, delete) posts back through btnOpera with "operation_key" (OperaApp),
    the keyword replies' rows (edit, delete) through btnReplies with "command|key" (OperaReplies). */
 
-function operaApp(op, key) {
-    __doPostBack('btnOpera', op + '_' + key);
+function opera(arg) {
+    __doPostBack('btnOpera', arg);
     return false;
 }
 
+function operaApp(op, key) { return opera(op + '_' + key); }
+
 function editApp(key) { return operaApp('edit', key); }
 
-function setDefault(key) { return operaApp('default', key); }
+/* default: comm.js's setDefault(key), posting "default_<key>" through opera */
 
 function delApp(key) {
     if (confirm('确定要删除该应用吗？')) operaApp('delete', key);
