@@ -155,7 +155,7 @@
             <ContentTemplate>
                 <fieldset><legend>版式</legend><table><asp:PlaceHolder ID="phLayouts" runat="server"></asp:PlaceHolder></table></fieldset>
                 <fieldset><legend>默认版式规则 <a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加</a></legend><ol id="olRules" runat="server"></ol></fieldset>
-                <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户更改版式" />
+                <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户更改版式" onclick="opera('SwitchChange');" />
             </ContentTemplate>
         </uc1:pop>
         <uc1:pop ID="rule" runat="server" Title="默认版式规则" OnOkClick="SaveRule" Width="400">

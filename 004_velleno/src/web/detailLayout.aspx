@@ -97,7 +97,7 @@
         <ContentTemplate>
             <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server" /></table>
             <div>默认版式规则：<ol id="olRules" runat="server"></ol><a id="aAddRule" runat="server" href="#" onserverclick="ToAddRule">添加规则</a></div>
-            <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" />
+            <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" onclick="opera('SwitchChange');" />
         </ContentTemplate>
     </uc1:pop>
 

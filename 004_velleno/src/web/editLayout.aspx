@@ -46,7 +46,7 @@
                     <table class="layouts"><asp:PlaceHolder ID="phLayouts" runat="server" /></table>
                     <div>默认版式规则：<ol id="olRules" runat="server"></ol>
                         <asp:LinkButton ID="lbAddRule" runat="server" OnClick="ToAddRule">添加规则</asp:LinkButton></div>
-                    <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" />
+                    <asp:CheckBox ID="cbDisChange" runat="server" Text="禁止用户切换版式" onclick="opera('SwitchChange');" />
                     <div>扫码录入：<asp:DropDownList ID="ddlScan" runat="server" /> <asp:CheckBox ID="cbScan" runat="server" Text="扫码后自动保存" />
                         <asp:Button ID="btnScanset" runat="server" CssClass="btn" Text="保存" OnClick="SaveScanset" /></div>
                 </ContentTemplate>
