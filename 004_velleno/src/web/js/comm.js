@@ -481,3 +481,40 @@ function SortableLayouts() {
         opera((window.layoutSort || 'Sort') + '_' + ids.join(','));
     } });
 }
+
+/** The lists of the selector take the width of their text (detailLayout.aspx's query box, templet.aspx's condition box). */
+function AutoWidth(selector) {
+    var els = document.querySelectorAll(selector);
+    for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
+}
+
+/** Shows or hides the choice of several receivers (users, roles, units, colleagues) of msg.aspx and send.aspx, whose
+    sending reads the page's mutiMode. */
+function showMuti() {
+    mutiMode = !mutiMode;
+    var box = $f('mutiUser');
+    if (box) { box.className = box.className.replace(/\bhide\b/, ''); box.style.display = mutiMode ? 'block' : 'none'; }
+    return false;
+}
+
+/** The comments of detail.aspx and info.aspx: a comment's table (rid: its id) and its author. */
+function mentOf(el) {
+    while (el && el.tagName != 'TABLE') el = el.parentNode;
+    return el;
+}
+
+function mentAuthor(t) {
+    var a = t.querySelector('tr.attr a, tr.attr b');
+    return a ? (a.textContent || a.innerText) : '';
+}
+
+/** Enter in a condition's box of the search (search.aspx, table.aspx's 搜索栏) searches with the page's doFind (called by
+    the server after each search box is made). */
+function initFind(isPostBack) {
+    var tbs = document.querySelectorAll('#searcher input[type=text]');
+    for (var i = 0; i < tbs.length; i++) tbs[i].onkeydown = function (e) {
+        if ((e || window.event).keyCode != 13) return true;
+        doFind();
+        return false;
+    };
+}

@@ -160,21 +160,11 @@ function commEnded() {
     location.reload();
 }
 
-/* ---- comments (tables rid=<id> in divMent; the comment edited in editId) ---- */
-
-function mentOf(el) {
-    while (el && el.tagName != 'TABLE') el = el.parentNode;
-    return el;
-}
+/* ---- comments (tables rid=<id> in divMent: comm.js's mentOf, mentAuthor; the comment edited in editId) ---- */
 
 function mentText(t) {
     var b = t.querySelector('.inbubble') || t.querySelector('td.con');
     return b ? b.innerHTML : '';
-}
-
-function mentAuthor(t) {
-    var a = t.querySelector('tr.attr a, tr.attr b');
-    return a ? (a.textContent || a.innerText) : '';
 }
 
 function writeMent(text) {

@@ -55,12 +55,6 @@ function deleted(name) { ShowMsgPop('已删除版式“' + name + '”！'); }
     holds no choice for either, so there is nothing to show or hide. */
 function fieldsUpdated(hasCondFormats, hasOperations) { }
 
-/** The lists of the query box take the width of their text. */
-function AutoWidth(selector) {
-    var els = document.querySelectorAll(selector);
-    for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
-}
-
 /* ---- the layouts' list (版式管理: its rows' commands and their order, comm.js), rules and queries ---- */
 
 function post(id, arg) {

@@ -35,20 +35,10 @@ function toWrite() {
     return false;
 }
 
-/** The comment's table (rid: its id) and text. */
-function mentOf(el) {
-    while (el && el.tagName != 'TABLE') el = el.parentNode;
-    return el;
-}
-
+/** The comment's text (its table, rid: its id, is comm.js's mentOf). */
 function mentText(t) {
     var b = t.querySelector('.inbubble');
     return b ? b.innerHTML : '';
-}
-
-function mentAuthor(t) {
-    var a = t.querySelector('tr.attr a, tr.attr b');
-    return a ? (a.textContent || a.innerText) : '';
 }
 
 function reply(el) {

@@ -4,16 +4,6 @@
    result (an iframe of the records' view page, a report, a chart drawn by chart.js's drawECharts) is shown; print and
    open-as links (导出 is comm.js's toExport). */
 
-/** Sets up the conditions' boxes (called by the server after each search box is made). */
-function initFind(isPostBack) {
-    var tbs = document.querySelectorAll('#searcher input[type=text]');
-    for (var i = 0; i < tbs.length; i++) tbs[i].onkeydown = function (e) {
-        if ((e || window.event).keyCode != 13) return true;
-        doFind();
-        return false;
-    };
-}
-
 function initCtls() {
     initFind(true);
 }

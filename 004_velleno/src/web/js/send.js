@@ -4,14 +4,6 @@
 
 var mutiMode = false;
 
-/** Shows or hides the choice of several receivers (users, roles, units, colleagues). */
-function showMuti() {
-    mutiMode = !mutiMode;
-    var box = $f('mutiUser');
-    if (box) { box.className = box.className.replace(/\bhide\b/, ''); box.style.display = mutiMode ? 'block' : 'none'; }
-    return false;
-}
-
 /** The send button (also after the panel is redrawn) posts the event argument. */
 function setSendArg(e) {
     if (e.target && e.target.id == 'btnSend') $f('__EVENTARGUMENT').value = mutiMode ? 'true' : '';

@@ -276,15 +276,6 @@ function switchThumb() { return opera('switchThumb'); }
 
 /* ---- the quick search (搜索栏: a search layout's conditions, li by li, over the list) ---- */
 
-/** Enter in a condition's box searches. */
-function initFind(isPostBack) {
-    $('#searcher input[type=text]').keydown(function (e) {
-        if (e.keyCode != 13) return true;
-        doFind();
-        return false;
-    });
-}
-
 /** Searches (ToQuery, "searching:" or, with 在结果中搜索, "searchinres:" + the layout's name in Base64 + ":" + each
     condition's [value, value2]); an option button (btn) is its condition's value. */
 function doFind(btn) {

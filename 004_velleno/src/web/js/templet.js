@@ -46,12 +46,6 @@ function helperListChanged(ddl) {
     ddl.selectedIndex = 0;
 }
 
-/** The lists of a condition box take the width of their text. */
-function AutoWidth(selector) {
-    var els = document.querySelectorAll(selector);
-    for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
-}
-
 /** The field rows (tr fid, drawn anew by each update of the list): a click or double-click on a row opens that field's
     box (the server's showAttributes, through btnAddItem, edits the field of curFieldId); 添加字段 sets it to 0. */
 function InitTable() {
