@@ -247,6 +247,12 @@ Friend NotInheritable Class MonoGrid
             Finally
                 removing = False
             End Try
+            ' Mono moved the current cell onto the row below before it took the row away, and kept that row's old index as
+            ' the current cell's address (one row off: what was typed next went to the row below, and Tab led there).
+            If grid.CurrentCell IsNot Nothing AndAlso grid.CurrentCellAddress.Y <> grid.CurrentCell.RowIndex Then
+                GetType(DataGridView).GetField("currentCellAddress", Hidden).SetValue(grid, New Point(grid.CurrentCell.ColumnIndex, grid.CurrentCell.RowIndex))
+                If grid.IsCurrentCellInEditMode AndAlso grid.EndEdit() Then grid.BeginEdit(True)
+            End If
             ' The list cancels its new item as its last row goes: the grid's row for that item goes too, and a new item is
             ' added once the grid is done.
             If pendingItem IsNot Nothing AndAlso Not pendingItem.IsNew AndAlso pendingItem.Row.RowState = DataRowState.Detached Then

@@ -171,9 +171,12 @@ Public Class EntryGridTests
             ' The row header of the last order, then the Delete key.
             grid.Rows(1).Selected = True
             LmisUploadTests.AnsweringYes(Sub() GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)}))
-            ' The next order is typed into the new row and saved.
-            Type(grid, 1, "DataGridViewTextBoxColumn2", "PO-3")
-            Type(grid, 1, "DataGridViewTextBoxColumn7", "P-9")
+            ' The next order is typed where the key left the cursor, Tab on to its purchase number, and saved.
+            grid.EditingControl.Text = "PO-3"
+            For i As Integer = 1 To 5
+                GetType(DataGridView).GetMethod("ProcessTabKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {Keys.Tab})
+            Next
+            grid.EditingControl.Text = "P-9"
             Go(grid, 0, "DataGridViewTextBoxColumn2")
             screen.ItemPurchaseBindingNavigatorSaveItem.PerformClick()
 
