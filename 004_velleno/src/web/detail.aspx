@@ -62,7 +62,7 @@
             <ContentTemplate>
             <asp:HiddenField ID="curPageIndex" runat="server" Value="0" /><asp:HiddenField ID="editId" runat="server" />
             <div id="comments" runat="server" class="comments">
-                <div class="zoneTitle">评论（<asp:Label ID="mCount" runat="server"></asp:Label>）<span id="delAll" runat="server" visible="false"><a href="#" onclick="return delComment(0);">删除全部</a></span></div>
+                <div class="zoneTitle">评论<asp:Label ID="mCount" runat="server"></asp:Label><span id="delAll" runat="server" visible="false"><a href="#" onclick="return delComment(0);">删除全部</a></span></div>
                 <div id="divMent" runat="server"></div>
                 <div id="pager" runat="server" class="pager"></div>
             </div>
