@@ -426,10 +426,11 @@ function UpdateColIndex() {
     scanCols = { scan: col(myscan.scol), count: col(myscan.ncol2), price: col(myscan.ncol3), factor: col(myscan.scol2) };
 }
 
-/** After the settings (and at the start): scanning starts unless nofocus (where 扫码 is shown); none set stops it. */
+/** After the settings (and at the start): scanning starts unless nofocus, where the camera can be had (https or this
+    machine, as 扫码 is shown; 扫码 itself shows once the page is opened again after the first settings); none set stops it. */
 function initScan() {
     if (!window.myscan) stopScan();
-    else if (!myscan.nofocus && !scanner && $f('btnScan')) startScan();
+    else if (!myscan.nofocus && !scanner && window.isSecureContext) startScan();
 }
 
 /** 扫码: the camera's picture under the tools, each code it reads going into the grid (scanned); again stops it. */
