@@ -22,6 +22,16 @@ function initBtns() {
         if (e.target.type == 'checkbox') showSelected();
         else $f('curObjItemId').value = curRid; // the row menu's 删除 (DelObjItem) and 就地编辑 act on the clicked record
     };
+    // a listed row double-clicked (not the one edited in place): the user's command (behave, DblClickBehave): 就地编辑
+    // the row menu's, 编辑 and 打开 the record's page, 就地打开 it over the list
+    gv.ondblclick = function (e) {
+        if (!$(e.target).closest('tr.dr').length) return;
+        var b = $f('behave').value;
+        if (b == 'InPlaceEdit') $f('Edit_InPlace').click();
+        else if (b == 'Edit') toEdit();
+        else if (b == 'Open') detail();
+        else if (b == 'InPlaceOpen') toPopup('detail.aspx?tid=' + tid + '&rid=' + curRid);
+    };
 }
 
 /** After a postback has drawn the list again (TablePreRender): its new rows answer clicks. */
