@@ -23,9 +23,11 @@ function initBtns() {
         else $f('curObjItemId').value = curRid; // the row menu's 删除 (DelObjItem) and 就地编辑 act on the clicked record
     };
     // a listed row double-clicked (not the one edited in place): the user's command (behave, DblClickBehave): 就地编辑
-    // the row menu's, 编辑 and 打开 the record's page, 就地打开 it over the list
+    // the row menu's, 编辑 and 打开 the record's page, 就地打开 it over the list; in mode=select (选取 shown) it is taken
     gv.ondblclick = function (e) {
-        if (!$(e.target).closest('tr.dr').length) return;
+        var tr = $(e.target).closest('tr.dr');
+        if (!tr.length) return;
+        if ($f('btnSelect')) { tr.find('> :first-child input[type=checkbox]').prop('checked', true); return selectRows(); }
         var b = $f('behave').value;
         if (b == 'InPlaceEdit') $f('Edit_InPlace').click();
         else if (b == 'Edit') toEdit();
