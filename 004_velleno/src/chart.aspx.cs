@@ -661,6 +661,7 @@ namespace velleno
                     m.RegisterScript("ShowMsgPop('设置默认图表成功！');");
                     break;
                 case "editRule":
+                    BindChartsTable();
                     ShowRule(view.DefaultLayoutRules, argValue);
                     break;
                 case "delRule":
@@ -687,6 +688,7 @@ namespace velleno
                     m.RegisterScript("ShowMsgPop('删除图表成功！');");
                     break;
                 case "SwitchChange":
+                    BindChartsTable();
                     bool canChange = cbDisChange.Checked == false;
                     if (canChange == view.ChartChangable)   // 没做改变
                         return;
@@ -702,6 +704,7 @@ namespace velleno
                         list.Add(Util.DecodeBase64(key));
                     t.ViewSetting.ChartSetting.Charts.Sort((x, y) => list.IndexOf(x.Name).CompareTo(list.IndexOf(y.Name)));    // 按照客户端提供的排序进行排序
                     Templets.Update(t);
+                    BindChartsTable();
                     break;
                 default:
                     string newName = Util.DecodeBase64(action);
