@@ -65,6 +65,39 @@ namespace WebPlatform.Tests
             Assert.Equal("金额", (string)data["serNames"][0]);
         }
 
+        // chart.aspx's 图表管理: the rows dragged into an order post "sort_<ids>"; the box, redrawn, lists them in it.
+        [Fact]
+        public void ChartsDraggedIntoAnOrderAreListedInItInTheRedrawnBox()
+        {
+            Templet t = NewForm(out _, out _, out _);
+            foreach (string n in new[] { "图A", "图B", "图C" })
+                t.ViewSetting.ChartSetting.Charts.Add(new Chart { Name = n });
+            Templets.Update(t);
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/chart.aspx", ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
+            var form = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
+            form.Add("__EVENTARGUMENT", "sort_" + string.Join(",", new[] { "图C", "图A", "图B" }.Select(Util.EncodeBase64)));
+            Site.Set(ctx.Request, "form", form);
+            Site.Set(ctx.Request, "checked_form", true);
+            HttpContext.Current = ctx;
+            var page = new chart();
+            Site.Set(page, "_context", ctx);
+            Site.Set(page, "_request", ctx.Request);
+            Site.Controls(page);
+            Site.Set(page, "isPostBack", true);
+            Site.Set(page, "t", t);
+            Site.Set(page, "view", t.ViewSetting.ChartSetting);
+            Site.Set(page, "tid", t.ID);
+            try
+            {
+                typeof(chart).GetMethod("ManageCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
+            }
+            finally { HttpContext.Current = null; }
+            var phCharts = (System.Web.UI.Control)typeof(chart).GetField("phCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
+            string rows = string.Concat(phCharts.Controls.OfType<System.Web.UI.LiteralControl>().Select(l => l.Text));
+            Assert.True(rows.IndexOf(">图C<") >= 0 && rows.IndexOf(">图C<") < rows.IndexOf(">图A<") && rows.IndexOf(">图A<") < rows.IndexOf(">图B<"), rows);
+        }
+
         // getOverview.aspx answers the form's hover fields (its 属性, 缩略图's fields) of a record; none chosen, nothing.
         [Fact]
         public void AnOverviewListsTheHoverFieldsOfTheRecord()
