@@ -97,7 +97,7 @@ Friend NotInheritable Class MonoGrid
             Next
         Next
         ' Nor did the grid lose the focus to the button that closes the screen, whose saves on closing missed the cell.
-        AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle())
+        AddHandler screen.FormClosing, Sub() mended.ForEach(Sub(m) m.Settle(True))
     End Sub
 
     ''' <summary>The AutoScaleDimensions the screen's InitializeComponent sets (Me.AutoScaleDimensions = New SizeF(w, h)),
@@ -472,10 +472,13 @@ Friend NotInheritable Class MonoGrid
         If enterHandlers IsNot Nothing AndAlso grid.Rows.IndexOf(entered) >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, grid.Rows.IndexOf(entered)))
     End Sub
 
-    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save.</summary>
-    Private Sub Settle()
+    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save; on closing, a new row
+    ''' typed into is committed, as Windows' grid does as it loses the focus, and one the data refuses is dropped too (the
+    ''' screens' saves on closing ended the app on it: a new fiscal year with only its Current box ticked).</summary>
+    Private Sub Settle(Optional ByVal closing As Boolean = False)
         Move()
         grid.EndEdit()
+        If closing AndAlso pending IsNot Nothing AndAlso touched AndAlso grid.CurrentRow Is pending AndAlso Not Commit(pending.Index, grid.CurrentCell.ColumnIndex) Then touched = False
         ' Current or not (the cursor may have landed on another row while the item was added).
         If pending IsNot Nothing AndAlso Not touched Then
             If grid.CurrentRow Is pending Then grid.CurrentCell = Nothing

@@ -290,4 +290,20 @@ Public Class EntryGridTests
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub A_new_fiscal_year_with_only_its_Current_box_ticked_is_refused_and_dropped_as_its_screen_closes()
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button16.PerformClick()
+            Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
+            Dim refused As Exception = Nothing
+            AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
+            Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
+            years.FiscalYearDataGridView.CurrentCell.Value = True
+            years.Close()
+
+            Assert.IsType(Of Data.NoNullAllowedException)(refused)
+            Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
+        End Using
+    End Sub
 End Class
