@@ -201,10 +201,13 @@ namespace velleno
 					if (report.Except != null && report.Except.Contains(field))
 						continue;
 				}
+				// The form's ID is selected anyway (t.ID) and is the detail table's last column.
+				if (viewField.FieldName == "ID" && viewField.TempletId == tid)
+					continue;
 				fieldItems.Add(new FieldItem(field, ty));
 				if (viewField.IsDynamicType)
 					AddOrNewField(subReportFields, viewField);
-				else if (viewField.FieldName != "ID" || viewField.TempletId != tid)
+				else
 					selectfields.Append("," + Fields.getLimitedName(hasUnions, tid, viewField));
 			}
 

@@ -147,6 +147,22 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ADetailReportShowsTheRecordsIDTicked()
+        {
+            Field title, qty;
+            Templet t = NewForm("明细ID", out title, out qty);
+            int id = Save(t, title, "甲", qty, 1);
+
+            // report.aspx's 明细记录 with ID ticked among the fields: the detail rows carry the ID once
+            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
+            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(qty.FieldName);
+            report.ViewFields.Add("ID");
+            var rows = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).DetailTable;
+            Assert.Equal(id, Assert.Single(rows.Select())["ID"]);
+        }
+
+        [Fact]
         public void AnExportedWorkbookImportsIntoAnotherForm()
         {
             Field title, qty, title2, qty2;
