@@ -95,6 +95,8 @@ namespace Institute.Tests
                     Call(frm, "dgCourse_CellClick", Field(frm, "dgSubject"), new DataGridViewCellEventArgs(0, 0));
                     // Add Photo: the user takes Browse, then opens the file in the file dialog.
                     object files = Field(frm, "openStudPhoto");
+                    // Mono's dialog opens on ~/Desktop, whose absence it reports in a box of its own
+                    ((FileDialog)files).InitialDirectory = Folder;
                     user.Tick += delegate
                     {
                         foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is ImageOption && f.Visible).ToList())
