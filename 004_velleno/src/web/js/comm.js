@@ -385,10 +385,12 @@ function AttachSorting(panelId) {
 }
 
 /** 导出 (search.aspx, report.aspx): the shown result (the element of the given id; none: search.aspx's result) as an
-    Excel sheet (an HTML table that Excel opens). */
+    Excel sheet (an HTML table that Excel opens; the byte-order mark and the http-equiv charset, which Excel reads where it
+    ignores <meta charset>, keep its Chinese headers and cells from being read in the local code page). */
 function toExport(id) {
     var r = $f(id || 'result');
-    var html = '<html><head><meta charset="utf-8" /></head><body>' + r.innerHTML + '</body></html>';
+    var html = '\ufeff<html><head><meta http-equiv="Content-Type" content="text/html; charset=utf-8" /></head><body>' + r.innerHTML +
+        '</body></html>';
     var a = document.createElement('a');
     a.href = URL.createObjectURL(new Blob([html], { type: 'application/vnd.ms-excel' }));
     a.download = (document.title || '导出') + '.xls';
