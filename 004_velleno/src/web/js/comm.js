@@ -474,6 +474,11 @@ function delLayout(td) { return confirm('确定要删除该版式吗？') ? oper
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
 
+/** The apps' lists of wxadmin.aspx and feishu.aspx (OperaApp, "operation_key", through the page's opera); their default
+    radio is setDefault(key). */
+function editApp(key) { return opera('edit_' + key); }
+function delApp(key) { return confirm('确定要删除该应用吗？') ? opera('delete_' + key) : false; }
+
 /** After the layouts' box is drawn: its rows are dragged into an order (jQuery UI's sortable: the pages load
     js/jquery-ui.js), posted as "Sort_<ids>" (sidebar.aspx's and chart.aspx's command is "sort", their layoutSort) with the
     ids of the made layouts, the rows that can be renamed (the system's layouts keep their places). */

@@ -6,11 +6,4 @@ function opera(arg) {
     return false;
 }
 
-function editApp(key) { return opera('edit_' + key); }
-
-/* default: comm.js's setDefault(key), posting "default_<key>" through opera */
-
-function delApp(key) {
-    if (confirm('确定要删除该应用吗？')) opera('delete_' + key);
-    return false;
-}
+/* the apps' rows: comm.js's editApp, setDefault and delApp, posting through opera */

@@ -7,16 +7,7 @@ function opera(arg) {
     return false;
 }
 
-function operaApp(op, key) { return opera(op + '_' + key); }
-
-function editApp(key) { return operaApp('edit', key); }
-
-/* default: comm.js's setDefault(key), posting "default_<key>" through opera */
-
-function delApp(key) {
-    if (confirm('确定要删除该应用吗？')) operaApp('delete', key);
-    return false;
-}
+/* the apps' rows: comm.js's editApp, setDefault and delApp, posting through opera */
 
 /** 添加 beside 全匹配 or 半匹配 opens the reply box empty, its title naming the match that the save (OperaReplies) takes. */
 function addReply(mode) {
