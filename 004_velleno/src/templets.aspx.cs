@@ -251,6 +251,19 @@ namespace velleno
             };
         }
 
+        [System.Web.Services.WebMethod]
+        public static string AddFolder(string name, int _folderid)
+        {
+            try
+            {
+                return "D" + Templets.addFolder(name, _folderid).ToString();
+            }
+            catch (Exception ex)
+            {
+                return "新建文件夹失败：" + ex.Message;
+            }
+        }
+
         protected void ShowDataManage(object sender, EventArgs e)
         {
             int tid = Convert.ToInt32(curTempletId.Value);

@@ -155,5 +155,15 @@ namespace WebPlatform.Tests
             }
             finally { System.Web.HttpContext.Current = null; }
         }
+
+        [Fact]
+        public void TheDesignCentreMakesFolders()
+        {
+            // 新建文件夹 asks the page method AddFolder, which answers the new folder's span id; the name is taken after.
+            Util.SetPrincipal("admin");
+            string name = "文件夹 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Assert.Matches(@"^D\d+$", templets.AddFolder(name, 0));
+            Assert.Contains("重名", templets.AddFolder(name, 0));
+        }
     }
 }

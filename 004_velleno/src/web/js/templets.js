@@ -104,6 +104,12 @@ function setReadCond() {
     $('#power_cbReadCond').prop('disabled', $f('power_ddlReadPower').value == '-1');
 }
 
+/** 浏览条件 and 编辑条件, when checked: the role's condition is set in the search page (kept in the session as ReadCond or
+    EditCond, which savePowers reads). */
+$(document).on('click', '#power_cbReadCond, #power_cbEditCond', function () {
+    if (this.checked) ShowFilter(curTid(), this.id == 'power_cbReadCond' ? 'ReadCond' : 'EditCond');
+});
+
 // importXls (数据管理 → 从Excel导入)
 /** The built page has no import method of its own: the chosen form's records entry page (edit.aspx) imports a sheet
     (its file box xlsToUpload reads the rows into the grid, where they are checked and saved). */
@@ -126,6 +132,29 @@ function addTemplet() {
         else alert(ret);
     });
     return false;
+}
+
+/** 新建文件夹: a folder in the current folder (asks its name, page method AddFolder, which answers "D<id>" or the reason);
+    the page is drawn again with it. */
+function addFolder() {
+    var name = prompt('新文件夹的名称：', '');
+    if (!name) return false;
+    PageMethods.AddFolder(name, folderid, function (ret) {
+        if (ret && ret.charAt(0) == 'D') location.reload();
+        else alert(ret);
+    });
+    return false;
+}
+
+/** 权限列表: every role's rights on the chosen form (btnOpera, ExeOpera's "ListPower_<tid>"). */
+function listPower() {
+    __doPostBack($f('btnOpera').name, 'ListPower_' + curTid());
+    return false;
+}
+
+/** A role's 条件 in the rights list (权限列表): its read or edit condition, kept in the session under key, shown read-only. */
+function viewFilter(tid, key) {
+    return ShowFilter(tid, key, true);
 }
 
 /** Keeps the chosen form as the paste source ("copy|tid" or "cut|tid") in the session. */
