@@ -4,6 +4,7 @@
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml" id="guide">
 <head runat="server"><title>向导</title>
+    <script src="js/comm.js" type="text/javascript"></script>
 </head>
 <body style="margin:1.5em 2.5em 2em">
     <form id="form1" runat="server">

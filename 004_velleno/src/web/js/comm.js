@@ -319,6 +319,30 @@ function doCleanComplete(msg) {
     ShowMsgPop(msg);
 }
 
+/** The server's message (summary.aspx, guide.aspx) in the message box. */
+function showMsgPop(html) {
+    ShowMsgPop(html);
+}
+
+/** 仅查看 (dir.aspx, thumb.aspx): a folder that holds several forms' records shows one form's only (the page's ShowOnly,
+    through its link types, with the form's id). */
+function showOnly(tid) {
+    __doPostBack('types', tid);
+    return false;
+}
+
+/** A double click on a user (unit: a unit) name box (ui.SetSpecialText): the user or unit is chosen in selectUser.aspx,
+    which adds the name to the box. */
+function showUserTree(id, unit) {
+    window.open('selectUser.aspx?tb=' + enc(id) + (unit ? '&type=Unit' : ''), '_blank', 'width=420,height=520,resizable=yes,scrollbars=yes');
+    return false;
+}
+
+/** A click on a photo shown small in a list: the photo in its own window. */
+function showOriPhoto(img) {
+    return toPopup(img.src);
+}
+
 /** Puts the text of the rich-text editors (CKEditor, when loaded) into their fields before a postback. */
 function UpdateEditorElement(id) {
     if (!window.CKEDITOR) return;

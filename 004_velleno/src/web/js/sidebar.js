@@ -129,6 +129,11 @@ window.addEventListener('load', function () {
 function reloadTree(dirid) {
     __doPostBack($f('btnExe').name, 'reloadDirs|' + dirid);
 }
+/** Forms, favourites or shortcuts changed in the main frame (guide.aspx's import, dataHome.aspx): the start block's lists
+    are drawn again (btnExe, "reloadStarts"). */
+function reloadTabs(name) {
+    __doPostBack($f('btnExe').name, 'reloadStarts|' + name);
+}
 /* Called when search blocks are shown: its work is the date picker (js/datepicker, My97 WdatePicker, which no registry
    serves) on their date boxes, which take the date as typed. */
 function LoadDatePicker() { }

@@ -39,10 +39,6 @@ function reloadPage() {
     __doPostBack('btnOpera', '');
 }
 
-function showMsgPop(html) {
-    ShowMsgPop(html);
-}
-
 /** 版式: the layouts' list goes with 图文 (0), the editor with HTML (2). */
 function setHtmlArea() {
     var mode = $('#fmt_rblMode input:checked').val();
