@@ -412,9 +412,11 @@ namespace velleno
 
             if (!packageReleased)
             {
+                // the address is read here: the thread runs after the request, when the page's controls are gone
+                string url = this.urlPackage.HRef;
                 new Thread(new ThreadStart(delegate
                 {
-                    ui.DownloadFile(this.urlPackage.HRef, package, status);
+                    ui.DownloadFile(url, package, status);
                 })).Start();
             }
             

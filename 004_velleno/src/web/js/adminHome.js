@@ -28,6 +28,33 @@ function reTry() {
     return false;
 }
 
+/** After 升级 (toGetPackage, which starts downloading the update package): its status, shown on the button, asked for each
+    second (ajax.aspx?action=getDownloadStatus: -2 none, -1 failed, 0 not begun, 1 done, else the percentage); once
+    downloaded, the page method doUpgrade installs it and leaves its end in Temp/upgrading.txt (0 refused, 1 done and the
+    system restarts, 9 done, else the reason it failed). */
+function getUpgradeStatus() {
+    var btn = $('[id$=btnUpgrade]')[0];
+    function show(text) { if (btn) { btn.disabled = true; btn.value = text; } }
+    function upgraded(st) {
+        if (st == '1') { show('升级完成，系统正在重启 …'); whenRestarted(function () { location.reload(); }); }
+        else if (st == '9') show('升级完成');
+        else if (st == '0') show('没有权限升级');
+        else show(st);
+    }
+    function readUpgrade() { getText('Temp/upgrading.txt?t=' + new Date().getTime(), upgraded); }
+    getText('ajax.aspx?action=getDownloadStatus&t=' + new Date().getTime(), function (st) {
+        if (st == '-1' || st == '-2') show('下载更新包失败');
+        else if (st == '1') {
+            show('正在升级 …');
+            PageMethods.doUpgrade('', readUpgrade, readUpgrade);
+        }
+        else {
+            show('正在下载更新包 ' + (st == '0' ? '' : st) + ' …');
+            setTimeout(getUpgradeStatus, 1000);
+        }
+    });
+}
+
 $(function () {
     if (window.defTab && window.actSelectTab) actSelectTab('tabs', defTab);
     PageMethods.getStatis(gotStats);
