@@ -9,7 +9,9 @@
     <title>系统设置</title>
     <meta http-equiv="Content-Type" content="text/html; charset=gb2312" />
     <meta http-equiv="X-UA-Compatible" content="IE=EmulateIE7" />
+    <script type="text/javascript" src="js/comm.js"></script>
     <script type="text/javascript" src="ckeditor/ckeditor.js"></script>
+    <script type="text/javascript" src="js/admin.js"></script>
 </head>
 <body>
     <form id="form1" runat="server">

@@ -5,6 +5,8 @@
 <head runat="server">
     <title>帮助</title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <%-- 全屏: the help opened again in a window of its own (fullWindow=true), which takes the whole screen --%>
+    <script type="text/javascript">function MaximizeWindow() { window.moveTo(0, 0); window.resizeTo(screen.availWidth, screen.availHeight); }</script>
     <style type="text/css" id="css" runat="server"></style>
 </head>
 <body>

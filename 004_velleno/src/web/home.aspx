@@ -5,6 +5,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml" id="home">
 <head runat="server">
     <title>首页</title>
+    <script src="js/comm.js" type="text/javascript"></script>
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
 </head>
 <body>

@@ -105,6 +105,13 @@ function filterSetted(sessionName) {
     else history.back();
 }
 
+/** 另存 of a filter being edited (mode=editFilter): the filter is saved as a new one under the name typed (the box's
+    OK, SaveFilter, with the argument "_"). */
+function saveAs() {
+    __doPostBack($f('filterAttr_btnOK').name, '_');
+    return false;
+}
+
 function CancelFilter() {
     if (window.opener) window.close();
     else history.back();

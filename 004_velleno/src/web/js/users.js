@@ -183,3 +183,11 @@ function updateUser(html) {
 
 document.addEventListener('click', hideMenus);
 window.addEventListener('load', hideMenus);
+
+/** 解除绑定 of the user's WeChat or Feishu account (page methods UnbindWx, UnbindFs). */
+function unbindWx(name) { return unbind(PageMethods.UnbindWx, name); }
+function unbindFs(name) { return unbind(PageMethods.UnbindFs, name); }
+function unbind(method, name) {
+    if (confirm('确定要解除绑定吗？')) method(name, function (err) { if (err) alert(err); else location.reload(); });
+    return false;
+}
