@@ -1,5 +1,6 @@
 using System;
 using System.Web.UI.HtmlControls;
+using System.Web.UI.WebControls;
 using velleno.Model;
 
 namespace velleno
@@ -16,6 +17,13 @@ namespace velleno
             cell.Attributes["fid"] = f.ID.ToString();
             cell.Attributes["dt"] = ((int)f.DataType).ToString();
             if (readOnly) cell.Attributes["disabled"] = "disabled";
+            else if (f.AutoComplete.HasValue)
+            {
+                // the cell's text box is made in the browser: the auto-complete's attributes (advac's double-click) go on the cell
+                var tb = new TextBox();
+                SetAutoComplete(tb, f, f.AutoComplete.Value, cell);
+                foreach (string key in tb.Attributes.Keys) cell.Attributes[key] = tb.Attributes[key];
+            }
             if (!Util.IsNullOrEmpty(value))
             {
                 cell.Attributes["val"] = value is DateTime ? ((DateTime)value).ToString(Time.getFormat(f.DateTimeType)) : Util.AsText(value);

@@ -410,6 +410,8 @@ namespace velleno
         ddl.DataBind();
         if (ddl.Items.Count == 0) ddl.Items.Add(new ListItem("- 无 -", ""));
       }
+      FillSearchLayouts(null, null); // the search and tree boxes' second lists: the entries of the form they show
+      FillTreeFilter(null, null);
     }
 
 

@@ -32,7 +32,7 @@
         <a accesskey="D" href="#" onclick="return delConfirm()" id="delDir" runat="server" onserverclick="DelDir">删除 　　　Alt+D</a>
         <a accesskey="N" href="#" onclick="return renameDir()" id="renameDir" runat="server">重命名　　 Alt+N</a>
         <a accesskey="F" href="#" onclick="return Search()">搜索　　　 Alt+F</a>
-        <a href="#" id="shortcut" runat="server" onclick="reloadSidebar()" onserverclick="AddShortcut">添加快捷方式</a>
+        <a href="#" id="shortcut" runat="server" onclick="shortcutAdded()" onserverclick="AddShortcut">添加快捷方式</a>
         <div id="sep"></div>
         <a accesskey="P" href="#" id="dirPower" runat="server" onserverclick="ShowPower">权限 　　　Alt+P</a>
         <a accesskey="R" href="#" id="dirAttr" runat="server" onserverclick="ShowAttributes">属性 　　　Alt+R</a>

@@ -368,9 +368,15 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
-/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径). */
+/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径), or is being saved (dir.aspx's and
+    templets.aspx's 添加快捷方式 call it as they post): the side bar, whose start block lists the shortcuts, is loaded again
+    once the save is done. */
 function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
+    try {
+        var side = getTop().frames['leftFrame'];
+        if (side) side.setTimeout(function () { side.location.reload(); }, 1500);
+    } catch (e) { }
 }
 
 /** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:
@@ -458,6 +464,7 @@ function filterChanged(ddl) {
    without the element (the clicked one is taken), wxadmin.aspx's apps give their id ---- */
 
 function b64(s) { return btoa(unescape(encodeURIComponent(s))); }
+function unb64(s) { return decodeURIComponent(escape(atob(s))); }
 
 function layoutId(el) {
     if (typeof el == 'string') return el;
@@ -473,6 +480,15 @@ function rename(a) {
 function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
+
+/** 编辑 of a layout (detailLayout.aspx, editLayout.aspx): the page's list ddlLayouts takes it, and its change posts. */
+function edit(td) {
+    var ddl = $f('ddlLayouts'), name = unb64(layoutId(td));
+    HideDialog('manage_popup');
+    for (var i = 0; i < ddl.options.length; i++)
+        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
+    return false;
+}
 
 /** The apps' lists of wxadmin.aspx and feishu.aspx (OperaApp, "operation_key", through the page's opera); their default
     radio is setDefault(key). */

@@ -64,14 +64,6 @@ function post(id, arg) {
 
 function opera(arg) { return post('btnManage', arg); }
 
-function edit(td) {
-    var ddl = $f('ddlLayouts'), name = decodeURIComponent(escape(atob(layoutId(td))));
-    HideDialog('manage_popup');
-    for (var i = 0; i < ddl.options.length; i++)
-        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
-    return false;
-}
-
 function toTableLayout() {
     HideDialog('manage_popup');
     $f('zone0').scrollIntoView();

@@ -129,15 +129,6 @@ function Search(all) {
     return false;
 }
 
-/** 添加快捷方式 (before the page posts it to AddShortcut): once it is saved, the side bar, whose start block lists the
-    shortcuts, is loaded again. */
-function reloadSidebar() {
-    try {
-        var side = getTop().frames['leftFrame'];
-        if (side) side.setTimeout(function () { side.location.reload(); }, 1500);
-    } catch (e) { }
-}
-
 function sortFiles() { return true; }
 
 /** After the folders are sorted by name or time ("Name|Ascending" ...): the order is kept for this folder (ajax.aspx's

@@ -97,14 +97,3 @@ function opera(arg) {
     return false;
 }
 
-function edit(td) {
-    var ddl = $f('ddlLayouts'), name = unb64(layoutId(td));
-    HideDialog('manage_popup');
-    for (var i = 0; i < ddl.options.length; i++)
-        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
-    return false;
-}
-
-function unb64(s) {
-    try { return decodeURIComponent(escape(atob(s))); } catch (e) { return s; }
-}

@@ -339,7 +339,29 @@ function beforeLeave() {
 
 /* ---- choosing records of another form (pop "ff"), import, scanning ---- */
 
-function getRecords() { return ShowPop('ff_popup') || ShowPop('ff'); }
+function getRecords() { acCell = null; return ShowPop('ff_popup') || ShowPop('ff'); }
+
+/** 更多记录… (more records asked for than the grid loads): the form's records, in this window. */
+function toOpen(href) {
+    location.href = href;
+    return false;
+}
+
+/* A double-click on a cell with an input hint (rows.SetAutoComplete: "fid_source field_dbtype"): btnAdvac posts it to
+   ShowAdvAc, which shows the pop "ff" with the source form's records (filtered by the values of the row's needfids, sent
+   in condvals); the pop's OK puts the picked record's first column into the cell. */
+var acCell = null;
+function advac(tb, ti) {
+    endEdit();
+    acCell = tb.tagName == 'TD' ? tb : tb.parentNode;
+    var tr = acCell.parentNode, vals = {}, need = (acCell.getAttribute('needfids') || '').split(',');
+    for (var i = 0; i < need.length; i++) {
+        var td = need[i] ? tr.querySelector('td[fid="' + need[i] + '"]') : null;
+        if (td && td.getAttribute('val')) vals[need[i]] = td.getAttribute('val');
+    }
+    $f('condvals').value = JSON.stringify(vals);
+    __doPostBack($f('btnAdvac').name, ti);
+}
 
 /** A click on a source record in the pop (the server's rows tr[rid] of #ff_values) picks it or lets it go. */
 document.addEventListener('click', function (e) {
@@ -353,6 +375,12 @@ document.addEventListener('click', function (e) {
 /** The pop's OK: the picked source records become new rows (btnLoad -> LoadOrImport, "ttid:rids:colfids"). */
 function selectValues() {
     var trs = document.querySelectorAll('table.values tr[picked="1"]'), rids = [];
+    if (acCell && trs.length) {
+        var td = trs[0].cells[0];
+        setCell(acCell, td.getAttribute('value') || td.textContent);
+        acCell = null;
+        return HideDialog('ff_popup');
+    }
     for (var i = 0; i < trs.length; i++) rids.push(trs[i].getAttribute('rid'));
     if (!rids.length) { alert('请先选择数据！'); return false; }
     var ths = tbodyEl().querySelectorAll('th[fid]'), fids = [];

@@ -48,6 +48,13 @@ function doSearch(blockid, btn) {
     return false;
 }
 
+/** Enter in a search block's box searches, as its 搜索 link does. */
+$(document).on('keydown', 'ul.conds input[type=text]', function (e) {
+    if (e.keyCode != 13) return true;
+    doSearch($(this).closest('ul.conds').attr('rel'));
+    return false;
+});
+
 /** Whether every condition of the block (a jQuery set) that takes input has its value. */
 function CondFull(conds) {
     var els = $(conds).find('li').find('input[type=text]:first,select:first');
@@ -101,7 +108,7 @@ function InitForLayout(layout) {
 
 /** A layout was saved under a new name (base64). */
 function savedAs(name64) {
-    ShowMsgPop('已另存为版式“' + decodeURIComponent(escape(atob(name64))) + '”。');
+    ShowMsgPop('已另存为版式“' + unb64(name64) + '”。');
 }
 
 /** A block was added (or edited): the page is asked for anew (a GET: reloading the answer to the box's OK would post it again). */
@@ -145,7 +152,7 @@ function opera(arg) {
 
 /** Opens the layout in the layout mode (sidebar.aspx?layout=<name>). */
 function edit(td) {
-    location = 'sidebar.aspx?layout=' + encodeURIComponent(decodeURIComponent(escape(atob(layoutId(td)))));
+    location = 'sidebar.aspx?layout=' + encodeURIComponent(unb64(layoutId(td)));
     return false;
 }
 

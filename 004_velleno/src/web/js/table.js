@@ -227,7 +227,8 @@ function doPrint() {
 
 /* 保存 / 保存为… of the layouts' menu (OperaLayout: "saveCurLayout_}<columns>" or "saveAsLayout_<name>}<columns>",
    Hr in the command for the form's newStyle, a leading "_" keeps 显示全部内容). The columns' positions and widths are
-   changed only by dragging them (no library here), so none are sent: the layout keeps the fields' own order. */
+   changed only by dragging them, which this page does not offer (its jQuery UI serves the layouts' box), so none are sent:
+   the layout keeps the fields' own order. */
 function layoutCommand(cmd, name) {
     var hr = $('#form1').hasClass('newStyle') ? 'Hr' : '';
     return opera(($f('cbell').checked ? '_' : '') + cmd.replace('Layout', hr + 'Layout') + '_' + name + '}');
