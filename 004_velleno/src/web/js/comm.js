@@ -370,12 +370,12 @@ function ajaxUpload(input, a, b, c) {
 
 /** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径), or is being saved (dir.aspx's and
     templets.aspx's 添加快捷方式 call it as they post): the side bar, whose start block lists the shortcuts, is loaded again
-    once the save is done. */
+    once the save is done (the timer's script is the side bar's own: a page that posts back whole goes before it runs). */
 function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
     try {
         var side = getTop().frames['leftFrame'];
-        if (side) side.setTimeout(function () { side.location.reload(); }, 1500);
+        if (side) side.setTimeout('location.reload();', 1500);
     } catch (e) { }
 }
 
