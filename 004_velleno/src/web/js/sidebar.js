@@ -55,6 +55,12 @@ $(document).on('keydown', 'ul.conds input[type=text]', function (e) {
     return false;
 });
 
+/** After a date is picked in a search block's box, the block's next box. */
+function focusNext() {
+    var tbs = $(this).closest('ul.conds').find('input[type=text]'), i = tbs.index(this);
+    if (i >= 0 && i < tbs.length - 1) tbs[i + 1].focus();
+}
+
 /** Whether every condition of the block (a jQuery set) that takes input has its value. */
 function CondFull(conds) {
     var els = $(conds).find('li').find('input[type=text]:first,select:first');
