@@ -231,6 +231,25 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void I12_ThreeItemsToIssueAreSavedOneAfterTheOtherAndListedByName()
+        {
+            getSettings.isAdmin = true;
+            getSettings.UserPermission(23);
+            using (frmSettings frm = new frmSettings())
+            {
+                frm.Show();
+                ((TabControl)Field(frm, "t")).SelectedIndex = 4;
+                foreach (string item in new[] { "Pen", "Book", "Cap" })
+                {
+                    Set(frm, "txtDiscription", item);
+                    Call(frm, "btnSaveMaterial_Click", frm, EventArgs.Empty);
+                }
+                DataGridView grid = (DataGridView)Field(frm, "grdMaterials");
+                Assert.Equal(new[] { "Book", "Cap", "Pen" }, grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[1].Value.ToString()));
+            }
+        }
+
+        [Fact]
         public void I12_TwoExpensesAreSavedOneAfterTheOther()
         {
             getSettings.isAdmin = true;

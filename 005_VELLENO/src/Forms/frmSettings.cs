@@ -711,6 +711,7 @@ namespace VELLENO.Forms
         {
             DataSet ds = new DataSet();
             ds = GetData.GetDataAsOut("IssueMaterial");
+            grdMaterials.DataSource = null;
             grdMaterials.DataSource = ds;
             grdMaterials.DataMember = ds.Tables[0].ToString();
             grdMaterials.Sort(grdMaterials.Columns[1], System.ComponentModel.ListSortDirection.Ascending);
