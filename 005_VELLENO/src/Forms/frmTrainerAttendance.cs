@@ -825,6 +825,7 @@ namespace VELLENO.Forms
             if (r < 0)
                 return;
             selectedRow = r;
+            gdvTrainerAttendance.CurrentCell = gdvTrainerAttendance.Rows[r].Cells[0]; // Mono scrolls Present out of view on a click in the last column
             DataSet ds = new DataSet();
             int tid = Convert.ToInt32(gdvTrainerAttendance.Rows[selectedRow].Cells[1].Value);
             ds = GetData.getInfo("Select * from TrainerAttendanceDuration where AttendanceDate=#" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(dtTrainerAttendance.Value.Date) + "# and TrainerID=" + tid, "TrainerAttendanceDuration");
