@@ -1,13 +1,10 @@
 using System;
-using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
-using System.Security.Principal;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading;
-using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using Newtonsoft.Json;
@@ -29,16 +26,10 @@ namespace WebPlatform.Tests
         /// <summary>A question typed into aichat.aspx and sent; what the page answers (its start-up script).</summary>
         static string Ask(string appId, string question)
         {
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/aichat.aspx", ""), new HttpResponse(TextWriter.Null));
-            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            Site.Set(ctx.Request, "form", Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true));
-            Site.Set(ctx.Request, "checked_form", true);
-            HttpContext.Current = ctx;
-            try
+            var page = new aichat();
+            var answer = new StringBuilder();
+            Site.Request(page, "aichat.aspx", () =>
             {
-                var page = new aichat();
-                Site.Set(page, "_context", ctx);
-                Site.Set(page, "_request", ctx.Request);
                 var ais = new DropDownList();
                 ais.Items.Add(appId);
                 Site.Set(page, "ddlAis", ais);
@@ -50,13 +41,11 @@ namespace WebPlatform.Tests
                 Site.Set(page, "tbInput", new System.Web.UI.HtmlControls.HtmlTextArea { Value = question });
                 typeof(aichat).GetMethod("btnSend_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
                 // the scripts registered for the browser (Mono's ClientScriptManager keeps them in a list)
-                var answer = new StringBuilder();
                 for (object entry = typeof(ClientScriptManager).GetField("startupScriptBlocks", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page.ClientScript);
                      entry != null; entry = entry.GetType().GetField("Next").GetValue(entry))
                     answer.Append(entry.GetType().GetField("Script").GetValue(entry));
-                return Regex.Unescape(answer.ToString());
-            }
-            finally { HttpContext.Current = null; }
+            });
+            return Regex.Unescape(answer.ToString());
         }
 
         [Fact]

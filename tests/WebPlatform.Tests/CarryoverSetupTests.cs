@@ -1,9 +1,6 @@
 using System;
 using System.Data;
-using System.IO;
 using System.Reflection;
-using System.Security.Principal;
-using System.Web;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
@@ -33,18 +30,7 @@ namespace WebPlatform.Tests
         /// <summary>The carry-over box as the user leaves it, and its OK clicked.</summary>
         static void SaveBox(int source, int target, string buttonText, bool auto, string posted)
         {
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(TextWriter.Null));
-            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            // the posted form: the mapping rows in __EVENTARGUMENT
-            object form = Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
-            ((System.Collections.Specialized.NameValueCollection)form).Add("__EVENTARGUMENT", posted);
-            Site.Set(ctx.Request, "form", form);
-            Site.Set(ctx.Request, "checked_form", true);
-            HttpContext.Current = ctx;
-
             var page = new templets();
-            Site.Set(page, "_context", ctx);
-            Site.Set(page, "_request", ctx.Request);
             Site.Set(page, "curTempletId", new HiddenField { Value = source.ToString() });
             Site.Set(page, "tsStat", List(target.ToString(), target.ToString()));
             Site.Set(page, "tsList", List(target.ToString(), target.ToString()));
@@ -68,11 +54,8 @@ namespace WebPlatform.Tests
             Site.Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
             Site.Set(co, "upPop", Site.Panel());
             Site.Set(page, "co", co);
-            try
-            {
-                typeof(templets).GetMethod("SaveCarryover", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            // the posted form: the mapping rows in __EVENTARGUMENT
+            Site.Request(page, "templets.aspx", () => typeof(templets).GetMethod("SaveCarryover", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty }), "__EVENTARGUMENT", posted);
         }
 
         [Fact]

@@ -1,8 +1,6 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Security.Principal;
-using System.Web;
 using Newtonsoft.Json.Linq;
 using velleno;
 using velleno.Model;
@@ -42,12 +40,9 @@ namespace WebPlatform.Tests
 
         static T InRequest<T>(string page, Func<T> call)
         {
-            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/" + page, ""), new HttpResponse(TextWriter.Null))
-            {
-                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
-            };
-            try { return call(); }
-            finally { HttpContext.Current = null; }
+            T result = default(T);
+            Site.Request(null, page, () => result = call());
+            return result;
         }
 
         // chart.aspx's Build sends this as chartData, which js/chart.js draws: the records grouped by the X field.
@@ -73,26 +68,16 @@ namespace WebPlatform.Tests
             foreach (string n in new[] { "图A", "图B", "图C" })
                 t.ViewSetting.ChartSetting.Charts.Add(new Chart { Name = n });
             Templets.Update(t);
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/chart.aspx", ""), new HttpResponse(TextWriter.Null));
-            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            var form = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
-            form.Add("__EVENTARGUMENT", "sort_" + string.Join(",", new[] { "图C", "图A", "图B" }.Select(Util.EncodeBase64)));
-            Site.Set(ctx.Request, "form", form);
-            Site.Set(ctx.Request, "checked_form", true);
-            HttpContext.Current = ctx;
             var page = new chart();
-            Site.Set(page, "_context", ctx);
-            Site.Set(page, "_request", ctx.Request);
-            Site.Controls(page);
-            Site.Set(page, "isPostBack", true);
-            Site.Set(page, "t", t);
-            Site.Set(page, "view", t.ViewSetting.ChartSetting);
-            Site.Set(page, "tid", t.ID);
-            try
+            Site.Request(page, "chart.aspx", () =>
             {
+                Site.Controls(page);
+                Site.Set(page, "isPostBack", true);
+                Site.Set(page, "t", t);
+                Site.Set(page, "view", t.ViewSetting.ChartSetting);
+                Site.Set(page, "tid", t.ID);
                 typeof(chart).GetMethod("ManageCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            }, "__EVENTARGUMENT", "sort_" + string.Join(",", new[] { "图C", "图A", "图B" }.Select(Util.EncodeBase64)));
             var phCharts = (System.Web.UI.Control)typeof(chart).GetField("phCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
             string rows = string.Concat(phCharts.Controls.OfType<System.Web.UI.LiteralControl>().Select(l => l.Text));
             Assert.True(rows.IndexOf(">图C<") >= 0 && rows.IndexOf(">图C<") < rows.IndexOf(">图A<") && rows.IndexOf(">图A<") < rows.IndexOf(">图B<"), rows);

@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.IO;
+using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -125,8 +127,11 @@ namespace WebPlatform.Tests
             var page = new templet();
             Site.Controls(page);
             ui.BindDataTypeList((System.Web.UI.WebControls.DropDownList)Control(page, "dataType"));
+            // the kinds as templet.aspx's markup lists them
             var kinds = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType");
-            foreach (string kind in Enum.GetNames(typeof(SpecialText))) kinds.Items.Add(kind);
+            string markup = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templet.aspx"));
+            foreach (Match m in Regex.Matches(Regex.Match(markup, "ID=\"ddlSubType\".*?</asp:DropDownList>").Value, "<asp:ListItem Value=\"(.*?)\">(.*?)</asp:ListItem>"))
+                kinds.Items.Add(new System.Web.UI.WebControls.ListItem(m.Groups[2].Value, m.Groups[1].Value));
             typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
             Assert.Equal("UserName", kinds.SelectedValue);
         }
@@ -136,24 +141,16 @@ namespace WebPlatform.Tests
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
             Util.SetPrincipal("admin");
-            var ctx = new System.Web.HttpContext(new System.Web.HttpRequest("", "http://127.0.0.1/templets.aspx", "mode=DataAdmin"), new System.Web.HttpResponse(System.IO.TextWriter.Null));
-            ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
-            var profile = new ProfileCommon();
-            profile.Initialize("admin", true);
-            Site.Set(ctx, "profile", profile);
-            System.Web.SessionState.SessionStateUtility.AddHttpSessionStateToContext(ctx, new System.Web.SessionState.HttpSessionStateContainer("s", new System.Web.SessionState.SessionStateItemCollection(), new System.Web.HttpStaticObjectsCollection(), 20, true, System.Web.HttpCookieMode.UseCookies, System.Web.SessionState.SessionStateMode.InProc, false));
-            System.Web.HttpContext.Current = ctx;
-            try
+            var page = new templets();
+            Site.Controls(page);
+            Site.Request(page, "templets.aspx?mode=DataAdmin", () =>
             {
-                var page = new templets();
-                Site.Controls(page);
-                Site.Set(page, "_context", ctx);
-                Site.Set(page, "_request", ctx.Request);
-                Site.Set(page, "_response", ctx.Response);
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                Site.Set(System.Web.HttpContext.Current, "profile", profile);
                 typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-                Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
-            }
-            finally { System.Web.HttpContext.Current = null; }
+            });
+            Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
         }
     }
 }

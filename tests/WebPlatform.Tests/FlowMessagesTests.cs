@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.Data;
 using System.Threading;
-using System.Web;
-using System.Web.SessionState;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -153,21 +151,14 @@ namespace WebPlatform.Tests
             As("fm_carl");
             // 发起: edit.aspx?mode=flow saves the draft, then opens its record (edit.aspx?rid=..&mode=flow) to be filled.
             int rid = Data.saveObjItem(new ObjItem(tid, 0, 0, 0, "fm_carl", "fm_carl", DateTime.Now, 0), flow, new FormFlowAttrs { Subject = "" }, DateTime.Now, null, null);
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + tid + "&rid=" + rid + "&mode=flow"), new HttpResponse(new System.IO.StringWriter()));
-            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
-            HttpContext.Current = ctx;
             var page = new edit();
-            try
+            var ctx = Site.Request(page, "edit.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow", () =>
             {
                 As("fm_carl");
-                Site.Set(page, "_context", ctx);
-                Site.Set(page, "_request", ctx.Request);
-                Site.Set(page, "_response", ctx.Response);
                 Site.Controls(page);
                 page.Load += (EventHandler)Delegate.CreateDelegate(typeof(EventHandler), page, "Page_Load"); // AutoEventWireup
                 typeof(edit).GetMethod("OnLoad", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            });
             // no prompt page: the form edits the draft's record
             Assert.Null(ctx.Response.RedirectLocation);
             var state = (System.Web.UI.StateBag)typeof(System.Web.UI.Control).GetProperty("ViewState", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);

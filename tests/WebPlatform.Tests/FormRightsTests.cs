@@ -2,9 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
-using System.Web;
 using System.Web.Security;
-using System.Web.SessionState;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using velleno;
@@ -106,15 +104,10 @@ namespace WebPlatform.Tests
             Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric }, t.ID, false);
 
             // 权限 in the design centre (ShowPower) on that form, for the role chosen in the box.
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(System.IO.TextWriter.Null));
-            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
-            HttpContext.Current = ctx;
             var fields = new CheckBoxList();
-            try
+            var page = new templets();
+            Site.Request(page, "templets.aspx", () =>
             {
-                var page = new templets();
-                Site.Set(page, "_context", ctx);
-                Site.Set(page, "_request", ctx.Request);
                 Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
                 Site.Set(page, "cblFields", fields);
                 var roles = new DropDownList();
@@ -129,8 +122,7 @@ namespace WebPlatform.Tests
                 Site.Set(box, "upPop", Site.Panel());
                 Site.Set(page, "power", box);
                 typeof(templets).GetMethod("ShowPower", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            });
             // 部分字段: the text field can be given alone.
             Assert.Contains("备注", fields.Items.Cast<ListItem>().Select(i => i.Text));
         }

@@ -1,9 +1,5 @@
 using System;
-using System.IO;
 using System.Reflection;
-using System.Security.Principal;
-using System.Web;
-using System.Web.SessionState;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using velleno;
@@ -32,11 +28,7 @@ namespace WebPlatform.Tests
             Data.saveObjItem(item, null, null, DateTime.Now);
 
             // the box as the user leaves it: 清零, 数量 = 0, for the role admin; its OK
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/templets.aspx", ""), new HttpResponse(TextWriter.Null));
-            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            HttpContext.Current = ctx;
             var page = new templets();
-            Site.Set(page, "_context", ctx);
             Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
             Site.Set(page, "tbOprName", new TextBox { Text = "清零" });
             for (int i = 1; i <= 5; i++)
@@ -57,37 +49,22 @@ namespace WebPlatform.Tests
             Site.Set(opr, "popup", new HtmlGenericControl("div") { ID = "opr_popup" });
             Site.Set(opr, "upPop", Site.Panel());
             Site.Set(page, "opr", opr);
-            try
-            {
-                typeof(templets).GetMethod("SaveOpr", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(page, new object[] { null, EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            Site.Request(page, "templets.aspx", () => typeof(templets).GetMethod("SaveOpr", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(page, new object[] { null, EventArgs.Empty }));
 
             // table.aspx: the operation's link in the record's row posts "<operation>_<record>" to DoOpera
             t = Templets.getTempletById(t.ID);
-            ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/table.aspx", ""), new HttpResponse(TextWriter.Null));
-            ctx.User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" });
-            var form = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
-            form.Add("__EVENTARGUMENT", t.Operations[0].ID + "_" + item.ID);
-            Site.Set(ctx.Request, "form", form);
-            Site.Set(ctx.Request, "checked_form", true);
-            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
-            HttpContext.Current = ctx;
             var table = new table();
-            Site.Set(table, "_context", ctx);
-            Site.Set(table, "_request", ctx.Request);
-            Site.Controls(table);
-            // as its Page_Load leaves a postback
-            Site.Set(table, "isPostBack", true);
-            Site.Set(table, "t", t);
-            Site.Set(table, "ts", t.ViewSetting.TableSetting);
-            Site.Set(table, "tp", velleno.Power.getTempletPower(t.ID));
-            Site.Set(table, "setting", new getData_setting(GettingDataWay.Templet, t.ID));
-            try
+            Site.Request(table, "table.aspx", () =>
             {
+                Site.Controls(table);
+                // as its Page_Load leaves a postback
+                Site.Set(table, "isPostBack", true);
+                Site.Set(table, "t", t);
+                Site.Set(table, "ts", t.ViewSetting.TableSetting);
+                Site.Set(table, "tp", velleno.Power.getTempletPower(t.ID));
+                Site.Set(table, "setting", new getData_setting(GettingDataWay.Templet, t.ID));
                 typeof(table).GetMethod("DoOpera", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(table, new object[] { null, EventArgs.Empty });
-            }
-            finally { HttpContext.Current = null; }
+            }, "__EVENTARGUMENT", t.Operations[0].ID + "_" + item.ID);
             Assert.Equal(0, Convert.ToInt32(Sys.db.ExecuteScalar(System.Data.CommandType.Text, "select [" + qty.FieldName + "] from [" + t.TableName + "]")));
         }
     }

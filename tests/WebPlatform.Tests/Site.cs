@@ -1,5 +1,7 @@
 using System;
 using System.IO;
+using System.Web;
+using System.Web.SessionState;
 
 // The platform keeps its state in static classes over one database: its tests run one at a time.
 [assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
@@ -59,6 +61,31 @@ namespace WebPlatform.Tests
             System.Reflection.PropertyInfo mode = type.GetProperty("UpdateMode");
             mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
             return panel;
+        }
+
+        /// <summary>A request for a page as the site hands it to the page: the signed-in admin, the posted form (names and
+        /// values in pairs: __EVENTARGUMENT, the page's fields) and a session; HttpContext.Current while run runs, and the
+        /// page's own context, request and response. url: the page and its query ("templets.aspx?mode=DataAdmin").</summary>
+        public static HttpContext Request(System.Web.UI.Page page, string url, Action run, params string[] form)
+        {
+            string[] parts = url.Split('?');
+            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/" + parts[0], parts.Length > 1 ? parts[1] : ""), new HttpResponse(TextWriter.Null));
+            ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
+            var posted = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
+            for (int i = 0; i + 1 < form.Length; i += 2) posted.Add(form[i], form[i + 1]);
+            Set(ctx.Request, "form", posted);
+            Set(ctx.Request, "checked_form", true);
+            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            HttpContext.Current = ctx;
+            if (page != null)
+            {
+                Set(page, "_context", ctx);
+                Set(page, "_request", ctx.Request);
+                Set(page, "_response", ctx.Response);
+            }
+            try { run(); }
+            finally { HttpContext.Current = null; }
+            return ctx;
         }
 
         /// <summary>A page's (and its user controls') controls, made and placed as the markup would.</summary>
