@@ -1,9 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.IO;
 using System.Linq;
-using System.Security.Principal;
-using System.Web;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -36,11 +33,7 @@ namespace WebPlatform.Tests
             Field name, amount;
             Templet t = NewForm(out name, out amount);
             // The page's request, signed in as the administrator (full rights on the form).
-            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/rows.aspx", "tid=" + t.ID), new HttpResponse(TextWriter.Null))
-            {
-                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
-            };
-            try
+            Site.Request(null, "rows.aspx?tid=" + t.ID, () =>
             {
                 bool prompted = false;
                 string msg;
@@ -58,8 +51,7 @@ namespace WebPlatform.Tests
                 Assert.Equal(2, saved.Ids.Count);
                 Assert.Equal(250m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
                 Assert.Equal(2, Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Count);
-            }
-            finally { HttpContext.Current = null; }
+            });
         }
 
         [Fact]

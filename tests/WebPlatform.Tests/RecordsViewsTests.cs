@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Net.Http;
-using System.Security.Principal;
 using System.Web;
 using System.Web.Http;
 using System.Web.Http.Routing;
@@ -51,11 +50,7 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + t.ID), new HttpResponse(TextWriter.Null))
-            {
-                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
-            };
-            try
+            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
             {
                 int first = Save(t, name, amount, "甲公司", "12").Ids.Single();
                 // Access refuses the text: the record is not stored as 12 or as "12x".
@@ -75,8 +70,7 @@ namespace WebPlatform.Tests
                 var pager = Data.getContextCompactObjs(found, new ObjIndex(t.ID, third), out cur, out head, out tail);
                 Assert.True(cur >= 0);
                 Assert.Equal(new[] { "丙公司", "甲公司" }.OrderBy(v => v, StringComparer.Ordinal), pager.Select(o => Util.AsText(o.Value)).OrderBy(v => v, StringComparer.Ordinal));
-            }
-            finally { HttpContext.Current = null; }
+            });
         }
 
         [Fact]
@@ -92,16 +86,11 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/edit.aspx", "tid=" + t.ID), new HttpResponse(TextWriter.Null))
-            {
-                User = new GenericPrincipal(new GenericIdentity("admin", "Forms"), new[] { "admin" })
-            };
-            try
+            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
             {
                 Save(t, name, amount, "甲公司", "12");
                 Save(t, name, amount, "乙公司", "30");
-            }
-            finally { HttpContext.Current = null; }
+            });
             Assert.Equal(2, (int)Count(t.ID, null).data);
             var unknown = Count(t.ID, "没有这个");
             Assert.Equal(113, (int)unknown.code);
