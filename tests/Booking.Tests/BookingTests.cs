@@ -21,7 +21,7 @@ namespace Booking.Tests
             $"<Razm><OneRazm><Tip>{Tip}</Tip><District>{rayon}</District><Format>{Format}</Format><Period>{period}</Period>" +
             $"<IDRazm>{id}</IDRazm><Parent>{parent}</Parent>{stend}{deleted}</OneRazm></Razm>";
 
-        // B1: a user's reservation is made, listed, changed, its placements confirmed, its deal marked deleted, and removed.
+        // Reservations: a user's reservation is made, listed, changed, its placements confirmed, its deal marked deleted, and removed.
         [Fact]
         public void Reservations()
         {
@@ -52,7 +52,7 @@ namespace Booking.Tests
             Assert.Empty(Rows("RetrieveRazm", id));
         }
 
-        // B2: the look-ups: the document host's settings, a user's city and roles, a city's districts, types and formats,
+        // The look-ups: the document host's settings, a user's city and roles, a city's districts, types and formats,
         // and the periods still to come (an administrator also sees those begun in the last 30 days).
         [Fact]
         public void LookUps()
@@ -81,7 +81,7 @@ namespace Booking.Tests
             Assert.Contains(begun, forAdmin);
         }
 
-        // B3: placements of a reservation: added, listed with their period and booker, changed, found by the filter,
+        // Placements of a reservation: added, listed with their period and booker, changed, found by the filter,
         // and removed (by an empty stand list, or by naming them as deleted).
         [Fact]
         public void Placements()

@@ -14,7 +14,7 @@ namespace Booking.Tests
         readonly ServedSite site;
         public PictureTests(ServedSite site) => this.site = site;
 
-        // B4: UploadPicture posts the picture to the document host named by GetHost (its stand-in here, keeping the files
+        // Pictures: UploadPicture posts the picture to the document host named by GetHost (its stand-in here, keeping the files
         // in the service's ElmaFilesFolder) and answers the host's reply, the file's name; GetPicture by that name gives
         // the same bytes back. When the host can't be reached the fault comes back to the client.
         [Fact]

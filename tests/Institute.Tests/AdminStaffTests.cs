@@ -13,7 +13,7 @@ namespace Institute.Tests
 {
     /// <summary>
     /// Pay salary, GSM settings, users and permissions, batches, the timetable, documents and the
-    /// upgrade's blank database (I2, I5, I6, I10, I13-I16), through the forms as the user fills them.
+    /// upgrade's blank database (users, courses, timetable and the other settings and reports), through the forms as the user fills them.
     /// </summary>
     public class AdminStaffTests : Institute
     {

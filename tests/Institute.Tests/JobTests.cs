@@ -10,7 +10,7 @@ using Xunit;
 
 namespace Institute.Tests
 {
-    /// <summary>One test a job (I1-I16), through the program's own classes, behind the licence check.</summary>
+    /// <summary>One test a job, through the program's own classes, behind the licence check.</summary>
     public class JobTests : Institute
     {
         int NewStudent(string first, string last, int reg)

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>Typing into the screens under Mono: the editable grids as MonoGrid mends them for LIMS's screens,
-''' a bound box set in code (S2), the new fiscal year (S14).</summary>
+''' a bound box set in code (the office's district), the new fiscal year.</summary>
 Public Class EntryGridTests
     Implements IDisposable
 

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-''' <summary>S8-S13: purchase orders, receipts, issues, Mag Faram, disposals and expired items.</summary>
+''' <summary>Purchase orders, receipts, issues, Mag Faram, disposals and expired items.</summary>
 Public Class EntryTests
     Implements IDisposable
 

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 
-''' <summary>S17: the monthly upload (menu "Upload to Web-based LMIS") sends last month's figures of the LMIS items that
+''' <summary>The monthly upload (menu "Upload to Web-based LMIS") sends last month's figures of the LMIS items that
 ''' hs.sql ships to the central LMIS (lmis.sql), whose item list knows their codes.</summary>
 Public Class LmisUploadTests
     Implements IDisposable

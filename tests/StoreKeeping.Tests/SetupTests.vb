@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 
-''' <summary>S2-S5: office and district, signatories, commodities, health facilities.</summary>
+''' <summary>Office and district, signatories, commodities, health facilities.</summary>
 Public Class SetupTests
     Implements IDisposable
 

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>S1 and S18: the start (LIMS with the menu HS inside it, the backup reminder, the stock check).</summary>
+''' <summary>The start (LIMS with the menu HS inside it, the backup reminder, the stock check).</summary>
 Public Class StartTests
     Implements IDisposable
 

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Shared
 
-''' <summary>S14-S17: closing a fiscal year, the reports, the stock balance and the monthly LMIS figures.</summary>
+''' <summary>Closing a fiscal year, the reports, the stock balance and the monthly LMIS figures.</summary>
 Public Class YearTests
     Implements IDisposable
 

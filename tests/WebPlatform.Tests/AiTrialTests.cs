@@ -16,7 +16,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The AI chat (W22) on its trial: aichat.aspx's send button spends a trial use a question, and refuses once none is
+    /// The AI chat on its trial: aichat.aspx's send button spends a trial use a question, and refuses once none is
     /// left.
     /// </summary>
     public class AiTrialTests

@@ -12,7 +12,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A carry-over (W26) set up in the design centre's carry-over box and run by its timer: the box's OK through the
+    /// A carry-over set up in the design centre's carry-over box and run by its timer: the box's OK through the
     /// page's own SaveCarryover, with the mapping rows posted as the box's script posts them, then the 42-second tick.
     /// </summary>
     public class CarryoverSetupTests

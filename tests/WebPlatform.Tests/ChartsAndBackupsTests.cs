@@ -10,8 +10,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A form's chart and overview (W10) as chart.aspx and thumb.aspx's getOverview.aspx ask them, and the whole
-    /// backup (W17).
+    /// A form's chart and overview as chart.aspx and thumb.aspx's getOverview.aspx ask them, and the whole
+    /// backup.
     /// </summary>
     public class ChartsAndBackupsTests
     {

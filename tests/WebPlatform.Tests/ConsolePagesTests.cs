@@ -11,7 +11,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Signing in and the setup page (W1, W5) through the pages' own server code: where signing in goes on to (the
+    /// Signing in and the setup page through the pages' own server code: where signing in goes on to (the
     /// address that returnTo gets), and the setup page's refusal of an empty server name, whose message its error
     /// handler leaves for the answer to the browser. (The side bar's tree and the admin console's statistics read the
     /// user's profile, whose class the ASP.NET host compiles: they are tried in the browser.)

@@ -13,8 +13,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The data jobs through the business layer, as the pages call it: records and folders (W8), search (W9), reports
-    /// (W10), Excel export and import (W16), and forms designed by the AI from its reply (W22), on the Jet stand-in.
+    /// The data jobs through the business layer, as the pages call it: records and folders, search, reports
+    /// Excel export and import, and forms designed by the AI from its reply, on the Jet stand-in.
     /// </summary>
     public class DataTests
     {

@@ -11,7 +11,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The design centre's work on forms (W6) through the business layer as its pages call it: importing exported
+    /// The design centre's work on forms through the business layer as its pages call it: importing exported
     /// forms, and the data management's batch update.
     /// </summary>
     public class DesignTests

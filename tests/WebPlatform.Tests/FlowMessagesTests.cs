@@ -12,8 +12,8 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// Flows, bulletins and reminders through the business layer as the pages call it: a flow handled by users other than its creator
-    /// (W11: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
-    /// new comment on the page asked for after posting (W14), a reminder on add (W25).
+    /// (the workflow: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
+    /// new comment on the page asked for after posting, a reminder on add.
     /// </summary>
     public class FlowMessagesTests
     {

@@ -14,9 +14,9 @@ using Power = velleno.Power;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A form's filters (W9) and the rights of roles on forms (W7) through the business layer as the design centre's
-    /// pages call it: advSearch's SaveFilter and its list of a filter's records by name (the side bar's filter links,
-    /// W3), the rights box's save (Power.saveTempletPowers with the roles' rights the box keeps) and roles.aspx's
+    /// A form's filters and the rights of roles on forms through the business layer as the design centre's
+    /// pages call it: advSearch's SaveFilter and its list of a filter's records by name (the side bar's filter links),
+    /// the rights box's save (Power.saveTempletPowers with the roles' rights the box keeps) and roles.aspx's
     /// deleting of a role.
     /// </summary>
     public class FormRightsTests

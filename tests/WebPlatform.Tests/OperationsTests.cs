@@ -10,7 +10,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A custom operation (W6/W8) made in the design centre's 自定义操作 box, through the page's own SaveOpr, then run on
+    /// A custom operation made in the design centre's 自定义操作 box, through the page's own SaveOpr, then run on
     /// a record through table.aspx's own DoOpera, as the operation's link in the record's row posts it (by its ID).
     /// </summary>
     public class OperationsTests

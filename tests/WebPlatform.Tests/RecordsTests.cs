@@ -9,7 +9,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The record pages' own calls (W8): the rows page's save, which changes the records it loaded and adds the new
+    /// The record pages' own calls: the rows page's save, which changes the records it loaded and adds the new
     /// rows, the table's batch update of the selected records, and the edit right that the detail page and the API ask.
     /// </summary>
     public class RecordsTests

@@ -15,7 +15,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Records entered, found and counted (W8, W24, W28): the rows page's save refusing a letter in a number
+    /// Records entered, found and counted (pages, favourites, the REST API): the rows page's save refusing a letter in a number
     /// field as Access does, the detail page's pager over the records found, autocomplete on a plain field and the
     /// API's count asked for a filter the form lacks.
     /// </summary>

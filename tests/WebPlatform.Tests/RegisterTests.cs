@@ -6,7 +6,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// W2, registering a user: the registration page's path (regPage.submit: Users.CreateUser, then the new user's
+    /// Registering a user: the registration page's path (regPage.submit: Users.CreateUser, then the new user's
     /// last sign-in date through Membership) makes a membership user in the Access providers and its extended
     /// information in the platform's database; that user then signs in with the password given.
     /// </summary>

@@ -7,7 +7,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The shop (W18) through the business layer as its pages call it: an order made from the cart as OrderVerify
+    /// The shop through the business layer as its pages call it: an order made from the cart as OrderVerify
     /// submits it, read back and moved on by the order admin.
     /// </summary>
     public class ShopTests

@@ -6,7 +6,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// W1, signing in: the sign-in page's path (Users.getUserName, then Membership.ValidateUser) through the Access
+    /// Signing in: the sign-in page's path (Users.getUserName, then Membership.ValidateUser) through the Access
     /// providers that Web.config names, over App_Data/ASPNetDB.mdb made from its schema.
     /// </summary>
     public class SignInTests

@@ -10,7 +10,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The reminders that the start's 60-second timer sends (W25), called as the timer calls it (the carry-over timer, W26: CarryoverSetupTests).
+    /// The reminders that the start's 60-second timer sends, called as the timer calls it (the carry-over timer: CarryoverSetupTests).
     /// </summary>
     public class TimerTests
     {

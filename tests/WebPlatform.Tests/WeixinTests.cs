@@ -13,7 +13,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// WeChat (W20): an official account added as wxadmin adds it answers a text message that the WeChat host posts to
+    /// WeChat: an official account added as wxadmin adds it answers a text message that the WeChat host posts to
     /// weixin.aspx, signed with the app's token, as the page hands it to the account's message handler.
     /// </summary>
     public class WeixinTests

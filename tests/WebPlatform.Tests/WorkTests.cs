@@ -13,8 +13,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The work pages' jobs through the business layer, as the pages call it: messages (W12), SMS through the gateway
-    /// that the setting SmsGateway names (W13), bulletins with comments (W14), downloads (W15), units (W19).
+    /// The work pages' jobs through the business layer, as the pages call it: messages, SMS through the gateway
+    /// that the setting SmsGateway names, bulletins with comments, downloads, units.
     /// </summary>
     public class WorkTests
     {
