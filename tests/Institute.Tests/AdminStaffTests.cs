@@ -25,7 +25,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I10_ChoosingAStaffMemberPaidByBatchListsTheBatches()
+        public void Staff_ChoosingAStaffMemberPaidByBatchListsTheBatches()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "M_Name", "L_Name", "DOJ", "Teaching", "SalaryType" },
                 new object[] { 1, "Meena", "", "Iyer", new DateTime(2020, 1, 6), true, "Other" }, 6));
@@ -43,7 +43,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I13_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
+        public void Announcements_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
         {
             using (frmSettings frm = new frmSettings())
             {
@@ -66,7 +66,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I2_AUserIsSavedAndARoleIsGivenItsPermissions()
+        public void Users_AUserIsSavedAndARoleIsGivenItsPermissions()
         {
             using (UserManagement frm = new UserManagement())
             {
@@ -94,7 +94,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I5_ABatchIsSavedWithTheDaysTickedAndTimesTyped()
+        public void Courses_ABatchIsSavedWithTheDaysTickedAndTimesTyped()
         {
             using (frmBatch frm = new frmBatch())
             {
@@ -118,7 +118,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I6_TheTimetableShowsAndItsWaitBoxCloses()
+        public void Timetable_TheTimetableShowsAndItsWaitBoxCloses()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
@@ -164,7 +164,7 @@ namespace Institute.Tests
         /// rows copy into it.
         /// </summary>
         [Fact]
-        public void I15_TheBlankMigrationDatabaseTakesAnOlderDatabase()
+        public void Backup_TheBlankMigrationDatabaseTakesAnOlderDatabase()
         {
             string scripts = Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath);
             string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");

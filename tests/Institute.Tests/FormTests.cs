@@ -22,7 +22,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I7_ThePaymentFormOpensOnTheStudentTheRegistrationHandsIt()
+        public void Fees_ThePaymentFormOpensOnTheStudentTheRegistrationHandsIt()
         {
             Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { 1, "Nina", "Das", 1, 1, "0001001" }, 5));
             Assert.Equal(1, Sync.SaveData("StudentSubject", new object[] { "StudID", "CourseID" }, new object[] { 1, 10 }, 1));
@@ -39,7 +39,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I8_TheOutstandingAndRefundReportsListTheirStudentsByRegistrationNumber()
+        public void PaymentReports_TheOutstandingAndRefundReportsListTheirStudentsByRegistrationNumber()
         {
             Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { 1, "Om", "Pal", 1, 1, "0001002" }, 5));
             Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, 1, 0 }, 2));
@@ -65,7 +65,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I4_APhotoAddedFromAFileIsSavedWithTheStudentAndOnItsIdentityCard()
+        public void Students_APhotoAddedFromAFileIsSavedWithTheStudentAndOnItsIdentityCard()
         {
             string photo = Path.Combine(Folder, "anita.png");
             using (Bitmap red = new Bitmap(30, 36))

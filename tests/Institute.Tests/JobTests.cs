@@ -29,7 +29,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I1_NoLicenceIsInForceAndAMadeUpKeyIsRefused()
+        public void Licence_NoLicenceIsInForceAndAMadeUpKeyIsRefused()
         {
             CheckLicenseExpiry check = new CheckLicenseExpiry();
             Assert.False(check.chkLicense());
@@ -50,7 +50,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I2_TheAdministratorSignsInAndAWrongPasswordIsRefused()
+        public void Users_TheAdministratorSignsInAndAWrongPasswordIsRefused()
         {
             Assert.False(SignIn("admin", "wrong"));
             Assert.True(SignIn("admin", "admin"));
@@ -61,7 +61,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I3_AnEnquiryIsFoundByTheFollowUpSearchAndDeleted()
+        public void Enquiries_AnEnquiryIsFoundByTheFollowUpSearchAndDeleted()
         {
             int id = NewStudent("Asha", "Rao", 0);
             DataSet found = new cClass().Fetch_EnquiryFollowup("Ash", "", 0, 0, 1, false, DateTime.Now, DateTime.Now, "");
@@ -71,7 +71,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I4_RegisteredStudentsOfABatchAreListedForIdentityCards()
+        public void Students_RegisteredStudentsOfABatchAreListedForIdentityCards()
         {
             int a = NewStudent("Ravi", "Kumar", 1);
             NewStudent("Enquiry", "Only", 0);
@@ -92,7 +92,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I5_DeletingACourseTakesItsSubjectsBatchesAndPayments()
+        public void Courses_DeletingACourseTakesItsSubjectsBatchesAndPayments()
         {
             NewCourse(1, 10, 5000);
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
@@ -104,7 +104,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I6_TheTimetableOfAnInstructorListsTheDaysOfHisBatches()
+        public void Timetable_TheTimetableOfAnInstructorListsTheDaysOfHisBatches()
         {
             NewCourse(1, 10, 5000);
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 4, "Mira", "Sen", true }, 3));
@@ -124,7 +124,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I7_ADiscountIsSpreadOverTheUnpaidInstallments()
+        public void Fees_ADiscountIsSpreadOverTheUnpaidInstallments()
         {
             Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID", "RemainingAmount" }, new object[] { 1, 1, 10, 9000 }, 3));
             for (int i = 1; i <= 3; i++)
@@ -138,7 +138,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I8_ThePaymentsOfAStudentAreReportedWithTheirSubject()
+        public void PaymentReports_ThePaymentsOfAStudentAreReportedWithTheirSubject()
         {
             int id = NewStudent("Nina", "Das", 1);
             NewCourse(1, 10, 5000);
@@ -153,7 +153,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I9_TheMonthlyAttendanceCountsTheDaysEachStudentWasPresent()
+        public void Attendance_TheMonthlyAttendanceCountsTheDaysEachStudentWasPresent()
         {
             int id = NewStudent("Om", "Pal", 1);
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
@@ -176,7 +176,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I10_AStaffRecordIsUpdatedInPlace()
+        public void Staff_AStaffRecordIsUpdatedInPlace()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name" }, new object[] { 4, "Mira", "Sen" }, 2));
             DataSync staff = new DataSync { Trainer_ID = 4, T_FName = "Mira", T_LName = "Sen-Roy", T_City = "Pune", T_DOJ = DateTime.Now.Date, T_DOB = new DateTime(1990, 5, 1), Teaching = true, Remarks = "" };
@@ -188,7 +188,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I11_TheResultsOfATestAreReportedForItsBatch()
+        public void Tests_TheResultsOfATestAreReportedForItsBatch()
         {
             int id = NewStudent("Uma", "Iyer", 1);
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
@@ -215,7 +215,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I12_ExpenseTypesAreSavedAndRefusedTwice()
+        public void ExpensesAndMaterials_ExpenseTypesAreSavedAndRefusedTwice()
         {
             getSettings.isAdmin = true;
             getSettings.UserPermission(23);
@@ -231,7 +231,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I12_ThreeItemsToIssueAreSavedOneAfterTheOtherAndListedByName()
+        public void ExpensesAndMaterials_ThreeItemsToIssueAreSavedOneAfterTheOtherAndListedByName()
         {
             getSettings.isAdmin = true;
             getSettings.UserPermission(23);
@@ -250,7 +250,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I12_TwoExpensesAreSavedOneAfterTheOther()
+        public void ExpensesAndMaterials_TwoExpensesAreSavedOneAfterTheOther()
         {
             getSettings.isAdmin = true;
             Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
@@ -268,7 +268,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I13_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
+        public void Announcements_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
         {
             int id = NewStudent("Lata", "Roy", 1);
             Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1/sms?u=[userid]&to=[mobile]&text=[message]', SmsUserID='inst'"));
@@ -282,7 +282,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I14_TheDocumentsOfAStudentReplaceThoseSavedBefore()
+        public void Documents_TheDocumentsOfAStudentReplaceThoseSavedBefore()
         {
             using (DataGridView grid = new DataGridView())
             {
@@ -302,7 +302,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I14_ASecondDocumentIsListedInTheDocumentTabAndSaved()
+        public void Documents_ASecondDocumentIsListedInTheDocumentTabAndSaved()
         {
             Assert.True(SignIn("admin", "admin"));
             NewStudent("Asha", "Rai", 1);
@@ -340,7 +340,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I15_ABackupCopiesTheDatabaseIntoADatedFolder()
+        public void Backup_ABackupCopiesTheDatabaseIntoADatedFolder()
         {
             string target = System.IO.Path.Combine(Folder, "backup");
             System.IO.Directory.CreateDirectory(target);
@@ -354,7 +354,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I16_TheFinancialYearAndReceiptNumberComeFromTheSettings()
+        public void Settings_TheFinancialYearAndReceiptNumberComeFromTheSettings()
         {
             Assert.Equal(1, Sync.UpdateTable("Configuration", new object[] { "1", "FinancialYear", "CurrentReceiptNo" }, new object[] { "1", "2030-2031", 41 }, 2));
             getSettings.LoadConfiguration();
