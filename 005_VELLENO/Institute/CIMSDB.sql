@@ -67,7 +67,7 @@ CREATE TABLE Refund (RefundID COUNTER PRIMARY KEY, StudID LONG, RefundAmount LON
 CREATE TABLE AttendanceMaster (AttendanceID LONG PRIMARY KEY, BatchId LONG, AttendanceDate DATETIME);
 CREATE TABLE AttendanceTransaction (AttendanceID LONG, StudentID LONG);
 CREATE TABLE TrainerAttendanceMaster (TAttendanceID LONG PRIMARY KEY, AttendanceDate DATETIME);
-CREATE TABLE TrainerAttendanceTransaction (TAttendanceID LONG, TrainerID LONG, Present YESNO, Duration DOUBLE, AttendanceDate DATETIME);
+CREATE TABLE TrainerAttendanceTransaction (TAttendanceID LONG, TrainerID LONG, Duration DOUBLE, Present YESNO, AttendanceDate DATETIME);
 CREATE TABLE TrainerAttendanceDuration (AttendanceDate DATETIME, TrainerID LONG, BatchID LONG, Duration DOUBLE);
 
 -- Tests

@@ -43,6 +43,25 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Staff_AttendanceWithOneAbsentIsShownSoOnReopening()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 1, "Meena", "Iyer", new DateTime(2020, 1, 6), false }, 4));
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 2, "Ravi", "Das", new DateTime(2020, 1, 6), false }, 4));
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(0, 0));
+                Call(frm, "btnAttSave_Click_1", frm, EventArgs.Empty);
+            }
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                DataGridView grid = (DataGridView)Field(frm, "gdvTrainerAttendance");
+                Assert.Equal(new[] { false, true }, grid.Rows.Cast<DataGridViewRow>().Select(r => (bool)r.Cells["tPresent"].Value));
+            }
+        }
+
+        [Fact]
         public void Announcements_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
         {
             using (frmSettings frm = new frmSettings())
