@@ -137,6 +137,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheSideBarsSearchAndTreeBoxesOpenWithTheShownFormsLayoutsAndReports()
+        {
+            // sidebar.aspx?layout=: the 搜索版块 and 数据树 boxes open on the first form, whose search layouts and reports their
+            // 版式 and 报表 lists show, so that 确定 at once adds the block (AddSearchBlock, AddDataTreeBlock read them).
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("000侧栏 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { new Report { TempletID = t.ID, Name = "汇总" } };
+            Templets.Update(t);
+            var page = new sidebar();
+            Site.Controls(page);
+            Site.Request(page, "sidebar.aspx?layout=", () => typeof(sidebar).GetMethod("PreProcessForAddElement", Flags).Invoke(page, null));
+            Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
+            Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
+            Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
+        }
+
+        [Fact]
         public void TheDataCentreLinksOpenTheFormsForTheirData()
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
