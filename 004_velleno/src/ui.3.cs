@@ -356,7 +356,7 @@ namespace velleno
                 }
             }
 
-            html = Regexes.FieldCode.Replace(html, m => getHtmlByFieldCode(objItem, m.Value, flowContext));
+            html = Regexes.FieldCode.Replace(html, m => getHtmlByFieldCode(objItem, m.Groups["field"].Value + m.Groups["format"].Value, flowContext));
 
             html = Regexes.HtmlVariable.Replace(html, m =>
             {

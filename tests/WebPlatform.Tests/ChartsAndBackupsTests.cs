@@ -96,6 +96,16 @@ namespace WebPlatform.Tests
             Assert.Equal("类别：甲<br />金额：12", overview);
         }
 
+        // A free detail layout (detail.aspx) and summary.aspx's HTML format: each field code shows the record's value, in its {format}.
+        [Fact]
+        public void AFreeLayoutsFieldCodesShowTheRecordsValues()
+        {
+            Templet t = NewForm(out Field kind, out Field amount, out int rid);
+            ObjItem item = Data.getObjItem(t.ID, rid, true);
+            string html = InRequest("summary.aspx", () => ui.getDetailHtml("类别是[" + kind.FieldName + "]，金额是[" + amount.FieldName + "{0.00}]", item, null));
+            Assert.Equal("类别是甲，金额是12.00", html);
+        }
+
         // backup.aspx's 系统备份 zips the site through ui.Backup: its files, and App_Data's databases.
         [Fact]
         public void AWholeBackupZipsTheSiteWithItsDatabases()
