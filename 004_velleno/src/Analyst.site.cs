@@ -76,7 +76,6 @@ namespace velleno
             }
             tb.Rows.Add(tr);
 
-            int colCnt = tr.Cells.Count;
             bool isShowStat = !rs.DontStatistics && (fieldsNum.Count > 0 || rs.ShowCount);
             int statSpan = fields.Count - fieldsNum.Count;
             string totalText = fieldsNum.Count == 0 && rs.ShowCount ? "共计：" : getTotalText(rs.ComputeFunction);
@@ -90,7 +89,7 @@ namespace velleno
             {
                 tr = new HtmlTableRow();
                 tb.Rows.Add(tr);
-                MakeTotalRow(tr, colCnt - rd.TotalValues.Count, rd.TotalValues, formats, forGroup.Count == 1 && !rs.ShowDetail ? 0 : 1, totalText, rs.ShowDetail);
+                MakeTotalRow(tr, forGroup.Count + statSpan, rd.TotalValues, formats, forGroup.Count == 1 && !rs.ShowDetail ? 0 : 1, totalText, rs.ShowDetail);
             }
 
             string title = withTitle && !string.IsNullOrEmpty(rs.Title) ? "<div class=\"reportTitle\">" + System.Web.HttpUtility.HtmlEncode(rs.Title) + "</div>" : "";

@@ -163,6 +163,37 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ADetailReportWithIDTickedHasItsGrandTotalUnderTheTotalledColumn()
+        {
+            Field title, qty;
+            Templet t = NewForm("明细合计", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+            Save(t, title, "丙", qty, 12);
+            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
+            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(qty.FieldName);
+            report.ViewFields.Add("ID");
+
+            // report.aspx draws the report (ShowReport); its 导出 saves the same table as the .xls
+            var page = new velleno.web.report();
+            Site.Request(page, "report.aspx?tid=" + t.ID, () =>
+            {
+                Site.Controls(page);
+                Site.Set(page, "isPostBack", true);
+                Site.Set(page, "tid", t.ID);
+                Site.Set(page, "t", t);
+                Site.Set(page, "tp", velleno.Power.getTempletPower(t.ID));
+                Site.Set(page, "setting", All(t));
+                typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
+            });
+            var rows = ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
+            var total = rows[rows.Count - 1];
+            Assert.Equal("15", total.Cells[1].InnerText);
+            Assert.Equal("数量", rows[0].Cells[Math.Max(total.Cells[0].ColSpan, 1)].InnerText);
+        }
+
+        [Fact]
         public void AnExportedWorkbookImportsIntoAnotherForm()
         {
             Field title, qty, title2, qty2;

@@ -373,7 +373,7 @@ namespace velleno.web
 			{
 				tr = new HtmlTableRow();
 				tb.Rows.Add(tr);
-				MakeTotalRow(tr, colCnt - rd.TotalValues.Count, rd.TotalValues, forGroup.Count == 1 && !rs.ShowDetail ? 0 : 1, totalText, showCountCol);
+				MakeTotalRow(tr, forGroup.Count + statSpan, rd.TotalValues, forGroup.Count == 1 && !rs.ShowDetail ? 0 : 1, totalText, showCountCol);
 			}
 			
 			this.reportTitle.Visible = rs.ShowTitle;
