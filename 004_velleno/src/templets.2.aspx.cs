@@ -553,12 +553,12 @@ namespace velleno
             cblViews.Items.Clear();
             ddlThumb.Items.Add(new ListItem("- 无 -", ""));
 
-            // A null hover list counts as empty. Attachment fields feed the thumbnail list, and
+            // A null hover list counts as empty. Photo fields feed the thumbnail list, and
             // all other visible fields feed the hover list.
             var hovShowing = ct.ViewSetting.ThumbSetting.HoverShowing ?? new StringCollection();
             foreach (Field f in fields)
                 if (f.Visible)
-                    if (Fields.getDataType(f) == DataType.File)
+                    if (Fields.getDataType(f) == DataType.Photo)
                         ddlThumb.Items.Add(new ListItem(f.Name, f.FieldName));
                     else
                     {
@@ -567,7 +567,7 @@ namespace velleno
                         cblViews.Items.Add(li);
                     }
             Util.TrySetListValue(this.ddlThumb, ct.ViewSetting.ThumbSetting.ThumbFieldName);
-            // Item 0 is the "none" entry, so the list is enabled only when at least one attachment
+            // Item 0 is the "none" entry, so the list is enabled only when at least one photo
             // field exists.
             this.ddlThumb.Enabled = ddlThumb.Items.Count > 1;
             this.cblViews.Visible = cblViews.Items.Count > 0;

@@ -152,5 +152,32 @@ namespace WebPlatform.Tests
             });
             Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
         }
+
+        [Fact]
+        public void TheThumbnailListOffersThePhotoFieldChosen()
+        {
+            // A photo field, the form's thumbnail (templet.aspx makes the first one so), and a file field.
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("相册 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field photo = new Field { Name = "照片", DataType = DataType.Photo, Visible = true };
+            Fields.addField(photo, t.ID, false);
+            Fields.addField(new Field { Name = "附件", DataType = DataType.File, Visible = true }, t.ID, false);
+            t.ViewSetting.ThumbSetting.ThumbFieldName = photo.FieldName;
+            Templets.Update(t);
+
+            // templets.aspx's 属性 (ShowAttributes) fills 缩略图's list, whose choice 确定 saves.
+            var page = new templets();
+            Site.Request(page, "templets.aspx", () =>
+            {
+                Site.Controls(page);
+                System.Web.HttpContext.Current.Handler = page;
+                ((System.Web.UI.WebControls.HiddenField)Control(page, "curTempletId")).Value = t.ID.ToString();
+                typeof(templets).GetMethod("ShowAttributes", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            var thumb = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlThumb");
+            Assert.Equal(photo.FieldName, thumb.SelectedValue);
+            Assert.Equal(2, thumb.Items.Count);
+        }
+
     }
 }
