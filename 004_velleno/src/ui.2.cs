@@ -102,7 +102,7 @@ namespace velleno {
     /// </summary>
     /// <param name="ddls"></param>
     public static void BindQueryCondOperators(params DropDownList[] ddls) {
-      List<CondOperator> ops = new List<CondOperator>() { CondOperator.等于, CondOperator.包含, CondOperator.始于, CondOperator.止于, CondOperator.始于, CondOperator.止于, CondOperator.小于, CondOperator.大于, CondOperator.小于, CondOperator.大于, CondOperator.等于, CondOperator.不等于 };
+      List<CondOperator> ops = new List<CondOperator>() { CondOperator.等于, CondOperator.包含, CondOperator.始于, CondOperator.止于, CondOperator.小于, CondOperator.大于, CondOperator.不等于 };
       foreach(DropDownList ddl in ddls) {
         ddl.DataSource = ops;
         ddl.DataBind();
@@ -110,7 +110,7 @@ namespace velleno {
     }
 
     public static void BindSearchCondOperators(params DropDownList[] ddls) {
-      List<CondOperator> ops = new List<CondOperator>() { CondOperator.小于, CondOperator.包含, CondOperator.大于, CondOperator.等于, CondOperator.包含, CondOperator.始于, CondOperator.止于, CondOperator.始于, CondOperator.止于, CondOperator.包含全部, CondOperator.等于, CondOperator.不等于 };
+      List<CondOperator> ops = new List<CondOperator>() { CondOperator.小于, CondOperator.包含, CondOperator.大于, CondOperator.等于, CondOperator.始于, CondOperator.止于, CondOperator.包含全部, CondOperator.不等于 };
       foreach(DropDownList ddl in ddls) {
         ddl.DataSource = ops;
         ddl.DataBind();

@@ -179,5 +179,20 @@ namespace WebPlatform.Tests
             Assert.Equal(2, thumb.Items.Count);
         }
 
+        [Fact]
+        public void TheConditionListsOfferEachOperatorOnce()
+        {
+            // templet.aspx's and detailLayout.aspx's query conditions, and dataHome.aspx's search conditions
+            var query = new System.Web.UI.WebControls.DropDownList();
+            var search = new System.Web.UI.WebControls.DropDownList();
+            ui.BindQueryCondOperators(query);
+            ui.BindSearchCondOperators(search);
+            foreach (var list in new[] { query, search })
+            {
+                var names = new List<string>();
+                foreach (System.Web.UI.WebControls.ListItem i in list.Items) names.Add(i.Value);
+                Assert.Equal(names.Count, new HashSet<string>(names).Count);
+            }
+        }
     }
 }
