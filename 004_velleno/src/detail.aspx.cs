@@ -491,6 +491,17 @@ namespace velleno
                                 phOprs.Controls.Add(btn);
                             }
                 }
+            //结转按钮(DoOpera的carryover_)
+            if (Util.Have(t.Carryovers))
+                foreach (Carryover co in t.Carryovers)
+                    if (co.Enabled && Data.InMoment(co.CarryMoment) && Power.Carryoverable(t, co))
+                    {
+                        HtmlInputButton btn = new HtmlInputButton();
+                        btn.Attributes["class"] = "btn";
+                        btn.Attributes["onclick"] = "carryover('" + co.ID + "');";
+                        btn.Value = co.ButtonText;
+                        phOprs.Controls.Add(btn);
+                    }
 
             if (IsPostBack)
             {

@@ -1538,6 +1538,11 @@ namespace velleno
                 tcs[0].ColumnSpan = 2;
                 tcs.Remove(tcs[1]);
             }
+            else if (e.Row.RowType == DataControlRowType.Header)
+                //字段列的表头带字段ID(查询框的curFieldId)
+                for (int i = 0; i < e.Row.Cells.Count && i < gv.Columns.Count; i++)
+                    if (Util.IsNumeric(gv.Columns[i].AccessibleHeaderText))
+                        e.Row.Cells[i].Attributes["fid"] = gv.Columns[i].AccessibleHeaderText;
         }
 
         private DataControlField getColumn(Field f)

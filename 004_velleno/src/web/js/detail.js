@@ -67,6 +67,17 @@ function generated(html, deleted, selfDest) {
     if (deleted && !selfDest) setTimeout(back, 3000);
 }
 
+/** A carry-over's button (the form's carry-overs): the record is carried over (DoOpera, "carryover_<tid>,<rid>_<id>"). */
+function carryover(id) {
+    return arg('btnOpera', 'carryover_' + tid + ',' + rid + '_' + id);
+}
+
+/** The carry-over's message; the record deleted by it (selfDest: this one) is left. */
+function carryovered(msg, deleted, selfDest) {
+    ShowMsgPop(msg);
+    if (deleted && selfDest) setTimeout(back, 3000);
+}
+
 /** Deletes the record with its flow. */
 function delFlow() {
     if (confirm('确定要删除该记录及其流程吗？')) arg('btnOpera', 'delete_' + tid + ',' + rid);
@@ -115,6 +126,18 @@ function chkPassword(msg, parm) {
 
 function showTask(id) {
     return arg('btnShow', id);
+}
+
+/** 确定 of a step's box (ShowTaskInfo, to its handler or the flow's starter): the reminder's box (催办, DoRemind) for
+    the step's handlers, or, where the step has no way of notice, the message why not and the box closed. */
+function showRemind() {
+    HideDialog('step_popup');
+    return ShowPop('rmd_popup');
+}
+
+function showAndExit(msg) {
+    alert(msg);
+    return HideDialog('step_popup');
 }
 
 function getHistory(code) {

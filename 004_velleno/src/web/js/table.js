@@ -166,6 +166,55 @@ function opera(arg) {
 
 function manageLayout() { return opera('manage'); }
 
+/** 过滤器 (the box cbf): the form's filter buttons (#filters, in the path) shown or hidden; 保存 of the layouts' menu
+    keeps it (SaveLayout: the layout's ShowFilter, which draws them so). */
+function showFilters(on) {
+    $('#filters').toggle(on);
+}
+
+$(function () { if ($f('cbf')) showFilters($f('cbf').checked); });
+
+/** The batch box's buttons of the form's carry-overs (DoCarryover, through btnCo, with its id) and of the forms
+    generated from it (ToGenerate, through btnGenerate: "<form id>", "<form id>|edit" or "<form>|<foreign key>|<key>|
+    <sub-form>"): the checked records (or, chosen there, all listed ones) are carried over or generate them. */
+function batchPost(btnId, arg) {
+    showSelected();
+    var sel = document.querySelector('[id$=rbSelected]');
+    if (sel && sel.checked && !$f('curObjItemId').value) { alert('请先选择记录！'); return false; }
+    __doPostBack(document.querySelector('input[id$=' + btnId + ']').name, arg);
+    return false;
+}
+
+function carryover(id) { return batchPost('btnCo', id); }
+
+function toGener(arg) { return batchPost('btnGenerate', arg); }
+
+/** After a carry-over of the records chosen: the list again. */
+function reloadPage() {
+    location.reload();
+}
+
+/* ---- 查询 (the box query: the records of another form whose field holds this column's values; ToQuery with the
+   column's field in curFieldId draws it, ExecQuery lists them) ---- */
+
+/** A field's column head right-clicked: the box for its values. */
+$(document).on('contextmenu', '#gv th[fid]', function () {
+    $f('curFieldId').value = $(this).attr('fid');
+    __doPostBack('btnQuery', 'query');
+    return false;
+});
+
+/** The box's comment on the target and the field chosen; name: the column's field. */
+function setComment(name) {
+    var tar = $('#query_tarTemplets option:selected').text(), f = $('#query_queryFields option:selected');
+    $('#comment').text(f.val() ? '列出《' + tar + '》中“' + f.text() + '”的值包含在本列“' + name + '”中的记录。' : '');
+}
+
+/** The box is drawn: its lists as wide as their text. */
+function queryShown() {
+    AutoWidth('#query_popup select');
+}
+
 /* ---- the list's own tools (the markup's and the page code's calls) ---- */
 
 /** The header's box: every row of the page is checked or unchecked with it; the checked ones go into curObjItemId. */
@@ -301,8 +350,9 @@ function doFind(btn) {
     return false;
 }
 
-/** The list is the search's result now: the marks of the filter buttons and of the navigation's node go. */
-function afterSearch() { removeActives('#headzone, #navbox'); }
+/** The list is the search's result now: the marks of the filter buttons and of the navigation's node go (a search
+    layout's navigation box keeps its chosen keys). */
+function afterSearch() { removeActives('#headzone, #navbox > ul'); }
 
 /** Whether every condition of the search has its value. */
 function CondFull(el) {
@@ -314,6 +364,80 @@ function CondFull(el) {
 
 /* 在结果中搜索: the search reads the box when it posts (searchinres:); ticking it alone has nothing to do. */
 function switchRange() { }
+
+/* ---- a search layout's navigation box (#navbox: li[fid] a level each, its keys the buttons val of getKeys; the levels
+   after the first are filled as the key before them is chosen, a tile layout shows all at once) ---- */
+
+/** The box is drawn: Enter in a box of its own keys adds the key (as 添加 does). */
+function navBoxUpdated() {
+    $('#ulLevel > li.hide').hide();
+    $('#ulLevel').on('keydown', 'input.tbmore', function (e) {
+        if (e.keyCode != 13) return;
+        $(this).closest('.addbox').find('button').click();
+        return false;
+    });
+}
+
+/** The keys chosen, {fid: value}, level by level (up to the li given). */
+function navChosen(upTo) {
+    var keys = {};
+    $('#ulLevel > li').each(function () {
+        var cur = $(this).find('button.cur');
+        if (cur.length) keys[$(this).attr('fid')] = cur.attr('val');
+        return this != upTo;
+    });
+    return keys;
+}
+
+/** A key clicked: chosen (a chosen one clicked again: dropped), the levels after it drawn anew for the keys chosen
+    (a level layout shows the next one), and the list searched. */
+function doNav(btn, e) {
+    if (e) e.preventDefault();
+    var li = $(btn).closest('li'), on = !$(btn).hasClass('cur');
+    li.find('button.cur').removeClass('cur');
+    $(btn).toggleClass('cur', on);
+    if (!$('#searcher').hasClass('Tile')) {
+        var next = li.nextAll('li');
+        next.addClass('hide').hide().find('.items').empty();
+        if (on && next.length) navKeys(next.first(), navChosen(li[0]));
+    }
+    doNavSearch();
+}
+
+/** A level's keys (getKeys) among the records of the keys chosen before it. */
+function navKeys(li, keys) {
+    $.ajax({ type: 'POST', url: 'table.aspx/getKeys', contentType: 'application/json; charset=utf-8', dataType: 'json',
+        data: JSON.stringify({ fid: +li.attr('fid'), json: JSON.stringify(keys) }),
+        success: function (r) { li.removeClass('hide').show().find('.items').html(r.d); }
+    });
+}
+
+/** 执行搜索: the records of the keys chosen (ToQuery, "_" + {fid: value}). */
+function doNavSearch() {
+    __doPostBack('btnQuery', '_' + JSON.stringify(navChosen()));
+}
+
+/** 添加 of a level's own key (a text, or a range of numbers or dates "from~to"): the key is added and chosen. */
+function navAdd(btn, val) {
+    window.event.preventDefault();
+    if (val.replace('~', '')) {
+        var key = $('<button type="button" class="btn sec" onclick="doNav(this,event)"></button>').attr('val', val).text(val);
+        $(btn).closest('.addbox').before(key);
+        doNav(key[0]);
+    }
+}
+
+function addItem(btn) {
+    navAdd(btn, $(btn).siblings('input.tbmore').val());
+}
+
+function addNumberItem(btn) {
+    navAdd(btn, $(btn).siblings('.tb_1').val() + '~' + $(btn).siblings('.tb_2').val());
+}
+
+function addTimeItem(btn) {
+    addNumberItem(btn);
+}
 
 /* ---- data navigation: a report's groups as a tree (getDataTree) over the list; a node lists its records ---- */
 
