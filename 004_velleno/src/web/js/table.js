@@ -373,7 +373,7 @@ function navBoxUpdated() {
     $('#ulLevel > li.hide').hide();
     $('#ulLevel').on('keydown', 'input.tbmore', function (e) {
         if (e.keyCode != 13) return;
-        $(this).closest('.addbox').find('button').click();
+        $(this).closest('.addbox').find('button')[0].click();
         return false;
     });
 }
