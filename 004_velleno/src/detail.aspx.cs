@@ -491,10 +491,10 @@ namespace velleno
                                 phOprs.Controls.Add(btn);
                             }
                 }
-            //结转按钮(DoOpera的carryover_)
+            //结转按钮(DoOpera的carryover_)：同记录列表，完全控制者不论时段
             if (Util.Have(t.Carryovers))
                 foreach (Carryover co in t.Carryovers)
-                    if (co.Enabled && Data.InMoment(co.CarryMoment) && Power.Carryoverable(t, co))
+                    if (co.Enabled && (tp.MainPower == OperatePower.All || Data.InMoment(co.CarryMoment)) && Power.Carryoverable(t, co))
                     {
                         HtmlInputButton btn = new HtmlInputButton();
                         btn.Attributes["class"] = "btn";
