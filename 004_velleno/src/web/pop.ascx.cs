@@ -228,6 +228,10 @@ namespace velleno
                 btnArea.Controls.AddAt(btnArea.Controls.IndexOf(btnOK) + 1, custom);
             }
             if (!string.IsNullOrEmpty(OnClientUpdated)) scripts.Add(OnClientUpdated);
+            // the buttons stand outside upPop: in a partial update OK's click script and whether it is shown go with the scripts
+            if (ScriptManager.GetCurrent(Page) != null && ScriptManager.GetCurrent(Page).IsInAsyncPostBack)
+                scripts.Insert(0, "(function(b){if(b){b.setAttribute('onclick'," + HttpUtility.JavaScriptStringEncode(btnOK.OnClientClick, true)
+                    + ");b.style.display='" + (btnOK.Visible ? "" : "none") + "';}})($f('" + btnOK.ClientID + "'))");
             if (scripts.Count > 0)
                 ScriptManager.RegisterStartupScript(upPop, typeof(pop), ClientID + "_scripts", string.Join(";", scripts), true); // each script may end without ";"
         }
