@@ -13,8 +13,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The data jobs through the business layer, as the pages call it: records and folders (W8), search (W9), reports
-    /// (W10), Excel export and import (W16), and forms designed by the AI from its reply (W22), on the Jet stand-in.
+    /// The data jobs through the business layer, as the pages call it: records and folders, search, reports
+    /// Excel export and import, and forms designed by the AI from its reply, on the Jet stand-in.
     /// </summary>
     public class DataTests
     {
@@ -160,6 +160,37 @@ namespace WebPlatform.Tests
             report.ViewFields.Add("ID");
             var rows = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).DetailTable;
             Assert.Equal(id, Assert.Single(rows.Select())["ID"]);
+        }
+
+        [Fact]
+        public void ADetailReportWithIDTickedHasItsGrandTotalUnderTheTotalledColumn()
+        {
+            Field title, qty;
+            Templet t = NewForm("明细合计", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+            Save(t, title, "丙", qty, 12);
+            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
+            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(qty.FieldName);
+            report.ViewFields.Add("ID");
+
+            // report.aspx draws the report (ShowReport); its 导出 saves the same table as the .xls
+            var page = new velleno.web.report();
+            Site.Request(page, "report.aspx?tid=" + t.ID, () =>
+            {
+                Site.Controls(page);
+                Site.Set(page, "isPostBack", true);
+                Site.Set(page, "tid", t.ID);
+                Site.Set(page, "t", t);
+                Site.Set(page, "tp", velleno.Power.getTempletPower(t.ID));
+                Site.Set(page, "setting", All(t));
+                typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
+            });
+            var rows = ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
+            var total = rows[rows.Count - 1];
+            Assert.Equal("15", total.Cells[1].InnerText);
+            Assert.Equal("数量", rows[0].Cells[Math.Max(total.Cells[0].ColSpan, 1)].InnerText);
         }
 
         [Fact]
