@@ -332,7 +332,9 @@ namespace velleno
                         dt.Columns.Add(new DataColumn("rid", typeof(int)));
                         // The type of the "val" column follows the sort key so the DataView
                         // compares dates as dates and text as text. 对象主键 has no single column name
-                        // yet; it is resolved for each template in the loop.
+                        // yet; it is resolved for each template in the loop. A folder's 名称 (Name) is
+                        // that field.
+                        if (sort.According == SortAccording.Name) sort = new SortSetting(SortAccording.FirstIdenField, sort.SortExpression, sort.SortDirection);
                         switch (sort.According)
                         {
                             case SortAccording.FirstIdenField:

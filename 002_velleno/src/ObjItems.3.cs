@@ -119,8 +119,8 @@ namespace velleno
                         throw new Exception("意外的模板权限枚举值！");
                 }
                 // fieldName is reassigned for each template, because the first identifying field
-                // differs between templates.
-                if (sort.According == SortAccording.FirstIdenField) fieldName = t.FirstIdenField;
+                // differs between templates. A folder's 名称 (Name) is that field.
+                if (sort.According == SortAccording.FirstIdenField || sort.According == SortAccording.Name) fieldName = t.FirstIdenField;
                 cmd = d.GetSqlStringCommand("select ID," + fieldName + " from [" + t.TableName + "] where " + c);
                 Field dynField = getSortField(sort, t);
                 if (dynField != null && dynField.IsDynamicType)

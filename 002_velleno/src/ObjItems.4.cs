@@ -204,13 +204,16 @@ namespace velleno
 
         /// <summary>
         /// Code, Standard, Creator and Modify use the enum name itself as the field name; CreationTime sorts
-        /// by the LastModified column, as the folder listing does. Any other value throws.
+        /// by the LastModified column, as the folder listing does; Name (a folder's 名称) is the first identifying
+        /// field. Any other value throws.
         /// </summary>
         static Field getSortField(SortSetting sort, Templet t)
         {
             switch (sort.According)
             {
                 case SortAccording.None:
+                case SortAccording.Name:
+                case SortAccording.FirstIdenField:
                     return Fields.getField(t.ID, t.FirstIdenField);
                 case SortAccording.Field:
                     return Fields.getField(t.ID, sort.SortExpression);

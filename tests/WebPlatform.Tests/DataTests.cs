@@ -219,6 +219,23 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFolderOfTwoFormsSortsByName()
+        {
+            // dir.aspx's 名称 over a folder that two forms save into: the records' first identifying field.
+            int dir = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Field title, qty, title2, qty2;
+            Templet t = NewForm("甲", out title, out qty), t2 = NewForm("乙", out title2, out qty2);
+            t.DefaultDir = t2.DefaultDir = dir;
+            t.FirstIdenField = title.FieldName;
+            t2.FirstIdenField = title2.FieldName;
+            Templets.Update(t);
+            Templets.Update(t2);
+            int b = Save(t, title, "B", qty, 1), c = Save(t2, title2, "C", qty2, 1), a = Save(t2, title2, "A", qty2, 1);
+            var setting = new getData_setting(GettingDataWay.Directory, dir) { SortSetting = new SortSetting(SortAccording.Name, null) };
+            Assert.Equal(new[] { new ObjIndex(t2.ID, a), new ObjIndex(t.ID, b), new ObjIndex(t2.ID, c) }, Data.GetObjIndexes(setting, false));
+        }
+
+        [Fact]
         public void FoldersAndCommentsAreMadeChangedAndDeleted()
         {
             int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
