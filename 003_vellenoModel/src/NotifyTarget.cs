@@ -10,12 +10,12 @@ namespace velleno.Model
     {
         None = 0,
         /// <summary> 流程的所有参与者 </summary>
-        FlowParticipant = 1,
+        FlowParticipant = 8,
         /// <summary> 任务的执行者 </summary>
-        TaskExecutor = 2,
+        TaskExecutor = 4,
         /// <summary> 流程发起者 </summary>
-        FlowCreator = 4,
+        FlowCreator = 1,
         /// <summary> 移交方（上一步的办理人） </summary>
-        Handover = 8,
+        Handover = 2,
     }
 }

@@ -3,7 +3,7 @@
    its paths; its paths as <a nextid condition="action|logic|filter name"> in div.nexts; start and end first and last);
    in design mode (the save button shown) a step is added before the end (the paths that led to the end lead to it),
    and a click on a step renames it, sets its handlers (users, roles) or deletes it (its paths pass on to its next
-   steps), or sets its powers (returning, transferring) or its time limit and automatic handling. beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
+   steps), or sets its powers (returning, transferring) or its time limit and automatic handling, or its notices. beforeSave writes the steps with their paths into the hidden field nodeObjs, which Save reads. */
 
 var newNodeId = 0;
 
@@ -100,16 +100,41 @@ function setAuto(el) {
     setObj(el, o);
 }
 
+/** The step's notices (the model's Notify): their ways, and whom they tell when the step's task starts, when it is
+    done, before its time limit ends (so many days before) and when the limit has passed; names by their bits. */
+function setNotify(el) {
+    var o = nodeObj(el), n = o.Notify || { BeforeTimeUnit: 1 }, targets = ['发起者', '移交方', '处理者', '参与者'];
+    var asks = [['NotifyWays', '的通知方式', ['消息', '邮件', '短信', '微信', '飞书']], ['OnStart', '开始时通知', targets],
+        ['OnComplete', '完成时通知', targets], ['OnBefore', '到期前通知', targets], ['OnTimeout', '超时时通知', targets]];
+    for (var i = 0; i < asks.length; i++) {
+        var key = asks[i][0], names = asks[i][2];
+        var s = prompt('“' + o.Name + '”' + asks[i][1] + '（' + names.join('，') + '；逗号分隔，空为无）：',
+            names.filter(function (x, j) { return n[key] & 1 << j; }).join(','));
+        if (s == null) return;
+        n[key] = 0;
+        s.split(/[,，;；\s]+/).forEach(function (x) { if (names.indexOf(x) >= 0) n[key] |= 1 << names.indexOf(x); });
+    }
+    if (n.OnBefore) {
+        var days = prompt('到期前几天通知：', n.BeforeNumber || 1);
+        if (days == null) return;
+        n.BeforeNumber = +days || 1;
+        n.BeforeTimeUnit = 1;
+    }
+    o.Notify = n;
+    setObj(el, o);
+}
+
 function clickNode(el) {
     var o = nodeObj(el);
     if (o.Type == 2) return;
-    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交），5 时限与自动处理' : ''), '2');
+    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交），5 时限与自动处理，6 通知' : ''), '2');
     if (act == '1') {
         var name = prompt('步骤名称：', o.Name);
         if (name) { o.Name = name; setObj(el, o); }
     } else if (act == '2') setHandlers(el);
     else if (act == '4' && o.Type == 1) setPower(el);
     else if (act == '5' && o.Type == 1) setAuto(el);
+    else if (act == '6' && o.Type == 1) setNotify(el);
     else if (act == '3' && o.Type == 1 && confirm('确定要删除步骤“' + o.Name + '”吗？')) {
         var ids = [], as = el.querySelectorAll('a[nextid]');
         for (var i = 0; i < as.length; i++) ids.push(as[i].getAttribute('nextid'));
