@@ -17,7 +17,8 @@
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
     </asp:ScriptManager>
-    <asp:UpdatePanel ID="box" runat="server" UpdateMode="Conditional" RenderMode="Block" OnPreRender="UpPreRender">
+    <asp:UpdatePanel ID="box" runat="server" UpdateMode="Conditional" RenderMode="Block" OnPreRender="UpPreRender" ChildrenAsTriggers="false">
+        <Triggers><asp:AsyncPostBackTrigger ControlID="ddlts" /><asp:AsyncPostBackTrigger ControlID="ddlFilter" /></Triggers>
         <ContentTemplate>
         <div class="bar">
             <asp:DropDownList ID="ddlts" runat="server" AutoPostBack="True" OnSelectedIndexChanged="TempletChanged"></asp:DropDownList>
