@@ -12,7 +12,7 @@
     <form id="form1" runat="server">
     <asp:ScriptManager ID="s1" runat="server" />
     <div class="pageTitle">微信应用</div>
-    <asp:UpdatePanel ID="upApps" runat="server" UpdateMode="Conditional">
+    <asp:UpdatePanel ID="upApps" runat="server" UpdateMode="Conditional" ChildrenAsTriggers="false">
     <ContentTemplate>
         <table id="apps" runat="server" class="normal" cellspacing="1">
             <tr><th>序号</th><th>应用名称</th><th>ID</th><th>默认</th><th>删除</th></tr>
