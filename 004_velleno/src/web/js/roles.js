@@ -17,7 +17,7 @@ function attMouseEvent(id) {
     div.onclick = function (e) {
         if (!chooseRole(e.target)) return;
         menu.style.cssText = 'display:block;position:absolute;z-index:100;background:#fff;border:1px solid #888;padding:4px;'
-            + 'left:' + e.pageX + 'px;top:' + e.pageY + 'px';
+            + 'left:' + (e.pageX + 4) + 'px;top:' + (e.pageY + 4) + 'px'; // beside the pointer: a double click's second click stays on the role
     };
     div.ondblclick = function (e) {
         if (chooseRole(e.target)) $f('showAttributes').click();
