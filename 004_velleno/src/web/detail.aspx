@@ -58,7 +58,7 @@
                 <a href="#" id="toFav" runat="server">收藏</a>
             </td>
         </tr></table>
-        <asp:UpdatePanel ID="ments" runat="server" UpdateMode="Conditional" RenderMode="Block" Visible="false">
+        <asp:UpdatePanel ID="ments" runat="server" UpdateMode="Conditional" RenderMode="Inline" Visible="false">
             <ContentTemplate>
             <asp:HiddenField ID="curPageIndex" runat="server" Value="0" /><asp:HiddenField ID="editId" runat="server" />
             <div id="comments" runat="server" class="comments">
