@@ -13,7 +13,7 @@ namespace Institute.Tests
 {
     /// <summary>
     /// Pay salary, GSM settings, users and permissions, batches, the timetable, documents and the
-    /// upgrade's blank database (I2, I5, I6, I10, I13-I16), through the forms as the user fills them.
+    /// upgrade's blank database (users, courses, timetable and the other settings and reports), through the forms as the user fills them.
     /// </summary>
     public class AdminStaffTests : Institute
     {
@@ -25,7 +25,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I10_ChoosingAStaffMemberPaidByBatchListsTheBatches()
+        public void Staff_ChoosingAStaffMemberPaidByBatchListsTheBatches()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "M_Name", "L_Name", "DOJ", "Teaching", "SalaryType" },
                 new object[] { 1, "Meena", "", "Iyer", new DateTime(2020, 1, 6), true, "Other" }, 6));
@@ -43,7 +43,26 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I13_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
+        public void Staff_AttendanceWithOneAbsentIsShownSoOnReopening()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 1, "Meena", "Iyer", new DateTime(2020, 1, 6), false }, 4));
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 2, "Ravi", "Das", new DateTime(2020, 1, 6), false }, 4));
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(0, 0));
+                Call(frm, "btnAttSave_Click_1", frm, EventArgs.Empty);
+            }
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                DataGridView grid = (DataGridView)Field(frm, "gdvTrainerAttendance");
+                Assert.Equal(new[] { false, true }, grid.Rows.Cast<DataGridViewRow>().Select(r => (bool)r.Cells["tPresent"].Value));
+            }
+        }
+
+        [Fact]
+        public void Announcements_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
         {
             using (frmSettings frm = new frmSettings())
             {
@@ -66,7 +85,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I2_AUserIsSavedAndARoleIsGivenItsPermissions()
+        public void Users_AUserIsSavedAndARoleIsGivenItsPermissions()
         {
             using (UserManagement frm = new UserManagement())
             {
@@ -94,7 +113,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I5_ABatchIsSavedWithTheDaysTickedAndTimesTyped()
+        public void Courses_ABatchIsSavedWithTheDaysTickedAndTimesTyped()
         {
             using (frmBatch frm = new frmBatch())
             {
@@ -118,7 +137,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void I6_TheTimetableShowsAndItsWaitBoxCloses()
+        public void Timetable_TheTimetableShowsAndItsWaitBoxCloses()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
@@ -164,7 +183,7 @@ namespace Institute.Tests
         /// rows copy into it.
         /// </summary>
         [Fact]
-        public void I15_TheBlankMigrationDatabaseTakesAnOlderDatabase()
+        public void Backup_TheBlankMigrationDatabaseTakesAnOlderDatabase()
         {
             string scripts = Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath);
             string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");
