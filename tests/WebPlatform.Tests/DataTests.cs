@@ -4,6 +4,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Text;
+using System.Text.RegularExpressions;
 using Newtonsoft.Json;
 using velleno;
 using velleno.Model;
@@ -304,6 +305,22 @@ namespace WebPlatform.Tests
             Assert.Equal(new HashSet<string> { "客户", "金额" }, new HashSet<string>(Fields.getFields(order.ID, false, false).Select(f => f.Name)));
             Relation relation = Assert.Single(Templets.getTempletById(customer.ID).Relations);
             Assert.Equal(order.TableName, relation.TempletTable);
+        }
+
+        [Fact]
+        public void ASearchKeepsTheSearchLayoutsConditionsForTheNextPick()
+        {
+            // search.aspx: a search posts back through btnDo; the layout's conditions in #searcher are drawn only when the
+            // layout is chosen (FilterChanged), so the panel holding them is redrawn by the form and layout lists alone
+            // (its children, when they are its triggers, or its triggers), never by btnDo.
+            string markup = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "search.aspx"));
+            string box = Regex.Match(markup, "<asp:UpdatePanel ID=\"box\".*?</asp:UpdatePanel>", RegexOptions.Singleline).Value;
+            Assert.Contains("id=\"searcher\"", box);
+            string ids = box.Substring(0, box.IndexOf('>')).Contains("ChildrenAsTriggers=\"false\"") ? "ControlID=\"(\\w+)\"" : "\\b[iI][dD]=\"(\\w+)\"";
+            var redrawers = Regex.Matches(box, ids).Cast<Match>().Select(m => m.Groups[1].Value).ToList();
+            Assert.DoesNotContain("btnDo", redrawers);
+            Assert.Contains("ddlts", redrawers);
+            Assert.Contains("ddlFilter", redrawers);
         }
     }
 }

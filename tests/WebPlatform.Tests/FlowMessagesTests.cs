@@ -140,6 +140,23 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AStepsNoticeAtItsStartReachesItsHandler()
+        {
+            // 一's 通知 as flow.aspx's designer sets it: 消息 to its handler (fm_bob) when its task starts.
+            int tid;
+            var flow = MakeFlow(out tid);
+            flow.FlowNodes.Find(n => n.ID == "n1").Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.TaskExecutor, BeforeTimeUnit = TimeUnit.Day };
+            wf.Save(flow);
+            Start(tid, wf.getTempletWorkFlow(tid), "事假");
+            // the messages go out after the start (Reminds.Notify sends in the background)
+            string toBob = "select count(*) from Message where Sendee = '|" + Users.getUserID("fm_bob", false) + "|' and Subject like '收到待办事项：%" + Templets.getTempletById(tid).Name + "%'";
+            int count = 0;
+            for (int i = 0; i < 40 && count == 0; i++, Thread.Sleep(250))
+                count = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, toBob));
+            Assert.Equal(1, count);
+        }
+
+        [Fact]
         public void AStarterWithoutRightsOnTheFormOpensTheFlowsDraftToFillIt()
         {
             // The start step names fm_carl, who holds no rights on the form.
