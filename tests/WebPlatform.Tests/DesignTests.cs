@@ -137,6 +137,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheSideBarsSearchAndTreeBoxesOpenWithTheShownFormsLayoutsAndReports()
+        {
+            // sidebar.aspx?layout=: the 搜索版块 and 数据树 boxes open on the first form, whose search layouts and reports their
+            // 版式 and 报表 lists show, so that 确定 at once adds the block (AddSearchBlock, AddDataTreeBlock read them).
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("000侧栏 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { new Report { TempletID = t.ID, Name = "汇总" } };
+            Templets.Update(t);
+            var page = new sidebar();
+            Site.Controls(page);
+            Site.Request(page, "sidebar.aspx?layout=", () => typeof(sidebar).GetMethod("PreProcessForAddElement", Flags).Invoke(page, null));
+            Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
+            Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
+            Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
+        }
+
+        [Fact]
         public void TheDataCentreLinksOpenTheFormsForTheirData()
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
@@ -151,6 +169,48 @@ namespace WebPlatform.Tests
                 typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
             });
             Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+        }
+
+        [Fact]
+        public void TheThumbnailListOffersThePhotoFieldChosen()
+        {
+            // A photo field, the form's thumbnail (templet.aspx makes the first one so), and a file field.
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("相册 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field photo = new Field { Name = "照片", DataType = DataType.Photo, Visible = true };
+            Fields.addField(photo, t.ID, false);
+            Fields.addField(new Field { Name = "附件", DataType = DataType.File, Visible = true }, t.ID, false);
+            t.ViewSetting.ThumbSetting.ThumbFieldName = photo.FieldName;
+            Templets.Update(t);
+
+            // templets.aspx's 属性 (ShowAttributes) fills 缩略图's list, whose choice 确定 saves.
+            var page = new templets();
+            Site.Request(page, "templets.aspx", () =>
+            {
+                Site.Controls(page);
+                System.Web.HttpContext.Current.Handler = page;
+                ((System.Web.UI.WebControls.HiddenField)Control(page, "curTempletId")).Value = t.ID.ToString();
+                typeof(templets).GetMethod("ShowAttributes", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            var thumb = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlThumb");
+            Assert.Equal(photo.FieldName, thumb.SelectedValue);
+            Assert.Equal(2, thumb.Items.Count);
+        }
+
+        [Fact]
+        public void TheConditionListsOfferEachOperatorOnce()
+        {
+            // templet.aspx's and detailLayout.aspx's query conditions, and dataHome.aspx's search conditions
+            var query = new System.Web.UI.WebControls.DropDownList();
+            var search = new System.Web.UI.WebControls.DropDownList();
+            ui.BindQueryCondOperators(query);
+            ui.BindSearchCondOperators(search);
+            foreach (var list in new[] { query, search })
+            {
+                var names = new List<string>();
+                foreach (System.Web.UI.WebControls.ListItem i in list.Items) names.Add(i.Value);
+                Assert.Equal(names.Count, new HashSet<string>(names).Count);
+            }
         }
     }
 }
