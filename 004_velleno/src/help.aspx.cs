@@ -243,7 +243,7 @@ namespace velleno
 
 				if (Request["fullWindow"] == "true")
 					ClientScript.RegisterStartupScript(GetType(), "MaximizeWindow", string.Format("MaximizeWindow();"), true);
-				else fullWindow.Attributes["onclick"] = "window.open(location.href + '&fullWindow=true','fullWin');opener=null;window.close();";
+				else fullWindow.Attributes["onclick"] = "window.open(location.pathname + (location.search ? location.search + '&' : '?') + 'fullWindow=true' + location.hash,'fullWin');opener=null;window.close();";
 
 				fullWindow.Visible = !Util.IsMobile();
 
