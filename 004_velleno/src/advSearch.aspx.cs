@@ -436,8 +436,7 @@ namespace velleno
                 CondOperator.大于, CondOperator.小于,
                 CondOperator.包含, CondOperator.不包含,
                 CondOperator.始于, CondOperator.止于,
-                CondOperator.介于, CondOperator.等于, CondOperator.不等于,
-                CondOperator.大于, CondOperator.小于
+                CondOperator.介于
             };
             foreach (DropDownList opDpl in opDpls)
             {

@@ -71,6 +71,8 @@ function toTableLayout() {
 }
 
 function editQuery(id) { return post('lbAddQuery', id); }
+/** 确定 of the query box: SaveQuery reads the list's display settings (aRender's render, as the server drew them) from the argument. */
+function queryOk() { $f('__EVENTARGUMENT').value = $('#pop_aRender').attr('render') || '{}'; }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
 
 /** The tag of the field chosen in ddlfs, to be written into the free layout: [field] or the $variable$ itself. */
