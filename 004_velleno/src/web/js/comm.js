@@ -534,6 +534,16 @@ function AutoWidth(selector) {
     for (var i = 0; i < els.length; i++) els[i].style.width = 'auto';
 }
 
+/** + of a condition (templet.aspx's and detailLayout.aspx's query boxes): the next condition not ticked shows, ticked. */
+function addQueryCond(a) {
+    var d = $(a).nextAll('div').add($(a).parent().nextAll('div')).filter(function () {
+        return $(this).find('input:checkbox').length && !$(this).find('input:checkbox').prop('checked');
+    }).first();
+    d.removeClass('hide').find('input:checkbox').prop('checked', true);
+    $(a).addClass('hide');
+    return false;
+}
+
 /** Shows or hides the choice of several receivers (users, roles, units, colleagues) of msg.aspx and send.aspx, whose
     sending reads the page's mutiMode. */
 function showMuti() {
