@@ -8,7 +8,7 @@ namespace velleno.Model
     [Serializable]
     public class RelatedQuery
     {
-        public string ID { get; set; }
+        public string ID { get; set; } = Guid.NewGuid().ToString("N");
 
         public string Name { get; set; }
 
@@ -26,12 +26,12 @@ namespace velleno.Model
 
         public string Filter { get; set; }
 
-        public System.Collections.Generic.List<DynCondition> DynConditions { get; set; }
+        public System.Collections.Generic.List<DynCondition> DynConditions { get; set; } = new System.Collections.Generic.List<DynCondition>();
 
         /// <summary>
         /// 过滤器与各动态条件依次组合的逻辑运算符
         /// </summary>
-        public System.Collections.Generic.List<LogicOperator> LogicOperators { get; set; }
+        public System.Collections.Generic.List<LogicOperator> LogicOperators { get; set; } = new System.Collections.Generic.List<LogicOperator>();
 
         /// <summary>
         /// 动态条件作为一组（加括号）再与过滤器组合

@@ -59,7 +59,7 @@
         </asp:UpdatePanel>
     </div>
 
-    <uc1:pop ID="pop" runat="server" Title="关联查询" OnOkClick="SaveQuery">
+    <uc1:pop ID="pop" runat="server" Title="关联查询" OnOkClientClick="setRender();" OnOkClick="SaveQuery">
         <ContentTemplate>
         <asp:UpdatePanel ID="upQuery" runat="server" UpdateMode="Conditional" OnLoad="InitAutoWidth">
             <ContentTemplate>
