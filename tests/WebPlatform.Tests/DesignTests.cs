@@ -194,5 +194,51 @@ namespace WebPlatform.Tests
                 Assert.Equal(names.Count, new HashSet<string>(names).Count);
             }
         }
+
+        /// <summary>detailLayout.aspx's query box as the user leaves it (its list's settings posted by its 确定), and its OK.</summary>
+        static void SaveQueryBox(int tid, string refName, string name, string table, string source, string target, string render)
+        {
+            var page = new detailLayout();
+            Site.Controls(page);
+            Site.Set(page, "tid", tid);
+            System.Func<string, System.Web.UI.WebControls.DropDownList> list = v => { var l = new System.Web.UI.WebControls.DropDownList(); l.Items.Add(v); return l; };
+            Site.Set(page, "ddlVarName", list(refName));
+            Site.Set(page, "qName", new System.Web.UI.WebControls.TextBox { Text = name });
+            Site.Set(page, "ddlQueryTemplets", list(table));
+            Site.Set(page, "cbCond2", new System.Web.UI.WebControls.CheckBox { Checked = true });
+            Site.Set(page, "ddlSourceFields", list(source));
+            Site.Set(page, "ddlCondOperators", list("等于"));
+            Site.Set(page, "ddlTargetFields", list(target));
+            Site.Set(page, "ddlResultSortFields", list("ID"));
+            Site.Set(page, "ddlSortDirection", list("Ascending"));
+            var pop = (pop)typeof(detailLayout).GetField("pop", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
+            Site.Set(pop, "popup", new System.Web.UI.HtmlControls.HtmlGenericControl("div") { ID = "pop_popup" });
+            Site.Set(pop, "upPop", Site.Panel());
+            Site.Request(page, "detailLayout.aspx?tid=" + tid, () => typeof(detailLayout).GetMethod("SaveQuery", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty }), "__EVENTARGUMENT", render);
+        }
+
+        [Fact]
+        public void QueriesAddedToADetailLayoutAreEachKeptWithTheirCondition()
+        {
+            Util.SetPrincipal("admin");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet host = Templets.getTempletById(Templets.addTemplet("客户 " + tag, 0));
+            Templet sub = Templets.getTempletById(Templets.addTemplet("订单 " + tag, 0));
+            Field name = new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 };
+            Fields.addField(name, host.ID, false);
+            Field customer = new Field { Name = "客户名", DataType = DataType.Text, ContentLen = 50 };
+            Fields.addField(customer, sub.ID, false);
+            string render = Util.ToJson(ui.getDefaultRender(sub, host), false);
+
+            // Two queries added in the box, one after the other: both kept, each under its own ID, with its condition.
+            SaveQueryBox(host.ID, "$D0", "订单列表", sub.TableName, customer.FieldName, name.FieldName, render);
+            SaveQueryBox(host.ID, "$D1", "全部订单", sub.TableName, customer.FieldName, name.FieldName, render);
+            var saved = Templets.getTempletById(host.ID).ViewSetting.Querys;
+            Assert.Equal(new[] { "订单列表", "全部订单" }, saved.ConvertAll(q => q.Name).ToArray());
+            Assert.NotEqual(saved[0].ID, saved[1].ID);
+            Assert.Equal(customer.FieldName, saved[0].DynConditions[0].SourceField);
+            Assert.Equal(CondOperator.等于, saved[0].DynConditions[0].Operator);
+            Assert.Equal(name.FieldName, saved[0].DynConditions[0].TargetField);
+        }
     }
 }
