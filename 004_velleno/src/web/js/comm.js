@@ -319,6 +319,30 @@ function doCleanComplete(msg) {
     ShowMsgPop(msg);
 }
 
+/** The server's message (summary.aspx, guide.aspx) in the message box. */
+function showMsgPop(html) {
+    ShowMsgPop(html);
+}
+
+/** 仅查看 (dir.aspx, thumb.aspx): a folder that holds several forms' records shows one form's only (the page's ShowOnly,
+    through its link types, with the form's id). */
+function showOnly(tid) {
+    __doPostBack('types', tid);
+    return false;
+}
+
+/** A double click on a user (unit: a unit) name box (ui.SetSpecialText): the user or unit is chosen in selectUser.aspx,
+    which adds the name to the box. */
+function showUserTree(id, unit) {
+    window.open('selectUser.aspx?tb=' + enc(id) + (unit ? '&type=Unit' : ''), '_blank', 'width=420,height=520,resizable=yes,scrollbars=yes');
+    return false;
+}
+
+/** A click on a photo shown small in a list: the photo in its own window. */
+function showOriPhoto(img) {
+    return toPopup(img.src);
+}
+
 /** Puts the text of the rich-text editors (CKEditor, when loaded) into their fields before a postback. */
 function UpdateEditorElement(id) {
     if (!window.CKEDITOR) return;
@@ -368,9 +392,38 @@ function ajaxUpload(input, a, b, c) {
     return false;
 }
 
-/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径). */
+/** A shortcut was saved (table.aspx after 保存为捷径, advSearch.aspx after its 保存为捷径), or is being saved (dir.aspx's and
+    templets.aspx's 添加快捷方式 call it as they post): the side bar, whose start block lists the shortcuts, is loaded again
+    once the save is done (the timer's script is the side bar's own: a page that posts back whole goes before it runs). */
 function shortcutAdded() {
     ShowMsgPop('已保存为快捷方式！');
+    try {
+        var side = getTop().frames['leftFrame'];
+        if (side) side.setTimeout('location.reload();', 1500);
+    } catch (e) { }
+}
+
+/** The date boxes' picker: WdatePicker({el, dateFmt, onpicked}) is the call the server writes on their focus (My97
+    DatePicker's, which no registry serves). For the formats yyyy-MM-dd and yyyy-MM the browser's own picker opens; the
+    date picked goes into the box as its text (a change of the box, as typing makes) and onpicked runs with the box as
+    this. Other formats are typed. */
+function WdatePicker(o) {
+    var el = o.el, p = el.nextSibling, type = { 'yyyy-MM-dd': 'date', 'yyyy-MM': 'month' }[o.dateFmt];
+    if (!type) return;
+    if (!p || p.className != 'datePicker') {
+        p = document.createElement('input');
+        p.className = 'datePicker';
+        p.style.cssText = 'position:absolute;opacity:0;width:0;height:0;border:0;padding:0';
+        el.parentNode.insertBefore(p, el.nextSibling);
+    }
+    p.type = type;
+    p.value = el.value;
+    p.onchange = function () {
+        el.value = p.value;
+        el.dispatchEvent(new Event('change'));
+        if (o.onpicked) o.onpicked.call(el);
+    };
+    try { p.showPicker(); } catch (e) { }
 }
 
 /** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:
@@ -458,6 +511,7 @@ function filterChanged(ddl) {
    without the element (the clicked one is taken), wxadmin.aspx's apps give their id ---- */
 
 function b64(s) { return btoa(unescape(encodeURIComponent(s))); }
+function unb64(s) { return decodeURIComponent(escape(atob(s))); }
 
 function layoutId(el) {
     if (typeof el == 'string') return el;
@@ -473,6 +527,15 @@ function rename(a) {
 function delLayout(td) { return confirm('确定要删除该版式吗？') ? opera('delete_' + layoutId(td)) : false; }
 function editRule(id) { return opera('editRule_' + id); }
 function delRule(id) { return confirm('确定要删除该规则吗？') ? opera('delRule_' + id) : false; }
+
+/** 编辑 of a layout (detailLayout.aspx, editLayout.aspx): the page's list ddlLayouts takes it, and its change posts. */
+function edit(td) {
+    var ddl = $f('ddlLayouts'), name = unb64(layoutId(td));
+    HideDialog('manage_popup');
+    for (var i = 0; i < ddl.options.length; i++)
+        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
+    return false;
+}
 
 /** The apps' lists of wxadmin.aspx and feishu.aspx (OperaApp, "operation_key", through the page's opera); their default
     radio is setDefault(key). */
