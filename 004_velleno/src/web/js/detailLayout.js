@@ -70,9 +70,10 @@ function toTableLayout() {
     return false;
 }
 
+/** The query box's 确定: the list's display settings (the JSON the server left in 列表's render) in __EVENTARGUMENT for SaveQuery. */
+function setRender() { $f('__EVENTARGUMENT').value = $f('pop_aRender').getAttribute('render') || ''; }
+
 function editQuery(id) { return post('lbAddQuery', id); }
-/** 确定 of the query box: SaveQuery reads the list's display settings (aRender's render, as the server drew them) from the argument. */
-function queryOk() { $f('__EVENTARGUMENT').value = $('#pop_aRender').attr('render') || '{}'; }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
 
 /** The tag of the field chosen in ddlfs, to be written into the free layout: [field] or the $variable$ itself. */
