@@ -73,9 +73,9 @@ namespace velleno
                         = "setVisible();";
                     foreach (DropDownList ddl in new DropDownList[] { ddlViews, mViews })
                     {
-                        ddl.Items.Add(new ListItem("缩略视图", DataViews.Table.ToString()));
+                        ddl.Items.Add(new ListItem("缩略视图", DataViews.Thumbnail.ToString()));
                         ddl.Items.Add(new ListItem("表格视图", DataViews.Table.ToString()));
-                        ddl.Items.Add(new ListItem("概要视图", DataViews.Detail.ToString()));
+                        ddl.Items.Add(new ListItem("概要视图", DataViews.Overview.ToString()));
                         ddl.Items.Add(new ListItem("详情视图", DataViews.Detail.ToString()));
                         ddl.Items.Add(new ListItem("图表视图", DataViews.Chart.ToString()));
                         ddl.Items.Add(new ListItem("报表视图", DataViews.Report.ToString()));
