@@ -59,7 +59,7 @@
         </asp:UpdatePanel>
     </div>
 
-    <uc1:pop ID="pop" runat="server" Title="关联查询" OnOkClick="SaveQuery">
+    <uc1:pop ID="pop" runat="server" Title="关联查询" OnOkClientClick="setRender();" OnOkClick="SaveQuery">
         <ContentTemplate>
         <asp:UpdatePanel ID="upQuery" runat="server" UpdateMode="Conditional" OnLoad="InitAutoWidth">
             <ContentTemplate>
@@ -68,11 +68,11 @@
             <div id="queryCond" runat="server">
                 <div><asp:CheckBox ID="cbCond1" runat="server" Text="过滤器：" /><asp:DropDownList ID="ddlFilters" runat="server" /></div>
                 <asp:RadioButtonList ID="rbl1" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="And" Selected="True">并且</asp:ListItem><asp:ListItem Value="Or">或者</asp:ListItem><asp:ListItem Value="AndAll">并且（整组）</asp:ListItem><asp:ListItem Value="OrAll">或者（整组）</asp:ListItem></asp:RadioButtonList>
-                <div><asp:CheckBox ID="cbCond2" runat="server" /><asp:DropDownList ID="ddlSourceFields" runat="server" /><asp:DropDownList ID="ddlCondOperators" runat="server" /><asp:DropDownList ID="ddlTargetFields" runat="server" /> <a id="add1" runat="server" href="#">+</a></div>
+                <div><asp:CheckBox ID="cbCond2" runat="server" /><asp:DropDownList ID="ddlSourceFields" runat="server" /><asp:DropDownList ID="ddlCondOperators" runat="server" /><asp:DropDownList ID="ddlTargetFields" runat="server" /> <a id="add1" runat="server" href="#" onclick="return addQueryCond(this);">+</a></div>
                 <div id="d1" runat="server"><asp:RadioButtonList ID="rbl2" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="And" Selected="True">并且</asp:ListItem><asp:ListItem Value="Or">或者</asp:ListItem></asp:RadioButtonList>
-                    <asp:CheckBox ID="cbCond3" runat="server" /><asp:DropDownList ID="ddlSourceFields3" runat="server" /><asp:DropDownList ID="ddlCondOperators3" runat="server" /><asp:DropDownList ID="ddlTargetFields3" runat="server" /> <a id="add2" runat="server" href="#">+</a></div>
+                    <asp:CheckBox ID="cbCond3" runat="server" /><asp:DropDownList ID="ddlSourceFields3" runat="server" /><asp:DropDownList ID="ddlCondOperators3" runat="server" /><asp:DropDownList ID="ddlTargetFields3" runat="server" /> <a id="add2" runat="server" href="#" onclick="return addQueryCond(this);">+</a></div>
                 <div id="d2" runat="server"><asp:RadioButtonList ID="rbl3" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="And" Selected="True">并且</asp:ListItem><asp:ListItem Value="Or">或者</asp:ListItem></asp:RadioButtonList>
-                    <asp:CheckBox ID="cbCond4" runat="server" /><asp:DropDownList ID="ddlSourceFields4" runat="server" /><asp:DropDownList ID="ddlCondOperators4" runat="server" /><asp:DropDownList ID="ddlTargetFields4" runat="server" /> <a id="add3" runat="server" href="#">+</a></div>
+                    <asp:CheckBox ID="cbCond4" runat="server" /><asp:DropDownList ID="ddlSourceFields4" runat="server" /><asp:DropDownList ID="ddlCondOperators4" runat="server" /><asp:DropDownList ID="ddlTargetFields4" runat="server" /> <a id="add3" runat="server" href="#" onclick="return addQueryCond(this);">+</a></div>
                 <div id="d3" runat="server"><asp:RadioButtonList ID="rbl4" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow"><asp:ListItem Value="And" Selected="True">并且</asp:ListItem><asp:ListItem Value="Or">或者</asp:ListItem></asp:RadioButtonList>
                     <asp:CheckBox ID="cbCond5" runat="server" /><asp:DropDownList ID="ddlSourceFields5" runat="server" /><asp:DropDownList ID="ddlCondOperators5" runat="server" /><asp:DropDownList ID="ddlTargetFields5" runat="server" /></div>
                 <div id="d4" runat="server"></div>
