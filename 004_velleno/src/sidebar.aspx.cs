@@ -1376,7 +1376,7 @@ namespace velleno
             txt = Util.AsText(gInfo.StartValue) + spt + Util.AsText(gInfo.EndValue);
           }
           else txt = Util.AsText(gv);
-          Node.url = baseUrl + "&f" + fReal.ID + "=" + HttpUtility.UrlEncode(txt);
+          Node.url = baseUrl + "&f" + (fReal.DataType == velleno.Model.DataType.Attribute ? "_" + fReal.FieldName : fReal.ID.ToString()) + "=" + HttpUtility.UrlEncode(txt);//基本属性（ID为0）以名称指定
           Node.open = expDeep > level + 1;
           if (item.Details is List<ReportItem>)
           {

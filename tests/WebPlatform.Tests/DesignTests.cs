@@ -155,6 +155,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ADataTreeNodeOfABaseAttributeGroupNamesItsField()
+        {
+            // A 数据树 block over a report grouped by [创建人] (a base attribute, whose field ID is 0): getTree's node opens
+            // view.aspx?tid=<its url>, which the reader (ui.getReader) takes by the attribute's name, f_Builder.
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("数据树 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, t.ID, false);
+            Data.saveObjItem(new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2), null, null, DateTime.Now, null, null);
+            var report = new Report { TempletID = t.ID, Name = "按创建人" };
+            report.Groups.Add(new ReportGroup { GroupBy = "Builder", OrderBy = "Builder", GroupMode = GroupMode.All });
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
+            Templets.Update(t);
+            string tree = null;
+            Site.Request(null, "sidebar.aspx/getTree", () => tree = sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
+            Assert.Contains("\"url\":\"" + t.ID + "&f_Builder=admin\"", tree);
+        }
+
+        [Fact]
         public void TheDataCentreLinksOpenTheFormsForTheirData()
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.

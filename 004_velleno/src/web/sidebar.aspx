@@ -194,10 +194,10 @@
             <asp:ListItem Value="3" Text="3层" />
         </asp:DropDownList><br />
         视图：<asp:DropDownList ID="ddlVs" runat="server" AutoPostBack="true" OnSelectedIndexChanged="FillVsLayouts">
-            <asp:ListItem Value="eTable" Text="表格" Selected="True" />
-            <asp:ListItem Value="eDetails" Text="详细" />
-            <asp:ListItem Value="eChart" Text="图表" />
-            <asp:ListItem Value="eReport" Text="报表" />
+            <asp:ListItem Value="Table" Text="表格" Selected="True" />
+            <asp:ListItem Value="Detail" Text="详细" />
+            <asp:ListItem Value="Chart" Text="图表" />
+            <asp:ListItem Value="Report" Text="报表" />
         </asp:DropDownList>
         <asp:DropDownList ID="ddlVsLayouts" runat="server"></asp:DropDownList>
     </ContentTemplate>

@@ -60,21 +60,11 @@ function ListUpdated() {
     }
 }
 
-/* The categories' tree, the tag list and the quick search box, once. */
-function treeHtml(nodes) {
-    var buf = '<ul>';
-    for (var i = 0; i < nodes.length; i++) {
-        var n = nodes[i];
-        buf += '<li><a href="' + (n.url || '#') + '"' + (n.click ? ' onclick="' + n.click.replace(/"/g, '&quot;') + '"' : '') + '>'
-            + n.name + '</a>' + (n.children && n.children.length ? treeHtml(n.children) : '') + '</li>';
-    }
-    return buf + '</ul>';
-}
-
+/* The categories' tree (comm.js drawTree), the tag list and the quick search box, once. */
 (function () {
     function init() {
         var tree = $f('ulInfoTree');
-        if (tree && tree.getAttribute('treedata')) tree.innerHTML = treeHtml(JSON.parse(tree.getAttribute('treedata'))).replace(/^<ul>|<\/ul>$/g, '');
+        if (tree) drawTree(tree);
         var tags = document.querySelectorAll('#ulTags li');
         for (var i = 0; i < tags.length; i++) {
             tags[i].style.cursor = 'pointer';

@@ -167,3 +167,74 @@ function changeTitle(name) {
     $('#b1').text(name + ' 预览区：');
     $('#b2').text(name + ' 候选区：');
 }
+
+/* ---- trees: the lists ul.ztree[treedata] (信息分类, the 树形版块) drawn from their nodes (comm.js drawTree); a 数据树
+   block (div.taskArea[tree]: its TreeBlock) asks the page method getTree for its report's groups, a node opening its
+   records (view.aspx?tid=<node's url>, in the block's view and layout) ---- */
+
+/** An information category's node: the information centre lists it. */
+function showInfos(c) { return toLoad('infoList.aspx?category=' + enc(c)); }
+
+function InitTrees() {
+    $('ul.ztree[treedata]').each(function () { drawTree(this); });
+    $('div.taskArea[tree]').each(function () {
+        var box = $(this), b = box.attr('tree'), view = box.attr('view'), layout = box.attr('layout');
+        box.removeAttr('tree');
+        $.ajax({ type: 'POST', url: 'sidebar.aspx/getTree', contentType: 'application/json; charset=utf-8', dataType: 'json',
+            data: '{"b":' + b + '}',
+            success: function (r) {
+                var d = r && r.d;
+                if (!/^\{/.test(d)) return box.text(d || '');
+                drawTree($('<ul class="ztree"></ul>').appendTo(box.empty()), [JSON.parse(d)], function (n) {
+                    return 'view.aspx?tid=' + n.url + (view ? '&view=' + view : '') + (layout ? '&layout=' + enc(layout) : '');
+                });
+            }
+        });
+    });
+}
+$(InitTrees);
+window.addEventListener('load', function () {
+    if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(InitTrees);
+});
+
+/* ---- the data calendar (UserControls/calendar.ascx): its commands and a cell's date go to its hidden button btnTurn
+   (DoOpera); one request at a time (a second partial postback would cancel the first) ---- */
+
+var cldWaiting = [];
+
+function cldPost(name, arg) {
+    var prm = window.Sys && Sys.WebForms && Sys.WebForms.PageRequestManager.getInstance();
+    if (prm && prm.get_isInAsyncPostBack()) cldWaiting.push([name, arg]);
+    else __doPostBack(name, arg);
+}
+window.addEventListener('load', function () {
+    if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(function () {
+        var w = cldWaiting.shift();
+        if (w) setTimeout(function () { cldPost(w[0], w[1]); }, 0);
+    });
+});
+
+/** Prev, Next, Today, Day, Month, Year or a date, for the calendar that holds el. */
+function cldTurn(el, arg) {
+    cldPost($(el).closest('div.cld').find('input[type=submit]').attr('name'), arg);
+    return false;
+}
+
+/** Called by the calendar after it is sent: drawn empty ('init'), it asks for its days. */
+function initCalendar(id, state) {
+    if (state != 'init') return;
+    function go() { cldTurn($('#' + id + ' div.cld')[0], 'reload'); }
+    if (document.readyState == 'complete') go(); else window.addEventListener('load', go);
+}
+
+/** A cell: in the year and month views it opens its year or month; a day with records lists them (body's base + the day),
+    in a new window where the body's target is pop. Its add link goes on. */
+$(document).on('click', 'table.cldBody td[text]', function (e) {
+    if ($(e.target).closest('a').length) return true;
+    var td = $(this), body = td.closest('table'), view = body.attr('view'), text = td.attr('text');
+    if (view == 'Year') return cldTurn(this, text + '-01-01');
+    if (view == 'Month') return cldTurn(this, parseInt(body.closest('div.cld').find('.cldTitle').text(), 10) + '-' + text + '-01');
+    if (!td.attr('count')) return false;
+    var url = body.attr('base') + enc(text);
+    return body.attr('target') == 'pop' ? toPopup(url) : toLoad(url);
+});
