@@ -33,7 +33,8 @@ namespace velleno
         public static readonly Regex treeNavUrl = new Regex(@"[?&]f(?:\d+|_\w+)=", Options);
         public static readonly Regex treeUrlArg = new Regex(@"^f(?:(?<fid>\d+)|_(?<ba>\w+))$", Options);
 
-        /// <summary>The separator of a range in a tree link's value: {=} with both ends, {-} without.</summary>
+        /// <summary>The separator of a range in a tree link's value: {=} with both ends, {-} with the start
+        /// only (the group's own bounds).</summary>
         public static readonly Regex betweenMode = new Regex(@"\{(?<mode>[=-])\}", Options);
 
         /// <summary>

@@ -606,9 +606,9 @@ namespace velleno
                                     if (value == bm.Value) continue;  //仅有分隔符，无任何数据
                                     if (bm.Groups["mode"].Value == "=")   //两端含有
                                         filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.介于, Value1 = value.Substring(0, bm.Index), Value2 = value.Substring(bm.Index + bm.Length) });
-                                    else  //不含
+                                    else  //含起点，不含终点（同分组的条件）
                                     {
-                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.大于, Value1 = value.Substring(0, bm.Index) });
+                                        filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.大于等于, Value1 = value.Substring(0, bm.Index) });
                                         filter.LogicOperators.Add(LogicOperator.And);
                                         filter.Filters.Add(new FilterCondition { FieldName = f.FieldName, Operator = CondOperator.小于, Value1 = value.Substring(bm.Index + bm.Length) });
                                     }

@@ -155,21 +155,35 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void ADataTreeNodeOfABaseAttributeGroupNamesItsField()
+        public void ADataTreeNodeListsItsGroupsRecords()
         {
-            // A 数据树 block over a report grouped by [创建人] (a base attribute, whose field ID is 0): getTree's node opens
-            // view.aspx?tid=<its url>, which the reader (ui.getReader) takes by the attribute's name, f_Builder.
+            // A 数据树 block over a report grouped by [创建人] (a base attribute, whose field ID is 0) and a date: a day's node
+            // opens view.aspx?tid=<its url>, whose reader (ui.getReader) finds the day's record, saved at its midnight (12-03, not
+            // the last group, links 12-03 00:00{-}12-04 00:00).
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("数据树 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
-            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, t.ID, false);
-            Data.saveObjItem(new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2), null, null, DateTime.Now, null, null);
+            Fields.addField(new Field { Name = "日期", DataType = DataType.DateTime, AllowNull = true, AllowRepeat = true, Visible = true }, t.ID, false);
+            Field day = Fields.getFields(t.ID, false, false)[0];
+            foreach (int d in new[] { 3, 5 })
+            {
+                var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+                o.Data[day] = new DateTime(2026, 12, d);
+                Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            }
             var report = new Report { TempletID = t.ID, Name = "按创建人" };
             report.Groups.Add(new ReportGroup { GroupBy = "Builder", OrderBy = "Builder", GroupMode = GroupMode.All });
+            report.Groups.Add(new ReportGroup { GroupBy = day.FieldName, OrderBy = day.FieldName, GroupMode = GroupMode.All });
             t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
             Templets.Update(t);
-            string tree = null;
-            Site.Request(null, "sidebar.aspx/getTree", () => tree = sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
-            Assert.Contains("\"url\":\"" + t.ID + "&f_Builder=admin\"", tree);
+            int found = -1;
+            Site.Request(null, "sidebar.aspx/getTree", () =>
+            {
+                var tree = Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
+                string url = (string)tree["children"][0]["children"][0]["url"];
+                Site.Request(null, "view.aspx?tid=" + url, () =>
+                    found = Data.GetObjIndexes(ui.getReader(System.Web.HttpContext.Current.Request), false, true).Count);
+            });
+            Assert.Equal(1, found);
         }
 
         [Fact]
