@@ -410,8 +410,9 @@ namespace velleno
         ddl.DataBind();
         if (ddl.Items.Count == 0) ddl.Items.Add(new ListItem("- 无 -", ""));
       }
-      FillSearchLayouts(null, null); // the search and tree boxes' second lists: the entries of the form they show
+      FillSearchLayouts(null, null); // the search, tree and calendar boxes' second lists: the entries of the form they show
       FillTreeFilter(null, null);
+      CldBindChanged(null, null);
     }
 
 

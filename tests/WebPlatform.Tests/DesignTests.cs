@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
@@ -139,8 +140,9 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheSideBarsSearchAndTreeBoxesOpenWithTheShownFormsLayoutsAndReports()
         {
-            // sidebar.aspx?layout=: the 搜索版块 and 数据树 boxes open on the first form, whose search layouts and reports their
-            // 版式 and 报表 lists show, so that 确定 at once adds the block (AddSearchBlock, AddDataTreeBlock read them).
+            // sidebar.aspx?layout=: the 搜索版块, 数据树 and 数据日历 boxes open on the first form, whose search layouts, reports and
+            // date fields their 版式, 报表 and 日期 lists show, so that 确定 at once adds the
+            // block (AddSearchBlock, AddDataTreeBlock, AddCldBlock read them).
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("000侧栏 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
             t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
@@ -152,6 +154,7 @@ namespace WebPlatform.Tests
             Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
             Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
             Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
+            Assert.Contains(((System.Web.UI.WebControls.DropDownList)Control(page, "ddlDate")).Items.Cast<System.Web.UI.WebControls.ListItem>(), i => i.Value == "LastModified");
         }
 
         [Fact]
