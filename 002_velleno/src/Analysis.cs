@@ -1646,11 +1646,8 @@ namespace velleno
 
         private static bool NeedMerge(GroupMode groupMode, DbType type)
         {
-            // OnlyCorpse forces grouping by exact value even for date and number fields.
-            if (groupMode == GroupMode.Specified)
-            {
-                return false;
-            }
+            // Dates and numbers are grouped in ranges in every mode: Specified (手动分组) splits them at its values, or as Auto
+            // where it has none (the data calendar). The model's GroupMode has no mode of exact values (OnlyCorpse).
             return type == DbType.DateTime || type == DbType.Decimal;
         }
 

@@ -667,8 +667,9 @@ namespace velleno
         }
         protected void Page_PreRender(object sender, EventArgs e)
         {
-            cld.Attributes["style"] = "width:" + new Unit(Width).ToString();
-            cld.Attributes["theme"] = Theme;
+            // On the calendar's table: Mono's UpdatePanel has no Attributes.
+            body.Attributes["style"] = "width:" + new Unit(Width).ToString();
+            body.Attributes["theme"] = Theme;
             body.Attributes["view"] = View.ToString();
             // The body has no rows when DoOpera did not run in this request, so the client is told
             // "init" instead of "cldok" or "clderr".

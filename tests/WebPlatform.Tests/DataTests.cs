@@ -147,6 +147,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheDataCalendarsReportGroupsItsDatesByDay()
+        {
+            // The side bar's 数据日历 (calendar.RenderData) groups its date field in the Specified mode with a day's time span:
+            // its cells look each day up as a range (GroupInfo), by its start's day.
+            int tid = Templets.addTemplet("日历 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "日期", DataType = DataType.DateTime, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Templet t = Templets.getTempletById(tid);
+            Field day = Fields.getFields(tid, false, false)[0];
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[day] = new DateTime(2026, 12, 3, 10, 0, 0);
+            Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            var report = new Report { TempletID = tid, ShowCount = true };
+            report.Groups.Add(new ReportGroup { AutoTimeSpan = TimeSpanUnit.Day, GroupBy = day.FieldName, GroupMode = GroupMode.Specified, OrderBy = day.FieldName });
+            ReportItem item = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Single();
+            Assert.Equal("20261203", ((DateTime)((GroupInfo)item.GroupValue).StartValue).ToString("yyyyMMdd"));
+        }
+
+        [Fact]
         public void ADetailReportShowsTheRecordsIDTicked()
         {
             Field title, qty;
