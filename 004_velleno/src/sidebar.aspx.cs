@@ -236,8 +236,8 @@ namespace velleno
           }
         }//end foreach
       }
-      else if (layout.CalendarBlocks != null)
-      {//即使用户偶然回退回来，日历控件依然应该正确呈现：
+      else if (!isLayoutMode && layout.CalendarBlocks != null)
+      {//即使用户偶然回退回来，日历控件依然应该正确呈现（版式模式下日历都在候选区，见下）：
         foreach (CalendarBlock cb in layout.CalendarBlocks)
           if (blocks.Contains(cb.ID))
             inMain.Controls.Add(MakeCalendarBlock(cb));

@@ -87,9 +87,14 @@ function areaBlocks(id) {
     return ids;
 }
 
-/** Sets up the layout mode: a click on a block's title moves it to the other area; the save buttons post the areas. */
+/** Sets up the layout mode: the blocks placed as the layout has them (layout: [the bar's block ids in order, the unused
+    ones]; the server sends the user's own blocks in the candidate area); a click on a block's title moves it to the other
+    area; the save buttons post the areas. */
 function InitForLayout(layout) {
     var main = $f('inMain'), other = $f('inOther');
+    if (layout && main && other) $.each([main, other], function (i, area) {
+        $.each(layout[i] || [], function (j, id) { var el = $f(id); if (el) area.appendChild(el); });
+    });
     function move(e) {
         var el = e.target;
         while (el && el.parentNode != main && el.parentNode != other) el = el.parentNode;
