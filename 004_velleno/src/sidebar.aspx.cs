@@ -236,8 +236,8 @@ namespace velleno
           }
         }//end foreach
       }
-      else if (layout.CalendarBlocks != null)
-      {//即使用户偶然回退回来，日历控件依然应该正确呈现：
+      else if (!isLayoutMode && layout.CalendarBlocks != null)
+      {//即使用户偶然回退回来，日历控件依然应该正确呈现（版式模式下日历都在候选区，见下）：
         foreach (CalendarBlock cb in layout.CalendarBlocks)
           if (blocks.Contains(cb.ID))
             inMain.Controls.Add(MakeCalendarBlock(cb));
@@ -410,8 +410,9 @@ namespace velleno
         ddl.DataBind();
         if (ddl.Items.Count == 0) ddl.Items.Add(new ListItem("- 无 -", ""));
       }
-      FillSearchLayouts(null, null); // the search and tree boxes' second lists: the entries of the form they show
+      FillSearchLayouts(null, null); // the search, tree and calendar boxes' second lists: the entries of the form they show
       FillTreeFilter(null, null);
+      CldBindChanged(null, null);
     }
 
 
@@ -1376,7 +1377,7 @@ namespace velleno
             txt = Util.AsText(gInfo.StartValue) + spt + Util.AsText(gInfo.EndValue);
           }
           else txt = Util.AsText(gv);
-          Node.url = baseUrl + "&f" + fReal.ID + "=" + HttpUtility.UrlEncode(txt);
+          Node.url = baseUrl + "&f" + (fReal.DataType == velleno.Model.DataType.Attribute ? "_" + fReal.FieldName : fReal.ID.ToString()) + "=" + HttpUtility.UrlEncode(txt);//基本属性（ID为0）以名称指定
           Node.open = expDeep > level + 1;
           if (item.Details is List<ReportItem>)
           {
