@@ -84,7 +84,8 @@ Friend NotInheritable Class MonoGrid
                                     BindOnChange(screen)
                                 End Sub
         ' A tool bar button takes no focus, so the screen's Validate() before its save would be all that commits the cell:
-        ' the grids are settled before the button's own Click handlers run.
+        ' the grids are settled before the button's own Click handlers run, the new row typed into committed but for the
+        ' navigator's Delete, which takes that row away.
         For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)()
             For Each item As ToolStripItem In bar.Items
                 Dim events As EventHandlerList = CType(GetType(Component).GetProperty("Events", Hidden).GetValue(item, Nothing), EventHandlerList)
@@ -92,7 +93,7 @@ Friend NotInheritable Class MonoGrid
                 Dim handlers As [Delegate] = events(k)
                 If handlers Is Nothing Then Continue For
                 events.RemoveHandler(k, handlers)
-                events.AddHandler(k, New EventHandler(Sub() mended.ForEach(Sub(m) m.Settle())))
+                events.AddHandler(k, New EventHandler(Sub() mended.ForEach(Sub(m) m.Settle(item IsNot TryCast(bar, BindingNavigator)?.DeleteItem))))
                 events.AddHandler(k, handlers)
             Next
         Next
@@ -173,10 +174,27 @@ Friend NotInheritable Class MonoGrid
         AddHandler g.CellBeginEdit, AddressOf BeginEdit
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
+        ' Mono's Escape takes the editing control away with the focus in it, and the grid, still its screen's active
+        ' control, took no keys till clicked: it gets the focus back, as on Windows.
+        AddHandler g.EditingControlShowing, Sub(s, e) AddHandler e.Control.Disposed, Sub() If Not g.Focused AndAlso g.FindForm()?.ActiveControl Is g Then g.Focus()
         ' Mono's Delete key took the selected rows' items from the list, and the grid, following the list, lost its current
         ' cell (one row off: what was typed next went to the row below): the key takes the rows from the grid, as Windows'
-        ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected.
-        AddHandler g.KeyDown, Sub(s, e) If e.KeyCode = Keys.Delete AndAlso g.AllowUserToDeleteRows Then g.SelectedRows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList().ForEach(AddressOf g.Rows.Remove)
+        ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected. Each row is asked for
+        ' with UserDeletingRow and told of with UserDeletedRow, as on Windows (Mono raised neither, so the screens'
+        ' confirmations never showed); a row kept is left unselected, for Mono's key.
+        AddHandler g.KeyDown, Sub(s, e)
+                                  If e.KeyCode <> Keys.Delete OrElse Not g.AllowUserToDeleteRows Then Return
+                                  For Each r As DataGridViewRow In g.SelectedRows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).ToList()
+                                      Dim ask As New DataGridViewRowCancelEventArgs(r)
+                                      Raise("OnUserDeletingRow", ask)
+                                      If ask.Cancel Then
+                                          r.Selected = False
+                                      Else
+                                          g.Rows.Remove(r)
+                                          Raise("OnUserDeletedRow", New DataGridViewRowEventArgs(r))
+                                      End If
+                                  Next
+                              End Sub
     End Sub
 
     ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>
@@ -346,8 +364,8 @@ Friend NotInheritable Class MonoGrid
         If cell Is Nothing Then Return
         moveTo = Nothing
         GetType(DataGridView).GetField("new_row_editing", Hidden).SetValue(grid, False)
-        ' Unless the user moved on meanwhile.
-        If cell.RowIndex < 0 OrElse grid.CurrentRow Is cell.OwningRow Then Return
+        ' Unless the user moved on or took the row away (the Delete key on a row the data refused) meanwhile.
+        If cell.RowIndex < 0 OrElse grid.CurrentRow Is cell.OwningRow OrElse Not grid.Rows.Contains(cell.OwningRow) Then Return
         If grid.CurrentRow IsNot Nothing AndAlso grid.CurrentRow IsNot moveFrom AndAlso grid.CurrentRow.Index < Count() Then Return
         adding = True
         Try
@@ -472,13 +490,13 @@ Friend NotInheritable Class MonoGrid
         If enterHandlers IsNot Nothing AndAlso grid.Rows.IndexOf(entered) >= 0 Then enterHandlers.DynamicInvoke(grid, New DataGridViewCellEventArgs(e.ColumnIndex, grid.Rows.IndexOf(entered)))
     End Sub
 
-    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save; on closing, a new row
-    ''' typed into is committed, as Windows' grid does as it loses the focus, and one the data refuses is dropped too (the
-    ''' screens' saves on closing ended the app on it: a new fiscal year with only its Current box ticked).</summary>
-    Private Sub Settle(Optional ByVal closing As Boolean = False)
+    ''' <summary>Commits the cell being typed in and drops a new row left untouched, before a save; on closing or a tool bar
+    ''' click, a new row typed into is committed, as Windows' grid does as it loses the focus, and one the data refuses is
+    ''' dropped too (the screens' saves ended the app on it: a new fiscal year with only its Current box ticked).</summary>
+    Private Sub Settle(Optional ByVal committing As Boolean = False)
         Move()
         grid.EndEdit()
-        If closing AndAlso pending IsNot Nothing AndAlso touched AndAlso grid.CurrentRow Is pending AndAlso Not Commit(pending.Index, grid.CurrentCell.ColumnIndex) Then touched = False
+        If committing AndAlso pending IsNot Nothing AndAlso touched AndAlso grid.CurrentRow Is pending AndAlso Not Commit(pending.Index, grid.CurrentCell.ColumnIndex) Then touched = False
         ' Current or not (the cursor may have landed on another row while the item was added).
         If pending IsNot Nothing AndAlso Not touched Then
             If grid.CurrentRow Is pending Then grid.CurrentCell = Nothing

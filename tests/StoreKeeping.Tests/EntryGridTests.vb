@@ -184,6 +184,25 @@ Public Class EntryGridTests
         End Using
     End Sub
 
+    Private Shared Sub DeleteKey(ByVal grid As DataGridView, ByVal row As Integer)
+        ' The row header clicked, then the Delete key.
+        grid.Rows(row).Selected = True
+        GetType(DataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {New KeyEventArgs(Keys.Delete)})
+    End Sub
+
+    <Fact>
+    Public Sub The_Delete_key_on_an_opening_balance_asks_first_and_No_keeps_it()
+        db.Item("Pills", 50)
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button8.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of Form7)().Single().OpeningBalance1DataGridView
+            Go(grid, 0, "DataGridViewTextBoxColumn4")
+
+            Assert.Equal({"Are you sure you want to delete this row?"}, LmisUploadTests.AnsweringYes(Sub() DeleteKey(grid, 0), "No"))
+            Assert.Equal({"Pills"}, Rows("SELECT itemname FROM openingBalance"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub A_quantity_typed_wrong_gets_the_screens_message_and_keeps_the_cell()
         Dim ob As Integer = db.Item("Gloves", 0)
@@ -256,6 +275,21 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub An_expired_item_without_its_id_is_taken_away_with_the_Delete_key_and_Save_writes_the_other_rows()
+        Assert.Equal({"7|5"}, OnExpiredItem7(
+            Sub(details)
+                Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
+                Type(grid, 0, "DataGridViewTextBoxColumn4", "5")
+                Type(grid, 1, "DataGridViewTextBoxColumn4", "4")
+                LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn4"))
+                LmisUploadTests.AnsweringYes(Sub()
+                                                 DeleteKey(grid, 1)
+                                                 details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                                             End Sub)
+            End Sub))
+    End Sub
+
+    <Fact>
     Public Sub An_expired_items_new_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
         Assert.Equal({"7|3"}, OnExpiredItem7(
             Sub(details)
@@ -287,6 +321,22 @@ Public Class EntryGridTests
             Go(years.FiscalYearDataGridView, 1, "DataGridViewTextBoxColumn1")
             years.Close()
 
+            Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_new_fiscal_year_with_only_its_Current_box_ticked_is_refused_and_dropped_by_the_tool_bar_Save()
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button16.PerformClick()
+            Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
+            Dim refused As Exception = Nothing
+            AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
+            Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
+            years.FiscalYearDataGridView.CurrentCell.Value = True
+            years.FiscalYearBindingNavigatorSaveItem.PerformClick()
+
+            Assert.IsType(Of Data.NoNullAllowedException)(refused)
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub

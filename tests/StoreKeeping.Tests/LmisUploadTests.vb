@@ -12,9 +12,9 @@ Public Class LmisUploadTests
         db.Dispose()
     End Sub
 
-    ''' <summary>Runs an action, answering Yes to each question box it raises and closing the other boxes; returns the
-    ''' boxes' messages.</summary>
-    Friend Shared Function AnsweringYes(ByVal action As Action) As List(Of String)
+    ''' <summary>Runs an action, answering Yes (or the answer given) to each question box it raises and closing the other
+    ''' boxes; returns the boxes' messages.</summary>
+    Friend Shared Function AnsweringYes(ByVal action As Action, Optional ByVal answer As String = "Yes") As List(Of String)
         Dim shown As New List(Of String)
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub()
@@ -23,7 +23,7 @@ Public Class LmisUploadTests
                                             ' Mono's message box draws its text, kept in msgbox_text.
                                             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                                             If text IsNot Nothing Then shown.Add(CStr(text.GetValue(f)))
-                                            Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                            Dim yes As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = answer)
                                             If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
                                         End If
                                     Next
