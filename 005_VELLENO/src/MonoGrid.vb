@@ -181,7 +181,8 @@ Friend NotInheritable Class MonoGrid
         ' cell (one row off: what was typed next went to the row below): the key takes the rows from the grid, as Windows'
         ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected. Each row is asked for
         ' with UserDeletingRow and told of with UserDeletedRow, as on Windows (Mono raised neither, so the screens'
-        ' confirmations never showed); a row kept is left unselected, for Mono's key.
+        ' confirmations never showed); a row kept is left unselected, for Mono's key, and the grid keeps the keys after the
+        ' screen's question (Mono gave the focus back to none).
         AddHandler g.KeyDown, Sub(s, e)
                                   If e.KeyCode <> Keys.Delete OrElse Not g.AllowUserToDeleteRows Then Return
                                   For Each r As DataGridViewRow In g.SelectedRows.Cast(Of DataGridViewRow)().Where(Function(x) Not x.IsNewRow).ToList()
@@ -194,6 +195,7 @@ Friend NotInheritable Class MonoGrid
                                           Raise("OnUserDeletedRow", New DataGridViewRowEventArgs(r))
                                       End If
                                   Next
+                                  g.Focus()
                               End Sub
     End Sub
 
