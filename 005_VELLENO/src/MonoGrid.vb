@@ -191,6 +191,8 @@ Friend NotInheritable Class MonoGrid
                                       If ask.Cancel Then
                                           r.Selected = False
                                       Else
+                                          ' A new row the data refused is not checked again as Mono moves the cursor off it.
+                                          If r Is pending Then touched = False
                                           g.Rows.Remove(r)
                                           Raise("OnUserDeletedRow", New DataGridViewRowEventArgs(r))
                                       End If

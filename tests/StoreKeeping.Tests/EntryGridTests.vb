@@ -282,10 +282,10 @@ Public Class EntryGridTests
                 Type(grid, 0, "DataGridViewTextBoxColumn4", "5")
                 Type(grid, 1, "DataGridViewTextBoxColumn4", "4")
                 LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn4"))
-                LmisUploadTests.AnsweringYes(Sub()
-                                                 DeleteKey(grid, 1)
-                                                 details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
-                                             End Sub)
+                Assert.Empty(LmisUploadTests.AnsweringYes(Sub()
+                                                              DeleteKey(grid, 1)
+                                                              details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                                                          End Sub))
             End Sub))
     End Sub
 
