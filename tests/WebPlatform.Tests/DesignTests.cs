@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.IO;
+using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -9,7 +11,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The design centre's work on forms (W6) through the business layer as its pages call it: importing exported
+    /// The design centre's work on forms through the business layer as its pages call it: importing exported
     /// forms, and the data management's batch update.
     /// </summary>
     public class DesignTests
@@ -125,10 +127,31 @@ namespace WebPlatform.Tests
             var page = new templet();
             Site.Controls(page);
             ui.BindDataTypeList((System.Web.UI.WebControls.DropDownList)Control(page, "dataType"));
+            // the kinds as templet.aspx's markup lists them
             var kinds = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType");
-            foreach (string kind in Enum.GetNames(typeof(SpecialText))) kinds.Items.Add(kind);
+            string markup = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templet.aspx"));
+            foreach (Match m in Regex.Matches(Regex.Match(markup, "ID=\"ddlSubType\".*?</asp:DropDownList>").Value, "<asp:ListItem Value=\"(.*?)\">(.*?)</asp:ListItem>"))
+                kinds.Items.Add(new System.Web.UI.WebControls.ListItem(m.Groups[2].Value, m.Groups[1].Value));
             typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
             Assert.Equal("UserName", kinds.SelectedValue);
+        }
+
+        [Fact]
+        public void TheSideBarsSearchAndTreeBoxesOpenWithTheShownFormsLayoutsAndReports()
+        {
+            // sidebar.aspx?layout=: the 搜索版块 and 数据树 boxes open on the first form, whose search layouts and reports their
+            // 版式 and 报表 lists show, so that 确定 at once adds the block (AddSearchBlock, AddDataTreeBlock read them).
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("000侧栏 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { new Report { TempletID = t.ID, Name = "汇总" } };
+            Templets.Update(t);
+            var page = new sidebar();
+            Site.Controls(page);
+            Site.Request(page, "sidebar.aspx?layout=", () => typeof(sidebar).GetMethod("PreProcessForAddElement", Flags).Invoke(page, null));
+            Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
+            Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
+            Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
         }
 
         [Fact]
@@ -136,24 +159,114 @@ namespace WebPlatform.Tests
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
             Util.SetPrincipal("admin");
-            var ctx = new System.Web.HttpContext(new System.Web.HttpRequest("", "http://127.0.0.1/templets.aspx", "mode=DataAdmin"), new System.Web.HttpResponse(System.IO.TextWriter.Null));
-            ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
-            var profile = new ProfileCommon();
-            profile.Initialize("admin", true);
-            Site.Set(ctx, "profile", profile);
-            System.Web.SessionState.SessionStateUtility.AddHttpSessionStateToContext(ctx, new System.Web.SessionState.HttpSessionStateContainer("s", new System.Web.SessionState.SessionStateItemCollection(), new System.Web.HttpStaticObjectsCollection(), 20, true, System.Web.HttpCookieMode.UseCookies, System.Web.SessionState.SessionStateMode.InProc, false));
-            System.Web.HttpContext.Current = ctx;
-            try
+            var page = new templets();
+            Site.Controls(page);
+            Site.Request(page, "templets.aspx?mode=DataAdmin", () =>
             {
-                var page = new templets();
-                Site.Controls(page);
-                Site.Set(page, "_context", ctx);
-                Site.Set(page, "_request", ctx.Request);
-                Site.Set(page, "_response", ctx.Response);
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                Site.Set(System.Web.HttpContext.Current, "profile", profile);
                 typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-                Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+            });
+            Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+        }
+
+        [Fact]
+        public void TheThumbnailListOffersThePhotoFieldChosen()
+        {
+            // A photo field, the form's thumbnail (templet.aspx makes the first one so), and a file field.
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("相册 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field photo = new Field { Name = "照片", DataType = DataType.Photo, Visible = true };
+            Fields.addField(photo, t.ID, false);
+            Fields.addField(new Field { Name = "附件", DataType = DataType.File, Visible = true }, t.ID, false);
+            t.ViewSetting.ThumbSetting.ThumbFieldName = photo.FieldName;
+            Templets.Update(t);
+
+            // templets.aspx's 属性 (ShowAttributes) fills 缩略图's list, whose choice 确定 saves.
+            var page = new templets();
+            Site.Request(page, "templets.aspx", () =>
+            {
+                Site.Controls(page);
+                System.Web.HttpContext.Current.Handler = page;
+                ((System.Web.UI.WebControls.HiddenField)Control(page, "curTempletId")).Value = t.ID.ToString();
+                typeof(templets).GetMethod("ShowAttributes", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            var thumb = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlThumb");
+            Assert.Equal(photo.FieldName, thumb.SelectedValue);
+            Assert.Equal(2, thumb.Items.Count);
+        }
+
+        [Fact]
+        public void TheConditionListsOfferEachOperatorOnce()
+        {
+            // templet.aspx's and detailLayout.aspx's query conditions, and dataHome.aspx's search conditions
+            var query = new System.Web.UI.WebControls.DropDownList();
+            var search = new System.Web.UI.WebControls.DropDownList();
+            ui.BindQueryCondOperators(query);
+            ui.BindSearchCondOperators(search);
+            foreach (var list in new[] { query, search })
+            {
+                var names = new List<string>();
+                foreach (System.Web.UI.WebControls.ListItem i in list.Items) names.Add(i.Value);
+                Assert.Equal(names.Count, new HashSet<string>(names).Count);
             }
-            finally { System.Web.HttpContext.Current = null; }
+        }
+
+        /// <summary>detailLayout.aspx's query box as the user leaves it (its list's settings posted by its 确定), and its OK.</summary>
+        static void SaveQueryBox(int tid, string refName, string name, string table, string source, string target, string render)
+        {
+            var page = new detailLayout();
+            Site.Controls(page);
+            Site.Set(page, "tid", tid);
+            System.Func<string, System.Web.UI.WebControls.DropDownList> list = v => { var l = new System.Web.UI.WebControls.DropDownList(); l.Items.Add(v); return l; };
+            Site.Set(page, "ddlVarName", list(refName));
+            Site.Set(page, "qName", new System.Web.UI.WebControls.TextBox { Text = name });
+            Site.Set(page, "ddlQueryTemplets", list(table));
+            Site.Set(page, "cbCond2", new System.Web.UI.WebControls.CheckBox { Checked = true });
+            Site.Set(page, "ddlSourceFields", list(source));
+            Site.Set(page, "ddlCondOperators", list("等于"));
+            Site.Set(page, "ddlTargetFields", list(target));
+            Site.Set(page, "ddlResultSortFields", list("ID"));
+            Site.Set(page, "ddlSortDirection", list("Ascending"));
+            var pop = (pop)typeof(detailLayout).GetField("pop", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
+            Site.Set(pop, "popup", new System.Web.UI.HtmlControls.HtmlGenericControl("div") { ID = "pop_popup" });
+            Site.Set(pop, "upPop", Site.Panel());
+            Site.Request(page, "detailLayout.aspx?tid=" + tid, () => typeof(detailLayout).GetMethod("SaveQuery", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty }), "__EVENTARGUMENT", render);
+        }
+
+        [Fact]
+        public void QueriesAddedToADetailLayoutAreEachKeptWithTheirCondition()
+        {
+            Util.SetPrincipal("admin");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet host = Templets.getTempletById(Templets.addTemplet("客户 " + tag, 0));
+            Templet sub = Templets.getTempletById(Templets.addTemplet("订单 " + tag, 0));
+            Field name = new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 };
+            Fields.addField(name, host.ID, false);
+            Field customer = new Field { Name = "客户名", DataType = DataType.Text, ContentLen = 50 };
+            Fields.addField(customer, sub.ID, false);
+            string render = Util.ToJson(ui.getDefaultRender(sub, host), false);
+
+            // Two queries added in the box, one after the other: both kept, each under its own ID, with its condition.
+            SaveQueryBox(host.ID, "$D0", "订单列表", sub.TableName, customer.FieldName, name.FieldName, render);
+            SaveQueryBox(host.ID, "$D1", "全部订单", sub.TableName, customer.FieldName, name.FieldName, render);
+            var saved = Templets.getTempletById(host.ID).ViewSetting.Querys;
+            Assert.Equal(new[] { "订单列表", "全部订单" }, saved.ConvertAll(q => q.Name).ToArray());
+            Assert.NotEqual(saved[0].ID, saved[1].ID);
+            Assert.Equal(customer.FieldName, saved[0].DynConditions[0].SourceField);
+            Assert.Equal(CondOperator.等于, saved[0].DynConditions[0].Operator);
+            Assert.Equal(name.FieldName, saved[0].DynConditions[0].TargetField);
+        }
+
+        [Fact]
+        public void TheDesignCentreMakesFolders()
+        {
+            // 新建文件夹 asks the page method AddFolder, which answers the new folder's span id; the name is taken after.
+            Util.SetPrincipal("admin");
+            string name = "文件夹 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Assert.Matches(@"^D\d+$", templets.AddFolder(name, 0));
+            Assert.Contains("重名", templets.AddFolder(name, 0));
         }
     }
 }

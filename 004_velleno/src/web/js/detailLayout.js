@@ -64,19 +64,14 @@ function post(id, arg) {
 
 function opera(arg) { return post('btnManage', arg); }
 
-function edit(td) {
-    var ddl = $f('ddlLayouts'), name = decodeURIComponent(escape(atob(layoutId(td))));
-    HideDialog('manage_popup');
-    for (var i = 0; i < ddl.options.length; i++)
-        if (ddl.options[i].value == name) { ddl.selectedIndex = i; __doPostBack(ddl.name, ''); }
-    return false;
-}
-
 function toTableLayout() {
     HideDialog('manage_popup');
     $f('zone0').scrollIntoView();
     return false;
 }
+
+/** The query box's 确定: the list's display settings (the JSON the server left in 列表's render) in __EVENTARGUMENT for SaveQuery. */
+function setRender() { $f('__EVENTARGUMENT').value = $f('pop_aRender').getAttribute('render') || ''; }
 
 function editQuery(id) { return post('lbAddQuery', id); }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
