@@ -395,6 +395,8 @@ Friend NotInheritable Class MonoGrid
                 ' Windows' dialog where the screen handles no DataError (Mono's showed only the event's type name).
                 MessageBox.Show("The following exception occurred in the DataGridView:" & vbCrLf & vbCrLf & ex.ToString() & vbCrLf & vbCrLf &
                                 "To replace this default dialog please handle the DataError event.", "DataGridView Default Error Dialog")
+                ' The grid keeps the keys after it (Mono gave the focus back to none).
+                grid.Focus()
             Else
                 GetType(DataGridView).GetMethod("OnDataError", Hidden, Nothing, New Type() {GetType(Boolean), GetType(DataGridViewDataErrorEventArgs)}, Nothing) _
                     .Invoke(grid, New Object() {False, New DataGridViewDataErrorEventArgs(ex, column, row, DataGridViewDataErrorContexts.Commit)})
