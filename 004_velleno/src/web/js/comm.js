@@ -179,15 +179,24 @@ function CanelEvent(e) {
     return false;
 }
 
-/** Shows or hides a menu (id or element). */
+/** Shows a sub-menu (id or element) beside the menu item the pointer is over, and hides it when the pointer leaves
+    for somewhere else than the sub-menu itself, so that its items can be reached and clicked. */
 function showSubMenu(id) {
-    var el = $f(id);
-    if (el) el.style.display = 'block';
+    var el = $f(id), a = window.event && window.event.currentTarget;
+    if (!el) return;
+    if (a && a.getBoundingClientRect) {
+        var r = a.getBoundingClientRect();
+        el.style.position = 'absolute';
+        el.style.left = (r.right + window.pageXOffset) + 'px';
+        el.style.top = (r.top + window.pageYOffset) + 'px';
+        el.style.background = '#fff';
+    }
+    el.style.display = 'block';
 }
 
 function hideSubMenu(id) {
-    var el = $f(id);
-    if (el) el.style.display = 'none';
+    var el = $f(id), to = window.event && window.event.relatedTarget;
+    if (el && !(to && el.contains(to))) el.style.display = 'none';
 }
 
 /** Fits the frame that holds this page to its content. */
