@@ -139,6 +139,8 @@ namespace velleno
             getData_setting setting = Util.ParseJson<getData_setting>(json, true);
             if (setting.Argument is Int64)
                 setting.Argument = Convert.ToInt32(setting.Argument);
+            else if (setting.Argument is Newtonsoft.Json.Linq.JArray) // the records' indexes (Indexes: dataHome's 我的收藏 in thumb.aspx)
+                setting.Argument = ((Newtonsoft.Json.Linq.JArray)setting.Argument).ToObject<List<ObjIndex>>();
             return setting;
         }
         #endregion

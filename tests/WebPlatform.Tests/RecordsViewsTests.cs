@@ -74,6 +74,20 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void FavouritesOpenedInTheGalleryAreReadBackFromThePageState()
+        {
+            // dataHome.aspx's 我的收藏 → thumb.aspx keeps its reader (the records' indexes) as ui.ReaderJson; 排序 and the pager read it back.
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Site.Request(null, "thumb.aspx", () =>
+            {
+                var fav = new List<ObjIndex> { new ObjIndex(t.ID, Save(t, name, amount, "甲公司", "12").Ids.Single()) };
+                var reader = ui.ParseReader(ui.ReaderJson(new getData_setting(GettingDataWay.Indexes, fav)));
+                Assert.Equal(fav, Data.GetObjIndexes(reader, false));
+            });
+        }
+
+        [Fact]
         public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
         {
             Field name, amount;
