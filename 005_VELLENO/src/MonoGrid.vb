@@ -273,6 +273,9 @@ Friend NotInheritable Class MonoGrid
             ' the current cell's address (one row off: what was typed next went to the row below, and Tab led there).
             If grid.CurrentCell IsNot Nothing AndAlso grid.CurrentCellAddress.Y <> grid.CurrentCell.RowIndex Then
                 GetType(DataGridView).GetField("currentCellAddress", Hidden).SetValue(grid, New Point(grid.CurrentCell.ColumnIndex, grid.CurrentCell.RowIndex))
+                ' An edit the move began (EditOnEnter) on the row for new records, which holds no item, is not committed there
+                ' (the last purchase order taken with the Delete key: the screen's DataError, twice).
+                If grid.IsCurrentCellInEditMode AndAlso grid.CurrentCell.RowIndex >= list.Count Then grid.CancelEdit()
                 If grid.IsCurrentCellInEditMode AndAlso grid.EndEdit() Then grid.BeginEdit(True)
             End If
             ' The list cancels its new item as its last row goes: the grid's row for that item goes too, and a new item is
