@@ -184,6 +184,20 @@ Public Class EntryGridTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub The_only_purchase_order_taken_with_the_Delete_key_from_its_cell_being_edited_shows_no_error()
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button10.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of purchase)().Single().ItemPurchaseDataGridView
+            ' Its purchase number clicked (the screen edits on enter), then its row header and the Delete key.
+            Go(grid, 0, "DataGridViewTextBoxColumn7")
+            Assert.Empty(LmisUploadTests.AnsweringYes(Sub() DeleteKey(grid, 0)))
+            Assert.Empty(Rows("SELECT doNo FROM itemPurchase"))
+        End Using
+    End Sub
+
     Private Shared Sub DeleteKey(ByVal grid As DataGridView, ByVal row As Integer)
         ' The row header clicked, then the Delete key.
         grid.Rows(row).Selected = True
