@@ -139,6 +139,8 @@ namespace velleno
             getData_setting setting = Util.ParseJson<getData_setting>(json, true);
             if (setting.Argument is Int64)
                 setting.Argument = Convert.ToInt32(setting.Argument);
+            else if (setting.Argument is Newtonsoft.Json.Linq.JArray) //记录索引列表（如收藏、缓存的记录）
+                setting.Argument = ((Newtonsoft.Json.Linq.JArray)setting.Argument).ToObject<List<ObjIndex>>();
             return setting;
         }
         #endregion

@@ -74,6 +74,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void FavouritesOpenedInTheThumbnailsSortByNameAfterAPostback()
+        {
+            // dataHome.aspx's 打开选中项 opens the ticked records as an index list; thumb.aspx keeps its reader in the view state
+            // (ReaderJson) and reads it back on the postback of 排序 > 名称 (ParseReader).
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Site.Request(null, "thumb.aspx", () =>
+            {
+                int b = Save(t, name, amount, "乙公司", "1").Ids.Single();
+                int a = Save(t, name, amount, "甲公司", "2").Ids.Max();
+                var favs = new getData_setting(GettingDataWay.Indexes, new List<ObjIndex> { new ObjIndex(t.ID, a), new ObjIndex(t.ID, b) });
+                favs.SortSetting = new SortSetting(SortAccording.Name, "Name");
+                var back = ui.ParseReader(ui.ReaderJson(favs));
+                Assert.Equal(new[] { b, a }, Data.GetObjIndexes(back, false, true).Select(i => i.RecordID));
+            });
+        }
+
+        [Fact]
         public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
         {
             Field name, amount;
