@@ -32,7 +32,7 @@
 <div id="dataOpera" runat="server"><asp:DropDownList ID="ddlDataOpera" runat="server"><asp:ListItem Value="Disable">只能通过流程访问</asp:ListItem><asp:ListItem Value="Readonly">流程外只读</asp:ListItem><asp:ListItem Value="Enable">流程外只能新建</asp:ListItem></asp:DropDownList></div>
 </ContentTemplate></uc1:pop>
 <uc1:pop ID="attr" runat="server" OnOkClick="saveAttributes" Title="属性"><ContentTemplate>
-<div>默认视图： <asp:DropDownList ID="ddlViews" runat="server"><asp:ListItem Value="1">表格</asp:ListItem><asp:ListItem Value="0">卡片</asp:ListItem><asp:ListItem Value="2">概览</asp:ListItem><asp:ListItem Value="3">详细</asp:ListItem><asp:ListItem Value="4">图表</asp:ListItem><asp:ListItem Value="5">报表</asp:ListItem></asp:DropDownList>  手机： <asp:DropDownList ID="mViews" runat="server"><asp:ListItem Value="">默认</asp:ListItem><asp:ListItem Value="1">表格</asp:ListItem><asp:ListItem Value="0">卡片</asp:ListItem><asp:ListItem Value="3">详细</asp:ListItem></asp:DropDownList></div>
+<div>默认视图： <asp:DropDownList ID="ddlViews" runat="server"></asp:DropDownList>  手机： <asp:DropDownList ID="mViews" runat="server"></asp:DropDownList></div>
 <div id="defFilter" runat="server"><asp:DropDownList ID="ddlFilter" runat="server"></asp:DropDownList></div>
 <div>字段数： <asp:Literal ID="fCount" runat="server" />  记录数： <asp:Literal ID="rCount" runat="server" /></div>
 <div>唯一键： <asp:CheckBoxList ID="uKeys" runat="server" RepeatLayout="Flow"></asp:CheckBoxList></div>
