@@ -138,6 +138,8 @@ namespace velleno
                 Templet curTemp = Templets.getTempletById(int.Parse(curFilterTid.Value));
                 BuildFilterUI(curTemp);
             }
+            //整页回发（如弹出框的“确定”）时也要重新绑定：目录和模板列表是后台生成的内容，不存于ViewState
+            if (IsPostBack && !s1.IsInAsyncPostBack) BindAll(null, null);
             //对一些执行Postback的控件触发异步刷新，
             //因为可能存在嵌套冒泡的情况，所以这里冒泡向上的控件一定要先注册相应事件，否则无法触发异步刷新
             foreach (var ctl in new System.Web.UI.Control[] { showAttrs, showPower, dataManage, fastFilter, exportSelected, backupSelected,

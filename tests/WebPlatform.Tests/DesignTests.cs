@@ -172,6 +172,28 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheFormsStayListedAfterABoxPostsThePageBack()
+        {
+            // 属性's or 权限's 确定 posts the whole page back: the forms, drawn by the server, are listed again.
+            Util.SetPrincipal("admin");
+            string name = "回发 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templets.addTemplet(name, 0);
+            var page = new templets();
+            Site.Controls(page);
+            Site.Set(page, "isPostBack", true);
+            Site.Request(page, "templets.aspx", () =>
+            {
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                Site.Set(System.Web.HttpContext.Current, "profile", profile);
+                typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            object list = Control(page, "objsDiv");
+            var drawn = (System.Web.UI.Control)list.GetType().GetProperty("ContentTemplateContainer").GetValue(list);
+            Assert.Contains(name, ((System.Web.UI.LiteralControl)drawn.Controls[0]).Text);
+        }
+
+        [Fact]
         public void TheThumbnailListOffersThePhotoFieldChosen()
         {
             // A photo field, the form's thumbnail (templet.aspx makes the first one so), and a file field.
