@@ -148,6 +148,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheDataCalendarsReportGroupsItsDatesByDay()
+        {
+            // The side bar's 数据日历 (calendar.RenderData) groups its date field in the Specified mode with a day's time span:
+            // its cells look each day up as a range (GroupInfo), by its start's day.
+            int tid = Templets.addTemplet("日历 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "日期", DataType = DataType.DateTime, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Templet t = Templets.getTempletById(tid);
+            Field day = Fields.getFields(tid, false, false)[0];
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[day] = new DateTime(2026, 12, 3, 10, 0, 0);
+            Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            var report = new Report { TempletID = tid, ShowCount = true };
+            report.Groups.Add(new ReportGroup { AutoTimeSpan = TimeSpanUnit.Day, GroupBy = day.FieldName, GroupMode = GroupMode.Specified, OrderBy = day.FieldName });
+            ReportItem item = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Single();
+            Assert.Equal("20261203", ((DateTime)((GroupInfo)item.GroupValue).StartValue).ToString("yyyyMMdd"));
+        }
+
+        [Fact]
         public void ADetailReportShowsTheRecordsIDTicked()
         {
             Field title, qty;
@@ -217,6 +235,23 @@ namespace WebPlatform.Tests
 
             // An import template has the headers and one empty row.
             Assert.True(ExcelHelper.MakeExcelTemplet(t2.ID).Exists);
+        }
+
+        [Fact]
+        public void AFolderOfTwoFormsSortsByName()
+        {
+            // dir.aspx's 名称 over a folder that two forms save into: the records' first identifying field.
+            int dir = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Field title, qty, title2, qty2;
+            Templet t = NewForm("甲", out title, out qty), t2 = NewForm("乙", out title2, out qty2);
+            t.DefaultDir = t2.DefaultDir = dir;
+            t.FirstIdenField = title.FieldName;
+            t2.FirstIdenField = title2.FieldName;
+            Templets.Update(t);
+            Templets.Update(t2);
+            int b = Save(t, title, "B", qty, 1), c = Save(t2, title2, "C", qty2, 1), a = Save(t2, title2, "A", qty2, 1);
+            var setting = new getData_setting(GettingDataWay.Directory, dir) { SortSetting = new SortSetting(SortAccording.Name, null) };
+            Assert.Equal(new[] { new ObjIndex(t2.ID, a), new ObjIndex(t.ID, b), new ObjIndex(t2.ID, c) }, Data.GetObjIndexes(setting, false));
         }
 
         [Fact]
