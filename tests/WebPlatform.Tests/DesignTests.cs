@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
@@ -139,8 +140,9 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheSideBarsSearchAndTreeBoxesOpenWithTheShownFormsLayoutsAndReports()
         {
-            // sidebar.aspx?layout=: the 搜索版块 and 数据树 boxes open on the first form, whose search layouts and reports their
-            // 版式 and 报表 lists show, so that 确定 at once adds the block (AddSearchBlock, AddDataTreeBlock read them).
+            // sidebar.aspx?layout=: the 搜索版块, 数据树 and 数据日历 boxes open on the first form, whose search layouts, reports and
+            // date fields their 版式, 报表 and 日期 lists show, so that 确定 at once adds the
+            // block (AddSearchBlock, AddDataTreeBlock, AddCldBlock read them).
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("000侧栏 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
             t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
@@ -152,6 +154,39 @@ namespace WebPlatform.Tests
             Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
             Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
             Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
+            Assert.Contains(((System.Web.UI.WebControls.DropDownList)Control(page, "ddlDate")).Items.Cast<System.Web.UI.WebControls.ListItem>(), i => i.Value == "LastModified");
+        }
+
+        [Fact]
+        public void ADataTreeNodeListsItsGroupsRecords()
+        {
+            // A 数据树 block over a report grouped by [创建人] (a base attribute, whose field ID is 0) and a date: a day's node
+            // opens view.aspx?tid=<its url>, whose reader (ui.getReader) finds the day's record, saved at its midnight (12-03, not
+            // the last group, links 12-03 00:00{-}12-04 00:00).
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("数据树 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Fields.addField(new Field { Name = "日期", DataType = DataType.DateTime, AllowNull = true, AllowRepeat = true, Visible = true }, t.ID, false);
+            Field day = Fields.getFields(t.ID, false, false)[0];
+            foreach (int d in new[] { 3, 5 })
+            {
+                var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+                o.Data[day] = new DateTime(2026, 12, d);
+                Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            }
+            var report = new Report { TempletID = t.ID, Name = "按创建人" };
+            report.Groups.Add(new ReportGroup { GroupBy = "Builder", OrderBy = "Builder", GroupMode = GroupMode.All });
+            report.Groups.Add(new ReportGroup { GroupBy = day.FieldName, OrderBy = day.FieldName, GroupMode = GroupMode.All });
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
+            Templets.Update(t);
+            int found = -1;
+            Site.Request(null, "sidebar.aspx/getTree", () =>
+            {
+                var tree = Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
+                string url = (string)tree["children"][0]["children"][0]["url"];
+                Site.Request(null, "view.aspx?tid=" + url, () =>
+                    found = Data.GetObjIndexes(ui.getReader(System.Web.HttpContext.Current.Request), false, true).Count);
+            });
+            Assert.Equal(1, found);
         }
 
         [Fact]
@@ -169,6 +204,28 @@ namespace WebPlatform.Tests
                 typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
             });
             Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+        }
+
+        [Fact]
+        public void TheFormsStayListedAfterABoxPostsThePageBack()
+        {
+            // 属性's or 权限's 确定 posts the whole page back: the forms, drawn by the server, are listed again.
+            Util.SetPrincipal("admin");
+            string name = "回发 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templets.addTemplet(name, 0);
+            var page = new templets();
+            Site.Controls(page);
+            Site.Set(page, "isPostBack", true);
+            Site.Request(page, "templets.aspx", () =>
+            {
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                Site.Set(System.Web.HttpContext.Current, "profile", profile);
+                typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            object list = Control(page, "objsDiv");
+            var drawn = (System.Web.UI.Control)list.GetType().GetProperty("ContentTemplateContainer").GetValue(list);
+            Assert.Contains(name, ((System.Web.UI.LiteralControl)drawn.Controls[0]).Text);
         }
 
         [Fact]
