@@ -205,7 +205,8 @@ namespace velleno
         /// <summary>
         /// Code, Standard, Creator and Modify use the enum name itself as the field name; CreationTime sorts
         /// by the LastModified column, as the folder listing does; Name (a folder's 名称) is the first identifying
-        /// field. Any other value throws.
+        /// field. ID and Field sort by the field SortExpression names (ID itself, or a column whose head table.aspx's
+        /// GvSorting was clicked). Any other value throws.
         /// </summary>
         static Field getSortField(SortSetting sort, Templet t)
         {
@@ -215,6 +216,7 @@ namespace velleno
                 case SortAccording.Name:
                 case SortAccording.FirstIdenField:
                     return Fields.getField(t.ID, t.FirstIdenField);
+                case SortAccording.ID:
                 case SortAccording.Field:
                     return Fields.getField(t.ID, sort.SortExpression);
                 case SortAccording.Code:
