@@ -13,7 +13,6 @@ namespace velleno.Model
         public getData_setting()
         {
             PageSize = int.MaxValue;
-            GetAll = true;
         }
 
         public getData_setting(GettingDataWay way)
