@@ -74,16 +74,38 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void FavouritesOpenedInTheGalleryAreReadBackFromThePageState()
+        public void FavouritesOpenedInTheThumbnailsSortByNameAfterAPostback()
         {
-            // dataHome.aspx's 我的收藏 → thumb.aspx keeps its reader (the records' indexes) as ui.ReaderJson; 排序 and the pager read it back.
+            // dataHome.aspx's 打开选中项 opens the ticked records as an index list; thumb.aspx keeps its reader in the view state
+            // (ReaderJson) and reads it back on the postback of 排序 > 名称 (ParseReader).
             Field name, amount;
             Templet t = NewForm(out name, out amount);
             Site.Request(null, "thumb.aspx", () =>
             {
-                var fav = new List<ObjIndex> { new ObjIndex(t.ID, Save(t, name, amount, "甲公司", "12").Ids.Single()) };
-                var reader = ui.ParseReader(ui.ReaderJson(new getData_setting(GettingDataWay.Indexes, fav)));
-                Assert.Equal(fav, Data.GetObjIndexes(reader, false));
+                int b = Save(t, name, amount, "乙公司", "1").Ids.Single();
+                int a = Save(t, name, amount, "甲公司", "2").Ids.Max();
+                var favs = new getData_setting(GettingDataWay.Indexes, new List<ObjIndex> { new ObjIndex(t.ID, a), new ObjIndex(t.ID, b) });
+                favs.SortSetting = new SortSetting(SortAccording.Name, "Name");
+                var back = ui.ParseReader(ui.ReaderJson(favs));
+                Assert.Equal(new[] { b, a }, Data.GetObjIndexes(back, false, true).Select(i => i.RecordID));
+            });
+        }
+
+        [Fact]
+        public void AColumnHeadOfTheTableSortsByItsField()
+        {
+            // table.aspx's GvSorting: a field's column sends its FieldName, which is no SortAccording name, so the sort is
+            // SortAccording.ID with that name as its expression; a number column's first click sorts descending.
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Site.Request(null, "table.aspx?tid=" + t.ID, () =>
+            {
+                int a = Save(t, name, amount, "甲公司", "5").Ids.Max();
+                int b = Save(t, name, amount, "乙公司", "20").Ids.Max();
+                int c = Save(t, name, amount, "丙公司", "12").Ids.Max();
+                var reader = new getData_setting(GettingDataWay.Templet, t.ID);
+                reader.SortSetting = new SortSetting(SortAccording.ID, amount.FieldName, System.Web.UI.WebControls.SortDirection.Descending);
+                Assert.Equal(new[] { b, c, a }, Data.GetObjIndexes(reader, false, true).Select(i => i.RecordID));
             });
         }
 
