@@ -179,15 +179,18 @@ function CanelEvent(e) {
     return false;
 }
 
-/** Shows or hides a menu (id or element). */
+/** Shows or hides a menu (id or element): shown beside the item pointed at, so the pointer can reach it; kept while
+    the pointer moves onto or within it. */
 function showSubMenu(id) {
-    var el = $f(id);
-    if (el) el.style.display = 'block';
+    var el = $f(id), r = window.event && window.event.target.getBoundingClientRect();
+    if (!el) return;
+    if (r) { el.style.position = 'absolute'; el.style.left = (r.right + window.pageXOffset) + 'px'; el.style.top = (r.top + window.pageYOffset) + 'px'; }
+    el.style.display = 'block';
 }
 
 function hideSubMenu(id) {
-    var el = $f(id);
-    if (el) el.style.display = 'none';
+    var el = $f(id), to = window.event && window.event.relatedTarget;
+    if (el && !(to && el.contains(to))) el.style.display = 'none';
 }
 
 /** Fits the frame that holds this page to its content. */
