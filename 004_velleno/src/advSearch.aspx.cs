@@ -729,7 +729,7 @@ namespace velleno
                 if (power.MainPower == OperatePower.All)
                     html.AppendLine("<div></div>");
                 foreach (SearchLayout f in layouts)
-                    html.Append("<a href=\"" + favSrch + HttpUtility.UrlEncode(f.Name) + "\">" + Util.ToHtml(f.Name) + "</a>");
+                    html.Append("<a href=\"" + favSrch + HttpUtility.UrlEncode((f.Mode == SearchMode.Normal ? "s" : f.Mode == SearchMode.NavLevely ? "n" : "t") + f.Name) + "\">" + Util.ToHtml(f.Name) + "</a>");
             }
             return html.ToString();
         }
