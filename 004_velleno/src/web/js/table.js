@@ -172,8 +172,6 @@ function showFilters(on) {
     $('#filters').toggle(on);
 }
 
-$(function () { if ($f('cbf')) showFilters($f('cbf').checked); });
-
 /** The batch box's buttons of the form's carry-overs (DoCarryover, through btnCo, with its id) and of the forms
     generated from it (ToGenerate, through btnGenerate: "<form id>", "<form id>|edit" or "<form>|<foreign key>|<key>|
     <sub-form>"): the checked records (or, chosen there, all listed ones) are carried over or generate them. */
