@@ -451,25 +451,17 @@ function dataNav(report) {
         success: function (r) {
             var d = r && r.d;
             if (!/^\[/.test(d)) return box.text(d || '');
-            box.empty().append(navNodes(JSON.parse(d)));
+            box.empty().append(drawTree('<ul></ul>', JSON.parse(d), function (n) { return '#' + n.url; }));
         }
     });
 }
 
-function navNodes(ns) {
-    var ul = $('<ul></ul>');
-    $.each(ns, function (i, n) {
-        var a = $('<a href="#"></a>').text(n.name).click(function () {
-            $('#navbox .cur').removeClass('cur');
-            $(this).addClass('cur');
-            return opera('dataNav_' + n.url);
-        });
-        var li = $('<li></li>').append(a).appendTo(ul);
-        if (n.children) li.append(navNodes(n.children).toggle(!!n.open));
-        if (n.children) a.before($('<span class="pointer">± </span>').click(function () { li.children('ul').toggle(); }));
-    });
-    return ul;
-}
+/* a node lists its records (its url, after the #, is the reader's argument) */
+$(document).on('click', '#navbox > ul a', function () {
+    $('#navbox .cur').removeClass('cur');
+    $(this).addClass('cur');
+    return opera('dataNav_' + $(this).attr('href').substring(1));
+});
 
 /** The navigation's settings were saved: its list of reports ({reports, def}) is drawn again, the default shown. */
 function dataNavSeted(arg) {
