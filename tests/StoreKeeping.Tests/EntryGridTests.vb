@@ -341,22 +341,17 @@ Public Class EntryGridTests
 
     <Fact>
     Public Sub A_new_fiscal_year_with_only_its_Current_box_ticked_is_refused_and_dropped_by_the_tool_bar_Save()
-        Using lims As LIMS = db.StartLims()
-            Menu(lims).Button16.PerformClick()
-            Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
-            Dim refused As Exception = Nothing
-            AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
-            Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
-            years.FiscalYearDataGridView.CurrentCell.Value = True
-            years.FiscalYearBindingNavigatorSaveItem.PerformClick()
-
-            Assert.IsType(Of Data.NoNullAllowedException)(refused)
-            Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
-        End Using
+        TickOnlyCurrent(Sub(years) years.FiscalYearBindingNavigatorSaveItem.PerformClick())
     End Sub
 
     <Fact>
     Public Sub A_new_fiscal_year_with_only_its_Current_box_ticked_is_refused_and_dropped_as_its_screen_closes()
+        TickOnlyCurrent(Sub(years) years.Close())
+    End Sub
+
+    ''' <summary>New Fiscal Year: only the new row's Current box ticked, then finish (Save or close): the data refuses the
+    ''' yearless row, which is dropped.</summary>
+    Private Sub TickOnlyCurrent(ByVal finish As Action(Of newfiscalyear))
         Using lims As LIMS = db.StartLims()
             Menu(lims).Button16.PerformClick()
             Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
@@ -364,7 +359,7 @@ Public Class EntryGridTests
             AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
             Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
             years.FiscalYearDataGridView.CurrentCell.Value = True
-            years.Close()
+            finish(years)
 
             Assert.IsType(Of Data.NoNullAllowedException)(refused)
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
