@@ -449,7 +449,7 @@ namespace velleno
                         db.ExecuteNonQuery(CommandType.Text, "update " + reportTableName + " set " + rg.GroupBy + " = " + MaxNumber + " where " + rg.GroupBy + " is null");
                     }
                     string sortstr = GetByFieldOrCol(rg, colNames);
-                    // Date and numeric groups are split into ranges unless the mode is OnlyCorpse;
+                    // Date and numeric groups are split into ranges unless the mode is All;
                     // other types group by exact value.
                     rc.NeedMergeGroup[i] = NeedMerge(rg.GroupMode, type);
                     if (rc.NeedMergeGroup[i])
@@ -1646,8 +1646,12 @@ namespace velleno
 
         private static bool NeedMerge(GroupMode groupMode, DbType type)
         {
-            // Dates and numbers are grouped in ranges in every mode: Specified (手动分组) splits them at its values, or as Auto
-            // where it has none (the data calendar). The model's GroupMode has no mode of exact values (OnlyCorpse).
+            // All (按所有值分组, the first commit's OnlyCorpse, 原值) groups dates and numbers by exact value too; Specified
+            // (手动分组) splits them at its values, or as Auto where it has none (the data calendar).
+            if (groupMode == GroupMode.All)
+            {
+                return false;
+            }
             return type == DbType.DateTime || type == DbType.Decimal;
         }
 

@@ -148,6 +148,38 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AReportGroupsANumberByEachOfItsValues()
+        {
+            // report.aspx's 按所有值分组 (GroupMode.All, the first commit's 原值): one row a value, not ranges as 自动分组.
+            Field title, qty;
+            Templet t = NewForm("按值", out title, out qty);
+            Save(t, title, "甲", qty, 3);
+            Save(t, title, "乙", qty, 3);
+            Save(t, title, "丙", qty, 25);
+            var report = new Report { TempletID = t.ID, Name = "按数量", ShowCount = true };
+            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, OrderBy = qty.FieldName, GroupMode = GroupMode.All });
+            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
+            Assert.Equal(new[] { "3", "25" }, data.ReportItems.Select(i => Analyst.GetGroupText(qty, i.GroupValue)));
+        }
+
+        [Fact]
+        public void AReportSplitsANumberAtTheValuesTyped()
+        {
+            // report.aspx's 手动分组 on 数量 with 分组间隔 "5": the page's separators split the report at 5.
+            Field title, qty;
+            Templet t = NewForm("手动", out title, out qty);
+            Save(t, title, "甲", qty, 3);
+            Save(t, title, "乙", qty, 7);
+            Save(t, title, "丙", qty, 9);
+            var splits = (List<object>)typeof(velleno.web.report).GetMethod("MakeSplitVilues", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                .Invoke(new velleno.web.report(), new object[] { System.Data.DbType.Decimal, "5" });
+            var report = new Report { TempletID = t.ID, Name = "按数量", ShowCount = true };
+            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, OrderBy = qty.FieldName, GroupMode = GroupMode.Specified, SplitValues = splits });
+            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
+            Assert.Equal(new[] { 1m, 2m }, data.ReportItems.Select(i => i.Values.Last()));
+        }
+
+        [Fact]
         public void TheDataCalendarsReportGroupsItsDatesByDay()
         {
             // The side bar's 数据日历 (calendar.RenderData) groups its date field in the Specified mode with a day's time span:

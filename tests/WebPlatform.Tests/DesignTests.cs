@@ -175,7 +175,7 @@ namespace WebPlatform.Tests
             }
             var report = new Report { TempletID = t.ID, Name = "按创建人" };
             report.Groups.Add(new ReportGroup { GroupBy = "Builder", OrderBy = "Builder", GroupMode = GroupMode.All });
-            report.Groups.Add(new ReportGroup { GroupBy = day.FieldName, OrderBy = day.FieldName, GroupMode = GroupMode.All });
+            report.Groups.Add(new ReportGroup { GroupBy = day.FieldName, OrderBy = day.FieldName, GroupMode = GroupMode.Auto, AutoTimeSpan = TimeSpanUnit.Day });
             t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
             Templets.Update(t);
             int found = -1;

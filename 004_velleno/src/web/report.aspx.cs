@@ -936,8 +936,8 @@ namespace velleno.web
 			{
 				foreach(string str in strs)
 				{
-					double temp;
-					if(!double.TryParse(str, out temp))
+					decimal temp;
+					if(!decimal.TryParse(str, out temp))
 						throw new Exception("输入了无效的区间分隔值！");
 					if(!sv.Contains(temp))
 						sv.Add(temp);
