@@ -65,8 +65,10 @@ function fsChanged() {
     insertCode($f('fmt_ddlfs'));
 }
 
-/** The variables' and queries' lists (also called when the panel of the lists is drawn, with nothing chosen). */
+/** The variables' and queries' lists (also called when the panel of the lists is drawn: then none is left chosen, so that
+    the first item picked is inserted too). */
 function showTag() {
     var e = window.event;
     if (e && e.type == 'change') insertCode(e.target);
+    else $('#fmt_ddlfs, #fmt_ddlVars, #fmt_ddlQuerys').prop('selectedIndex', -1);
 }
