@@ -14,6 +14,7 @@ namespace velleno.Model
         {
             FlowNodes = new List<FlowNode>();
             Options = new FlowOptions();
+            LastModified = DateTime.Now;
         }
 
         public int ID { get; set; }
