@@ -790,6 +790,14 @@ namespace SqlServerStandIn
             if (!t[0].Is("INSERT") && !t[0].Is("DELETE")) return t;
             if (t[0].Is("DELETE"))
             {
+                // DELETE a FROM t [AS] a ...: the second FROM names the table that a stands for; SQLite takes DELETE FROM t AS a
+                if (t.Count > 3 && t[1].IsName && t[2].Is("FROM") && t[3].IsName)
+                {
+                    int alias = t.Count > 4 && t[4].Is("AS") ? 5 : 4;
+                    bool aliased = alias < t.Count && t[alias].IsName && string.Equals(t[alias].Text, t[1].Text, StringComparison.OrdinalIgnoreCase);
+                    if (aliased || string.Equals(t[3].Text, t[1].Text, StringComparison.OrdinalIgnoreCase)) t.RemoveAt(1);
+                    if (aliased && alias == 4) t.Insert(3, new Tok(K.Word, "AS"));
+                }
                 if (t.Count > 1 && !t[1].Is("FROM")) t.Insert(1, new Tok(K.Word, "FROM"));
                 return t;
             }

@@ -94,6 +94,8 @@ namespace SqlServerStandIn
                 int len = head[2] << 8 | head[3];
                 var body = new byte[len - 8];
                 if (!Fill(body, body.Length)) return false;
+                // an attention in the middle of a message: the client gave the message up, and SQL Server drops it
+                if (head[0] == 0x06 && !first) { ms.SetLength(0); first = true; }
                 if (first) { type = head[0]; status = head[1]; first = false; }
                 ms.Write(body, 0, body.Length);
                 if ((head[1] & 0x01) != 0) break;
