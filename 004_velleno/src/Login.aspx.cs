@@ -62,7 +62,7 @@ namespace velleno
 
                 if (isLayoutMode)
                 {
-                    Header.Controls.Add(new LiteralControl("<script src='Ckeditor/ckeditor.js'></script><script src='Ckeditor/Ckfinder/ckfinder.js'></script>"));
+                    Header.Controls.Add(new LiteralControl("<script src='ckeditor/ckeditor.js'></script><script src='Ckeditor/Ckfinder/ckfinder.js'></script>"));
 
                     lbox.Attributes["contenteditable"] = "true";
                     bbox.Attributes["contenteditable"] = "true";

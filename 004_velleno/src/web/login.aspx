@@ -10,10 +10,11 @@
     </script>
     <script src="js/comm.js" type="text/javascript"></script>
     <script src="js/login.js" type="text/javascript"></script>
+    <script type="text/javascript">var wxOpenHost = '<%= System.Configuration.ConfigurationManager.AppSettings["WeixinOpenHost"] ?? "https://open.weixin.qq.com" %>';</script>
 </head>
 <body onload="$('#box_tbUser, #box_tbPassword').eq(0).focus();">
     <form id="form1" runat="server">
-    <asp:ScriptManager ID="s1" runat="server">
+    <asp:ScriptManager ID="s1" runat="server" OnAsyncPostBackError="AsyncError">
         <Scripts>
             <asp:ScriptReference Name="MicrosoftAjax.js" ScriptMode="Auto" Path="~/js/MsAjax.js" />
         </Scripts>
@@ -24,8 +25,8 @@
             <asp:ListItem Value="Theme" Text="默认" Selected="True" />
         </asp:RadioButtonList>
         输入：<asp:RadioButtonList ID="rblInput" runat="server" RepeatDirection="Horizontal" RepeatLayout="Flow">
-            <asp:ListItem Value="UserName" Text="输入用户名" Selected="True" />
-            <asp:ListItem Value="SelectUser" Text="选择用户名" />
+            <asp:ListItem Value="InputName" Text="输入用户名" Selected="True" />
+            <asp:ListItem Value="SelectName" Text="选择用户名" />
         </asp:RadioButtonList>
         <asp:CheckBox ID="cbVcode" runat="server" Text="验证码" />
         <asp:CheckBox ID="wxLogin" runat="server" Text="微信扫码登录" />
