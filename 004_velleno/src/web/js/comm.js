@@ -217,6 +217,38 @@ function toSend(type, to, subject) {
     return toPopup(page + '?to=' + enc(to) + (subject ? '&subject=' + enc(subject) : ''));
 }
 
+/** 扫码传送 (the user menu): a phone sends text or a file to this page. get.aspx's operaTunnel opens a tunnel under a new
+    key (do=enter); the box shows the QR code of tunnel.aspx?key=..&mode=convey at the address phones reach
+    (getbaseurl); every 2 s the tunnel is asked what came (a text, or get.aspx's answer to the uploaded file, kept in
+    Temp), which the box lists; the box closed, the tunnel closes (do=quit). */
+function convey() {
+    var key = Math.random().toString(36).substring(2, 10), tunnel = 'get.aspx?action=operaTunnel&key=' + key;
+    getText(tunnel + '&do=enter');
+    getText('get.aspx?action=getbaseurl', function (base) {
+        var url = (base || location.href.replace(/[^\/]*$/, '')) + 'tunnel.aspx?key=' + key + '&mode=convey';
+        ShowMsgPop('<div id="convey_' + key + '"><img src="barcode.ashx?type=QrCode&size=large&ratio=3&text=' + enc(url)
+            + '" alt="" width="200" /><p>用手机扫描二维码，发送文字或文件到这里：<br /><a href="' + url + '" target="_blank">' + url
+            + '</a></p><ul class="conveyed"></ul></div>', '扫码传送');
+        var timer = setInterval(function () {
+            var box = $f('convey_' + key);
+            if (!box || $f('msgPop').style.display == 'none') {
+                clearInterval(timer);
+                return getText(tunnel + '&do=quit');
+            }
+            getText(tunnel + '&mode=convey', function (text) {
+                if (!text) return;
+                var li = document.createElement('li'), r = /^\{'error'/.test(text) ? eval('(' + text + ')') : null;
+                if (!r) li.textContent = text;
+                else if (r.error) li.innerHTML = '<span style="color:red">' + r.error + '</span>';
+                else for (var i = 0; i < r.files.length; i++) li.innerHTML += '<a href="#" onclick="return down(\'' + r.files[i]
+                    + '\',\'' + r.names[i] + '\',\'Temp\');">' + r.names[i] + r.files[i].replace(/^[^.]*/, '') + '</a> ';
+                box.querySelector('ul').appendChild(li);
+            });
+        }, 2000);
+    });
+    return false;
+}
+
 /** Downloads a file of a folder (download.aspx: TempData, InfoAttach, AutoBakup, ...; none: the uploaded files). */
 function down(file, name, dir) {
     location.href = 'download.aspx?file=' + enc(file) + (name ? '&name=' + enc(name) : '') + (dir ? '&dir=' + enc(dir) : '');
