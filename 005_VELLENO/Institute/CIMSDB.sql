@@ -28,7 +28,7 @@ CREATE TABLE StudentReg (StudID LONG PRIMARY KEY, FName TEXT(50), MName TEXT(50)
   F_MName TEXT(50), F_LName TEXT(50), M_FName TEXT(50), M_MName TEXT(50), M_LName TEXT(50), State TEXT(50), Pincode TEXT(15));
 CREATE TABLE StudentCourse (StudID LONG, CourseID LONG);
 CREATE TABLE StudentSubject (StudID LONG, CourseID LONG);
-CREATE TABLE StudentBatch (nBatchID LONG, nStudentID LONG, nStatus LONG DEFAULT 0);
+CREATE TABLE StudentBatch (nStudentID LONG, nBatchID LONG, nStatus LONG DEFAULT 0);
 CREATE TABLE StudentEnquiryCourse (StudID LONG, CourseID LONG);
 CREATE TABLE StudentEnquirySubject (StudID LONG, CourseID LONG);
 CREATE TABLE StudentInterestedCourse (StudID LONG, CourseID LONG);
@@ -45,7 +45,7 @@ CREATE TABLE Course (CourseID LONG PRIMARY KEY, [Name] TEXT(255), Fees CURRENCY,
   IsCourseLevel YESNO);
 CREATE TABLE SubjectCourse (CourseID LONG PRIMARY KEY, [Name] TEXT(255), Fees CURRENCY, Duration LONG, Course LONG, MonthlyFees CURRENCY,
   DurationType TEXT(20));
-CREATE TABLE Batch (nBatchID LONG PRIMARY KEY, BatchName TEXT(255), nCourseID LONG, nInstructorID LONG, RoomNo TEXT(50));
+CREATE TABLE Batch (nBatchID LONG PRIMARY KEY, nCourseID LONG, BatchName TEXT(255), nInstructorID LONG, RoomNo TEXT(50));
 CREATE TABLE BatchDays (dBatchID LONG, nDay LONG, startTime DATETIME, endTime DATETIME);
 CREATE TABLE CourseTrainer (TrainerID LONG, CourseID LONG);
 CREATE TABLE TableCourseTrainer (TrainerID LONG, CourseID LONG);
@@ -68,16 +68,16 @@ CREATE TABLE AttendanceMaster (AttendanceID LONG PRIMARY KEY, BatchId LONG, Atte
 CREATE TABLE AttendanceTransaction (AttendanceID LONG, StudentID LONG);
 CREATE TABLE TrainerAttendanceMaster (TAttendanceID LONG PRIMARY KEY, AttendanceDate DATETIME);
 CREATE TABLE TrainerAttendanceTransaction (TAttendanceID LONG, TrainerID LONG, Duration DOUBLE, Present YESNO, AttendanceDate DATETIME);
-CREATE TABLE TrainerAttendanceDuration (AttendanceDate DATETIME, TrainerID LONG, BatchID LONG, Duration DOUBLE);
+CREATE TABLE TrainerAttendanceDuration (TrainerID LONG, BatchID LONG, AttendanceDate DATETIME, Duration DOUBLE);
 
 -- Tests
 CREATE TABLE Tests (TestID LONG PRIMARY KEY, TestName TEXT(255), MaximumMarks LONG, BatchID LONG);
 CREATE TABLE TestResults (TestID LONG, BatchID LONG, TestDate DATETIME, StudID LONG, MarksObtained LONG, StudAbsent YESNO, Rank LONG DEFAULT 0);
 
 -- Staff and salary
-CREATE TABLE TrainerDetails (TrainerID LONG PRIMARY KEY, F_Name TEXT(50), M_Name TEXT(50), L_Name TEXT(100), Address TEXT(255), City TEXT(50),
-  DOJ DATETIME, Contact TEXT(50), EMail TEXT(100), Qualification TEXT(100), Experience TEXT(50), LastEmp TEXT(100), TrainerPic OLEOBJECT,
-  Teaching YESNO, RegistrationNo TEXT(50), DOB DATETIME, Category TEXT(50), Remarks TEXT(255), SalaryType TEXT(50), EmployeeNo TEXT(50));
+CREATE TABLE TrainerDetails (TrainerID LONG PRIMARY KEY, F_Name TEXT(50), M_Name TEXT(50), L_Name TEXT(100), EMail TEXT(100), Address TEXT(255),
+  City TEXT(50), Contact TEXT(50), DOJ DATETIME, Qualification TEXT(100), Experience TEXT(50), LastEmp TEXT(100), TrainerPic OLEOBJECT,
+  Teaching YESNO, DOB DATETIME, RegistrationNo TEXT(50), Category TEXT(50), Remarks TEXT(255), SalaryType TEXT(50), EmployeeNo TEXT(50));
 CREATE TABLE SalaryType (TrainerID LONG, SalaryTypeID LONG, BatchID LONG);
 CREATE TABLE TrainerFixedSalary (tSalSetupID LONG PRIMARY KEY, trainerID LONG, basicSalary CURRENCY, HRA CURRENCY, CCA CURRENCY,
   Conveyance CURRENCY, splAllowance CURRENCY, TotalPayment CURRENCY);

@@ -62,6 +62,24 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Staff_BatchHoursSavedForAStaffMemberAreShownOnAClickOnHisRow()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 1, "Meena", "Iyer", new DateTime(2020, 1, 6), true }, 4));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                DataGridView hours = (DataGridView)Field(frm, "dgvBatchWiseDur");
+                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(6, 0));
+                hours.Rows[0].Cells[4].Value = "2.5";
+                Call(frm, "btnSaveDur_Click", frm, EventArgs.Empty);
+                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(2, 0));
+                Assert.Equal("Morning", hours.Rows[0].Cells[2].Value);
+                Assert.Equal(2.5, Convert.ToDouble(hours.Rows[0].Cells[4].Value));
+            }
+        }
+
+        [Fact]
         public void Announcements_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
         {
             using (frmSettings frm = new frmSettings())
