@@ -10,9 +10,11 @@
     </script>
     <script src="js/comm.js" type="text/javascript"></script>
     <script src="js/login.js" type="text/javascript"></script>
-    <script type="text/javascript">var wxOpenHost = '<%= System.Configuration.ConfigurationManager.AppSettings["WeixinOpenHost"] ?? "https://open.weixin.qq.com" %>';</script>
 </head>
 <body onload="$('#box_tbUser, #box_tbPassword').eq(0).focus();">
+    <!-- the WeChat box's scan frame (login.js initWxLogin) goes to WeChat's sign-in host, the setting WeixinOpenHost
+         where it is set; outside the head, to whose controls the layout mode adds the editor's scripts -->
+    <script type="text/javascript">var wxOpenHost = '<%= System.Configuration.ConfigurationManager.AppSettings["WeixinOpenHost"] ?? "https://open.weixin.qq.com" %>';</script>
     <form id="form1" runat="server">
     <asp:ScriptManager ID="s1" runat="server" OnAsyncPostBackError="AsyncError">
         <Scripts>
