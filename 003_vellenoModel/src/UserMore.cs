@@ -45,9 +45,11 @@ namespace velleno.Model
             ValidatedInfo = new SerializableDictionary<string, DateTime>();
         }
 
+        /// <summary>The text that UserExInfo.More keeps (Users.AddSmsVerifyLog writes it): XML, as every reader of the
+        /// column takes it back (Util.XmlDeserialize).</summary>
         public string ToJSON()
         {
-            return Newtonsoft.Json.JsonConvert.SerializeObject(this);
+            return velleno.Utility.Util.XmlSerialiaze(this);
         }
     }
 }
