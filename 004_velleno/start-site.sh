@@ -5,7 +5,8 @@
 # and nginx in front of it. Build first (dotnet build VELLENO.sln). Runtime files go to run/site/.
 #   004_velleno/start-site.sh          start (the servers keep running in the background)
 #   004_velleno/start-site.sh stop     stop what this script started
-# SITE_PORT, FASTCGI_PORT, BOOKING_SQL_PORT and AI_PORT (8080, 9000, 1433, 8703) run a second copy beside the first.
+# SITE_PORT, FASTCGI_PORT, BOOKING_SQL_PORT, DOCUMENT_HOST_PORT and AI_PORT (8080, 9000, 1433, 8702, 8703) run a second
+# copy (from another checkout) beside the first: the booking database's and the document host's ports go into its Web.config.
 set -e
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 SITE=$ROOT/004_velleno/src/web
@@ -13,6 +14,7 @@ RUN=$ROOT/run/site
 SQLSERVER=$ROOT/stubs/SqlServer/bin/Debug/SqlServer.exe
 SMSGATEWAY=$ROOT/stubs/SmsGateway/bin/Debug/SmsGateway.exe
 SITE_PORT=${SITE_PORT:-8080}; FASTCGI_PORT=${FASTCGI_PORT:-9000}; BOOKING_SQL_PORT=${BOOKING_SQL_PORT:-1433}
+DOCUMENT_HOST_PORT=${DOCUMENT_HOST_PORT:-8702}
 
 stop() {
     [ -f "$RUN/nginx.pid" ] && nginx -p "$ROOT/" -c run/site/site.nginx.conf -e run/site/nginx-error.log -s stop 2>/dev/null || true
@@ -42,7 +44,10 @@ mkdir -p "$SITE/App_Data/Temp" "$SITE/Logs" "$SITE/Temp/UnZip" "$SITE/UploadFile
 mono "$SITE/bin/Jet.exe" "$SITE/App_Data/velleno.mdb" "$SITE/App_Data/velleno.access.sql"
 mono "$SITE/bin/Jet.exe" "$SITE/App_Data/ASPNetDB.mdb" "$SITE/App_Data/ASPNetDB.access.sql"
 
-# the booking service's database on the SQL Server stand-in, unless a server already answers on 1433
+# the booking service's database and document host (sqlConnectionString's and HostElma's ports in Web.config)
+sed -i "s/127\.0\.0\.1,[0-9]*;Initial Catalog=elma3;/127.0.0.1,$BOOKING_SQL_PORT;Initial Catalog=elma3;/; s#\"HostElma\" value=\"http://127\.0\.0\.1:[0-9]*/\"#\"HostElma\" value=\"http://127.0.0.1:$DOCUMENT_HOST_PORT/\"#" "$SITE/Web.config"
+
+# the booking service's database on the SQL Server stand-in, unless a server already answers on BOOKING_SQL_PORT
 if ! listening $BOOKING_SQL_PORT; then
     nohup mono "$SQLSERVER" --data "$RUN/sqlserver" --port $BOOKING_SQL_PORT --browser-port 0 \
         --schema "elma3=$ROOT/004_velleno/src/VELLENO/Web/booking.sql" > "$RUN/sqlserver.log" 2>&1 &
@@ -57,10 +62,10 @@ if [ -f "$AIHOST" ] && ! listening $AI_PORT; then
     echo $! > "$RUN/aihost.pid"
 fi
 
-# the document host's stand-in (the booking service's HostElma, 127.0.0.1:8702 in Web.config), keeping the uploaded
+# the document host's stand-in (the booking service's HostElma, 127.0.0.1:DOCUMENT_HOST_PORT), keeping the uploaded
 # files in App_Data/ElmaFiles, the service's ElmaFilesFolder; unless one already answers there
-if ! listening 8702; then
-    nohup mono "$ROOT/stubs/DocumentHost/bin/Debug/DocumentHost.exe" --port 8702 --files "$SITE/App_Data/ElmaFiles" \
+if ! listening $DOCUMENT_HOST_PORT; then
+    nohup mono "$ROOT/stubs/DocumentHost/bin/Debug/DocumentHost.exe" --port $DOCUMENT_HOST_PORT --files "$SITE/App_Data/ElmaFiles" \
         --token booking > "$RUN/dochost.log" 2>&1 &
     echo $! > "$RUN/dochost.pid"
 fi

@@ -1,6 +1,4 @@
 <%@ Control Language="C#" AutoEventWireup="true" Inherits="velleno.pop" %>
-<script type="text/javascript">//comm.js where the page has not loaded it: loaded again, it would replace the page's own functions
-if (!window.ShowPop) document.write('<script type="text/javascript" src="<%= ResolveUrl("~/js/comm.js") %>"><\/script>');</script>
 <div id="popup" runat="server" class="pop" style="display:none;">
     <asp:UpdatePanel ID="upPop" runat="server" UpdateMode="Conditional" RenderMode="Inline" OnPreRender="UpdatePanel_PreRender">
     <ContentTemplate>
