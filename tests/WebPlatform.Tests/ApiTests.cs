@@ -20,9 +20,9 @@ namespace WebPlatform.Tests
 
         /// <summary>
         /// A controller as Web API hands it a request: the admin signed in, the API on, and, as in the API, a request
-        /// with no session.
+        /// with no session (the record views' count asks through it too).
         /// </summary>
-        static T Controller<T>(string url) where T : ApiController, new()
+        internal static T Controller<T>(string url) where T : ApiController, new()
         {
             Sys.Api.Enabled = true;
             HttpContext.Current = new HttpContext(new HttpRequest("", url, ""), new HttpResponse(new StringWriter()));

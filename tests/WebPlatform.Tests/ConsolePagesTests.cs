@@ -1,7 +1,5 @@
 using System;
-using System.IO;
 using System.Reflection;
-using System.Security.Principal;
 using System.Web;
 using System.Web.UI.WebControls;
 using velleno;
@@ -20,60 +18,40 @@ namespace WebPlatform.Tests
     {
         public ConsolePagesTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        static HttpContext Request(string page, string query, string user)
-        {
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/" + page, query), new HttpResponse(TextWriter.Null));
-            if (user != null) ctx.User = new GenericPrincipal(new GenericIdentity(user, "Forms"), new[] { "admin" });
-            return HttpContext.Current = ctx;
-        }
-
-        static void Set(object page, string field, object value)
-        {
-            page.GetType().GetField(field, BindingFlags.Instance | BindingFlags.NonPublic).SetValue(page, value);
-        }
-
         [Fact]
         public void SigningInGoesOnToTheStartPageOrThePageAskedFor()
         {
-            try
-            {
-                Request("login.aspx", "", null);
-                Assert.Equal("default.aspx", ui.getReturnUrl());
-                // a page asked for opens in the start page's frame; the sign-in page itself is never gone back to
-                Request("login.aspx", "returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"), null);
-                Assert.Equal("default.aspx?src=" + HttpUtility.UrlEncode("dir.aspx?id=3"), ui.getReturnUrl());
-                Request("login.aspx", "returnUrl=login.aspx", null);
-                Assert.Equal("default.aspx", ui.getReturnUrl());
-            }
-            finally { HttpContext.Current = null; }
+            Site.Request(null, "login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
+            // a page asked for opens in the start page's frame; the sign-in page itself is never gone back to
+            Site.Request(null, "login.aspx?returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"),
+                () => Assert.Equal("default.aspx?src=" + HttpUtility.UrlEncode("dir.aspx?id=3"), ui.getReturnUrl()));
+            Site.Request(null, "login.aspx?returnUrl=login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
         }
 
         [Fact]
         public void SetupRefusesAnEmptyServerNameAndLeavesTheMessageForTheBrowser()
         {
-            HttpContext ctx = Request("setup.aspx", "", "admin");
-            try
+            var page = new setup();
+            Site.Request(page, "setup.aspx", () =>
             {
-                var page = new setup();
-                Set(page, "rbAccess", new RadioButton { Checked = false });
-                Set(page, "rbSqlServer", new RadioButton { Checked = true });
-                Set(page, "tbServer", new TextBox { Text = "  " });
+                Site.Set(page, "rbAccess", new RadioButton { Checked = false });
+                Site.Set(page, "rbSqlServer", new RadioButton { Checked = true });
+                Site.Set(page, "tbServer", new TextBox { Text = "  " });
                 var ex = Assert.ThrowsAny<Exception>(() => page.GetType().GetMethod("btnOk_Clicked", BindingFlags.Instance | BindingFlags.NonPublic)
                     .Invoke(page, new object[] { null, EventArgs.Empty }));
                 Exception refusal = ex is TargetInvocationException ? ex.InnerException : ex;
                 Assert.Equal("请输入SQL Server服务器名称或地址！", refusal.Message);
 
                 // the asynchronous postback's error handler: the message goes back, the error stays for the answer to carry
-                ctx.AddError(refusal);
+                HttpContext.Current.AddError(refusal);
                 // (System.Web.Extensions, which the test project does not reference: its types by name)
                 const string ext = ", System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35";
                 object sm = Activator.CreateInstance(Type.GetType("System.Web.UI.ScriptManager" + ext, true));
                 object args = Activator.CreateInstance(Type.GetType("System.Web.UI.AsyncPostBackErrorEventArgs" + ext, true), refusal);
                 page.GetType().GetMethod("AsyncError", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new[] { sm, args });
                 Assert.Equal(refusal.Message, sm.GetType().GetProperty("AsyncPostBackErrorMessage").GetValue(sm));
-                Assert.Same(refusal, ctx.Error);
-            }
-            finally { HttpContext.Current = null; }
+                Assert.Same(refusal, HttpContext.Current.Error);
+            });
         }
     }
 }

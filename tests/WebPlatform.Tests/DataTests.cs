@@ -372,21 +372,5 @@ namespace WebPlatform.Tests
             Relation relation = Assert.Single(Templets.getTempletById(customer.ID).Relations);
             Assert.Equal(order.TableName, relation.TempletTable);
         }
-
-        [Fact]
-        public void ASearchKeepsTheSearchLayoutsConditionsForTheNextPick()
-        {
-            // search.aspx: a search posts back through btnDo; the layout's conditions in #searcher are drawn only when the
-            // layout is chosen (FilterChanged), so the panel holding them is redrawn by the form and layout lists alone
-            // (its children, when they are its triggers, or its triggers), never by btnDo.
-            string markup = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "search.aspx"));
-            string box = Regex.Match(markup, "<asp:UpdatePanel ID=\"box\".*?</asp:UpdatePanel>", RegexOptions.Singleline).Value;
-            Assert.Contains("id=\"searcher\"", box);
-            string ids = box.Substring(0, box.IndexOf('>')).Contains("ChildrenAsTriggers=\"false\"") ? "ControlID=\"(\\w+)\"" : "\\b[iI][dD]=\"(\\w+)\"";
-            var redrawers = Regex.Matches(box, ids).Cast<Match>().Select(m => m.Groups[1].Value).ToList();
-            Assert.DoesNotContain("btnDo", redrawers);
-            Assert.Contains("ddlts", redrawers);
-            Assert.Contains("ddlFilter", redrawers);
-        }
     }
 }

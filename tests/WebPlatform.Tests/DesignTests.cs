@@ -124,17 +124,20 @@ namespace WebPlatform.Tests
             Field user = new Field { Name = "客户", DataType = DataType.SpecialText, ContentLen = 255, Argument = new SpecialTexts(SpecialText.UserName, null) };
             Fields.addField(user, t.ID, false);
 
-            // The field box of templet.aspx, its controls as the markup makes them, opens the field (a click on its row).
-            var page = new templet();
-            Site.Controls(page);
-            ui.BindDataTypeList((System.Web.UI.WebControls.DropDownList)Control(page, "dataType"));
-            // the kinds as templet.aspx's markup lists them
-            var kinds = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType");
-            string markup = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templet.aspx"));
-            foreach (Match m in Regex.Matches(Regex.Match(markup, "ID=\"ddlSubType\".*?</asp:DropDownList>").Value, "<asp:ListItem Value=\"(.*?)\">(.*?)</asp:ListItem>"))
-                kinds.Items.Add(new System.Web.UI.WebControls.ListItem(m.Groups[2].Value, m.Groups[1].Value));
-            typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
-            Assert.Equal("UserName", kinds.SelectedValue);
+            // The field box of templet.aspx opens the field (a click on its row): the page made from its markup (its list of
+            // kinds too) and run as the site's host makes and runs it.
+            foreach (string markup in new[] { "templet.aspx", "UserControls/pop.ascx" })
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Site.Root, markup)));
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Site.Root, markup), true);
+            }
+            Site.Request(null, "templet.aspx?tid=" + t.ID, () =>
+            {
+                object page = System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/templet.aspx", typeof(templet));
+                ((System.Web.IHttpHandler)page).ProcessRequest(System.Web.HttpContext.Current);
+                typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
+                Assert.Equal("UserName", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType")).SelectedValue);
+            });
         }
 
         [Fact]

@@ -149,10 +149,12 @@ namespace WebPlatform.Tests
             wf.Save(flow);
             Start(tid, wf.getTempletWorkFlow(tid), "事假");
             // the messages go out after the start (Reminds.Notify sends in the background)
-            string toBob = "select count(*) from Message where Sendee = '|" + Users.getUserID("fm_bob", false) + "|' and Subject like '收到待办事项：%" + Templets.getTempletById(tid).Name + "%'";
+            System.Data.Common.DbCommand toBob = Sys.db.GetSqlStringCommand("select count(*) from Message where Sendee = @Sendee and Subject like @Subject");
+            Sys.db.AddInParameter(toBob, "Sendee", DbType.String, "|" + Users.getUserID("fm_bob", false) + "|");
+            Sys.db.AddInParameter(toBob, "Subject", DbType.String, "收到待办事项：%" + Templets.getTempletById(tid).Name + "%");
             int count = 0;
             for (int i = 0; i < 40 && count == 0; i++, Thread.Sleep(250))
-                count = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, toBob));
+                count = Convert.ToInt32(Sys.db.ExecuteScalar(toBob));
             Assert.Equal(1, count);
         }
 

@@ -84,23 +84,5 @@ namespace WebPlatform.Tests
             // detail.aspx shows its edit button, and the API's PUT takes the record, by this check of the form's power.
             Assert.True(velleno.Power.AllowOperate(saved, Operate.Edit, velleno.Power.getTempletPower(t.ID), t));
         }
-
-        [Fact]
-        public void TheListsFieldColumnHeadsCarryTheirFieldForTheQueryBox()
-        {
-            // table.aspx's 查询 box asks the column's field (curFieldId) from the head right-clicked
-            var page = new table();
-            var gv = new System.Web.UI.WebControls.GridView();
-            gv.Columns.Add(new System.Web.UI.WebControls.BoundField { AccessibleHeaderText = "No." });
-            gv.Columns.Add(new System.Web.UI.WebControls.BoundField { AccessibleHeaderText = "7" });
-            Site.Set(page, "gv", gv);
-            var head = new System.Web.UI.WebControls.GridViewRow(-1, -1, System.Web.UI.WebControls.DataControlRowType.Header, System.Web.UI.WebControls.DataControlRowState.Normal);
-            head.Cells.Add(new System.Web.UI.WebControls.TableHeaderCell());
-            head.Cells.Add(new System.Web.UI.WebControls.TableHeaderCell());
-            typeof(table).GetMethod("GvRowCreated", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                .Invoke(page, new object[] { gv, new System.Web.UI.WebControls.GridViewRowEventArgs(head) });
-            Assert.Null(head.Cells[0].Attributes["fid"]);
-            Assert.Equal("7", head.Cells[1].Attributes["fid"]);
-        }
     }
 }

@@ -147,20 +147,11 @@ namespace WebPlatform.Tests
             Assert.Equal(113, (int)unknown.code);
         }
 
-        /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller: the admin signed in, the API on.</summary>
+        /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller.</summary>
         static ApiResult Count(int tid, string filter)
         {
-            Sys.Api.Enabled = true;
-            string url = "http://127.0.0.1/api/" + tid + "/count" + (filter == null ? "" : "?filter=" + Uri.EscapeDataString(filter));
-            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/api/" + tid + "/count", filter == null ? "" : "filter=" + filter), new HttpResponse(new StringWriter()));
-            try
-            {
-                Util.SetPrincipal("admin");
-                var c = new DataCountController { Request = new HttpRequestMessage(HttpMethod.Get, url), Configuration = new HttpConfiguration() };
-                c.RequestContext.RouteData = new HttpRouteData(new HttpRoute());
-                c.RequestContext.RouteData.Values["Token"] = null;
-                return (ApiResult)((ObjectContent)c.Get(tid, filter).Content).Value;
-            }
+            var c = ApiTests.Controller<DataCountController>("http://127.0.0.1/api/" + tid + "/count" + (filter == null ? "" : "?filter=" + Uri.EscapeDataString(filter)));
+            try { return (ApiResult)((ObjectContent)c.Get(tid, filter).Content).Value; }
             finally { HttpContext.Current = null; }
         }
     }

@@ -25,15 +25,17 @@ namespace WebPlatform.Tests
             foreach (string file in Directory.GetFiles(appData))
                 File.Copy(file, Path.Combine(unzipped, Path.GetFileName(file)));
             File.WriteAllText(Path.Combine(appData, "made-after-the-backup.txt"), "x");
-            HttpContext.Current = new HttpContext(new System.Web.Hosting.SimpleWorkerRequest("maint.aspx", "", TextWriter.Null));
             try
             {
-                // as SysRestore hands on the site's folders
-                string wwwPath = HttpContext.Current.Server.MapPath(".") + "\\";
-                string dir = Directory.GetDirectories(wwwPath).Single(d => Path.GetFileName(d) == "App_Data");
-                typeof(velleno.maint).GetMethod("chkOriDir", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, new object[] { dir });
+                Site.Request(null, "maint.aspx", () =>
+                {
+                    // as SysRestore hands on the site's folders
+                    string wwwPath = HttpContext.Current.Server.MapPath(".") + "\\";
+                    string dir = Directory.GetDirectories(wwwPath).Single(d => Path.GetFileName(d) == "App_Data");
+                    typeof(velleno.maint).GetMethod("chkOriDir", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, new object[] { dir });
+                });
             }
-            finally { HttpContext.Current = null; Directory.Delete(Path.Combine(Site.Root, "Temp"), true); }
+            finally { Directory.Delete(Path.Combine(Site.Root, "Temp"), true); }
 
             Assert.False(File.Exists(Path.Combine(appData, "made-after-the-backup.txt")));
             Assert.True(File.Exists(Path.Combine(appData, "AI", "chat.ai")));

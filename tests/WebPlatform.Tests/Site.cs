@@ -6,6 +6,10 @@ using System.Web.SessionState;
 // The platform keeps its state in static classes over one database: its tests run one at a time.
 [assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
 
+/// <summary>The profile class that the site's host generates from Web.config's profile section (inherits velleno.ProfileCommon)
+/// and that the pages' compiled markup names (its Profile property): App.config's compilation section references it.</summary>
+public class ProfileCommon : velleno.ProfileCommon { }
+
 namespace WebPlatform.Tests
 {
     /// <summary>
@@ -69,7 +73,8 @@ namespace WebPlatform.Tests
         public static HttpContext Request(System.Web.UI.Page page, string url, Action run, params string[] form)
         {
             string[] parts = url.Split('?');
-            var ctx = new HttpContext(new HttpRequest("", "http://127.0.0.1/" + parts[0], parts.Length > 1 ? parts[1] : ""), new HttpResponse(TextWriter.Null));
+            // a worker request as the host's, which maps the site's paths (Server.MapPath, the page compiler)
+            var ctx = new HttpContext(new System.Web.Hosting.SimpleWorkerRequest(parts[0], parts.Length > 1 ? parts[1] : "", TextWriter.Null));
             ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
             var posted = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
             for (int i = 0; i + 1 < form.Length; i += 2) posted.Add(form[i], form[i + 1]);
