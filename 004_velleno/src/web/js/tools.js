@@ -14,10 +14,13 @@ function showContent(html, title, modal, width) {
 }
 
 /** The page-address tool: the address of the chosen page (and its chosen form and view) and its HTML link, kept up to
-    date as the choices change. */
+    date as the choices change; the list last chosen gives it: the page list its page, a shortcut view.aspx?shortcut=<id>
+    (as the side bar opens it), a favourite its own address, the others the chosen form's. */
 function InitUrlQuery() {
     var lists = document.querySelectorAll('#upQuery select');
-    function build() {
+    function build(list) {
+        var id = list ? list.id : '', v = list ? list.value : '';
+        if (id == 'ddlPage' || (id == 'ddlShortcut' || id == 'ddlFav') && v) return show(id == 'ddlShortcut' ? 'view.aspx?shortcut=' + enc(v) : v);
         var page = $f('ddlPage').value, type = $f('ddlTypes') ? $f('ddlTypes').value : '';
         var tidList = { Table: 'ddlBrowse', Add: 'ddlAdd', Search: 'ddlSearch', Start: 'ddlStart', Scan: 'ddlScan' }[type];
         var url = page;
@@ -28,11 +31,17 @@ function InitUrlQuery() {
                 + (type == 'Start' ? '&mode=flow' : ''); // edit.aspx starts the form's flow only in mode=flow
             if (type == 'Table' && $f('ddlFilters') && $f('ddlFilters').value) url += '&filter=' + enc($f('ddlFilters').value);
         }
+        show(url);
+    }
+    function show(url) {
         if ($f('url')) $f('url').value = url;
         if ($f('html')) $f('html').value = '<a href="' + url + '">' + url + '</a>';
     }
+    $('#ddlShortcut, #ddlFav').each(function () { // none chosen at first, so that choosing the only one changes the list
+        if (this.options.length && this.options[0].value) $(this).prepend('<option value="">-' + (this.id == 'ddlFav' ? '收藏' : '快捷方式') + '-</option>').val('');
+    });
     for (var i = 0; i < lists.length; i++) lists[i].onchange = (function (old) {
-        return function (e) { build(); if (old) return old.call(this, e); };
+        return function (e) { build(this); if (old) return old.call(this, e); };
     })(lists[i].onchange);
     if ($f('btnOk')) $f('btnOk').onclick = function () {
         var target = (location.search.match(/[?&]target=([^&]*)/) || [])[1];
