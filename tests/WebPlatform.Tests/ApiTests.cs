@@ -94,6 +94,9 @@ namespace WebPlatform.Tests
             var file = Controller<DataFileController>("http://127.0.0.1/api/datafile").Get(tid, rid, fid, "Fput01.txt");
             Assert.Equal(HttpStatusCode.OK, file.StatusCode);
             Assert.Equal("合同", file.Content.ReadAsStringAsync().Result);
+            // named as download.aspx names it (the record's name for it with the saved file's extension), typed by that
+            Assert.Equal("合同.txt", file.Content.Headers.ContentDisposition.FileNameStar);
+            Assert.Equal("text/plain", file.Content.Headers.ContentType.MediaType);
         }
 
         [Fact]

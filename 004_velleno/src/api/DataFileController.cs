@@ -48,7 +48,8 @@ namespace velleno.api
             var path = Path.Combine(Sys.AppPath, f.DataType == DataType.Photo ? "UploadPicts" : "UploadFiles", Sys.DatabaseType.ToString(), item.File);
             if (!File.Exists(path)) return Helper.getResponse(this, HttpStatusCode.NotFound);
 
-            var name = string.IsNullOrEmpty(item.Name) ? item.File : item.Name;
+            // the record's name for the file with the saved file's extension, as download.aspx names it (filebox)
+            var name = string.IsNullOrEmpty(item.Name) ? item.File : Path.GetFileNameWithoutExtension(item.Name) + Path.GetExtension(item.File);
             var response = new HttpResponseMessage(HttpStatusCode.OK) { Content = new StreamContent(File.OpenRead(path)) };
             response.Content.Headers.ContentType = new MediaTypeHeaderValue(MimeMapping.GetMimeMapping(name));
             response.Content.Headers.TryAddWithoutValidation("Content-Disposition", MakeContentDisposition(name));
