@@ -70,8 +70,9 @@ function toTableLayout() {
     return false;
 }
 
-/** The query box's 确定: the list's display settings (the JSON the server left in 列表's render) in __EVENTARGUMENT for SaveQuery. */
-function setRender() { $f('__EVENTARGUMENT').value = $f('pop_aRender').getAttribute('render') || ''; }
+/** The query box's 确定: the list's display settings (the JSON the server left in 列表's render) in __EVENTARGUMENT for SaveQuery
+    (none before a form is picked, when 列表 is not drawn: SaveQuery refuses that itself). */
+function setRender() { var a = $f('pop_aRender'); $f('__EVENTARGUMENT').value = a && a.getAttribute('render') || ''; }
 
 function editQuery(id) { return post('lbAddQuery', id); }
 function delQuery(id) { return confirm('确定要删除该查询吗？') ? post('btnDel', id) : false; }
