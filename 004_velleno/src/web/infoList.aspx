@@ -6,6 +6,8 @@
 <head runat="server">
     <title>信息中心</title>
     <script src="js/comm.js" type="text/ecmascript"></script>
+    <script src="js/jquery.ztree.js" type="text/ecmascript"></script>
+    <link href="js/zTreeStyle/zTreeStyle.css" type="text/css" rel="stylesheet" />
     <script src="js/infoList.js" type="text/ecmascript"></script>
 </head>
 <body>

@@ -7,6 +7,8 @@
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
     <script src="js/jquery-ui.js" type="text/javascript"></script>
+    <script src="js/jquery.ztree.js" type="text/javascript"></script>
+    <link href="js/zTreeStyle/zTreeStyle.css" type="text/css" rel="stylesheet" />
     <script src="js/sidebar.js" type="text/javascript"></script>
     <base target="mainFrame" />
 </head>

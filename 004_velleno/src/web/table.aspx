@@ -9,6 +9,8 @@
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
     <script src="js/comm.js" type="text/javascript"></script>
     <script src="js/jquery-ui.js" type="text/javascript"></script>
+    <script src="js/jquery.ztree.js" type="text/javascript"></script>
+    <link href="js/zTreeStyle/zTreeStyle.css" type="text/css" rel="stylesheet" />
     <script src="ckeditor/ckeditor.js" type="text/javascript"></script>
     <script src="js/table.js" type="text/javascript"></script>
 	<style type="text/css" media="print">#btnArea,a#addRecord{display:none !important}</style>

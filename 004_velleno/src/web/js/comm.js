@@ -608,18 +608,3 @@ function initFind(isPostBack) {
     };
 }
 
-/* ---- trees (ul.ztree: the side bar's tree blocks, the information categories): a plain nested list, as table.aspx's data
-   navigation; a node's link is href(node) or its url, its onclick its click script; ± opens and closes its children ---- */
-function drawTree(ul, nodes, href) {
-    ul = $(ul).empty();
-    $.each(nodes || JSON.parse(ul.attr('treedata') || '[]'), function (i, n) {
-        var a = $('<a></a>').text(n.name).attr('href', (href ? href(n) : n.url) || '#');
-        if (n.click) a.attr('onclick', n.click);
-        var li = $('<li></li>').append(a).appendTo(ul);
-        if (n.children && n.children.length) {
-            drawTree($('<ul></ul>').toggle(!!n.open).appendTo(li), n.children, href);
-            a.before($('<span class="pointer">± </span>').click(function () { li.children('ul').toggle(); }));
-        }
-    });
-    return ul;
-}

@@ -60,11 +60,11 @@ function ListUpdated() {
     }
 }
 
-/* The categories' tree (comm.js drawTree), the tag list and the quick search box, once. */
+/* The categories' tree (zTree, js/jquery.ztree.js: a node runs its click script), the tag list and the quick search box, once. */
 (function () {
     function init() {
         var tree = $f('ulInfoTree');
-        if (tree) drawTree(tree);
+        if (tree) $.fn.zTree.init($(tree), {}, JSON.parse(tree.getAttribute('treedata') || '[]'));
         var tags = document.querySelectorAll('#ulTags li');
         for (var i = 0; i < tags.length; i++) {
             tags[i].style.cursor = 'pointer';

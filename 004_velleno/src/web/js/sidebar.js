@@ -178,15 +178,19 @@ function changeTitle(name) {
     $('#b2').text(name + ' 候选区：');
 }
 
-/* ---- trees: the lists ul.ztree[treedata] (信息分类, the 树形版块) drawn from their nodes (comm.js drawTree); a 数据树
-   block (div.taskArea[tree]: its TreeBlock) asks the page method getTree for its report's groups, a node opening its
-   records (view.aspx?tid=<node's url>, in the block's view and layout) ---- */
+/* ---- trees: the lists ul.ztree[treedata] (信息分类, the 树形版块) drawn from their nodes by zTree (js/jquery.ztree.js);
+   a 数据树 block (div.taskArea[tree]: its TreeBlock) asks the page method getTree for its report's groups, a node opening
+   its records (view.aspx?tid=<node's url>, in the block's view and layout). A node runs its click script; its url opens
+   in the main frame (zTree would open a link in a new window: the nodes' urls are not made links, key url "href") ---- */
 
 /** An information category's node: the information centre lists it. */
 function showInfos(c) { return toLoad('infoList.aspx?category=' + enc(c)); }
 
 function InitTrees() {
-    $('ul.ztree[treedata]').each(function () { drawTree(this); });
+    $('ul.ztree[treedata]').each(function () {
+        $.fn.zTree.init($(this), { data: { key: { url: 'href' } }, callback: { onClick: function (e, id, n) { if (n.url) toLoad(n.url); } } },
+            JSON.parse($(this).attr('treedata')));
+    });
     $('div.taskArea[tree]').each(function () {
         var box = $(this), b = box.attr('tree'), view = box.attr('view'), layout = box.attr('layout');
         box.removeAttr('tree');
@@ -195,9 +199,10 @@ function InitTrees() {
             success: function (r) {
                 var d = r && r.d;
                 if (!/^\{/.test(d)) return box.text(d || '');
-                drawTree($('<ul class="ztree"></ul>').appendTo(box.empty()), [JSON.parse(d)], function (n) {
-                    return 'view.aspx?tid=' + n.url + (view ? '&view=' + view : '') + (layout ? '&layout=' + enc(layout) : '');
-                });
+                $.fn.zTree.init($('<ul class="ztree"></ul>').attr('id', 'tree_' + box.parent().attr('id')).appendTo(box.empty()), { data: { key: { url: 'href' } },
+                    callback: { onClick: function (e, id, n) {
+                        toLoad('view.aspx?tid=' + n.url + (view ? '&view=' + view : '') + (layout ? '&layout=' + enc(layout) : ''));
+                    } } }, [JSON.parse(d)]);
             }
         });
     });

@@ -451,17 +451,12 @@ function dataNav(report) {
         success: function (r) {
             var d = r && r.d;
             if (!/^\[/.test(d)) return box.text(d || '');
-            box.empty().append(drawTree('<ul></ul>', JSON.parse(d), function (n) { return '#' + n.url; }));
+            /* drawn by zTree (js/jquery.ztree.js); a node lists its records (its url is the reader's argument, not a link) */
+            $.fn.zTree.init($('<ul id="navTree" class="ztree"></ul>').appendTo(box.empty()), { data: { key: { url: 'href' } },
+                callback: { onClick: function (e, id, n) { opera('dataNav_' + n.url); } } }, JSON.parse(d));
         }
     });
 }
-
-/* a node lists its records (its url, after the #, is the reader's argument) */
-$(document).on('click', '#navbox > ul a', function () {
-    $('#navbox .cur').removeClass('cur');
-    $(this).addClass('cur');
-    return opera('dataNav_' + $(this).attr('href').substring(1));
-});
 
 /** The navigation's settings were saved: its list of reports ({reports, def}) is drawn again, the default shown. */
 function dataNavSeted(arg) {
