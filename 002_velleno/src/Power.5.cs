@@ -101,6 +101,8 @@ namespace velleno
                     if (t.SecOptions.DisPrint)
                         return !Users.InRoles(t.SecOptions.ExceptiveRoles);
                     break;
+                case Operate.FlowDo: // Templets.ReadableOutFlow asks it; no security option protects handling a flow
+                    break;
                 default: throw new Exception("意外的ProtectMode枚举值！");
             }
 

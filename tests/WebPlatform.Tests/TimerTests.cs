@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.Data;
 using System.Data.Common;
@@ -6,6 +7,7 @@ using velleno;
 using velleno.Model;
 using velleno.Utility;
 using Xunit;
+using Power = velleno.Power;
 
 namespace WebPlatform.Tests
 {
@@ -53,6 +55,44 @@ namespace WebPlatform.Tests
             // The next tick finds it not yet due again.
             Reminds.TimerElapsed(null, null);
             Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select count(*) from Message where Subject = '新记录待处理'")));
+        }
+
+        [Fact]
+        public void AReminderLinkOnAFlowFormListsItsRecordForItsReceiver()
+        {
+            // A flow form (开始 -> 结束) whose records may be read outside the flow, a record, a role that reads it with
+            // its user tm_dora, and a reminder to her.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("报销 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
+            start.Nexts.Add(new Next { NextID = "end" });
+            wf.Save(new WorkFlow { TempletID = tid, FlowNodes = new List<FlowNode> { start, end }, LastMender = "admin", DataOpera = DataOpera.Readonly });
+            int rid = Data.saveObjItem(new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" }, null, null, DateTime.Now);
+            string role = "读者" + tid;
+            Users.AddRole(role);
+            Power.saveTempletPowers(tid, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, Visible = true } } });
+            if (Users.getUserID("tm_dora", false) <= 0)
+                Users.CreateUser("tm_dora", "", 0, "tm_dora#2026", false, "", "", "", "q", "a", "tm_dora@velleno.test", false, null);
+            System.Web.Security.Roles.AddUserToRole("tm_dora", role);
+            Reminds.AddRemind(new Reminder
+            {
+                Name = "报销待审",
+                TempletID = tid,
+                CheckMoment = CheckMoment.Loop,
+                StartTime = DateTime.Now,
+                LoopCycle = new LoopCycle { Quantity = 1, TimeUnit = TimeSpanUnit.Day },
+                Receiver = new Executor { ExecutorMode = ExecutorMode.Assigned, Users = new StringCollection { "tm_dora" } },
+                Enabled = true,
+                RemindWay = NotifyWay.Email,
+            });
+
+            // view.aspx?remind=…, opened by tm_dora: the reminder's records by its condition (none: the whole form).
+            Util.SetPrincipal("tm_dora");
+            Reminder r = Reminds.getRemind(Reminds.getReminds(tid)[0].ID);
+            var g = new getData_setting(GettingDataWay.Filter, r.Condition ?? new Filter(r.TempletID));
+            List<ObjIndex> records = Data.GetObjIndexes(g, false, false);
+            Assert.Equal(rid, Assert.Single(records).RecordID);
         }
     }
 }
