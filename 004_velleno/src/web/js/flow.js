@@ -127,14 +127,14 @@ function setNotify(el) {
 function clickNode(el) {
     var o = nodeObj(el);
     if (o.Type == 2) return;
-    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交），5 时限与自动处理，6 通知' : ''), '2');
+    var act = prompt('“' + o.Name + '”：1 重命名，2 设置处理者' + (o.Type == 1 ? '，3 删除，4 处理权限（退回、转交），5 时限与自动处理，6 通知' : '，6 通知'), '2');
     if (act == '1') {
         var name = prompt('步骤名称：', o.Name);
         if (name) { o.Name = name; setObj(el, o); }
     } else if (act == '2') setHandlers(el);
     else if (act == '4' && o.Type == 1) setPower(el);
     else if (act == '5' && o.Type == 1) setAuto(el);
-    else if (act == '6' && o.Type == 1) setNotify(el);
+    else if (act == '6') setNotify(el);
     else if (act == '3' && o.Type == 1 && confirm('确定要删除步骤“' + o.Name + '”吗？')) {
         var ids = [], as = el.querySelectorAll('a[nextid]');
         for (var i = 0; i < as.length; i++) ids.push(as[i].getAttribute('nextid'));
