@@ -27,8 +27,8 @@
         <div runat="server" id="layoutTable" enableviewstate="False" class="normal"></div>
         <div id="main" runat="server" enableviewstate="False"></div>
         </div>
+        <div id="taskTitle" runat="server" visible="false" class="zoneTitle"></div>
         <div id="taskForm" runat="server" visible="false" class="taskForm">
-            <div id="taskTitle" runat="server" class="zoneTitle"></div>
             <div id="backPrompt" runat="server" visible="false" class="backPrompt"></div>
             <div id="remarks" runat="server" visible="false"></div>
             <div id="divIden" runat="server" visible="false">身份：<asp:RadioButtonList ID="rblIdens" runat="server" RepeatLayout="Flow" RepeatDirection="Horizontal"></asp:RadioButtonList></div>
@@ -78,15 +78,15 @@
         <asp:UpdatePanel ID="btnArea" runat="server" UpdateMode="Conditional" RenderMode="Block">
             <ContentTemplate>
         <div class="footBtnArea">
-            <asp:Button ID="btnPass" runat="server" CssClass="btn" Text="通过" OnClick="ProcessTask" />
-            <asp:Button ID="btnReject" runat="server" CssClass="btn" Text="否决" OnClick="ProcessTask" />
+            <asp:Button ID="btnPass" runat="server" CssClass="btn" Text="通过" Visible="false" OnClick="ProcessTask" />
+            <asp:Button ID="btnReject" runat="server" CssClass="btn" Text="否决" Visible="false" OnClick="ProcessTask" />
             <asp:Button ID="btnComplete" runat="server" CssClass="btn" Text="完成" Visible="false" OnClick="ProcessTask" />
             <input type="button" id="backFlow" runat="server" class="btn" value="退回" onclick="showBack();" />
             <input type="button" id="btnTransfer" runat="server" class="btn" value="转办" onclick="showTransfer();" />
             <asp:Button ID="toComm" runat="server" CssClass="btn" Text="沟通" OnClick="Communicate" />
             <asp:Button ID="btnEndComm" runat="server" CssClass="btn" Text="结束沟通" OnClick="Communicate" />
             <input type="button" id="btnPercent" runat="server" class="btn" value="报告进度" onclick="showPercent();" />
-            <a id="withdraw" runat="server" href="#" class="btn" onserverclick="ShowWithdraw">撤回</a>
+            <a id="withdraw" runat="server" visible="false" href="#" class="btn" onserverclick="ShowWithdraw">撤回</a>
             <asp:Button ID="btnAttrs" runat="server" CssClass="btn" Text="流程" OnClick="ExeOpera" />
             <asp:Button ID="toEdit" runat="server" CssClass="btn" Text="编辑" OnClick="ToEdit" ToolTip="进入编辑状态&#13;快捷键：Alt+E" AccessKey="E"  />
             <asp:Button ID="toDel" runat="server" CssClass="btn" Text="删除" OnClientClick="return confirm('确定要删除吗？');" OnClick="ToDel" ToolTip="删除&#13;快捷键：Alt+D" AccessKey="D"  />
@@ -130,15 +130,15 @@
         </uc2:pop>
         <uc2:pop ID="step" runat="server" Title="下一步" OnOkClick="toProcessTask" Width="450">
             <ContentTemplate>
-                <div id="exersArea" runat="server">处理人：<asp:DropDownList ID="ddlNodes" runat="server"></asp:DropDownList></div>
-                <div id="timeArea" runat="server"><asp:CheckBox ID="cbDeadline" runat="server" Text="期限：" /><asp:TextBox ID="tbDeadline" runat="server"></asp:TextBox><ul id="ulTime" runat="server"></ul></div>
+                <div id="taskdetail" runat="server"></div>
+                <ul id="ulOv" runat="server"></ul>
+                <div id="translog" runat="server"></div>
             </ContentTemplate>
         </uc2:pop>
         <uc2:pop ID="au" runat="server" Title="审核" OnOkClick="ProcessTask" Width="450">
             <ContentTemplate>
-                <div id="taskdetail" runat="server"></div>
-                <ul id="ulOv" runat="server"></ul>
-                <div id="translog" runat="server"></div>
+                <div id="exersArea" runat="server">处理人：<asp:DropDownList ID="ddlNodes" runat="server"></asp:DropDownList></div>
+                <div id="timeArea" runat="server"><ul id="ulTime" runat="server"></ul></div>
             </ContentTemplate>
         </uc2:pop>
         <uc2:pop ID="opn" runat="server" Title="意见" Width="450">
@@ -196,7 +196,8 @@
         <uc2:pop ID="bac" runat="server" Title="访问限制" OnOkClick="SaveBac" Width="400">
             <ContentTemplate>
                 <asp:CheckBox ID="cbBacField" runat="server" Text="按字段：" /><asp:DropDownList ID="bacDdl" runat="server"></asp:DropDownList><br />
-                <asp:CheckBox ID="cbBacPwd" runat="server" Text="密码：" /><asp:TextBox ID="tbBacPwd" runat="server" TextMode="Password"></asp:TextBox>
+                <asp:CheckBox ID="cbBacPwd" runat="server" Text="密码：" /><asp:TextBox ID="tbBacPwd" runat="server" TextMode="Password"></asp:TextBox><br />
+                <asp:CheckBox ID="cbDeadline" runat="server" Text="截止时间：" /><asp:TextBox ID="tbDeadline" runat="server"></asp:TextBox>
             </ContentTemplate>
         </uc2:pop>
     </form>
