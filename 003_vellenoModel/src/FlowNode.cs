@@ -19,6 +19,9 @@ namespace velleno.Model
             TaskType = TaskType.Approve;
             TimeLimit = new TimeLimit { TimeUnit = TimeUnit.Day };
             Notify = new Notify { BeforeTimeUnit = TimeUnit.Day };
+            // detail.aspx's task buttons, the step's log and its state read them; nothing sets them otherwise
+            PassText = "通过";
+            RejectText = "否决";
         }
 
         public string ID { get; set; }
