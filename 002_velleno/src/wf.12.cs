@@ -210,6 +210,7 @@ namespace velleno
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Tasks where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "delete from Snapshot where FlowID = " + flowId);
                     db.ExecuteNonQuery(trans, CommandType.Text, "update WorkFlows set State = " + ((byte)velleno.Model.FlowState.Inited).ToString() + ", StartTime = null where ID = " + flowId);
+                    nexts.Add(startNode); // 开始 gives its notices as the steps to redo do below
                 }
                 // 回退流程数据
                 else if (mode == velleno.Model.BackMode.MinAffect)
