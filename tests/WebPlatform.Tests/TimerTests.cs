@@ -61,7 +61,7 @@ namespace WebPlatform.Tests
         public void AReminderLinkOnAFlowFormListsItsRecordForItsReceiver()
         {
             // A flow form (开始 -> 结束) whose records may be read outside the flow, a record, a role that reads it with
-            // its user tm_dora, and a reminder to her.
+            // its user, and a reminder to her.
             Util.SetPrincipal("admin");
             int tid = Templets.addTemplet("报销 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
@@ -72,9 +72,9 @@ namespace WebPlatform.Tests
             string role = "读者" + tid;
             Users.AddRole(role);
             Power.saveTempletPowers(tid, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, Visible = true } } });
-            if (Users.getUserID("tm_dora", false) <= 0)
-                Users.CreateUser("tm_dora", "", 0, "tm_dora#2026", false, "", "", "", "q", "a", "tm_dora@velleno.test", false, null);
-            System.Web.Security.Roles.AddUserToRole("tm_dora", role);
+            string dora = "tm_dora" + tid;
+            System.Web.Security.Membership.CreateUser(dora, "pass1234", dora + "@velleno.test");
+            System.Web.Security.Roles.AddUserToRole(dora, role);
             Reminds.AddRemind(new Reminder
             {
                 Name = "报销待审",
@@ -82,13 +82,13 @@ namespace WebPlatform.Tests
                 CheckMoment = CheckMoment.Loop,
                 StartTime = DateTime.Now,
                 LoopCycle = new LoopCycle { Quantity = 1, TimeUnit = TimeSpanUnit.Day },
-                Receiver = new Executor { ExecutorMode = ExecutorMode.Assigned, Users = new StringCollection { "tm_dora" } },
+                Receiver = new Executor { ExecutorMode = ExecutorMode.Assigned, Users = new StringCollection { dora } },
                 Enabled = true,
                 RemindWay = NotifyWay.Email,
             });
 
-            // view.aspx?remind=…, opened by tm_dora: the reminder's records by its condition (none: the whole form).
-            Util.SetPrincipal("tm_dora");
+            // view.aspx?remind=…, opened by its receiver: the reminder's records by its condition (none: the whole form).
+            Util.SetPrincipal(dora);
             Reminder r = Reminds.getRemind(Reminds.getReminds(tid)[0].ID);
             var g = new getData_setting(GettingDataWay.Filter, r.Condition ?? new Filter(r.TempletID));
             List<ObjIndex> records = Data.GetObjIndexes(g, false, false);
