@@ -21,6 +21,7 @@ namespace velleno.Model
         Searching = 4,
         Indexes = 5,
         FilterReference = 6,
+        FindResult = 7,
         // 调用方使用的其他名称，与上面的成员同值
         ByTid = Templet,
         ByFilter = Filter,

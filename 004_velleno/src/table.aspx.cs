@@ -268,7 +268,7 @@ namespace velleno
                             if (!Util.Have(setting.Filters))
                                 hotFilters.Add(((Filter)setting.Argument).Name);
                         }
-                        else if (setting.Way == GettingDataWay.Searching)
+                        else if (setting.Way == GettingDataWay.FindResult)
                         {
                             if (!Util.Have(setting.Filters))
                                 hotFilters.Add(((KeyValuePair<int, string>)setting.Argument).Value);

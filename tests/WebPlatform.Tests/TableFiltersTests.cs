@@ -1,0 +1,60 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Web.UI.WebControls;
+using velleno;
+using velleno.Model;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// table.aspx with a form's filters: the 筛选 box's 确定 (the pop box ft as the page holds it), whose postback the
+    /// page knows by its source ft$btnOK, and the list of a search made on dataHome.aspx (the reader Searching).
+    /// </summary>
+    public class TableFiltersTests
+    {
+        public TableFiltersTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        /// <summary>A form 客户 with a text field 城市 and the filter 北京客户 (城市 = 北京).</summary>
+        static Templet FormWithFilter()
+        {
+            int tid = Templets.addTemplet("客户 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "城市", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
+            Templet t = Templets.getTempletById(tid);
+            var filter = new Filter(tid) { Name = "北京客户" };
+            filter.Filters.Add(new FilterCondition { FieldName = Fields.getFields(tid, false, false).First(f => f.Name == "城市").FieldName, Operator = CondOperator.等于, Value1 = "北京", CondIndex = 1 });
+            t.Filters.Add(filter);
+            Templets.Update(t);
+            return Templets.getTempletById(tid);
+        }
+
+        [Fact]
+        public void ASearchOnAFormWithFiltersIsListed()
+        {
+            Templet t = FormWithFilter();
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[Fields.getFields(t.ID, false, false).First(f => f.Name == "城市")] = "北京";
+            Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+
+            // dataHome.aspx's search of the form (its key 北京), handed to the list as the reader
+            var sr = new SearchSetting { KeyWord = "北京", RestrictTemplet = true, TempletId = t.ID };
+            var page = new table();
+            Site.Request(page, "table.aspx?tid=" + t.ID + "&reader=1", () =>
+            {
+                Site.Controls(page);
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                Site.Set(System.Web.HttpContext.Current, "profile", profile);
+                page.Session["LastReader"] = new Dictionary<int, getData_setting> { { 1, new getData_setting(GettingDataWay.Searching, sr) } };
+                typeof(table).GetMethod("Page_Load", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
+            });
+            var path = (System.Web.UI.HtmlControls.HtmlGenericControl)typeof(table).GetField("path", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page);
+            // the path shows the form's filter buttons, none of them chosen
+            Assert.Contains(">北京客户</button>", path.InnerHtml);
+            Assert.DoesNotContain(" cur\"", path.InnerHtml);
+        }
+    }
+}
