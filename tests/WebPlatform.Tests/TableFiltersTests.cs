@@ -32,6 +32,23 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheFilterBoxsOkNamesItselfAsThePostbacksSource()
+        {
+            // the box ft of table.aspx: the page reads its 确定 by the postback's source (__EVENTTARGET) "ft$btnOK"
+            var page = new table();
+            Site.Controls(page);
+            var ft = (pop)typeof(table).GetField("ft", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page);
+            ft.ID = "ft";
+            var ok = (Button)typeof(pop).GetField("btnOK", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(ft);
+            ok.ID = "btnOK";
+            ft.HideOnOkClientClick = false;
+            Site.Request(page, "table.aspx", () => typeof(pop).GetMethod("UpdatePanel_PreRender", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(ft, new object[] { null, EventArgs.Empty }));
+            Assert.Equal("ft$btnOK", ok.UniqueID);
+            // its click, before the submit, puts its name (the button's name is its UniqueID) where __doPostBack puts a source
+            Assert.Contains("this.form.__EVENTTARGET.value=this.name", ok.OnClientClick);
+        }
+
+        [Fact]
         public void ASearchOnAFormWithFiltersIsListed()
         {
             Templet t = FormWithFilter();

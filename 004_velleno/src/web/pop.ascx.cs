@@ -213,7 +213,10 @@ namespace velleno
             btnCanel.Visible = ShowCanelButton;
             close.Visible = ShowCloseButton;
             if (Width > 0) popup.Style["width"] = Width + "px";
-            btnOK.OnClientClick = (OnOkClientClick ?? "") + (HideOnOkClientClick ? hide : "");
+            // the submit names 确定 as the postback's source (__EVENTTARGET, as __doPostBack does; table.aspx rebuilds its 筛选
+            // box's conditions for it), keeping the argument a page's script put in __EVENTARGUMENT
+            btnOK.OnClientClick = (OnOkClientClick ?? "") + (HideOnOkClientClick ? hide : "")
+                + "if(this.form.__EVENTTARGET)this.form.__EVENTTARGET.value=this.name;";
             btnCanel.Attributes["onclick"] = hide + OnClientCanel;
             close.Attributes["onclick"] = hide + OnClientCanel;
             btnHelp.Visible = !string.IsNullOrEmpty(HelpSubject);
