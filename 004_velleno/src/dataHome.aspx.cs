@@ -196,7 +196,7 @@ namespace velleno
             ListItem li = new ListItem("-包含-", "");          //“无”意味着：搜索时以逗号为分隔符再用from in查询
             ddlfs.Items.Add(li);
             foreach (Field f in fieldLst)
-                if (f.DataType == DataType.Text) continue;
+                if (f.IsRichText) continue;
                 else
                 {
                     li = new ListItem(f.Name, f.FieldName);
