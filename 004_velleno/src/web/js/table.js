@@ -172,6 +172,13 @@ function showFilters(on) {
     $('#filters').toggle(on);
 }
 
+/** A filter button (#filters, its filter's name in Base64) is chosen or let go: the records of the filters chosen are
+    listed (DoGlq, their names joined by commas; none chosen: all records). */
+$(document).on('click', '#filters button[filter]', function () {
+    $(this).toggleClass('cur');
+    __doPostBack('btnGlq', $('#filters button.cur').map(function () { return $(this).attr('filter'); }).get().join(','));
+});
+
 /** The batch box's buttons of the form's carry-overs (DoCarryover, through btnCo, with its id) and of the forms
     generated from it (ToGenerate, through btnGenerate: "<form id>", "<form id>|edit" or "<form>|<foreign key>|<key>|
     <sub-form>"): the checked records (or, chosen there, all listed ones) are carried over or generate them. */
