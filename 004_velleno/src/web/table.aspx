@@ -85,11 +85,11 @@
             <table cellspacing="0" class="PagerBar" id="PagerBar">
                 <tr>
                       <td>
-                            <asp:LinkButton ID="btnFirst" runat="server" ToolTip="第一页&#13;快捷键：Home" OnClick="ToPage" AccessKey="F" CssClass="f-first"></asp:LinkButton>
-                            <asp:LinkButton ID="btnPrevious" runat="server" ToolTip="上一页&#13;快捷键：←或PageUp" OnClick="ToPage" AccessKey="P" CssClass="f-prev"></asp:LinkButton>
+                            <asp:LinkButton ID="btnFirst" runat="server" ToolTip="第一页&#13;快捷键：Home" OnClick="ToPage" AccessKey="F" CssClass="f-first"><i class="f-first" title="第一页"></i></asp:LinkButton>
+                            <asp:LinkButton ID="btnPrevious" runat="server" ToolTip="上一页&#13;快捷键：←或PageUp" OnClick="ToPage" AccessKey="P" CssClass="f-prev"><i class="f-prev" title="上一页"></i></asp:LinkButton>
                             <asp:Label ID="lblCount" runat="server" CssClass="count"></asp:Label>
-                            <asp:LinkButton ID="btnNext" runat="server" ToolTip="下一页&#13;快捷键：→或PageDown" OnClick="ToPage" AccessKey="N" CssClass="f-next"></asp:LinkButton>
-                            <asp:LinkButton ID="btnLast" runat="server" ToolTip="最后一页&#13;快捷键：End" OnClick="ToPage" AccessKey="L" CssClass="f-last"></asp:LinkButton>
+                            <asp:LinkButton ID="btnNext" runat="server" ToolTip="下一页&#13;快捷键：→或PageDown" OnClick="ToPage" AccessKey="N" CssClass="f-next"><i class="f-next" title="下一页"></i></asp:LinkButton>
+                            <asp:LinkButton ID="btnLast" runat="server" ToolTip="最后一页&#13;快捷键：End" OnClick="ToPage" AccessKey="L" CssClass="f-last"><i class="f-last" title="最后一页"></i></asp:LinkButton>
                             <select id="rCount" runat="server"></select>
                       </td>
                       <td align="right">
