@@ -6,6 +6,7 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/datepicker/WdatePicker.js" type="text/javascript"></script>
     <script src="js/echarts.min.js" type="text/javascript"></script>
     <script src="js/chart.js" type="text/javascript"></script>
     <script src="js/search.js" type="text/javascript"></script>

@@ -6,6 +6,7 @@
 <head runat="server">
     <title></title>
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/datepicker/WdatePicker.js" type="text/javascript"></script>
     <script src="js/jquery-ui.js" type="text/javascript"></script>
     <script src="js/sidebar.js" type="text/javascript"></script>
     <base target="mainFrame" />

@@ -8,6 +8,7 @@
     <title></title>
     <meta http-equiv="X-UA-Compatible" content="IE=7" />
     <script src="js/comm.js" type="text/javascript"></script>
+    <script src="js/datepicker/WdatePicker.js" type="text/javascript"></script>
     <script src="js/jquery-ui.js" type="text/javascript"></script>
     <script src="ckeditor/ckeditor.js" type="text/javascript"></script>
     <script src="js/table.js" type="text/javascript"></script>

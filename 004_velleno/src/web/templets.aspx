@@ -5,6 +5,7 @@
 <head runat="server">
     <title></title>
     <script type="text/javascript" src="js/comm.js"></script>
+    <script type="text/javascript" src="js/datepicker/WdatePicker.js"></script>
     <script type="text/javascript" src="ckeditor/ckeditor.js"></script>
     <script type="text/javascript" src="js/templets.js"></script>
 </head>

@@ -412,27 +412,18 @@ function shortcutAdded() {
     } catch (e) { }
 }
 
-/** The date boxes' picker: WdatePicker({el, dateFmt, onpicked}) is the call the server writes on their focus (My97
-    DatePicker's, which no registry serves). For the formats yyyy-MM-dd and yyyy-MM the browser's own picker opens; the
-    date picked goes into the box as its text (a change of the box, as typing makes) and onpicked runs with the box as
-    this. Other formats are typed. */
-function WdatePicker(o) {
-    var el = o.el, p = el.nextSibling, type = { 'yyyy-MM-dd': 'date', 'yyyy-MM': 'month' }[o.dateFmt];
-    if (!type) return;
-    if (!p || p.className != 'datePicker') {
-        p = document.createElement('input');
-        p.className = 'datePicker';
-        p.style.cssText = 'position:absolute;opacity:0;width:0;height:0;border:0;padding:0';
-        el.parentNode.insertBefore(p, el.nextSibling);
-    }
-    p.type = type;
-    p.value = el.value;
-    p.onchange = function () {
-        el.value = p.value;
-        el.dispatchEvent(new Event('change'));
-        if (o.onpicked) o.onpicked.call(el);
-    };
-    try { p.showPicker(); } catch (e) { }
+/** A date picked in a search condition's box (the date boxes' WdatePicker onpicked of table.aspx's search bar, search.aspx
+    and the side bar's search blocks; the picker, js/datepicker/WdatePicker.js, calls it with the box as this): the next
+    box of the conditions' list. */
+function focusNext() {
+    var tbs = $(this).closest('ul').find('input[type=text]'), i = tbs.index(this);
+    if (i >= 0 && i < tbs.length - 1) tbs[i + 1].focus();
+}
+
+/** A date picked in the 起 box of a search key's own range (getKeys' 更多 box, table.aspx's navigation box and
+    search.aspx): the 止 box next. */
+function datePicked() {
+    $(this).nextAll('input.tbmore').first().focus();
 }
 
 /** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:

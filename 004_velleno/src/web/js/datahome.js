@@ -38,14 +38,14 @@ function selectDir() {
 }
 
 /** As the key word is typed, the field list keeps the fields it can be sought in: a number in a number field, a date
-    (2024, 2024-3, 2024-03-05 10:00 ...) in a date field; each word of it (two for 介于) must fit. */
+    (2024, 2024-3, 2024-03-05 10:00 ...) in a date field; each word of it (a date or a time of day; two for 介于) must fit. */
 function kwKeyup() {
     var ddl = $f('ddlfs'), kw = $.trim($f('kw').value);
     if (!ddl) return;
     var words = kw ? kw.split(/\s+/) : [];
     function fits(type) {
         for (var i = 0; i < words.length; i++)
-            if (type == 'Decimal' && isNaN(words[i]) || type == 'DateTime' && !/^\d{4}[\d\-\/.:]*$/.test(words[i])) return false;
+            if (type == 'Decimal' && isNaN(words[i]) || type == 'DateTime' && !/^(\d{4}[\d\-\/.:]*|\d{1,2}:[\d:]*)$/.test(words[i])) return false;
         return true;
     }
     for (var i = 1; i < ddl.options.length; i++) {
@@ -71,6 +71,11 @@ window.addEventListener('load', function () {
     }
     showTab('search');
     setSubOptions();
+    // a date field chosen (its option's type DateTime, its format fmt where it has one): the key box opens the picker
+    $f('kw').onfocus = function () {
+        var o = $f('ddlfs') && $f('ddlfs').options[$f('ddlfs').selectedIndex];
+        if (o && o.getAttribute('type') == 'DateTime') WdatePicker({ el: this, dateFmt: o.getAttribute('fmt') || undefined });
+    };
     $f('kw').onkeydown = function (e) {
         if (e.keyCode == 13) { $f('btnDo').click(); return false; }
     };

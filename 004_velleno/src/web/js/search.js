@@ -36,12 +36,6 @@ function CondFull(el) {
     return true;
 }
 
-/** After a date is picked, the next box. */
-function focusNext() {
-    var tbs = document.querySelectorAll('#searcher input[type=text]');
-    for (var i = 0; i < tbs.length - 1; i++) if (tbs[i] == document.activeElement) return tbs[i + 1].focus();
-}
-
 /** Shows the result: a report (made hidden), a chart (div.echart, drawn with ECharts by chart.js). */
 function RenderResult() {
     var r = $f('result');

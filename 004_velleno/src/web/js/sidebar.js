@@ -55,12 +55,6 @@ $(document).on('keydown', 'ul.conds input[type=text]', function (e) {
     return false;
 });
 
-/** After a date is picked in a search block's box, the block's next box. */
-function focusNext() {
-    var tbs = $(this).closest('ul.conds').find('input[type=text]'), i = tbs.index(this);
-    if (i >= 0 && i < tbs.length - 1) tbs[i + 1].focus();
-}
-
 /** Whether every condition of the block (a jQuery set) that takes input has its value. */
 function CondFull(conds) {
     var els = $(conds).find('li').find('input[type=text]:first,select:first');
@@ -152,8 +146,8 @@ function reloadTree(dirid) {
 function reloadTabs(name) {
     __doPostBack($f('btnExe').name, 'reloadStarts|' + name);
 }
-/* Called when search blocks are shown: its work is the date picker (js/datepicker, My97 WdatePicker, which no registry
-   serves) on their date boxes, which take the date as typed. */
+/* Called when search blocks are shown: its work is the date picker's (js/datepicker/WdatePicker.js, which the page
+   loads), opened by their date boxes' focus. */
 function LoadDatePicker() { }
 
 /* ---- the layouts' box (管理版式): its rows' commands and their order (comm.js) post to the box's btnOpera; the order as

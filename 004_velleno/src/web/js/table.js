@@ -179,6 +179,11 @@ $(document).on('click', '#filters button[filter]', function () {
     __doPostBack('btnGlq', $('#filters button.cur').map(function () { return $(this).attr('filter'); }).get().join(','));
 });
 
+/** A date picked in the 筛选 box (its date boxes' WdatePicker onpicked, the box as this): its condition is ticked. */
+function picked() {
+    $(this).closest('li').find('input[type=checkbox]').prop('checked', true);
+}
+
 /** The batch box's buttons of the form's carry-overs (DoCarryover, through btnCo, with its id) and of the forms
     generated from it (ToGenerate, through btnGenerate: "<form id>", "<form id>|edit" or "<form>|<foreign key>|<key>|
     <sub-form>"): the checked records (or, chosen there, all listed ones) are carried over or generate them. */
