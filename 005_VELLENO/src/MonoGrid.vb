@@ -174,9 +174,12 @@ Friend NotInheritable Class MonoGrid
         AddHandler g.CellBeginEdit, AddressOf BeginEdit
         AddHandler g.CellValueChanged, Sub(s, e) Touch(e.RowIndex)
         AddHandler g.Leave, Sub() Settle()
-        ' Mono's Escape takes the editing control away with the focus in it, and the grid, still its screen's active
-        ' control, took no keys till clicked: it gets the focus back, as on Windows.
-        AddHandler g.EditingControlShowing, Sub(s, e) AddHandler e.Control.Disposed, Sub() If Not g.Focused AndAlso g.FindForm()?.ActiveControl Is g Then g.Focus()
+        ' Mono's Escape takes the editing control away with the focus in it, and the focus went nowhere (Mono made the
+        ' screen's first control its active one, unfocused), so the grid took no keys till clicked: once the key is done,
+        ' the grid gets the focus back where no control of the active screen has it, as on Windows.
+        AddHandler g.EditingControlShowing, Sub(s, e) AddHandler e.Control.Disposed, Sub() If Not g.Disposing AndAlso Not g.IsDisposed Then g.BeginInvoke(New MethodInvoker(AddressOf Refocus))
+        ' Nor did a click give it the focus where no control of its screen had it (after a screen's message box).
+        AddHandler g.MouseDown, Sub() If Not g.ContainsFocus Then g.Focus()
         ' Mono's Delete key took the selected rows' items from the list, and the grid, following the list, lost its current
         ' cell (one row off: what was typed next went to the row below): the key takes the rows from the grid, as Windows'
         ' does and the screens' Delete buttons do, before Mono's key, which then finds none selected. Each row is asked for
@@ -199,6 +202,12 @@ Friend NotInheritable Class MonoGrid
                                   Next
                                   g.Focus()
                               End Sub
+    End Sub
+
+    ''' <summary>The grid takes the focus where no control of its screen, the active one, has it.</summary>
+    Private Sub Refocus()
+        Dim screen As Form = grid.FindForm()
+        If Not grid.IsDisposed AndAlso screen IsNot Nothing AndAlso screen.MdiParent?.ActiveMdiChild Is screen AndAlso Not screen.ContainsFocus Then grid.Focus()
     End Sub
 
     ''' <summary>The screen's own handlers of a row event, taken from the grid to be called when the row changes.</summary>
@@ -380,7 +389,9 @@ Friend NotInheritable Class MonoGrid
             ' A screen that moves on to a hidden cell from SelectionChanged (Form7 after Enter) left Mono's grid with no
             ' current cell, and the key being handled then ended the app (Windows refuses that move): the cell stays.
             If grid.CurrentCell Is Nothing Then grid.CurrentCell = cell
-            CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = cell.RowIndex
+            ' A screen that moved the cursor on at once (the details screens' SelectionChanged after Enter) left the new item
+            ' untouched: it goes, as Windows' grid cancels a new row left so (the screens' saves on RowsRemoved wrote it blank).
+            If grid.CurrentRow IsNot cell.OwningRow AndAlso cell.OwningRow Is pending AndAlso Not touched Then Drop() Else CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = cell.RowIndex
         Finally
             adding = False
         End Try

@@ -239,6 +239,33 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub A_purchase_detail_typed_then_Enter_and_taken_with_its_row_header_and_the_Delete_key_leaves_no_blank_detail_saved()
+        db.Item("Depo", 100)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-3', '2083', '05', '04', @p0, 'P-9', @p1)", donor, HsServer.Year)
+        Using lims As LIMS = db.StartLims()
+            form4_id = CStr(order)
+            form4_dohs = CStr(donor)
+            Dim details As New purchaseDetails With {.MdiParent = lims}
+            details.Show()
+            Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn3", "Depo")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "7")
+            Type(grid, 0, "DataGridViewTextBoxColumn8", "3")
+            GetType(DataGridView).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {Keys.Enter})
+            Application.DoEvents()
+            Assert.Equal({"7|3.00"}, Rows("SELECT purchaseQty, unitRate FROM itemPurchaseDetails"))
+            ' The row header clicked, then the Delete key.
+            Dim header As New MouseEventArgs(MouseButtons.Left, 1, grid.RowHeadersWidth \ 2, grid.GetRowDisplayRectangle(0, False).Top + 5, 0)
+            GetType(DataGridView).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {header})
+            GetType(DataGridView).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {header})
+            DeleteKey(grid, 0)
+
+            Assert.Empty(Rows("SELECT id FROM itemPurchaseDetails"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub An_expired_item_typed_with_its_id_is_saved_from_the_tool_bar()
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
