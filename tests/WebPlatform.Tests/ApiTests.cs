@@ -20,9 +20,9 @@ namespace WebPlatform.Tests
 
         /// <summary>
         /// A controller as Web API hands it a request: the admin signed in, the API on, and, as in the API, a request
-        /// with no session.
+        /// with no session (the record views' count asks through it too).
         /// </summary>
-        static T Controller<T>(string url) where T : ApiController, new()
+        internal static T Controller<T>(string url) where T : ApiController, new()
         {
             Sys.Api.Enabled = true;
             HttpContext.Current = new HttpContext(new HttpRequest("", url, ""), new HttpResponse(new StringWriter()));
@@ -94,6 +94,9 @@ namespace WebPlatform.Tests
             var file = Controller<DataFileController>("http://127.0.0.1/api/datafile").Get(tid, rid, fid, "Fput01.txt");
             Assert.Equal(HttpStatusCode.OK, file.StatusCode);
             Assert.Equal("合同", file.Content.ReadAsStringAsync().Result);
+            // named as download.aspx names it (the record's name for it with the saved file's extension), typed by that
+            Assert.Equal("合同.txt", file.Content.Headers.ContentDisposition.FileNameStar);
+            Assert.Equal("text/plain", file.Content.Headers.ContentType.MediaType);
         }
 
         [Fact]
