@@ -58,6 +58,21 @@ namespace velleno
             Response.Write(msg.Length + "|error|500|" + msg + "|");
         }
 
+        /// <summary>Writes a desktop browser's page with the user's menu (UserContext.FastMenu) at the end of its body,
+        /// which js/comm.js shows at the main window's bottom right.</summary>
+        protected override void Render(HtmlTextWriter writer)
+        {
+            var sm = ScriptManager.GetCurrent(this);
+            if (!Request.IsAuthenticated || IsMobile || sm != null && sm.IsInAsyncPostBack) { base.Render(writer); return; }
+            using (var sw = new StringWriter())
+            {
+                base.Render(new HtmlTextWriter(sw));
+                string html = sw.ToString();
+                int end = html.LastIndexOf("</body>", StringComparison.OrdinalIgnoreCase);
+                writer.Write(end < 0 ? html : html.Insert(end, ui.My.FastMenu));
+            }
+        }
+
         protected override void OnPreInit(EventArgs e)
         {
             if (!IsPostBack && Sys.DenyAnonymous && !Request.IsAuthenticated)

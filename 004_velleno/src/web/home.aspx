@@ -137,5 +137,6 @@
     </uc1:pop>
     
     </form>
+    <%= velleno.ui.My.FastMenu %>
 </body>
 </html>

@@ -199,6 +199,21 @@ function hideSubMenu(id) {
     if (el && !(to && el.contains(to))) el.style.display = 'none';
 }
 
+/** The user's menu (ui.getNavMenu_Pc, div#sestons, which MyPage and home.aspx write into a page), shown in the main
+    frame: a click on its icon #caller shows or hides the heads, on a head the menu named by its mid; any click closes
+    the menu shown before. */
+window.addEventListener('load', function () {
+    var box = $f('sestons');
+    if (!box || window.name != 'mainFrame') return;
+    box.classList.add('main');
+    document.addEventListener('click', function (e) {
+        var a = e.target, shown = box.querySelector('.menu.shown'), menu = a.getAttribute && $f(a.getAttribute('mid'));
+        if (a.id == 'caller') box.classList.toggle('open');
+        if (shown) shown.classList.remove('shown');
+        if (menu && menu != shown) menu.classList.add('shown');
+    });
+});
+
 /** Fits the frame that holds this page to its content. */
 function tryFitParent() {
     try { if (window.frameElement) window.frameElement.style.height = document.documentElement.scrollHeight + 'px'; } catch (e) { }
