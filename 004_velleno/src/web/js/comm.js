@@ -199,6 +199,21 @@ function hideSubMenu(id) {
     if (el && !(to && el.contains(to))) el.style.display = 'none';
 }
 
+/** The user's menu (ui.getNavMenu_Pc, div#sestons, which MyPage and home.aspx write into a page), shown in the main
+    frame: a click on its icon #caller shows or hides the heads, on a head the menu named by its mid; any click closes
+    the menu shown before. */
+window.addEventListener('load', function () {
+    var box = $f('sestons');
+    if (!box || window.name != 'mainFrame') return;
+    box.classList.add('main');
+    document.addEventListener('click', function (e) {
+        var a = e.target, shown = box.querySelector('.menu.shown'), menu = a.getAttribute && $f(a.getAttribute('mid'));
+        if (a.id == 'caller') box.classList.toggle('open');
+        if (shown) shown.classList.remove('shown');
+        if (menu && menu != shown) menu.classList.add('shown');
+    });
+});
+
 /** Fits the frame that holds this page to its content. */
 function tryFitParent() {
     try { if (window.frameElement) window.frameElement.style.height = document.documentElement.scrollHeight + 'px'; } catch (e) { }
@@ -215,6 +230,38 @@ function user(name) {
 function toSend(type, to, subject) {
     var page = type == 'mail' ? 'mail.aspx' : type == 'sms' ? 'sms.aspx' : 'send.aspx';
     return toPopup(page + '?to=' + enc(to) + (subject ? '&subject=' + enc(subject) : ''));
+}
+
+/** 扫码传送 (the user menu): a phone sends text or a file to this page. get.aspx's operaTunnel opens a tunnel under a new
+    key (do=enter); the box shows the QR code of tunnel.aspx?key=..&mode=convey at the address phones reach
+    (getbaseurl); every 2 s the tunnel is asked what came (a text, or get.aspx's answer to the uploaded file, kept in
+    Temp), which the box lists; the box closed, the tunnel closes (do=quit). */
+function convey() {
+    var key = Math.random().toString(36).substring(2, 10), tunnel = 'get.aspx?action=operaTunnel&key=' + key;
+    getText(tunnel + '&do=enter');
+    getText('get.aspx?action=getbaseurl', function (base) {
+        var url = (base || location.href.replace(/[^\/]*$/, '')) + 'tunnel.aspx?key=' + key + '&mode=convey';
+        ShowMsgPop('<div id="convey_' + key + '"><img src="barcode.ashx?type=QrCode&size=large&ratio=3&text=' + enc(url)
+            + '" alt="" width="200" /><p>用手机扫描二维码，发送文字或文件到这里：<br /><a href="' + url + '" target="_blank">' + url
+            + '</a></p><ul class="conveyed"></ul></div>', '扫码传送');
+        var timer = setInterval(function () {
+            var box = $f('convey_' + key);
+            if (!box || $f('msgPop').style.display == 'none') {
+                clearInterval(timer);
+                return getText(tunnel + '&do=quit');
+            }
+            getText(tunnel + '&mode=convey', function (text) {
+                if (!text) return;
+                var li = document.createElement('li'), r = /^\{'error'/.test(text) ? eval('(' + text + ')') : null;
+                if (!r) li.textContent = text;
+                else if (r.error) li.innerHTML = '<span style="color:red">' + r.error + '</span>';
+                else for (var i = 0; i < r.files.length; i++) li.innerHTML += '<a href="#" onclick="return down(\'' + r.files[i]
+                    + '\',\'' + r.names[i] + '\',\'Temp\');">' + r.names[i] + r.files[i].replace(/^[^.]*/, '') + '</a> ';
+                box.querySelector('ul').appendChild(li);
+            });
+        }, 2000);
+    });
+    return false;
 }
 
 /** Downloads a file of a folder (download.aspx: TempData, InfoAttach, AutoBakup, ...; none: the uploaded files). */
@@ -412,27 +459,18 @@ function shortcutAdded() {
     } catch (e) { }
 }
 
-/** The date boxes' picker: WdatePicker({el, dateFmt, onpicked}) is the call the server writes on their focus (My97
-    DatePicker's, which no registry serves). For the formats yyyy-MM-dd and yyyy-MM the browser's own picker opens; the
-    date picked goes into the box as its text (a change of the box, as typing makes) and onpicked runs with the box as
-    this. Other formats are typed. */
-function WdatePicker(o) {
-    var el = o.el, p = el.nextSibling, type = { 'yyyy-MM-dd': 'date', 'yyyy-MM': 'month' }[o.dateFmt];
-    if (!type) return;
-    if (!p || p.className != 'datePicker') {
-        p = document.createElement('input');
-        p.className = 'datePicker';
-        p.style.cssText = 'position:absolute;opacity:0;width:0;height:0;border:0;padding:0';
-        el.parentNode.insertBefore(p, el.nextSibling);
-    }
-    p.type = type;
-    p.value = el.value;
-    p.onchange = function () {
-        el.value = p.value;
-        el.dispatchEvent(new Event('change'));
-        if (o.onpicked) o.onpicked.call(el);
-    };
-    try { p.showPicker(); } catch (e) { }
+/** A date picked in a search condition's box (the date boxes' WdatePicker onpicked of table.aspx's search bar, search.aspx
+    and the side bar's search blocks; the picker, js/datepicker/WdatePicker.js, calls it with the box as this): the next
+    box of the conditions' list. */
+function focusNext() {
+    var tbs = $(this).closest('ul').find('input[type=text]'), i = tbs.index(this);
+    if (i >= 0 && i < tbs.length - 1) tbs[i + 1].focus();
+}
+
+/** A date picked in the 起 box of a search key's own range (getKeys' 更多 box, table.aspx's navigation box and
+    search.aspx): the 止 box next. */
+function datePicked() {
+    $(this).nextAll('input.tbmore').first().focus();
 }
 
 /** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:
@@ -608,18 +646,3 @@ function initFind(isPostBack) {
     };
 }
 
-/* ---- trees (ul.ztree: the side bar's tree blocks, the information categories): a plain nested list, as table.aspx's data
-   navigation; a node's link is href(node) or its url, its onclick its click script; ± opens and closes its children ---- */
-function drawTree(ul, nodes, href) {
-    ul = $(ul).empty();
-    $.each(nodes || JSON.parse(ul.attr('treedata') || '[]'), function (i, n) {
-        var a = $('<a></a>').text(n.name).attr('href', (href ? href(n) : n.url) || '#');
-        if (n.click) a.attr('onclick', n.click);
-        var li = $('<li></li>').append(a).appendTo(ul);
-        if (n.children && n.children.length) {
-            drawTree($('<ul></ul>').toggle(!!n.open).appendTo(li), n.children, href);
-            a.before($('<span class="pointer">± </span>').click(function () { li.children('ul').toggle(); }));
-        }
-    });
-    return ul;
-}

@@ -172,6 +172,18 @@ function showFilters(on) {
     $('#filters').toggle(on);
 }
 
+/** A filter button (#filters, its filter's name in Base64) is chosen or let go: the records of the filters chosen are
+    listed (DoGlq, their names joined by commas; none chosen: all records). */
+$(document).on('click', '#filters button[filter]', function () {
+    $(this).toggleClass('cur');
+    __doPostBack('btnGlq', $('#filters button.cur').map(function () { return $(this).attr('filter'); }).get().join(','));
+});
+
+/** A date picked in the 筛选 box (its date boxes' WdatePicker onpicked, the box as this): its condition is ticked. */
+function picked() {
+    $(this).closest('li').find('input[type=checkbox]').prop('checked', true);
+}
+
 /** The batch box's buttons of the form's carry-overs (DoCarryover, through btnCo, with its id) and of the forms
     generated from it (ToGenerate, through btnGenerate: "<form id>", "<form id>|edit" or "<form>|<foreign key>|<key>|
     <sub-form>"): the checked records (or, chosen there, all listed ones) are carried over or generate them. */
@@ -451,17 +463,12 @@ function dataNav(report) {
         success: function (r) {
             var d = r && r.d;
             if (!/^\[/.test(d)) return box.text(d || '');
-            box.empty().append(drawTree('<ul></ul>', JSON.parse(d), function (n) { return '#' + n.url; }));
+            /* drawn by zTree (js/jquery.ztree.js); a node lists its records (its url is the reader's argument, not a link) */
+            $.fn.zTree.init($('<ul id="navTree" class="ztree"></ul>').appendTo(box.empty()), { data: { key: { url: 'href' } },
+                callback: { onClick: function (e, id, n) { opera('dataNav_' + n.url); } } }, JSON.parse(d));
         }
     });
 }
-
-/* a node lists its records (its url, after the #, is the reader's argument) */
-$(document).on('click', '#navbox > ul a', function () {
-    $('#navbox .cur').removeClass('cur');
-    $(this).addClass('cur');
-    return opera('dataNav_' + $(this).attr('href').substring(1));
-});
 
 /** The navigation's settings were saved: its list of reports ({reports, def}) is drawn again, the default shown. */
 function dataNavSeted(arg) {
