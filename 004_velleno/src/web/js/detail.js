@@ -124,7 +124,10 @@ function chkPassword(msg, parm) {
 
 /* ---- the flow ---- */
 
+/** A task of the history box (getHistory): its box (step, ShowTaskInfo) takes the history's place (it opened beneath
+    it, and the 催办 box's 确定 under it). */
 function showTask(id) {
+    HideDialog('msgPop');
     return arg('btnShow', id);
 }
 
