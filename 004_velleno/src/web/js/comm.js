@@ -199,6 +199,21 @@ function hideSubMenu(id) {
     if (el && !(to && el.contains(to))) el.style.display = 'none';
 }
 
+/** The user's menu (ui.getNavMenu_Pc, div#sestons, which MyPage and home.aspx write into a page), shown in the main
+    frame: a click on its icon #caller shows or hides the heads, on a head the menu named by its mid; any click closes
+    the menu shown before. */
+window.addEventListener('load', function () {
+    var box = $f('sestons');
+    if (!box || window.name != 'mainFrame') return;
+    box.classList.add('main');
+    document.addEventListener('click', function (e) {
+        var a = e.target, shown = box.querySelector('.menu.shown'), menu = a.getAttribute && $f(a.getAttribute('mid'));
+        if (a.id == 'caller') box.classList.toggle('open');
+        if (shown) shown.classList.remove('shown');
+        if (menu && menu != shown) menu.classList.add('shown');
+    });
+});
+
 /** Fits the frame that holds this page to its content. */
 function tryFitParent() {
     try { if (window.frameElement) window.frameElement.style.height = document.documentElement.scrollHeight + 'px'; } catch (e) { }
@@ -444,27 +459,18 @@ function shortcutAdded() {
     } catch (e) { }
 }
 
-/** The date boxes' picker: WdatePicker({el, dateFmt, onpicked}) is the call the server writes on their focus (My97
-    DatePicker's, which no registry serves). For the formats yyyy-MM-dd and yyyy-MM the browser's own picker opens; the
-    date picked goes into the box as its text (a change of the box, as typing makes) and onpicked runs with the box as
-    this. Other formats are typed. */
-function WdatePicker(o) {
-    var el = o.el, p = el.nextSibling, type = { 'yyyy-MM-dd': 'date', 'yyyy-MM': 'month' }[o.dateFmt];
-    if (!type) return;
-    if (!p || p.className != 'datePicker') {
-        p = document.createElement('input');
-        p.className = 'datePicker';
-        p.style.cssText = 'position:absolute;opacity:0;width:0;height:0;border:0;padding:0';
-        el.parentNode.insertBefore(p, el.nextSibling);
-    }
-    p.type = type;
-    p.value = el.value;
-    p.onchange = function () {
-        el.value = p.value;
-        el.dispatchEvent(new Event('change'));
-        if (o.onpicked) o.onpicked.call(el);
-    };
-    try { p.showPicker(); } catch (e) { }
+/** A date picked in a search condition's box (the date boxes' WdatePicker onpicked of table.aspx's search bar, search.aspx
+    and the side bar's search blocks; the picker, js/datepicker/WdatePicker.js, calls it with the box as this): the next
+    box of the conditions' list. */
+function focusNext() {
+    var tbs = $(this).closest('ul').find('input[type=text]'), i = tbs.index(this);
+    if (i >= 0 && i < tbs.length - 1) tbs[i + 1].focus();
+}
+
+/** A date picked in the 起 box of a search key's own range (getKeys' 更多 box, table.aspx's navigation box and
+    search.aspx): the 止 box next. */
+function datePicked() {
+    $(this).nextAll('input.tbmore').first().focus();
 }
 
 /** The uploader's files (box and label pairs of its list cblFiles) are dragged into another order (jQuery UI's sortable:
