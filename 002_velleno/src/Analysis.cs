@@ -256,7 +256,7 @@ namespace velleno
 			}
 
 			Database db = Sys.db;
-			string sql = "select t.ID," + selectfields.ToString().TrimStart(',') + " into " + reportTableName + " from " + t.TableName + " as t" + Comm.Nolock;
+			string sql = "select t.ID" + selectfields.ToString() + " into " + reportTableName + " from " + t.TableName + " as t" + Comm.Nolock;
 			string layerSql = "";
 			string fromCond = "";
 			// The command text is a placeholder; the real SQL is set once it has been assembled,
@@ -338,7 +338,7 @@ namespace velleno
 				{
 					fromCond = t.TableName + " as t" + Comm.Nolock;
 				}
-				sql = "select t.ID," + selectfields.ToString().TrimStart(',') + " into " + reportTableName + " from " + fromCond;
+				sql = "select t.ID" + selectfields.ToString() + " into " + reportTableName + " from " + fromCond;
 			}
 
 			if (hasUnions)

@@ -180,6 +180,21 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AReportGroupsByTheRecordsIDShowingOnlyText()
+        {
+            Field title, qty;
+            Templet t = NewForm("报表ID名称", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+
+            // 报表设置: ID as the group and only 名称 ticked; without details a text field adds no column to the report's table
+            var report = new Report { TempletID = t.ID, Name = "按ID" };
+            report.Groups.Add(new ReportGroup { GroupBy = "ID", GroupMode = GroupMode.All });
+            report.ViewFields.Add(title.FieldName);
+            Assert.Equal(2, Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Count);
+        }
+
+        [Fact]
         public void TheDataCalendarsReportGroupsItsDatesByDay()
         {
             // The side bar's 数据日历 (calendar.RenderData) groups its date field in the Specified mode with a day's time span:
