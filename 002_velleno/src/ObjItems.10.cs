@@ -412,8 +412,9 @@ namespace velleno
             }
             if (HttpContext.Current.Session["CurObjIndexes"] != null)
                 return ((DataIndexCache)HttpContext.Current.Session["CurObjIndexes"]).DataReader;
+            // a value never stored comes from the profile as a new reader, which names nothing to read
             object v = HttpContext.Current.Profile.GetPropertyValue("DataReadingSetting");
-            if (v.IsDbNullOrNull())
+            if (v.IsDbNullOrNull() || ((getData_setting)v).Argument == null)
                 throw new Exception("尚未浏览任何数据！");
             return (getData_setting)v;
         }

@@ -110,6 +110,18 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheTableViewWithoutAFormTellsAUserWhoBrowsedNothingSo()
+        {
+            // table.aspx without tid takes the form of the last records browsed (Data.InSameTemplet(null)); a user who has
+            // browsed none has no reader in the profile, which gives a new (empty) one for a value never stored.
+            Site.Request(null, "table.aspx", () =>
+            {
+                HttpContext.Current.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("u" + Guid.NewGuid().ToString("N").Substring(0, 8), "Forms"), new string[0]);
+                Assert.Equal("尚未浏览任何数据！", Assert.Throws<Exception>(() => Data.InSameTemplet(null)).Message);
+            });
+        }
+
+        [Fact]
         public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
         {
             Field name, amount;
