@@ -158,12 +158,13 @@ namespace velleno
         }
 
         /// <summary>A postback from a panel inside the box's content redraws the whole box: Mono sends nothing for an inner
-        /// panel whose outer one (upPop) is not redrawn.</summary>
+        /// panel whose outer one (upPop) is not redrawn. OK stands outside the content: its handler redraws the box itself.</summary>
         protected override void OnPreRender(EventArgs e)
         {
             base.OnPreRender(e);
             ScriptManager sm = ScriptManager.GetCurrent(Page);
-            if (sm != null && sm.IsInAsyncPostBack && (sm.AsyncPostBackSourceElementID ?? "").StartsWith(UniqueID + "$"))
+            if (sm != null && sm.IsInAsyncPostBack && (sm.AsyncPostBackSourceElementID ?? "").StartsWith(UniqueID + "$")
+                && sm.AsyncPostBackSourceElementID != btnOK.UniqueID)
                 upPop.Update();
         }
 

@@ -85,6 +85,7 @@
         </asp:UpdatePanel>
         <div id="footer" runat="server"></div>
     </ContentTemplate>
+    <Triggers><asp:AsyncPostBackTrigger ControlID="p$btnOK" EventName="Click" /></Triggers>
     </asp:UpdatePanel>
     
     <asp:UpdatePanel ID="upBtns" runat="server" ChildrenAsTriggers="false" UpdateMode="Conditional">
