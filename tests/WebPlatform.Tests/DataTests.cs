@@ -389,8 +389,10 @@ namespace WebPlatform.Tests
 
             // An OpenAI-style chat completions service on this machine that answers with the design.
             string asked = null;
+            var free = new System.Net.Sockets.TcpListener(IPAddress.Loopback, 0);
+            free.Start(); int port = ((IPEndPoint)free.LocalEndpoint).Port; free.Stop();
             var listener = new HttpListener();
-            listener.Prefixes.Add("http://127.0.0.1:18094/");
+            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
             listener.Start();
             try
             {
@@ -403,7 +405,7 @@ namespace WebPlatform.Tests
                     c.Response.OutputStream.Write(b, 0, b.Length);
                     c.Response.Close();
                 });
-                Sys.Ai.Apps["test"] = new AiApp { ID = "test", Name = "test", Endpoint = "http://127.0.0.1:18094/v1/chat/completions", ApiKey = "k", Model = "m", ModelType = AiType.Ollama };
+                Sys.Ai.Apps["test"] = new AiApp { ID = "test", Name = "test", Endpoint = "http://127.0.0.1:" + port + "/v1/chat/completions", ApiKey = "k", Model = "m", ModelType = AiType.Ollama };
 
                 string msg;
                 Assert.True(Ais.DesignTemplets(0, "test", "设计客户和订单", out msg), msg);
