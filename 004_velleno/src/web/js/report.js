@@ -81,6 +81,7 @@ function setDetailSort() {
 }
 
 function PreMakeReport() {
+    show($f('EmptyPrompt'), false); // 生成报表 redraws only the report's panels: the page's prompt (no report yet) goes
     show($f('loading'), true);
 }
 
