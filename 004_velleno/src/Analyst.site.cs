@@ -48,7 +48,7 @@ namespace velleno
                 if (rs.Groups.Exists(g => g.GroupBy == item)) continue;
                 Field f = Fields.getField(tid, item);
                 if (f == null) continue;
-                bool isNum = Fields.getDbtype(f) == DbType.Decimal;
+                bool isNum = Fields.getDbtype(f) == DbType.Decimal && !Util.Is(f.FieldName, "SecLevel", "ID");
                 if (!(rs.ShowDetail || isNum)) continue;
                 if (isNum)
                 {

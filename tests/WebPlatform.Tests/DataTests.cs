@@ -260,6 +260,37 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AReportGroupedByANumberWithIDTickedHasACellUnderEachHeading()
+        {
+            Field title, qty;
+            Templet t = NewForm("报表最大", out title, out qty);
+            Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+            Save(t, title, "丙", qty, 2);
+            // 报表设置: 数量 as the group, 数量 and ID ticked, 最大值, 计数
+            var report = new Report { TempletID = t.ID, Name = "最大", ShowCount = true, ComputeFunction = ComputeFunction.max };
+            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(qty.FieldName);
+            report.ViewFields.Add("ID");
+
+            var page = new velleno.web.report();
+            Site.Request(page, "report.aspx?tid=" + t.ID, () =>
+            {
+                Site.Controls(page);
+                Site.Set(page, "isPostBack", true);
+                Site.Set(page, "tid", t.ID);
+                Site.Set(page, "t", t);
+                Site.Set(page, "tp", velleno.Power.getTempletPower(t.ID));
+                Site.Set(page, "setting", All(t));
+                typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
+            });
+            var rows = ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
+            Assert.Equal(rows[0].Cells.Count, rows[1].Cells.Count);
+            Assert.Equal("计数", rows[0].Cells[rows[0].Cells.Count - 1].InnerText);
+            Assert.Equal("1", rows[1].Cells[rows[1].Cells.Count - 1].InnerText);
+        }
+
+        [Fact]
         public void AnExportedWorkbookImportsIntoAnotherForm()
         {
             Field title, qty, title2, qty2;

@@ -275,7 +275,7 @@ namespace velleno.web
 				if(f == null)
 					continue;
 				DbType dbt = Fields.getDbtype(f);
-                if (dbt == DbType.Decimal && Fields.getNumFormat(f).SpecialFormat == NumSpecialFormat.Score)
+                if (dbt == DbType.Decimal && (Fields.getNumFormat(f).SpecialFormat == NumSpecialFormat.Score || Util.Is(f.FieldName, "SecLevel", "ID")))
                     dbt = DbType.String;
                 if (f.DataType == DataType.SingleList)
                 {
