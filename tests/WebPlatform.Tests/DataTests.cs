@@ -242,6 +242,15 @@ namespace WebPlatform.Tests
             report.ViewFields.Add("ID");
 
             // report.aspx draws the report (ShowReport); its 导出 saves the same table as the .xls
+            var rows = ShowReport(t, report);
+            var total = rows[rows.Count - 1];
+            Assert.Equal("15", total.Cells[1].InnerText);
+            Assert.Equal("数量", rows[0].Cells[Math.Max(total.Cells[0].ColSpan, 1)].InnerText);
+        }
+
+        /// <summary>report.aspx draws the report (ShowReport) into its table rt, as after the settings box's 生成报表.</summary>
+        static System.Web.UI.HtmlControls.HtmlTableRowCollection ShowReport(Templet t, Report report)
+        {
             var page = new velleno.web.report();
             Site.Request(page, "report.aspx?tid=" + t.ID, () =>
             {
@@ -253,10 +262,7 @@ namespace WebPlatform.Tests
                 Site.Set(page, "setting", All(t));
                 typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
             });
-            var rows = ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
-            var total = rows[rows.Count - 1];
-            Assert.Equal("15", total.Cells[1].InnerText);
-            Assert.Equal("数量", rows[0].Cells[Math.Max(total.Cells[0].ColSpan, 1)].InnerText);
+            return ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
         }
 
         [Fact]
@@ -273,18 +279,7 @@ namespace WebPlatform.Tests
             report.ViewFields.Add(qty.FieldName);
             report.ViewFields.Add("ID");
 
-            var page = new velleno.web.report();
-            Site.Request(page, "report.aspx?tid=" + t.ID, () =>
-            {
-                Site.Controls(page);
-                Site.Set(page, "isPostBack", true);
-                Site.Set(page, "tid", t.ID);
-                Site.Set(page, "t", t);
-                Site.Set(page, "tp", velleno.Power.getTempletPower(t.ID));
-                Site.Set(page, "setting", All(t));
-                typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
-            });
-            var rows = ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
+            var rows = ShowReport(t, report);
             Assert.Equal(rows[0].Cells.Count, rows[1].Cells.Count);
             Assert.Equal("计数", rows[0].Cells[rows[0].Cells.Count - 1].InnerText);
             Assert.Equal("1", rows[1].Cells[rows[1].Cells.Count - 1].InnerText);
