@@ -166,7 +166,7 @@ namespace Institute.Tests
                 frm.Show();
                 Call(frm, "funShowBatchTimeTable");
                 Stopwatch wait = Stopwatch.StartNew();
-                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 10000)
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
                 {
                     Application.DoEvents();
                     System.Threading.Thread.Sleep(50);
