@@ -159,30 +159,26 @@ namespace WebPlatform.Tests
             Assert.Equal(113, (int)unknown.code);
         }
 
-        /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller.</summary>
-
         [Fact]
-        public void MakingAReportLeavesTheSettingsBoxAsDrawn()
+        public void MakingAReportRedrawsTheReportAndNotTheSettingsBox()
         {
-            // report.aspx's 生成报表 (the box's OK, an asynchronous postback) redraws the report, not the box: its group lists
-            // keep the marks of a number or a date field (the options' type, drawn on the first load only), by which 报表设置
-            // offers 按所有值分组/自动分组/手动分组 again.
-            const string ext = ", System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35";
-            var page = new System.Web.UI.Page();
-            var sm = (System.Web.UI.Control)Activator.CreateInstance(Type.GetType("System.Web.UI.ScriptManager" + ext, true));
-            sm.GetType().GetMethod("SetCurrent", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic).Invoke(null, new object[] { page, sm });
-            page.Controls.Add(sm);
-            var box = new pop { ID = "p" };
-            Site.Controls(box);
-            page.Controls.Add(box);
-            var ok = (System.Web.UI.Control)typeof(pop).GetField("btnOK", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(box);
-            ok.ID = "btnOK";
-            Site.Set(sm, "_isInAsyncPostBack", true);
-            Site.Set(sm, "_asyncPostBackSourceElementID", ok.UniqueID);
-            typeof(pop).GetMethod("OnPreRender", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(box, new object[] { EventArgs.Empty });
-            object upPop = typeof(pop).GetField("upPop", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(box);
-            Assert.False((bool)upPop.GetType().GetField("_requiresUpdate", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(upPop));
+            // report.aspx, made from its markup and run as the site's host runs it: its first load, then 报表设置's 生成报表
+            // (p$btnOK, an asynchronous postback of the report's panel up) posted back with the page's view state. The box
+            // is left as drawn: its group lists keep the marks of a number or a date field (drawn on the first load only),
+            // by which it offers 按所有值分组/自动分组/手动分组 again.
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            string first = Site.Run("report.aspx?tid=" + t.ID);
+            Assert.Contains("'p$btnOK'", first);   // among the asynchronous triggers that the page hands its script
+            string state = System.Text.RegularExpressions.Regex.Match(first, "id=\"__VIEWSTATE\" value=\"([^\"]*)\"").Groups[1].Value;
+            // 名称 as the group, 数量 ticked (as drawn)
+            string delta = Site.Run("report.aspx?tid=" + t.ID, "__VIEWSTATE", state, "p$ddlG1", name.FieldName, "p$cblFields$1", amount.FieldName,
+                "s1", "up|p$btnOK", "p$btnOK", "生成报表");
+            Assert.Contains("|updatePanel|up|", delta);
+            Assert.DoesNotContain("|updatePanel|p_upPop|", delta);
         }
+
+        /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller.</summary>
         static ApiResult Count(int tid, string filter)
         {
             var c = ApiTests.Controller<DataCountController>("http://127.0.0.1/api/" + tid + "/count" + (filter == null ? "" : "?filter=" + Uri.EscapeDataString(filter)));

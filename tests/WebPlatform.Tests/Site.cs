@@ -93,6 +93,32 @@ namespace WebPlatform.Tests
             return ctx;
         }
 
+        /// <summary>A page made from its markup (with the pop box's) and run as the site's host runs it, for the user signed in
+        /// (Util.SetPrincipal), posted (the form's names and values in pairs) or not: what it writes.</summary>
+        public static string Run(string url, params string[] form)
+        {
+            string file = url.Split('?')[0];
+            foreach (string markup in new[] { file, "UserControls/pop.ascx" })
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, markup)));
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup), true);
+            }
+            var written = new MemoryStream();
+            Request(null, url, () =>
+            {
+                HttpContext.Current.User = System.Threading.Thread.CurrentPrincipal;
+                var profile = new ProfileCommon();   // the host's generated profile class (above)
+                profile.Initialize(HttpContext.Current.User.Identity.Name, true);
+                Set(HttpContext.Current, "profile", profile);
+                if (form.Length > 0) Set(HttpContext.Current.Request, "http_method", "POST");
+                HttpContext.Current.Response.Filter = written;
+                HttpContext.Current.Handler = (IHttpHandler)System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/" + file, typeof(System.Web.UI.Page));
+                HttpContext.Current.Handler.ProcessRequest(HttpContext.Current);
+                HttpContext.Current.Response.Flush();
+            }, form);
+            return System.Text.Encoding.UTF8.GetString(written.ToArray());
+        }
+
         /// <summary>A page's (and its user controls') controls, made and placed as the markup would.</summary>
         public static void Controls(object o)
         {

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
-using System.Web.UI.WebControls;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -11,7 +10,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// table.aspx with a form's filters: the 筛选 box's 确定 (the pop box ft as the page holds it), whose postback the
+    /// table.aspx with a form's filters: the 筛选 box's 确定, whose postback the
     /// page knows by its source ft$btnOK, and the list of a search made on dataHome.aspx (the reader Searching).
     /// </summary>
     public class TableFiltersTests
@@ -34,18 +33,10 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheFilterBoxsOkNamesItselfAsThePostbacksSource()
         {
-            // the box ft of table.aspx: the page reads its 确定 by the postback's source (__EVENTTARGET) "ft$btnOK"
-            var page = new table();
-            Site.Controls(page);
-            var ft = (pop)typeof(table).GetField("ft", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page);
-            ft.ID = "ft";
-            var ok = (Button)typeof(pop).GetField("btnOK", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(ft);
-            ok.ID = "btnOK";
-            ft.HideOnOkClientClick = false;
-            Site.Request(page, "table.aspx", () => typeof(pop).GetMethod("UpdatePanel_PreRender", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(ft, new object[] { null, EventArgs.Empty }));
-            Assert.Equal("ft$btnOK", ok.UniqueID);
-            // its click, before the submit, puts its name (the button's name is its UniqueID) where __doPostBack puts a source
-            Assert.Contains("this.form.__EVENTTARGET.value=this.name", ok.OnClientClick);
+            // table.aspx as the site's host runs it: the 筛选 box ft's 确定, a submit, puts its name ft$btnOK where __doPostBack
+            // puts a postback's source (__EVENTTARGET), by which the page knows it
+            string page = Site.Run("table.aspx?tid=" + FormWithFilter().ID);
+            Assert.Matches("name=\"ft\\$btnOK\"[^>]*onclick=\"[^\"]*this\\.form\\.__EVENTTARGET\\.value=this\\.name;", page);
         }
 
         [Fact]

@@ -68,7 +68,7 @@ namespace WebPlatform.Tests
             var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
             start.Nexts.Add(new Next { NextID = "end" });
             wf.Save(new WorkFlow { TempletID = tid, FlowNodes = new List<FlowNode> { start, end }, LastMender = "admin", DataOpera = DataOpera.Readonly });
-            int rid = Data.saveObjItem(new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" }, null, null, DateTime.Now);
+            Data.saveObjItem(new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" }, null, null, DateTime.Now);
             string role = "读者" + tid;
             Users.AddRole(role);
             Power.saveTempletPowers(tid, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, Visible = true } } });
@@ -87,12 +87,11 @@ namespace WebPlatform.Tests
                 RemindWay = NotifyWay.Email,
             });
 
-            // view.aspx?remind=…, opened by its receiver: the reminder's records by its condition (none: the whole form).
+            // view.aspx?remind=…, opened by its receiver: the reminder's records by its condition (none: the whole form) open in
+            // the form's view.
             Util.SetPrincipal(dora);
-            Reminder r = Reminds.getRemind(Reminds.getReminds(tid)[0].ID);
-            var g = new getData_setting(GettingDataWay.Filter, r.Condition ?? new Filter(r.TempletID));
-            List<ObjIndex> records = Data.GetObjIndexes(g, false, false);
-            Assert.Equal(rid, Assert.Single(records).RecordID);
+            string page = Site.Run("view.aspx?remind=" + Reminds.getReminds(tid)[0].ID);
+            Assert.Contains("Object moved to <a href=\"/table.aspx", page);
         }
     }
 }
