@@ -115,11 +115,15 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void AFlowReturnedToItsStartWaitsForItsStarterWhoSubmitsItAgain()
+        public void AFlowReturnedToItsStartTellsItsStarterWhoSubmitsItAgain()
         {
+            // flow.aspx's 开始 with 6 通知: 消息 to 发起者 at its start; detail.aspx's 退回 from 一 to 开始.
             int tid;
             var flow = MakeFlow(out tid);
-            var instance = Start(tid, flow, "出差");
+            flow.FlowNodes.Find(n => n.ID == wf.StartNodeID).Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.FlowCreator, BeforeTimeUnit = TimeUnit.Day };
+            wf.Save(flow);
+            var instance = Start(tid, wf.getTempletWorkFlow(tid), "出差");
+            string subject = instance.Subject;
             var u = As("fm_bob");
             int pageCount, total;
             var ti = wf.getTasks(u, false, "fm_bob", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
@@ -129,6 +133,10 @@ namespace WebPlatform.Tests
             wf.BackFlow(instance, toStart.ID, node.ID, BackMode.MinAffect, "请补充", u);
             instance = wf.getFlowInstance(instance.ID);
             Assert.Equal(FlowState.Inited, instance.State);
+            var sent = Sys.db.GetSqlStringCommand("select count(*) from Message where Subject like @Subject and Reader like @Reader");
+            Sys.db.AddInParameter(sent, "Subject", DbType.String, "%《" + subject + "》已被退回开始%");
+            Sys.db.AddInParameter(sent, "Reader", DbType.String, "%|" + Users.getUserID("admin", false) + "|%");
+            Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(sent)));
 
             // 提交 on detail.aspx: the starter passes the start step again and the flow runs.
             var me = As("admin").Identities[0];

@@ -169,39 +169,5 @@ namespace WebPlatform.Tests
             wf.ProcessTask(ti.TaskID, task, item, wf.getNextSteps(instance, task, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
             Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
         }
-
-        [Fact]
-        public void AFlowReturnedToItsStartSendsTheStartsMessage()
-        {
-            // flow.aspx's 开始 with 6 通知: 消息 to 发起者 at its start; detail.aspx's 退回 from 审批 to 开始.
-            var admin = Admin;
-            Identity me = admin.Identities[0];
-            int tid = Templets.addTemplet("退回 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
-            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
-            start.Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.FlowCreator, BeforeTimeUnit = TimeUnit.Day };
-            var task = new FlowNode { ID = "n1", Name = "审批", Type = NodeType.Normal, Executor = new Executor { Users = new StringCollection { "admin" } } };
-            var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
-            start.Nexts.Add(new Next { NextID = task.ID });
-            task.Nexts.Add(new Next { NextID = end.ID });
-            wf.Save(new WorkFlow { TempletID = tid, FlowNodes = new System.Collections.Generic.List<FlowNode> { start, task, end }, LastMender = "admin" });
-            var flow = wf.getTempletWorkFlow(tid);
-            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
-            string subject = "出差 " + tid;
-            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = subject, Identity = me }, DateTime.Now, null);
-            item = Data.getObjItem(tid, rid, true);
-            var instance = wf.getFlowInstance(tid, rid);
-            start = instance.FlowDefine.FindNode(wf.StartNodeID);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
-
-            instance = wf.getFlowInstance(instance.ID);
-            task = instance.FlowDefine.FindNode("n1");
-            var toStart = wf.getSnapshots(instance, task).Find(sn => sn.NodeID == wf.StartNodeID);
-            wf.BackFlow(instance, toStart.ID, task.ID, BackMode.MinAffect, "请补充", admin);
-
-            var sent = Sys.db.GetSqlStringCommand("select count(*) from Message where Subject like @Subject and Reader like @Reader");
-            Sys.db.AddInParameter(sent, "Subject", DbType.String, "%《" + subject + "》已被退回开始%");
-            Sys.db.AddInParameter(sent, "Reader", DbType.String, "%|" + admin.ID + "|%");
-            Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(sent)));
-        }
     }
 }
