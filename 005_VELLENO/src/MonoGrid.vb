@@ -386,11 +386,11 @@ Friend NotInheritable Class MonoGrid
         adding = True
         Try
             grid.CurrentCell = cell
-            ' A screen that moves on to a hidden cell from SelectionChanged (Form7 after Enter) left Mono's grid with no
-            ' current cell, and the key being handled then ended the app (Windows refuses that move): the cell stays.
+            ' Where the screen's SelectionChanged moved on to a hidden cell (Form7 after Enter), the grid has no current cell:
+            ' the cell stays current, as on Windows, which refuses that move.
             If grid.CurrentCell Is Nothing Then grid.CurrentCell = cell
-            ' A screen that moved the cursor on at once (the details screens' SelectionChanged after Enter) left the new item
-            ' untouched: it goes, as Windows' grid cancels a new row left so (the screens' saves on RowsRemoved wrote it blank).
+            ' Where the screen moved the cursor on at once (the details screens' SelectionChanged after Enter) and the new item
+            ' is untouched, it goes, as Windows' grid cancels a new row left so.
             If grid.CurrentRow IsNot cell.OwningRow AndAlso cell.OwningRow Is pending AndAlso Not touched Then Drop() Else CType(grid.BindingContext(grid.DataSource, grid.DataMember), CurrencyManager).Position = cell.RowIndex
         Finally
             adding = False

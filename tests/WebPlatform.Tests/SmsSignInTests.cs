@@ -11,7 +11,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Signing in by an SMS code (W1): the code that ajax.aspx's sendSmsVcode keeps in the session for a phone number
+    /// Signing in by an SMS code: the code that ajax.aspx's sendSmsVcode keeps in the session for a phone number
     /// signs in that phone's user through the sign-in page's LoginBySms, which logs the phone as verified
     /// (Users.AddSmsVerifyLog, UserExInfo.More), each time the user signs in so; a wrong code is refused.
     /// </summary>
