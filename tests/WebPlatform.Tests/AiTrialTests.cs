@@ -1,12 +1,9 @@
 using System;
 using System.Net;
 using System.Net.Sockets;
-using System.Reflection;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading;
-using System.Web.UI;
-using System.Web.UI.WebControls;
 using Newtonsoft.Json;
 using velleno;
 using velleno.Model;
@@ -23,29 +20,11 @@ namespace WebPlatform.Tests
     {
         public AiTrialTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        /// <summary>A question typed into aichat.aspx and sent; what the page answers (its start-up script).</summary>
+        /// <summary>aichat.aspx opened, a question typed and sent with the AI app chosen: what the page answers (its start-up scripts).</summary>
         static string Ask(string appId, string question)
         {
-            var page = new aichat();
-            var answer = new StringBuilder();
-            Site.Request(page, "aichat.aspx", () =>
-            {
-                var ais = new DropDownList();
-                ais.Items.Add(appId);
-                Site.Set(page, "ddlAis", ais);
-                foreach (string hidden in new[] { "curUrl", "curContent", "curSelection", "kbAnonId" }) Site.Set(page, hidden, new HiddenField());
-                // the page's ScriptManager, as its start makes it the page's current one (System.Web.Extensions, which
-                // the test project does not reference: by name)
-                Type sm = Type.GetType("System.Web.UI.ScriptManager, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
-                sm.GetMethod("SetCurrent", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, new[] { page, Activator.CreateInstance(sm) });
-                Site.Set(page, "tbInput", new System.Web.UI.HtmlControls.HtmlTextArea { Value = question });
-                typeof(aichat).GetMethod("btnSend_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-                // the scripts registered for the browser (Mono's ClientScriptManager keeps them in a list)
-                for (object entry = typeof(ClientScriptManager).GetField("startupScriptBlocks", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page.ClientScript);
-                     entry != null; entry = entry.GetType().GetField("Next").GetValue(entry))
-                    answer.Append(entry.GetType().GetField("Script").GetValue(entry));
-            });
-            return Regex.Unescape(answer.ToString());
+            string page = Site.Run("aichat.aspx");
+            return Regex.Unescape(Site.Run("aichat.aspx", "__VIEWSTATE", Site.ViewState(page), "ddlAis", appId, "tbInput", question, "__EVENTTARGET", "btnSend", "sm", "msgzone|btnSend"));
         }
 
         [Fact]

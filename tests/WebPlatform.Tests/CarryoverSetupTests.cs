@@ -1,9 +1,5 @@
 using System;
 using System.Data;
-using System.Reflection;
-using System.Web.UI;
-using System.Web.UI.HtmlControls;
-using System.Web.UI.WebControls;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -12,50 +8,24 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A carry-over set up in the design centre's carry-over box and run by its timer: the box's OK through the
-    /// page's own SaveCarryover, with the mapping rows posted as the box's script posts them, then the 42-second tick.
+    /// A carry-over set up in the design centre's carry-over box and run by its timer: the box's OK posted back to
+    /// templets.aspx with the mapping rows as the box's script posts them, then the 42-second tick.
     /// </summary>
     public class CarryoverSetupTests
     {
         public CarryoverSetupTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
-        static DropDownList List(string selected, params string[] values)
-        {
-            var ddl = new DropDownList();
-            foreach (string v in values) ddl.Items.Add(v);
-            ddl.SelectedValue = selected;
-            return ddl;
-        }
-
-        /// <summary>The carry-over box as the user leaves it, and its OK clicked.</summary>
+        /// <summary>templets.aspx with the form chosen and its 属性 open, then the carry-over box (添加结转) as the user leaves it:
+        /// 结转源数据 into the target, every minute, its button's text, and its 确定 with the mapping rows that the box's script posts.</summary>
         static void SaveBox(int source, int target, string buttonText, bool auto, string posted)
         {
-            var page = new templets();
-            Site.Set(page, "curTempletId", new HiddenField { Value = source.ToString() });
-            Site.Set(page, "tsStat", List(target.ToString(), target.ToString()));
-            Site.Set(page, "tsList", List(target.ToString(), target.ToString()));
-            Site.Set(page, "cbStat", new CheckBox());
-            Site.Set(page, "cbList", new CheckBox { Checked = true });
-            Site.Set(page, "cbGroup", new CheckBox());
-            foreach (string name in new[] { "cbDelStat", "cbDelList", "delCoSrc", "cbCocond" }) Site.Set(page, name, new CheckBox());
-            Site.Set(page, "ddlDelStat", List("All", "All", "Period"));
-            Site.Set(page, "ddlDelList", List("All", "All", "Period"));
-            Site.Set(page, "cblSyns", new CheckBoxList());
-            Site.Set(page, "cbMoment", new CheckBox { Checked = true });
-            Site.Set(page, "ddlMoment", List("Minute", "OnChange", "Day", "Minute"));
-            Site.Set(page, "ddlTimepos", List("Front", "Front", "Back"));
-            Site.Set(page, "tbDays", new TextBox { Text = "1" });
-            Site.Set(page, "cbAuto", new CheckBox { Checked = auto });
-            Site.Set(page, "coBtnText", new TextBox { Text = buttonText });
-            Site.Set(page, "ulCos", new HtmlGenericControl("ul"));
-            Site.Set(page, "coSrcs", new HtmlGenericControl("div"));
-            Site.Set(page, "build", Site.Panel());
-            var co = new pop();
-            Site.Set(co, "popup", new HtmlGenericControl("div") { ID = "co_popup" });
-            Site.Set(co, "upPop", Site.Panel());
-            Site.Set(page, "co", co);
-            // the posted form: the mapping rows in __EVENTARGUMENT
-            Site.Request(page, "templets.aspx", () => typeof(templets).GetMethod("SaveCarryover", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty }), "__EVENTARGUMENT", posted);
+            string tid = source.ToString(), page = Site.Run("templets.aspx");
+            page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "__EVENTTARGET", "showAttrs", "s1", "objsDiv|showAttrs");
+            page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "__EVENTTARGET", "attr$btnCo", "__EVENTARGUMENT", "Add|0", "s1", "attr$upPop|attr$btnCo");
+            var form = new System.Collections.Generic.List<string> { "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "co$cbList", "on", "co$tsList", target.ToString(),
+                "co$cbMoment", "on", "co$ddlMoment", "Minute", "co$tbDays", "1", "co$coBtnText", buttonText, "__EVENTARGUMENT", posted, "s1", "co$upPop|co$btnOK", "co$btnOK", "确定" };
+            if (auto) form.AddRange(new[] { "co$cbAuto", "on" });
+            Site.Run("templets.aspx", form.ToArray());
         }
 
         [Fact]

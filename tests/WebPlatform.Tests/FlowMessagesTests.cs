@@ -178,18 +178,10 @@ namespace WebPlatform.Tests
             As("fm_carl");
             // 发起: edit.aspx?mode=flow saves the draft, then opens its record (edit.aspx?rid=..&mode=flow) to be filled.
             int rid = Data.saveObjItem(new ObjItem(tid, 0, 0, 0, "fm_carl", "fm_carl", DateTime.Now, 0), flow, new FormFlowAttrs { Subject = "" }, DateTime.Now, null, null);
-            var page = new edit();
-            var ctx = Site.Request(page, "edit.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow", () =>
-            {
-                As("fm_carl");
-                Site.Controls(page);
-                page.Load += (EventHandler)Delegate.CreateDelegate(typeof(EventHandler), page, "Page_Load"); // AutoEventWireup
-                typeof(edit).GetMethod("OnLoad", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { EventArgs.Empty });
-            });
+            string page = Site.Run("edit.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow");
             // no prompt page: the form edits the draft's record
-            Assert.Null(ctx.Response.RedirectLocation);
-            var state = (System.Web.UI.StateBag)typeof(System.Web.UI.Control).GetProperty("ViewState", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
-            Assert.Equal(new List<int> { rid }, state["OriRids"]);
+            Assert.DoesNotContain("Object moved", page);
+            Assert.Contains("事由", page);
         }
 
         [Fact]

@@ -1,10 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Reflection;
 using System.Web.Security;
-using System.Web.UI.HtmlControls;
-using System.Web.UI.WebControls;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -103,28 +100,11 @@ namespace WebPlatform.Tests
             Fields.addField(new Field { Name = "备注", DataType = DataType.Text, ContentLen = 50 }, t.ID, false);
             Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric }, t.ID, false);
 
-            // 权限 in the design centre (ShowPower) on that form, for the role chosen in the box.
-            var fields = new CheckBoxList();
-            var page = new templets();
-            Site.Request(page, "templets.aspx", () =>
-            {
-                Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
-                Site.Set(page, "cblFields", fields);
-                var roles = new DropDownList();
-                roles.Items.Add("admin");
-                Site.Set(page, "roles", roles);
-                foreach (string name in new[] { "ddlPowerFrom", "ddlDataOpera", "ddlReadPower" }) Site.Set(page, name, new DropDownList());
-                foreach (string name in new[] { "cbPowerAs", "cbFullPower", "cbApplyToAll" }) Site.Set(page, name, new CheckBox());
-                foreach (string name in new[] { "powerAs", "dataOpera", "divMent" }) Site.Set(page, name, new HtmlGenericControl("div"));
-                Site.Set(page, "rbSome", new RadioButton());
-                var box = new pop();
-                Site.Set(box, "popup", new HtmlGenericControl("div") { ID = "power_popup" });
-                Site.Set(box, "upPop", Site.Panel());
-                Site.Set(page, "power", box);
-                typeof(templets).GetMethod("ShowPower", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            });
+            // 权限 in the design centre on that form, for the role first in the box (admin).
+            string page = Site.Run("templets.aspx");
+            page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", t.ID.ToString(), "__EVENTTARGET", "showPower", "s1", "objsDiv|showPower");
             // 部分字段: the text field can be given alone.
-            Assert.Contains("备注", fields.Items.Cast<ListItem>().Select(i => i.Text));
+            Assert.Matches("name=\"power\\$cblFields\\$\\d+\"[^>]*/><label[^>]*>备注</label>", page);
         }
 
         [Fact]

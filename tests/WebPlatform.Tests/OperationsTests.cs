@@ -1,7 +1,6 @@
 using System;
-using System.Reflection;
-using System.Web.UI.HtmlControls;
-using System.Web.UI.WebControls;
+using System.Collections.Generic;
+using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -10,8 +9,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A custom operation made in the design centre's 自定义操作 box, through the page's own SaveOpr, then run on
-    /// a record through table.aspx's own DoOpera, as the operation's link in the record's row posts it (by its ID).
+    /// A custom operation made in the design centre's 自定义操作 box (templets.aspx: the form's 属性, 添加自定义操作, the
+    /// box's 确定), then run on a record from table.aspx, as the operation's link in the record's row posts it (btnOpera, by its ID).
     /// </summary>
     public class OperationsTests
     {
@@ -27,44 +26,21 @@ namespace WebPlatform.Tests
             item.Data[Fields.getField(t.ID, qty.FieldName)] = 5.0;
             Data.saveObjItem(item, null, null, DateTime.Now);
 
-            // the box as the user leaves it: 清零, 数量 = 0, for the role admin; its OK
-            var page = new templets();
-            Site.Set(page, "curTempletId", new HiddenField { Value = t.ID.ToString() });
-            Site.Set(page, "tbOprName", new TextBox { Text = "清零" });
-            for (int i = 1; i <= 5; i++)
-            {
-                var fs = new DropDownList();
-                fs.Items.Add(new ListItem("", ""));
-                fs.Items.Add(new ListItem("数量", qty.FieldName));
-                if (i == 1) fs.SelectedIndex = 1;
-                Site.Set(page, "fs" + i, fs);
-                Site.Set(page, "tbValue" + i, new TextBox { Text = i == 1 ? "0" : "" });
-            }
-            Site.Set(page, "oprRoles", new TextBox { Text = "admin" });
-            Site.Set(page, "cbOprOnly", new CheckBox());
-            Site.Set(page, "oprs", new HtmlGenericControl("div"));
-            Site.Set(page, "divAddOpr", new HtmlGenericControl("div"));
-            Site.Set(page, "divOpr", Site.Panel());
-            var opr = new pop();
-            Site.Set(opr, "popup", new HtmlGenericControl("div") { ID = "opr_popup" });
-            Site.Set(opr, "upPop", Site.Panel());
-            Site.Set(page, "opr", opr);
-            Site.Request(page, "templets.aspx", () => typeof(templets).GetMethod("SaveOpr", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).Invoke(page, new object[] { null, EventArgs.Empty }));
+            // the form chosen, its 属性, 添加自定义操作; the box as the user leaves it (清零, 数量 = 0, for the role admin), its 确定
+            string tid = t.ID.ToString(), page = Site.Run("templets.aspx");
+            page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "__EVENTTARGET", "showAttrs", "s1", "objsDiv|showAttrs");
+            page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "__EVENTTARGET", "attr$aAddOpr", "s1", "attr$upPop|attr$aAddOpr");
+            Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "opr$tbOprName", "清零", "opr$fs1", qty.FieldName,
+                "opr$tbValue1", "0", "opr$oprRoles", "admin", "s1", "opr$upPop|opr$btnOK", "opr$btnOK", "确定");
 
-            // table.aspx: the operation's link in the record's row posts "<operation>_<record>" to DoOpera
-            t = Templets.getTempletById(t.ID);
-            var table = new table();
-            Site.Request(table, "table.aspx", () =>
-            {
-                Site.Controls(table);
-                // as its Page_Load leaves a postback
-                Site.Set(table, "isPostBack", true);
-                Site.Set(table, "t", t);
-                Site.Set(table, "ts", t.ViewSetting.TableSetting);
-                Site.Set(table, "tp", velleno.Power.getTempletPower(t.ID));
-                Site.Set(table, "setting", new getData_setting(GettingDataWay.Templet, t.ID));
-                typeof(table).GetMethod("DoOpera", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(table, new object[] { null, EventArgs.Empty });
-            }, "__EVENTARGUMENT", t.Operations[0].ID + "_" + item.ID);
+            // table.aspx: the operation's link in the record's row posts "<operation>_<record>" (with the columns shown, ticked in
+            // the page's field list as drawn)
+            string url = "table.aspx?tid=" + tid;
+            page = Site.Run(url);
+            var form = new List<string> { "__VIEWSTATE", Site.ViewState(page), "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT",
+                Templets.getTempletById(t.ID).Operations[0].ID + "_" + item.ID, "s1", "upObjs|btnOpera" };
+            foreach (Match shown in Regex.Matches(page, "name=\"(p\\$fs\\$\\d+)\" checked=\"checked\" value=\"([^\"]*)\"")) form.AddRange(new[] { shown.Groups[1].Value, shown.Groups[2].Value });
+            Site.Run(url, form.ToArray());
             Assert.Equal(0, Convert.ToInt32(Sys.db.ExecuteScalar(System.Data.CommandType.Text, "select [" + qty.FieldName + "] from [" + t.TableName + "]")));
         }
     }

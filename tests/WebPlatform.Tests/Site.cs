@@ -67,6 +67,21 @@ namespace WebPlatform.Tests
             return panel;
         }
 
+        /// <summary>The session that the requests share while set, as a browser's session cookie keeps one; while null, each request's own.</summary>
+        public static HttpSessionStateContainer Session;
+
+        public static HttpSessionStateContainer NewSession()
+        {
+            return new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false);
+        }
+
+        /// <summary>The view state that a page (or an asynchronous postback's answer) written by Run hands back to the browser.</summary>
+        public static string ViewState(string written)
+        {
+            var m = System.Text.RegularExpressions.Regex.Match(written, "id=\"__VIEWSTATE\" value=\"([^\"]*)\"|\\|hiddenField\\|__VIEWSTATE\\|([^|]*)\\|");
+            return m.Groups[1].Success ? m.Groups[1].Value : m.Groups[2].Value;
+        }
+
         /// <summary>A request for a page as the site hands it to the page: the signed-in admin, the posted form (names and
         /// values in pairs: __EVENTARGUMENT, the page's fields) and a session; HttpContext.Current while run runs, and the
         /// page's own context, request and response. url: the page and its query ("templets.aspx?mode=DataAdmin").</summary>
@@ -80,7 +95,7 @@ namespace WebPlatform.Tests
             for (int i = 0; i + 1 < form.Length; i += 2) posted.Add(form[i], form[i + 1]);
             Set(ctx.Request, "form", posted);
             Set(ctx.Request, "checked_form", true);
-            SessionStateUtility.AddHttpSessionStateToContext(ctx, new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            SessionStateUtility.AddHttpSessionStateToContext(ctx, Session ?? NewSession());
             HttpContext.Current = ctx;
             if (page != null)
             {
@@ -98,7 +113,7 @@ namespace WebPlatform.Tests
         public static string Run(string url, params string[] form)
         {
             string file = url.Split('?')[0];
-            foreach (string markup in new[] { file, "UserControls/pop.ascx" })
+            foreach (string markup in new[] { file, "UserControls/pop.ascx", "UserControls/FileUploader.ascx", "rows.inc" })
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, markup)));
                 File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup), true);

@@ -1,7 +1,5 @@
 using System;
-using System.Collections.Generic;
 using System.Linq;
-using System.Reflection;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -47,22 +45,16 @@ namespace WebPlatform.Tests
             o.Data[Fields.getFields(t.ID, false, false).First(f => f.Name == "城市")] = "北京";
             Data.saveObjItem(o, null, null, DateTime.Now, null, null);
 
-            // dataHome.aspx's search of the form (its key 北京), handed to the list as the reader
-            var sr = new SearchSetting { KeyWord = "北京", RestrictTemplet = true, TempletId = t.ID };
-            var page = new table();
-            Site.Request(page, "table.aspx?tid=" + t.ID + "&reader=1", () =>
+            // dataHome.aspx's search of the form (its key 北京), whose answer goes on to the list (the session keeps the reader)
+            Site.Session = Site.NewSession();
+            try
             {
-                Site.Controls(page);
-                var profile = new ProfileCommon();
-                profile.Initialize("admin", true);
-                Site.Set(System.Web.HttpContext.Current, "profile", profile);
-                page.Session["LastReader"] = new Dictionary<int, getData_setting> { { 1, new getData_setting(GettingDataWay.Searching, sr) } };
-                typeof(table).GetMethod("Page_Load", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            });
-            var path = (System.Web.UI.HtmlControls.HtmlGenericControl)typeof(table).GetField("path", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(page);
-            // the path shows the form's filter buttons, none of them chosen
-            Assert.Contains(">北京客户</button>", path.InnerHtml);
-            Assert.DoesNotContain(" cur\"", path.InnerHtml);
+                string moved = Site.Run("dataHome.aspx", "__VIEWSTATE", Site.ViewState(Site.Run("dataHome.aspx")), "ddlts", t.ID.ToString(), "kw", "北京", "btnDo", "搜索");
+                string page = Site.Run(System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value));
+                // the path shows the form's filter buttons, none of them chosen
+                Assert.Matches("class=\"btn sec\" filter=\"[^\"]*\">北京客户</button>", page);
+            }
+            finally { Site.Session = null; }
         }
     }
 }

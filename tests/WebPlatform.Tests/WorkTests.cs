@@ -37,16 +37,21 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheUploadersFilesKeepTheOrderDraggedForEveryRead()
         {
-            // m_infoEdit's 发布 reads the uploader's files three times; the order dragged comes in its hidden field arg.
-            var up = new FileUploader();
-            var page = new System.Web.UI.Page();
-            Site.Set(page, "isPostBack", true);
-            up.Page = page;
-            Site.Set(up, "arg", new System.Web.UI.WebControls.HiddenField { Value = "2,0,1" });
-            var state = (System.Web.UI.StateBag)typeof(System.Web.UI.Control).GetProperty("ViewState", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(up);
-            state["Files"] = new System.Collections.Generic.List<UploadedFileInfo> { new UploadedFileInfo(true, "a1", "Fa.txt"), new UploadedFileInfo(true, "b2", "Fb.txt"), new UploadedFileInfo(true, "c3", "Fc.txt") };
-            Assert.Equal(new[] { "c3", "a1", "b2" }, up.Files.Select(f => f.OriName));
-            Assert.Equal(new[] { "c3", "a1", "b2" }, up.Files.Select(f => f.OriName));
+            // m_infoEdit.aspx: three files uploaded into its uploader (as get.aspx records them for the uploader's UploadID, the
+            // session's and the uploader's ids), its postback that lists them, then 发布 with the order dragged (the hidden arg),
+            // which reads the uploader's files three times.
+            Util.SetPrincipal("admin");
+            Site.Session = Site.NewSession();
+            try
+            {
+                string page = Site.Run("m_infoEdit.aspx"), title = "附件" + Guid.NewGuid().ToString("N").Substring(0, 6);
+                foreach (string f in new[] { "a1", "b2", "c3" }) ui.AddUploadedFile(Site.Session.SessionID + "uploader", "F" + f + ".txt", f);
+                page = Site.Run("m_infoEdit.aspx", "__VIEWSTATE", Site.ViewState(page), "__EVENTTARGET", "uploader$btn", "sm", "uploader$fuPanel|uploader$btn");
+                Site.Run("m_infoEdit.aspx", "__VIEWSTATE", Site.ViewState(page), "tbTitle", title, "uploader$arg", "2,0,1", "btnSubmit", "发布");
+            }
+            finally { Site.Session = null; }
+            int id = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select max(ID) from Info"));
+            Assert.Equal(new[] { "c3", "a1", "b2" }, Infos.getInfo(id, "admin", new InfoPower { AllowRead = true, ReadLevel = 255 }).Attachments.Values);
         }
 
         [Fact]
