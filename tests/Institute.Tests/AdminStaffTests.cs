@@ -155,6 +155,34 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Courses_ABatchOpenedFromBatchSearchShowsItsSubjectInstructorAndDaysAndAnUpdateKeepsThem()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 3, "Morning", 10, 1, "R1" }, 4));
+            foreach (int day in new[] { 1, 3 })
+                Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                    new object[] { 3, day, new DateTime(1899, 12, 30, 9, 0, 0), new DateTime(1899, 12, 30, 10, 30, 0) }, 3));
+            Func<string> rows = () => string.Join(";", Query("SELECT * FROM Batch").Rows.Cast<DataRow>().Concat(Query("SELECT * FROM BatchDays ORDER BY nDay").Rows.Cast<DataRow>())
+                .Select(r => string.Join(",", r.ItemArray)));
+            string saved = rows();
+            using (frmBatchsearch search = new frmBatchsearch())
+            {
+                search.Show();
+                Call(search, "grdbatch_CellDoubleClick", search, new DataGridViewCellEventArgs(1, 0));
+                using (frmBatch frm = OpenForms().OfType<frmBatch>().Single())
+                {
+                    Assert.Equal("10", ((ComboBox)Field(frm, "cmbSubject")).SelectedValue);
+                    Assert.Equal("1", ((ComboBox)Field(frm, "cmbInstructor")).SelectedValue);
+                    DataGridView days = (DataGridView)Field(frm, "grdDays");
+                    Assert.Equal(new[] { true, false, true, false, false, false, false }, days.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToBoolean(r.Cells[0].EditedFormattedValue)));
+                    Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                }
+            }
+            Assert.Contains("Batch updated successfully.", Messages);
+            Assert.Equal(saved, rows());
+        }
+
+        [Fact]
         public void Timetable_TheTimetableShowsAndItsWaitBoxCloses()
         {
             Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));

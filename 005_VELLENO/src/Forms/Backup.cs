@@ -198,6 +198,7 @@ namespace VELLENO.Forms
                                 this.MdiParent = MdiParent;
                                 worker = new BackgroundWorker();
                                 worker.DoWork += new DoWorkEventHandler(worker_DoWork);
+                                GlobalClass.showProcess = true;
                                 // The chosen folder must hold a file named CIMSDB.mdb directly
                                 // inside it, which is the layout the backup produces in its dated
                                 // folder.
@@ -244,8 +245,8 @@ namespace VELLENO.Forms
         void worker_DoWork(object Sender, DoWorkEventArgs e)
         {
             processing process = new processing();
-            GlobalClass.showProcess = true;
-            process.ShowDialog();
+            if (GlobalClass.showProcess)
+                process.ShowDialog();
         }
         #endregion
 

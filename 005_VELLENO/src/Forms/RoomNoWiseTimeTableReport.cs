@@ -135,6 +135,7 @@ namespace VELLENO.Forms
                     worker.WorkerSupportsCancellation = true;
                     worker.DoWork += new DoWorkEventHandler(worker_DoWork1);
                     worker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
+                    GlobalClass.showProcess = true;
                     worker.RunWorkerAsync();
 
                     obj.studReceipt = new frmStdRecipt();
@@ -485,8 +486,8 @@ namespace VELLENO.Forms
         private void worker_DoWork1(object sender, DoWorkEventArgs e)
         {
             processing obj = new processing();
-            GlobalClass.showProcess = true;
-            obj.ShowDialog();
+            if (GlobalClass.showProcess)
+                obj.ShowDialog();
         }
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {

@@ -37,7 +37,7 @@ namespace VELLENO.Forms
             for (int i = 0; i < days.Length; i++)
                 grdDays.Rows.Add(false, days[i], "09:00", "10:00");
             if (iTrainerId > 0)
-                cmbInstructor.SelectedValue = iTrainerId;
+                cmbInstructor.SelectedValue = iTrainerId.ToString();
             if (IsUpdate)
                 SetFields();
             getSettings.UserPermission(16);
@@ -50,11 +50,13 @@ namespace VELLENO.Forms
                 return;
             DataRow dr = ds.Tables[0].Rows[0];
             txtBatchName.Text = dr["BatchName"].ToString();
-            cmbSubject.SelectedValue = Convert.ToInt32(dr["nCourseID"]);
+            cmbSubject.SelectedValue = dr["nCourseID"].ToString();
             if (dr["nInstructorID"] != DBNull.Value)
-                cmbInstructor.SelectedValue = Convert.ToInt32(dr["nInstructorID"]);
+                cmbInstructor.SelectedValue = dr["nInstructorID"].ToString();
             txtRoomNo.Text = dr["RoomNo"].ToString();
             DataSet dsDays = GetData.getInfo("SELECT * FROM BatchDays WHERE dBatchID=?", "BatchDays", BatchID);
+            // The first day's tick box is being edited since the rows were added: its tick shows once the edit ends.
+            grdDays.EndEdit();
             foreach (DataRow d in dsDays.Tables[0].Rows)
             {
                 int day = Convert.ToInt32(d[1]);

@@ -702,12 +702,13 @@ namespace VELLENO.Forms
         public void funShowBatchTimeTable()
         {
             // The progress dialog runs on a background thread while the report is built on the UI
-            // thread. GlobalClass.showProcess is set true there and set false here once the report
-            // is shown.
+            // thread. GlobalClass.showProcess is set true before the worker starts and set false
+            // once the report is shown.
             worker = new BackgroundWorker();
             worker.WorkerSupportsCancellation = true;
             worker.DoWork += new DoWorkEventHandler(worker_DoWork1);
             worker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
+            GlobalClass.showProcess = true;
             worker.RunWorkerAsync();
 
             obj.studReceipt = new Reports.ReportsForm.frmStdRecipt();
@@ -1068,8 +1069,8 @@ namespace VELLENO.Forms
         private void worker_DoWork1(object sender, DoWorkEventArgs e)
         {
             processing frmProg = new processing();
-            GlobalClass.showProcess = true;
-            frmProg.ShowDialog();
+            if (GlobalClass.showProcess)
+                frmProg.ShowDialog();
 
         }
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)

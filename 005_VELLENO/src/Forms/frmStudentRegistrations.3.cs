@@ -38,6 +38,7 @@ namespace VELLENO.Forms
             worker = new System.ComponentModel.BackgroundWorker();
             worker.DoWork += new System.ComponentModel.DoWorkEventHandler(worker_DoWork1);
             worker.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(worker_RunWorkerCompleted1);
+            GlobalClass.showProcess = true;
                  worker.RunWorkerAsync();
                  
 
@@ -330,10 +331,10 @@ namespace VELLENO.Forms
         {
 
             processing process = new processing();
-            // The flag is set before ShowDialog. The dialog shows only while the flag is true, and
-            // the report code clears it when it is done.
-            GlobalClass.showProcess = true;
-            process.ShowDialog();
+            // The flag is set before the worker starts. The dialog shows only while the flag is
+            // true, and the report code clears it when it is done.
+            if (GlobalClass.showProcess)
+                process.ShowDialog();
 
         }
         /// <summary>
@@ -404,6 +405,7 @@ namespace VELLENO.Forms
                 worker = new System.ComponentModel.BackgroundWorker();
                 worker.DoWork += new System.ComponentModel.DoWorkEventHandler(worker_DoWorkForIcard);
                 worker.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(worker_RunWorkerCompletedForIcard);
+                GlobalClass.showProcess = true;
                 worker.RunWorkerAsync();
 
 
@@ -617,8 +619,8 @@ namespace VELLENO.Forms
         {
 
             processing process = new processing();
-            GlobalClass.showProcess = true;
-            process.ShowDialog();
+            if (GlobalClass.showProcess)
+                process.ShowDialog();
 
         }
 
