@@ -24,7 +24,9 @@ namespace VELLENO.Forms
                return;
             }
 
+           Image photo = new Bitmap(pb_snap.Image);
            pb_snap.Image.Dispose();
+           pb_snap.Image = photo;
 
                     #region StudentInfo
            
