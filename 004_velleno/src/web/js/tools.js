@@ -20,16 +20,18 @@ function InitUrlQuery() {
     var lists = document.querySelectorAll('#upQuery select');
     function build(list) {
         var id = list ? list.id : '', v = list ? list.value : '';
-        if (id == 'ddlPage' || (id == 'ddlShortcut' || id == 'ddlFav') && v) return show(id == 'ddlShortcut' ? 'view.aspx?shortcut=' + enc(v) : v);
+        if ((id == 'ddlPage' || id == 'ddlShortcut' || id == 'ddlFav') && v) return show(id == 'ddlShortcut' ? 'view.aspx?shortcut=' + enc(v) : v);
         var page = $f('ddlPage').value, type = $f('ddlTypes') ? $f('ddlTypes').value : '';
-        var tidList = { Table: 'ddlBrowse', Add: 'ddlAdd', Search: 'ddlSearch', Start: 'ddlStart', Scan: 'ddlScan' }[type];
+        var tidList = { Table: 'ddlBrowse', Detail: 'ddlBrowse', Chart: 'ddlBrowse', Report: 'ddlBrowse', Add: 'ddlAdd', Search: 'ddlSearch', Start: 'ddlStart', Scan: 'ddlScan' }[type];
+        var lays = $f({ Table: 'laysTable', Detail: 'laysDetail', Chart: 'laysChart', Report: 'laysReport' }[type]);
         var url = page;
         if (tidList && $f(tidList) && $f(tidList).value) {
             var tid = $f(tidList).value;
-            url = { Table: 'table.aspx', Add: 'edit.aspx', Search: 'search.aspx', Start: 'edit.aspx', Scan: 'tools.aspx' }[type]
+            url = { Table: 'table.aspx', Detail: 'detail.aspx', Chart: 'chart.aspx', Report: 'report.aspx', Add: 'edit.aspx', Search: 'search.aspx', Start: 'edit.aspx', Scan: 'tools.aspx' }[type]
                 + '?tid=' + enc(tid) + (type == 'Scan' ? '&tool=scan&field=' + enc($f('ddlScanFields').value) : '')
                 + (type == 'Start' ? '&mode=flow' : ''); // edit.aspx starts the form's flow only in mode=flow
-            if (type == 'Table' && $f('ddlFilters') && $f('ddlFilters').value) url += '&filter=' + enc($f('ddlFilters').value);
+            if (tidList == 'ddlBrowse' && $f('ddlFilters') && $f('ddlFilters').value) url += '&filter=' + enc($f('ddlFilters').value);
+            if (lays && lays.value) url += '&' + ({ Chart: 'chart', Report: 'report' }[type] || 'layout') + '=' + (lays.value == 'automatic' ? '' : enc(lays.value)); // the automatic table layout is layout=""
         }
         show(url);
     }
@@ -37,8 +39,8 @@ function InitUrlQuery() {
         if ($f('url')) $f('url').value = url;
         if ($f('html')) $f('html').value = '<a href="' + url + '">' + url + '</a>';
     }
-    $('#ddlShortcut, #ddlFav').each(function () { // none chosen at first, so that choosing the only one changes the list
-        if (this.options.length && this.options[0].value) $(this).prepend('<option value="">-' + (this.id == 'ddlFav' ? '收藏' : '快捷方式') + '-</option>').val('');
+    $('#ddlPage, #ddlShortcut, #ddlFav').each(function () { // none chosen at first, so that choosing the only one changes the list
+        if (this.options.length && this.options[0].value) $(this).prepend('<option value="">-' + { ddlPage: '页面', ddlShortcut: '快捷方式', ddlFav: '收藏' }[this.id] + '-</option>').val('');
     });
     for (var i = 0; i < lists.length; i++) lists[i].onchange = (function (old) {
         return function (e) { build(this); if (old) return old.call(this, e); };
