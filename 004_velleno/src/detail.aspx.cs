@@ -2483,6 +2483,7 @@ namespace velleno
                 }
                 ui.InitUploader(tszone, files, false, false, false);
                 tszone.Attributes["class"] = "filer";
+                BindDocTemplates();
                 tsm.Show();
                 return;
             }

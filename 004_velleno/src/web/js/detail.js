@@ -32,9 +32,10 @@ function toLayout() {
     return false;
 }
 
-/** Export: the form's document templates (each exports the record through it). */
+/** Export: the form's document templates (each exports the record through it); to whom may change them (the box holds
+    the uploader) the server opens it with the saved templates in the uploader (showDocTemplates). */
 function toExportDoc() {
-    return ShowPop('tsm_popup');
+    return $f('tszone_f') ? showDocTemplates() : ShowPop('tsm_popup');
 }
 
 function exportDocs(id) {
