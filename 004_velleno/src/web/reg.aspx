@@ -70,6 +70,7 @@
         <tr id="tr_smscode" runat="server">
           <td><dl><dt>短信验证码：</dt><dd>发送到上面手机号的验证码。</dd></dl></td>
           <td valign="bottom"><asp:TextBox ID="smscode" runat="server" Width="150px"></asp:TextBox><span id="required_smscode" runat="server" class="required">*</span>
+              <a href="#" id="aSms" onclick="getText('ajax.aspx?action=sendSmsVcode&amp;tel=' + enc($f('phone').value), function (t) { ShowMsgPop(t || '验证码发送失败！', '短信验证码'); }); return false;">获取验证码</a>
               <asp:RequiredFieldValidator ID="RequiredVal_smscode" runat="server" ControlToValidate="smscode" Display="None" ErrorMessage="请输入短信验证码！"></asp:RequiredFieldValidator>
           </td>
         </tr>
