@@ -1,6 +1,11 @@
 using System;
+using System.IO;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Web;
 using System.Web.Security;
 using velleno;
+using velleno.Model;
 using Xunit;
 
 namespace WebPlatform.Tests
@@ -33,6 +38,36 @@ namespace WebPlatform.Tests
 
             Assert.ThrowsAny<Exception>(() => Users.CreateUser("alice", "", 0, "other#2026", true, "", "", "", "", "", "", false, null));
             Assert.True(Membership.ValidateUser("alice", "alice#2026"));
+        }
+
+        [Fact]
+        public void WithTheSmsAccountSavedAndThePhoneRequiredTheCodeRowSendsACodeToThePhoneTyped()
+        {
+            // smsadmin.aspx's account saved; admin.aspx: registration on, the phone enabled and required
+            Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "velleno", UserID = "velleno", Password = "velleno123", Enabled = true };
+            Sys.EnableUserReg = true;
+            Sys.EnabledUserFields[UserFields.Phone] = true;
+
+            // reg.aspx made from its markup and run as the site's host runs it
+            foreach (string markup in new[] { "reg.aspx", "UserControls/pop.ascx" })
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Site.Root, markup)));
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Site.Root, markup), true);
+            }
+            var html = new MemoryStream();
+            Site.Request(null, "reg.aspx", () =>
+            {
+                HttpContext.Current.Response.Filter = html;
+                object page = System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/reg.aspx", typeof(regPage));
+                ((IHttpHandler)page).ProcessRequest(HttpContext.Current);
+                HttpContext.Current.Response.Flush();
+            });
+            string text = Encoding.UTF8.GetString(html.ToArray());
+
+            // the code that 注 册 requires (the row's box: 填写手机短信验证码) is sent by ajax.aspx's sendSmsVcode to the number in the phone box
+            Assert.Contains("填写手机短信验证码", text);
+            string phone = Regex.Match(text, "<input [^>]*name=\"phone\" id=\"(\\w+)\"").Groups[1].Value;
+            Assert.Matches(@"ajax\.aspx\?action=sendSmsVcode&amp;tel=' \+ enc\(\$f\('" + phone + @"'\)\.value\)", text);
         }
     }
 }
