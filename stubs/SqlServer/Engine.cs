@@ -471,7 +471,7 @@ namespace SqlServerStandIn
         }
 
         /// <summary>SELECT ... INTO t FROM ...: a new table of the selected columns and rows. SELECT * from one table makes
-        /// the new table as that one is (its column types and identity), else the columns take the types SQLite gives.</summary>
+        /// the new table as that one is (its column types and identity), else the columns take the selected columns' types.</summary>
         void SelectIntoTable(List<Tok> t, int into)
         {
             string target = t[into + 1].Text;
@@ -487,14 +487,23 @@ namespace SqlServerStandIn
                     cmd.Parameters.Add(new SqliteParameter("@n", source));
                     sql = cmd.ExecuteScalar() as string;
                 }
-            if (sql != null)
-            {
-                var toks = Lexer.Lex(sql);
-                int open = toks.FindIndex(x => x.IsSym("("));
-                Ddl("CREATE TABLE " + q + " " + Lexer.Render(toks.Skip(open).ToList()));
-                tr.Sql = "INSERT INTO " + q + " " + tr.Sql;
-            }
-            else tr.Sql = "CREATE TABLE " + q + " AS " + tr.Sql;
+            if (sql == null)
+                using (var cmd = Command(tr))
+                using (var r = Reader(cmd))
+                {
+                    var cols = new List<string>();
+                    for (int i = 0; i < r.FieldCount; i++)
+                    {
+                        string name = r.GetName(i), decl = r.GetDataTypeName(i);
+                        if (Catalog.SqlType(decl) == null) decl = tr.Hints.TryGetValue(name, out var hint) ? Translator.StorageType(hint) : "";
+                        cols.Add("\"" + name.Replace("\"", "\"\"") + "\"" + (decl == "" ? "" : " \"" + decl + "\""));
+                    }
+                    sql = "(" + string.Join(", ", cols) + ")";
+                }
+            var toks = Lexer.Lex(sql);
+            int open = toks.FindIndex(x => x.IsSym("("));
+            Ddl("CREATE TABLE " + q + " " + Lexer.Render(toks.Skip(open).ToList()));
+            tr.Sql = "INSERT INTO " + q + " " + tr.Sql;
             tr.Verb = "INSERT";
             cat.Changed(Db);
             Run(tr);
