@@ -25,6 +25,7 @@ namespace velleno
             switch (setting.Way)
             {
                 case GettingDataWay.Templet:
+                    if (setting.Argument == null) throw new Exception("尚未浏览任何数据！");   // the profile's new reader for a value never stored
                     int tid = (int)setting.Argument;
                     list = Search(tid, setting.SortSetting, setting.Filters, setting.IgnorePower);
                     break;
@@ -344,6 +345,7 @@ namespace velleno
         {
             if (setting == null)
                 setting = GetLastReader(null);
+            if (setting.Way == GettingDataWay.Templet && setting.Argument == null) throw new Exception("尚未浏览任何数据！");   // as in GetObjIndexes
             // These ways name their template directly, so the answer is true without loading any
             // records, even if none match.
             if (setting.Way == GettingDataWay.Templet)
@@ -412,9 +414,8 @@ namespace velleno
             }
             if (HttpContext.Current.Session["CurObjIndexes"] != null)
                 return ((DataIndexCache)HttpContext.Current.Session["CurObjIndexes"]).DataReader;
-            // a value never stored comes from the profile as a new reader, which names nothing to read
             object v = HttpContext.Current.Profile.GetPropertyValue("DataReadingSetting");
-            if (v.IsDbNullOrNull() || ((getData_setting)v).Argument == null)
+            if (v.IsDbNullOrNull())
                 throw new Exception("尚未浏览任何数据！");
             return (getData_setting)v;
         }

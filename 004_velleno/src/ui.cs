@@ -650,6 +650,7 @@ namespace velleno
                 else
                 {
                     setting = Data.GetLastReader(null);  //将每次页面加载后的reader返回给前端
+                    if (setting.Way == GettingDataWay.Templet && setting.Argument == null) throw new Exception("尚未浏览任何数据！");   // as in Data.GetObjIndexes
                     setting.Fresh = false;
                 }
             }
