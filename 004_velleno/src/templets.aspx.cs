@@ -343,7 +343,7 @@ namespace velleno
             {
                 if (p.IsFormul) { reFillFields.Add(p.ID); return true; }
                 return p.DataType == DataType.Photo || p.DataType == DataType.File || p.DataType == DataType.Query ||
-                    p.DataType == DataType.SpecialText || p.DataType == DataType.Formula || p.DataType == DataType.Numeric ||
+                    p.DataType == DataType.SpecialText || p.DataType == DataType.Formula ||
                     p.IsRichText || p.IfReadOnly || p.ContentLen > 100 || !_Fields(tid).Contains(p) ||
                     p.DataType == DataType.Variable;
             });
