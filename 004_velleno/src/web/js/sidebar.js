@@ -177,8 +177,8 @@ function changeTitle(name) {
    its records (view.aspx?tid=<node's url>, in the block's view and layout). A node runs its click script; its url opens
    in the main frame (zTree would open a link in a new window: the nodes' urls are not made links, key url "href") ---- */
 
-/** An information category's node: the information centre lists it. */
-function showInfos(c) { return toLoad('infoList.aspx?category=' + enc(c)); }
+/** An information category's node: the information centre lists it (a new list: a new v, see infoList's PageState). */
+function showInfos(c) { return toLoad('infoList.aspx?v=' + Math.random().toString(36).substring(2, 5) + '&category=' + enc(c)); }
 
 function InitTrees() {
     $('ul.ztree[treedata]').each(function () {
