@@ -212,27 +212,12 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheDataManagementsUpdateOffersANumberField()
         {
-            // templets.aspx: a form's 数据管理 (the link dataManage posts the page back with the form chosen; the host reads a GET's
-            // postback fields from its query) fills 更新's list.
+            // templets.aspx: a form's 数据管理 (the link dataManage posts the page back with the form chosen) fills 更新's list.
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("客户 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
             Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, t.ID, false);
-            foreach (string markup in new[] { "templets.aspx", "UserControls/pop.ascx" })
-            {
-                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Site.Root, markup)));
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Site.Root, markup), true);
-            }
-            object page = null;
-            Site.Request(null, "templets.aspx?__EVENTTARGET=dataManage&curTempletId=" + t.ID, () =>
-            {
-                var profile = new ProfileCommon();
-                profile.Initialize("admin", true);
-                Site.Set(System.Web.HttpContext.Current, "profile", profile);
-                page = System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/templets.aspx", typeof(templets));
-                ((System.Web.IHttpHandler)page).ProcessRequest(System.Web.HttpContext.Current);
-            });
-            var offered = ((System.Web.UI.WebControls.DropDownList)Control(page, "forUpdate")).Items.Cast<System.Web.UI.WebControls.ListItem>().Select(i => i.Text);
-            Assert.Contains("数量", offered);
+            string page = Site.Run("templets.aspx", "__EVENTTARGET", "dataManage", "curTempletId", t.ID.ToString());
+            Assert.Matches(@"<select name=""dm\$forUpdate""(?:(?!</select>)[\s\S])*>数量</option>", page);
         }
 
         [Fact]

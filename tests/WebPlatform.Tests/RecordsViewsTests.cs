@@ -125,20 +125,9 @@ namespace WebPlatform.Tests
         public void TheRootFolderOpensForAUserWhoBrowsedNothing()
         {
             // home.aspx's 打开目录 (dir.aspx) in a new user's first session: the page compares the last reader with its folder.
-            Directory.CreateDirectory(Path.Combine(Site.Root, "UserControls"));
-            foreach (string markup in new[] { "dir.aspx", "UserControls/pop.ascx" })
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Site.Root, markup), true);
-            Site.Request(null, "dir.aspx", () =>
-            {
-                string user = "u" + Guid.NewGuid().ToString("N").Substring(0, 8);
-                HttpContext.Current.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity(user, "Forms"), new string[0]);
-                var profile = new ProfileCommon();   // the site's host gives the page the signed-in user's profile
-                profile.Initialize(user, true);
-                Site.Set(HttpContext.Current, "profile", profile);
-                object page = System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/dir.aspx", typeof(dir));
-                ((IHttpHandler)page).ProcessRequest(HttpContext.Current);
-                Assert.Equal(200, HttpContext.Current.Response.StatusCode);
-            });
+            Util.SetPrincipal("u" + Guid.NewGuid().ToString("N").Substring(0, 8));
+            string page = Site.Run("dir.aspx");
+            Assert.Contains("id=\"dir\"", page);
         }
 
         [Fact]
