@@ -122,6 +122,15 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheRootFolderOpensForAUserWhoBrowsedNothing()
+        {
+            // home.aspx's 打开目录 (dir.aspx) in a new user's first session: the page compares the last reader with its folder.
+            Util.SetPrincipal("u" + Guid.NewGuid().ToString("N").Substring(0, 8));
+            string page = Site.Run("dir.aspx");
+            Assert.Contains("id=\"dir\"", page);
+        }
+
+        [Fact]
         public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
         {
             Field name, amount;
