@@ -53,7 +53,7 @@ namespace velleno
             {
                 List<ObjIndex> result = new List<ObjIndex>();
                 foreach (int tid in tids)
-                    result.AddRange(getObjItemsByTempletIndir(dirid, tid, null, null));
+                    result.AddRange(getObjItemsByTempletIndir(dirid, tid, null, null) ?? new List<ObjIndex>());
                 return result;
             }
             // 构造一个临时的 DataTable 来做排序
