@@ -116,7 +116,10 @@ namespace WebPlatform.Tests
             foreach (string markup in new[] { file, "UserControls/pop.ascx", "UserControls/FileUploader.ascx", "rows.inc" })
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, markup)));
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup), true);
+                // once: a markup file written again is compiled again, and after a number of recompilations the host
+                // unloads the application (which stalls the test process)
+                if (!File.Exists(Path.Combine(Root, markup)))
+                    File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup));
             }
             var written = new MemoryStream();
             Request(null, url, () =>
