@@ -32,13 +32,14 @@ namespace velleno.Utility
         public static string GenerateRanString() => RanCode(8);
 
         /// <summary>
-        /// 对象的文本形式：null 和 DBNull 为空串，时间取 Time.Default 格式。
+        /// 对象的文本形式：null 和 DBNull 为空串，时间取 Time.Default 格式，小数不带末尾的 0。
         /// </summary>
         public static string AsText(this object o)
         {
             if (o == null || o is DBNull) return "";
             if (o is string s) return s;
             if (o is DateTime dt) return dt.ToString(Time.Default);
+            if (o is decimal m) return m.ToString("0.############################", CultureInfo.CurrentCulture);
             if (o is Newtonsoft.Json.Linq.JValue jv) return jv.Value == null ? "" : AsText(jv.Value);
             if (o is Newtonsoft.Json.Linq.JToken jt) return jt.ToString(Newtonsoft.Json.Formatting.None);
             return Convert.ToString(o, CultureInfo.CurrentCulture);
