@@ -210,6 +210,17 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheDataManagementsUpdateOffersANumberField()
+        {
+            // templets.aspx: a form's 数据管理 (the link dataManage posts the page back with the form chosen) fills 更新's list.
+            Util.SetPrincipal("admin");
+            Templet t = Templets.getTempletById(Templets.addTemplet("客户 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Fields.addField(new Field { Name = "数量", DataType = DataType.Numeric, AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, t.ID, false);
+            string page = Site.Run("templets.aspx", "__EVENTTARGET", "dataManage", "curTempletId", t.ID.ToString());
+            Assert.Matches(@"<select name=""dm\$forUpdate""(?:(?!</select>)[\s\S])*>数量</option>", page);
+        }
+
+        [Fact]
         public void TheFormsStayListedAfterABoxPostsThePageBack()
         {
             // 属性's or 权限's 确定 posts the whole page back: the forms, drawn by the server, are listed again.
