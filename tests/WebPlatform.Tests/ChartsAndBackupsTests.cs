@@ -68,18 +68,9 @@ namespace WebPlatform.Tests
             foreach (string n in new[] { "图A", "图B", "图C" })
                 t.ViewSetting.ChartSetting.Charts.Add(new Chart { Name = n });
             Templets.Update(t);
-            var page = new chart();
-            Site.Request(page, "chart.aspx", () =>
-            {
-                Site.Controls(page);
-                Site.Set(page, "isPostBack", true);
-                Site.Set(page, "t", t);
-                Site.Set(page, "view", t.ViewSetting.ChartSetting);
-                Site.Set(page, "tid", t.ID);
-                typeof(chart).GetMethod("ManageCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty });
-            }, "__EVENTARGUMENT", "sort_" + string.Join(",", new[] { "图C", "图A", "图B" }.Select(Util.EncodeBase64)));
-            var phCharts = (System.Web.UI.Control)typeof(chart).GetField("phCharts", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
-            string rows = string.Concat(phCharts.Controls.OfType<System.Web.UI.LiteralControl>().Select(l => l.Text));
+            string url = "chart.aspx?tid=" + t.ID, page = Site.Run(url);
+            string rows = Site.Run(url, Site.Form(page, "sm", "m$upPop|m$btnManageDo", "__EVENTTARGET", "m$btnManageDo",
+                "__EVENTARGUMENT", "sort_" + string.Join(",", new[] { "图C", "图A", "图B" }.Select(Util.EncodeBase64))));
             Assert.True(rows.IndexOf(">图C<") >= 0 && rows.IndexOf(">图C<") < rows.IndexOf(">图A<") && rows.IndexOf(">图A<") < rows.IndexOf(">图B<"), rows);
         }
 

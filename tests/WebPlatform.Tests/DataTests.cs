@@ -165,18 +165,15 @@ namespace WebPlatform.Tests
         [Fact]
         public void AReportSplitsANumberAtTheValuesTyped()
         {
-            // report.aspx's 手动分组 on 数量 with 分组间隔 "5": the page's separators split the report at 5.
+            // report.aspx's 手动分组 on 数量 with 分组间隔 "5" (名称 ticked, which adds no column; 计数): the page's separators split the
+            // report at 5.
             Field title, qty;
             Templet t = NewForm("手动", out title, out qty);
             Save(t, title, "甲", qty, 3);
             Save(t, title, "乙", qty, 7);
             Save(t, title, "丙", qty, 9);
-            var splits = (List<object>)typeof(velleno.web.report).GetMethod("MakeSplitVilues", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                .Invoke(new velleno.web.report(), new object[] { System.Data.DbType.Decimal, "5" });
-            var report = new Report { TempletID = t.ID, Name = "按数量", ShowCount = true };
-            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, OrderBy = qty.FieldName, GroupMode = GroupMode.Specified, SplitValues = splits });
-            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
-            Assert.Equal(new[] { 1m, 2m }, data.ReportItems.Select(i => i.Values.Last()));
+            var rows = Report(t, "p$ddlG1", qty.FieldName, "p$ddlP1", GroupMode.Specified.ToString(), "p$tbSep1", "5", "p$cblFields$0", title.FieldName, "p$cbCount", "on");
+            Assert.Equal(new[] { "1", "2" }, new[] { rows[1].Last(), rows[2].Last() });   // the count of each group
         }
 
         [Fact]
@@ -236,33 +233,28 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 1);
             Save(t, title, "乙", qty, 2);
             Save(t, title, "丙", qty, 12);
-            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
-            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            report.ViewFields.Add("ID");
-
-            // report.aspx draws the report (ShowReport); its 导出 saves the same table as the .xls
-            var rows = ShowReport(t, report);
-            var total = rows[rows.Count - 1];
-            Assert.Equal("15", total.Cells[1].InnerText);
-            Assert.Equal("数量", rows[0].Cells[Math.Max(total.Cells[0].ColSpan, 1)].InnerText);
+            // 报表设置: 名称 as the group, 数量 (as drawn) and ID ticked, 明细记录 sorted by the first ticked (as the box's script
+            // sets detail_sort); its 导出 saves the same table as the .xls
+            var rows = Report(t, "p$ddlG1", title.FieldName, "p$cblFields$6", "ID", "p$cbDetail", "on", "p$detail_sort", qty.FieldName);
+            Assert.Equal("15", rows.Last()[rows[0].IndexOf("数量")]);
         }
 
-        /// <summary>report.aspx draws the report (ShowReport) into its table rt, as after the settings box's 生成报表.</summary>
-        static System.Web.UI.HtmlControls.HtmlTableRowCollection ShowReport(Templet t, Report report)
+        /// <summary>report.aspx's table rt as 报表设置's 生成报表 (p$btnOK, posted asynchronously with the page's view state) redraws
+        /// it, the box set as given (its names and values in pairs): each row's cells, a cell as many times as the columns it spans.</summary>
+        static List<List<string>> Report(Templet t, params string[] settings)
         {
-            var page = new velleno.web.report();
-            Site.Request(page, "report.aspx?tid=" + t.ID, () =>
+            string url = "report.aspx?tid=" + t.ID, page = Site.Run(url);
+            string table = Regex.Match(Site.Run(url, Site.Form(page, settings.Concat(new[] { "s1", "up|p$btnOK", "p$btnOK", "生成报表" }).ToArray())),
+                "<table[^>]*id=\"rt\".*?</table>", RegexOptions.Singleline).Value;
+            var rows = new List<List<string>>();
+            foreach (Match row in Regex.Matches(table, "<tr.*?</tr>", RegexOptions.Singleline))
             {
-                Site.Controls(page);
-                Site.Set(page, "isPostBack", true);
-                Site.Set(page, "tid", t.ID);
-                Site.Set(page, "t", t);
-                Site.Set(page, "tp", velleno.Power.getTempletPower(t.ID));
-                Site.Set(page, "setting", All(t));
-                typeof(velleno.web.report).GetMethod("ShowReport", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { report });
-            });
-            return ((System.Web.UI.HtmlControls.HtmlTable)page.FindControl("rt")).Rows;
+                rows.Add(new List<string>());
+                foreach (Match c in Regex.Matches(row.Value, "<t[dh]([^>]*)>(.*?)</t[dh]>", RegexOptions.Singleline))
+                    for (int n = int.Parse(Regex.Match(c.Groups[1].Value + " colspan=\"1\"", "colspan=\"(\\d+)\"").Groups[1].Value); n > 0; n--)
+                        rows.Last().Add(System.Web.HttpUtility.HtmlDecode(Regex.Replace(c.Groups[2].Value, "<[^>]+>", "")).Trim());
+            }
+            return rows;
         }
 
         [Fact]
@@ -273,16 +265,11 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 1);
             Save(t, title, "乙", qty, 2);
             Save(t, title, "丙", qty, 2);
-            // 报表设置: 数量 as the group, 数量 and ID ticked, 最大值, 计数
-            var report = new Report { TempletID = t.ID, Name = "最大", ShowCount = true, ComputeFunction = ComputeFunction.max };
-            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            report.ViewFields.Add("ID");
-
-            var rows = ShowReport(t, report);
-            Assert.Equal(rows[0].Cells.Count, rows[1].Cells.Count);
-            Assert.Equal("计数", rows[0].Cells[rows[0].Cells.Count - 1].InnerText);
-            Assert.Equal("1", rows[1].Cells[rows[1].Cells.Count - 1].InnerText);
+            // 报表设置: 数量 as the group, 数量 (as drawn) and ID ticked, 最大值, 计数
+            var rows = Report(t, "p$ddlG1", qty.FieldName, "p$cblFields$6", "ID", "p$ddlCompute", ComputeFunction.max.ToString(), "p$cbCount", "on");
+            Assert.Equal(rows[0].Count, rows[1].Count);
+            Assert.Equal("计数", rows[0].Last());
+            Assert.Equal("1", rows[1].Last());
         }
 
         [Fact]

@@ -90,9 +90,8 @@ namespace WebPlatform.Tests
             Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
         }
 
-        const System.Reflection.BindingFlags Flags = System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic;
-
-        static object Control(object o, string name) { return o.GetType().GetField(name, Flags).GetValue(o); }
+        /// <summary>A list as a page that Run wrote draws it.</summary>
+        static string List(string page, string name) { return Regex.Match(page, "<select name=\"" + Regex.Escape(name) + "\".*?</select>", RegexOptions.Singleline).Value; }
 
         [Fact]
         public void AQueryFieldsSourceListOffersTheSourceFormsTextFields()
@@ -102,17 +101,13 @@ namespace WebPlatform.Tests
             Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, AllowRepeat = true, AllowNull = true }, src.ID, false);
             Fields.addField(new Field { Name = "介绍", DataType = DataType.Text, ContentLen = 50, EnEditor = true }, src.ID, false);
 
-            // templet.aspx's 查询: the source form chosen in its list (InitByTemplet) fills the condition's source fields.
-            var page = new templet();
-            Site.Controls(page);
-            ((System.Web.UI.WebControls.HiddenField)Control(page, "curFieldId")).Value = "0";
-            var forms = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlTemplets");
-            forms.Items.Add(src.TableName);
-            typeof(templet).GetMethod("InitByTemplet", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-            var sources = new List<string>();
-            foreach (System.Web.UI.WebControls.ListItem i in ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlSourceFields")).Items) sources.Add(i.Text);
-            Assert.Contains("名称", sources);
-            Assert.DoesNotContain("介绍", sources);
+            // templet.aspx's 添加字段, 类型 查询, and the source form chosen in 查询's list (InitByTemplet) fills the condition's source fields.
+            string url = "templet.aspx?tid=" + Templets.addTemplet("订单 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0), page = Site.Run(url);
+            page += Site.Run(url, Site.Form(page, "s1", "s1|btnAddItem", "__EVENTTARGET", "btnAddItem", "curFieldId", "0"));
+            page += Site.Run(url, Site.Form(page, "s1", "pop$upPop|pop$dataType", "__EVENTTARGET", "pop$dataType", "pop$dataType", DataType.Query.ToString()));
+            string sources = List(Site.Run(url, Site.Form(page, "s1", "pop$upQuery|pop$ddlTemplets", "__EVENTTARGET", "pop$ddlTemplets", "pop$ddlTemplets", src.TableName)), "pop$ddlSourceFields");
+            Assert.Contains(">名称<", sources);
+            Assert.DoesNotContain(">介绍<", sources);
         }
 
         [Fact]
@@ -124,20 +119,10 @@ namespace WebPlatform.Tests
             Field user = new Field { Name = "客户", DataType = DataType.SpecialText, ContentLen = 255, Argument = new SpecialTexts(SpecialText.UserName, null) };
             Fields.addField(user, t.ID, false);
 
-            // The field box of templet.aspx opens the field (a click on its row): the page made from its markup (its list of
-            // kinds too) and run as the site's host makes and runs it.
-            foreach (string markup in new[] { "templet.aspx", "UserControls/pop.ascx" })
-            {
-                Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Site.Root, markup)));
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Site.Root, markup), true);
-            }
-            Site.Request(null, "templet.aspx?tid=" + t.ID, () =>
-            {
-                object page = System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/templet.aspx", typeof(templet));
-                ((System.Web.IHttpHandler)page).ProcessRequest(System.Web.HttpContext.Current);
-                typeof(templet).GetMethod("InitControlsByField", Flags).Invoke(page, new object[] { Fields.getField(t.ID, user.FieldName) });
-                Assert.Equal("UserName", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlSubType")).SelectedValue);
-            });
+            // The field box of templet.aspx opens the field: a click on its row posts btnAddItem with the field's id.
+            string url = "templet.aspx?tid=" + t.ID, page = Site.Run(url);
+            page = Site.Run(url, Site.Form(page, "s1", "s1|btnAddItem", "__EVENTTARGET", "btnAddItem", "curFieldId", Fields.getField(t.ID, user.FieldName).ID.ToString()));
+            Assert.Contains("<option selected=\"selected\" value=\"UserName\">", List(page, "pop$ddlSubType"));
         }
 
         [Fact]
@@ -151,13 +136,13 @@ namespace WebPlatform.Tests
             t.Search = new Search { Layouts = new List<SearchLayout> { new SearchLayout { Name = "按名称" } } };
             t.ViewSetting.ReportSetting.Reports = new List<Report> { new Report { TempletID = t.ID, Name = "汇总" } };
             Templets.Update(t);
-            var page = new sidebar();
-            Site.Controls(page);
-            Site.Request(page, "sidebar.aspx?layout=", () => typeof(sidebar).GetMethod("PreProcessForAddElement", Flags).Invoke(page, null));
-            Assert.Equal(t.ID.ToString(), ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlts")).SelectedValue);
-            Assert.Equal("按名称", ((System.Web.UI.WebControls.DropDownList)Control(page, "sls")).SelectedValue);
-            Assert.Equal("汇总", ((System.Web.UI.WebControls.DropDownList)Control(page, "ddlReport")).SelectedValue);
-            Assert.Contains(((System.Web.UI.WebControls.DropDownList)Control(page, "ddlDate")).Items.Cast<System.Web.UI.WebControls.ListItem>(), i => i.Value == "LastModified");
+            string page = Site.Run("sidebar.aspx?layout=");
+            string[] form = Site.Form(page);   // as 确定 posts the lists
+            Func<string, string> posted = name => form[Array.IndexOf(form, name) + 1];
+            Assert.Equal(t.ID.ToString(), posted("asb$ddlts"));
+            Assert.Equal("按名称", posted("asb$sls"));
+            Assert.Equal("汇总", posted("dnb$ddlReport"));
+            Assert.Contains("value=\"LastModified\"", List(page, "cld$ddlDate"));
         }
 
         [Fact]
@@ -197,38 +182,19 @@ namespace WebPlatform.Tests
         {
             // The top bar's 数据中心 and the home page's 浏览 open templets.aspx?mode=DataAdmin: the forms with 数据管理.
             Util.SetPrincipal("admin");
-            var page = new templets();
-            Site.Controls(page);
-            Site.Request(page, "templets.aspx?mode=DataAdmin", () =>
-            {
-                var profile = new ProfileCommon();
-                profile.Initialize("admin", true);
-                Site.Set(System.Web.HttpContext.Current, "profile", profile);
-                typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-            });
-            Assert.True(((System.Web.UI.Control)Control(page, "dataManage")).Visible);
+            Assert.Contains("id=\"dataManage\"", Site.Run("templets.aspx?mode=DataAdmin"));
         }
 
         [Fact]
         public void TheFormsStayListedAfterABoxPostsThePageBack()
         {
-            // 属性's or 权限's 确定 posts the whole page back: the forms, drawn by the server, are listed again.
+            // 属性's (or 权限's) 确定 posts the whole page back: the forms, drawn by the server, are listed again.
             Util.SetPrincipal("admin");
             string name = "回发 " + Guid.NewGuid().ToString("N").Substring(0, 6);
-            Templets.addTemplet(name, 0);
-            var page = new templets();
-            Site.Controls(page);
-            Site.Set(page, "isPostBack", true);
-            Site.Request(page, "templets.aspx", () =>
-            {
-                var profile = new ProfileCommon();
-                profile.Initialize("admin", true);
-                Site.Set(System.Web.HttpContext.Current, "profile", profile);
-                typeof(templets).GetMethod("Page_Load", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-            });
-            object list = Control(page, "objsDiv");
-            var drawn = (System.Web.UI.Control)list.GetType().GetProperty("ContentTemplateContainer").GetValue(list);
-            Assert.Contains(name, ((System.Web.UI.LiteralControl)drawn.Controls[0]).Text);
+            string tid = Templets.addTemplet(name, 0).ToString(), page = Site.Run("templets.aspx");
+            page += Site.Run("templets.aspx", Site.Form(page, "s1", "s1|showAttrs", "__EVENTTARGET", "showAttrs", "curTempletId", tid));
+            string back = Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "attr$btnOK", "确定"));
+            Assert.Contains("<span tid='" + tid + "' class='c'>" + name + "</span>", back);
         }
 
         [Fact]
@@ -244,17 +210,10 @@ namespace WebPlatform.Tests
             Templets.Update(t);
 
             // templets.aspx's 属性 (ShowAttributes) fills 缩略图's list, whose choice 确定 saves.
-            var page = new templets();
-            Site.Request(page, "templets.aspx", () =>
-            {
-                Site.Controls(page);
-                System.Web.HttpContext.Current.Handler = page;
-                ((System.Web.UI.WebControls.HiddenField)Control(page, "curTempletId")).Value = t.ID.ToString();
-                typeof(templets).GetMethod("ShowAttributes", Flags).Invoke(page, new object[] { null, EventArgs.Empty });
-            });
-            var thumb = (System.Web.UI.WebControls.DropDownList)Control(page, "ddlThumb");
-            Assert.Equal(photo.FieldName, thumb.SelectedValue);
-            Assert.Equal(2, thumb.Items.Count);
+            string page = Site.Run("templets.aspx");
+            string thumb = List(Site.Run("templets.aspx", Site.Form(page, "s1", "s1|showAttrs", "__EVENTTARGET", "showAttrs", "curTempletId", t.ID.ToString())), "attr$ddlThumb");
+            Assert.Contains("<option selected=\"selected\" value=\"" + photo.FieldName + "\">", thumb);
+            Assert.Equal(2, Regex.Matches(thumb, "<option").Count);
         }
 
         [Fact]
@@ -273,26 +232,16 @@ namespace WebPlatform.Tests
             }
         }
 
-        /// <summary>detailLayout.aspx's query box as the user leaves it (its list's settings posted by its 确定), and its OK.</summary>
-        static void SaveQueryBox(int tid, string refName, string name, string table, string source, string target, string render)
+        /// <summary>detailLayout.aspx's 添加查询, the form chosen in 查询 (its condition's fields drawn), its name and condition
+        /// (the variable as offered), and 确定, which posts the list's settings (setRender: the drawn aRender's).</summary>
+        static void AddQuery(string url, string name, string table, string source, string target)
         {
-            var page = new detailLayout();
-            Site.Controls(page);
-            Site.Set(page, "tid", tid);
-            System.Func<string, System.Web.UI.WebControls.DropDownList> list = v => { var l = new System.Web.UI.WebControls.DropDownList(); l.Items.Add(v); return l; };
-            Site.Set(page, "ddlVarName", list(refName));
-            Site.Set(page, "qName", new System.Web.UI.WebControls.TextBox { Text = name });
-            Site.Set(page, "ddlQueryTemplets", list(table));
-            Site.Set(page, "cbCond2", new System.Web.UI.WebControls.CheckBox { Checked = true });
-            Site.Set(page, "ddlSourceFields", list(source));
-            Site.Set(page, "ddlCondOperators", list("等于"));
-            Site.Set(page, "ddlTargetFields", list(target));
-            Site.Set(page, "ddlResultSortFields", list("ID"));
-            Site.Set(page, "ddlSortDirection", list("Ascending"));
-            var pop = (pop)typeof(detailLayout).GetField("pop", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(page);
-            Site.Set(pop, "popup", new System.Web.UI.HtmlControls.HtmlGenericControl("div") { ID = "pop_popup" });
-            Site.Set(pop, "upPop", Site.Panel());
-            Site.Request(page, "detailLayout.aspx?tid=" + tid, () => typeof(detailLayout).GetMethod("SaveQuery", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, new object[] { null, EventArgs.Empty }), "__EVENTARGUMENT", render);
+            string page = Site.Run(url);
+            page += Site.Run(url, Site.Form(page, "sm", "upq|lbAddQuery", "__EVENTTARGET", "lbAddQuery"));
+            page += Site.Run(url, Site.Form(page, "sm", "pop$upQuery|pop$ddlQueryTemplets", "__EVENTTARGET", "pop$ddlQueryTemplets", "pop$ddlQueryTemplets", table));
+            string render = System.Web.HttpUtility.HtmlDecode(Regex.Match(page, "id=\"pop_aRender\"[^>]*render=\"([^\"]*)\"").Groups[1].Value);
+            Site.Run(url, Site.Form(page, "pop$qName", name, "pop$cbCond2", "on", "pop$ddlSourceFields", source, "pop$ddlCondOperators", CondOperator.等于.ToString(),
+                "pop$ddlTargetFields", target, "__EVENTARGUMENT", render, "pop$btnOK", "确定"));
         }
 
         [Fact]
@@ -306,11 +255,15 @@ namespace WebPlatform.Tests
             Fields.addField(name, host.ID, false);
             Field customer = new Field { Name = "客户名", DataType = DataType.Text, ContentLen = 50 };
             Fields.addField(customer, sub.ID, false);
-            string render = Util.ToJson(ui.getDefaultRender(sub, host), false);
 
             // Two queries added in the box, one after the other: both kept, each under its own ID, with its condition.
-            SaveQueryBox(host.ID, "$D0", "订单列表", sub.TableName, customer.FieldName, name.FieldName, render);
-            SaveQueryBox(host.ID, "$D1", "全部订单", sub.TableName, customer.FieldName, name.FieldName, render);
+            // detail.aspx's 版式 opens the layouts of the record shown (of a form with a list of edit layouts, as editLayout.aspx
+            // makes it: detailLayout.aspx lists them, and stops at a form without one)
+            host.ViewSetting.EditSetting.Layouts = new List<EditLayout>();
+            Templets.Update(host);
+            string url = "detailLayout.aspx?tid=" + host.ID + "&rid=" + Data.saveObjItem(new ObjItem { TempletId = host.ID, Builder = "admin", LastMender = "admin" }, null, null, DateTime.Now);
+            AddQuery(url, "订单列表", sub.TableName, customer.FieldName, name.FieldName);
+            AddQuery(url, "全部订单", sub.TableName, customer.FieldName, name.FieldName);
             var saved = Templets.getTempletById(host.ID).ViewSetting.Querys;
             Assert.Equal(new[] { "订单列表", "全部订单" }, saved.ConvertAll(q => q.Name).ToArray());
             Assert.NotEqual(saved[0].ID, saved[1].ID);

@@ -135,13 +135,11 @@ namespace WebPlatform.Tests
             // 订单's 客户 hints 客户's 名称: its cell on the rows page calls advac, which posts "fid_source field_type" to ShowAdvAc.
             Field name, amount;
             Templet src = NewForm(out name, out amount);
-            var customer = new Field { ID = 9001, TempletId = src.ID, Name = "客户", DataType = DataType.Text, ContentLen = 50,
-                AutoComplete = new AutoComplete { TempletTable = src.TableName, FieldName = name.FieldName } };
-            var page = new rows();
-            Site.Controls(page);
-            var cell = (System.Web.UI.HtmlControls.HtmlTableCell)typeof(rows).GetMethod("MakeCell", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                .Invoke(page, new object[] { customer, null, false, 1 });
-            Assert.Equal("advac(this,'9001_" + name.ID + "_String');", cell.Attributes["ondblclick"]);
+            int tid = Templets.addTemplet("订单 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "客户", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true,
+                AutoComplete = new AutoComplete { TempletTable = src.TableName, FieldName = name.FieldName } }, tid, false);
+            int customer = Fields.getFields(tid, false, false).Single(f => f.Name == "客户").ID;
+            Assert.Contains("ondblclick=\"advac(this,&#39;" + customer + "_" + name.ID + "_String&#39;);\"", Site.Run("rows.aspx?tid=" + tid));
         }
 
         [Fact]

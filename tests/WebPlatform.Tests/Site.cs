@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Web;
 using System.Web.SessionState;
+using System.Text.RegularExpressions;
 
 // The platform keeps its state in static classes over one database: its tests run one at a time.
 [assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
@@ -101,8 +102,10 @@ namespace WebPlatform.Tests
             foreach (string markup in new[] { file, "UserControls/pop.ascx" })
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, markup)));
-                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup), true);
+                if (!File.Exists(Path.Combine(Root, markup))) File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup));
             }
+            foreach (string inc in Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.inc"))
+                if (!File.Exists(Path.Combine(Root, Path.GetFileName(inc)))) File.Copy(inc, Path.Combine(Root, Path.GetFileName(inc)));
             var written = new MemoryStream();
             Request(null, url, () =>
             {
@@ -117,6 +120,39 @@ namespace WebPlatform.Tests
                 HttpContext.Current.Response.Flush();
             }, form);
             return System.Text.Encoding.UTF8.GetString(written.ToArray());
+        }
+
+        /// <summary>The form that a browser posts from a page that Run wrote (and the answers to its asynchronous postbacks after
+        /// it, which redraw its panels and hidden fields): its fields (the ticked boxes, the lists' chosen items, no buttons), with
+        /// set's (names and values in pairs; null: left out) in their place; for Run.</summary>
+        public static string[] Form(string page, params string[] set)
+        {
+            var form = new System.Collections.Generic.Dictionary<string, string>();
+            Func<string, string, string> attr = (tag, a) =>
+            {
+                var m = Regex.Match(tag, "\\s" + a + "=\"([^\"]*)\"");
+                return m.Success ? HttpUtility.HtmlDecode(m.Groups[1].Value) : null;
+            };
+            foreach (Match m in Regex.Matches(page, "<input\\b[^>]*>"))
+            {
+                string name = attr(m.Value, "name"), type = (attr(m.Value, "type") ?? "text").ToLowerInvariant();
+                if (name != null && attr(m.Value, "disabled") == null && (type == "checkbox" || type == "radio" ? attr(m.Value, "checked") != null : type != "submit" && type != "button" && type != "image"))
+                    form[name] = attr(m.Value, "value") ?? (type == "checkbox" || type == "radio" ? "on" : "");
+            }
+            foreach (Match m in Regex.Matches(page, "(<select\\b[^>]*>)(.*?)</select>", RegexOptions.Singleline))
+            {
+                Match option = Regex.Match(m.Groups[2].Value, "<option[^>]*selected=\"selected\"[^>]*>");
+                if (!option.Success) option = Regex.Match(m.Groups[2].Value, "<option[^>]*>");
+                if (attr(m.Groups[1].Value, "name") != null && attr(m.Groups[1].Value, "disabled") == null && option.Success) form[attr(m.Groups[1].Value, "name")] = attr(option.Value, "value");
+            }
+            foreach (Match m in Regex.Matches(page, "(<textarea\\b[^>]*>)(.*?)</textarea>", RegexOptions.Singleline))
+                if (attr(m.Groups[1].Value, "name") != null) form[attr(m.Groups[1].Value, "name")] = HttpUtility.HtmlDecode(m.Groups[2].Value);
+            foreach (Match m in Regex.Matches(page, "\\|hiddenField\\|([^|]*)\\|([^|]*)\\|")) form[m.Groups[1].Value] = m.Groups[2].Value;
+            for (int i = 0; i + 1 < set.Length; i += 2)
+                if (set[i + 1] == null) form.Remove(set[i]); else form[set[i]] = set[i + 1];
+            var pairs = new System.Collections.Generic.List<string>();
+            foreach (var f in form) { pairs.Add(f.Key); pairs.Add(f.Value); }
+            return pairs.ToArray();
         }
 
         /// <summary>A page's (and its user controls') controls, made and placed as the markup would.</summary>
