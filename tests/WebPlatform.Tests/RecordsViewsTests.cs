@@ -94,19 +94,19 @@ namespace WebPlatform.Tests
         [Fact]
         public void AColumnHeadOfTheTableSortsByItsField()
         {
-            // table.aspx's GvSorting: a field's column sends its FieldName, which is no SortAccording name, so the sort is
-            // SortAccording.ID with that name as its expression; a number column's first click sorts descending.
+            // table.aspx's column head (gv's Sort$<FieldName>, posted asynchronously): GvSorting sorts by that field, a number
+            // column descending on its first click.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "table.aspx?tid=" + t.ID, () =>
+            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
             {
-                int a = Save(t, name, amount, "甲公司", "5").Ids.Max();
-                int b = Save(t, name, amount, "乙公司", "20").Ids.Max();
-                int c = Save(t, name, amount, "丙公司", "12").Ids.Max();
-                var reader = new getData_setting(GettingDataWay.Templet, t.ID);
-                reader.SortSetting = new SortSetting(SortAccording.ID, amount.FieldName, System.Web.UI.WebControls.SortDirection.Descending);
-                Assert.Equal(new[] { b, c, a }, Data.GetObjIndexes(reader, false, true).Select(i => i.RecordID));
+                Save(t, name, amount, "甲公司", "5");
+                Save(t, name, amount, "乙公司", "20");
+                Save(t, name, amount, "丙公司", "12");
             });
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upObjs|gv", "__EVENTTARGET", "gv", "__EVENTARGUMENT", "Sort$" + amount.FieldName));
+            Assert.True(sorted.IndexOf("乙公司") >= 0 && sorted.IndexOf("乙公司") < sorted.IndexOf("丙公司") && sorted.IndexOf("丙公司") < sorted.IndexOf("甲公司"), sorted);
         }
 
         [Fact]
