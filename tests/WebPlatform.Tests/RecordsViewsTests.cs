@@ -94,19 +94,19 @@ namespace WebPlatform.Tests
         [Fact]
         public void AColumnHeadOfTheTableSortsByItsField()
         {
-            // table.aspx's GvSorting: a field's column sends its FieldName, which is no SortAccording name, so the sort is
-            // SortAccording.ID with that name as its expression; a number column's first click sorts descending.
+            // table.aspx's column head (gv's Sort$<FieldName>, posted asynchronously): GvSorting sorts by that field, a number
+            // column descending on its first click.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "table.aspx?tid=" + t.ID, () =>
+            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
             {
-                int a = Save(t, name, amount, "甲公司", "5").Ids.Max();
-                int b = Save(t, name, amount, "乙公司", "20").Ids.Max();
-                int c = Save(t, name, amount, "丙公司", "12").Ids.Max();
-                var reader = new getData_setting(GettingDataWay.Templet, t.ID);
-                reader.SortSetting = new SortSetting(SortAccording.ID, amount.FieldName, System.Web.UI.WebControls.SortDirection.Descending);
-                Assert.Equal(new[] { b, c, a }, Data.GetObjIndexes(reader, false, true).Select(i => i.RecordID));
+                Save(t, name, amount, "甲公司", "5");
+                Save(t, name, amount, "乙公司", "20");
+                Save(t, name, amount, "丙公司", "12");
             });
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upObjs|gv", "__EVENTTARGET", "gv", "__EVENTARGUMENT", "Sort$" + amount.FieldName));
+            Assert.True(sorted.IndexOf("乙公司") >= 0 && sorted.IndexOf("乙公司") < sorted.IndexOf("丙公司") && sorted.IndexOf("丙公司") < sorted.IndexOf("甲公司"), sorted);
         }
 
         [Fact]
@@ -144,13 +144,11 @@ namespace WebPlatform.Tests
             // 订单's 客户 hints 客户's 名称: its cell on the rows page calls advac, which posts "fid_source field_type" to ShowAdvAc.
             Field name, amount;
             Templet src = NewForm(out name, out amount);
-            var customer = new Field { ID = 9001, TempletId = src.ID, Name = "客户", DataType = DataType.Text, ContentLen = 50,
-                AutoComplete = new AutoComplete { TempletTable = src.TableName, FieldName = name.FieldName } };
-            var page = new rows();
-            Site.Controls(page);
-            var cell = (System.Web.UI.HtmlControls.HtmlTableCell)typeof(rows).GetMethod("MakeCell", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                .Invoke(page, new object[] { customer, null, false, 1 });
-            Assert.Equal("advac(this,'9001_" + name.ID + "_String');", cell.Attributes["ondblclick"]);
+            int tid = Templets.addTemplet("订单 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "客户", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true,
+                AutoComplete = new AutoComplete { TempletTable = src.TableName, FieldName = name.FieldName } }, tid, false);
+            int customer = Fields.getFields(tid, false, false).Single(f => f.Name == "客户").ID;
+            Assert.Contains("ondblclick=\"advac(this,&#39;" + customer + "_" + name.ID + "_String&#39;);\"", Site.Run("rows.aspx?tid=" + tid));
         }
 
         [Fact]
