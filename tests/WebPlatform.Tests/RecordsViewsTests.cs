@@ -122,11 +122,14 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void TheRootFolderOpensForAUserWhoBrowsedNothing()
+        public void AFolderOpensForAUserWhoBrowsedNothing()
         {
-            // home.aspx's 打开目录 (dir.aspx) in a new user's first session: the page compares the last reader with its folder.
+            // A folder (dir.aspx?id=, as home.aspx's 打开目录 opens the root) in a new user's first session: the page compares
+            // the last reader with its folder. A folder of its own: the root holds other tests' records.
+            Util.SetPrincipal("admin");
+            int dir = Dirs.addDir("d" + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             Util.SetPrincipal("u" + Guid.NewGuid().ToString("N").Substring(0, 8));
-            string page = Site.Run("dir.aspx");
+            string page = Site.Run("dir.aspx?id=" + dir);
             Assert.Contains("id=\"dir\"", page);
         }
 
