@@ -57,17 +57,6 @@ namespace WebPlatform.Tests
             f.SetValue(o, value);
         }
 
-        /// <summary>An update panel that redraws when told, as the pages' markup makes theirs (System.Web.Extensions, which the
-        /// test project does not reference: by name).</summary>
-        public static object Panel()
-        {
-            Type type = Type.GetType("System.Web.UI.UpdatePanel, System.Web.Extensions, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", true);
-            object panel = Activator.CreateInstance(type);
-            System.Reflection.PropertyInfo mode = type.GetProperty("UpdateMode");
-            mode.SetValue(panel, Enum.Parse(mode.PropertyType, "Conditional"));
-            return panel;
-        }
-
         /// <summary>The session that the requests share while set, as a browser's session cookie keeps one; while null, each request's own.</summary>
         public static HttpSessionStateContainer Session;
 
@@ -168,19 +157,6 @@ namespace WebPlatform.Tests
             var pairs = new System.Collections.Generic.List<string>();
             foreach (var f in form) { pairs.Add(f.Key); pairs.Add(f.Value); }
             return pairs.ToArray();
-        }
-
-        /// <summary>A page's (and its user controls') controls, made and placed as the markup would.</summary>
-        public static void Controls(object o)
-        {
-            foreach (var c in o.GetType().GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic))
-                if (typeof(System.Web.UI.Control).IsAssignableFrom(c.FieldType) && c.GetValue(o) == null)
-                {
-                    object control = c.FieldType.Name == "UpdatePanel" ? Panel() : Activator.CreateInstance(c.FieldType);
-                    c.SetValue(o, control);
-                    ((System.Web.UI.Control)o).Controls.Add((System.Web.UI.Control)control);
-                    if (c.FieldType.Assembly == typeof(velleno.rows).Assembly) Controls(control);
-                }
         }
 
         /// <summary>Makes the site before the first use of the platform's classes, and starts the platform as the site's
