@@ -41,7 +41,7 @@ namespace WebPlatform.Tests
         static T InRequest<T>(string page, Func<T> call)
         {
             T result = default(T);
-            Site.Request(null, page, () => result = call());
+            Site.Request(page, () => result = call());
             return result;
         }
 
@@ -79,12 +79,12 @@ namespace WebPlatform.Tests
         public void AnOverviewListsTheHoverFieldsOfTheRecord()
         {
             Templet t = NewForm(out Field kind, out Field amount, out int rid);
-            Assert.Equal("", InRequest("getOverview.aspx", () => Data.getOverView(t.ID, rid, false)));
+            string url = "getOverview.aspx?tid=" + t.ID + "&rid=" + rid;
+            Assert.Equal("", Site.Run(url));
 
             t.ViewSetting.ThumbSetting.HoverShowing = new System.Collections.Specialized.StringCollection { kind.FieldName, amount.FieldName };
             Templets.Update(t);
-            string overview = InRequest("getOverview.aspx", () => Data.getOverView(t.ID, rid, false));
-            Assert.Equal("类别：甲<br />金额：12", overview);
+            Assert.Equal("类别：甲<br />金额：12", Site.Run(url));
         }
 
         // A free detail layout (detail.aspx) and summary.aspx's HTML format: each field code shows the record's value, in its {format}.

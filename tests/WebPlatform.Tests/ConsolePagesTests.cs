@@ -19,11 +19,11 @@ namespace WebPlatform.Tests
         [Fact]
         public void SigningInGoesOnToTheStartPageOrThePageAskedFor()
         {
-            Site.Request(null, "login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
+            Site.Request("login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
             // a page asked for opens in the start page's frame; the sign-in page itself is never gone back to
-            Site.Request(null, "login.aspx?returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"),
+            Site.Request("login.aspx?returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"),
                 () => Assert.Equal("default.aspx?src=" + HttpUtility.UrlEncode("dir.aspx?id=3"), ui.getReturnUrl()));
-            Site.Request(null, "login.aspx?returnUrl=login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
+            Site.Request("login.aspx?returnUrl=login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
         }
 
         [Fact]

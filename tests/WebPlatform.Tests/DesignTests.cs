@@ -167,11 +167,11 @@ namespace WebPlatform.Tests
             t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
             Templets.Update(t);
             int found = -1;
-            Site.Request(null, "sidebar.aspx/getTree", () =>
+            Site.Request("sidebar.aspx/getTree", () =>
             {
                 var tree = Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
                 string url = (string)tree["children"][0]["children"][0]["url"];
-                Site.Request(null, "view.aspx?tid=" + url, () =>
+                Site.Request("view.aspx?tid=" + url, () =>
                     found = Data.GetObjIndexes(ui.getReader(System.Web.HttpContext.Current.Request), false, true).Count);
             });
             Assert.Equal(1, found);

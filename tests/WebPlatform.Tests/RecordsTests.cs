@@ -33,7 +33,7 @@ namespace WebPlatform.Tests
             Field name, amount;
             Templet t = NewForm(out name, out amount);
             // The page's request, signed in as the administrator (full rights on the form).
-            Site.Request(null, "rows.aspx?tid=" + t.ID, () =>
+            Site.Request("rows.aspx?tid=" + t.ID, () =>
             {
                 bool prompted = false;
                 string msg;

@@ -50,7 +50,7 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
+            Site.Request("edit.aspx?tid=" + t.ID, () =>
             {
                 int first = Save(t, name, amount, "甲公司", "12").Ids.Single();
                 // Access refuses the text: the record is not stored as 12 or as "12x".
@@ -80,7 +80,7 @@ namespace WebPlatform.Tests
             // (ReaderJson) and reads it back on the postback of 排序 > 名称 (ParseReader).
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "thumb.aspx", () =>
+            Site.Request("thumb.aspx", () =>
             {
                 int b = Save(t, name, amount, "乙公司", "1").Ids.Single();
                 int a = Save(t, name, amount, "甲公司", "2").Ids.Max();
@@ -98,7 +98,7 @@ namespace WebPlatform.Tests
             // column descending on its first click.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
+            Site.Request("edit.aspx?tid=" + t.ID, () =>
             {
                 Save(t, name, amount, "甲公司", "5");
                 Save(t, name, amount, "乙公司", "20");
@@ -114,11 +114,8 @@ namespace WebPlatform.Tests
         {
             // table.aspx without tid takes the form of the last records browsed (Data.InSameTemplet(null)); a user who has
             // browsed none has no reader in the profile, which gives a new (empty) one for a value never stored.
-            Site.Request(null, "table.aspx", () =>
-            {
-                HttpContext.Current.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("u" + Guid.NewGuid().ToString("N").Substring(0, 8), "Forms"), new string[0]);
-                Assert.Equal("尚未浏览任何数据！", Assert.Throws<Exception>(() => Data.InSameTemplet(null)).Message);
-            });
+            Util.SetPrincipal("u" + Guid.NewGuid().ToString("N").Substring(0, 8));
+            Assert.Equal("尚未浏览任何数据！", Assert.ThrowsAny<Exception>(() => Site.Run("table.aspx")).GetBaseException().Message);
         }
 
         [Fact]
@@ -159,7 +156,7 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request(null, "edit.aspx?tid=" + t.ID, () =>
+            Site.Request("edit.aspx?tid=" + t.ID, () =>
             {
                 Save(t, name, amount, "甲公司", "12");
                 Save(t, name, amount, "乙公司", "30");
@@ -180,9 +177,8 @@ namespace WebPlatform.Tests
             Templet t = NewForm(out name, out amount);
             string first = Site.Run("report.aspx?tid=" + t.ID);
             Assert.Contains("'p$btnOK'", first);   // among the asynchronous triggers that the page hands its script
-            string state = System.Text.RegularExpressions.Regex.Match(first, "id=\"__VIEWSTATE\" value=\"([^\"]*)\"").Groups[1].Value;
             // 名称 as the group, 数量 ticked (as drawn)
-            string delta = Site.Run("report.aspx?tid=" + t.ID, "__VIEWSTATE", state, "p$ddlG1", name.FieldName, "p$cblFields$1", amount.FieldName,
+            string delta = Site.Run("report.aspx?tid=" + t.ID, "__VIEWSTATE", Site.ViewState(first), "p$ddlG1", name.FieldName, "p$cblFields$1", amount.FieldName,
                 "s1", "up|p$btnOK", "p$btnOK", "生成报表");
             Assert.Contains("|updatePanel|up|", delta);
             Assert.DoesNotContain("|updatePanel|p_upPop|", delta);

@@ -27,7 +27,7 @@ namespace WebPlatform.Tests
             File.WriteAllText(Path.Combine(appData, "made-after-the-backup.txt"), "x");
             try
             {
-                Site.Request(null, "maint.aspx", () =>
+                Site.Request("maint.aspx", () =>
                 {
                     // as SysRestore hands on the site's folders
                     string wwwPath = HttpContext.Current.Server.MapPath(".") + "\\";

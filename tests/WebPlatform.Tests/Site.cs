@@ -47,7 +47,7 @@ namespace WebPlatform.Tests
             AppDomain.CurrentDomain.SetData("DataDirectory", appData);
         }
 
-        /// <summary>Sets a page's control or field, as the page's markup would, through its own or a base class's field.</summary>
+        /// <summary>Sets an object's field, its own or a base class's.</summary>
         public static void Set(object o, string field, object value)
         {
             Type type = o.GetType();
@@ -73,9 +73,9 @@ namespace WebPlatform.Tests
         }
 
         /// <summary>A request for a page as the site hands it to the page: the signed-in admin, the posted form (names and
-        /// values in pairs: __EVENTARGUMENT, the page's fields) and a session; HttpContext.Current while run runs, and the
-        /// page's own context, request and response. url: the page and its query ("templets.aspx?mode=DataAdmin").</summary>
-        public static HttpContext Request(System.Web.UI.Page page, string url, Action run, params string[] form)
+        /// values in pairs: __EVENTARGUMENT, the page's fields) and a session; HttpContext.Current while run runs.
+        /// url: the page and its query ("templets.aspx?mode=DataAdmin").</summary>
+        public static HttpContext Request(string url, Action run, params string[] form)
         {
             string[] parts = url.Split('?');
             // a worker request as the host's, which maps the site's paths (Server.MapPath, the page compiler)
@@ -87,12 +87,6 @@ namespace WebPlatform.Tests
             Set(ctx.Request, "checked_form", true);
             SessionStateUtility.AddHttpSessionStateToContext(ctx, Session ?? NewSession());
             HttpContext.Current = ctx;
-            if (page != null)
-            {
-                Set(page, "_context", ctx);
-                Set(page, "_request", ctx.Request);
-                Set(page, "_response", ctx.Response);
-            }
             try { run(); }
             finally { HttpContext.Current = null; }
             return ctx;
@@ -111,7 +105,7 @@ namespace WebPlatform.Tests
             foreach (string inc in Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.inc"))
                 if (!File.Exists(Path.Combine(Root, Path.GetFileName(inc)))) File.Copy(inc, Path.Combine(Root, Path.GetFileName(inc)));
             var written = new MemoryStream();
-            Request(null, url, () =>
+            Request(url, () =>
             {
                 HttpContext.Current.User = System.Threading.Thread.CurrentPrincipal;
                 var profile = new ProfileCommon();   // the host's generated profile class (above)
