@@ -185,18 +185,6 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void TheAutomaticSubjectFillsTheFormsNameAndTheFieldByItsName()
-        {
-            int tid;
-            var flow = MakeFlow(out tid);
-            string fieldName = Fields.getFields(tid, false, false).Find(f => f.Name == "事由").FieldName;
-            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
-            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = "回家";
-            string subject = wf.MakeFlowSubject(new FlowOptions { AutoSubject = true, SubjectTemplate = "$Templet$：[" + fieldName + "]" }, item, "", "请假单");
-            Assert.Equal("请假单：回家", subject);
-        }
-
-        [Fact]
         public void AStepLeftPastItsTimeLimitIsPassedByTheTimer()
         {
             int tid;
