@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.Drawing;
 using System.IO;
@@ -126,12 +127,20 @@ namespace Institute.Tests
             DataRow student = Query("SELECT StudID, Picture FROM StudentReg WHERE FName='Anita'").Rows[0];
             using (Bitmap saved = new Bitmap(new MemoryStream((byte[])student["Picture"])))
                 Assert.True(saved.GetPixel(15, 18).R > 200 && saved.GetPixel(15, 18).G < 60);
-            // The identity card takes the photo file of the student.
+            // The identity card of the student, as the user asks for it, shows the photo file of the student.
             using (IdentityForm card = new IdentityForm())
             {
-                SetField(card, "studid", student["StudID"].ToString());
-                using (Bitmap shown = new Bitmap(new MemoryStream((byte[])card.StudImage().Rows.Cast<DataRow>().Single()["img"])))
-                    Assert.True(shown.GetPixel(15, 18).R > 200 && shown.GetPixel(15, 18).G < 60);
+                card.Show();
+                ComboBox students = (ComboBox)Field(card, "clsComboBox1");
+                students.SelectedValue = student["StudID"].ToString();
+                ((Button)Field(card, "btnview")).PerformClick();
+                Form shown = Application.OpenForms.Cast<Form>().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt);
+                List<Control> controls = new List<Control> { shown };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                Bitmap picture = (Bitmap)controls.OfType<PictureBox>().Single().Image;
+                shown.Dispose();
+                Assert.True(picture.GetPixel(15, 18).R > 200 && picture.GetPixel(15, 18).G < 60);
             }
         }
     }
