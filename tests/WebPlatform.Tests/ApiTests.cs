@@ -2,7 +2,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Net;
 using System.Net.Http;
-using System.Threading;
 using System.Web;
 using System.Web.Http;
 using System.Web.Http.Routing;
@@ -157,39 +156,42 @@ namespace WebPlatform.Tests
             Assert.Null(last.paging.next);
         }
 
-        [Fact]
-        public void ASignedInTokenIsReadBackUntilItIsRefreshedAndATamperedOneIsRefused()
+        // POST api/retoken with the token in the request's Authorization header
+        static ApiResult ReToken(string token)
         {
-            // Sign-in (LoginController): a token is made for the user and recorded.
-            TokenInfo issued;
-            string token = Jwt.GenerateToken("admin", out issued);
-            Apis.SaveToken(issued);
+            var c = Controller<ReTokenController>("http://127.0.0.1/api/retoken");
+            Site.Set(HttpContext.Current.Request, "headers", new System.Collections.Specialized.NameValueCollection { { "Authorization", "Bearer " + token } });
+            return Result(c.Post());
+        }
 
-            // A request's Authorization header (Helper.TryAuthorize): read back, signature checked, still recorded.
-            TokenInfo read = Jwt.getTokenInfo("Bearer " + token);
-            Assert.Equal("admin", read.user);
-            Assert.True(Jwt.ValidateToken(read));
-            Assert.False(Jwt.NeedRefresh(read));
+        [Fact]
+        public void ASignedInTokenIsKeptUntilItIsOldThenRefreshedAndATamperedOneIsRefused()
+        {
+            // POST api/login: a user's name and password give a token for the user.
+            string user = "tok_" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
+            Util.SetPrincipal("admin");
+            Users.CreateUser(user, "", 0, user + "#2026", false, "", "", "", "q", "a", user + "@velleno.test", false, null);
+            string Login(string name, string password) => Result(Controller<LoginController>("http://127.0.0.1/api/login").Post(new LoginRequest { UserName = name, Password = password })).token?.token;
+            Assert.Null(Login(user, "wrong#2026"));
+            string token = Login(user, user + "#2026");
+            Assert.Equal(user, Jwt.getTokenInfo(token).user);
 
-            // Another user's payload under this signature is refused.
-            string[] parts = token.Split('.');
-            TokenInfo other;
-            string[] forged = Jwt.GenerateToken("other", out other).Split('.');
-            Assert.Null(Jwt.getTokenInfo(parts[0] + "." + forged[1] + "." + parts[2]));
+            // a token not yet old is given back as it is
+            Assert.Equal(token, ReToken(token).token.token);
+            // another user's aged under this token's signature is refused
+            string[] mine = token.Split('.'), admins = Login("admin", "velleno123").Split('.');
+            Assert.Equal((int)ErrCode.Token无效, ReToken(mine[0] + "." + admins[1] + "." + mine[2]).code);
 
-            // Refresh (ReTokenController): the new token is valid at once, the old one is retired after the delay.
-            TokenInfo renewed;
-            Jwt.GenerateToken("admin", out renewed);
-            Apis.RefreshToken(read, renewed, 0, Jwt.maxRefreshable);
-            Thread.Sleep(1100);
-            Assert.True(Jwt.ValidateToken(renewed));
-            Assert.False(Jwt.ValidateToken(read));
-
-            // An expired token is no longer valid, but may still be refreshed within the refreshable time.
-            renewed.exp = renewed.iat - 1;
-            Assert.True(Jwt.IsExpired(renewed));
-            Assert.False(Jwt.ValidateToken(renewed));
-            Assert.True(Jwt.Refreshable(renewed));
+            // the same token made a day ago (expired, within the refreshable time; HS256 with the API's secret): a new one for the user
+            TokenInfo old = Jwt.getTokenInfo(token);
+            old.iat -= 86400; old.exp -= 86400;
+            string aged = mine[0] + "." + Util.Base64Url(System.Text.Encoding.UTF8.GetBytes(Util.ToJson(old, false)));
+            using (var hs = new System.Security.Cryptography.HMACSHA256(System.Text.Encoding.UTF8.GetBytes(Sys.Api.Secret)))
+                aged += "." + Util.Base64Url(hs.ComputeHash(System.Text.Encoding.UTF8.GetBytes(aged)));
+            string renewed = ReToken(aged).token.token;
+            Assert.NotEqual(token, renewed);
+            Assert.Equal(user, Jwt.getTokenInfo(renewed).user);
+            Assert.True(Jwt.ValidateToken(Jwt.getTokenInfo(renewed)));
         }
     }
 }

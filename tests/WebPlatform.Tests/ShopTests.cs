@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
@@ -7,8 +9,7 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The shop through the business layer as its pages call it: an order made from the cart as OrderVerify
-    /// submits it, read back and moved on by the order admin.
+    /// The shop: the goods in the customer's cart submitted as an order from OrderVerify.aspx, read back and moved on by the order admin.
     /// </summary>
     public class ShopTests
     {
@@ -17,27 +18,30 @@ namespace WebPlatform.Tests
         [Fact]
         public void AnOrderFromTheCartIsReadBackAndItsStateChangeIsLogged()
         {
-            // The signed-in customer, as OrderVerify reads them (the site's start has run by then).
+            // eShopSetting's rules, pay ways and send ways; the customer's cart as addToCart.aspx keeps it in their profile
             Util.SetPrincipal("admin");
-            UserInfo me = Users.getUserInfo("admin", false);
+            Sys.EShopSetting.BusinessRules = new List<BusinessRule> { new BusinessRule { RuleName = "九折", Basis = "无", OperaChar = "×", OperaNum = 0.9 } };
+            Sys.EShopSetting.PayWays = new Dictionary<string, string> { ["货到付款"] = "" };
+            Sys.EShopSetting.SendWays = new List<string> { "快递" };
+            Sys.Save();
             double spent = eShop.getSumOrderPrice("admin");
-            var cart = new Cart();
-            cart.Add(1, 1, "苹果", 12.5, "元");
-            cart.Add(1, 1);
-            cart.Add(1, 2, "梨", 8, "元");
+            var profile = new ProfileCommon();
+            profile.Initialize("admin", true);
+            profile.ShoppingCart = new Cart();
+            profile.ShoppingCart.Add(1, 1, "苹果", 12.5, "元");
+            profile.ShoppingCart.Add(1, 1);
+            profile.ShoppingCart.Add(1, 2, "梨", 8, "元");
+            profile.Save();
 
-            // OrderVerify.OrderSubmit: the goods' sum, a rule's step and the total after it.
-            var order = new Order { ID = "D" + Util.RanCode(6), Address = "北京", Contact = me.UserName, CustomComment = "", Email = "",
-                InvoiceTitle = "", Phone = "", Zip = "", PayWay = "货到付款", SendWay = "快递", OrderStatus = OrderStatus.待审核,
-                Submiter = "admin", SubmitTime = DateTime.Now, SumPrice = cart.TotalPrice, TotalPrice = cart.TotalPrice * 0.9,
-                PriceUnit = cart.PriceUnit };
-            foreach (OrderItem item in cart.Goods) item.OrderID = order.ID;
-            order.OrderItems = cart.Goods;
-            order.BusinessMent.Add("九折", "33.00×0.9=29.70元");
-            eShop.addOrder(order);
+            // the order page as the browser posts it back with its submit button
+            string page = Site.Run("OrderVerify.aspx");
+            string answer = Site.Run("OrderVerify.aspx", Site.Form(page, "__EVENTTARGET", "btnSubmit", "tbAddress", "北京"));
+            string id = Regex.Match(Util.DecodeBase64(Uri.UnescapeDataString(Regex.Match(answer, "msg=([^\"&]*)").Groups[1].Value)), "D[0-9A-Za-z]{6}").Value;
 
             // orderAdmin's detail shows the goods' sum, the rule's step, the total and the lines.
-            Order read = eShop.getOrderById(order.ID);
+            Order read = eShop.getOrderById(id);
+            Assert.Equal("北京", read.Address);
+            Assert.Equal("货到付款", read.PayWay);
             Assert.Equal(33, read.SumPrice);
             Assert.Equal(29.7, read.TotalPrice, 2);
             Assert.Equal("33.00×0.9=29.70元", read.BusinessMent["九折"]);
@@ -46,8 +50,8 @@ namespace WebPlatform.Tests
             Assert.Equal(spent + 33, eShop.getSumOrderPrice("admin"));
 
             // orderAdmin's save: the new state with a log entry naming it.
-            eShop.UpdateOrder(order.ID, "请付款", OrderStatus.待付款);
-            read = eShop.getOrderById(order.ID);
+            eShop.UpdateOrder(id, "请付款", OrderStatus.待付款);
+            read = eShop.getOrderById(id);
             Assert.Equal(OrderStatus.待付款, read.OrderStatus);
             Assert.Contains("待付款", read.OperaLog[0].Log);
         }

@@ -60,6 +60,9 @@ namespace WebPlatform.Tests
         /// <summary>The session that the requests share while set, as a browser's session cookie keeps one; while null, each request's own.</summary>
         public static HttpSessionStateContainer Session;
 
+        /// <summary>The body that Run's request posts while set (a POST without a form, as the WeChat host posts its XML).</summary>
+        public static Stream Body;
+
         public static HttpSessionStateContainer NewSession()
         {
             return new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false);
@@ -85,6 +88,7 @@ namespace WebPlatform.Tests
             for (int i = 0; i + 1 < form.Length; i += 2) posted.Add(form[i], form[i + 1]);
             Set(ctx.Request, "form", posted);
             Set(ctx.Request, "checked_form", true);
+            if (Body != null) Set(ctx.Request, "input_stream", Body);
             SessionStateUtility.AddHttpSessionStateToContext(ctx, Session ?? NewSession());
             HttpContext.Current = ctx;
             try { run(); }
@@ -111,7 +115,7 @@ namespace WebPlatform.Tests
                 var profile = new ProfileCommon();   // the host's generated profile class (above)
                 profile.Initialize(HttpContext.Current.User.Identity.Name, true);
                 Set(HttpContext.Current, "profile", profile);
-                if (form.Length > 0) Set(HttpContext.Current.Request, "http_method", "POST");
+                if (form.Length > 0 || Body != null) Set(HttpContext.Current.Request, "http_method", "POST");
                 HttpContext.Current.Response.Filter = written;
                 HttpContext.Current.Handler = (IHttpHandler)System.Web.Compilation.BuildManager.CreateInstanceFromVirtualPath("~/" + file, typeof(System.Web.UI.Page));
                 HttpContext.Current.Handler.ProcessRequest(HttpContext.Current);

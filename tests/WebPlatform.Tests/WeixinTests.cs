@@ -7,18 +7,18 @@ using System.Xml.Linq;
 using velleno;
 using velleno.Model;
 using velleno.Utility;
-using velleno.WeixinHandler;
 using Xunit;
 
 namespace WebPlatform.Tests
 {
     /// <summary>
     /// WeChat: an official account added as wxadmin adds it answers a text message that the WeChat host posts to
-    /// weixin.aspx, signed with the app's token, as the page hands it to the account's message handler.
+    /// weixin.aspx, signed with the app's token, with the page's answer.
     /// </summary>
     public class WeixinTests
     {
-        public WeixinTests() { Site.Ready(); }
+        // WeChat on, as admin.aspx turns it on
+        public WeixinTests() { Site.Ready(); Sys.Weixin.Enabled = true; }
 
         // the host's plain-mode signature: SHA-1 of the token, timestamp and nonce in ordinal order
         static string Sign(params string[] parts)
@@ -28,19 +28,15 @@ namespace WebPlatform.Tests
                 return string.Concat(sha1.ComputeHash(Encoding.UTF8.GetBytes(string.Concat(parts))).Select(b => b.ToString("x2")));
         }
 
-        static MpHandlers Post(QyApp app, string signature, string timestamp, string nonce, string from, string text)
+        // the WeChat host's POST of a text message to weixin.aspx, signed with the app's token: what the page answers
+        static XElement Post(QyApp app, string text)
         {
-            var body = new MemoryStream(Encoding.UTF8.GetBytes("<xml><ToUserName><![CDATA[" + app.Account + "]]></ToUserName><FromUserName><![CDATA["
-                + from + "]]></FromUserName><CreateTime>" + timestamp + "</CreateTime><MsgType><![CDATA[text]]></MsgType><Content><![CDATA["
+            string ts = "1797340000", nonce = "42871";
+            Site.Body = new MemoryStream(Encoding.UTF8.GetBytes("<xml><ToUserName><![CDATA[" + app.Account + "]]></ToUserName><FromUserName><![CDATA["
+                + "o_sender]]></FromUserName><CreateTime>" + ts + "</CreateTime><MsgType><![CDATA[text]]></MsgType><Content><![CDATA["
                 + text + "]]></Content><MsgId>1234567890123456</MsgId></xml>"));
-            // weixin.aspx reads the body first to find the app by ToUserName, then hands the same stream on
-            Assert.Equal(app.Account, XDocument.Load(body).Root.Element("ToUserName").Value);
-            var postModel = new Senparc.Weixin.MP.Entities.Request.PostModel
-            {
-                Signature = signature, Timestamp = timestamp, Nonce = nonce,
-                Token = app.Token, EncodingAESKey = app.EncodingAESKey, AppId = app.CorpID,
-            };
-            return new MpHandlers(body, postModel, 4);
+            try { return XDocument.Parse(Site.Run("weixin.aspx?signature=" + Sign(app.Token, ts, nonce) + "&timestamp=" + ts + "&nonce=" + nonce)).Root; }
+            finally { Site.Body = null; }
         }
 
         [Fact]
@@ -52,11 +48,7 @@ namespace WebPlatform.Tests
             Sys.Weixin.AddQyApp(-1, "gh_" + tag, "服务号 " + tag, "wx" + tag, "secret", "tok" + tag, "abcdefghijklmnopqrstuvwxyz0123456789ABCDEFG", WeixinAppType.Service);
             QyApp app = Sys.Weixin.QyApps.Values.Single(a => a.Account == "gh_" + tag);
 
-            string ts = "1797340000", nonce = "42871";
-            MpHandlers handlers = Post(app, Sign(app.Token, ts, nonce), ts, nonce, "o_sender", "你好");
-            Assert.NotNull(handlers.RequestMessage);
-            handlers.Execute();
-            XElement reply = handlers.FinalResponseDocument.Root;
+            XElement reply = Post(app, "你好");
 
             Assert.Equal("o_sender", reply.Element("ToUserName").Value);
             Assert.Equal(app.Account, reply.Element("FromUserName").Value);
@@ -75,12 +67,7 @@ namespace WebPlatform.Tests
             Sys.Weixin.StrictReplies = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["营业时间" + tag] = "每天9点到18点" };
             Sys.Weixin.FuzzyReplies = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase) { ["停车" + tag] = "可免费停车" };
             Sys.Save();
-            string Answer(string text)
-            {
-                MpHandlers handlers = Post(app, Sign(app.Token, "1797340000", "7"), "1797340000", "7", "o_sender", text);
-                handlers.Execute();
-                return handlers.FinalResponseDocument.Root.Element("Content").Value;
-            }
+            string Answer(string text) => Post(app, text).Element("Content").Value;
 
             RightType edition = Sys.LicenseType;
             try
