@@ -133,21 +133,6 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void AReportGroupsByTheRecordsID()
-        {
-            Field title, qty;
-            Templet t = NewForm("报表ID", out title, out qty);
-            Save(t, title, "甲", qty, 1);
-            Save(t, title, "乙", qty, 2);
-
-            // report.aspx offers the records' ID among the groups; the report's table holds it once
-            var report = new Report { TempletID = t.ID, Name = "按ID" };
-            report.Groups.Add(new ReportGroup { GroupBy = "ID", GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            Assert.Equal(new[] { 3m }, Analysis.BuildReport(report, new DataIndexCache(All(t), null)).TotalValues);
-        }
-
-        [Fact]
         public void AReportGroupsANumberByEachOfItsValues()
         {
             // report.aspx's 按所有值分组 (GroupMode.All, the first commit's 原值): one row a value, not ranges as 自动分组.

@@ -61,9 +61,12 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheSummaryFormatBoxNamesEveryVariable()
         {
-            // summary.aspx's 版式 (ShowEditFormat) lists each variable's code under its name.
-            foreach (Variable v in Enum.GetValues(typeof(Variable)))
-                Assert.False(string.IsNullOrEmpty(Data.getVariableName(v)), v.ToString());
+            // summary.aspx's 版式 (ShowEditFormat, posted asynchronously for the form shown) lists each variable's code under its name.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("摘要 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            string url = "summary.aspx?tid=" + tid, page = Site.Run(url);
+            string box = Site.Run(url, Site.Form(page, "sm", "sm|btnChgFormat", "__EVENTTARGET", "btnChgFormat", "curTempletId", tid.ToString()));
+            foreach (Variable v in Enum.GetValues(typeof(Variable))) Assert.Contains("]：$" + v + "$", box);
         }
 
         [Fact]
@@ -149,7 +152,7 @@ namespace WebPlatform.Tests
         public void ADataTreeNodeListsItsGroupsRecords()
         {
             // A 数据树 block over a report grouped by [创建人] (a base attribute, whose field ID is 0) and a date: a day's node
-            // opens view.aspx?tid=<its url>, whose reader (ui.getReader) finds the day's record, saved at its midnight (12-03, not
+            // opens view.aspx?tid=<its url>, which opens the form's view over the day's record, saved at its midnight (12-03, not
             // the last group, links 12-03 00:00{-}12-04 00:00).
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("数据树 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
@@ -166,15 +169,11 @@ namespace WebPlatform.Tests
             report.Groups.Add(new ReportGroup { GroupBy = day.FieldName, OrderBy = day.FieldName, GroupMode = GroupMode.Auto, AutoTimeSpan = TimeSpanUnit.Day });
             t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
             Templets.Update(t);
-            int found = -1;
+            string url = null;
             Site.Request("sidebar.aspx/getTree", () =>
-            {
-                var tree = Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }));
-                string url = (string)tree["children"][0]["children"][0]["url"];
-                Site.Request("view.aspx?tid=" + url, () =>
-                    found = Data.GetObjIndexes(ui.getReader(System.Web.HttpContext.Current.Request), false, true).Count);
-            });
-            Assert.Equal(1, found);
+                url = (string)Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }))["children"][0]["children"][0]["url"]);
+            string moved = Site.Run("view.aspx?tid=" + url);   // to the form's view, table.aspx
+            Assert.Contains("<li>共1项</li>", Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value)));
         }
 
         [Fact]
@@ -230,16 +229,14 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheConditionListsOfferEachOperatorOnce()
         {
-            // templet.aspx's and detailLayout.aspx's query conditions, and dataHome.aspx's search conditions
-            var query = new System.Web.UI.WebControls.DropDownList();
-            var search = new System.Web.UI.WebControls.DropDownList();
-            ui.BindQueryCondOperators(query);
-            ui.BindSearchCondOperators(search);
-            foreach (var list in new[] { query, search })
+            // templet.aspx's query conditions (its field box's 查询) and dataHome.aspx's search conditions (a form chosen)
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("条件 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            foreach (string list in new[] { List(Site.Run("templet.aspx?tid=" + tid), "pop$ddlCondOperators"), List(Site.Run("dataHome.aspx?target=" + tid), "modes") })
             {
-                var names = new List<string>();
-                foreach (System.Web.UI.WebControls.ListItem i in list.Items) names.Add(i.Value);
-                Assert.Equal(names.Count, new HashSet<string>(names).Count);
+                var values = Regex.Matches(list, "value=\"([^\"]*)\"").Cast<Match>().Select(m => m.Groups[1].Value).ToList();
+                Assert.NotEmpty(values);
+                Assert.Equal(values.Count, values.Distinct().Count());
             }
         }
 

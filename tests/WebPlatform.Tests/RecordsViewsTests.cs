@@ -76,19 +76,30 @@ namespace WebPlatform.Tests
         [Fact]
         public void FavouritesOpenedInTheThumbnailsSortByNameAfterAPostback()
         {
-            // dataHome.aspx's 打开选中项 opens the ticked records as an index list; thumb.aspx keeps its reader in the view state
-            // (ReaderJson) and reads it back on the postback of 排序 > 名称 (ParseReader).
+            // 收藏 (ajax.aspx's addFavorite) of two records, dataHome.aspx's 我的收藏 with both ticked and 打开选中项, which opens
+            // thumb.aspx over them; its 排序 > 名称 (an asynchronous postback) reads the page's reader back from the view state.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("thumb.aspx", () =>
+            int a = 0, b = 0;
+            Site.Request("edit.aspx?tid=" + t.ID, () =>
             {
-                int b = Save(t, name, amount, "乙公司", "1").Ids.Single();
-                int a = Save(t, name, amount, "甲公司", "2").Ids.Max();
-                var favs = new getData_setting(GettingDataWay.Indexes, new List<ObjIndex> { new ObjIndex(t.ID, a), new ObjIndex(t.ID, b) });
-                favs.SortSetting = new SortSetting(SortAccording.Name, "Name");
-                var back = ui.ParseReader(ui.ReaderJson(favs));
-                Assert.Equal(new[] { b, a }, Data.GetObjIndexes(back, false, true).Select(i => i.RecordID));
+                a = Save(t, name, amount, "甲公司", "2").Ids.Single();
+                b = Save(t, name, amount, "乙公司", "1").Ids.Max();
             });
+            Site.Session = Site.NewSession();
+            try
+            {
+                foreach (int rid in new[] { a, b }) Site.Run("ajax.aspx?action=addFavorite&tid=" + t.ID + "&rid=" + rid);
+                string home = Site.Run("dataHome.aspx");
+                var ticked = new List<string> { "__EVENTTARGET", "btnOpen" };
+                foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches(home, "name=\"(favObj\\$\\d+)\" value=\"([^\"]*)\""))
+                    ticked.AddRange(new[] { m.Groups[1].Value, m.Groups[2].Value });
+                Site.Run("dataHome.aspx", Site.Form(home, ticked.ToArray()));
+                string thumb = Site.Run("thumb.aspx");
+                string sorted = Site.Run("thumb.aspx", Site.Form(thumb, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
+                Assert.True(sorted.IndexOf("乙公司") >= 0 && sorted.IndexOf("乙公司") < sorted.IndexOf("甲公司"), sorted);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
