@@ -168,29 +168,28 @@ namespace WebPlatform.Tests
         public void ASignedInTokenIsKeptUntilItIsOldThenRefreshedAndATamperedOneIsRefused()
         {
             // POST api/login: a user's name and password give a token for the user.
-            string user = "tok_" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
-            Util.SetPrincipal("admin");
-            Users.CreateUser(user, "", 0, user + "#2026", false, "", "", "", "q", "a", user + "@velleno.test", false, null);
-            string Login(string name, string password) => Result(Controller<LoginController>("http://127.0.0.1/api/login").Post(new LoginRequest { UserName = name, Password = password })).token?.token;
-            Assert.Null(Login(user, "wrong#2026"));
-            string token = Login(user, user + "#2026");
-            Assert.Equal(user, Jwt.getTokenInfo(token).user);
+            string Login(string password) => Result(Controller<LoginController>("http://127.0.0.1/api/login").Post(new LoginRequest { UserName = "admin", Password = password })).token?.token;
+            Assert.Null(Login("wrong#2026"));
+            string token = Login("velleno123");
+            Assert.Equal("admin", Jwt.getTokenInfo(token).user);
 
             // a token not yet old is given back as it is
             Assert.Equal(token, ReToken(token).token.token);
-            // another user's aged under this token's signature is refused
-            string[] mine = token.Split('.'), admins = Login("admin", "velleno123").Split('.');
-            Assert.Equal((int)ErrCode.Token无效, ReToken(mine[0] + "." + admins[1] + "." + mine[2]).code);
+            // another user's payload under this token's signature is refused
+            string[] mine = token.Split('.');
+            TokenInfo old = Jwt.getTokenInfo(token);
+            old.user = "other";
+            Assert.Equal((int)ErrCode.Token无效, ReToken(mine[0] + "." + Util.Base64Url(System.Text.Encoding.UTF8.GetBytes(Util.ToJson(old, false))) + "." + mine[2]).code);
 
             // the same token made a day ago (expired, within the refreshable time; HS256 with the API's secret): a new one for the user
-            TokenInfo old = Jwt.getTokenInfo(token);
+            old.user = "admin";
             old.iat -= 86400; old.exp -= 86400;
             string aged = mine[0] + "." + Util.Base64Url(System.Text.Encoding.UTF8.GetBytes(Util.ToJson(old, false)));
             using (var hs = new System.Security.Cryptography.HMACSHA256(System.Text.Encoding.UTF8.GetBytes(Sys.Api.Secret)))
                 aged += "." + Util.Base64Url(hs.ComputeHash(System.Text.Encoding.UTF8.GetBytes(aged)));
             string renewed = ReToken(aged).token.token;
             Assert.NotEqual(token, renewed);
-            Assert.Equal(user, Jwt.getTokenInfo(renewed).user);
+            Assert.Equal("admin", Jwt.getTokenInfo(renewed).user);
             Assert.True(Jwt.ValidateToken(Jwt.getTokenInfo(renewed)));
         }
     }
