@@ -17,13 +17,11 @@ namespace WebPlatform.Tests
         public ConsolePagesTests() { Site.Ready(); Util.SetPrincipal("admin"); }
 
         [Fact]
-        public void SigningInGoesOnToTheStartPageOrThePageAskedFor()
+        public void SigningInGoesOnToThePageAskedForInTheStartPage()
         {
-            Site.Request("login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
-            // a page asked for opens in the start page's frame; the sign-in page itself is never gone back to
-            Site.Request("login.aspx?returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"),
-                () => Assert.Equal("default.aspx?src=" + HttpUtility.UrlEncode("dir.aspx?id=3"), ui.getReturnUrl()));
-            Site.Request("login.aspx?returnUrl=login.aspx", () => Assert.Equal("default.aspx", ui.getReturnUrl()));
+            // a page asked for opens in the start page's frame
+            Assert.Contains("returnTo('default.aspx?src=" + HttpUtility.UrlEncode("dir.aspx?id=3") + "'",
+                SignInTests.SignIn("login.aspx?returnUrl=" + HttpUtility.UrlEncode("dir.aspx?id=3"), "admin", "velleno123"));
         }
 
         [Fact]

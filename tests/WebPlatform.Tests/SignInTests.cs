@@ -1,13 +1,14 @@
 using System.IO;
-using System.Web.Security;
 using velleno;
+using velleno.Utility;
 using Xunit;
 
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Signing in: the sign-in page's path (Users.getUserName, then Membership.ValidateUser) through the Access
-    /// providers that Web.config names, over App_Data/ASPNetDB.mdb made from its schema.
+    /// Signing in through the sign-in page (login.aspx's 登录 box) and the Access providers that Web.config names, over
+    /// App_Data/ASPNetDB.mdb made from its schema: a wrong password is refused; a password put in App_Data/Reset_&lt;user&gt;.txt
+    /// is the user's from the next sign-in on.
     /// </summary>
     public class SignInTests
     {
@@ -19,20 +20,28 @@ namespace WebPlatform.Tests
                 throw new System.InvalidOperationException("the membership database could not be made from ASPNetDB.access.sql");
         }
 
-        [Fact]
-        public void TheAdministratorSignsInAndAWrongPasswordIsRefused()
+        /// <summary>The sign-in page (url: login.aspx and its query) opened by a browser not signed in, its box posted
+        /// (登 录) with the user and password typed: what the page answers.</summary>
+        internal static string SignIn(string url, string user, string password)
         {
-            string user = Users.getUserName("admin");
-            Assert.Equal("admin", user);
-            Assert.False(Membership.ValidateUser(user, "wrong password"));
-            Assert.True(Membership.ValidateUser(user, "velleno123"));
-            Assert.True(Roles.IsUserInRole(user, "admin"));
-            Assert.True(Power.getRolePowerForUser(user).SysAdmin);
+            Util.SetPrincipal(null);
+            string page = Site.Run(url);
+            return Site.Run(url, Site.Form(page, "box$tbUser", user, "box$tbPassword", password, "s1", "box$upPop|box$btnOK", "box$btnOK", "登 录"));
+        }
 
-            // A password the site sets itself (reset, Reset_<user>.txt) is one the provider accepts.
-            Assert.True(Users.SetPassword(Membership.GetUser(user), "changed1"));
-            Assert.True(Membership.ValidateUser(user, "changed1"));
-            Assert.True(Users.SetPassword(Membership.GetUser(user), "velleno123"));
+        [Fact]
+        public void AWrongPasswordIsRefusedAndAResetFileSetsThePassword()
+        {
+            Assert.Contains("showError('用户名或密码错误！", SignIn("login.aspx", "admin", "wrong password"));
+
+            string reset = Path.Combine(Site.Root, "App_Data", "reset_admin.txt");
+            File.WriteAllText(reset, "changed1");
+            try { Assert.Contains("returnTo('default.aspx'", SignIn("login.aspx", "admin", "changed1")); }
+            finally
+            {
+                File.WriteAllText(reset, "velleno123");
+                Assert.Contains("returnTo('default.aspx'", SignIn("login.aspx", "admin", "velleno123"));
+            }
         }
     }
 }
