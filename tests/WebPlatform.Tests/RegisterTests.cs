@@ -1,40 +1,47 @@
 using System;
 using System.Text.RegularExpressions;
-using System.Web.Security;
 using velleno;
 using velleno.Model;
+using velleno.Utility;
 using Xunit;
 
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Registering a user: the registration page's path (regPage.submit: Users.CreateUser, then the new user's
-    /// last sign-in date through Membership) makes a membership user in the Access providers and its extended
-    /// information in the platform's database; that user then signs in with the password given.
+    /// Registering a user through the registration page (reg.aspx's 注 册): the new user signs in with the password given;
+    /// a name taken is refused.
     /// </summary>
     public class RegisterTests
     {
         static RegisterTests() { Site.Ready(); }
 
+        /// <summary>reg.aspx opened by a browser not signed in, the image code read from the image it shows (vcode.aspx),
+        /// the form posted (注 册) with the name and password typed: what the page answers.</summary>
+        static string Register(string name, string password)
+        {
+            Util.SetPrincipal(null);
+            Site.Session = Site.NewSession();
+            try
+            {
+                string page = Site.Run("reg.aspx");
+                Site.Run("vcode.aspx");
+                string code = (string)((System.Web.SessionState.IHttpSessionState)Site.Session)["vcode"];
+                return Site.Run("reg.aspx", Site.Form(page, "userName", name, "passWord", password, "rePassWord", password, "realName", "爱丽丝", "address", "一号路", "zip", "100000",
+                    "question", "宠物名", "answer", "旺财", "email", name + "@velleno.cn", "vcode", code, "s1", "footup|btnSubmit", "btnSubmit", "注 册"));
+            }
+            finally { Site.Session = null; }
+        }
+
         [Fact]
         public void ARegisteredUserSignsInAndTheNameIsNotTakenTwice()
         {
-            Users.CreateUser("alice", "", 0, "alice#2026", false, "一号路", "100000", "13800138000",
-                "宠物名", "旺财", "alice@velleno.cn", false, null);
-            MembershipUser mu = Membership.GetUser("alice");
-            mu.LastLoginDate = DateTime.Now.AddSeconds(1);
-            Membership.UpdateUser(mu);
+            // admin.aspx: registration on, no phone field (the image code is asked)
+            Sys.EnableUserReg = true;
+            Sys.EnabledUserFields[UserFields.Phone] = false;
 
-            Assert.True(Membership.ValidateUser("alice", "alice#2026"));
-            Assert.False(Membership.ValidateUser("alice", "alice#2025"));
-            Assert.Equal("alice@velleno.cn", Membership.GetUser("alice").Email);
-            var info = Users.getUserExtInfo("alice");
-            Assert.True(info.HasValue);
-            Assert.Equal("13800138000", info.Value.Phone);
-            Assert.False(info.Value.Sex);
-
-            Assert.ThrowsAny<Exception>(() => Users.CreateUser("alice", "", 0, "other#2026", true, "", "", "", "", "", "", false, null));
-            Assert.True(Membership.ValidateUser("alice", "alice#2026"));
+            Assert.Contains("prompt.aspx?type=Success", Register("alice", "alice#2026"));
+            Assert.Contains("returnTo('default.aspx'", SignInTests.SignIn("login.aspx", "alice", "alice#2026"));
+            Assert.Contains("|error|500|系统中已存在用户名\"alice\"！|", Register("alice", "other#2026"));
         }
 
         [Fact]
