@@ -70,9 +70,10 @@ namespace Institute.Tests
         {
             using (VELLENO.Forms.frmLogin login = new VELLENO.Forms.frmLogin())
             {
+                login.Show();
                 Set(login, "txtUserName", user);
                 Set(login, "txtPassword", password);
-                Call(login, "btnLogin_Click", login, EventArgs.Empty);
+                Click(login, "btnLogin");
                 return login.DialogResult == DialogResult.OK;
             }
         }
@@ -80,6 +81,18 @@ namespace Institute.Tests
         protected static void Set(object form, string control, string text)
         {
             ((Control)Field(form, control)).Text = text;
+        }
+
+        /// <summary>Clicks a button of a shown form, as the user does.</summary>
+        protected static void Click(object form, string button)
+        {
+            ((IButtonControl)Field(form, button)).PerformClick();
+        }
+
+        /// <summary>Raises a control's event through the control (OnClick, OnCellClick...), as the user's click on it does.</summary>
+        protected static void Raise(object control, string on, EventArgs e)
+        {
+            Call(control, on, e);
         }
 
         protected static void SetField(object obj, string name, object value)
