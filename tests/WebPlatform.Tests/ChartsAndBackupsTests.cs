@@ -45,13 +45,17 @@ namespace WebPlatform.Tests
             return result;
         }
 
-        // chart.aspx's Build sends this as chartData, which js/chart.js draws: the records grouped by the X field.
+        // chart.aspx opened on the form's chart: its first build (btnBuild "first", posted asynchronously with the settings
+        // drawn) sends chartData, which js/chart.js draws: the records grouped by the X field.
         [Fact]
         public void AChartsDataSumsTheRecordsByCategoryInTheChartScriptsShape()
         {
             Templet t = NewForm(out Field kind, out Field amount, out _);
-            var chart = new Chart { Name = "类别统计", ChartType = ChartType.bar, ComputeFunction = ComputeFunction.sum, FieldX = kind.FieldName, FieldY = amount.FieldName, GroupMode = GroupMode.All };
-            var data = JObject.Parse(Util.ToJson(InRequest("chart.aspx", () => Analyst.getData(t.ID, new getData_setting(GettingDataWay.Templet, t.ID), chart, chart.Name)), false));
+            t.ViewSetting.ChartSetting.Charts.Add(new Chart { Name = "类别统计", ChartType = ChartType.bar, ComputeFunction = ComputeFunction.sum, FieldX = kind.FieldName, FieldY = amount.FieldName, GroupMode = GroupMode.All });
+            Templets.Update(t);
+            string url = "chart.aspx?tid=" + t.ID + "&chart=" + Uri.EscapeDataString("类别统计"), page = Site.Run(url);
+            string built = Site.Run(url, Site.Form(page, "sm", "upBtnArea|btnBuild", "__EVENTTARGET", "btnBuild", "__EVENTARGUMENT", "first"));
+            var data = JObject.Parse(System.Text.RegularExpressions.Regex.Match(built, "chartData = (.*?);updateChart\\(\\);").Groups[1].Value);
             Assert.Equal("bar", (string)data["type"]);
             var cats = data["categories"].Select(c => (string)c).ToList();
             var sums = data["series"][0].Select(v => decimal.Parse(v.Type == JTokenType.Object ? (string)v["v"] : (string)v)).ToList();

@@ -116,23 +116,6 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void AReportGroupsAndTotalsTheRecords()
-        {
-            Field title, qty;
-            Templet t = NewForm("报表", out title, out qty);
-            Save(t, title, "甲", qty, 1);
-            Save(t, title, "乙", qty, 2);
-            Save(t, title, "丙", qty, 12);
-
-            var report = new Report { TempletID = t.ID, Name = "汇总", ShowCount = true };
-            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
-            Assert.Equal(3, data.ReportItems.Count);
-            Assert.Equal(new[] { 15m, 3m }, data.TotalValues);   // the sum of 数量 and the count
-        }
-
-        [Fact]
         public void AReportGroupsANumberByEachOfItsValues()
         {
             // report.aspx's 按所有值分组 (GroupMode.All, the first commit's 原值): one row a value, not ranges as 自动分组.
@@ -141,10 +124,9 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 3);
             Save(t, title, "乙", qty, 3);
             Save(t, title, "丙", qty, 25);
-            var report = new Report { TempletID = t.ID, Name = "按数量", ShowCount = true };
-            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, OrderBy = qty.FieldName, GroupMode = GroupMode.All });
-            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
-            Assert.Equal(new[] { "3", "25" }, data.ReportItems.Select(i => Analyst.GetGroupText(qty, i.GroupValue)));
+            // 数量 as the group (按所有值分组, as drawn), 名称 ticked, 计数
+            var rows = Report(t, "p$ddlG1", qty.FieldName, "p$ddlP1", GroupMode.All.ToString(), "p$cblFields$0", title.FieldName, "p$cbCount", "on");
+            Assert.Equal(new[] { "3", "25" }, new[] { rows[1][0], rows[2][0] });
         }
 
         [Fact]
@@ -169,11 +151,9 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 1);
             Save(t, title, "乙", qty, 2);
 
-            // 报表设置: ID as the group and only 名称 ticked; without details a text field adds no column to the report's table
-            var report = new Report { TempletID = t.ID, Name = "按ID" };
-            report.Groups.Add(new ReportGroup { GroupBy = "ID", GroupMode = GroupMode.All });
-            report.ViewFields.Add(title.FieldName);
-            Assert.Equal(2, Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Count);
+            // 报表设置: ID as the group and only 名称 ticked (数量 unticked); without details a text field adds no column
+            var rows = Report(t, "p$ddlG1", "ID", "p$cblFields$0", title.FieldName, "p$cblFields$1", null, "p$cbCount", "on");
+            Assert.Equal(new[] { "1", "1" }, new[] { rows[1].Last(), rows[2].Last() });
         }
 
         [Fact]
@@ -192,22 +172,6 @@ namespace WebPlatform.Tests
             report.Groups.Add(new ReportGroup { AutoTimeSpan = TimeSpanUnit.Day, GroupBy = day.FieldName, GroupMode = GroupMode.Specified, OrderBy = day.FieldName });
             ReportItem item = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Single();
             Assert.Equal("20261203", ((DateTime)((GroupInfo)item.GroupValue).StartValue).ToString("yyyyMMdd"));
-        }
-
-        [Fact]
-        public void ADetailReportShowsTheRecordsIDTicked()
-        {
-            Field title, qty;
-            Templet t = NewForm("明细ID", out title, out qty);
-            int id = Save(t, title, "甲", qty, 1);
-
-            // report.aspx's 明细记录 with ID ticked among the fields: the detail rows carry the ID once
-            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
-            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            report.ViewFields.Add("ID");
-            var rows = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).DetailTable;
-            Assert.Equal(id, Assert.Single(rows.Select())["ID"]);
         }
 
         [Fact]

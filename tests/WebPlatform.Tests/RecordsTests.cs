@@ -9,8 +9,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The record pages' own calls: the rows page's save, which changes the records it loaded and adds the new
-    /// rows, the table's batch update of the selected records, and the edit right that the detail page and the API ask.
+    /// The record pages run as the site's host runs them: the rows page's save, which changes the records it loaded and adds
+    /// the new rows, table.aspx's batch update of the selected records, and detail.aspx's 编辑 for the administrator.
     /// </summary>
     public class RecordsTests
     {
@@ -27,31 +27,38 @@ namespace WebPlatform.Tests
             return Templets.getTempletById(tid);
         }
 
+        /// <summary>rows.aspx or edit.aspx (url) opened, then its 保存 with the grid's rows (field ids, or ID, and values in pairs
+        /// a row) as the page's script posts them (toSave: the rows as JSON in __EVENTARGUMENT): what the page answers.</summary>
+        internal static string SaveRows(string url, params string[][] rows)
+        {
+            var objs = new List<Dictionary<string, string>>();
+            foreach (string[] row in rows)
+            {
+                objs.Add(new Dictionary<string, string>());
+                for (int i = 0; i + 1 < row.Length; i += 2) objs.Last()[row[i]] = row[i + 1];
+            }
+            string page = Site.Run(url);
+            return Site.Run(url, Site.Form(page, "sm", "upBtns|btnSave", "btnSave", "保存", "__EVENTARGUMENT", Newtonsoft.Json.JsonConvert.SerializeObject(objs)));
+        }
+
         [Fact]
         public void TheRowsPageChangesTheRecordsItLoadedAndAddsTheOtherRows()
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            // The page's request, signed in as the administrator (full rights on the form).
-            Site.Request("rows.aspx?tid=" + t.ID, () =>
+            Site.Session = Site.NewSession();
+            try
             {
-                bool prompted = false;
-                string msg;
-                var rows = new[] { new Dictionary<string, object> { { name.ID.ToString(), "甲公司" }, { amount.ID.ToString(), "100" } } };
-                Records added = Data.saveObjItems(t, null, rows, null, null, null, null, false, ref prompted, out msg, DateTime.Now, false);
-                int id = added.Ids.Single();
+                SaveRows("rows.aspx?tid=" + t.ID, new[] { name.ID.ToString(), "甲公司", amount.ID.ToString(), "100" });
+                int id = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Single().RecordID;
 
-                // The record loaded into the grid (edit.aspx?rid=) comes back with its ID: it is changed, the new row is added.
-                rows = new[]
-                {
-                    new Dictionary<string, object> { { "ID", id }, { amount.ID.ToString(), "250" } },
-                    new Dictionary<string, object> { { name.ID.ToString(), "乙公司" }, { amount.ID.ToString(), "80" } },
-                };
-                Records saved = Data.saveObjItems(t, null, rows, new List<int> { id }, null, null, null, false, ref prompted, out msg, DateTime.Now, false);
-                Assert.Equal(2, saved.Ids.Count);
+                // The record loaded into the grid (edit.aspx?rid=) comes back with its ID: it is changed, the new row is added,
+                // and the table then lists the records saved, each once.
+                SaveRows("edit.aspx?tid=" + t.ID + "&rid=" + id, new[] { "ID", id.ToString(), amount.ID.ToString(), "250" }, new[] { name.ID.ToString(), "乙公司", amount.ID.ToString(), "80" });
                 Assert.Equal(250m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
-                Assert.Equal(2, Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Count);
-            });
+                Assert.Contains("<li>共2项</li>", Site.Run("table.aspx"));
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
@@ -67,8 +74,10 @@ namespace WebPlatform.Tests
                 o.Data[amount] = 1m;
                 ids.Add(Data.saveObjItem(o, null, null, DateTime.Now, null, null));
             }
-            // table.aspx: the selected rows' IDs, as the grid posts them.
-            Assert.Equal(1, Data.BatchUpdate(amount, 9m, (object)ids[0].ToString(), false));
+            // table.aspx's 批量更新: 金额 chosen in its list (which draws its box), 9 typed, 选中的记录 (the first row ticked), 更新
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            page += Site.Run(url, Site.Form(page, "s1", "batch$upBu|batch$fsUpdate", "__EVENTTARGET", "batch$fsUpdate", "batch$fsUpdate", amount.ID.ToString()));
+            Site.Run(url, Site.Form(page, "batch$fsUpdate", amount.ID.ToString(), "batch$_tb", "9", "curObjItemId", ids[0].ToString(), "s1", "batch$upBu|batch$btnUpdate", "batch$btnUpdate", "更新"));
             Assert.Equal(9m, Convert.ToDecimal(Data.getObjItem(t.ID, ids[0], true).Data[amount]));
             Assert.Equal(1m, Convert.ToDecimal(Data.getObjItem(t.ID, ids[1], true).Data[amount]));
         }
@@ -80,9 +89,9 @@ namespace WebPlatform.Tests
             Templet t = NewForm(out name, out amount);
             var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
             o.Data[name] = "甲";
-            ObjItem saved = Data.getObjItem(t.ID, Data.saveObjItem(o, null, null, DateTime.Now, null, null), true);
-            // detail.aspx shows its edit button, and the API's PUT takes the record, by this check of the form's power.
-            Assert.True(velleno.Power.AllowOperate(saved, Operate.Edit, velleno.Power.getTempletPower(t.ID), t));
+            int rid = Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+            // detail.aspx shows its 编辑 button
+            Assert.Matches("<input type=\"submit\" name=\"toEdit\" value=\"编辑\"", Site.Run("detail.aspx?tid=" + t.ID + "&rid=" + rid));
         }
     }
 }

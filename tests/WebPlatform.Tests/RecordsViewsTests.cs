@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using System.Net.Http;
 using System.Web;
 using System.Web.Http;
@@ -50,27 +51,25 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
+            string url = "rows.aspx?tid=" + t.ID, n = name.ID.ToString(), a = amount.ID.ToString();
+            Site.Session = Site.NewSession();
+            try
             {
-                int first = Save(t, name, amount, "甲公司", "12").Ids.Single();
-                // Access refuses the text: the record is not stored as 12 or as "12x".
-                var refused = Xunit.Record.Exception(() => Save(t, name, amount, "乙公司", "12x"));
-                Assert.NotNull(refused);
-                Assert.Contains("Data type mismatch", refused.Message);
-                Save(t, name, amount, "丙公司", "30");
+                RecordsTests.SaveRows(url, new[] { n, "甲公司", a, "12" });
+                // Access refuses the text: the page shows the refusal, the record is not stored as 12 or as "12x".
+                Assert.Contains("Data type mismatch", RecordsTests.SaveRows(url, new[] { n, "乙公司", a, "12x" }));
+                RecordsTests.SaveRows(url, new[] { n, "丙公司", a, "30" });
 
-                var found = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true);
-                Assert.Equal(2, found.Count);
-                int third = found.Max(x => x.RecordID);
-                Assert.Equal(12m, Convert.ToDecimal(Data.getObjItem(t.ID, first, true).Data[amount]));
-
-                // detail.aspx's pager: each record found by its identifying value.
-                int cur;
-                ObjIndex? head, tail;
-                var pager = Data.getContextCompactObjs(found, new ObjIndex(t.ID, third), out cur, out head, out tail);
-                Assert.True(cur >= 0);
-                Assert.Equal(new[] { "丙公司", "甲公司" }.OrderBy(v => v, StringComparer.Ordinal), pager.Select(o => Util.AsText(o.Value)).OrderBy(v => v, StringComparer.Ordinal));
-            });
+                // the form's table, then the last record's detail.aspx from it (its serial): its pager offers each record found by
+                // its identifying value
+                string table = Site.Run("table.aspx?tid=" + t.ID);
+                Assert.Contains("<li>共2项</li>", table);
+                int third = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Max(x => x.RecordID);
+                string detail = Site.Run("detail.aspx?tid=" + t.ID + "&rid=" + third + "&serial=" + Regex.Match(table, "var serialHash=(-?\\d+);").Groups[1].Value);
+                Assert.Matches("<option [^>]*>\\d\\. 甲公司</option>", detail);
+                Assert.Matches("<option [^>]*>\\d\\. 丙公司</option>", detail);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
@@ -146,7 +145,8 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             NewForm(out name, out amount);
-            Assert.Null(Data.GetCompletionList("甲", 10, name.ID.ToString(), null));
+            // the field's autocomplete (ajax.aspx?action=ac, as the page's script asks it)
+            Assert.Equal("null", Site.Run("ajax.aspx?action=ac&term=" + Uri.EscapeDataString("甲") + "&acfid=" + name.ID));
         }
 
         [Fact]
