@@ -38,13 +38,6 @@ namespace WebPlatform.Tests
             return t;
         }
 
-        static T InRequest<T>(string page, Func<T> call)
-        {
-            T result = default(T);
-            Site.Request(page, () => result = call());
-            return result;
-        }
-
         // chart.aspx opened on the form's chart: its first build (btnBuild "first", posted asynchronously with the settings
         // drawn) sends chartData, which js/chart.js draws: the records grouped by the X field.
         [Fact]
@@ -96,18 +89,19 @@ namespace WebPlatform.Tests
         public void AFreeLayoutsFieldCodesShowTheRecordsValues()
         {
             Templet t = NewForm(out Field kind, out Field amount, out int rid);
-            ObjItem item = Data.getObjItem(t.ID, rid, true);
-            string html = InRequest("summary.aspx", () => ui.getDetailHtml("类别是[" + kind.FieldName + "]，金额是[" + amount.FieldName + "{0.00}]", item, null));
-            Assert.Equal("类别是甲，金额是12.00", html);
+            t.ViewSetting.OverViewSetting.ViewFormat = OverViewFormat.DetailView;
+            t.ViewSetting.OverViewSetting.HtmlTemplet = "类别是[" + kind.FieldName + "]，金额是[" + amount.FieldName + "{0.00}]";
+            Templets.Update(t);
+            Assert.Contains("类别是甲，金额是12.00", Site.Run("summary.aspx?tid=" + t.ID));
         }
 
-        // backup.aspx's 系统备份 zips the site through ui.Backup: its files, and App_Data's databases.
+        // backup.aspx's 系统备份 (备份, posted asynchronously) zips the site for download: its files, and App_Data's databases.
         [Fact]
         public void AWholeBackupZipsTheSiteWithItsDatabases()
         {
-            string zip = Path.Combine(Site.Root, "App_Data", "Temp", "backup.zip");
-            Directory.CreateDirectory(Path.GetDirectoryName(zip));
-            Assert.True(InRequest("backup.aspx", () => ui.Backup(ref zip, false)));
+            string page = Site.Run("backup.aspx");
+            Assert.Contains("down('Backup(", Site.Run("backup.aspx", Site.Form(page, "s1", "upBackup|btnBackup", "btnBackup", "备份")));
+            string zip = Path.Combine(Site.Root, "App_Data", "Temp", "Backup(" + DateTime.Now.ToString("yyyyMMdd") + ").zip");
             using (var z = new ICSharpCode.SharpZipLib.Zip.ZipFile(zip))
             {
                 Assert.NotNull(z.GetEntry("Web.config"));
