@@ -258,9 +258,13 @@ namespace WebPlatform.Tests
             t2.FirstIdenField = title2.FieldName;
             Templets.Update(t);
             Templets.Update(t2);
-            int b = Save(t, title, "B", qty, 1), c = Save(t2, title2, "C", qty2, 1), a = Save(t2, title2, "A", qty2, 1);
-            var setting = new getData_setting(GettingDataWay.Directory, dir) { SortSetting = new SortSetting(SortAccording.Name, null) };
-            Assert.Equal(new[] { new ObjIndex(t2.ID, a), new ObjIndex(t.ID, b), new ObjIndex(t2.ID, c) }, Data.GetObjIndexes(setting, false));
+            Save(t, title, "名B1", qty, 1);
+            Save(t2, title2, "名C1", qty2, 1);
+            Save(t2, title2, "名A1", qty2, 1);
+            // the folder's 排序 > 名称 (an asynchronous postback)
+            string url = "dir.aspx?id=" + dir, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
+            Assert.True(sorted.IndexOf("名A1") >= 0 && sorted.IndexOf("名A1") < sorted.IndexOf("名B1") && sorted.IndexOf("名B1") < sorted.IndexOf("名C1"), sorted);
         }
 
         [Fact]
