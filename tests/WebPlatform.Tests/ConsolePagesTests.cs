@@ -9,8 +9,7 @@ namespace WebPlatform.Tests
     /// <summary>
     /// Signing in and the setup page through the pages' own server code: where signing in goes on to (the
     /// address that returnTo gets), and setup.aspx's refusal of an empty server name, whose error its error handler
-    /// leaves for the answer to the browser. (The side bar's tree and the admin console's statistics read the
-    /// user's profile, whose class the ASP.NET host compiles: they are tried in the browser.)
+    /// leaves for the answer to the browser.
     /// </summary>
     public class ConsolePagesTests
     {

@@ -38,12 +38,12 @@ namespace WebPlatform.Tests
             return Templets.getTempletById(tid);
         }
 
-        static Records Save(Templet t, Field name, Field amount, string n, string a)
+        /// <summary>Records entered on the rows page (名称 and 数量 in pairs, a row each) and saved by its 保存.</summary>
+        static void Save(Templet t, Field name, Field amount, params string[] values)
         {
-            bool prompted = false;
-            string msg;
-            var rows = new[] { new Dictionary<string, object> { { name.ID.ToString(), n }, { amount.ID.ToString(), a } } };
-            return Data.saveObjItems(t, null, rows, null, null, null, null, false, ref prompted, out msg, DateTime.Now, false);
+            var rows = new List<string[]>();
+            for (int i = 0; i + 1 < values.Length; i += 2) rows.Add(new[] { name.ID.ToString(), values[i], amount.ID.ToString(), values[i + 1] });
+            RecordsTests.SaveRows("rows.aspx?tid=" + t.ID, rows.ToArray());
         }
 
         [Fact]
@@ -79,16 +79,11 @@ namespace WebPlatform.Tests
             // thumb.aspx over them; its 排序 > 名称 (an asynchronous postback) reads the page's reader back from the view state.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            int a = 0, b = 0;
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                a = Save(t, name, amount, "甲公司", "2").Ids.Single();
-                b = Save(t, name, amount, "乙公司", "1").Ids.Max();
-            });
+            Save(t, name, amount, "甲公司", "2", "乙公司", "1");
             Site.Session = Site.NewSession();
             try
             {
-                foreach (int rid in new[] { a, b }) Site.Run("ajax.aspx?action=addFavorite&tid=" + t.ID + "&rid=" + rid);
+                foreach (ObjIndex rid in Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true)) Site.Run("ajax.aspx?action=addFavorite&tid=" + t.ID + "&rid=" + rid.RecordID);
                 string home = Site.Run("dataHome.aspx");
                 var ticked = new List<string> { "__EVENTTARGET", "btnOpen" };
                 foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches(home, "name=\"(favObj\\$\\d+)\" value=\"([^\"]*)\""))
@@ -108,12 +103,7 @@ namespace WebPlatform.Tests
             // column descending on its first click.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                Save(t, name, amount, "甲公司", "5");
-                Save(t, name, amount, "乙公司", "20");
-                Save(t, name, amount, "丙公司", "12");
-            });
+            Save(t, name, amount, "甲公司", "5", "乙公司", "20", "丙公司", "12");
             string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
             string sorted = Site.Run(url, Site.Form(page, "s1", "upObjs|gv", "__EVENTTARGET", "gv", "__EVENTARGUMENT", "Sort$" + amount.FieldName));
             Assert.True(sorted.IndexOf("乙公司") >= 0 && sorted.IndexOf("乙公司") < sorted.IndexOf("丙公司") && sorted.IndexOf("丙公司") < sorted.IndexOf("甲公司"), sorted);
@@ -167,11 +157,7 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                Save(t, name, amount, "甲公司", "12");
-                Save(t, name, amount, "乙公司", "30");
-            });
+            Save(t, name, amount, "甲公司", "12", "乙公司", "30");
             Assert.Equal(2, (int)Count(t.ID, null).data);
             var unknown = Count(t.ID, "没有这个");
             Assert.Equal(113, (int)unknown.code);

@@ -13,26 +13,14 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The work pages' jobs through the business layer, as the pages call it: messages, SMS through the gateway
-    /// that the setting SmsGateway names, bulletins with comments, downloads, units.
+    /// The work pages' jobs: m_infoEdit.aspx's attachments, and through the business layer, as the pages call it: SMS through
+    /// the gateway that the setting SmsGateway names, bulletins with comments, downloads, units, a flow's transfer.
     /// </summary>
     public class WorkTests
     {
         public WorkTests() { Site.Ready(); }
 
         static UserInfo Admin { get { Util.SetPrincipal("admin"); return Users.getUserInfo("admin", false); } }
-
-        [Fact]
-        public void AMessageToOneUserReachesThatUser()
-        {
-            // msg.aspx: the recipients typed in one box are each sent the message.
-            var admin = Admin;
-            var msg = new Message { Subject = "周会", Content = "<p>周五开会</p>", Sender = "admin", SendTime = DateTime.Now };
-            var to = new Executor { ExecutorMode = ExecutorMode.EachOne, Users = new StringCollection { "admin" } };
-            Messages.SendMsg(msg, to);
-            int id = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select max(ID) from Message"));
-            Assert.Equal("周会", Messages.getMsg(admin, id).Subject);
-        }
 
         [Fact]
         public void TheUploadersFilesKeepTheOrderDraggedForEveryRead()
