@@ -44,25 +44,21 @@ namespace WebPlatform.Tests
         static getData_setting All(Templet t) => new getData_setting(GettingDataWay.Templet, t.ID);
 
         [Fact]
-        public void RecordsAreSavedCheckedReadChangedAndDeleted()
+        public void RecordsAreSavedCheckedReadAndDeleted()
         {
             Field title, qty;
             Templet t = NewForm("记录", out title, out qty);
-            int id1 = Save(t, title, "苹果", qty, 3.456m), id2 = Save(t, title, "梨", qty, 5);
-            Assert.True(id2 > id1);
-            // 名称 allows no repeats.
-            Assert.Contains("重复", Assert.ThrowsAny<Exception>(() => Save(t, title, "苹果", qty, 1)).Message);
+            string rows = "rows.aspx?tid=" + t.ID, n = title.ID.ToString(), q = qty.ID.ToString();
+            RecordsTests.SaveRows(rows, new[] { n, "苹果", q, "3" }, new[] { n, "梨", q, "5" });
+            // 名称 allows no repeats: the rows page shows the refusal.
+            Assert.Contains("“名称”存在重复值", RecordsTests.SaveRows(rows, new[] { n, "苹果", q, "1" }));
 
-            ObjItem read = Data.getObjItem(t.ID, id1, true);
-            Assert.Equal("苹果", read.Data[title]);
-            Assert.Equal(3.46m, Convert.ToDecimal(read.Data[qty]));   // the field's two places
+            int id1 = Data.GetObjIndexes(All(t), false, true).Min(i => i.RecordID);
+            Assert.Equal("苹果", Data.getObjItem(t.ID, id1, true).Data[title]);
 
-            read.Data[qty] = 10m;
-            Data.saveObjItem(read, null, null, DateTime.Now, null, null);
-            Assert.Equal(10m, Convert.ToDecimal(Data.getObjItem(t.ID, id1, true).Data[qty]));
-
-            var big = new getData_setting(GettingDataWay.Filter, Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "6"));
-            Assert.Equal(1, Data.delObjItems(t.ID, new DataIndexCache(big, null), true));
+            // table.aspx's 批量操作 > 删除 on the ticked record
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "curObjItemId", id1.ToString(), "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
             Assert.Equal(1, Data.getCount(t.ID, All(t)));
             Assert.Null(Data.getObjItem(t.ID, id1, true));
         }

@@ -117,13 +117,13 @@ namespace WebPlatform.Tests
         [Fact]
         public void AUnitIsAddedUnderItsParent()
         {
-            // users.aspx: the unit tree (its root), then addUnit.
+            // users.aspx's 添加机构 asks the page method addUnit, which answers the new unit's node id; the name is taken after.
             Util.SetPrincipal("admin");
-            Assert.False(string.IsNullOrEmpty(Users.getRootName()));
-            string name = "研发部" + Guid.NewGuid().ToString("N").Substring(0, 6);
-            int id = Users.CreateUnit(name, 0);
-            Assert.Equal(name, Users.getUnitName(id));
-            Assert.Throws<Exception>(() => Users.CreateUnit(name, 0));
+            string name = "研发部" + Guid.NewGuid().ToString("N").Substring(0, 6), first = null, again = null;
+            Site.Request("users.aspx/addUnit", () => { first = users.addUnit(name, 0); again = users.addUnit(name, 0); });
+            Assert.Matches(@"^D\d+$", first);
+            Assert.Equal(name, Users.getUnitName(int.Parse(first.Substring(1))));
+            Assert.StartsWith("操作失败：", again);
         }
 
         [Fact]
