@@ -64,23 +64,23 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void ASearchFindsTheRecordsItsFilterNames()
+        public void ASearchListsTheRecordsItFinds()
         {
             Field title, qty;
             Templet t = NewForm("检索", out title, out qty);
-            Save(t, title, "甲", qty, 1);
-            int id = Save(t, title, "乙", qty, 2);
-            Save(t, title, "丙", qty, 3);
+            Save(t, title, "检甲记录", qty, 1);
+            Save(t, title, "检乙记录", qty, 2);
 
-            Filter byName = Data.BuildFilter(t.ID, title.FieldName, DataType.Text, CondOperator.包含, "乙");
-            int total;
-            var items = Data.getObjItems(t, new getData_setting(GettingDataWay.Filter, byName), null, false, true, out total, true);
-            Assert.Equal(id, Assert.Single(items).ID);
-            Assert.True(Data.MatchFilter(items[0], byName));
-
-            Filter over1 = Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "1");
-            Assert.Equal(2, Data.getCount(t.ID, new getData_setting(GettingDataWay.Filter, over1)));
-            Assert.False(Data.MatchFilter(Data.getObjItem(t.ID, id - 1, true), over1));
+            // dataHome.aspx's search of the form for 检乙, whose answer goes on to the list (the session keeps the reader)
+            Site.Session = Site.NewSession();
+            try
+            {
+                string moved = Site.Run("dataHome.aspx", "__VIEWSTATE", Site.ViewState(Site.Run("dataHome.aspx")), "ddlts", t.ID.ToString(), "kw", "检乙", "btnDo", "搜索");
+                string page = Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value));
+                Assert.Contains("检乙记录", page);
+                Assert.DoesNotContain("检甲记录", page);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
