@@ -88,12 +88,16 @@ namespace WebPlatform.Tests
         {
             Field title, qty;
             Templet t = NewForm("近期", out title, out qty);
-            int id = Save(t, title, "甲", qty, 1);
-            // advSearch.aspx's 在过去… 2 年 on the update time: the span goes into Value1 as JSON.
-            Filter last2Years = new Filter(t.ID);
-            last2Years.Filters.Add(new FilterCondition { FieldName = "LastModified", DataType = DataType.DateTime, Operator = CondOperator.介于,
-                Value1 = Util.ToJson(new DateSpan(DatePart.Last, 2, DateSection.Year), false) });
-            Assert.Equal(id, Assert.Single(Data.GetObjIndexes(new getData_setting(GettingDataWay.Filter, last2Years), false, false)).RecordID);
+            Save(t, title, "近期甲记录", qty, 1);
+            // advSearch.aspx's first condition: the update time 在过去… 2 年, then 搜索, which goes on to the records found
+            Site.Session = Site.NewSession();
+            try
+            {
+                string url = "advSearch.aspx?tid=" + t.ID, page = Site.Run(url);
+                string moved = Site.Run(url, Site.Form(page, "dplFileds1", "LastModified", "dplOper1", DatePart.Last.ToString(), "tb3_1", "2", "d_1", DateSection.Year.ToString(), "btnDoSearch", "搜索"));
+                Assert.Contains("近期甲记录", Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value)));
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
