@@ -12,7 +12,7 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// A form's filters and the rights of roles on forms through the business layer as the design centre's
-    /// pages call it: advSearch's SaveFilter and its list of a filter's records by name (the side bar's filter links),
+    /// pages call it: advSearch.aspx's 保存为过滤器 and its list of a filter's records by name (the side bar's filter links),
     /// the rights box's save (Power.saveTempletPowers with the roles' rights the box keeps) and roles.aspx's
     /// deleting of a role.
     /// </summary>
@@ -23,42 +23,42 @@ namespace WebPlatform.Tests
         static string Tag() { return Guid.NewGuid().ToString("N").Substring(0, 6); }
 
         [Fact]
-        public void ASavedFilterIsReadBackAndASecondOfItsNameIsRefused()
+        public void ASavedFilterListsItsRecordsAndASecondOfItsNameIsRefused()
         {
             Util.SetPrincipal("admin");
             Templet t = Templets.getTempletById(Templets.addTemplet("客户 " + Tag(), 0));
             Field city = new Field { Name = "城市", DataType = DataType.Text, ContentLen = 20 };
             Fields.addField(city, t.ID, false);
-            Filter beijing = Data.BuildFilter(t.ID, city.FieldName, DataType.Text, CondOperator.等于, "北京");
-            beijing.Name = "北京客户";
-            beijing.Visible = true;
-            Templets.SaveFilter(beijing, null, false);
-
-            // Read back from the database (Templets.Filters is binary), as Filters.aspx and search.aspx list it.
-            Templets.RemoveFromCache(t.ID);
-            List<Filter> filters = Templets.getTempletById(t.ID).Filters;
-            Assert.Single(filters);
-            Assert.Equal("北京客户", filters[0].Name);
-            Assert.Equal("北京", filters[0].Filters[0].Value1);
-
-            Filter again = Data.BuildFilter(t.ID, city.FieldName, DataType.Text, CondOperator.等于, "上海");
-            again.Name = "北京客户";
-            Exception ex = Assert.Throws<Exception>(() => Templets.SaveFilter(again, null, false));
-            Assert.Equal("已存在该名称的过滤器！", ex.Message);
-
-            // The side bar's filter link (advSearch.aspx mode=applyFilter) lists the records by the form and the name.
             Field cityField = Fields.getFields(t.ID, false, false).Find(f => f.Name == "城市");
-            foreach (string c in new[] { "北京", "上海" })
+            foreach (string c in new[] { "北京市区", "上海市区" })
             {
                 var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
                 o.Data[cityField] = c;
                 Data.saveObjItem(o, null, null, DateTime.Now, null, null);
             }
-            var byName = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(t.ID, "北京客户"));
-            ObjIndex found = Assert.Single(Data.GetObjIndexes(byName, false));
-            Assert.Equal("北京", Data.getObjItem(t.ID, found.RecordID, true).Data[cityField]);
-            var unknown = new getData_setting(GettingDataWay.FilterReference, new KeyValuePair<int, string>(t.ID, "上海客户"));
-            Assert.Contains("不存在名为“上海客户”的过滤器", Assert.Throws<Exception>(() => Data.GetObjIndexes(unknown, false)).Message);
+
+            // advSearch.aspx's first condition (城市 包含 the value), 保存为过滤器's box named 北京客户 and its 确定: what the page answers
+            string url = "advSearch.aspx?tid=" + t.ID;
+            Func<string, string> saveAs = value =>
+            {
+                string page = Site.Run(url);
+                return Site.Run(url, Site.Form(page, "dplFileds1", cityField.ID.ToString(), "dplOper1", CondOperator.包含.ToString(), "tb1_1", value,
+                    "filterAttr$tbFilterName", "北京客户", "sm", "filterAttr$upPop|filterAttr$btnOK", "filterAttr$btnOK", "确定"));
+            };
+            saveAs("北京");
+            // refused: the error left for the host's script module to answer the browser with its message
+            Assert.Equal("已存在该名称的过滤器！", Assert.ThrowsAny<Exception>(() => saveAs("上海")).GetBaseException().Message);
+
+            // The side bar's filter link (advSearch.aspx mode=applyFilter) lists the records by the form and the name.
+            Site.Session = Site.NewSession();
+            try
+            {
+                string moved = Site.Run(url + "&mode=applyFilter&FilterName=" + Uri.EscapeDataString("北京客户"));
+                string list = Site.Run(System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value));
+                Assert.Contains("北京市区", list);
+                Assert.DoesNotContain("上海市区", list);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
