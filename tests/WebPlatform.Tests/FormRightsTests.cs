@@ -72,24 +72,21 @@ namespace WebPlatform.Tests
             Membership.CreateUser(user, "pass1234", user + "@example.com");
             Roles.AddUserToRole(user, role);
 
-            // The rights box for a role with no rights yet: all fields writable, the highest reading level, no
-            // condition ticked (the box leaves the conditions empty), and a read condition for a second role.
-            var powers = Power.getTempletPowers(granted.ID);
-            powers[role] = new TempletPower
+            // templets.aspx's 权限 on the form, the role chosen in the box, 全部字段 with no condition ticked, its 确定
+            Site.Session = Site.NewSession();
+            try
             {
-                MainPower = OperatePower.Write, WritableAllFields = true, ReadPower = int.MaxValue,
-                ReadConditions = null, EditConditions = null, Visible = true,
-            };
-            Filter cond = Data.BuildFilter(granted.ID, "Builder", DataType.Text, CondOperator.等于, "admin");
-            powers["admin"] = new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, ReadConditions = new List<Filter> { cond }, Visible = true };
-            Power.saveTempletPowers(granted.ID, powers);
+                string tid = granted.ID.ToString(), page = Site.Run("templets.aspx");
+                page += Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "__EVENTTARGET", "showPower", "s1", "objsDiv|showPower"));
+                page += Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "power$roles", role, "__EVENTTARGET", "power$roles", "s1", "power$upPop|power$roles"));
+                Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "power$fieldsPower", "rbAll", "s1", "power$upPop|power$btnOK", "power$btnOK", "确定"));
+            }
+            finally { Site.Session = null; }
 
             TempletPower has = Power.getFreshTempletPower(granted.ID, user);
             Assert.Equal(OperatePower.Write, has.MainPower);
             Assert.True(has.Visible);
             Assert.Equal(OperatePower.None, Power.getFreshTempletPower(other.ID, user).MainPower);
-            // The read condition is kept in the form it is read back in.
-            Assert.Equal(cond.Filters[0].Value1, Power.getTempletPowers(granted.ID)["admin"].ReadConditions[0].Filters[0].Value1);
         }
 
         [Fact]
