@@ -115,8 +115,9 @@ namespace WebPlatform.Tests
             Power.setPower(role, rp);
             Power.saveTempletPowers(t.ID, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, Visible = true } } });
 
-            Users.DelRole(role);
-            Users.AddRole(role);
+            // roles.aspx's 删除 and 添加 ask its page methods delRole and addRole
+            Site.Request("roles.aspx/delRole", () => Assert.Equal("", roles.delRole(role)));
+            Site.Request("roles.aspx/addRole", () => Assert.Equal("", roles.addRole(role, "")));
 
             Assert.False(Power.getRolePower(role).EnCreatTemplet);
             Assert.False(Power.getTempletPowers(t.ID).ContainsKey(role));
