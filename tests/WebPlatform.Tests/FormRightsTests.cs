@@ -11,10 +11,8 @@ using Power = velleno.Power;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// A form's filters and the rights of roles on forms through the business layer as the design centre's
-    /// pages call it: advSearch.aspx's 保存为过滤器 and its list of a filter's records by name (the side bar's filter links),
-    /// the rights box's save (Power.saveTempletPowers with the roles' rights the box keeps) and roles.aspx's
-    /// deleting of a role.
+    /// A form's filters and the rights of roles on forms through the pages: advSearch.aspx's 保存为过滤器 and its list of a
+    /// filter's records by name (the side bar's filter links), templets.aspx's 权限 box and roles.aspx's deleting of a role.
     /// </summary>
     public class FormRightsTests
     {
