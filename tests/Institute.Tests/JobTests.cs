@@ -36,13 +36,14 @@ namespace Institute.Tests
             Assert.False(check.chkTrialLicense());
             using (license lic = new license())
             {
+                lic.Show();
                 for (int i = 1; i <= 5; i++)
                 {
                     ((Control)Field(lic, "txtAppKey" + i)).Text = "12345";
                     ((Control)Field(lic, "txtUnlockKey" + i)).Text = "123456";
                 }
                 ((RadioButton)Field(lic, "rdbPremium")).Checked = true;
-                Call(lic, "btnOk_Click", lic, EventArgs.Empty);
+                Click(lic, "btnOk");
                 Assert.NotEqual(DialogResult.OK, lic.DialogResult);
             }
             Assert.False(check.chkLicense());
@@ -113,10 +114,9 @@ namespace Institute.Tests
                 new object[] { 3, 2, new DateTime(1899, 12, 30, 9, 0, 0), new DateTime(1899, 12, 30, 10, 0, 0) }, 3));
             using (InstructorWiseTimeTableReport frm = new InstructorWiseTimeTableReport())
             {
-                frm.CreateControl();
-                Call(frm, "InstructorWiseTimeTableReport_Load", frm, EventArgs.Empty);
+                frm.Show();
                 ((ComboBox)Field(frm, "cmbInstructor")).SelectedIndex = 1;
-                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                Click(frm, "btnView");
                 DataTable dt = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
                 Assert.Equal("Tuesday", dt.Rows.Cast<DataRow>().Single()["Day"]);
                 Assert.Equal("Morning", dt.Rows[0]["Batch"]);
@@ -166,10 +166,9 @@ namespace Institute.Tests
             }
             using (MonthlyAttendaceReport frm = new MonthlyAttendaceReport())
             {
-                frm.CreateControl();
-                Call(frm, "MonthlyAttendaceReport_Load", frm, EventArgs.Empty);
+                frm.Show();
                 ((ComboBox)Field(frm, "cmbBatch")).SelectedIndex = 1;
-                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                Click(frm, "btnView");
                 DataTable dt = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
                 Assert.Equal(2, Convert.ToInt32(dt.Rows.Cast<DataRow>().Single()["Days Present"]));
             }
@@ -197,11 +196,10 @@ namespace Institute.Tests
                 new object[] { 1, 3, DateTime.Now.Date, id, 42, false }, 5));
             using (BatchTestResult frm = new BatchTestResult())
             {
-                frm.CreateControl();
-                Call(frm, "BatchTestResult_Load", frm, EventArgs.Empty);
+                frm.Show();
                 ((ComboBox)Field(frm, "cmbBatch")).SelectedIndex = 1;
                 ((ComboBox)Field(frm, "cmbTest")).SelectedIndex = 1;
-                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                Click(frm, "btnView");
                 ObjectClass obj = (ObjectClass)Field(frm, "obj");
                 // the viewer shows each table the report was given in a grid
                 List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
@@ -221,10 +219,12 @@ namespace Institute.Tests
             getSettings.UserPermission(23);
             using (frmSettings frm = new frmSettings())
             {
+                frm.Show();
+                ((TabControl)Field(frm, "t")).SelectedIndex = 5;
                 Set(frm, "txtExpenseType", "Rent");
-                Call(frm, "btnSaveExpence_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSaveExpence");
                 Set(frm, "txtExpenseType", "Rent");
-                Call(frm, "btnSaveExpence_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSaveExpence");
             }
             Assert.Equal("1", Scalar("SELECT COUNT(*) FROM ExpenseTypes WHERE Type='Rent'"));
             Assert.Contains("This expense type already exists.", Messages);
@@ -242,7 +242,7 @@ namespace Institute.Tests
                 foreach (string item in new[] { "Pen", "Book", "Cap" })
                 {
                     Set(frm, "txtDiscription", item);
-                    Call(frm, "btnSaveMaterial_Click", frm, EventArgs.Empty);
+                    Click(frm, "btnSaveMaterial");
                 }
                 DataGridView grid = (DataGridView)Field(frm, "grdMaterials");
                 Assert.Equal(new[] { "Book", "Cap", "Pen" }, grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => r.Cells[1].Value.ToString()));
@@ -261,7 +261,7 @@ namespace Institute.Tests
                 {
                     ((ComboBox)Field(frm, "cmbExpenses")).SelectedIndex = 1;
                     Set(frm, "txtExpenseAmount", amount);
-                    Call(frm, "cmbSaveExpense_Click", frm, EventArgs.Empty);
+                    Click(frm, "cmbSaveExpense");
                 }
                 Assert.Equal(2, ((DataGridView)Field(frm, "grdExpenses")).Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
             }
@@ -281,28 +281,29 @@ namespace Institute.Tests
             Assert.Equal(id.ToString(), Scalar("SELECT StudID FROM SmsLog"));
         }
 
-        [Fact]
-        public void Documents_TheDocumentsOfAStudentReplaceThoseSavedBefore()
+        /// <summary>Does what opens the dialog, and answers the dialog, once it shows, as the user does.</summary>
+        static void Answer(CommonDialog dialog, Action answer, Action open)
         {
-            using (DataGridView grid = new DataGridView())
+            // Mono's dialogs open on ~/Desktop, whose absence they report in a box of their own
+            System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop));
+            using (Timer user = new Timer { Interval = 50 })
             {
-                grid.Columns.Add("doc_id", "");
-                grid.Columns.Add("submissiondate", "");
-                grid.Columns.Add("imagename", "");
-                grid.Columns.Add(new DataGridViewImageColumn { Name = "image" });
-                grid.Columns.Add("size", "");
-                grid.AllowUserToAddRows = false;
-                grid.Rows.Add(1, DateTime.Now.Date, "marks.jpg", new byte[] { 1, 2, 3 }, "0 KB");
-                Assert.True(new cClass().Attached_Document_I(grid, 9));
-                Assert.True(new cClass().Attached_Document_I(grid, 9));
+                user.Tick += delegate
+                {
+                    Form form = (Form)Field(dialog, "form");
+                    if (!form.Visible)
+                        return;
+                    user.Stop();
+                    // answered after this tick, so that what the answer opens is not left inside it
+                    form.BeginInvoke(answer);
+                };
+                user.Start();
+                open();
             }
-            DataTable docs = Query("SELECT Image_Name, Image_Document FROM Attached_Documents WHERE StudId=9");
-            Assert.Equal("marks.jpg", docs.Rows.Cast<DataRow>().Single()["Image_Name"]);
-            Assert.Equal(new byte[] { 1, 2, 3 }, (byte[])docs.Rows[0]["Image_Document"]);
         }
 
         [Fact]
-        public void Documents_ASecondDocumentIsListedInTheDocumentTabAndSaved()
+        public void Documents_TheDocumentsOfAStudentAreListedAndSavedInPlaceOfThoseSavedBefore()
         {
             Assert.True(SignIn("admin", "admin"));
             NewStudent("Asha", "Rai", 1);
@@ -317,17 +318,26 @@ namespace Institute.Tests
                 using (frmStudentRegistrations frm = new frmStudentRegistrations())
                 {
                     frm.Show();
-                    ((ComboBox)Field(frm, "cboStudentName")).SelectedIndex = 1;
+                    ((TabControl)Field(frm, "tabControl1")).SelectedTab = (TabPage)Field(frm, "tabDocument");
+                    DataGridView listed = (DataGridView)Field(frm, "dgvAttachment");
+                    FileDialog dialog = (FileDialog)Field(frm, "ofdDocument");
                     foreach (string file in new[] { "first.jpg", "second.jpg" })
                     {
+                        // choosing the student lists the documents saved before
+                        ((ComboBox)Field(frm, "cboStudentName")).SelectedIndex = 1;
+                        string path = System.IO.Path.Combine(Folder, file);
+                        using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(20, 20))
+                            page.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg);
                         ((ComboBox)Field(frm, "cboDocumentType")).SelectedIndex = 1;
-                        Set(frm, "txtSourcePath", file);
-                        SetField(frm, "sImageName", file);
-                        SetField(frm, "bImgDoc", new byte[] { 1, 2, 3 });
-                        Call(frm, "btnAdd_Click", frm, EventArgs.Empty);
+                        Answer(dialog, () =>
+                        {
+                            ((ComboBox)Field(dialog, "fileNameComboBox")).Text = path;
+                            ((Button)Field(dialog, "openSaveButton")).PerformClick();
+                        }, () => Click(frm, "btnBrowse"));
+                        Click(frm, "btnAdd");
+                        Assert.Equal(file == "first.jpg" ? 1 : 2, listed.Rows.Count);
+                        Click(frm, "btnSave_Attachment");
                     }
-                    Assert.Equal(2, ((DataGridView)Field(frm, "dgvAttachment")).Rows.Count);
-                    Call(frm, "btnSave_Attachment_Click", frm, EventArgs.Empty);
                 }
             }
             finally
@@ -336,21 +346,38 @@ namespace Institute.Tests
                     System.IO.File.Delete(photo);
             }
             Assert.Contains("Document Images Saved Successfully.", Messages);
-            Assert.Equal(new object[] { "first.jpg", "second.jpg" }, Query("SELECT Image_Name FROM Attached_Documents ORDER BY Attach_Id").Rows.Cast<DataRow>().Select(r => r[0]));
+            DataTable docs = Query("SELECT Image_Name, Image_Document FROM Attached_Documents ORDER BY Attach_Id");
+            Assert.Equal(new object[] { "first.jpg", "second.jpg" }, docs.Rows.Cast<DataRow>().Select(r => r[0]));
+            Assert.NotEmpty((byte[])docs.Rows[1]["Image_Document"]);
         }
 
         [Fact]
         public void Backup_ABackupCopiesTheDatabaseIntoADatedFolder()
         {
-            string target = System.IO.Path.Combine(Folder, "backup");
+            // the user picks a folder on the desktop, where the dialog opens
+            string target = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), System.IO.Path.GetFileName(Folder));
             System.IO.Directory.CreateDirectory(target);
-            using (Backup frm = new Backup())
+            try
             {
-                ((FolderBrowserDialog)Field(frm, "folderBrowserDialog1")).SelectedPath = target;
-                SetField(frm, "FilePath", target);
-                Call(frm, "btnGoBackup_Click", frm, EventArgs.Empty);
+                using (Backup frm = new Backup())
+                {
+                    frm.Show();
+                    FolderBrowserDialog dialog = (FolderBrowserDialog)Field(frm, "folderBrowserDialog1");
+                    Answer(dialog, () =>
+                    {
+                        object folders = Field(dialog, "folderBrowserTreeView");
+                        folders.GetType().GetProperty("SelectedPath").SetValue(folders, target);
+                        ((Button)Field(dialog, "okButton")).PerformClick();
+                    }, () => Click(frm, "btnBackup"));
+                    Click(frm, "btnGoBackup");
+                }
+                Assert.Contains("Backup completed successfully.", Messages);
+                Assert.True(System.IO.File.Exists(System.IO.Path.Combine(target, "VELLENOBackup_" + DateTime.Now.ToString("yyyyMMdd"), "CIMSDB.mdb")));
             }
-            Assert.True(System.IO.File.Exists(System.IO.Path.Combine(target, "VELLENOBackup_" + DateTime.Now.ToString("yyyyMMdd"), "CIMSDB.mdb")));
+            finally
+            {
+                System.IO.Directory.Delete(target, true);
+            }
         }
 
         [Fact]
