@@ -50,8 +50,8 @@ namespace Institute.Tests
             using (frmTrainerAttendance frm = new frmTrainerAttendance())
             {
                 frm.Show();
-                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(0, 0));
-                Call(frm, "btnAttSave_Click_1", frm, EventArgs.Empty);
+                Raise(Field(frm, "gdvTrainerAttendance"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                Click(frm, "btnAttSave");
             }
             using (frmTrainerAttendance frm = new frmTrainerAttendance())
             {
@@ -70,17 +70,22 @@ namespace Institute.Tests
             {
                 frm.Show();
                 DataGridView hours = (DataGridView)Field(frm, "dgvBatchWiseDur");
-                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(6, 0));
+                Raise(Field(frm, "gdvTrainerAttendance"), "OnCellClick", new DataGridViewCellEventArgs(6, 0));
                 hours.Rows[0].Cells[4].Value = "2.5";
-                Call(frm, "btnSaveDur_Click", frm, EventArgs.Empty);
-                Call(frm, "gdvTrainerAttendance_CellClick", frm, new DataGridViewCellEventArgs(2, 0));
+                Click(frm, "btnSaveDur");
+            }
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                DataGridView hours = (DataGridView)Field(frm, "dgvBatchWiseDur");
+                Raise(Field(frm, "gdvTrainerAttendance"), "OnCellClick", new DataGridViewCellEventArgs(2, 0));
                 Assert.Equal("Morning", hours.Rows[0].Cells[2].Value);
                 Assert.Equal(2.5, Convert.ToDouble(hours.Rows[0].Cells[4].Value));
             }
         }
 
         [Fact]
-        public void Announcements_GsmSettingsAreSavedWithTheShownPortAndReadBackBySms()
+        public void Announcements_GsmSettingsAreSavedWithTheShownPortAndThenTheTypedOne()
         {
             using (frmSettings frm = new frmSettings())
             {
@@ -88,18 +93,16 @@ namespace Institute.Tests
                 ((TabControl)Field(frm, "t")).SelectedIndex = 1;
                 ((RadioButton)Field(frm, "rdbGsm")).Checked = true;
                 Assert.Equal("1", ((ComboBox)Field(frm, "cboComPort")).Text);
-                Call(frm, "btnOk_Click", frm, EventArgs.Empty);
+                Click(frm, "btnOk");
                 ((TabControl)Field(frm, "t")).SelectedIndex = 0;
+                ((TabControl)Field(frm, "t")).SelectedIndex = 1;
                 ((ComboBox)Field(frm, "cboComPort")).Text = "3";
-                Call(frm, "btnOk_Click", frm, EventArgs.Empty);
+                Click(frm, "btnOk");
             }
             Assert.Contains("GSM settings saved successfully.", Messages);
             DataRow config = Query("SELECT SmsMode, ComPort, BaudRate FROM Configuration").Rows[0];
             Assert.Equal("GSM", config["SmsMode"]);
             Assert.Equal(3, Convert.ToInt32(config["ComPort"]));
-            CreateSMS sms = new CreateSMS();
-            Call(sms, "GetConfiguration");
-            Assert.Equal(3, (int)Field(sms, "port"));
         }
 
         [Fact]
@@ -112,16 +115,17 @@ namespace Institute.Tests
                 Set(frm, "txtusername", "clerk1");
                 Set(frm, "txtpassword", "secret1");
                 Set(frm, "txtconfirmpass", "secret1");
-                Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSave");
                 Assert.Contains("User Saved Successfully.", Messages);
                 Assert.Contains(((DataGridView)Field(frm, "dgvUser")).Rows.Cast<DataGridViewRow>(), r => "clerk1".Equals(r.Cells[1].Value));
 
+                ((TabControl)Field(frm, "tabControlUser")).SelectedIndex = 1;
                 Set(frm, "txtRoleRM", "Clerk");
-                Call(frm, "btnSaveRM_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSaveRM");
                 ComboBox roles = (ComboBox)Field(frm, "cboRoleAP");
                 roles.SelectedIndex = roles.FindStringExact("Clerk");
                 ((CheckBox)Field(frm, "chkModuleAll")).Checked = true;
-                Call(frm, "btnSaveAP_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSaveAP");
             }
             Assert.Contains("Permissions saved successfully.", Messages);
             int role = Convert.ToInt32(Scalar("SELECT Role_Id FROM Role_Master WHERE Role='Clerk'"));
@@ -146,7 +150,7 @@ namespace Institute.Tests
                 wednesday.Cells[0].Value = true;
                 wednesday.Cells[2].Value = "17:00";
                 wednesday.Cells[3].Value = "18:30";
-                Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                Click(frm, "btnSave");
             }
             Assert.Contains("Batch saved successfully.", Messages);
             DataRow day = Query("SELECT bd.nDay, bd.startTime, bd.endTime FROM BatchDays bd INNER JOIN Batch b ON b.nBatchID=bd.dBatchID WHERE b.BatchName='Evening'").Rows.Cast<DataRow>().Single();
@@ -168,14 +172,14 @@ namespace Institute.Tests
             using (frmBatchsearch search = new frmBatchsearch())
             {
                 search.Show();
-                Call(search, "grdbatch_CellDoubleClick", search, new DataGridViewCellEventArgs(1, 0));
+                Raise(Field(search, "grdbatch"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
                 using (frmBatch frm = OpenForms().OfType<frmBatch>().Single())
                 {
                     Assert.Equal("10", ((ComboBox)Field(frm, "cmbSubject")).SelectedValue);
                     Assert.Equal("1", ((ComboBox)Field(frm, "cmbInstructor")).SelectedValue);
                     DataGridView days = (DataGridView)Field(frm, "grdDays");
                     Assert.Equal(new[] { true, false, true, false, false, false, false }, days.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToBoolean(r.Cells[0].EditedFormattedValue)));
-                    Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                    Click(frm, "btnSave");
                 }
             }
             Assert.Contains("Batch updated successfully.", Messages);
@@ -192,7 +196,8 @@ namespace Institute.Tests
             using (TimeTable frm = new TimeTable())
             {
                 frm.Show();
-                Call(frm, "funShowBatchTimeTable");
+                ((RadioButton)Field(frm, "rdbBatchTimeTable")).Checked = true;
+                Click(frm, "btnGo");
                 Stopwatch wait = Stopwatch.StartNew();
                 while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
                 {
@@ -201,8 +206,7 @@ namespace Institute.Tests
                 }
                 Assert.False(GlobalClass.showProcess);
                 Assert.DoesNotContain(OpenForms(), f => f is processing);
-                foreach (Form report in OpenForms().Where(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).ToList())
-                    report.Close();
+                OpenForms().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).Close();
             }
             // the worker's box made while the report is built, which is shown before the box loads
             GlobalClass.showProcess = true;

@@ -51,7 +51,7 @@ namespace Institute.Tests
             {
                 frm.Show();
                 ((ComboBox)Field(frm, "ddlBat")).SelectedIndex = 1;   // active students only, as the form opens
-                Call(frm, "viewOutStandingBath_Click", frm, EventArgs.Empty);
+                Click(frm, "viewOutStandingBath");
                 DataGridView grid = (DataGridView)Field(frm, "dgvOutstanding");
                 Assert.Equal("0001002", grid.Rows.Cast<DataGridViewRow>().Single(r => !r.IsNewRow).Cells["RegistrationNumber"].Value);
             }
@@ -59,7 +59,7 @@ namespace Institute.Tests
             using (DateWiseRefund frm = new DateWiseRefund())
             {
                 frm.Show();
-                Call(frm, "btnView_Click", frm, EventArgs.Empty);
+                Click(frm, "btnView");
                 DataTable refunds = (DataTable)((DataGridView)Field(frm, "grdReport")).DataSource;
                 Assert.Equal("0001002", refunds.Rows.Cast<DataRow>().Single()["Reg. No."]);
             }
@@ -92,8 +92,8 @@ namespace Institute.Tests
                     Set(frm, "txtLName", "Sharma");
                     Set(frm, "txtContactNo", "9812345678");
                     Set(frm, "txtRegistrationNo", "101");
-                    Call(frm, "gdvCourse_CellClick", Field(frm, "gdvCourse"), new DataGridViewCellEventArgs(0, 0));
-                    Call(frm, "dgCourse_CellClick", Field(frm, "dgSubject"), new DataGridViewCellEventArgs(0, 0));
+                    Raise(Field(frm, "gdvCourse"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                    Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
                     // Add Photo: the user takes Browse, then opens the file in the file dialog.
                     object files = Field(frm, "openStudPhoto");
                     // Mono's dialog opens on ~/Desktop, whose absence it reports in a box of its own
@@ -110,10 +110,10 @@ namespace Institute.Tests
                     };
                     user.Start();
                     Label addPhoto = (Label)Field(frm, "label33");
-                    typeof(Control).GetMethod("OnClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(addPhoto, new object[] { EventArgs.Empty });
+                    Raise(addPhoto, "OnClick", EventArgs.Empty);
                     user.Stop();
                     Assert.Equal("Clear Photo", addPhoto.Text);
-                    Call(frm, "btnSave_Click", frm, EventArgs.Empty);
+                    Click(frm, "btnSave");
                 }
             }
             finally
