@@ -1,42 +1,56 @@
+using System;
 using System.IO;
-using System.Linq;
-using System.Reflection;
-using System.Web;
 using Xunit;
 
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The whole-system restore of maint.aspx (velleno.maint.SysRestore) brings the site's folders to the backup's
-    /// state, folder by folder (chkOriDir), from the backup unzipped in Temp/UnZip.
+    /// The whole-system restore of maint.aspx: its script hands the backup uploaded to the site's Temp folder to the page
+    /// method SysRestore, which brings the site's folders to the backup's state and then restarts the application.
     /// </summary>
     public class RestoreTests
     {
-        public RestoreTests() { Site.Ready(); }
+        /// <summary>The site in an AppDomain of its own (its own Site folder), as the host runs it: the restart unloads it.</summary>
+        public class Restoring : MarshalByRefObject
+        {
+            public string Root => Site.Root;
+
+            /// <summary>The user's backup of the site (Web.config, bin and App_Data's files, not its subfolders) in Temp,
+            /// a file made after it, and the restore of the backup: SysRestore's answer.</summary>
+            public string Restore()
+            {
+                Site.Ready();
+                string appData = Path.Combine(Site.Root, "App_Data"), backup = Path.Combine(Site.Root, "Temp", "backup");
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "offlineFile.htm"), Path.Combine(Site.Root, "offlineFile.htm"));
+                File.WriteAllText(Path.Combine(appData, "AI", "chat.ai"), "prompt");
+                velleno.Utility.Util.CopyFiles(Site.Root, backup, true, false);
+                velleno.Utility.Util.CopyFiles(Path.Combine(Site.Root, "bin"), Path.Combine(backup, "bin"), true, true);
+                velleno.Utility.Util.CopyFiles(appData, Path.Combine(backup, "App_Data"), true, false);
+                velleno.Utility.ZipClass.ZipFileDictory(backup, Path.Combine(Site.Root, "Temp", "backup.zip"), 1);
+                Directory.Delete(backup, true);
+                File.WriteAllText(Path.Combine(appData, "made-after-the-backup.txt"), "x");
+                string answer = null;
+                Site.Request("maint.aspx", () => answer = velleno.maint.SysRestore("backup.zip"));
+                return answer;
+            }
+        }
 
         [Fact]
         public void TheRestoreKeepsAppDatasSubfoldersWhichTheBackupLeavesOut()
         {
-            string appData = Path.Combine(Site.Root, "App_Data"), unzipped = Path.Combine(Site.Root, "Temp", "UnZip", "App_Data");
-            Directory.CreateDirectory(Path.Combine(appData, "AI"));
-            File.WriteAllText(Path.Combine(appData, "AI", "chat.ai"), "prompt");
-            Directory.CreateDirectory(unzipped);
-            // the backup holds App_Data's files (the databases), not its subfolders
-            foreach (string file in Directory.GetFiles(appData))
-                File.Copy(file, Path.Combine(unzipped, Path.GetFileName(file)));
-            File.WriteAllText(Path.Combine(appData, "made-after-the-backup.txt"), "x");
-            try
+            AppDomainSetup setup = AppDomain.CurrentDomain.SetupInformation;
+            AppDomain domain = AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = setup.ApplicationBase, ConfigurationFile = setup.ConfigurationFile });
+            var site = (Restoring)domain.CreateInstanceAndUnwrap(typeof(Restoring).Assembly.FullName, typeof(Restoring).FullName);
+            string appData = Path.Combine(site.Root, "App_Data"), answer = site.Restore();
+            // the application restarts after its answer: its domain unloads
+            bool unloaded = false;
+            for (int i = 0; i < 100 && !unloaded; i++)
             {
-                Site.Request("maint.aspx", () =>
-                {
-                    // as SysRestore hands on the site's folders
-                    string wwwPath = HttpContext.Current.Server.MapPath(".") + "\\";
-                    string dir = Directory.GetDirectories(wwwPath).Single(d => Path.GetFileName(d) == "App_Data");
-                    typeof(velleno.maint).GetMethod("chkOriDir", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, new object[] { dir });
-                });
+                System.Threading.Thread.Sleep(100);
+                try { domain.GetData("x"); } catch (AppDomainUnloadedException) { unloaded = true; }
             }
-            finally { Directory.Delete(Path.Combine(Site.Root, "Temp"), true); }
-
+            Assert.True(unloaded, answer);
+            Assert.StartsWith("{complete:true", answer);
             Assert.False(File.Exists(Path.Combine(appData, "made-after-the-backup.txt")));
             Assert.True(File.Exists(Path.Combine(appData, "AI", "chat.ai")));
         }
