@@ -74,21 +74,52 @@ namespace Institute.Tests
         [Fact]
         public void Students_RegisteredStudentsOfABatchAreListedForIdentityCards()
         {
+            Assert.True(SignIn("admin", "admin"));
             int a = NewStudent("Ravi", "Kumar", 1);
-            NewStudent("Enquiry", "Only", 0);
-            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 5, a, 0 }, 2));
-            using (DataGridView grid = new DataGridView())
-            using (DateTimePicker from = new DateTimePicker())
-            using (DateTimePicker to = new DateTimePicker())
-            using (CheckBox byDate = new CheckBox())
+            int b = NewStudent("Enquiry", "Only", 0);
+            int c = NewStudent("Mira", "Sen", 1);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 5, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 6, "Evening", 10 }, 2));
+            foreach (int[] sb in new[] { new[] { 5, a }, new[] { 5, b }, new[] { 6, c } })
+                Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { sb[0], sb[1], 0 }, 2));
+            // The form loads DefaultPhoto.jpg beside the running program, here the test host.
+            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
+            bool copied = !System.IO.File.Exists(photo);
+            if (copied)
+                System.IO.File.Copy("DefaultPhoto.jpg", photo);
+            try
             {
-                grid.Columns.Add(new DataGridViewCheckBoxColumn());
-                grid.Columns.Add("studname", "Name");
-                grid.Columns.Add("ic_studid", "Id");
-                grid.Columns.Add("regno", "Reg No");
-                new cClass().Fill_StudentForICard(grid, 2, 5, from, to, byDate);
-                Assert.Equal(1, grid.Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
-                Assert.Equal(a, Convert.ToInt32(grid.Rows[0].Cells["ic_studid"].Value));
+                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                {
+                    frm.Show();
+                    ((TabControl)Field(frm, "tabControl1")).SelectedTab = (TabPage)Field(frm, "tbICard");
+                    ((RadioButton)Field(frm, "rdbBatchwise")).Checked = true;
+                    ComboBox batches = (ComboBox)Field(frm, "cmbStudentForIcard");
+                    batches.SelectedIndex = batches.FindStringExact("Morning");
+                    Click(frm, "btnGo");
+                    DataGridView listed = (DataGridView)Field(frm, "dgvCheckList");
+                    Assert.Equal(new[] { a }, listed.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToInt32(r.Cells["ic_studid"].Value)));
+                    // the box in the grid's header ticks every student, and Print opens the cards of those ticked
+                    ((CheckBox)listed.Controls["checkboxHeader"]).Checked = true;
+                    Assert.Equal("Total 1 Student(s) Select ", ((Label)Field(frm, "lblCheckCount")).Text);
+                    Click(frm, "btnPrint");
+                    System.Diagnostics.Stopwatch wait = System.Diagnostics.Stopwatch.StartNew();
+                    Form cards;
+                    while ((cards = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt)) == null && wait.ElapsedMilliseconds < 30000)
+                        Application.DoEvents();
+                    Assert.NotNull(cards);
+                    List<Control> controls = new List<Control> { cards };
+                    for (int i = 0; i < controls.Count; i++)
+                        controls.AddRange(controls[i].Controls.Cast<Control>());
+                    DataTable students = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentReg");
+                    cards.Dispose();
+                    Assert.Equal(a, Convert.ToInt32(students.Rows.Cast<DataRow>().Single()["StudID"]));
+                }
+            }
+            finally
+            {
+                if (copied)
+                    System.IO.File.Delete(photo);
             }
         }
 

@@ -359,7 +359,9 @@ namespace VELLENO.Forms
             string strBatch = "";
             string strCourse = "";
   
+            Image photo = new Bitmap(pb_snap.Image);
             pb_snap.Image.Dispose();
+            pb_snap.Image = photo;
             studidForIcard = "";
             
             // With no rows in the grid the method stops early. It warns and leaves studidForIcard

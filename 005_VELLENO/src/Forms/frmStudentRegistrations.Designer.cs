@@ -1286,6 +1286,7 @@ namespace VELLENO.Forms
             this.rdbCoursewise.Size = new System.Drawing.Size(130, 23);
             this.rdbCoursewise.Text = "Coursewise";
             this.rdbCoursewise.UseVisualStyleBackColor = true;
+            this.rdbCoursewise.CheckedChanged += new System.EventHandler(this.IdentitySearchFilter);
             // 
             // rdbBatchwise
             // 
@@ -1294,6 +1295,7 @@ namespace VELLENO.Forms
             this.rdbBatchwise.Size = new System.Drawing.Size(130, 23);
             this.rdbBatchwise.Text = "Batchwise";
             this.rdbBatchwise.UseVisualStyleBackColor = true;
+            this.rdbBatchwise.CheckedChanged += new System.EventHandler(this.IdentitySearchFilter);
             // 
             // rdbStudentwise
             // 
@@ -1302,6 +1304,7 @@ namespace VELLENO.Forms
             this.rdbStudentwise.Size = new System.Drawing.Size(130, 23);
             this.rdbStudentwise.Text = "Studentwise";
             this.rdbStudentwise.UseVisualStyleBackColor = true;
+            this.rdbStudentwise.CheckedChanged += new System.EventHandler(this.IdentitySearchFilter);
             // 
             // btnExit
             // 
@@ -1319,6 +1322,7 @@ namespace VELLENO.Forms
             this.btnPrint.Size = new System.Drawing.Size(90, 23);
             this.btnPrint.Text = "Print";
             this.btnPrint.UseVisualStyleBackColor = true;
+            this.btnPrint.Click += new System.EventHandler(this.btnview_Click);
             // 
             // cmbStudentForIcard
             // 
@@ -1622,6 +1626,7 @@ namespace VELLENO.Forms
             this.rdbHorizontal.Size = new System.Drawing.Size(130, 23);
             this.rdbHorizontal.Text = "Horizontal";
             this.rdbHorizontal.UseVisualStyleBackColor = true;
+            this.rdbHorizontal.Checked = true;
             // 
             // gbFont
             // 
@@ -1645,6 +1650,7 @@ namespace VELLENO.Forms
             this.rdbBackground.Size = new System.Drawing.Size(130, 23);
             this.rdbBackground.Text = "Background";
             this.rdbBackground.UseVisualStyleBackColor = true;
+            this.rdbBackground.CheckedChanged += new System.EventHandler(this.rdbNone_CheckedChanged);
             // 
             // rdb1Stripe
             // 
@@ -1653,6 +1659,7 @@ namespace VELLENO.Forms
             this.rdb1Stripe.Size = new System.Drawing.Size(130, 23);
             this.rdb1Stripe.Text = "rdb1 Stripe";
             this.rdb1Stripe.UseVisualStyleBackColor = true;
+            this.rdb1Stripe.CheckedChanged += new System.EventHandler(this.rdbNone_CheckedChanged);
             // 
             // gbIdType
             // 
@@ -1679,6 +1686,7 @@ namespace VELLENO.Forms
             this.rdbStandard.Size = new System.Drawing.Size(130, 23);
             this.rdbStandard.Text = "Standard";
             this.rdbStandard.UseVisualStyleBackColor = true;
+            this.rdbStandard.Checked = true;
             // 
             // rdb2Stripe
             // 
@@ -1687,6 +1695,7 @@ namespace VELLENO.Forms
             this.rdb2Stripe.Size = new System.Drawing.Size(130, 23);
             this.rdb2Stripe.Text = "rdb2 Stripe";
             this.rdb2Stripe.UseVisualStyleBackColor = true;
+            this.rdb2Stripe.CheckedChanged += new System.EventHandler(this.rdbNone_CheckedChanged);
             // 
             // lblColor
             // 

@@ -609,6 +609,7 @@ namespace VELLENO.Forms
         {
             val.SetFrmSize(this);
             funOnPageLoad();
+            show_chkBox();
             dgvCheckList.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 10, FontStyle.Bold);
             dgSubject.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 8, FontStyle.Bold);
             gdvCourse.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 8, FontStyle.Bold);
