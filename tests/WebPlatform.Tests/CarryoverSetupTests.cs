@@ -17,7 +17,7 @@ namespace WebPlatform.Tests
 
         /// <summary>templets.aspx with the form chosen and its 属性 open, then the carry-over box (添加结转) as the user leaves it:
         /// 结转源数据 into the target, every minute, its button's text, and its 确定 with the mapping rows that the box's script posts.</summary>
-        static void SaveBox(int source, int target, string buttonText, bool auto, string posted)
+        static void SaveBox(int source, int target, string buttonText, bool auto, string posted, params string[] more)
         {
             string tid = source.ToString(), page = Site.Run("templets.aspx");
             page = Site.Run("templets.aspx", "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "__EVENTTARGET", "showAttrs", "s1", "objsDiv|showAttrs");
@@ -25,6 +25,7 @@ namespace WebPlatform.Tests
             var form = new System.Collections.Generic.List<string> { "__VIEWSTATE", Site.ViewState(page), "curTempletId", tid, "co$cbList", "on", "co$tsList", target.ToString(),
                 "co$cbMoment", "on", "co$ddlMoment", "Minute", "co$tbDays", "1", "co$coBtnText", buttonText, "__EVENTARGUMENT", posted, "s1", "co$upPop|co$btnOK", "co$btnOK", "确定" };
             if (auto) form.AddRange(new[] { "co$cbAuto", "on" });
+            form.AddRange(more);
             Site.Run("templets.aspx", form.ToArray());
         }
 
@@ -64,16 +65,7 @@ namespace WebPlatform.Tests
             var old = new ObjItem { TempletId = target.ID, Builder = "admin", LastMender = "admin" };
             old.Data[Fields.getField(target.ID, to.FieldName)] = 10.0;
             Data.saveObjItem(old, null, null, DateTime.Now);
-            var carryover = new Carryover { ID = "c", Name = "每分钟", Enabled = true, AutoRun = true, TargetTempletID = target.ID };
-            carryover.CarryMoment = new CarryMoment { Enabled = true, Period = Period.Minute, Days = 1 };
-            carryover.DetailMap.Enabled = true;
-            carryover.DetailMap.Target = target.TableName;
-            carryover.DetailMap.Maps[to.FieldName] = from.FieldName;
-            carryover.DetailMap.ClearData = true;
-            carryover.DetailMap.ClearRange = "All";
-            source = Templets.getTempletById(source.ID);
-            source.Carryovers = new System.Collections.Generic.List<Carryover> { carryover };
-            Templets.UpdateExtSetting(source);
+            SaveBox(source.ID, target.ID, "每分钟", true, "[[\",,sum\"],[\"" + from.FieldName + "," + to.FieldName + "\"]]", "co$cbDelList", "on", "co$ddlDelList", "All");
 
             Data.AutoCarryover(null, null);
             string sum = "select sum([" + to.FieldName + "]) from [" + target.TableName + "]";
