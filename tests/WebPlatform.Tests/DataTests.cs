@@ -270,26 +270,30 @@ namespace WebPlatform.Tests
         [Fact]
         public void FoldersAndCommentsAreMadeChangedAndDeleted()
         {
-            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
-            int sub = Dirs.addDir("子目录", root);
-            Assert.Contains(Dirs.getSubDirs(root, null), d => d.ID == sub);
-            Dirs.addDir("乙", root);
-            // dir.aspx's 名称 sort.
-            Assert.Equal(new[] { "乙", "子目录" }, Dirs.getSubDirs(root, new SortSetting(SortAccording.Name, null)).Select(d => d.DirName));
-            Dirs.RenameDir(sub, "子目录2");
+            // dir.aspx's 新建目录 and 重命名 (its page methods AddDir and RenameDir), its 名称 sort, and 删除 of the folder chosen
+            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0), sub = 0;
+            Site.Request("dir.aspx/AddDir", () => { sub = int.Parse(dir.AddDir("子目录夹", root).Substring(1)); dir.AddDir("乙目录夹", root); });
+            string url = "dir.aspx?id=" + root, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
+            Assert.True(sorted.IndexOf("乙目录夹") >= 0 && sorted.IndexOf("乙目录夹") < sorted.IndexOf("子目录夹"), sorted);
+            Site.Request("dir.aspx/RenameDir", () => Assert.Equal("", dir.RenameDir(sub, "子目录2")));
             Assert.Equal("子目录2", Dirs.getDirName(sub));
-            Dirs.delDir(sub);
+            Site.Run(url, Site.Form(page, "curId", sub.ToString(), "__EVENTTARGET", "delDir"));
             Assert.Null(Dirs.getDirById(sub));
 
+            // detail.aspx's 发表评论 on a form with comments on, the comment changed (editId) and deleted (btnDelMent)
             Field title, qty;
             Templet t = NewForm("评论", out title, out qty);
+            t.CommentSetting = new CommentSetting { Enabled = true };
+            Templets.Update(t);
             int id = Save(t, title, "甲", qty, 1);
-            int c = Comments.AddComment(t.ID, id, "好", "admin");
+            string detail = "detail.aspx?tid=" + t.ID + "&rid=" + id;
+            page = Site.Run(detail);
+            Assert.Contains("好评一条", Site.Run(detail, Site.Form(page, "ckMent", "好评一条", "s1", "ments|btnMent", "btnMent", "发表")));
             int pages, total;
-            Assert.Single(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
-            Comments.UpdateComment(c, "很好", "admin");
-            Assert.Equal("很好", Comments.getComment(c).Value.Content);
-            Comments.DelComment(c);
+            int c = Assert.Single(Comments.getComments(t.ID, id, 1, 10, out pages, out total)).ID;
+            Assert.Contains("很好一条", Site.Run(detail, Site.Form(page, "ckMent", "很好一条", "editId", c.ToString(), "s1", "ments|btnMent", "btnMent", "发表")));
+            Site.Run(detail, Site.Form(page, "__EVENTARGUMENT", c.ToString(), "s1", "ments|btnDelMent", "btnDelMent", ""));
             Assert.Empty(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
         }
 
