@@ -305,17 +305,25 @@ namespace WebPlatform.Tests
             int id = Save(t, title, "甲", qty, 2);
             string dir = Path.Combine(Site.Root, "DocTemplates");
             Directory.CreateDirectory(dir);
-            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), xlsxId = tag + "x", docxId = tag + "w";
+            t.DocTemplates = new List<DocTemplate> { new DocTemplate(xlsxId + ".xlsx", "单据表"), new DocTemplate(docxId + ".docx", "单据文") };
+            Templets.Update(t);
+            // detail.aspx's 导出 of a document template (btnOpera, export_<its id>): the file it hands the browser to download
+            Func<string, string> export = doc =>
+            {
+                string url = "detail.aspx?tid=" + t.ID + "&rid=" + id, page = Site.Run(url);
+                string answer = Site.Run(url, Site.Form(page, "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "export_" + doc));
+                return Path.Combine(Site.Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
+            };
 
             // Excel: {{Field}} cells, as MiniExcel fills them.
-            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, tag + ".xlsx"),
+            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, xlsxId + ".xlsx"),
                 new[] { new Dictionary<string, object> { { "名称", "{{" + title.FieldName + "}}" }, { "数量", "{{" + qty.FieldName + "}}" } } });
-            FileInfo xlsx = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".xlsx", "单据"), t, null, id);
-            var row = MiniExcelLibs.MiniExcel.Query(xlsx.FullName, useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
+            var row = MiniExcelLibs.MiniExcel.Query(export(xlsxId), useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
             Assert.Equal("甲", row["名称"]);
 
             // Word: {# Field #} and {@ Variable @} tags.
-            string docx = Path.Combine(dir, tag + ".docx");
+            string docx = Path.Combine(dir, docxId + ".docx");
             using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(docx)))
             {
                 void put(string entry, string xml)
@@ -328,9 +336,8 @@ namespace WebPlatform.Tests
                 put("_rels/.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"word/document.xml\"/></Relationships>");
                 put("word/document.xml", "<w:document xmlns:w=\"http://schemas.openxmlformats.org/wordprocessingml/2006/main\"><w:body><w:p><w:r><w:t>名称：{# " + title.FieldName + " #}，填表人：{@ UserName @}</w:t></w:r></w:p></w:body></w:document>");
             }
-            FileInfo word = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".docx", "单据"), t, null, id);
             string text;
-            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(word.FullName))
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(export(docxId)))
             using (var r = new StreamReader(zip.GetInputStream(zip.GetEntry("word/document.xml"))))
                 text = System.Text.RegularExpressions.Regex.Replace(r.ReadToEnd(), "<[^>]+>", "");
             Assert.Contains("名称：甲，填表人：admin", text);
