@@ -45,7 +45,8 @@ namespace WebPlatform.Tests
         [Fact]
         public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
         {
-            // sms.aspx: the platform's form post, to the gateway that the test's configuration points at this machine.
+            // The platform's form post, to the gateway that the test's configuration points at this machine.
+            Util.SetPrincipal("admin");
             Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "corp", UserID = "u1", Password = "pw", Enabled = true };
             var listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:18092/");
@@ -65,17 +66,21 @@ namespace WebPlatform.Tests
                     c.Response.Close();
                 });
 
-                string msg;
+                // sms.aspx's 发送 with the number and text typed (posted asynchronously): what the page answers
+                Func<string> send = () =>
+                {
+                    string page = Site.Run("sms.aspx");
+                    return Site.Run("sms.aspx", Site.Form(page, "nums", "13800000000", "smsBody", "测试短信", "sm", "up|btnSend", "btnSend", "发送"));
+                };
                 var served = serve("0,1");
-                Assert.True(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.Contains("短信发送成功！", send());
                 Assert.True(served.Wait(30000));
                 Assert.StartsWith("/hy/?uid=u1", posted);
                 Assert.Contains("mobile=13800000000", posted);
 
                 served = serve("-1");
-                Assert.False(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.Contains("权限验证失败！", send());
                 Assert.True(served.Wait(30000));
-                Assert.Equal("权限验证失败！", msg);
             }
             finally { listener.Stop(); }
         }
