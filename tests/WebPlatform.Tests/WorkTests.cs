@@ -13,8 +13,9 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The work pages' jobs: m_infoEdit.aspx's attachments, and through the business layer, as the pages call it: SMS through
-    /// the gateway that the setting SmsGateway names, bulletins with comments, downloads, units, a flow's transfer.
+    /// The work pages' jobs: m_infoEdit.aspx's attachments, sms.aspx's 发送 through the gateway that the setting SmsGateway
+    /// names, users.aspx's 添加机构; and through the business layer, as the pages call it: bulletins with comments, downloads,
+    /// a flow's transfer.
     /// </summary>
     public class WorkTests
     {
