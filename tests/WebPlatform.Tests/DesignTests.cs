@@ -12,8 +12,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The design centre's work on forms through the business layer as its pages call it: importing exported
-    /// forms, and the data management's batch update.
+    /// The design centre's work on forms through its pages (templets.aspx, templet.aspx, summary.aspx, sidebar.aspx,
+    /// detailLayout.aspx), and the import of exported forms through the business layer as its pages call it.
     /// </summary>
     public class DesignTests
     {
@@ -84,13 +84,24 @@ namespace WebPlatform.Tests
                 Data.saveObjItem(item, null, null, DateTime.Now);
             }
 
-            // The data management's update, limited by a filter (state = 新), then over all records.
-            Filter onlyNew = Data.BuildFilter(t.ID, state.FieldName, DataType.Text, CondOperator.等于, "新");
-            Assert.Equal(2, Data.BatchUpdate(state, "已处理", onlyNew, false));
+            // templets.aspx's 数据管理 of the form, 更新 状态 (its box drawn) 为 已处理, limited by a condition, then over all records.
             string count = "select count(*) from [" + t.TableName + "] where [" + state.FieldName + "] = '已处理'";
-            Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
-            Assert.Equal(3, Data.BatchUpdate(state, "已处理"));
-            Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+            Site.Session = Site.NewSession();
+            try
+            {
+                string tid = t.ID.ToString(), page = Site.Run("templets.aspx", "__EVENTTARGET", "dataManage", "curTempletId", tid);
+                page += Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "dm$forUpdate", state.ID.ToString(), "__EVENTTARGET", "dm$forUpdate", "s1", "dm$upPop|dm$forUpdate"));
+                // its 条件 (advSearch.aspx?mode=temp): 状态 等于 新, whose 确定 keeps it for the update
+                string adv = "advSearch.aspx?tid=" + t.ID + "&mode=temp", cond = Site.Run(adv);
+                Site.Run(adv, Site.Form(cond, "dplFileds1", state.ID.ToString(), "dplOper1", CondOperator.等于.ToString(), "tb1_1", "新", "btnSaveTempFilter", "确定"));
+                Action<string> update = onlyMatching => Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "dm$forUpdate", state.ID.ToString(),
+                    "dm$_tb", "已处理", "dm$cbFilter", onlyMatching, "s1", "dm$upPop|dm$btnUpdate", "dm$btnUpdate", "更新"));
+                update("on");   // 仅更新符合条件的记录
+                Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+                update(null);
+                Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+            }
+            finally { Site.Session = null; }
         }
 
         /// <summary>A list as a page that Run wrote draws it.</summary>
