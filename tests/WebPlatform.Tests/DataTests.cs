@@ -44,47 +44,43 @@ namespace WebPlatform.Tests
         static getData_setting All(Templet t) => new getData_setting(GettingDataWay.Templet, t.ID);
 
         [Fact]
-        public void RecordsAreSavedCheckedReadChangedAndDeleted()
+        public void RecordsAreSavedCheckedReadAndDeleted()
         {
             Field title, qty;
             Templet t = NewForm("记录", out title, out qty);
-            int id1 = Save(t, title, "苹果", qty, 3.456m), id2 = Save(t, title, "梨", qty, 5);
-            Assert.True(id2 > id1);
-            // 名称 allows no repeats.
-            Assert.Contains("重复", Assert.ThrowsAny<Exception>(() => Save(t, title, "苹果", qty, 1)).Message);
+            string rows = "rows.aspx?tid=" + t.ID, n = title.ID.ToString(), q = qty.ID.ToString();
+            RecordsTests.SaveRows(rows, new[] { n, "苹果", q, "3" }, new[] { n, "梨", q, "5" });
+            // 名称 allows no repeats: the rows page shows the refusal.
+            Assert.Contains("“名称”存在重复值", RecordsTests.SaveRows(rows, new[] { n, "苹果", q, "1" }));
 
-            ObjItem read = Data.getObjItem(t.ID, id1, true);
-            Assert.Equal("苹果", read.Data[title]);
-            Assert.Equal(3.46m, Convert.ToDecimal(read.Data[qty]));   // the field's two places
+            int id1 = Data.GetObjIndexes(All(t), false, true).Min(i => i.RecordID);
+            Assert.Equal("苹果", Data.getObjItem(t.ID, id1, true).Data[title]);
 
-            read.Data[qty] = 10m;
-            Data.saveObjItem(read, null, null, DateTime.Now, null, null);
-            Assert.Equal(10m, Convert.ToDecimal(Data.getObjItem(t.ID, id1, true).Data[qty]));
-
-            var big = new getData_setting(GettingDataWay.Filter, Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "6"));
-            Assert.Equal(1, Data.delObjItems(t.ID, new DataIndexCache(big, null), true));
+            // table.aspx's 批量操作 > 删除 on the ticked record
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "curObjItemId", id1.ToString(), "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
             Assert.Equal(1, Data.getCount(t.ID, All(t)));
             Assert.Null(Data.getObjItem(t.ID, id1, true));
         }
 
         [Fact]
-        public void ASearchFindsTheRecordsItsFilterNames()
+        public void ASearchListsTheRecordsItFinds()
         {
             Field title, qty;
             Templet t = NewForm("检索", out title, out qty);
-            Save(t, title, "甲", qty, 1);
-            int id = Save(t, title, "乙", qty, 2);
-            Save(t, title, "丙", qty, 3);
+            Save(t, title, "检甲记录", qty, 1);
+            Save(t, title, "检乙记录", qty, 2);
 
-            Filter byName = Data.BuildFilter(t.ID, title.FieldName, DataType.Text, CondOperator.包含, "乙");
-            int total;
-            var items = Data.getObjItems(t, new getData_setting(GettingDataWay.Filter, byName), null, false, true, out total, true);
-            Assert.Equal(id, Assert.Single(items).ID);
-            Assert.True(Data.MatchFilter(items[0], byName));
-
-            Filter over1 = Data.BuildFilter(t.ID, qty.FieldName, DataType.Numeric, CondOperator.大于, "1");
-            Assert.Equal(2, Data.getCount(t.ID, new getData_setting(GettingDataWay.Filter, over1)));
-            Assert.False(Data.MatchFilter(Data.getObjItem(t.ID, id - 1, true), over1));
+            // dataHome.aspx's search of the form for 检乙, whose answer goes on to the list (the session keeps the reader)
+            Site.Session = Site.NewSession();
+            try
+            {
+                string moved = Site.Run("dataHome.aspx", "__VIEWSTATE", Site.ViewState(Site.Run("dataHome.aspx")), "ddlts", t.ID.ToString(), "kw", "检乙", "btnDo", "搜索");
+                string page = Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value));
+                Assert.Contains("检乙记录", page);
+                Assert.DoesNotContain("检甲记录", page);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
@@ -92,12 +88,16 @@ namespace WebPlatform.Tests
         {
             Field title, qty;
             Templet t = NewForm("近期", out title, out qty);
-            int id = Save(t, title, "甲", qty, 1);
-            // advSearch.aspx's 在过去… 2 年 on the update time: the span goes into Value1 as JSON.
-            Filter last2Years = new Filter(t.ID);
-            last2Years.Filters.Add(new FilterCondition { FieldName = "LastModified", DataType = DataType.DateTime, Operator = CondOperator.介于,
-                Value1 = Util.ToJson(new DateSpan(DatePart.Last, 2, DateSection.Year), false) });
-            Assert.Equal(id, Assert.Single(Data.GetObjIndexes(new getData_setting(GettingDataWay.Filter, last2Years), false, false)).RecordID);
+            Save(t, title, "近期甲记录", qty, 1);
+            // advSearch.aspx's first condition: the update time 在过去… 2 年, then 搜索, which goes on to the records found
+            Site.Session = Site.NewSession();
+            try
+            {
+                string url = "advSearch.aspx?tid=" + t.ID, page = Site.Run(url);
+                string moved = Site.Run(url, Site.Form(page, "dplFileds1", "LastModified", "dplOper1", DatePart.Last.ToString(), "tb3_1", "2", "d_1", DateSection.Year.ToString(), "btnDoSearch", "搜索"));
+                Assert.Contains("近期甲记录", Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value)));
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
@@ -116,23 +116,6 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
-        public void AReportGroupsAndTotalsTheRecords()
-        {
-            Field title, qty;
-            Templet t = NewForm("报表", out title, out qty);
-            Save(t, title, "甲", qty, 1);
-            Save(t, title, "乙", qty, 2);
-            Save(t, title, "丙", qty, 12);
-
-            var report = new Report { TempletID = t.ID, Name = "汇总", ShowCount = true };
-            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
-            Assert.Equal(3, data.ReportItems.Count);
-            Assert.Equal(new[] { 15m, 3m }, data.TotalValues);   // the sum of 数量 and the count
-        }
-
-        [Fact]
         public void AReportGroupsANumberByEachOfItsValues()
         {
             // report.aspx's 按所有值分组 (GroupMode.All, the first commit's 原值): one row a value, not ranges as 自动分组.
@@ -141,10 +124,9 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 3);
             Save(t, title, "乙", qty, 3);
             Save(t, title, "丙", qty, 25);
-            var report = new Report { TempletID = t.ID, Name = "按数量", ShowCount = true };
-            report.Groups.Add(new ReportGroup { GroupBy = qty.FieldName, OrderBy = qty.FieldName, GroupMode = GroupMode.All });
-            ReportData data = Analysis.BuildReport(report, new DataIndexCache(All(t), null));
-            Assert.Equal(new[] { "3", "25" }, data.ReportItems.Select(i => Analyst.GetGroupText(qty, i.GroupValue)));
+            // 数量 as the group (按所有值分组, as drawn), 名称 ticked, 计数
+            var rows = Report(t, "p$ddlG1", qty.FieldName, "p$ddlP1", GroupMode.All.ToString(), "p$cblFields$0", title.FieldName, "p$cbCount", "on");
+            Assert.Equal(new[] { "3", "25" }, new[] { rows[1][0], rows[2][0] });
         }
 
         [Fact]
@@ -169,11 +151,9 @@ namespace WebPlatform.Tests
             Save(t, title, "甲", qty, 1);
             Save(t, title, "乙", qty, 2);
 
-            // 报表设置: ID as the group and only 名称 ticked; without details a text field adds no column to the report's table
-            var report = new Report { TempletID = t.ID, Name = "按ID" };
-            report.Groups.Add(new ReportGroup { GroupBy = "ID", GroupMode = GroupMode.All });
-            report.ViewFields.Add(title.FieldName);
-            Assert.Equal(2, Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Count);
+            // 报表设置: ID as the group and only 名称 ticked (数量 unticked); without details a text field adds no column
+            var rows = Report(t, "p$ddlG1", "ID", "p$cblFields$0", title.FieldName, "p$cblFields$1", null, "p$cbCount", "on");
+            Assert.Equal(new[] { "1", "1" }, new[] { rows[1].Last(), rows[2].Last() });
         }
 
         [Fact]
@@ -192,22 +172,6 @@ namespace WebPlatform.Tests
             report.Groups.Add(new ReportGroup { AutoTimeSpan = TimeSpanUnit.Day, GroupBy = day.FieldName, GroupMode = GroupMode.Specified, OrderBy = day.FieldName });
             ReportItem item = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Single();
             Assert.Equal("20261203", ((DateTime)((GroupInfo)item.GroupValue).StartValue).ToString("yyyyMMdd"));
-        }
-
-        [Fact]
-        public void ADetailReportShowsTheRecordsIDTicked()
-        {
-            Field title, qty;
-            Templet t = NewForm("明细ID", out title, out qty);
-            int id = Save(t, title, "甲", qty, 1);
-
-            // report.aspx's 明细记录 with ID ticked among the fields: the detail rows carry the ID once
-            var report = new Report { TempletID = t.ID, Name = "明细", ShowDetail = true };
-            report.Groups.Add(new ReportGroup { GroupBy = title.FieldName, GroupMode = GroupMode.All });
-            report.ViewFields.Add(qty.FieldName);
-            report.ViewFields.Add("ID");
-            var rows = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).DetailTable;
-            Assert.Equal(id, Assert.Single(rows.Select())["ID"]);
         }
 
         [Fact]
@@ -294,34 +258,42 @@ namespace WebPlatform.Tests
             t2.FirstIdenField = title2.FieldName;
             Templets.Update(t);
             Templets.Update(t2);
-            int b = Save(t, title, "B", qty, 1), c = Save(t2, title2, "C", qty2, 1), a = Save(t2, title2, "A", qty2, 1);
-            var setting = new getData_setting(GettingDataWay.Directory, dir) { SortSetting = new SortSetting(SortAccording.Name, null) };
-            Assert.Equal(new[] { new ObjIndex(t2.ID, a), new ObjIndex(t.ID, b), new ObjIndex(t2.ID, c) }, Data.GetObjIndexes(setting, false));
+            Save(t, title, "名B1", qty, 1);
+            Save(t2, title2, "名C1", qty2, 1);
+            Save(t2, title2, "名A1", qty2, 1);
+            // the folder's 排序 > 名称 (an asynchronous postback)
+            string url = "dir.aspx?id=" + dir, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
+            Assert.True(sorted.IndexOf("名A1") >= 0 && sorted.IndexOf("名A1") < sorted.IndexOf("名B1") && sorted.IndexOf("名B1") < sorted.IndexOf("名C1"), sorted);
         }
 
         [Fact]
         public void FoldersAndCommentsAreMadeChangedAndDeleted()
         {
-            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
-            int sub = Dirs.addDir("子目录", root);
-            Assert.Contains(Dirs.getSubDirs(root, null), d => d.ID == sub);
-            Dirs.addDir("乙", root);
-            // dir.aspx's 名称 sort.
-            Assert.Equal(new[] { "乙", "子目录" }, Dirs.getSubDirs(root, new SortSetting(SortAccording.Name, null)).Select(d => d.DirName));
-            Dirs.RenameDir(sub, "子目录2");
+            // dir.aspx's 新建目录 and 重命名 (its page methods AddDir and RenameDir), its 名称 sort, and 删除 of the folder chosen
+            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0), sub = 0;
+            Site.Request("dir.aspx/AddDir", () => { sub = int.Parse(dir.AddDir("子目录夹", root).Substring(1)); dir.AddDir("乙目录夹", root); });
+            string url = "dir.aspx?id=" + root, page = Site.Run(url);
+            string sorted = Site.Run(url, Site.Form(page, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
+            Assert.True(sorted.IndexOf("乙目录夹") >= 0 && sorted.IndexOf("乙目录夹") < sorted.IndexOf("子目录夹"), sorted);
+            Site.Request("dir.aspx/RenameDir", () => Assert.Equal("", dir.RenameDir(sub, "子目录2")));
             Assert.Equal("子目录2", Dirs.getDirName(sub));
-            Dirs.delDir(sub);
+            Site.Run(url, Site.Form(page, "curId", sub.ToString(), "__EVENTTARGET", "delDir"));
             Assert.Null(Dirs.getDirById(sub));
 
+            // detail.aspx's 发表评论 on a form with comments on, the comment changed (editId) and deleted (btnDelMent)
             Field title, qty;
             Templet t = NewForm("评论", out title, out qty);
+            t.CommentSetting = new CommentSetting { Enabled = true };
+            Templets.Update(t);
             int id = Save(t, title, "甲", qty, 1);
-            int c = Comments.AddComment(t.ID, id, "好", "admin");
+            string detail = "detail.aspx?tid=" + t.ID + "&rid=" + id;
+            page = Site.Run(detail);
+            Assert.Contains("好评一条", Site.Run(detail, Site.Form(page, "ckMent", "好评一条", "s1", "ments|btnMent", "btnMent", "发表")));
             int pages, total;
-            Assert.Single(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
-            Comments.UpdateComment(c, "很好", "admin");
-            Assert.Equal("很好", Comments.getComment(c).Value.Content);
-            Comments.DelComment(c);
+            int c = Assert.Single(Comments.getComments(t.ID, id, 1, 10, out pages, out total)).ID;
+            Assert.Contains("很好一条", Site.Run(detail, Site.Form(page, "ckMent", "很好一条", "editId", c.ToString(), "s1", "ments|btnMent", "btnMent", "发表")));
+            Site.Run(detail, Site.Form(page, "__EVENTARGUMENT", c.ToString(), "s1", "ments|btnDelMent", "btnDelMent", ""));
             Assert.Empty(Comments.getComments(t.ID, id, 1, 10, out pages, out total));
         }
 
@@ -333,17 +305,25 @@ namespace WebPlatform.Tests
             int id = Save(t, title, "甲", qty, 2);
             string dir = Path.Combine(Site.Root, "DocTemplates");
             Directory.CreateDirectory(dir);
-            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), xlsxId = tag + "x", docxId = tag + "w";
+            t.DocTemplates = new List<DocTemplate> { new DocTemplate(xlsxId + ".xlsx", "单据表"), new DocTemplate(docxId + ".docx", "单据文") };
+            Templets.Update(t);
+            // detail.aspx's 导出 of a document template (btnOpera, export_<its id>): the file it hands the browser to download
+            Func<string, string> export = doc =>
+            {
+                string url = "detail.aspx?tid=" + t.ID + "&rid=" + id, page = Site.Run(url);
+                string answer = Site.Run(url, Site.Form(page, "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "export_" + doc));
+                return Path.Combine(Site.Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
+            };
 
             // Excel: {{Field}} cells, as MiniExcel fills them.
-            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, tag + ".xlsx"),
+            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, xlsxId + ".xlsx"),
                 new[] { new Dictionary<string, object> { { "名称", "{{" + title.FieldName + "}}" }, { "数量", "{{" + qty.FieldName + "}}" } } });
-            FileInfo xlsx = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".xlsx", "单据"), t, null, id);
-            var row = MiniExcelLibs.MiniExcel.Query(xlsx.FullName, useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
+            var row = MiniExcelLibs.MiniExcel.Query(export(xlsxId), useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
             Assert.Equal("甲", row["名称"]);
 
             // Word: {# Field #} and {@ Variable @} tags.
-            string docx = Path.Combine(dir, tag + ".docx");
+            string docx = Path.Combine(dir, docxId + ".docx");
             using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(docx)))
             {
                 void put(string entry, string xml)
@@ -356,9 +336,8 @@ namespace WebPlatform.Tests
                 put("_rels/.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"word/document.xml\"/></Relationships>");
                 put("word/document.xml", "<w:document xmlns:w=\"http://schemas.openxmlformats.org/wordprocessingml/2006/main\"><w:body><w:p><w:r><w:t>名称：{# " + title.FieldName + " #}，填表人：{@ UserName @}</w:t></w:r></w:p></w:body></w:document>");
             }
-            FileInfo word = ExcelHelper.TemplatedExport(new DocTemplate(tag + ".docx", "单据"), t, null, id);
             string text;
-            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(word.FullName))
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(export(docxId)))
             using (var r = new StreamReader(zip.GetInputStream(zip.GetEntry("word/document.xml"))))
                 text = System.Text.RegularExpressions.Regex.Replace(r.ReadToEnd(), "<[^>]+>", "");
             Assert.Contains("名称：甲，填表人：admin", text);

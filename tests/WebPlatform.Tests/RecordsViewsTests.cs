@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using System.Net.Http;
 using System.Web;
 using System.Web.Http;
@@ -37,12 +38,12 @@ namespace WebPlatform.Tests
             return Templets.getTempletById(tid);
         }
 
-        static Records Save(Templet t, Field name, Field amount, string n, string a)
+        /// <summary>Records entered on the rows page (名称 and 数量 in pairs, a row each) and saved by its 保存.</summary>
+        static void Save(Templet t, Field name, Field amount, params string[] values)
         {
-            bool prompted = false;
-            string msg;
-            var rows = new[] { new Dictionary<string, object> { { name.ID.ToString(), n }, { amount.ID.ToString(), a } } };
-            return Data.saveObjItems(t, null, rows, null, null, null, null, false, ref prompted, out msg, DateTime.Now, false);
+            var rows = new List<string[]>();
+            for (int i = 0; i + 1 < values.Length; i += 2) rows.Add(new[] { name.ID.ToString(), values[i], amount.ID.ToString(), values[i + 1] });
+            RecordsTests.SaveRows("rows.aspx?tid=" + t.ID, rows.ToArray());
         }
 
         [Fact]
@@ -50,27 +51,25 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
+            string url = "rows.aspx?tid=" + t.ID, n = name.ID.ToString(), a = amount.ID.ToString();
+            Site.Session = Site.NewSession();
+            try
             {
-                int first = Save(t, name, amount, "甲公司", "12").Ids.Single();
-                // Access refuses the text: the record is not stored as 12 or as "12x".
-                var refused = Xunit.Record.Exception(() => Save(t, name, amount, "乙公司", "12x"));
-                Assert.NotNull(refused);
-                Assert.Contains("Data type mismatch", refused.Message);
-                Save(t, name, amount, "丙公司", "30");
+                RecordsTests.SaveRows(url, new[] { n, "甲公司", a, "12" });
+                // Access refuses the text: the page shows the refusal, the record is not stored as 12 or as "12x".
+                Assert.Contains("Data type mismatch", RecordsTests.SaveRows(url, new[] { n, "乙公司", a, "12x" }));
+                RecordsTests.SaveRows(url, new[] { n, "丙公司", a, "30" });
 
-                var found = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true);
-                Assert.Equal(2, found.Count);
-                int third = found.Max(x => x.RecordID);
-                Assert.Equal(12m, Convert.ToDecimal(Data.getObjItem(t.ID, first, true).Data[amount]));
-
-                // detail.aspx's pager: each record found by its identifying value.
-                int cur;
-                ObjIndex? head, tail;
-                var pager = Data.getContextCompactObjs(found, new ObjIndex(t.ID, third), out cur, out head, out tail);
-                Assert.True(cur >= 0);
-                Assert.Equal(new[] { "丙公司", "甲公司" }.OrderBy(v => v, StringComparer.Ordinal), pager.Select(o => Util.AsText(o.Value)).OrderBy(v => v, StringComparer.Ordinal));
-            });
+                // the form's table, then the last record's detail.aspx from it (its serial): its pager offers each record found by
+                // its identifying value
+                string table = Site.Run("table.aspx?tid=" + t.ID);
+                Assert.Contains("<li>共2项</li>", table);
+                int third = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Max(x => x.RecordID);
+                string detail = Site.Run("detail.aspx?tid=" + t.ID + "&rid=" + third + "&serial=" + Regex.Match(table, "var serialHash=(-?\\d+);").Groups[1].Value);
+                Assert.Matches("<option [^>]*>\\d\\. 甲公司</option>", detail);
+                Assert.Matches("<option [^>]*>\\d\\. 丙公司</option>", detail);
+            }
+            finally { Site.Session = null; }
         }
 
         [Fact]
@@ -80,16 +79,11 @@ namespace WebPlatform.Tests
             // thumb.aspx over them; its 排序 > 名称 (an asynchronous postback) reads the page's reader back from the view state.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            int a = 0, b = 0;
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                a = Save(t, name, amount, "甲公司", "2").Ids.Single();
-                b = Save(t, name, amount, "乙公司", "1").Ids.Max();
-            });
+            Save(t, name, amount, "甲公司", "2", "乙公司", "1");
             Site.Session = Site.NewSession();
             try
             {
-                foreach (int rid in new[] { a, b }) Site.Run("ajax.aspx?action=addFavorite&tid=" + t.ID + "&rid=" + rid);
+                foreach (ObjIndex rid in Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true)) Site.Run("ajax.aspx?action=addFavorite&tid=" + t.ID + "&rid=" + rid.RecordID);
                 string home = Site.Run("dataHome.aspx");
                 var ticked = new List<string> { "__EVENTTARGET", "btnOpen" };
                 foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches(home, "name=\"(favObj\\$\\d+)\" value=\"([^\"]*)\""))
@@ -109,12 +103,7 @@ namespace WebPlatform.Tests
             // column descending on its first click.
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                Save(t, name, amount, "甲公司", "5");
-                Save(t, name, amount, "乙公司", "20");
-                Save(t, name, amount, "丙公司", "12");
-            });
+            Save(t, name, amount, "甲公司", "5", "乙公司", "20", "丙公司", "12");
             string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
             string sorted = Site.Run(url, Site.Form(page, "s1", "upObjs|gv", "__EVENTTARGET", "gv", "__EVENTARGUMENT", "Sort$" + amount.FieldName));
             Assert.True(sorted.IndexOf("乙公司") >= 0 && sorted.IndexOf("乙公司") < sorted.IndexOf("丙公司") && sorted.IndexOf("丙公司") < sorted.IndexOf("甲公司"), sorted);
@@ -146,7 +135,8 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             NewForm(out name, out amount);
-            Assert.Null(Data.GetCompletionList("甲", 10, name.ID.ToString(), null));
+            // the field's autocomplete (ajax.aspx?action=ac, as the page's script asks it)
+            Assert.Equal("null", Site.Run("ajax.aspx?action=ac&term=" + Uri.EscapeDataString("甲") + "&acfid=" + name.ID));
         }
 
         [Fact]
@@ -167,11 +157,7 @@ namespace WebPlatform.Tests
         {
             Field name, amount;
             Templet t = NewForm(out name, out amount);
-            Site.Request("edit.aspx?tid=" + t.ID, () =>
-            {
-                Save(t, name, amount, "甲公司", "12");
-                Save(t, name, amount, "乙公司", "30");
-            });
+            Save(t, name, amount, "甲公司", "12", "乙公司", "30");
             Assert.Equal(2, (int)Count(t.ID, null).data);
             var unknown = Count(t.ID, "没有这个");
             Assert.Equal(113, (int)unknown.code);

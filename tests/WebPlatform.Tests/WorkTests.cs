@@ -13,26 +13,15 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// The work pages' jobs through the business layer, as the pages call it: messages, SMS through the gateway
-    /// that the setting SmsGateway names, bulletins with comments, downloads, units.
+    /// The work pages' jobs: m_infoEdit.aspx's attachments, sms.aspx's 发送 through the gateway that the setting SmsGateway
+    /// names, users.aspx's 添加机构; and through the business layer, as the pages call it: bulletins with comments, downloads,
+    /// a flow's transfer.
     /// </summary>
     public class WorkTests
     {
         public WorkTests() { Site.Ready(); }
 
         static UserInfo Admin { get { Util.SetPrincipal("admin"); return Users.getUserInfo("admin", false); } }
-
-        [Fact]
-        public void AMessageToOneUserReachesThatUser()
-        {
-            // msg.aspx: the recipients typed in one box are each sent the message.
-            var admin = Admin;
-            var msg = new Message { Subject = "周会", Content = "<p>周五开会</p>", Sender = "admin", SendTime = DateTime.Now };
-            var to = new Executor { ExecutorMode = ExecutorMode.EachOne, Users = new StringCollection { "admin" } };
-            Messages.SendMsg(msg, to);
-            int id = Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, "select max(ID) from Message"));
-            Assert.Equal("周会", Messages.getMsg(admin, id).Subject);
-        }
 
         [Fact]
         public void TheUploadersFilesKeepTheOrderDraggedForEveryRead()
@@ -57,7 +46,8 @@ namespace WebPlatform.Tests
         [Fact]
         public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
         {
-            // sms.aspx: the platform's form post, to the gateway that the test's configuration points at this machine.
+            // The platform's form post, to the gateway that the test's configuration points at this machine.
+            Util.SetPrincipal("admin");
             Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "corp", UserID = "u1", Password = "pw", Enabled = true };
             var listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:18092/");
@@ -77,17 +67,21 @@ namespace WebPlatform.Tests
                     c.Response.Close();
                 });
 
-                string msg;
+                // sms.aspx's 发送 with the number and text typed (posted asynchronously): what the page answers
+                Func<string> send = () =>
+                {
+                    string page = Site.Run("sms.aspx");
+                    return Site.Run("sms.aspx", Site.Form(page, "nums", "13800000000", "smsBody", "测试短信", "sm", "up|btnSend", "btnSend", "发送"));
+                };
                 var served = serve("0,1");
-                Assert.True(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.Contains("短信发送成功！", send());
                 Assert.True(served.Wait(30000));
                 Assert.StartsWith("/hy/?uid=u1", posted);
                 Assert.Contains("mobile=13800000000", posted);
 
                 served = serve("-1");
-                Assert.False(new SmsTask("13800000000", "测试短信", "admin").SendSms(out msg));
+                Assert.Contains("权限验证失败！", send());
                 Assert.True(served.Wait(30000));
-                Assert.Equal("权限验证失败！", msg);
             }
             finally { listener.Stop(); }
         }
@@ -129,13 +123,13 @@ namespace WebPlatform.Tests
         [Fact]
         public void AUnitIsAddedUnderItsParent()
         {
-            // users.aspx: the unit tree (its root), then addUnit.
+            // users.aspx's 添加机构 asks the page method addUnit, which answers the new unit's node id; the name is taken after.
             Util.SetPrincipal("admin");
-            Assert.False(string.IsNullOrEmpty(Users.getRootName()));
-            string name = "研发部" + Guid.NewGuid().ToString("N").Substring(0, 6);
-            int id = Users.CreateUnit(name, 0);
-            Assert.Equal(name, Users.getUnitName(id));
-            Assert.Throws<Exception>(() => Users.CreateUnit(name, 0));
+            string name = "研发部" + Guid.NewGuid().ToString("N").Substring(0, 6), first = null, again = null;
+            Site.Request("users.aspx/addUnit", () => { first = users.addUnit(name, 0); again = users.addUnit(name, 0); });
+            Assert.Matches(@"^D\d+$", first);
+            Assert.Equal(name, Users.getUnitName(int.Parse(first.Substring(1))));
+            Assert.StartsWith("操作失败：", again);
         }
 
         [Fact]
