@@ -30,6 +30,17 @@ Public Class EntryGridTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Opens the screen (purchase order, item expire) from the menu and clicks its first row's Details
+    ''' button; returns the details screen it opens.</summary>
+    Friend Shared Function Details(Of TScreen As Form, T As Form)(ByVal lims As LIMS, ByVal entry As Button, ByVal grid As Func(Of TScreen, DataGridView)) As T
+        entry.PerformClick()
+        Application.DoEvents()
+        Dim list As DataGridView = grid(lims.MdiChildren.OfType(Of TScreen)().Single())
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {New DataGridViewCellEventArgs(list.Columns("Details").Index, 0)})
+        Application.DoEvents()
+        Return lims.MdiChildren.OfType(Of T)().Single()
+    End Function
+
     Private Function Rows(ByVal sql As String) As List(Of String)
         Dim found As New List(Of String)
         Using connection As New SqlClient.SqlConnection(db.ConnectionString)
@@ -198,6 +209,14 @@ Public Class EntryGridTests
         End Using
     End Sub
 
+    Private Shared Function OpenPurchaseDetails(ByVal lims As LIMS) As purchaseDetails
+        Return Details(Of purchase, purchaseDetails)(lims, Menu(lims).Button10, Function(f) f.ItemPurchaseDataGridView)
+    End Function
+
+    Private Shared Function OpenExpireDetails(ByVal lims As LIMS) As ItemExpireDetails
+        Return Details(Of ItemExpire, ItemExpireDetails)(lims, Menu(lims).Button15, Function(f) f.ItemExpireDataGridView)
+    End Function
+
     Private Shared Sub DeleteKey(ByVal grid As DataGridView, ByVal row As Integer)
         ' The row header clicked, then the Delete key.
         grid.Rows(row).Selected = True
@@ -224,12 +243,7 @@ Public Class EntryGridTests
         Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
         db.Scalar("INSERT INTO itemPurchaseDetails (itemPurchaseId, itemName, purchaseQty, unitRate, total) VALUES (@p0, @p1, 5, 2, 10)", order, ob)
         Using lims As LIMS = db.StartLims()
-            ' A purchase order's Details reads the order in form4_id and its donor in form4_dohs.
-            form4_id = CStr(order)
-            form4_dohs = CStr(donor)
-            Dim details As New purchaseDetails With {.MdiParent = lims}
-            details.Show()
-            Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
+            Dim grid As DataGridView = OpenPurchaseDetails(lims).ItemPurchaseDetailsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn6", "6x")
 
             Assert.Equal({"Please specify the numeric value"}, LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn8")).Distinct())
@@ -242,12 +256,9 @@ Public Class EntryGridTests
     Public Sub A_purchase_detail_typed_then_Enter_and_taken_with_its_row_header_and_the_Delete_key_leaves_no_blank_detail_saved()
         db.Item("Depo", 100)
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
-        Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-3', '2083', '05', '04', @p0, 'P-9', @p1)", donor, HsServer.Year)
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-3', '2083', '05', '04', @p0, 'P-9', @p1)", donor, HsServer.Year)
         Using lims As LIMS = db.StartLims()
-            form4_id = CStr(order)
-            form4_dohs = CStr(donor)
-            Dim details As New purchaseDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As purchaseDetails = OpenPurchaseDetails(lims)
             Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn3", "Depo")
             Type(grid, 0, "DataGridViewTextBoxColumn6", "7")
@@ -270,10 +281,7 @@ Public Class EntryGridTests
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
         Using lims As LIMS = db.StartLims()
-            ' ItemExpire's Details hands the entry's id on in form4_id.
-            form4_id = "1"
-            Dim details As New ItemExpireDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As ItemExpireDetails = OpenExpireDetails(lims)
             Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
             ' The id is typed at once, before the current cell has moved onto the new item.
             grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells("DataGridViewTextBoxColumn1")
@@ -287,16 +295,14 @@ Public Class EntryGridTests
         End Using
     End Sub
 
-    ''' <summary>Expiry entry 1 with its item 7 (3 condoms), its details screen opened as ItemExpire's Details opens it
-    ''' (form4_id): the work done there, then the details saved (id|expireQty).</summary>
+    ''' <summary>Expiry entry 1 with its item 7 (3 condoms), its details screen opened with its Details button: the work
+    ''' done there, then the details saved (id|expireQty).</summary>
     Private Function OnExpiredItem7(ByVal work As Action(Of ItemExpireDetails)) As List(Of String)
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
         db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
         Using lims As LIMS = db.StartLims()
-            form4_id = "1"
-            Dim details As New ItemExpireDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As ItemExpireDetails = OpenExpireDetails(lims)
             work(details)
             Return Rows("SELECT id, expireQty FROM itemExpireDetails")
         End Using

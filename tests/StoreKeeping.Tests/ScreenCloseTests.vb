@@ -13,16 +13,12 @@ Public Class ScreenCloseTests
 
     <Fact>
     Public Sub Closing_a_purchase_orders_details_brings_the_purchase_order_back_and_closing_that_the_main_screen()
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('1', '2083', '05', '04', @p0, 'P-1', @p1)", donor, HsServer.Year)
         Using lims As LIMS = db.StartLims()
             Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
-            menu.Button10.PerformClick()
-            Application.DoEvents()
+            Dim details As purchaseDetails = EntryGridTests.Details(Of purchase, purchaseDetails)(lims, menu.Button10, Function(f) f.ItemPurchaseDataGridView)
             Dim order As purchase = lims.MdiChildren.OfType(Of purchase)().Single()
-            ' The purchase order's Details hands its row on in the form4_ fields, as purchase does.
-            form4_id = "1" : form4_dano = "1" : form4_year = "2083" : form4_month = "05" : form4_day = "04" : form4_dohs = "1" : form4_purchaseno = "P-1"
-            Dim details As New purchaseDetails With {.WindowState = FormWindowState.Maximized, .MdiParent = lims}
-            details.Show()
-            Application.DoEvents()
             Assert.False(order.ItemPurchaseDataGridView.Enabled)
 
             details.Button1.PerformClick()
