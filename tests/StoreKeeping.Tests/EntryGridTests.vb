@@ -36,7 +36,7 @@ Public Class EntryGridTests
         entry.PerformClick()
         Application.DoEvents()
         Dim list As DataGridView = grid(lims.MdiChildren.OfType(Of TScreen)().Single())
-        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {New DataGridViewCellEventArgs(list.Columns("Details").Index, 0)})
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {New DataGridViewCellEventArgs(list.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Name.ToLower() = "details").Index, 0)})
         Application.DoEvents()
         Return lims.MdiChildren.OfType(Of T)().Single()
     End Function

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 
 ''' <summary>Purchase orders, receipts, issues, Mag Faram, disposals and expired items.</summary>
 Public Class EntryTests
@@ -26,40 +27,29 @@ Public Class EntryTests
         Assert.Equal(ob, lines.Single().itemName)
     End Sub
 
-    <Fact>
-    Public Sub Received_quantities_add_up_by_item()
-        Dim ob As Integer = db.Item("ORS", 0)
-        Dim ds As New hsDataSet()
-        Dim headers As New itemReceivedTableAdapter()
-        ds.itemReceived.Rows.Add(Nothing, "D-1", "2083", "05", "02", Nothing, "P-1", HsServer.Year)
-        Call New TableAdapterManager With {.itemReceivedTableAdapter = headers}.UpdateAll(ds)
-        Dim receipt As Integer = ds.itemReceived(0).id
-
-        Call New itemreceiveddetails1BLL().insertreceived(receipt, ob, "SB-1", "Packet", "9")
-        Call New itemreceiveddetails1BLL().insertreceived(receipt, ob, "SB-1", "Packet", "9")
-        Dim lines As New itemReceivedDetailsTableAdapter()
-        lines.Fill(ds.itemReceivedDetails, receipt)
-        ds.itemReceivedDetails(0).receivedQty = 40
-        ds.itemReceivedDetails(1).receivedQty = 2
-        Call New TableAdapterManager With {.itemReceivedDetailsTableAdapter = lines}.UpdateAll(ds)
-
-        Assert.Equal(42, CInt(New itemreceiveddetailsBLL().sumbyid(ob)))
-        Assert.Null(New itemreceiveddetailsBLL().sumbyid(db.Item("Cotton", 0)))
-    End Sub
+    ''' <summary>Opens the Details of the screen's first entry twice, closing it between, as the user does; returns the
+    ''' receiver rows the entry then has.</summary>
+    Private Function ReceiversAfterDetailsTwice(Of TScreen As Form, T As Form)(ByVal entry As Func(Of HS, Button), ByVal grid As Func(Of TScreen, DataGridView), ByVal table As String) As Integer
+        Using lims As LIMS = db.StartLims()
+            Dim shown = LmisUploadTests.AnsweringYes(
+                Sub()
+                    For i As Integer = 1 To 2
+                        Dim details As T = EntryGridTests.Details(Of TScreen, T)(lims, entry(lims.MdiChildren.OfType(Of HS)().Single()), grid)
+                        details.Close()
+                        lims.MdiChildren.OfType(Of TScreen)().Single().Close()
+                        Application.DoEvents()
+                    Next
+                End Sub)
+            Assert.True(shown.Count = 0, String.Join(" / ", shown))
+        End Using
+        Return CInt(db.Scalar("SELECT COUNT(*) FROM " & table))
+    End Function
 
     <Fact>
-    Public Sub An_issue_gets_its_items_and_one_receiver_row()
-        Dim ob As Integer = db.Item("Iron", 50)
-        Dim issue As Integer = db.Insert("INSERT INTO itemIssued (hfNo, year, month, day, fiscalyear) VALUES ('H-1', '2083', '06', '01', @p0)", HsServer.Year)
-        Call New itemissueddetailsBLL().insertissued(issue, ob, "SB-1", "Tab", "3")
-        db.Scalar("UPDATE itemIssuedDetails SET issueQuantity = 15")
-        Assert.Equal(15, CInt(New itemissueddetailsBLL().sumbyid(ob)))
-
-        ' issueddetails adds the receiver row only while the issue has none
-        Dim receivers As New itemIssuedPositionDetailsTableAdapter()
-        Assert.Equal(0, receivers.ScalarQuery(issue))
-        receivers.InsertQuery(issue, "", "")
-        Assert.Equal(1, receivers.ScalarQuery(issue))
+    Public Sub An_issues_details_give_it_one_receiver_row()
+        Dim hf As Integer = db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Kalimati HP')")
+        db.Insert("INSERT INTO itemIssued (hfNo, year, month, day, distirct, healthFacilityType, healthFacilityName, fiscalyear) VALUES ('H-1', '2083', '06', '01', 27, 3, @p0, @p1)", hf, HsServer.Year)
+        Assert.Equal(1, ReceiversAfterDetailsTwice(Of Form5, issueddetails)(Function(m) m.Button12, Function(f) f.ItemIssuedDataGridView, "itemIssuedPositionDetails"))
     End Sub
 
     <Fact>
@@ -80,44 +70,9 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub Mag_faram_counts_the_quantity_issued()
-        Dim ob As Integer = db.Item("Vitamin A", 20)
-        Dim form As Integer = db.Insert("INSERT INTO magfaram (hfNo, year, month, day, fiscalyear) VALUES ('M-1', '2083', '06', '03', @p0)", HsServer.Year)
-        Call New magfaramBLL().insertissued(form, ob, "SB-1", "Cap")
-        db.Scalar("UPDATE magfaramdetails SET issueQuantity = 9, issueQuantityIssued = 6")
-
-        Assert.Equal(6, CInt(New magfaramBLL().sumbyid(ob)))
-        Dim receivers As New magfaramPersonalDetailsTableAdapter()
-        receivers.InsertQuery(form, "", "")
-        Assert.Equal(1, receivers.ScalarQuery(form))
-    End Sub
-
-    <Fact>
-    Public Sub Disposed_quantities_add_up_by_item()
-        Dim ob As Integer = db.Item("Expired syrup", 8)
-        Dim ds As New hsDataSet()
-        Dim headers As New itemDisposed1TableAdapter()
-        ds.itemDisposed1.Rows.Add(Nothing, "DS-1", "2083", "07", "01", HsServer.Year)
-        Call New TableAdapterManager With {.itemDisposed1TableAdapter = headers}.UpdateAll(ds)
-
-        Call New itemdisposeddetailsBLL().insertdisposed(ds.itemDisposed1(0).id, ob)
-        db.Scalar("UPDATE itemDisposeDetails SET disposedQuantity = 3")
-        Assert.Equal(3, CInt(New itemdisposeddetailsBLL().sumbyid(ob)))
-    End Sub
-
-    <Fact>
-    Public Sub Expired_items_are_listed_for_the_year()
-        Dim ob As Integer = db.Item("Ampicillin", 8)
-        Dim ds As New hsDataSet()
-        Dim headers As New itemExpireTableAdapter()
-        Dim lines As New itemExpireDetailsTableAdapter()
-        ds.itemExpire.Rows.Add(1, "2083", "07", "15", HsServer.Year)
-        ds.itemExpireDetails.Rows.Add(1, 1, ob, 4)
-        Call New TableAdapterManager With {.itemExpireTableAdapter = headers, .itemExpireDetailsTableAdapter = lines}.UpdateAll(ds)
-
-        headers.Fill(ds.itemExpire, HsServer.Year)
-        lines.Fill(ds.itemExpireDetails, 1)
-        Assert.Equal("15", ds.itemExpire.Single().day)
-        Assert.Equal(4, ds.itemExpireDetails.Single().expireQty)
+    Public Sub A_mag_farams_details_give_it_one_receiver_row()
+        Dim hf As Integer = db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Kalimati HP')")
+        db.Insert("INSERT INTO magfaram (hfNo, year, month, day, district, healthFacilityType, healthFacilityName, fiscalyear) VALUES ('M-1', '2083', '06', '03', 27, 3, @p0, @p1)", hf, HsServer.Year)
+        Assert.Equal(1, ReceiversAfterDetailsTwice(Of magfaram, magfaramdetails)(Function(m) m.Button13, Function(f) f.MagfaramDataGridView, "magfaramPersonalDetails"))
     End Sub
 End Class

@@ -40,6 +40,12 @@ Public Class StartTests
         db.Item("Zinc", 4)
         Dim issue As Integer = db.Insert("INSERT INTO itemIssued (hfNo, year, month, day, fiscalyear) VALUES ('1', '2083', '05', '01', @p0)", HsServer.Year)
         db.Scalar("INSERT INTO itemIssuedDetails (itemIssuedId, itemId, issueQuantity) VALUES (@p0, @p1, 12)", issue, paracetamol)
+        Dim receipt As Integer = db.Insert("INSERT INTO itemReceived (daNo, year, month, day, fiscalyear) VALUES ('D-1', '2083', '04', '10', @p0)", HsServer.Year)
+        db.Scalar("INSERT INTO itemReceivedDetails (itemReceivedId, itemName, receivedQty) VALUES (@p0, @p1, 5)", receipt, paracetamol)
+        Dim disposal As Integer = db.Insert("INSERT INTO itemDisposed (disposalNo, year, month, day, fiscalyear) VALUES ('DS-1', '2083', '07', '01', @p0)", HsServer.Year)
+        db.Scalar("INSERT INTO itemDisposeDetails (disposedId, itemId, disposedQuantity) VALUES (@p0, @p1, 1)", disposal, paracetamol)
+        Dim form As Integer = db.Insert("INSERT INTO magfaram (hfNo, year, month, day, fiscalyear) VALUES ('M-1', '2083', '06', '03', @p0)", HsServer.Year)
+        db.Scalar("INSERT INTO magfaramdetails (itemIssuedId, itemId, issueQuantity, issueQuantityIssued) VALUES (@p0, @p1, 9, 3)", form, paracetamol)
 
         Using lims As New LIMS()
             Assert.Empty(Start(lims))
@@ -47,7 +53,8 @@ Public Class StartTests
             Dim warning As NegativeItemsValue = lims.MdiChildren.OfType(Of NegativeItemsValue)().Single()
             Dim row As DataGridViewRow = warning.DataGridView1.Rows.Cast(Of DataGridViewRow)().Single()
             Assert.Equal("Paracetamol", row.Cells("Item Name").Value)
-            Assert.Equal(-2, row.Cells("Stock").Value)
+            ' 10 opening + 5 received - 1 disposed - 12 issued - 3 given on the Mag Faram.
+            Assert.Equal(-1, row.Cells("Stock").Value)
         End Using
     End Sub
 
