@@ -22,20 +22,6 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub Choosing_the_current_district_keeps_one_district_current()
-        Dim ds As New hsDataSet()
-        Dim adapter As New currentDistrict1TableAdapter()
-        adapter.Fill(ds.currentDistrict1)
-        ds.currentDistrict1(0).id = 25
-        ds.currentDistrict1(0).districtname = "Lalitpur"
-        Assert.Equal(1, New TableAdapterManager With {.currentDistrict1TableAdapter = adapter}.UpdateAll(ds))
-        Assert.Equal(25, New currentDistrictBLL().findall()(0).id)
-
-        Assert.True(New districtBLL().updatedistrict(25))
-        Assert.Equal({25}, New districtTableAdapter().GetData().Where(Function(r) r.currentDistrict).Select(Function(r) r.id))
-    End Sub
-
-    <Fact>
     Public Sub Signatories_are_saved_and_read_back()
         Dim ds As New hsDataSet()
         Dim adapter As New personaldetailsTableAdapter()

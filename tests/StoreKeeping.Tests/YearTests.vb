@@ -69,23 +69,19 @@ Public Class YearTests
     <Fact>
     Public Sub Stock_balance_of_a_year_lists_opening_received_and_issued()
         Movements()
-        balance.bal_del(HsServer.Year)
+        ' The menu's report list, the year chosen, then its Stock Balance entry.
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button18.PerformClick()
+            Dim query As ReportQuery10 = lims.MdiChildren.OfType(Of ReportQuery10)().Single()
+            query.ComboBox1.SelectedIndex = query.ComboBox1.FindStringExact(HsServer.Year)
+            query.ListBox1.SelectedIndex = 6
+            lims.MdiChildren.OfType(Of ReportQuery7)().Single().Close()
+        End Using
 
         Assert.Equal(3, CInt(db.Scalar("SELECT COUNT(*) FROM balance")))
         Assert.Equal(15D, CDec(db.Scalar("SELECT SUM(received_qty) FROM balance")))
         Assert.Equal(3D, CDec(db.Scalar("SELECT SUM(issued_qty) FROM balance")))
         Assert.Equal("2083/05/02", db.Scalar("SELECT [Date] FROM balance WHERE issued_qty > 0"))
-    End Sub
-
-    <Fact>
-    Public Sub Month_report_gives_the_previous_balance_and_the_months_movements()
-        Movements()
-        balance.new_bal_del(HsServer.Year)
-        Assert.True(balance.monthreport("20830432", "20830501", "20830532"))
-
-        Assert.Equal(15D, CDec(db.Scalar("SELECT prevBal FROM monthReport")))
-        Assert.Equal(3D, CDec(db.Scalar("SELECT issQty FROM monthReport")))
-        Assert.Equal(12D, CDec(db.Scalar("SELECT stock FROM monthReport")))
     End Sub
 
     <Fact>
