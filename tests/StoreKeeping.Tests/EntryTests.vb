@@ -12,19 +12,21 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub A_purchase_order_gets_its_items()
+    Public Sub A_purchase_order_gets_the_item_chosen_from_its_details_item_list()
         Dim ob As Integer = db.Item("Gloves", 0)
-        Dim ds As New hsDataSet()
-        Dim headers As New itemPurchaseTableAdapter()
-        ds.itemPurchase.Rows.Add(Nothing, "PO-1", "05", "10", Nothing, "P-7", HsServer.Year, "2083")
-        Call New TableAdapterManager With {.itemPurchaseTableAdapter = headers}.UpdateAll(ds)
-        Dim order As Integer = ds.itemPurchase(0).id
-        Assert.True(order > 0)
-
-        Call New itempurchaseBLL().inserpurchase(order, ob, "Pair")
-        Dim lines As New hsDataSet.itemPurchaseDetailsDataTable()
-        Call New itemPurchaseDetailsTableAdapter().Fill(lines, order)
-        Assert.Equal(ob, lines.Single().itemName)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '05', '10', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        Using lims As LIMS = db.StartLims()
+            Dim shown = LmisUploadTests.AnsweringYes(
+                Sub()
+                    EntryGridTests.Details(Of purchase, purchaseDetails)(lims, lims.MdiChildren.OfType(Of HS)().Single().Button10, Function(f) f.ItemPurchaseDataGridView).Button3.PerformClick()
+                    Dim list As addpurchasedetailsitem = lims.MdiChildren.OfType(Of addpurchasedetailsitem)().Single()
+                    list.ListBox1.SelectedIndex = list.ListBox1.FindStringExact("Gloves")
+                    list.Button1.PerformClick()
+                End Sub)
+            Assert.True(shown.Count = 0, String.Join(" / ", shown))
+        End Using
+        Assert.Equal(ob, CInt(db.Scalar("SELECT itemName FROM itemPurchaseDetails WHERE itemPurchaseId = @p0", order)))
     End Sub
 
     ''' <summary>Opens the Details of the screen's first entry twice, closing it between, as the user does; returns the
