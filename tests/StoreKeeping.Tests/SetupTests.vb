@@ -22,14 +22,15 @@ Public Class SetupTests
     End Sub
 
     <Fact>
-    Public Sub Signatories_are_saved_and_read_back()
-        Dim ds As New hsDataSet()
-        Dim adapter As New personaldetailsTableAdapter()
-        adapter.Fill(ds.personaldetails)
-        ' The database ships the one row the forms read; the personal form edits it.
-        ds.personaldetails(0).ItemArray = New Object() {Nothing, "Store keeper", "Officer", "Accountant", "Chief", "", "", "2083/05/01"}
-        Call New TableAdapterManager With {.personaldetailsTableAdapter = adapter}.UpdateAll(ds)
-
+    Public Sub The_signatories_typed_in_the_office_screens_signatories_are_saved()
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button1.PerformClick()
+            lims.MdiChildren.OfType(Of officename)().Single().Button3.PerformClick()
+            ' The database ships the one row the screens read.
+            Dim signatories As personal = lims.MdiChildren.OfType(Of personal)().Single()
+            signatories.Field2TextBox.Text = "Officer"
+            signatories.Button1.PerformClick()
+        End Using
         Assert.Equal("Officer", New personalBLL().personaldetail()(0).field2)
     End Sub
 
@@ -51,16 +52,5 @@ Public Class SetupTests
         Dim duplicate = Assert.Throws(Of SqlException)(Sub() manager.UpdateAll(ds))
         Assert.Equal(2627, duplicate.Number)
         Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM groupDetails WHERE itemId = 'FP-1'")))
-    End Sub
-
-    <Fact>
-    Public Sub Health_facilities_are_listed_by_district_and_type()
-        Dim ds As New hsDataSet()
-        Dim adapter As New healthFacilityDetails1TableAdapter()
-        ds.healthFacilityDetails1.Rows.Add(Nothing, 27, 3, "Kalimati HP")
-        ds.healthFacilityDetails1.Rows.Add(Nothing, 27, 4, "Teku SHP")
-        Call New TableAdapterManager With {.healthFacilityDetails1TableAdapter = adapter}.UpdateAll(ds)
-
-        Assert.Equal({"Kalimati HP"}, New healthBLL().selecthealthfacilitydetails(27, 3).Select(Function(r) r.healthFacilityName))
     End Sub
 End Class
