@@ -154,6 +154,25 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub An_item_row_with_a_code_in_use_gets_the_screens_message_and_is_not_saved()
+        Dim group As Integer = db.Insert("INSERT INTO groupName (groupName) VALUES ('Family Planning')")
+        db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000099', @p0, 'Condom', 'Pcs', 52, 0, 0)", group)
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button2.PerformClick()
+            lims.MdiChildren.OfType(Of groupitems)().Single().Button1.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of groupdetails)().Single().GroupDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn2", "00000099")
+            Type(grid, 0, "DataGridViewTextBoxColumn5", "Gauze")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "Pcs")
+            Type(grid, 0, "DataGridViewTextBoxColumn7", "52")
+
+            Assert.Contains(LmisUploadTests.AnsweringYes(Sub() Go(grid, 1, "DataGridViewTextBoxColumn5")), Function(m) m.StartsWith("Duplicate Itemcode"))
+            Assert.Equal(0, grid.CurrentCell.RowIndex)
+            Assert.Empty(Rows("SELECT id FROM groupDetails WHERE itemName = 'Gauze'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_last_purchase_order_deleted_with_Yes_is_deleted_from_the_database_with_no_blank_one_saved()
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)

@@ -33,24 +33,4 @@ Public Class SetupTests
         End Using
         Assert.Equal("Officer", New personalBLL().personaldetail()(0).field2)
     End Sub
-
-    <Fact>
-    Public Sub An_item_code_can_be_used_only_once()
-        Dim ds As New hsDataSet()
-        Dim groups As New groupNameTableAdapter()
-        ds.groupName.AddgroupNameRow("Family Planning")
-        Call New TableAdapterManager With {.groupNameTableAdapter = groups}.UpdateAll(ds)
-        Dim group As Integer = ds.groupName(0).id
-
-        Dim items As New groupDetailsTableAdapter()
-        ds.groupDetails.Rows.Add(Nothing, "FP-1", "1", group, "Condom", "Pcs", 7, True, False)
-        Dim manager As New TableAdapterManager With {.groupDetailsTableAdapter = items}
-        manager.UpdateAll(ds)
-        Assert.Equal("Condom", New groupdetailsBLL().findbyid(ds.groupDetails(0).id)(0).itemName)
-
-        ds.groupDetails.Rows.Add(Nothing, "FP-1", "2", group, "Pills", "Cycle", 8, True, False)
-        Dim duplicate = Assert.Throws(Of SqlException)(Sub() manager.UpdateAll(ds))
-        Assert.Equal(2627, duplicate.Number)
-        Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM groupDetails WHERE itemId = 'FP-1'")))
-    End Sub
 End Class
