@@ -55,20 +55,27 @@ Public Class EntryTests
     End Sub
 
     <Fact>
-    Public Sub A_hafa_number_is_used_once_a_year_and_a_failed_save_writes_nothing()
-        Dim ds As New hsDataSet()
-        Dim issues As New itemIssuedTableAdapter()
-        Dim donors As New donorsTableAdapter()
-        ds.donors.Rows.Add(Nothing, "WHO", "")
-        ds.itemIssued.Rows.Add(Nothing, "H-1", "2083", "06", "01", "", "", Nothing, Nothing, Nothing, HsServer.Year)
-        ds.itemIssued.Rows.Add(Nothing, "H-1", "2083", "06", "02", "", "", Nothing, Nothing, Nothing, HsServer.Year)
-        Dim manager As New TableAdapterManager With {.itemIssuedTableAdapter = issues, .donorsTableAdapter = donors}
+    Public Sub A_hafa_number_used_this_year_is_refused_by_the_issue_screens_Save()
+        Dim hf As Integer = db.Insert("INSERT INTO healthFacilityDetails (districts, healthFacilityTypes, healthFacilityName) VALUES (27, 3, 'Kalimati HP')")
+        For Each number In {"H-1", "H-2"}
+            db.Insert("INSERT INTO itemIssued (hfNo, year, month, day, distirct, healthFacilityType, healthFacilityName, fiscalyear) VALUES (@p0, '2083', '06', '01', 27, 3, @p1, @p2)", number, hf, HsServer.Year)
+        Next
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button12.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of Form5)().Single().ItemIssuedDataGridView
+            Application.DoEvents()
+            grid.CurrentCell = grid.Rows(1).Cells("DataGridViewTextBoxColumn2")
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = "H-1"
+            ' The row's Save button clicked: the cursor moves onto it, then its click.
+            grid.CurrentCell = grid.Rows(1).Cells("savebtn")
+            Application.DoEvents()
+            Dim save As New DataGridViewCellEventArgs(grid.Columns("savebtn").Index, 1)
+            Dim shown = LmisUploadTests.AnsweringYes(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, New Object() {save}))
 
-        Dim duplicate = Assert.Throws(Of SqlException)(Sub() manager.UpdateAll(ds))
-        Assert.Equal(2627, duplicate.Number)
-        Assert.Equal(0, CInt(db.Scalar("SELECT COUNT(*) FROM itemIssued")))
-        Assert.Equal(0, CInt(db.Scalar("SELECT COUNT(*) FROM donors")))
-        Assert.Equal(DataRowState.Added, ds.donors(0).RowState)
+            Assert.Contains("Duplicate HAFA Number", shown)
+        End Using
+        Assert.Equal(1, CInt(db.Scalar("SELECT COUNT(*) FROM itemIssued WHERE hfNo = 'H-2'")))
     End Sub
 
     <Fact>
