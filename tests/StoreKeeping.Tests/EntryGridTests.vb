@@ -402,18 +402,16 @@ Public Class EntryGridTests
     End Sub
 
     ''' <summary>New Fiscal Year: only the new row's Current box ticked, then finish (Save or close): the data refuses the
-    ''' yearless row, which is dropped.</summary>
+    ''' yearless row (the grid's error box, the screen handling no DataError), which is dropped.</summary>
     Private Sub TickOnlyCurrent(ByVal finish As Action(Of newfiscalyear))
         Using lims As LIMS = db.StartLims()
             Menu(lims).Button16.PerformClick()
             Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
-            Dim refused As Exception = Nothing
-            AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
             Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
             years.FiscalYearDataGridView.CurrentCell.Value = True
-            finish(years)
+            Dim shown = LmisUploadTests.AnsweringYes(Sub() finish(years))
 
-            Assert.IsType(Of Data.NoNullAllowedException)(refused)
+            Assert.Contains(shown, Function(m) m.Contains("NoNullAllowedException"))
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub
