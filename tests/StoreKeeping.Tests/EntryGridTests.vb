@@ -359,9 +359,11 @@ Public Class EntryGridTests
     Public Sub An_expired_items_new_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
         Assert.Equal({"7|3"}, OnExpiredItem7(
             Sub(details)
-                Go(details.ItemExpireDetailsDataGridView, 1, "DataGridViewTextBoxColumn4")
-                Go(details.ItemExpireDetailsDataGridView, 0, "DataGridViewTextBoxColumn4")
-                details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                Assert.Empty(LmisUploadTests.AnsweringYes(Sub()
+                                                              Go(details.ItemExpireDetailsDataGridView, 1, "DataGridViewTextBoxColumn4")
+                                                              Go(details.ItemExpireDetailsDataGridView, 0, "DataGridViewTextBoxColumn4")
+                                                              details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                                                          End Sub))
             End Sub))
     End Sub
 
