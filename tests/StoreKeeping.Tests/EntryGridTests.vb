@@ -30,6 +30,17 @@ Public Class EntryGridTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Opens the screen (purchase order, item expire) from the menu and clicks its first row's Details
+    ''' button; returns the details screen it opens.</summary>
+    Friend Shared Function Details(Of TScreen As Form, T As Form)(ByVal lims As LIMS, ByVal entry As Button, ByVal grid As Func(Of TScreen, DataGridView)) As T
+        entry.PerformClick()
+        Application.DoEvents()
+        Dim list As DataGridView = grid(lims.MdiChildren.OfType(Of TScreen)().Single())
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, New Object() {New DataGridViewCellEventArgs(list.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Name.ToLower() = "details").Index, 0)})
+        Application.DoEvents()
+        Return lims.MdiChildren.OfType(Of T)().Single()
+    End Function
+
     Private Function Rows(ByVal sql As String) As List(Of String)
         Dim found As New List(Of String)
         Using connection As New SqlClient.SqlConnection(db.ConnectionString)
@@ -143,6 +154,25 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub An_item_row_with_a_code_in_use_gets_the_screens_message_and_is_not_saved()
+        Dim group As Integer = db.Insert("INSERT INTO groupName (groupName) VALUES ('Family Planning')")
+        db.Insert("INSERT INTO groupDetails (itemId, groupId, itemName, unit, refNo, lmisItem, itemEdit) VALUES ('00000099', @p0, 'Condom', 'Pcs', 52, 0, 0)", group)
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button2.PerformClick()
+            lims.MdiChildren.OfType(Of groupitems)().Single().Button1.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of groupdetails)().Single().GroupDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn2", "00000099")
+            Type(grid, 0, "DataGridViewTextBoxColumn5", "Gauze")
+            Type(grid, 0, "DataGridViewTextBoxColumn6", "Pcs")
+            Type(grid, 0, "DataGridViewTextBoxColumn7", "52")
+
+            Assert.Contains(LmisUploadTests.AnsweringYes(Sub() Go(grid, 1, "DataGridViewTextBoxColumn5")), Function(m) m.StartsWith("Duplicate Itemcode"))
+            Assert.Equal(0, grid.CurrentCell.RowIndex)
+            Assert.Empty(Rows("SELECT id FROM groupDetails WHERE itemName = 'Gauze'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub The_last_purchase_order_deleted_with_Yes_is_deleted_from_the_database_with_no_blank_one_saved()
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
@@ -198,6 +228,14 @@ Public Class EntryGridTests
         End Using
     End Sub
 
+    Private Shared Function OpenPurchaseDetails(ByVal lims As LIMS) As purchaseDetails
+        Return Details(Of purchase, purchaseDetails)(lims, Menu(lims).Button10, Function(f) f.ItemPurchaseDataGridView)
+    End Function
+
+    Private Shared Function OpenExpireDetails(ByVal lims As LIMS) As ItemExpireDetails
+        Return Details(Of ItemExpire, ItemExpireDetails)(lims, Menu(lims).Button15, Function(f) f.ItemExpireDataGridView)
+    End Function
+
     Private Shared Sub DeleteKey(ByVal grid As DataGridView, ByVal row As Integer)
         ' The row header clicked, then the Delete key.
         grid.Rows(row).Selected = True
@@ -224,12 +262,7 @@ Public Class EntryGridTests
         Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '01', '02', @p0, 'P-7', @p1)", donor, HsServer.Year)
         db.Scalar("INSERT INTO itemPurchaseDetails (itemPurchaseId, itemName, purchaseQty, unitRate, total) VALUES (@p0, @p1, 5, 2, 10)", order, ob)
         Using lims As LIMS = db.StartLims()
-            ' A purchase order's Details reads the order in form4_id and its donor in form4_dohs.
-            form4_id = CStr(order)
-            form4_dohs = CStr(donor)
-            Dim details As New purchaseDetails With {.MdiParent = lims}
-            details.Show()
-            Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
+            Dim grid As DataGridView = OpenPurchaseDetails(lims).ItemPurchaseDetailsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn6", "6x")
 
             Assert.Equal({"Please specify the numeric value"}, LmisUploadTests.AnsweringYes(Sub() Go(grid, 0, "DataGridViewTextBoxColumn8")).Distinct())
@@ -242,12 +275,9 @@ Public Class EntryGridTests
     Public Sub A_purchase_detail_typed_then_Enter_and_taken_with_its_row_header_and_the_Delete_key_leaves_no_blank_detail_saved()
         db.Item("Depo", 100)
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
-        Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-3', '2083', '05', '04', @p0, 'P-9', @p1)", donor, HsServer.Year)
+        db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-3', '2083', '05', '04', @p0, 'P-9', @p1)", donor, HsServer.Year)
         Using lims As LIMS = db.StartLims()
-            form4_id = CStr(order)
-            form4_dohs = CStr(donor)
-            Dim details As New purchaseDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As purchaseDetails = OpenPurchaseDetails(lims)
             Dim grid As DataGridView = details.ItemPurchaseDetailsDataGridView
             Type(grid, 0, "DataGridViewTextBoxColumn3", "Depo")
             Type(grid, 0, "DataGridViewTextBoxColumn6", "7")
@@ -270,10 +300,7 @@ Public Class EntryGridTests
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
         Using lims As LIMS = db.StartLims()
-            ' ItemExpire's Details hands the entry's id on in form4_id.
-            form4_id = "1"
-            Dim details As New ItemExpireDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As ItemExpireDetails = OpenExpireDetails(lims)
             Dim grid As DataGridView = details.ItemExpireDetailsDataGridView
             ' The id is typed at once, before the current cell has moved onto the new item.
             grid.CurrentCell = grid.Rows(grid.Rows.Count - 1).Cells("DataGridViewTextBoxColumn1")
@@ -287,16 +314,14 @@ Public Class EntryGridTests
         End Using
     End Sub
 
-    ''' <summary>Expiry entry 1 with its item 7 (3 condoms), its details screen opened as ItemExpire's Details opens it
-    ''' (form4_id): the work done there, then the details saved (id|expireQty).</summary>
+    ''' <summary>Expiry entry 1 with its item 7 (3 condoms), its details screen opened with its Details button: the work
+    ''' done there, then the details saved (id|expireQty).</summary>
     Private Function OnExpiredItem7(ByVal work As Action(Of ItemExpireDetails)) As List(Of String)
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
         db.Scalar("INSERT INTO itemExpireDetails (id, itemExpireId, itemName, expireQty) VALUES (7, 1, @p0, 3)", condom)
         Using lims As LIMS = db.StartLims()
-            form4_id = "1"
-            Dim details As New ItemExpireDetails With {.MdiParent = lims}
-            details.Show()
+            Dim details As ItemExpireDetails = OpenExpireDetails(lims)
             work(details)
             Return Rows("SELECT id, expireQty FROM itemExpireDetails")
         End Using
@@ -334,9 +359,11 @@ Public Class EntryGridTests
     Public Sub An_expired_items_new_row_only_clicked_into_is_not_saved_and_the_app_goes_on()
         Assert.Equal({"7|3"}, OnExpiredItem7(
             Sub(details)
-                Go(details.ItemExpireDetailsDataGridView, 1, "DataGridViewTextBoxColumn4")
-                Go(details.ItemExpireDetailsDataGridView, 0, "DataGridViewTextBoxColumn4")
-                details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                Assert.Empty(LmisUploadTests.AnsweringYes(Sub()
+                                                              Go(details.ItemExpireDetailsDataGridView, 1, "DataGridViewTextBoxColumn4")
+                                                              Go(details.ItemExpireDetailsDataGridView, 0, "DataGridViewTextBoxColumn4")
+                                                              details.ItemExpireDetailsBindingNavigatorSaveItem.PerformClick()
+                                                          End Sub))
             End Sub))
     End Sub
 
@@ -377,18 +404,16 @@ Public Class EntryGridTests
     End Sub
 
     ''' <summary>New Fiscal Year: only the new row's Current box ticked, then finish (Save or close): the data refuses the
-    ''' yearless row, which is dropped.</summary>
+    ''' yearless row (the grid's error box, the screen handling no DataError), which is dropped.</summary>
     Private Sub TickOnlyCurrent(ByVal finish As Action(Of newfiscalyear))
         Using lims As LIMS = db.StartLims()
             Menu(lims).Button16.PerformClick()
             Dim years As newfiscalyear = lims.MdiChildren.OfType(Of newfiscalyear)().Single()
-            Dim refused As Exception = Nothing
-            AddHandler years.FiscalYearDataGridView.DataError, Sub(s, e) refused = e.Exception
             Go(years.FiscalYearDataGridView, 1, "DataGridViewCheckBoxColumn1")
             years.FiscalYearDataGridView.CurrentCell.Value = True
-            finish(years)
+            Dim shown = LmisUploadTests.AnsweringYes(Sub() finish(years))
 
-            Assert.IsType(Of Data.NoNullAllowedException)(refused)
+            Assert.Contains(shown, Function(m) m.Contains("NoNullAllowedException"))
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub
