@@ -16,17 +16,41 @@ Public Class EntryTests
         Dim ob As Integer = db.Item("Gloves", 0)
         Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
         Dim order As Integer = db.Insert("INSERT INTO itemPurchase (doNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('PO-1', '2083', '05', '10', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        ChooseItem(Of purchase, purchaseDetails, addpurchasedetailsitem)(Function(m) m.Button10, Function(f) f.ItemPurchaseDataGridView, Function(d) d.Button3)
+        Assert.Equal(ob, CInt(db.Scalar("SELECT itemName FROM itemPurchaseDetails WHERE itemPurchaseId = @p0", order)))
+    End Sub
+
+    ''' <summary>Opens the screen's first entry's Details from the menu, clicks its Add button, chooses Gloves in the
+    ''' item list that opens and clicks its OK.</summary>
+    Private Sub ChooseItem(Of TScreen As Form, TDetails As Form, TList As Form)(ByVal entry As Func(Of HS, Button), ByVal grid As Func(Of TScreen, DataGridView), ByVal add As Func(Of TDetails, Button))
         Using lims As LIMS = db.StartLims()
             Dim shown = LmisUploadTests.AnsweringYes(
                 Sub()
-                    EntryGridTests.Details(Of purchase, purchaseDetails)(lims, lims.MdiChildren.OfType(Of HS)().Single().Button10, Function(f) f.ItemPurchaseDataGridView).Button3.PerformClick()
-                    Dim list As addpurchasedetailsitem = lims.MdiChildren.OfType(Of addpurchasedetailsitem)().Single()
-                    list.ListBox1.SelectedIndex = list.ListBox1.FindStringExact("Gloves")
-                    list.Button1.PerformClick()
+                    add(EntryGridTests.Details(Of TScreen, TDetails)(lims, entry(lims.MdiChildren.OfType(Of HS)().Single()), grid)).PerformClick()
+                    Dim list As TList = lims.MdiChildren.OfType(Of TList)().Single()
+                    Dim items As ListBox = CType(list.Controls.Find("ListBox1", True).Single(), ListBox)
+                    items.SelectedIndex = items.FindStringExact("Gloves")
+                    CType(list.Controls.Find("Button1", True).Single(), Button).PerformClick()
                 End Sub)
             Assert.True(shown.Count = 0, String.Join(" / ", shown))
         End Using
-        Assert.Equal(ob, CInt(db.Scalar("SELECT itemName FROM itemPurchaseDetails WHERE itemPurchaseId = @p0", order)))
+    End Sub
+
+    <Fact>
+    Public Sub A_receipt_gets_the_item_chosen_from_its_details_item_list()
+        Dim ob As Integer = db.Item("Gloves", 0)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        Dim receipt As Integer = db.Insert("INSERT INTO itemReceived (daNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('DA-1', '2083', '05', '12', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        ChooseItem(Of Form4, receivedetails, addreceivedetailsitem)(Function(m) m.Button11, Function(f) f.ItemReceivedDataGridView, Function(d) d.Button7)
+        Assert.Equal(ob, CInt(db.Scalar("SELECT itemName FROM itemReceivedDetails WHERE itemReceivedId = @p0", receipt)))
+    End Sub
+
+    <Fact>
+    Public Sub A_disposal_gets_the_item_chosen_from_its_details_item_list()
+        Dim ob As Integer = db.Item("Gloves", 0)
+        Dim disposal As Integer = db.Insert("INSERT INTO itemDisposed (disposalNo, year, month, day, fiscalyear) VALUES ('D-1', '2083', '07', '02', @p0)", HsServer.Year)
+        ChooseItem(Of commoditydisposed, disposeddetails, adddisposeddetailsitem)(Function(m) m.Button14, Function(f) f.ItemDisposed1DataGridView, Function(d) d.Button7)
+        Assert.Equal(ob, CInt(db.Scalar("SELECT itemId FROM itemDisposeDetails WHERE disposedId = @p0", disposal)))
     End Sub
 
     ''' <summary>Opens the Details of the screen's first entry twice, closing it between, as the user does; returns the
