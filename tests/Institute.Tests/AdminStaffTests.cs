@@ -222,9 +222,12 @@ namespace Institute.Tests
             }
         }
 
+        /// <summary>The open forms, read again while a worker opens one meanwhile.</summary>
         static Form[] OpenForms()
         {
-            return Application.OpenForms.Cast<Form>().ToArray();
+            while (true)
+                try { return Application.OpenForms.Cast<Form>().ToArray(); }
+                catch (InvalidOperationException) { }
         }
 
         /// <summary>

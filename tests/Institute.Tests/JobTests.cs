@@ -104,9 +104,14 @@ namespace Institute.Tests
                     Assert.Equal("Total 1 Student(s) Select ", ((Label)Field(frm, "lblCheckCount")).Text);
                     Click(frm, "btnPrint");
                     System.Diagnostics.Stopwatch wait = System.Diagnostics.Stopwatch.StartNew();
-                    Form cards;
-                    while ((cards = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt)) == null && wait.ElapsedMilliseconds < 30000)
+                    Form cards = null;
+                    // the report's worker opens the viewer while the list of open forms is read
+                    while (cards == null && wait.ElapsedMilliseconds < 30000)
+                    {
                         Application.DoEvents();
+                        try { cards = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt); }
+                        catch (InvalidOperationException) { }
+                    }
                     Assert.NotNull(cards);
                     List<Control> controls = new List<Control> { cards };
                     for (int i = 0; i < controls.Count; i++)
