@@ -82,50 +82,35 @@ namespace Institute.Tests
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 6, "Evening", 10 }, 2));
             foreach (int[] sb in new[] { new[] { 5, a }, new[] { 5, b }, new[] { 6, c } })
                 Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { sb[0], sb[1], 0 }, 2));
-            // The form loads DefaultPhoto.jpg beside the running program, here the test host.
-            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
-            bool copied = !System.IO.File.Exists(photo);
-            if (copied)
-                System.IO.File.Copy("DefaultPhoto.jpg", photo);
-            try
+            Registration("tbICard", frm =>
             {
-                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                ((RadioButton)Field(frm, "rdbBatchwise")).Checked = true;
+                ComboBox batches = (ComboBox)Field(frm, "cmbStudentForIcard");
+                batches.SelectedIndex = batches.FindStringExact("Morning");
+                Click(frm, "btnGo");
+                DataGridView listed = (DataGridView)Field(frm, "dgvCheckList");
+                Assert.Equal(new[] { a }, listed.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToInt32(r.Cells["ic_studid"].Value)));
+                // the box in the grid's header ticks every student, and Print opens the cards of those ticked
+                ((CheckBox)listed.Controls["checkboxHeader"]).Checked = true;
+                Assert.Equal("Total 1 Student(s) Select ", ((Label)Field(frm, "lblCheckCount")).Text);
+                Click(frm, "btnPrint");
+                System.Diagnostics.Stopwatch wait = System.Diagnostics.Stopwatch.StartNew();
+                Form cards = null;
+                // the report's worker opens the viewer while the list of open forms is read
+                while (cards == null && wait.ElapsedMilliseconds < 30000)
                 {
-                    frm.Show();
-                    ((TabControl)Field(frm, "tabControl1")).SelectedTab = (TabPage)Field(frm, "tbICard");
-                    ((RadioButton)Field(frm, "rdbBatchwise")).Checked = true;
-                    ComboBox batches = (ComboBox)Field(frm, "cmbStudentForIcard");
-                    batches.SelectedIndex = batches.FindStringExact("Morning");
-                    Click(frm, "btnGo");
-                    DataGridView listed = (DataGridView)Field(frm, "dgvCheckList");
-                    Assert.Equal(new[] { a }, listed.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToInt32(r.Cells["ic_studid"].Value)));
-                    // the box in the grid's header ticks every student, and Print opens the cards of those ticked
-                    ((CheckBox)listed.Controls["checkboxHeader"]).Checked = true;
-                    Assert.Equal("Total 1 Student(s) Select ", ((Label)Field(frm, "lblCheckCount")).Text);
-                    Click(frm, "btnPrint");
-                    System.Diagnostics.Stopwatch wait = System.Diagnostics.Stopwatch.StartNew();
-                    Form cards = null;
-                    // the report's worker opens the viewer while the list of open forms is read
-                    while (cards == null && wait.ElapsedMilliseconds < 30000)
-                    {
-                        Application.DoEvents();
-                        try { cards = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt); }
-                        catch (InvalidOperationException) { }
-                    }
-                    Assert.NotNull(cards);
-                    List<Control> controls = new List<Control> { cards };
-                    for (int i = 0; i < controls.Count; i++)
-                        controls.AddRange(controls[i].Controls.Cast<Control>());
-                    DataTable students = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentReg");
-                    cards.Dispose();
-                    Assert.Equal(a, Convert.ToInt32(students.Rows.Cast<DataRow>().Single()["StudID"]));
+                    Application.DoEvents();
+                    try { cards = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt); }
+                    catch (InvalidOperationException) { }
                 }
-            }
-            finally
-            {
-                if (copied)
-                    System.IO.File.Delete(photo);
-            }
+                Assert.NotNull(cards);
+                List<Control> controls = new List<Control> { cards };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                DataTable students = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentReg");
+                cards.Dispose();
+                Assert.Equal(a, Convert.ToInt32(students.Rows.Cast<DataRow>().Single()["StudID"]));
+            });
         }
 
         [Fact]
@@ -344,43 +329,28 @@ namespace Institute.Tests
             Assert.True(SignIn("admin", "admin"));
             NewStudent("Asha", "Rai", 1);
             Assert.Equal(1, Sync.SaveData("Document_Type", new object[] { "Doc_Id", "Doc_Type", "Status" }, new object[] { 1, "Marksheet", 0 }, 2));
-            // The form loads DefaultPhoto.jpg beside the running program, here the test host.
-            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
-            bool copied = !System.IO.File.Exists(photo);
-            if (copied)
-                System.IO.File.Copy("DefaultPhoto.jpg", photo);
-            try
+            Registration("tabDocument", frm =>
             {
-                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                DataGridView listed = (DataGridView)Field(frm, "dgvAttachment");
+                FileDialog dialog = (FileDialog)Field(frm, "ofdDocument");
+                foreach (string file in new[] { "first.jpg", "second.jpg" })
                 {
-                    frm.Show();
-                    ((TabControl)Field(frm, "tabControl1")).SelectedTab = (TabPage)Field(frm, "tabDocument");
-                    DataGridView listed = (DataGridView)Field(frm, "dgvAttachment");
-                    FileDialog dialog = (FileDialog)Field(frm, "ofdDocument");
-                    foreach (string file in new[] { "first.jpg", "second.jpg" })
+                    // choosing the student lists the documents saved before
+                    ((ComboBox)Field(frm, "cboStudentName")).SelectedIndex = 1;
+                    string path = System.IO.Path.Combine(Folder, file);
+                    using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(20, 20))
+                        page.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg);
+                    ((ComboBox)Field(frm, "cboDocumentType")).SelectedIndex = 1;
+                    Answer(dialog, () =>
                     {
-                        // choosing the student lists the documents saved before
-                        ((ComboBox)Field(frm, "cboStudentName")).SelectedIndex = 1;
-                        string path = System.IO.Path.Combine(Folder, file);
-                        using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(20, 20))
-                            page.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg);
-                        ((ComboBox)Field(frm, "cboDocumentType")).SelectedIndex = 1;
-                        Answer(dialog, () =>
-                        {
-                            ((ComboBox)Field(dialog, "fileNameComboBox")).Text = path;
-                            ((Button)Field(dialog, "openSaveButton")).PerformClick();
-                        }, () => Click(frm, "btnBrowse"));
-                        Click(frm, "btnAdd");
-                        Assert.Equal(file == "first.jpg" ? 1 : 2, listed.Rows.Count);
-                        Click(frm, "btnSave_Attachment");
-                    }
+                        ((ComboBox)Field(dialog, "fileNameComboBox")).Text = path;
+                        ((Button)Field(dialog, "openSaveButton")).PerformClick();
+                    }, () => Click(frm, "btnBrowse"));
+                    Click(frm, "btnAdd");
+                    Assert.Equal(file == "first.jpg" ? 1 : 2, listed.Rows.Count);
+                    Click(frm, "btnSave_Attachment");
                 }
-            }
-            finally
-            {
-                if (copied)
-                    System.IO.File.Delete(photo);
-            }
+            });
             Assert.Contains("Document Images Saved Successfully.", Messages);
             DataTable docs = Query("SELECT Image_Name, Image_Document FROM Attached_Documents ORDER BY Attach_Id");
             Assert.Equal(new object[] { "first.jpg", "second.jpg" }, docs.Rows.Cast<DataRow>().Select(r => r[0]));
@@ -424,6 +394,30 @@ namespace Institute.Tests
             Assert.Equal(new DateTime(2030, 4, 1), getSettings.dtFrom);
             Assert.Equal(new DateTime(2031, 3, 31), getSettings.dtTo);
             Assert.Equal("2030-2031/41", getSettings.getReceiptNo());
+        }
+
+        /// <summary>Opens the registration form on one of its tabs, as the program does; the form loads DefaultPhoto.jpg
+        /// beside the running program, here the test host.</summary>
+        private static void Registration(string tab, Action<frmStudentRegistrations> use)
+        {
+            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
+            bool copied = !System.IO.File.Exists(photo);
+            if (copied)
+                System.IO.File.Copy("DefaultPhoto.jpg", photo);
+            try
+            {
+                using (frmStudentRegistrations frm = new frmStudentRegistrations())
+                {
+                    frm.Show();
+                    ((TabControl)Field(frm, "tabControl1")).SelectedTab = (TabPage)Field(frm, tab);
+                    use(frm);
+                }
+            }
+            finally
+            {
+                if (copied)
+                    System.IO.File.Delete(photo);
+            }
         }
     }
 }
