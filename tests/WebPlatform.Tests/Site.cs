@@ -63,6 +63,15 @@ namespace WebPlatform.Tests
         /// <summary>The body that Run's request posts while set (a POST without a form, as the WeChat host posts its XML).</summary>
         public static Stream Body;
 
+        /// <summary>The page that Run's request comes from while set (the browser's Referer header).</summary>
+        public static string Referer;
+
+        class WorkerRequest : System.Web.Hosting.SimpleWorkerRequest
+        {
+            public WorkerRequest(string page, string query) : base(page, query, TextWriter.Null) { }
+            public override string GetKnownRequestHeader(int index) { return index == HeaderReferer ? Referer : base.GetKnownRequestHeader(index); }
+        }
+
         public static HttpSessionStateContainer NewSession()
         {
             return new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false);
@@ -82,7 +91,7 @@ namespace WebPlatform.Tests
         {
             string[] parts = url.Split('?');
             // a worker request as the host's, which maps the site's paths (Server.MapPath, the page compiler)
-            var ctx = new HttpContext(new System.Web.Hosting.SimpleWorkerRequest(parts[0], parts.Length > 1 ? parts[1] : "", TextWriter.Null));
+            var ctx = new HttpContext(new WorkerRequest(parts[0], parts.Length > 1 ? parts[1] : ""));
             ctx.User = new System.Security.Principal.GenericPrincipal(new System.Security.Principal.GenericIdentity("admin", "Forms"), new[] { "admin" });
             var posted = (System.Collections.Specialized.NameValueCollection)Activator.CreateInstance(typeof(HttpRequest).Assembly.GetType("System.Web.WebROCollection"), true);
             for (int i = 0; i + 1 < form.Length; i += 2) posted.Add(form[i], form[i + 1]);

@@ -112,12 +112,17 @@ namespace WebPlatform.Tests
         [Fact]
         public void FilesDownloadFromTheirFoldersOnlyOnAnyHost()
         {
-            // download.aspx and fileService.aspx ask Comm.AllowDownload, whose folder rules are written with '\'.
+            // download.aspx, from a page of the site, asks Comm.AllowDownload, whose folder rules are written with '\'.
             string attach = Path.Combine(Site.Root, "InfoAttach", Sys.DatabaseType.ToString());
             Directory.CreateDirectory(attach);
-            File.WriteAllText(Path.Combine(attach, "a.txt"), "a");
-            Assert.True(Comm.AllowDownload(new FileInfo(Path.Combine(attach, "a.txt"))));
-            Assert.False(Comm.AllowDownload(new FileInfo(Path.Combine(Site.Root, "App_Data", "velleno.mdb"))));
+            File.WriteAllText(Path.Combine(attach, "a.txt"), "附件");
+            Site.Referer = "http://127.0.0.1/info.aspx";
+            try
+            {
+                Assert.EndsWith("附件", Site.Run("download.aspx?dir=InfoAttach&file=a.txt"));
+                Assert.Contains("禁止该操作", Site.Run("download.aspx?dir=App_Data&file=velleno.mdb"));
+            }
+            finally { Site.Referer = null; }
         }
 
         [Fact]
