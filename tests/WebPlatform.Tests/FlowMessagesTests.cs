@@ -207,14 +207,10 @@ namespace WebPlatform.Tests
         public void ANewCommentIsOnThePageAskedForAfterPosting()
         {
             As("admin");
-            var power = new InfoPower { AllowRead = true, ReadLevel = 255, AllowComment = true, AllowAdmin = true, AllowPublish = true };
             int id = Infos.saveInfo(new Info { Title = "年会", Content = "下周五", Author = "admin", AllowComment = true, Audited = true }, false);
-            Infos.AddComment(id, "收到", "admin", power);
-            int pageCount, total;
-            // info.aspx asks for the last page as int.MaxValue after adding.
-            var page = Infos.getComments(id, int.MaxValue, 15, out pageCount, out total, "admin", power);
-            Assert.Equal(1, total);
-            Assert.Equal("收到", Assert.Single(page).Content);
+            // info.aspx's 发表评论, which then asks for the last page as int.MaxValue: the comment is on it.
+            string url = "info.aspx?id=" + id, page = Site.Run(url);
+            Assert.Contains("inbubble\">收到<", Site.Run(url, Site.Form(page, "ckMent", "收到", "btnMent", "发表评论")));
         }
 
         [Fact]
