@@ -89,24 +89,21 @@ namespace WebPlatform.Tests
         [Fact]
         public void ABulletinIsReadWithItsCommentsNeighboursAndTags()
         {
-            // infoEdit, info and infoList: publish, comment, stick, read in the list's context.
+            // info.aspx: a bulletin with its comment count, its neighbour and its related one (by tag), stuck by 置顶;
+            // infoList.aspx's top tags.
             var admin = Admin;
-            var power = new InfoPower { AllowRead = true, ReadLevel = 255, AllowComment = true, AllowAdmin = true, AllowPublish = true };
             string tag = "标签" + Guid.NewGuid().ToString("N").Substring(0, 6);
             int first = Infos.saveInfo(new Info { Title = "第一条", Content = "甲", Author = "admin", Tags = tag, AllowComment = true, Audited = true }, false);
             int second = Infos.saveInfo(new Info { Title = "第二条", Content = "乙", Author = "admin", Tags = tag + ",其他", AllowComment = true, Audited = true }, false);
-            Infos.AddComment(second, "好", "admin", power);
+            string url = "info.aspx?id=" + second, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "ckMent", "好", "btnMent", "发表评论"));
+            Assert.Contains("评论(1)", page = Site.Run(url));
+            Assert.Matches("一篇：</span>[^<]*<a href='info.aspx\\?id=" + first + "'", page);
+            Assert.Matches("<li>[^<]*<a href='info.aspx\\?id=" + first + "'", page);
+            Assert.Contains("<li>" + tag + "</li>", Site.Run("infoList.aspx"));
 
-            var context = Infos.getInfoContext(second, new InfoListSetting { PageSize = 20 }, new InfoReadCommand(), power);
-            Assert.Equal(1, context.CurrentInfo.CommentCount);
-            Assert.Contains(context.Related, c => c.ID == first);
-            Assert.Equal(first, (context.PrevInfo ?? context.NextInfo).ID);
-            Assert.Contains(tag, Infos.getTopTags(100).Cast<string>());
-
-            Infos.SwitchTopStatus(first);
-            Assert.True(Infos.getInfo(first, "admin", power).AtTop);
-            Infos.SwitchTopStatus(first);
-            Assert.False(Infos.getInfo(first, "admin", power).AtTop);
+            Site.Run(url, Site.Form(page, "__EVENTTARGET", "aTop"));
+            Assert.Contains("取消置顶", Site.Run(url));
         }
 
         [Fact]
