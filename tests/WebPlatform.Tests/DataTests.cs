@@ -109,10 +109,14 @@ namespace WebPlatform.Tests
             o.Data[title] = "甲";
             Data.saveObjItem(o, null, null, DateTime.Now.AddDays(-1), null, null);
             Save(t, title, "乙", qty, 2);
-            // templet.aspx's 输入提示: 返回记录 (one) sorted by 数量, a field that is not an attribute.
-            var ac = new AutoComplete { TempletTable = t.TableName, FieldName = title.FieldName, SortField = qty.FieldName,
-                SortDirection = System.Web.UI.WebControls.SortDirection.Descending, ResultMode = QueryResultMode.Top1 };
-            Assert.Equal("乙", Assert.Single(Data.getAutoCompleteValues(new Filter(t.ID), ac)));
+            // a field filled from the form (templet.aspx's 输入提示: 返回记录, one, sorted by 数量, a field that is not an
+            // attribute), as the edit page's script asks get.aspx for its value
+            Fields.addField(new Field { Name = "填入", DataType = DataType.Text, ContentLen = 50, AllowNull = true, AllowRepeat = true, Visible = true,
+                AutoComplete = new AutoComplete { TempletTable = t.TableName, FieldName = title.FieldName, SortField = qty.FieldName, AutoFill = true,
+                    SortDirection = System.Web.UI.WebControls.SortDirection.Descending, ResultMode = QueryResultMode.Top1,
+                    DynConditions = new List<DynCondition>(), LogicOperators = new List<LogicOperator>() } }, t.ID, false);
+            int fill = Fields.getFields(t.ID, false, false).First(f => f.Name == "填入").ID;
+            Assert.Equal("乙", Site.Run("get.aspx?action=getValue&arg=&acfid=" + fill));
         }
 
         [Fact]
