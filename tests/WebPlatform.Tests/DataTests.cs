@@ -163,19 +163,29 @@ namespace WebPlatform.Tests
         [Fact]
         public void TheDataCalendarsReportGroupsItsDatesByDay()
         {
-            // The side bar's 数据日历 (calendar.RenderData) groups its date field in the Specified mode with a day's time span:
-            // its cells look each day up as a range (GroupInfo), by its start's day.
+            // The side bar's 数据日历 (a block of the user's saved side bar) on a date field, opened on 今天: its month's
+            // cells look each day up in its report (grouped as Specified by a day's time span), a record's day shows 1.
+            Util.SetPrincipal("admin");
             int tid = Templets.addTemplet("日历 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             Fields.addField(new Field { Name = "日期", DataType = DataType.DateTime, AllowNull = true, AllowRepeat = true, Visible = true }, tid, false);
             Templet t = Templets.getTempletById(tid);
             Field day = Fields.getFields(tid, false, false)[0];
             var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
-            o.Data[day] = new DateTime(2026, 12, 3, 10, 0, 0);
+            o.Data[day] = DateTime.Today.AddHours(10);
             Data.saveObjItem(o, null, null, DateTime.Now, null, null);
-            var report = new Report { TempletID = tid, ShowCount = true };
-            report.Groups.Add(new ReportGroup { AutoTimeSpan = TimeSpanUnit.Day, GroupBy = day.FieldName, GroupMode = GroupMode.Specified, OrderBy = day.FieldName });
-            ReportItem item = Analysis.BuildReport(report, new DataIndexCache(All(t), null)).ReportItems.Single();
-            Assert.Equal("20261203", ((DateTime)((GroupInfo)item.GroupValue).StartValue).ToString("yyyyMMdd"));
+            var profile = new global::ProfileCommon();
+            profile.Initialize("admin", true);
+            var saved = profile.CommProfile.SidebarLayout;
+            profile.CommProfile.SidebarLayout = new SidebarLayout { BlockIds = new List<string> { "cldT" }, SavedAt = DateTime.Now.AddYears(1),
+                CalendarBlocks = new List<CalendarBlock> { new CalendarBlock { ID = "cldT", Title = "日历", TempletID = tid, BindField = day.FieldName } } };
+            profile.Save();
+            try
+            {
+                string page = Site.Run("sidebar.aspx");
+                string cells = Site.Run("sidebar.aspx", Site.Form(page, "__EVENTTARGET", "cldT_$btnTurn", "__EVENTARGUMENT", "Today"));
+                Assert.Matches("text=\"" + DateTime.Today.ToString("yyyy-MM-dd") + "\"[^>]*count=\"1\"", cells);
+            }
+            finally { profile.CommProfile.SidebarLayout = saved; profile.Save(); }
         }
 
         [Fact]

@@ -110,7 +110,7 @@ namespace WebPlatform.Tests
         public static string Run(string url, params string[] form)
         {
             string file = url.Split('?')[0];
-            foreach (string markup in new[] { file, "UserControls/pop.ascx", "UserControls/FileUploader.ascx" })
+            foreach (string markup in new[] { file, "UserControls/pop.ascx", "UserControls/FileUploader.ascx", "UserControls/calendar.ascx" })
             {
                 Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Root, markup)));
                 if (!File.Exists(Path.Combine(Root, markup))) File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, markup), Path.Combine(Root, markup));
