@@ -338,7 +338,7 @@ namespace velleno
 
                     updateFieldsStr += field.FieldName + "=@" + field.FieldName + ",";
 
-                    db.AddInParameter(cmd, field.FieldName, Fields.getDbtype(field), pair.Value);
+                    db.AddInParameter(cmd, field.FieldName, Fields.getDbtype(field), field.DataType == DataType.Numeric ? limitDecimal(pair.Value, field.NumberFormat) : pair.Value);
                 }
 
                 if (templet.UnionKeys != null && templet.UnionKeys.Count > 1)    //当有多个唯一字段时，验证是否存在一行中这些字段值相同的记录

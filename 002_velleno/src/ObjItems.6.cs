@@ -272,6 +272,7 @@ namespace velleno
                                 // paraPre is ParamPrefix + "P", which matches the names given when
                                 // the parameters were added. The record key is the field ID text,
                                 // so "12" addresses the P12 parameter.
+                                if (f.DataType == DataType.Numeric) val = limitDecimal(val, f.NumberFormat);
                                 cmd.Parameters[paraPre + kp.Key].Value = val;
                             }
                         }

@@ -62,6 +62,24 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TheRowsPageStoresNumbersToTheFieldsDecimalPlaces()
+        {
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Site.Session = Site.NewSession();
+            try
+            {
+                // a new row (rows.aspx), then the record loaded into the grid (edit.aspx?rid=): 2 decimal places each time
+                SaveRows("rows.aspx?tid=" + t.ID, new[] { amount.ID.ToString(), "3.456" });
+                int id = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Single().RecordID;
+                Assert.Equal(3.46m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
+                SaveRows("edit.aspx?tid=" + t.ID + "&rid=" + id, new[] { "ID", id.ToString(), amount.ID.ToString(), "5.678" });
+                Assert.Equal(5.68m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
+            }
+            finally { Site.Session = null; }
+        }
+
+        [Fact]
         public void ABatchUpdateChangesOnlyTheSelectedRecords()
         {
             Field name, amount;
