@@ -52,34 +52,31 @@ namespace WebPlatform.Tests
             return wf.getTempletWorkFlow(tid);
         }
 
-        /// <summary>Starts the flow on a new record as admin; the instance after the start.</summary>
+        /// <summary>Starts the flow on a new record as admin (its draft, then detail.aspx's 提交); the instance after the start.</summary>
         static FlowInstance Start(int tid, WorkFlow flow, string reason)
         {
             var me = As("admin").Identities[0];
             var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
             item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = reason;
             int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "", Identity = me }, DateTime.Now, null);
-            item = Data.getObjItem(tid, rid, true);
-            var instance = wf.getFlowInstance(tid, rid);
-            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
-            return wf.getFlowInstance(instance.ID);
+            Click("admin", tid, rid, "btnComplete");
+            return wf.getFlowInstance(tid, rid);
         }
 
-        /// <summary>The user's pending task of the flow passed as the detail page does.</summary>
+        /// <summary>The user's pending task of the flow passed on the detail page (通过: an approval step's btnComplete).</summary>
         static void Pass(string user, FlowInstance instance)
         {
-            var u = As(user);
-            int pageCount, total;
-            var ti = wf.getTasks(u, false, user, null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
-                .Find(t => t.FlowID == instance.ID);
-            Assert.NotNull(ti);
-            instance = wf.getFlowInstance(instance.ID);
-            var node = instance.FlowDefine.FindNode(ti.Node.ID);
-            var item = Data.getObjItem(instance.TempletID, instance.FormID, true);
-            var me = u.Identities[0];
-            Assert.True(wf.TaskPassable(ti.TaskID, node, instance, user, true));
-            wf.ProcessTask(ti.TaskID, node, item, wf.getNextSteps(instance, node, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
+            Click(user, instance.TempletID, instance.FormID, "btnComplete");
+        }
+
+        /// <summary>detail.aspx of the flow's record opened by the user, then a submit button of its button area clicked (detail.js
+        /// hands 通过/否决/完成's id as the argument): the page and its answer.</summary>
+        static string Click(string user, int tid, int rid, string button)
+        {
+            As(user);
+            string url = "detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow", page = Site.Run(url);
+            Assert.Contains("name=\"" + button + "\"", page);
+            return page + Site.Run(url, Site.Form(page, "s1", "btnArea|" + button, button, "x", "__EVENTARGUMENT", button));
         }
 
         [Fact]
@@ -124,13 +121,13 @@ namespace WebPlatform.Tests
             wf.Save(flow);
             var instance = Start(tid, wf.getTempletWorkFlow(tid), "出差");
             string subject = instance.Subject;
-            var u = As("fm_bob");
-            int pageCount, total;
-            var ti = wf.getTasks(u, false, "fm_bob", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
-                .Find(t => t.FlowID == instance.ID);
-            var node = instance.FlowDefine.FindNode(ti.Node.ID);
-            var toStart = wf.getSnapshots(instance, node).Find(sn => sn.NodeID == wf.StartNodeID);
-            wf.BackFlow(instance, toStart.ID, node.ID, BackMode.MinAffect, "请补充", u);
+            // 退回 (showBack: btnAttrs posted back with Back) lists the steps to return to; its box's 确定 with 开始 chosen.
+            As("fm_bob");
+            string url = "detail.aspx?tid=" + tid + "&rid=" + instance.FormID + "&mode=flow", page = Site.Run(url);
+            Assert.Contains("id=\"backFlow\"", page);
+            page += Site.Run(url, Site.Form(page, "s1", "btnArea|btnAttrs", "__EVENTTARGET", "btnAttrs", "__EVENTARGUMENT", "Back"));
+            string toStart = System.Text.RegularExpressions.Regex.Match(page, "value=\"(\\d+)\"[^>]*/><label[^>]*>开始").Groups[1].Value;
+            Site.Run(url, Site.Form(page, "s1", "backto$upPop|backto$btnOK", "backto$btnOK", "确定", "backto$rblBack", toStart, "backto$tbBackMent", "请补充"));
             instance = wf.getFlowInstance(instance.ID);
             Assert.Equal(FlowState.Inited, instance.State);
             var sent = Sys.db.GetSqlStringCommand("select count(*) from Message where Subject like @Subject and Reader like @Reader");
@@ -139,11 +136,7 @@ namespace WebPlatform.Tests
             Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(sent)));
 
             // 提交 on detail.aspx: the starter passes the start step again and the flow runs.
-            var me = As("admin").Identities[0];
-            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
-            Assert.True(wf.TaskPassable(0, start, instance, "admin", true));
-            var item = Data.getObjItem(tid, instance.FormID, true);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+            Click("admin", tid, instance.FormID, "btnComplete");
             Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
         }
 

@@ -141,6 +141,7 @@ namespace WebPlatform.Tests
             int tid = Templets.addTemplet("流程 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
             var task = new FlowNode { ID = "n1", Name = "审批", Type = NodeType.Normal, TaskType = TaskType.Transaction, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            task.Power.AllowTransfer = true;
             var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
             start.Nexts.Add(new Next { NextID = task.ID });
             task.Nexts.Add(new Next { NextID = end.ID });
@@ -148,24 +149,27 @@ namespace WebPlatform.Tests
             wf.Save(flow);
             flow = wf.getTempletWorkFlow(tid);
 
-            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
-            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "请假申请", Identity = me }, DateTime.Now, null);
-            item = Data.getObjItem(tid, rid, true);
+            int rid = Data.saveObjItem(new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" }, flow, new FormFlowAttrs { Subject = "请假申请", Identity = me }, DateTime.Now, null);
             var instance = wf.getFlowInstance(tid, rid);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+            // detail.aspx's buttons: 提交 (the draft's btnComplete), 转办 (its box's 确定), 通过 (a transaction step's btnPass); detail.js hands the button's id as the argument.
+            string url = "detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow";
+            Func<string, string, string[], string> click = (button, panel, set) =>
+            {
+                string page = Site.Run(url);
+                Assert.Contains("name=\"" + button + "\"", page);
+                return Site.Run(url, Site.Form(page, new[] { "s1", panel + "|" + button, button, "x", "__EVENTARGUMENT", button }.Concat(set).ToArray()));
+            };
+            click("btnComplete", "btnArea", new string[0]);
 
-            // The task waits in the user's pending list.
-            int pageCount, total;
-            var pending = wf.getTasks(admin, true, "admin", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total);
-            var ti = pending.Find(t => t.FlowID == instance.ID);
-            Assert.NotNull(ti);
-            Assert.Equal("审批", ti.Node.Name);
+            // The task waits in the user's pending list (trans.aspx); its link opens it.
+            var link = System.Text.RegularExpressions.Regex.Match(Site.Run("trans.aspx"), "<a href='(detail.aspx\\?tid=" + tid + "&rid=" + rid + "&mode=flow&task=\\d+)'>[^|]*｜审批</a>");
+            Assert.True(link.Success);
+            url = link.Groups[1].Value;
 
             // Transferred from admin to admin (the task stays), then passed: the flow ends.
-            wf.Transfer(wf.getFlowInstance(instance.ID), task.ID, "admin", "admin", admin);
-            item = Data.getObjItem(tid, rid, true);
-            instance = wf.getFlowInstance(instance.ID);
-            wf.ProcessTask(ti.TaskID, task, item, wf.getNextSteps(instance, task, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
+            click("tfer$btnOK", "tfer$upPop", new[] { "tfer$tbUser", "admin" });
+            Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
+            click("btnPass", "btnArea", new string[0]);
             Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
         }
     }
