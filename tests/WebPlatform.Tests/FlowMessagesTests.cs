@@ -52,13 +52,17 @@ namespace WebPlatform.Tests
             return wf.getTempletWorkFlow(tid);
         }
 
-        /// <summary>Starts the flow on a new record as admin (its draft, then detail.aspx's 提交); the instance after the start.</summary>
-        static FlowInstance Start(int tid, WorkFlow flow, string reason)
+        /// <summary>Starts the flow on a new record as admin: 发起 (edit.aspx?mode=flow) saves its draft and opens the draft's record,
+        /// whose 保存 posts its row with 事由 typed in (rows.js hands the rows as JSON), then detail.aspx's 提交; the instance after.</summary>
+        static FlowInstance Start(int tid, string reason)
         {
-            var me = As("admin").Identities[0];
-            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
-            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = reason;
-            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "", Identity = me }, DateTime.Now, null);
+            As("admin");
+            string moved = Site.Run("edit.aspx?tid=" + tid + "&mode=flow");
+            string url = System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Match(moved, "href=\"/?([^\"]*)\"").Groups[1].Value);
+            int rid = int.Parse(System.Text.RegularExpressions.Regex.Match(url, "rid=(\\d+)").Groups[1].Value);
+            string row = Newtonsoft.Json.JsonConvert.SerializeObject(new[] { new Dictionary<string, string> { { "ID", rid.ToString() }, { Fields.getFields(tid, false, false).Find(f => f.Name == "事由").ID.ToString(), reason } } });
+            string page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "sm", "upBtns|btnSave", "btnSave", "保存", "__EVENTARGUMENT", row));
             Click("admin", tid, rid, "btnComplete");
             return wf.getFlowInstance(tid, rid);
         }
@@ -88,7 +92,7 @@ namespace WebPlatform.Tests
             string fieldName = Fields.getFields(tid, false, false).Find(f => f.Name == "事由").FieldName;
             flow.Options = new FlowOptions { AutoSubject = true, SubjectTemplate = "$Templet$：[" + fieldName + "]" };
             wf.Save(flow);
-            var instance = Start(tid, wf.getTempletWorkFlow(tid), "回家");
+            var instance = Start(tid, "回家");
             Assert.Equal(t.Name + "：回家", instance.Subject);
             Pass("fm_bob", instance);
 
@@ -119,7 +123,7 @@ namespace WebPlatform.Tests
             var flow = MakeFlow(out tid);
             flow.FlowNodes.Find(n => n.ID == wf.StartNodeID).Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.FlowCreator, BeforeTimeUnit = TimeUnit.Day };
             wf.Save(flow);
-            var instance = Start(tid, wf.getTempletWorkFlow(tid), "出差");
+            var instance = Start(tid, "出差");
             string subject = instance.Subject;
             // 退回 (showBack: btnAttrs posted back with Back) lists the steps to return to; its box's 确定 with 开始 chosen.
             As("fm_bob");
@@ -148,7 +152,7 @@ namespace WebPlatform.Tests
             var flow = MakeFlow(out tid);
             flow.FlowNodes.Find(n => n.ID == "n1").Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.TaskExecutor, BeforeTimeUnit = TimeUnit.Day };
             wf.Save(flow);
-            Start(tid, wf.getTempletWorkFlow(tid), "事假");
+            Start(tid, "事假");
             // the messages go out after the start (Reminds.Notify sends in the background)
             System.Data.Common.DbCommand toBob = Sys.db.GetSqlStringCommand("select count(*) from Message where Sendee = @Sendee and Subject like @Subject");
             Sys.db.AddInParameter(toBob, "Sendee", DbType.String, "|" + Users.getUserID("fm_bob", false) + "|");
@@ -187,7 +191,7 @@ namespace WebPlatform.Tests
                 n2.TimeLimit = new TimeLimit { TimeLimitMode = TimeLimitMode.RelatedTime, Number = 0, TimeUnit = TimeUnit.Minute };
                 n2.AutoProcess = new AutoProcess { Mode = AutoMode.ByTime, Action = AutoAction.Pass };
             });
-            var instance = Start(tid, flow, "出差");
+            var instance = Start(tid, "出差");
             Pass("fm_bob", instance);
             Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
             Thread.Sleep(1100);

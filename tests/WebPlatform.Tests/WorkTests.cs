@@ -136,8 +136,7 @@ namespace WebPlatform.Tests
         public void AFlowStartsItsTaskIsTransferredAndPassedAndItEnds()
         {
             // trans.aspx and the detail page's flow actions: a form with a flow start -> 审批 (admin) -> end.
-            var admin = Admin;
-            Identity me = admin.Identities[0];
+            Util.SetPrincipal("admin");
             int tid = Templets.addTemplet("流程 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
             var task = new FlowNode { ID = "n1", Name = "审批", Type = NodeType.Normal, TaskType = TaskType.Transaction, Executor = new Executor { Users = new StringCollection { "admin" } } };
@@ -147,9 +146,9 @@ namespace WebPlatform.Tests
             task.Nexts.Add(new Next { NextID = end.ID });
             var flow = new WorkFlow { TempletID = tid, FlowNodes = new System.Collections.Generic.List<FlowNode> { start, task, end }, LastMender = "admin" };
             wf.Save(flow);
-            flow = wf.getTempletWorkFlow(tid);
 
-            int rid = Data.saveObjItem(new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" }, flow, new FormFlowAttrs { Subject = "请假申请", Identity = me }, DateTime.Now, null);
+            // 发起 (edit.aspx?mode=flow) saves the flow's draft and opens its record.
+            int rid = int.Parse(System.Text.RegularExpressions.Regex.Match(Site.Run("edit.aspx?tid=" + tid + "&mode=flow"), "rid=(\\d+)").Groups[1].Value);
             var instance = wf.getFlowInstance(tid, rid);
             // detail.aspx's buttons: 提交 (the draft's btnComplete), 转办 (its box's 确定), 通过 (a transaction step's btnPass); detail.js hands the button's id as the argument.
             string url = "detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow";
