@@ -11,7 +11,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Flows, bulletins and reminders through the business layer as the pages call it: a flow handled by users other than its creator
+    /// Flows through the pages their users click (edit.aspx's 发起, detail.aspx's buttons), bulletins and reminders through the
+    /// business layer as the pages call it: a flow handled by users other than its creator
     /// (the workflow: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
     /// new comment on the page asked for after posting, a reminder on add.
     /// </summary>
