@@ -11,7 +11,8 @@ using Xunit;
 namespace WebPlatform.Tests
 {
     /// <summary>
-    /// Flows, bulletins and reminders through the business layer as the pages call it: a flow handled by users other than its creator
+    /// Flows through the pages their users click (edit.aspx's 发起, detail.aspx's buttons), bulletins and reminders through the
+    /// business layer as the pages call it: a flow handled by users other than its creator
     /// (the workflow: withdrawing, returning's right, the automatic subject, an automatic step run by the timer), a bulletin's
     /// new comment on the page asked for after posting, a reminder on add.
     /// </summary>
@@ -52,34 +53,35 @@ namespace WebPlatform.Tests
             return wf.getTempletWorkFlow(tid);
         }
 
-        /// <summary>Starts the flow on a new record as admin; the instance after the start.</summary>
-        static FlowInstance Start(int tid, WorkFlow flow, string reason)
+        /// <summary>Starts the flow on a new record as admin: 发起 (edit.aspx?mode=flow) saves its draft and opens the draft's record,
+        /// whose 保存 posts its row with 事由 typed in (rows.js hands the rows as JSON), then detail.aspx's 提交; the instance after.</summary>
+        static FlowInstance Start(int tid, string reason)
         {
-            var me = As("admin").Identities[0];
-            var item = new ObjItem { TempletId = tid, Builder = "admin", LastMender = "admin" };
-            item.Data[Fields.getFields(tid, false, false).Find(f => f.Name == "事由")] = reason;
-            int rid = Data.saveObjItem(item, flow, new FormFlowAttrs { Subject = "", Identity = me }, DateTime.Now, null);
-            item = Data.getObjItem(tid, rid, true);
-            var instance = wf.getFlowInstance(tid, rid);
-            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
-            return wf.getFlowInstance(instance.ID);
+            As("admin");
+            string moved = Site.Run("edit.aspx?tid=" + tid + "&mode=flow");
+            string url = System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Match(moved, "href=\"/?([^\"]*)\"").Groups[1].Value);
+            int rid = int.Parse(System.Text.RegularExpressions.Regex.Match(url, "rid=(\\d+)").Groups[1].Value);
+            string row = Newtonsoft.Json.JsonConvert.SerializeObject(new[] { new Dictionary<string, string> { { "ID", rid.ToString() }, { Fields.getFields(tid, false, false).Find(f => f.Name == "事由").ID.ToString(), reason } } });
+            string page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "sm", "upBtns|btnSave", "btnSave", "保存", "__EVENTARGUMENT", row));
+            Click("admin", tid, rid, "btnComplete");
+            return wf.getFlowInstance(tid, rid);
         }
 
-        /// <summary>The user's pending task of the flow passed as the detail page does.</summary>
+        /// <summary>The user's pending task of the flow passed on the detail page (通过: an approval step's btnComplete).</summary>
         static void Pass(string user, FlowInstance instance)
         {
-            var u = As(user);
-            int pageCount, total;
-            var ti = wf.getTasks(u, false, user, null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
-                .Find(t => t.FlowID == instance.ID);
-            Assert.NotNull(ti);
-            instance = wf.getFlowInstance(instance.ID);
-            var node = instance.FlowDefine.FindNode(ti.Node.ID);
-            var item = Data.getObjItem(instance.TempletID, instance.FormID, true);
-            var me = u.Identities[0];
-            Assert.True(wf.TaskPassable(ti.TaskID, node, instance, user, true));
-            wf.ProcessTask(ti.TaskID, node, item, wf.getNextSteps(instance, node, item, ti.TaskID, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "同意", DateTime.Now);
+            Click(user, instance.TempletID, instance.FormID, "btnComplete");
+        }
+
+        /// <summary>detail.aspx of the flow's record opened by the user, then a submit button of its button area clicked (detail.js
+        /// hands 通过/否决/完成's id as the argument): the page and its answer.</summary>
+        static string Click(string user, int tid, int rid, string button)
+        {
+            As(user);
+            string url = "detail.aspx?tid=" + tid + "&rid=" + rid + "&mode=flow", page = Site.Run(url);
+            Assert.Contains("name=\"" + button + "\"", page);
+            return page + Site.Run(url, Site.Form(page, "s1", "btnArea|" + button, button, "x", "__EVENTARGUMENT", button));
         }
 
         [Fact]
@@ -91,7 +93,7 @@ namespace WebPlatform.Tests
             string fieldName = Fields.getFields(tid, false, false).Find(f => f.Name == "事由").FieldName;
             flow.Options = new FlowOptions { AutoSubject = true, SubjectTemplate = "$Templet$：[" + fieldName + "]" };
             wf.Save(flow);
-            var instance = Start(tid, wf.getTempletWorkFlow(tid), "回家");
+            var instance = Start(tid, "回家");
             Assert.Equal(t.Name + "：回家", instance.Subject);
             Pass("fm_bob", instance);
 
@@ -122,15 +124,15 @@ namespace WebPlatform.Tests
             var flow = MakeFlow(out tid);
             flow.FlowNodes.Find(n => n.ID == wf.StartNodeID).Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.FlowCreator, BeforeTimeUnit = TimeUnit.Day };
             wf.Save(flow);
-            var instance = Start(tid, wf.getTempletWorkFlow(tid), "出差");
+            var instance = Start(tid, "出差");
             string subject = instance.Subject;
-            var u = As("fm_bob");
-            int pageCount, total;
-            var ti = wf.getTasks(u, false, "fm_bob", null, TransType.Pending, 20, 0, wf.getViewDefaultSort(TransType.Pending), out pageCount, out total)
-                .Find(t => t.FlowID == instance.ID);
-            var node = instance.FlowDefine.FindNode(ti.Node.ID);
-            var toStart = wf.getSnapshots(instance, node).Find(sn => sn.NodeID == wf.StartNodeID);
-            wf.BackFlow(instance, toStart.ID, node.ID, BackMode.MinAffect, "请补充", u);
+            // 退回 (showBack: btnAttrs posted back with Back) lists the steps to return to; its box's 确定 with 开始 chosen.
+            As("fm_bob");
+            string url = "detail.aspx?tid=" + tid + "&rid=" + instance.FormID + "&mode=flow", page = Site.Run(url);
+            Assert.Contains("id=\"backFlow\"", page);
+            page += Site.Run(url, Site.Form(page, "s1", "btnArea|btnAttrs", "__EVENTTARGET", "btnAttrs", "__EVENTARGUMENT", "Back"));
+            string toStart = System.Text.RegularExpressions.Regex.Match(page, "value=\"(\\d+)\"[^>]*/><label[^>]*>开始").Groups[1].Value;
+            Site.Run(url, Site.Form(page, "s1", "backto$upPop|backto$btnOK", "backto$btnOK", "确定", "backto$rblBack", toStart, "backto$tbBackMent", "请补充"));
             instance = wf.getFlowInstance(instance.ID);
             Assert.Equal(FlowState.Inited, instance.State);
             var sent = Sys.db.GetSqlStringCommand("select count(*) from Message where Subject like @Subject and Reader like @Reader");
@@ -139,11 +141,7 @@ namespace WebPlatform.Tests
             Assert.Equal(1, Convert.ToInt32(Sys.db.ExecuteScalar(sent)));
 
             // 提交 on detail.aspx: the starter passes the start step again and the flow runs.
-            var me = As("admin").Identities[0];
-            var start = instance.FlowDefine.FindNode(wf.StartNodeID);
-            Assert.True(wf.TaskPassable(0, start, instance, "admin", true));
-            var item = Data.getObjItem(tid, instance.FormID, true);
-            wf.ProcessTask(0, start, item, wf.getNextSteps(instance, start, item, 0, me, ProcessAction.Pass), null, null, me, ProcessAction.Pass, "", DateTime.Now);
+            Click("admin", tid, instance.FormID, "btnComplete");
             Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
         }
 
@@ -155,7 +153,7 @@ namespace WebPlatform.Tests
             var flow = MakeFlow(out tid);
             flow.FlowNodes.Find(n => n.ID == "n1").Notify = new Notify { NotifyWays = NotifyWay.Message, OnStart = NotifyTarget.TaskExecutor, BeforeTimeUnit = TimeUnit.Day };
             wf.Save(flow);
-            Start(tid, wf.getTempletWorkFlow(tid), "事假");
+            Start(tid, "事假");
             // the messages go out after the start (Reminds.Notify sends in the background)
             System.Data.Common.DbCommand toBob = Sys.db.GetSqlStringCommand("select count(*) from Message where Sendee = @Sendee and Subject like @Subject");
             Sys.db.AddInParameter(toBob, "Sendee", DbType.String, "|" + Users.getUserID("fm_bob", false) + "|");
@@ -194,7 +192,7 @@ namespace WebPlatform.Tests
                 n2.TimeLimit = new TimeLimit { TimeLimitMode = TimeLimitMode.RelatedTime, Number = 0, TimeUnit = TimeUnit.Minute };
                 n2.AutoProcess = new AutoProcess { Mode = AutoMode.ByTime, Action = AutoAction.Pass };
             });
-            var instance = Start(tid, flow, "出差");
+            var instance = Start(tid, "出差");
             Pass("fm_bob", instance);
             Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
             Thread.Sleep(1100);
