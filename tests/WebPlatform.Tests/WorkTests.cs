@@ -100,7 +100,7 @@ namespace WebPlatform.Tests
             Assert.Contains("评论(1)", page = Site.Run(url));
             Assert.Matches("一篇：</span>[^<]*<a href='info.aspx\\?id=" + first + "'", page);
             Assert.Matches("<li>[^<]*<a href='info.aspx\\?id=" + first + "'", page);
-            Assert.Contains("<li>" + tag + "</li>", Site.Run("infoList.aspx"));
+            Assert.Contains("<li>" + tag + "</li>", Site.Run("infoList.aspx?tag=" + Uri.EscapeDataString(tag)));   // as its tag links open it
 
             Site.Run(url, Site.Form(page, "__EVENTTARGET", "aTop"));
             Assert.Contains("取消置顶", Site.Run(url));
