@@ -95,11 +95,6 @@ namespace Institute.Tests
             Call(control, on, e);
         }
 
-        protected static void SetField(object obj, string name, object value)
-        {
-            obj.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).SetValue(obj, value);
-        }
-
         protected static object Field(object obj, string name)
         {
             for (Type t = obj.GetType(); t != null; t = t.BaseType)

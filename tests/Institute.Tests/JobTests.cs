@@ -236,7 +236,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_ExpenseTypesAreSavedAndRefusedTwice()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             getSettings.UserPermission(23);
             using (frmSettings frm = new frmSettings())
             {
@@ -254,7 +254,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_ThreeItemsToIssueAreSavedOneAfterTheOtherAndListedByName()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             getSettings.UserPermission(23);
             using (frmSettings frm = new frmSettings())
             {
@@ -273,7 +273,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_TwoExpensesAreSavedOneAfterTheOther()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
             using (frmExpenses frm = new frmExpenses())
             {
