@@ -166,11 +166,22 @@ namespace Institute.Tests
             Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID" }, new object[] { 1, id, 10 }, 2));
             Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "PayDate", "ReceiptNo" },
                 new object[] { 1, 1, id, 2500, 2500, 1, DateTime.Now.Date, "R1" }, 7));
-            DataSet ds = new cClass().Fetch_PaymentDetails(id, 1, "", "");
-            DataRow row = ds.Tables[0].Rows.Cast<DataRow>().Single();
-            Assert.Equal("Nina Das", row["StudentName"]);
-            Assert.Equal("Subject 10", row["Subject"]);
-            Assert.Equal(2500, Convert.ToInt32(row["StudPay"]));
+            using (StudentPayment frm = new StudentPayment())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlStudent")).SelectedIndex = 1;
+                Click(frm, "viewStudentPayment");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                // the viewer shows each table the report was given in a grid
+                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                DataRow row = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentPayment").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal("Nina Das", row["StudentName"]);
+                Assert.Equal("Subject 10", row["Subject"]);
+                Assert.Equal(2500, Convert.ToInt32(row["StudPay"]));
+            }
         }
 
         [Fact]
