@@ -151,7 +151,19 @@ namespace Institute.Tests
             for (int i = 1; i <= 3; i++)
                 Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "Discount" },
                     new object[] { i, 1, 1, 0, 3000, i, 0 }, 6));
-            Assert.True(new cClass().DiscountOnAllInstallmentT(8000, 1000, false, 1, 1, true));
+            // the payment form hands the student's payment to the discount dialog as it opens it
+            Discount.studid = "1";
+            Discount.payid = "1";
+            Discount.remainingamount = "9000";
+            Discount.ismultisubject = false;
+            using (Discount frm = new Discount())
+            {
+                frm.Show();
+                Set(frm, "txtDiscount", "1000");
+                ((CheckBox)Field(frm, "chkAllInstallment")).Checked = true;
+                Click(frm, "comButton1");
+            }
+            Assert.Contains("Discount Given Successfully", Messages);
             Assert.Equal("8000", Scalar("SELECT RemainingAmount FROM PaymentDetails WHERE PayID=1"));
             DataTable inst = Query("SELECT InstallmentAmount, Discount FROM InstallmentDetails ORDER BY InstalmentNo");
             Assert.Equal(new[] { 2667, 2667, 2666 }, inst.Rows.Cast<DataRow>().Select(r => Convert.ToInt32(r[0])).ToArray());
