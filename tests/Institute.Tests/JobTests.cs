@@ -312,16 +312,36 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void Announcements_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
+        public void Announcements_AnSmsIsSentThroughTheGatewayTemplateAndLogged()
         {
+            Assert.True(SignIn("admin", "admin"));
             int id = NewStudent("Lata", "Roy", 1);
-            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1/sms?u=[userid]&to=[mobile]&text=[message]', SmsUserID='inst'"));
-            CreateSMS sms = new CreateSMS();
-            sms.alSendTo.Add("Contact");
-            int count = 0;
-            string url = sms.sendsms(id.ToString(), "Hello", ref count);
-            Assert.Equal("http://127.0.0.1/sms?u=inst&to=9800000" + id + "&text=Hello", url);
-            Assert.True(sms.Insert_SMSDetails(new[] { "msg=Hello&stud=" + id }, "GSM", "General"));
+            // the gateway: a listener on this machine that answers each request and keeps its address
+            System.Net.HttpListener gateway = new System.Net.HttpListener();
+            int port = new Random().Next(20000, 30000);
+            gateway.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            gateway.Start();
+            System.Threading.Tasks.Task<string> sent = System.Threading.Tasks.Task.Run(() =>
+            {
+                System.Net.HttpListenerContext request = gateway.GetContext();
+                byte[] ok = System.Text.Encoding.ASCII.GetBytes("OK");
+                request.Response.OutputStream.Write(ok, 0, ok.Length);
+                request.Response.Close();
+                return request.Request.RawUrl;
+            });
+            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1:" + port + "/sms?u=[userid]&from=inst&x=1&to=[mobile]&text=[message]', SmsUserID='inst'"));
+            using (frmAnnouncement frm = new frmAnnouncement())
+            {
+                frm.Show();
+                ((RadioButton)Field(frm, "rdbAll")).Checked = true;
+                Click(frm, "btnAllRegGo");
+                ((ListView)Field(frm, "lstStudents")).Items[0].Checked = true;
+                Set(frm, "txtMessage", "Hello");
+                Click(frm, "btnSendSms");
+            }
+            gateway.Stop();
+            Assert.Equal("/sms?u=inst&from=inst&x=1&to=9800000" + id + "&text=Hello", sent.Result);
+            Assert.Contains("Message sent successfully", Messages);
             Assert.Equal(id.ToString(), Scalar("SELECT StudID FROM SmsLog"));
         }
 
