@@ -85,8 +85,12 @@ Public Class YearTests
     End Sub
 
     <Fact>
-    Public Sub Todays_Nepali_date_comes_from_the_calendar_table()
-        Dim bs As String = webbased.GetNepaliDate()
+    Public Sub The_upload_screen_shows_todays_Nepali_date_from_the_calendar_table()
+        Dim bs As String = Nothing
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button19.PerformClick()
+            bs = lims.MdiChildren.OfType(Of upload)().Single().Label1.Text
+        End Using
         Assert.Matches("^\d{4}/\d{2}/\d{2}$", bs)
         Assert.InRange(CInt(bs.Substring(0, 4)), Now.Year + 56, Now.Year + 57)
     End Sub
