@@ -151,7 +151,19 @@ namespace Institute.Tests
             for (int i = 1; i <= 3; i++)
                 Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "Discount" },
                     new object[] { i, 1, 1, 0, 3000, i, 0 }, 6));
-            Assert.True(new cClass().DiscountOnAllInstallmentT(8000, 1000, false, 1, 1, true));
+            // the payment form hands the student's payment to the discount dialog as it opens it
+            Discount.studid = "1";
+            Discount.payid = "1";
+            Discount.remainingamount = "9000";
+            Discount.ismultisubject = false;
+            using (Discount frm = new Discount())
+            {
+                frm.Show();
+                Set(frm, "txtDiscount", "1000");
+                ((CheckBox)Field(frm, "chkAllInstallment")).Checked = true;
+                Click(frm, "comButton1");
+            }
+            Assert.Contains("Discount Given Successfully", Messages);
             Assert.Equal("8000", Scalar("SELECT RemainingAmount FROM PaymentDetails WHERE PayID=1"));
             DataTable inst = Query("SELECT InstallmentAmount, Discount FROM InstallmentDetails ORDER BY InstalmentNo");
             Assert.Equal(new[] { 2667, 2667, 2666 }, inst.Rows.Cast<DataRow>().Select(r => Convert.ToInt32(r[0])).ToArray());
@@ -166,11 +178,22 @@ namespace Institute.Tests
             Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID" }, new object[] { 1, id, 10 }, 2));
             Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "PayDate", "ReceiptNo" },
                 new object[] { 1, 1, id, 2500, 2500, 1, DateTime.Now.Date, "R1" }, 7));
-            DataSet ds = new cClass().Fetch_PaymentDetails(id, 1, "", "");
-            DataRow row = ds.Tables[0].Rows.Cast<DataRow>().Single();
-            Assert.Equal("Nina Das", row["StudentName"]);
-            Assert.Equal("Subject 10", row["Subject"]);
-            Assert.Equal(2500, Convert.ToInt32(row["StudPay"]));
+            using (StudentPayment frm = new StudentPayment())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlStudent")).SelectedIndex = 1;
+                Click(frm, "viewStudentPayment");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                // the viewer shows each table the report was given in a grid
+                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
+                for (int i = 0; i < controls.Count; i++)
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                DataRow row = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentPayment").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal("Nina Das", row["StudentName"]);
+                Assert.Equal("Subject 10", row["Subject"]);
+                Assert.Equal(2500, Convert.ToInt32(row["StudPay"]));
+            }
         }
 
         [Fact]
@@ -236,7 +259,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_ExpenseTypesAreSavedAndRefusedTwice()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             getSettings.UserPermission(23);
             using (frmSettings frm = new frmSettings())
             {
@@ -254,7 +277,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_ThreeItemsToIssueAreSavedOneAfterTheOtherAndListedByName()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             getSettings.UserPermission(23);
             using (frmSettings frm = new frmSettings())
             {
@@ -273,7 +296,7 @@ namespace Institute.Tests
         [Fact]
         public void ExpensesAndMaterials_TwoExpensesAreSavedOneAfterTheOther()
         {
-            getSettings.isAdmin = true;
+            Assert.True(SignIn("admin", "admin"));
             Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
             using (frmExpenses frm = new frmExpenses())
             {
@@ -289,16 +312,36 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void Announcements_AnSmsIsBuiltFromTheGatewayTemplateAndLogged()
+        public void Announcements_AnSmsIsSentThroughTheGatewayTemplateAndLogged()
         {
+            Assert.True(SignIn("admin", "admin"));
             int id = NewStudent("Lata", "Roy", 1);
-            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1/sms?u=[userid]&to=[mobile]&text=[message]', SmsUserID='inst'"));
-            CreateSMS sms = new CreateSMS();
-            sms.alSendTo.Add("Contact");
-            int count = 0;
-            string url = sms.sendsms(id.ToString(), "Hello", ref count);
-            Assert.Equal("http://127.0.0.1/sms?u=inst&to=9800000" + id + "&text=Hello", url);
-            Assert.True(sms.Insert_SMSDetails(new[] { "msg=Hello&stud=" + id }, "GSM", "General"));
+            // the gateway: a listener on this machine that answers each request and keeps its address
+            System.Net.HttpListener gateway = new System.Net.HttpListener();
+            int port = new Random().Next(20000, 30000);
+            gateway.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            gateway.Start();
+            System.Threading.Tasks.Task<string> sent = System.Threading.Tasks.Task.Run(() =>
+            {
+                System.Net.HttpListenerContext request = gateway.GetContext();
+                byte[] ok = System.Text.Encoding.ASCII.GetBytes("OK");
+                request.Response.OutputStream.Write(ok, 0, ok.Length);
+                request.Response.Close();
+                return request.Request.RawUrl;
+            });
+            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1:" + port + "/sms?u=[userid]&from=inst&x=1&to=[mobile]&text=[message]', SmsUserID='inst'"));
+            using (frmAnnouncement frm = new frmAnnouncement())
+            {
+                frm.Show();
+                ((RadioButton)Field(frm, "rdbAll")).Checked = true;
+                Click(frm, "btnAllRegGo");
+                ((ListView)Field(frm, "lstStudents")).Items[0].Checked = true;
+                Set(frm, "txtMessage", "Hello");
+                Click(frm, "btnSendSms");
+            }
+            gateway.Stop();
+            Assert.Equal("/sms?u=inst&from=inst&x=1&to=9800000" + id + "&text=Hello", sent.Result);
+            Assert.Contains("Message sent successfully", Messages);
             Assert.Equal(id.ToString(), Scalar("SELECT StudID FROM SmsLog"));
         }
 
