@@ -147,21 +147,40 @@ namespace Institute.Tests
         [Fact]
         public void Fees_ADiscountIsSpreadOverTheUnpaidInstallments()
         {
-            Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID", "RemainingAmount" }, new object[] { 1, 1, 10, 9000 }, 3));
+            Assert.True(SignIn("admin", "admin"));
+            int id = NewStudent("Nina", "Das", 1);
+            NewCourse(1, 10, 9000);
+            Assert.Equal(1, Sync.SaveData("StudentSubject", new object[] { "StudID", "CourseID" }, new object[] { id, 10 }, 1));
+            Assert.Equal(1, Sync.SaveData("PaymentDetails", new object[] { "PayID", "StudID", "CourseID", "RemainingAmount", "NoOfInst", "MultipleCourseIds", "PaymentMode" },
+                new object[] { 1, id, 10, 9000, 3, false, 1 }, 6));
             for (int i = 1; i <= 3; i++)
-                Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "Discount" },
-                    new object[] { i, 1, 1, 0, 3000, i, 0 }, 6));
-            // the payment form hands the student's payment to the discount dialog as it opens it
-            Discount.studid = "1";
-            Discount.payid = "1";
-            Discount.remainingamount = "9000";
-            Discount.ismultisubject = false;
-            using (Discount frm = new Discount())
+                Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "Discount", "InstallmentDate" },
+                    new object[] { i, 1, id, 0, 3000, i, 0, DateTime.Now.Date.AddMonths(i) }, 7));
+            // the installments' marks are read from the Images folder beside the program, here beside the tests
+            ControlClass.getImagesPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(new Uri(GetType().Assembly.CodeBase).LocalPath), "Images") + "/";
+            using (frmPayment frm = new frmPayment())
+            using (Timer user = new Timer { Interval = 50 })
             {
                 frm.Show();
-                Set(frm, "txtDiscount", "1000");
-                ((CheckBox)Field(frm, "chkAllInstallment")).Checked = true;
-                Click(frm, "comButton1");
+                ComboBox students = (ComboBox)Field(frm, "ddlStudName");
+                students.SelectedIndex = students.FindStringExact("Nina  Das");
+                ((ComboBox)Field(frm, "cmbCourseName")).SelectedIndex = 1;
+                // the discount dialog opens modally: the user answers it once it is shown
+                user.Tick += delegate
+                {
+                    Form d = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f is Discount && f.Visible);
+                    if (d == null)
+                        return;
+                    user.Stop();
+                    d.BeginInvoke((MethodInvoker)delegate
+                    {
+                        Set(d, "txtDiscount", "1000");
+                        ((CheckBox)Field(d, "chkAllInstallment")).Checked = true;
+                        Click(d, "comButton1");
+                    });
+                };
+                user.Start();
+                Click(frm, "btnDiscount");
             }
             Assert.Contains("Discount Given Successfully", Messages);
             Assert.Equal("8000", Scalar("SELECT RemainingAmount FROM PaymentDetails WHERE PayID=1"));
