@@ -44,8 +44,6 @@ namespace Institute.Tests
             closer.Interval = 50;
             closer.Tick += delegate { AnswerMessageBoxes(); };
             closer.Start();
-            // as the program's Application.Run does: the workers' completions run on this thread, while it pumps
-            System.Threading.SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
         }
 
         /// <summary>Closes the program's message boxes (modal, on this thread) and keeps their texts.</summary>
