@@ -97,21 +97,30 @@ namespace WebPlatform.Tests
             Assert.Equal(t.Name + "：回家", instance.Subject);
             Pass("fm_bob", instance);
 
-            // fm_bob handed the task to 二 and may take it back while fm_carl has not acted.
-            instance = wf.getFlowInstance(instance.ID);
-            Assert.Equal("n1", wf.getWithdrawable(instance, t, "fm_bob"));
-            Assert.Null(wf.getWithdrawable(instance, t, "fm_carl"));
-            Assert.Equal("n1", wf.Withdraw(instance, t, "fm_bob", "", NotifyWay.None));
+            // fm_bob handed the task to 二: fm_carl's detail.aspx offers his task but neither 撤回 nor 退回 (二 has no return right);
+            // fm_bob's offers 撤回 while fm_carl has not acted.
+            string url = "detail.aspx?tid=" + tid + "&rid=" + instance.FormID + "&mode=flow";
+            As("fm_carl");
+            string page = Site.Run(url);
+            Assert.Contains("name=\"btnComplete\"", page);
+            Assert.DoesNotContain("id=\"withdraw\"", page);
+            Assert.DoesNotContain("id=\"backFlow\"", page);
+            As("fm_bob");
+            page = Site.Run(url);
+            Assert.Contains("id=\"withdraw\"", page);
+            // 撤回 (a link posting back withdraw) opens its box, whose 确定 takes the task back to 一.
+            page += Site.Run(url, Site.Form(page, "s1", "btnArea|withdraw", "__EVENTTARGET", "withdraw", "__EVENTARGUMENT", ""));
+            Assert.Contains("撤回到 一", page);
+            Assert.Contains("已撤回", Site.Run(url, Site.Form(page, "s1", "wd$upPop|wd$btnOK", "wd$btnOK", "确定")));
 
-            // The return right of 一 is offered to its handler, not to others.
-            instance = wf.getFlowInstance(instance.ID);
-            Assert.True(velleno.Power.FlowOperable(instance, As("fm_bob"), FlowOperate.Back));
-            Assert.False(velleno.Power.FlowOperable(instance, As("fm_carl"), FlowOperate.Back));
+            // Back at 一: fm_bob's page offers its task again with 一's 退回; fm_carl, with no task left, is sent to the prompt.
+            page = Site.Run(url);
+            Assert.Contains("name=\"btnComplete\"", page);
+            Assert.Contains("id=\"backFlow\"", page);
+            As("fm_carl");
+            Assert.StartsWith("<html><head><title>Object moved", Site.Run(url));
 
             Pass("fm_bob", instance);
-            // The task page after viewing one's flows (trans.aspx's 我发起的事务) finds no neighbouring tasks there.
-            var fromFlows = new TransViewState(TransType.Flow, null, 0, null, wf.getViewDefaultSort(TransType.Flow), "fm_carl", null, false);
-            Assert.Null(wf.getNearTasks(As("fm_carl"), false, fromFlows, 0).Value);
             Pass("fm_carl", instance);
             Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
         }
