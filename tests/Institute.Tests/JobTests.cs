@@ -159,28 +159,18 @@ namespace Institute.Tests
             // the installments' marks are read from the Images folder beside the program, here beside the tests
             ControlClass.getImagesPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(new Uri(GetType().Assembly.CodeBase).LocalPath), "Images") + "/";
             using (frmPayment frm = new frmPayment())
-            using (Timer user = new Timer { Interval = 50 })
             {
                 frm.Show();
                 ComboBox students = (ComboBox)Field(frm, "ddlStudName");
                 students.SelectedIndex = students.FindStringExact("Nina  Das");
                 ((ComboBox)Field(frm, "cmbCourseName")).SelectedIndex = 1;
                 // the discount dialog opens modally: the user answers it once it is shown
-                user.Tick += delegate
+                Answer(() => Application.OpenForms.Cast<Form>().FirstOrDefault(f => f is Discount), d =>
                 {
-                    Form d = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f is Discount && f.Visible);
-                    if (d == null)
-                        return;
-                    user.Stop();
-                    d.BeginInvoke((MethodInvoker)delegate
-                    {
-                        Set(d, "txtDiscount", "1000");
-                        ((CheckBox)Field(d, "chkAllInstallment")).Checked = true;
-                        Click(d, "comButton1");
-                    });
-                };
-                user.Start();
-                Click(frm, "btnDiscount");
+                    Set(d, "txtDiscount", "1000");
+                    ((CheckBox)Field(d, "chkAllInstallment")).Checked = true;
+                    Click(d, "comButton1");
+                }, () => Click(frm, "btnDiscount"));
             }
             Assert.Contains("Discount Given Successfully", Messages);
             Assert.Equal("8000", Scalar("SELECT RemainingAmount FROM PaymentDetails WHERE PayID=1"));
@@ -365,20 +355,26 @@ namespace Institute.Tests
         }
 
         /// <summary>Does what opens the dialog, and answers the dialog, once it shows, as the user does.</summary>
-        static void Answer(CommonDialog dialog, Action answer, Action open)
+        static void Answer(CommonDialog dialog, Action<Form> answer, Action open)
         {
             // Mono's dialogs open on ~/Desktop, whose absence they report in a box of their own
             System.IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop));
+            Answer(() => (Form)Field(dialog, "form"), answer, open);
+        }
+
+        /// <summary>Does what opens a modal form, and answers the form (shown: the form, or null), once it shows.</summary>
+        static void Answer(Func<Form> shown, Action<Form> answer, Action open)
+        {
             using (Timer user = new Timer { Interval = 50 })
             {
                 user.Tick += delegate
                 {
-                    Form form = (Form)Field(dialog, "form");
-                    if (!form.Visible)
+                    Form form = shown();
+                    if (form == null || !form.Visible)
                         return;
                     user.Stop();
                     // answered after this tick, so that what the answer opens is not left inside it
-                    form.BeginInvoke(answer);
+                    form.BeginInvoke((MethodInvoker)(() => answer(form)));
                 };
                 user.Start();
                 open();
@@ -403,7 +399,7 @@ namespace Institute.Tests
                     using (System.Drawing.Bitmap page = new System.Drawing.Bitmap(20, 20))
                         page.Save(path, System.Drawing.Imaging.ImageFormat.Jpeg);
                     ((ComboBox)Field(frm, "cboDocumentType")).SelectedIndex = 1;
-                    Answer(dialog, () =>
+                    Answer(dialog, d =>
                     {
                         ((ComboBox)Field(dialog, "fileNameComboBox")).Text = path;
                         ((Button)Field(dialog, "openSaveButton")).PerformClick();
@@ -431,7 +427,7 @@ namespace Institute.Tests
                 {
                     frm.Show();
                     FolderBrowserDialog dialog = (FolderBrowserDialog)Field(frm, "folderBrowserDialog1");
-                    Answer(dialog, () =>
+                    Answer(dialog, d =>
                     {
                         object folders = Field(dialog, "folderBrowserTreeView");
                         folders.GetType().GetProperty("SelectedPath").SetValue(folders, target);
