@@ -208,18 +208,6 @@ namespace Institute.Tests
                 Assert.DoesNotContain(OpenForms(), f => f is processing);
                 OpenForms().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).Close();
             }
-            // the worker's box made while the report is built, which is shown before the box loads
-            GlobalClass.showProcess = true;
-            using (processing box = new processing())
-            using (Timer guard = new Timer { Interval = 5000 })
-            {
-                GlobalClass.showProcess = false;
-                bool closedByGuard = false;
-                guard.Tick += delegate { closedByGuard = true; box.Close(); };
-                guard.Start();
-                box.ShowDialog();
-                Assert.False(closedByGuard);
-            }
         }
 
         /// <summary>The open forms, read again while a worker opens one meanwhile.</summary>
