@@ -135,10 +135,7 @@ namespace Institute.Tests
                 students.SelectedValue = student["StudID"].ToString();
                 ((Button)Field(card, "btnview")).PerformClick();
                 Form shown = Application.OpenForms.Cast<Form>().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt);
-                List<Control> controls = new List<Control> { shown };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                Bitmap picture = (Bitmap)controls.OfType<PictureBox>().Single().Image;
+                Bitmap picture = (Bitmap)Within(shown).OfType<PictureBox>().Single().Image;
                 shown.Dispose();
                 Assert.True(picture.GetPixel(15, 18).R > 200 && picture.GetPixel(15, 18).G < 60);
             }

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using VELLENO.Class;
@@ -117,6 +118,21 @@ namespace Institute.Tests
             {
                 throw e.InnerException;
             }
+        }
+
+        /// <summary>The controls inside a form or control, however deep.</summary>
+        protected static List<Control> Within(Control top)
+        {
+            List<Control> controls = new List<Control> { top };
+            for (int i = 0; i < controls.Count; i++)
+                controls.AddRange(controls[i].Controls.Cast<Control>());
+            return controls;
+        }
+
+        /// <summary>The table of the report viewer that it shows in a grid.</summary>
+        protected static DataTable Shown(Control viewer, string table)
+        {
+            return Within(viewer).OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == table);
         }
 
         protected DataTable Query(string sql, params object[] values)

@@ -104,10 +104,7 @@ namespace Institute.Tests
                     catch (InvalidOperationException) { }
                 }
                 Assert.NotNull(cards);
-                List<Control> controls = new List<Control> { cards };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                DataTable students = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentReg");
+                DataTable students = Shown(cards, "StudentReg");
                 cards.Dispose();
                 Assert.Equal(a, Convert.ToInt32(students.Rows.Cast<DataRow>().Single()["StudID"]));
             });
@@ -194,10 +191,7 @@ namespace Institute.Tests
                 Click(frm, "viewStudentPayment");
                 ObjectClass obj = (ObjectClass)Field(frm, "obj");
                 // the viewer shows each table the report was given in a grid
-                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                DataRow row = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "StudentPayment").Rows.Cast<DataRow>().Single();
+                DataRow row = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "StudentPayment").Rows.Cast<DataRow>().Single();
                 obj.studReceipt.Dispose();
                 Assert.Equal("Nina Das", row["StudentName"]);
                 Assert.Equal("Subject 10", row["Subject"]);
@@ -255,10 +249,7 @@ namespace Institute.Tests
                 Click(frm, "btnView");
                 ObjectClass obj = (ObjectClass)Field(frm, "obj");
                 // the viewer shows each table the report was given in a grid
-                List<Control> controls = new List<Control> { (Control)Field(obj.studReceipt, "crystalReportViewer1") };
-                for (int i = 0; i < controls.Count; i++)
-                    controls.AddRange(controls[i].Controls.Cast<Control>());
-                DataTable marks = controls.OfType<DataGridView>().Select(g => g.DataSource).OfType<DataTable>().Single(t => t.TableName == "TestResults");
+                DataTable marks = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "TestResults");
                 Assert.Equal("Uma Iyer", marks.Rows[0]["StudentName"]);
                 Assert.Equal("42", marks.Rows[0]["MarksObtained"].ToString());
                 obj.studReceipt.Dispose();
@@ -338,7 +329,17 @@ namespace Institute.Tests
                 request.Response.Close();
                 return request.Request.RawUrl;
             });
-            Assert.Equal(1, Sync.Myquery("UPDATE Configuration SET SmsMode='ServerString', SmsString='http://127.0.0.1:" + port + "/sms?u=[userid]&from=inst&x=1&to=[mobile]&text=[message]', SmsUserID='inst'"));
+            // the gateway's address, account and sender, saved on the SMS tab of the settings
+            using (frmSettings settings = new frmSettings())
+            {
+                settings.Show();
+                ((TabControl)Field(settings, "t")).SelectedIndex = 1;
+                Set(settings, "txtSmsServerString", "http://127.0.0.1:" + port + "/sms?u=[userid]&p=[password]&from=[Senderid]&to=[mobile]&text=[message]");
+                Set(settings, "txtSmsUserID", "inst");
+                Set(settings, "txtSmsPassword", "secret");
+                Set(settings, "txtSender", "INST");
+                Click(settings, "btnSaveSMS");
+            }
             using (frmAnnouncement frm = new frmAnnouncement())
             {
                 frm.Show();
@@ -349,7 +350,7 @@ namespace Institute.Tests
                 Click(frm, "btnSendSms");
             }
             gateway.Stop();
-            Assert.Equal("/sms?u=inst&from=inst&x=1&to=9800000" + id + "&text=Hello", sent.Result);
+            Assert.Equal("/sms?u=inst&p=secret&from=INST&to=9800000" + id + "&text=Hello", sent.Result);
             Assert.Contains("Message sent successfully", Messages);
             Assert.Equal(id.ToString(), Scalar("SELECT StudID FROM SmsLog"));
         }
