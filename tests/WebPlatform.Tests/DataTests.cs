@@ -317,28 +317,16 @@ namespace WebPlatform.Tests
             Field title, qty;
             Templet t = NewForm("模板化导出", out title, out qty);
             int id = Save(t, title, "甲", qty, 2);
-            string dir = Path.Combine(Site.Root, "DocTemplates");
-            Directory.CreateDirectory(dir);
-            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), xlsxId = tag + "x", docxId = tag + "w";
-            t.DocTemplates = new List<DocTemplate> { new DocTemplate(xlsxId + ".xlsx", "单据表"), new DocTemplate(docxId + ".docx", "单据文") };
-            Templets.Update(t);
-            // detail.aspx's 导出 of a document template (btnOpera, export_<its id>): the file it hands the browser to download
-            Func<string, string> export = doc =>
-            {
-                string url = "detail.aspx?tid=" + t.ID + "&rid=" + id, page = Site.Run(url);
-                string answer = Site.Run(url, Site.Form(page, "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "export_" + doc));
-                return Path.Combine(Site.Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
-            };
+            Directory.CreateDirectory(Path.Combine(Site.Root, "DocTemplates"));   // where the box keeps the templates
+            // The two files chosen in the box, in Temp under the names get.aspx's upload gives them (F, six letters).
+            string temp = Path.Combine(Site.Root, "Temp"), tag = Guid.NewGuid().ToString("N").Substring(0, 5), xlsx = "F" + tag + "x.xlsx", docx = "F" + tag + "w.docx";
+            Directory.CreateDirectory(temp);
 
             // Excel: {{Field}} cells, as MiniExcel fills them.
-            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(dir, xlsxId + ".xlsx"),
+            MiniExcelLibs.MiniExcel.SaveAs(Path.Combine(temp, xlsx),
                 new[] { new Dictionary<string, object> { { "名称", "{{" + title.FieldName + "}}" }, { "数量", "{{" + qty.FieldName + "}}" } } });
-            var row = MiniExcelLibs.MiniExcel.Query(export(xlsxId), useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
-            Assert.Equal("甲", row["名称"]);
-
             // Word: {# Field #} and {@ Variable @} tags.
-            string docx = Path.Combine(dir, docxId + ".docx");
-            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(docx)))
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipOutputStream(File.Create(Path.Combine(temp, docx))))
             {
                 void put(string entry, string xml)
                 {
@@ -350,8 +338,25 @@ namespace WebPlatform.Tests
                 put("_rels/.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"word/document.xml\"/></Relationships>");
                 put("word/document.xml", "<w:document xmlns:w=\"http://schemas.openxmlformats.org/wordprocessingml/2006/main\"><w:body><w:p><w:r><w:t>名称：{# " + title.FieldName + " #}，填表人：{@ UserName @}</w:t></w:r></w:p></w:body></w:document>");
             }
+
+            // detail.aspx's 导出, which opens the 文档模板 box for whom may change it (btnOpera, showDocTemplates), then its 确定 with
+            // the files added (setDocTemplates: name#file|...), which keeps them (SaveDocTemplates)
+            string url = "detail.aspx?tid=" + t.ID + "&rid=" + id, page = null;
+            Func<string> open = () => Site.Run(url, Site.Form(page = Site.Run(url), "s1", "btnArea|btnOpera", "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "showDocTemplates"));
+            string box = open();
+            Site.Run(url, Site.Form(page + box, "__EVENTARGUMENT", "单据表#" + xlsx + "|单据文#" + docx, "tsm$btnOK", "确定"));
+            // 导出 again: the box's button of a template (exportDocs: export_<its id>) and the file handed to the browser
+            box = open();
+            Func<string, string> export = name =>
+            {
+                string doc = Regex.Match(box, "id=\"(?:\\w*tsm_)?(\\w+)\"[^>]*>" + name + "</button>").Groups[1].Value;
+                string answer = Site.Run(url, Site.Form(page + box, "s1", "btnArea|btnOpera", "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "export_" + doc));
+                return Path.Combine(Site.Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
+            };
+            var row = MiniExcelLibs.MiniExcel.Query(export("单据表"), useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
+            Assert.Equal("甲", row["名称"]);
             string text;
-            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(export(docxId)))
+            using (var zip = new ICSharpCode.SharpZipLib.Zip.ZipFile(export("单据文")))
             using (var r = new StreamReader(zip.GetInputStream(zip.GetEntry("word/document.xml"))))
                 text = System.Text.RegularExpressions.Regex.Replace(r.ReadToEnd(), "<[^>]+>", "");
             Assert.Contains("名称：甲，填表人：admin", text);
