@@ -13,7 +13,7 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// The design centre's work on forms through its pages (templets.aspx, templet.aspx, summary.aspx, sidebar.aspx,
-    /// detailLayout.aspx), and the import of exported forms through the business layer as its pages call it.
+    /// detailLayout.aspx).
     /// </summary>
     public class DesignTests
     {
@@ -22,7 +22,7 @@ namespace WebPlatform.Tests
         [Fact]
         public void ExportedFormsImportAsNewFormsThatReferToEachOther()
         {
-            // Two forms, the second with a field that looks up the first, exported as the design centre does.
+            // Two forms, the second with a field that looks up the first, both chosen (selectedTids) in the design centre.
             Util.SetPrincipal("admin");
             string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
             Templet master = Templets.getTempletById(Templets.addTemplet("客户 " + tag, 0));
@@ -32,22 +32,18 @@ namespace WebPlatform.Tests
             Field customer = new Field { Name = "客户", DataType = DataType.Query };
             customer.Query = new Query { TempletTable = master.TableName, SourceField = name.FieldName, DynConditions = new List<DynCondition>(), LogicOperators = new List<LogicOperator>() };
             Fields.addField(customer, detail.ID, false);
-            var pack = new TempletPack
-            {
-                Templets = new Dictionary<Templet, List<Field>>
-                {
-                    { Util.FullClone(master), Fields.getFields(master.ID, false, false) },
-                    { Util.FullClone(detail), Fields.getFields(detail.ID, false, false) },
-                },
-                HashedPassword = Util.MD5("secret", false),
-            };
-            pack = Util.FullClone(pack);
 
-            // The pack's password is checked before the import.
-            Assert.False(Templets.ValidateProtectPassword("wrong", pack.HashedPassword));
-            Assert.True(Templets.ValidateProtectPassword("secret", pack.HashedPassword));
+            // templets.aspx's 导出选中的模板 hands the browser the file (down), which the import uploads (ajaxUpload.aspx keeps it in
+            // Temp under its name) for the page method CheckFile.
+            string page = Site.Run("templets.aspx");
+            string answer = Site.Run("templets.aspx", Site.Form(page, "selectedTids", master.ID + "," + detail.ID, "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected"));
+            string file = Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value;
+            Directory.CreateDirectory(Path.Combine(Site.Root, "Temp"));
+            File.Copy(Path.Combine(Site.Root, "App_Data", "Temp", file), Path.Combine(Site.Root, "Temp", file), true);
             int before = Templets.getTempletCount();
-            Templets.ImportTemplet(pack.Templets, 0);
+            string imported = null;
+            Site.Request("templets.aspx/CheckFile", () => imported = templets.CheckFile(0, file, "templet"));
+            Assert.Contains("complete:1", imported);
 
             // Both come in as new forms with new names and tables, and the lookup follows the imported master.
             Assert.Equal(before + 2, Templets.getTempletCount());
