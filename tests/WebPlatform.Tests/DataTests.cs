@@ -242,22 +242,23 @@ namespace WebPlatform.Tests
             Templet t = NewForm("导出", out title, out qty), t2 = NewForm("导入", out title2, out qty2);
             Save(t, title, "甲", qty, 1);
             Save(t, title, "乙", qty, 2.5m);
-            FileInfo xlsx = ExcelHelper.ExportExcel(t.ID, All(t));
-            Assert.True(xlsx.Exists);
+            // table.aspx's 导出 > 导出到Excel over 当前所有记录 hands the browser the workbook (down).
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            string answer = Site.Run(url, Site.Form(page, "batch$range", "rbAll", "s1", "batch$batchBtns|batch$ExportExcel", "__EVENTTARGET", "batch$ExportExcel"));
+            string xlsx = Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value;
+            Directory.CreateDirectory(Path.Combine(Site.Root, "Temp"));
+            File.Copy(Path.Combine(Site.Root, "App_Data", "Temp", xlsx), Path.Combine(Site.Root, "Temp", xlsx), true);
 
-            // The rows page reads a workbook whose headers are the fields' names into new records.
-            int count, ignored;
-            List<ObjItem> mapped = ExcelHelper.MapRecords(t2, xlsx.FullName, 100, "admin", out count, out ignored);
-            Assert.Equal(new HashSet<string> { "甲", "乙" }, new HashSet<string>(mapped.Select(o => (string)o.Data[title2])));
-
-            // The import (templets page) saves them; its progress tells how many.
-            var progress = new ExcelImportDetail { UserName = "admin", BasePath = Site.Root, ClientIP = "127.0.0.1" };
-            ExcelHelper.ImportExcel(t2.ID, xlsx.FullName, false, progress);
-            Assert.Equal(2, progress.ImportCount);
-            Assert.Equal(2, Data.getCount(t2.ID, All(t2)));
-
-            // An import template has the headers and one empty row.
-            Assert.True(ExcelHelper.MakeExcelTemplet(t2.ID).Exists);
+            // The other form's rows page: 从Excel导入 (the file where get.aspx's upload keeps it, Temp under its name) reads the
+            // workbook, whose headers are the fields' names, into the grid's rows (btnLoad, "_500:file:the columns' fields"),
+            // which its 保存 saves as the grid holds them.
+            string rows = "rows.aspx?tid=" + t2.ID, n = title2.ID.ToString(), q = qty2.ID.ToString();
+            string loaded = Site.Run(rows, Site.Form(Site.Run(rows), "sm", "sm|btnLoad", "btnLoad", "", "__EVENTARGUMENT", "_500:" + xlsx + ":" + n + "," + q));
+            string[][] grid = Regex.Matches(loaded, "<tr class=\"dr\".*?</tr>", RegexOptions.Singleline).Cast<Match>().Select(tr =>
+                Regex.Matches(tr.Value, "<td[^>]*fid=\"(\\d+)\"[^>]*val=\"([^\"]*)\"").Cast<Match>().SelectMany(td => new[] { td.Groups[1].Value, td.Groups[2].Value }).ToArray()).ToArray();
+            RecordsTests.SaveRows(rows, grid);
+            var saved = Data.GetObjIndexes(All(t2), false, true).Select(i => Data.getObjItem(t2.ID, i.RecordID, true));
+            Assert.Equal(new HashSet<string> { "甲|1", "乙|2.5" }, new HashSet<string>(saved.Select(o => o.Data[title2] + "|" + Convert.ToDecimal(o.Data[qty2]).ToString("0.##"))));
         }
 
         [Fact]
