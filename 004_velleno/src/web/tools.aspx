@@ -43,7 +43,7 @@
         <ContentTemplate>
         <div>
             <asp:DropDownList ID="ddlPage" runat="server">
-                <asp:ListItem Value="info.aspx">信息中心</asp:ListItem>
+                <asp:ListItem Value="infoList.aspx">信息中心</asp:ListItem>
                 <asp:ListItem Value="infoEdit.aspx">发布信息</asp:ListItem>
                 <asp:ListItem Value="dataHome.aspx">数据中心</asp:ListItem>
                 <asp:ListItem Value="templets.aspx">模板设计</asp:ListItem>
