@@ -23,7 +23,10 @@ function InitUrlQuery() {
         if ((id == 'ddlPage' || id == 'ddlShortcut' || id == 'ddlFav') && v) return show(id == 'ddlShortcut' ? 'view.aspx?shortcut=' + enc(v) : v);
         var page = $f('ddlPage').value, type = $f('ddlTypes') ? $f('ddlTypes').value : '';
         var tidList = { Table: 'ddlBrowse', Detail: 'ddlBrowse', Chart: 'ddlBrowse', Report: 'ddlBrowse', Add: 'ddlAdd', Search: 'ddlSearch', Start: 'ddlStart', Scan: 'ddlScan' }[type];
-        var lays = $f({ Table: 'laysTable', Detail: 'laysDetail', Chart: 'laysChart', Report: 'laysReport' }[type]);
+        var lays = $f({ Table: 'laysTable', Detail: 'laysDetail', Chart: 'laysChart', Report: 'laysReport', Add: 'laysEdit' }[type]);
+        $('#ddlTypes').siblings('select').each(function () { // the type shows only the lists its address reads
+            this.style.display = this.id == tidList || this == lays || this.id == { ddlBrowse: 'ddlFilters', ddlScan: 'ddlScanFields' }[tidList] ? '' : 'none';
+        });
         var url = page;
         if (tidList && $f(tidList) && $f(tidList).value) {
             var tid = $f(tidList).value;
