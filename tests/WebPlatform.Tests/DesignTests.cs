@@ -91,8 +91,9 @@ namespace WebPlatform.Tests
             {
                 string tid = t.ID.ToString(), page = Site.Run("templets.aspx", "__EVENTTARGET", "dataManage", "curTempletId", tid);
                 page += Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "dm$forUpdate", state.ID.ToString(), "__EVENTTARGET", "dm$forUpdate", "s1", "dm$upPop|dm$forUpdate"));
-                // its 条件 (advSearch.aspx?mode=temp): 状态 等于 新, whose 确定 keeps it for the update
-                string adv = "advSearch.aspx?tid=" + t.ID + "&mode=temp", cond = Site.Run(adv);
+                // its 设置条件 beside 仅更新符合条件的记录 (advSearch.aspx?mode=temp under the link's key): 状态 等于 新, whose 确定 keeps it for the update
+                string key = Regex.Match(page, "仅更新符合条件的记录</label> <a [^>]*ShowFilter\\(\\$f\\('curTempletId'\\).value, '(\\w+)'\\);\">设置条件").Groups[1].Value;
+                string adv = "advSearch.aspx?tid=" + t.ID + "&mode=temp&SessionName=" + key, cond = Site.Run(adv);
                 Site.Run(adv, Site.Form(cond, "dplFileds1", state.ID.ToString(), "dplOper1", CondOperator.等于.ToString(), "tb1_1", "新", "btnSaveTempFilter", "确定"));
                 Action<string> update = onlyMatching => Site.Run("templets.aspx", Site.Form(page, "curTempletId", tid, "dm$forUpdate", state.ID.ToString(),
                     "dm$_tb", "已处理", "dm$cbFilter", onlyMatching, "s1", "dm$upPop|dm$btnUpdate", "dm$btnUpdate", "更新"));
