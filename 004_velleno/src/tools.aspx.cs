@@ -238,6 +238,7 @@ namespace velleno
             if (ddlFav.Items.Count == 0)
                 ddlFav.Items.Add(new ListItem("- 无 -", ""));
             FillFilters(null, null); //浏览打开于第一个模板：其过滤器与版式
+            FillFields(null, null); //扫码亦然：其字段
         }
         #endregion
 
