@@ -310,7 +310,7 @@ namespace velleno
                 case ComputeFunction.min: return "最小：";
                 case ComputeFunction.var: return "方差：";
                 case ComputeFunction.stdev: return "标准偏差：";
-                case ComputeFunction.Roll: return "计数：";
+                case ComputeFunction.count: return "计数：";
                 default:
                     throw new Exception("意外的ComputeFunction枚举值！");
             }
@@ -424,7 +424,7 @@ namespace velleno
             List<ChartCol> yFields = new List<ChartCol>();
             List<bool> isPercents = new List<bool>();
 
-            if (cs.ComputeFunction == ComputeFunction.Roll) //计数
+            if (cs.ComputeFunction == ComputeFunction.count) //计数
             {
                 yFields.Add(new ChartCol("计数", "count", "count(ID)"));
                 dtChart.Columns.Add(new DataColumn("count", typeof(decimal)));

@@ -57,6 +57,20 @@ namespace WebPlatform.Tests
             Assert.Equal("金额", (string)data["serNames"][0]);
         }
 
+        // chart.aspx's 统计 计数 (its 金额 box unticked) and 生成图表: the records counted by the X field.
+        [Fact]
+        public void ACountChartCountsTheRecordsByCategory()
+        {
+            Templet t = NewForm(out Field kind, out _, out _);
+            string url = "chart.aspx?tid=" + t.ID, page = Site.Run(url);
+            string built = Site.Run(url, Site.Form(page, "sm", "upBtnArea|btnBuild", "__EVENTTARGET", "btnBuild", "ddlXs", kind.FieldName, "ddlStatMode", "4", "cblYs$0", null));
+            var data = JObject.Parse(System.Text.RegularExpressions.Regex.Match(built, "chartData = (.*?);updateChart\\(\\);").Groups[1].Value);
+            var cats = data["categories"].Select(c => (string)c).ToList();
+            var counts = data["series"][0].Select(v => decimal.Parse(v.Type == JTokenType.Object ? (string)v["v"] : (string)v)).ToList();
+            Assert.Equal(2m, counts[cats.IndexOf("甲")]);
+            Assert.Equal(1m, counts[cats.IndexOf("乙")]);
+        }
+
         // chart.aspx's 图表管理: the rows dragged into an order post "sort_<ids>"; the box, redrawn, lists them in it.
         [Fact]
         public void ChartsDraggedIntoAnOrderAreListedInItInTheRedrawnBox()
