@@ -114,7 +114,7 @@ namespace velleno
         Field pf = Templets.getPreviewField(t);
         if (pf != null)
         {
-          string val = (string)objItem.Data[pf];
+          string val = objItem.Data[pf] as string;
           // Preview values are '|'-separated files, each "name#path"; the thumbnail uses the path
           // of the first file.
           List<string> files = Util.SplitToList(val, new char[] { '|' }, false);

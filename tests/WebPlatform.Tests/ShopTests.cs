@@ -27,11 +27,27 @@ namespace WebPlatform.Tests
             double spent = eShop.getSumOrderPrice("admin");
             var profile = new ProfileCommon();
             profile.Initialize("admin", true);
+            // the goods: a form whose picture field is its thumbnail (templet.aspx makes it so), the apple pictured, the pear not
+            Templet t = Templets.getTempletById(Templets.addTemplet("商品 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+            Field photo = new Field { Name = "图片", DataType = DataType.Photo, Visible = true };
+            Fields.addField(photo, t.ID, false);
+            t.ViewSetting.ThumbSetting.ThumbFieldName = photo.FieldName;
+            Templets.Update(t);
+            var apple = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            apple.Data[Fields.getField(t.ID, photo.FieldName)] = "苹果.jpg#upload/apple.jpg";
+            int appleId = Data.saveObjItem(apple, null, null, DateTime.Now, null, null);
+            int pearId = Data.saveObjItem(new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2), null, null, DateTime.Now, null, null);
             profile.ShoppingCart = new Cart();
-            profile.ShoppingCart.Add(1, 1, "苹果", 12.5, "元");
-            profile.ShoppingCart.Add(1, 1);
-            profile.ShoppingCart.Add(1, 2, "梨", 8, "元");
+            profile.ShoppingCart.Add(t.ID, appleId, "苹果", 12.5, "元");
+            profile.ShoppingCart.Add(t.ID, appleId);
+            profile.ShoppingCart.Add(t.ID, pearId, "梨", 8, "元");
             profile.Save();
+
+            // cart.aspx lists both, the pear with the no-picture image
+            string cart = Site.Run("cart.aspx");
+            Assert.Contains("Thumb.ashx?src=upload/apple.jpg", cart);
+            Assert.Contains("images/nopict.gif", cart);
+            Assert.Contains(">梨<", cart);
 
             // the order page as the browser posts it back with its submit button
             string page = Site.Run("OrderVerify.aspx");
