@@ -96,7 +96,7 @@ namespace velleno
         /// </summary>
         public static void ChangePasswordByFiles()
         {
-            string[] files = Directory.GetFiles(Sys.AppPath + "App_Data\\", "reset_*.txt");
+            string[] files = Array.FindAll(Directory.GetFiles(Sys.AppPath + "App_Data\\", "*.txt"), f => Path.GetFileName(f).StartsWith("reset_", StringComparison.OrdinalIgnoreCase));
             foreach (var file in files)
             {
                 var fi = new FileInfo(file);

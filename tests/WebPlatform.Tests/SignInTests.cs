@@ -32,9 +32,16 @@ namespace WebPlatform.Tests
         [Fact]
         public void AWrongPasswordIsRefusedAndAResetFileSetsThePassword()
         {
-            Assert.Contains("showError('用户名或密码错误！", SignIn("login.aspx", "admin", "wrong password"));
-
-            string reset = Path.Combine(Site.Root, "App_Data", "reset_admin.txt");
+            // the second wrong password in a session names the file that resets it
+            Site.Session = Site.NewSession();
+            string page;
+            try
+            {
+                Assert.Contains("showError('用户名或密码错误！", SignIn("login.aspx", "admin", "wrong password"));
+                page = SignIn("login.aspx", "admin", "wrong password");
+            }
+            finally { Site.Session = null; }
+            string reset = Path.Combine(Site.Root, "App_Data", System.Text.RegularExpressions.Regex.Match(page, "名为 (\\S+) 的文件").Groups[1].Value);
             File.WriteAllText(reset, "changed1");
             try { Assert.Contains("returnTo('default.aspx'", SignIn("login.aspx", "admin", "changed1")); }
             finally
