@@ -156,6 +156,16 @@ namespace WebPlatform.Tests
             Assert.Null(last.paging.next);
         }
 
+        [Fact]
+        public void ABulletinPostedWithoutTagsIsListedByTheInfoCentre()
+        {
+            // POST api/infos with a title and content only; infoList.aspx (信息中心) lists it.
+            string title = "通知" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
+            Result(Controller<InfosController>("http://127.0.0.1/api/infos").Post(new NewInfo { title = title, content = "内容" }), HttpStatusCode.Created);
+            Util.SetPrincipal("admin");
+            Assert.Contains(title, Site.Run("infoList.aspx"));
+        }
+
         // POST api/retoken with the token in the request's Authorization header
         static ApiResult ReToken(string token)
         {
