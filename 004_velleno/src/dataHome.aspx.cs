@@ -297,7 +297,7 @@ namespace velleno
                 switch (searchTarget)
                 {
                     case SearchTarget.Info:
-                        Response.Redirect("infoList.aspx?k=" + Server.UrlEncode(kw));
+                        Response.Redirect("infoList.aspx?v=" + Util.RanCode(3) + "&k=" + Server.UrlEncode(kw));
                         return;
                     case SearchTarget.Google:
                         Response.Redirect("http://www.google.com.tw/custom?hl=zh-CN&inlang=zh-CN&lr=lang_zh-CN&newwindow=0&ie=utf-8&q=" + Server.UrlEncode(kw));

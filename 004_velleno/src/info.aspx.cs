@@ -51,7 +51,7 @@ namespace velleno
             if (allowAdmin) sb.Append("<a href=\"javascript:__doPostBack('lbReader','')\" title='点击查看已读用户'><i class='f-foot green'></i>浏览(" + curInfo.ClickTimes + ")</a>"); //下划线式添加点击事件会导致回发后文本中的空格及换行将被移除
             else sb.Append("<a class='cyan'><i class='f-foot green'></i>浏览(" + curInfo.ClickTimes + ")</a>");
 
-            sb.Append("<a href='infoList.aspx?u=" + Server.UrlEncode(author) + "' title='查看该用户发布的"+Sys.InfoType+"'><i class='f-user orange'></i>" + Users.getDisplayName(author) + "</a>");
+            sb.Append("<a href='infoList.aspx?v=" + Util.RanCode(3) + "&u=" + Server.UrlEncode(author) + "' title='查看该用户发布的"+Sys.InfoType+"'><i class='f-user orange'></i>" + Users.getDisplayName(author) + "</a>");
             sb.Append(Time.getShortTimeText(curInfo.PublishTime , false));
             if (!curInfo.Audited) sb.Append("　<i class='f-sec blue'></i>密级 " + curInfo.SecLevel.ToString());
             attrs.InnerHtml = sb.ToString();
@@ -80,8 +80,8 @@ namespace velleno
             sb = new StringBuilder();
             //栏目及标签
             if (!string.IsNullOrEmpty(Sys.InfoCategory)) //有启用栏目
-                if(string.IsNullOrEmpty(curInfo.Category)) sb.Append("<a href='infoList.aspx?category=' title='栏目'><i class='f-location fb1 greenish'></i>" + Sys.InfoCenterText + "</a>　");
-                else sb.Append("<a href='infoList.aspx?category=" + Server.UrlEncode(curInfo.Category) + "' title='栏目'><i class='f-location fb1 greenish'></i>" + HttpUtility.HtmlEncode(curInfo.Category) + "</a>　");
+                if(string.IsNullOrEmpty(curInfo.Category)) sb.Append("<a href='infoList.aspx?v=" + Util.RanCode(3) + "&category=' title='栏目'><i class='f-location fb1 greenish'></i>" + Sys.InfoCenterText + "</a>　");
+                else sb.Append("<a href='infoList.aspx?v=" + Util.RanCode(3) + "&category=" + Server.UrlEncode(curInfo.Category) + "' title='栏目'><i class='f-location fb1 greenish'></i>" + HttpUtility.HtmlEncode(curInfo.Category) + "</a>　");
             if (!string.IsNullOrEmpty(curInfo.Tags))
             {
                 string[] tags = curInfo.Tags.Split(new char[] { ',' , '，' } , StringSplitOptions.RemoveEmptyEntries);
@@ -90,7 +90,7 @@ namespace velleno
                     sb.Append("<i class='f-tags greenish' title='标签'></i>");
                     for (int i = 0; i < tags.Length; i++)
                     {
-                        sb.Append("<a href='infoList.aspx?tag=" + Server.UrlEncode(tags[i]) + "'>" + HttpUtility.HtmlEncode(tags[i]) + "</a>");
+                        sb.Append("<a href='infoList.aspx?v=" + Util.RanCode(3) + "&tag=" + Server.UrlEncode(tags[i]) + "'>" + HttpUtility.HtmlEncode(tags[i]) + "</a>");
                         if (i < tags.Length - 1) sb.Append("，");
                     }
                 }

@@ -281,7 +281,7 @@ namespace velleno
         switch (st)
         {
           case SearchTarget.Info:
-            url = "infoList.aspx?k=" + Server.UrlEncode(kw);
+            url = "infoList.aspx?v=" + Util.RanCode(3) + "&k=" + Server.UrlEncode(kw);
             break;
           case SearchTarget.Baidu:
             url = "http://www.baidu.com/s?wd=" + Server.UrlEncode(kw);
