@@ -49,32 +49,16 @@ namespace WebPlatform.Tests
             Site.Session = Site.NewSession();
             try
             {
-                SaveRows("rows.aspx?tid=" + t.ID, new[] { name.ID.ToString(), "甲公司", amount.ID.ToString(), "100" });
+                // numbers are stored to the field's decimal places (2), in a new row and in the record loaded
+                SaveRows("rows.aspx?tid=" + t.ID, new[] { name.ID.ToString(), "甲公司", amount.ID.ToString(), "3.456" });
                 int id = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Single().RecordID;
+                Assert.Equal(3.46m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
 
                 // The record loaded into the grid (edit.aspx?rid=) comes back with its ID: it is changed, the new row is added,
                 // and the table then lists the records saved, each once.
-                SaveRows("edit.aspx?tid=" + t.ID + "&rid=" + id, new[] { "ID", id.ToString(), amount.ID.ToString(), "250" }, new[] { name.ID.ToString(), "乙公司", amount.ID.ToString(), "80" });
-                Assert.Equal(250m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
-                Assert.Contains("<li>共2项</li>", Site.Run("table.aspx"));
-            }
-            finally { Site.Session = null; }
-        }
-
-        [Fact]
-        public void TheRowsPageStoresNumbersToTheFieldsDecimalPlaces()
-        {
-            Field name, amount;
-            Templet t = NewForm(out name, out amount);
-            Site.Session = Site.NewSession();
-            try
-            {
-                // a new row (rows.aspx), then the record loaded into the grid (edit.aspx?rid=): 2 decimal places each time
-                SaveRows("rows.aspx?tid=" + t.ID, new[] { amount.ID.ToString(), "3.456" });
-                int id = Data.GetObjIndexes(new getData_setting(GettingDataWay.Templet, t.ID), false, true).Single().RecordID;
-                Assert.Equal(3.46m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
-                SaveRows("edit.aspx?tid=" + t.ID + "&rid=" + id, new[] { "ID", id.ToString(), amount.ID.ToString(), "5.678" });
+                SaveRows("edit.aspx?tid=" + t.ID + "&rid=" + id, new[] { "ID", id.ToString(), amount.ID.ToString(), "5.678" }, new[] { name.ID.ToString(), "乙公司", amount.ID.ToString(), "80" });
                 Assert.Equal(5.68m, Convert.ToDecimal(Data.getObjItem(t.ID, id, true).Data[amount]));
+                Assert.Contains("<li>共2项</li>", Site.Run("table.aspx"));
             }
             finally { Site.Session = null; }
         }
