@@ -131,6 +131,25 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFolderListsTheRecordsBesideThoseOfAFormWhoseFlowKeepsThemReadOnly()
+        {
+            // dir.aspx over a folder that two forms save into, one of them given a flow (开始 -> 结束) that keeps its records
+            // read-only: the other form's records are listed.
+            Field name, amount, name2, amount2;
+            Templet t = NewForm(out name, out amount), flowed = NewForm(out name2, out amount2);
+            int dir = Dirs.addDir("d" + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            t.DefaultDir = flowed.DefaultDir = dir;
+            Templets.Update(t);
+            Templets.Update(flowed);
+            Save(t, name, amount, "甲公司", "1");
+            Save(flowed, name2, amount2, "乙公司", "2");
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new System.Collections.Specialized.StringCollection { "admin" } } };
+            start.Nexts.Add(new Next { NextID = "end" });
+            wf.Save(new WorkFlow { TempletID = flowed.ID, FlowNodes = new List<FlowNode> { start, new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() } }, LastMender = "admin", DataOpera = DataOpera.Readonly });
+            Assert.Contains("甲公司", Site.Run("dir.aspx?id=" + dir));
+        }
+
+        [Fact]
         public void AutocompleteOnAFieldWithoutASettingAnswersNothing()
         {
             Field name, amount;
