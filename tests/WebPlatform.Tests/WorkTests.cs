@@ -14,7 +14,7 @@ namespace WebPlatform.Tests
 {
     /// <summary>
     /// The work pages' jobs: m_infoEdit.aspx's attachments, sms.aspx's 发送 through the gateway that the setting SmsGateway
-    /// names, users.aspx's 添加机构; and through the business layer, as the pages call it: bulletins with comments, downloads,
+    /// names, send.aspx's messages, users.aspx's 添加机构; and through the business layer, as the pages call it: bulletins with comments, downloads,
     /// a flow's transfer.
     /// </summary>
     public class WorkTests
@@ -43,12 +43,10 @@ namespace WebPlatform.Tests
             Assert.Equal(new[] { "c3", "a1", "b2" }, Infos.getInfo(id, "admin", new InfoPower { AllowRead = true, ReadLevel = 255 }).Attachments.Values);
         }
 
-        [Fact]
-        public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
+        /// <summary>What the platform posts to its SMS gateway (the setting SmsGateway: this machine's port 18092, answered here
+        /// with reply) while send runs: the path and the form posted.</summary>
+        internal static string Gateway(string reply, System.Action send)
         {
-            // The platform's form post, to the gateway that the test's configuration points at this machine.
-            Util.SetPrincipal("admin");
-            Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "corp", UserID = "u1", Password = "pw", Enabled = true };
             var listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:18092/");
             // another run of these tests may hold the port for a while
@@ -58,7 +56,7 @@ namespace WebPlatform.Tests
             try
             {
                 string posted = null;
-                System.Threading.Tasks.Task serve(string reply) => listener.GetContextAsync().ContinueWith(t =>
+                var served = listener.GetContextAsync().ContinueWith(t =>
                 {
                     var c = t.Result;
                     using (var r = new StreamReader(c.Request.InputStream)) posted = c.Request.Url.AbsolutePath + "?" + r.ReadToEnd();
@@ -66,24 +64,64 @@ namespace WebPlatform.Tests
                     c.Response.OutputStream.Write(b, 0, b.Length);
                     c.Response.Close();
                 });
-
-                // sms.aspx's 发送 with the number and text typed (posted asynchronously): what the page answers
-                Func<string> send = () =>
-                {
-                    string page = Site.Run("sms.aspx");
-                    return Site.Run("sms.aspx", Site.Form(page, "nums", "13800000000", "smsBody", "测试短信", "sm", "up|btnSend", "btnSend", "发送"));
-                };
-                var served = serve("0,1");
-                Assert.Contains("短信发送成功！", send());
+                send();
                 Assert.True(served.Wait(30000));
-                Assert.StartsWith("/hy/?uid=u1", posted);
-                Assert.Contains("mobile=13800000000", posted);
-
-                served = serve("-1");
-                Assert.Contains("权限验证失败！", send());
-                Assert.True(served.Wait(30000));
+                return posted;
             }
-            finally { listener.Stop(); }
+            finally { listener.Close(); }
+        }
+
+        [Fact]
+        public void AnSmsGoesToTheGatewayAndItsRefusalIsReported()
+        {
+            // The platform's form post, to the gateway that the test's configuration points at this machine.
+            Util.SetPrincipal("admin");
+            Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.蜘蛛, EnterpriseCode = "corp", UserID = "u1", Password = "pw", Enabled = true };
+            // sms.aspx's 发送 with the number and text typed (posted asynchronously): what the page answers
+            string answer = null;
+            System.Action send = () =>
+            {
+                string page = Site.Run("sms.aspx");
+                answer = Site.Run("sms.aspx", Site.Form(page, "nums", "13800000000", "smsBody", "测试短信", "sm", "up|btnSend", "btnSend", "发送"));
+            };
+            string posted = Gateway("0,1", send);
+            Assert.Contains("短信发送成功！", answer);
+            Assert.StartsWith("/hy/?uid=u1", posted);
+            Assert.Contains("mobile=13800000000", posted);
+
+            Gateway("-1", send);
+            Assert.Contains("权限验证失败！", answer);
+        }
+
+        [Fact]
+        public void AMessageSentToTwoUsersIsReadByEachAndAnEmptyReceiverIsRefused()
+        {
+            // send.aspx's 发送 (消息 ticked) with the receivers typed, as admin: to nobody, then to admin and a new user, who finds
+            // it in the inbox (msgs.aspx) and opens it (msgDetail.aspx).
+            Util.SetPrincipal("admin");
+            string user = "msg_" + Guid.NewGuid().ToString("N").Substring(0, 6), subject = "周会" + user;
+            Users.CreateUser(user, "", 0, user + "#2026", false, "", "", "", "q", "a", user + "@velleno.test", false, null);
+            Func<string, string> send = to =>
+            {
+                string page = Site.Run("send.aspx");
+                return Site.Run("send.aspx", Site.Form(page, "tbUser", to, "tbSubject", subject, "ckContent", "<p>周五开会</p>", "sm", "up|btnSend", "btnSend", "发送"));
+            };
+            try
+            {
+                Assert.Contains("未指定有效的接收者", send(""));
+                Assert.Contains("消息发送成功！", send("admin," + user));
+
+                Util.SetPrincipal(user);
+                string inbox = Site.Run("msgs.aspx");
+                Assert.Matches("href='msgDetail.aspx\\?id=\\d+'><b>" + subject + "<", inbox);
+                Assert.Contains("<p>周五开会</p>", Site.Run(System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value));
+            }
+            finally
+            {
+                // users.aspx's 删除, as the administrator: the free licence has room for 5 users
+                Util.SetPrincipal("admin");
+                Site.Request("users.aspx/delUser", () => users.delUser(user));
+            }
         }
 
         [Fact]
