@@ -1,0 +1,34 @@
+using System.IO;
+using velleno;
+using velleno.Utility;
+using Xunit;
+
+namespace WebPlatform.Tests
+{
+    /// <summary>
+    /// maint.aspx's 系统清理: the boxes ticked, 开始清理 (a full postback).
+    /// </summary>
+    public class MaintTests
+    {
+        public MaintTests() { Site.Ready(); Util.SetPrincipal("admin"); }
+
+        // 清除用户操作日志 empties the Logs folder last, so that the cleaning's own line (and every later log) goes into it.
+        [Fact]
+        public void TheCleaningEmptiesTheLogsFolderAndLogsItselfIntoIt()
+        {
+            foreach (string d in new[] { "Temp", "App_Data/Temp", "Thumbs", "Logs" }) Directory.CreateDirectory(Path.Combine(Site.Root, d));
+            string old = Path.Combine(Site.Root, "Logs", "old.txt");
+            File.WriteAllText(old, "old");
+            bool on = Sys.EnOperaLog;
+            Sys.EnOperaLog = true;
+            try
+            {
+                string page = Site.Run("maint.aspx");
+                Site.Run("maint.aspx", Site.Form(page, "cbRepeatFiles", "on", "cbDelThumbs", "on", "cbLog", "on", "btnExe", "开始清理"));
+            }
+            finally { Sys.EnOperaLog = on; }
+            Assert.False(File.Exists(old));
+            Assert.Contains("系统清理", File.ReadAllText(Path.Combine(Site.Root, "Logs", "admin.txt")));
+        }
+    }
+}
