@@ -29,7 +29,10 @@ namespace WebPlatform.Tests
                 string code = (string)((System.Web.SessionState.IHttpSessionState)Site.Session)["vcode"];
                 if (phone != "")
                 {
-                    string posted = WorkTests.Gateway("0,1", () => Site.Run("ajax.aspx?action=sendSmsVcode&tel=" + phone));
+                    // the address the link asks, with the phone box's value (enc($f('<the box's id>').value))
+                    string box = Regex.Match(page, "<input [^>]*name=\"phone\" id=\"(\\w+)\"").Groups[1].Value;
+                    string ask = Regex.Match(page, "id=\"aSms\" onclick=\"getText\\('([^']*)' \\+ enc\\(\\$f\\('" + box + "'\\)\\.value\\)").Groups[1].Value;
+                    string posted = WorkTests.Gateway("0,1", () => Site.Run(System.Web.HttpUtility.HtmlDecode(ask) + phone));
                     sms = Regex.Match(System.Web.HttpUtility.UrlDecode(posted), "验证码是：(\\d+)").Groups[1].Value;
                     if (wrong) sms = (int.Parse(sms) + 1).ToString();
                 }
