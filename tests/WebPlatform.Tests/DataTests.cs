@@ -245,9 +245,7 @@ namespace WebPlatform.Tests
             // table.aspx's 导出 > 导出到Excel over 当前所有记录 hands the browser the workbook (down).
             string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
             string answer = Site.Run(url, Site.Form(page, "batch$range", "rbAll", "s1", "batch$batchBtns|batch$ExportExcel", "__EVENTTARGET", "batch$ExportExcel"));
-            string xlsx = Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value;
-            Directory.CreateDirectory(Path.Combine(Site.Root, "Temp"));
-            File.Copy(Path.Combine(Site.Root, "App_Data", "Temp", xlsx), Path.Combine(Site.Root, "Temp", xlsx), true);
+            string xlsx = Site.Uploaded(Site.Downloaded(answer));
 
             // The other form's rows page: 从Excel导入 (the file where get.aspx's upload keeps it, Temp under its name) reads the
             // workbook, whose headers are the fields' names, into the grid's rows (btnLoad, "_500:file:the columns' fields"),
@@ -352,7 +350,7 @@ namespace WebPlatform.Tests
             {
                 string doc = Regex.Match(box, "id=\"(?:\\w*tsm_)?(\\w+)\"[^>]*>" + name + "</button>").Groups[1].Value;
                 string answer = Site.Run(url, Site.Form(page + box, "s1", "btnArea|btnOpera", "__EVENTTARGET", "btnOpera", "__EVENTARGUMENT", "export_" + doc));
-                return Path.Combine(Site.Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
+                return Site.Downloaded(answer);
             };
             var row = MiniExcelLibs.MiniExcel.Query(export("单据表"), useHeaderRow: true).Cast<IDictionary<string, object>>().Single();
             Assert.Equal("甲", row["名称"]);

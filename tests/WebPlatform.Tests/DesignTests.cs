@@ -37,9 +37,7 @@ namespace WebPlatform.Tests
             // Temp under its name) for the page method CheckFile.
             string page = Site.Run("templets.aspx");
             string answer = Site.Run("templets.aspx", Site.Form(page, "selectedTids", master.ID + "," + detail.ID, "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected"));
-            string file = Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value;
-            Directory.CreateDirectory(Path.Combine(Site.Root, "Temp"));
-            File.Copy(Path.Combine(Site.Root, "App_Data", "Temp", file), Path.Combine(Site.Root, "Temp", file), true);
+            string file = Site.Uploaded(Site.Downloaded(answer));
             int before = Templets.getTempletCount();
             string imported = null;
             Site.Request("templets.aspx/CheckFile", () => imported = templets.CheckFile(0, file, "templet"));

@@ -43,7 +43,7 @@ namespace WebPlatform.Tests
         }
 
         /// <summary>users.aspx's 删除 of the user, as the administrator (the free licence has room for 5 users).</summary>
-        static void Delete(string name)
+        internal static void Delete(string name)
         {
             Util.SetPrincipal("admin");
             Site.Request("users.aspx/delUser", () => Assert.Equal("", users.delUser(name)));

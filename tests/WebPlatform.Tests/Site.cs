@@ -72,6 +72,21 @@ namespace WebPlatform.Tests
             public override string GetKnownRequestHeader(int index) { return index == HeaderReferer ? Referer : base.GetKnownRequestHeader(index); }
         }
 
+        /// <summary>The file that a page's answer hands the browser to download (down('name',null,'TempData'): App_Data/Temp).</summary>
+        public static string Downloaded(string answer)
+        {
+            return Path.Combine(Root, "App_Data", "Temp", Regex.Match(answer, "down\\('([^']*)',null,'TempData'\\)").Groups[1].Value);
+        }
+
+        /// <summary>A file chosen in the browser's upload box, put where get.aspx's and ajaxUpload.aspx's uploads keep it (Temp,
+        /// under its name): that name, which the page's script hands on.</summary>
+        public static string Uploaded(string file)
+        {
+            Directory.CreateDirectory(Path.Combine(Root, "Temp"));
+            File.Copy(file, Path.Combine(Root, "Temp", Path.GetFileName(file)), true);
+            return Path.GetFileName(file);
+        }
+
         public static HttpSessionStateContainer NewSession()
         {
             return new HttpSessionStateContainer("s", new SessionStateItemCollection(), new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false);

@@ -118,9 +118,7 @@ namespace WebPlatform.Tests
             }
             finally
             {
-                // users.aspx's 删除, as the administrator: the free licence has room for 5 users
-                Util.SetPrincipal("admin");
-                Site.Request("users.aspx/delUser", () => users.delUser(user));
+                RegisterTests.Delete(user);   // the free licence has room for 5 users
             }
         }
 
