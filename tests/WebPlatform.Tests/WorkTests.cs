@@ -114,7 +114,11 @@ namespace WebPlatform.Tests
                 Util.SetPrincipal(user);
                 string inbox = Site.Run("msgs.aspx");
                 Assert.Matches("href='msgDetail.aspx\\?id=\\d+'><b>" + subject + "<", inbox);
-                Assert.Contains("<p>周五开会</p>", Site.Run(System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value));
+                string link = System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value, detail = Site.Run(link);
+                Assert.Contains("<p>周五开会</p>", detail);
+                // its 删除: the user's copy goes, so that a user made later with the same ID does not find it
+                Site.Run(link, Site.Form(detail, "__EVENTTARGET", "btnDel"));
+                Assert.DoesNotContain(subject, Site.Run("msgs.aspx"));
             }
             finally
             {
