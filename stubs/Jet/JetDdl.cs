@@ -180,9 +180,15 @@ namespace Jet
             return 0;
         }
 
-        static string CounterTrigger(string table, string column) =>
-            "CREATE TRIGGER " + Q("jet_counter_" + table + "_" + column) + " AFTER INSERT ON " + Q(table) + " WHEN NEW." + Q(column) + " IS NULL BEGIN UPDATE " + Q(table)
-            + " SET " + Q(column) + " = (SELECT ifnull(max(" + Q(column) + "), 0) + 1 FROM " + Q(table) + ") WHERE rowid = NEW.rowid; END";
+        // As Jet's AutoNumber, a number once given is not given again after its row is deleted: jet_counters keeps the highest.
+        static string CounterTrigger(string table, string column)
+        {
+            string key = "'" + (table + "." + column).Replace("'", "''") + "'", max = "(SELECT ifnull(max(" + Q(column) + "), 0) FROM " + Q(table) + ")";
+            return "CREATE TABLE IF NOT EXISTS jet_counters (name TEXT PRIMARY KEY, seq INTEGER); CREATE TRIGGER " + Q("jet_counter_" + table + "_" + column)
+                + " AFTER INSERT ON " + Q(table) + " WHEN NEW." + Q(column) + " IS NULL BEGIN INSERT OR IGNORE INTO jet_counters VALUES (" + key + ", 0); "
+                + "UPDATE jet_counters SET seq = max(seq, " + max + ") + 1 WHERE name = " + key + "; UPDATE " + Q(table) + " SET " + Q(column)
+                + " = (SELECT seq FROM jet_counters WHERE name = " + key + ") WHERE rowid = NEW.rowid; END";
+        }
 
         static List<List<Node>> Split(List<Node> seq)
         {

@@ -199,7 +199,7 @@ namespace Jet
             var s = Current();
             var t = Table("Tables", "TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "TABLE_TYPE", "TABLE_GUID", "DESCRIPTION", "TABLE_PROPID", "DATE_CREATED", "DATE_MODIFIED");
             var views = s.Strings("SELECT name FROM sqlite_master WHERE type = 'view'");
-            foreach (string name in s.Tables.Where(n => n != "jet_rebuild").OrderBy(n => n, StringComparer.OrdinalIgnoreCase))
+            foreach (string name in s.Tables.Where(n => n != "jet_rebuild" && n != "jet_counters").OrderBy(n => n, StringComparer.OrdinalIgnoreCase))
             {
                 string type = views.Contains(name) ? "VIEW" : "TABLE";
                 if (Match(r, 2, name) && Match(r, 3, type)) t.Rows.Add(null, null, name, type);
