@@ -116,7 +116,7 @@ namespace WebPlatform.Tests
                 Assert.Matches("href='msgDetail.aspx\\?id=\\d+'><b>" + subject + "<", inbox);
                 string link = System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value, detail = Site.Run(link);
                 Assert.Contains("<p>周五开会</p>", detail);
-                // its 删除: the user's copy goes, so that a user made later with the same ID does not find it
+                // its 删除 takes it out of the inbox
                 Site.Run(link, Site.Form(detail, "__EVENTTARGET", "btnDel"));
                 Assert.DoesNotContain(subject, Site.Run("msgs.aspx"));
             }
