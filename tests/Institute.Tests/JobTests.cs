@@ -293,7 +293,7 @@ namespace Institute.Tests
         }
 
         [Fact]
-        public void ExpensesAndMaterials_TwoExpensesAreSavedOneAfterTheOther()
+        public void ExpensesAndMaterials_TwoExpensesAreSavedOneAfterTheOtherAndOneOpenedIsUpdated()
         {
             Assert.True(SignIn("admin", "admin"));
             Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
@@ -306,7 +306,14 @@ namespace Institute.Tests
                     Set(frm, "txtExpenseAmount", amount);
                     Click(frm, "cmbSaveExpense");
                 }
-                Assert.Equal(2, ((DataGridView)Field(frm, "grdExpenses")).Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
+                DataGridView grid = (DataGridView)Field(frm, "grdExpenses");
+                Assert.Equal(2, grid.Rows.Cast<DataGridViewRow>().Count(r => !r.IsNewRow));
+                // the first row opened, its amount changed and updated
+                object id = grid.Rows[0].Cells[0].Value;
+                Raise(grid, "OnCellClick", new DataGridViewCellEventArgs(3, 0));
+                Set(frm, "txtExpenseAmount", "300");
+                Click(frm, "cmbSaveExpense");
+                Assert.Equal(300m, Convert.ToDecimal(Scalar("SELECT Amount FROM Expenses WHERE ID=" + id)));
             }
         }
 

@@ -178,7 +178,7 @@ namespace VELLENO.Forms
                 isExpenseUpdate = true;
                 btnDeleteExpense.Enabled = true;
                 ExpenseID = (int)grdExpenses.Rows[e.RowIndex].Cells[0].Value;
-                cmbExpenses.SelectedValue = (int)grdExpenses.Rows[e.RowIndex].Cells[1].Value;
+                cmbExpenses.SelectedValue = grdExpenses.Rows[e.RowIndex].Cells[1].Value.ToString();
                 txtExpenseAmount.Text = grdExpenses.Rows[e.RowIndex].Cells[3].Value.ToString();
                 dtExpenseDate.Value = Convert.ToDateTime(grdExpenses.Rows[e.RowIndex].Cells[4].Value);
                 txtExpensesRemarks.Text = grdExpenses.Rows[e.RowIndex].Cells[5].Value.ToString();
