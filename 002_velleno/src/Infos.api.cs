@@ -175,10 +175,10 @@ namespace velleno
                     DbCommand cmd;
                     if (id <= 0)
                         cmd = Command("insert into Info (Title, Content, Attach, [Time], Author, Tags, Summary, SecLevel, AllowComment, AtTop, ClickTimes, Category, Audited) values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8, @P9, 0, @P10, @P11)",
-                            info.Title, info.Content ?? "", attach, DateTime.Now, info.Author, info.Tags ?? "", info.Summary, info.SecLevel, info.AllowComment, info.AtTop, info.Category, info.Audited);
+                            info.Title, info.Content ?? "", attach, DateTime.Now, info.Author, info.Tags ?? "", info.Summary, info.SecLevel, info.AllowComment, info.AtTop, info.Category ?? "", info.Audited);
                     else
                         cmd = Command("update Info set Title = @P0, Content = @P1, Attach = @P2, EditTime = @P3, Tags = @P4, Summary = @P5, SecLevel = @P6, AllowComment = @P7, AtTop = @P8, Category = @P9, Audited = @P10 where ID = @P11",
-                            info.Title, info.Content ?? "", attach, DateTime.Now, info.Tags ?? "", info.Summary, info.SecLevel, info.AllowComment, info.AtTop, info.Category, info.Audited, id);
+                            info.Title, info.Content ?? "", attach, DateTime.Now, info.Tags ?? "", info.Summary, info.SecLevel, info.AllowComment, info.AtTop, info.Category ?? "", info.Audited, id);
                     using (cmd) db.ExecuteNonQuery(cmd, trans);
                     if (id <= 0)
                         using (var last = Command("select max(ID) from Info where Author = @P0", info.Author))

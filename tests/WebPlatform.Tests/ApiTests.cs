@@ -159,11 +159,13 @@ namespace WebPlatform.Tests
         [Fact]
         public void ABulletinPostedWithoutTagsIsListedByTheInfoCentre()
         {
-            // POST api/infos with a title and content only; infoList.aspx (信息中心) lists it.
+            // POST api/infos with a title and content only; infoList.aspx (信息中心) lists it, and so does 信息中心's 栏目 link
+            // (category=, as info.aspx gives it for a bulletin with no 栏目).
             string title = "通知" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
             Result(Controller<InfosController>("http://127.0.0.1/api/infos").Post(new NewInfo { title = title, content = "内容" }), HttpStatusCode.Created);
             Util.SetPrincipal("admin");
             Assert.Contains(title, Site.Run("infoList.aspx"));
+            Assert.Contains(title, Site.Run("infoList.aspx?v=abc&category="));
         }
 
         // POST api/retoken with the token in the request's Authorization header
