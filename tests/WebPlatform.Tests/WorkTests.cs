@@ -96,8 +96,8 @@ namespace WebPlatform.Tests
         [Fact]
         public void AMessageSentToTwoUsersIsReadByEachAndAnEmptyReceiverIsRefused()
         {
-            // send.aspx's 发送 (消息 ticked) with the receivers typed, as admin: to nobody, then to admin and a new user, who finds
-            // it in the inbox (msgs.aspx) and opens it (msgDetail.aspx).
+            // send.aspx's 发送 (消息 ticked) with the receivers typed, as admin: to nobody, then to admin and a new user, each of whom
+            // finds it in the inbox (msgs.aspx) and opens it (msgDetail.aspx).
             Util.SetPrincipal("admin");
             string user = "msg_" + Guid.NewGuid().ToString("N").Substring(0, 6), subject = "周会" + user;
             Users.CreateUser(user, "", 0, user + "#2026", false, "", "", "", "q", "a", user + "@velleno.test", false, null);
@@ -111,14 +111,17 @@ namespace WebPlatform.Tests
                 Assert.Contains("未指定有效的接收者", send(""));
                 Assert.Contains("消息发送成功！", send("admin," + user));
 
-                Util.SetPrincipal(user);
-                string inbox = Site.Run("msgs.aspx");
-                Assert.Matches("href='msgDetail.aspx\\?id=\\d+'><b>" + subject + "<", inbox);
-                string link = System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value, detail = Site.Run(link);
-                Assert.Contains("<p>周五开会</p>", detail);
-                // its 删除 takes it out of the inbox
-                Site.Run(link, Site.Form(detail, "__EVENTTARGET", "btnDel"));
-                Assert.DoesNotContain(subject, Site.Run("msgs.aspx"));
+                foreach (string receiver in new[] { "admin", user })
+                {
+                    Util.SetPrincipal(receiver);
+                    string inbox = Site.Run("msgs.aspx");
+                    Assert.Matches("href='msgDetail.aspx\\?id=\\d+'><b>" + subject + "<", inbox);
+                    string link = System.Text.RegularExpressions.Regex.Match(inbox, "msgDetail.aspx\\?id=\\d+(?='><b>" + subject + ")").Value, detail = Site.Run(link);
+                    Assert.Contains("<p>周五开会</p>", detail);
+                    // its 删除 takes it out of the inbox
+                    Site.Run(link, Site.Form(detail, "__EVENTTARGET", "btnDel"));
+                    Assert.DoesNotContain(subject, Site.Run("msgs.aspx"));
+                }
             }
             finally
             {
