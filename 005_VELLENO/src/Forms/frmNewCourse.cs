@@ -280,7 +280,7 @@ namespace VELLENO.Forms
             txtsubjectfees.Text = ds.Tables[0].Rows[0].ItemArray[2].ToString();
             txtMonthlyFees.Text = ds.Tables[0].Rows[0].ItemArray[5].ToString();
             txtsubjectduration.Text = ds.Tables[0].Rows[0].ItemArray[3].ToString();
-            cmbCourse.SelectedValue = Convert.ToInt32(ds.Tables[0].Rows[0].ItemArray[4]);
+            cmbCourse.SelectedValue = ds.Tables[0].Rows[0].ItemArray[4].ToString();
             // ddlDuration.Text is set after cmbCourse so that the course change handler does not
             // run with the subject's values half loaded.
             ddlDuration.Text = ds.Tables[0].Rows[0].ItemArray[6].ToString();

@@ -858,7 +858,7 @@ namespace VELLENO.Forms
                 {
                     // Selecting the student in the combo box lets its selection handler load that
                     // student.
-                    this.cmbStudNameMonthlyPay.SelectedValue = Convert.ToInt32(ds.Tables[0].Rows[0][0]);
+                    this.cmbStudNameMonthlyPay.SelectedValue = ds.Tables[0].Rows[0][0].ToString();
                 }
                 else
                     getSettings.Message_Warning("Registration number not found.");
@@ -884,7 +884,7 @@ namespace VELLENO.Forms
                 DataSet ds = GetData.getInfo(dsregn, "InstallmentDetails");
                 if (ds.Tables[0].Rows.Count > 0)
                 {
-                    this.ddlOthFStudName.SelectedValue = Convert.ToInt32(ds.Tables[0].Rows[0][0]);
+                    this.ddlOthFStudName.SelectedValue = ds.Tables[0].Rows[0][0].ToString();
                 }
                 else
                     getSettings.Message_Warning("Registration number not found.");

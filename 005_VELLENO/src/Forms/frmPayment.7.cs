@@ -776,7 +776,7 @@ namespace VELLENO.Forms
                 {
                     // Setting SelectedValue raises the combo's own selection handler, which loads
                     // that student.
-                    cbo.SelectedValue = Convert.ToInt32(dsDetail.Tables[0].Rows[0]["StudId"]);
+                    cbo.SelectedValue = dsDetail.Tables[0].Rows[0]["StudId"].ToString();
                 }
                 else if (dsDetail.Tables[0].Rows.Count > 1)
                 {
