@@ -194,7 +194,7 @@ namespace VELLENO.Forms
             this.txtMMob.Text = ds_StudDetails.Tables[0].Rows[0].ItemArray[10].ToString();
             this.txtHomeNo.Text = ds_StudDetails.Tables[0].Rows[0].ItemArray[11].ToString();
             this.txtEMail.Text = ds_StudDetails.Tables[0].Rows[0].ItemArray[12].ToString();
-            this.cmbCollege.SelectedValue = Convert.ToInt32(ds_StudDetails.Tables[0].Rows[0].ItemArray[13]);
+            this.cmbCollege.SelectedValue = ds_StudDetails.Tables[0].Rows[0].ItemArray[13].ToString();
             this.txtStream.Text = ds_StudDetails.Tables[0].Rows[0].ItemArray[14].ToString();
             this.txtClass.Text = ds_StudDetails.Tables[0].Rows[0].ItemArray[15].ToString();
             if (!ds_StudDetails.Tables[0].Rows[0].ItemArray[17].ToString().Equals(""))

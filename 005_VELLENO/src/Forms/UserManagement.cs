@@ -1054,7 +1054,7 @@ namespace VELLENO.Forms
                 txtusername.Text = dgvUser.Rows[e.RowIndex].Cells[1].Value.ToString();
                 txtpassword.Text = encryptpassword.decrypt(dgvUser.Rows[e.RowIndex].Cells[2].Value.ToString());
                 if (Convert.ToBoolean(dgvUser.Rows[e.RowIndex].Cells[3].Value))
-                    cboRole.SelectedValue = 1;
+                    cboRole.SelectedValue = "1";
                 chkChangePassword.Visible = true;
                 pnlPassword.Visible = false;
                 chkChangePassword.Checked = false;
@@ -1064,7 +1064,7 @@ namespace VELLENO.Forms
                         cboRole.SelectedIndex = 0;
                 }
                 else
-                    cboRole.SelectedValue = Convert.ToInt32(dgvUser.Rows[e.RowIndex].Cells["Role_Id"].FormattedValue);
+                    cboRole.SelectedValue = dgvUser.Rows[e.RowIndex].Cells["Role_Id"].FormattedValue.ToString();
             }
         }
         private void btnClear_Click(object sender, EventArgs e)
@@ -1183,7 +1183,7 @@ namespace VELLENO.Forms
                     if (iRole_Id != 1) // Admin staff not selected
                     {
                         Class.getSettings.Message_Warning("Can't be update role of last admin user.");
-                        cboRole.SelectedValue = 1; //Administrator role
+                        cboRole.SelectedValue = "1"; //Administrator role
                         return;
                     }
                 }

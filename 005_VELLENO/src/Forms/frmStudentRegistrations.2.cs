@@ -464,7 +464,7 @@ namespace VELLENO.Forms
                 this.txtMMob.Text = ds.Tables[0].Rows[0].ItemArray[10].ToString();
                 this.txtHomeNo.Text = ds.Tables[0].Rows[0].ItemArray[11].ToString();
                 this.txtEMail.Text = ds.Tables[0].Rows[0].ItemArray[12].ToString();
-                this.cmbCollege.SelectedValue = Convert.ToInt32(ds.Tables[0].Rows[0].ItemArray[13]);
+                this.cmbCollege.SelectedValue = ds.Tables[0].Rows[0].ItemArray[13].ToString();
                 this.txtStream.Text = ds.Tables[0].Rows[0].ItemArray[14].ToString();
                 this.txtClass.Text = ds.Tables[0].Rows[0].ItemArray[15].ToString();
                 // The join date may be empty in the row, and dtJoining keeps its previous value in
