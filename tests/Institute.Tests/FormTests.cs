@@ -39,6 +39,34 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Fees_AStudentFoundByRegistrationNumberIsChosenWithItsFeesOnTheMonthlyAndOtherFeesTabs()
+        {
+            Assert.Equal(1, Sync.SaveData("SubjectCourse", new object[] { "CourseID", "Name", "Fees", "Course", "MonthlyFees" }, new object[] { 11, "Typing", 0, 1, 500 }, 4));
+            Assert.Equal(1, Sync.SaveData("OptionalFees", new object[] { "FeesID", "Discription", "Amount" }, new object[] { 1, "Library", 200 }, 2));
+            for (int id = 1; id <= 2; id++)
+            {
+                Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "MName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { id, "Student", "", id.ToString(), 1, 1, "000100" + id }, 6));
+                Assert.Equal(1, Sync.SaveData("StudentSubject", new object[] { "StudID", "CourseID" }, new object[] { id, 11 }, 1));
+            }
+            using (frmPayment frm = new frmPayment())
+            {
+                frm.Show();
+                TabControl tabs = (TabControl)Field(frm, "tabControl1");
+                tabs.SelectedTab = (TabPage)Field(frm, "tabMonthlyPayment");
+                Set(frm, "txtRegNoMonthly", "1002");
+                Click(frm, "btnsearchRegNoMonthly");
+                Assert.Equal("2", ((ComboBox)Field(frm, "cmbStudNameMonthlyPay")).SelectedValue);
+                Assert.Equal("Typing (Computer )", ((ListView)Field(frm, "lstSubjectsMonthlyPay")).Items.Cast<ListViewItem>().Single().Text);
+                tabs.SelectedTab = (TabPage)Field(frm, "tabOtherFees");
+                Set(frm, "txtOthFRegNo", "1002");
+                Click(frm, "btnOthFGo");
+                Assert.Equal("2", ((ComboBox)Field(frm, "ddlOthFStudName")).SelectedValue);
+                Assert.True(((Button)Field(frm, "btnOthFSave")).Enabled);
+                Assert.Equal("Library", ((ListView)Field(frm, "lvOtherFees")).Items.Cast<ListViewItem>().Single().Text);
+            }
+        }
+
+        [Fact]
         public void PaymentReports_TheOutstandingAndRefundReportsListTheirStudentsByRegistrationNumber()
         {
             Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { 1, "Om", "Pal", 1, 1, "0001002" }, 5));

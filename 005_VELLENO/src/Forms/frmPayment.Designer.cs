@@ -768,9 +768,9 @@ namespace VELLENO.Forms
             this.tabControl1.TabPages.Add(this.tabInstallmentPayment);
             this.tabControl1.TabPages.Add(this.tabModifyPayments);
             this.tabControl1.TabPages.Add(this.tabRefund);
-            this.tabControl1.TabPages.Add(this.tabExpenses);
             this.tabControl1.TabPages.Add(this.tabMonthlyPayment);
             this.tabControl1.TabPages.Add(this.tabOtherFees);
+            this.tabControl1.TabPages.Add(this.tabExpenses);
             this.tabControl1.SelectedIndexChanged += new System.EventHandler(this.tabControl1_SelectedIndexChanged);
             // 
             // tabInstallmentPayment
@@ -1042,6 +1042,7 @@ namespace VELLENO.Forms
             this.cmbStudNameMonthlyPay.Location = new System.Drawing.Point(125, 20);
             this.cmbStudNameMonthlyPay.Size = new System.Drawing.Size(150, 23);
             this.cmbStudNameMonthlyPay.FormattingEnabled = true;
+            this.cmbStudNameMonthlyPay.SelectedIndexChanged += new System.EventHandler(this.rdbSubjectLevel_M_CheckedChanged);
             // 
             // lstSubjectsMonthlyPay
             // 
