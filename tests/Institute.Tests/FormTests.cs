@@ -51,12 +51,19 @@ namespace Institute.Tests
             using (frmPayment frm = new frmPayment())
             {
                 frm.Show();
+                ((ComboBox)Field(frm, "ddlStudName")).SelectedValue = "1";   // the installment tab's student first
                 TabControl tabs = (TabControl)Field(frm, "tabControl1");
                 tabs.SelectedTab = (TabPage)Field(frm, "tabMonthlyPayment");
                 Set(frm, "txtRegNoMonthly", "1002");
                 Click(frm, "btnsearchRegNoMonthly");
                 Assert.Equal("2", ((ComboBox)Field(frm, "cmbStudNameMonthlyPay")).SelectedValue);
-                Assert.Equal("Typing (Computer )", ((ListView)Field(frm, "lstSubjectsMonthlyPay")).Items.Cast<ListViewItem>().Single().Text);
+                ListViewItem subject = ((ListView)Field(frm, "lstSubjectsMonthlyPay")).Items.Cast<ListViewItem>().Single();
+                Assert.Equal("Typing (Computer )", subject.Text);
+                subject.Checked = true;
+                Set(frm, "txtTotMonthlySubFees", "500");
+                Click(frm, "btnSaveMonthlyPay");
+                Assert.Contains("Student monthly payment saved successfully.", Messages);
+                Assert.Equal("2", Scalar("SELECT StudID FROM InstallmentDetails"));
                 tabs.SelectedTab = (TabPage)Field(frm, "tabOtherFees");
                 Set(frm, "txtOthFRegNo", "1002");
                 Click(frm, "btnOthFGo");

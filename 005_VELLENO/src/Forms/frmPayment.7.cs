@@ -598,6 +598,14 @@ namespace VELLENO.Forms
 
         #region Month Payment
 
+        private void cmbStudNameMonthlyPay_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            // The monthly save reads m_Studid, so it is set to the chosen student first.
+            if (cmbStudNameMonthlyPay.SelectedIndex > 0)
+                m_Studid = Convert.ToInt32(cmbStudNameMonthlyPay.SelectedValue);
+            rdbSubjectLevel_M_CheckedChanged(sender, e);
+        }
+
         /// <summary>
         /// Redraw is locked while the lists are rebuilt and must be released with IntPtr.Zero at
         /// the end. At course level the subject list is filled again after the course list, because

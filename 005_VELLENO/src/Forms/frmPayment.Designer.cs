@@ -1042,7 +1042,7 @@ namespace VELLENO.Forms
             this.cmbStudNameMonthlyPay.Location = new System.Drawing.Point(125, 20);
             this.cmbStudNameMonthlyPay.Size = new System.Drawing.Size(150, 23);
             this.cmbStudNameMonthlyPay.FormattingEnabled = true;
-            this.cmbStudNameMonthlyPay.SelectedIndexChanged += new System.EventHandler(this.rdbSubjectLevel_M_CheckedChanged);
+            this.cmbStudNameMonthlyPay.SelectedIndexChanged += new System.EventHandler(this.cmbStudNameMonthlyPay_SelectedIndexChanged);
             // 
             // lstSubjectsMonthlyPay
             // 
@@ -1278,7 +1278,7 @@ namespace VELLENO.Forms
             this.btnSaveMonthlyPay.Name = "btnSaveMonthlyPay";
             this.btnSaveMonthlyPay.Location = new System.Drawing.Point(356, 78);
             this.btnSaveMonthlyPay.Size = new System.Drawing.Size(90, 23);
-            this.btnSaveMonthlyPay.Text = "Save Monthly Pay";
+            this.btnSaveMonthlyPay.Text = "Save";
             this.btnSaveMonthlyPay.UseVisualStyleBackColor = true;
             this.btnSaveMonthlyPay.Click += new System.EventHandler(this.btnSaveMonthlyPay_Click);
             // 
