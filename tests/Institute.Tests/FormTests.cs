@@ -69,7 +69,9 @@ namespace Institute.Tests
                 Click(frm, "btnOthFGo");
                 Assert.Equal("2", ((ComboBox)Field(frm, "ddlOthFStudName")).SelectedValue);
                 Assert.True(((Button)Field(frm, "btnOthFSave")).Enabled);
-                Assert.Equal("Library", ((ListView)Field(frm, "lvOtherFees")).Items.Cast<ListViewItem>().Single().Text);
+                ((ListView)Field(frm, "lvOtherFees")).Items.Cast<ListViewItem>().Single(i => i.Text == "Library").Checked = true;
+                Click(frm, "btnOthFSave");
+                Assert.Equal("2", Scalar("SELECT StudID FROM StudentsOtherFees"));
             }
         }
 

@@ -1621,7 +1621,7 @@ namespace VELLENO.Forms
             this.btnOthFSave.Name = "btnOthFSave";
             this.btnOthFSave.Location = new System.Drawing.Point(336, 49);
             this.btnOthFSave.Size = new System.Drawing.Size(90, 23);
-            this.btnOthFSave.Text = "Oth FSave";
+            this.btnOthFSave.Text = "Save";
             this.btnOthFSave.UseVisualStyleBackColor = true;
             this.btnOthFSave.Click += new System.EventHandler(this.btnOthFSave_Click);
             // 
