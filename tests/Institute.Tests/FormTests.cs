@@ -45,7 +45,7 @@ namespace Institute.Tests
             Assert.Equal(1, Sync.SaveData("OptionalFees", new object[] { "FeesID", "Discription", "Amount" }, new object[] { 1, "Library", 200 }, 2));
             for (int id = 1; id <= 2; id++)
             {
-                Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "MName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { id, "Student", "", id.ToString(), 1, 1, "000100" + id }, 6));
+                Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "MName", "LName", "Reg", "StudStatus", "RegistrationNumber", "Contact" }, new object[] { id, "Student", "", id.ToString(), 1, 1, "000100" + id, "980000000" + id }, 7));
                 Assert.Equal(1, Sync.SaveData("StudentSubject", new object[] { "StudID", "CourseID" }, new object[] { id, 11 }, 1));
             }
             using (frmPayment frm = new frmPayment())
@@ -72,6 +72,9 @@ namespace Institute.Tests
                 ((ListView)Field(frm, "lvOtherFees")).Items.Cast<ListViewItem>().Single(i => i.Text == "Library").Checked = true;
                 Click(frm, "btnOthFSave");
                 Assert.Equal("2", Scalar("SELECT StudID FROM StudentsOtherFees"));
+                Set(frm, "txtContactOtherFee", "9800000001");
+                Click(frm, "btnSearchContactOF");
+                Assert.Equal("1", ((ComboBox)Field(frm, "ddlOthFStudName")).SelectedValue);
             }
         }
 
