@@ -1047,7 +1047,7 @@ namespace VELLENO.Forms
             // lstSubjectsMonthlyPay
             // 
             this.lstSubjectsMonthlyPay.Name = "lstSubjectsMonthlyPay";
-            this.lstSubjectsMonthlyPay.Location = new System.Drawing.Point(10, 198);
+            this.lstSubjectsMonthlyPay.Location = new System.Drawing.Point(125, 198);
             this.lstSubjectsMonthlyPay.Size = new System.Drawing.Size(600, 180);
             this.lstSubjectsMonthlyPay.CheckBoxes = true;
             this.lstSubjectsMonthlyPay.View = System.Windows.Forms.View.List;
@@ -1106,51 +1106,51 @@ namespace VELLENO.Forms
             // lblSubNameMothlyPay
             // 
             this.lblSubNameMothlyPay.Name = "lblSubNameMothlyPay";
-            this.lblSubNameMothlyPay.Location = new System.Drawing.Point(287, 20);
+            this.lblSubNameMothlyPay.Location = new System.Drawing.Point(10, 201);
             this.lblSubNameMothlyPay.Size = new System.Drawing.Size(110, 23);
-            this.lblSubNameMothlyPay.Text = "Sub Name Mothly Pay";
+            this.lblSubNameMothlyPay.Text = "Subjects :";
             // 
             // lblStudNameMonthlyPay
             // 
             this.lblStudNameMonthlyPay.Name = "lblStudNameMonthlyPay";
             this.lblStudNameMonthlyPay.Location = new System.Drawing.Point(10, 23);
             this.lblStudNameMonthlyPay.Size = new System.Drawing.Size(110, 23);
-            this.lblStudNameMonthlyPay.Text = "Stud Name Monthly Pay :";
+            this.lblStudNameMonthlyPay.Text = "Student Name :";
             // 
             // lblPayDate
             // 
             this.lblPayDate.Name = "lblPayDate";
-            this.lblPayDate.Location = new System.Drawing.Point(409, 20);
+            this.lblPayDate.Location = new System.Drawing.Point(287, 23);
             this.lblPayDate.Size = new System.Drawing.Size(110, 23);
-            this.lblPayDate.Text = "Pay Date";
+            this.lblPayDate.Text = "Pay Date :";
             // 
             // lblMonthlyDiscount
             // 
             this.lblMonthlyDiscount.Name = "lblMonthlyDiscount";
-            this.lblMonthlyDiscount.Location = new System.Drawing.Point(10, 52);
+            this.lblMonthlyDiscount.Location = new System.Drawing.Point(564, 81);
             this.lblMonthlyDiscount.Size = new System.Drawing.Size(110, 23);
-            this.lblMonthlyDiscount.Text = "Monthly Discount :";
+            this.lblMonthlyDiscount.Text = "Discount :";
             // 
             // lblTotalAmount
             // 
             this.lblTotalAmount.Name = "lblTotalAmount";
-            this.lblTotalAmount.Location = new System.Drawing.Point(531, 20);
+            this.lblTotalAmount.Location = new System.Drawing.Point(564, 52);
             this.lblTotalAmount.Size = new System.Drawing.Size(110, 23);
-            this.lblTotalAmount.Text = "Total Amount";
+            this.lblTotalAmount.Text = "Total Amount :";
             // 
             // lblTax
             // 
             this.lblTax.Name = "lblTax";
-            this.lblTax.Location = new System.Drawing.Point(653, 20);
+            this.lblTax.Location = new System.Drawing.Point(287, 52);
             this.lblTax.Size = new System.Drawing.Size(110, 23);
-            this.lblTax.Text = "Tax";
+            this.lblTax.Text = "Tax :";
             // 
             // lblPaymentAmt
             // 
             this.lblPaymentAmt.Name = "lblPaymentAmt";
-            this.lblPaymentAmt.Location = new System.Drawing.Point(775, 20);
+            this.lblPaymentAmt.Location = new System.Drawing.Point(10, 52);
             this.lblPaymentAmt.Size = new System.Drawing.Size(110, 23);
-            this.lblPaymentAmt.Text = "Payment Amt";
+            this.lblPaymentAmt.Text = "Payment Amount :";
             // 
             // panel3
             // 
@@ -1162,41 +1162,41 @@ namespace VELLENO.Forms
             // txtMonthlyDiscount
             // 
             this.txtMonthlyDiscount.Name = "txtMonthlyDiscount";
-            this.txtMonthlyDiscount.Location = new System.Drawing.Point(125, 49);
+            this.txtMonthlyDiscount.Location = new System.Drawing.Point(679, 78);
             this.txtMonthlyDiscount.Size = new System.Drawing.Size(150, 23);
             this.txtMonthlyDiscount.KeyPress += new System.Windows.Forms.KeyPressEventHandler(this.txtMonthlyDiscount_KeyPress);
             // 
             // txtTotalMonthlyPay
             // 
             this.txtTotalMonthlyPay.Name = "txtTotalMonthlyPay";
-            this.txtTotalMonthlyPay.Location = new System.Drawing.Point(287, 49);
+            this.txtTotalMonthlyPay.Location = new System.Drawing.Point(679, 49);
             this.txtTotalMonthlyPay.Size = new System.Drawing.Size(150, 23);
             // 
             // txtMonthlyTax
             // 
             this.txtMonthlyTax.Name = "txtMonthlyTax";
-            this.txtMonthlyTax.Location = new System.Drawing.Point(449, 49);
+            this.txtMonthlyTax.Location = new System.Drawing.Point(402, 49);
             this.txtMonthlyTax.Size = new System.Drawing.Size(150, 23);
             // 
             // txtSubjectFees
             // 
             this.txtSubjectFees.Name = "txtSubjectFees";
-            this.txtSubjectFees.Location = new System.Drawing.Point(611, 49);
+            this.txtSubjectFees.Location = new System.Drawing.Point(125, 49);
             this.txtSubjectFees.Size = new System.Drawing.Size(150, 23);
             // 
             // dtMonthlyPayDate
             // 
             this.dtMonthlyPayDate.Name = "dtMonthlyPayDate";
-            this.dtMonthlyPayDate.Location = new System.Drawing.Point(773, 49);
+            this.dtMonthlyPayDate.Location = new System.Drawing.Point(402, 20);
             this.dtMonthlyPayDate.Size = new System.Drawing.Size(110, 23);
             this.dtMonthlyPayDate.ValueChanged += new System.EventHandler(this.dtMonthlyPayDate_ValueChanged);
             // 
             // chkChequeMonthlyPay
             // 
             this.chkChequeMonthlyPay.Name = "chkChequeMonthlyPay";
-            this.chkChequeMonthlyPay.Location = new System.Drawing.Point(10, 78);
+            this.chkChequeMonthlyPay.Location = new System.Drawing.Point(389, 78);
             this.chkChequeMonthlyPay.Size = new System.Drawing.Size(130, 23);
-            this.chkChequeMonthlyPay.Text = "Cheque Monthly Pay";
+            this.chkChequeMonthlyPay.Text = "Cheque";
             this.chkChequeMonthlyPay.UseVisualStyleBackColor = true;
             this.chkChequeMonthlyPay.CheckedChanged += new System.EventHandler(this.chkChequeMonthlyPay_CheckedChanged);
             // 
@@ -1205,7 +1205,7 @@ namespace VELLENO.Forms
             this.grpbChequeDetMonthlyPay.Name = "grpbChequeDetMonthlyPay";
             this.grpbChequeDetMonthlyPay.Location = new System.Drawing.Point(10, 386);
             this.grpbChequeDetMonthlyPay.Size = new System.Drawing.Size(858, 90);
-            this.grpbChequeDetMonthlyPay.Text = "Cheque Det Monthly Pay";
+            this.grpbChequeDetMonthlyPay.Text = "Cheque";
             this.grpbChequeDetMonthlyPay.Visible = false;
             this.grpbChequeDetMonthlyPay.Controls.Add(this.txtMonthlyPayBranchName);
             this.grpbChequeDetMonthlyPay.Controls.Add(this.label26);
@@ -1219,64 +1219,64 @@ namespace VELLENO.Forms
             // txtMonthlyPayBranchName
             // 
             this.txtMonthlyPayBranchName.Name = "txtMonthlyPayBranchName";
-            this.txtMonthlyPayBranchName.Location = new System.Drawing.Point(10, 20);
+            this.txtMonthlyPayBranchName.Location = new System.Drawing.Point(125, 20);
             this.txtMonthlyPayBranchName.Size = new System.Drawing.Size(150, 23);
             // 
             // label26
             // 
             this.label26.Name = "label26";
-            this.label26.Location = new System.Drawing.Point(172, 23);
+            this.label26.Location = new System.Drawing.Point(287, 23);
             this.label26.Size = new System.Drawing.Size(110, 23);
-            this.label26.Text = "Monthly Pay Bank Name :";
+            this.label26.Text = "Bank Name :";
             // 
             // txtMonthlyPayBankName
             // 
             this.txtMonthlyPayBankName.Name = "txtMonthlyPayBankName";
-            this.txtMonthlyPayBankName.Location = new System.Drawing.Point(287, 20);
+            this.txtMonthlyPayBankName.Location = new System.Drawing.Point(402, 20);
             this.txtMonthlyPayBankName.Size = new System.Drawing.Size(150, 23);
             // 
             // label27
             // 
             this.label27.Name = "label27";
-            this.label27.Location = new System.Drawing.Point(449, 23);
+            this.label27.Location = new System.Drawing.Point(564, 23);
             this.label27.Size = new System.Drawing.Size(110, 23);
-            this.label27.Text = "Monthly Pay Cheq No :";
+            this.label27.Text = "Cheque No :";
             // 
             // txtMonthlyPayCheqNo
             // 
             this.txtMonthlyPayCheqNo.Name = "txtMonthlyPayCheqNo";
-            this.txtMonthlyPayCheqNo.Location = new System.Drawing.Point(564, 20);
+            this.txtMonthlyPayCheqNo.Location = new System.Drawing.Point(679, 20);
             this.txtMonthlyPayCheqNo.Size = new System.Drawing.Size(150, 23);
             // 
             // label28
             // 
             this.label28.Name = "label28";
-            this.label28.Location = new System.Drawing.Point(10, 52);
+            this.label28.Location = new System.Drawing.Point(10, 23);
             this.label28.Size = new System.Drawing.Size(110, 23);
-            this.label28.Text = "Monthly Cheque Date :";
+            this.label28.Text = "Bank Branch :";
             // 
             // btnCloseMonthlyPay
             // 
             this.btnCloseMonthlyPay.Name = "btnCloseMonthlyPay";
-            this.btnCloseMonthlyPay.Location = new System.Drawing.Point(152, 78);
+            this.btnCloseMonthlyPay.Location = new System.Drawing.Point(693, 165);
             this.btnCloseMonthlyPay.Size = new System.Drawing.Size(90, 23);
-            this.btnCloseMonthlyPay.Text = "Close Monthly Pay";
+            this.btnCloseMonthlyPay.Text = "Close";
             this.btnCloseMonthlyPay.UseVisualStyleBackColor = true;
             this.btnCloseMonthlyPay.Click += new System.EventHandler(this.btnCloseMonthlyPay_Click);
             // 
             // btnClearMonthlyPay
             // 
             this.btnClearMonthlyPay.Name = "btnClearMonthlyPay";
-            this.btnClearMonthlyPay.Location = new System.Drawing.Point(254, 78);
+            this.btnClearMonthlyPay.Location = new System.Drawing.Point(666, 107);
             this.btnClearMonthlyPay.Size = new System.Drawing.Size(90, 23);
-            this.btnClearMonthlyPay.Text = "Clear Monthly Pay";
+            this.btnClearMonthlyPay.Text = "Clear";
             this.btnClearMonthlyPay.UseVisualStyleBackColor = true;
             this.btnClearMonthlyPay.Click += new System.EventHandler(this.btnClearMonthlyPay_Click);
             // 
             // btnSaveMonthlyPay
             // 
             this.btnSaveMonthlyPay.Name = "btnSaveMonthlyPay";
-            this.btnSaveMonthlyPay.Location = new System.Drawing.Point(356, 78);
+            this.btnSaveMonthlyPay.Location = new System.Drawing.Point(564, 107);
             this.btnSaveMonthlyPay.Size = new System.Drawing.Size(90, 23);
             this.btnSaveMonthlyPay.Text = "Save";
             this.btnSaveMonthlyPay.UseVisualStyleBackColor = true;
@@ -1285,51 +1285,51 @@ namespace VELLENO.Forms
             // btnSetMonthlyDisc
             // 
             this.btnSetMonthlyDisc.Name = "btnSetMonthlyDisc";
-            this.btnSetMonthlyDisc.Location = new System.Drawing.Point(458, 78);
+            this.btnSetMonthlyDisc.Location = new System.Drawing.Point(458, 107);
             this.btnSetMonthlyDisc.Size = new System.Drawing.Size(90, 23);
-            this.btnSetMonthlyDisc.Text = "Set Monthly Disc";
+            this.btnSetMonthlyDisc.Text = "Apply";
             this.btnSetMonthlyDisc.UseVisualStyleBackColor = true;
             this.btnSetMonthlyDisc.Click += new System.EventHandler(this.btnSetMonthlyDisc_Click);
             // 
             // rdbDiscPerc
             // 
             this.rdbDiscPerc.Name = "rdbDiscPerc";
-            this.rdbDiscPerc.Location = new System.Drawing.Point(560, 78);
+            this.rdbDiscPerc.Location = new System.Drawing.Point(142, 107);
             this.rdbDiscPerc.Size = new System.Drawing.Size(130, 23);
-            this.rdbDiscPerc.Text = "Disc Perc";
+            this.rdbDiscPerc.Text = "Discount %";
             this.rdbDiscPerc.UseVisualStyleBackColor = true;
             this.rdbDiscPerc.CheckedChanged += new System.EventHandler(this.rdbDiscPerc_CheckedChanged);
             // 
             // rdbDiscAmt
             // 
             this.rdbDiscAmt.Name = "rdbDiscAmt";
-            this.rdbDiscAmt.Location = new System.Drawing.Point(702, 78);
+            this.rdbDiscAmt.Location = new System.Drawing.Point(10, 107);
             this.rdbDiscAmt.Size = new System.Drawing.Size(130, 23);
-            this.rdbDiscAmt.Text = "Disc Amt";
+            this.rdbDiscAmt.Text = "Discount Amount";
             this.rdbDiscAmt.UseVisualStyleBackColor = true;
             this.rdbDiscAmt.CheckedChanged += new System.EventHandler(this.rdbDiscAmt_CheckedChanged);
             // 
             // btnSetMonthlyTaxRate
             // 
             this.btnSetMonthlyTaxRate.Name = "btnSetMonthlyTaxRate";
-            this.btnSetMonthlyTaxRate.Location = new System.Drawing.Point(844, 78);
+            this.btnSetMonthlyTaxRate.Location = new System.Drawing.Point(287, 78);
             this.btnSetMonthlyTaxRate.Size = new System.Drawing.Size(90, 23);
-            this.btnSetMonthlyTaxRate.Text = "Set Monthly Tax Rate";
+            this.btnSetMonthlyTaxRate.Text = "Set";
             this.btnSetMonthlyTaxRate.UseVisualStyleBackColor = true;
             this.btnSetMonthlyTaxRate.Click += new System.EventHandler(this.btnSetMonthlyTaxRate_Click);
             // 
             // txtMonthlyTaxRate
             // 
             this.txtMonthlyTaxRate.Name = "txtMonthlyTaxRate";
-            this.txtMonthlyTaxRate.Location = new System.Drawing.Point(10, 107);
+            this.txtMonthlyTaxRate.Location = new System.Drawing.Point(125, 78);
             this.txtMonthlyTaxRate.Size = new System.Drawing.Size(150, 23);
             // 
             // lblChequeDate
             // 
             this.lblChequeDate.Name = "lblChequeDate";
-            this.lblChequeDate.Location = new System.Drawing.Point(726, 20);
+            this.lblChequeDate.Location = new System.Drawing.Point(10, 52);
             this.lblChequeDate.Size = new System.Drawing.Size(110, 23);
-            this.lblChequeDate.Text = "Cheque Date";
+            this.lblChequeDate.Text = "Cheque Date :";
             // 
             // dtMonthlyChequeDate
             // 
@@ -1347,9 +1347,9 @@ namespace VELLENO.Forms
             // btnMonthlyReceipt
             // 
             this.btnMonthlyReceipt.Name = "btnMonthlyReceipt";
-            this.btnMonthlyReceipt.Location = new System.Drawing.Point(172, 107);
+            this.btnMonthlyReceipt.Location = new System.Drawing.Point(10, 136);
             this.btnMonthlyReceipt.Size = new System.Drawing.Size(90, 23);
-            this.btnMonthlyReceipt.Text = "Monthly Receipt";
+            this.btnMonthlyReceipt.Text = "Receipt";
             this.btnMonthlyReceipt.UseVisualStyleBackColor = true;
             this.btnMonthlyReceipt.Click += new System.EventHandler(this.btnMonthlyReceipt_Click_1);
             // 
@@ -1362,36 +1362,36 @@ namespace VELLENO.Forms
             // lblTaxRate
             // 
             this.lblTaxRate.Name = "lblTaxRate";
-            this.lblTaxRate.Location = new System.Drawing.Point(436, 107);
+            this.lblTaxRate.Location = new System.Drawing.Point(10, 81);
             this.lblTaxRate.Size = new System.Drawing.Size(110, 23);
-            this.lblTaxRate.Text = "Tax Rate";
+            this.lblTaxRate.Text = "Tax Rate :";
             // 
             // lblMonthlySubFees
             // 
             this.lblMonthlySubFees.Name = "lblMonthlySubFees";
-            this.lblMonthlySubFees.Location = new System.Drawing.Point(558, 107);
+            this.lblMonthlySubFees.Location = new System.Drawing.Point(564, 23);
             this.lblMonthlySubFees.Size = new System.Drawing.Size(110, 23);
-            this.lblMonthlySubFees.Text = "Monthly Sub Fees";
+            this.lblMonthlySubFees.Text = "Monthly Fees :";
             // 
             // txtTotMonthlySubFees
             // 
             this.txtTotMonthlySubFees.Name = "txtTotMonthlySubFees";
-            this.txtTotMonthlySubFees.Location = new System.Drawing.Point(680, 107);
+            this.txtTotMonthlySubFees.Location = new System.Drawing.Point(679, 20);
             this.txtTotMonthlySubFees.Size = new System.Drawing.Size(150, 23);
             // 
             // lblPercSign
             // 
             this.lblPercSign.Name = "lblPercSign";
-            this.lblPercSign.Location = new System.Drawing.Point(10, 136);
+            this.lblPercSign.Location = new System.Drawing.Point(429, 110);
             this.lblPercSign.Size = new System.Drawing.Size(110, 23);
-            this.lblPercSign.Text = "Perc Sign";
+            this.lblPercSign.Text = "%";
             // 
             // rdbMonthlyDoublePrint
             // 
             this.rdbMonthlyDoublePrint.Name = "rdbMonthlyDoublePrint";
             this.rdbMonthlyDoublePrint.Location = new System.Drawing.Point(132, 136);
             this.rdbMonthlyDoublePrint.Size = new System.Drawing.Size(130, 23);
-            this.rdbMonthlyDoublePrint.Text = "Monthly Double Print";
+            this.rdbMonthlyDoublePrint.Text = "Double Print";
             this.rdbMonthlyDoublePrint.UseVisualStyleBackColor = true;
             // 
             // rdbMonthlySinglePrint
@@ -1399,7 +1399,7 @@ namespace VELLENO.Forms
             this.rdbMonthlySinglePrint.Name = "rdbMonthlySinglePrint";
             this.rdbMonthlySinglePrint.Location = new System.Drawing.Point(274, 136);
             this.rdbMonthlySinglePrint.Size = new System.Drawing.Size(130, 23);
-            this.rdbMonthlySinglePrint.Text = "Monthly Single Print";
+            this.rdbMonthlySinglePrint.Text = "Single Print";
             this.rdbMonthlySinglePrint.UseVisualStyleBackColor = true;
             // 
             // lblInstChequeDate
@@ -1441,7 +1441,7 @@ namespace VELLENO.Forms
             this.label29.Name = "label29";
             this.label29.Location = new System.Drawing.Point(416, 139);
             this.label29.Size = new System.Drawing.Size(110, 23);
-            this.label29.Text = "Reg No Monthly :";
+            this.label29.Text = "Reg No :";
             // 
             // txtRegNoMonthly
             // 
@@ -1454,7 +1454,7 @@ namespace VELLENO.Forms
             this.btnsearchRegNoMonthly.Name = "btnsearchRegNoMonthly";
             this.btnsearchRegNoMonthly.Location = new System.Drawing.Point(693, 136);
             this.btnsearchRegNoMonthly.Size = new System.Drawing.Size(90, 23);
-            this.btnsearchRegNoMonthly.Text = "btnsearch Reg No Monthly";
+            this.btnsearchRegNoMonthly.Text = "Search";
             this.btnsearchRegNoMonthly.UseVisualStyleBackColor = true;
             this.btnsearchRegNoMonthly.Click += new System.EventHandler(this.btnsearchRegNoMonthly_Click);
             // 
@@ -1463,7 +1463,7 @@ namespace VELLENO.Forms
             this.label30.Name = "label30";
             this.label30.Location = new System.Drawing.Point(112, 168);
             this.label30.Size = new System.Drawing.Size(110, 23);
-            this.label30.Text = "Contact Monthly :";
+            this.label30.Text = "Contact No :";
             // 
             // tabOtherFees
             // 
@@ -2189,7 +2189,7 @@ namespace VELLENO.Forms
             this.groupBox7.Name = "groupBox7";
             this.groupBox7.Location = new System.Drawing.Point(220, 484);
             this.groupBox7.Size = new System.Drawing.Size(304, 61);
-            this.groupBox7.Text = "group Box7";
+            this.groupBox7.Text = "Level";
             this.groupBox7.Controls.Add(this.rdbCourseLevel_M);
             this.groupBox7.Controls.Add(this.rdbSubjectLevel_M);
             // 
@@ -2198,7 +2198,7 @@ namespace VELLENO.Forms
             this.rdbCourseLevel_M.Name = "rdbCourseLevel_M";
             this.rdbCourseLevel_M.Location = new System.Drawing.Point(10, 20);
             this.rdbCourseLevel_M.Size = new System.Drawing.Size(130, 23);
-            this.rdbCourseLevel_M.Text = "Course Level M";
+            this.rdbCourseLevel_M.Text = "Course Level";
             this.rdbCourseLevel_M.UseVisualStyleBackColor = true;
             // 
             // rdbSubjectLevel_M
@@ -2206,7 +2206,7 @@ namespace VELLENO.Forms
             this.rdbSubjectLevel_M.Name = "rdbSubjectLevel_M";
             this.rdbSubjectLevel_M.Location = new System.Drawing.Point(152, 20);
             this.rdbSubjectLevel_M.Size = new System.Drawing.Size(130, 23);
-            this.rdbSubjectLevel_M.Text = "Subject Level M";
+            this.rdbSubjectLevel_M.Text = "Subject Level";
             this.rdbSubjectLevel_M.UseVisualStyleBackColor = true;
             this.rdbSubjectLevel_M.CheckedChanged += new System.EventHandler(this.rdbSubjectLevel_M_CheckedChanged);
             // 
@@ -2253,7 +2253,7 @@ namespace VELLENO.Forms
             this.btnSearchContactMon.Name = "btnSearchContactMon";
             this.btnSearchContactMon.Location = new System.Drawing.Point(10, 165);
             this.btnSearchContactMon.Size = new System.Drawing.Size(90, 23);
-            this.btnSearchContactMon.Text = "Search Contact Mon";
+            this.btnSearchContactMon.Text = "Search";
             this.btnSearchContactMon.UseVisualStyleBackColor = true;
             this.btnSearchContactMon.Click += new System.EventHandler(this.btnSearchContactMon_Click);
             // 
