@@ -154,10 +154,22 @@ namespace Institute.Tests
                     Assert.Equal("Clear Photo", addPhoto.Text);
                     Click(frm, "btnSave");
                 }
+                // Batch Search: the batch clicked, then its student double-clicked, opens the registration with its subject ticked
+                Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, Convert.ToInt32(Scalar("SELECT StudID FROM StudentReg")), 0 }, 2));
+                using (frmBatchsearch search = new frmBatchsearch())
+                {
+                    search.Show();
+                    Raise(Field(search, "grdbatch"), "OnCellClick", new DataGridViewCellEventArgs(1, 0));
+                    Raise(Field(search, "grdStudent"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
+                }
+                ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;   // the opened form's licence check set them again
+                Form opened = Application.OpenForms.Cast<Form>().Single(f => f is frmStudentRegistrations);
+                Assert.Equal(true, ((DataGridView)Field(opened, "dgSubject")).Rows[0].Cells[0].FormattedValue);
             }
             finally
             {
-                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is frmPayment).ToList())
+                frmStudentRegistrations.isreg = false;   // Batch Search set it for the form it opened
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is frmPayment || f is frmStudentRegistrations).ToList())
                     f.Dispose();
                 if (copied)
                     File.Delete(empty);

@@ -570,9 +570,9 @@ namespace VELLENO.Forms
 
                 for (int ixr = 0; ixr < gdvCourse.Rows.Count; ixr++)
                 {
-                    // All course ticks are reset to 0 before the saved ones are set, so a previous
+                    // All course ticks are cleared before the saved ones are set, so a previous
                     // selection does not carry over.
-                    gdvCourse.Rows[ixr].Cells[0].Value = 0;
+                    gdvCourse.Rows[ixr].Cells[0].Value = false;
                 }
 
                 for (int ix = 0; ix < val1.Length; ix++)
@@ -581,7 +581,7 @@ namespace VELLENO.Forms
                     {
                         if (Convert.ToInt32(val1[ix]) == Convert.ToInt32(gdvCourse.Rows[ixr].Cells[1].Value))
                         {
-                            gdvCourse.Rows[ixr].Cells[0].Value = 1;
+                            gdvCourse.Rows[ixr].Cells[0].Value = true;
                         }
                     }
                 }
@@ -697,7 +697,7 @@ namespace VELLENO.Forms
                 // earlier from surviving.
                 for (int ix = 0; ix < this.dgSubject.Rows.Count; ix++)
                 {
-                    this.dgSubject.Rows[ix].Cells[0].Value = 0;
+                    this.dgSubject.Rows[ix].Cells[0].Value = false;
                 }
                 for (int ix = 0; ix < valsid.Length; ix++)
                 {
@@ -705,7 +705,7 @@ namespace VELLENO.Forms
                     {
                         if (Convert.ToInt32(valsid[ix]) == Convert.ToInt32(this.dgSubject.Rows[ixr].Cells[1].Value))
                         {
-                            this.dgSubject.Rows[ixr].Cells[0].Value = 1;
+                            this.dgSubject.Rows[ixr].Cells[0].Value = true;
                             // Monthly Fees Calculation
                             if (dgSubject.Rows[ixr].Cells[3].Value.ToString() != "0")
                             {

@@ -76,7 +76,6 @@ namespace VELLENO.Forms
                 txtRegistrationNo.Focus();
                 return false;
             }
-            // A tick is true once clicked, 1 when SetFields loaded it (Mono formats that as "1").
             bool subject = false;
             dgSubject.EndEdit();
             for (int i = 0; i < dgSubject.RowCount; i++)
