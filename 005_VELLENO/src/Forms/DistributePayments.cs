@@ -208,7 +208,7 @@ namespace VELLENO.Forms
                 dgv1.HeaderText = "Include";
                 grdSubject.Columns.Insert(0, dgv1);
                 foreach (DataGridViewRow dgvr in grdSubject.Rows) {
-                    dgvr.Cells[0].Value = 1;
+                    dgvr.Cells[0].Value = true;
                 }
             }
 
@@ -526,11 +526,11 @@ namespace VELLENO.Forms
                 DataGridViewCheckBoxCell chkCell = new DataGridViewCheckBoxCell();
                 chkCell = (DataGridViewCheckBoxCell)grdSubject.Rows[grdSubject.CurrentRow.Index].Cells[0];
                 if (Convert.ToInt32(chkCell.Value) == 0) {
-                    chkCell.Value = 1;
+                    chkCell.Value = true;
                     grdSubject.Rows[grdSubject.CurrentRow.Index].Cells[4].ReadOnly = false;
                 }
                 else {
-                    chkCell.Value = 0;
+                    chkCell.Value = false;
                     grdSubject.Rows[grdSubject.CurrentRow.Index].Cells[4].ReadOnly = true;
 
                 }
