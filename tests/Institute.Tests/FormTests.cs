@@ -135,8 +135,7 @@ namespace Institute.Tests
                     Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
                     // Add Photo: the user takes Browse, then opens the file in the file dialog.
                     object files = Field(frm, "openStudPhoto");
-                    // Mono's dialog opens on ~/Desktop, whose absence it reports in a box of its own
-                    ((FileDialog)files).InitialDirectory = Folder;
+                    OpenOnNoImages((FileDialog)files);
                     user.Tick += delegate
                     {
                         foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f is ImageOption && f.Visible).ToList())

@@ -120,6 +120,14 @@ namespace Institute.Tests
             }
         }
 
+        /// <summary>Has a file dialog open on a folder that holds no image, where the user types the file's full path: Mono's
+        /// dialog draws the thumbnails of the images it lists on a thread that, were Open clicked meanwhile, would wait for the
+        /// clicking thread as that waits for it. (Nor does the dialog open on ~/Desktop, whose absence it reports in a box.)</summary>
+        protected void OpenOnNoImages(FileDialog dialog)
+        {
+            dialog.InitialDirectory = Directory.CreateDirectory(Path.Combine(Folder, "no images")).FullName;
+        }
+
         /// <summary>The controls inside a form or control, however deep.</summary>
         protected static List<Control> Within(Control top)
         {

@@ -313,7 +313,7 @@ namespace Institute.Tests
                 Raise(grid, "OnCellClick", new DataGridViewCellEventArgs(3, 0));
                 Set(frm, "txtExpenseAmount", "300");
                 Click(frm, "cmbSaveExpense");
-                Assert.Equal(300m, Convert.ToDecimal(Scalar("SELECT Amount FROM Expenses WHERE ID=" + id)));
+                Assert.Equal(300m, Convert.ToDecimal(Query("SELECT Amount FROM Expenses WHERE ID=?", id).Rows[0][0]));
             }
         }
 
@@ -398,6 +398,7 @@ namespace Institute.Tests
             {
                 DataGridView listed = (DataGridView)Field(frm, "dgvAttachment");
                 FileDialog dialog = (FileDialog)Field(frm, "ofdDocument");
+                OpenOnNoImages(dialog);
                 foreach (string file in new[] { "first.jpg", "second.jpg" })
                 {
                     // choosing the student lists the documents saved before
