@@ -2,7 +2,7 @@ namespace VELLENO.Forms
 {
     // The controls of frmPayment, laid out here: the pieces of the class declare them and their handlers but hold no
     // InitializeComponent. Each control goes into the tab, group or panel that the code uses it with; captions come from
-    // the controls' names.
+    // the controls' names, but on the Monthly Payment tab, whose captions stand beside their boxes as the Installment tab's do.
     partial class frmPayment
     {
         private void InitializeComponent()
