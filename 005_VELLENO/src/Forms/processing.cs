@@ -25,6 +25,24 @@ namespace VELLENO.Forms
             watchFlag = GlobalClass.showProcess;
         }
 
+        /// <summary>
+        /// Mono's message loop of a box shown by a worker can die of a race with the UI thread (an
+        /// InvalidOperationException, "Collection was modified", from its paint bookkeeping); the box
+        /// then closes rather than stay open with no loop to close it.
+        /// </summary>
+        public new DialogResult ShowDialog()
+        {
+            try
+            {
+                return base.ShowDialog();
+            }
+            catch (InvalidOperationException)
+            {
+                Dispose();
+                return DialogResult.Abort;
+            }
+        }
+
         private void processing_Load(object sender, EventArgs e)
         {
             watchFlag = watchFlag || GlobalClass.showProcess;
