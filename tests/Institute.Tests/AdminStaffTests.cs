@@ -31,6 +31,9 @@ namespace Institute.Tests
                 new object[] { 1, "Meena", "", "Iyer", new DateTime(2020, 1, 6), true, "Other" }, 6));
             Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
             Assert.Equal(1, Sync.SaveData("SalaryType", new object[] { "TrainerID", "SalaryTypeID", "BatchID" }, new object[] { 1, 2, 3 }, 2));
+            // The administrator signs in with the rights as the program's start leaves them, and opens Pay Salary first.
+            getSettings.bIsView_UP = getSettings.bIsAdd_UP = getSettings.bIsEdit_UP = getSettings.bIsDelete_UP = getSettings.bIsPrint_UP = false;
+            Assert.True(SignIn("admin", "admin"));
             using (frmTrainerSalary frm = new frmTrainerSalary())
             {
                 frm.Show();
@@ -40,6 +43,24 @@ namespace Institute.Tests
                 Assert.Equal("Morning", row.Cells["BatchName1"].Value);
                 Assert.Equal("Hourly", row.Cells["SalaryType1"].Value);
             }
+            Assert.DoesNotContain(Messages, m => m.StartsWith("You do not have permission"));
+        }
+
+        [Fact]
+        public void Staff_PaySalaryRefusesTheChoiceOfAStaffMemberToARoleWithoutAdd()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 1, "Meena", "Iyer", new DateTime(2020, 1, 6), true }, 4));
+            Assert.Equal(1, Sync.SaveData("Role_Master", new object[] { "Role_Id", "Role" }, new object[] { 2, "Clerk" }, 1));
+            Assert.Equal(1, Sync.SaveData("Role_Assign", new object[] { "Role_Assign_Id", "Role_Id", "Module_Id", "IsModule", "IsView", "IsAdd" }, new object[] { 1, 2, 13, true, true, false }, 5));
+            Assert.Equal(1, Sync.SaveData("Users", new object[] { "UserID", "UserName", "Password1", "admin", "Role_Id" }, new object[] { 2, "clerk1", new PasswordEncrypt().encrypt("secret1"), false, 2 }, 4));
+            Assert.True(SignIn("clerk1", "secret1"));
+            using (frmTrainerSalary frm = new frmTrainerSalary())
+            {
+                frm.Show();
+                Messages.Clear();
+                ((ComboBox)Field(frm, "ddlTrainerName")).SelectedIndex = 1;
+            }
+            Assert.Equal(new[] { "You do not have permission to Add.\nPlease contact the administrator." }, Messages);
         }
 
         [Fact]

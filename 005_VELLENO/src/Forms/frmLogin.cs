@@ -47,6 +47,8 @@ namespace VELLENO.Forms
             getSettings.isAdmin = dr["admin"] != DBNull.Value && Convert.ToBoolean(dr["admin"]);
             getSettings.currentRoleID = dr["Role_Id"] == DBNull.Value ? 0 : Convert.ToInt32(dr["Role_Id"]);
             getSettings.LoadUserPermissions();
+            // The administrator holds every right from the start; a role's rights are set by each form it opens.
+            getSettings.bIsView_UP = getSettings.bIsAdd_UP = getSettings.bIsEdit_UP = getSettings.bIsDelete_UP = getSettings.bIsPrint_UP = getSettings.isAdmin;
             DialogResult = DialogResult.OK;
             Close();
         }
