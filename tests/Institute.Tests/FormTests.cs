@@ -164,6 +164,24 @@ namespace Institute.Tests
                 ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;   // the opened form's licence check set them again
                 Form opened = Application.OpenForms.Cast<Form>().Single(f => f is frmStudentRegistrations);
                 Assert.Equal(true, ((DataGridView)Field(opened, "dgSubject")).Rows[0].Cells[0].FormattedValue);
+                opened.Close();   // unsaved
+                // Then a new student is registered through the form the main window's Student > Registration makes
+                using (VELLENO.frmMainMDI main = new VELLENO.frmMainMDI())
+                using (Form frm = (Form)((Delegate)Field(((Array)Field(main, "entries")).Cast<object>().Single(m => (string)Field(m, "Text") == "Registration"), "Make")).DynamicInvoke())
+                {
+                    frm.Show();
+                    ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;
+                    Set(frm, "txtFName", "Ravi");
+                    Set(frm, "txtLName", "Rao");
+                    Set(frm, "txtContactNo", "9812345679");
+                    Set(frm, "txtRegistrationNo", "102");
+                    Raise(Field(frm, "gdvCourse"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                    Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                    Click(frm, "btnSave");
+                }
+                Assert.Equal(2, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
+                DataRow ravi = Query("SELECT StudID FROM StudentReg WHERE FName='Ravi'").Rows.Cast<DataRow>().Single();
+                Assert.Equal(1, Query("SELECT StudFeeID FROM StudFeeDetails WHERE StudID=?", ravi["StudID"]).Rows.Count);
             }
             finally
             {
@@ -173,7 +191,6 @@ namespace Institute.Tests
                 if (copied)
                     File.Delete(empty);
             }
-            Assert.Contains("Student Registered Successfully.\n Do you want to go for payment?", Messages);
             DataRow student = Query("SELECT StudID, Picture FROM StudentReg WHERE FName='Anita'").Rows[0];
             using (Bitmap saved = new Bitmap(new MemoryStream((byte[])student["Picture"])))
                 Assert.True(saved.GetPixel(15, 18).R > 200 && saved.GetPixel(15, 18).G < 60);
