@@ -114,6 +114,16 @@ namespace Institute.Tests
                     g.Clear(Color.Red);
                 red.Save(photo, System.Drawing.Imaging.ImageFormat.Png);
             }
+            // A student's names, contact and registration number typed, and the course and its subject ticked
+            void Fill(Form frm, string first, string last, string contact, string number)
+            {
+                Set(frm, "txtFName", first);
+                Set(frm, "txtLName", last);
+                Set(frm, "txtContactNo", contact);
+                Set(frm, "txtRegistrationNo", number);
+                Raise(Field(frm, "gdvCourse"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+            }
             // The form loads DefaultPhoto.jpg beside the running program, here the test host.
             string empty = Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
             bool copied = !File.Exists(empty);
@@ -127,12 +137,7 @@ namespace Institute.Tests
                     // The form's licence check sets the paths again: the database and its photos are in the test's folder
                     ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;
                     frm.Show();
-                    Set(frm, "txtFName", "Anita");
-                    Set(frm, "txtLName", "Sharma");
-                    Set(frm, "txtContactNo", "9812345678");
-                    Set(frm, "txtRegistrationNo", "101");
-                    Raise(Field(frm, "gdvCourse"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
-                    Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                    Fill(frm, "Anita", "Sharma", "9812345678", "101");
                     // Add Photo: the user takes Browse, then opens the file in the file dialog.
                     object files = Field(frm, "openStudPhoto");
                     OpenOnNoImages((FileDialog)files);
@@ -171,12 +176,7 @@ namespace Institute.Tests
                 {
                     frm.Show();
                     ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;
-                    Set(frm, "txtFName", "Ravi");
-                    Set(frm, "txtLName", "Rao");
-                    Set(frm, "txtContactNo", "9812345679");
-                    Set(frm, "txtRegistrationNo", "102");
-                    Raise(Field(frm, "gdvCourse"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
-                    Raise(Field(frm, "dgSubject"), "OnCellClick", new DataGridViewCellEventArgs(0, 0));
+                    Fill(frm, "Ravi", "Rao", "9812345679", "102");
                     Click(frm, "btnSave");
                 }
                 Assert.Equal(2, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
