@@ -180,8 +180,7 @@ namespace Institute.Tests
                     Click(frm, "btnSave");
                 }
                 Assert.Equal(2, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
-                DataRow ravi = Query("SELECT StudID FROM StudentReg WHERE FName='Ravi'").Rows.Cast<DataRow>().Single();
-                Assert.Equal(1, Query("SELECT StudFeeID FROM StudFeeDetails WHERE StudID=?", ravi["StudID"]).Rows.Count);
+                Assert.Equal(new[] { "Anita", "Ravi" }, Query("SELECT s.FName FROM StudentReg s INNER JOIN StudFeeDetails f ON f.StudID=s.StudID ORDER BY s.FName").Rows.Cast<DataRow>().Select(r => (string)r[0]));
             }
             finally
             {
