@@ -158,27 +158,48 @@ namespace Institute.Tests
                     Assert.Equal("Clear Photo", addPhoto.Text);
                     Click(frm, "btnSave");
                 }
-                // Batch Search: the batch clicked, then its student double-clicked, opens the registration with its subject ticked
                 Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, Convert.ToInt32(Scalar("SELECT StudID FROM StudentReg")), 0 }, 2));
-                using (frmBatchsearch search = new frmBatchsearch())
-                {
-                    search.Show();
-                    Raise(Field(search, "grdbatch"), "OnCellClick", new DataGridViewCellEventArgs(1, 0));
-                    Raise(Field(search, "grdStudent"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
-                }
-                ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;   // the opened form's licence check set them again
-                Form opened = Application.OpenForms.Cast<Form>().Single(f => f is frmStudentRegistrations);
-                Assert.Equal(true, ((DataGridView)Field(opened, "dgSubject")).Rows[0].Cells[0].FormattedValue);
-                opened.Close();   // unsaved
-                // Then a new student is registered through the form the main window's Student > Registration makes
                 using (VELLENO.frmMainMDI main = new VELLENO.frmMainMDI())
-                using (Form frm = (Form)((Delegate)Field(((Array)Field(main, "entries")).Cast<object>().Single(m => (string)Field(m, "Text") == "Registration"), "Make")).DynamicInvoke())
                 {
-                    frm.Show();
-                    ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;
+                    // The main window on screen with its menu; its start's database and sign-in are the test's own
+                    main.Shown -= (EventHandler)Delegate.CreateDelegate(typeof(EventHandler), main, "frmMainMDI_Shown");
+                    main.Show();
+                    Call(main, "BuildMenu");
+                    // A form opened from the main window's Student menu
+                    void Open(string entry) => main.MainMenuStrip.Items.Cast<ToolStripMenuItem>().Single(g => g.Text == "Student").DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == entry).PerformClick();
+                    Form Registration()
+                    {
+                        ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;   // the form's licence check set them again
+                        return main.MdiChildren.Single(f => f is frmStudentRegistrations);
+                    }
+                    // Batch Search: the batch clicked, then its student double-clicked, opens the registration with its subject ticked
+                    Form FromBatchSearch()
+                    {
+                        Open("Batch Search");
+                        Form search = main.MdiChildren.Single(f => f is frmBatchsearch);
+                        Raise(Field(search, "grdbatch"), "OnCellClick", new DataGridViewCellEventArgs(1, 0));
+                        Raise(Field(search, "grdStudent"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
+                        return Registration();
+                    }
+                    Form opened = FromBatchSearch();
+                    Assert.Equal(true, ((DataGridView)Field(opened, "dgSubject")).Rows[0].Cells[0].FormattedValue);
+                    opened.Close();   // unsaved
+                    // Then Student > Registration registers a new student
+                    Open("Registration");
+                    Form frm = Registration();
                     Fill(frm, "Ravi", "Rao", "9812345679", "102");
                     Click(frm, "btnSave");
+                    frm.Close();
+                    // A student's form left open is brought back by Student > Registration, and still updates her
+                    opened = FromBatchSearch();
+                    Open("Registration");
+                    Assert.Same(opened, Registration());
+                    Set(opened, "txtAddress", "MG Road");
+                    Click(opened, "btnSave");
+                    Assert.True(opened.IsDisposed);
                 }
+                Assert.Equal("Student details updated successfully.", Messages.Last());
+                Assert.Equal("MG Road", Scalar("SELECT Address FROM StudentReg WHERE FName='Anita'"));
                 Assert.Equal(2, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
                 Assert.Equal(new[] { "Anita", "Ravi" }, Query("SELECT s.FName FROM StudentReg s INNER JOIN StudFeeDetails f ON f.StudID=s.StudID ORDER BY s.FName").Rows.Cast<DataRow>().Select(r => (string)r[0]));
             }
