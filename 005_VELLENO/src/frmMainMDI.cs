@@ -43,7 +43,7 @@ namespace VELLENO
             new MenuEntry("Enquiry", "Subjectwise Followup", delegate { return new SubjectwiseEnquiryFollowup(); }),
             new MenuEntry("Enquiry", "Callerwise Followup", delegate { return new CallerwiseFollowup(); }),
             new MenuEntry("Enquiry", "Call Summary", delegate { return new CallSummaryOfDay(); }),
-            new MenuEntry("Student", "Registration", delegate { return new frmStudentRegistrations(); }),
+            new MenuEntry("Student", "Registration", delegate { frmStudentRegistrations.isreg = false; return new frmStudentRegistrations(); }),
             new MenuEntry("Student", "Batch Search", delegate { return new frmBatchsearch(); }),
             new MenuEntry("Student", "Identity Card", delegate { return new IdentityForm(); }),
             new MenuEntry("Fees", "Fee/Payment", delegate { return new frmPayment(); }),
@@ -222,12 +222,12 @@ namespace VELLENO
                 if (child.GetType() == frm.GetType() && !child.IsDisposed)
                 {
                     frm.Dispose();
+                    if (child is frmStudentRegistrations)   // an open registration form keeps the mode it was opened in
+                        frmStudentRegistrations.isreg = ((frmStudentRegistrations)child).isupdate;
                     child.Activate();
                     return;
                 }
             }
-            if (frm is frmStudentRegistrations)
-                frmStudentRegistrations.isreg = false;   // a new form registers; an open one brought back keeps its mode
             if (frm.FormBorderStyle == FormBorderStyle.FixedDialog)
             {
                 frm.StartPosition = FormStartPosition.CenterParent;

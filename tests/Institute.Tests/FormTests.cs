@@ -167,10 +167,11 @@ namespace Institute.Tests
                     Call(main, "BuildMenu");
                     // A form opened from the main window's Student menu
                     void Open(string entry) => main.MainMenuStrip.Items.Cast<ToolStripMenuItem>().Single(g => g.Text == "Student").DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == entry).PerformClick();
-                    Form Registration()
+                    // The registration form as Batch Search or the menu left it on screen
+                    frmStudentRegistrations Registration(bool update)
                     {
                         ControlClass.s_getDBPath = ControlClass.getStudentPhotosPath = Folder;   // the form's licence check set them again
-                        return main.MdiChildren.Single(f => f is frmStudentRegistrations);
+                        return main.MdiChildren.OfType<frmStudentRegistrations>().Single(f => f.isupdate == update);
                     }
                     // Batch Search: the batch clicked, then its student double-clicked, opens the registration with its subject ticked
                     Form FromBatchSearch()
@@ -179,29 +180,35 @@ namespace Institute.Tests
                         Form search = main.MdiChildren.Single(f => f is frmBatchsearch);
                         Raise(Field(search, "grdbatch"), "OnCellClick", new DataGridViewCellEventArgs(1, 0));
                         Raise(Field(search, "grdStudent"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
-                        return Registration();
+                        Form student = Registration(true);
+                        Assert.Equal(true, ((DataGridView)Field(student, "dgSubject")).Rows[0].Cells[0].FormattedValue);
+                        return student;
                     }
-                    Form opened = FromBatchSearch();
-                    Assert.Equal(true, ((DataGridView)Field(opened, "dgSubject")).Rows[0].Cells[0].FormattedValue);
-                    opened.Close();   // unsaved
+                    FromBatchSearch().Close();   // unsaved
                     // Then Student > Registration registers a new student
                     Open("Registration");
-                    Form frm = Registration();
-                    Fill(frm, "Ravi", "Rao", "9812345679", "102");
-                    Click(frm, "btnSave");
-                    frm.Close();
-                    // A student's form left open is brought back by Student > Registration, and still updates her
-                    opened = FromBatchSearch();
+                    Fill(Registration(false), "Ravi", "Rao", "9812345679", "102");
+                    Click(Registration(false), "btnSave");
+                    // A new student's form left open while a student's form from Batch Search is closed unsaved, then brought back
                     Open("Registration");
-                    Assert.Same(opened, Registration());
+                    Form frm = Registration(false);
+                    FromBatchSearch().Close();
+                    Open("Registration");
+                    Assert.Same(frm, Registration(false));
+                    Fill(frm, "Kiran", "Das", "9812345670", "103");
+                    Click(frm, "btnSave");
+                    // A student's form left open is brought back by Student > Registration, and still updates her
+                    Form opened = FromBatchSearch();
+                    Open("Registration");
+                    Assert.Same(opened, Registration(true));
                     Set(opened, "txtAddress", "MG Road");
                     Click(opened, "btnSave");
                     Assert.True(opened.IsDisposed);
                 }
                 Assert.Equal("Student details updated successfully.", Messages.Last());
                 Assert.Equal("MG Road", Scalar("SELECT Address FROM StudentReg WHERE FName='Anita'"));
-                Assert.Equal(2, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
-                Assert.Equal(new[] { "Anita", "Ravi" }, Query("SELECT s.FName FROM StudentReg s INNER JOIN StudFeeDetails f ON f.StudID=s.StudID ORDER BY s.FName").Rows.Cast<DataRow>().Select(r => (string)r[0]));
+                Assert.Equal(3, Messages.Count(m => m == "Student Registered Successfully.\n Do you want to go for payment?"));
+                Assert.Equal(new[] { "Anita", "Kiran", "Ravi" }, Query("SELECT s.FName FROM StudentReg s INNER JOIN StudFeeDetails f ON f.StudID=s.StudID ORDER BY s.FName").Rows.Cast<DataRow>().Select(r => (string)r[0]));
             }
             finally
             {
