@@ -110,8 +110,8 @@ namespace velleno {
             }
 
             // 准备请求数据
-            var http = new HttpClient();
             string[] re;
+            using (var http = new HttpClient()) {
             switch (GetProtocol(app)) {
                 case velleno.Model.AiApiProtocol.Responses:
                 case velleno.Model.AiApiProtocol.ResponsesStatic:
@@ -124,6 +124,7 @@ namespace velleno {
                     break;
                 case velleno.Model.AiApiProtocol.Static:
                 case velleno.Model.AiApiProtocol.ChatCompletions:
+                    http.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Bearer", app.ApiKey);
                     var resp2 = await http.PostAsync(GetRequestUri(app, "embeddings"), new StringContent(JsonConvert.SerializeObject(new { model = GetStaticModel(app), input = input }), Encoding.UTF8, "application/json"));
                     re = JObject.Parse(await Respond(resp2)).SelectToken("data[0].embedding").Select(x => x.ToString()).ToArray();
                     break;
@@ -132,6 +133,7 @@ namespace velleno {
                     re = JObject.Parse(await Respond(resp4)).SelectToken("embedding.values").Select(x => x.ToString()).ToArray();
                     break;
                 default: throw new Exception("不支持的API");
+            }
             }
             var re1 = new double[re.Length];
             for (var i = 0; i < re.Length; i++) {
@@ -440,7 +442,7 @@ namespace velleno {
             // the returned URI.
             var fileUri = IsImageMimeType(mime) ? Convert2Base64(inputPath, mime) : await UploadProviderFileAsync(app, inputPath);
             var obj = new {
-                systemInstruction = (app.Other as JObject).ContainsKey("attach") ? new {
+                systemInstruction = (app.Other as JObject)?.ContainsKey("attach") == true ? new {
                     role = "system",
                     parts = new[]{new {
                         text = prompt
@@ -455,14 +457,17 @@ namespace velleno {
                 }}
             };
 
-            var http = new HttpClient();
             var str1 = JsonConvert.SerializeObject(obj, new JsonSerializerSettings {
                 NullValueHandling = NullValueHandling.Ignore
             });
             // The reply is streamed as newline-separated JSON objects; each line is parsed on its
             // own below.
-            var response = await http.PostAsync(GetRequestUri(app, "streamGenerateContent"), new StringContent(str1, Encoding.UTF8, "application/x-www-form-urlencoded"));
-            var json = await Respond(response);
+            HttpResponseMessage response;
+            string json;
+            using (var http = new HttpClient()) {
+                response = await http.PostAsync(GetRequestUri(app, "streamGenerateContent"), new StringContent(str1, Encoding.UTF8, "application/x-www-form-urlencoded"));
+                json = await Respond(response);
+            }
 
             response.EnsureSuccessStatusCode();
             var msg = "";
@@ -481,7 +486,7 @@ namespace velleno {
                         if (jt != null) {
                             // Text parts are concatenated in stream order, for example "Hel" then
                             // "lo" gives "Hello".
-                            msg += Regex.Unescape((string)jt);
+                            msg += (string)jt;
                             re = msg;
                         }
                     }
