@@ -137,8 +137,8 @@ namespace velleno
 			string whereCond = null;
 			string reportTableName = "Temp_" + Util.RanCode(5);
 			// Permission filtering is skipped when there is no HTTP context or when the request
-			// carries a bool under "IgnorePower"; the value itself is not checked.
-			bool ignorePower = HttpContext.Current == null || HttpContext.Current.Items["IgnorePower"] is bool;
+			// carries true under "IgnorePower".
+			bool ignorePower = HttpContext.Current == null || (HttpContext.Current.Items["IgnorePower"] is bool ip && ip);
 
 			DbCommand cmd = Data.getCommand(tid, "ID", cache.DataReader, null, !ignorePower, false, null);
 			// The filter is applied as an ID subquery, so the temporary table receives only rows
@@ -276,7 +276,7 @@ namespace velleno
 				}
 				// Subqueries are built in the order the unions are listed, so parameters from the
 				// dynamic SQL are collected in the same order as the joins that use them.
-				if (hasUnions && unions.Count > 1)
+				if (hasUnions)
 				{
 					sortedTemplets.Sort((x, y) => unions.FindIndex(u => u.TempletTable == x.TableName).CompareTo(unions.FindIndex(u => u.TempletTable == y.TableName)));
 				}
@@ -1458,15 +1458,14 @@ namespace velleno
             {
                 //十分钟为一区间
                 int tenMin = min.Minute;
-                // Minutes 50 and above would round to 60, an invalid minute, so the hour start is
-                // used instead.
+                // For minutes 50 and above the hour start is used instead.
                 if (tenMin >= 50)
                 {
                     time = new DateTime(min.Year, min.Month, min.Day, min.Hour, 0, 0);
                 }
                 else
                 {
-                    tenMin = (int)Math.Ceiling(tenMin / 10d) * 10;
+                    tenMin = (int)Math.Floor(tenMin / 10d) * 10;
                     time = new DateTime(min.Year, min.Month, min.Day, min.Hour, tenMin, 0);
                 }
                 while (time <= max)
@@ -1495,7 +1494,7 @@ namespace velleno
                 }
                 else
                 {
-                    tenSec = (int)Math.Ceiling(tenSec / 10d) * 10;
+                    tenSec = (int)Math.Floor(tenSec / 10d) * 10;
                     time = new DateTime(min.Year, min.Month, min.Day, min.Hour, min.Minute, tenSec);
                 }
                 while (time <= max)
