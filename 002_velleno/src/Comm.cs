@@ -589,9 +589,9 @@ namespace velleno
                 foreach (string t in ts)
                 {
                     // SQL Server reads the row count stored in sysindexes for the heap or
-                    // clustered entry (status = 0) instead of scanning the table. The result is
+                    // clustered entry (indid 0 or 1) instead of scanning the table. The result is
                     // the count the server has recorded.
-                    using (DbCommand cmd = db.GetSqlStringCommand("select rowcnt from sysindexes where id in (select id from sysobjects where name = @name) and status = 0"))
+                    using (DbCommand cmd = db.GetSqlStringCommand("select rowcnt from sysindexes where id in (select id from sysobjects where name = @name) and indid < 2"))
                     {
                         db.AddInParameter(cmd, "name", DbType.String, t);
                         count += Convert.ToInt32(db.ExecuteScalar(cmd));
