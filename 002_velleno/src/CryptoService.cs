@@ -53,7 +53,7 @@ namespace velleno
             return System.Text.Encoding.ASCII.GetBytes(sTemp);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
         public static string Encrypto(string Source)
         {
             Byte[] bIn = System.Text.Encoding.UTF8.GetBytes(Source);
@@ -62,16 +62,18 @@ namespace velleno
             mCSP.Key = getKey();
             mCSP.IV = getIV();
 
-            ICryptoTransform encrypto = mCSP.CreateEncryptor();
-            CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Write);
-            cs.Write(bIn, 0, bIn.Length);
-            cs.FlushFinalBlock();
+            using (ICryptoTransform encrypto = mCSP.CreateEncryptor())
+            using (CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Write))
+            {
+                cs.Write(bIn, 0, bIn.Length);
+                cs.FlushFinalBlock();
+            }
             ms.Close();
 
             return Convert.ToBase64String(ms.ToArray());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
+        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
         public static string Decrypto(string Source)
         {
             // nothing decrypts to nothing, as on .NET (Mono's decryptor refuses an empty final block)
@@ -82,11 +84,12 @@ namespace velleno
             mCSP.Key = getKey();
             mCSP.IV = getIV();
 
-            ICryptoTransform encrypto = mCSP.CreateDecryptor();
-            CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Read);
-            StreamReader sr = new StreamReader(cs);
-
-            return sr.ReadToEnd();
+            using (ICryptoTransform encrypto = mCSP.CreateDecryptor())
+            using (CryptoStream cs = new CryptoStream(ms, encrypto, CryptoStreamMode.Read))
+            using (StreamReader sr = new StreamReader(cs))
+            {
+                return sr.ReadToEnd();
+            }
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
