@@ -194,10 +194,7 @@ namespace velleno
 			};
 
 			// 会话消息
-			var input = new List<object>()
-			{
-				new { role = "user", content = context.Prompt }
-			};
+			var input = new List<object>();
 
 			// 有会话历史
 			if (context.History != null)
@@ -211,6 +208,8 @@ namespace velleno
 					});
 				}
 			}
+
+			input.Add(new { role = "user", content = context.Prompt });
 
 			// 兼容 OpenAI Responses API
 			var requestBody = new
