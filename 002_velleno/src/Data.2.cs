@@ -68,18 +68,17 @@ namespace velleno
                 if (kws.Length > 1 && Util.IsDateTime(kws[0]))
                 {
                     StringCollection sc = new StringCollection();
-                    // Steps by two and consumes each token with its successor as a pair; an
-                    // unpaired date keeps the following token separately.
-                    for (int i = 0; i < kws.Length; i++, i++)
+                    // Steps by one and consumes a date together with a following time token; any
+                    // other token is kept separately.
+                    for (int i = 0; i < kws.Length; i++)
                     {
                         if (Util.IsDate(kws[i]) && i < kws.Length - 1 && Regex.IsMatch(kws[i + 1], @"^((20|21|22|23|[0-1]?\d):[0-5]?\d(:[0-5]?\d)?)$"))
-                            sc.Add(kws[i] + " " + kws[i + 1]);
-                        else
                         {
-                            sc.Add(kws[i]);
-                            if (i < kws.Length - 1)
-                                sc.Add(kws[i + 1]);
+                            sc.Add(kws[i] + " " + kws[i + 1]);
+                            i++;
                         }
+                        else
+                            sc.Add(kws[i]);
                     }
                     kws = Util.StringCollToArray(sc);
                 }
