@@ -88,9 +88,9 @@ namespace velleno
                         else
                         {
                             // With count 100, 60 already used and a tail of 30, the text fits
-                            // whole. With a tail of 70, index becomes 100-60-70 = -30, and the
-                            // field is dropped.
-                            index = Math.Min(count - charStrCounts - tail, 50);
+                            // whole. With a tail of 70, the plain text is cut to the 40 left,
+                            // less the label.
+                            index = Math.Min(count - charStrCounts - Util.CountCharsAsCHS(connector), 50);
                             if (index > 0)
                             {
                                 v_tmp1 = Util.TrimStr(v_tmp1, index);
