@@ -124,8 +124,8 @@ namespace velleno
 				{
 					Field field1 = Fields.getFieldById(context.KeyFieldID);
                     field2 = Fields.getFieldById(context.ForeignFieldID);
-                    if (String.IsNullOrEmpty(keyFieldValue)) throw new Exception("必须输入\"" + field2.Name + "\"！");
                     if (field1 == null || field2 == null) throw new Exception("错误：关联字段已被删除！");
+                    if (String.IsNullOrEmpty(keyFieldValue)) throw new Exception("必须输入\"" + field2.Name + "\"！");
                     Templet t = Templets.getTempletById(field1.TempletId);
                     if (isFlowMode && t.WorkFlow != null && !Power.Addable(target, tp, t.WorkFlow.StartNode, t.ID))
                         throw new Exception("没有权限！");
@@ -310,7 +310,7 @@ namespace velleno
                                 StringBuilder keys3 = new StringBuilder(sql2);
                                 StringBuilder values3 = new StringBuilder(sql3);
                                 DbCommand cmdInsert2 = db.GetSqlStringCommand(sql4);
-                                if (templetT.DefaultDir >= 0 && templetS.DefaultDir >= 0 && gS.Maps.ContainsKey("DirID")) values3.Replace("@DirID", "DirID");
+                                if (templetT.DefaultDir >= 0 && templetS.DefaultDir >= 0 && gS.Maps.ContainsKey("DirID")) values3.Replace("@DirID", "a.DirID");
                                 else db.AddInParameter(cmdInsert2, "DirID", DbType.Int32, templetS.DefaultDir);
                                 db.AddInParameter(cmdInsert2, "SecLevel", DbType.Byte, templetS.DefaultSecLevel);
                                 db.AddInParameter(cmdInsert2, "Builder", DbType.String, userName);
@@ -388,7 +388,7 @@ namespace velleno
                                     cmdSourceSelect.CommandText = Regs.SelectAll.Replace(cmdSourceSelect.CommandText, ("select a.ID," + Regex.Replace(sql3, @"@\w+,?", "")).TrimEnd(','));
                                     // Rows are ordered by keyField so child rows are inserted
                                     // grouped by parent.
-                                    cmdSourceSelect.CommandText = "select " + sql3.Replace(t, "keyField,") + values2 + " from (" + cmdSourceSelect.CommandText + ") as T" + Util.RanCode(3) + " order by 1";
+                                    cmdSourceSelect.CommandText = "select " + sql3.Replace(t, "keyField,").Replace("a.DirID", "DirID") + values2 + " from (" + cmdSourceSelect.CommandText + ") as T" + Util.RanCode(3) + " order by 1";
                                     AddParams(cmdInsert2, cmdSourceSelect.Parameters, false);
                                 }
                                 else
@@ -636,8 +636,8 @@ namespace velleno
                 {
                     Field field1 = Fields.getFieldById(context.KeyFieldID);
                     field2 = Fields.getFieldById(context.ForeignFieldID);
-                    if (String.IsNullOrEmpty(keyFieldValue)) throw new Exception("必须输入\"" + field2.Name + "\"！");
                     if (field1 == null || field2 == null) throw new Exception("错误：关联字段已被删除！");
+                    if (String.IsNullOrEmpty(keyFieldValue)) throw new Exception("必须输入\"" + field2.Name + "\"！");
                     if (!Power.FieldEditable(field2, tp, null)) throw new Exception("对《" + target.Name + "》的字段\"" + field2.Name + "\"没有编辑权限！");
                     keys.Append("[" + field2.FieldName + "],");
                     values.Append("@" + field2.FieldName + ",");
@@ -676,6 +676,7 @@ namespace velleno
                         cmdRead.CommandText = Regs.SelectAll.Replace(cmdRead.CommandText, "select " + sql3);
                         sql1 += sql2 + ") " + cmdRead.CommandText;
                         cmdSourceOrder = DbHelper.CloneCommand(db, cmdRead);
+                        AddParams(cmdInsert, cmdRead.Parameters, false);
                     }
                     else //不需要条件时，多表复制性能更高
                     {
