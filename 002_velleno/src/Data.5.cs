@@ -269,7 +269,7 @@ namespace velleno {
 						// Linked rows are rewritten only when the value changed as text. An
 						// unchanged value skips synchronisation but still runs validation and
 						// refill below.
-						if (oldValue.ToString() != value.ToString())
+						if (Convert.ToString(oldValue) != Convert.ToString(value))
 						{
 							foreach (var r in rs)
 							{
