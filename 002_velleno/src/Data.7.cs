@@ -53,6 +53,7 @@ namespace velleno
                     continue;
                 }
                 var key = c.UniqueKey(t.ID);
+                var ran = false;
                 try
                 {
                     if (CarryoverLastRuns.TryGetValue(key, out var d))
@@ -67,6 +68,7 @@ namespace velleno
                     // The timestamp is stored before the carry-over runs, so a failing carry-over
                     // is also held off for twenty minutes instead of retrying on every trigger.
                     CarryoverLastRuns[key] = DateTime.Now;
+                    ran = true;
 
                     Util.SetPrincipal(Sys.Identity.UserName);
                     // A configured condition selects records by filter; otherwise the template ID
@@ -97,8 +99,11 @@ namespace velleno
                 {
                     // Runs on success, skip-free failure and error alike, so the saved last-run
                     // time is always refreshed once the throttle check has passed.
-                    c.LastRun = DateTime.Now;
-                    Templets.UpdateExtSetting(t);
+                    if (ran)
+                    {
+                        c.LastRun = DateTime.Now;
+                        Templets.UpdateExtSetting(t);
+                    }
                 }
             }
         }
