@@ -15,8 +15,9 @@ namespace velleno
     {
         private static void UpdateV2_0(Database dbc)   //数据转换
         {
-            // Any failure in this block stops the remaining rows silently. Rows that were already
-            // written stay converted, because there is no transaction.
+            // A row that is not well-formed XML or has no DetailSetting is left as it is; any other
+            // failure stops the remaining rows and is passed on. Rows that were already written stay
+            // converted, because there is no transaction.
             try
             {
                 // Only settings still in the old format are selected, because the new layout
@@ -40,10 +41,10 @@ namespace velleno
                     if (string.IsNullOrEmpty(hts))
                         continue;
                     xd = new XmlDocument();
-                    xd.LoadXml(hts);
-                    // This assumes DetailSetting exists whenever the text contains
-                    // <UseHtmlTemplet>. If it is missing, the conversion aborts.
+                    try { xd.LoadXml(hts); } catch (XmlException) { continue; }
                     htsE = (XmlElement)xd.SelectSingleNode("/ViewSetting/DetailSetting");
+                    if (htsE == null)
+                        continue;
                     oldHtE = xd.SelectSingleNode("/ViewSetting/DetailSetting/HtmlTemplet");
                     htE = xd.CreateElement("HtmlTemplets");
                     if (oldHtE != null)
@@ -82,11 +83,9 @@ namespace velleno
                     chartE = (XmlElement)xd.SelectSingleNode("/ViewSetting/ChartSetting");
                     if (chartE != null && chartE.HasChildNodes)
                     {
-                        // This assumes any non-empty ChartSetting has a SortDirection child. If
-                        // one is missing, sd is null and the whole conversion stops, because the
-                        // catch below swallows the error.
+                        // A ChartSetting without a SortDirection child is wrapped as it is.
                         XmlElement sd = (XmlElement)chartE.SelectSingleNode("SortDirection");
-                        if (string.IsNullOrEmpty(sd.InnerXml))
+                        if (sd != null && string.IsNullOrEmpty(sd.InnerXml))
                         {
                             // An empty SortDirection becomes "Ascending". The first attribute is
                             // removed at the same time, so the element no longer carries its
@@ -113,7 +112,7 @@ namespace velleno
                     dbc.ExecuteNonQuery(cmd);
                 }
             }
-            catch { }
+            catch { throw; }
         }
 
         private static void UpdateV2_2(Database dbc)
