@@ -28,6 +28,7 @@ namespace velleno
             {
                 level++;
                 row = table.Rows.Find(parentId);
+                if (row == null) break;
                 parentId = (int)row["ParentID"];
             }
             return level;
@@ -163,7 +164,7 @@ namespace velleno
             if (j > -1)
                 return sql.Substring(i, j - i).Trim();
             else
-                return sql.Substring(i);
+                return sql.Substring(i).Trim();
         }
 
         [MethodImplAttribute(MethodImplOptions.NoInlining)]
