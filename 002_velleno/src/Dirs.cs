@@ -498,7 +498,7 @@ namespace velleno
                         // Each copy gets "F", five random lower-case characters and the stored
                         // file's extension. Copying with overwrite off throws if that name already
                         // exists in Temp.
-                        fileName = "F" + Util.RanCode(5).ToLower() + fileName.Substring(fileName.LastIndexOf("."));
+                        fileName = "F" + Util.RanCode(5).ToLower() + fileName.Substring(fileName.LastIndexOf(".") < 0 ? fileName.Length : fileName.LastIndexOf("."));
                         string target = tempDir + fileName;
                         File.Copy(file, target, false);
                         r.Add(fileName);
