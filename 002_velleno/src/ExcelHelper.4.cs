@@ -693,12 +693,14 @@ namespace velleno
                                     name = alias.temp;
                             }
 
-                            // Repeated headers are dropped, so the list index can differ from the
-                            // reader ordinal after a repeat.
+                            // A repeated header keeps an empty placeholder, so the list index stays
+                            // equal to the reader ordinal.
                             if (!imp.cols.Contains(name))
                             {
                                 imp.cols.Add(name);
                             }
+                            else
+                                imp.cols.Add(string.Empty);
                         }
 
                         if (setting.updateMode && !imp.cols.Contains("id"))
@@ -1059,8 +1061,7 @@ namespace velleno
                                                             if (kv2.Key.FieldName != dc.TargetField) continue;
 
                                                             // The reader is indexed by the position in the
-                                                            // column list. This equals the ordinal only when no
-                                                            // header was dropped as a repeat.
+                                                            // column list, which equals the reader ordinal.
                                                             newValue = Util.AsText(r[kv2.Value]).Trim();
                                                             if (kv2.Key.DataType == velleno.Model.DataType.DateTime)
                                                             {
