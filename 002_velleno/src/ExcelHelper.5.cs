@@ -165,8 +165,8 @@ namespace velleno
             byte ss;
             // A cell value that parses as a byte is taken as a level and multiplied by 10, e.g. 3
             // becomes 30. Anything else falls back to the templet default. A value over 25
-            // overflows the byte cast without a check, e.g. 26 gives 260, which wraps to 4.
-            if (!byte.TryParse(Util.AsText(origDirId).Trim(), out ss)) ss = ctpl.DefaultSecLevel;
+            // would not fit in a byte once multiplied, so it also falls back to the default.
+            if (!byte.TryParse(Util.AsText(origDirId).Trim(), out ss) || ss > byte.MaxValue / 10) ss = ctpl.DefaultSecLevel;
             else ss = (byte)(ss * 10);
             db.AddInParameter(cmd, "SecLevel", DbType.Byte, ss);
 
