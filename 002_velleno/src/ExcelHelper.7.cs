@@ -363,8 +363,8 @@ namespace velleno
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
-				// The key's name is looked up exactly as stored, without lowering.
-				return !this.cols.Contains(kvp.Key.Name);
+				// The key's name is lowered before the lookup, like the other checks in this class.
+				return !this.cols.Contains(kvp.Key.Name.ToLower());
 			}
 
 			[MethodImpl(MethodImplOptions.NoInlining)]
