@@ -273,7 +273,7 @@ namespace velleno
                     Group gpQuery = m.Groups["query"];
                     if(gpQuery.Success)
                     {
-                        string key = gpQuery.Value.TrimEnd('.');
+                        string key = gpQuery.Value.TrimEnd('.', '\x0020');
                         Dictionary<string, string> cols;
                         if(dicQueryFields.TryGetValue(key, out cols))
                             cols[col] = null;
@@ -361,6 +361,8 @@ namespace velleno
 
             #endregion
 
+            try
+            {
             List<string> listAttrs = new List<string>(dicAttrs.Keys);
             int num = 0, dlen = fList.Count;
             using(IDataReader reader = Sys.db.ExecuteReader(cmd))
@@ -440,6 +442,12 @@ namespace velleno
 
             Util.DeleteFolder(tmpPath, false);
             return new FileInfo(fp);
+            }
+            catch
+            {
+                Util.DeleteFolder(tmpPath, false);
+                throw;
+            }
         }
 
         /// <summary>
