@@ -7,6 +7,7 @@ using System.IO;
 using System.Collections.Generic;
 using System.IO.Compression;
 using System.Text.RegularExpressions;
+using System.Globalization;
 using MiniExcelLibs;
 using MiniExcelLibs.Picture;
 using System.Runtime.CompilerServices;
@@ -244,8 +245,8 @@ namespace velleno
                     // element with a parseable width wins.
                     if (!int.TryParse(elm.GetAttribute("min"), out int cMin) || !int.TryParse(elm.GetAttribute("max"), out int cMax) || !elm.HasAttribute("width")) continue;
                     if (colIdx < cMin || colIdx > cMax) continue;
-                    // double.TryParse here uses the current culture.
-                    if (!double.TryParse(elm.GetAttribute("width"), out double parsedW)) continue;
+                    // double.TryParse here uses the invariant culture.
+                    if (!double.TryParse(elm.GetAttribute("width"), NumberStyles.Float, CultureInfo.InvariantCulture, out double parsedW)) continue;
                     wCharWidth = parsedW;
                     break;
                 }
@@ -255,7 +256,7 @@ namespace velleno
             if (Math.Abs(wCharWidth - 8.43) < 0.0001)
             {
                 var sheetFormat = xml.SelectSingleNode("/x:worksheet/x:sheetFormatPr", ns) as XmlElement;
-                if (sheetFormat != null && sheetFormat.HasAttribute("defaultColWidth") && double.TryParse(sheetFormat.GetAttribute("defaultColWidth"), out double sFmtW))
+                if (sheetFormat != null && sheetFormat.HasAttribute("defaultColWidth") && double.TryParse(sheetFormat.GetAttribute("defaultColWidth"), NumberStyles.Float, CultureInfo.InvariantCulture, out double sFmtW))
                 {
                     wCharWidth = sFmtW;
                 }
@@ -272,7 +273,7 @@ namespace velleno
         {
             // 1. 首先尝试获取行节点的行高
             var rowNode = xml.SelectSingleNode($"/x:worksheet/x:sheetData/x:row[@r='{rowRefIdx}']", ns) as XmlElement;
-            if (rowNode != null && rowNode.HasAttribute("ht") && double.TryParse(rowNode.GetAttribute("ht"), out double rowH))
+            if (rowNode != null && rowNode.HasAttribute("ht") && double.TryParse(rowNode.GetAttribute("ht"), NumberStyles.Float, CultureInfo.InvariantCulture, out double rowH))
             {
                 // ht is in points. Worked example: 15 pt becomes 15 * 96 / 72 = 20 px.
                 return (int)Math.Round(PtToPx(rowH));
@@ -282,7 +283,7 @@ namespace velleno
             var sheetFormat = xml.SelectSingleNode("/x:worksheet/x:sheetFormatPr", ns) as XmlElement;
             if (sheetFormat != null)
             {
-                if (sheetFormat.HasAttribute("defaultRowHeight") && double.TryParse(sheetFormat.GetAttribute("defaultRowHeight"), out double fmtH))
+                if (sheetFormat.HasAttribute("defaultRowHeight") && double.TryParse(sheetFormat.GetAttribute("defaultRowHeight"), NumberStyles.Float, CultureInfo.InvariantCulture, out double fmtH))
                 {
                     return (int)Math.Round(PtToPx(fmtH));
                 }
@@ -303,7 +304,7 @@ namespace velleno
 
             // The height is stored back in points. Worked example: 48 px becomes 36 pt.
             // customHeight is needed, or Excel may recompute the height.
-            rowNode.SetAttribute("ht", PxToPt(heightPx).ToString("0.###"));   // 单位为点
+            rowNode.SetAttribute("ht", PxToPt(heightPx).ToString("0.###", CultureInfo.InvariantCulture));   // 单位为点
             rowNode.SetAttribute("customHeight", "1");   // 告诉 Excel 这是自定义高度行
             return true;
         }
