@@ -259,10 +259,10 @@ namespace velleno
                 f.AllowRepeat = false;
                 f.DefaultVal = "";
             }
-            string sql = "[Name],FieldName,DataType,ContentLen,EnEditor,AllowNull,AllowRepeat,DefaultVal,Options,SecLevel,TempletId,InnerLink,AutoComplete,Formula,Query,Visible,[Regex],[Note]";
+            string sql = "[Name],FieldName,DataType,ContentLen,EnEditor,AllowNull,AllowRepeat,DefaultVal,Options,SecLevel,TempletId,InnerLink,AutoComplete,Formula,Query,Visible,[Regex],[Note],[Remark]";
             // DataType, ContentLen, SecLevel and templetId are numeric and are concatenated into
             // the SQL. Every text or binary value goes through a parameter.
-            string sqltrail = "@Name,@FieldName," + (byte)f.DataType + "," + f.ContentLen + ",@EnEditor,@AllowNull,@AllowRepeat,@DefaultVal,@Options," + f.SecLevel + "," + templetId + ",@InnerLink,@AutoComplete,@Formula,@Query,@Visible,@Regex,@Note";
+            string sqltrail = "@Name,@FieldName," + (byte)f.DataType + "," + f.ContentLen + ",@EnEditor,@AllowNull,@AllowRepeat,@DefaultVal,@Options," + f.SecLevel + "," + templetId + ",@InnerLink,@AutoComplete,@Formula,@Query,@Visible,@Regex,@Note,@Remark";
             if (keepAttrs)
             {
                 // Layout positions are copied only with keepAttrs. Otherwise these columns are
@@ -341,6 +341,7 @@ namespace velleno
             }
             db.AddInParameter(cmd, "Regex", DbType.String, f.Regex);
             db.AddInParameter(cmd, "Note", DbType.String, f.Note);
+            db.AddInParameter(cmd, "Remark", DbType.String, f.Remark);
             cmds.Add(cmd);
             // The column change and the Fields insert run as one transaction list.
             DbHelper.ExeTransaction(db, cmds);
@@ -1122,6 +1123,7 @@ namespace velleno
             if (f.DataType == DataType.Query)
             {
                 // The cast throws when Query has no value.
+                if (((Query)f.Query).DynConditions != null)
                 foreach (var dc in ((Query)f.Query).DynConditions)
                 {
                     var tf = getField(f.TempletId, dc.TargetField);
@@ -1212,6 +1214,7 @@ namespace velleno
             bool result = false;
             if (f.DataType == DataType.Query)
             {
+                if (((Query)f.Query).DynConditions != null)
                 foreach (var dc in ((Query)f.Query).DynConditions)
                 {
                     if (dc.TargetField == fieldName)
@@ -1274,6 +1277,7 @@ namespace velleno
             Field tf;
             if (f.DataType == DataType.Query)
             {
+                if (((Query)f.Query).DynConditions != null)
                 foreach (var dc in ((Query)f.Query).DynConditions)
                 {
                     tf = getField(f.TempletId, dc.TargetField);
