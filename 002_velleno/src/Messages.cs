@@ -311,7 +311,7 @@ namespace velleno
 				condition.Append("Reader like '%|" + userInfo.ID.ToString() + "|%'");
 				if(msgType==MsgType.Read)
 					condition.Append(" and [Read] like '%|"+userInfo.ID.ToString()+"|%'");
-				else
+				else if(msgType==MsgType.Unread)
 					condition.Append(" and [Read] not like '%|"+userInfo.ID.ToString()+"|%'");
 			}
 			
@@ -371,7 +371,7 @@ namespace velleno
 				case MsgsSortField.Files:
 					// This must give the same order as the page list for prev and next to match
 					// what the user saw.
-					orderField="len(Files)";
+					orderField=Sys.IsAccess?"Files":"cast(Files as nvarchar(4000))";
 					break;
 				default:
 					throw new Exception("意外的MsgsSortField枚举值："+reader.Sort.SortField.ToString());
