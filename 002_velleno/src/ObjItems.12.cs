@@ -86,13 +86,13 @@ namespace velleno
                 {
                     Field field2 = Fields.getFieldById(context.KeyFieldID);
                     relationField = Fields.getFieldById(context.ForeignFieldID);
-                    if (string.IsNullOrEmpty(keyFieldValue))
-                    {
-                        throw new Exception("必须输入\"" + relationField.Name + "\"！");
-                    }
                     if ((field2 == null) || (relationField == null))
                     {
                         throw new Exception("错误：关联字段已被删除！");
+                    }
+                    if (string.IsNullOrEmpty(keyFieldValue))
+                    {
+                        throw new Exception("必须输入\"" + relationField.Name + "\"！");
                     }
                     if (!Power.FieldEditable(relationField, powerDemand, null))
                     {
@@ -386,13 +386,13 @@ namespace velleno
                 {
                     Field field9 = Fields.getFieldById(context.KeyFieldID);
                     field8 = Fields.getFieldById(context.ForeignFieldID);
-                    if (string.IsNullOrEmpty(keyFieldValue))
-                    {
-                        throw new Exception("必须输入\"" + field8.Name + "\"！");
-                    }
                     if ((field9 == null) || (field8 == null))
                     {
                         throw new Exception("错误：关联字段已被删除！");
+                    }
+                    if (string.IsNullOrEmpty(keyFieldValue))
+                    {
+                        throw new Exception("必须输入\"" + field8.Name + "\"！");
                     }
                     if (!Power.FieldEditable(field8, powerDemand, null))
                     {
@@ -576,9 +576,16 @@ namespace velleno
                             // in finally.
                             LockAutoNumber(f.ID);
                         }
+                        List<object> ids = new List<object>();
                         using(IDataReader reader = database.ExecuteReader(transaction, CommandType.Text, "select ID from [" + templetAttribute + "] order by ID"))
                         {
                             while (reader.Read())
+                            {
+                                ids.Add(reader[0]);
+                            }
+                        }
+                        foreach (object id in ids)
+                        {
                             {
                                 if (flag)
                                 {
@@ -594,8 +601,8 @@ namespace velleno
                                     // suffix. Uniqueness is not checked.
                                     parameter.Value = text + Util.RanCode(8) + rule.Suffix;
                                 }
-                                parameter2.Value = reader[0];
-                                database.ExecuteNonQuery(command);
+                                parameter2.Value = id;
+                                database.ExecuteNonQuery(command, transaction);
                             }
                         }
                         // Zero rows leave num at its initial value, so nothing is stored.
