@@ -345,7 +345,7 @@ namespace velleno
                                 sortby = sort.According.ToString();
                                 break;
                             case SortAccording.ID:
-                                dt.Columns.Add(new DataColumn("val", typeof(byte)));
+                                dt.Columns.Add(new DataColumn("val", typeof(int)));
                                 sortby = sort.According.ToString();
                                 break;
                             case SortAccording.LastModified:
@@ -388,10 +388,11 @@ namespace velleno
                             {
                                 sortsql = MakeSortSQL(sortby, sort.SortDirection);
                             }
-                            // rightsql is set again by each case that uses it. No view power skips
-                            // the template, development power adds no limit, read-only limits by
-                            // security level, and edit power also lets the user see records they
-                            // built.
+                            // rightsql is cleared for each template and set by each case that uses
+                            // it. No view power skips the template, development power adds no
+                            // limit, read-only limits by security level, and edit power also lets
+                            // the user see records they built.
+                            rightsql = "";
                             if (!ignorePower)
                             {
                                 TempletPower power = Power.getTempletPower(tid);
@@ -484,8 +485,9 @@ namespace velleno
 
                         // The default DataView sort is ascending, and " desc" is added only for
                         // Descending. Rows from different templates are merged by value here, not
-                        // by template.
-                        dt.DefaultView.Sort = "val" + (sort.SortDirection == System.Web.UI.WebControls.SortDirection.Descending ? " desc" : "");
+                        // by template. Without a "val" column (自定字段) rows keep the order each
+                        // template's query returned.
+                        dt.DefaultView.Sort = dt.Columns.Contains("val") ? "val" + (sort.SortDirection == System.Web.UI.WebControls.SortDirection.Descending ? " desc" : "") : "";
                         List<ObjIndex> ids1 = new List<ObjIndex>(dt.Rows.Count);
                         foreach (DataRowView drv in dt.DefaultView)
                         {
@@ -1180,14 +1182,14 @@ namespace velleno
                     // GetObjIndexes is called with false as its second argument.
                     var data = GetObjIndexes(setting, false);
                     rids = data.ConvertAll<int>(idx => idx.RecordID);
+                    HttpContext.Current.Session[key] = rids;
                 }
                 catch
                 {
-                    // A failed query is cached as an empty list, so in that session the condition
-                    // matches nothing until the entry is removed.
+                    // A failed query gives an empty list for this call only; it is not cached, so
+                    // the next call queries again.
                     rids = new List<int>();
                 }
-                HttpContext.Current.Session[key] = rids;
             }
 
             return rids;
