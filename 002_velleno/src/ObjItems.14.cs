@@ -40,15 +40,15 @@ namespace velleno
                             break;
                         case DateSection.Week:
                             // DayOfWeek formatted with "d" is its number, 0 for Sunday to 6 for
-                            // Saturday. Subtracting it from 1 moves back to Monday, and the extra
-                            // -7 steps one week further back.
-                            begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")) - 7);
+                            // Saturday. (n + 6) % 7 counts the days since Monday, so subtracting it
+                            // moves back to Monday, and the extra -7 steps one week further back.
+                            begin = now.AddDays(-((Convert.ToInt32(now.DayOfWeek.ToString("d")) + 6) % 7) - 7);
                             break;
                         case DateSection.Quarter:
-                            // (Month - 1) % 3 is the month's offset inside its quarter. For May
-                            // the offset is 1, so -3 - 1 moves back to January, and AddDays(1 -
-                            // Day) then moves to the 1st of that month.
-                            begin = now.AddMonths(-3 - (now.Month - 1) % 3).AddDays(1 - now.Day);
+                            // (Month - 1) % 3 is the month's offset inside its quarter. AddDays(1 -
+                            // Day) first moves to the 1st of the month; for May the offset is 1, so
+                            // -3 - 1 then moves back to January.
+                            begin = now.AddDays(1 - now.Day).AddMonths(-3 - (now.Month - 1) % 3);
                             break;
                         case DateSection.Year:
                             begin = new DateTime(now.Year - 1, 1, 1);
@@ -67,10 +67,10 @@ namespace velleno
                             begin = now.AddDays(1 - now.Day);
                             break;
                         case DateSection.Week:
-                            begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")));
+                            begin = now.AddDays(-((Convert.ToInt32(now.DayOfWeek.ToString("d")) + 6) % 7));
                             break;
                         case DateSection.Quarter:
-                            begin = now.AddMonths(-((now.Month - 1) % 3)).AddDays(1 - now.Day);
+                            begin = now.AddDays(1 - now.Day).AddMonths(-((now.Month - 1) % 3));
                             break;
                         case DateSection.Year:
                             begin = new DateTime(now.Year, 1, 1);
@@ -89,13 +89,13 @@ namespace velleno
                             begin = now.AddDays(1 - now.Day).AddMonths(1);
                             break;
                         case DateSection.Week:
-                            begin = now.AddDays(1 - Convert.ToInt32(now.DayOfWeek.ToString("d")) + 7);
+                            begin = now.AddDays(-((Convert.ToInt32(now.DayOfWeek.ToString("d")) + 6) % 7) + 7);
                             break;
                         case DateSection.Quarter:
-                            // This reaches the previous quarter's first month and then adds 3
-                            // months, giving the first day of the next quarter. For May this is -4
-                            // months to January, then +3 to April, then the 1st.
-                            begin = now.AddMonths(-3 - (now.Month - 1) % 3).AddDays(1 - now.Day).AddMonths(3);
+                            // This moves to the 1st of the month and then forward to the first
+                            // month of the next quarter. For May this is the 1st, then +2 months
+                            // to July.
+                            begin = now.AddDays(1 - now.Day).AddMonths(3 - (now.Month - 1) % 3);
                             break;
                         case DateSection.Year:
                             begin = new DateTime(now.Year + 1, 1, 1);
@@ -398,22 +398,27 @@ namespace velleno
                             // The master key column in the value list is swapped for the
                             // foreign-key parameter, so each row inserts one key read below.
                             cmd.CommandText = "insert into [" + r.TempletTable + "] (" + fieldString + ") values (" + valueString.Replace("[" + r.KeyField + "]", "@" + r.ForeignKeyField) + ")";
-                            using (IDataReader reader = db.ExecuteReader(CommandType.Text, "select [" + r.KeyField + "] from [" + t.TableName
+                            List<object> keys = new List<object>();
+                            using (IDataReader reader = db.ExecuteReader(tran, CommandType.Text, "select [" + r.KeyField + "] from [" + t.TableName
                                 + "] a where not exists (select ID from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] = a.[" + r.KeyField + "])"))
                             {
                                 while (reader.Read())
                                 {
-                                    cmd.Parameters[0].Value = reader[0];
-                                    // 可能存在多个自动编号字段，必须分别用新值
-                                    foreach (KeyValuePair<Field, DbParameter> kvp in dictAutoNumPars)
-                                    {
-                                        // Each auto-number field draws its own fresh value for
-                                        // every row. The fields it locks are recorded in
-                                        // dictLockedSerialField.
-                                        kvp.Value.Value = AutoNumber(db, tran, kvp.Key, r.TempletTable, dictLockedSerialField, now);
-                                    }
-                                    db.ExecuteNonQuery(cmd, tran);
+                                    keys.Add(reader[0]);
                                 }
+                            }
+                            foreach (object key in keys)
+                            {
+                                cmd.Parameters[0].Value = key;
+                                // 可能存在多个自动编号字段，必须分别用新值
+                                foreach (KeyValuePair<Field, DbParameter> kvp in dictAutoNumPars)
+                                {
+                                    // Each auto-number field draws its own fresh value for
+                                    // every row. The fields it locks are recorded in
+                                    // dictLockedSerialField.
+                                    kvp.Value.Value = AutoNumber(db, tran, kvp.Key, r.TempletTable, dictLockedSerialField, now);
+                                }
+                                db.ExecuteNonQuery(cmd, tran);
                             }
                             // The last used running values are written inside the transaction, so
                             // a rollback also discards them.
