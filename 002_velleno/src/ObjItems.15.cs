@@ -340,9 +340,11 @@ namespace velleno
 
                 if (dc.Parameters != null && dc.Parameters.Count > 0)
                 {
-                    foreach (DbParameter dp in dc.Parameters)
-                        cmd.Parameters.Add(dp);
+                    DbParameter[] dps = new DbParameter[dc.Parameters.Count];
+                    dc.Parameters.CopyTo(dps, 0);
                     dc.Parameters.Clear();
+                    foreach (DbParameter dp in dps)
+                        cmd.Parameters.Add(dp);
                 }
             }
             else
