@@ -50,6 +50,7 @@ namespace velleno
             // Maps an auto-number field ID to the last serial issued for it. Its keys are also the
             // set of fields unlocked at the end.
             Dictionary<int, int> fieldLastSerial = new Dictionary<int, int>();
+            List<int> lockedFields = new List<int>();
 
             //数据库连接
             using (DbConnection conn = db.CreateConnection())
@@ -159,6 +160,7 @@ namespace velleno
                                         {
                                             throw new Exception("字段“" + fld.Name + "”正被锁定，无法自动生成编号！");
                                         }
+                                        lockedFields.Add(fld.ID);
                                     }
                                 }
                             }
@@ -241,6 +243,7 @@ namespace velleno
                     {
                         UnlockAutoNumber(fieldLastSerial.Keys);
                     }
+                    UnlockAutoNumber(lockedFields);
                 }
             }
         }
