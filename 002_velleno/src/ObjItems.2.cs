@@ -381,11 +381,11 @@ namespace velleno
                 else
                 {
                     // If the extra sort part already names the sort field, only the extra part is
-                    // used, so the same column does not appear twice in order by. Its commas are
-                    // trimmed at both ends.
+                    // used, with that field marked descending, so the same column does not appear
+                    // twice in order by. Its commas are trimmed at both ends.
                     if (Regex.IsMatch(otherSortPart, @"\b" + sortFieldName + @"\b", RegexOptions.IgnoreCase))
                     {
-                        return " order by " + otherSortPart.Trim(',');
+                        return " order by " + Regex.Replace(otherSortPart.Trim(','), @"\b" + sortFieldName + @"\b", "$0 desc", RegexOptions.IgnoreCase);
                     }
                     return " order by [" + sortFieldName + "] desc" + otherSortPart;
                 }
@@ -755,7 +755,7 @@ namespace velleno
                 tf.FieldName + "] like @fileName";
             using (DbCommand cmd = db.GetSqlStringCommand(sql))
             {
-                db.AddInParameter(cmd, "fileName", DbType.String, "%" + fileName + "%");
+                db.AddInParameter(cmd, "fileName", DbType.String, "%" + escapeLikeValue(fileName) + "%");
                 // The name is matched anywhere in the column, so a name that is part of a longer
                 // stored name also counts as a reference.
                 return (int)db.ExecuteScalar(cmd) > 0;
