@@ -63,7 +63,7 @@ namespace velleno
             Type fieldType = typeof(string);
             string fieldName = sort.According.ToString();
             // Creation time is sorted by the LastModified column after UpdateDirIndex runs for
-            // these templates. Its column type stays string.
+            // these templates. Its column type is DateTime.
             if (sort.According == SortAccording.CreationTime)
             {
                 List<Templet> templets = new List<Templet>();
@@ -74,6 +74,7 @@ namespace velleno
                 }
                 UpdateDirIndex(templets);
                 fieldName = SortAccording.LastModified.ToString();
+                fieldType = typeof(DateTime);
             }
             else if (sort.According == SortAccording.LastModified)
             {
@@ -501,7 +502,7 @@ namespace velleno
                             finalFieldValue = Util.getCurrentUserName();
                             break;
                         case BaseAttribute.LastMender:
-                            finalFieldValue = DateTime.Now.ToString();
+                            finalFieldValue = Util.getCurrentUserName();
                             break;
                         case BaseAttribute.LastModified:
                             if (fid_condValues.TryGetValue(sourceField.FieldName, out finalFieldValue))
@@ -615,6 +616,8 @@ namespace velleno
                             pair.Value.Add(field);
                         if (pair.Value.Count > 0)
                             ProcessDynamicField(cmd, pair.Value, true);
+                        ProcessReadProtect(Templets.getTempletById(filter.TempletID), cmd);
+                        if (cmd.CommandText == "select ID from Templets where 1 <> 1") return null;
                         // The aggregate runs over the filtered query wrapped as a derived table.
                         // The dynamic field must be part of that inner select, which is why it is
                         // added above.
@@ -630,6 +633,8 @@ namespace velleno
                     {
                         if (pair.Value.Count > 0)
                             ProcessDynamicField(cmd, pair.Value, true);
+                        ProcessReadProtect(Templets.getTempletById(filter.TempletID), cmd);
+                        if (cmd.CommandText == "select ID from Templets where 1 <> 1") return new string[] { "0" };
                         // Only a lowercase "select *" at the very start is replaced by count(*).
                         // Any other form is left unchanged.
                         Regex reg = new Regex(@"^select \*", RegexOptions.None);//不能区分大小写
