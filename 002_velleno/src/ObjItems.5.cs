@@ -386,9 +386,8 @@ namespace velleno
                             DbCommand flowCmd = db.GetSqlStringCommand("update WorkFlows set Flow = @Flow, Subject = @Subject, State = @State, Builder = @Builder, EndTime = @EndTime, Starter = @Starter where TempletID = "
                                 + tid.ToString() + " and FormID = " + rid.ToString());
                             db.AddInParameter(flowCmd, "Flow", DbType.String, Util.XmlSerialiaze(flow));
-                            // On update the subject is taken as given and is not rebuilt from the
-                            // template.
-                            db.AddInParameter(flowCmd, "Subject", DbType.String, flowAttrs.Subject);
+                            // On update the subject is built the same way as on insert.
+                            db.AddInParameter(flowCmd, "Subject", DbType.String, makeFlowSubject(flow.Options, objItem, flowAttrs.Subject, templet.Name));
                             db.AddInParameter(flowCmd, "State", DbType.Byte, (byte)0);
                             db.AddInParameter(flowCmd, "Builder", DbType.String, objItem.Builder);
                             db.AddInParameter(flowCmd, "EndTime", DbType.DateTime, balanceTime.ToString(Time.Default));
