@@ -349,7 +349,7 @@ namespace velleno
 										}
 										else if (isV2FieldCode)
 										{
-											DateTime maxValue = isV1Empty ? DateTime.MinValue : DateTime.Parse(v1);
+											DateTime maxValue = isV1Empty ? Time.MinTime : DateTime.Parse(v1);
 											cm += " between " + Time.getSqlTimeString(maxValue) + " and " + v2;
 										}
 										else
