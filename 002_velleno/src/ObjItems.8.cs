@@ -122,6 +122,8 @@ namespace velleno
             DbCommand cmd = null;
             IDataReader reader = null;
 
+            try
+            {
             switch (sortSetting.According)
             {
                 case SortAccording.DefaultPosition:
@@ -164,6 +166,16 @@ namespace velleno
                         {
                             continue;
                         }
+                        // The reader from the previous template is closed before a new one is
+                        // opened; only the last reader is closed after the switch.
+                        if (reader != null)
+                        {
+                            reader.Close();
+                        }
+                        if (cmd != null)
+                        {
+                            cmd.Dispose();
+                        }
                         if (f.IsDynamicType)
                         {
                             cmd = db.GetSqlStringCommand("select ID from [" + (string)Templets.getAttribute(kvp.Key, "TableName") + "] where ID in (" + kvp.Value.Value + ")");
@@ -172,12 +184,6 @@ namespace velleno
                         else
                         {
                             cmd = db.GetSqlStringCommand("select ID,[" + fieldName + "] from [" + (string)Templets.getAttribute(kvp.Key, "TableName") + "] where ID in (" + kvp.Value.Value + ")");
-                        }
-                        // The reader from the previous template is closed before a new one is
-                        // opened; only the last reader is closed after the switch.
-                        if (reader != null)
-                        {
-                            reader.Close();
                         }
                         reader = db.ExecuteReader(cmd);
                         while (reader.Read())
@@ -195,15 +201,19 @@ namespace velleno
                     {
                         // The enum name is used as the column name, so these enum members must
                         // match column names in every template table.
+                        if (reader != null)
+                        {
+                            reader.Close();
+                        }
+                        if (cmd != null)
+                        {
+                            cmd.Dispose();
+                        }
                         cmd = db.GetSqlStringCommand(
                                 "select ID," + sortSetting.According.ToString() + " from ["
                                 + (string)Templets.getAttribute(pair.Key, "TableName") + "] where ID in ("
                                 + pair.Value + ")");
 
-                        if (reader != null)
-                        {
-                            reader.Close();
-                        }
                         reader = db.ExecuteReader(cmd);
                         while (reader.Read())
                         {
@@ -256,14 +266,17 @@ namespace velleno
                     }
                     break;
             }
-
-            if (reader != null)
-            {
-                reader.Close();
             }
-            if (cmd != null)
+            finally
             {
-                cmd.Dispose();
+                if (reader != null)
+                {
+                    reader.Close();
+                }
+                if (cmd != null)
+                {
+                    cmd.Dispose();
+                }
             }
 
             // Whatever order the queries returned, the result follows the order of the input
