@@ -583,7 +583,7 @@ namespace velleno
                         int value = Util.CountCharsAsCHS(cleaned + f.Name);
                         if (n + value > count || value > 50)
                         {
-                            m = Math.Min(count - n - value, 50);
+                            m = Math.Min(count - n - Util.CountCharsAsCHS(f.Name), 50);
                             if (m > 0)
                             {
                                 cleaned = Util.TrimStr(cleaned, m);
