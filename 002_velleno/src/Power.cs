@@ -31,6 +31,7 @@ namespace velleno
             {
                 if (Sys.DenyAnonymous)
                     return rp;
+                roleName = "匿名用户";
             }
             // Rows.Find needs the RolePower table to have Role as its primary key. A role with no
             // row gets an all-false RolePower.
@@ -184,13 +185,12 @@ namespace velleno
         public static void setPower(string roleName, RolePower rp)
         {
             DataTable RoleTb = (DataTable)Comm.GlobalDs.Tables["RolePower"];
-            // Find runs before the lock, so the row lookup and the insert are not one atomic step.
-            DataRow dr = RoleTb.Rows.Find(roleName);
-
+            // Find runs under the lock, so the row lookup and the insert are one atomic step.
             // Rows are changed under the shared lock, so concurrent writers do not interleave
             // fields of the same row.
             lock (Comm.objLock)
             {
+                DataRow dr = RoleTb.Rows.Find(roleName);
                 bool addFlag = false;
                 if (dr == null)
                 {
