@@ -162,9 +162,8 @@ namespace velleno
                     var c1Var = !string.IsNullOrEmpty(fc.Value1) && Regs.VarOrCode.IsMatch(fc.Value1);
                     var c2Var = !string.IsNullOrEmpty(fc.Value2) && Regs.VarOrCode.IsMatch(fc.Value2);
 
-                    // Value1 is not null-checked here, so a condition with an empty Value1 throws
-                    // and is logged as a failed run.
-                    return c1Var || c2Var || fc.Value1.StartsWith("{");
+                    // An empty Value1 does not count as starting with "{".
+                    return c1Var || c2Var || (!string.IsNullOrEmpty(fc.Value1) && fc.Value1.StartsWith("{"));
                   }))
                   {
                     condition.Filters.Add(new FilterCondition()
