@@ -432,6 +432,7 @@ namespace velleno
                 con.SmsContent = Util.ClearHtmlTags(content, false);
             con.MsgContent = content;
             con.WeixinContent = content;
+            con.FeishuContent = content;
             // RemindId is null, so internal messages go out through SendMsg.
             Notify(way, new RemindTo(exers), subject, con, null, user);
         }
