@@ -97,9 +97,10 @@ namespace velleno
 					webrequest.Method = "POST";
 					webrequest.ContentType = "application/x-www-form-urlencoded;charset=utf-8";
 					webrequest.ContentLength = postData.Length;
-					Stream outstream = webrequest.GetRequestStream();
-					outstream.Write(postData, 0, postData.Length);
-					outstream.Close();
+					using (Stream outstream = webrequest.GetRequestStream())
+					{
+						outstream.Write(postData, 0, postData.Length);
+					}
 
 					string sResult = "";
 					using (HttpWebResponse webresponse = (HttpWebResponse)webrequest.GetResponse())
@@ -254,7 +255,7 @@ namespace velleno
             // becomes "13800000000,13900000000".
             this.number = System.Text.RegularExpressions.Regex.Replace(number, @"\D+", smsseparator);
             // At least three leading digits are required, so input that held no digits fails here.
-            if (!System.Text.RegularExpressions.Regex.IsMatch(this.number, @"^\d{3,}[0-9 ,]*$"))
+            if (!System.Text.RegularExpressions.Regex.IsMatch(this.number, @"^\d{3,}[0-9 ,|]*$"))
                 throw new Exception("电话号码无效！");
         }
         private string number;
