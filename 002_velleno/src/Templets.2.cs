@@ -151,9 +151,9 @@ namespace velleno
                                 // it is, so the layout keeps pointing at the source field ID.
                                 if (!int.TryParse(match.Groups["fid"].Value, out var oidx) || !dictFGSourceFid.TryGetValue(oidx, out var nidx))
                                     return text;
-                                // Only the double-quoted form is rewritten; a match written with
-                                // single quotes returns unchanged even when a new ID exists.
-                                return text.Replace("fid=\"" + oidx + "\"", "fid=\"" + nidx + "\"");
+                                // The fid digits are rewritten whether the attribute uses single
+                                // or double quotes.
+                                return text.Replace(match.Groups["fid"].Value, nidx.ToString());
                             });
                         }
 
