@@ -399,27 +399,27 @@ namespace velleno
             // Rounds up so a final partial batch still gets its own file. For example, 4500 rows
             // with a batch of 2000 gives 3 files, _0, _1 and _2, holding 2000, 2000 and 500 rows.
             // An empty table gives 0, so no file is written and the list comes back empty.
-            int count = (int)Math.Ceiling((double)Count(table) / batch);
+            int count;
             string sql, filename, path;
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
             using (System.Data.Common.DbConnection conn = db.CreateConnection())
             {
                 conn.Open();
-                System.Data.Common.DbTransaction tran = conn.BeginTransaction();
+                System.Data.Common.DbTransaction tran = conn.BeginTransaction(Sys.IsAccess ? IsolationLevel.ReadCommitted : IsolationLevel.Serializable);
+                count = (int)Math.Ceiling((double)(int)db.ExecuteScalar(tran, CommandType.Text, "select count(*) from [" + table + "]") / batch);
                 for (int i = 0; i < count; i++)
                 {
                     // Each batch after the first restarts after the largest ID among the first
                     // i*batch rows in ID order. This relies on IDs being unique and on rows not
-                    // being added or removed between batches. If rows change mid-export, later
-                    // files can skip or repeat rows.
+                    // being added or removed between batches, which the transaction enforces.
                     if (i == 0)
                         sql = "select top " + batch + " * from [" + table + "] order by ID asc";
                     else
                         sql = "select top " + batch + " * from [" + table 
                             + "] where ID > (Select Max(ID) from (select top " + i * batch + " ID from [" + table 
                             + "] order by ID asc) as T) order by ID asc";
-                    // This query runs through db on its own connection, not through conn or tran.
-                    DataSet data = db.ExecuteDataSet(CommandType.Text, sql);
+                    // This query runs on conn within tran.
+                    DataSet data = db.ExecuteDataSet(tran, CommandType.Text, sql);
                     // File names follow the pattern tid_batchindex.data and have no timestamp, so
                     // a second export into the same baseDir overwrites the earlier files of that
                     // template.
