@@ -147,15 +147,22 @@ namespace velleno
                 cmdU.CommandText = sqlUpdate + " where ID = @ID";
                 db.AddInParameter(cmdU, "ID", DbType.Int32, "ID", DataRowVersion.Original);
 
-                cmdI.Connection = cmdU.Connection = db.CreateConnection();
+                DbConnection conn = db.CreateConnection();
+                try
+                {
+                    cmdI.Connection = cmdU.Connection = conn;
 
-                da.InsertCommand = cmdI;
-                da.UpdateCommand = cmdU;
+                    da.InsertCommand = cmdI;
+                    da.UpdateCommand = cmdU;
 
-                da.Update(dataTable);
-
-                cmdI.Dispose();
-                cmdU.Dispose();
+                    da.Update(dataTable);
+                }
+                finally
+                {
+                    if (conn != null) conn.Dispose();
+                    cmdI.Dispose();
+                    cmdU.Dispose();
+                }
 
                 Data.UpdateDirIndex(new List<Templet> { tm });
 
