@@ -67,7 +67,7 @@ namespace velleno
             foreach (DataRow dr in Table.Select("PowerAs is not null"))
             {
                 var intPowerAs = (int)dr["PowerAs"];
-                var tid = rtn.Find(a => a.PowerAs == intPowerAs);//作为以tid为名的权限的映射方
+                var tid = rtn.Find(a => a.ID == intPowerAs);//作为以tid为名的权限的映射方
                 if (tid != null)
                 {
                     var t = getTempletById((int)dr["ID"]);
