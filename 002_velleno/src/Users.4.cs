@@ -228,10 +228,10 @@ namespace velleno
 				num = db.ExecuteNonQuery(dbCommand);
 			}
 
-			// The cache is compared with the realName argument even when realnameChangable is
-			// false, so the cached RealName can be set to a value that was not written to the
+			// The cache is compared with the realName argument only when realnameChangable is
+			// true, so the cached RealName only takes a value that was written to the
 			// database.
-			if (getDisplayName(userName) != realName)
+			if (realnameChangable && getDisplayName(userName) != realName)
 			{
 				DataRow res = UsersTable.Rows.Find(userName);
 				if (res == null)
