@@ -244,8 +244,9 @@ namespace velleno
 		{
 			if (!string.IsNullOrEmpty(name))
 			{
-				// Unlike getUserName, quotes in the name are not checked here.
-				DataRow[] rows = UsersTable.Select("UserName = '" + name + "' or RealName = '" + name + "'");
+				// Unlike getUserName, quotes in the name are allowed here; they are doubled for the filter.
+				string q = name.Replace("'", "''");
+				DataRow[] rows = UsersTable.Select("UserName = '" + q + "' or RealName = '" + q + "'");
 				if (rows.Length > 0) return (int)rows[0]["ID"];
 			}
 			return -1;
