@@ -42,7 +42,7 @@ namespace velleno
 
             bool enabledAttr1 = !string.IsNullOrEmpty(Sys.UserAttrs.Attr1);
             bool enabledAttr2 = !string.IsNullOrEmpty(Sys.UserAttrs.Attr2);
-            bool enabledAttr3 = !Util.IsBackTime(Sys.UserAttrs.Attr3);
+            bool enabledAttr3 = !string.IsNullOrEmpty(Sys.UserAttrs.Attr3);
 
             // Attribute headers are added after the fixed headers, so they always form the last
             // columns, in the order Attr1, Attr2, Attr3.
