@@ -181,7 +181,7 @@ namespace velleno
                         password = defaultpwd;
                         if (i_pwd >= 0)
                         {
-                            password = row["密码"].ToString().Trim();
+                            password = Util.AsText(row["密码"]).Trim();
                             if (string.IsNullOrWhiteSpace(password))
                             {
                                 password = defaultpwd;
@@ -192,7 +192,7 @@ namespace velleno
                         realname = "";
                         if (i_nm >= 0)
                         {
-                            realname = row["真实姓名"].ToString().Trim();
+                            realname = Util.AsText(row["真实姓名"]).Trim();
                             if (!string.IsNullOrEmpty(realname))
                             {
                                 if (!IsValidName(realname))
@@ -253,7 +253,7 @@ namespace velleno
                                 malefirst = !(new string[] { "女", "female", "women", "woman", "girl" }.Contains(sex, StringComparer.OrdinalIgnoreCase));
                             }
                         }
-                        address = i_adr >= 0 ? row["地址"].ToString().Trim() : defaultAddress;
+                        address = i_adr >= 0 ? Util.AsText(row["地址"]).Trim() : defaultAddress;
                         zip = i_zip >= 0 ? Util.AsText(row["邮编"]).Trim() : defaultZip;
 
                         if (i_eml >= 0)
@@ -273,7 +273,7 @@ namespace velleno
                         {
                             email = defaultEmail;
                         }
-                        phone = i_phn >= 0 ? row["电话"].ToString().Trim() : defaultPhone;
+                        phone = i_phn >= 0 ? Util.AsText(row["电话"]).Trim() : defaultPhone;
 
                         if (hasPwda)
                         {
@@ -303,6 +303,7 @@ namespace velleno
                         }
 
                         MembershipCreateStatus status;
+                        bool created = false;
                         try
                         {
                             // Accounts are created already approved. On failure CreateUser returns
@@ -310,6 +311,7 @@ namespace velleno
                             // turns into a report line.
                             if (Membership.CreateUser(usr, password, email, pwdq, pwda, true, out status) != null)
                             {
+                                created = true;
 
                                 parm_username.Value = usr;
                                 parm_unitid.Value = unitId;
@@ -322,7 +324,7 @@ namespace velleno
                                 um = new UserMore();
                                 if (i_attr1 > -1)
                                 {
-                                    um.Attr1 = row[Sys.UserAttrs.Attr1].ToString().Trim();
+                                    um.Attr1 = Util.AsText(row[Sys.UserAttrs.Attr1]).Trim();
                                 }
                                 if (i_attr2 > -1)
                                 {
@@ -330,7 +332,7 @@ namespace velleno
                                 }
                                 if (i_attr3 > -1)
                                 {
-                                    um.Attr3 = row[Sys.UserAttrs.Attr3].ToString().Trim();
+                                    um.Attr3 = Util.AsText(row[Sys.UserAttrs.Attr3]).Trim();
                                 }
                                 // The custom attributes are stored as serialized XML in the More
                                 // column. Attributes whose columns are absent stay unset.
@@ -345,13 +347,14 @@ namespace velleno
                                     continue;
                                 }
                                 n++;
+                                created = false;
                                 if (i_role >= 0)
                                 {
                                     // Roles may be separated by ASCII or full-width semicolons,
                                     // the enumeration comma, a space or a pipe, and empty pieces
                                     // are dropped. For example, "admin；editor  |x" gives three
                                     // roles.
-                                    roles = row["角色"].ToString().Trim().Split(";；、 |".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
+                                    roles = Util.AsText(row["角色"]).Trim().Split(";；、 |".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
                                     if (roles.Length > 0)
                                     {
                                         roles2 = roles;
@@ -410,6 +413,10 @@ namespace velleno
                         }
                         catch (Exception exp)
                         {
+                            if (created)
+                            {
+                                Membership.DeleteUser(usr);
+                            }
                             rptb.AppendLine("第" + (rowIndex + 2) + "行：" + exp.Message);
                         }
                     }
