@@ -30,6 +30,8 @@ namespace VELLENO.DAL
             SQLiteCommand sqlcmd = connection.CreateCommand();
 
             System.Data.Common.DbTransaction trans = connection.BeginTransaction();
+            try
+            {
 
             sqlcmd.CommandText = "insert into Chat_Contacts(BelongContact,ConversationId,ContactId,NamePyFirst,NamePyFull,ChatPyFirstName,ChatPyFullName,Type,ChineseName,ChineseGroupName) values (@BelongContact,@ConversationId,@ContactId,@NamePyFirst,@NamePyFull,@ChatPyFirstName,@ChatPyFullName,@Type,@ChineseName,@ChineseGroupName)";
 
@@ -50,7 +52,11 @@ namespace VELLENO.DAL
                 sqlcmd.ExecuteNonQuery();
             }
             trans.Commit();
-            connection.Close();
+            }
+            finally
+            {
+                connection.Close();
+            }
         }
 
         #endregion
@@ -271,8 +277,16 @@ namespace VELLENO.DAL
                                     + ") and BelongContact=@BelongContact and ContactId<>@BelongContact";
 
 
-            DataTable dt = SQLiteHelper.ExecuteDataTable(connection,
+            DataTable dt;
+            try
+            {
+                dt = SQLiteHelper.ExecuteDataTable(connection,
                     sql, param);
+            }
+            finally
+            {
+                connection.Close();
+            }
             if (dt != null && dt.Rows.Count > 0)
             {
                 models = dt.ToList<ConModel>();
@@ -307,8 +321,16 @@ namespace VELLENO.DAL
 where BelongContact=@BelongContact and ConversationId in (" + inList + ")";
 
 
-                DataTable dt = SQLiteHelper.ExecuteDataTable(connection,
+                DataTable dt;
+                try
+                {
+                    dt = SQLiteHelper.ExecuteDataTable(connection,
                         sql, param.ToArray());
+                }
+                finally
+                {
+                    connection.Close();
+                }
                 if (dt != null && dt.Rows.Count > 0)
                 {
                     models = dt.ToList<ConModel>();
@@ -316,6 +338,7 @@ where BelongContact=@BelongContact and ConversationId in (" + inList + ")";
             }
             catch (Exception ex)
             { 
+                return null;
             }
             return models;
         }
@@ -340,8 +363,16 @@ where BelongContact=@BelongContact and ConversationId in (" + inList + ")";
             string sql = @"select ConversationId,ContactId as ConID from StaticGroupPeoMsg
 where BelongContact=@BelongContact and ConversationId in (" + inList + ")";
 
-            DataTable dt = SQLiteHelper.ExecuteDataTable(connection,
+            DataTable dt;
+            try
+            {
+                dt = SQLiteHelper.ExecuteDataTable(connection,
                     sql, param.ToArray());
+            }
+            finally
+            {
+                connection.Close();
+            }
             if (dt != null && dt.Rows.Count > 0)
             {
                 models = dt.ToList<ConModel>();
