@@ -59,9 +59,17 @@ namespace VELLENO.DAL
                     // A new connection is created and opened on every call. It is not taken from
                     // connPool, so the caller has to close it.
                     SQLiteConnection connection = new SQLiteConnection(config);
-                    if (connection.State !=    System.Data .ConnectionState.Open )
+                    try
                     {
-                        connection.Open();
+                        if (connection.State !=    System.Data .ConnectionState.Open )
+                        {
+                            connection.Open();
+                        }
+                    }
+                    catch
+                    {
+                        connection.Dispose();
+                        throw;
                     }
 
                     return connection;
