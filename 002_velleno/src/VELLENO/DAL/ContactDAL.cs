@@ -23,6 +23,7 @@ namespace VELLENO.DAL
         /// </summary>
         public static void AddContact(List<Contract> contact, long belongContact)
         {
+            System.Data.Common.DbTransaction myTrans = null;
             try
             {                
                 string str = ConnMng.GetConnectionString();
@@ -31,7 +32,7 @@ namespace VELLENO.DAL
                 // inserted in that case.
                 if (conn == null || conn.State != ConnectionState.Open) { return; }
                     SQLiteCommand cmd = conn.CreateCommand();
-                    System.Data.Common.DbTransaction myTrans = conn.BeginTransaction();
+                    myTrans = conn.BeginTransaction();
                     cmd.CommandText = "insert into Contacts \r\n(BelongContact,ContactId,DataVersion,DeptId,IsExistsPhoto,Photo,Name,Phone,Email,Position,FirstNamePy,FirstNameNum,FullNamePy,FullNameNum,Sort,IsUpdate,PhotoIsDown,viewLev,openLev,KHstatus) \r\nvalues (@BelongContact,@ContactId,@DataVersion,@DeptId,@IsExistsPhoto,@Photo,@Name,@Phone,@Email,@Position,@FirstNamePy,@FirstNameNum,@FullNamePy,@FullNameNum,@Sort,@IsUpdate,@PhotoIsDown,@viewLev,@openLev,@status)";
 
                     foreach (Contract item in contact)
@@ -63,6 +64,7 @@ namespace VELLENO.DAL
             }
             catch 
             {
+                try { if (myTrans != null) { myTrans.Rollback(); myTrans.Dispose(); } } catch { }
 
             }
         }
@@ -242,10 +244,10 @@ namespace VELLENO.DAL
                 new SQLiteParameter("@contactid",contactid),
                                            };
             // The limit of 50 is applied inside the subquery, before the department joins. "group
-            // by c.id" keeps one row per department, and "c.Id > 0" drops matches with no
-            // department link.
+            // by a.contactId, c.id" keeps one row per contact and department, and "c.Id > 0" drops
+            // matches with no department link.
             string sql = @"select a.*,c.deptname,c.DeptAllName from 
-(select * from Contacts where (Name like '%' || @Name || '%' or FirstNamePy like '%' || @Name || '%' or FullNamePy like '%' || @Name || '%') and belongContact = @contactid limit 50) a left join DepartWithContact b on a.[contactId] = b.contactId left join Departments c on b.deptId = c.Id where a.BelongContact=@contactid and c.Id > 0 group by  c.id";
+(select * from Contacts where (Name like '%' || @Name || '%' or FirstNamePy like '%' || @Name || '%' or FullNamePy like '%' || @Name || '%') and belongContact = @contactid limit 50) a left join DepartWithContact b on a.[contactId] = b.contactId left join Departments c on b.deptId = c.Id where a.BelongContact=@contactid and c.Id > 0 group by a.contactId, c.id";
             SQLiteConnection myConnection = ConnMng.GetConnection();
             DataTable ResTable = SQLiteHelper.ExecuteDataTable(myConnection, sql, parameters);
             if (ResTable != null)
@@ -315,17 +317,18 @@ namespace VELLENO.DAL
         /// <summary>
         /// Rewrites the main fields of existing contacts in one transaction, keyed on ContactId and
         /// account. A contact with no row is skipped silently, because the update matches nothing.
-        /// Exceptions are swallowed.
+        /// Exceptions roll the batch back and are passed on to the caller.
         /// </summary>
         public static void UpdateContact(List<Contract> contact, long belongContact)
         {
+            System.Data.Common.DbTransaction myTrans = null;
             try
             {
                 string str = ConnMng.GetConnectionString();
                     SQLiteConnection conn = ConnMng.GetConnection();
                     if (conn == null || conn.State != ConnectionState.Open) { return; }
                     SQLiteCommand cmd = conn.CreateCommand();
-                    System.Data.Common.DbTransaction myTrans = conn.BeginTransaction();
+                    myTrans = conn.BeginTransaction();
                     cmd.CommandText = @"update Contacts set DataVersion=@DataVersion,DeptId=@DeptId,IsExistsPhoto=@IsExistsPhoto,Name=@Name,
                         Phone=@Phone,Email=@Email,Position=@Position,FirstNamePy=@FirstNamePy,FirstNameNum=@FirstNameNum,FullNamePy=@FullNamePy,
                         FullNameNum=@FullNameNum,Sort=@Sort,IsUpdate = @IsUpdate,PhotoIsDown = @PhotoIsDown,viewLev = @viewLev,openLev =@openLev,
@@ -358,6 +361,8 @@ namespace VELLENO.DAL
             }
             catch
             {
+                try { if (myTrans != null) { myTrans.Rollback(); myTrans.Dispose(); } } catch { }
+                throw;
 
             }
         }
@@ -636,7 +641,8 @@ where a.BelongContact=@BelongContact and  a.contactId=@ContactId and c.Id > 0 gr
                 StringBuilder sb = new StringBuilder();
                 foreach (var item in ids)
                 {
-                    sb.Append(ContactDAL.GetContactById(Convert.ToInt32(item), belongContact).Name + ",");
+                    Contract member = ContactDAL.GetContactById(Convert.ToInt32(item), belongContact);
+                    if (member != null) { sb.Append(member.Name + ","); }
                 }
                 sb.Remove(sb.Length - 1, 1);
                 return sb.ToString();
