@@ -20,8 +20,8 @@ namespace VELLENO.DAL
         /// </summary>
         public static void AddDepartment(List<Department> dept, long belongContact)
         {
-            // Any failure, including a failed insert partway through, is swallowed here, so
-            // callers cannot tell whether the rows were written.
+            // Any failure, including a failed insert partway through, is passed on to the
+            // caller.
             try
             {
                 ConnMng.GetConnectionString();
@@ -37,10 +37,13 @@ namespace VELLENO.DAL
                     // column order exactly: BelongContact, Id, Version, ParentId, DeptName,
                     // DeptAllName, Sort.
                     cmd.CommandText = "insert into Departments values(@BelongContact,@Id,@Version,@ParentId,@DeptName,@DeptAllName,@Sort)";
+                    try
+                    {
                     foreach (var item in dept)
                     {
-                        // AddWithValue runs on the same command on every pass, so from the second
-                        // item on each name appears in the collection more than once.
+                        // The same command is reused on every pass, so its parameters are cleared
+                        // before each item's values are added.
+                        cmd.Parameters.Clear();
                         cmd.Parameters.AddWithValue("@Id", item.Id);
                         cmd.Parameters.AddWithValue("@BelongContact", belongContact);
                         cmd.Parameters.AddWithValue("@Version", item.Version);
@@ -50,9 +53,16 @@ namespace VELLENO.DAL
                         cmd.Parameters.AddWithValue("@Sort", item.Sort);
                         cmd.ExecuteNonQuery();
                     }
+                    }
+                    catch
+                    {
+                        Transaction.Rollback();
+                        cn.Close();
+                        throw;
+                    }
 
-                    // Rows become visible only at this commit; an exception before it leaves the
-                    // transaction open and skips the close.
+                    // Rows become visible only at this commit; an exception before it rolls the
+                    // transaction back and closes the connection.
                     Transaction.Commit();
                     cn.Close();
                 }
@@ -60,6 +70,7 @@ namespace VELLENO.DAL
             }
             catch
             {
+                throw;
             }
 
         }
@@ -70,15 +81,15 @@ namespace VELLENO.DAL
         /// </summary>
         public static bool DepartmentFull(List<Department> lstDpt_C, long belongContact)
         {
-            // The transaction begins before the null and state check below, so a null connection
-            // throws here rather than reaching the false branch.
+            // The transaction begins only after the null and state check below, so a null or
+            // closed connection reaches the false branch.
             ConnMng.GetConnectionString();
             bool result = false;
             SQLiteConnection cn = ConnMng.GetConnection();
-            System.Data.Common.DbTransaction Transaction = cn.BeginTransaction();
 
             if (cn != null && cn.State == System.Data.ConnectionState.Open)
             {
+                System.Data.Common.DbTransaction Transaction = cn.BeginTransaction();
                 try
                 {
                     foreach (var item in lstDpt_C)
@@ -124,6 +135,7 @@ namespace VELLENO.DAL
                     // On failure no rows from the list are kept, and the exception is passed to
                     // the caller.
                     Transaction.Rollback();
+                    cn.Close();
                     throw;
                 }
             }
@@ -311,8 +323,8 @@ namespace VELLENO.DAL
         /// </summary>
         public static void UpdateDepartments(List<Department> dept, long belongContact)
         {
-            // As in AddDepartment, errors are swallowed and the commit is skipped, so a failing
-            // batch writes nothing and the caller is not told.
+            // As in AddDepartment, errors are passed on to the caller and the commit is skipped,
+            // so a failing batch writes nothing.
             try
             {
                 ConnMng.GetConnectionString();
@@ -326,6 +338,7 @@ namespace VELLENO.DAL
                                           "set Version = @Version,ParentId = @ParentId,DeptName = @DeptName,DeptAllName = @DeptAllName,Sort = @Sort where Id = @Id and BelongContact=@BelongContact";
                     foreach (var item in dept)
                     {
+                        cmd.Parameters.Clear();
                         cmd.Parameters.AddWithValue("@Id", item.Id);
                         cmd.Parameters.AddWithValue("@BelongContact", belongContact);
                         cmd.Parameters.AddWithValue("@Version", item.Version);
@@ -342,6 +355,7 @@ namespace VELLENO.DAL
             }
             catch
             {
+                throw;
             }
         }
 
