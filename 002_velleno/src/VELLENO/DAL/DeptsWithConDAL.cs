@@ -49,7 +49,8 @@ namespace VELLENO.DAL
             {
                 foreach (var item in lstContracts_C)
                 {
-                    SQLiteCommand cmd = (SQLiteCommand)cn.CreateCommand();
+                    using (SQLiteCommand cmd = (SQLiteCommand)cn.CreateCommand())
+                    {
                     SQLiteParameter[] parameters = new SQLiteParameter[]
 					        { 
 						        new SQLiteParameter("@BelongContact", item.BelongContact), 
@@ -72,6 +73,7 @@ namespace VELLENO.DAL
                         }
                     }
                     cmd.ExecuteNonQuery();
+                    }
                 }
 
                 Transaction.Commit();
@@ -85,6 +87,10 @@ namespace VELLENO.DAL
                 // sees false.
                 Transaction.Rollback();
                 return result;
+            }
+            finally
+            {
+                Transaction.Dispose();
             }
         }
 
