@@ -70,11 +70,11 @@ namespace VELLENO.DAL
 
         /// <summary>
         /// Bulk-loads the group list inside one transaction, so a reader never sees part of the
-        /// list. Any exception is swallowed, so the caller cannot tell a failed load from an empty
-        /// one.
+        /// list. Any exception rolls the load back and is passed on to the caller.
         /// </summary>
         public static void FullGroupSql(List<StaticGroupMsg> rsp,long belongContact)
         {
+            SQLiteTransaction trans = null;
             try
             {
                 string _Conn = ConnMng.GetConnectionString();
@@ -86,7 +86,7 @@ namespace VELLENO.DAL
                 SQLiteCommand com = Conn.CreateCommand();              
                 // The transaction must start before the first insert so that all rows commit
                 // together at Commit.
-                SQLiteTransaction trans = Conn.BeginTransaction();
+                trans = Conn.BeginTransaction();
            
                 com.CommandText = "insert into StaticGroupMsg(BelongContact,ConversationId,Name,ManagerId,CreateTime) values (@BelongContact,@ConversationId,@Name,@ManagerId,@CreateTime)";
                 for (int i = 0; i < rsp.Count; i++)
@@ -106,6 +106,11 @@ namespace VELLENO.DAL
             }
             catch
             {
+                if (trans != null)
+                {
+                    try { trans.Rollback(); } catch { }
+                }
+                throw;
             }
         }
 
@@ -123,14 +128,22 @@ namespace VELLENO.DAL
 
             com.CommandText = "insert into StaticGroupPeoMsg(BelongContact,ConversationId,ContactId) values (@BelongContact,@ConversationId,@ContactId)";
             //拆分数组 
-            for (int i = 0; i < members.Length; i++)
+            try
             {
-                com.Parameters.AddWithValue("@BelongContact", rsp.belongContact);
-                com.Parameters.AddWithValue("@ConversationId", rsp.groupId.ToString());
-                com.Parameters.AddWithValue("@ContactId", members[i]);
-                com.ExecuteNonQuery();
+                for (int i = 0; i < members.Length; i++)
+                {
+                    com.Parameters.AddWithValue("@BelongContact", rsp.belongContact);
+                    com.Parameters.AddWithValue("@ConversationId", rsp.groupId.ToString());
+                    com.Parameters.AddWithValue("@ContactId", members[i]);
+                    com.ExecuteNonQuery();
+                }
+                trans.Commit();
             }
-            trans.Commit();
+            catch
+            {
+                trans.Rollback();
+                throw;
+            }
             Conn.Close();
         }
 
@@ -266,12 +279,13 @@ namespace VELLENO.DAL
 
         /// <summary>
         /// Bulk-loads member rows for every group in rsp, one row per entry in tar, all in one
-        /// transaction. Exceptions are swallowed as in FullGroupSql.
+        /// transaction. Exceptions are passed on as in FullGroupSql.
         /// </summary>
         public static void FullGroupPeoSql(List<StaticGroupMsg> rsp,long belongContact)
         {
             string _Conn = ConnMng.GetConnectionString();
            SQLiteConnection Conn = ConnMng.GetConnection();
+            SQLiteTransaction trans = null;
             try
             {              
                 if (Conn == null || Conn.State != System.Data.ConnectionState.Open)
@@ -279,7 +293,7 @@ namespace VELLENO.DAL
                     return;
                 }
                 SQLiteCommand com = Conn.CreateCommand();
-                SQLiteTransaction trans = Conn.BeginTransaction();
+                trans = Conn.BeginTransaction();
                
                 com.CommandText = "insert into StaticGroupPeoMsg(BelongContact,ConversationId,ContactId) values (@BelongContact,@ConversationId,@ContactId)";
 
@@ -302,6 +316,11 @@ namespace VELLENO.DAL
             }
             catch
             {
+                if (trans != null)
+                {
+                    try { trans.Rollback(); } catch { }
+                }
+                throw;
             }
         }
 
