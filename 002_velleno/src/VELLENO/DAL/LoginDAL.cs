@@ -462,8 +462,8 @@ namespace VELLENO.DAL
         }
 
         /// <summary>
-        /// Any exception is reported as false, so a database failure looks like "no row". A caller
-        /// relying on this may then go on to insert a new row.
+        /// A database failure is passed on to the caller rather than reported as false, so it is
+        /// never mistaken for "no row".
         /// </summary>
         public static bool IsExistBaseInfo(long BelongContact)
         {
@@ -479,7 +479,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-                return false;
+                throw;
             }
         }
 
