@@ -68,7 +68,7 @@ namespace VELLENO.DAL
 
             var cmd = con.CreateCommand();
             // All inserts in the loop commit together at the end. An exception inside the loop
-            // leaves the remaining records unsaved.
+            // rolls back the whole batch and closes the connection.
             DbTransaction ts = con.BeginTransaction();
             // Same positional column order as the single-record insert, and it must stay in step
             // with it and with the table.
@@ -91,7 +91,17 @@ namespace VELLENO.DAL
                 cmd.Parameters.AddWithValue("@Text", record.Text);
                 cmd.Parameters.AddWithValue("@AudioIsRead", record.AudioIsRead);
                 cmd.Parameters.AddWithValue("@Title", record.Title);
-                cmd.ExecuteNonQuery();
+                try
+                {
+                    cmd.ExecuteNonQuery();
+                }
+                catch
+                {
+                    ts.Rollback();
+                    ts.Dispose();
+                    con.Close();
+                    throw;
+                }
             }
             ts.Commit();
             // The connection obtained from ConnMng is closed here, after the commit.
@@ -705,7 +715,7 @@ namespace VELLENO.DAL
             // The age filter is a fractional day count. occureTime is converted to local time and
             // cut to the minute, then subtracted from now. For example, a message 2.5 days old
             // gives 2.5, which is kept for @day = 3 and dropped for @day = 2.
-            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and type in(2,8)";
+            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and type in(2,8)";
 
             DataTable dt = SQLiteHelper.ExecuteDataTable(con, strSql, dbParams);
 
@@ -739,7 +749,7 @@ namespace VELLENO.DAL
              };
 
             // Same age and keyword filters as SelectRecordNumPic, limited to type 1.
-            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and type = 1";
+            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and type = 1";
 
             DataTable dt = SQLiteHelper.ExecuteDataTable(con, strSql, dbParams);
 
@@ -774,7 +784,7 @@ namespace VELLENO.DAL
 
             // Because of the type in (5,10) alternative inside the brackets, the keyword never
             // excludes anything here. Every type 5 or 10 record within the age limit is returned.
-            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in (5,10)) and type in (5,10)";
+            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in (5,10)) and type in (5,10)";
 
             DataTable dt = SQLiteHelper.ExecuteDataTable(con, strSql, dbParams);
 
@@ -808,7 +818,7 @@ namespace VELLENO.DAL
 
             // Keyword matches of any type are returned, plus every type 5 or 10 record within the
             // age limit whether or not its Text matches.
-            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10))";
+            string strSql = "select * from Msg_Records where ConversationId=@ConversationId and BelongContact=@BelongContact and (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10))";
 
             DataTable dt = SQLiteHelper.ExecuteDataTable(con, strSql, dbParams);
 
@@ -994,7 +1004,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
            // the keyword.
            strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId 
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10))  order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10))  order by id DESC limit @beginNum,10";
 
            
             // Unlike the methods above, this one does not check the connection state before
@@ -1029,7 +1039,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // row limit. Every keyword match in range is returned.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId 
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%')  order by id DESC";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%')  order by id DESC";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1066,7 +1076,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // first.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId 
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 2 or type=8 or type=12)  order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 2 or type=8 or type=12)  order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1101,7 +1111,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // Only type 1 rows pass. Paging is 10 rows from offset @beginNum.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId 
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 1)  order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 1)  order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1137,7 +1147,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // paging apply.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId 
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 5 or type = 10)  order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and (Text like '%' || @m || '%' or type in(5,10)) and(type = 5 or type = 10)  order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1245,7 +1255,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // rows from offset @beginNum, newest first.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(0,5,10)
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1277,11 +1287,11 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
              };
             string strSql = "";
 
-            // Both the Type in(0,5,10) condition and the type 2 or 8 condition must hold at the
+            // Both the Type in(2,8) condition and the type 2 or 8 condition must hold at the
             // same time.
             strSql = @"select * from Msg_Records 
- where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(0,5,10)
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 2 or type=8) order by id DESC limit @beginNum,10";
+ where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(2,8)
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 2 or type=8) order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1312,10 +1322,10 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
              };
             string strSql = "";
 
-            // Both the Type in(0,5,10) condition and type = 1 must hold at the same time.
+            // Both the Type in(1) condition and type = 1 must hold at the same time.
             strSql = @"select * from Msg_Records 
- where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(0,5,10)
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 1) order by id DESC limit @beginNum,10";
+ where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(1)
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 1) order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
@@ -1351,7 +1361,7 @@ and ConversationId = @ConversationId and BelongContact = @BelongContact";
             // still must match the keyword.
             strSql = @"select * from Msg_Records 
  where BelongContact=@BelongContact and ConversationId=@ConversationId and Type in(0,5,10)
- and  (julianday( datetime('now') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 5 or type=10) order by id DESC limit @beginNum,10";
+ and  (julianday( datetime('now','localtime') )-julianday(strftime('%Y-%m-%d %H:%M',datetime(occureTime,'localtime'))))<=@day and Text like '%' || @m || '%' and (type = 5 or type=10) order by id DESC limit @beginNum,10";
 
 
             SQLiteConnection con = ConnMng.GetConnection();
