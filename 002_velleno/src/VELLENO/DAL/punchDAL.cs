@@ -61,8 +61,8 @@ namespace VELLENO.DAL
             }
             SQLiteCommand cmd = myConnection.CreateCommand();
             // The insert runs inside its own transaction on this connection and is committed only
-            // after ExecuteNonQuery returns; if the insert throws, Commit and Close are never
-            // reached.
+            // after ExecuteNonQuery returns; if the insert throws, the transaction is rolled back
+            // and the connection is still closed.
             SQLiteTransaction transaction = myConnection.BeginTransaction();
             cmd.CommandText = @"insert into Punch(BelongContact,oneStartTime,oneEndTime,twoStartTime,twoEndTime,userType,TXBeginStatus,TXEndStatus) values (@BelongContact,@oneStartTime,@oneEndTime,@twoStartTime,@twoEndTime,@userType,@TXBeginStatus,@TXEndStatus)";//写入sql语句
 
@@ -77,11 +77,23 @@ namespace VELLENO.DAL
             cmd.Parameters.AddWithValue("@TXBeginStatus", "1");
             cmd.Parameters.AddWithValue("@TXEndStatus", "1");
 
-            cmd.ExecuteNonQuery();
-            transaction.Commit();
-            // Only this method closes the connection it obtained; the update methods leave it to
-            // whatever SQLiteHelper or ConnMng does.
-            myConnection.Close();
+            try
+            {
+                cmd.ExecuteNonQuery();
+                transaction.Commit();
+            }
+            catch
+            {
+                transaction.Rollback();
+                throw;
+            }
+            finally
+            {
+                cmd.Dispose();
+                // Only this method closes the connection it obtained; the update methods leave it to
+                // whatever SQLiteHelper or ConnMng does.
+                myConnection.Close();
+            }
         }
 
         /// <summary>
@@ -89,8 +101,8 @@ namespace VELLENO.DAL
         /// </summary>
         public static void updatePunch(long belongContact, punchModel punch)
         {
-            // Every update swallows all exceptions, so a failed write is silent and the caller
-            // cannot detect it.
+            // Every update passes exceptions on to the caller, so a failed write can be
+            // detected.
             try
             {
                 ConnMng.GetConnectionString();
@@ -117,7 +129,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-
+                throw;
             }
         }
 
@@ -148,7 +160,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-
+                throw;
             }
         }
 
@@ -179,7 +191,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-
+                throw;
             }
         }
 
@@ -210,7 +222,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-
+                throw;
             }
         }
 
@@ -239,7 +251,7 @@ namespace VELLENO.DAL
             }
             catch
             {
-
+                throw;
             }
         }
 
