@@ -145,7 +145,7 @@ namespace velleno
 						{
 							execSql = "select Exer,State,[Percent],[Time],ID,[Ment],0 as sortby from History where TaskID = " + task.ID;
 							execSql += " UNION select UserName," + ((byte)NodeState.Received).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
-								+ strExecutors + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by sortby,ID";
+								+ (strExecutors.Length > 0 ? strExecutors : "null") + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by sortby,ID";
 						}
 					}
 					else
@@ -156,7 +156,7 @@ namespace velleno
 						execSql = "select * from (select top 10 Exer,State,[Percent],[Time],ID,[Ment],0 as sortby from History where TaskID = "
 							+ task.ID + " order by ID) t1";
 						execSql += " UNION select * from (select top 10 UserName," + ((byte)NodeState.Received).ToString() + " as State,0 as [Percent],null as [Time],0 as ID,null as [Ment],1 as sortby from UserExInfo as a where ID in ("
-							+ strExecutors + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by ID) t2 order by sortby,ID";
+							+ (strExecutors.Length > 0 ? strExecutors : "null") + ") and not exists (select ID from History where TaskID = " + task.ID + " and Exer = a.UserName) order by ID) t2 order by sortby,ID";
 					}
 
 					List<UserExecStatus> firstPart = new List<UserExecStatus>();
@@ -293,7 +293,7 @@ namespace velleno
 					if (Util.Is(task.State, NodeState.Received, NodeState.Partially))
 					{
 						execUsers = new List<string>();
-						strSql = "select UserName from UserExInfo as a where ID in (" + strExecutors + ") and not exists (select ID from History where TaskID = "
+						strSql = "select UserName from UserExInfo as a where ID in (" + (strExecutors.Length > 0 ? strExecutors : "null") + ") and not exists (select ID from History where TaskID = "
 							+ task.ID + " and Exer = a.UserName)";
 						using (IDataReader rdExecs = Sys.db.ExecuteReader(CommandType.Text, strSql))
 						{
