@@ -116,10 +116,10 @@ namespace velleno
 				conn.Open();
 				DbTransaction trans = conn.BeginTransaction();
 				db.ExecuteNonQuery(cmd, trans);
-				// The new ID is read back with max(ID) inside the same transaction, so the History
-				// row below points at this discussion task and both inserts commit or roll back
-				// together.
-				commId = (int)db.ExecuteScalar(trans, CommandType.Text, "select max(ID) from Tasks");
+				// The new ID is read back with @@IDENTITY on the same connection and transaction,
+				// so the History row below points at this discussion task and both inserts commit
+				// or roll back together.
+				commId = Convert.ToInt32(db.ExecuteScalar(trans, CommandType.Text, Comm.SqlGetLastID));
 
 				string sql = "insert into History (FlowID,TaskID,State,Exer,Uid,[Time],[Ment]) values (" + flow.ID + "," + commId + "," + (byte)NodeState.Passed + ",@Exer,@Uid," + nowSql + ",@Ment)";
 				DbCommand logcmd = db.GetSqlStringCommand(sql);
