@@ -34,6 +34,11 @@ namespace velleno
 
             TimeSpan Tworkflow = dtEnd.Subtract(dtStart);
             TimeSpan Tused = dtUsedto.Subtract(dtStart);
+            // A span of zero length is fully used from its only moment on.
+            if (Tworkflow.Ticks == 0)
+            {
+                return 100;
+            }
             // Percentage of the span elapsed, truncated toward zero. For example, a 10-hour span
             // with 2.5 hours used gives 25. It is not capped, so a moment after the end gives more
             // than 100.
