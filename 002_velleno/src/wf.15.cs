@@ -35,7 +35,7 @@ public static partial class wf
                 GetNext(flow, list, n, dr, user, noTask);
             }
         }
-        else
+        else if (node.Nexts != null)
         {
             foreach (var next in node.Nexts)
             {
@@ -70,7 +70,13 @@ public static partial class wf
             if(ShouldSkip(user,user,n))
             {
                 //如果要跳过，则继续找跳过节点的的下一个节点
-                list.AddRange(GetNextID(flow, n, dr, user, noTask));
+                foreach (var m in GetNextID(flow, n, dr, user, noTask))
+                {
+                    if (!list.Contains(m))
+                    {
+                        list.Add(m);
+                    }
+                }
             }
             else
             {
