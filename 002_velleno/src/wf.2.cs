@@ -286,9 +286,8 @@ namespace velleno
                         }
                     }
 
-                    // Only truncation errors are turned into a message here; any other failure is
-                    // swallowed, bStart stays false and the start fields are not passed to
-                    // history.
+                    // Truncation errors are turned into a message here; any other failure is
+                    // rethrown, so the transaction is not committed.
                     try
                     {
                         bStart = db.ExecuteNonQuery(cmdStart, trans) > 0;
@@ -299,6 +298,7 @@ namespace velleno
                         {
                             throw new Exception("流程开始步骤的事件设置中，指定的字段长度不够，写入失败！");
                         }
+                        throw;
                     }
 
                     if (bStart)
@@ -344,7 +344,7 @@ namespace velleno
                 else
                 {
                     dictMailTo = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                    if ((1 & (int)NTarget) > 0)
+                    if ((1 & (int)NTarget) > 0 || (2 & (int)NTarget) > 0)
                     {//发起者
                         dictMailTo[uid.UserName] = uid.ID;
                     }
