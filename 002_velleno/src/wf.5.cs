@@ -174,9 +174,9 @@ namespace velleno
                             }
                             foreach (string user in srcUsers)
                             {
-                                if (!node.Executor.Users.Contains(user))
+                                if (node.Executor.Users.Contains(user))
                                 {
-                                    node.Executor.Users.Add(user);
+                                    node.Executor.Users.Remove(user);
                                 }
                             }
                         }
