@@ -110,7 +110,8 @@ namespace velleno
                                 else
                                 {
                                     task.EndTime = endTime;
-                                    task.IsExceed = DateTime.Now > endTime;
+                                    DateTime? finishTime = toDateTime(reader[13]);
+                                    task.IsExceed = (finishTime.HasValue ? finishTime.Value : DateTime.Now) > endTime;
                                 }
                                 task.Handover = getIdentity(reader.GetString(9));
                                 task.FlowCreator = reader.GetString(10);
