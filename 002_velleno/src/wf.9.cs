@@ -144,6 +144,7 @@ namespace velleno
         public static void OperaFlow(int flowid, Model.FlowOperate action, Model.UserInfo userBase, bool sysAdmin)
         {
             Model.FlowInstance flow = getFlowInstance(flowid);
+            if (flow == null) throw new Exception("操作失败：流程不存在，可能已被删除！");
             Database db = Sys.db;
             switch (action)
             {
