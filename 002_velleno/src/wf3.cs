@@ -171,9 +171,8 @@ namespace velleno
                     inst.FlowCreator = (string)rd[10];
                     inst.ExerCount = rd.GetInt32(11);
 
-                    // The state column is unboxed as int here, whereas getTask reads the same
-                    // column with GetByte.
-                    inst.State = (velleno.Model.NodeState)(int)rd[12];
+                    // The state column is read with GetByte, as getTask reads the same column.
+                    inst.State = (velleno.Model.NodeState)rd.GetByte(12);
 
                     inst.FinishTime = toDateTime(rd[13]);
                     DateTime? finishTime = inst.FinishTime;
@@ -200,7 +199,7 @@ namespace velleno
                     else {
                         inst.TotalPercent = (Convert.ToInt32(ptp) + inst.ExerCount * 100);
                     }
-                    inst.FlowState = (velleno.Model.FlowState)(int)rd[17];
+                    inst.FlowState = (velleno.Model.FlowState)rd.GetByte(17);
 
                     DateTime? flowEndTime = toDateTime(rd[18]);
                     // A flow end time equal to the max value is treated as no deadline before the
