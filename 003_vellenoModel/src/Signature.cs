@@ -1,4 +1,5 @@
 using System;
+using System.Net;
 using System.Text.RegularExpressions;
 using System.Collections.Generic;
 
@@ -111,7 +112,7 @@ namespace velleno.Model
 			int at = signature.IndexOf("<svg ", StringComparison.OrdinalIgnoreCase);
 			if (at > -1)
 			{
-				signature = signature.Insert(at + 4, string.Format(" class=\"signature\" title=\"{0}，{1}\"", User, Time.ToString("yyyy-MM-dd HH:mm:ss")));
+				signature = signature.Insert(at + 4, string.Format(" class=\"signature\" title=\"{0}，{1}\"", WebUtility.HtmlEncode(User), Time.ToString("yyyy-MM-dd HH:mm:ss")));
 			}
 			return signature;
 		}
