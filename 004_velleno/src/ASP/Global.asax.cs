@@ -130,7 +130,7 @@ using System.Threading;
                 string[] errs = Directory.GetFiles(HttpRuntime.AppDomainAppPath + "HttpErrors", code + ".*");
                 // A page named after the status code, e.g. 404.htm, takes over. Redirect ends the
                 // response here, so the code below does not run.
-                if (errs.Length > 0) Response.Redirect("HttpErrors/" + Path.GetFileName(errs[0]));
+                if (errs.Length > 0) Response.Redirect("~/HttpErrors/" + Path.GetFileName(errs[0]));
             }
 
             string title = "";
