@@ -29,8 +29,8 @@ namespace ASP {
         #region PUBLIC_OVERRIDE_PAGETHEME_PROPERTIES
         protected override string AppRelativeTemplateSourceDirectory {
             get {
-                // Fixed to the Gray folder under /web.
-                return "/web/App_Themes/Gray/";
+                // App-relative path of the Gray folder.
+                return "~/App_Themes/Gray/";
             }
         }
         protected override global::System.Collections.IDictionary ControlSkins {
