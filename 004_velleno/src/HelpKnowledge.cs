@@ -167,6 +167,8 @@ namespace velleno
                 score += Math.Min(count, 8) * 2.2;
             }
 
+            if (score <= 0) return score;
+
             // Only the first 8 page terms count, at 1.5 each, so a long page adds at most 12.
             foreach (string raw in activeTerms.Take(8))
             {
