@@ -141,6 +141,7 @@ namespace velleno
 
                     Rectangle rec = new Rectangle(0, 0, width, high);
                     g.DrawImage(bMap, rec, 0, 0, iWidth, iHeight, GraphicsUnit.Pixel);
+                    g.Dispose();
                     bMap.Dispose();
                     bMap = newbtmap;
                     // GIF allows at most 256 colours, so the full-colour result is reduced with an
@@ -148,7 +149,9 @@ namespace velleno
                     if (imgFormat == ImageFormat.Gif)
                     {
                         OctreeQuantizer quantizer = new OctreeQuantizer(255, 8);
+                        Bitmap fullBitmap = bMap;
                         bMap = quantizer.Quantize(bMap);
+                        fullBitmap.Dispose();
                     }
                     isChanged = true;
                 }
@@ -158,12 +161,18 @@ namespace velleno
 
             // Unchanged uploads are written byte for byte, keeping their metadata and avoiding
             // re-encoding loss.
+            try
+            {
             if (isChanged)
 				bMap.Save(destFileName,imgFormat);
 				else
 				postedFile.SaveAs(destFileName);
+            }
+            finally
+            {
 				bMap.Dispose();
                 postedFile.InputStream.Close();
+            }
 
             // Only the file name is returned, reflecting any extension change above.
             return Path.GetFileName(destFileName);
