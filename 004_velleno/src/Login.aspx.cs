@@ -364,7 +364,7 @@ namespace velleno
                     if (!isInitPwd)
                         pwd.Title = isRandomPwd ? "您的密码是随机密码，请修改…" : "您的密码已过期，请修改…";
                     ViewState["uid"] = u;
-                    ViewState["pwd"] = p;
+                    Session["chgPwd"] = p;
                     box.Hide();
                     pwd.Show();
                     return;
@@ -668,7 +668,7 @@ namespace velleno
 
             string u = ViewState["uid"] as string;
             string initpwd = Users.getInitData(UserFields.Password);
-            string oldpwd = ViewState["pwd"] as string;
+            string oldpwd = Session["chgPwd"] as string;
             if (string.IsNullOrEmpty(u))
                 throw new Exception("操作已过期，请重新登录操作！");
             if (newPassword == initpwd)
