@@ -72,6 +72,11 @@ namespace velleno
             popDetail.Title = "订单 " + orderid;
             Order curOrder = eShop.getOrderById(orderid);
             if (curOrder == null) throw new Exception("系统中找不到编号为“" + orderid + "”的订单！");
+            if (!ui.My.RolePower.SysAdmin && !ui.My.RolePower.OrderAdmin && curOrder.Submiter != this.Page.User.Identity.Name)
+            {
+                ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                return;
+            }
             this.ViewState["OrderUnit"] = curOrder.PriceUnit;
             rptOrderItems.DataSource = curOrder.OrderItems;
             rptOrderItems.DataBind();
@@ -130,6 +135,11 @@ namespace velleno
             string orderid = curOrderID.Value;
             popLogs.Title = "订单操作记录：" + orderid;
             Order curOrder = eShop.getOrderById(orderid);
+            if (curOrder != null && !ui.My.RolePower.SysAdmin && !ui.My.RolePower.OrderAdmin && curOrder.Submiter != this.Page.User.Identity.Name)
+            {
+                ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                return;
+            }
             if (curOrder != null)
             {
                 foreach (OrderLogItem itm in curOrder.OperaLog)
