@@ -55,7 +55,7 @@ namespace velleno
             {
                 
                 // An empty cart only shows a message; the rest of the page is still built, and
-                // submitting saves an order with no items.
+                // OrderSubmit refuses to store an order with no items.
                 if (Profile.ShoppingCart.Goods.Count == 0) ToShowMsg("您还没有选购任何商品！", PromptType.Info);
                 
                 if (Sys.EShopSetting.BusinessComment == "") RuleMent.Visible = false;
@@ -299,6 +299,11 @@ namespace velleno
         protected void OrderSubmit(object sender, EventArgs e)
         {
             Cart cart = Profile.ShoppingCart;
+            if (cart.Goods.Count == 0)
+            {
+                ToShowMsg("您还没有选购任何商品！", PromptType.Info);
+                return;
+            }
             Order order = new Order();
             // The order ID is "D" plus Util.RanCode(6); nothing here checks that the ID is unique.
             order.ID = "D" + Util.RanCode(6);
