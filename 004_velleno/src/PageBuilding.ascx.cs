@@ -90,9 +90,15 @@ public partial class usercontrols_pagebuilding : System.Web.UI.UserControl
     /// </summary>
     private void BuildPages(DataTable siteTable)
     {
+        int tasks = 0;
         foreach (DataRow row in siteTable.Rows)
         {
             BuildChannel(int.Parse(row["id"].ToString()));
+            tasks += (int)ViewState["tasks"];
+        }
+        if (siteTable.Rows.Count > 0)
+        {
+            ViewState["tasks"] = tasks;  //记录所有站点的任务数
         }
     }
 
@@ -107,6 +113,8 @@ public partial class usercontrols_pagebuilding : System.Web.UI.UserControl
         dir.Selete();
         this.BuildChannel(dir);
     }
+
+    private bool jsAdded;
 
     /// <summary>
     /// 生成指定栏目以及所属对象的页面。
@@ -127,7 +135,11 @@ public partial class usercontrols_pagebuilding : System.Web.UI.UserControl
                                 var l = setTimeout(s,t);
                             }
                         </script>";
-        this.PlaceHolder1.Controls.Add(new LiteralControl(js));
+        if (!jsAdded)
+        {
+            this.PlaceHolder1.Controls.Add(new LiteralControl(js));
+            jsAdded = true;
+        }
 
         //获取目录id下有视图类型的文档
         DataTable dtAllObjects = dir.GetAllObjects("'index','doc','special','article','download','pic'");
