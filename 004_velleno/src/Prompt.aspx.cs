@@ -58,8 +58,8 @@ namespace velleno
                     url = "调用此消息页面的参数有误！";
                 }
 
-                //编码和解码都会过滤如：<script ...></script>（也许只是解码会过滤），而我们只要过滤开头与结果的<script，忽略大小写。
-                url = System.Text.RegularExpressions.Regex.Replace(url, @"<\/?script[^>]*>", (m)=>m.Value.Replace("<","&lt;").Replace(">","&gt;"), System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+                //消息可含链接等标记（如“立即登录”、错误页的“查看系统日志”），只转义<script标记及带事件属性（on...=，系统日志链接的 onclick='return toPopup(this.href);' 除外）的标记，忽略大小写。
+                url = System.Text.RegularExpressions.Regex.Replace(url, @"<\/?script[^>]*>|<(?:[^>""']|""[^""]*""|'[^']*')*(?<=[\s/""'])on\w+\s*=(?!'return toPopup\(this\.href\);'[\s/]*>)(?:[^>""']|""[^""]*""|'[^']*')*>?", (m)=>m.Value.Replace("<","&lt;").Replace(">","&gt;"), System.Text.RegularExpressions.RegexOptions.IgnoreCase);
             }
 
             content.InnerHtml = Util.SplitParagraph(url, false);
