@@ -34,7 +34,7 @@ namespace velleno
             if (! IsPostBack)
             {
                 bool blEs = "True".Equals(ConfigurationManager.AppSettings["Setup"], StringComparison.OrdinalIgnoreCase);
-                if (blEs && (Session["EnSetup"] == null || !(bool)Session["EnSetup"]))
+                if ((blEs && (Session["EnSetup"] == null || !(bool)Session["EnSetup"])) || (!blEs && !Request.IsLocal))
                 {
                     form1.Visible = false;
                     string msg = blEs ? "没有权限！" : "该页面仅允许从服务器本机进行访问！";
@@ -99,7 +99,7 @@ namespace velleno
             string cns, defDb;
 
             bool blEs = "True".Equals(ConfigurationManager.AppSettings["Setup"], StringComparison.OrdinalIgnoreCase);
-            if (blEs && (Session["EnSetup"] == null || !(bool)Session["EnSetup"]))
+            if ((blEs && (Session["EnSetup"] == null || !(bool)Session["EnSetup"])) || (!blEs && !Request.IsLocal))
                 throw new Exception("没有权限！");
 
             if ( rbAccess.Checked )
@@ -169,6 +169,8 @@ namespace velleno
                     throw new Exception(msg);
                 }
 
+                try
+                {
                 switch (server.Information.Version.Major)
                 {
                     case 9: // SQL 2005
@@ -185,7 +187,11 @@ namespace velleno
                     default:
                         throw new Exception("不支持的SQL Server版本！");
                 }
-                server.ConnectionContext.Disconnect();
+                }
+                finally
+                {
+                    server.ConnectionContext.Disconnect();
+                }
 
                 csb.InitialCatalog = vellenoDbName;
                 using (SqlConnection conn = new SqlConnection(csb.ToString()))
