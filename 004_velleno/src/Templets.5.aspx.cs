@@ -58,6 +58,8 @@ namespace velleno
 			}
 			else //单个导出
 			{
+				if( Power.getTempletPower( int.Parse( curTempletId.Value ) ).MainPower != OperatePower.All )
+					throw new Exception( "对选中的模板没有权限！" );
 				Templet t = Templets.getTempletById( int.Parse( curTempletId.Value ) );
                 List<Field> fs = Fields.getFields(t.ID, false, false);
 				Fields.SortFields( fs, LayoutType.SingleColEdit );
@@ -257,6 +259,7 @@ namespace velleno
 									if( !string.IsNullOrEmpty( pack.HashedPassword ) )
 									{
 										HttpContext.Current.Session["EncryptedPack"] = pack;
+										HttpContext.Current.Session.Remove( "BackupPackValidated" );
 										return "{complete:3, msg:'需要密码！'}";
 									}
 									backups = pack.Backups;
@@ -319,6 +322,7 @@ namespace velleno
 				BackupPack pack = (BackupPack)HttpContext.Current.Session["EncryptedPack"];
 				if( !Templets.ValidateProtectPassword( password, pack.HashedPassword ) )
 					return "{complete:4, msg:'密码错误！'}";
+				HttpContext.Current.Session["BackupPackValidated"] = true;
 
 				List<DataBackup> backups = pack.Backups;
 				foreach( DataBackup bak in backups )
@@ -374,6 +378,8 @@ namespace velleno
 						if( t is BackupPack ) //导出时设置了密码
 						{
 							BackupPack pack = (BackupPack)t;
+							if( !string.IsNullOrEmpty( pack.HashedPassword ) && HttpContext.Current.Session["BackupPackValidated"] == null )
+								return "{complete:4, msg:'密码错误！'}";
 							backups = pack.Backups;
 						}
 						else  //兼容旧的备份文件
