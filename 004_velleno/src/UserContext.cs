@@ -58,7 +58,7 @@ namespace velleno
                 string key = UserInfo.UserName + ( isMobile ? "_m" : "_pc" );
                 var cache = HttpRuntime.Cache[key] as FastMenuCache;
 
-                if ( cache != null && cache.CacheTime > Time.LastPowerChanged ) return cache.Menu;
+                if ( cache != null && cache.CacheTime > Time.LastPowerChanged && cache.CacheTime > Time.LastTempletChanged ) return cache.Menu;
                 else
                 {
                     string content;
