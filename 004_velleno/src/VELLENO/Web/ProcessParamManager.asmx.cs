@@ -36,18 +36,17 @@ namespace VELLENO.Web
             string gorod = root.Descendants("Gorod").FirstOrDefault().Value;
             string UserID = root.Descendants("UserID").FirstOrDefault().Value;
 
+            System.Data.SqlClient.SqlConnection sqlConnection1 = new System.Data.SqlClient.SqlConnection();
             try
             {
-                System.Data.SqlClient.SqlConnection sqlConnection1 = new System.Data.SqlClient.SqlConnection();
                 sqlConnection1.ConnectionString = System.Configuration.ConfigurationManager.ConnectionStrings["sqlConnectionString"].ToString();
                 sqlConnection1.Open();
                 SqlDataAdapter sqlDa = new SqlDataAdapter();
                 //run insert sql query
                 string sqlInsert = String.Format("INSERT INTO Reservation (Uid, Name, Gorod, TipBroni, [User], CreatedDate) VALUES(N'{0}',N'{1}',N'{2}',N'{3}',{4}, getdate())", uid, SqlText(name), SqlText(gorod), SqlText(tipBroni), SqlNumber(UserID));
 
-                sqlDa.InsertCommand = new SqlCommand(sqlInsert, sqlConnection1);
-                sqlDa.InsertCommand.ExecuteNonQuery();
-                sqlDa.SelectCommand = new SqlCommand("SELECT SCOPE_IDENTITY() id", sqlConnection1);
+                sqlDa.InsertCommand = new SqlCommand(sqlInsert + "; SELECT SCOPE_IDENTITY() id", sqlConnection1);
+                sqlDa.SelectCommand = sqlDa.InsertCommand;
                 DataSet dsInsert = new DataSet();
                 sqlDa.Fill(dsInsert);
                 StringBuilder identity = new StringBuilder();
@@ -61,6 +60,7 @@ namespace VELLENO.Web
             }
             catch (Exception ex)
             {
+                sqlConnection1.Close();
                 return string.Empty;
             }
         }
@@ -217,6 +217,7 @@ namespace VELLENO.Web
                 {
                     strBuffer = dr[0].ToString();
                 }
+                sqlConnection1.Close();
             }
             string strPathPicture = FilesFolder + strBuffer +".jpg";
             Image imageSource = null;
@@ -257,6 +258,11 @@ namespace VELLENO.Web
             }
             catch (Exception exception)
             {
+            }
+            finally
+            {
+                if (imageSource != null)
+                    imageSource.Dispose();
             }
             return string.Empty;
         }
@@ -358,9 +364,8 @@ namespace VELLENO.Web
 
                         string sqlInsertRazm = String.Format("INSERT INTO Reservation_ParametryRazmesc (Parent, Uid, Rayon, Tip, Format, MarkStend, Period) " +
                             " VALUES({0},N'{1}',N'{2}',N'{3}',N'{4}',N'{5}',{6})", SqlNumber(ssParent), Uid, SqlText(ssDistrict), SqlText(ssTip), SqlText(ssFormat), SqlText(ssStend), SqlNumber(ssPeriod));
-                        sqlDa.InsertCommand = new SqlCommand(sqlInsertRazm, sqlConnection1);
-                        sqlDa.InsertCommand.ExecuteNonQuery();
-                        sqlDa.SelectCommand = new SqlCommand("SELECT SCOPE_IDENTITY() id", sqlConnection1);
+                        sqlDa.InsertCommand = new SqlCommand(sqlInsertRazm + "; SELECT SCOPE_IDENTITY() id", sqlConnection1);
+                        sqlDa.SelectCommand = sqlDa.InsertCommand;
                         DataSet ds = new DataSet();
                         sqlDa.Fill(ds);
                         strUid.Clear();
@@ -730,7 +735,7 @@ namespace VELLENO.Web
                     strOutput.Append(dr[1].ToString());
                     strOutput.Append(@"</UID>");
                     strOutput.Append(@"<Name>");
-                    strOutput.Append(dr[2].ToString());
+                    strOutput.Append(System.Security.SecurityElement.Escape(dr[2].ToString()));
                     strOutput.Append(@"</Name>");
                     strOutput.Append(@"<Gorod>");
                     strOutput.Append(dr[3].ToString());
@@ -987,13 +992,14 @@ namespace VELLENO.Web
         public string UploadPicture(byte[] data, string HostElma, string ApplicationToken, string AuthToken)
         {
             WebClient client = new WebClient();
-            Uri uri = new Uri(HostElma + "API/REST/Files/Upload");
+            Uri uri = new Uri(ConfigurationManager.AppSettings["HostElma"] + "API/REST/Files/Upload");
             client.Headers["ApplicationToken"] = ApplicationToken;
             client.Headers["AuthToken"] = AuthToken;
             client.Headers["Content-Type"] = "application/json";
             client.Headers["FileName"] = "Stend.png";
 
             byte[] result = client.UploadData(uri, "POST", data);
+            client.Dispose();
             return System.Text.Encoding.UTF8.GetString(result);
         }        
 
