@@ -69,7 +69,8 @@ namespace velleno.WeixinHandler
             }
             else if (Regex.IsMatch(cmd, @"^Q\d+$", RegexOptions.IgnoreCase))
             {
-                int tid = int.Parse(cmd.Substring(1));
+                int tid;
+                if (!int.TryParse(cmd.Substring(1), out tid)) return "指定的模板不存在！";
                 Templet t = Templets.getTempletById(tid);
                 if(t == null) return "指定的模板不存在！";
                 TempletPower tp = Power.getFreshTempletPower(tid, userName);
