@@ -114,8 +114,8 @@ namespace velleno.WeixinHandler
       }
       else if (Regex.IsMatch(input, @"^Q?\d+$", RegexOptions.IgnoreCase))
       {
-        var tid = int.Parse(input.TrimStart('Q', 'q'));
-        var templet = Templets.getTempletById(tid);
+        int tid;
+        var templet = int.TryParse(input.TrimStart('Q', 'q'), out tid) ? Templets.getTempletById(tid) : null;
         if (templet == null)
           return Util.NoneAs(getFuzzyMatched(input), "找不到指定的查询目标！");
         
@@ -414,6 +414,8 @@ namespace velleno.WeixinHandler
           var wh = wc.ResponseHeaders;
           var length = wh["Content-Length"];
           var fctype = wh["Content-Type"];
+          if (fctype != null && fctype.IndexOf("json", StringComparison.OrdinalIgnoreCase) > -1)
+            throw new Exception(Encoding.UTF8.GetString(file));
           string ext;
           switch (req.MsgType)
           {
