@@ -401,7 +401,7 @@ namespace velleno
                 FileInfo packageInfo = new FileInfo(Path.GetDirectoryName(Sys.AppPath.TrimEnd('\\')) + "\\download\\update.zip");
                 if (packageInfo.Exists)
                 {
-                    packageInfo.CopyTo(package);
+                    packageInfo.CopyTo(package, true);
                     status.Url = urlPackage.HRef;
                     status.DestFile = package;
                     status.TotalSize = packageInfo.Length;
