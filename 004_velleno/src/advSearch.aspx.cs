@@ -625,7 +625,7 @@ namespace velleno
                 Data.CacheObjIndexes(qResults, a);
                 string url = ui.getViewPage(DataViews.Table, true);
                 if (Request["srcmode"] == "select")
-                    url += Util.AddUrlParam(url, "mode", "select");
+                    url = Util.AddUrlParam(url, "mode", "select");
                 ScriptManager.RegisterStartupScript(this.up, this.GetType(), "toResult", "parent.location='" + url + "';", true);
                 Profile.CommProfile.Finder[tid] = filter;
                 Profile.Save();
@@ -745,7 +745,7 @@ namespace velleno
             if (t.Search != null && t.Search.Layouts != null)
                 foreach (SearchLayout f in t.Search.Layouts)
                     sb.AppendLine("<tr layoutid='" + Util.EncodeBase64(f.Name) + "'><td class='left'>" +
-                        f.Name + "</td><td><input type='radio'" + (f.Name == t.Search.DefaultLayout ? "checked='checked'" : "") +
+                        Util.ToHtml(f.Name) + "</td><td><input type='radio'" + (f.Name == t.Search.DefaultLayout ? "checked='checked'" : "") +
                         " name='layouts' onclick='setDefault(this);' /></td>" +
                         "<td><a href='###' onclick='rename(this);'>更名</a></td>" +
                         "<td onclick='delLayout(this);' title='删除版式' class='deler'></td>" +
@@ -768,11 +768,11 @@ namespace velleno
                         string li = "<li><a href='#' title='点击查看或编辑' onclick='return editRule(\"" + r.ID + "\");'>";
                         if (r.Roles != null && r.Roles.Length > 0)
                         {
-                            li += Util.TrimStr(Util.ListToString(r.Roles, "、", false, false), 13) + "：";
+                            li += Util.ToHtml(Util.TrimStr(Util.ListToString(r.Roles, "、", false, false), 13)) + "：";
                             if (string.IsNullOrEmpty(r.DefaultLayout))
                                 li += "高级搜索";
                             else
-                                li += r.DefaultLayout;
+                                li += Util.ToHtml(r.DefaultLayout);
                             sb.Append(li + "</a><a href='#' onclick='return delRule(\"" + r.ID + "\");' title='删除' class='del2'></a></li>");
                         }
                     }
@@ -860,6 +860,8 @@ namespace velleno
 
         protected void OperaLayout(object sender, EventArgs e)
         {
+            if (Power.getTempletPower(t.ID).MainPower != OperatePower.All)
+                throw new Exception(ui.getNoRightMsg());
             string arg = Request.Form[postEventArgumentID];
             string[] args = arg.Split('_');
             string operaType = args[0];
