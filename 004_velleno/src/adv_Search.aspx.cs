@@ -194,7 +194,7 @@ namespace velleno
             Filter filter = BuildFilter();
             string key = Request["SessionName"] == null ? "TempFilter" : Request["SessionName"];
             Session[key] = filter;
-            ScriptManager.RegisterStartupScript(up, this.GetType(), "CloseWin", "filterSetted('" + key + "');", true);
+            ScriptManager.RegisterStartupScript(up, this.GetType(), "CloseWin", "filterSetted('" + HttpUtility.JavaScriptStringEncode(key) + "');", true);
         }
 
         private void InitFilter(Filter filter)
@@ -491,7 +491,7 @@ namespace velleno
                 // 这个功能是应用于下位机执勤信息检索
                 Data.CacheObjIndexes(ids, gds);
                 string viewPage = ui.getViewPage(DataViews.Table, true);
-                if (Request["srcmode"] == "select") viewPage += Util.AddUrlParam(viewPage, "mode", "select");
+                if (Request["srcmode"] == "select") viewPage = Util.AddUrlParam(viewPage, "mode", "select");
                 ScriptManager.RegisterStartupScript(up, this.GetType(), "toResult", "parent.location='" + viewPage + "';", true);
                 Profile.CommProfile.Finder[tid] = filter;
                 Profile.Save();
@@ -620,7 +620,7 @@ namespace velleno
             if (t.Search != null && t.Search.Layouts != null)
             {
                 foreach (SearchLayout item in t.Search.Layouts)
-                    sb.AppendLine("<tr layoutid='" + Util.EncodeBase64(item.Name) + "'><td class='left'>" + item.Name + "</td><td><input type='radio'" +
+                    sb.AppendLine("<tr layoutid='" + Util.EncodeBase64(item.Name) + "'><td class='left'>" + Server.HtmlEncode(item.Name) + "</td><td><input type='radio'" +
                                   (item.Name == t.Search.DefaultLayout ? "checked='checked'" : "") + " name='layouts' onclick='setDefault(this);' /></td><td><a href='###' onclick='rename(this);'>更名</a></td><td onclick='delLayout(this);' title='删除版式' class='del pointer'></td><td class='hide'>" + ui.getLayoutDescription(tid, item) + "</td></tr>");
             }
             phLayouts.Controls.Add(new LiteralControl(sb.ToString()));
@@ -644,7 +644,7 @@ namespace velleno
                         {
                             txt += Server.HtmlEncode(Util.TrimStr(Util.ListToString(rule.Roles, "、", false), 13)) + "：";
                             if (string.IsNullOrEmpty(rule.DefaultLayout)) txt += "高级搜索";
-                            else txt += rule.DefaultLayout;
+                            else txt += Server.HtmlEncode(rule.DefaultLayout);
                             sb.Append(txt + "</a><a href='#' onclick='return delRule(\"" + rule.ID + "\");' title='删除' class='del'></a></li>");
                         }
                     }
@@ -729,6 +729,8 @@ namespace velleno
 
         protected void OperaLayout(object sender, EventArgs e)
         {
+            TempletPower tp = Power.getTempletPower(tid);
+            if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
             string argument = Request.Form[postEventArgumentID];
             string[] sp = argument.Split('_');
             string opera = sp[0];
