@@ -417,7 +417,7 @@ namespace velleno
                                 raw = Util.ToJson(res);
                                 var rsaveId1 = Ais.SaveTalk(app.ID, latest, raw, res.function_call.name, username, askTime, true);
                                 if (!string.IsNullOrEmpty(res.reply)) reply += "<div class=\"ai_reply\">" + Ais.RenderReply(res.reply, res.reply_format) + "</div>";
-                                reply += string.Format("<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"function_call({0},this);\">{1}</button></div>", rsaveId1, res.cta_label);
+                                reply += string.Format("<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"function_call({0},this);\">{1}</button></div>", rsaveId1, HttpUtility.HtmlEncode(res.cta_label));
                                 break;
                             }
                             var rsaveId = Ais.SaveTalk(app.ID, latest, raw, res.function_call.name, username, askTime, true);
@@ -436,7 +436,7 @@ namespace velleno
                                 var onclick = args is Args_batchupdate
                                     ? string.Format("batch_update_confirm({0},this);", rsaveId)
                                     : string.Format("function_call({0},this);", rsaveId);
-                                reply += "<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"" + onclick + "\">" + Util.NoneAs(res.cta_label, "执行") + "</button></div>";
+                                reply += "<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"" + onclick + "\">" + HttpUtility.HtmlEncode(Util.NoneAs(res.cta_label, "执行")) + "</button></div>";
                             }
                         }
                         break;
@@ -591,9 +591,9 @@ namespace velleno
                                 if (way != null && !string.IsNullOrWhiteSpace(way))
                                 {
                                     needsAction = true;
-                                    detail = "<b>发给：</b>" + toUsers.Replace(",", "，") + "<br /><b>内容：</b>" + Ais.RenderReply(content, ReplyFormat.markdown);
+                                    detail = "<b>发给：</b>" + Util.ToHtml(toUsers.Replace(",", "，")) + "<br /><b>内容：</b>" + Ais.RenderReply(content, ReplyFormat.markdown);
                                     var subject = Util.Get<string>(arg, "subject");
-                                    if (!string.IsNullOrWhiteSpace(subject)) detail = detail.Insert(0, "<b>主题：</b>" + subject + "<br />");
+                                    if (!string.IsNullOrWhiteSpace(subject)) detail = detail.Insert(0, "<b>主题：</b>" + Util.ToHtml(subject) + "<br />");
                                     buttonText = "发送通知";
                                 }
                             }
@@ -614,7 +614,7 @@ namespace velleno
                         break;
                     case Function.sendsmsbydata:
                         var smsData = Util.Get<int>(arg, "tid");
-                        if (smsData > 0 && Util.Get<int>(arg, "fid") > 0)
+                        if (smsData > 0 && Util.Get<string>(arg, "phonefield") != null)
                         {
                             var smsDataContent = Util.Get<string>(arg, "content");
                             if (smsDataContent != null && !string.IsNullOrWhiteSpace(smsDataContent))
@@ -636,7 +636,7 @@ namespace velleno
                                 if (mailContent != null && !string.IsNullOrWhiteSpace(mailContent))
                                 {
                                     needsAction = true;
-                                    detail = "<b>发给：</b>" + toEmails.Replace(",", "，") + "<br /><b>主题：</b>" + mailSubject + "<br /><b>内容：</b>" + Ais.RenderReply(mailContent, ReplyFormat.markdown);
+                                    detail = "<b>发给：</b>" + Util.ToHtml(toEmails.Replace(",", "，")) + "<br /><b>主题：</b>" + Util.ToHtml(mailSubject) + "<br /><b>内容：</b>" + Ais.RenderReply(mailContent, ReplyFormat.markdown);
                                     buttonText = "发送邮件";
                                 }
                             }
@@ -644,7 +644,7 @@ namespace velleno
                         break;
                     case Function.sendmailbydata:
                         var mailData = Util.Get<int>(arg, "tid");
-                        if (mailData > 0 && Util.Get<int>(arg, "fid") > 0)
+                        if (mailData > 0 && Util.Get<string>(arg, "emailfield") != null)
                         {
                             var mailSubject = Util.Get<string>(arg, "subject");
                             if (mailSubject != null)
@@ -669,7 +669,7 @@ namespace velleno
                     var onclick = func == Function.batchupdate
                         ? string.Format("batch_update_confirm({0},this);", msgid) // 绑定回调事件
                         : string.Format("function_call({0},this);", msgid); // 绑定回调事件
-                    html += "<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"" + onclick + "\">" + Util.NoneAs(res.cta_label, buttonText) + "</button></div>";
+                    html += "<div class=\"ai_action\"><button type=\"button\" class=\"btn cool smaller\" onclick=\"" + onclick + "\">" + HttpUtility.HtmlEncode(Util.NoneAs(res.cta_label, buttonText)) + "</button></div>";
                     return new AiMessage { Role = "assistant", Content = html };
                 }
                 else return new AiMessage { Role = "system", Content = "AI 返回的函数调用不正确！" };
