@@ -426,9 +426,9 @@ namespace velleno
                     return;
                 }
                 string cssRootID = Request["CssRootID"];
-                //使用URL的hash作为缓存键，因为URL已经包含了不同的查询条件
+                //使用会话ID和URL的hash作为缓存键，因为URL已经包含了不同的查询条件，会话ID区分不同用户
                 int hash = Request.RawUrl.GetHashCode();
-                string cacheKey = hash.ToString();
+                string cacheKey = Session.SessionID + "|" + hash.ToString();
 
                 if (string.IsNullOrEmpty(htmlCode))
                 {
