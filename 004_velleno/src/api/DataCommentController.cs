@@ -41,6 +41,11 @@ namespace velleno.api
             }
             else
             {
+                var o = Data.getObjItem(t, rid);
+                if (o == null)
+                    return Helper.getResponse(this, ErrCode.操作失败, "找不到指定的记录！", HttpStatusCode.OK);
+                if (Power.Protected(o, t.SecOptions, Operate.Read))
+                    return Helper.getResponse(this, ErrCode.操作失败, "对指定记录没有浏览权限！", HttpStatusCode.OK);
                 pagesize = Helper.fixPagesize(pagesize);
                 int recordcount, pagecount;
 
