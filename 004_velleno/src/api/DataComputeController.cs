@@ -44,8 +44,8 @@ namespace velleno.api {
                             indexid2 = indexid1;
                             indexid1 = tmpInt;
                         }
-                        for (int indexid = indexid1; indexid <= indexid2; indexid++)
-                            oids.Add(new ObjIndex(tid, indexid));
+                        for (long indexid = indexid1; indexid <= indexid2; indexid++)
+                            oids.Add(new ObjIndex(tid, (int)indexid));
                     } else if (Regex.IsMatch(filter, @"^(\d|,)+$")) {
                         var tts = filter.Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
                         foreach (var tt in tts)
@@ -90,12 +90,12 @@ namespace velleno.api {
                 if (int.TryParse(f, out fid)) {
                     var f1 = Fields.getFieldById(fid);
                     if (f1 != null) {
-                        fieldIds.Add(f1.FieldName, f);
+                        fieldIds[f1.FieldName] = f;
                         if (Fields.getDbtype(f1) == System.Data.DbType.Decimal && !Util.Is(Fields.getNumFormat(f1).SpecialFormat, NumSpecialFormat.日期转换文本, NumSpecialFormat.日期时间转换文本)) {
                             if (!fieldsList1.Contains(f1.FieldName))
                                 fieldsList1.Add(f1.FieldName);
                             var nf = Fields.getNumFormat(f1);
-                            fieldNF.Add(f1.FieldName, nf);
+                            fieldNF[f1.FieldName] = nf;
                         } else
                             if (!fieldsList2.Contains(f1.FieldName))
                             fieldsList2.Add(f1.FieldName);
