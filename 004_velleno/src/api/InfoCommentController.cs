@@ -83,7 +83,7 @@ namespace velleno.api
                 return Helper.getResponse(this, ErrCode.操作失败, "找不到要评论的主题！", HttpStatusCode.OK);
             if (!power.AllowComment || !i.AllowComment)
                 return Helper.getResponse(this, ErrCode.没有权限, null, HttpStatusCode.OK);
-            if (string.IsNullOrEmpty(cmt.content))
+            if (cmt == null || string.IsNullOrEmpty(cmt.content))
                 return Helper.getResponse(this, ErrCode.操作失败, "必须输入评论内容！", HttpStatusCode.OK);
             try
             {
