@@ -47,13 +47,11 @@ namespace velleno.api
                     }
                 }
 
-                DateTime loginDate;
                 // A nonce already present is rejected; the timestamp itself is only part of the
                 // signature, not checked for age.
-                if (!nonceCache.TryGetValue(nonce, out loginDate))
+                if (nonceCache.TryAdd(nonce, DateTime.Now))
                 {
                     valid = true;
-                    nonceCache.AddOrUpdate(nonce, DateTime.Now, (key, value) => DateTime.Now);
                 }
             }
             if (!valid) actionContext.Response = new System.Net.Http.HttpResponseMessage(HttpStatusCode.Forbidden);
