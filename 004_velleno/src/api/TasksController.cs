@@ -191,7 +191,7 @@ namespace velleno.api
 					foreach (string nxt in Util.SplitToList(process.nextsteps, ",，".ToCharArray(), false))
 					{
 						FlowNode fn = fi.FlowDefine.FindNode(nxt);
-						if (fn != null) tos.Add(fn);
+						if (fn != null && !tos.Contains(fn)) tos.Add(fn);
 					}
 					bool vetoing = task.TaskType == TaskType.Approve && task.RejectToVeto && pa == ProcessAction.Reject;
 					if (tos.Count == 0 && !vetoing) return Helper.getResponse(this, ErrCode.操作失败, "必须指定下一步！", HttpStatusCode.OK);
@@ -288,6 +288,8 @@ namespace velleno.api
 		[HttpDelete]
 		public HttpResponseMessage BackTask(int id, [FromBody] BackInfo backing)
 		{
+            HttpResponseMessage res = Helper.CheckPower(this); if (res != null) return res;
+            if (!Sys.WorkFlow.Enabled) return Helper.getResponse(this, ErrCode.系统禁止该操作, "系统未启用工作流功能！", HttpStatusCode.OK);
 			FlowNode task;
 			FlowInstance fi = wf.getFlowInstance(id, out task);
 			if (fi == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
