@@ -77,7 +77,7 @@ namespace velleno.api
             if (!rolePower.SysAdmin && !rolePower.UserAdmin && !Sys.EnableUserReg)
                 return Helper.getResponse(this, ErrCode.系统禁止该操作, "系统禁止了用户注册！", HttpStatusCode.OK);
 
-            if (string.IsNullOrEmpty(user.name))
+            if (user == null || string.IsNullOrEmpty(user.name))
                 return Helper.getResponse(this, ErrCode.调用方法或参数错误, "必须指定用户名！", HttpStatusCode.OK);
             if (string.IsNullOrEmpty(user.password))
                 return Helper.getResponse(this, ErrCode.调用方法或参数错误, "必须指定用户密码！", HttpStatusCode.OK);
