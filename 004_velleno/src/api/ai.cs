@@ -34,9 +34,9 @@ namespace velleno.api
                 JObject args;
                 if (!TryGetCall(ReadBody(), function, out call, out args)) return Helper.getResponse(this, ErrCode.调用方法或参数错误, "无效的函数调用。", HttpStatusCode.OK);
                 string error = ValidateCall(call, args);
-                // Two messages are matched by their text to pick the error code, so rewording
-                // either message in the validators changes the code returned.
-                if (!string.IsNullOrEmpty(error)) return Helper.getResponse(this, error == "无效的模板 ID。" ? ErrCode.找不到指定的定义 : error.EndsWith("没有该模板的浏览权限！") ? ErrCode.没有权限 : ErrCode.调用方法或参数错误, error, HttpStatusCode.OK);
+                // Three messages are matched by their text to pick the error code, so rewording
+                // any of them in the validators changes the code returned.
+                if (!string.IsNullOrEmpty(error)) return Helper.getResponse(this, error == "无效的模板 ID。" ? ErrCode.找不到指定的定义 : error.EndsWith("没有该模板的浏览权限！") || error.EndsWith("没有该模板的添加记录权限！") ? ErrCode.没有权限 : ErrCode.调用方法或参数错误, error, HttpStatusCode.OK);
 
                 object res = ExecuteCall(call, args);
                 // A trial use is spent only after the call runs without throwing. Validation
