@@ -32,12 +32,13 @@ namespace velleno.api
             System.Net.Http.HttpResponseMessage res = Helper.CheckPower(this);
             if (res != null) return res;
 
-            // A single field is looked up by fid alone. The template power of tid only decides
-            // whether the caller may see it, and a MainPower of zero refuses.
+            // A single field is looked up by fid and must belong to template tid. The template
+            // power of tid decides whether the caller may see it, and a MainPower of zero refuses.
             if (fid > 0)
             {
                 velleno.Model.Field fld = Fields.getFieldById(fid);
                 if (fld == null) return Helper.getResponse(this, System.Net.HttpStatusCode.NotFound);
+                if (fld.TempletID != tid) return Helper.getResponse(this, System.Net.HttpStatusCode.NotFound);
 
 
                 var tfp = Power.getTempletPower(tid);
@@ -419,7 +420,7 @@ namespace velleno.api
             if (!string.IsNullOrEmpty(inf.tags)) item.Tags = inf.tags;
             if (inf.seclevel.HasValue) item.SecLevel = inf.seclevel.Value;
             if (inf.commentable.HasValue) item.AllowComment = inf.commentable.Value;
-            if (inf.sticky.HasValue) item.AtTop = inf.sticky.Value;
+            if (inf.sticky.HasValue && power.AllowAdmin) item.AtTop = inf.sticky.Value;
             // Audit state is recomputed on every edit, so an article that was already audited goes
             // back to unaudited when a non-admin edits it while article audit is switched on.
             // Admins, or a site with audit off, always save as audited.
