@@ -213,6 +213,7 @@ namespace velleno
                 Field bindField = context.BindField;
                 if (bindField != null && Fields.getDbtype(bindField) == System.Data.DbType.DateTime)
                 {
+                    if (!(ViewState[ClientID + "View"] is CalendarView)) View = context.DefaultView;
                     switch (View)
                     {
                         case CalendarView.Month: GenerateMonthView(context); break;
