@@ -48,6 +48,7 @@ namespace velleno
         {
           cart.Goods.Clear();
           Profile.Save();
+          hasGood = false;
           ToShowMsg("当前购物车中没有任何商品！", PromptType.Info);
         }
         // Rows keep the order in which goods were added to the cart.
