@@ -297,7 +297,7 @@ namespace velleno
                 StringBuilder sb = new StringBuilder();
                 foreach (velleno.Model.Chart chart in cs)
                     sb.Append("<tr chartid='" + Util.EncodeBase64(chart.Name) + "'><td class='left'>"
-                        + chart.Name + "</td><td><input type='radio'" + (defaultChart == chart.Name ? "checked='checked'" : "")
+                        + Server.HtmlEncode(chart.Name) + "</td><td><input type='radio'" + (defaultChart == chart.Name ? "checked='checked'" : "")
                         + " name='charts' onclick='setDefault(this);' /></td><td><a href='###' onclick='rename(this);'>更名</a></td><td onclick='delChart(this);' title='删除' class='del'></td></tr>");
                 phCharts.Controls.Add(new LiteralControl(sb.ToString()));
 
@@ -327,7 +327,7 @@ namespace velleno
                     if (rule.Roles != null && rule.Roles.Length > 0)
                     {
                         li += Server.HtmlEncode(Util.ListToString(rule.Roles, "、", false).TrimStr(13)) + "：";
-                        li += rule.DefaultLayout;
+                        li += Server.HtmlEncode(rule.DefaultLayout);
                         sb.Append(li + "</a><a href='#' onclick='return delRule(\"" + rule.ID + "\");' title='删除' class='del'></a></li>");
                     }
                 }
@@ -613,6 +613,8 @@ namespace velleno
             string argValue = argus.Length > 1 ? argus[1] : ""; // 不解码的argus：ruleid Or sorted
             if (!string.IsNullOrEmpty(argValue))
                 if (!Util.Is<string>(action, "saveas", "editRule", "delRule", "sort")) argValue = Util.DecodeBase64(argValue);   // 其余操作的参数需先解码
+            if (!Util.Is<string>(action, "switchChart", "manage", "editRule") && Power.getTempletPower(tid).MainPower != OperatePower.All)
+                throw new Exception("没有权限！");
             switch (action)
             {
                 case "save":    // 更新当前图表设置
