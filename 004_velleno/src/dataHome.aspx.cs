@@ -102,7 +102,7 @@ namespace velleno
                 if (int.TryParse(Request["dirid"], out dirId))
                 {
                     cbDir.Checked = true;
-                    ddlts.SelectedValue = SearchTarget.Data.ToString();
+                    Util.TrySetListValue(ddlts, SearchTarget.Data.ToString());
                     divSubDir.Style["display"] = "block";
                     cbSubDir.Checked = false;
                 }
