@@ -16,7 +16,7 @@ namespace velleno
                 Response.Redirect("login.aspx?ReturnUrl=" + Server.UrlEncode("datacenter.aspx"));
 
             #region 设置起始页并更改页面样式
-            if (Request["src"] != null)
+            if (Request["src"] != null && IsLocalUrl(Request["src"]))
                 mainFrame.Attributes["src"] = Request["src"];
             else
             {
@@ -52,6 +52,17 @@ namespace velleno
             #endregion
 
             lr.Attributes["user"] = User.Identity.Name;
+        }
+
+        private static bool IsLocalUrl(string url)
+        {
+            string u = string.Empty;
+            foreach (char c in url)
+                if (c > ' ') u += (c == '\\' ? '/' : c);
+            if (u.StartsWith("//")) return false;
+            int colon = u.IndexOf(':');
+            int end = u.IndexOfAny(new char[] { '/', '?', '#' });
+            return colon < 0 || (end >= 0 && colon > end);
         }
     }
 }
