@@ -1210,7 +1210,7 @@ namespace velleno
             NameValueCollection nvc = Request.QueryString;
             foreach (string key in nvc.Keys)
                 if (!ignore.Contains(key, StringComparer.OrdinalIgnoreCase))
-                    url += "&" + key + "=" + nvc[key];
+                    url += "&" + HttpUtility.UrlEncode(key) + "=" + HttpUtility.UrlEncode(nvc[key]);
 
             StringBuilder layouts = new StringBuilder();
             if (layoutable)
@@ -1605,9 +1605,9 @@ namespace velleno
                         sb.AppendLine("<a href='###' class='current'>" + (i + 1) + "</a>");
                     else
                         sb.AppendLine("<a href='###' onclick='toPage(" + i + ");'>" + (i + 1) + "</a>");
-                if (end < pageCount - 1)
+                if (end < pageCount)
                 {
-                    if (end < pageCount - 2) sb.AppendLine("…");
+                    if (end < pageCount - 1) sb.AppendLine("…");
                     sb.AppendLine("<a href='###' onclick='toPage(" + (pageCount - 1) + ");'>" + pageCount + "</a>");
                 }
                 if (curPage < pageCount - 1)
@@ -1906,7 +1906,7 @@ namespace velleno
                 foreach (string path in ((string)val).Split('|'))
                 {
                     string[] nameInfo = path.Split('#');
-                    if (nameInfo.Length == 2)
+                    if (nameInfo.Length == 2 && nameInfo[1] == Path.GetFileName(nameInfo[1].Replace('\\', '/')))
                     {
                         FileInfo src = new FileInfo(Sys.AppPath + "Temp\\" + nameInfo[1]);
                         if (src.Exists)
@@ -2668,7 +2668,7 @@ namespace velleno
             foreach (string docstr in arg.Split('|'))
             {
                 string[] split = docstr.Split('#');
-                if (split.Length == 2)
+                if (split.Length == 2 && split[1] == Path.GetFileName(split[1].Replace('\\', '/')))
                 {
                     FileInfo tmp = new FileInfo(Sys.AppPath + "Temp\\" + split[1]);
                     if (tmp.Exists)
@@ -3094,15 +3094,18 @@ namespace velleno
                     return "尝试次数过多，请 8 小时后再试。";
 
                 #region 统计尝试次数，防止暴力破解
-                Dictionary<string, List<DateTime>> dicChkTime = HttpContext.Current.Cache["AccessChecking"] as Dictionary<string, List<DateTime>>;
-                List<DateTime> list;
-                if (dicChkTime != null)
-                    if (dicChkTime.TryGetValue(chkKey, out list))
-                        list.Add(DateTime.Now);
+                lock (chkLock)
+                {
+                    Dictionary<string, List<DateTime>> dicChkTime = HttpContext.Current.Cache["AccessChecking"] as Dictionary<string, List<DateTime>>;
+                    List<DateTime> list;
+                    if (dicChkTime != null)
+                        if (dicChkTime.TryGetValue(chkKey, out list))
+                            list.Add(DateTime.Now);
+                        else
+                            dicChkTime.Add(chkKey, new List<DateTime>() { DateTime.Now });
                     else
-                        dicChkTime.Add(chkKey, new List<DateTime>() { DateTime.Now });
-                else
-                    HttpContext.Current.Cache["AccessChecking"] = new Dictionary<string, List<DateTime>>() { { chkKey, new List<DateTime>() { DateTime.Now } } };
+                        HttpContext.Current.Cache["AccessChecking"] = new Dictionary<string, List<DateTime>>() { { chkKey, new List<DateTime>() { DateTime.Now } } };
+                }
                 #endregion
 
                 bool ok = false;
@@ -3125,17 +3128,22 @@ namespace velleno
             }
         }
 
+        private static readonly object chkLock = new object();
+
         private static bool TooFrequentTry(string key)
         {
-            Dictionary<string, List<DateTime>> dicChkTime = HttpContext.Current.Cache["AccessChecking"] as Dictionary<string, List<DateTime>>;
-            List<DateTime> list;
-            if (dicChkTime != null && dicChkTime.TryGetValue(key, out list))
+            lock (chkLock)
             {
-                DateTime dt = DateTime.Now.AddHours(-8); //8小时内，如果达到4次则认为过于频繁
-                list.RemoveAll(d => d < dt);
-                return list.Count >= 4;
+                Dictionary<string, List<DateTime>> dicChkTime = HttpContext.Current.Cache["AccessChecking"] as Dictionary<string, List<DateTime>>;
+                List<DateTime> list;
+                if (dicChkTime != null && dicChkTime.TryGetValue(key, out list))
+                {
+                    DateTime dt = DateTime.Now.AddHours(-8); //8小时内，如果达到4次则认为过于频繁
+                    list.RemoveAll(d => d < dt);
+                    return list.Count >= 4;
+                }
+                return false;
             }
-            return false;
         }
         #endregion
     }
