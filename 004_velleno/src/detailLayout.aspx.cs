@@ -1688,21 +1688,26 @@ namespace velleno
         /// </summary>
         private bool MatchRule(DefaultLayoutRule rule, ObjItem objItem, string[] roles)
         {
+            bool result;
             if (rule.Condition != null)
             {
                 bool match = Data.MatchFilter(objItem, rule.Condition); //比如来自文件夹时可以为文件夹名写规则赋默认版式
                 if (rule.Roles != null && rule.Roles.Length > 0)
                 {
                     bool matchRole = Users.InRoles(rule.Roles, roles);
-                    if (rule.Operator == LogicOperator.And) { return match ? matchRole : false; }
-                    else { return !match ? matchRole : true; }
+                    if (rule.Operator == LogicOperator.And) { result = match ? matchRole : false; }
+                    else { result = !match ? matchRole : true; }
                 }
-                return match;
+                else result = match;
             }
-            else
+            else if (!rule.ForMobile.HasValue || (rule.Roles != null && rule.Roles.Length > 0))
             {
-                return Users.InRoles(rule.Roles, roles);
+                result = Users.InRoles(rule.Roles, roles);
             }
+            else return IsMobile == rule.ForMobile.Value;
+            if (!rule.ForMobile.HasValue) return result;
+            bool matchDevice = IsMobile == rule.ForMobile.Value;
+            return rule.MobOperator == LogicOperator.And ? (result && matchDevice) : (result || matchDevice);
         }
 
         protected void InitAutoWidth(object sender, EventArgs e)
