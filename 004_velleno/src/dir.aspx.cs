@@ -270,7 +270,7 @@ namespace velleno
                     sb.Append(" adm='1'");
                     subAdmin = true;
                 }
-                sb.Append(">" + d.DirName + "</span></div>");
+                sb.Append(">" + Util.ToHtml(d.DirName) + "</span></div>");
             }
             upDirs.ContentTemplateContainer.Controls.Add(new LiteralControl(sb.ToString()));
             countDir.Text = dirs.Count.ToString();
@@ -415,7 +415,7 @@ namespace velleno
         protected void sort(object sender, EventArgs e)
         {
             HtmlAnchor a = (HtmlAnchor)sender;
-            string s = a.ID.Split('_')[1];
+            string s = a.ID.Substring(1);
             SortSetting ss = new SortSetting();
             ss.SortExpression = s;
             if (setting.SortSetting != null && setting.SortSetting.SortExpression == ss.SortExpression)
@@ -676,7 +676,7 @@ namespace velleno
             try
             {
                 newName = SharedFiles.RenameFile(fileId, newName);
-                return "{Success:true, NewName:'" + newName + "'}";
+                return "{Success:true, NewName:'" + ui.ProcessMsgForJs(newName) + "'}";
             }
             catch (Exception err)
             {
@@ -769,7 +769,7 @@ namespace velleno
                                     ask = "复制成功！是否复制其 " + st.Name + "？";
                             }
                             ScriptManager.RegisterStartupScript(upObjs, this.GetType(), "AskScript",
-                                "askCopySubRecords(" + tid + "," + rid + "," + item.ID + ",'" + ask + "');", true);
+                                "askCopySubRecords(" + tid + "," + int.Parse(paste[3]) + "," + item.ID + ",'" + ask + "');", true);
                         }
                 }
                 //如果粘贴的目录是当前目录，而其已存放了等同新列表页数及总记录数的记录，则需要增加记录数来刷新数据。否则在最后一页粘贴时不会增加记录数。
