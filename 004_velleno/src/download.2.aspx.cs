@@ -24,7 +24,7 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
         bool valid = (Session["Downloading"] as string) == fileId;//满足此条件表明是已经登录了的用户（防止对下载链接进行重放）
         if (!valid)
         {
-            valid = referrer != null && (referrer.Host == Request.Url.Host || Request.IsAuthenticated) && referrer.LocalPath.EndsWith(".aspx");
+            valid = referrer != null && Request.IsAuthenticated && referrer.LocalPath.EndsWith(".aspx");
         }//防盗链：只有在本站登录的用户才可以从本站页面进行下载
         if (valid)
         {
@@ -194,6 +194,7 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
             if (stream.Length > int.MaxValue)
             {
                 httpContext.Response.StatusCode = 413;//请求实体太大
+                stream.Close();
                 return false;
             }
             if (httpContext.Request.Headers["If-Range"] != null)
@@ -201,6 +202,7 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
                 if (httpContext.Request.Headers["If-Range"].Replace("\"", "") != eTag)//如果不是从请求头中获取范围信息的请求
                 {
                     httpContext.Response.StatusCode = 412;//先决条件失败(从排队等待上传的驱动器重新启动文件上传)
+                    stream.Close();
                     return false;
                 }
             }
@@ -214,7 +216,6 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
                 httpContext.Response.AppendHeader("Last-Modified", lastUpdateTiemStamp.ToString("r"));//最后修改的日期和时间
                 httpContext.Response.ContentType = "application/octet-stream";//指定发送文件到浏览器，浏览器要弹出是否让用户强制下载的对话框
                 httpContext.Response.AddHeader("Content-Disposition", "attachment;filename=" + velleno.Util.ProcessFileName(fileName));//指定后台保存的发布文件文件名
-                httpContext.Response.AddHeader("Content-Length", (fileLength - startBytes).ToString());//总长度
                 httpContext.Response.AddHeader("Connection", "Keep-Alive");//保证连接状态以便进行Range请求
                 httpContext.Response.ContentEncoding = Encoding.UTF8;
 
@@ -233,6 +234,7 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
                     httpContext.Response.AddHeader("Content-Range", string.Format(" bytes {0}-{1}/{2}", startBytes, fileLength - 1, fileLength));//客户端会将收到的多个片段拼接一个完整的文件
                 }
 
+                httpContext.Response.AddHeader("Content-Length", (fileLength - startBytes).ToString());//总长度
                 br.BaseStream.Seek(startBytes, SeekOrigin.Begin);//设定文件读取指针开始的位置
                 int maxCount = (int)Math.Ceiling((fileLength - startBytes + 0.0) / packSize);//将全部数据分割成多少个次操作
 
@@ -240,7 +242,7 @@ public partial class download : System.Web.UI.Page, System.Web.SessionState.IReq
                 {
                     httpContext.Response.BinaryWrite(br.ReadBytes(packSize));//此方法会占用web服务器的连接数
                     if (i == maxCount - 1)
-                        httpContext.Response.End();//结束此次文件传输，服务器会检查连接状态以判断传输是否成功
+                        httpContext.Response.Flush();//输出此次文件传输的全部数据
                     if (sleep > 1)
                         System.Threading.Thread.Sleep(sleep);//会中断此处代码执行指定的毫秒数
                 }
