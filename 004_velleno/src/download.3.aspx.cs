@@ -1,5 +1,5 @@
 using System.Web;
 
-public class download : PageBase
+public partial class download
 {
 }
