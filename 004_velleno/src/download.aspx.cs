@@ -38,7 +38,7 @@ namespace velleno
                 legalRefer = (urlRefer.Host == Request.Url.Host || Sys.PublicUrls.ContainsValue(appUrl.ToLower()))
                     && urlRefer.LocalPath.EndsWith(".aspx");
             }
-            if (legalRefer)
+            if (legalRefer && (Request.IsAuthenticated || !Sys.DenyAnonymous || file == "shortcut.url"))
             {
                 Cache.Insert(hashKey, true, null, DateTime.MaxValue, TimeSpan.FromSeconds(cacheDuration));  //缓存链接
                 if (!string.IsNullOrEmpty(file))
@@ -244,7 +244,7 @@ namespace velleno
                     if (interval > 1)
                         System.Threading.Thread.Sleep((int)interval);
                 }
-                response.End();
+                response.Flush();
                 return true;
             }
             catch
