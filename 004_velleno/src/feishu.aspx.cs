@@ -185,8 +185,9 @@ namespace velleno
         {
             Dictionary<String, FeishuApp> apps = Sys.Feishu.Apps;
             if (!Util.Have(apps)) throw new Exception("请先添加飞书应用！");
-            // The list is bound only while it is empty, so items kept in ViewState are not bound
-            // twice on later postbacks.
+            // The list is cleared and bound again each time, so items kept in ViewState are not
+            // bound twice and the list matches the current apps.
+            ddlLink.Items.Clear();
             if (ddlLink.Items.Count == 0)
             {
                 ddlLink.DataSource = apps.Values;
