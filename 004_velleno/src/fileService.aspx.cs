@@ -98,7 +98,7 @@ namespace velleno
 				{
 					string action = (directLink ? "直链下载：" : "下载：") + newName;
 
-					if (!string.IsNullOrEmpty(newName))
+					if (!string.IsNullOrEmpty(Request.QueryString["name"]))
 						action += $"（{file.Name}）";
 
 					Users.OperaLog(ui.My.UserInfo.UserName, action);
@@ -180,8 +180,9 @@ namespace velleno
 					return combineInside(Path.Combine(Sys.AppPath, "DocTemplates"), fileName);
 			}
 
-			// Unknown or missing dir values fall back to the Files folder, which is not flagged
+			// Unknown or missing dir values fall back to the Files folder, which is flagged
 			// for signature validation.
+			needValidate = true;
 			return combineInside(Path.Combine(Sys.AppPath, "Files", Sys.DatabaseType.ToString()), fileName);
 		}
 
