@@ -71,7 +71,7 @@ namespace velleno
                             msg += " <a href='login.aspx?ReturnUrl=" + HttpUtility.UrlEncode(ui.getRequestedRelUrl()) + "'>立即登录</a>";
                         return false;
                     }
-                    if (Power.Protected(t, velleno.Model.Operate.Read))
+                    if (Power.Protected(t, velleno.Model.Operate.Edit))
                         throw new Exception("操作目标被数据保护禁止编辑！");
                     // The operation is matched by its ID with a loose comparison against the do
                     // parameter.
