@@ -20,7 +20,7 @@ namespace velleno
     /// </summary>
     public class get : Page
     {
-        private object lockObj = new object();
+        private static readonly object lockObj = new object();
 
         #region Common
         protected ProfileCommon Profile
@@ -494,6 +494,11 @@ namespace velleno
             {
                 int count;
                 if (!int.TryParse(Request["count"], out count)) count = 10;
+                Uri feedUri;
+                if (!Uri.TryCreate(feed, UriKind.Absolute, out feedUri)
+                    || (feedUri.Scheme != Uri.UriSchemeHttp && feedUri.Scheme != Uri.UriSchemeHttps)
+                    || feedUri.IsLoopback || IsInternalHost(feedUri))
+                    throw new Exception("不允许的订阅地址！");
                 XmlDocument doc = new XmlDocument();
                 doc.XmlResolver = null;
                 try
@@ -521,7 +526,7 @@ namespace velleno
                     string title = node.GetElementsByTagName("title")[0].InnerText;
                     string url = node.GetElementsByTagName("link")[0].InnerText;
                     if (string.IsNullOrEmpty(url)) url = ((XmlElement)node.GetElementsByTagName("link")[0]).GetAttribute("href");
-                    html.Append("<li><a href='" + url + "' rel='pop'>" + title + "</a></li>");
+                    html.Append("<li><a href='" + HttpUtility.HtmlEncode(url) + "' rel='pop'>" + HttpUtility.HtmlEncode(title) + "</a></li>");
                 }
                 string siteUrl = feed;
                 nodes = doc.GetElementsByTagName("channel");
@@ -537,12 +542,21 @@ namespace velleno
                         }
                     }
                 }
-                return "<ul srcurl='" + siteUrl + "'>" + html.ToString() + "</ul>";
+                return "<ul srcurl='" + HttpUtility.HtmlEncode(siteUrl) + "'>" + html.ToString() + "</ul>";
             }
             catch (Exception ex)
             {
                 return "<div class='padcenter gray'>加载错误：" + ex.Message + "</div>";
             }
+        }
+
+        private static bool IsInternalHost(Uri uri)
+        {
+            foreach (IPAddress ip in Dns.GetHostAddresses(uri.DnsSafeHost))
+            {
+                if (IPAddress.IsLoopback(ip) || Util.IsPrivateIp(ip.ToString())) return true;
+            }
+            return false;
         }
 
         private Subscription getSubscription()
