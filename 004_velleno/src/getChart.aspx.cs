@@ -218,6 +218,7 @@ namespace velleno
                                 Drawing2D.LinearGradientBrush linearGradientBrush = new Drawing2D.LinearGradientBrush(rect, Color.Brown, Color.PeachPuff, Drawing2D.LinearGradientMode.Horizontal);
                                 linearGradientBrush.InterpolationColors = colorBlend;
                                 g.FillRectangle(linearGradientBrush, rect);
+                                linearGradientBrush.Dispose();
                                 g.DrawRectangle(pen2, rectLeft, height - log - rectLength, rectSpace, rectLength);
                             }
 
@@ -282,6 +283,7 @@ namespace velleno
                                 Drawing2D.LinearGradientBrush linearGradientBrush = new Drawing2D.LinearGradientBrush(rect, Color.Brown, Color.PeachPuff, Drawing2D.LinearGradientMode.Horizontal);
                                 linearGradientBrush.InterpolationColors = colorBlend;
                                 g.FillRectangle(linearGradientBrush, rect);
+                                linearGradientBrush.Dispose();
                                 g.DrawRectangle(pen2, rectLeft, log, rectSpace, rectLength);
                             }
 
@@ -352,6 +354,7 @@ namespace velleno
                                 Drawing2D.LinearGradientBrush linearGradientBrush = new Drawing2D.LinearGradientBrush(rect, Color.Brown, Color.PeachPuff, Drawing2D.LinearGradientMode.Horizontal);
                                 linearGradientBrush.InterpolationColors = colorBlend;
                                 g.FillRectangle(linearGradientBrush, rect);
+                                linearGradientBrush.Dispose();
                                 g.DrawRectangle(pen2, rectLeft, isNeg ? lineHeight : lineHeight - rectLength, rectSpace, rectLength);
 
                             }
@@ -481,25 +484,31 @@ namespace velleno
                                 // The first label is shifted right and the rest left by 18 px so
                                 // the text does not sit on the line segment that arrives from the
                                 // left.
-                                g.DrawString(numToStr(csum / sum * 100), fontVal, new SolidBrush(Color.Red), thisPoint.X + (i == 0 ? 2 : -18), thisPoint.Y - 16);
+                                using (SolidBrush redBrush = new SolidBrush(Color.Red))
+                                    g.DrawString(numToStr(csum / sum * 100), fontVal, redBrush, thisPoint.X + (i == 0 ? 2 : -18), thisPoint.Y - 16);
                             }
-                            g.FillEllipse(new SolidBrush(Color.Black), new Rectangle(thisPoint.X - 2, thisPoint.Y - 2, 4, 4));
+                            g.FillEllipse(blackbrush, new Rectangle(thisPoint.X - 2, thisPoint.Y - 2, 4, 4));
                             lastPoint = thisPoint;
 
                         }
                     }
                     else
                     {
-                        // sendErr writes a second JPEG to the same response stream; the chart
-                        // title and the blank chart bitmap below are still saved after it.
+                        // sendErr writes the error image to the response stream; the chart
+                        // title and the blank chart bitmap below are then skipped.
                         sendErr("无法生成包含负值的排列图！");
                     }
                 }
+                fontSmall.Dispose(); fontBig.Dispose(); fontTitleAxis.Dispose(); fontVal.Dispose();
+                pen1.Dispose(); pen2.Dispose(); blackbrush.Dispose(); britTitleAxis.Dispose(); valbrush.Dispose();
+                if (type == "1" && minv < 0) return;
                 // The chart title is aligned to the top of its box, while the axis titles above
                 // used vertical centring.
                 titleF.LineAlignment = StringAlignment.Near;
                 //输出图表标题
-                g.DrawString(chartTitle, new Font("Arial", 9, FontStyle.Bold), new SolidBrush(ColorTranslator.FromHtml("#000033")), new Rectangle(65, bottomMore, width - edgeWidth -5, log - 5), titleF);
+                using (Font titleFont = new Font("Arial", 9, FontStyle.Bold))
+                using (SolidBrush titleBrush = new SolidBrush(ColorTranslator.FromHtml("#000033")))
+                    g.DrawString(chartTitle, titleFont, titleBrush, new Rectangle(65, bottomMore, width - edgeWidth -5, log - 5), titleF);
                 bitmap.Save(Response.OutputStream, ici, eps);
             }
             finally
