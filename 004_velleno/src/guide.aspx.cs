@@ -89,7 +89,7 @@ namespace velleno
             // An empty selection resolves to the folder itself. File.Exists is false for it, so it
             // is rejected.
             if (!file.StartsWith(baseDir, StringComparison.OrdinalIgnoreCase) || !File.Exists(file)) throw new Exception("指定的应用方案文件不存在！");
-            using (FileStream stream = new FileStream(file, FileMode.Open))
+            using (FileStream stream = new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read))
             {
                 BinaryFormatter bf = new BinaryFormatter();
                 Object entity = null;
