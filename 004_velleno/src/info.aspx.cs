@@ -192,7 +192,7 @@ namespace velleno
                     bool isMine = c.UserName == Page.User.Identity.Name;
                     string cssClass = "ment"; //已通过审核
                     if(isMine)cssClass +=" mine";
-                    else if (c.UserName == (ViewState["Builder"] as string)) cssClass += " builder";
+                    else if (c.UserName == (ViewState["Author"] as string)) cssClass += " builder";
                     else cssClass += " other";
                     if (!c.Audited) cssClass += " unaudit";
 
@@ -241,9 +241,9 @@ namespace velleno
                 for (int i = loop1; i < loop2; i++)
                     if (i == curPage) sb.AppendLine("<a href='###' class='current'>" + (i + 1) + "</a>");
                     else sb.AppendLine("<a href='###' onclick='toPage(" + i + ");'>" + (i + 1) + "</a>");
-                if (loop2 < pageCount - 1)
+                if (loop2 < pageCount)
                 {
-                    if (loop2 < pageCount - 2) sb.AppendLine("…");
+                    if (loop2 < pageCount - 1) sb.AppendLine("…");
                     sb.AppendLine("<a href='###' onclick='toPage(" + (pageCount - 1) + ");'>" + pageCount + "</a>");
                 }
                 if (curPage < pageCount - 1) sb.AppendLine("<a href='###' onclick='toPage(" + (curPage + 1) + ");' title='下一页'>&gt;</a>");
