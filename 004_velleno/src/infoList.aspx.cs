@@ -215,7 +215,7 @@ namespace velleno
                 StringBuilder sb = new StringBuilder("<ul id='ulTags'>");
                 int showCount = Math.Min(14, tags.Count);
                 for (int i = 0; i < showCount; i++)
-                    sb.Append("<li>" + tags[i] + "</li>");
+                    sb.Append("<li>" + HttpUtility.HtmlEncode(tags[i]) + "</li>");
                 sb.Append("</ul>");
                 if (tags.Count > showCount)
                 {
@@ -223,7 +223,7 @@ namespace velleno
                     for (int i = showCount; i < tags.Count; i++)
                     {
                         string tag = tags[i];
-                        sb.AppendLine("<option value=\"" + tag.Replace("\"", "&quot;") + "\">" + tag + "</option>");
+                        sb.AppendLine("<option value=\"" + HttpUtility.HtmlAttributeEncode(tag) + "\">" + HttpUtility.HtmlEncode(tag) + "</option>");
                     }
                     sb.Append("</select>");
                 }
@@ -390,9 +390,9 @@ namespace velleno
                         sb.AppendLine("<a class='current'>" + (i + 1) + "</a>");
                     else
                         sb.AppendLine("<a onclick='toPage(" + i + ");'>" + (i + 1) + "</a>");
-                if (end < pagecount - 1)
+                if (end < pagecount)
                 {
-                    if (end < pagecount - 2)
+                    if (end < pagecount - 1)
                         sb.AppendLine("…");
                     sb.AppendLine("<a href='###' onclick='toPage(" + (pagecount - 1) + ");'>" + pagecount + "</a>");
                 }
@@ -510,7 +510,7 @@ namespace velleno
             {
                 var sb = new StringBuilder();
                 for (int i = 0; i < tagCount; i++)
-                    sb.Append("<a>" + tgs[i] + "</a>");
+                    sb.Append("<a>" + HttpUtility.HtmlEncode(tgs[i]) + "</a>");
                 divtags.InnerHtml = sb.ToString();
             }
             else
@@ -518,7 +518,7 @@ namespace velleno
 
             var divAuthor = (HtmlGenericControl)e.Item.FindControl("author");
             string author = "";
-            if (Request.IsAuthenticated && !Users.IsAnonymous(dt.Author)) author = "<a rel=\"" + dt.Author + "\"><i class=\"f-user orange\"></i>" + Users.getDisplayName(dt.Author) + "</a>";
+            if (Request.IsAuthenticated && !Users.IsAnonymous(dt.Author)) author = "<a rel=\"" + HttpUtility.HtmlAttributeEncode(dt.Author) + "\"><i class=\"f-user orange\"></i>" + HttpUtility.HtmlEncode(Users.getDisplayName(dt.Author)) + "</a>";
             author = author + " " + Time.getShortTimeText(dt.PublishTime, false);
             divAuthor.InnerHtml = author;
         }
