@@ -79,7 +79,13 @@ namespace velleno
             string author = Util.getUserName();
             Info info;
             if (editMode)
+            {
                 info = Infos.getInfo(infoid, author, infoPwr);
+                if (info == null)
+                    throw new Exception("指定的记录不存在！");
+                if (info.Author != author)
+                    throw new Exception(ui.getNoRightMsg());
+            }
             else info = new Info();
             info.Author = author;
             if (Users.IsAnonymous(info.Author) && !infoPwr.AllowPublish)
