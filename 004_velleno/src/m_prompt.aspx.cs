@@ -21,7 +21,7 @@ namespace velleno
                 var reftUri = Request.UrlReferrer;
                 var isFromCurrentArticle = reftUri != null && reftUri.Host == Request.Url.Host
                     && (reftUri.LocalPath.EndsWith(".aspx") || reftUri.LocalPath.EndsWith("to.htm"));
-                if (!isFromCurrentArticle && Regex.IsMatch(msg, @"\bscript\b", RegexOptions.IgnoreCase)) //防止XSS攻击
+                if (!isFromCurrentArticle) //防止XSS攻击
                     msg = Server.HtmlEncode(msg);
             }
             content.InnerHtml = Util.SplitParagraph(msg, false);
