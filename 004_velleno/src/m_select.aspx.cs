@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
+using System.Web;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using velleno.Model;
@@ -84,7 +85,7 @@ namespace velleno
                 main.InnerHtml = sb.ToString();
                 this.Page.Title = prefix;
                 this.form1.Attributes["class"] = action;
-                ClientScript.RegisterStartupScript(this.GetType(), "setBaseUrl", "var baseUrl='" + nextpage + "';", true);
+                ClientScript.RegisterStartupScript(this.GetType(), "setBaseUrl", "var baseUrl='" + HttpUtility.JavaScriptStringEncode(nextpage) + "';", true);
             }
         }
 
