@@ -402,6 +402,9 @@ namespace velleno
         [System.Web.Services.WebMethod]
         public static string SysRestore(string fileName)
         {
+            if (!ui.My.RolePower.SysAdmin)
+                return "{complete:false,msg:'" + ui.ProcessMsgForJs(ui.getNoRightMsg()) + "'}";
+
             if (Sys.IsDemo || Sys.IsDeveloping)
                 //不允许演示用户强制在线浏览者登录，否则将断开在线客户的连接
                 return "{complete:false,msg:'演示版不允许执行还原操作！'}";
@@ -731,11 +734,11 @@ namespace velleno
                     ServerConnection conn = new ServerConnection();
                     conn.ConnectionString = connObject.ToString();
                     Server svr = new Server(conn);
-                    svr.ConnectionContext.Connect();
-
                     //用户实例库不支持重命名
                     if (connObject.UserInstance)
                         throw new Exception("该操作不支持 SQL Server 用户实例模式！");
+
+                    svr.ConnectionContext.Connect();
 
                     Dictionary<string, string> dbsToRestore = new Dictionary<string, string>(2);
                     dbsToRestore.Add(velleno, strDb);
