@@ -18,7 +18,7 @@ namespace velleno
             {
                 string src = Request["src"];
                 if (!string.IsNullOrEmpty(src))
-                    if (Regex.IsMatch(src, @"[\?&]alone=1", RegexOptions.IgnoreCase))//把pc菜单中使用alone=1的pc功能重定向到pc端使用
+                    if (IsLocalUrl(src) && Regex.IsMatch(src, @"[\?&]alone=1", RegexOptions.IgnoreCase))//把pc菜单中使用alone=1的pc功能重定向到pc端使用
                         Response.Redirect(src);
                     else
                         Response.Redirect("m_page.aspx?src=" + Server.UrlEncode(src));
@@ -57,6 +57,14 @@ namespace velleno
                 sysadmin.Visible = rp.SysAdmin;
                 useradmin.Visible = !rp.SysAdmin && rp.UserAdmin;
             }
+        }
+
+        private static bool IsLocalUrl(string url)
+        {
+            string u = url.Trim();
+            if (u.StartsWith("//") || u.StartsWith("/\\") || u.StartsWith("\\")) return false;
+            Uri result;
+            return Uri.TryCreate(u, UriKind.Relative, out result);
         }
 
         protected void ChangePwd(object sender, EventArgs e)
