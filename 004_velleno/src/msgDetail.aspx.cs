@@ -1,5 +1,6 @@
 using System;
 using System.Text;
+using System.Web;
 using System.Web.UI;
 using velleno.Model;
 using System.IO;
@@ -91,12 +92,12 @@ namespace velleno
 					fromTo += "， <a href='#' onclick='return toShowSendee();'>查看收件人</a>";
 
 				btnReply.Visible = ui.My.RolePower.MsgPower.AllowSend;
-				btnReply.Attributes["onclick"] = "return toSend('msg', '" + msg.Sender + "','Re: " + msg.Subject.Replace("'", "\\'")
+				btnReply.Attributes["onclick"] = "return toSend('msg', '" + msg.Sender + "','Re: " + msg.Subject.Replace("\\", "\\\\").Replace("'", "\\'")
 					+ "');";
 			}
 
 			btnForward.Visible = ui.My.RolePower.MsgPower.AllowSend;
-			btnForward.Attributes["onclick"] = "return toSend('', null, 'Fw: " + msg.Subject.Replace("'", "\\'")
+			btnForward.Attributes["onclick"] = "return toSend('', null, 'Fw: " + msg.Subject.Replace("\\", "\\\\").Replace("'", "\\'")
 				+ "', " + msgid.ToString()
 				+ ");";
 
@@ -114,10 +115,12 @@ namespace velleno
 					sb.Append("<div class='fileBlock'><img src='images/fileico/" + Path.GetExtension(field.Key).Trim('.')
 						+ ".gif' onerror=\"this.src='images/fileico/unknown.gif'\" class='fileico' />");
 					FileInfo file = new FileInfo(Sys.AppPath + "InfoAttach\\" + Sys.DatabaseType + "\\" + field.Key);
+					string htmlName = HttpUtility.HtmlEncode(field.Value).Replace("'", "&#39;");
+					string jsName = HttpUtility.HtmlEncode(field.Value.Replace("\\", "\\\\").Replace("\"", "\\\"")).Replace("'", "&#39;");
 					if (file.Exists)
-						sb.Append("<a href='###' onclick='return filebox(\"" + field.Key + "\",\"" + field.Value + "\",\"InfoAttach\",\"" + Sys.DatabaseType + "\",\"" + Util.FormatSize(file.Length) + "\",\"" + Sys.InternetUrl + "\");'>" + field.Value + "</a>");
+						sb.Append("<a href='###' onclick='return filebox(\"" + field.Key + "\",\"" + jsName + "\",\"InfoAttach\",\"" + Sys.DatabaseType + "\",\"" + Util.FormatSize(file.Length) + "\",\"" + Sys.InternetUrl + "\");'>" + htmlName + "</a>");
 					else
-						sb.Append("<span title='该文件已不存在' class='gray'>" + field.Value + "</span>");
+						sb.Append("<span title='该文件已不存在' class='gray'>" + htmlName + "</span>");
 					sb.Append("</div>　");//&emsp;
 				}
 				this.attachs.InnerHtml = "<span class='attKey'>附件：</span> " + sb.ToString();
