@@ -61,7 +61,7 @@ namespace velleno
                         dataCenter.Text = Sys.DataCenterText;
                         break;
                     case "login":
-                        var pwdSet = Users.getInitData(UserFields.Pwd);
+                        var pwdSet = (Request.IsLocal && !Request.IsAuthenticated) ? Users.getInitData(UserFields.Pwd) : "";
                         initpwd.InnerText = pwdSet;
                         if (string.IsNullOrEmpty(pwdSet)) this.Login.Visible = false;
                         break;
@@ -79,7 +79,7 @@ namespace velleno
                 }
 
                 string helpHtml = "";
-                var helpControl = (HtmlGenericControl)Page.FindControl(subject);
+                var helpControl = Page.FindControl(subject) as HtmlGenericControl;
                 if (helpControl != null)
                 {
                     if (helpControl.Controls.Count > 0)
