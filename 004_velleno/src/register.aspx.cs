@@ -287,6 +287,7 @@ namespace velleno {
 				switch (mode) {
 					case "init":
 						#region 保存初始用户信息
+						if (!ui.My.RolePower.UserAdmin) throw new Exception(ui.getNoRightMsg());
 						try {
 							Users.SaveUserDefaultValue(vPwd, vSex, vAddr, vZip,
 							  vPhone, vQuestion, vAnswer, vEmail);
