@@ -95,7 +95,7 @@ namespace velleno
 				}
 				catch (Exception ex)
 				{
-					HttpRuntime.Cache[key] = ex.Message;
+					if (filter != null) HttpRuntime.Cache[key] = ex.Message;
 				}
 			}
 		}
