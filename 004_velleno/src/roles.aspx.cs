@@ -120,6 +120,8 @@ namespace velleno
 		[WebMethod]
 		public static string delRole(string roleName)
 		{
+			if (!ui.My.RolePower.SysAdmin)
+				return "没有权限！";
 			try
 			{
 				Users.DelRole(roleName);
@@ -166,6 +168,7 @@ namespace velleno
 			spanMailBatch.Style["display"] = cbMailSend.Checked ? "" : "none";
 			spanMsgBatch.Style["display"] = cbMsgSend.Checked ? "" : "none";
 			spanWxBatch.Style["display"] = cbWxSend.Checked ? "" : "none";
+			spanFsBatch.Style["display"] = cbFsSend.Checked ? "" : "none";
 		}
 
 		protected void ShowAttributes(object sender, EventArgs e)
@@ -453,9 +456,9 @@ namespace velleno
                 rp.FeishuPower.AllowSend = this.cbFsSend.Checked;
                 rp.FeishuPower.AllowBatchSend = cbFsSend.Checked && cbFsBatchSend.Checked;
                 rp.MailPower.AllowSend = this.cbMailSend.Checked;
-				rp.MailPower.AllowBatchSend = cbMailBatchSend.Checked;
+				rp.MailPower.AllowBatchSend = cbMailSend.Checked && cbMailBatchSend.Checked;
 				rp.MsgPower.AllowSend = this.cbMsgSend.Checked;
-				rp.MsgPower.AllowBatchSend = cbMsgBatchSend.Checked;
+				rp.MsgPower.AllowBatchSend = cbMsgSend.Checked && cbMsgBatchSend.Checked;
 			}
 			Power.setRolePower(role, rp, ui.My.RolePower);
 			ui.ClearPowerCache(ui.My.UserInfo.UserName);
@@ -472,6 +475,8 @@ namespace velleno
 		[WebMethod]
 		public static string RenameRole(string oldName, string newName)
 		{
+			if (!ui.My.RolePower.SysAdmin)
+				return "没有权限！";
 			try
 			{
 				Users.RenameRole(oldName, newName);
