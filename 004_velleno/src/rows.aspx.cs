@@ -1097,7 +1097,7 @@ namespace velleno
                     foreach (string value in kvp.Key.Split('|'))
                     {
                         string[] parts = value.Split('#');
-                        if (parts.Length == 2)
+                        if (parts.Length == 2 && parts[1] == Path.GetFileName(parts[1].Replace('\\', '/')))
                         {
                             FileInfo fi = new FileInfo(Sys.AppPath + @"Temp\" + parts[1]);
                             if (fi.Exists) fi.MoveTo(Sys.AppPath + (kvp.Value ? "UploadPicts" : "UploadFiles") + @"\" + Sys.DatabaseType + @"\" + parts[1]);
@@ -1162,7 +1162,7 @@ namespace velleno
             int maxOrderBy, errOrderBy, deledCount;
             if (fromFile)
             {
-                var maxString = ss[0]; var filename = ss[1];
+                var maxString = ss[0]; var filename = Path.GetFileName(ss[1]);
                 var path = HttpContext.Current.Server.MapPath("~/Temp/" + filename);
                 if (!Regex.IsMatch(path, @"\.(xls|xlsx|xml)$", RegexOptions.IgnoreCase))
                     throw new Exception("不支持的文件格式！");
