@@ -507,7 +507,11 @@ namespace velleno
         protected void InitNavSearcher(Templet t, string searchLayout, SearchMode searchMode)
         {
             SearchLayout sl = (string.IsNullOrEmpty(searchLayout) || t.Search == null) ? null : t.Search.FindLayout(searchLayout);
-            if (sl == null) ShowErr("找不到指定的搜索版式！");
+            if (sl == null)
+            {
+                ShowErr("找不到指定的搜索版式！");
+                return;
+            }
             ulLevel.Controls.Clear();
             ulLevel.Attributes["class"] = searchMode.ToString();
             foreach (FilterCondition fc in sl.Filter.Filters)
