@@ -155,7 +155,7 @@ namespace velleno
                     // Builds the path by climbing parent links to the root, inserting each name in
                     // front followed by the marker.
                     for (TempletFolder tf = folder; tf != null; tf = Templets.getFolder(tf.ParentID))
-                        sb.Insert(0, tf.Name + mark);
+                        sb.Insert(0, Server.HtmlEncode(tf.Name) + mark);
                     // Removes the trailing marker; Add throws if two folders produce the same path
                     // text.
                     sorted.Add(Util.TrimEnd(sb.ToString(), mark), fid);
