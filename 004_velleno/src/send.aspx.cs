@@ -87,7 +87,7 @@ namespace velleno
                     if (msg != null)
                     {
                         StringBuilder delay = new StringBuilder("<p>&nbsp;</p>");
-                        delay.Append("<fieldset class='mtop_l'><legend>" + msg.Subject + "〔" + Users.getDisplayName(msg.Sender) + "〕<span class='reset gray i'>" + Time.getShortTimeText(msg.SendTime, false) + "</span></legend>");
+                        delay.Append("<fieldset class='mtop_l'><legend>" + HttpUtility.HtmlEncode(msg.Subject) + "〔" + Users.getDisplayName(msg.Sender) + "〕<span class='reset gray i'>" + Time.getShortTimeText(msg.SendTime, false) + "</span></legend>");
                         delay.Append("<div class='padbox'>");
                         delay.Append(msg.Content);
                         if (msg.Files != null && msg.Files.Count > 0)
@@ -95,8 +95,8 @@ namespace velleno
                             delay.AppendLine("<div class='reset mtop_n' style='border-top:1px #aaa dashed;padding-top:3px'><span class='attKey'>附件：</span>");
                             foreach (var kv in msg.Files)
                             {
-                                delay.Append("<img src='images/fileico/" + Path.GetExtension(kv.Key).Trim(new char[] { '.' }) + ".gif' onerror=\"this.src='images/fileico/unknown.gif'\" class='fileico' />");
-                                delay.Append("<a href='#' onclick='return down(\"" + kv.Key + "\",\"" + kv.Value + "\",\"InfoAttach\");'>" + kv.Value + "</a>　");
+                                delay.Append("<img src='images/fileico/" + HttpUtility.HtmlEncode(Path.GetExtension(kv.Key).Trim(new char[] { '.' })) + ".gif' onerror=\"this.src='images/fileico/unknown.gif'\" class='fileico' />");
+                                delay.Append("<a href='#' onclick='return down(\"" + HttpUtility.HtmlEncode(HttpUtility.JavaScriptStringEncode(kv.Key)) + "\",\"" + HttpUtility.HtmlEncode(HttpUtility.JavaScriptStringEncode(kv.Value)) + "\",\"InfoAttach\");'>" + HttpUtility.HtmlEncode(kv.Value) + "</a>　");
                             }
                             delay.Append("</div>");
                         }
@@ -244,7 +244,7 @@ namespace velleno
                     delegate (Match m)
                     {
                         string url = m.Groups["url"].Value;
-                        string file = Sys.AppPath + url.Replace("/", "\\");//"Temp/Pic.gif"
+                        string file = Sys.AppPath + HttpUtility.UrlDecode(url).Replace("/", "\\");//"Temp/Pic.gif"
                         string tempDir = Path.GetFullPath(Sys.AppPath + "Temp\\");
                         if (!Path.GetFullPath(file).StartsWith(tempDir, StringComparison.OrdinalIgnoreCase))
                             return m.Value;
