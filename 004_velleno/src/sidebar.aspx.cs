@@ -1302,6 +1302,7 @@ namespace velleno
         int tid = b.TempletID;
         Templet t = Templets.getTempletById(tid);
         if (t == null) return "模板不存在";
+        if (Power.getTempletPower(tid).MainPower == OperatePower.None || Power.Protected(t, Operate.Read)) return "没有权限！";
         //步骤1：过滤器
         getData_setting gds;
         if (string.IsNullOrEmpty(b.Filter))
@@ -2256,6 +2257,7 @@ namespace velleno
           {
             SearchBlock sb = sl.SearchBlocks.Find(x => x.ID == li.Value);
             donot = sb != null;
+            if (layout.SearchBlocks == null) layout.SearchBlocks = new List<SearchBlock>();
             if (donot && !layout.SearchBlocks.Exists(y => y.ID == sb.ID))
             {
               Templet t = Templets.getTempletById(sb.TempletID);
