@@ -1178,8 +1178,8 @@ namespace velleno
                 ToPage(null, null);//tid == this.ID修改本表中特定记录的键值 未删除源记录时也需要刷新
             }
             batch.Hide();
-            batch.RegisterScript("ShowMsgPop('已添加到：<a href=\"detail.aspx?tid=" + ids[3] + "&fid=" + ids[2] + "&value=" + Server.UrlEncode(fillValue) + "\" onclick=\"return toPopup(this.href);\">"
-                + fillValue + "</a>。 <a href=\"table.aspx?tid=" + tid + "&range=generated\" onclick=\"return toPopup(this.href);\">查看添加的记录</a>');");
+            batch.RegisterScript("ShowMsgPop('已添加到：<a href=\"detail.aspx?tid=" + ids[3] + "&fid=" + ids[2] + "&value=" + HttpUtility.JavaScriptStringEncode(Server.UrlEncode(fillValue)) + "\" onclick=\"return toPopup(this.href);\">"
+                + HttpUtility.JavaScriptStringEncode(Server.HtmlEncode(fillValue)) + "</a>。 <a href=\"table.aspx?tid=" + tid + "&range=generated\" onclick=\"return toPopup(this.href);\">查看添加的记录</a>');");
         }
 
         protected void ToGenerate(object sender, EventArgs e)
@@ -1919,7 +1919,7 @@ namespace velleno
                     foreach (var u in file.Key.Split('|'))
                     {
                         var vals = u.Split('#');
-                        if (vals.Length == 2)
+                        if (vals.Length == 2 && vals[1] == Path.GetFileName(vals[1].Replace('\\', '/')))
                         {
                             var fi = new FileInfo(Sys.AppPath + "Temp\\" + vals[1]);
                             if (fi.Exists) fi.MoveTo(Sys.AppPath + (file.Value ? "UploadPicts\\" : "UploadFiles\\") + Sys.DatabaseType + "\\" + vals[1]);
@@ -2872,7 +2872,7 @@ namespace velleno
                         foreach (var u in ((string)val).Split('|'))
                         {
                             var vs = u.Split('#');
-                            if (vs.Length == 2)
+                            if (vs.Length == 2 && vs[1] == Path.GetFileName(vs[1].Replace('\\', '/')))
                             {
                                 var fi = new FileInfo(Sys.AppPath + "Temp\\" + vs[1]);
                                 if (fi.Exists) fi.MoveTo(Sys.AppPath + (f.DataType == DataType.Photo ? "UploadPicts\\" : "UploadFiles\\")
@@ -3008,7 +3008,7 @@ namespace velleno
             var query = Request.QueryString;
             foreach (string key in query.Keys)
                 if (!filters.Contains(key, StringComparer.OrdinalIgnoreCase))
-                    url += "&" + key + "=" + query[key];
+                    url += "&" + HttpUtility.UrlEncode(key) + "=" + HttpUtility.UrlEncode(query[key]);
             url += "&layout=";
             var sb = new StringBuilder();
             string curLayoutName = ViewState["curLayoutName"] as string;
@@ -3049,7 +3049,7 @@ namespace velleno
             {
                 foreach (TableLayout l in ts.Layouts)
                     sb.AppendLine("<tr layoutid='" + Util.EncodeBase64(l.Name) + "'>" +
-                        "<td class='left'>" + l.Name + "</td>" +
+                        "<td class='left'>" + Server.HtmlEncode(l.Name) + "</td>" +
                         "<td><input type='radio'" + (l.Name == ts.DefaultLayout ? "checked='checked'" : "") + " name='layouts' onclick='setDefault(this);' /></td>" +
                         "<td><a href='###' onclick='rename(this);'>更名</a></td>" +
                         "<td onclick='delLayout(this);' title='删除版式' class='del pointer'></td></tr>");
@@ -3326,7 +3326,7 @@ namespace velleno
                 case "widthChanged":
                     bool orderChanged = argCommand == "orderChanged";
                     ViewState["ColsStatus"] = argValue;
-                    ViewState["UpdateFooter"] = true;
+                    Items["UpdateFooter"] = true;
                     if (orderChanged && Session["FieldsCache"] != null)
                     {
                         var fields = (List<Field>)Session["FieldsCache"];
@@ -3346,6 +3346,7 @@ namespace velleno
                     break;
                 case "saveAsLayout":
                 case "saveAsHrLayout":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     {
                         bool isNewStyle = argCommand == "saveAsHrLayout";
                         int pos = argValue.LastIndexOf("}");
@@ -3353,7 +3354,7 @@ namespace velleno
                         {
                             string name = argValue.Substring(0, pos);
                             string frag = argValue.Substring(pos + 1);
-                            ViewState["curLayoutName"] = name;
+                            ViewState["curLayoutName"] = null;
                             SaveLayout(isNewStyle, sub, sls.SelectedValue, name, frag, true);
                         }
                         else
@@ -3362,6 +3363,7 @@ namespace velleno
                     break;
                 case "saveCurHrLayout":
                 case "saveCurLayout":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     {
                         bool isNewStyle = argCommand == "saveCurHrLayout";
                         int pos = argValue.IndexOf("}");
@@ -3378,6 +3380,7 @@ namespace velleno
                     }
                     break;
                 case "default":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     {
                         argValue = Util.DecodeBase64(argValue);
                         ts.DefaultLayout = argValue;
@@ -3389,6 +3392,7 @@ namespace velleno
                     ShowRule(ts.DefaultLayoutRules, argValue);
                     break;
                 case "delRule":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     DelRule(argValue);
                     break;
                 case "manage":
@@ -3397,6 +3401,7 @@ namespace velleno
                     manage.Show();
                     break;
                 case "SwitchChange":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     bool v = !cbDisChange.Checked;//原来是允许更改 现在存储变为了 是否禁止改变
                     if (v != ts.LayoutChangable)
                     {
@@ -3406,6 +3411,7 @@ namespace velleno
                     }
                     break;
                 case "delete":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     //按名称删除版式 并移除以该版式为默认的规则
                     argValue = Util.DecodeBase64(argValue);
                     TableLayout last = ts.FindLayout(argValue);
@@ -3431,6 +3437,7 @@ namespace velleno
                     ToPage(argCommand == "reloadFirstPage" ? btnFirst : null, null);
                     break;
                 case "Sort":
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     string[] ids = argValue.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                     List<string> sortid = new List<string>();
                     foreach (string id in ids) sortid.Add(Util.DecodeBase64(id));
@@ -3447,6 +3454,7 @@ namespace velleno
                     colsChanged(null, null);
                     break;
                 default:
+                    if (tp.MainPower != OperatePower.All) throw new Exception("没有权限！");
                     argValue = Util.DecodeBase64(argValue);
                     string newName = Util.DecodeBase64(argCommand);
                     TableLayout old = ts.FindLayout(newName);
@@ -3539,6 +3547,7 @@ namespace velleno
             if (co == null) throw new Exception("未找到该结转设置，可能已被删除！");
             if (co.Condition != null)
             {
+                if (reader == setting) reader = Util.FullClone(setting);
                 if (reader.Filters == null) reader.Filters = new List<Filter>();
                 reader.Filters.Add(co.Condition);
             }
