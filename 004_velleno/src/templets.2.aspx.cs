@@ -919,7 +919,7 @@ namespace velleno
                 if (idx > -1)
                 {
                     replaced = true;
-                    if (ct.Relations.FindIndex(r => r.ChildTempletID == childTid) > -1)
+                    if (ct.Relations.FindIndex(idx + 1, r => r.ChildTempletID == childTid) > -1)
                         throw new Exception("错误：《" + ddlChildren.SelectedItem.Text + "》已经是当前模板的子模板！");
                     ct.Relations[idx] = curRelate;
                 }
