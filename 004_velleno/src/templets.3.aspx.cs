@@ -502,6 +502,7 @@ public partial class templets : MyPage
             Templets.RemoveFromCache(tSelf.ID);
             tSelf = Templets.getTempletById(tSelf.ID);
             if (ex.Message.Contains("将截断")) throw new Exception("操作失败：不能再添加更多的生成设置！");
+            throw;
         }
 
         BindGenerators(tSelf);
@@ -614,8 +615,8 @@ public partial class templets : MyPage
     {
         int tid = Convert.ToInt32(curTempletId.Value);
         Templet t = Templets.getTempletById(tid);
-        if (t.Carryovers == null) throw new Exception("错误：找不到该结转设置，可能已被删除！");
         String arg = Request.Form[postEventArgumentID];
+        if (t.Carryovers == null && !arg.StartsWith("Add|")) throw new Exception("错误：找不到该结转设置，可能已被删除！");
         String[] args = arg.Split(new char[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
         if (args.Length != 2) throw new Exception("意外错误：参数格式不正确！");
         String src = args[1];
