@@ -223,7 +223,11 @@ namespace velleno
             // Only an existing carryover triggers the update notification; a new one is appended
             // instead.
             if (saved) Data.CarryoverUpdated(t.ID, carryover);
-            else t.Carryovers.Add(carryover);
+            else
+            {
+                if (t.Carryovers == null) t.Carryovers = new List<Carryover>();
+                t.Carryovers.Add(carryover);
+            }
             Templets.Update(t);
             // Deleting the source also cascades to relations marked for synchronized delete; the
             // alert names the first related template found and appends "等" if there are more.
@@ -262,7 +266,7 @@ namespace velleno
         {
             var tid = Convert.ToInt32(curTempletId.Value); // 获取当前模板
             var t = Templets.getTempletById(tid);
-            if (!Util.Have(t.Carryovers)) throw new Exception("未找到该结转设置，可能已被删除！");
+            if (t == null || !Util.Have(t.Carryovers)) throw new Exception("未找到该结转设置，可能已被删除！");
             var coid = Request.Form[postEventArgumentID]; // 获取当前结转设置
             var carryover = t.Carryovers.Find(c => c.ID == coid);
             if (carryover == null) throw new Exception("未找到该结转设置，可能已被删除！");
