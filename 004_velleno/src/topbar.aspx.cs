@@ -233,9 +233,9 @@ namespace velleno
       {
         if (f.DataType == DataType.Query)
           continue;//引用字段不可搜索
-        // Defaults to the last required, non-repeating field; formula buttons still count here
-        // even when they are not listed.
-        if (!f.AllowNull && !f.AllowRepeat)
+        // Defaults to the last required, non-repeating field; formula buttons are not listed and
+        // so are not counted here.
+        if (!f.AllowNull && !f.AllowRepeat && !Fields.IsFormulaBtn(f))
           defIndex = ddlfs.Items.Count;
         if (!Fields.IsFormulaBtn(f))
           ddlfs.Items.Add(new ListItem(f.Name, f.FieldName));
