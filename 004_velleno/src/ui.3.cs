@@ -21,7 +21,7 @@ namespace velleno
             Templet t = Templets.getTempletById(objItem.TempletId);
             List<RelatedQuery> rqs = t.ViewSetting.Querys;
             
-            bool brokenAccess = HttpContext.Current != null && HttpContext.Current.Items.Contains("IgnorePower");
+            bool brokenAccess = HttpContext.Current != null && HttpContext.Current.Items["IgnorePower"] is bool ip && ip;
 
             if (rqs != null && rqs.Count > 0)
             {
@@ -173,7 +173,7 @@ namespace velleno
                                             }
                                         default: // Table类型
                                             {
-                                                bool forClear = (view == "Table.Clear");
+                                                bool forClear = string.Equals(view, "Table.Clear", StringComparison.OrdinalIgnoreCase);
 
                                                 subObjs = Data.Query(rq, objItem, qFields, flowContext, brokenAccess);
 
@@ -346,6 +346,12 @@ namespace velleno
                                         else // 非重复行
                                             html = reNumeral.Replace(html, evalRowNumber ?? (evalRowNumber = delegate(Match m)
                                                 {
+                                                    if (m.Groups["field"].Success)
+                                                    {
+                                                        if (m.Groups["suffix"].Success && !m.Groups["suffix"].Value.Equals(".R", StringComparison.OrdinalIgnoreCase))
+                                                            return Compute(source.ID, subObjs, m.Groups["field"].Value, m.Value, m.Groups["suffix"].Value.TrimStart('.'));
+                                                        return getHtmlByFieldCode(subObjs[0], m.Groups["field"].Value, flowContext);
+                                                    }
                                                     return "";
                                                 }));
                                     }
@@ -532,6 +538,8 @@ namespace velleno
 
             if (Fields.getDbtype(field) != DbType.Decimal)
                 return code;
+            if (!Util.Is(func, "sum", "avg", "max", "min", "var", "stdev"))
+                return code;
 
             DataTable table = new DataTable();
             table.Columns.Add(new DataColumn("val", typeof(decimal)));
@@ -651,7 +659,7 @@ namespace velleno
                 if (il.Target == InnerLinkTarget.QueryResults)
                 {
                     if (string.IsNullOrEmpty(il.BaseUrl))
-                        href = value;
+                        href = HttpUtility.HtmlAttributeEncode(value);
                     else
                     {
                         href = il.BaseUrl + HttpUtility.UrlEncode(value);
