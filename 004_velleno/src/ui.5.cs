@@ -131,6 +131,9 @@ namespace velleno
                 return "default.aspx";
             if (ret.IndexOf("alone=1", StringComparison.OrdinalIgnoreCase) == -1 && ret.IndexOf("default.aspx", StringComparison.OrdinalIgnoreCase) == -1)
                 return "default.aspx?src=" + HttpUtility.UrlEncode(ret);
+            Uri abs;
+            if (ret.StartsWith("//") || ret.StartsWith("/\\") || ret.StartsWith("\\") || (!ret.StartsWith("/") && Uri.TryCreate(ret, UriKind.Absolute, out abs) && !String.Equals(abs.Host, HttpContext.Current.Request.Url.Host, StringComparison.OrdinalIgnoreCase)))
+                return "default.aspx";
             return ret;
         }
 
@@ -159,6 +162,9 @@ namespace velleno
                     //有效期最多为12小时，超过12小时只允许登录一次
                     HttpRuntime.Cache.Insert("LoginTimeStamp", loggedIns, null, DateTime.MaxValue, TimeSpan.FromHours(12), CacheItemPriority.NotRemovable, null);
                 }
+
+                if (!String.Equals(Util.MD5(userName + key + timestamp, false), code, StringComparison.OrdinalIgnoreCase))
+                    return false;
 
                 var item = userName + timestamp;
                 DateTime dt;
@@ -534,8 +540,8 @@ namespace velleno
                         var kv = fileId.Split('#');
                         if (kv.Length == 2)
                         {
-                            var fileName = kv[1];
-                            var showName = kv[0];
+                            var fileName = HttpUtility.HtmlEncode(kv[1]);
+                            var showName = HttpUtility.HtmlEncode(kv[0]);
                             if (photo)
                                 buf.Append("<span" + dragTitle + " dir=\"" + dir + "\" class=\"imgBlock\" name=\"" + showName + "\" file=\"" + fileName + "\"><img src='thumb.ashx?src=" + fileName + "' />" + delDiv + "</span>");
                             else
