@@ -74,7 +74,7 @@ namespace velleno
 							// Monthly buttons are used only for Date/Year formats within about 600
 							// days; otherwise one button per year is shown.
 							bool showMonth = Util.Is(format, DateTimeType.Date, DateTimeType.Year) && span.TotalDays <= 600; // 初始视图最大猜测范围两年；
-							for (DateTime cur = start; cur <= end; cur = showMonth ? cur.AddMonths(1) : cur.AddYears(1))
+							for (DateTime cur = showMonth ? new DateTime(start.Year, start.Month, 1) : new DateTime(start.Year, 1, 1); cur <= end; cur = showMonth ? cur.AddMonths(1) : cur.AddYears(1))
 							{
 								if (showMonth)
 									addButton(sbHtml, cur.ToString("yyyy年M月"), cur.ToString("yyyy-MM-01") + "~" + new DateTime(cur.Year, cur.Month, 1).AddMonths(1).AddSeconds(-1).ToString(Time.Default));
@@ -87,7 +87,7 @@ namespace velleno
 						}
 						else if (span.TotalDays <= 2) // 日期区间小于等于两日连续日展示
 						{
-							for (var cur = start; cur <= end; cur = cur.AddDays(1))
+							for (var cur = start.Date; cur <= end; cur = cur.AddDays(1))
 								addButton(sbHtml, cur.ToString("yyyy年M.d"), cur.ToString("yyyy-MM-dd") + "~" + cur.ToString("yyyy-MM-dd 23:59:59"));
 						}
 						else
