@@ -87,6 +87,9 @@ namespace velleno
                 else
                     uName = Users.getUserName(uInfo);
                 string app = Request["app"], appUser = Request["appuser"];
+                bool inApp = !string.IsNullOrEmpty(Request.UserAgent) && Request.UserAgent.IndexOf(appType == AppType.Feishu ? "Lark" : "MicroMessenger", StringComparison.OrdinalIgnoreCase) > -1;
+                if (string.IsNullOrEmpty(app) || string.IsNullOrEmpty(appUser) || !inApp && (Session["appuser"] as string) != appUser)
+                    throw new Exception("操作过期，请重试！");
                 bool isNew = false;
                 if (string.IsNullOrEmpty(uName))
                 {
