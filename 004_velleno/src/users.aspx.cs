@@ -346,7 +346,7 @@ namespace velleno
                 }
                 else
                 {
-                    users = Roles.GetUsersInRole(role1);
+                    users = roleMode ? Roles.GetUsersInRole(role1) : new string[0];
                     string title = role1;
                     if(users.Length>0)
                         title += "(" + users.Length + ")：";
@@ -395,7 +395,7 @@ namespace velleno
 
             objsDiv.Attributes["paste"] = Session["ToCut"] == null ? "" : "1";
             string js = "var curUnitId = " + unitid + ";searchMode=" + searchMode.ToString().ToLower() + ";scrollToTop(0);";
-            if (roleMode) js += "var curRole='" + role1 + "';";
+            if (roleMode) js += "var curRole='" + HttpUtility.JavaScriptStringEncode(role1) + "';";
             ScriptManager.RegisterStartupScript(upObjs, GetType(), "setCurVars", js, true);
             upObjs.Update();
         }
@@ -436,7 +436,6 @@ namespace velleno
 
             if (tnParent.Value == strValue)
             {
-                tnParent.Selected = true;
                 return tnParent;
             }
 
@@ -876,6 +875,8 @@ namespace velleno
         {
             try
             {
+                if (!ui.My.RolePower.UserAdmin)
+                    return "你没有权限执行该操作！";
                 Users.MoveUser(userName, tarUnitId);
                 return "1";
             }
@@ -893,6 +894,8 @@ namespace velleno
         {
             try
             {
+                if (!ui.My.RolePower.UserAdmin)
+                    return "你没有权限执行该操作！";
                 Users.MoveUnit(srcUnitId, tarUnitId);
                 return "1";
             }
@@ -1034,6 +1037,8 @@ namespace velleno
         {
             try
             {
+                if (!ui.My.RolePower.UserAdmin)
+                    return "你没有权限执行该操作！";
                 Users.RenameUnit(unitid, newName);
                 return "";
             }
@@ -1201,6 +1206,8 @@ namespace velleno
         {
             try
             {
+                if (!ui.My.RolePower.UserAdmin)
+                    return "你没有权限执行该操作！";
                 Users.UpdateUnitsOrder(curUnit, strOrder);
             }
             catch (Exception ex)
@@ -1213,7 +1220,9 @@ namespace velleno
         [WebMethod]
         public static string ImportExcel(string fileName)
         {
-            string f = HttpContext.Current.Server.MapPath("~/Temp/" + fileName);
+            if (!ui.My.RolePower.UserAdmin)
+                return "你没有权限执行该操作！";
+            string f = HttpContext.Current.Server.MapPath("~/Temp/" + Path.GetFileName(fileName));
             if (!File.Exists(f))
                 return "找不到需要导入的Excel文件！";
 
