@@ -89,7 +89,7 @@ namespace velleno
           {
             int rdX = rd.Next(bitMap.Width);
             int rdY = rd.Next(bitMap.Height);
-            graph.DrawRectangle(new Pen(Color.LightGray, 0), rdX, rdY, 1, 1);
+            using (Pen noisePen = new Pen(Color.LightGray, 0)) graph.DrawRectangle(noisePen, rdX, rdY, 1, 1);
           }
           //随机生成字符
           for (int i = 0; i < strCode.Length; i++)
@@ -108,6 +108,8 @@ namespace velleno
                       drawBrush,
         (float)(i * 12),
                       (float)padding);
+            drawBrush.Dispose();
+            drawFont.Dispose();
           }
           using (MemoryStream ms = new MemoryStream())
           {
