@@ -19,7 +19,7 @@ namespace velleno.web
 {
     public partial class Admin : MyPage
     {
-        protected object objLock = new object(); //POST全局置的加锁对象
+        protected static object objLock = new object(); //POST全局置的加锁对象
         protected void Page_Load(object sender, EventArgs e)
         {
             if(!IsPostBack)
@@ -181,7 +181,7 @@ namespace velleno.web
             {
                 throw new Exception("要启用找回密码功能，必须设置有效的邮件发送信息！");
             }
-            lock(this.objLock)
+            lock(objLock)
             {
                 bool ap = !(Comm.Vars.DenyAnonymous == ev.DenyAnonymous);
                 bool rnp = !(Comm.Vars.EnRealName == ev.EnRealName);
