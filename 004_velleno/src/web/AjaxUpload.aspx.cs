@@ -76,6 +76,7 @@ namespace velleno.web
                                 catch (Exception exception)
                                 {
                                     strError = exception.Message;
+                                    throw;
                                 }
                             }
                             else
