@@ -432,7 +432,7 @@ namespace velleno
             }
             else
             {
-                bool ignorePower = HttpContext.Current != null && HttpContext.Current.Items.Contains("IgnorePower");
+                bool ignorePower = HttpContext.Current != null && HttpContext.Current.Items["IgnorePower"] is bool ip && ip;
                 foreach (string ss in cs.FieldY.Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries))
                 {
                     fiY = Fields.getField(tid, ss);
