@@ -80,16 +80,13 @@ namespace velleno
                 if (keyWordList.Length > 1 && Util.IsDateTime(keyWordList[0]))
                 {
                     StringCollection strs = new StringCollection();
-                    // Tokens are read in pairs with step 2. If a pair is not date+time, both
-                    // tokens are kept as they are, and a trailing odd token is kept alone.
-                    for (int i = 0; i < keyWordList.Length; i += 2)
+                    // Tokens are read one by one. A date followed by a time is kept as one token;
+                    // any other token is kept as it is.
+                    for (int i = 0; i < keyWordList.Length; i++)
                         if (Util.IsDate(keyWordList[i]) && i < keyWordList.Length - 1 && Regex.IsMatch(keyWordList[i + 1], @"^((20|21|22|23|[0-1]?\d):[0-5]?\d(:[0-5]?\d)?)$"))
-                            strs.Add(keyWordList[i] + " " + keyWordList[i + 1]);
+                            strs.Add(keyWordList[i] + " " + keyWordList[++i]);
                         else
-                        {
                             strs.Add(keyWordList[i]);
-                            if (i < keyWordList.Length - 1) strs.Add(keyWordList[i + 1]);
-                        }
                     keyWordList = Util.StringCollToArray(strs);
                 }
             }
