@@ -148,6 +148,15 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AnAutomaticDateSplitStartsAtTheEarliestTime()
+        {
+            // 自动分组 on a date: 40 minutes split by ten minutes, a minute by ten seconds, each from the earliest value's own ten.
+            DateTime min = new DateTime(2024, 3, 1, 10, 5, 5);
+            Assert.Equal(new DateTime(2024, 3, 1, 10, 0, 0), Analysis.NaturalSplit(min, min.AddMinutes(40))[0]);
+            Assert.Equal(new DateTime(2024, 3, 1, 10, 5, 0), Analysis.NaturalSplit(min, min.AddSeconds(60))[0]);
+        }
+
+        [Fact]
         public void AReportGroupsByTheRecordsIDShowingOnlyText()
         {
             Field title, qty;

@@ -53,6 +53,17 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFieldKeepsTheRemarkItIsAddedWith()
+        {
+            // A field added with a 备忘 (Remark) reads it back.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("备忘 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Field f = new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, Remark = "先填名称" };
+            Fields.addField(f, tid, false);
+            Assert.Equal("先填名称", Fields.getField(tid, f.FieldName).Remark);
+        }
+
+        [Fact]
         public void TheSummaryFormatBoxNamesEveryVariable()
         {
             // summary.aspx's 版式 (ShowEditFormat, posted asynchronously for the form shown) lists each variable's code under its name.
