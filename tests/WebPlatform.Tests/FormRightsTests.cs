@@ -120,5 +120,20 @@ namespace WebPlatform.Tests
             Assert.False(Power.getRolePower(role).EnCreatTemplet);
             Assert.False(Power.getTempletPowers(t.ID).ContainsKey(role));
         }
+
+        [Fact]
+        public void AFormWhoseRightsFollowAnotherIsListedForARoleWithRightsOnThatOther()
+        {
+            Util.SetPrincipal("admin");
+            string role = "映射" + Tag();
+            Templet source = Templets.getTempletById(Templets.addTemplet("源 " + role, 0));
+            Templet follower = Templets.getTempletById(Templets.addTemplet("随 " + role, 0));
+            follower.PowerAs = source.ID;
+            Templets.Update(follower);
+            Users.AddRole(role);
+            Power.saveTempletPowers(source.ID, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, Visible = true } } });
+
+            Assert.Contains(Templets.getTemplets(role, OperatePower.Read), t => t.ID == follower.ID);
+        }
     }
 }

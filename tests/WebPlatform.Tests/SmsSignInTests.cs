@@ -50,5 +50,12 @@ namespace WebPlatform.Tests
 
             Assert.Contains("|error|500|短信验证码不正确！|", SignInBySms("13800138009", true));
         }
+
+        [Fact]
+        public void SeveralNumbersAreTakenOnAPlatformThatJoinsThemWithPipes()
+        {
+            Sys.SmsSetting = new SmsSetting { SmsPlatform = SmsPlatform.A, UserID = "u1", Enabled = true };
+            Assert.Equal("13800138009|13800138010", new SmsTask("13800138009, 13800138010", "你好", "admin").Numbers);
+        }
     }
 }
