@@ -131,6 +131,8 @@ namespace velleno.web
         [WebMethod]
         public static string SysRestore(string fileName)
         {
+            if (!ui.My.RolePower.SysAdmin)
+                return "{complete:false,msg:'" + ui.ProcessMsgForJs(ui.getNoRightMsg()) + "'}";
             string tempPath = HttpContext.Current.Server.MapPath(".") + "\\";
             string unzipPath = tempPath + "Temp\\UnZip\\";
             string[] oldFiles = Directory.GetFiles(tempPath);
