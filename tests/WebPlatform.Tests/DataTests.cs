@@ -290,6 +290,15 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFoldersNameIsListedAsText()
+        {
+            // dir.aspx lists a sub-folder's name as text, as it lists a file's name.
+            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Dirs.addDir("研发&测试", root);
+            Assert.Contains(">研发&amp;测试</span>", Site.Run("dir.aspx?id=" + root));
+        }
+
+        [Fact]
         public void FoldersAndCommentsAreMadeChangedAndDeleted()
         {
             // dir.aspx's 新建目录 and 重命名 (its page methods AddDir and RenameDir), its 名称 sort, and 删除 of the folder chosen

@@ -30,5 +30,16 @@ namespace WebPlatform.Tests
             Assert.False(File.Exists(old));
             Assert.Contains("系统清理", File.ReadAllText(Path.Combine(Site.Root, "Logs", "admin.txt")));
         }
+
+        // 系统还原's page methods (maint.aspx's and backup.aspx's) answer a user who is no system admin with 没有权限.
+        [Fact]
+        public void TheRestoreIsForSystemAdminsOnly()
+        {
+            string answer = null, old = null;
+            Site.Request("maint.aspx", () => { Util.SetPrincipal(""); answer = maint.SysRestore("a.zip"); old = velleno.web.Backup.SysRestore("a.zip"); });
+            Util.SetPrincipal("admin");
+            Assert.Contains("没有权限", answer);
+            Assert.Contains("没有权限", old);
+        }
     }
 }
