@@ -761,6 +761,6 @@ namespace velleno.web {
 			}
 		}
 		#endregion
-		protected object objLock = new object();
+		protected static object objLock = new object();
 	}
 }
