@@ -191,6 +191,17 @@ namespace WebPlatform.Tests
                 url = (string)Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }))["children"][0]["children"][0]["url"]);
             string moved = Site.Run("view.aspx?tid=" + url);   // to the form's view, table.aspx
             Assert.Contains("<li>共1项</li>", Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value)));
+
+            // A user without rights on the form is given no tree.
+            string plain = "u" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            System.Web.Security.Membership.CreateUser(plain, "pass1234", plain + "@example.com");
+            Util.SetPrincipal(plain);
+            try
+            {
+                Site.Request("sidebar.aspx/getTree", () => { System.Web.HttpContext.Current.User = System.Threading.Thread.CurrentPrincipal;
+                    Assert.Equal("没有权限！", sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" })); });
+            }
+            finally { Util.SetPrincipal("admin"); }
         }
 
         [Fact]

@@ -135,5 +135,22 @@ namespace WebPlatform.Tests
 
             Assert.Contains(Templets.getTemplets(role, OperatePower.Read), t => t.ID == follower.ID);
         }
+
+        [Fact]
+        public void AUserWithoutSystemRightsCannotDeleteARole()
+        {
+            Util.SetPrincipal("admin");
+            string tag = Tag(), role = "角色" + tag, user = "u" + tag;
+            Users.AddRole(role);
+            Membership.CreateUser(user, "pass1234", user + "@example.com");
+            Util.SetPrincipal(user);
+            try
+            {
+                Site.Request("roles.aspx/delRole", () => { System.Web.HttpContext.Current.User = System.Threading.Thread.CurrentPrincipal;
+                    Assert.Equal("没有权限！", roles.delRole(role)); });
+            }
+            finally { Util.SetPrincipal("admin"); }
+            Assert.True(Roles.RoleExists(role));
+        }
     }
 }
