@@ -498,7 +498,7 @@ namespace velleno
                     foreach (string item in items)
                     {
                         string[] its = item.Split('#');
-                        if (its.Length == 2)
+                        if (its.Length == 2 && its[1] == System.IO.Path.GetFileName(its[1].Replace('\\', '/')))
                         {
                             System.IO.FileInfo uploaded = new System.IO.FileInfo(Sys.AppPath + "Temp\\" + its[1]);
                             if (uploaded.Exists) uploaded.MoveTo(Sys.AppPath + (uf.DataType == DataType.Photo ? "UploadPicts\\" : "UploadFiles\\") + Sys.DatabaseType.ToString() + "\\" + its[1]);
