@@ -68,6 +68,9 @@ namespace WebPlatform.Tests
             // GET api/{tid}/compute: the sum of a number field over all records, and the count of a text field.
             var sum = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: qty.ToString())).data;
             Assert.Equal(8m, decimal.Parse(sum[qty.ToString()]));
+            // The same field listed twice is summed once.
+            var twice = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: qty + "," + qty)).data;
+            Assert.Equal(8m, decimal.Parse(twice[qty.ToString()]));
             var count = (Dictionary<string, string>)Result(Controller<DataComputeController>("http://127.0.0.1/api/" + tid + "/compute").Get(tid, fields: title.ToString(), function: ComputeFunction.count)).data;
             Assert.Equal("2", count[title.ToString()]);
 
@@ -131,6 +134,9 @@ namespace WebPlatform.Tests
             var one = (velleno.api.FieldInfo)Result(Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields/" + fid).Get(tid, fid)).data;
             Assert.False(one.allownull);
             Assert.Equal(HttpStatusCode.NotFound, Controller<FieldsController>("http://127.0.0.1/api/" + tid + "/fields/0").Get(tid, int.MaxValue).StatusCode);
+            // A field of another form is not found under this one.
+            int tid2 = Templets.addTemplet("字段 " + System.Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Assert.Equal(HttpStatusCode.NotFound, Controller<FieldsController>("http://127.0.0.1/api/" + tid2 + "/fields/" + fid).Get(tid2, fid).StatusCode);
         }
 
         [Fact]
