@@ -209,12 +209,23 @@ namespace WebPlatform.Tests
             var link = System.Text.RegularExpressions.Regex.Match(Site.Run("trans.aspx"), "<a href='(detail.aspx\\?tid=" + tid + "&rid=" + rid + "&mode=flow&task=\\d+)'>[^|]*｜审批</a>");
             Assert.True(link.Success);
             url = link.Groups[1].Value;
+            // The API's task (api/TasksController) loads the same task with its state.
+            Assert.Equal(NodeState.Received, wf.getTaskInstance(int.Parse(url.Substring(url.LastIndexOf('=') + 1))).State);
 
             // Transferred from admin to admin (the task stays), then passed: the flow ends.
             click("tfer$btnOK", "tfer$upPop", new[] { "tfer$tbUser", "admin" });
             Assert.Equal(FlowState.Running, wf.getFlowState(instance.ID));
             click("btnPass", "btnArea", new string[0]);
             Assert.Equal(FlowState.Finished, wf.getFlowState(instance.ID));
+        }
+
+        [Fact]
+        public void AFlowOperationOnAMissingFlowSaysTheFlowIsGone()
+        {
+            Assert.Equal("操作失败：流程不存在，可能已被删除！", Assert.Throws<Exception>(() => wf.OperaFlow(-1, FlowOperate.Pause, Admin, true)).Message);
+            // A span with equal start and end is fully used from that moment on.
+            DateTime now = DateTime.Now;
+            Assert.Equal(100, wf.getTimeUsed(now, now, now));
         }
     }
 }
