@@ -148,6 +148,15 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AnAutomaticDateSplitStartsAtTheEarliestTime()
+        {
+            // 自动分组 on a date: 40 minutes split by ten minutes, a minute by ten seconds, each from the earliest value's own ten.
+            DateTime min = new DateTime(2024, 3, 1, 10, 5, 5);
+            Assert.Equal(new DateTime(2024, 3, 1, 10, 0, 0), Analysis.NaturalSplit(min, min.AddMinutes(40))[0]);
+            Assert.Equal(new DateTime(2024, 3, 1, 10, 5, 0), Analysis.NaturalSplit(min, min.AddSeconds(60))[0]);
+        }
+
+        [Fact]
         public void AReportGroupsByTheRecordsIDShowingOnlyText()
         {
             Field title, qty;
@@ -278,6 +287,15 @@ namespace WebPlatform.Tests
             string url = "dir.aspx?id=" + dir, page = Site.Run(url);
             string sorted = Site.Run(url, Site.Form(page, "s1", "upSortMenus|_Name", "__EVENTTARGET", "_Name"));
             Assert.True(sorted.IndexOf("名A1") >= 0 && sorted.IndexOf("名A1") < sorted.IndexOf("名B1") && sorted.IndexOf("名B1") < sorted.IndexOf("名C1"), sorted);
+        }
+
+        [Fact]
+        public void AFoldersNameIsListedAsText()
+        {
+            // dir.aspx lists a sub-folder's name as text, as it lists a file's name.
+            int root = Dirs.addDir("目录 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Dirs.addDir("研发&测试", root);
+            Assert.Contains(">研发&amp;测试</span>", Site.Run("dir.aspx?id=" + root));
         }
 
         [Fact]

@@ -53,6 +53,17 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFieldKeepsTheRemarkItIsAddedWith()
+        {
+            // A field added with a 备忘 (Remark) reads it back.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("备忘 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Field f = new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50, Remark = "先填名称" };
+            Fields.addField(f, tid, false);
+            Assert.Equal("先填名称", Fields.getField(tid, f.FieldName).Remark);
+        }
+
+        [Fact]
         public void TheSummaryFormatBoxNamesEveryVariable()
         {
             // summary.aspx's 版式 (ShowEditFormat, posted asynchronously for the form shown) lists each variable's code under its name.
@@ -180,6 +191,17 @@ namespace WebPlatform.Tests
                 url = (string)Newtonsoft.Json.Linq.JObject.Parse(sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" }))["children"][0]["children"][0]["url"]);
             string moved = Site.Run("view.aspx?tid=" + url);   // to the form's view, table.aspx
             Assert.Contains("<li>共1项</li>", Site.Run(System.Web.HttpUtility.HtmlDecode(Regex.Match(moved, "Object moved to <a href=\"/([^\"]*)\"").Groups[1].Value)));
+
+            // A user without rights on the form is given no tree.
+            string plain = "u" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            System.Web.Security.Membership.CreateUser(plain, "pass1234", plain + "@example.com");
+            Util.SetPrincipal(plain);
+            try
+            {
+                Site.Request("sidebar.aspx/getTree", () => { System.Web.HttpContext.Current.User = System.Threading.Thread.CurrentPrincipal;
+                    Assert.Equal("没有权限！", sidebar.getTree(new TreeBlock { TempletID = t.ID, GroupBy = "按创建人" })); });
+            }
+            finally { Util.SetPrincipal("admin"); }
         }
 
         [Fact]
