@@ -300,7 +300,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
                     {
                         fc.Operator = CondOperator.等于;
                         MembershipUser u = Membership.GetUser();
-                        fc.Value1 = u.Email;
+                        fc.Value1 = u != null ? u.Email : null;
                     }
 
                     if (!string.IsNullOrEmpty(fc.Value1))
@@ -543,6 +543,7 @@ public class View : MyPage, System.Web.SessionState.IRequiresSessionState {
 
     private Shortcut? getShortcut(string scid)
     {
+        if (Profile.MyShortcuts != null)
         foreach (Shortcut sc in Profile.MyShortcuts)
         {
             if (sc.ID == scid)
