@@ -71,9 +71,9 @@ namespace velleno.web
                         {
                             news.Add(files[int.Parse(id)]);
                         }
-                        // The reordered list is returned but not written back to view state;
-                        // callers that keep it must store it, as showFiles does.
+                        // The reordered list is written back to view state and returned.
                         files = news;
+                        ViewState["Files"] = files;
                         arg.Value = "";
                     }
                     catch { }
