@@ -283,8 +283,9 @@ namespace velleno.web
                 });
                 velleno.DAL.Templets.Update(templetById);
             }
-            catch
+            catch (Exception exception)
             {
+                ScriptManager.RegisterStartupScript(this.up, base.GetType(), "saveOrderError", "alert('" + HttpUtility.JavaScriptStringEncode("保存排序失败：" + exception.Message) + "');", true);
             }
         }
 
