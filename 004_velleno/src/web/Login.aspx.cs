@@ -189,7 +189,7 @@ namespace velleno.web
                             }
                             string msg = SendMail(user, newPassword);
                             if (!string.IsNullOrEmpty(msg) && msg.Contains("失败"))
-                                this._msg.InnerHtml = "找回密码邮件发送失败！您的密码已被重置为“<span class='red'>" + Util.ToHtml(newPassword) + "</span>”，请登录后及时修改。";
+                                this._msg.InnerHtml = "找回密码邮件发送失败！您的密码已被重置，请联系管理员获取新密码。";
                             this.PwdRecovery.ActiveStepIndex = 2;
                         }
                     else
