@@ -95,6 +95,14 @@ namespace velleno.web
                     lblProm.Text = "没有符合条件的记录！";
             }
         }
+        private bool CanViewOrder(Order order)
+        {
+            if (ui.UserContext.RolePower.SysAdmin || ui.UserContext.RolePower.OrderAdmin)
+                return true;
+            string user = this.Page.User.Identity.Name;
+            return !string.IsNullOrEmpty(user) && string.Equals(order.Submiter, user, StringComparison.OrdinalIgnoreCase);
+        }
+
         #region events
         /// <summary>
         /// 展开详细订单信息
@@ -107,6 +115,11 @@ namespace velleno.web
             Order order = eShop.getOrderById(orderID);
             if (order == null)
                 throw new Exception("系统中找不到编号为“" + orderID + "”的订单！");
+            if (!CanViewOrder(order))
+            {
+                ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                return;
+            }
 
             ViewState["OrderUnit"] = order.PriceUnit;
 
@@ -184,6 +197,11 @@ namespace velleno.web
             string orderID = curOrderID.Value;
             popLogs.Title = "订单操作记录：" + orderID;
             Order order = eShop.getOrderById(orderID);
+            if (order != null && !CanViewOrder(order))
+            {
+                ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                return;
+            }
             if (order != null)
             {
                 foreach (OrderLogItem logItem in order.OperaLog)
