@@ -251,7 +251,7 @@ namespace velleno.web
 	                        switch (r.CondOperator)
 	                        {
 	                            case CondOperator.等于:
-	                                cond = (now == value1);
+	                                cond = (now.Date == value1.Date);
 	                                break;
 	                            case CondOperator.介于:
 	                                DateTime value2 = DateTime.Parse(r.Value2);
@@ -490,7 +490,7 @@ namespace velleno.web
 	                        switch (r.CondOperator)
 	                        {
 	                            case CondOperator.等于:
-	                                cond = (now == value1);
+	                                cond = (now.Date == value1.Date);
 	                                break;
 	                            case CondOperator.介于:
 	                                DateTime value2 = DateTime.Parse(r.Value2);
