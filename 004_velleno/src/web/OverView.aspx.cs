@@ -712,6 +712,10 @@ namespace velleno.web
         protected void SaveFormat(object sender, EventArgs e)
         {
             int tid = int.Parse(curTempletId.Value);
+            if (!Power.EnDataAdmin(tid))
+            {
+                throw new Exception("没有权限！");
+            }
             Templet t = Templets.getTempletById(tid);
 
             OverViewFormat oriMode = t.ViewSetting.OverViewSetting.ViewFormat;
