@@ -149,6 +149,7 @@ namespace velleno.web
                     System.Drawing.Image img2 = img1.GetThumbnailImage((int)width, (int)height,null, IntPtr.Zero);
                     img1.Dispose();
                     img1 = new System.Drawing.Bitmap(img2);
+                    img2.Dispose();
                 }
                 else
                 {
@@ -164,7 +165,12 @@ namespace velleno.web
                 if (format == System.Drawing.Imaging.ImageFormat.Gif)
                 {
                     OctreeQuantizer q = new OctreeQuantizer(255, 8);
-                    img1 = q.Quantize(img1);
+                    System.Drawing.Bitmap unquantized = img1;
+                    img1 = q.Quantize(unquantized);
+                    if (!ReferenceEquals(unquantized, img1))
+                    {
+                        unquantized.Dispose();
+                    }
                     img1.Save(res.OutputStream, format);
                     if (def) {
                         img1.Save(cacheFile, format);
