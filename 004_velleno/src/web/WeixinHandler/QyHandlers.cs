@@ -68,7 +68,9 @@ namespace velleno.web.WeixinHandler
 
             if (Regex.IsMatch(text, @"^Q\d+$", RegexOptions.IgnoreCase))
             {
-                int tid = int.Parse(text.Substring(1));
+                int tid;
+                if (!int.TryParse(text.Substring(1), out tid))
+                    return "指定的模板不存在！";
                 Templet templet = Templets.getTempletById(tid);
                 if (templet == null)
                     return "指定的模板不存在！";
@@ -237,10 +239,13 @@ namespace velleno.web.WeixinHandler
             {
                 string accessToken = AccessTokenContainer.TryGetToken(app.CorpID, app.Secret);
                 string url = string.Format("https://qyapi.weixin.qq.com/cgi-bin/media/get?access_token={0}&media_id={1}", accessToken.AsUrlData(), mediaid.AsUrlData());
-                System.Net.WebClient wc = new System.Net.WebClient();
-                byte[] buffer = wc.DownloadData(url);
-
-                System.Net.WebHeaderCollection headers = wc.ResponseHeaders;
+                byte[] buffer;
+                System.Net.WebHeaderCollection headers;
+                using (System.Net.WebClient wc = new System.Net.WebClient())
+                {
+                    buffer = wc.DownloadData(url);
+                    headers = wc.ResponseHeaders;
+                }
                 string contentLength = headers["Content-Length"];
                 string contentDisposition = headers["Content-disposition"];
                 string fileExt = contentDisposition.TrimEnd('"', '\'');
@@ -258,6 +263,11 @@ namespace velleno.web.WeixinHandler
                     label = Users.getDisplayName(userName) + "_" + DateTime.Now.ToString("yyMMdd");
                 string filename = "wx_" + Util.RanCode(4) + fileExt;
                 string path = Sys.AppPath + "Files\\" + Sys.DatabaseType + "\\" + filename;
+                while (System.IO.File.Exists(path))
+                {
+                    filename = "wx_" + Util.RanCode(4) + fileExt;
+                    path = Sys.AppPath + "Files\\" + Sys.DatabaseType + "\\" + filename;
+                }
                 using (System.IO.FileStream fs = new System.IO.FileStream(path,System.IO.FileMode.Create))
                 {
                     foreach (byte bt in buffer)
