@@ -38,7 +38,7 @@ namespace velleno.web
                 if (!IsPostBack)
                 {
                     lStartAt.Text = String.Format("{0:yyyy-MM-dd HH:mm:ss}",s.StartAt);
-                    lVer.Text = String.Format("{0:0.0#} Build {0:yyyyMMdd}", Assembly.GetExecutingAssembly().GetName().Version);
+                    lVer.Text = String.Format("{0} Build {1:yyyyMMdd}", Assembly.GetExecutingAssembly().GetName().Version.ToString(2), System.IO.File.GetLastWriteTime(Assembly.GetExecutingAssembly().Location));
 
                     string serv="企业[远程/10并发用户]";
                     // 判断是否已注册
