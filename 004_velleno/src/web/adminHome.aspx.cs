@@ -260,7 +260,7 @@ namespace velleno.web
             sb.AppendLine("数据库类型：" + Sys.DatabaseType.ToString() + "<br />");
             sb.AppendLine("注册状态：" + Sys.LicenseType.ToString() + "<br />");
             sb.AppendLine("登录用户：" + User.Identity.Name + "<br />");
-            if (phUrls.Controls.Count > 0)
+            if (phUrls.Controls.Count > 0 && phUrls.Controls[0] is HtmlAnchor)
             {
                 sb.AppendLine("从网络访问的地址：" + ((HtmlAnchor)phUrls.Controls[0]).HRef + "<br />");
             }
@@ -280,7 +280,7 @@ namespace velleno.web
             {
                 msg = "提交失败：" + ex.Message;
             }
-            ScriptManager.RegisterStartupScript(upFeedBack, this.GetType(), "Prompt", "alert('" + msg + "');", true);
+            ScriptManager.RegisterStartupScript(upFeedBack, this.GetType(), "Prompt", "alert('" + HttpUtility.JavaScriptStringEncode(msg) + "');", true);
         }
         #endregion
 
