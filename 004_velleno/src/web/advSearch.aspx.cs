@@ -401,6 +401,8 @@ namespace velleno.web
         /// <param name="e"></param>
         protected void SaveFilter(object sender, EventArgs e)
         {
+            if (!Power.EnDataAdmin(tid, Power.getTempletPower(tid)))
+                throw new Exception(ui.getNoRightMsg());
             Filter filter = BuildFilter();
             //对过滤器进行测试，以保证它是有效的
             try
@@ -525,7 +527,7 @@ namespace velleno.web
         {
             Filter filter = new Filter();
             filter.TempletID = tid;
-            Regex regex = new Regex(@"^(\$(UserName|(UserUnit\d*)|Now|UserRealName|UserIP)\$)|(\[\w{2,20}\])$", RegexOptions.IgnoreCase);//这里临时生成Regex实例
+            Regex regex = new Regex(@"^((\$(UserName|(UserUnit\d*)|Now|UserRealName|UserIP)\$)|(\[\w{2,20}\]))$", RegexOptions.IgnoreCase);//这里临时生成Regex实例
             for (byte i = 1; i <= 5; i++)//遍历5个条件块
             {
                 DropDownList dplFileds = (DropDownList)this.FindControl("dplFileds" + i);
@@ -681,7 +683,7 @@ namespace velleno.web
                     filter.Filters.Add(c);
 
                     //读取或运算值
-                    if (i > 1)//第一个条件不用设置或还是和运算
+                    if (filter.Filters.Count > 1)//第一个条件不用设置或还是和运算
                     {
                         RadioButtonList rbl = (RadioButtonList)this.FindControl("rbl" + (i - 1));
                         filter.LogicOperators.Add((LogicOperator)Enum.Parse(typeof(LogicOperator), rbl.SelectedValue, true));
@@ -771,6 +773,8 @@ namespace velleno.web
 
         protected void SaveLayout(object sender, EventArgs e)
         {
+            if (!Power.EnDataAdmin(tid, Power.getTempletPower(tid)))
+                throw new Exception(ui.getNoRightMsg());
             string strArray = Request.Form[postEventArgumentID];
             string[] strs = strArray.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
             List<int> layoutPlaceholders = new List<int>();
@@ -1025,6 +1029,8 @@ namespace velleno.web
 
         protected void OperaLayout(object sender, EventArgs e)
         {
+            if (Power.getTempletPower(tid).MainPower != OperatePower.ControlAll)
+                throw new Exception(ui.getNoRightMsg());
             string argName = Request.Form[postEventArgumentID];
             string[] argAry = argName.Split('_');
             argName = argAry[0];
