@@ -61,6 +61,7 @@ namespace velleno.web
 
                 // 把文件流发送到客户端   
                 response.WriteFile(result.filename);
+                response.Flush();
                 fi.Delete();
                 // 停止页面的执行   
                 response.End();
@@ -139,7 +140,7 @@ namespace velleno.web
             string msg = string.Empty;
             if (tool.ShrinkDatabase()) msg = "数据库压缩成功";
             else msg = "数据库压缩未完全成功";
-            msg = Server.UrlEncode(msg);
+            msg = HttpUtility.JavaScriptStringEncode(msg);
             ScriptManager.RegisterClientScriptBlock(upClean, upClean.GetType(), "succeed", "if(top.openDialog){msg = encodeURIComponent('\\n" + msg + "');top.openDialog(1,msg);}", true);
         }
 
