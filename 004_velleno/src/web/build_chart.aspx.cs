@@ -430,26 +430,28 @@ namespace velleno.web
                         }
                         else
                         {
+                            oriDt.Columns.Add(new DataColumn("chartCat", typeof(string)));
                             foreach (DataRow r in oriDt.Rows)
                             {
                                 // Null dates are skipped in ungrouped mode. The category text
-                                // truncates to the precision of the field's date-time type, but
-                                // the count filter matches the exact stored instant.
+                                // truncates to the precision of the field's date-time type, and
+                                // each category counts every row that shares its text.
                                 if (Util.IsDbNullOrNull(r[xField]))
                                     continue;
                                 string cat;
                                 switch (atType2)
                                 {
                                     case DateTimeType.yyyyM:
-                                        cat = ((DateTime)r[xField]).ToString("yy-M-d H:mm:ss");
+                                        cat = ((DateTime)r[xField]).ToString("yy-M");
                                         break;
                                     case DateTimeType.yyyyMd_Hm:
                                         cat = ((DateTime)r[xField]).ToString("yy-M-d HH:mm");
                                         break;
                                     default:
-                                        cat = ((DateTime)r[xField]).ToString("yy-M-d");
+                                        cat = Time.getTimeText((DateTime)r[xField], atType2);
                                         break;
                                 }
+                                r["chartCat"] = cat;
                                 if (!containCat(dt, cat))
                                 {
                                     DataRow dr = dt.NewRow();
@@ -466,6 +468,8 @@ namespace velleno.web
                                             + "\"的数量太多，会导致横坐标过长，请筛除部份数据后再试，或选择其它字段作为横坐标！");
                                 }
                             }
+                            foreach (DataRow cr in dt.Rows)
+                                cr["val"] = oriDt.Compute(comput, "chartCat = '" + ((string)cr["cat"]).Replace("'", "''") + "'");
                         }
                     }
                     else
