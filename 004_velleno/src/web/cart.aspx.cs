@@ -76,14 +76,15 @@ namespace velleno.web
             searchRow["MONEY"] = money;
 
             Storage.UpdateCart(new { ID = id, NUM = num }, velleno.BLL.Rule.CartUpdate.Update);
+            gvCart.EditIndex = -1;
             RefreshDataGrid();
         }
 
         protected void GvRowBound(object sender, GridViewRowEventArgs e)
         {
-            // Header rows also go through the thumbnail step, so the header text of cell 1 is
-            // turned into a tag too.
-            if (e.Row.RowType != DataControlRowType.DataRow && e.Row.RowType != DataControlRowType.Header) return;
+            // Only data rows go through the thumbnail step, so the header text of cell 1 is
+            // left as it is.
+            if (e.Row.RowType != DataControlRowType.DataRow) return;
 
             e.Row.Cells[1].Text = FileExt.CreateThumbnailTag("comm", (string)e.Row.Cells[1].Text);
         }
