@@ -226,7 +226,7 @@ namespace velleno.web
         private void showError(string msg)
         {
             this.EmptyPrompt.Visible = true;
-            this.EmptyPrompt.InnerHtml = "<img src='images/info.gif' align='absMiddle' /> " + msg;
+            this.EmptyPrompt.InnerHtml = "<img src='images/info.gif' align='absMiddle' /> " + HttpUtility.HtmlEncode(msg);
             ScriptManager.RegisterStartupScript(this.main, this.GetType(), "hideLoading", "$('#loading').hide();", true);
         }
 
@@ -761,7 +761,7 @@ namespace velleno.web
             if (cs.SortField != null)
             {
                 DataView dv = dt.DefaultView;
-                dv.Sort = (cs.SortField == xFieldName && cs.ComputeFunction != ComputeFunction.CountData? "catValue" : "val") + (cs.SortDirection == SortDirection.Descending ? " desc" : "");
+                dv.Sort = (cs.SortField == xFieldName && (cs.ComputeFunction != ComputeFunction.CountData || cs.FieldY != xFieldName) ? "catValue" : "val") + (cs.SortDirection == SortDirection.Descending ? " desc" : "");
                 return dv.ToTable(true, "cat", "val");
             }
             return dt;
