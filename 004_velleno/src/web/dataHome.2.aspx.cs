@@ -92,7 +92,7 @@ namespace velleno.web
             UpdatePanel vUpdatePanel = (UpdatePanel)sender;
             if (vUpdatePanel.ChildrenAsTriggers == false && vUpdatePanel.UpdateMode == UpdatePanelUpdateMode.Conditional)
             {
-                Control parent = this.Parent;
+                Control parent = vUpdatePanel.Parent;
                 Control nextParent = null;
                 while ((parent != null) && (!(parent is UpdatePanel)))
                 {
@@ -124,7 +124,7 @@ namespace velleno.web
             foreach (ListItem item in cblFavorites.Items)
             {
                 if (item.Selected == true)
-                    MyFavorite.Remove(Vars.LoginUser.ID, int.Parse(item.Value));
+                    MyFavorite.Remove(Vars.LoginUser.ID, int.Parse(item.Value.Split('|')[2]));
             }
             FillFavItems();
         }
@@ -132,7 +132,7 @@ namespace velleno.web
         protected void OpenItems(object sender, EventArgs e)
         {
             ScriptManager scriptManager = ScriptManager.GetCurrent(this);
-            string script=string.Format("open({0});", cblFavorites.SelectedValue);
+            string script=string.Format("open({0});", HttpUtility.JavaScriptStringEncode(cblFavorites.SelectedValue, true));
             if (scriptManager != null && scriptManager.IsInAsyncPostBack)
                 ScriptManager.RegisterClientScriptBlock(upFavs, upFavs.GetType(), "JsNextStep", script, true);
             else
