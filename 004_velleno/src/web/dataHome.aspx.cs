@@ -424,6 +424,7 @@ namespace velleno.web
         {
             string dirid = Request.Form[postEventArgumentID];
             Dir dir = Dirs.getDirById(int.Parse(dirid));
+            if (dir == null) { throw new Exception("该目录已不存在，请重新选择！"); }
             if (!Power.chkDirPower(dir.ID, OperatePower.Read))
             {
                 throw new Exception("您没有权限搜索该目录！请重新选择，或联系管理员授予权限。");
