@@ -252,7 +252,7 @@ namespace velleno.web
 
                     // 检查任务合法性：
                     // 1) 无实例，分支结点
-                    if (!wf.TaskProcessable(taskID, tFlow.State, ui.UserContext.UserInfo))
+                    if (tFlow != null && !wf.TaskProcessable(taskID, tFlow.State, ui.UserContext.UserInfo))
                         node = null;
                 }
                 else // 使用实例（浏览）
@@ -1696,7 +1696,7 @@ namespace velleno.web
                 CheckTypeMatch(dc, it.ID);
                 q.DynConditions.Add(dc);
 
-                if (cbCond1.Checked || q.DynConditions.Count > 0)
+                if (cbCond1.Checked || q.DynConditions.Count > 1)
                 {
                     LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), this.rbl2.SelectedValue);
                     q.LogicOperators.Add(lo);
@@ -1718,7 +1718,7 @@ namespace velleno.web
                 CheckTypeMatch(dc, it.ID);
                 q.DynConditions.Add(dc);
 
-                if (cbCond1.Checked || q.DynConditions.Count > 0)
+                if (cbCond1.Checked || q.DynConditions.Count > 1)
                 {
                     LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), this.rbl3.SelectedValue);
                     q.LogicOperators.Add(lo);
@@ -1739,7 +1739,7 @@ namespace velleno.web
                 CheckTypeMatch(dc, it.ID);
                 q.DynConditions.Add(dc);
 
-                if (cbCond1.Checked || q.DynConditions.Count > 0)
+                if (cbCond1.Checked || q.DynConditions.Count > 1)
                 {
                     LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), this.rbl4.SelectedValue);
                     q.LogicOperators.Add(lo);
