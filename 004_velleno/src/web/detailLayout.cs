@@ -28,8 +28,8 @@ namespace velleno.web {
         protected void InitInterface() {
             sm.RegisterPostBackControl(upQuery);//可选模板
             lbAddQuery.OnClientClick = "javascript:return addQuery()";
-            BindTempletsForHtml();
             InitPage();
+            BindTempletsForHtml();
             InitVarAndField();
             InitQueryList();
         }
@@ -214,6 +214,7 @@ namespace velleno.web {
                 foreach (XmlNode node in templets) {
                     if (node.Name != "Keyword") {
                         xmlDoc.DocumentElement.ReplaceChild(templets, _templets);
+                        break;
                     }
                 }
             } else {
