@@ -65,9 +65,9 @@ namespace velleno.web
             {
                 //禁用右键菜单
                 Page.Form.Attributes.Add("oncontextmenu", "return false;");
-                SetButtons();
-
                 bodyAttr.Visible = this.dirAttr.Visible = false;
+
+                SetButtons();
                 SortMenus();
                 DirAttributes();
             }
@@ -99,7 +99,12 @@ namespace velleno.web
             if (!Page.IsPostBack)
             {
                 //将pagesize的可选项缓存
-                ViewState["pageSizeItems"] = this.ddlPagesize.Items;
+                List<string> pageSizeItems = new List<string>();
+                foreach (ListItem item in this.ddlPagesize.Items)
+                {
+                    pageSizeItems.Add(item.Value);
+                }
+                ViewState["pageSizeItems"] = pageSizeItems.ToArray();
             }
         }
         #endregion
@@ -289,8 +294,11 @@ namespace velleno.web
             {
                 case "all":
                     this.DataView1.AutoGenerateColumns = true;
-                    this.DataView1.Columns[0].Visible = false;
-                    this.DataView1.Columns[1].Visible = false;
+                    if (this.DataView1.Columns.Count > 1)
+                    {
+                        this.DataView1.Columns[0].Visible = false;
+                        this.DataView1.Columns[1].Visible = false;
+                    }
                     break;
                 case "xform":
                     this.DataView1.AutoGenerateColumns = false;
@@ -327,7 +335,7 @@ namespace velleno.web
             #region 获取类型为sType的对象
             DataRow[] rows = DataView.dt.Select("objType='" + (sType ?? string.Empty).Replace("'", "''") + "'");
             if(DataView.dt.Columns.Contains("state") && sType!="docs"){
-                rows = DataView.dt.Select("state='LeftPageOK'");
+                rows = DataView.dt.Select("objType='" + (sType ?? string.Empty).Replace("'", "''") + "' AND state='LeftPageOK'");
             }
             if (rows.Length == 0)
                 DataView1.DataSource = null;
@@ -343,7 +351,7 @@ namespace velleno.web
             this.DataView1.DataBind();
             #endregion
             countDir.Text = this.dirsCount.Text;
-            countObj.Text = tree.SelectedNode.ChildNodes.Count.ToString();
+            countObj.Text = rows.Length.ToString();
             this.upStat.Update();
 
             phLocation.Controls.Clear();
