@@ -204,6 +204,8 @@ namespace velleno.web
 				{
 					// 413 请求实体过大
 					httpContext.Response.StatusCode = 413;
+					reader.Close();
+					myFile.Close();
 					return false;
 				}
 				if (httpContext.Request.Headers["If-Range"] != null
@@ -211,6 +213,8 @@ namespace velleno.web
 				{
 					// 412  请求的先决条件错误
 					httpContext.Response.StatusCode = 412;
+					reader.Close();
+					myFile.Close();
 					return false;
 				}
 
@@ -237,7 +241,7 @@ namespace velleno.web
 					{
 						httpContext.Response.StatusCode = 206; //Partial Content
 						string[] range = httpContext.Request.Headers["Range"].Split(new char[] { '=', '-' });
-						startBytes = Convert.ToInt64(range[1]);
+						startBytes = range[1].Length > 0 ? Convert.ToInt64(range[1]) : Math.Max(0, fileSize - Convert.ToInt64(range[2]));
 						if (startBytes < 0 || startBytes >= fileSize)
 						{
 							return false;
@@ -256,7 +260,7 @@ namespace velleno.web
 					for (int i = 0; i < maxCount && httpContext.Response.IsClientConnected; i++)
 					{
 						httpContext.Response.BinaryWrite(reader.ReadBytes(packSize));
-						if (i == maxCount - 1) httpContext.Response.End();
+						if (i == maxCount - 1) httpContext.Response.Flush();
 						if (sleep > 1) System.Threading.Thread.Sleep(sleep);
 					}
 				}
