@@ -178,7 +178,7 @@ namespace velleno.web
                     mainTabs.ActiveTabIndex = eShopconfig.selectedTab;
             }
 
-            return true;
+            return eShopconfig != null;
         }
 
         // 添加消费规则
@@ -289,12 +289,12 @@ namespace velleno.web
             string customerTemplet = to.TrimStr(ckCustomerTemplet.Text);
 
             string adminTag = "adminTemplet.txt";
-            if (!string.IsNullOrEmpty(tbAdminNotifySubject.Text))
-                adminTag = tbAdminNotifySubject.Text;
+            if (!string.IsNullOrEmpty(Path.GetFileName(tbAdminNotifySubject.Text)))
+                adminTag = Path.GetFileName(tbAdminNotifySubject.Text);
 
             string customerTag = "customerTemplet.txt";
-            if (!string.IsNullOrEmpty(tbCustomerNotifySubject.Text))
-                customerTag = tbCustomerNotifySubject.Text;
+            if (!string.IsNullOrEmpty(Path.GetFileName(tbCustomerNotifySubject.Text)))
+                customerTag = Path.GetFileName(tbCustomerNotifySubject.Text);
 
             using (StreamWriter sw = new StreamWriter(templetPath + adminTag, false, Encoding.UTF8))
                 sw.Write(adminTemplet);
