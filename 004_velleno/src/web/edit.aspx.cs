@@ -130,11 +130,8 @@ namespace velleno.web
         // 新建记录
         protected void New( object sender , EventArgs e )
         {
-            Response.Redirect( "edit.aspx?" + 
-                Cryptography.Encrypt( 
-                    createParams(
-                        new string[] { "nav " + Request.Params[ "nav" ] }
-                    ) ) );
+            Response.Redirect( "edit.aspx?nav=" + 
+                HttpUtility.UrlEncode( Request.Params[ "nav" ] ) );
         }
 
         // 最终操作确认
@@ -248,12 +245,18 @@ namespace velleno.web
                     fs.Close();
                     Microsoft.Office.Interop.Excel.Application excel =
                         new Microsoft.Office.Interop.Excel.Application();
-                    excel.Application.Workbooks.Add( true );
-                    excel.Visible = false;
-                    excel.Workbooks[ 1 ].SaveAs( fn , Microsoft.Office.Interop.Excel.XlFileFormat.xlWorkbookNormal );
-                    excel.Workbooks.Close();
-                    excel.DisplayAlerts = false;
-                    excel.Application.Quit();
+                    try
+                    {
+                        excel.DisplayAlerts = false;
+                        excel.Application.Workbooks.Add( true );
+                        excel.Visible = false;
+                        excel.Workbooks[ 1 ].SaveAs( fn , Microsoft.Office.Interop.Excel.XlFileFormat.xlWorkbookNormal );
+                        excel.Workbooks.Close();
+                    }
+                    finally
+                    {
+                        excel.Application.Quit();
+                    }
                 }
                 for ( var i = 0 ; i < getTables().Length ; ++i )
                 {
@@ -290,7 +293,7 @@ namespace velleno.web
                     texcel.setData( getTables()[ i ] , 0 , data.Rows.Count + 4 , "状态" );
                     texcel.setData( getTables()[ i ] , 0 , data.Rows.Count + 5 , "文档编号" );
                     for ( var k = 0 ; k < 7 ; k++ )
-                        texcel.setData( getTables()[ i ] , 1 , data.Rows.Count + 6 , "" );
+                        texcel.setData( getTables()[ i ] , 1 , data.Rows.Count + k , "" );
                     for ( var j = 0 ; j < extnames[ i ].Length ; ++j )
                     {
                         texcel.setData( getTables()[ i ] , 0 , data.Rows.Count + j + 7 , extnames[ i ][ j ].ToString() );
