@@ -258,7 +258,7 @@ namespace velleno.web
                     string fieldHtml = this.getFieldHtml(field, flag2, width, height);
                     if (asBlock)
                     {
-                        str = regex.Replace(str, fieldHtml, 1);
+                        str = regex.Replace(str, fieldHtml.Replace("$", "$$"), 1);
                     }
                     else
                     {
@@ -632,13 +632,13 @@ namespace velleno.web
             {
                 this.ToShowMsg("该模板已被删除！", PromptType.Alert);
             }
+            velleno.Model.TempletPower power = velleno.DAL.Power.getTempletPower(this.tid);
+            if (power.MainPower != velleno.Model.OperatePower.FullCtrl)
+            {
+                this.ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+            }
             if (!base.IsPostBack)
             {
-                velleno.Model.TempletPower power = velleno.DAL.Power.getTempletPower(this.tid);
-                if (power.MainPower != velleno.Model.OperatePower.FullCtrl)
-                {
-                    this.ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
-                }
                 this.Page.Title = "《" + this.t.Name + "》表单版式";
                 this.layoutTitle.InnerHtml = Util.ToHtml(this.Page.Title);
                 string layout = base.Request["layout"];
