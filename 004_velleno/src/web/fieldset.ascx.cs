@@ -127,13 +127,13 @@ namespace velleno.web
                 fieldtab.Style.Add("width", Width + (this.Width.EndsWith("%") ? "" : "px"));
 
             if (!string.IsNullOrEmpty(this.Height))
-                Content.Style.Add("height", Height + (this.Height.EndsWith("px") ? "" : "px"));
+                Content.Style.Add("height", Height + (this.Height.EndsWith("px") || this.Height.EndsWith("%") ? "" : "px"));
 
             if (!string.IsNullOrEmpty(TabIndent))
                 lpad.Style.Add("width", TabIndent + (this.TabIndent.EndsWith("%") ? "" : "px"));
 
             if (!string.IsNullOrEmpty(HeadWidth))
-                head.Style.Add("width", HeadWidth + (this.HeadWidth.EndsWith("px") ? "" : "px"));
+                head.Style.Add("width", HeadWidth + (this.HeadWidth.EndsWith("px") || this.HeadWidth.EndsWith("%") ? "" : "px"));
 
             if (!string.IsNullOrEmpty(DecorationChar))
                 dot.InnerHtml = DecorationChar;
