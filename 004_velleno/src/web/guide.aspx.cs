@@ -88,7 +88,7 @@ namespace velleno.web
                 throw new Exception("指定的应用方案文件不存在！");
             }
 
-            using (FileStream stream = new FileStream(templetFilePath, FileMode.Open))
+            using (FileStream stream = new FileStream(templetFilePath, FileMode.Open, FileAccess.Read))
             {
                 BinaryFormatter formater = new BinaryFormatter();
                 formater.Binder = new TempletBinder();
