@@ -30,6 +30,8 @@ namespace velleno.web
 				Response.Redirect("m.aspx");
 
 			string src = Request["src"];
+			if (src != null && !IsLocalPath(src))
+				src = null;
 			// 加载主页内容
 			if (string.IsNullOrEmpty(src))
 			{
@@ -63,6 +65,18 @@ namespace velleno.web
 				tb.Attributes["rows"] = "24,*";
 
 			lr.Attributes["user"] = User.Identity.Name;
+		}
+
+		private static bool IsLocalPath(string url)
+		{
+			foreach (char c in url)
+				if (c < ' ') return false;
+			string u = url.TrimStart(' ');
+			if (u.StartsWith("//") || u.StartsWith("/\\") || u.StartsWith("\\"))
+				return false;
+			int end = u.IndexOfAny(new char[] { '/', '?', '#' });
+			int colon = u.IndexOf(':');
+			return colon < 0 || (end >= 0 && colon > end);
 		}
 	}
 }
