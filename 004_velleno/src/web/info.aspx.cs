@@ -19,9 +19,9 @@ namespace velleno.web
 
         protected void Page_Load(object sender, EventArgs e)
         {
+            aTop.ServerClick += new EventHandler(SetTop);
             if (!IsPostBack)
             {
-                aTop.ServerClick += new EventHandler(SetTop);
                 FillData();
                 ShowAttrs();
                 ShowList();
@@ -55,11 +55,11 @@ namespace velleno.web
             {
                 string[] tags = info.Tags.Split(' ');
                 string tagLinks = "";
-                string url = "list.aspx?tag={0}&catetag=" + Cookie.Get("catetag");
+                string url = "list.aspx?tag={0}&catetag=" + HttpUtility.UrlEncode(Cookie.Get("catetag"));
                 foreach (string tag in tags)
                 {
                     if (string.IsNullOrEmpty(tag)) continue;
-                    tagLinks += "<a href=\"" + string.Format(url, tag) + "\">" + tag + "</a>";
+                    tagLinks += "<a href=\"" + HttpUtility.HtmlAttributeEncode(string.Format(url, HttpUtility.UrlEncode(tag))) + "\">" + HttpUtility.HtmlEncode(tag) + "</a>";
                 }
                 tdTags.InnerHtml = tagLinks;
             }
@@ -211,7 +211,7 @@ namespace velleno.web
                 string nb = "<span style=\"margin-right:20px;font-weight:bold;\">前后引用： </span>";
                 foreach (KeyObject o in ls)
                 {
-                    nb += "<a href=\"" + string.Format("info.aspx?id={0}&catetag=" + Cookie.Get("catetag"), o.Id) + "\">" + o.Title + "</a> | ";
+                    nb += "<a href=\"" + HttpUtility.HtmlAttributeEncode(string.Format("info.aspx?id={0}&catetag=" + HttpUtility.UrlEncode(Cookie.Get("catetag")), o.Id)) + "\">" + HttpUtility.HtmlEncode(o.Title) + "</a> | ";
                 }
                 nb = nb.TrimEnd(new char[] { ' ', '|', ' ' });
                 nearby.InnerHtml = nb;
@@ -234,7 +234,7 @@ namespace velleno.web
             {
                 string time = HttpUtility.HtmlAttributeEncode(o.MentionTime);
                 d += "<div class=\"ment\">";
-                d += "<div class=\"mothers\" title=\"点此拷贝其引用\"><a class=\"paster\" href=\"" + url + "&amp;tag=ment&amp;date=" + time + "\">#</a><p class=\"content\">" + o.Mention + "</p></div>";
+                d += "<div class=\"mothers\" title=\"点此拷贝其引用\"><a class=\"paster\" href=\"" + url + "&amp;tag=ment&amp;date=" + time + "\">#</a><p class=\"content\">" + HttpUtility.HtmlEncode(o.Mention) + "</p></div>";
                 d += "<p class=\"reference\"><span>向上引用</span><a class=\"nickname\" href=\"" + url + "&amp;tag=" + HttpUtility.UrlEncode(o.Mentioner) + "\">" + HttpUtility.HtmlEncode(o.Mentioner) + "</a>	于";
                 d += "<a href=\"" + url + "&amp;tag=ment&amp;date=" + time + "\">" + HttpUtility.HtmlEncode(o.MentionTime) + "</a>发表的评论";
                 if (o.Account == Cookie.Account) d += "<a href=\"#\" class='edit' ref=\"" + HttpUtility.HtmlAttributeEncode(o.Id) + "\">修改</a><a href=\"#\" class='revise' ref=\"" + time + "\">删除</a>";
