@@ -152,6 +152,7 @@ namespace velleno.web
 
             id = Infos.saveInfo(obj, cbWx.Checked);
             string root = Server.MapPath("~");
+            StringBuilder failed = new StringBuilder();
             foreach (var att in uploader.Files)
             {
                 // 首次保存附件到正式目录
@@ -163,7 +164,7 @@ namespace velleno.web
                         File.Move(tmppath, root + @"\InfoAttach\" + Sys.DatabaseType + @"\" + att.FullName);
                         att.Temp = false;
                     }
-                    catch { }
+                    catch { failed.Append(HttpUtility.HtmlEncode(att.OriName)).Append(' '); }
                 }
             }
             // 保存时才进行删除
@@ -176,7 +177,10 @@ namespace velleno.web
                 catch { }
             }
             uploader.deletedFiles = new List<string>();
-            ToShowMsg("提交成功！ 您现在可以：<div style='margin:8px 0 0 22px'><a href='infoList.aspx'>返回" + Sys.InfoCenterText + "</a>&nbsp;&nbsp;<a href='info.aspx?id=" + id.ToString() + "'>浏览刚刚提交的内容</a></div>", PromptType.Success);
+            if (failed.Length > 0)
+                ToShowMsg("内容已提交，但以下附件保存失败，请重新上传：" + failed.ToString(), PromptType.Alert);
+            else
+                ToShowMsg("提交成功！ 您现在可以：<div style='margin:8px 0 0 22px'><a href='infoList.aspx'>返回" + Sys.InfoCenterText + "</a>&nbsp;&nbsp;<a href='info.aspx?id=" + id.ToString() + "'>浏览刚刚提交的内容</a></div>", PromptType.Success);
         }
     }
 }
