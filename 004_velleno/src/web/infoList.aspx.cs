@@ -34,7 +34,7 @@ namespace velleno.web
 
                 if (Request.IsAuthenticated) {
                     tbAuthor.Attributes["acfid"] = "UserName";
-                    tbAuthor.Attributes["chars="] = ";；,，、";
+                    tbAuthor.Attributes["chars"] = ";；,，、";
 
                     InfoListSetting setting = Profile.InfoListSetting;
                     if (setting != null) {
