@@ -42,6 +42,9 @@ namespace velleno.web
                     Session.Clear();
                     //移除当前用户的所有Cookie
                     Response.Cookies.Clear();
+                    Response.Cookies["U"].Expires = DateTime.Now.AddDays(-1);
+                    Response.Cookies["PW"].Expires = DateTime.Now.AddDays(-1);
+                    FormsAuthentication.SignOut();
                     HttpContext.Current.User = null;
                 }
 
@@ -85,6 +88,7 @@ namespace velleno.web
                                     memberAct = SetSession_Member(u);
                                     Response.Cookies["U"].Value = u;
                                     Response.Cookies["PW"].Value = p;
+                                    Response.Cookies["PW"].HttpOnly = true;
                                     Response.Cookies["U"].Expires = DateTime.Now.AddDays(7);
                                     Response.Cookies["PW"].Expires = DateTime.Now.AddDays(7);
                                     FormsAuthentication.RedirectFromLoginPage(memberAct.Member.LoginID, RememberMe.Checked);
@@ -129,6 +133,7 @@ namespace velleno.web
                                 memberAct = SetSession_Member(u);
                                 Response.Cookies["U"].Value = u;
                                 Response.Cookies["PW"].Value = p;
+                                Response.Cookies["PW"].HttpOnly = true;
                                 Response.Cookies["U"].Expires = DateTime.Now.AddDays(7);
                                 Response.Cookies["PW"].Expires = DateTime.Now.AddDays(7);
                                 FormsAuthentication.RedirectFromLoginPage(memberAct.Member.LoginID, RememberMe.Checked);
@@ -169,7 +174,7 @@ namespace velleno.web
             memberService = new Memberships();
 
             //判断验证码是否正确。
-            if (divVcode.Style["display"] == "block" && tbVcode.Text.ToUpper() != Session["CheckCode"].ToString().ToUpper())
+            if (divVcode.Style["display"] == "block" && (Session["CheckCode"] == null || tbVcode.Text.ToUpper() != Session["CheckCode"].ToString().ToUpper()))
             {
                 //结束当前脚本运行。
                 alertScript("验证码不正确，请重新输入。");
@@ -302,8 +307,7 @@ namespace velleno.web
                     Password = mUser.GetUserName(tbUserName.Text).ModifyPassword(mMember.LoginPassword, SecurityHelper.GeneratPasswordByUpLowLetterNoNum(6));
                 }
 
-                Password = CryptoPwd.Encrypt(Password);
-                mMember.LoginPassword = Password;
+                mMember.LoginPassword = CryptoPwd.Encrypt(Password);
 
                 string txtEmail, txtBody, strEmailServicePasssword;
 
