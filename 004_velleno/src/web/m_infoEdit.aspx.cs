@@ -85,10 +85,12 @@ namespace velleno.web
 
             if (hasId) info = Infos.getInfo(id, UserName);
             else info = new Info();
+            if (info == null)
+                ToShowMsg("指定的记录不存在！", PromptType.Alert);
             
             info.Author = UserName;
-            if (string.IsNullOrEmpty(info.Author) && !ui.UserContext.RolePower.InfoPower.AllowPublish)
-                ToShowMsg("会话超时，请重新登录操作！", PromptType.Alert);
+            if (!ui.UserContext.RolePower.InfoPower.AllowPublish)
+                ToShowMsg(string.IsNullOrEmpty(info.Author) ? "会话超时，请重新登录操作！" : ui.getNoRightMsg(), PromptType.Alert);
             info.Title = tbTitle.Text.Trim();
             if (string.IsNullOrEmpty(info.Title)) throw new Exception("必须输入标题！");
             info.Category = ddlTypes.SelectedValue;
@@ -107,6 +109,7 @@ namespace velleno.web
                     info.Attachments.Add(file.FullName, file.OriName);
                 }
             }
+            else info.Attachments = null;
             id = Infos.saveInfo(info, cbWx.Checked);
             //移动临时文件
             string mapPath = Server.MapPath("~");
