@@ -178,8 +178,7 @@ namespace velleno.web
                         if (!string.IsNullOrEmpty(msg) && msg.Contains("失败"))
                         {
                             _msg.InnerHtml =
-                                 "找回密码邮件发送失败！您的密码已被重置为“<span class='red'>" + Util.ToHtml(np)
-                                + "</span>”，请登录后及时修改。";
+                                 "找回密码邮件发送失败！您的密码已被重置，请联系管理员获取新密码。";
                         }
                         PwdRecovery.ActiveStepIndex = 2;
                     }
