@@ -25,6 +25,7 @@ namespace velleno.web
                 {
                     msg = Server.HtmlEncode(msg);
                 }
+                msg = Regex.Replace(msg, @"<\/?script[^>]*>|<(?:[^>""']|""[^""]*""|'[^']*')*(?<=[\s/""'])on\w+\s*=(?:[^>""']|""[^""]*""|'[^']*')*>?", m => m.Value.Replace("<", "&lt;").Replace(">", "&gt;"), RegexOptions.IgnoreCase);
             }
 
             content.InnerHtml = Util.SplitParagraph(msg, false);
