@@ -249,8 +249,9 @@ namespace velleno.web
 
 		void SingleMailSend(string[] receivers)
 		{
-			MailMessage message = new MailMessage();
-			SmtpClient client = new SmtpClient();
+			using (MailMessage message = new MailMessage())
+			using (SmtpClient client = new SmtpClient())
+			{
 			message.From = new MailAddress(fromAddr, oaModel.name);
 			for (int i = 0; i < limit; i++)
 				message.To.Add(receivers[i]);
@@ -267,6 +268,7 @@ namespace velleno.web
 			client.Timeout = 20000; // 20秒超时
 			client.Send(message);
 			client.Dispose();
+			}
 		}
 
 		void AcceptParam4Mail(int oaId)
