@@ -61,6 +61,8 @@ namespace velleno.web
 		
 		protected void Page_Load(object sender, EventArgs e)
 		{
+			if (IsPostBack && !ui.UserContext.RolePower.SysAdmin)
+				throw new Exception(ui.getNoRightMsg());
 			if (!IsPostBack){
 				if (!ui.UserContext.RolePower.SysAdmin)
 					ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
@@ -135,7 +137,7 @@ namespace velleno.web
 				ScriptManager.RegisterStartupScript(upBackup, GetType(), "hideupg", js, true);
 			}catch(Exception ex){
 				File.Delete(zipFilePath);
-				ScriptManager.RegisterStartupScript(upBackup, this.GetType(), "hideupg", "alert('备份失败：" + ex.Message.Replace("\\","\\\\") + "');setUpg(false,'loading2','upBackup');", true);
+				ScriptManager.RegisterStartupScript(upBackup, this.GetType(), "hideupg", "alert('备份失败：" + ex.Message.Replace("\\","\\\\").Replace("'","\\'") + "');setUpg(false,'loading2','upBackup');", true);
 			}
 		}
 		protected void BackupDB(object sender,EventArgs e){
@@ -166,9 +168,12 @@ namespace velleno.web
 				ScriptManager.RegisterStartupScript(upBackup, this.GetType(), "hideupg", "alert('" + ex.Message + "');setUpg(false,'loading3','btns3');", true);
 			}
 		}
-		[WebMethod]
+		[WebMethod(EnableSession=true)]
 		public static string SysRestore(string fileName)
 		{
+			if(!ui.UserContext.RolePower.SysAdmin){
+				return "{complete:false,msg:'没有权限执行该操作！'}";
+			}
 			DataUnit p = new DataUnit();
 			if(Sys.IsDemo||Sys.IsDeveloping){
 				return "{complete:false,msg:'开发版或演示版不允许执行还原操作！'}";
@@ -373,6 +378,7 @@ namespace velleno.web
 				    server.ConnectionContext.Connect();
 				    
 				    if(scsb.UserInstance){
+						server.ConnectionContext.Disconnect();
 						throw new Exception("该操作不支持 SQL Server 用户实例模式！");
 					}
 				    
@@ -436,7 +442,7 @@ namespace velleno.web
 			}else{
 				js="错误：未找到要恢复的数据库备份文件！";
 			}
-			ScriptManager.RegisterStartupScript(upBackup, this.GetType(), "dbRestored", "dbRestored('" + js + "');", true);
+			ScriptManager.RegisterStartupScript(upBackup, this.GetType(), "dbRestored", "dbRestored('" + (js ?? "").Replace("\\","\\\\").Replace("'","\\'") + "');", true);
 		}
 		static void SetOffline(string strConn,string dbName){
 			using(var cmd = new SqlConnection(strConn)){
