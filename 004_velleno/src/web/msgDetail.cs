@@ -108,11 +108,11 @@ namespace velleno.web
 
 				// 回复
 				btnReply.Visible = UserContext.RolePower.MsgPower.AllowSend;
-				btnReply.Attributes["onclick"] = "return toSend('msg', '" + info.Sender + "','Re: " + info.Subject.Replace("'", "\\'") + "');";
+				btnReply.Attributes["onclick"] = "return toSend('msg', '" + info.Sender + "','Re: " + System.Web.HttpUtility.JavaScriptStringEncode(info.Subject) + "');";
 			}
 			// 转发
 			btnForward.Visible = UserContext.RolePower.MsgPower.AllowSend;
-			btnForward.Attributes["onclick"] = "return toSend('', null, 'Fw: " + info.Subject.Replace("'", "\\'") + "', " + msgid + ");";
+			btnForward.Attributes["onclick"] = "return toSend('', null, 'Fw: " + System.Web.HttpUtility.JavaScriptStringEncode(info.Subject) + "', " + msgid + ");";
 
 			subject.InnerText = info.Subject;
 			contentArea.InnerHtml = info.Content;
@@ -129,12 +129,12 @@ namespace velleno.web
 					if (fi.Exists)
 					{
 						fs.Append(
-							"<a href='###' onclick='return filebox(\"" + f.Key + "\",\"" + f.Value + "\",\"InfoAttach\",\"" + Sys.DatabaseType + "\",\"" + Util.FormatSize(fi.Length) + "\");'>" + f.Value + "</a>"
+							"<a href='###' onclick='return filebox(\"" + f.Key + "\",\"" + System.Web.HttpUtility.JavaScriptStringEncode(f.Value) + "\",\"InfoAttach\",\"" + Sys.DatabaseType + "\",\"" + Util.FormatSize(fi.Length) + "\");'>" + System.Web.HttpUtility.HtmlEncode(f.Value) + "</a>"
 						);
 					}
 					else
 					{
-						fs.Append("<span title='该文件已不存在' class='gray'>" + f.Value + "</span>");
+						fs.Append("<span title='该文件已不存在' class='gray'>" + System.Web.HttpUtility.HtmlEncode(f.Value) + "</span>");
 					}
 					fs.Append("</div>　");
 				}
