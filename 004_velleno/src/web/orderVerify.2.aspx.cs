@@ -41,6 +41,14 @@ namespace velleno.web
                     {
                         string zip = "", address = "", contactName = "", phone = "", email = "";
                         o.GetSN2SendInfo(out zip, out address, out contactName, out phone, out email, VELLENO.VerifyOrderID);
+                        if (!string.IsNullOrEmpty(address))
+                        {
+                            tbZip.Text = zip;
+                            tbAddress.Text = address;
+                            tbContactName.Text = contactName;
+                            tbPhone.Text = phone;
+                            tbEmail.Text = email;
+                        }
                     }
                 }
                 else
@@ -71,7 +79,8 @@ namespace velleno.web
             {
                 string  theSendWay = sys.GetSendWay(VELLENO.Conn, 1);
                 double s = Common.BLL.Utility.SendAmount(rblSendWays.SelectedValue, theSendWay);
-                lblAmount.Text = string.Format("{0:C}", (Common.BLL.Utility.ObjToDouble(lblAmount.Text.Trim("￥".ToCharArray())) + s));
+                bllOrder order = new bllOrder(VELLENO.VerifyOrderID, VELLENO.Conn);
+                lblAmount.Text = string.Format("{0:C}", (Convert.ToDouble(order.Amount) + s));
             }
         }
 
@@ -129,7 +138,7 @@ namespace velleno.web
                 }
                 else
                 {
-                    Response.Redirect("SubmitSucceed.aspx?return_code=0&OrderResult=" + err);
+                    Response.Redirect("SubmitSucceed.aspx?return_code=0&OrderResult=" + orderNO);
                 }
             }
             else
