@@ -50,8 +50,8 @@ namespace velleno.web
 				bool valid = hostUrl != null
 					&& hostUrl.Host == Request.Url.Host
 					&& (hostUrl.LocalPath.EndsWith(".aspx") || hostUrl.LocalPath.EndsWith("to.htm"));
-				if (!valid && Regex.IsMatch(msg, @"\bscript\b", RegexOptions.IgnoreCase))
-				{	// 其中如果有 <script> 标记，转成文本，防止跨网站脚本攻击。
+				if (!valid)
+				{	// 将其转成文本，防止跨网站脚本攻击。
 					msg = Server.HtmlEncode(msg);
 				}
 			}
@@ -103,7 +103,7 @@ namespace velleno.web
 					box.RegisterScript("AfterReged();");
 				}
 				else
-					box.RegisterScript(string.Format("setTimeout('toLoad(\"{0}\");',3500);", Request["returnUrl"]));
+					box.RegisterScript(string.Format("setTimeout('toLoad(\"{0}\");',3500);", HttpUtility.JavaScriptStringEncode(HttpUtility.JavaScriptStringEncode(Request["returnUrl"]))));
 			}
 		}
 	}
