@@ -355,10 +355,10 @@ namespace velleno.web
                 rp.WeixinPower.AllowBatchSend = cbWxSend.Checked ? cbWxBatchSend.Checked : false;
 
                 rp.MailPower.AllowSend = cbMailSend.Checked;
-                rp.MailPower.AllowBatchSend = cbMailBatchSend.Checked;
+                rp.MailPower.AllowBatchSend = cbMailSend.Checked ? cbMailBatchSend.Checked : false;
 
                 rp.MsgPower.AllowSend = cbMsgSend.Checked;
-                rp.MsgPower.AllowBatchSend = cbMsgBatchSend.Checked;
+                rp.MsgPower.AllowBatchSend = cbMsgSend.Checked ? cbMsgBatchSend.Checked : false;
             }
 
             Power.setRolePower(roleName, rp,ui.UserContext.RolePower);
