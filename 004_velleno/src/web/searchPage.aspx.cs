@@ -68,9 +68,12 @@ namespace velleno.web {
 
                 InitByLayout(sl);
             } else {
-                // On postback only the template is reloaded; the condition controls are rebuilt by
-                // SwitchLayout and are not rebuilt on a search postback.
+                // On postback only the template is reloaded and its rights checked; the condition
+                // controls are rebuilt by SwitchLayout and are not rebuilt on a search postback.
                 t = Templets.getTempletById(tid);
+                if(Power.getTempletPower(tid).MainPower == OperatePower.None) {
+                    ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+                }
             }
 
             // Registered on every request so that changing the layout triggers a partial AJAX
