@@ -113,9 +113,9 @@ namespace velleno.web
                 StringBuilder sb = new StringBuilder();
 
                 string css = "item";
-                // In the AddFlow branch with no startable flows, templets stays null, so reading
-                // Count here depends on ToShowMsg not returning.
-                int count = templets.Count;
+                // In the AddFlow branch with no startable flows, templets stays null, which is
+                // counted here as no templates.
+                int count = templets == null ? 0 : templets.Count;
                 if (count > 0)
                 {
                     if (count == 1 && action != "AddFlow")
