@@ -38,7 +38,7 @@ namespace velleno.web
             {
                 bllMember member = new bllMember(VELLENO.SessionUsername);
                 int index = member.Category.LastIndexOf(".");
-                string parent = member.Category.Substring(0, index);
+                string parent = index >= 0 ? member.Category.Substring(0, index) : "";
                 DataSet ds = pc.GetFullChildren(parent);
                 for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                 {
