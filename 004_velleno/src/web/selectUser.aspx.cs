@@ -64,10 +64,10 @@ public partial class selectUser : MyPage, System.Web.SessionState.IRequiresSessi
                 nd.SelectAction = System.Web.UI.WebControls.TreeNodeSelectAction.Select;
                 Nds.Add(nd);
                 initTree(nd.ChildNodes, unitId);
-                // Climbs from a childless department and removes it, then its parent if that one
-                // became empty. Depth 0 is the root, which is never removed.
+                // Removes a childless department; its parent is checked by the caller once its own
+                // users are added. Depth 0 is the root, which is never removed.
                 if (!selectUnit)
-                    for (; nd.Depth > 0 && nd.ChildNodes.Count == 0; nd = nd.Parent)//删除无用户的部门，level>0表示非root
+                    if (nd.Depth > 0 && nd.ChildNodes.Count == 0)//删除无用户的部门，level>0表示非root
                         nd.Parent.ChildNodes.Remove(nd);
             }
         if (!selectUnit)
