@@ -20,12 +20,12 @@ namespace velleno.web
         {
             ddlServers.Items.Clear();
 
-            OleDbEnumerator enumerator = new OleDbEnumerator();
-
-            var dbs = enumerator.GetElements();
+            var dbs = new DataTable();
+            using (OleDbDataReader reader = OleDbEnumerator.GetEnumerator(Type.GetTypeFromProgID("SQLOLEDB Enumerator")))
+                dbs.Load(reader);
             foreach (System.Data.DataRow db in dbs.Rows)
             {
-                string server = string.Concat((object[])db.ItemArray.Clone());
+                string server = Convert.ToString(db["SOURCES_NAME"]);
                 ddlServers.Items.Add(server);
             }
 
