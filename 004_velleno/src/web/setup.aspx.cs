@@ -28,7 +28,7 @@ namespace velleno.web {
             vellenoDbName = csb.InitialCatalog;
 
             var setup = System.Configuration.ConfigurationManager.AppSettings["Setup"] == "True";
-            var denied = setup && (Session["EnSetup"] == null || !(bool)Session["EnSetup"]);
+            var denied = setup ? (Session["EnSetup"] == null || !(bool)Session["EnSetup"]) : !Request.IsLocal;
             if (!IsPostBack) {
                 if (denied) {
                     form1.Visible = false;
@@ -144,6 +144,7 @@ namespace velleno.web {
                     msg += "\n原始错误信息：" + ex.Message;
                     throw new Exception(msg);
                 }
+                try {
                 switch (serv.Information.Version.Major - 8) {
                     case 0:
                         throw new Exception("该SQL Server版本太旧，请使用SQL Server 2005/2008或更新版本！");
@@ -159,7 +160,10 @@ namespace velleno.web {
                     default:
                         throw new Exception("不支持的SQL Server版本！");
                 }
-                serv.ConnectionContext.Disconnect();
+                }
+                finally {
+                    serv.ConnectionContext.Disconnect();
+                }
                 csb.InitialCatalog = vellenoDbName;
                 using (var conn = new SqlConnection(csb.ToString())) {
                     try {
@@ -195,8 +199,8 @@ namespace velleno.web {
             membershipSection.DefaultProvider = ddb == "AccessDB" ? "AccessMembershipProvider" : "AspNetSqlMembershipProvider";
 
             config.AppSettings.Settings["Setup"].Value = "True";
-            ConfigurationManager.AppSettings.Set("Setup", "True");
             config.Save();
+            ConfigurationManager.RefreshSection("appSettings");
 
             System.Web.Security.FormsAuthentication.SignOut();
             HttpRuntime.UnloadAppDomain();
