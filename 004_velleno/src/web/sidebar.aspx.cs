@@ -967,7 +967,7 @@ namespace velleno.web
                 string url = ele.Argument;
                 if (ele.ElementType == CustomElementType.HTML)
                 {
-                    MatchCollection ms = Regex.Matches(url, @"\s+href=['\""](?<href>.+)['\""]");
+                    MatchCollection ms = Regex.Matches(url, @"\s+href=['\""](?<href>[^'\""]+)['\""]");
                     if (ms.Count > 0) url = ms[0].Groups["href"].Value;
                 }
 
@@ -1109,6 +1109,7 @@ namespace velleno.web
             var ids = new List<string>();
             foreach (Match m in ms) ids.Add(m.Groups["sc"].Value);
 
+            if (Profile.MyShortcuts == null) return new List<Shortcut>();
             return Profile.MyShortcuts.FindAll(item => ids.Contains(item.ID));
         }
 
