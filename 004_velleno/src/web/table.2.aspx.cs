@@ -349,6 +349,12 @@ namespace velleno.web
 
                 // The count is read again because showObjItems above may have stored a new value.
                 pagerCount = (int)ViewState["ItemsCount"];
+                pageCount = ui.getPageCount(pagerCount, setting.PageSize);
+                if (setting.PageIndex > Math.Max(0, pageCount - 1))
+                {
+                    setting.PageIndex = Math.Max(0, pageCount - 1);
+                    showObjItems();
+                }
 
                 bool multiPagers = pageCount > 1;
 
