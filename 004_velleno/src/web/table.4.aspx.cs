@@ -625,7 +625,7 @@ namespace velleno.web
 
             Data.CacheObjIndexes(indexes, gs);
 
-            ui.ToViewPage(DataViews.Calendar);
+            ui.ToViewPage(DataViews.Table);
         }
 
         protected void ShowFastFilter(object sender, EventArgs e)
