@@ -147,9 +147,9 @@ namespace velleno.web {
                         }
                         else {
                             SpecialText st = (SpecialText)f.Argument;
-                            if (st == SpecialText.EmailAddress || st == SpecialText.MobileNumber) {
-                                // E-mail and mobile fields get a fixed MaxLength of 12 here
-                                // instead of the field length.
+                            if (st == SpecialText.MobileNumber) {
+                                // Mobile fields get a fixed MaxLength of 12 here instead of the
+                                // field length.
                                 _tb.MaxLength = 12;
                             }
                             else {
