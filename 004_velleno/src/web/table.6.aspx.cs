@@ -222,7 +222,7 @@ namespace velleno.web
         {
             string args = Request.Form[postEventArgumentID];
 
-            string[] arrOpera = args.Split(new char[] { '_' });
+            string[] arrOpera = args.Split(new char[] { '_' }, 2);
             string opera = arrOpera[0];
             string argValue = arrOpera.Length > 1 ? arrOpera[1] : "";
 
