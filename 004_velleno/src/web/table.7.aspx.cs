@@ -55,7 +55,7 @@ namespace velleno.web
                     li.Controls.Add(span);
                     // Hidden checkbox and label under the break keep the second line aligned with
                     // the first, which starts with the visible checkbox.
-                    li.Controls.Add(new LiteralControl("<br /><span class='hidden'><input type='checkbox' />" + f.Name + "：</span>"));
+                    li.Controls.Add(new LiteralControl("<br /><span class='hidden'><input type='checkbox' />" + Util.TrimStr(f.Name, 8) + "：</span>"));
 
                     rb = new RadioButton();
                     rb.ID = "rb2_" + f.ID;
