@@ -1633,7 +1633,7 @@ namespace velleno.web
 
                         q.DynConditions.Add(dc);
 
-                        if (cbCond1.Checked || q.DynConditions.Count > 0)
+                        if (cbCond1.Checked || q.DynConditions.Count > 1)
                         {
                             LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), rbl2.SelectedValue);
                             q.LogicOperators.Add(lo);
@@ -1653,7 +1653,7 @@ namespace velleno.web
 
                         q.DynConditions.Add(dc);
 
-                        if (cbCond1.Checked || q.DynConditions.Count > 0)
+                        if (cbCond1.Checked || q.DynConditions.Count > 1)
                         {
                             LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), rbl3.SelectedValue);
                             q.LogicOperators.Add(lo);
@@ -1673,7 +1673,7 @@ namespace velleno.web
 
                         q.DynConditions.Add(dc);
 
-                        if (cbCond1.Checked || q.DynConditions.Count > 0)
+                        if (cbCond1.Checked || q.DynConditions.Count > 1)
                         {
                             LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), rbl4.SelectedValue);
                             q.LogicOperators.Add(lo);
@@ -1859,7 +1859,7 @@ namespace velleno.web
 
                         il.DynConditions.Add(dc);
 
-                        if (cond1.Checked || il.DynConditions.Count > 0)
+                        if (cond1.Checked || il.DynConditions.Count > 1)
                         {
                             LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), rbl_2.SelectedValue);
                             il.LogicOperators.Add(lo);
@@ -1879,7 +1879,7 @@ namespace velleno.web
 
                         il.DynConditions.Add(dc);
 
-                        if (cond1.Checked || il.DynConditions.Count > 0)
+                        if (cond1.Checked || il.DynConditions.Count > 1)
                         {
                             LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), rbl_3.SelectedValue);
                             il.LogicOperators.Add(lo);
@@ -1956,7 +1956,7 @@ namespace velleno.web
 
                     ac.DynConditions.Add(dc); 
 
-                    if (acCond1.Checked || ac.DynConditions.Count > 0)
+                    if (acCond1.Checked || ac.DynConditions.Count > 1)
                     {
                         LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), ac_rbl_2.SelectedValue);
                         ac.LogicOperators.Add(lo);
@@ -1976,7 +1976,7 @@ namespace velleno.web
 
                     ac.DynConditions.Add(dc);
 
-                    if (acCond1.Checked || ac.DynConditions.Count > 0)
+                    if (acCond1.Checked || ac.DynConditions.Count > 1)
                     {
                         LogicOperator lo = (LogicOperator)Enum.Parse(typeof(LogicOperator), ac_rbl_3.SelectedValue);
                         ac.LogicOperators.Add(lo);
