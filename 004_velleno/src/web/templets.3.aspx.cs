@@ -278,9 +278,8 @@ namespace velleno.web
             // auto-attached fields (whose FieldName equals Name) are dropped. Every other data
             // type is excluded here, even though getFilterCondition can handle more.
             List<Field> cs = fields.FindAll(item => (((item.DataType == DataType.MEmo && !item.EnEditor) || item.DataType == DataType.Photo) && item.FieldName != item.Name));
-            // This compares one field's FieldName with the other's Name, not like with like, so
-            // the order it produces comes from those mixed keys.
-            cs.Sort(delegate(Field f1, Field f2) { return f1.FieldName.CompareTo(f2.Name); });                  //自动附加字段在后
+            // Fields are ordered by comparing their FieldName values with each other.
+            cs.Sort(delegate(Field f1, Field f2) { return f1.FieldName.CompareTo(f2.FieldName); });                  //自动附加字段在后
             //少于11个字段时无限制，否则只有不使用编辑器的字段平铺显示
             foreach (Field f in cs)
             {
