@@ -67,7 +67,10 @@ namespace velleno.web
             //--------导出指定模板
             else
             {
-                Templet templet = Templets.getTempletById(int.Parse(curTempletId.Value));
+                int curId = int.Parse(curTempletId.Value);
+                if (Power.getTempletPower(curId).MainPower != OperatePower.All)
+                    throw new Exception("对该模板没有权限！");
+                Templet templet = Templets.getTempletById(curId);
                 List<Field> fs = Fields.getFields(templet.ID, false, false);
                 Fields.SortFields(fs, LayoutType.MultiColEdit);
 
@@ -76,7 +79,7 @@ namespace velleno.web
 
                 exportObj.Add(templet, fs);
                 //模板名、系统名作为导出文件名
-                fileName = templet.Name + "(" + DateTime.Now.ToString("yyyy-MM-dd") + ").templet";
+                fileName = Util.SpecificCharsProcess(templet.Name, Util.SpecificChars.FileName).Replace("'", "_") + "(" + DateTime.Now.ToString("yyyy-MM-dd") + ").templet";
 
             }
             string path = Server.MapPath(".") + "\\App_Data\\Temp\\" + fileName;
@@ -129,7 +132,7 @@ namespace velleno.web
             else
                 bakFileName = Sys.OrgName + Sys.SysName;
 
-            bakFileName = Util.SpecificCharsProcess(bakFileName, Util.SpecificChars.Path);
+            bakFileName = Util.SpecificCharsProcess(bakFileName, Util.SpecificChars.Path).Replace("'", "_");
             bakFileName = "~/App_Data/Temp/" + bakFileName + "_备份_" + DateTime.Now.ToString("yyyyMMdd") + ".zip";
 
             string zipPath = Server.MapPath(bakFileName);
@@ -152,7 +155,7 @@ namespace velleno.web
         public static string CheckFile(int _folderid, string fileName, string restoreType)
         {
             string basePath = HttpContext.Current.Server.MapPath(".") + "\\";
-            FileInfo fi = new FileInfo(basePath + "Temp\\" + fileName);
+            FileInfo fi = new FileInfo(basePath + "Temp\\" + Path.GetFileName(fileName));
             string returnStr;
 
             try
@@ -347,6 +350,7 @@ namespace velleno.web
                         Data.ClearObjItem(curTemplet.ID);
 
                         List<Field> oldFields = Fields.getFields(curTemplet.ID, false, false);
+                        bakFields.ForEach(bakField => bakField.ID = 0);
                         oldFields.ForEach(oldField =>
                         {
                             Field bakField = bakFields.Find(
@@ -509,6 +513,7 @@ namespace velleno.web
         protected void DelFolder(object sender, EventArgs e)
         {
             int templetFolderId = int.Parse(curFolderId.Value);
+            Templet[] templets = Templets.getTemplets(templetFolderId);
             Templets.delTempletFolder(templetFolderId);
             Sys.TempletOrders.RemoveOrders(templetFolderId);
             Sys.Save();
@@ -517,7 +522,7 @@ namespace velleno.web
             {
                 string htmlDir = "Templets/" + templetFolderId + "";
                 if (Directory.Exists(MapPath(htmlDir))) Directory.Delete(MapPath(htmlDir), true);
-                Templet[] templets = Templets.getTemplets(folderid);
+                if (templets.Length == 0) return;
                 SiteConfig sc = SiteConfig.SiteOption;
                 foreach (Content content in Data.getEntityData(templets[0].ID))
                 {
@@ -571,7 +576,7 @@ namespace velleno.web
             foreach (TempletFolder tf in subs)
             {
                 if (ui.UserContext.RolePower.SysAdmin || Templets.ExistChildren(tf.ID, tmps))
-                    builder.Append("<div class='obj templetdir'><div></div><span id='D" + tf.ID + "'>" + tf.Name + "</span></div>");
+                    builder.Append("<div class='obj templetdir'><div></div><span id='D" + tf.ID + "'>" + HttpUtility.HtmlEncode(tf.Name) + "</span></div>");
             }
             upDirs.ContentTemplateContainer.Controls.Add(new LiteralControl(builder.ToString()));
             if (IsPostBack)
