@@ -229,6 +229,7 @@ namespace velleno.web
                 }
                 catch
                 {
+                    if (Directory.Exists(unzipPath)) Directory.Delete(unzipPath, true);
                     return "文件解压失败！请尝试换种压缩软件打包为.zip格式再导入。";
                 }
                 string excelDir = unzipPath + @"\Excel";
@@ -251,11 +252,13 @@ namespace velleno.web
             }
             if (!Regex.IsMatch(excelPath, @"\.(xls|xml)$", RegexOptions.IgnoreCase))
             {
+                if (unzipPath != null && Directory.Exists(unzipPath)) Directory.Delete(unzipPath, true);
                 return "操作失败：无法找到有效的Excel文件！";
             }
 
             if (!File.Exists(excelPath))
             {
+                if (unzipPath != null && Directory.Exists(unzipPath)) Directory.Delete(unzipPath, true);
                 return "找不到需要导入的Excel文件！";
             }
 
