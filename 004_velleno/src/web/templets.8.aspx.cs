@@ -111,6 +111,7 @@ namespace velleno.web
         {
             this.IsInDesignMode = (Request.QueryString["mode"] == "design");//如果是设计模式，则获得最高管理权限
             UrlParser();
+            this.IsInDesignMode = IsInDesignMode && !readOnly;
             if (!IsInDesignMode && curModuleId == 0)
             {
                 Response.Redirect("tree2.aspx?msg=" + HttpUtility.UrlEncode("请指定模块！"));
@@ -196,7 +197,7 @@ namespace velleno.web
             svals2 = tools.AsString(svals2);
             if (IsInDesignMode)
             {
-                Write(selectedTids.Value);
+                Write(HttpUtility.HtmlEncode(selectedTids.Value));
                 return;
             }
             int objid = 0;
