@@ -466,7 +466,7 @@ namespace velleno.web
                 foreach (Operation opr in operations)
                 {
                     sbOprs.Append("<li oprid='" + Util.EncodeBase64(opr.Name)
-                        + "'><a href='#' onclick='return editOpr(this);'>" + opr.Name
+                        + "'><a href='#' onclick='return editOpr(this);'>" + HttpUtility.HtmlEncode(opr.Name)
                         + "</a><img src='images/del.gif' title='删除' onclick=\"delOpr(this);\" /></li>");
                 }
                 oprs.InnerHtml = sbOprs.ToString();
