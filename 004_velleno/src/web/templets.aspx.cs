@@ -356,6 +356,11 @@ namespace velleno.web
             cbTime.Checked = !string.IsNullOrEmpty(anr.TimeFormat);
             if (cbTime.Checked)
                 tbTime.Text = anr.TimeFormat;
+            ddlLoop.Items.Clear();
+            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
+            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
+            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
+            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
             cbSerial.Checked = anr.SerialDigit != 0;
             if (cbSerial.Checked)
             {
@@ -367,11 +372,6 @@ namespace velleno.web
             cbSuffix.Checked = !string.IsNullOrEmpty(anr.Suffix);
             if (cbSuffix.Checked)
                 tbSuffix.Text = anr.Suffix.ToString();
-
-            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
-            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
-            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
-            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
 
             ui.SetAutoCheck(cbPrefix, tbPrefix);
             ui.SetAutoCheck(cbTime, tbTime);
