@@ -172,7 +172,7 @@ namespace velleno.web
                                 SpecialText texttype = (SpecialText)field.Argument;
                                 if (texttype == SpecialText.ID18 || texttype == SpecialText.ICCard)
                                 {
-                                    _tb.MaxLength = 12;
+                                    _tb.MaxLength = (texttype == SpecialText.ID18 ? 18 : 12);
                                 }
                                 else
                                 {
@@ -578,7 +578,10 @@ namespace velleno.web
                                     uploadPath + @"\Temp\" + info.FullName,
                                     uploadPath + @"\" + (!_uploader.OnlyPhotos ? "UploadFiles\\" : "UploadPicts\\") + Sys.DatabaseType + @"\" + info.FullName);
                             }
-                            catch { }
+                            catch (Exception ex)
+                            {
+                                throw new Exception("上传文件保存失败：" + ex.Message);
+                            }
 
                             info.Temp = false;
                         }
