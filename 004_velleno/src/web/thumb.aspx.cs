@@ -42,7 +42,7 @@ namespace velleno.web
                 if (int.TryParse(Request["tid"], out tid))
                 {
                     Templet t = Templets.getTempletById(tid);
-                    if (t.WorkFlow != null)
+                    if (t != null && t.WorkFlow != null)
                     {
                         if (t.WorkFlow.DataOpera == DataOpera.StartWithoutFlow)
                         {
@@ -256,8 +256,7 @@ namespace velleno.web
             HtmlAnchor a = (HtmlAnchor)sender;
 
             string id = a.ID;
-            string[] idItems = id.Split(new char[] { '_' }, StringSplitOptions.RemoveEmptyEntries);
-            string sortOption = idItems[0];
+            string sortOption = id.Substring(1);
 
             SortSetting lastSetting = new SortSetting();
             lastSetting.SortExpression = sortOption;
@@ -394,7 +393,7 @@ namespace velleno.web
                             img = l[1];
                         }
                     }
-                    sb.Append(" img='" + img + "'></td></tr></table>");
+                    sb.Append(" img='" + HttpUtility.HtmlEncode(img) + "'></td></tr></table>");
                 }
                 else
                 {
