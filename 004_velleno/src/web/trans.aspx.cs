@@ -854,7 +854,7 @@ namespace velleno.web
             if (task.State != NodeState.Completed && task.EndTime != null)
             {
                 // 此刻*不*考虑是否超期。
-                int usedPercent = wf.getTimeUsed(task.StartTime, task.EndTime.Value, DateTime.Now);
+                int usedPercent = wf.getTimeUsed(task.StartTime, task.EndTime.Value, (wf.IsCompleted(task.State) && task.FinishTime != null) ? task.FinishTime.Value : DateTime.Now);
                 sb_ov.Append("<li class='mtop_s'>已用时间： <div class='progressBar corner'><div class='" + (usedPercent < 100 ? "finish" : "reject") + "' style='width:" + Math.Min(usedPercent, 100) + "%'></div></div>" +
                     (usedPercent <= 1000 ? usedPercent.ToString() : ">1000") + "%</li>"
                     );
@@ -1077,7 +1077,7 @@ namespace velleno.web
                         }
                         else
                         {
-                            int day = int.Parse(ddld.SelectedValue);
+                            int day = Math.Min(int.Parse(ddld.SelectedValue), DateTime.DaysInMonth(year, month));
                             finder.StartTime = new DateTime(year, month, day);
                             finder.EndTime = new DateTime(year, month, day).AddDays(1).AddSeconds(-1);
                         }
@@ -1158,7 +1158,7 @@ namespace velleno.web
                         }
                         else
                         {
-                            int day = int.Parse(ddld_Tasks.SelectedValue);
+                            int day = Math.Min(int.Parse(ddld_Tasks.SelectedValue), DateTime.DaysInMonth(year, month));
                             finder.StartTime = new DateTime(year, month, day);
                             finder.EndTime = new DateTime(year, month, day).AddDays(1).AddSeconds(-1);
                         }
