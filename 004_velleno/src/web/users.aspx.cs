@@ -170,7 +170,7 @@ namespace velleno.web
 
             StringBuilder sbSubUnits = new StringBuilder();
             
-            bool rolesSearch = !this.IsPostBack && Request["key"] != null || Request["role"] != null;
+            bool rolesSearch = !this.IsPostBack && !string.IsNullOrEmpty(Request["key"]) || roleSpecified;
 
             string[] users = null;
             if (rolesSearch)
@@ -214,19 +214,19 @@ namespace velleno.web
             {
                 users = Users.getUsers(unitid);
 
-                string country = "当前机构：<span class='colorText'>" + getUnitPath(unitid) + "</span>";
+                string country = "当前机构：<span class='colorText'>" + HttpUtility.HtmlEncode(getUnitPath(unitid)) + "</span>";
                 
                 string level = Users.getLevelName(unitid);
                 if (!string.IsNullOrEmpty(level))
                 {
-                    country += "， <a href='#' onclick='ShowLevels();' class='u'>机构级别</a>：<span class='colorText'>" + level + "</span>";
+                    country += "， <a href='#' onclick='ShowLevels();' class='u'>机构级别</a>：<span class='colorText'>" + HttpUtility.HtmlEncode(level) + "</span>";
                 }
                 divLocation.InnerHtml = country;
 
                 Dictionary<int, string> dicSubUnits = Users.getSubUnits(unitid);
                 foreach (KeyValuePair<int, string> kp in dicSubUnits)
                 {
-                    sbSubUnits.Append("<div class='obj unitbg'><div></div><span id='D" + kp.Key + "'>" + kp.Value + "</span></div>");
+                    sbSubUnits.Append("<div class='obj unitbg'><div></div><span id='D" + kp.Key + "'>" + HttpUtility.HtmlEncode(kp.Value) + "</span></div>");
                 }
             }
 
@@ -237,7 +237,7 @@ namespace velleno.web
                 bool bSysAdmin = Users.IsAdministrator(roles);
                 string sRoles = Util.ListToString(roles, "，", false, false);
                 UserInfo info = Users.getUserInfo(u,false);
-                string rName = en && info.RealName != info.UserName ? info.RealName : "";
+                string rName = en && info.RealName != info.UserName ? HttpUtility.HtmlEncode(info.RealName) : "";
                 string userObj = info.IsRector ?
                         "<div class='obj rector'><div title='" + sRoles + "'>&nbsp;" + rName + "</div><span class='" +
                         (bSysAdmin ? "Rector Admin" : "Rector")
@@ -449,19 +449,19 @@ namespace velleno.web
             
             if (mu != null && efs.ContainsKey(UserFields.Email) && !string.IsNullOrEmpty(mu.Email))
             {
-                sbUserInfo.Append("<li>电子邮箱： <a href=\"mailto:" + mu.Email + "\" target='_blank' class='u'>" + mu.Email + "</a></li>");
+                sbUserInfo.Append("<li>电子邮箱： <a href=\"mailto:" + HttpUtility.HtmlEncode(mu.Email) + "\" target='_blank' class='u'>" + HttpUtility.HtmlEncode(mu.Email) + "</a></li>");
             }
             if (efs.ContainsKey(UserFields.Phone) && !string.IsNullOrEmpty(ui.Phone))
             {
-                sbUserInfo.Append("<li>电话： " + ui.Phone + "</li>");
+                sbUserInfo.Append("<li>电话： " + HttpUtility.HtmlEncode(ui.Phone) + "</li>");
             }
             if (efs.ContainsKey(UserFields.Address) && !string.IsNullOrEmpty(ui.Address))
             {
-                sbUserInfo.Append("<li>地址： " + ui.Address + "</li>");
+                sbUserInfo.Append("<li>地址： " + HttpUtility.HtmlEncode(ui.Address) + "</li>");
             }
             if (efs.ContainsKey(UserFields.Zip) && !string.IsNullOrEmpty(ui.Zip))
             {
-                sbUserInfo.Append("<li>邮编： " + ui.Zip + "</li>");
+                sbUserInfo.Append("<li>邮编： " + HttpUtility.HtmlEncode(ui.Zip) + "</li>");
             }
 
             if (mu != null)
@@ -495,7 +495,7 @@ namespace velleno.web
             {
                 this.btnUnlock.Visible = true;
 
-                if (mu.IsLockedOut)
+                if (mu != null && mu.IsLockedOut)
                 {
                     this.btnUnlock.Text = "解除锁定";
                     this.btnUnlock.ToolTip = "该用户现已被锁定。点此解除锁定，允许登录";
