@@ -66,7 +66,8 @@ namespace velleno.web
                 {
                     int x = random.Next(image.Width);
                     int y = random.Next(image.Height);
-                    graphics.DrawRectangle(new Pen(Color.LightGray, 0f), x, y, 1, 1);
+                    using (Pen pen = new Pen(Color.LightGray, 0f))
+                        graphics.DrawRectangle(pen, x, y, 1, 1);
                 }
 
                 for (int i = 0; i < sText.Length; i++)
@@ -81,6 +82,8 @@ namespace velleno.web
                         top = 0;
                     }
                     graphics.DrawString(sText.Substring(i, 1), font, brush, i * 12, top);
+                    font.Dispose();
+                    brush.Dispose();
                 }
 
                 using (MemoryStream stream = new MemoryStream())
