@@ -57,7 +57,7 @@ namespace velleno.web
                     char Num = (char)i;
                     // Rejected characters are redrawn, so the loop always returns exactly len
                     // characters.
-                    if ("01ol".IndexOf(Num) <= -1)//过滤难以区分的字符
+                    if ("01OL".IndexOf(Num) <= -1)//过滤难以区分的字符
                     {
                         strTxt = strTxt + Num.ToString();//取得随机字符串
                     }
@@ -94,7 +94,7 @@ namespace velleno.web
                 {
                     x1 = rd1.Next(image.Width);
                     y1 = rd1.Next(image.Height);
-                    g.DrawRectangle(new Pen(Color.LightGray, 0), x1, y1, 1, 1);//点
+                    using (Pen pen = new Pen(Color.LightGray, 0)) g.DrawRectangle(pen, x1, y1, 1, 1);//点
                 }
                 for (int i = 0; i < strCode.Length; i++)
                 {
@@ -111,6 +111,8 @@ namespace velleno.web
                         tam = 0;
                     }
                     g.DrawString(strCode.Substring(i, 1), font, brush, (float)i * 12, (float)tam);
+                    font.Dispose();
+                    brush.Dispose();
                 }
                 using (System.IO.MemoryStream mem = new System.IO.MemoryStream())
                 {
