@@ -287,7 +287,7 @@ namespace velleno.web
         {
             HtmlAnchor control = (HtmlAnchor)sender;
             string id = control.ID;
-            string temp = id.Split(new char[] { '_' }, StringSplitOptions.RemoveEmptyEntries)[0];
+            string temp = id.Substring(1);
             SortSetting sortSetting = new SortSetting();
             sortSetting.SortExpression = temp;
             if (setting.SortSetting != null && setting.SortSetting.SortExpression == sortSetting.SortExpression)
@@ -361,7 +361,7 @@ namespace velleno.web
                 if (c is HtmlAnchor)
                 {
                     HtmlAnchor a = (HtmlAnchor)c;
-                    if (setting.SortSetting != null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) && a.ID.EndsWith(setting.SortSetting.SortExpression))
+                    if (setting.SortSetting != null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) && a.ID == "_" + setting.SortSetting.SortExpression)
                     {
                         a.Attributes["class"] = setting.SortSetting.SortDirection.ToString();
                     }
@@ -410,7 +410,7 @@ namespace velleno.web
                         if (ca.Count > 1)
                             p = ca[1];
                     }
-                    objs.Append(" img='" + p + "'>");
+                    objs.Append(" img='" + HttpUtility.HtmlEncode(p) + "'>");
                 }
                 else
                 {
