@@ -91,9 +91,14 @@ namespace velleno {
     protected global::System.Web.UI.HtmlControls.HtmlForm form1;
 
     protected void Page_Load(object sender, EventArgs e) {
+      // Without administrator rights a postback is refused, and the first load shows only the
+      // no-rights message without binding the lists.
+      if (!ui.My.RolePower.SysAdmin) {
+        if (IsPostBack) throw new Exception(ui.getNoRightMsg());
+        ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
+        return;
+      }
       if (!IsPostBack) {
-        // ToShowMsg is given the no-rights message here; whatever follows still binds the lists.
-        if (!ui.My.RolePower.SysAdmin) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
         BindQyApps();
         BindReplies();
         tbSubscribe.Text = Sys.Weixin.SubscribeReply;
@@ -106,7 +111,7 @@ namespace velleno {
         this.aDir.Attributes["dirid"] = dir.ID.ToString();
         this.aDir.InnerText = dir.DirName;
       }
-      // Registered on every request, first load and postback alike, so these buttons keep posting
+      // Registered on every permitted request, first load and postback alike, so these buttons keep posting
       // back asynchronously inside their update panels.
       s1.RegisterAsyncPostBackControl(btnAdd);
       s1.RegisterAsyncPostBackControl(btnSave);
@@ -220,6 +225,7 @@ namespace velleno {
       // throws.
       String dirId = this.Request.Form[postEventArgumentID];
       Dir dir = Dirs.getDirById(Int32.Parse(dirId));
+      if (dir == null) throw new Exception("找不到该目录，可能已被删除。");
       this.aDir.Attributes["dirid"] = dirId;
       this.aDir.InnerText = dir.DirName;
     }
@@ -278,13 +284,16 @@ namespace velleno {
     protected void ToMakeLink(object sender, System.EventArgs e) {
       var apps = Sys.Weixin.QyApps;
       if (apps == null || apps.Count == 0) throw new Exception("请先添加微信应用！");
-      // Bound only once, so a choice made in the list survives reopening the dialog.
-      if (ddlLink.Items.Count == 0) {
-        ddlLink.DataSource = apps.Values;
-        ddlLink.DataTextField = "Name";
-        ddlLink.DataValueField = "ID";
-        ddlLink.DataBind();
-      }
+      // Rebound each time so the list matches the saved apps; a choice made earlier is kept when
+      // that app still exists.
+      var sel = ddlLink.SelectedValue;
+      ddlLink.Items.Clear();
+      ddlLink.DataSource = apps.Values;
+      ddlLink.DataTextField = "Name";
+      ddlLink.DataValueField = "ID";
+      ddlLink.DataBind();
+      var selItem = ddlLink.Items.FindByValue(sel);
+      if (selItem != null) selItem.Selected = true;
       tbLink.Text = "default.aspx";
       ml.Show();
     }
