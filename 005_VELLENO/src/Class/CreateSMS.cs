@@ -160,10 +160,13 @@ namespace VELLENO.Class
             {
 
                 WebRequest urlReq = WebRequest.Create(sURL);
-                Stream data = urlReq.GetResponse().GetResponseStream();
-                StreamReader sr = new StreamReader(data);
-                semMsgId = sr.ReadToEnd();
-                sr.Close();
+                using (WebResponse resp = urlReq.GetResponse())
+                {
+                    Stream data = resp.GetResponseStream();
+                    StreamReader sr = new StreamReader(data);
+                    semMsgId = sr.ReadToEnd();
+                    sr.Close();
+                }
             }
             catch (Exception ex)
             {
@@ -206,6 +209,7 @@ namespace VELLENO.Class
                             decimal dTotalLen;
                             int nSingleMsg, nTotal;
                             string funcMsg;
+                            string origMsg = msg;
                             dTotalLen = (decimal)msg.Length / 150;
                             nSingleMsg = 1;
                             nTotal = 0;
@@ -231,6 +235,7 @@ namespace VELLENO.Class
                                     msg = "";
                                 }
                             }
+                            msg = origMsg;
                         }
                         else
                         {
@@ -244,6 +249,7 @@ namespace VELLENO.Class
             }
             catch (Exception)
             {
+                bReturnVal = false;
                 oSMSCom.Close();
             }
 
@@ -285,6 +291,7 @@ namespace VELLENO.Class
                     catch (TimeoutException)
                     {
                         Error = "Phone connected on " + portname;
+                        break;
                     }
                     catch (Exception)
                     {
