@@ -112,14 +112,14 @@ namespace VELLENO.Class
                             }
                             parameter.Value = value;
                             strErrmsg = strErrmsg + " : " + value;
-                            // StatusDate is sent as text wrapped in #. An empty or NULL value
-                            // becomes the current date and time.
+                            // A StatusDate that is not typed as a date is sent as text wrapped in #.
+                            // An empty or NULL value becomes the current date and time.
                             if (parameter.SourceColumn.Equals("StatusDate"))
                             {
 
                                 if (string.IsNullOrEmpty(value.ToString()))
-                                    parameter.Value = "#" + DateTime.Now + "#";
-                                else
+                                    parameter.Value = parameter.DbType == DbType.DateTime ? (object)DateTime.Now : "#" + DateTime.Now + "#";
+                                else if (parameter.DbType != DbType.DateTime)
                                     parameter.Value = "#" + value + "#";
                             }
                         }
@@ -136,7 +136,7 @@ namespace VELLENO.Class
                 // For 2 errors and 35 rows into Courses this reads "002 errors | 00035 records
                 // copied | ", then the time, then "Courses load completed.".
                 strprogress = strprogress + errorCount.ToString("000") + " errors | " +returnValue.ToString("00000")
-                                    + " records copied | " + DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss")+ " "
+                                    + " records copied | " + DateTime.Now.ToString("MM/dd/yyyy HH:mm:ss")+ " "
                                     + destinationTableName + " load completed.\n";
             }
             catch (Exception e)
@@ -377,6 +377,7 @@ namespace VELLENO.Class
 
                 //Create the destination reader
                 System.Data.IDataReader destinationReader = destinationCommand.ExecuteReader();
+                destinationReader.Close();
 
 
                 System.Data.IDbCommand dCommand = destination.CreateCommand();
@@ -460,6 +461,7 @@ namespace VELLENO.Class
                         try
                         {
                             int count = 0;
+                            string strMapping = null;
                             foreach (IDbDataParameter parameter in dCommand.Parameters)
                             {
                                 object value = dsSource.Tables[0].Rows[i][parameter.SourceColumn];
@@ -482,7 +484,7 @@ namespace VELLENO.Class
                                 {
                                     clsID ID = new clsID();
                                     int newID = MaxID(destinationTableName, parameter.SourceColumn, destination);
-                                    alStudentRefNo.Add(newID + "," + dsSource.Tables[0].Rows[i][0].ToString());
+                                    strMapping = newID + "," + dsSource.Tables[0].Rows[i][0].ToString();
                                     parameter.Value = newID;
                                 }
                                 else
@@ -492,6 +494,7 @@ namespace VELLENO.Class
                             }
 
                             dCommand.ExecuteNonQuery();
+                            if (strMapping != null) alStudentRefNo.Add(strMapping);
                             returnValue++;
                         }
 
@@ -502,7 +505,7 @@ namespace VELLENO.Class
                     }
                 }
                 strprogress = strprogress + errCnt.ToString("000") + " errors | " + returnValue.ToString("00000")
-                + " records copied | " + DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss") + " "
+                + " records copied | " + DateTime.Now.ToString("MM/dd/yyyy HH:mm:ss") + " "
                 + destinationTableName + " load completed.\n";
 
 
@@ -611,11 +614,18 @@ namespace VELLENO.Class
                         dCommand = source.CreateCommand();
                     string[] values = arrList[i].ToString().Split(',');
                     // IDs are written unquoted, so the key field must be numeric. The pair "41,7"
-                    // gives UPDATE Expenses SET ExpenseTypeID=41 WHERE ExpenseTypeID=7.
-                    dCommand.CommandText = "UPDATE " + bossTable + " SET " + keyfield + "=" + values[0] + " WHERE " + keyfield + "=" + values[1];
+                    // first gives UPDATE Expenses SET ExpenseTypeID=-(41) WHERE ExpenseTypeID=7,
+                    // and a last UPDATE turns -(41) into 41, so no row is renumbered twice.
+                    dCommand.CommandText = "UPDATE " + bossTable + " SET " + keyfield + "=-(" + values[0] + ") WHERE " + keyfield + "=" + values[1];
 
                     dCommand.ExecuteNonQuery();
                     returnVal++;
+                }
+
+                if (arrList.Count > 0)
+                {
+                    dCommand.CommandText = "UPDATE " + bossTable + " SET " + keyfield + "=-" + keyfield + " WHERE " + keyfield + "<0";
+                    dCommand.ExecuteNonQuery();
                 }
 
                 errorNo = bossTable + "'s records Updated.";
@@ -638,7 +648,7 @@ namespace VELLENO.Class
             if (returnVal > 0)
             {
                 progress = errCnt.ToString("000") + " errors | "
-                                   + errorNo + " | " + DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss") + " "
+                                   + errorNo + " | " + DateTime.Now.ToString("MM/dd/yyyy HH:mm:ss") + " "
                                    + bossTable + " load completed.\n";
             }
             return progress;
