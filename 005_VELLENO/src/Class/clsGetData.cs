@@ -40,7 +40,7 @@ namespace VELLENO.Class
                 ad = new OleDbDataAdapter("Select " + ValueMember + "," + DisplayMember + " From [" + TableName + "]" , DataManager.conn);
 
             ad.Fill(ds, TableName);
-            dgv.DataSource = ds.Tables[TableName];
+            dgv.DataSource = ds;
             dgv.DataMember = ds.Tables[TableName].ToString();
         }
 
@@ -266,14 +266,18 @@ namespace VELLENO.Class
         {
             string queryString = "select Photo from StudentReg where StudID=" + studID;
             OleDbCommand cmd = new OleDbCommand(queryString, oleCon.getConn());
-            OleDbDataReader rdr = cmd.ExecuteReader();
             byte[] photo = null;
-            while (rdr.Read())
+            using (OleDbDataReader rdr = cmd.ExecuteReader())
             {
-                photo = (byte[])rdr["Photo"];
-                MemoryStream ms = new MemoryStream(photo);
-                Image returnImage = Image.FromStream(ms);
-                returnImage.Save("C:/photo.jpeg");
+                while (rdr.Read())
+                {
+                    photo = (byte[])rdr["Photo"];
+                    using (MemoryStream ms = new MemoryStream(photo))
+                    using (Image returnImage = Image.FromStream(ms))
+                    {
+                        returnImage.Save(Path.Combine(Path.GetTempPath(), "photo.jpeg"));
+                    }
+                }
             }
             return photo;
         }
@@ -376,7 +380,7 @@ namespace VELLENO.Class
                             else
                             {
                                 DateTime temp = (DateTime)AndValue[i];
-                                sql = sql + " #" + temp.Date + "#";
+                                sql = sql + " #" + getSettings.get_set_Date_MMddyyyy(temp.Date) + "#";
                             }
                         }
                     }
@@ -571,7 +575,7 @@ namespace VELLENO.Class
                             else
                             {
                                 DateTime dt = (DateTime)AndValue[i];
-                                sql = sql + " #" + dt.Date + "#";
+                                sql = sql + " #" + getSettings.get_set_Date_MMddyyyy(dt.Date) + "#";
                             }
                         }
                     }
@@ -581,7 +585,7 @@ namespace VELLENO.Class
             {
                 sql = sql + " From [" + TableName + "] ";
             }
-            sql += orderBy;
+            sql += " " + orderBy;
             OleDbDataAdapter ad = new OleDbDataAdapter(sql, DataManager.conn);
             AddValueParameters(ad.SelectCommand, paramValues);
             ad.Fill(ds, TableName);
@@ -671,7 +675,7 @@ namespace VELLENO.Class
                         else
                         {
                             DateTime dt = (DateTime)AndValue[i];
-                            sql = sql + " #" + dt.ToShortDateString() + "#";
+                            sql = sql + " #" + getSettings.get_set_Date_MMddyyyy(dt.Date) + "#";
                         }
                     }
                 }
@@ -922,7 +926,7 @@ namespace VELLENO.Class
 
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
-                iRtn = iRtn + Convert.ToInt32(ds.Tables[0].Rows[i][0]);
+                iRtn = iRtn + (ds.Tables[0].Rows[i].IsNull(0) ? 0 : Convert.ToInt32(ds.Tables[0].Rows[i][0]));
             }
 
             conn.Close();
@@ -944,7 +948,7 @@ namespace VELLENO.Class
         public bool IsValidMobileNo(string sInput)
         {
             bool IsValid = false;
-            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(sInput, @"((\(\d{3,4}\)|\d{3,4}-)\d{4,9}(-\d{1,5}|\d{0}))|(\d{4,12})", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+            System.Text.RegularExpressions.Match m = System.Text.RegularExpressions.Regex.Match(sInput, @"^(((\(\d{3,4}\)|\d{3,4}-)\d{4,9}(-\d{1,5}|\d{0}))|(\d{4,12}))$", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
             if (m.Success)
                 IsValid = true;
             return IsValid;
