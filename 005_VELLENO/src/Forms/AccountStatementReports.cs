@@ -206,9 +206,9 @@ namespace VELLENO.Forms
 			table.Columns.Add("FromDate", System.Type.GetType("System.DateTime"));
 			table.Columns.Add("ToDate", System.Type.GetType("System.DateTime"));
 			// The financial year comes from the earliest installment ever paid. With no
-			// installments, MIN is null, its text is empty, and Convert.ToDateTime throws.
+			// installments, MIN is null and From date is used instead.
 			ds=GetData.getInfo("Select MIN(PayDate) from InstallmentDetails","InstallmentDetails");
-			PayDate=Convert.ToDateTime(ds.Tables[0].Rows[0][0].ToString());
+			PayDate=ds.Tables[0].Rows[0][0].ToString()=="" ? dtFromDate.Value.Date : Convert.ToDateTime(ds.Tables[0].Rows[0][0].ToString());
 			DataRow row=table.NewRow();
 			mymonth=PayDate.Month;
 			myyear=PayDate.Year;
@@ -218,10 +218,9 @@ namespace VELLENO.Forms
 			{
 				myyear=myyear-1;
 			}
-			// This string is parsed with the current culture, so it reads as 1 April only under a
-			// month-first date format.
-			FyDate=Convert.ToDateTime("4/1/"+myyear);
-			FyDate=DateTime.Parse(VELLENO.Class.getSettings.get_set_Date_MMddyyyy(FyDate.Date));
+			// The date is built from its parts, so it reads as 1 April under any culture.
+			FyDate=new DateTime(myyear,4,1);
+			FyDate=DateTime.Parse(VELLENO.Class.getSettings.get_set_Date_MMddyyyy(FyDate.Date),System.Globalization.CultureInfo.InvariantCulture);
 			row[0]=FyDate.ToString("dd-MMM-yyyy");
 			// Opening balance is the fees from the financial-year start to the day before From
 			// date, minus expenses, staff TotalAmount and refunds in the same window. A null sum
@@ -312,7 +311,7 @@ namespace VELLENO.Forms
 			obj.studReceipt.paramNames[0] = "ClosingBalance";
 			// With no rows in the range Balance1 stays 0, so the closing balance falls back to the
 			// opening balance.
-			if(Balance1==0)
+			if(ds7.Tables[0].Rows.Count==0)
 				Balance1=Balance;
 			obj.studReceipt.paramValues[0] = Balance1;
 			VELLENO.Reports.RptReports.rptAccountStatement crystalReport=new VELLENO.Reports.RptReports.rptAccountStatement();
@@ -323,6 +322,11 @@ namespace VELLENO.Forms
 		private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			process.Close();
+			if(e.Error!=null)
+			{
+				VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+				return;
+			}
 			obj.studReceipt.Show();
 		}
 	}
