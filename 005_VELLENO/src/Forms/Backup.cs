@@ -72,8 +72,8 @@ namespace VELLENO.Forms
         private void btnGoBackup_Click(object sender, EventArgs e)
         {
 
-            // The configuration row is stamped with this time before the copy runs, so it is
-            // written even when no folder is chosen or the copy throws.
+            // The backup time is taken here; the configuration row is stamped with it only
+            // after the copy succeeds.
             dt = DateTime.Now;
 
 
@@ -85,8 +85,6 @@ namespace VELLENO.Forms
             // arrays passed to UpdateTable, so both arrays must stay the same length and in step.
             names[1] = "BckRemSetDate";
             values[1] = dt;
-
-            result = dbsync.UpdateTable("Configuration", names, values, 1);
 
             processing p = new processing();
 
@@ -127,6 +125,7 @@ namespace VELLENO.Forms
                     {
                         System.IO.File.Copy(sourcefile, dest, true);
                     }
+                    result = dbsync.UpdateTable("Configuration", names, values, 1);
                     p.Close();
 
                     VELLENO.Class.getSettings.Message_Success_Info("Backup completed successfully.");
@@ -147,6 +146,7 @@ namespace VELLENO.Forms
             }
             catch (Exception ex)
             {
+                p.Close();
                 getSettings.Message_Error(ex.Message);
             }
         }
