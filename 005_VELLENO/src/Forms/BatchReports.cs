@@ -578,6 +578,7 @@ namespace VELLENO.Forms
                 // Unlike the other reports, this one opens modally and without an MDI parent, so
                 // this form waits until the reminder window is closed.
                 frmPaymentReminder.ShowDialog();
+                frmPaymentReminder.Dispose();
 
             }
         }
