@@ -182,6 +182,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             // testtaken is checked first because noStudent is only updated when tests exist.
             if (!testtaken)
             {
