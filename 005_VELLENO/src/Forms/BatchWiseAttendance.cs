@@ -76,6 +76,7 @@ namespace VELLENO.Forms
                     // ShowDialog blocks this handler until worker_RunWorkerCompleted closes the
                     // dialog.
                     process.ShowDialog();   
+                    process.Dispose();
                 }
             }
             else
@@ -254,6 +255,11 @@ namespace VELLENO.Forms
         {
             // The dialog is closed first so that the warning messages are not hidden behind it.
             process.Close();
+            if (e.Error != null)
+            {
+                VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             if (!bBlankSheet)
             {
                 if (!attendancetaken)
