@@ -139,7 +139,7 @@ namespace VELLENO.Forms
                     {
                         strStatus = strStatus + 3;
                     }
-                    dsInfo = GetData.getInfo("Select StudID as StudID,FName as FName, MName ,LName as LName,Contact as Contact,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus,RegistrationNumber From StudentReg where StudID IN (" + strIntId + ") AND StudStatus IN (" + strStatus + ")", "StudentReg");
+                    dsInfo = GetData.getInfo("Select StudID as StudID,FName as FName, MName ,LName as LName,Contact as Contact,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus,RegistrationNumber From StudentReg where StudID IN (" + strIntId + ") AND StudStatus IN (" + strStatus.TrimEnd(',') + ")", "StudentReg");
 
                     ArrayList multilist = new ArrayList();
                     DataSet multidata = new DataSet();
@@ -410,11 +410,16 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             GlobalClass.showProcess = false;
+            if (e.Error != null)
+            {
+                getSettings.Message_Error(e.Error.Message);
+                return;
+            }
             if (task == "send")
             {
                 if (rdbByEmail.Checked == true)
                 {
-                    if (txtSubject.Text == "")
+                    if (txtSubject.Text.Trim() == "")
                     {
                         getSettings.Message_Warning("Please enter subject.");
                         txtSubject.Focus();
@@ -492,6 +497,10 @@ namespace VELLENO.Forms
             if (ddlBat.SelectedIndex == 0)
             {
                 getSettings.Message_Warning("Please select batch");
+            }
+            else if (payment == null || payment.Columns.Count == 0)
+            {
+                getSettings.Message_Warning("Please view the outstanding installments first.");
             }
             else
             {
