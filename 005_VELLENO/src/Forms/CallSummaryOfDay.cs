@@ -6,14 +6,15 @@ using System.Data.OleDb;
 using VELLENO.Reports.RptReports;
 using VELLENO.Reports.ReportsForm;
 using System.Resources;
+using System.Globalization;
 namespace VELLENO.Forms
 {
     public partial class CallSummaryOfDay : Form
     {
         
         /// <summary>
-        /// The fields below live as long as the form, so their contents carry over from one click
-        /// of Show to the next.
+        /// The fields below live as long as the form; the hashtables and date list are cleared
+        /// on each click of Show.
         /// </summary>
         Validation val = new Validation();
         clsGetData GetData = new clsGetData();
@@ -43,6 +44,9 @@ namespace VELLENO.Forms
         private void btnShow_Click(object sender, EventArgs e)
         {
             string userId = "";
+            htuserStatusCount.Clear();
+            htproductivecount.Clear();
+            htdates.Clear();
             // A fresh report dataset is built on each click, so tables from an earlier run never
             // reach the report.
             repds = new DataSet();//stores the records for crystal report
@@ -62,7 +66,7 @@ namespace VELLENO.Forms
 
                 // BETWEEN includes both ends, so calls on the 'From' and 'To' days are both
                 // counted.
-                ds = GetData.getInfo("select CallID,CallDate,Remarks,CalledBy,Status from FollowupDetails where CallDate between #" + dtfrom.Value.Date + "# and #" + dtTo.Value.Date + "#", "FollowupDetails");//gets all the followup details
+                ds = GetData.getInfo("select CallID,CallDate,Remarks,CalledBy,Status from FollowupDetails where DateValue(CallDate) between #" + dtfrom.Value.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture) + "# and #" + dtTo.Value.Date.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture) + "#", "FollowupDetails");//gets all the followup details
                 //To Create a datatable to store userwise productive count
                 DataTable tb = new DataTable("UserwiseProductiveCount");
                 tb.Columns.Add("calldate");
@@ -91,6 +95,10 @@ namespace VELLENO.Forms
                     {
                         htdates.Add(ds.Tables[0].Rows[i][1].ToString());
                         dr[0] = ds.Tables[0].Rows[i][1].ToString();
+                        if (!htuserStatusCount.Contains(ds.Tables[0].Rows[i][3].ToString()))
+                            htuserStatusCount.Add(ds.Tables[0].Rows[i][3].ToString(), ds.Tables[0].Rows[i][4].ToString());
+                        else
+                            htuserStatusCount[ds.Tables[0].Rows[i][3].ToString()] = htuserStatusCount[ds.Tables[0].Rows[i][3].ToString()] + "," + ds.Tables[0].Rows[i][4].ToString();
                     }
                 }
                 // This check runs after the loop, which does nothing on an empty result, so no
@@ -105,17 +113,22 @@ namespace VELLENO.Forms
                     repds.Tables.Add(ds.Tables[0].Copy());//copies the records from table already have to crystal report dataset
                     DataSet dsProductive = new DataSet();
                     DataSet dsunproductive = new DataSet();
-                    // One row is added per user, with two count queries over that user's
-                    // comma-joined status list. A status ID that appears twice in the list matches
-                    // the same FollowupStatus row only once.
+                    // One row is added per user; each status ID in that user's comma-joined
+                    // list is counted with two queries, so a repeated ID is counted each time.
                     foreach (string key in htuserStatusCount.Keys)
                     {
-                        dsProductive = GetData.getInfo("select count(*) from FollowupStatus where Productive=true and ID in(" + htuserStatusCount[key] + ")", "FollowupStatus");
-                        dsunproductive = GetData.getInfo("select count(*) from FollowupStatus where Productive=false and ID in(" + htuserStatusCount[key] + ")", "FollowupStatus");
+                        int productive = 0, unproductive = 0;
+                        foreach (string statusId in htuserStatusCount[key].ToString().Split(','))
+                        {
+                            dsProductive = GetData.getInfo("select count(*) from FollowupStatus where Productive=true and ID in(" + statusId + ")", "FollowupStatus");
+                            dsunproductive = GetData.getInfo("select count(*) from FollowupStatus where Productive=false and ID in(" + statusId + ")", "FollowupStatus");
+                            productive += Convert.ToInt32(dsProductive.Tables[0].Rows[0][0]);
+                            unproductive += Convert.ToInt32(dsunproductive.Tables[0].Rows[0][0]);
+                        }
                         DataRow dr1 = tb.NewRow();
                         dr1[1] = key;
-                        dr1[2] = dsProductive.Tables[0].Rows[0][0];
-                        dr1[3] = dsunproductive.Tables[0].Rows[0][0];
+                        dr1[2] = productive;
+                        dr1[3] = unproductive;
                         tb.Rows.Add(dr1);
                     }
                     repds.Tables.Add(tb);
