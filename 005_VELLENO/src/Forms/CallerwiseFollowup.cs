@@ -89,7 +89,7 @@ namespace VELLENO.Forms
             {
                 for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                 {
-                    statusids = statusids + ds.Tables[0].Rows[i][0].ToString() + ",";
+                    statusids = statusids + "," + ds.Tables[0].Rows[i][0].ToString();
                 }
             }
             if (rdbAll.Checked == true)
@@ -102,7 +102,7 @@ namespace VELLENO.Forms
             }
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
-                studIds = studIds + ds.Tables[0].Rows[i][1].ToString() + ",";
+                studIds = studIds + "," + ds.Tables[0].Rows[i][1].ToString();
                 callerids = callerids + ds.Tables[0].Rows[i][4].ToString() + ",";
             }
             if (ds.Tables[0].Rows.Count == 0)
@@ -141,7 +141,9 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
-            if (!followupfound)
+            if (e.Error != null)
+                VELLENO.Class.getSettings.Message_Warning("Unable to load followup details: " + e.Error.Message);
+            else if (!followupfound)
                 VELLENO.Class.getSettings.Message_Warning("No followup details found for given criteria.");
             else
                 obj.studReceipt.Show();
