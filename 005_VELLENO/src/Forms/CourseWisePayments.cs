@@ -375,7 +375,11 @@ namespace VELLENO.Forms
         {
             process.Close();
 
-            if (!paymentfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!paymentfound)
             {
                 getSettings.Message_Warning("No payments found for selected course.");
             }
