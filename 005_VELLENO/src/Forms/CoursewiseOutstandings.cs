@@ -168,9 +168,8 @@ namespace VELLENO.Forms
             config = this.GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration");
             reportData.Tables.Add(config.Tables[0].Copy());
             DataSet res = new DataSet();
-            // The pay id list is passed here without trimming its trailing comma, unlike the
-            // earlier IN lists.
-            res = this.GetData.getInfo(("select PayID,StudID,RemainingAmount from PaymentDetails where PayID in(" + paymentids + ") and RemainingAmount>0 and Active=1"), "PaymentDetails");
+            // The pay id list is trimmed of its trailing comma, like the earlier IN lists.
+            res = this.GetData.getInfo(("select PayID,StudID,RemainingAmount from PaymentDetails where PayID in(" + paymentids.TrimEnd(new char[] { ',' }) + ") and RemainingAmount>0 and Active=1"), "PaymentDetails");
             // With no active payment carrying a remaining amount, paymentfound is set false and no
             // report is built.
             if (res.Tables[0].Rows.Count > 0)
@@ -207,14 +206,14 @@ namespace VELLENO.Forms
                             // Outstanding total over all subject courses of the chosen course; the
                             // multi-course branch counts active payments only, while the other
                             // branch below counts all of them.
-                            records = this.GetData.getInfo("select sum(RemainingAmount) from PaymentDetails where StudID=" + pay[1] + " and CourseID in (" + courseids + ") and Active=1", "PaymentDetails");
+                            records = this.GetData.getInfo("select sum(RemainingAmount) from PaymentDetails where StudID=" + pay[1] + " and CourseID in (" + courseids.TrimEnd(new char[] { ',' }) + ") and Active=1", "PaymentDetails");
                             row["TotalOutstanding"] = records.Tables[0].Rows[0][0];
                             this.subjects = "";
 
                             // Multi-course payers take their subject list from StudentSubject; if
-                            // nothing is found, subjectid keeps its value from the previous
-                            // student.
-                            records = this.GetData.getInfo("select CourseID from StudentSubject where CourseID in (" + courseids + ") and StudID = " + pay[1], "SubjectWisePaymentDistrinbution");
+                            // nothing is found, subjectid stays the "0" placeholder.
+                            subjectid = "0";
+                            records = this.GetData.getInfo("select CourseID from StudentSubject where CourseID in (" + courseids.TrimEnd(new char[] { ',' }) + ") and StudID = " + pay[1], "SubjectWisePaymentDistrinbution");
                             if (records.Tables[0].Rows.Count > 0)
                             {
                                 subjectid = "0";
@@ -251,7 +250,7 @@ namespace VELLENO.Forms
                             row["PayID"] = pay[0];
                             row["StudID"] = pay[1];
 
-                            records = this.GetData.getInfo("select sum(RemainingAmount) from PaymentDetails where StudID=" + pay[1] + " and CourseID in(" + courseids + ") ", "PaymentDetails");
+                            records = this.GetData.getInfo("select sum(RemainingAmount) from PaymentDetails where StudID=" + pay[1] + " and CourseID in(" + courseids.TrimEnd(new char[] { ',' }) + ") ", "PaymentDetails");
                             row["TotalOutstanding"] = records.Tables[0].Rows[0][0];
                             this.subjects = "";
 
@@ -293,7 +292,7 @@ namespace VELLENO.Forms
                 this.strStatus = "";
                 // Status codes are 1 Active, 2 Inactive, 3 Archive. The click handler requires at
                 // least one box to be checked. With Archive unchecked the list ends in a comma,
-                // for example "1,2,", and is used in the IN clause as it is.
+                // for example "1,2,", which is trimmed before use in the IN clause.
                 if (this.chkActive.Checked)
                 {
                     this.strStatus = "1,";
@@ -309,7 +308,7 @@ namespace VELLENO.Forms
 
                 // Students are filtered by status only here; payment rows above are built for
                 // every student of the course regardless of status.
-                DataSet studentData = GetData.getInfo("Select StudID as StudID,FName as FName,LName as LName,Contact as Contact,RegistrationNumber as RegistrationNumber,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus From StudentReg where StudID IN (" + studids + ") AND StudStatus IN (" + strStatus + ")", "StudentReg");
+                DataSet studentData = GetData.getInfo("Select StudID as StudID,FName as FName,LName as LName,Contact as Contact,RegistrationNumber as RegistrationNumber,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus From StudentReg where StudID IN (" + studids.TrimEnd(new char[] { ',' }) + ") AND StudStatus IN (" + strStatus.TrimEnd(new char[] { ',' }) + ")", "StudentReg");
                 // noStudent is read by the completion handler to show its own message instead of
                 // opening the report.
                 if (studentData.Tables[0].Rows.Count < 1)
@@ -373,7 +372,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             this.process.Close();
-            if (!this.paymentfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!this.paymentfound)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected course.");
             }
