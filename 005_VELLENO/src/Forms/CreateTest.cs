@@ -56,7 +56,7 @@ namespace VELLENO.Forms
                 // The test row is removed first, then its rows in testResults, using the TestID of
                 // the last grid row clicked.
                 num = this.dbsync.Delete("Tests", "TestID", (long) this.m_tid);
-                num = this.dbsync.Delete("testResults", "TestID", (long) this.m_tid);
+                this.dbsync.Delete("testResults", "TestID", (long) this.m_tid);
                 if (num == 1)
                 {
                     getSettings.Message_Success_Info("Test Information Deleted Successfully.");
@@ -97,7 +97,7 @@ namespace VELLENO.Forms
                                     // scoped to the name together with the batch. Single quotes
                                     // are doubled so that a name containing an apostrophe still
                                     // forms valid SQL.
-                                    DataSet set = this.GetData.getInfo("Select TestName,BatchID from Tests where TestName='" + this.txtName.Text.Replace("'", "''") + "' and BatchID=" + this.ddlBatch.SelectedValue, "Tests");
+                                    DataSet set = this.GetData.getInfo("Select TestName,BatchID from Tests where TestName='" + this.txtName.Text.Trim().Replace("'", "''") + "' and BatchID=" + this.ddlBatch.SelectedValue, "Tests");
                                     if (set.Tables[0].Rows.Count == 0)
                                     {
                                         this.fields[0] = "TestID";
@@ -117,6 +117,8 @@ namespace VELLENO.Forms
                                         if (this.result == 1)
                                         {
                                             getSettings.Message_Success_Info("Test '" + this.txtName.Text.Trim() + "' has been Created.");
+                                            this.Clear();
+                                            this.SetGridTest();
                                         }
                                     }
                                     else
