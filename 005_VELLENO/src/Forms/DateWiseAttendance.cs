@@ -158,6 +158,11 @@ namespace VELLENO.Forms
 		private void worker_RunWorkerCompleted(object sender,RunWorkerCompletedEventArgs e)
 		{
 			process.Close();
+			if(e.Error!=null)
+			{
+				getSettings.Message_Warning(e.Error.Message);
+				return;
+			}
 			if(!attendancetaken)
 			{
 				getSettings.Message_Warning("No Attendance Taken For the Selected Batch on the Date Range Entered");
