@@ -261,6 +261,7 @@ namespace VELLENO.Forms
                 process.ShowDialog();
 
 			}
+			process.Dispose();
 		}
 
         private void worker_DoWork(object sender, DoWorkEventArgs e)
@@ -325,7 +326,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
-            if (!paymentfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!paymentfound)
             {
                 getSettings.Message_Warning("No payments received in selected date range.");
 
