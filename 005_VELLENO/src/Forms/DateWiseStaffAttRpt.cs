@@ -92,6 +92,7 @@ namespace VELLENO.Forms
             worker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
             worker.RunWorkerAsync();
             process.ShowDialog();
+            process.Dispose();
             }
         }
        
@@ -136,8 +137,14 @@ namespace VELLENO.Forms
         void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
-            if (!attendancetaken)
+            if (e.Error != null)
             {
+                obj.studReceipt.Dispose();
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!attendancetaken)
+            {
+                obj.studReceipt.Dispose();
                 getSettings.Message_Warning("No Attendance Taken on the Date Range Entered");
             }
 
