@@ -223,6 +223,8 @@ namespace VELLENO.Forms
 				// worker_RunWorkerCompleted closes the dialog.
 				worker.RunWorkerAsync();
 				process.ShowDialog();
+				process.Dispose();
+				worker.Dispose();
 			}
 		}
 		private void worker_DoWork(object sender, DoWorkEventArgs e)
@@ -253,8 +255,14 @@ namespace VELLENO.Forms
 		private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			process.Close();
-			if(!salaryPaid)
+			if(e.Error!=null)
 			{
+				obj.studReceipt.Dispose();
+				VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+			}
+			else if(!salaryPaid)
+			{
+				obj.studReceipt.Dispose();
 				VELLENO.Class.getSettings.Message_Warning("No salary paid in selected date range.");
 			}
 			else
