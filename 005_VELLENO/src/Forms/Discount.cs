@@ -51,28 +51,29 @@ namespace VELLENO.Forms
                 bool b = int.TryParse(str, out val);
                 if (b == true)
                 {
-                    // Only the literal text "0" is caught here. Negative numbers and other forms
-                    // are handled, if at all, by the bounds checks that follow.
-                    if (txtDiscount.Text != "0")
+                    // Zero and negative values are caught here, in any form the parser accepts.
+                    if (val > 0)
                     {
                         if (rdbAmount.Checked == true)
                         {
-                            if (!(Convert.ToInt32(txtDiscount.Text) > Convert.ToInt32(remainingamount)))
+                            if (!(Convert.ToInt32(txtDiscount.Text) > Convert.ToInt32(lblRemainingAmount.Text)))
                             {
                                 // The static remainingamount is lowered here, before any branch
                                 // runs, so later code reads the reduced value. lblRemainingAmount
                                 // still shows the amount from before the discount.
-                                remainingamount = Convert.ToString(Convert.ToInt32(remainingamount) - Convert.ToInt32(txtDiscount.Text));
+                                remainingamount = Convert.ToString(Convert.ToInt32(lblRemainingAmount.Text) - Convert.ToInt32(txtDiscount.Text));
                                 if (chkAllInstallment.Checked)//apply discount on all instalment
                                 {
                                     // This passes the already reduced remaining amount together
                                     // with the discount itself.
                                     if (oClass.DiscountOnAllInstallmentT(Convert.ToInt32(remainingamount), Convert.ToInt32(txtDiscount.Text), ismultisubject, Convert.ToInt32(payid), Convert.ToInt32(studid), true))
+                                    {
                                         getSettings.Message_Success_Info("Discount Given Successfully");
-                                    // The dialog closes with OK whatever DiscountOnAllInstallmentT
-                                    // returned. Only the success message depends on that result.
-                                    this.DialogResult = DialogResult.OK;
-                                    this.Close();
+                                        // The dialog closes with OK only when DiscountOnAllInstallmentT
+                                        // succeeded.
+                                        this.DialogResult = DialogResult.OK;
+                                        this.Close();
+                                    }
                                 }
                                 else if (ismultisubject)
                                 {
@@ -139,14 +140,16 @@ namespace VELLENO.Forms
                                 // gives 38250 / 100 = 382, so 2168 remains. The percent is at most
                                 // 100, so the product stays in range while the remaining amount is
                                 // under about 21 million.
-                                cal = (Convert.ToInt32(remainingamount) * Convert.ToInt32(txtDiscount.Text)) / 100;
-                                remainingamount = Convert.ToString(Convert.ToInt32(remainingamount) - cal);
+                                cal = (Convert.ToInt32(lblRemainingAmount.Text) * Convert.ToInt32(txtDiscount.Text)) / 100;
+                                remainingamount = Convert.ToString(Convert.ToInt32(lblRemainingAmount.Text) - cal);
                                 if (chkAllInstallment.Checked)//apply discount on all instalment
                                 {
                                     if (oClass.DiscountOnAllInstallmentT(Convert.ToInt32(remainingamount), cal, ismultisubject, Convert.ToInt32(payid), Convert.ToInt32(studid), true))
+                                    {
                                         getSettings.Message_Success_Info("Discount Given Successfully");
-                                    this.DialogResult = DialogResult.OK;
-                                    this.Close();
+                                        this.DialogResult = DialogResult.OK;
+                                        this.Close();
+                                    }
                                 }
                                 else if (ismultisubject)
                                 {
@@ -194,7 +197,7 @@ namespace VELLENO.Forms
                     }
                     else
                     {
-                        getSettings.Message_Warning("Discount can not be zero.");
+                        getSettings.Message_Warning("Discount must be greater than zero.");
                         txtDiscount.Focus();
                     }
                 }
