@@ -51,7 +51,7 @@ namespace VELLENO.Forms
                     dr[1] = ds.Tables[0].Rows[i][1];
                     dr[2] = ds.Tables[0].Rows[i][2];
 
-                    Int32 var = paymentamount * Convert.ToInt32(ds.Tables[0].Rows[i][2]) / totalfees;
+                    Int32 var = (Int32)((Int64)paymentamount * Convert.ToInt32(ds.Tables[0].Rows[i][2]) / totalfees);
                     wa = wa + var;
                     if (i == ds.Tables[0].Rows.Count - 1)
                         dr[3] = var + (paymentamount - wa);
@@ -75,6 +75,12 @@ namespace VELLENO.Forms
                 Int32 vAmt = 0;
                 foreach (DataGridViewRow dr in grdSubject.Rows)
                 {
+                    Int32 vDisc;
+                    if (dr.Cells[3].Value != null && !Int32.TryParse(dr.Cells[3].Value.ToString(), out vDisc))
+                    {
+                        Class.getSettings.Message_Warning("Enter a valid whole number as discount for all subjects.");
+                        return;
+                    }
                     vAmt = vAmt + (Convert.ToInt32(dr.Cells[2].Value) - Convert.ToInt32(dr.Cells[3].Value));
                 }
 
