@@ -135,7 +135,7 @@ namespace VELLENO.Forms
             }
             string strsub = "0";
             foreach (string str in arsids1) {
-                strsub += str + ",";
+                strsub += "," + str;
             }
             if (strsub != "0") {
                 if (this.paymentType != "Monthly")
