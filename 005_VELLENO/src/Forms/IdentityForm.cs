@@ -126,16 +126,27 @@ namespace VELLENO.Forms
             dt.Columns.Add("img", System.Type.GetType("System.Byte[]"));
             if (File.Exists(ControlClass.getStudentPhotosPath + "\\" + studid.ToString() + ".jpg"))
             {
-                FileStream fs = new FileStream(ControlClass.getStudentPhotosPath + "\\" + studid.ToString() + ".jpg", FileMode.Open);
-                BinaryReader br = new BinaryReader(fs);
-                DataRow dRow = dt.NewRow();
-                // The whole file is read in one call. The length is cast to int, so files of 2 GB
-                // or more will not fit.
-                dRow[0] = br.ReadBytes(Convert.ToInt32(br.BaseStream.Length));
-                dt.Rows.Add(dRow);
-                br = null;
-                fs.Close();
-                fs = null;
+                FileStream fs = null;
+                try
+                {
+                    fs = new FileStream(ControlClass.getStudentPhotosPath + "\\" + studid.ToString() + ".jpg", FileMode.Open, FileAccess.Read, FileShare.Read);
+                    BinaryReader br = new BinaryReader(fs);
+                    DataRow dRow = dt.NewRow();
+                    // The whole file is read in one call. The length is cast to int, so files of 2 GB
+                    // or more will not fit.
+                    dRow[0] = br.ReadBytes(Convert.ToInt32(br.BaseStream.Length));
+                    dt.Rows.Add(dRow);
+                    br = null;
+                }
+                catch (IOException)
+                {
+                }
+                finally
+                {
+                    if (fs != null)
+                        fs.Close();
+                    fs = null;
+                }
             }
 
             return dt;
@@ -145,6 +156,11 @@ namespace VELLENO.Forms
             // Runs on the UI thread, so closing the modal dialog here returns control to
             // btnview_Click_1, which then clears the lists.
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
@@ -156,6 +172,7 @@ namespace VELLENO.Forms
             // SelectedValue is read without a null check, so this handler expects the combo to be
             // bound with a value member.
             studid = clsComboBox1.SelectedValue.ToString();
+            lstbatch.Items.Clear();
             ListViewItem lstitem;
             DataSet _ds = new DataSet();
 
@@ -164,17 +181,16 @@ namespace VELLENO.Forms
             {
                 for (int i = 0; i < _ds.Tables[0].Rows.Count; i++)
                 {
-                    // Rows[0] is used and _ds is replaced inside the loop, so only the first batch
-                    // row is looked up. Items are added without clearing, so changing the
-                    // selection adds to the list.
-                    string batchid = _ds.Tables[0].Rows[0].ItemArray[1].ToString();
-                    _ds = GetData.getInfo("Select BatchName from Batch where nBatchID=" + batchid, "Batch");
-                    if (_ds.Tables.Count != 0)
-                    for (var j = 0; j < _ds.Tables[0].Rows.Count; j++)
+                    // Each batch row is looked up in its own data set. The list is cleared
+                    // first, so changing the selection replaces it.
+                    string batchid = _ds.Tables[0].Rows[i].ItemArray[1].ToString();
+                    DataSet _ds1 = GetData.getInfo("Select BatchName from Batch where nBatchID=" + batchid, "Batch");
+                    if (_ds1.Tables.Count != 0)
+                    for (var j = 0; j < _ds1.Tables[0].Rows.Count; j++)
                     {
                         lstitem = new ListViewItem();
-                        lstitem.Name = _ds.Tables[0].Rows[j][0].ToString();
-                        lstitem.Text = _ds.Tables[0].Rows[j][0].ToString();
+                        lstitem.Name = _ds1.Tables[0].Rows[j][0].ToString();
+                        lstitem.Text = _ds1.Tables[0].Rows[j][0].ToString();
                         lstbatch.Items.Add(lstitem);
                     }
                 }
@@ -213,6 +229,7 @@ namespace VELLENO.Forms
             if (chkbatch.Checked)
             {
                 studid = clsComboBox1.SelectedValue.ToString();
+                lstbatch.Items.Clear();
                 ListViewItem lstitem;
                 DataSet _ds = new DataSet();
 
