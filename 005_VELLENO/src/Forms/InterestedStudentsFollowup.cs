@@ -127,9 +127,8 @@ namespace VELLENO.Forms
 
             ds = this.GetData.getInfo(mySql, "FollowupDetails");
 
-            // The list starts with "0" so it is never empty; every ID is followed by a comma, so
-            // "0" plus IDs 5 and 9 gives "05,9,". The trailing comma reaches the IN clause as it
-            // stands.
+            // The list starts with "0" so it is never empty; every ID is preceded by a comma, so
+            // "0" plus IDs 5 and 9 gives "0,5,9".
             studIds = "0";
 
             if (ds.Tables[0].Rows.Count == 0)
@@ -143,7 +142,7 @@ namespace VELLENO.Forms
                 for (int k = 0; k < ds.Tables[0].Rows.Count; k++)
                 {
                     // Column 1 of the follow-up query is StudId.
-                    studIds += ds.Tables[0].Rows[k][1].ToString() + ",";
+                    studIds += "," + ds.Tables[0].Rows[k][1].ToString();
                     instituteNames += ds.Tables[0].Rows[k][4].ToString() + ",";
                 }
 
@@ -269,10 +268,11 @@ namespace VELLENO.Forms
                         {
                             sURL = clssms.sendsms(grdInterestedStudents.Rows[i].Cells[0].Value.ToString(), stmessage, ref count);
                             sreply = clssms.SendSMSBulk(sURL);
-                            // If one message fails, the loop stops at once and nothing is logged,
-                            // including messages already sent.
+                            // If one message fails, the loop stops at once after logging the
+                            // messages already sent.
                             if (sreply == "ERROR")
                             {
+                                clssms.Insert_SMSDetails(smsdata, clssms.smsmode, "Followup");
                                 Class.getSettings.Message_Error("Could not send message. Please check your internet connection Or Invalid URL.");
                                 lblSendingStatus.Text = "";
                                 return;
@@ -295,7 +295,8 @@ namespace VELLENO.Forms
                         }
                     }
                 }
-                // The log is written only after the loop finishes without an early return.
+                // Apart from a gateway error, the log is written only after the loop finishes
+                // without an early return.
                 bool isInserted = clssms.Insert_SMSDetails(smsdata, clssms.smsmode, "Followup");
                 if (isInserted == true)
                     Class.getSettings.Message_Success_Info("Message sent successfully");
@@ -306,6 +307,7 @@ namespace VELLENO.Forms
                 // No DoWork handler is attached. The worker only runs the completion handler,
                 // which shows the email summary once the sends are done.
                 worker = new BackgroundWorker();
+                sentemail = false;
                 int sentEmails = 0;
                 int i1 = 0;
                 int notsentEmails = 0;
@@ -366,7 +368,7 @@ namespace VELLENO.Forms
         private void btnPrint_Click(object sender, EventArgs e)
         {
             // The report is built on a worker thread while the processing dialog blocks the form;
-            // the completion handler shows the receipt form.
+            // the completion handler closes the dialog and shows the receipt form.
             process = new processing();
             obj.studReceipt = new frmStdRecipt();
             obj.studReceipt.MdiParent = this.MdiParent;
@@ -378,6 +380,7 @@ namespace VELLENO.Forms
             // ShowDialog blocks until the dialog closes. The worker is already running, so its
             // completion may arrive while the dialog is open.
             process.ShowDialog();
+            process.Dispose();
 
         }
 
@@ -421,7 +424,10 @@ namespace VELLENO.Forms
                     Class.getSettings.Message_Error("Could not send emails. Please check your internet connection or verify that you are using valid smtp settings.");
             }
             else
+            {
+                process.Close();
                 obj.studReceipt.Show();
+            }
         }
 
         #endregion
