@@ -84,8 +84,8 @@ namespace VELLENO.Forms
 
         void worker_DoWork(object sender, DoWorkEventArgs e)
         {
-            // The list starts with "0" and every ID adds a trailing comma, e.g. IDs 7 and 9 give
-            // "07,9,", which goes into the IN clause as is.
+            // The list starts with "0" and every ID adds a leading comma, e.g. IDs 7 and 9 give
+            // "0,7,9", which goes into the IN clause as is.
             string StudentName = "0";
             repds = new DataSet();
             ds = GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration");
@@ -102,7 +102,7 @@ namespace VELLENO.Forms
                 {
                     // Column 1 of each issue row is taken as the student ID for the student lookup
                     // below.
-                    StudentName = StudentName + ds.Tables[0].Rows[i][1].ToString() + ",";
+                    StudentName = StudentName + "," + ds.Tables[0].Rows[i][1].ToString();
                 }
                 ds = this.GetData.getInfo("select StudID, FName, LName,Contact from StudentReg where StudID in (" + StudentName + ")", "StudentReg");
                 // Tables go into repds in a fixed order: Configuration, issues, students, users;
@@ -136,7 +136,11 @@ namespace VELLENO.Forms
         {
             process.Close();
             // studentfound is set by the worker and read here, so it reflects only the last run.
-            if (!studentfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!studentfound)
             {
                 getSettings.Message_Warning("No issues found for selected item within selected date range.");
             }
