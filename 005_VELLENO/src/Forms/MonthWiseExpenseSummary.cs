@@ -250,7 +250,11 @@ namespace VELLENO.Forms
 
             process.Close();
             // Expensefound is set by the worker, so it must be read only after the work completes.
-            if (Expensefound == false)
+            if (e.Error != null)
+            {
+                VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (Expensefound == false)
             {
                 VELLENO.Class.getSettings.Message_Warning("No expenses found within seleceted date range.");
             }
