@@ -212,14 +212,18 @@ namespace VELLENO.Forms
             }
         }
         /// <summary>
-        /// Closes the wait dialog and then either warns that the batch has no active students or
-        /// shows the report form.
+        /// Closes the wait dialog and then reports a failure of the background work, warns that
+        /// the batch has no active students, or shows the report form.
         /// </summary>
         void worker_RunWorkerCompleted(object sender, System.ComponentModel.RunWorkerCompletedEventArgs e)
         {
             process.Close();
 
-            if (!studentfound)
+            if (e.Error != null)
+            {
+                VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!studentfound)
             {
                 VELLENO.Class.getSettings.Message_Warning("No student in selected batch.");
             }
