@@ -171,7 +171,8 @@ namespace VELLENO.Forms
                     int startHour = Convert.ToInt32(dtTimeMin.ToString("hh"));
                     startTime = dtTimeMin.ToString("tt");
                     // The latest end sets where slots stop. Any minutes past the hour round the
-                    // hour up, so 11:45 AM gives endHour 12 with endTime "AM".
+                    // hour up, so 11:45 AM gives endHour 12 with endTime "PM", as the slots below
+                    // name noon, and 12:30 PM gives endHour 1.
                     ds = GetData.getInfo("Select Max(endTime) from batchdays where dBatchID in (" + batchID.TrimEnd(',') + ")", "BatchDays");
                     DateTime dtTimeMax = Convert.ToDateTime(ds.Tables[0].Rows[0][0]);
                     int endHour = Convert.ToInt32(dtTimeMax.ToString("hh"));
@@ -181,6 +182,8 @@ namespace VELLENO.Forms
                         endHour = endHour + 1;
                     }
                     endTime = dtTimeMax.ToString("tt");
+                    if (endHour == 12) endTime = "PM";
+                    if (endHour > 12) endHour = 1;
 
                     // Generates labels of the form "hh:mm AM-hh:mm PM" in half-hour steps on a
                     // 12-hour clock. enMin alternates between 30 and 0 to mark which half of the
@@ -193,8 +196,9 @@ namespace VELLENO.Forms
                     int enMin = 0;
                     string firstTime = startTime;
                     string secondTime = startTime;
-                    // The loop only stops when enHour equals endHour and the AM/PM of the slot end
-                    // equals endTime. Both must line up exactly, since nothing else ends it.
+                    // The loop only stops after a slot that ends on the hour, when enHour equals
+                    // endHour and the AM/PM of the slot end equals endTime. Both must line up
+                    // exactly, since nothing else ends it.
                     while (bol == false)
                     {
                         if (enMin == 30)
@@ -245,7 +249,7 @@ namespace VELLENO.Forms
                         // The end meridiem of this slot becomes the start meridiem of the next
                         // one.
                         firstTime = secondTime;
-                        if (enHour == endHour && endTime == secondTime) bol = true;
+                        if (enMin == 0 && enHour == endHour && endTime == secondTime) bol = true;
                     }
                     string roomBatchIDs = batchID.TrimEnd(',');
                     // One chart row per slot. A batch lands in the slot whose [start, end) window
