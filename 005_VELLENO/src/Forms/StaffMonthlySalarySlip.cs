@@ -76,7 +76,6 @@ namespace VELLENO.Forms
         }
         private void btnView_Click(object sender, EventArgs e)
         {
-            process = new processing();
             if (ddlStaffName.SelectedIndex == 0)
             {
                 getSettings.Message_Warning("Please select staff name.");
@@ -110,12 +109,14 @@ namespace VELLENO.Forms
                 // this form.
                 obj.studReceipt = new frmStdRecipt();
                 obj.studReceipt.MdiParent = this.MdiParent;
+                process = new processing();
                 worker = new BackgroundWorker();
                 worker.DoWork += new DoWorkEventHandler(worker_DoWork);
                 worker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(worker_RunWorkerCompleted);
                 worker.RunWorkerAsync();
                 // ShowDialog blocks until worker_RunWorkerCompleted closes the progress dialog.
                 process.ShowDialog();
+                process.Dispose();
             }
         }
         void worker_DoWork(object sender, DoWorkEventArgs e)
