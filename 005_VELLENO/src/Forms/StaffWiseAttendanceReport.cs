@@ -134,13 +134,26 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
-            // No rows in the range means the report window is built but never shown.
-            if (!attendancetaken)
+            // A failed run or no rows in the range means the report window is released unshown.
+            if (e.Error != null)
             {
+                DisposeReportWindow();
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!attendancetaken)
+            {
+                DisposeReportWindow();
                 getSettings.Message_Warning("No Attendance Taken For the Selected Staff on the Date Range Entered");
             }
             else 
                 obj.studReceipt.Show();
+        }
+
+        private void DisposeReportWindow()
+        {
+            IDisposable rpt = (object)obj.studReceipt.crystalReport as IDisposable;
+            if (rpt != null) rpt.Dispose();
+            obj.studReceipt.Dispose();
         }
 
         /// <summary>
