@@ -159,7 +159,7 @@ namespace VELLENO.Forms
                 {
                     attendedIDs.Add(ds.Tables[0].Rows[i][0].ToString());
                 }
-                if (ds.Tables[0].Rows.Count == 0)
+                if (attIDs.Count == 0)
                 {
                     VELLENO.Class.getSettings.Message_Warning("There are No Records To Show");
                 }
@@ -211,7 +211,11 @@ namespace VELLENO.Forms
             // The processing dialog is closed first, so the warning or the report is not hidden
             // behind it.
             process.Close();
-            if (!attendancetaken)
+            if (e.Error != null)
+            {
+                VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!attendancetaken)
             {
                 VELLENO.Class.getSettings.Message_Warning("No attendance taken for the selected Student on the date range entered.");
             }
