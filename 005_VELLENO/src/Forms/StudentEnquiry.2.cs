@@ -151,7 +151,7 @@ namespace VELLENO.Forms
                         }
                     }
                 }
-                catch (Exception) { rowIndex = dgSubject.CurrentRow.Index; return; }
+                catch (Exception ex) { rowIndex = dgSubject.CurrentRow.Index; Class.getSettings.Message_Error(ex.Message); return; }
             }
         }
 
@@ -656,10 +656,12 @@ namespace VELLENO.Forms
             this.Close();
         }
         
+        private bool setFieldsDone = false;
         private void studentEnquiry_Activated(object sender, EventArgs e)
         {
-            if (m_Isupdate)
+            if (m_Isupdate && !setFieldsDone)
             {
+                setFieldsDone = true;
                 SetFields();
             }
         }
