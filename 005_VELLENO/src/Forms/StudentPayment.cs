@@ -25,6 +25,7 @@ namespace VELLENO.Forms
       
         string studentname, studentid, subjects = "",subjectids="0";
         string strStatus = "";
+        string regNo = "";
         private GroupBox groupBox4;
         private ComButton viewStudentPayment;
         private ClsComboBox ddlStudent;
@@ -313,8 +314,9 @@ namespace VELLENO.Forms
         {
             process = new processing(); 
             studentname = ddlStudent.Text;
-            studentid = ddlStudent.SelectedValue.ToString();
+            studentid = ddlStudent.SelectedValue != null ? ddlStudent.SelectedValue.ToString() : "0";
             if (GetData.IsNumeric(txtRegNo.Text.Trim())) { txtRegNo.Text = txtRegNo.Text.PadLeft(7, '0'); }
+            regNo = txtRegNo.Text.Trim();
             obj.studReceipt = new frmStdRecipt();
             obj.studReceipt.MdiParent = this.MdiParent;
 
@@ -350,7 +352,7 @@ namespace VELLENO.Forms
                             "#  AND #" + getSettings.get_set_Date_MMddyyyy(dtpToDt.Value.Date) + "# ";
                 }
 
-                string sRegNo = txtRegNo.Text.Trim();
+                string sRegNo = regNo;
                 DataSet pds = new DataSet();
                 ds = GetData.GetDataAsOut("Configuration");
                 pds.Tables.Add(ds.Tables[0].Copy());
@@ -525,6 +527,11 @@ namespace VELLENO.Forms
         void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             if (!paymentfound)
             {
                 getSettings.Message_Warning("Selected student has not given any installment.");
