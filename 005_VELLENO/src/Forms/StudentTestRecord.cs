@@ -37,6 +37,11 @@ namespace VELLENO.Forms
                 batchselected = true;
                 batchid = cmbBatch1.SelectedValue.ToString();
             }
+            else
+            {
+                batchselected = false;
+                batchid = "0";
+            }
             // Index 0 of the student list is treated as no selection.
             if (ddlStudent.SelectedIndex > 0)
             {
@@ -188,9 +193,9 @@ namespace VELLENO.Forms
                             newRow[2] = dsTestResults.Tables[0].Rows[0][2].ToString();
                             newRow[3] = dsTestResults.Tables[0].Rows[0][3].ToString();
                             newRow[4] = dsTestResults.Tables[0].Rows[0][4].ToString();
-                            // The average column is cast to an integer before it is stored in a
-                            // double column, so a fractional average such as 67.5 is cut to 67.
-                            newRow[5] = Convert.ToInt32(dsTestResults.Tables[0].Rows[0][5]);
+                            // The average column is stored as a double, so a fractional average
+                            // such as 67.5 keeps its fractional part.
+                            newRow[5] = Convert.ToDouble(dsTestResults.Tables[0].Rows[0][5]);
                             newRow[6] = dsTestResults.Tables[0].Rows[0][6].ToString();
                             // TestDate is formatted as a culture short-date string and then stored
                             // back into a DateTime column, so the time part is dropped.
@@ -222,7 +227,11 @@ namespace VELLENO.Forms
             // The progress dialog is closed first so that control returns from ShowDialog in
             // comButton1_Click before the report form appears.
             process.Close();
-            if (!testtaken)
+            if (e.Error != null)
+            {
+                Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!testtaken)
             {
                 Class.getSettings.Message_Warning("No Test Taken For the Selected Batch and Student.");
             }
