@@ -105,8 +105,14 @@ namespace VELLENO.Forms
 		private void worker_RunWorkerCompleted(object sender,RunWorkerCompletedEventArgs e)
 		{
 			process.Close();
-			if(!studentfound)
+			if(e.Error!=null)
 			{
+				obj.studReceipt.Dispose();
+				getSettings.Message_Warning(e.Error.Message);
+			}
+			else if(!studentfound)
+			{
+				obj.studReceipt.Dispose();
 				getSettings.Message_Warning("No item issued to selected student.");
 			}
 			else
