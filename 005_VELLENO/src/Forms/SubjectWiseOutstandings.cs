@@ -121,6 +121,7 @@ namespace VELLENO.Forms
             this.worker.RunWorkerAsync();
 
             this.process.ShowDialog();
+            this.process.Dispose();
 		}
 
 		/// <summary>
@@ -428,11 +429,17 @@ namespace VELLENO.Forms
 		private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
 		{
 			this.process.Close();
-			if (!this.outstandingfound)
+			if (e.Error != null)
 			{
+				this.obj.studReceipt.Dispose();
+				VELLENO.Class.getSettings.Message_Warning(e.Error.Message);
+			} else if (!this.outstandingfound)
+			{
+				this.obj.studReceipt.Dispose();
 				VELLENO.Class.getSettings.Message_Warning("No outstanding payments found for selected subject.");
 			} else if (this.noStudent)
 			{
+				this.obj.studReceipt.Dispose();
 				VELLENO.Class.getSettings.Message_Warning("No outstanding payments found for selected student status.");
 			} else
 				this.obj.studReceipt.Show();
