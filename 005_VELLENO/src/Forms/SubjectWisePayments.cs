@@ -96,6 +96,7 @@ namespace VELLENO.Forms
                     // ShowDialog blocks until worker_RunWorkerCompleted closes the dialog. That
                     // keeps the form from starting a second run while one is in progress.
                     process.ShowDialog();
+                    process.Dispose();
                     return;
 
                 }
@@ -135,21 +136,21 @@ namespace VELLENO.Forms
 
             for (int i = 0; i < tmpds.Tables[0].Rows.Count; i++)
             {
-                studIds += tmpds.Tables[0].Rows[i][0].ToString() + ",";
+                studIds += "," + tmpds.Tables[0].Rows[i][0].ToString();
             }
 
             tmpds = GetData.getInfo("select PayID from PaymentDetails where MultipleCourseIds=false and CourseID=" + subjectid, "PaymentDetails");
 
             for (int i = 0; i < tmpds.Tables[0].Rows.Count; i++)
             {
-                payIds = payIds + tmpds.Tables[0].Rows[i][0].ToString() + ",";
+                payIds = payIds + "," + tmpds.Tables[0].Rows[i][0].ToString();
             }
 
             tmpds = GetData.getInfo("select StudID from PaymentDetails where MultipleCourseIds=true and CourseID=" + subjectid, "PaymentDetails");
 
             for (int i = 0; i < tmpds.Tables[0].Rows.Count; i++)
             {
-                multiStudIds = multiStudIds + tmpds.Tables[0].Rows[i][0].ToString() + ",";
+                multiStudIds = multiStudIds + "," + tmpds.Tables[0].Rows[i][0].ToString();
             }
 
             tmpds = GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration");
@@ -195,6 +196,7 @@ namespace VELLENO.Forms
                 strStatus = strStatus + 2 + ",";
             if (chkArchive.Checked)
                 strStatus = strStatus + 3;
+            strStatus = strStatus.TrimEnd(',');
 
             tmpds = GetData.getInfo("Select StudID as StudID,FName as FName,LName as LName,RegistrationNumber as RegistrationNumber,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus From StudentReg where StudID IN (" + studIds + ") AND StudStatus IN (" + strStatus + ")", "StudentReg");
             // Payments exist but no student of the chosen statuses matches. RunWorkerCompleted
@@ -256,11 +258,18 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning("Unable to generate report.");
+                this.obj.studReceipt.Dispose();
+                return;
+            }
             // The checks run in this order: no payment rows first, then no matching students. The
             // report opens only when both pass.
             if (!paymentfound)
             {
                 getSettings.Message_Warning("No payments found for selected subject.");
+                this.obj.studReceipt.Dispose();
                 return;
             }
             else
@@ -268,6 +277,7 @@ namespace VELLENO.Forms
                 if (noStudent)
                 {
                     getSettings.Message_Warning("No payments received in selected date range");
+                    this.obj.studReceipt.Dispose();
                     return;
                 }
                 else
