@@ -132,10 +132,9 @@ namespace VELLENO.Forms
             ds = GetData.getInfo("select StudID from StudentEnquirySubject where CourseID = " + subjectid, "StudentEnquirySubject");
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
-                // Each ID is appended with a trailing comma, so the list reads "0" followed by
-                // "12,15,", for example "012,15,"; the leading zero is joined to the first ID
-                // rather than kept as a separate entry.
-                studentids = studentids + ds.Tables[0].Rows[i][0].ToString() + ",";
+                // Each ID is appended after a comma, so the list reads, for example, "0,12,15";
+                // the leading zero is kept as a separate entry.
+                studentids = studentids + "," + ds.Tables[0].Rows[i][0].ToString();
             }
             ds = new DataSet();
             if (rdbProductive.Checked)
@@ -150,7 +149,7 @@ namespace VELLENO.Forms
             {
                 for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                 {
-                    followupids = followupids + ds.Tables[0].Rows[i][0].ToString() + ",";
+                    followupids = followupids + "," + ds.Tables[0].Rows[i][0].ToString();
                 }
             }
             // "All" ignores the status list; the other two options restrict calls to the status
@@ -162,8 +161,8 @@ namespace VELLENO.Forms
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
                 // Collects the CalledBy column (index 4) into the user-ID list used for the Users
-                // query below; it ends with a comma and has no leading zero.
-                callids = callids + ds.Tables[0].Rows[i][4].ToString() + ",";
+                // query below; it is comma-separated and has no leading zero.
+                callids = callids + (i > 0 ? "," : "") + ds.Tables[0].Rows[i][4].ToString();
             }
             // When no calls match, the flag is cleared and the worker stops before building the
             // report; RunWorkerCompleted then shows a warning instead of opening the report form.
@@ -215,6 +214,11 @@ namespace VELLENO.Forms
             // The progress dialog opened by ShowDialog in cmdShow_Click is closed here, which
             // returns control to the form.
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             if (!followingfound)
             {
                 getSettings.Message_Warning("No followup details found for given criteria.");
