@@ -29,6 +29,7 @@ namespace VELLENO.Forms
         string testid = "";
         string batchname = "";
         string testname = "";
+        string rankno = "";
         private BackgroundWorker worker;
         private processing process;
         #endregion
@@ -70,6 +71,7 @@ namespace VELLENO.Forms
                         testid = Convert.ToInt32(ddlTest.SelectedValue).ToString();
                         batchname = ddlBatch.Text;
                         testname = ddlTest.Text;
+                        rankno = txtRankNo.Text;
                         worker = new BackgroundWorker();
 
                         worker.DoWork += new DoWorkEventHandler(worker_DoWork);
@@ -168,7 +170,7 @@ namespace VELLENO.Forms
 
             // The rank count limits how many rows are returned, taken in descending order of
             // marks.
-            dsDetails = GetData.getInfo("Select top " + Convert.ToInt32(txtRankNo.Text) + "  StudID as StudID,IIf([studabsent]=True,'Absent',[MarksObtained])  as MarksObtained,TestID as TestID,BatchID as BatchID,TestDate as TestDate,StudAbsent as StudAbsent, Rank as Rank From [TestResults] where BatchID = " + batchid + " AND TestID =" + testid + " And Rank <>0 order by MarksObtained desc", "TestResults");
+            dsDetails = GetData.getInfo("Select top " + Convert.ToInt32(rankno) + "  StudID as StudID,IIf([studabsent]=True,'Absent',[MarksObtained])  as MarksObtained,TestID as TestID,BatchID as BatchID,TestDate as TestDate,StudAbsent as StudAbsent, Rank as Rank From [TestResults] where BatchID = " + batchid + " AND TestID =" + testid + " And Rank <>0 order by MarksObtained desc", "TestResults");
             // Builds the comma-separated StudID list used by the IN filter on StudentReg. With no
             // rows, str stays "0".
             for (int i = 0; i < dsDetails.Tables[0].Rows.Count; i++)
@@ -242,6 +244,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
         private void comButton2_Click(object sender, EventArgs e)
