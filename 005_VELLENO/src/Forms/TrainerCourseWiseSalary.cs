@@ -367,7 +367,7 @@ namespace VELLENO.Forms
 
 		/// <summary>
 		/// Returns true when any current payment is above its balance. The true argument means a
-		/// call from Calculate, which checks the grid's Balance column.
+		/// call from Calculate, which checks the balance captured at load.
 		/// </summary>
 		private bool funValCourseFees(bool bIsFrmCalculate)
 		{
@@ -375,9 +375,9 @@ namespace VELLENO.Forms
 			{
                 for (int j = 0; j < dgvPaymentEntry.Rows.Count; j++)
                 {
-                    // Compares against the Balance column as it stands in the grid; if Calculate
-                    // has already run, that column already has the current payment taken off it.
-                    if (Convert.ToInt32(dgvPaymentEntry.Rows[j].Cells[6].Value) > Convert.ToInt32(dgvPaymentEntry.Rows[j].Cells[5].Value))
+                    // Compares against the balance captured at load, since an earlier Calculate
+                    // has already taken the current payment off the grid's Balance column.
+                    if (Convert.ToInt32(dgvPaymentEntry.Rows[j].Cells[6].Value) > Convert.ToInt32(arrBalance[j]))
                     {
                         return true;
                     }
