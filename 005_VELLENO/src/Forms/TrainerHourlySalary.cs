@@ -416,8 +416,8 @@ namespace VELLENO.Forms
             int salary = 0;
             DataTable dtH_Sal = new DataTable();
             dtH_Sal.Columns.Add("TrainerID", Type.GetType("System.Int32"));
-            dtH_Sal.Columns.Add("TotalDuration", Type.GetType("System.Int32"));
-            dtH_Sal.Columns.Add("HourlyAmount", Type.GetType("System.Int32"));
+            dtH_Sal.Columns.Add("TotalDuration", Type.GetType("System.Double"));
+            dtH_Sal.Columns.Add("HourlyAmount", Type.GetType("System.Double"));
             dtH_Sal.Columns.Add("HourlySalary", Type.GetType("System.Int32"));
             DataRow drH_Sal;
 
