@@ -205,6 +205,11 @@ namespace VELLENO.Forms
             //Calln function to check validation for required fields
             if (funRequiredFields())
                 return;
+            if (dgvPerStudPerMonthSal.Rows.Count == 0)
+            {
+                getSettings.Message_Warning("No salary data available to save.");
+                return;
+            }
             // The two arrays pair by position: sColName[i] names the column for sValue[i].
             object[] sColName = new object[8];
             object[] sValue = new object[8];
