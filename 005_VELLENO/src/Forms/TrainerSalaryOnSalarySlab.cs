@@ -60,7 +60,7 @@ namespace VELLENO.Forms
         private void ddlYear_SelectedIndexChanged(object sender, EventArgs e)
         {
             // Index 0 is "Select", so nothing is calculated until a real year is chosen.
-            if (ddlYear.SelectedIndex > 0)
+            if (ddlYear.SelectedIndex > 0 && ddlMonth.SelectedIndex > 0)
             {
                 month = Convert.ToInt32(ddlMonth.SelectedIndex.ToString());
                 year = Convert.ToInt32(ddlYear.Text);
