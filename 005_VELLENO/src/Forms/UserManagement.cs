@@ -1191,7 +1191,8 @@ namespace VELLENO.Forms
                     nResult = dbSync.Myquery("UPDATE Users SET UserName='" + qry + "',Password1='" + encryptPassword.Replace("'", "''") + "',admin=" + iAdmin + ",Role_Id=" + iRole_Id + " WHERE UserId=" + slaveauserid);
                 else
                     nResult = dbSync.Myquery("UPDATE Users SET UserName='" + qry + "',admin=" + iAdmin + ",Role_Id=" + iRole_Id + " WHERE UserId=" + slaveauserid);
-                btnSave.Text = "Save";
+                if (nResult == 1)
+                    btnSave.Text = "Save";
                 s = "Updated";
                 ing = "Updating";
             }
@@ -1201,6 +1202,7 @@ namespace VELLENO.Forms
                 Class.getSettings.Message_Success_Info("User " + s + " Successfully.");
                 Clear();
             }
+            else Class.getSettings.Message_Error("Error In " + ing + " User.");
 
 
 
@@ -1656,6 +1658,9 @@ namespace VELLENO.Forms
                             print4.ReadOnly = value1;
                             bBySystem = false;
                         }
+                        for (int i = 0; i < dgvCheckList.Rows.Count; i++)
+                            if (Convert.ToBoolean(dgvCheckList.Rows[i].Cells["ismodule"].FormattedValue))
+                                count = count + 1;
                     }
                     chkModuleAll.Text = " (Module Selected " + count + ")";
                 }
