@@ -173,6 +173,7 @@ namespace VELLENO.Forms
                                 this.Close();
                             }
                         }
+                        obj.Dispose();
                     }
             }
             else
@@ -285,7 +286,8 @@ namespace VELLENO.Forms
                 return true;
             }
 
-            if (Convert.ToInt32(txtCheckno.Text) == 0 | !(txtCheckno.Text.Length == 6))
+            int iChequeNo;
+            if (!int.TryParse(txtCheckno.Text, out iChequeNo) || iChequeNo == 0 | !(txtCheckno.Text.Length == 6))
             {
                 VELLENO.Class.getSettings.Message_Warning("Invalid cheque no.");
                 txtCheckno.Focus();
