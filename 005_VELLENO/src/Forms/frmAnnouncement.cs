@@ -236,7 +236,7 @@ namespace VELLENO.Forms
             // the list stays empty.
             if (strStatus != "")
             {
-                ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and StudID in (select nStudentID from StudentBatch)and StudStatus IN (" + strStatus + ")", "StudentReg");
+                ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and StudID in (select nStudentID from StudentBatch)and StudStatus IN (" + strStatus.TrimEnd(',') + ")", "StudentReg");
                 fillstudentList(ds1);
             }
         }
@@ -274,7 +274,7 @@ namespace VELLENO.Forms
                     }
 
 
-                    ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where StudID IN (" + studIDs + ")and StudStatus IN(" + strStatus + ")", "StudentReg");
+                    ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where StudID IN (" + studIDs.TrimEnd(',') + ")and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
                     fillstudentList(ds1);
                 }
             }
@@ -401,6 +401,7 @@ namespace VELLENO.Forms
                 int sentemailcount = 0;
                 int failedemailcount = 0;
                 int totalcount = 0;
+                sentemail = false;
                 foreach (ListViewItem item in lstStudents.Items)
                 {
                     if (item.Checked == true)
@@ -472,7 +473,7 @@ namespace VELLENO.Forms
             }
             // Single quotes are doubled so a name like O'Neil stays inside the string literal. The
             // trailing % makes both fields prefix matches, and an empty field matches every name.
-            ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where FName LIKE ('" + txtFName.Text.Trim().Replace("'", "''") + "%') and LName LIKE('" + txtLName.Text.Trim().Replace("'", "''") + "%') and StudStatus IN(" + strStatus + ")", "StudentReg");
+            ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where FName LIKE ('" + txtFName.Text.Trim().Replace("'", "''") + "%') and LName LIKE('" + txtLName.Text.Trim().Replace("'", "''") + "%') and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
             fillstudentList(ds1);            
         }
 
@@ -638,9 +639,14 @@ namespace VELLENO.Forms
             {
                 strStatus = strStatus + 3;
             }
+            if (strStatus == "")
+            {
+                getSettings.Message_Warning("Please select at least one 'Status' option.");
+                return;
+            }
             ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and JoinDate between #" 
                 + getSettings.get_set_Date_MMddyyyy(dtFromAllReg.Value.Date) + "# and #" 
-                + getSettings.get_set_Date_MMddyyyy(dtToAllReg.Value.Date) + "# and StudStatus IN ("+strStatus+")", "StudentReg");
+                + getSettings.get_set_Date_MMddyyyy(dtToAllReg.Value.Date) + "# and StudStatus IN ("+strStatus.TrimEnd(',')+")", "StudentReg");
             if (ds1.Tables[0].Rows.Count > 0)
                 fillstudentList(ds1);
             else
@@ -654,9 +660,9 @@ namespace VELLENO.Forms
         {
             lstStudents.Items.Clear();
 
-            // This compares full dates, year included. A birthday range that crosses the new year
-            // passes this check only when To carries a later year than From.
-            if (dtFromEnquiry.Value.Date > dtToEnquiry.Value.Date)
+            // This compares full dates, year included, so it applies only to the enquiry search.
+            // A birthday range that crosses the new year is handled below.
+            if (allEnquiry.Checked == true && dtFromEnquiry.Value.Date > dtToEnquiry.Value.Date)
             {
                 getSettings.Message_Warning("'From' date should not be greater than 'To' date.");
                 return;
@@ -700,7 +706,7 @@ namespace VELLENO.Forms
                 // or key <= 110. Otherwise "and" keeps keys between the bounds, inclusive.
                 string dobRange = "(" + dobKey + ">=" + fromDayKey + (fromDayKey <= toDayKey ? " and " : " or ") + dobKey + "<=" + toDayKey + ")";
                 ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and  " + dobRange
-                 + " and StudStatus IN(" + strStatus + ")", "StudentReg");
+                 + " and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
                 if (ds1.Tables[0].Rows.Count == 0)
                 {
                     getSettings.Message_Warning("There are no registered students whose birth date is in the given range of dates.");
