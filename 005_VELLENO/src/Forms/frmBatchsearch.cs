@@ -388,11 +388,11 @@ namespace VELLENO.Forms
                 grdbatch.TabIndex = 1;
                 grdbatch.Size1 = new Size(0, 0);
                 grdbatch.Location1 = new Point(0, 0);
-                // Columns are addressed by position in the query: 0 is the batch id (hidden), 1 is
-                // the staff name and 2 is the batch name.
+                // Columns are addressed by position in the grid: 0 is the batch id (hidden), 1 is
+                // the designer batch name column and 2 is the generated staff name column.
                 grdbatch.Columns[0].Visible = false;
-                grdbatch.Columns[1].HeaderText = "Staff Name";
-                grdbatch.Columns[2].HeaderText = "Batch Name";
+                grdbatch.Columns[2].HeaderText = "Staff Name";
+                grdbatch.Columns[1].HeaderText = "Batch Name";
                 {
                     if (ds.Tables[0].Rows.Count > 0)
                         groupBox2.Text = "Total " + ds.Tables[0].Rows.Count + " Batch(s) (click to view student list, double click to modify batch)";
@@ -765,12 +765,17 @@ namespace VELLENO.Forms
                 int iEndHour = Convert.ToInt32(EndTimeTemp.ToString("hh"));
                 int iEndMin = Convert.ToInt32(EndTimeTemp.ToString("mm"));
                 // Any leftover minutes round the last hour up. An end time of 04:15 PM gives
-                // iEndHour 5.
+                // iEndHour 5, and 12:15 PM gives 1 on the 12-hour clock.
                 if (iEndMin != 0)
                 {
                     iEndHour++;
                 }
+                if (iEndHour > 12)
+                    iEndHour = 1;
                 strEndTimePeriod = EndTimeTemp.ToString("tt");
+                // The slots mark 12 o'clock as PM, so an end of 11:30 AM rounds up to 12:00 PM.
+                if (iEndHour == 12)
+                    strEndTimePeriod = "PM";
 
                 //Creating half hour time slots
                 arrListTime.Clear();
@@ -818,7 +823,7 @@ namespace VELLENO.Forms
                         strCurTime = iFromHour.ToString().PadLeft(2, '0') + ":00 " + prevPeriodOfPrevTime + "-" + iFromHour.ToString().PadLeft(2, '0') + ":30 " + strPeriodForLastTime;
                     arrListTime.Add(strCurTime);
                     // Only when the slot ended at :30 is iToHour moved one hour ahead. The
-                    // termination check then compares the next full hour against iEndHour.
+                    // termination check runs only after a slot that ended on the hour.
                     if (iToMin == 30)
                     {
                         iFromHour = iToHour;
@@ -836,7 +841,7 @@ namespace VELLENO.Forms
                     // The loop stops only when the upper hour equals iEndHour and the AM/PM marker
                     // equals the one taken from the latest end time. If that pair is never
                     // reached, the loop never ends.
-                    if ((iToHour == iEndHour) && (strEndTimePeriod == strPeriodForLastTime))
+                    if ((iToMin == 0) && (iToHour == iEndHour) && (strEndTimePeriod == strPeriodForLastTime))
                         Istrue = true;
                 }
                 foreach (string strTime in arrListTime)
