@@ -86,8 +86,9 @@ namespace VELLENO.Forms
                         }
                         else
                         {
+                            string sRemarks = txtExpensesRemarks.Text;
                             if (txtExpensesRemarks.Text != "")
-                                txtExpensesRemarks.Text = txtExpensesRemarks.Text.Replace("'", "''");
+                                sRemarks = txtExpensesRemarks.Text.Replace("'", "''");
                             Mrp = Math.Round(Mrp, 2);
                             int i = 0;
                             if (!isExpenseUpdate)
@@ -95,7 +96,7 @@ namespace VELLENO.Forms
                                 if (!Class.getSettings.bIsAdd_UP) { Class.getSettings.Message_UserPermission("Add"); return; }
                                 i = dbsync.Myquery("insert into Expenses(ExpenseTypeID,Amount,ExpenseDate,UserID,Remarks) values(" +
                                     cmbExpenses.SelectedValue + ",'" + Mrp.ToString() + "'" + ",#" + Class.getSettings.get_set_Date_MMddyyyy(dtExpenseDate.Value.Date) + "#,"+
-                                    Class.getSettings.currentuserID+",'"+txtExpensesRemarks.Text.Trim()+"')");
+                                    Class.getSettings.currentuserID+",'"+sRemarks.Trim()+"')");
                                 sMsg = "Expense data saved successfully.";
                             }
                             else
@@ -103,7 +104,7 @@ namespace VELLENO.Forms
                                 if (!Class.getSettings.bIsEdit_UP) { Class.getSettings.Message_UserPermission("Edit"); return; }
                                 i = dbsync.Myquery("update Expenses set ExpenseTypeID = "+cmbExpenses.SelectedValue+",Amount='"+ Mrp.ToString() + "',ExpenseDate=#" + 
                                     Class.getSettings.get_set_Date_MMddyyyy(dtExpenseDate.Value.Date) + "#,UserID="+Class.getSettings.currentuserID+",Remarks='"+
-                                    txtExpensesRemarks.Text.Trim()+"' where ID = "+ ExpenseID);
+                                    sRemarks.Trim()+"' where ID = "+ ExpenseID);
                                 sMsg = "Expense data updated successfully.";
                             }
                             if (i == 1)
