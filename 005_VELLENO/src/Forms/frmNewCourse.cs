@@ -97,7 +97,7 @@ namespace VELLENO.Forms
             txtCourseName.Focus();
             btnDeleteCourse.Visible = true;
             btnDeleteSubject.Visible = true;
-            ddlDuration.SelectedIndex = 0;
+            if (!c_Isupdate) ddlDuration.SelectedIndex = 0;
             // This loads the permission flags (bIsAdd_UP, bIsEdit_UP, bIsDelete_UP) that the save
             // and delete handlers check.
             getSettings.UserPermission(9);
@@ -397,12 +397,13 @@ namespace VELLENO.Forms
         {
             DataSet ds = new DataSet();
             ds = GetData.getInfo("select * from Course", "Course");
+            fetchCourse.Clear();
             if (ds.Tables[0].Rows.Count != 0)
             {
                 foreach (DataRow dr in ds.Tables[0].Rows)
                 {
-                    // fetchCourse is a field and is never cleared, so names build up across calls.
-                    // This can only add matches, never remove one.
+                    // fetchCourse is a field and is cleared before this loop, so it holds the current names.
+                    // Names from earlier calls are not kept.
                     fetchCourse.Add(dr["Name"].ToString());
                 }
             }
@@ -457,10 +458,10 @@ namespace VELLENO.Forms
                     // each distributed share is based on the current subject count.
                     dsSubCourse = GetData.getInfo("SELECT CourseId,Fees,MonthlyFees FROM SubjectCourse WHERE Course=" + m_courseid + "", "SubCourse");
                     int iFees = 0;
-                    // Total fees win over monthly fees when both are above zero.
-                    if (Convert.ToInt32(txtTotalFeesCourse.Text) > 0)
+                    // The fee matching the selected course radio button is distributed.
+                    if (rdbTotalFeesCourse.Checked)
                         iFees = Convert.ToInt32(txtTotalFeesCourse.Text);
-                    else if (Convert.ToInt32(txtMonthlyFeesCourse.Text) > 0)
+                    else if (rdbMonthlyFeesCourse.Checked)
                         iFees = Convert.ToInt32(txtMonthlyFeesCourse.Text);
                     // This uses a non-short-circuit &, so both sides are evaluated. That is
                     // harmless here because both are plain comparisons.
@@ -493,6 +494,7 @@ namespace VELLENO.Forms
                 c_Isupdate = false;
                 m_courseid = 0;
                 SetGrid();
+                btnClear_Click_1(this, EventArgs.Empty);
             }
         }
 
@@ -558,7 +560,10 @@ namespace VELLENO.Forms
             if ((strCourseName != cmbCourse.Text) || (strSubjectName != txtsubjectname.Text))
             {
                 //MAKE SURE SUBJECT WITH SAME NAME ALREADY NOT REGISTERED UNDER SELECTED COURSE
-                if (fetchCourse.Contains(cmbCourse.Text) && fetchSubject.Contains(txtsubjectname.Text))
+                bool bSubjectExists = false;
+                foreach (DataRow drName in ds.Tables[0].Rows)
+                    if (drName["Course.Name"].ToString() == cmbCourse.Text && drName["SubjectCourse.Name"].ToString() == txtsubjectname.Text) bSubjectExists = true;
+                if (bSubjectExists)
                 {
                     getSettings.Message_Warning("Subject with this name already exist.");
                     txtsubjectname.Focus();
@@ -643,6 +648,11 @@ namespace VELLENO.Forms
         /// </summary>
         private void btnDelete_Click(object sender, EventArgs e)
         {
+            if (!getSettings.bIsDelete_UP)
+            {
+                getSettings.Message_UserPermission("Delete");
+                return;
+            }
             int ret = 0;
             DialogResult dlgret;
             dlgret = getSettings.Message_Confirmation("Are you sure you want to delete this record?");
