@@ -170,7 +170,7 @@ namespace VELLENO.Forms
 			// txtRegNo1 holds the original fee and txtCourseFee the fee being charged. The charged
 			// fee may not exceed the original, so it is reset to the original and the method
 			// returns without splitting.
-			if(Convert.ToInt32(txtRegNo1.Text) < Convert.ToInt32(txtCourseFee.Text))
+			if(txtRegNo1.Text != "" && txtCourseFee.Text != "" && Convert.ToInt32(txtRegNo1.Text) < Convert.ToInt32(txtCourseFee.Text))
 			{
 				getSettings.Message_Warning("Total fees can not be greater than original fees");
 				txtCourseFee.Text = txtRegNo1.Text;
@@ -179,9 +179,9 @@ namespace VELLENO.Forms
 				return true;
 			}
 			
-			// Both fields are parsed as integers below, so an empty value skips the split. A zero
-			// installment count would still reach the division.
-			if(txtNoOfInstallment.Text != "" && txtRegNo1.Text != "")
+			// The fields are parsed as numbers below, so an empty value skips the split. A zero
+			// installment count skips it as well.
+			if(txtNoOfInstallment.Text != "" && txtRegNo1.Text != "" && txtCourseFee.Text != "" && Convert.ToInt32(txtNoOfInstallment.Text) > 0)
 			{
 				setInstallments instForm = new setInstallments();
 				if(instForm.ShowDialog() == DialogResult.OK)
@@ -245,7 +245,7 @@ namespace VELLENO.Forms
 			}
 			// The count may only grow. Lowering it would leave stored installments outside the
 			// schedule.
-			if(Convert.ToInt32(txtNoOfInstallment.Text) < noOfInstallments )
+			if(txtNoOfInstallment.Text == "" || Convert.ToInt32(txtNoOfInstallment.Text) < noOfInstallments )
 			{
 				getSettings.Message_Warning("Number of installments must be greater than previous number of installments.");
 				return false;
