@@ -38,9 +38,10 @@ namespace VELLENO.Forms
             objCondV1[0] = CourseIds;
             objCond2[0] = "IN";
             GetData.Fillcombo(cmbCourseName, "SubjectCourse", "Name", "CourseID", objCond1, objCondV1, objCond2, 0, true, "Name");
-            // objDataSet is created empty just above, so Tables[0] does not exist here and this
-            // line throws once it runs.
-            cmbCourseName.DataSource = objDataSet.Tables[0];
+            // objDataSet is created empty just above, so Tables[0] is bound only when a table
+            // exists.
+            if (objDataSet.Tables.Count > 0)
+                cmbCourseName.DataSource = objDataSet.Tables[0];
 
         }
 
