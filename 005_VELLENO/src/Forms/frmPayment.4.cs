@@ -23,6 +23,16 @@ namespace VELLENO.Forms
 
             dtpstartdate = getSettings.dtStartDate;
 
+            for (int k = panel2.Controls.Count - 1; k >= 0; k--)
+            {
+                Control oldControl = panel2.Controls[k];
+                if (oldControl == chkCheque || oldControl == GrpCheq)
+                    continue;
+                PictureBox oldPb = oldControl as PictureBox;
+                if (oldPb != null && oldPb.Image != null)
+                    oldPb.Image.Dispose();
+                oldControl.Dispose();
+            }
             panel2.Controls.Clear();
             int j = 0;
 
@@ -627,11 +637,11 @@ namespace VELLENO.Forms
                 }
             }
             txttaxsourse.Text = Math.Floor(0.5 + (Convert.ToDouble(txtleaveInst.Text) * (Convert.ToDouble(txtInstTax.Text) / 100))).ToString();
-            // While nothing has been paid, the total is rebuilt from base plus tax plus the
-            // division remainder; once a payment is entered, the paid figure is shown instead.
+            // While nothing has been paid, the total is rebuilt from base plus tax; once a
+            // payment is entered, the paid figure is shown instead.
             if (Convert.ToDouble(source.Text) == 0)
             {
-                txtTotal.Text = Convert.ToString(Convert.ToDouble(txtleaveInst.Text) + Convert.ToDouble(txttaxsourse.Text) + amountLossByDivision);
+                txtTotal.Text = Convert.ToString(Convert.ToDouble(txtleaveInst.Text) + Convert.ToDouble(txttaxsourse.Text));
             }
             else
                 txtTotal.Text = Convert.ToString(Convert.ToDouble(source.Text));
