@@ -381,7 +381,7 @@ namespace VELLENO.Forms
                 otherfees = 0;
                 foreach (ListViewItem item in lstfeestypes.CheckedItems)
                 {
-                    otherfees = otherfees + Convert.ToInt16(item.Tag);
+                    otherfees = otherfees + Convert.ToInt32(item.Tag);
                     otherfeesselected.Add(item.Name);
                     totamt = totamt + Convert.ToInt32(item.Tag);
                     remainingAmount = remainingAmount + Convert.ToInt32(item.Tag);
