@@ -768,11 +768,12 @@ namespace VELLENO.Forms
         }
         #endregion
         /// <summary>
-        /// Each key press on the save button subscribes frmPayment_KeyDown again, so the handler
-        /// can be attached many times.
+        /// A key press on the save button subscribes frmPayment_KeyDown to the form, keeping at
+        /// most one subscription attached.
         /// </summary>
         private void btnSave_KeyDown(object sender, System.Windows.Forms.KeyEventArgs e)
         {
+            KeyDown -= new KeyEventHandler(frmPayment_KeyDown);
             KeyDown += new KeyEventHandler(frmPayment_KeyDown);
         }
 
