@@ -83,15 +83,17 @@ namespace VELLENO.Forms
                     objData1[4] = 0;
                     objData1[5] = iFeesAmt;
                    
-                    // iResult is overwritten on each pass, so the check below sees only the last
-                    // fee's save. If no fee is checked it stays 0 and no InstallmentDetails row or
+                    // The loop stops at the first fee that fails to save, so the check below sees
+                    // that failure. If no fee is checked it stays 0 and no InstallmentDetails row or
                     // receipt is written.
                     iResult = dbsync.SaveData("StudentsOtherFees", objFields1, objData1, 5);
+                    if (iResult != 1)
+                        break;
                 }
 
                 object[] objFields = new object[19];
                 object[] objData = new object[19];
-                // The installment row is written only when the last fee row saved with result 1.
+                // The installment row is written only when every fee row saved with result 1.
                 if (iResult == 1)
                 {
 
@@ -161,6 +163,9 @@ namespace VELLENO.Forms
                     else
                         iResult = dbsync.SaveData("InstallmentDetails", objFields, objData, 17);
                 }
+                // Without the installment row the fee rows saved under its InstID are taken out again.
+                if (iResult != 1)
+                    dbsync.Delete("StudentsOtherFees", "istallmentID", instPayid);
 
                 if (iResult == 1)
                 {
@@ -461,8 +466,8 @@ namespace VELLENO.Forms
                     lvwTemp2.Name = ds5.Tables[0].Rows[counter][1].ToString();
                     lvwTemp2.Text = ds5.Tables[0].Rows[counter][0].ToString() + " (" + dscourseLevelcheck.Tables[0].Rows[0][0].ToString() + " )";
                     // Entries never filled stay null, and Convert.ToInt16(null) gives 0, so they
-                    // match no real id. The loop has no break, so a later pass can overwrite Tag
-                    // with "F" after a match set "L".
+                    // match no real id. The loop stops at the first match, so a later pass can't
+                    // overwrite Tag with "F" after a match set "L".
                     foreach (string id in paidCourseids)
                     {
                         if (Convert.ToInt16(id) == Convert.ToInt16(lvwTemp2.Name))
@@ -474,6 +479,7 @@ namespace VELLENO.Forms
                             lvwTemp2.ForeColor = Color.Red;
                             lvwTemp2.Tag = "L";
                             ChangedBySystem = false;
+                            break;
                         }
                         else
                         {
