@@ -25,6 +25,7 @@ namespace VELLENO.Forms
         DataSync dbsync = new DataSync();
         int result = 0;
         int result1 = 0;
+        object loadedIdarr = null;
 
         public frmRegisterCourse()
         {
@@ -56,6 +57,7 @@ namespace VELLENO.Forms
             tax1 = 0;
 			tax = 0;
 
+            loadedIdarr = frmStudentRegistrations.idarr;
             DataSet ds = new DataSet();
             // This reloads the grid and rebuilds the ticks only from
             // frmStudentRegistrations.idarr, so ticks made on this screen are lost whenever it
@@ -231,12 +233,13 @@ namespace VELLENO.Forms
         }
 
         /// <summary>
-        /// Activated fires every time the form regains focus, so switching away and back resets the
-        /// selection and totals.
+        /// Activated fires every time the form regains focus; the selection and totals are rebuilt
+        /// only when the preloaded course list has been replaced since the last load.
         /// </summary>
         private void frmRegisterCourse_Activated(object sender, EventArgs e)
         {
-            setCourseSelection();
+            if (!ReferenceEquals(loadedIdarr, frmStudentRegistrations.idarr))
+                setCourseSelection();
         }
 
         private void cmdPayment_Click(object sender, EventArgs e)
