@@ -1242,7 +1242,7 @@ namespace VELLENO.Forms
                     {
                         System.Data.DataSet dsCourseWiseFees = new System.Data.DataSet();
                         dsCourseWiseFees = GetData.getInfo("Select * from TrainerCourseFeePay where TrainerID=" + m_trainerid + "" + " And BatchID=" + System.Convert.ToInt32(ddlBatch.SelectedValue) + "", "TrainerCourseFeePay");
-                        subFeeID = System.Convert.ToInt32(dsCourseWiseFees.Tables[0].Rows[0][0].ToString());
+                        if (dsCourseWiseFees.Tables[0].Rows.Count > 0) subFeeID = System.Convert.ToInt32(dsCourseWiseFees.Tables[0].Rows[0][0].ToString());
                         funFillCourseFees_dgv(m_trainerid);
                         tcTrnSalaryCat.TabPages.Add(tabPage4);
                         btnCourseFeesSave.Text = "Update";
@@ -1332,7 +1332,7 @@ namespace VELLENO.Forms
                     row1[0] = SubjectIDS;
                     row1[1] = C_Name;
                     row1[2] = Subject_Name;
-                    dsCourseFees = GetData.getInfo("Select * from TrainerCourseFeePay where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + " And BatchID=" + System.Convert.ToInt32(ddlBatch.SelectedValue) + "", "TrainerCourseFeePay");
+                    dsCourseFees = GetData.getInfo("Select * from TrainerCourseFeePay where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + " And BatchID=" + System.Convert.ToInt32(ddlBatch.SelectedValue) + " And SubID=" + SubjectIDS + "", "TrainerCourseFeePay");
                     if (dsCourseFees.Tables[0].Rows.Count > 0)
                     {
                         int PaymentAmount = System.Convert.ToInt32(dsCourseFees.Tables[0].Rows[0][3].ToString());
@@ -1410,6 +1410,7 @@ namespace VELLENO.Forms
                     rdbFixedSalary.Checked = true;
                     rdbOtherSalary.Enabled = false;
                     rdbFixedSalary.Enabled = true;
+                    btnInstSalSave.Enabled = true;
                     funSetFixedSal();
                 }
                 else if (ds1.Tables[0].Rows[0][0].ToString() == "Other")
@@ -1730,7 +1731,7 @@ namespace VELLENO.Forms
         }
         private void funClearHourly()
         {
-            if (ddlBatch.MaxLength > 0) ddlBatch.SelectedIndex = 0;
+            if (ddlBatch.Items.Count > 0) ddlBatch.SelectedIndex = 0;
             ddlTrainerNameSal.SelectedIndex = 0;
             txtPerHourAmt.Text = "";
             btnHourlyPaySave.Text = "Save";
@@ -1749,12 +1750,12 @@ namespace VELLENO.Forms
             btnPStudPMonthSave.Text = "Save";
             txtPerStudPerMonthAmt.Text = "";
             if (m_Isupdate) ddlTrainerNameSal.SelectedIndex = 0;
-            if (ddlBatch.MaxLength > 0) ddlBatch.SelectedIndex = 0;
+            if (ddlBatch.Items.Count > 0) ddlBatch.SelectedIndex = 0;
         }
         private void funTrnSalPlusPerOfFeesPerStud_Clear()
         {
             if (m_Isupdate) ddlTrainerNameSal.SelectedIndex = 0;
-            if (ddlBatch.MaxLength > 0) ddlBatch.SelectedIndex = 0;
+            if (ddlBatch.Items.Count > 0) ddlBatch.SelectedIndex = 0;
             txtComBasicSalary.Text = "";
             txtComCCA.Text = "";
             txtComConveyance.Text = "";
@@ -2035,7 +2036,6 @@ namespace VELLENO.Forms
             }
             else
             {
-                Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                 if (btnCourseFeesSave.Text == "Save")
                 {
                     if (!VELLENO.Class.getSettings.bIsAdd_UP)
@@ -2043,6 +2043,23 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Add");
                         return;
                     }
+                    for (int j = 0; j < dgvCourseFees.Rows.Count; j++)
+                    {
+                        try
+                        {
+                            if (System.Convert.ToInt32(dgvCourseFees.Rows[j].Cells[3].Value) == 0)
+                            {
+                                VELLENO.Class.getSettings.Message_Warning("Please enter payment per course.");
+                                return;
+                            }
+                        }
+                        catch
+                        {
+                            VELLENO.Class.getSettings.Message_Warning("Please enter payment per course.");
+                            return;
+                        }
+                    }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "SubID", "TrainerID", "Amount", "BatchID" };
                     object[] FldValues = new object[4];
                     for (int i = 0; i < dgvCourseFees.Rows.Count; i++)
@@ -2087,6 +2104,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Edit");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "SubFeeID", "SubID", "TrainerID", "Amount", "BatchID" };
                     object[] FldValues = new object[5];
                     FldValues[0] = this.subFeeID;
@@ -2106,7 +2124,14 @@ namespace VELLENO.Forms
                             else
                                 FldValues[3] = System.Convert.ToInt32(dgvCourseFees.Rows[i].Cells[3].Value);
                             FldValues[4] = ddlBatch.SelectedValue;
-                            Result = dbsync.UpdateTable("TrainerCourseFeePay", FldNames, FldValues, 4);
+                            System.Data.DataSet dsFee = GetData.getInfo("Select SubFeeID from TrainerCourseFeePay where TrainerID=? And BatchID=? And SubID=?", "TrainerCourseFeePay", System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue), System.Convert.ToInt32(ddlBatch.SelectedValue), System.Convert.ToInt32(FldValues[1]));
+                            if (dsFee.Tables[0].Rows.Count > 0)
+                            {
+                                FldValues[0] = System.Convert.ToInt32(dsFee.Tables[0].Rows[0][0].ToString());
+                                Result = dbsync.UpdateTable("TrainerCourseFeePay", FldNames, FldValues, 4);
+                            }
+                            else
+                                Result = dbsync.SaveData("TrainerCourseFeePay", new object[] { "SubID", "TrainerID", "Amount", "BatchID" }, new object[] { FldValues[1], FldValues[2], FldValues[3], FldValues[4] }, 3);
                             courseWiseSalary = true;
                         }
                         catch
@@ -2128,12 +2153,12 @@ namespace VELLENO.Forms
         }
         private void btnCourseFeesClear_Click(object sender, System.EventArgs e)
         {
-            for (int i = 0; i < dgvCourseFees.Rows.Count; i++)
+            for (int i = dgvCourseFees.Rows.Count - 1; i >= 0; i--)
             {
                 dgvCourseFees.Rows.Remove(dgvCourseFees.Rows[i]);
             }
             ddlTrainerNameSal.SelectedIndex = 0;
-            if (ddlBatch.MaxLength > 0) ddlBatch.SelectedIndex = 0;
+            if (ddlBatch.Items.Count > 0) ddlBatch.SelectedIndex = 0;
         }
 
         private void btnSalarySlabSave_Click(object sender, System.EventArgs e)//btnSalarySlabSave_Click
@@ -2254,7 +2279,6 @@ namespace VELLENO.Forms
                     }
                 }
 
-                Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                 if (btnSalarySlabSave.Text == "Save")
                 {
                     if (!VELLENO.Class.getSettings.bIsAdd_UP)
@@ -2262,6 +2286,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Add");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "TIDS", "StartNo", "EndNo", "AmtPerStud", "BatchIDS" };
                     object[] FldValues = new object[5];
 
@@ -2292,6 +2317,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Edit");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "TIDS", "StartNo", "EndNo", "AmtPerStud", "BatchIDS" };
                     object[] FldValues = new object[5];
                     Result = dbsync.deleteQuery("delete from TrainerSalarySlab where TIDS=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + " " +
@@ -2336,12 +2362,12 @@ namespace VELLENO.Forms
         }
         private void btnSalarySlabClear_Click(object sender, System.EventArgs e)
         {
-            for (int i = 0; i < dgvSalarySlab.Rows.Count; i++)
+            for (int i = dgvSalarySlab.Rows.Count - 1; i >= 0; i--)
             {
                 dgvSalarySlab.Rows.Remove(dgvSalarySlab.Rows[i]);
             }
             ddlTrainerNameSal.SelectedIndex = 0;
-            if (ddlBatch.MaxLength > 0) ddlBatch.SelectedIndex = 0;
+            if (ddlBatch.Items.Count > 0) ddlBatch.SelectedIndex = 0;
         }
 
         private void btnSaveFixAmtPlusCommsn_Click(object sender, System.EventArgs e)//btnSaveFixAmtPlusCommsn_Click
@@ -2349,7 +2375,6 @@ namespace VELLENO.Forms
             if (funReqFieldsSalPlusComm())
             {
 
-                Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                 if (btnSaveFixAmtPlusCommsn.Text == "Save")
                 {
                     if (!VELLENO.Class.getSettings.bIsAdd_UP)
@@ -2357,6 +2382,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Add");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "trainerID", "basicSalary", "HRA", "CCA", "Conveyance", "splAllowance", "PerOfStudFee", "BatchID" };
                     object[] FldValues = new object[8];
                     FldValues[0] = System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue);
@@ -2384,6 +2410,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Edit");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "tSalID", "trainerID", "basicSalary", "HRA", "CCA", "Conveyance", "splAllowance", "PerOfStudFee", "BatchID" };
                     object[] Value = new object[9];
                     Value[0] = this.tFSalPlusCommID;
@@ -2418,7 +2445,6 @@ namespace VELLENO.Forms
             }
             else
             {
-                Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                 if (btnPStudPMonthSave.Text == "Save")
                 {
                     if (!VELLENO.Class.getSettings.bIsAdd_UP)
@@ -2426,6 +2452,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Add");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "PerStudPerMonthAmt", "TrainerID", "BatchID" };
                     object[] FldValues = new object[3];
                     FldValues[0] = txtPerStudPerMonthAmt.Text;
@@ -2448,6 +2475,7 @@ namespace VELLENO.Forms
                         VELLENO.Class.getSettings.Message_UserPermission("Edit");
                         return;
                     }
+                    Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     object[] FldNames = new object[] { "TrainerID", "BatchID", "PerStudPerMonthAmt" };
                     object[] FldValues = new object[3];
                     FldValues[0] = ddlTrainerNameSal.SelectedValue;
@@ -2488,14 +2516,14 @@ namespace VELLENO.Forms
                 }
                 else
                 {
+                    if (!VELLENO.Class.getSettings.bIsAdd_UP)
+                    {
+                        VELLENO.Class.getSettings.Message_UserPermission("Add");
+                        return;
+                    }
                     Result = dbsync.Myquery("Update TrainerDetails set SalaryType='Fixed' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                     if (Result == 1)
                     {
-                        if (!VELLENO.Class.getSettings.bIsAdd_UP)
-                        {
-                            VELLENO.Class.getSettings.Message_UserPermission("Add");
-                            return;
-                        }
                         object[] FldNames = new object[] { "trainerID", "basicSalary", "HRA", "CCA", "Conveyance", "splAllowance", "TotalPayment" };
                         object[] Value = new object[7];
                         Value[0] = System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue);
@@ -2655,6 +2683,11 @@ namespace VELLENO.Forms
             }
             else
             {
+                if (!(btnHourlyPaySave.Text == "Save" ? VELLENO.Class.getSettings.bIsAdd_UP : VELLENO.Class.getSettings.bIsEdit_UP))
+                {
+                    VELLENO.Class.getSettings.Message_UserPermission(btnHourlyPaySave.Text == "Save" ? "Add" : "Edit");
+                    return;
+                }
                 failValue = dbsync.Myquery("Update TrainerDetails set SalaryType='Other' where TrainerID=" + System.Convert.ToInt32(ddlTrainerNameSal.SelectedValue) + "");
                 if (failValue == 1)
                 {
@@ -2716,6 +2749,7 @@ namespace VELLENO.Forms
 
         private void dgvSalarySlab_EditingControlShowing(object sender, System.Windows.Forms.DataGridViewEditingControlShowingEventArgs e)
         {
+            e.Control.KeyPress -= new System.Windows.Forms.KeyPressEventHandler(Control_KeyPress);
             e.Control.KeyPress +=new System.Windows.Forms.KeyPressEventHandler(Control_KeyPress);
         }
         private void Control_KeyPress(object sender, System.Windows.Forms.KeyPressEventArgs e)
