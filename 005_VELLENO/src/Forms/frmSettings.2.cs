@@ -177,8 +177,8 @@ namespace VELLENO.Forms
 		}
 
 		/// <summary>
-		/// This validates the slab inputs before saving. All numeric checks use Convert.ToInt32, so
-		/// non-integer text throws rather than failing validation.
+		/// This validates the slab inputs before saving. Non-integer text is rejected before the
+		/// numeric checks, which use Convert.ToInt32.
 		/// </summary>
 		private bool funReqFieldPT()
 		{
@@ -198,6 +198,12 @@ namespace VELLENO.Forms
 			{
 				getSettings.Message_Warning("Please enter PT per month.");
 				txtPTPerMonth1.Focus();
+				return false;
+			}
+			int iTmp;
+			if (!int.TryParse(txtStartAmt1.Text, out iTmp) || !int.TryParse(txtEndAmt1.Text, out iTmp) || !int.TryParse(txtPTPerMonth1.Text, out iTmp) || (txtMaxAmt1.Text != "" && !int.TryParse(txtMaxAmt1.Text, out iTmp)))
+			{
+				getSettings.Message_Warning("Not a valid number.");
 				return false;
 			}
 			// An empty maximum becomes "0". A non-zero maximum must be at least PT per month; 0
@@ -445,6 +451,13 @@ namespace VELLENO.Forms
 		{
 			// An empty box is treated as 0 so that the conversion below does not throw.
 			if (string.IsNullOrEmpty(txtPF1.Text.Trim())) txtPF1.Text = "0";
+			double dPF;
+			if (!double.TryParse(txtPF1.Text, out dPF))
+			{
+				getSettings.Message_Warning("Not a valid number.");
+				txtPF1.Focus();
+				return;
+			}
             if (Convert.ToDouble(txtPF1.Text) > 99.0)
             {
                 getSettings.Message_Warning("P.F. Percent Should Be 0 To 99 Percent...!");
@@ -455,6 +468,13 @@ namespace VELLENO.Forms
 		private void txtESIC1_Leave(object sender, EventArgs e)
 		{
 			if (string.IsNullOrEmpty(txtESIC1.Text.Trim())) txtESIC1.Text = "0";
+			double dESIC;
+			if (!double.TryParse(txtESIC1.Text, out dESIC))
+			{
+				getSettings.Message_Warning("Not a valid number.");
+				txtESIC1.Focus();
+				return;
+			}
             if (Convert.ToDouble(txtESIC1.Text) > 99.0)
             {
                 getSettings.Message_Warning("E.S.I.C. Percent Should Be 0 To 99 Percent...!");
