@@ -747,9 +747,15 @@ namespace VELLENO.Forms
                         if (txtSMTPPassword.Text.Trim() != "")
                         {
                             #endregion
-                            // An empty or non-numeric port throws here, because none of the checks
-                            // above test the port field.
-                            int email_portno = Convert.ToInt32(txtEmailPortNo.Text.Trim());
+                            // The port is checked here, because none of the checks above test the
+                            // port field.
+                            int email_portno;
+                            if (!int.TryParse(txtEmailPortNo.Text.Trim(), out email_portno))
+                            {
+                                getSettings.Message_Warning("Please enter port number. ");
+                                txtEmailPortNo.Focus();
+                                return;
+                            }
                             string email_server = txtSMTPServer.Text.Trim();
                             string email_user_id = txtSMTPUserID.Text.Trim();
                             string email_password = txtSMTPPassword.Text.Trim();
