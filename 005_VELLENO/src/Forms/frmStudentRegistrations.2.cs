@@ -194,7 +194,7 @@ namespace VELLENO.Forms
                     // Example: "42" becomes "0000042". Other text is stored trimmed.
                     bool result1 = Int32.TryParse(strno, out num);
                     if (result1)
-                        cmd.Parameters.Add("@RegistrationNumber", OleDbType.VarChar, 50).Value = txtRegistrationNo.Text.PadLeft(7, '0');
+                        cmd.Parameters.Add("@RegistrationNumber", OleDbType.VarChar, 50).Value = strno.PadLeft(7, '0');
                     else
                         cmd.Parameters.Add("@RegistrationNumber", OleDbType.VarChar, 50).Value = txtRegistrationNo.Text.Trim();
 
@@ -235,12 +235,19 @@ namespace VELLENO.Forms
                     cmd.Parameters.Add("@M_LName", OleDbType.VarChar, 50).Value = txtM_LName.Text.Trim();
                     cmd.Parameters.Add("@State", OleDbType.VarChar, 50).Value = cboState.Text.Trim();
                     cmd.Parameters.Add("@Pincode", OleDbType.VarChar, 15).Value = txtPincode.Text.Trim();
-                    cmd.Parameters.Add("@Remarks", OleDbType.VarChar, 250).Value = txtRemarks.Text.Replace("'", "''").Trim();
+                    cmd.Parameters.Add("@Remarks", OleDbType.VarChar, 250).Value = txtRemarks.Text.Trim();
 
                     #endregion
 
-                    iReturn = cmd.ExecuteNonQuery();
-                    Class.DataManager.conn.Close();
+                    try
+                    {
+                        iReturn = cmd.ExecuteNonQuery();
+                    }
+                    finally
+                    {
+                        Class.DataManager.conn.Close();
+                        cmd.Dispose();
+                    }
 
                     object[] Id = new object[2];
                     object[] IDv = new object[2];
@@ -752,7 +759,7 @@ namespace VELLENO.Forms
                                 // column index is shifted by one because of the leading check box
                                 // column.
                                 tempMonthlyFees += Convert.ToInt32(dgSubject.Rows[ixr].Cells[6].Value);
-                                txtMonthlyFees.Text = tempMonthlyFees.ToString();
+                                txtMonthlyFees.Text = (tempMonthlyFees + frmStudentRegistrations.fees_M).ToString();
 
                                 // Monthly tax is recomputed from the whole running monthly sum,
                                 // not added per subject. Example: tempMonthlyFees = 1500 and
@@ -771,7 +778,7 @@ namespace VELLENO.Forms
                                 frmStudentRegistrations.totalamt = Convert.ToInt32(frmStudentRegistrations.tax + tempMonthlyFees);
                                 // Optional fees are added only to the displayed monthly total, not
                                 // to the static totalamt.
-                                txtTotalMonthlyAmt.Text = Convert.ToString(frmStudentRegistrations.totalamt + optionalfeesamount);
+                                txtTotalMonthlyAmt.Text = Convert.ToString(frmStudentRegistrations.totalamt + frmStudentRegistrations.totalamt_M + optionalfeesamount);
                             }
                         }
                     }
