@@ -426,7 +426,9 @@ namespace VELLENO.Forms
                         sImageName = txtSourcePath.Text;
                         // The file is loaded as an image and turned into bytes now, so later adds
                         // and saves use the stored bytes and not the path.
-                        img = System.Drawing.Image.FromFile(sFlsName);
+                        if (img != null)
+                            img.Dispose();
+                        img = System.Drawing.Image.FromStream(new MemoryStream(File.ReadAllBytes(sFlsName)));
                         bImgDoc = imageToByteArray(img);
                         btnAdd.Enabled = true;
                         btnAdd.Focus();
@@ -587,7 +589,7 @@ namespace VELLENO.Forms
             {
                 if (cboStudentName.SelectedIndex <= 0)
                     Class.getSettings.Message_Warning("Please Select Student Name.");
-                if (cboDocumentType.SelectedIndex <= 0)
+                else if (cboDocumentType.SelectedIndex <= 0)
                     Class.getSettings.Message_Warning("Please select a document Type.");
                 else if (string.IsNullOrEmpty(txtSourcePath.Text))
                     Class.getSettings.Message_Warning("Please select a document to upload.");
@@ -646,10 +648,11 @@ namespace VELLENO.Forms
                     iDoc_Id = Convert.ToInt16(ds.Tables[0].Rows[i]["Doc_Id"]);
                     sDoc_Type = GetData.getInfo("SELECT Doc_Type FROM Document_Type WHERE Doc_Id=" + iDoc_Id);
                     sImageName = ds.Tables[0].Rows[i]["Image_Name"].ToString();
-                    // A null image column leaves bImgDoc holding the bytes of the previous row, or
-                    // of the last browsed file.
+                    // A null image column leaves bImgDoc empty for that row.
                     if (ds.Tables[0].Rows[i]["Image_Document"] != System.DBNull.Value)
                         bImgDoc = (byte[])ds.Tables[0].Rows[i]["Image_Document"];
+                    else
+                        bImgDoc = null;
                     sSize = ds.Tables[0].Rows[i]["Image_Size"].ToString();
                     DateTime dtSubDate = Convert.ToDateTime(ds.Tables[0].Rows[i]["SubmissionDate"]);
                     dgvAttachment.Rows.Add(0, iDoc_Id, sDoc_Type, dtSubDate.ToString(Class.getSettings.s_sDateFormat), sImageName, bImgDoc, sSize, "View", "Remove", dtSubDate.Date);
@@ -746,8 +749,8 @@ namespace VELLENO.Forms
             }
             else
             {
-                height = pbDocument.Image.Height;
-                width = pbDocument.Image.Width;
+                height = e.MarginBounds.Height;
+                width = i.Width * e.MarginBounds.Height / i.Height;
             }
             Rectangle destRect = new Rectangle(x, y, width, height);
             e.Graphics.DrawImage(i, destRect, 0, 0, i.Width, i.Height, GraphicsUnit.Pixel);
