@@ -485,5 +485,44 @@ namespace Institute.Tests
                     System.IO.File.Delete(photo);
             }
         }
+
+        [Fact]
+        public void Enquiries_TheCallSummaryCountsEveryCallOfTheDay()
+        {
+            Assert.Equal(1, Sync.SaveData("FollowupStatus", new object[] { "ID", "Status", "Productive" }, new object[] { 1, "Interested", true }, 2));
+            for (int i = 1; i <= 3; i++)
+                Assert.Equal(1, Sync.SaveData("FollowupDetails", new object[] { "StudID", "CallDate", "Remarks", "CalledBy", "Status" }, new object[] { 1, DateTime.Now.Date.AddHours(9 + i), "Call " + i, 1, 1 }, 4));
+            using (CallSummaryOfDay frm = new CallSummaryOfDay())
+            {
+                frm.Show();
+                Click(frm, "btnShow");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataRow row = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "UserwiseProductiveCount").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal("1", row["UserID"].ToString());
+                Assert.Equal("3", row["Productive"].ToString());
+                Assert.Equal("0", row["Unproductive"].ToString());
+            }
+        }
+
+        [Fact]
+        public void PaymentReports_TheAccountStatementIsMadeBeforeAnyInstallmentIsPaid()
+        {
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 1, 500, DateTime.Now.Date }, 2));
+            using (AccountStatementReports frm = new AccountStatementReports())
+            {
+                frm.Show();
+                Click(frm, "btnView");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                Control viewer = (Control)Field(obj.studReceipt, "crystalReportViewer1");
+                DataRow opening = Shown(viewer, "AccountStatement").Rows.Cast<DataRow>().Single();
+                DataRow expense = Shown(viewer, "CreditAmount").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal(0, Convert.ToInt32(opening["OpeningBalance"]));
+                Assert.Equal("Rent (Expense)", expense["Name"]);
+                Assert.Equal(-500, Convert.ToInt32(expense["Balance"]));
+            }
+        }
     }
 }
