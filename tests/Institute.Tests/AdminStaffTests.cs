@@ -271,5 +271,34 @@ namespace Institute.Tests
                 Assert.Equal("0000012", cCopyTable.getInfo(destination, "SELECT RegistrationNumber FROM StudentReg", "T").Tables[0].Rows[0][0]);
             }
         }
+
+        /// <summary>
+        /// An upgrade into a blank database that holds the expense type Rent already (one of the tables frmUpgrade lets
+        /// stand) gives the older database's other types new numbers, and each expense keeps its type.
+        /// </summary>
+        [Fact]
+        public void Backup_AnUpgradeKeepsEachExpenseWithItsType()
+        {
+            string scripts = Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath);
+            string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");
+            Assert.Equal(0, Jet.Program.Main(new[] { blank, Path.Combine(scripts, "CIMSDB.sql"), Path.Combine(scripts, "CIMSDB_Blank_Migration.sql") }));
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Salary" }, 1));
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 2, "Rent" }, 1));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 1, 700, DateTime.Now.Date }, 2));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 2, 300, DateTime.Now.Date }, 2));
+            string older = Path.Combine(Folder, "CIMSDB.mdb");
+            using (OleDbConnection source = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + older))
+            using (OleDbConnection destination = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + blank))
+            {
+                destination.Open();
+                using (OleDbCommand rent = new OleDbCommand("INSERT INTO ExpenseTypes (ID, Type) VALUES (1, 'Rent')", destination))
+                    Assert.Equal(1, rent.ExecuteNonQuery());
+                destination.Close();
+                Assert.Equal(2, cCopyTable.CopyTable(source, destination, "SELECT * FROM Expenses", "Expenses"));
+                Assert.Equal(1, cCopyTable.CopyTableModify(source, destination, "SELECT * FROM ExpenseTypes", "ExpenseTypes"));
+                DataTable expenses = cCopyTable.getInfo(destination, "SELECT t.Type, e.Amount FROM Expenses e INNER JOIN ExpenseTypes t ON e.ExpenseTypeID=t.ID ORDER BY e.Amount", "T").Tables[0];
+                Assert.Equal(new[] { "Rent 300", "Salary 700" }, expenses.Rows.Cast<DataRow>().Select(r => r[0] + " " + Convert.ToInt32(r[1])).ToArray());
+            }
+        }
     }
 }
