@@ -120,6 +120,8 @@ namespace VELLENO.Forms
                 // gets slots. For example, 17:45 gives hourMax 5 and then 6, while 17:00 stays 5.
                 if (tempMiniMax != 0) { hourMax++; }
                 tempmin = min.ToString("tt");
+                if (hourMax == 12) { tempmin = "PM"; }
+                if (hourMax > 12) { hourMax = 1; }
                 timemins.Clear();
                 string time; bool flag = false; int firstHour = hourMin; int secondHour, FirstMinute = 0, Secondmin = 0; string firsttempStart = tempStartNo; string secondtempstart = tempStartNo;
 
@@ -166,10 +168,10 @@ namespace VELLENO.Forms
                     if (Secondmin == 30) { firstHour = secondHour; FirstMinute = Secondmin; secondHour++; }
                     else { firstHour = secondHour; FirstMinute = 0; }
                     firsttempStart = secondtempstart;
-                    // The loop ends only when both the hour and the meridian match the latest end
-                    // time. Matching the hour alone would stop an AM hour that equals a PM end
-                    // hour.
-                    if (secondHour == hourMax && tempmin == secondtempstart) { flag = true; }
+                    // The loop ends after a slot that ends on the hour, when both the hour and the
+                    // meridian match the latest end time. Matching the hour alone would stop an AM
+                    // hour that equals a PM end hour.
+                    if (Secondmin == 0 && secondHour == hourMax && tempmin == secondtempstart) { flag = true; }
                 }
                 #endregion
 
