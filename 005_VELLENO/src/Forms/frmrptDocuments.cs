@@ -609,7 +609,11 @@ namespace VELLENO.Forms
             System.ComponentModel.RunWorkerCompletedEventArgs e)
      {
          process.Close();
-         if (noStudent)
+         if (e.Error != null)
+         {
+             Class.getSettings.Message_Warning(e.Error.Message);
+         }
+         else if (noStudent)
          {
              Class.getSettings.Message_Warning("There are no students found matching the specified criteria.");             
          }
