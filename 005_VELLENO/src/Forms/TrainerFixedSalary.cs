@@ -804,6 +804,11 @@ namespace VELLENO.Forms
         void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
