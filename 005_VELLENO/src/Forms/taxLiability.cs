@@ -255,7 +255,11 @@ namespace VELLENO.Forms
             process.Close();
             // Runs on the UI thread after DoWork. The dialog is closed before any message or
             // report is shown.
-            if (!recordfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!recordfound)
             {
                 getSettings.Message_Warning("No Payment done in selected date range.");
             }
