@@ -1675,6 +1675,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
@@ -1874,6 +1879,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted1(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
