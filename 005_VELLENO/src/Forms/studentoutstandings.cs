@@ -287,7 +287,11 @@ namespace VELLENO.Forms
         void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
-            if (!outstandingfound)
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!outstandingfound)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected student.");
             }
