@@ -127,7 +127,11 @@ namespace VELLENO.Forms
         {
             process.Close();
 
-            if (!smsfound)
+            if (e.Error != null)
+            {
+                Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!smsfound)
             {
                 Class.getSettings.Message_Warning("No Sms details found for given criteria.");
             }
@@ -139,7 +143,11 @@ namespace VELLENO.Forms
         {
             process.Close();
 
-            if (!bEnquirySource)
+            if (e.Error != null)
+            {
+                Class.getSettings.Message_Warning(e.Error.Message);
+            }
+            else if (!bEnquirySource)
             {
                 Class.getSettings.Message_Warning("No Enquiry Source found for given criteria.");
             }
