@@ -300,5 +300,53 @@ namespace Institute.Tests
                 Assert.Equal(new[] { "Rent 300", "Salary 700" }, expenses.Rows.Cast<DataRow>().Select(r => r[0] + " " + Convert.ToInt32(r[1])).ToArray());
             }
         }
+
+        [Fact]
+        public void Timetable_TheRoomTimetableShowsABatchOfItsLastHalfHour()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 3, "Early", 10, 1, "R1" }, 4));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 4, "Late", 10, 1, "R1" }, 4));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 1, new DateTime(1899, 12, 30, 16, 0, 0), new DateTime(1899, 12, 30, 16, 30, 0) }, 3));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 4, 2, new DateTime(1899, 12, 30, 16, 30, 0), new DateTime(1899, 12, 30, 17, 0, 0) }, 3));
+            using (RoomNoWiseTimeTableReport frm = new RoomNoWiseTimeTableReport())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlRoomNo")).SelectedIndex = 1;
+                Click(frm, "btnGo");
+                Stopwatch wait = Stopwatch.StartNew();
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataTable chart = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "BatchTimeTableChart");
+                obj.studReceipt.Dispose();
+                Assert.Equal(new[] { "04:00 PM-04:30 PM", "04:30 PM-05:00 PM" }, chart.Rows.Cast<DataRow>().Select(r => (string)r["Time"]));
+                Assert.Contains("Late", chart.Rows[1]["Tue"].ToString());
+            }
+        }
+
+        [Fact]
+        public void Staff_CourseWiseSalaryIsCalculatedAgainWithTheSamePayment()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("TrainerCourseFeePay", new object[] { "SubFeeID", "SubID", "TrainerID", "Amount", "BatchID" }, new object[] { 1, 10, 1, 5000, 3 }, 4));
+            using (TrainerCourseWiseSalary frm = new TrainerCourseWiseSalary { trainerID = 1, batchID = 3, strBatchName = "Morning", PaymentDate = DateTime.Now.Date })
+            {
+                frm.Show();
+                DataGridViewRow row = ((DataGridView)Field(frm, "dgvPaymentEntry")).Rows[0];
+                row.Cells[6].Value = 3000;
+                Click(frm, "btnCalculate");
+                Click(frm, "btnCalculate");
+                Assert.Empty(Messages);
+                Assert.Equal(3000, Convert.ToInt32(row.Cells[4].Value));
+                Assert.Equal(2000, Convert.ToInt32(row.Cells[5].Value));
+            }
+        }
     }
 }

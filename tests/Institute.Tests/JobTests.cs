@@ -524,5 +524,25 @@ namespace Institute.Tests
                 Assert.Equal(-500, Convert.ToInt32(expense["Balance"]));
             }
         }
+
+        [Fact]
+        public void Attendance_AStudentAbsentFromEverySessionIsReportedAbsent()
+        {
+            int id = NewStudent("Om", "Pal", 1);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, id, 0 }, 2));
+            Assert.Equal(1, Sync.SaveData("AttendanceMaster", new object[] { "AttendanceID", "BatchId", "AttendanceDate" }, new object[] { 1, 3, DateTime.Now.Date }, 2));
+            using (StudentAttendanceDatewise frm = new StudentAttendanceDatewise())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "cmbBatch1")).SelectedIndex = 1;
+                ((ComboBox)Field(frm, "cmbStudent")).SelectedValue = id.ToString();
+                Click(frm, "comButton1");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataTable sessions = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "studentpresenty");
+                obj.studReceipt.Dispose();
+                Assert.Equal("Absent", sessions.Rows.Cast<DataRow>().Single()["Status"]);
+            }
+        }
     }
 }
