@@ -348,5 +348,30 @@ namespace Institute.Tests
                 Assert.Equal(2000, Convert.ToInt32(row.Cells[5].Value));
             }
         }
+
+        /// <summary>Batch Search's timetable runs to the latest batch's end: a batch in its last half hour has its row.</summary>
+        [Fact]
+        public void Timetable_BatchSearchsTimetableHoldsTheLastHalfHour()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 1, new DateTime(1899, 12, 30, 9, 30, 0), new DateTime(1899, 12, 30, 10, 0, 0) }, 3));
+            using (frmBatchsearch search = new frmBatchsearch())
+            {
+                search.Show();
+                Click(search, "btnShowBtchTimeTbl");
+                Stopwatch wait = Stopwatch.StartNew();
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                DataTable chart = ((DataSet)Field(search, "repds")).Tables["BatchTimeTableChart"];
+                Assert.Equal(new[] { "09:00 AM-09:30 AM", "09:30 AM-10:00 AM" }, chart.Rows.Cast<DataRow>().Select(r => r["Time"].ToString()));
+                Assert.Contains("Morning", chart.Rows[1]["Mon"].ToString());
+                OpenForms().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).Close();
+            }
+        }
     }
 }
