@@ -535,7 +535,7 @@ namespace VELLENO.Forms
 
         private void ddlYear_SelectedIndexChanged(object sender, EventArgs e)
         {
-            if (ddlYear.SelectedIndex > 0)
+            if (ddlYear.SelectedIndex > 0 && ddlMonth.SelectedIndex > 0)
             {
                 month = Convert.ToInt32(ddlMonth.SelectedIndex);
                 year = Convert.ToInt32(ddlYear.Text);
