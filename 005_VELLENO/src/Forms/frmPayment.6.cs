@@ -336,9 +336,9 @@ namespace VELLENO.Forms
             }
             else
             {
-                // The non-short-circuit | makes both sides run, so the parse happens even when the
-                // length test alone would fail.
-                if ((Convert.ToInt32(txtMonthlyPayCheqNo.Text) == 0) | (!(txtMonthlyPayCheqNo.Text.Length == 6)))
+                // Text that is not a whole number is refused here with the zero and length tests.
+                int iChequeNo;
+                if (!int.TryParse(txtMonthlyPayCheqNo.Text, out iChequeNo) || (iChequeNo == 0) | (!(txtMonthlyPayCheqNo.Text.Length == 6)))
                 {
                     getSettings.Message_Warning("Invalid cheque no.");
                     ret = true;
@@ -346,8 +346,8 @@ namespace VELLENO.Forms
                 }
                 else
                 {
-                    // Reached only after Convert.ToInt32 has already accepted the text, so the dot
-                    // check does not catch decimal input.
+                    // Reached only after the text has parsed as a whole number, so the dot check
+                    // does not catch decimal input.
                     if (txtMonthlyPayCheqNo.Text.Trim().Contains(".") == true)
                     {
                         getSettings.Message_Warning("Please enter the valid chque number.");
@@ -383,7 +383,8 @@ namespace VELLENO.Forms
             }
             else
             {
-                if ((Convert.ToInt32(txtOthFChequeNo.Text) == 0) | (!(txtOthFChequeNo.Text.Length == 6)))
+                int iChequeNo;
+                if (!int.TryParse(txtOthFChequeNo.Text, out iChequeNo) || (iChequeNo == 0) | (!(txtOthFChequeNo.Text.Length == 6)))
                 {
                     getSettings.Message_Warning("Invalid cheque no.");
                     this.txtOthFChequeNo.Focus();
