@@ -126,7 +126,7 @@ namespace VELLENO.Forms
                 txtEMail.Text.Trim(), Convert.ToInt32(cmbCollege.SelectedValue), txtStream.Text.Trim(), txtClass.Text.Trim(), getSettings.getDate_en_us(dtJoining.Value).Date,
                 txtReference.Text.Trim(), regNo, status, DateTime.Now, ddlCategory.Text, ddlHearFrom.Text, txtSemester.Text.Trim(),
                 txtF_FName.Text.Trim(), txtF_MName.Text.Trim(), txtF_LName.Text.Trim(), txtM_FName.Text.Trim(), txtM_MName.Text.Trim(), txtM_LName.Text.Trim(),
-                cboState.Text.Trim(), txtPincode.Text.Trim(), txtRemarks.Text.Replace("'", "''").Trim() };
+                cboState.Text.Trim(), txtPincode.Text.Trim(), txtRemarks.Text.Trim() };
             foreach (object v in values)
                 cmd.Parameters.AddWithValue("@p" + cmd.Parameters.Count, v);
             if (content != null)
