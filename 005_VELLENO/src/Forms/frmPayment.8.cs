@@ -40,6 +40,13 @@ namespace VELLENO.Forms
         /// </summary>
         private void SetData()
         {
+            foreach (Control old in new ArrayList(panel2.Controls))
+                if (old != chkCheque && old != GrpCheq)
+                {
+                    if (old is PictureBox && ((PictureBox)old).Image != null)
+                        ((PictureBox)old).Image.Dispose();
+                    old.Dispose();
+                }
             panel2.Controls.Clear();
             Paydate.Clear();
             instAmount.Clear();
