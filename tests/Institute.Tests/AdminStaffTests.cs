@@ -373,5 +373,26 @@ namespace Institute.Tests
                 OpenForms().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).Close();
             }
         }
+
+        /// <summary>A month of fractional hours at an hourly rate with a fraction is worked out and saved as it is.</summary>
+        [Fact]
+        public void Staff_AnHourlySalaryOfFractionalHoursAtAFractionalRateIsSaved()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("HourlyPayment", new object[] { "HourlyID", "TrainerID", "HourlyAmt", "BatchID" }, new object[] { 1, 1, 95.5m, 3 }, 3));
+            foreach (int day in new[] { 4, 5 })
+                Assert.Equal(1, Sync.SaveData("TrainerAttendanceDuration", new object[] { "TrainerID", "BatchID", "AttendanceDate", "Duration" },
+                    new object[] { 1, 3, new DateTime(2024, 3, day), 6.25 }, 3));
+            using (TrainerHourlySalary frm = new TrainerHourlySalary { trainerID = 1, batchID = 3, monthNo = 3, yearNo = 2024 })
+            {
+                frm.Show();
+                Click(frm, "btnSave");
+            }
+            DataRow saved = Query("SELECT TotalDuration, HourlyPayment, NetSalary FROM PaymentTypeWise_Hourly").Rows.Cast<DataRow>().Single();
+            Assert.Equal(12.5, Convert.ToDouble(saved["TotalDuration"]));
+            Assert.Equal(95.5, Convert.ToDouble(saved["HourlyPayment"]));
+            Assert.Equal(1194, Convert.ToInt32(saved["NetSalary"]));   // 12.5 hours at 95.5 is 1193.75
+        }
     }
 }
