@@ -544,5 +544,23 @@ namespace Institute.Tests
                 Assert.Equal("Absent", sessions.Rows.Cast<DataRow>().Single()["Status"]);
             }
         }
+
+        [Fact]
+        public void Settings_SmtpDetailsWithoutAPortAreRefused()
+        {
+            Assert.True(SignIn("admin", "admin"));
+            getSettings.UserPermission(23);
+            using (frmSettings frm = new frmSettings())
+            {
+                frm.Show();
+                ((TabControl)Field(frm, "t")).SelectedIndex = 2;
+                Set(frm, "txtSMTPServer", "127.0.0.1");
+                Set(frm, "txtSMTPUserID", "office");
+                Set(frm, "txtSMTPPassword", "secret1");
+                Set(frm, "txtEmailPortNo", "");
+                Click(frm, "btnSMTPSave");
+            }
+            Assert.Contains("Please enter port number. ", Messages);
+        }
     }
 }
