@@ -1228,7 +1228,7 @@ namespace VELLENO.Forms
                 dbsync.T_Category = "";
             if (rdbTeaching.Checked) dbsync.Teaching = true;
             else dbsync.Teaching = false;
-            dbsync.Remarks = txtRemarks.Text.Replace("'", "''").Trim();
+            dbsync.Remarks = txtRemarks.Text.Trim();
             if (imgSource == "Browse")
             {
                 try
