@@ -646,7 +646,7 @@ namespace VELLENO.Forms
             // Numeric registration numbers are padded to seven digits to match the stored form.
             // For example, "42" becomes "0000042".
             if (GetData.IsNumeric(this.txtRegNo.Text.Trim()))
-                this.txtRegNo.Text = this.txtRegNo.Text.PadLeft(7, '0');
+                this.txtRegNo.Text = this.txtRegNo.Text.Trim().PadLeft(7, '0');
             // Name search with no student chosen falls through to the other modes. If none of them
             // is checked, the date range is used.
             if (rdbname.Checked & !string.IsNullOrEmpty(this.cmbStudent.Text))
