@@ -853,7 +853,7 @@ namespace VELLENO.Forms
             {
                 // Numeric registration numbers are stored padded to seven digits, so "123" is
                 // searched as "0000123". Single quotes are doubled to keep the SQL literal intact.
-                if (GetData.IsNumeric(txtRegNoMonthly.Text.Trim())) txtRegNoMonthly.Text = txtRegNoMonthly.Text.PadLeft(7, '0');
+                if (GetData.IsNumeric(txtRegNoMonthly.Text.Trim())) txtRegNoMonthly.Text = txtRegNoMonthly.Text.Trim().PadLeft(7, '0');
                 string dsregn = "select StudID from StudentReg where RegistrationNumber ='" + this.txtRegNoMonthly.Text.Replace("'", "''") + "'";
                 DataSet ds = GetData.getInfo(dsregn, "InstallmentDetails");
                 if (ds.Tables[0].Rows.Count > 0)
@@ -881,7 +881,7 @@ namespace VELLENO.Forms
         {
             if (this.txtOthFRegNo.Text.Trim() != "")
             {
-                if (GetData.IsNumeric(txtOthFRegNo.Text.Trim())) txtOthFRegNo.Text = txtOthFRegNo.Text.PadLeft(7, '0');
+                if (GetData.IsNumeric(txtOthFRegNo.Text.Trim())) txtOthFRegNo.Text = txtOthFRegNo.Text.Trim().PadLeft(7, '0');
                 string dsregn = "select StudID from StudentReg where RegistrationNumber ='" + this.txtOthFRegNo.Text.Replace("'", "''") + "'";
                 DataSet ds = GetData.getInfo(dsregn, "InstallmentDetails");
                 if (ds.Tables[0].Rows.Count > 0)
