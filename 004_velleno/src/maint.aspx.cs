@@ -72,6 +72,8 @@ namespace velleno
         /// </summary>
         protected void Page_Load(object sender, EventArgs e)
         {
+            if (IsPostBack && !ui.My.RolePower.SysAdmin)
+                throw new Exception(ui.getNoRightMsg());
             if (!IsPostBack)
             {
                 if (!ui.My.RolePower.SysAdmin)
