@@ -1800,6 +1800,7 @@ namespace velleno
       MatchCollection mc = reg.Matches(dataXml);
       List<string> ids = new List<string>();
       foreach (Match m in mc) ids.Add(m.Groups["sc"].Value);
+      if (Profile.MyShortcuts == null) return new List<Shortcut>();
       return Profile.MyShortcuts.FindAll(item => ids.Contains(item.ID));
     }
 
