@@ -3318,7 +3318,7 @@ namespace velleno
             string postValue = Request.Form[postEventArgumentID];
             bool sub = postValue.StartsWith("_");
             if (sub) postValue = postValue.TrimStart(new char[] { '_' });
-            var sp = postValue.Split('_');
+            var sp = postValue.Split(new char[] { '_' }, 2);
             string argCommand = sp[0], argValue = sp.Length > 1 ? sp[1] : "";
             switch (argCommand)
             {
