@@ -41,5 +41,24 @@ namespace WebPlatform.Tests
             Assert.Contains("没有权限", answer);
             Assert.Contains("没有权限", old);
         }
+
+        // A user who is no system admin, posting maint.aspx's 开始清理, is refused (没有权限) and nothing is cleaned.
+        [Fact]
+        public void APostbackIsForSystemAdminsOnlyToo()
+        {
+            foreach (string d in new[] { "Temp", "App_Data/Temp", "Thumbs", "Logs" }) Directory.CreateDirectory(Path.Combine(Site.Root, d));
+            string page = Site.Run("maint.aspx"), kept = Path.Combine(Site.Root, "Logs", "kept.txt");
+            File.WriteAllText(kept, "kept");
+            string plain = "u" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
+            System.Web.Security.Membership.CreateUser(plain, "pass1234", plain + "@example.com");
+            Util.SetPrincipal(plain);
+            try
+            {
+                var refusal = Assert.ThrowsAny<System.Exception>(() => Site.Run("maint.aspx", Site.Form(page, "cbLog", "on", "btnExe", "开始清理")));
+                Assert.Contains("没有权限", refusal.GetBaseException().Message);
+            }
+            finally { Util.SetPrincipal("admin"); }
+            Assert.True(File.Exists(kept));
+        }
     }
 }
