@@ -56,5 +56,16 @@ namespace WebPlatform.Tests
             }
             finally { Site.Session = null; }
         }
+
+        // table.aspx's 保存为… of the layouts' menu (btnOpr: "saveAsLayout_<name>}") with a name holding an underscore keeps
+        // the whole name.
+        [Fact]
+        public void ALayoutSavedAsANameWithAnUnderscoreKeepsIt()
+        {
+            Templet t = FormWithFilter();
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "__EVENTTARGET", "btnOpr", "__EVENTARGUMENT", "saveAsLayout_月报_北京}"));
+            Assert.NotNull(Templets.getTempletById(t.ID).ViewSetting.TableSetting.FindLayout("月报_北京"));
+        }
     }
 }
