@@ -67,7 +67,7 @@ namespace velleno
 				content.Add( t, fs );
 				fileName = t.Name + "(" + DateTime.Now.ToString("yyyy-MM-dd") + ").templet";
 			}
-			fileName = Util.FilterFileName(fileName);  //清除导出文件名中的非法字符
+			fileName = Util.FilterFileName(fileName).Replace("'", "_");  //清除导出文件名中的非法字符
 
 			if( ExistProtected( content.Keys ) ) //包含设置了导出密码的模板
 			{
@@ -168,7 +168,7 @@ namespace velleno
 			else
 				fileName = Sys.FullName;
 
-			fileName = Util.SpecificCharsProcess( fileName, Util.SpecificChars.FileNameIllegalChars, Util.SpecificCharsProcessMode.Replace );
+			fileName = Util.SpecificCharsProcess( fileName, Util.SpecificChars.FileNameIllegalChars, Util.SpecificCharsProcessMode.Replace ).Replace( "'", "_" );
 
 			fileName = Server.MapPath( "~/App_Data/Temp/" + fileName + "_备份_" + System.DateTime.Now.ToString( "yyyyMMdd" ) + ".zip" );
 			Templets.GenerateTempletBackup( ids, pwd, ref fileName );
