@@ -178,6 +178,11 @@ namespace velleno
             if (cbPrefix.Checked) tbPrefix.Text = r.Prefix;
             cbTime.Checked = !string.IsNullOrEmpty(r.TimeFormat);
             if (cbTime.Checked) tbTime.Text = r.TimeFormat;
+            ddlLoop.Items.Clear();
+            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
+            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
+            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
+            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
             cbSerial.Checked = r.SerialDigit > 0;
             if (cbSerial.Checked)
             {
@@ -188,10 +193,6 @@ namespace velleno
             }
             cbSuffix.Checked = !string.IsNullOrEmpty(r.Suffix);
             if (cbSuffix.Checked) tbSuffix.Text = r.Suffix.ToString();
-            ddlLoop.Items.Add(new ListItem("无", NumberPeriod.None.ToString()));
-            ddlLoop.Items.Add(new ListItem("日", NumberPeriod.Day.ToString()));
-            ddlLoop.Items.Add(new ListItem("月", NumberPeriod.Month.ToString()));
-            ddlLoop.Items.Add(new ListItem("年", NumberPeriod.Year.ToString()));
 
             ui.SetAutoCheck(cbPrefix, tbPrefix);
             ui.SetAutoCheck(cbTime, tbTime);
