@@ -174,8 +174,7 @@ namespace velleno {
 
         protected void sort(object sender, EventArgs e) {
             HtmlAnchor ha = (HtmlAnchor)sender;
-            string[] sa = ha.ID.Split(new char[] { '_' }, System.StringSplitOptions.RemoveEmptyEntries);
-            string sortWay = sa[0];
+            string sortWay = ha.ID.Substring(1);
             SortSetting ss = new SortSetting();
             ss.SortExpression = sortWay;
             if (setting.SortSetting != null && setting.SortSetting.SortExpression == ss.SortExpression)
@@ -241,7 +240,7 @@ namespace velleno {
             foreach (Control ctl in sub_sort.Controls) {
                 if (ctl is HtmlAnchor) {
                     HtmlAnchor ha = (HtmlAnchor)ctl;
-                    if (setting.SortSetting!=null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) && ha.ID.EndsWith(setting.SortSetting.SortExpression))
+                    if (setting.SortSetting!=null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) && ha.ID == "_" + setting.SortSetting.SortExpression)
                         ha.Attributes["class"] = setting.SortSetting.SortDirection.ToString();
                     else
                         ha.Attributes.Remove("class");
@@ -279,7 +278,7 @@ namespace velleno {
                         lsMed = Util.SplitToList(lsMed[0], new char[] { '#' }, false);
                         if (lsMed.Count > 1) value = lsMed[1];
                     }
-                    sb.Append(" img='" + value + "'></td></tr></table>");
+                    sb.Append(" img='" + HttpUtility.HtmlEncode(value) + "'></td></tr></table>");
                 } else
                     sb.Append(">" + tpt.Name+"</td></tr></table>");
 
