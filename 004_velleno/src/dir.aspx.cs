@@ -486,7 +486,7 @@ namespace velleno
                 {
                     HtmlAnchor a = (HtmlAnchor)ctl;
                     if (setting.SortSetting != null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) &&
-                        a.ID.EndsWith(setting.SortSetting.SortExpression))
+                        a.ID == "_" + setting.SortSetting.SortExpression)
                         a.Attributes["class"] = setting.SortSetting.SortDirection.ToString();
                     else
                         a.Attributes.Remove("class");
@@ -526,7 +526,7 @@ namespace velleno
                         srcs = Util.SplitToList(srcs[0], new char[] { '#' }, false);
                         if(srcs.Count > 1) src = srcs[1];
                     }
-                    builder.Append(" img='" + src + "'></td></tr></table>");
+                    builder.Append(" img='" + HttpUtility.HtmlEncode(src) + "'></td></tr></table>");
                 }
                 else
                 {
