@@ -347,7 +347,7 @@ namespace velleno.web
                 {
                     HtmlAnchor a = (HtmlAnchor)c;
                     if (setting.SortSetting != null && !string.IsNullOrEmpty(setting.SortSetting.SortExpression) &&
-                        a.ID.EndsWith(setting.SortSetting.SortExpression))
+                        a.ID == "_" + setting.SortSetting.SortExpression)
                         {
                         a.Attributes["class"] = setting.SortSetting.SortDirection.ToString();
                     }
