@@ -1070,7 +1070,7 @@ namespace velleno
 
       if (ad.State != NodeState.Completed && ad.EndTime.HasValue)
       {
-        int p = wf.getTimeUsed(ad.StartTime, ad.EndTime.Value, DateTime.Now);
+        int p = wf.getTimeUsed(ad.StartTime, ad.EndTime.Value, ad.FinishTime ?? DateTime.Now);
         sb.Append("<li class='mtop_s'>已用时间： <div class='progressBar'><div class='" + (p >= 100 ? "reject" : "finish") + "'");
         sb.Append(" style='width:" + Math.Min(p, 100) + "%'></div></div>" + (p > 1000 ? ">1000" : p.ToString()) + "%</li>");
       }
@@ -1546,7 +1546,7 @@ namespace velleno
             }
             else
             {
-              int day = int.Parse(ddld.SelectedValue);
+              int day = Math.Min(int.Parse(ddld.SelectedValue), DateTime.DaysInMonth(year, month));
               finder.StartTime = new DateTime(year, month, day);
               finder.EndTime = new DateTime(year, month, day).AddDays(1).AddSeconds(-1);
             }
@@ -1634,7 +1634,7 @@ namespace velleno
             }
             else
             {
-              int day = int.Parse(ddld_Tasks.SelectedValue);
+              int day = Math.Min(int.Parse(ddld_Tasks.SelectedValue), DateTime.DaysInMonth(year, month));
               finder.StartTime = new DateTime(year, month, day);
               finder.EndTime = new DateTime(year, month, day).AddDays(1).AddSeconds(-1);
             }
