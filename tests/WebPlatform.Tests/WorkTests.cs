@@ -227,5 +227,25 @@ namespace WebPlatform.Tests
             DateTime now = DateTime.Now;
             Assert.Equal(100, wf.getTimeUsed(now, now, now));
         }
+
+        [Fact]
+        public void FlowAndTaskSearchesTakeADayTheMonthLacks()
+        {
+            // trans.aspx's 查找 (查找事务 and 查找任务, offered once a form has a flow) with 在 …年2月30日: the day list offers 31
+            // days for every month.
+            Util.SetPrincipal("admin");
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new StringCollection { "admin" } } };
+            start.Nexts.Add(new Next { NextID = "end" });
+            wf.Save(new WorkFlow { TempletID = Templets.addTemplet("查找 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0), LastMender = "admin",
+                FlowNodes = new System.Collections.Generic.List<FlowNode> { start, new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() } } });
+            string page = Site.Run("trans.aspx");
+            string flows = Site.Run("trans.aspx", Site.Form(page, "s1", "findFlows$upPop|findFlows$btnOK", "findFlows$btnOK", "查找",
+                "findFlows$cbTime", "on", "findFlows$time", "rbSelect", "findFlows$ddlm", "2", "findFlows$ddld", "30"));
+            Assert.DoesNotContain("|error|", flows);
+            string tasks = Site.Run("trans.aspx?tab=finished", Site.Form(Site.Run("trans.aspx?tab=finished"), "s1", "findTasks$upPop|findTasks$btnOK",
+                "findTasks$btnOK", "查找", "findTasks$cbTime_Tasks", "on", "findTasks$time_Tasks", "rbSelect_Tasks", "findTasks$ddlm_Tasks", "2",
+                "findTasks$ddld_Tasks", "31"));
+            Assert.DoesNotContain("|error|", tasks);
+        }
     }
 }
