@@ -23,6 +23,7 @@ namespace velleno
                     && (reftUri.LocalPath.EndsWith(".aspx") || reftUri.LocalPath.EndsWith("to.htm"));
                 if (!isFromCurrentArticle) //防止XSS攻击
                     msg = Server.HtmlEncode(msg);
+                msg = Regex.Replace(msg, @"<\/?script[^>]*>|<(?:[^>""']|""[^""]*""|'[^']*')*(?<=[\s/""'])on\w+\s*=(?:[^>""']|""[^""]*""|'[^']*')*>?", m => m.Value.Replace("<", "&lt;").Replace(">", "&gt;"), RegexOptions.IgnoreCase);
             }
             content.InnerHtml = Util.SplitParagraph(msg, false);
 			var promptType = PromptType.Info;
