@@ -132,7 +132,7 @@ namespace velleno
                 if (int.TryParse(Request["task"], out taskID))
                 {
                     fi = wf.getFlowInstance(taskID, out curNode);
-                    if (!wf.TaskProcessable(taskID, fi.State, ui.My.UserInfo)) curNode = null;
+                    if (fi != null && !wf.TaskProcessable(taskID, fi.State, ui.My.UserInfo)) curNode = null;
                 }
                 else fi = wf.getFlowInstance(tid, rid);
                 if (fi == null) toFlow = false;
