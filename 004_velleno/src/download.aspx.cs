@@ -225,7 +225,7 @@ namespace velleno
                 {
                     response.StatusCode = 0xce;
                     string[] range = httpContext.Request.Headers["Range"].Split(new char[] { '=', '-' });
-                    readStart = Convert.ToInt64(range[1]);
+                    readStart = range[1].Length > 0 ? Convert.ToInt64(range[1]) : Math.Max(0L, fileLength - Convert.ToInt64(range[2]));
                     if ((readStart < 0L) || (readStart >= fileLength))
                         return false;
                 }
