@@ -21,11 +21,10 @@ namespace velleno
                 Response.Redirect("select.aspx");
             t = Templets.getTempletById(tid);
             if (t == null) ToShowMsg("该模板已被删除！", PromptType.Alert);
+            Model.TempletPower tpower = Power.getTempletPower(tid);
+            if (tpower.MainPower != Model.OperatePower.All) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
             if (!IsPostBack)
             {
-                Model.TempletPower tpower = Power.getTempletPower(tid);
-                if (tpower.MainPower != Model.OperatePower.All) ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
-
                 this.Title = t.Name + " > 录入 > 版式管理";
 
                 layoutTitle.InnerHtml = string.Format("{0} > 表单版式", t.Name);
@@ -95,7 +94,7 @@ namespace velleno
                 int width = found ? int.Parse(match.Groups["width"].Value) : 0;
                 int height = found ? int.Parse(match.Groups["height"].Value) : 0;
                 string fhtml = getFieldHtml(f, asBlock, width, height);
-                if (found) html = r.Replace(html, fhtml, 1);
+                if (found) html = r.Replace(html, fhtml.Replace("$", "$$"), 1);
                 else sb.AppendLine(fhtml);
             }
 
