@@ -166,13 +166,15 @@ namespace velleno {
     }
 
     /// <summary>
-    /// Returns true for a relative URL or an http(s) URL. A colon that follows the first '/', '?'
+    /// Returns true for a relative URL (not one that starts with // or a backslash, which browsers read as
+    /// another host) or an http(s) URL. A colon that follows the first '/', '?'
     /// or '#' is part of a path, query or fragment, not a scheme, so "a/b:c" counts as relative
     /// while " java\tscript:x" is read as the scheme "javascript" and refused.
     /// </summary>
     private static Boolean IsHttpOrRelativeUrl(String url) {
       // 浏览器会忽略空白及控制字符，判断协议前先去除
       String s = Regex.Replace(url, @"[\x00-\x20]", "");
+      if (s.StartsWith("//") || s.StartsWith("/\\") || s.StartsWith("\\")) return false;
       Int32 colon = s.IndexOf(':');
       if (colon < 0) return true;
       Int32 end = s.IndexOfAny(new Char[] { '/', '?', '#' });
