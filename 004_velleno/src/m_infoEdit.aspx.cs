@@ -88,8 +88,8 @@ namespace velleno
             }
             else info = new Info();
             info.Author = author;
-            if (Users.IsAnonymous(info.Author) && !infoPwr.AllowPublish)
-                ToShowMsg("会话超时，请重新登录操作！", PromptType.Alert);
+            if (!infoPwr.AllowPublish)
+                ToShowMsg(Users.IsAnonymous(info.Author) ? "会话超时，请重新登录操作！" : ui.getNoRightMsg(), PromptType.Alert);
             info.Title = tbTitle.Text.Trim();
             if (string.IsNullOrEmpty(info.Title))
                 throw new Exception("必须输入标题！");
@@ -108,6 +108,7 @@ namespace velleno
                 foreach (var file in uploader.Files)
                     info.Attachments.Add(file.FullName, file.OriName);
             }
+            else info.Attachments = null;
             infoid = Infos.saveInfo(info, cbWx.Checked);
             var path = Server.MapPath("~");
             foreach (var file in uploader.Files) //移动临时文件
