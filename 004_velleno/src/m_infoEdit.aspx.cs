@@ -111,6 +111,7 @@ namespace velleno
             else info.Attachments = null;
             infoid = Infos.saveInfo(info, cbWx.Checked);
             var path = Server.MapPath("~");
+            var failed = new System.Text.StringBuilder();
             foreach (var file in uploader.Files) //移动临时文件
             {
                 if (file.Temp)
@@ -121,7 +122,7 @@ namespace velleno
                             path + @"\InfoAttach\" + Sys.DatabaseType + @"\" + file.FullName);
                         file.Temp = false;
                     }
-                    catch { }
+                    catch { failed.Append(HttpUtility.HtmlEncode(file.OriName)).Append(' '); }
                 }
             }
             foreach (var file in uploader.deletedFiles)
@@ -133,6 +134,8 @@ namespace velleno
                 catch { }
             }
             uploader.deletedFiles = new List<string>();
+            if (failed.Length > 0)
+                ToShowMsg("内容已提交，但以下附件保存失败，请重新上传：" + failed.ToString(), PromptType.Alert);
             ToShowMsg("提交成功！<a href='m_page.aspx?src=" + Server.UrlEncode("info.aspx?inset=1&id=" + infoid) + "'>查看本文</a>，<a href='m_page.aspx?src="
                 + Server.UrlEncode("infolist.aspx?inset=1") + "'>进入" + Sys.InfoCenterText + "</a>", PromptType.Success);
         }
