@@ -115,7 +115,7 @@ namespace velleno
 			if (int.TryParse(Request["id"], out infoid)) info.ID = infoid;
 			info.Author = Util.getUserName();
 			if (info.ID > 0 && Infos.getInfo(infoid, info.Author, power)?.Author != info.Author) throw new Exception(ui.getNoRightMsg());
-			if (Users.IsAnonymous(info.Author) && !power.AllowPublish) throw new Exception("会话超时，请重新登录操作！");
+			if (!power.AllowPublish) throw new Exception(Users.IsAnonymous(info.Author) ? "会话超时，请重新登录操作！" : ui.getNoRightMsg());
 			info.Title = tbTitle.Text.Trim();
 			if (string.IsNullOrEmpty(info.Title)) throw new Exception("必须输入标题！");
 			info.Category = ddlTypes.SelectedValue;
