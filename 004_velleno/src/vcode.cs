@@ -45,9 +45,8 @@ namespace velleno
           if (rdNum >= 10) rdNum += 7;
           rdNum += 48;
           char charCode = (char)rdNum;
-          // '0' and '1' are dropped, and the loop draws again until len characters are kept; 'o'
-          // and 'l' never occur because only upper case is produced.
-          if ("01ol".IndexOf(charCode) <= -1)
+          // '0', '1', 'O' and 'L' are dropped, and the loop draws again until len characters are kept.
+          if ("01OL".IndexOf(charCode) <= -1)
             str += charCode.ToString();
         }
       }
