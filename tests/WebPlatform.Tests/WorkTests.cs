@@ -247,5 +247,24 @@ namespace WebPlatform.Tests
                 "findTasks$ddld_Tasks", "31"));
             Assert.DoesNotContain("|error|", tasks);
         }
+
+        [Fact]
+        public void ABulletinsAttachmentsAllTakenOutInMInfoEditAreGoneFromIt()
+        {
+            // A bulletin with one attachment, edited in m_infoEdit.aspx: its file ticked and 删除 (the uploader's btnDel), then 发布.
+            Util.SetPrincipal("admin");
+            string title = "附件" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            int id = Infos.saveInfo(new Info { Title = title, Author = "admin", Audited = true, SecLevel = 0,
+                Attachments = new System.Collections.Generic.Dictionary<string, string> { { "Fd4.txt", "d4" } } }, false);
+            Site.Session = Site.NewSession();
+            try
+            {
+                string url = "m_infoEdit.aspx?id=" + id, page = Site.Run(url);
+                page = Site.Run(url, "__VIEWSTATE", Site.ViewState(page), "uploader$cblFiles$0", "Fd4.txt", "uploader$btnDel.x", "5", "uploader$btnDel.y", "5", "sm", "uploader$fuPanel|uploader$btnDel");
+                Site.Run(url, "__VIEWSTATE", Site.ViewState(page), "tbTitle", title, "btnSubmit", "发布");
+            }
+            finally { Site.Session = null; }
+            Assert.Null(Infos.getInfo(id, "admin", new InfoPower { AllowRead = true, ReadLevel = 255 }).Attachments);
+        }
     }
 }
