@@ -317,5 +317,24 @@ namespace WebPlatform.Tests
             Assert.Matches(@"^D\d+$", templets.AddFolder(name, 0));
             Assert.Contains("重名", templets.AddFolder(name, 0));
         }
+
+        [Fact]
+        public void ADetailLayoutOpensForAFlowTaskThatIsGone()
+        {
+            // A form with a flow (start -> end) and a record; detailLayout.aspx in flow mode with the number of a task that no
+            // longer exists shows the record's layouts outside the flow.
+            Util.SetPrincipal("admin");
+            string formName = "流程 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            Templet t = Templets.getTempletById(Templets.addTemplet(formName, 0));
+            var start = new FlowNode { ID = wf.StartNodeID, Name = "开始", Type = NodeType.Start, Executor = new Executor { Users = new System.Collections.Specialized.StringCollection { "admin" } } };
+            var end = new FlowNode { ID = "end", Name = "结束", Type = NodeType.End, Executor = new Executor() };
+            start.Nexts.Add(new Next { NextID = end.ID });
+            wf.Save(new WorkFlow { TempletID = t.ID, FlowNodes = new List<FlowNode> { start, end }, LastMender = "admin" });
+            t = Templets.getTempletById(t.ID);
+            t.ViewSetting.EditSetting.Layouts = new List<EditLayout>();
+            Templets.Update(t);
+            int rid = Data.saveObjItem(new ObjItem { TempletId = t.ID, Builder = "admin", LastMender = "admin" }, null, null, DateTime.Now);
+            Assert.Contains(formName, Site.Run("detailLayout.aspx?tid=" + t.ID + "&rid=" + rid + "&mode=flow&task=" + int.MaxValue));
+        }
     }
 }
