@@ -348,7 +348,7 @@ namespace velleno
                         {
                             fc.Operator = CondOperator.等于;
                             MembershipUser user = Membership.GetUser();
-                            fc.Value1 = user.Email;
+                            fc.Value1 = user != null ? user.Email : null;
                         }
                         if (!String.IsNullOrEmpty(fc.Value1))
                         {
