@@ -209,7 +209,10 @@ namespace velleno
                 });
                 Templets.Update(t);
             }
-            catch { }
+            catch (Exception ex)
+            {
+                RegScript("alert('" + ui.ProcessMsgForJs("保存排序失败：" + ex.Message) + "');", "saveOrderError");
+            }
         }
         //当使用turePage分页时ajax不刷新DataGrid,可使用此方法强制刷新
         protected void AddScript(object sender, EventArgs e)
