@@ -144,7 +144,7 @@ namespace velleno
                             }
                             string msg = SendMail(user, newPwd);
                             if (!string.IsNullOrEmpty(msg) && msg.Contains("失败"))
-                                _msg.InnerHtml = "找回密码邮件发送失败！您的密码已被重置为“<span class='red'>" + Util.ToHtml(newPwd) + "</span>”，请登录后及时修改。";
+                                _msg.InnerHtml = "找回密码邮件发送失败！您的密码已被重置，请联系管理员重置密码。";
 
                             PwdRecovery.ActiveStepIndex = 2;
                         }
