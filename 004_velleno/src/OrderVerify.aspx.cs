@@ -222,7 +222,7 @@ namespace velleno
                                 needProcess = a <= t;
                                 break;
                             case CondOperator.等于:
-                                needProcess = a == t;
+                                needProcess = a.Date == t.Date;
                                 break;
                             case CondOperator.介于:
                                 DateTime e = DateTime.Parse(br.Value2);
@@ -447,7 +447,7 @@ namespace velleno
                                 needProcess = a <= t;
                                 break;
                             case CondOperator.等于:
-                                needProcess = a == t;
+                                needProcess = a.Date == t.Date;
                                 break;
                             case CondOperator.介于:
                                 DateTime e = DateTime.Parse(br.Value2);
