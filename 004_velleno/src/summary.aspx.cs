@@ -641,6 +641,7 @@ namespace velleno
         protected void SaveFormat(object sender, EventArgs e)
         {
             int tid = int.Parse(curTempletId.Value);
+            if (!Power.EnDataAdmin(tid)) throw new Exception("没有权限！");
             Templet t = Templets.getTempletById(tid);
             OverViewFormat oldMode = t.ViewSetting.OverViewSetting.ViewFormat;
             OverViewFormat newMode = (OverViewFormat)Enum.Parse(typeof(OverViewFormat), rblMode.SelectedValue);
