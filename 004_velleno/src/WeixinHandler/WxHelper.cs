@@ -437,6 +437,11 @@ namespace velleno.WeixinHandler
           var fileName = who + "_" + DateTime.Now.ToString("yyMMdd");
           var saveName = "wx_" + Util.RanCode(5) + ext;
           var fileAbsPath = Sys.AppPath + "Files\\" + Sys.DatabaseType + "\\" + saveName;
+          while (System.IO.File.Exists(fileAbsPath))
+          {
+            saveName = "wx_" + Util.RanCode(5) + ext;
+            fileAbsPath = Sys.AppPath + "Files\\" + Sys.DatabaseType + "\\" + saveName;
+          }
           using (var fs = new System.IO.FileStream(fileAbsPath, System.IO.FileMode.Create))
           {
             foreach (var b in file)
