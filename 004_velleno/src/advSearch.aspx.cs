@@ -374,6 +374,8 @@ namespace velleno
         /// </summary>
         protected void SaveFilter(object sender, EventArgs e)
         {
+            if (!Power.EnDataAdmin(tid, t.WorkFlow != null ? Power.getMaxTempletPower() : Power.getTempletPower(tid)))
+                throw new Exception(ui.getNoRightMsg());
             bool forOverride = Request.Form[postEventArgumentID] == "_"; // 覆盖
             Filter filter = BuildFilter();
             Data.getCommand(t, null, filter, true, false, null, null);
@@ -558,19 +560,19 @@ namespace velleno
                             if (dbType == DbType.Decimal)
                             {
                                 decimal d = 0M;
-                                if (!string.IsNullOrEmpty(cond.Value1) && !decimal.TryParse(cond.Value1, out d) && !Regs.VarOrCode.IsMatch(cond.Value1))
+                                if (!string.IsNullOrEmpty(cond.Value1) && !decimal.TryParse(cond.Value1, out d) && Regs.VarOrCode.Match(cond.Value1).Value != cond.Value1)
                                     throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
-                                if (cond.Operator == CondOperator.介于 && !string.IsNullOrEmpty(cond.Value2) && !decimal.TryParse(cond.Value2, out d) && !Regs.VarOrCode.IsMatch(cond.Value2))
+                                if (cond.Operator == CondOperator.介于 && !string.IsNullOrEmpty(cond.Value2) && !decimal.TryParse(cond.Value2, out d) && Regs.VarOrCode.Match(cond.Value2).Value != cond.Value2)
                                     throw new Exception("条件" + i + "中只能输入数字作为搜索关键字！");
                             }
                             else if (dbType == DbType.DateTime)
                             {
                                 System.DateTime time = System.DateTime.Now;
                                 string other;
-                                if (!string.IsNullOrEmpty(cond.Value1) && !Time.CheckInputTime(cond.Value1, out other, out time) && !Regs.Now.IsMatch(cond.Value1) && !Regs.VarOrCode.IsMatch(cond.Value1))
+                                if (!string.IsNullOrEmpty(cond.Value1) && !Time.CheckInputTime(cond.Value1, out other, out time) && !Regs.Now.IsMatch(cond.Value1) && Regs.VarOrCode.Match(cond.Value1).Value != cond.Value1)
                                     throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
                                 if (cond.Operator == CondOperator.介于 && !string.IsNullOrEmpty(cond.Value2) && !Time.CheckInputTime(cond.Value2, out other, out time)
-                                    && !Regs.Now.IsMatch(cond.Value2) && !Regs.VarOrCode.IsMatch(cond.Value2)) //日期跨段
+                                    && !Regs.Now.IsMatch(cond.Value2) && Regs.VarOrCode.Match(cond.Value2).Value != cond.Value2) //日期跨段
                                     throw new Exception("条件" + i + "中只能输入日期时间值作为搜索关键字！");
                             }
                             else if (cond.Operator == CondOperator.介于) // 字段类型不是数字、时间
@@ -658,6 +660,8 @@ namespace velleno
 
         protected void SaveLayout(object sender, EventArgs e)
         {
+            if (!Power.EnDataAdmin(tid, t.WorkFlow != null ? Power.getMaxTempletPower() : Power.getTempletPower(tid)))
+                throw new Exception(ui.getNoRightMsg());
             string plaStr = Request.Form[postEventArgumentID];
             string[] placeholders = plaStr.Split(",".ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries);
             List<int> idxPlaceholders = new List<int>(); //占位条件索引列表
