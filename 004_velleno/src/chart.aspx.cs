@@ -446,7 +446,7 @@ namespace velleno
             }
             catch (Exception ex)
             {
-                ScriptManager.RegisterStartupScript(this, this.GetType(), "showErr", "showMsg('" + ui.ProcessMsgForJs(ex.Message) + "');", true);
+                ScriptManager.RegisterStartupScript(this, this.GetType(), "showErr", "showMsg('" + ui.ProcessMsgForJs(HttpUtility.HtmlEncode(ex.Message)) + "');", true);
             }
         }
 
