@@ -447,6 +447,7 @@ namespace velleno
             // The id comes from the posted event argument. Without View power on the folder, the
             // change is rejected and the previous folder stays.
             Dir d = Dirs.getDirById(int.Parse(id));
+            if (d == null) throw new Exception("该目录已不存在，请重新选择！");
             if (!Power.chkDirPower(d.ID, OperatePower.Read))
                 throw new Exception("您没有权限搜索该目录！请重新选择，或联系管理员授予权限。");
 
