@@ -50,5 +50,34 @@ namespace WebPlatform.Tests
                 Assert.Contains("returnTo('default.aspx'", SignIn("login.aspx", "admin", "velleno123"));
             }
         }
+
+        [Fact]
+        public void TheMobilePagesPasswordRecoveryDoesNotShowTheNewPasswordWhenItsMailFails()
+        {
+            // 忘记密码 on the mobile sign-in page (m_login.aspx, no security question): the administrator's name with a mail
+            // address and 下一步; no mail server answers, so the new password does not reach the address
+            Sys.EnPasswordRecovery = true;
+            Directory.CreateDirectory(Path.Combine(Site.Root, "App_Themes"));   // the mails' style sheet (MailTask inlines it)
+            if (!File.Exists(Path.Combine(Site.Root, "App_Themes", "alone.css"))) File.WriteAllText(Path.Combine(Site.Root, "App_Themes", "alone.css"), "");
+            var admin = System.Web.Security.Membership.GetUser("admin");
+            string email = admin.Email;
+            admin.Email = "admin@mail.example";
+            System.Web.Security.Membership.UpdateUser(admin);
+            try
+            {
+                Util.SetPrincipal(null);
+                string page = Site.Run("m_login.aspx");
+                page = Site.Run("m_login.aspx", Site.Form(page, "pop$PwdRecovery$tbUserName", "admin",
+                    "pop$PwdRecovery$StartNavigationTemplateContainerID$StartNextButton", "下一步"));
+                Assert.Contains("您的密码已被重置，请联系管理员重置密码", page);
+                Assert.DoesNotContain("已被重置为", page);
+            }
+            finally
+            {
+                admin.Email = email;
+                System.Web.Security.Membership.UpdateUser(admin);
+                Users.SetPassword(admin, "velleno123");
+            }
+        }
     }
 }
