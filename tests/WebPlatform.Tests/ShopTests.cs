@@ -71,5 +71,30 @@ namespace WebPlatform.Tests
             Assert.Equal(OrderStatus.待付款, read.OrderStatus);
             Assert.Contains("待付款", read.OperaLog[0].Log);
         }
+
+        [Fact]
+        public void ARuleOnTodaysOrderDateAppliesOnTheOrderPage()
+        {
+            // eShopSetting's rule 下单时间 等于 today's date, ×0.9; the customer's cart holds one of the goods
+            Util.SetPrincipal("admin");
+            var rules = Sys.EShopSetting.BusinessRules;
+            Sys.EShopSetting.BusinessRules = new List<BusinessRule> { new BusinessRule { RuleName = "当日九折", Basis = "下单时间",
+                CondOperator = CondOperator.等于, Value1 = DateTime.Today.ToString("yyyy-MM-dd"), OperaChar = "×", OperaNum = 0.9 } };
+            try
+            {
+                Templet t = Templets.getTempletById(Templets.addTemplet("商品 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0));
+                int id = Data.saveObjItem(new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2), null, null, DateTime.Now, null, null);
+                var profile = new ProfileCommon();
+                profile.Initialize("admin", true);
+                profile.ShoppingCart = new Cart();
+                profile.ShoppingCart.Add(t.ID, id, "桃", 10, "元");
+                profile.Save();
+
+                // OrderVerify.aspx shows the rule's step and the total after it
+                string page = Site.Run("OrderVerify.aspx");
+                Assert.Contains("当日九折：<span class='red'>10.00×0.9=9.00元</span>", page);
+            }
+            finally { Sys.EShopSetting.BusinessRules = rules; }
+        }
     }
 }
