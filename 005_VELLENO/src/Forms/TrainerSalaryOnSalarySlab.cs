@@ -115,7 +115,7 @@ namespace VELLENO.Forms
                 // Slab rows are matched by this batch and by the enrolled count falling in
                 // StartNo..EndNo; a null AmtPerStud comes back as 0, so a matched slab with no
                 // amount gives a salary of 0 rather than failing.
-                dsInstallDet = GetData.getInfo("Select studID,StudPay from InstallmentDetails where StudID in (" + studID.TrimEnd(',') + ") And PayDate Between #" + startdt.Date + "# And #" + enddt.Date + "#", "InstallmentDetails");
+                dsInstallDet = GetData.getInfo("Select studID,StudPay from InstallmentDetails where StudID in (" + studID.TrimEnd(',') + ") And PayDate Between #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(startdt.Date) + "# And #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(enddt.Date) + "#", "InstallmentDetails");
                 DataTable dtCalc = new DataTable("SalaryCalculation");
                 dtCalc.Columns.Add("StudFeesPaid", System.Type.GetType("System.Int32"));
                 dtCalc.Columns.Add("SlabAmount", System.Type.GetType("System.Int32"));
