@@ -543,7 +543,7 @@ namespace VELLENO.Forms
                 foreach (DataGridViewRow dgvr in grdSubject.Rows) {
                     if (Convert.ToInt32(dgvr.Cells[0].Value) == 1) {
                         lstrowindex = dgvr.Index;
-                        subInstallments = paymentamount * Convert.ToInt32(dgvr.Cells[3].Value) / (totalremaining - remAmount);
+                        subInstallments = Convert.ToInt32(Convert.ToInt64(paymentamount) * Convert.ToInt32(dgvr.Cells[3].Value) / (totalremaining - remAmount));
                         dummy += subInstallments;
                         dgvr.Cells[4].Value = subInstallments;
                     }
