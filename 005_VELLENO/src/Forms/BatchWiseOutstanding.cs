@@ -542,11 +542,12 @@ namespace VELLENO.Forms
                             if (clssms.smsmode == "ServerString")
                             {
                                 strSmsString = clssms.sendsms(studid, strmessage, ref status);
-                                // A single "ERROR" ends the whole send; recipients already sent to
-                                // are not recorded.
+                                // A single "ERROR" ends the whole send after logging the recipients
+                                // already sent to.
                                 strStatus = clssms.SendSMSBulk(strSmsString);
                                 if (strStatus == "ERROR")
                                 {
+                                    clssms.Insert_SMSDetails(smsstring, clssms.smsmode, "Payment");
                                     getSettings.Message_Error("Could not send message. Please check your internet connection Or Invalid URL.");
                                     lblSendingStatus.Text = "";
                                     return;
