@@ -342,10 +342,10 @@ namespace VELLENO.Forms
                                 data = clsSms.sendsms(studID.TrimEnd(','), txtMessage.Text.Trim(), ref msgParts);
                                 Result = clsSms.SendSMSBulk(data);
                                 // A failure returns at once, so students after this one are not
-                                // sent to. Messages already sent in this click are not logged,
-                                // because Insert_SMSDetails is never reached.
+                                // sent to. Messages already sent in this click are logged first.
                                 if (Result == "ERROR")
                                 {
+                                    clsSms.Insert_SMSDetails(ResponseCodes, clsSms.smsmode, "Message");
                                     getSettings.Message_Error("Could not send message. Please check your internet connection Or Invalid URL.");
                                     lblSendingStatus.Text = "";
                                     return;
