@@ -1398,7 +1398,8 @@ namespace VELLENO.Forms
                     }
                     // A cheque number must be exactly 6 characters and must not be zero. 000000
                     // and 12345 are both rejected.
-                    if (Convert.ToInt32(txtChequeNo.Text) == 0 | txtChequeNo.Text.Length != 6)
+                    int iChequeNo;
+                    if (!int.TryParse(txtChequeNo.Text, out iChequeNo) || iChequeNo == 0 | txtChequeNo.Text.Length != 6)
                     {
                         getSettings.Message_Warning("Invalid cheque no.");
                         txtChequeNo.Focus();
