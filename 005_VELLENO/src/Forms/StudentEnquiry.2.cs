@@ -532,7 +532,7 @@ namespace VELLENO.Forms
             dbsync.M_LName = txtM_LName.Text.Trim();
             dbsync.State = cboState.Text.Trim();
             dbsync.Pincode = txtPincode.Text.Trim();
-            dbsync.Remarks = txtEnqRemarks.Text.Replace("'", "''").Trim();
+            dbsync.Remarks = txtEnqRemarks.Text.Trim();
 
             if (imgSource == "Browse")
             {
