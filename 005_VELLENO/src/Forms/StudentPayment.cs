@@ -315,7 +315,7 @@ namespace VELLENO.Forms
             process = new processing(); 
             studentname = ddlStudent.Text;
             studentid = ddlStudent.SelectedValue != null ? ddlStudent.SelectedValue.ToString() : "0";
-            if (GetData.IsNumeric(txtRegNo.Text.Trim())) { txtRegNo.Text = txtRegNo.Text.PadLeft(7, '0'); }
+            if (GetData.IsNumeric(txtRegNo.Text.Trim())) { txtRegNo.Text = txtRegNo.Text.Trim().PadLeft(7, '0'); }
             regNo = txtRegNo.Text.Trim();
             obj.studReceipt = new frmStdRecipt();
             obj.studReceipt.MdiParent = this.MdiParent;
