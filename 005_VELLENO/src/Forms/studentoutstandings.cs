@@ -71,12 +71,12 @@ namespace VELLENO.Forms
 
                     int number;
                     // Registration numbers that parse as integers are padded to seven digits with
-                    // leading zeros, so "42" is looked up as "0000042". The untrimmed text is
-                    // padded, so surrounding spaces are kept and count toward the width.
+                    // leading zeros, so "42" is looked up as "0000042". The trimmed text is
+                    // padded, so surrounding spaces do not count toward the width.
                     // Non-numeric input is looked up exactly as typed after trimming.
                     bool result = Int32.TryParse(regno, out number);
                     if (result)
-                        regno = txtRegNo.Text.PadLeft(7, '0');
+                        regno = regno.PadLeft(7, '0');
                     else
                         regno = txtRegNo.Text.Trim();
 
