@@ -88,8 +88,8 @@ namespace velleno
             }
             else info = new Info();
             info.Author = author;
-            if (Users.IsAnonymous(info.Author) && !infoPwr.AllowPublish)
-                ToShowMsg("会话超时，请重新登录操作！", PromptType.Alert);
+            if (!infoPwr.AllowPublish)
+                ToShowMsg(Users.IsAnonymous(info.Author) ? "会话超时，请重新登录操作！" : ui.getNoRightMsg(), PromptType.Alert);
             info.Title = tbTitle.Text.Trim();
             if (string.IsNullOrEmpty(info.Title))
                 throw new Exception("必须输入标题！");
@@ -108,8 +108,10 @@ namespace velleno
                 foreach (var file in uploader.Files)
                     info.Attachments.Add(file.FullName, file.OriName);
             }
+            else info.Attachments = null;
             infoid = Infos.saveInfo(info, cbWx.Checked);
             var path = Server.MapPath("~");
+            var failed = new System.Text.StringBuilder();
             foreach (var file in uploader.Files) //移动临时文件
             {
                 if (file.Temp)
@@ -120,7 +122,7 @@ namespace velleno
                             path + @"\InfoAttach\" + Sys.DatabaseType + @"\" + file.FullName);
                         file.Temp = false;
                     }
-                    catch { }
+                    catch { failed.Append(HttpUtility.HtmlEncode(file.OriName)).Append(' '); }
                 }
             }
             foreach (var file in uploader.deletedFiles)
@@ -132,6 +134,8 @@ namespace velleno
                 catch { }
             }
             uploader.deletedFiles = new List<string>();
+            if (failed.Length > 0)
+                ToShowMsg("内容已提交，但以下附件保存失败，请重新上传：" + failed.ToString(), PromptType.Alert);
             ToShowMsg("提交成功！<a href='m_page.aspx?src=" + Server.UrlEncode("info.aspx?inset=1&id=" + infoid) + "'>查看本文</a>，<a href='m_page.aspx?src="
                 + Server.UrlEncode("infolist.aspx?inset=1") + "'>进入" + Sys.InfoCenterText + "</a>", PromptType.Success);
         }

@@ -271,5 +271,128 @@ namespace Institute.Tests
                 Assert.Equal("0000012", cCopyTable.getInfo(destination, "SELECT RegistrationNumber FROM StudentReg", "T").Tables[0].Rows[0][0]);
             }
         }
+
+        /// <summary>
+        /// An upgrade into a blank database that holds the expense type Rent already (one of the tables frmUpgrade lets
+        /// stand) gives the older database's other types new numbers, and each expense keeps its type.
+        /// </summary>
+        [Fact]
+        public void Backup_AnUpgradeKeepsEachExpenseWithItsType()
+        {
+            string scripts = Path.GetDirectoryName(new Uri(typeof(Institute).Assembly.CodeBase).LocalPath);
+            string blank = Path.Combine(Folder, "CIMSDB_Temp.mdb");
+            Assert.Equal(0, Jet.Program.Main(new[] { blank, Path.Combine(scripts, "CIMSDB.sql"), Path.Combine(scripts, "CIMSDB_Blank_Migration.sql") }));
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Salary" }, 1));
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 2, "Rent" }, 1));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 1, 700, DateTime.Now.Date }, 2));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 2, 300, DateTime.Now.Date }, 2));
+            string older = Path.Combine(Folder, "CIMSDB.mdb");
+            using (OleDbConnection source = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + older))
+            using (OleDbConnection destination = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + blank))
+            {
+                destination.Open();
+                using (OleDbCommand rent = new OleDbCommand("INSERT INTO ExpenseTypes (ID, Type) VALUES (1, 'Rent')", destination))
+                    Assert.Equal(1, rent.ExecuteNonQuery());
+                destination.Close();
+                Assert.Equal(2, cCopyTable.CopyTable(source, destination, "SELECT * FROM Expenses", "Expenses"));
+                Assert.Equal(1, cCopyTable.CopyTableModify(source, destination, "SELECT * FROM ExpenseTypes", "ExpenseTypes"));
+                DataTable expenses = cCopyTable.getInfo(destination, "SELECT t.Type, e.Amount FROM Expenses e INNER JOIN ExpenseTypes t ON e.ExpenseTypeID=t.ID ORDER BY e.Amount", "T").Tables[0];
+                Assert.Equal(new[] { "Rent 300", "Salary 700" }, expenses.Rows.Cast<DataRow>().Select(r => r[0] + " " + Convert.ToInt32(r[1])).ToArray());
+            }
+        }
+
+        [Fact]
+        public void Timetable_TheRoomTimetableShowsABatchOfItsLastHalfHour()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 3, "Early", 10, 1, "R1" }, 4));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID", "RoomNo" }, new object[] { 4, "Late", 10, 1, "R1" }, 4));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 1, new DateTime(1899, 12, 30, 16, 0, 0), new DateTime(1899, 12, 30, 16, 30, 0) }, 3));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 4, 2, new DateTime(1899, 12, 30, 16, 30, 0), new DateTime(1899, 12, 30, 17, 0, 0) }, 3));
+            using (RoomNoWiseTimeTableReport frm = new RoomNoWiseTimeTableReport())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlRoomNo")).SelectedIndex = 1;
+                Click(frm, "btnGo");
+                Stopwatch wait = Stopwatch.StartNew();
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataTable chart = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "BatchTimeTableChart");
+                obj.studReceipt.Dispose();
+                Assert.Equal(new[] { "04:00 PM-04:30 PM", "04:30 PM-05:00 PM" }, chart.Rows.Cast<DataRow>().Select(r => (string)r["Time"]));
+                Assert.Contains("Late", chart.Rows[1]["Tue"].ToString());
+            }
+        }
+
+        [Fact]
+        public void Staff_CourseWiseSalaryIsCalculatedAgainWithTheSamePayment()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("TrainerCourseFeePay", new object[] { "SubFeeID", "SubID", "TrainerID", "Amount", "BatchID" }, new object[] { 1, 10, 1, 5000, 3 }, 4));
+            using (TrainerCourseWiseSalary frm = new TrainerCourseWiseSalary { trainerID = 1, batchID = 3, strBatchName = "Morning", PaymentDate = DateTime.Now.Date })
+            {
+                frm.Show();
+                DataGridViewRow row = ((DataGridView)Field(frm, "dgvPaymentEntry")).Rows[0];
+                row.Cells[6].Value = 3000;
+                Click(frm, "btnCalculate");
+                Click(frm, "btnCalculate");
+                Assert.Empty(Messages);
+                Assert.Equal(3000, Convert.ToInt32(row.Cells[4].Value));
+                Assert.Equal(2000, Convert.ToInt32(row.Cells[5].Value));
+            }
+        }
+
+        /// <summary>Batch Search's timetable runs to the latest batch's end: a batch in its last half hour has its row.</summary>
+        [Fact]
+        public void Timetable_BatchSearchsTimetableHoldsTheLastHalfHour()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("BatchDays", new object[] { "dBatchID", "nDay", "startTime", "endTime" },
+                new object[] { 3, 1, new DateTime(1899, 12, 30, 9, 30, 0), new DateTime(1899, 12, 30, 10, 0, 0) }, 3));
+            using (frmBatchsearch search = new frmBatchsearch())
+            {
+                search.Show();
+                Click(search, "btnShowBtchTimeTbl");
+                Stopwatch wait = Stopwatch.StartNew();
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                {
+                    Application.DoEvents();
+                    System.Threading.Thread.Sleep(50);
+                }
+                DataTable chart = ((DataSet)Field(search, "repds")).Tables["BatchTimeTableChart"];
+                Assert.Equal(new[] { "09:00 AM-09:30 AM", "09:30 AM-10:00 AM" }, chart.Rows.Cast<DataRow>().Select(r => r["Time"].ToString()));
+                Assert.Contains("Morning", chart.Rows[1]["Mon"].ToString());
+                OpenForms().Single(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt).Close();
+            }
+        }
+
+        /// <summary>A month of fractional hours at an hourly rate with a fraction is worked out and saved as it is.</summary>
+        [Fact]
+        public void Staff_AnHourlySalaryOfFractionalHoursAtAFractionalRateIsSaved()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "Teaching" }, new object[] { 1, "Meena", "Iyer", true }, 3));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("HourlyPayment", new object[] { "HourlyID", "TrainerID", "HourlyAmt", "BatchID" }, new object[] { 1, 1, 95.5m, 3 }, 3));
+            foreach (int day in new[] { 4, 5 })
+                Assert.Equal(1, Sync.SaveData("TrainerAttendanceDuration", new object[] { "TrainerID", "BatchID", "AttendanceDate", "Duration" },
+                    new object[] { 1, 3, new DateTime(2024, 3, day), 6.25 }, 3));
+            using (TrainerHourlySalary frm = new TrainerHourlySalary { trainerID = 1, batchID = 3, monthNo = 3, yearNo = 2024 })
+            {
+                frm.Show();
+                Click(frm, "btnSave");
+            }
+            DataRow saved = Query("SELECT TotalDuration, HourlyPayment, NetSalary FROM PaymentTypeWise_Hourly").Rows.Cast<DataRow>().Single();
+            Assert.Equal(12.5, Convert.ToDouble(saved["TotalDuration"]));
+            Assert.Equal(95.5, Convert.ToDouble(saved["HourlyPayment"]));
+            Assert.Equal(1194, Convert.ToInt32(saved["NetSalary"]));   // 12.5 hours at 95.5 is 1193.75
+        }
     }
 }

@@ -485,5 +485,82 @@ namespace Institute.Tests
                     System.IO.File.Delete(photo);
             }
         }
+
+        [Fact]
+        public void Enquiries_TheCallSummaryCountsEveryCallOfTheDay()
+        {
+            Assert.Equal(1, Sync.SaveData("FollowupStatus", new object[] { "ID", "Status", "Productive" }, new object[] { 1, "Interested", true }, 2));
+            for (int i = 1; i <= 3; i++)
+                Assert.Equal(1, Sync.SaveData("FollowupDetails", new object[] { "StudID", "CallDate", "Remarks", "CalledBy", "Status" }, new object[] { 1, DateTime.Now.Date.AddHours(9 + i), "Call " + i, 1, 1 }, 4));
+            using (CallSummaryOfDay frm = new CallSummaryOfDay())
+            {
+                frm.Show();
+                Click(frm, "btnShow");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataRow row = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "UserwiseProductiveCount").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal("1", row["UserID"].ToString());
+                Assert.Equal("3", row["Productive"].ToString());
+                Assert.Equal("0", row["Unproductive"].ToString());
+            }
+        }
+
+        [Fact]
+        public void PaymentReports_TheAccountStatementIsMadeBeforeAnyInstallmentIsPaid()
+        {
+            Assert.Equal(1, Sync.SaveData("ExpenseTypes", new object[] { "ID", "Type" }, new object[] { 1, "Rent" }, 1));
+            Assert.Equal(1, Sync.SaveData("Expenses", new object[] { "ExpenseTypeID", "Amount", "ExpenseDate" }, new object[] { 1, 500, DateTime.Now.Date }, 2));
+            using (AccountStatementReports frm = new AccountStatementReports())
+            {
+                frm.Show();
+                Click(frm, "btnView");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                Control viewer = (Control)Field(obj.studReceipt, "crystalReportViewer1");
+                DataRow opening = Shown(viewer, "AccountStatement").Rows.Cast<DataRow>().Single();
+                DataRow expense = Shown(viewer, "CreditAmount").Rows.Cast<DataRow>().Single();
+                obj.studReceipt.Dispose();
+                Assert.Equal(0, Convert.ToInt32(opening["OpeningBalance"]));
+                Assert.Equal("Rent (Expense)", expense["Name"]);
+                Assert.Equal(-500, Convert.ToInt32(expense["Balance"]));
+            }
+        }
+
+        [Fact]
+        public void Attendance_AStudentAbsentFromEverySessionIsReportedAbsent()
+        {
+            int id = NewStudent("Om", "Pal", 1);
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, id, 0 }, 2));
+            Assert.Equal(1, Sync.SaveData("AttendanceMaster", new object[] { "AttendanceID", "BatchId", "AttendanceDate" }, new object[] { 1, 3, DateTime.Now.Date }, 2));
+            using (StudentAttendanceDatewise frm = new StudentAttendanceDatewise())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "cmbBatch1")).SelectedIndex = 1;
+                ((ComboBox)Field(frm, "cmbStudent")).SelectedValue = id.ToString();
+                Click(frm, "comButton1");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataTable sessions = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "studentpresenty");
+                obj.studReceipt.Dispose();
+                Assert.Equal("Absent", sessions.Rows.Cast<DataRow>().Single()["Status"]);
+            }
+        }
+
+        [Fact]
+        public void Settings_SmtpDetailsWithoutAPortAreRefused()
+        {
+            Assert.True(SignIn("admin", "admin"));
+            getSettings.UserPermission(23);
+            using (frmSettings frm = new frmSettings())
+            {
+                frm.Show();
+                ((TabControl)Field(frm, "t")).SelectedIndex = 2;
+                Set(frm, "txtSMTPServer", "127.0.0.1");
+                Set(frm, "txtSMTPUserID", "office");
+                Set(frm, "txtSMTPPassword", "secret1");
+                Set(frm, "txtEmailPortNo", "");
+                Click(frm, "btnSMTPSave");
+            }
+            Assert.Contains("Please enter port number. ", Messages);
+        }
     }
 }

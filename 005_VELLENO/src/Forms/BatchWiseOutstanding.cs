@@ -139,7 +139,7 @@ namespace VELLENO.Forms
                     {
                         strStatus = strStatus + 3;
                     }
-                    dsInfo = GetData.getInfo("Select StudID as StudID,FName as FName, MName ,LName as LName,Contact as Contact,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus,RegistrationNumber From StudentReg where StudID IN (" + strIntId + ") AND StudStatus IN (" + strStatus + ")", "StudentReg");
+                    dsInfo = GetData.getInfo("Select StudID as StudID,FName as FName, MName ,LName as LName,Contact as Contact,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus,RegistrationNumber From StudentReg where StudID IN (" + strIntId + ") AND StudStatus IN (" + strStatus.TrimEnd(',') + ")", "StudentReg");
 
                     ArrayList multilist = new ArrayList();
                     DataSet multidata = new DataSet();
@@ -410,11 +410,16 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             GlobalClass.showProcess = false;
+            if (e.Error != null)
+            {
+                getSettings.Message_Error(e.Error.Message);
+                return;
+            }
             if (task == "send")
             {
                 if (rdbByEmail.Checked == true)
                 {
-                    if (txtSubject.Text == "")
+                    if (txtSubject.Text.Trim() == "")
                     {
                         getSettings.Message_Warning("Please enter subject.");
                         txtSubject.Focus();
@@ -493,6 +498,10 @@ namespace VELLENO.Forms
             {
                 getSettings.Message_Warning("Please select batch");
             }
+            else if (payment == null || payment.Columns.Count == 0)
+            {
+                getSettings.Message_Warning("Please view the outstanding installments first.");
+            }
             else
             {
                 // Reads payment, so View must be run for the current batch before sending.
@@ -533,11 +542,12 @@ namespace VELLENO.Forms
                             if (clssms.smsmode == "ServerString")
                             {
                                 strSmsString = clssms.sendsms(studid, strmessage, ref status);
-                                // A single "ERROR" ends the whole send; recipients already sent to
-                                // are not recorded.
+                                // A single "ERROR" ends the whole send after logging the recipients
+                                // already sent to.
                                 strStatus = clssms.SendSMSBulk(strSmsString);
                                 if (strStatus == "ERROR")
                                 {
+                                    clssms.Insert_SMSDetails(smsstring, clssms.smsmode, "Payment");
                                     getSettings.Message_Error("Could not send message. Please check your internet connection Or Invalid URL.");
                                     lblSendingStatus.Text = "";
                                     return;

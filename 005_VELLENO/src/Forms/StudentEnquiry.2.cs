@@ -151,7 +151,7 @@ namespace VELLENO.Forms
                         }
                     }
                 }
-                catch (Exception) { rowIndex = dgSubject.CurrentRow.Index; return; }
+                catch (Exception ex) { rowIndex = dgSubject.CurrentRow.Index; Class.getSettings.Message_Error(ex.Message); return; }
             }
         }
 
@@ -532,7 +532,7 @@ namespace VELLENO.Forms
             dbsync.M_LName = txtM_LName.Text.Trim();
             dbsync.State = cboState.Text.Trim();
             dbsync.Pincode = txtPincode.Text.Trim();
-            dbsync.Remarks = txtEnqRemarks.Text.Replace("'", "''").Trim();
+            dbsync.Remarks = txtEnqRemarks.Text.Trim();
 
             if (imgSource == "Browse")
             {
@@ -656,10 +656,12 @@ namespace VELLENO.Forms
             this.Close();
         }
         
+        private bool setFieldsDone = false;
         private void studentEnquiry_Activated(object sender, EventArgs e)
         {
-            if (m_Isupdate)
+            if (m_Isupdate && !setFieldsDone)
             {
+                setFieldsDone = true;
                 SetFields();
             }
         }

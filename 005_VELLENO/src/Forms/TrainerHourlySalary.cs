@@ -416,8 +416,8 @@ namespace VELLENO.Forms
             int salary = 0;
             DataTable dtH_Sal = new DataTable();
             dtH_Sal.Columns.Add("TrainerID", Type.GetType("System.Int32"));
-            dtH_Sal.Columns.Add("TotalDuration", Type.GetType("System.Int32"));
-            dtH_Sal.Columns.Add("HourlyAmount", Type.GetType("System.Int32"));
+            dtH_Sal.Columns.Add("TotalDuration", Type.GetType("System.Double"));
+            dtH_Sal.Columns.Add("HourlyAmount", Type.GetType("System.Double"));
             dtH_Sal.Columns.Add("HourlySalary", Type.GetType("System.Int32"));
             DataRow drH_Sal;
 
@@ -535,7 +535,7 @@ namespace VELLENO.Forms
 
         private void ddlYear_SelectedIndexChanged(object sender, EventArgs e)
         {
-            if (ddlYear.SelectedIndex > 0)
+            if (ddlYear.SelectedIndex > 0 && ddlMonth.SelectedIndex > 0)
             {
                 month = Convert.ToInt32(ddlMonth.SelectedIndex);
                 year = Convert.ToInt32(ddlYear.Text);

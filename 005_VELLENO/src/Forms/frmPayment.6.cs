@@ -336,9 +336,9 @@ namespace VELLENO.Forms
             }
             else
             {
-                // The non-short-circuit | makes both sides run, so the parse happens even when the
-                // length test alone would fail.
-                if ((Convert.ToInt32(txtMonthlyPayCheqNo.Text) == 0) | (!(txtMonthlyPayCheqNo.Text.Length == 6)))
+                // Text that is not a whole number is refused here with the zero and length tests.
+                int iChequeNo;
+                if (!int.TryParse(txtMonthlyPayCheqNo.Text, out iChequeNo) || (iChequeNo == 0) | (!(txtMonthlyPayCheqNo.Text.Length == 6)))
                 {
                     getSettings.Message_Warning("Invalid cheque no.");
                     ret = true;
@@ -346,8 +346,8 @@ namespace VELLENO.Forms
                 }
                 else
                 {
-                    // Reached only after Convert.ToInt32 has already accepted the text, so the dot
-                    // check does not catch decimal input.
+                    // Reached only after the text has parsed as a whole number, so the dot check
+                    // does not catch decimal input.
                     if (txtMonthlyPayCheqNo.Text.Trim().Contains(".") == true)
                     {
                         getSettings.Message_Warning("Please enter the valid chque number.");
@@ -383,7 +383,8 @@ namespace VELLENO.Forms
             }
             else
             {
-                if ((Convert.ToInt32(txtOthFChequeNo.Text) == 0) | (!(txtOthFChequeNo.Text.Length == 6)))
+                int iChequeNo;
+                if (!int.TryParse(txtOthFChequeNo.Text, out iChequeNo) || (iChequeNo == 0) | (!(txtOthFChequeNo.Text.Length == 6)))
                 {
                     getSettings.Message_Warning("Invalid cheque no.");
                     this.txtOthFChequeNo.Focus();
@@ -768,11 +769,12 @@ namespace VELLENO.Forms
         }
         #endregion
         /// <summary>
-        /// Each key press on the save button subscribes frmPayment_KeyDown again, so the handler
-        /// can be attached many times.
+        /// A key press on the save button subscribes frmPayment_KeyDown to the form, keeping at
+        /// most one subscription attached.
         /// </summary>
         private void btnSave_KeyDown(object sender, System.Windows.Forms.KeyEventArgs e)
         {
+            KeyDown -= new KeyEventHandler(frmPayment_KeyDown);
             KeyDown += new KeyEventHandler(frmPayment_KeyDown);
         }
 
@@ -851,7 +853,7 @@ namespace VELLENO.Forms
             {
                 // Numeric registration numbers are stored padded to seven digits, so "123" is
                 // searched as "0000123". Single quotes are doubled to keep the SQL literal intact.
-                if (GetData.IsNumeric(txtRegNoMonthly.Text.Trim())) txtRegNoMonthly.Text = txtRegNoMonthly.Text.PadLeft(7, '0');
+                if (GetData.IsNumeric(txtRegNoMonthly.Text.Trim())) txtRegNoMonthly.Text = txtRegNoMonthly.Text.Trim().PadLeft(7, '0');
                 string dsregn = "select StudID from StudentReg where RegistrationNumber ='" + this.txtRegNoMonthly.Text.Replace("'", "''") + "'";
                 DataSet ds = GetData.getInfo(dsregn, "InstallmentDetails");
                 if (ds.Tables[0].Rows.Count > 0)
@@ -879,7 +881,7 @@ namespace VELLENO.Forms
         {
             if (this.txtOthFRegNo.Text.Trim() != "")
             {
-                if (GetData.IsNumeric(txtOthFRegNo.Text.Trim())) txtOthFRegNo.Text = txtOthFRegNo.Text.PadLeft(7, '0');
+                if (GetData.IsNumeric(txtOthFRegNo.Text.Trim())) txtOthFRegNo.Text = txtOthFRegNo.Text.Trim().PadLeft(7, '0');
                 string dsregn = "select StudID from StudentReg where RegistrationNumber ='" + this.txtOthFRegNo.Text.Replace("'", "''") + "'";
                 DataSet ds = GetData.getInfo(dsregn, "InstallmentDetails");
                 if (ds.Tables[0].Rows.Count > 0)

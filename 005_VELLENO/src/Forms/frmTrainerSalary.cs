@@ -1398,7 +1398,8 @@ namespace VELLENO.Forms
                     }
                     // A cheque number must be exactly 6 characters and must not be zero. 000000
                     // and 12345 are both rejected.
-                    if (Convert.ToInt32(txtChequeNo.Text) == 0 | txtChequeNo.Text.Length != 6)
+                    int iChequeNo;
+                    if (!int.TryParse(txtChequeNo.Text, out iChequeNo) || iChequeNo == 0 | txtChequeNo.Text.Length != 6)
                     {
                         getSettings.Message_Warning("Invalid cheque no.");
                         txtChequeNo.Focus();
@@ -1675,6 +1676,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
@@ -1874,6 +1880,11 @@ namespace VELLENO.Forms
         private void worker_RunWorkerCompleted1(object sender, RunWorkerCompletedEventArgs e)
         {
             process.Close();
+            if (e.Error != null)
+            {
+                getSettings.Message_Warning(e.Error.Message);
+                return;
+            }
             obj.studReceipt.Show();
         }
 
