@@ -530,7 +530,7 @@ namespace VELLENO.Forms
                         drtemp["firstName"] = dsTrainerAttendance.Tables[0].Rows[i]["F_Name"].ToString();
                         drtemp["middleName"] = dsTrainerAttendance.Tables[0].Rows[i]["M_Name"].ToString();
                         drtemp["lastName"] = dsTrainerAttendance.Tables[0].Rows[i]["L_Name"].ToString();
-                        drtemp["tduration"] = "";
+                        drtemp["tduration"] = DBNull.Value;
                         drtemp["BatchWiseDuration"] = "Batchwise Hrs";
                         dtTrainerAtt.Rows.Add(drtemp);
                     }
@@ -1001,6 +1001,11 @@ namespace VELLENO.Forms
                     }
                     catch
                     {
+                        if (dgvBatchWiseDur.Rows[i].Cells[4].Value != DBNull.Value && dgvBatchWiseDur.Rows[i].Cells[4].Value.ToString().Trim() != "")
+                        {
+                            VELLENO.Class.getSettings.Message_Warning("Please enter valid value.");
+                            return;
+                        }
                     }
                 }
             }
@@ -1012,6 +1017,11 @@ namespace VELLENO.Forms
             tid = Convert.ToInt32(gdvTrainerAttendance.Rows[selectedRow].Cells["tID"].Value);
             DataSet dscheckDur = new DataSet();
             dscheckDur = GetData.getInfo("Select * from TrainerAttendanceDuration where AttendanceDate=#" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(dtTrainerAttendance.Value.Date) + "# and TrainerID=" + tid, "TrainerAttendanceDuration");
+            if (!VELLENO.Class.getSettings.bIsAdd_UP)
+            {
+                VELLENO.Class.getSettings.Message_UserPermission("Add");
+                return;
+            }
             if (dscheckDur.Tables[0].Rows.Count > 0)
             {
                 if (!VELLENO.Class.getSettings.bIsEdit_UP)
@@ -1020,11 +1030,6 @@ namespace VELLENO.Forms
                     return;
                 }
                 count = dbsync.Myquery("delete * from TrainerAttendanceDuration where AttendanceDate=#" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(dtTrainerAttendance.Value.Date) + "# and TrainerID=" + tid);
-            }
-            if (!VELLENO.Class.getSettings.bIsAdd_UP)
-            {
-                VELLENO.Class.getSettings.Message_UserPermission("Add");
-                return;
             }
             for (int i = 0; i < dgvBatchWiseDur.Rows.Count; i++)
             {
