@@ -267,7 +267,7 @@ namespace VELLENO.Forms
                 else
                 {
                     #endregion
-                    int iUpgrated = 0;
+                    int iUpgrated = 0, iFailed = 0;
                     // Two confirmations are required before anything is copied. Declining either
                     // one leaves the files untouched and falls through to reset the labels.
                     if (getSettings.Message_Confirmation("Are you sure you want to upgrade data?") == DialogResult.Yes)
@@ -281,7 +281,9 @@ namespace VELLENO.Forms
                             #region '--Loop For Upgrade All Tables------
                             // Tables are copied in the order the source schema lists them. A table
                             // counts toward iUpgrated only when the copy returns a positive
-                            // result. Its progress text is then appended to the log.
+                            // result. Its progress text is then appended to the log. A table with
+                            // rows of which none copied counts toward iFailed, but for the four the
+                            // blank database may hold already.
                             for (int j = 0; j < aTableNames.Length; j++)
                             {
                                 int iResult = 0;
@@ -300,12 +302,18 @@ namespace VELLENO.Forms
                                     iUpgrated = iUpgrated + 1;
                                     sProgressmsg = sProgressmsg + cCopyTable.s_Progressmsg;
                                 }
+                                else if (aTableNames[j] != "Module_Master" & aTableNames[j] != "Role_Master" & aTableNames[j] != "FollowupStatus" & aTableNames[j] != "ExpenseTypes")
+                                {
+                                    DataSet dsSource = cCopyTable.getInfo(connSource, sSQL + aTableNames[j], "TempTable");
+                                    if (dsSource.Tables.Count == 0 || dsSource.Tables[0].Rows.Count > 0)
+                                        iFailed = iFailed + 1;
+                                }
                             }
                             #endregion
                             #region '--Final Replace Old Database-----
-                            // The live database is replaced if at least one table copied. A
-                            // partial copy still goes ahead and replaces it.
-                            if (iUpgrated > 0)
+                            // The live database is replaced only if no table failed. A
+                            // partial copy leaves it untouched.
+                            if (iUpgrated > 0 && iFailed == 0)
                             {
                                 // If CIMSDB.mdb is absent, no swap happens, but the success
                                 // message, log and restart still follow.
