@@ -531,7 +531,7 @@ namespace VELLENO.Forms
     // The joins must stay parenthesised like this for Access. IIf/IsNull turn the nulls from a
     // missing attachment into 0, so "no document" rows have Attach_Id=0.
     sSQL = 
-      "SELECT sr.StudID, (sr.FName+' '+sr.MName+' '+sr.LName) AS StudentName, sr.RegistrationNumber AS RegNo, " +
+      "SELECT sr.StudID, (sr.FName & ' ' & sr.MName & ' ' & sr.LName) AS StudentName, sr.RegistrationNumber AS RegNo, " +
       "IIf(IsNull(ad.Attach_Id),0,ad.Attach_Id) AS Attach_Id, IIf(IsNull(ad.Doc_Id),0,ad.Doc_Id) AS Doc_Id, " +
       "IIF(ISNULL(ad.SubmissionDate),sr.JoinDate,ad.SubmissionDate) AS SubmissionDate, dt.Doc_Type, sb.nBatchID, b.BatchName AS Batch " +
       "FROM (((StudentReg AS sr " +
@@ -616,6 +616,7 @@ namespace VELLENO.Forms
          else if (noStudent)
          {
              Class.getSettings.Message_Warning("There are no students found matching the specified criteria.");             
+             obj.studReceipt.Dispose();
          }
          else obj.studReceipt.Show();
      }
