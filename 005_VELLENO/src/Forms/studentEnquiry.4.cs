@@ -22,11 +22,12 @@ namespace VELLENO.Forms
             dtComment.Columns.Add("CallBackDate");
             dtComment.Columns.Add("CallId");
             var sWhr = "";
-            // When popup student IDs are set, the history shows only calls whose call-back equals
-            // the From date. The value is wrapped in # as an Access/Jet date literal, written
+            // When popup student IDs are set, the history shows only calls whose call-back falls
+            // on the From date. The value is wrapped in # as an Access/Jet date literal, written
             // month-first.
             if (!string.IsNullOrEmpty(sPopStudIds))
-                sWhr = " AND CallBackDateTime = #" + getSettings.get_set_Date_MMddyyyy(dtEnquiryFrom.Value.Date) + "# ";
+                sWhr = " AND CallBackDateTime >= #" + getSettings.get_set_Date_MMddyyyy(dtEnquiryFrom.Value.Date) + "# AND CallBackDateTime < #" +
+                       getSettings.get_set_Date_MMddyyyy(dtEnquiryFrom.Value.Date.AddDays(1)) + "# ";
             // The inner join drops any call whose CalledBy has no matching Users row, so such
             // calls never appear here. Newest calls come first.
             var _Followup = GetData.getInfo("select CallDate,Remarks,Users.UserName,CallBackDateTime,CallId from FollowupDetails inner join Users on FollowupDetails.CalledBy = Users.UserID where StudID=" +
@@ -653,10 +654,12 @@ namespace VELLENO.Forms
         /// </summary>
         private byte[] ImageToStream(string filename)
         {
-            var image = new Bitmap(filename);
-            var stream = new MemoryStream();
-            image.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg);
-            return stream.ToArray();
+            using (var image = new Bitmap(filename))
+            {
+                var stream = new MemoryStream();
+                image.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg);
+                return stream.ToArray();
+            }
         }
 
         private void dtJoining_ValueChanged(object sender, EventArgs e)
@@ -823,8 +826,10 @@ namespace VELLENO.Forms
             {
                 var msgBackDate = new DataSet();
                 // The reminder form is given an empty DataSet and shown modally.
-                var FFollowUpDate = new Follow_Up(msgBackDate);
-                FFollowUpDate.ShowDialog();
+                using (var FFollowUpDate = new Follow_Up(msgBackDate))
+                {
+                    FFollowUpDate.ShowDialog();
+                }
             }
         }
 
