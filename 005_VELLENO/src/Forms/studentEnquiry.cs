@@ -523,10 +523,17 @@ namespace VELLENO.Forms
 					myCmd.Parameters.Add("@State",OleDbType.VarChar,50).Value = cboState.Text.Trim();
 					myCmd.Parameters.Add("@Pincode",OleDbType.VarChar,15).Value = txtPincode.Text.Trim();
 					myCmd.Parameters.Add("@Remarks",OleDbType.VarChar,250).Value = txtEnqRemarks.Text.Replace("'","''").Trim();
-					result=myCmd.ExecuteNonQuery();
-					// The connection is closed before the course and subject rows are written, as
-					// SaveData is called separately for each of them.
-					DataManager.conn.Close();
+					try
+					{
+						result=myCmd.ExecuteNonQuery();
+					}
+					finally
+					{
+						// The connection is closed before the course and subject rows are written, as
+						// SaveData is called separately for each of them.
+						DataManager.conn.Close();
+						myCmd.Dispose();
+					}
 					keyvalue[0]="StudId";
 					keyvalue[1]="CourseId";
 	
@@ -600,9 +607,10 @@ namespace VELLENO.Forms
                     {
                         // The Bitmap is created from the file and saved under a new name before
                         // being disposed, so the source file is not locked afterwards.
-                        System.Drawing.Bitmap bmp = new System.Drawing.Bitmap(openStudPhoto.FileName);
-                        bmp.Save(path+photoName,System.Drawing.Imaging.ImageFormat.Jpeg);
-                        bmp.Dispose();
+                        using (System.Drawing.Bitmap bmp = new System.Drawing.Bitmap(openStudPhoto.FileName))
+                        {
+                            bmp.Save(path+photoName,System.Drawing.Imaging.ImageFormat.Jpeg);
+                        }
                     }
 				}
 				catch(Exception ex)
