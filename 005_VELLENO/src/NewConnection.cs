@@ -55,13 +55,19 @@ namespace VELLENO
         public void insertImage(Int32 StudID, string imgPath)
         {
             OleDbConnection myConnection = getConn();
-            string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            paramData.Size = ImageToStream(imgPath).Length;
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                paramData.Size = ImageToStream(imgPath).Length;
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         /// <summary>
@@ -104,7 +110,8 @@ namespace VELLENO
         public byte[] retriveImage(int studID)
         {
             String sqlStr = "select Picture from StudentReg where StudID=" + studID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, getConn());
+            OleDbConnection myConnection = getConn();
+            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
             OleDbDataReader sdrReader = sqlCmd.ExecuteReader();
             Byte[] data = null;
             while (sdrReader.Read())
@@ -119,6 +126,8 @@ namespace VELLENO
                     Image img = Image.FromStream(ms);
                 }
             }
+            sdrReader.Close();
+            myConnection.Close();
             return data;
         }
 
