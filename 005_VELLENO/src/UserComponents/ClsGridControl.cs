@@ -63,7 +63,7 @@ namespace VELLENO.UserComponents
             this.Size = this.Size1;
             this.StandardTab = true;
             this.TabIndex = this.TabIndex1;
-            this.ColumnHeadersDefaultCellStyle.Font = new System.Drawing.Font("Microsoft Sans Shrief", 10F, System.Drawing.FontStyle.Bold);
+            this.ColumnHeadersDefaultCellStyle.Font = new System.Drawing.Font("Microsoft Sans Serif", 10F, System.Drawing.FontStyle.Bold);
             this.ScrollBars = ScrollBars.Horizontal;
             this.ScrollBars = ScrollBars.Vertical;
             this.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells;
