@@ -9,6 +9,7 @@ namespace VELLENO.UserComponents
     {
         private IContainer components = null;
         VELLENO.Class.Validation val = new VELLENO.Class.Validation();
+        private Font ownedFont = null;
         public ComLstControl()
         {
             InitializeComponent();
@@ -41,7 +42,10 @@ namespace VELLENO.UserComponents
             this.ForeColor = Color.Navy;
             if (!Font.Bold)
             {
-                Font = new Font(Font, FontStyle.Bold);
+                Font previous = ownedFont;
+                ownedFont = new Font(Font, FontStyle.Bold);
+                Font = ownedFont;
+                if (previous != null) previous.Dispose();
             }
         }
         protected override void OnMouseLeave(System.EventArgs e)
@@ -51,7 +55,10 @@ namespace VELLENO.UserComponents
             this.ForeColor = Color.Black;
             if (Font.Bold)
             {
-                Font = new Font(Font, FontStyle.Regular);
+                Font previous = ownedFont;
+                ownedFont = new Font(Font, FontStyle.Regular);
+                Font = ownedFont;
+                if (previous != null) previous.Dispose();
             }
         }
         #endregion
