@@ -113,9 +113,9 @@ namespace VELLENO.UserComponents
 		{
 			base.OnKeyPress (e);
 			
-			// Digit keys leave the flag false, so their character is suppressed. Any other key
-			// passes unless the check below rejects it.
-			if(!nonNumPressed)
+			// Digit keys leave the flag false, so a digit character they produce is suppressed. Any
+			// other character passes unless the check below rejects it.
+			if(!nonNumPressed && char.IsDigit(e.KeyChar))
 			{
 				e.Handled = true;
 			}
