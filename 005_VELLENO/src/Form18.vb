@@ -10,6 +10,10 @@ Public Class Form18
         Dim startdate As String = rep13fyear & "/" & rep13fmonth & "/" & "00"
         Dim enddate As String = rep13syear & "/" & rep13smonth & "/" & "32"
         Dim crreport As New ReportDocument()
+        AddHandler Me.FormClosed, Sub()
+                                      crreport.Close()
+                                      crreport.Dispose()
+                                  End Sub
         ' Relative path, resolved against the current working directory at run time.
         crreport.Load("CrystalReport18.rpt") ' use the name of the report which you created in your project
         Dim PVALSF As New ParameterValues()

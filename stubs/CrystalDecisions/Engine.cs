@@ -24,6 +24,9 @@ namespace CrystalDecisions.CrystalReports.Engine
         /// <summary>Keeps the path; a missing file does not throw, the viewer says so.</summary>
         public virtual void Load(string filename) => fileName = filename;
 
+        /// <summary>Lets go of the loaded layout.</summary>
+        public void Close() => fileName = null;
+
         public void SetDataSource(DataSet dataSet)
         {
             foreach (DataTable table in dataSet.Tables)
