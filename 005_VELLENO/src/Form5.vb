@@ -3,11 +3,13 @@ Public Class Form5
 
     Dim itemreceivedid As Integer
     Dim dakhilaNo As String
+    Dim disabledform As Form
     Private Sub Form5_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim currentform As Form
-        ' This undoes the disabling done in Form5_Load. It relies on the first MDI child being the
-        ' form that was disabled there.
-        currentform = LIMS.MdiChildren(0)
+        ' This undoes the disabling done in Form5_Load. It re-enables the form that was disabled
+        ' there.
+        If disabledform Is Nothing Then Exit Sub
+        currentform = disabledform
         For i As Integer = 0 To currentform.Controls.Count - 1
             currentform.Controls(i).Enabled = True
         Next
@@ -42,8 +44,9 @@ Public Class Form5
         Label4.Text = str
         Dim currentform As Form
         ' This disables the controls of whichever MDI child is active while this form loads.
-        ' FormClosed re-enables MdiChildren(0), so both must refer to the same form.
+        ' FormClosed re-enables the same form, which is kept in disabledform.
         currentform = LIMS.ActiveMdiChild
+        disabledform = currentform
         For i = 0 To currentform.Controls.Count - 1
             currentform.Controls(i).Enabled = False
 
@@ -145,6 +148,7 @@ Public Class Form5
         ' facility type, 9 facility name. Reordering the grid columns changes what lands in these
         ' shared fields. They are overwritten on every content click in a row, whichever column
         ' was clicked.
+        If Me.ItemIssuedDataGridView.Rows(e.RowIndex).IsNewRow Then Exit Sub
         forms5_id = Me.ItemIssuedDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString
         forms5_hfno = Me.ItemIssuedDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
         forms5_selectedyearstr = Me.ItemIssuedDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
@@ -224,6 +228,9 @@ Public Class Form5
 
                 'Add the event handler. 
                 AddHandler ctlCombo1.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+                RemoveHandler ctlCombo1.LostFocus, AddressOf ComboBox_LostFocus
+                RemoveHandler ctlCombo1.TextChanged, AddressOf ComboBox_TextChanged
+                RemoveHandler ctlCombo1.DropDownClosed, AddressOf ComboBox_DropDownClosed
                 AddHandler ctlCombo1.LostFocus, AddressOf ComboBox_LostFocus
                 AddHandler ctlCombo1.TextChanged, AddressOf ComboBox_TextChanged
                 AddHandler ctlCombo1.DropDownClosed, AddressOf ComboBox_DropDownClosed
@@ -237,6 +244,9 @@ Public Class Form5
 
             If ctlCombo2 IsNot Nothing Then
 
+                RemoveHandler ctlCombo2.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler ctlCombo2.LostFocus, AddressOf ComboBox1_LostFocus
+                RemoveHandler ctlCombo2.GotFocus, AddressOf ComboBox1_GotFocus
                 AddHandler ctlCombo2.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler ctlCombo2.LostFocus, AddressOf ComboBox1_LostFocus
                 AddHandler ctlCombo2.GotFocus, AddressOf ComboBox1_GotFocus
@@ -339,6 +349,10 @@ Public Class Form5
                 itemissuedid = dgv2.Cells(0).Value.ToString
 
             Next
+            If itemissuedid = 0 OrElse itemreceivedid = 0 Then
+                MessageBox.Show("Please copy a row and select the row to paste into")
+                Exit Sub
+            End If
             Dim cmd As SqlClient.SqlCommand
             Dim sql As String
             ' This copies every detail line of the copied issue and gives the copies the target
@@ -360,7 +374,7 @@ Public Class Form5
             End Try
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
 
         End Try
     End Sub
@@ -398,7 +412,7 @@ Public Class Form5
                 End If
             End If
         Catch exc As Exception
-
+            MessageBox.Show(exc.Message)
         End Try
     End Sub
 End Class
