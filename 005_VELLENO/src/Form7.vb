@@ -5,6 +5,7 @@ Public Class Form7
     ''' </summary>
     Dim cellEndEdit As DataGridViewCell
     Public i As Integer
+    Private disabledHS As Form
 
 
     Private Sub OpeningBalance1BindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpeningBalance1BindingNavigatorSaveItem.Click
@@ -21,7 +22,8 @@ Public Class Form7
     End Sub
     Private Sub Form7_FormClosed(sender As System.Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim a As Integer
-        Dim F As Form = CType(LIMS.MdiChildren(0), HS)
+        Dim F As Form = disabledHS
+        If F Is Nothing Then Exit Sub
 
         For a = 0 To F.Controls.Count - 1
             F.Controls(a).Enabled = True
@@ -67,9 +69,10 @@ Public Class Form7
         End Try
 
 
-        ' The controls disabled here are turned back on in FormClosed through MdiChildren(0), so
-        ' both must refer to the same HS form.
+        ' The controls disabled here are turned back on in FormClosed through the HS form kept
+        ' in disabledHS.
         Dim FORMS As Form = CType(LIMS.ActiveMdiChild, HS)
+        disabledHS = FORMS
         For i1 As Integer = 0 To FORMS.Controls.Count - 1
             FORMS.Controls(i1).Enabled = False
         Next
@@ -82,10 +85,10 @@ Public Class Form7
     Private Sub OpeningBalance1DataGridView_DataError(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles OpeningBalance1DataGridView.DataError
 
 
-        ' Having a DataError handler suppresses the grid's default error dialog, so only commit
-        ' errors without an exception are reported.
-        If (e.Exception Is Nothing) AndAlso (e.Context = DataGridViewDataErrorContexts.Commit) Then
-            MessageBox.Show("Error:")
+        ' Having a DataError handler suppresses the grid's default error dialog, so commit
+        ' errors are reported here.
+        If (e.Context And DataGridViewDataErrorContexts.Commit) = DataGridViewDataErrorContexts.Commit Then
+            MessageBox.Show("Error:" & If(e.Exception IsNot Nothing, " " & e.Exception.Message, ""))
         End If
     End Sub
     Private Sub OpeningBalance1DataGridView_DefaultValuesNeeded(ByVal sender As Object, _
@@ -120,6 +123,7 @@ Public Class Form7
 
     Private Sub OpeningBalance1DataGridView_EditingControlShowing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles OpeningBalance1DataGridView.EditingControlShowing
 
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
 
         i = OpeningBalance1DataGridView.CurrentRow.Index
@@ -135,7 +139,9 @@ Public Class Form7
                 RemoveHandler comboBox.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
                 AddHandler comboBox.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
 
+                RemoveHandler comboBox.DropDownClosed, AddressOf Me.ComboBox1_DropDownClosed
                 AddHandler comboBox.DropDownClosed, AddressOf Me.ComboBox1_DropDownClosed
+                RemoveHandler comboBox.GotFocus, AddressOf Me.ComboBox1_GotFocus
                 AddHandler comboBox.GotFocus, AddressOf Me.ComboBox1_GotFocus
             End If
         End If
@@ -220,8 +226,15 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim s As String = InputBox("Enter Item Name, or part of it")
-        ' Find matches the whole value, not part of it, and returns -1 when nothing matches.
-        Dim i As Integer = OpeningBalance1BindingSource.Find("itemname", s)
+        ' The first row whose itemname contains the text is chosen; i stays -1 when nothing matches.
+        Dim i As Integer = -1
+        For j As Integer = 0 To OpeningBalance1BindingSource.Count - 1
+            Dim v As Object = CType(OpeningBalance1BindingSource(j), System.Data.DataRowView)("itemname")
+            If Not IsDBNull(v) AndAlso v.ToString.IndexOf(s, StringComparison.OrdinalIgnoreCase) >= 0 Then
+                i = j
+                Exit For
+            End If
+        Next
         OpeningBalance1BindingSource.Position = i
     End Sub
 
