@@ -2,6 +2,8 @@ Imports System.Windows.Forms
 Namespace VELLENO
 Public Class ItemExpire
 
+    Private disabledHS As HS
+
     Private Sub ItemExpireBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemExpireBindingNavigatorSaveItem.Click
         ' Validate and EndEdit push the pending cell edit into the dataset before UpdateAll, so
         ' the edit is saved too.
@@ -13,7 +15,8 @@ Public Class ItemExpire
 
     Private Sub ItemExpire_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         ' This re-enables the controls that Load disabled on the HS child.
-        Dim f As HS = LIMS.MdiChildren(0)
+        Dim f As HS = disabledHS
+        If f Is Nothing Then Return
         For i = 0 To f.Controls.Count - 1
             f.Controls.Item(i).Enabled = True
         Next
@@ -49,6 +52,7 @@ Public Class ItemExpire
 
         Try
             Dim f As HS = LIMS.ActiveMdiChild
+            disabledHS = f
             For i = 0 To f.Controls.Count - 1
                 ' Load fails silently here if the active child is not an HS form.
                 f.Controls.Item(i).Enabled = False
@@ -62,10 +66,11 @@ Public Class ItemExpire
     Private Sub ItemExpireDataGridView_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemExpireDataGridView.CellContentClick
         ' These values are copied before the column is checked, so any cell click overwrites them.
         ' ItemExpireDetails reads them after Show.
-        form4_id = ItemExpireDataGridView.Rows(e.RowIndex).Cells(0).Value.ToString
-        form4_year = ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
-        form4_month = ItemExpireDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
-        form4_day = ItemExpireDataGridView.Rows(e.RowIndex).Cells(3).Value.ToString
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+        form4_id = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(0).Value)
+        form4_year = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value)
+        form4_month = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(2).Value)
+        form4_day = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(3).Value)
 
         Dim selectedGrid As DataGridView = CType(sender, DataGridView)
         If selectedGrid.Columns(e.ColumnIndex).Name = "Details" Then
@@ -126,8 +131,8 @@ Public Class ItemExpire
             Dim minorifc As String = "20" + allifc.Substring(3, 2)
             Dim m As String
             Dim monthvalue As Integer
-            m = ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
-            monthvalue = m
+            m = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value)
+            Integer.TryParse(m, monthvalue)
             ' The first calendar year of the fiscal year only accepts months 04 to 12. The year
             ' cell text and the month text are compared as numbers through Visual Basic's implicit
             ' conversion.
@@ -157,10 +162,10 @@ Public Class ItemExpire
     End Sub
 
     Private Sub ItemExpireDataGridView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles ItemExpireDataGridView.DataError
-        ' Handling DataError stops the grid's default error dialog. Only commit errors with no
-        ' exception are reported.
-        If e.Exception Is Nothing AndAlso e.Context = DataGridViewDataErrorContexts.Commit Then
-            MessageBox.Show("Error:")
+        ' Handling DataError stops the grid's default error dialog.
+        ' Errors that carry an exception are reported when a value is parsed or committed.
+        If e.Exception IsNot Nothing AndAlso (e.Context And (DataGridViewDataErrorContexts.Commit Or DataGridViewDataErrorContexts.Parsing)) <> 0 Then
+            MessageBox.Show("Error: " & e.Exception.Message)
         End If
 
     End Sub
