@@ -102,7 +102,7 @@ Public Class LIMS
 
     Dim p As Integer
 
-    ' Any exception here, including a failed CInt on an empty sum, ends the check with no message.
+    ' Any exception here ends the check with no message; an empty sum counts as zero.
     Try
       For Each i In d.Rows
 
@@ -131,8 +131,8 @@ Public Class LIMS
         Dim magfaram As String = magfaramobj.sumbyid(p)
 
 
-        totalavailable = CInt(openingbal) + CInt(itemreceived)
-        stockout = CInt(itemdisposed) + CInt(itemissued) + CInt(magfaram)
+        totalavailable = CInt(openingbal) + If(itemreceived = "", 0, CInt(itemreceived))
+        stockout = If(itemdisposed = "", 0, CInt(itemdisposed)) + If(itemissued = "", 0, CInt(itemissued)) + If(magfaram = "", 0, CInt(magfaram))
         ' Example: opening 10 plus received 5, minus disposed 2, issued 8 and magfaram 6, gives -1
         ' and raises the warning.
         stockin = totalavailable - stockout
