@@ -10,6 +10,7 @@ Public Class magfaram
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Private itemreceivedid As Integer
     Private dakhilaNo As String
+    Private disabledForm As HS
     Private Sub MagfaramBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MagfaramBindingNavigatorSaveItem.Click
         ' Validate commits the cell being edited and EndEdit pushes it into the table. Only then
         ' does UpdateAll see the change.
@@ -22,7 +23,8 @@ Public Class magfaram
     Private Sub magfaram_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' Re-enables the controls that Load disabled on the HS child.
-        Dim myform As HS = LIMS.MdiChildren(0)
+        Dim myform As HS = disabledForm
+        If myform Is Nothing Then Return
         ' For an Integer, Nothing is 0.
         For i As Integer = Nothing To myform.Controls.Count - 1
             myform.Controls(i).Enabled = True
@@ -64,6 +66,7 @@ Public Class magfaram
 
         ' Disables the calling MDI child while this form is open. FormClosed enables it again.
         Dim myform As HS = LIMS.ActiveMdiChild
+        disabledForm = myform
         For i As Integer = Nothing To myform.Controls.Count - 1
             myform.Controls(i).Enabled = False
         Next i
@@ -158,9 +161,11 @@ Public Class magfaram
                 Me.Validate()
                 Me.MagfaramBindingSource.EndEdit()
                 Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
-            Catch ex As Exception
-                ' Any failure during save is reported as a duplicate number.
+            Catch ex As SqlException When ex.Number = 2627
                 MsgBox("Duplicate MagFaram Number", MsgBoxStyle.Critical, "ERROR")
+            Catch ex As Exception
+                ' Any other failure during save is reported with its own message.
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
             End Try
 
         End If
@@ -266,6 +271,9 @@ Public Class magfaram
 
             Dim combo As ComboBox = CType(e.Control, ComboBox)
             If combo IsNot Nothing Then
+                RemoveHandler combo.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler combo.LostFocus, AddressOf ComboBox1_LostFocus
+                RemoveHandler combo.GotFocus, AddressOf ComboBox1_GotFocus
                 AddHandler combo.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler combo.LostFocus, AddressOf ComboBox1_LostFocus
                 AddHandler combo.GotFocus, AddressOf ComboBox1_GotFocus
@@ -378,7 +386,7 @@ Public Class magfaram
 
             End Try
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -414,7 +422,7 @@ Public Class magfaram
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
