@@ -11,6 +11,7 @@ Public Class NoWheelComboBox
         ' MouseWheel handlers receive a zero delta.
         Dim meaHand = New MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0)
         MyBase.OnMouseWheel(meaHand)
+        Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() Me._onMouseWheel = False))
     End Sub
 
     Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
