@@ -78,5 +78,14 @@ Public Class Report11
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Me.Close()
     End Sub
+
+    Private Sub Report11_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Dim doc As ReportDocument = TryCast(CrystalReportViewer1.ReportSource, ReportDocument)
+        CrystalReportViewer1.ReportSource = Nothing
+        If doc IsNot Nothing Then
+            doc.Close()
+            doc.Dispose()
+        End If
+    End Sub
 End Class
 End Namespace
