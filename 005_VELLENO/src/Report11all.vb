@@ -67,5 +67,14 @@ Public Class Report11all
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Me.Close()
     End Sub
+
+    Private Sub Report11all_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Dim reportDocument1 As ReportDocument = TryCast(CrystalReportViewer1.ReportSource, ReportDocument)
+        CrystalReportViewer1.ReportSource = Nothing
+        If reportDocument1 IsNot Nothing Then
+            reportDocument1.Close()
+            reportDocument1.Dispose()
+        End If
+    End Sub
 End Class
 End Namespace
