@@ -16,6 +16,10 @@ Public Class Report12all
         Dim fyear As String = rep12fyear & "/" & rep12fmonth & "/00"
 
         Dim report = New ReportDocument
+        AddHandler Me.FormClosed, Sub()
+                                      report.Close()
+                                      report.Dispose()
+                                  End Sub
 
         ' A relative file name is resolved from the process's current directory, so the template
         ' must be found there at run time.
