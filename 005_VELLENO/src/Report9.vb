@@ -55,6 +55,15 @@ Public Class Report9
         Me.Close()
     End Sub
 
+    Private Sub Report9_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Dim doc As ReportDocument = TryCast(CrystalReportViewer1.ReportSource, ReportDocument)
+        If doc IsNot Nothing Then
+            CrystalReportViewer1.ReportSource = Nothing
+            doc.Close()
+            doc.Dispose()
+        End If
+    End Sub
+
     Private Sub CrystalReportViewer1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CrystalReportViewer1.Load
 
     End Sub
