@@ -60,6 +60,15 @@ Public Class ReportMagFaram
 
     End Sub
 
+    Private Sub ReportMagFaram_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        Dim report As ReportDocument = TryCast(CrystalReportViewer1.ReportSource, ReportDocument)
+        If report IsNot Nothing Then
+            CrystalReportViewer1.ReportSource = Nothing
+            report.Close()
+            report.Dispose()
+        End If
+    End Sub
+
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Me.Close()
     End Sub
