@@ -1,15 +1,16 @@
 Namespace VELLENO
 Public Class ReportQuery10
+    Private disabledForm As Windows.Forms.Form
     ''' <summary>
-    ''' Re-enables every control on the first MDI child, undoing what Load disabled. Load acted on
-    ''' the active child, so both must be the same HS form. CType throws if that child is not an HS,
-    ''' and indexing throws when there are no MDI children.
+    ''' Re-enables every control on the MDI child that Load disabled, undoing what Load did. Load
+    ''' stores that child, so both act on the same HS form.
     ''' </summary>
     Private Sub ReportQuery10_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim FScontrols As Windows.Forms.Form
         Dim x As Integer
 
-        FScontrols = CType(LIMS.MdiChildren(0), HS)
+        FScontrols = disabledForm
+        If FScontrols Is Nothing Then Exit Sub
         For x = 0 To FScontrols.Controls.Count - 1
             FScontrols.Controls(x).Enabled = True
         Next
@@ -26,6 +27,7 @@ Public Class ReportQuery10
         ' The active MDI child must be an HS form; with none active CType yields Nothing and the
         ' loop throws.
         FScontrols = CType(LIMS.ActiveMdiChild, HS)
+        disabledForm = FScontrols
         For x = 0 To FScontrols.Controls.Count - 1
             FScontrols.Controls(x).Enabled = False
         Next
