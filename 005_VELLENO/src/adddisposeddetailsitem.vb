@@ -27,7 +27,10 @@ Public Class adddisposeddetailsitem
 
         dt = fiscalyear.currentfiscalyear
 
-        ' Fails if no current fiscal year row exists.
+        ' Nothing is loaded if no current fiscal year row exists.
+        If dt.Rows.Count = 0 Then
+            Return
+        End If
         Dim currentyear As String = dt.Rows(0).Item("year")
         Me.DataTable1TableAdapter.Fill(Me.HsDataSet.DataTable1, currentyear)
         Me.ListBox1.SelectedIndex = -1
