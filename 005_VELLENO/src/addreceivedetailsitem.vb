@@ -72,7 +72,7 @@ Public Class addreceivedetailsitem
                 ss.insertreceived(id, itemName, stockbookNo, unit, refNo)
             Next
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
         Me.Close()
 
