@@ -51,20 +51,31 @@ Module balance
         insertCommand5.Parameters.AddWithValue("@fy", If(currentfy, String.Empty))
 
 
+        Dim trans As SqlTransaction = Nothing
         Try
             conn_str.Open()
-            ' No transaction is used. If a step fails after the delete, balance keeps only the
-            ' rows inserted before the failure.
+            ' All steps run in one transaction. If a step fails after the delete, the previous
+            ' balance rows are restored.
+            trans = conn_str.BeginTransaction()
+            deleteCommand.Transaction = trans
+            insertCommand1.Transaction = trans
+            insertCommand2.Transaction = trans
+            insertCommand3.Transaction = trans
+            insertCommand4.Transaction = trans
+            insertCommand5.Transaction = trans
             deleteCommand.ExecuteNonQuery()
             insertCommand1.ExecuteNonQuery()
             insertCommand2.ExecuteNonQuery()
             insertCommand3.ExecuteNonQuery()
             insertCommand4.ExecuteNonQuery()
             insertCommand5.ExecuteNonQuery()
+            trans.Commit()
         Catch ex As Exception
-            ' The error is only shown. The Sub returns normally, so the caller cannot tell that
-            ' the rebuild failed.
+            ' The error is shown, the rebuild is rolled back and the error is passed on to the
+            ' caller.
             MessageBox.Show(ex.ToString)
+            If trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then trans.Rollback()
+            Throw
         Finally
             conn_str.Close()
         End Try
@@ -130,18 +141,29 @@ Module balance
         insertCommand5.Parameters.AddWithValue("@fy", currentfy)
 
 
+        Dim trans As SqlTransaction = Nothing
         Try
             conn_str.Open()
-            ' No transaction is used. If a step fails after the delete, newbalance keeps only the
-            ' rows inserted before the failure, and the error is only shown, never returned.
+            ' All steps run in one transaction. If a step fails after the delete, the previous
+            ' newbalance rows are restored and the error is passed on to the caller.
+            trans = conn_str.BeginTransaction()
+            deleteCommand.Transaction = trans
+            insertCommand1.Transaction = trans
+            insertCommand2.Transaction = trans
+            insertCommand3.Transaction = trans
+            insertCommand4.Transaction = trans
+            insertCommand5.Transaction = trans
             deleteCommand.ExecuteNonQuery()
             insertCommand1.ExecuteNonQuery()
             insertCommand2.ExecuteNonQuery()
             insertCommand3.ExecuteNonQuery()
             insertCommand4.ExecuteNonQuery()
             insertCommand5.ExecuteNonQuery()
+            trans.Commit()
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            If trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then trans.Rollback()
+            Throw
         Finally
             conn_str.Close()
         End Try
