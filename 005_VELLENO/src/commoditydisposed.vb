@@ -59,6 +59,9 @@ Public Class commoditydisposed
     End Sub
 
     Private Sub ItemDisposed1DataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemDisposed1DataGridView.CellClick
+        If e.RowIndex < 0 Then
+            Return
+        End If
         ' Cells 2, 3 and 4 are the year, month and day columns in the grid's column order.
         form6_year = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
         form6_month = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(3).Value.ToString
@@ -88,6 +91,9 @@ Public Class commoditydisposed
 
     End Sub
     Private Sub ItemDisposed1DataGridView_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemDisposed1DataGridView.CellContentClick
+        If e.RowIndex < 0 OrElse ItemDisposed1DataGridView.Rows(e.RowIndex).IsNewRow Then
+            Return
+        End If
         form6_id = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(0).Value.ToString
         form6_disposeno = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
         form6_year = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
@@ -220,21 +226,28 @@ Public Class commoditydisposed
     End Sub
 
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
-        Me.Validate()
-        Me.ItemDisposed1BindingSource.EndEdit()
-        Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+        Try
+            Me.Validate()
+            Me.ItemDisposed1BindingSource.EndEdit()
+            Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
 
     End Sub
 
     Private Sub ItemDisposed1DataGridView_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles ItemDisposed1DataGridView.RowsRemoved
         Try
-            ' Removing a row writes the delete to the database at once; a failure is reported as
-            ' dependent detail rows still existing.
+            ' Removing a row writes the delete to the database at once; on failure the deleted
+            ' rows are restored and the error is reported.
             Me.Validate()
             Me.ItemDisposed1BindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-            MessageBox.Show("Please Delete all the items from Dispose personal details")
+            For Each r As DataRow In Me.HsDataSet.itemDisposed1.Select("", "", DataViewRowState.Deleted)
+                r.RejectChanges()
+            Next
+            MessageBox.Show("Please Delete all the items from Dispose personal details" & vbCrLf & ex.Message)
         End Try
     End Sub
 
