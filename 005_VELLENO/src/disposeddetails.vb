@@ -1,13 +1,13 @@
 Namespace VELLENO
 Public Class disposeddetails
+    Private disabledForm As Form
     Private Sub disposeddetails_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Try
 
-            ' Re-enables every control on the second MDI child, which Load disabled. If that child
-            ' is missing or is not a commoditydisposed form, the error is swallowed and its
-            ' controls stay disabled.
-            Dim f As Form = CType(LIMS.MdiChildren(1), commoditydisposed)
+            ' Re-enables every control on the form that Load disabled. If Load disabled none,
+            ' the error is swallowed.
+            Dim f As Form = disabledForm
             Dim i As Integer = 0
             For i = 0 To f.Controls.Count - 1
                 f.Controls(i).Enabled = True
@@ -67,6 +67,7 @@ Public Class disposeddetails
         Try
             ' At load time the active child is still the form that opened this one.
             Dim F1 As Form = CType(LIMS.ActiveMdiChild, commoditydisposed)
+            disabledForm = F1
             Dim L3 As Integer = 0
             For L3 = 0 To F1.Controls.Count - 1
                 F1.Controls(L3).Enabled = False
@@ -90,9 +91,9 @@ Public Class disposeddetails
         Dim rowindex As Integer = e.RowIndex
         Dim dg As DataGridView = CType(sender, DataGridView)
         ' Each listed column saves the whole dataset as soon as it changes. Validate and EndEdit
-        ' push the pending cell value into the table first. The item combo (index 2) is not
-        ' listed, so an item change reaches the database with the next save.
-        If dg.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
+        ' push the pending cell value into the table first. The item combo (index 2) is saved
+        ' by the first check.
+        If dg.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" OrElse e.ColumnIndex = 2 Then
             Try
                 Me.Validate()
                 Me.ItemDisposeDetailsBindingSource.EndEdit()
@@ -316,6 +317,7 @@ Public Class disposeddetails
     End Sub
 
     Private Sub ItemDisposeDetailsDataGridView_EditingControlShowing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ItemDisposeDetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
         i = ItemDisposeDetailsDataGridView.CurrentRow.Index
         ' Column 2 is the item combo, the only one whose editing control is a ComboBox.
@@ -323,6 +325,8 @@ Public Class disposeddetails
             Dim cb As ComboBox = CType(e.Control, ComboBox)
 
             If cb IsNot Nothing Then
+                RemoveHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler cb.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler cb.GotFocus, AddressOf ComboBox_GotFocus
             End If
