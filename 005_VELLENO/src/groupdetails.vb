@@ -3,12 +3,13 @@ Public Class groupdetails
 
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Dim lastrow As Boolean
+    Dim callerForm As Form
     Private Sub groupdetails_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
-        Dim frm As groupitems
-        ' Undoes the disabling done in Load. It takes the second MDI child as the groupitems form,
-        ' so it depends on the order in which MDI children were opened.
-        frm = LIMS.MdiChildren(1)
+        Dim frm As Form
+        ' Undoes the disabling done in Load, on the same child form that Load disabled.
+        frm = callerForm
+        If frm Is Nothing Then Return
         Dim ct As Integer
         For ct = 0 To frm.Controls.Count - 1
             frm.Controls(ct).Enabled = True
@@ -36,6 +37,7 @@ Public Class groupdetails
         ' Every control of the calling child form stays disabled while this form is open.
         ' FormClosed turns them back on.
         childForm = LIMS.ActiveMdiChild
+        callerForm = childForm
         For i = 0 To childForm.Controls.Count - 1
             childForm.Controls(i).Enabled = False
         Next i
@@ -218,7 +220,7 @@ Public Class groupdetails
             Dim nNumber As Integer = Nothing
 
             nValue = cell.Value.ToString
-            If Int32.TryParse(nValue, nNumber) = False Then
+            If Int32.TryParse(nValue, Globalization.NumberStyles.None, Globalization.CultureInfo.InvariantCulture, nNumber) = False Then
                 cell.ErrorText = "An Item Code must be a number"
                 GroupDetailsDataGridView.Rows(cell.RowIndex).ErrorText = _
                     "An ItemCode must be a number"
@@ -275,8 +277,8 @@ Public Class groupdetails
     End Function
  
     ''' <summary>
-    ''' A removal is saved at once. Any failure here is reported as related items still existing,
-    ''' whatever the real cause.
+    ''' A removal is saved at once. Any failure here is reported with its real message, and the
+    ''' pending deletion is undone.
     ''' </summary>
     Private Sub GroupDetailsDataGridView_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles GroupDetailsDataGridView.RowsRemoved
         Try
@@ -284,7 +286,10 @@ Public Class groupdetails
             Me.GroupDetailsBindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-            MessageBox.Show("First Delete all the items related to this items")
+            For Each row As System.Data.DataRow In Me.HsDataSet.groupDetails.Select("", "", System.Data.DataViewRowState.Deleted)
+                row.RejectChanges()
+            Next
+            MessageBox.Show("First Delete all the items related to this items" & vbCrLf & ex.Message)
         End Try
     End Sub
 
