@@ -3,13 +3,15 @@ Imports VELLENO.hsDataSetTableAdapters
 Namespace VELLENO
 Public Class groupitems
 
+    Private lockedForm As Form
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close()
     End Sub
 
     Private Sub groupitems_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            With CType(LIMS.MdiChildren(0), HS)
+            With CType(lockedForm, HS)
                 Dim i As Integer
                 For i = 0 To .Controls.Count - 1
                     .Controls(i).Enabled = True
@@ -23,7 +25,7 @@ Public Class groupitems
     End Sub
     ''' <summary>
     ''' Locks the active HS child's controls while this window is open; FormClosed unlocks those of
-    ''' the first MDI child.
+    ''' the same form.
     ''' </summary>
     Private Sub groupitems_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ClearBeforeFill is set, so reloading replaces rows rather than duplicating them.
@@ -39,6 +41,7 @@ Public Class groupitems
         Label4.Text = b.ToString
         Dim f As Form
         f = CType(LIMS.ActiveMdiChild, HS)
+        lockedForm = f
         Dim i As Integer
         For i = 0 To f.Controls.Count - 1
             f.Controls(i).Enabled = False
@@ -57,6 +60,7 @@ Public Class groupitems
             Form.MdiParent = LIMS
             Form.Show()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
 
         End Try
 
