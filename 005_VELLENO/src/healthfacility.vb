@@ -1,5 +1,7 @@
 Namespace VELLENO
 Public Class healthfacility
+    Private lockedChild As System.Windows.Forms.Form
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close()
 
@@ -8,9 +10,9 @@ Public Class healthfacility
     Private Sub healthfacility_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim i As Integer
         Dim f As System.Windows.Forms.Form
-        ' Undoes the lock set in Load, but on the first MDI child; this throws if there is none or
-        ' it is not an HS.
-        f = CType(LIMS.MdiChildren(0), HS)
+        ' Undoes the lock set in Load on the HS child that was active when this dialog loaded.
+        f = lockedChild
+        If f Is Nothing Then Return
         For i = 0 To f.Controls.Count - 1
             f.Controls(i).Enabled = True
         Next
@@ -36,6 +38,7 @@ Public Class healthfacility
         ' Every control on the active HS child stays disabled until this dialog's FormClosed
         ' handler runs.
         mdi = CType(LIMS.ActiveMdiChild, HS)
+        lockedChild = mdi
         For h = 0 To mdi.Controls.Count - 1
             mdi.Controls(h).Enabled = False
         Next
