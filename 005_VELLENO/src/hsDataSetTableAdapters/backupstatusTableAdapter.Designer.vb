@@ -189,7 +189,7 @@ Namespace VELLENO.hsDataSetTableAdapters
             Me._commandCollection(2).CommandText = "UPDATE [backupstatus] SET [id] = @id, [backupdate] = @backupdate, [status] = @sta"& _ 
                 "tus WHERE (([id] = @Original_id) AND ((@IsNull_backupdate = 1 AND [backupdate] I"& _ 
                 "S NULL) OR ([backupdate] = @Original_backupdate)) AND ((@IsNull_status = 1 AND [s"& _ 
-                "tatus] IS NULL) OR ([status] = @Original_status)));"&Global.Microsoft.VisualBasic.ChrW(13)&Global.Microsoft.VisualBasic.ChrW(10)&"SELECT id, backupdat"& _ 
+                "tatus] IS NULL) OR (ISNULL(@IsNull_status, 0) <> 1)));"&Global.Microsoft.VisualBasic.ChrW(13)&Global.Microsoft.VisualBasic.ChrW(10)&"SELECT id, backupdat"& _ 
                 "e, status FROM backupstatus WHERE (id = @id)"
             Me._commandCollection(2).CommandType = Global.System.Data.CommandType.Text
             Me._commandCollection(2).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@id", Global.System.Data.SqlDbType.Int, 4, Global.System.Data.ParameterDirection.Input, 0, 0, "id", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
