@@ -384,6 +384,7 @@ Public Class issueddetails
     End Sub
 
     Private Sub ItemIssuedDetailsDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ItemIssuedDetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
 
         i = ItemIssuedDetailsDataGridView.CurrentRow.Index
@@ -397,7 +398,9 @@ Public Class issueddetails
                 RemoveHandler cell.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
                 AddHandler cell.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
 
+                RemoveHandler cell.DropDownClosed, AddressOf ComboBox_DropDownClosed
                 AddHandler cell.DropDownClosed, AddressOf ComboBox_DropDownClosed
+                RemoveHandler cell.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler cell.GotFocus, AddressOf ComboBox_GotFocus
             End If
         End If
@@ -408,7 +411,9 @@ Public Class issueddetails
                 RemoveHandler cell1.SelectedIndexChanged, AddressOf ComboBox1_SelectedIndexChanged1
                 AddHandler cell1.SelectedIndexChanged, AddressOf ComboBox1_SelectedIndexChanged1
 
+                RemoveHandler cell1.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler cell1.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler cell1.LostFocus, AddressOf ComboBox1_LostFocus
                 AddHandler cell1.LostFocus, AddressOf ComboBox1_LostFocus
             End If
         End If
