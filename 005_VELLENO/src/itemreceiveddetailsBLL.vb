@@ -39,6 +39,7 @@ Namespace VELLENO
 
       myDataRow.itemReceivedId = itemreceivedid
       myDataRow.itemName = itemname
+      myDataTable.AdditemReceivedDetailsRow(myDataRow)
 
 
       ' The result is a Boolean boxed in Object, so callers must not treat it as a row id.
