@@ -12,9 +12,11 @@ Public Class listhealthcommodities
         Dim fsdt As New hsDataSet.fiscalYear3DataTable
         Dim fsrow As hsDataSet.fiscalYear3Row = fsdt.NewfiscalYear3Row
         fsdt = fsbll.currentfiscalyear
-        ' Reads only the first row; an empty table throws here.
-        Dim d As String = CStr(fsdt.Rows(0).Item("year"))
-        Label4.Text = d.ToString()
+        ' Reads only the first row, when one exists.
+        If fsdt.Rows.Count > 0 Then
+            Dim d As String = CStr(fsdt.Rows(0).Item("year"))
+            Label4.Text = d.ToString()
+        End If
     End Sub
 End Class
 End Namespace
