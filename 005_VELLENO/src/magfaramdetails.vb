@@ -11,6 +11,10 @@ Public Class magfaramdetails
     ''' </summary>
     Private cellEndEdit As DataGridViewCell = Nothing
     ''' <summary>
+    ''' The child form whose controls Load disabled, re-enabled when this form closes.
+    ''' </summary>
+    Private disabledChild As Form = Nothing
+    ''' <summary>
     ''' The row index of the cell last put into edit mode.
     ''' </summary>
     Public i As Integer
@@ -39,9 +43,8 @@ Public Class magfaramdetails
         'the form is closed so make the main form childs enabled
         Try
 
-            ' Only the second MDI child is re-enabled, and only if it is a magfaram. Otherwise the
-            ' cast throws and nothing is re-enabled.
-            Dim mdichild As Form = CType(My.Forms.LIMS.MdiChildren(1), magfaram)
+            ' Re-enables the child that Load disabled. If Load disabled none, nothing is re-enabled.
+            Dim mdichild As Form = disabledChild
             Dim i As Integer
             For i = 0 To mdichild.Controls.Count - 1
                 mdichild.Controls.Item(i).Enabled = True
@@ -136,6 +139,7 @@ Public Class magfaramdetails
             ' Disables the active Form5 while this form is open. Any other active child fails the
             ' cast and is left as it is.
             Dim mainchild As Form = CType(My.Forms.LIMS.ActiveMdiChild, Form5)
+            disabledChild = mainchild
             Dim i As Integer
             For i = 0 To mainchild.Controls.Count - 1
                 mainchild.Controls.Item(i).Enabled = False
@@ -290,6 +294,7 @@ Public Class magfaramdetails
     End Sub
 
     Private Sub MagfaramdetailsDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles MagfaramdetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
         i = MagfaramdetailsDataGridView.CurrentRow.Index
         ' Column 2 is the item combo. The other columns get only the KeyDown hook.
@@ -302,6 +307,8 @@ Public Class magfaramdetails
 
                 ' Add the event handler. 
                 AddHandler combo.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+                RemoveHandler combo.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler combo.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler combo.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler combo.GotFocus, AddressOf ComboBox_GotFocus
             End If
