@@ -1,6 +1,8 @@
 Namespace VELLENO
 Public Class newfiscalyear
 
+    Private disabledWindow As HS
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Close()
     End Sub
@@ -15,9 +17,8 @@ Public Class newfiscalyear
     End Sub
 
     Private Sub newfiscalyear_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' Re-enables every control of the first child window, while Load disabled them through the
-        ' active one; both must refer to the same window.
-        With CType(LIMS.MdiChildren(0), HS)
+        ' Re-enables every control of the window whose controls Load disabled.
+        With disabledWindow
             For I As Integer = 0 To .Controls.Count - 1
                 .Controls.Item(I).Enabled = True
             Next
@@ -27,7 +28,8 @@ Public Class newfiscalyear
     Private Sub newfiscalyear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' ClearBeforeFill is set, so only database rows are shown.
         Me.FiscalYearTableAdapter.Fill(Me.HsDataSet.fiscalYear)
-        With CType(LIMS.ActiveMdiChild, HS)
+        disabledWindow = CType(LIMS.ActiveMdiChild, HS)
+        With disabledWindow
             For I As Integer = 0 To .Controls.Count - 1
                 .Controls.Item(I).Enabled = False
             Next
