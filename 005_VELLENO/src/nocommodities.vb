@@ -1,9 +1,11 @@
 Namespace VELLENO
 Public Class nocommodities
 
+    Private lockedForm As HS
+
     Private Sub nocommodities_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' Re-enables every control of the first MDI child, cast to HS.
-        With CType(LIMS.MdiChildren(0), HS)
+        ' Re-enables every control of the HS window locked on load.
+        With lockedForm
             For xx = 0 To .Controls.Count - 1
                 .Controls.Item(xx).Enabled = True
             Next
@@ -12,7 +14,8 @@ Public Class nocommodities
 
     Private Sub nocommodities_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Locks the active HS window while this notice is open.
-        With CType(LIMS.ActiveMdiChild, HS)
+        lockedForm = CType(LIMS.ActiveMdiChild, HS)
+        With lockedForm
             For xx = 0 To .Controls.Count - 1
                 .Controls.Item(xx).Enabled = False
             Next
