@@ -51,7 +51,7 @@ Public Class officename
             Me.OfficeNameBindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -75,7 +75,7 @@ Public Class officename
             Me.OfficeNameBindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -143,7 +143,7 @@ Public Class officename
             Me.CurrentDistrict1BindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
