@@ -1,10 +1,12 @@
 Namespace VELLENO
 Public Class personal
 
+    Private disabledForm As Form
+
     Private Sub personal_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' Re-enables the controls of the first MDI child of LIMS, which must be an officename form
-        ' or the cast throws; Load disabled the active child.
-        Dim o As Form = CType(LIMS.MdiChildren(0), officename)
+        ' Re-enables the controls of the form that Load disabled
+        ' (the active officename MDI child of LIMS at load).
+        Dim o As Form = disabledForm
         For i As Integer = 0 To o.Controls.Count - 1
             o.Controls(i).Enabled = True
         Next
@@ -12,6 +14,7 @@ Public Class personal
     Private Sub personal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.PersonaldetailsTableAdapter.Fill(Me.HsDataSet.personaldetails)
         Dim o As Form = CType(LIMS.ActiveMdiChild, officename)
+        disabledForm = o
         For i As Integer = 0 To o.Controls.Count - 1
             o.Controls(i).Enabled = False
         Next
