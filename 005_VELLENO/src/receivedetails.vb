@@ -10,6 +10,10 @@ Public Class receivedetails
     ''' Row index of the cell whose editing control was last shown.
     ''' </summary>
     Public i As Integer
+    ''' <summary>
+    ''' The Form4 whose controls Load disabled, or Nothing when Load found none.
+    ''' </summary>
+    Private openerForm As Form4
 
     ''' <summary>
     ''' Writes pending signatory edits, then re-enables the Form4 controls that Load disabled.
@@ -27,9 +31,9 @@ Public Class receivedetails
         End Try
 
         Dim form As Form
-        ' Assumes the second MDI child is a Form4. Any other form there makes the cast throw, and
-        ' this is outside the Try.
-        form = CType(LIMS.MdiChildren(1), Form4)
+        ' The Form4 that Load disabled. When Load found none, nothing was disabled.
+        form = openerForm
+        If form Is Nothing Then Return
         Dim ii As Integer
         For ii = 0 To form.Controls.Count - 1 Step +1
             form.Controls(ii).Enabled = True
@@ -153,7 +157,8 @@ Public Class receivedetails
             Dim form As Form
             ' During Load, the active MDI child is taken to be the Form4 that opened this screen.
             ' If it is not, the cast throws and nothing is disabled.
-            form = CType(LIMS.ActiveMdiChild, Form4)
+            openerForm = CType(LIMS.ActiveMdiChild, Form4)
+            form = openerForm
             Dim ii As Integer
             For ii = 0 To form.Controls.Count - 1 Step +1
                 form.Controls(ii).Enabled = False
@@ -288,8 +293,8 @@ Public Class receivedetails
                 End If
 
                 ' For a rate edit, unit cost = rate × (1 + VAT) and total = quantity × unit cost +
-                ' other cost. For example, qty 10, rate 100, VAT 0.13 and other 20 give unit cost
-                ' 113 and total 1150.
+                ' other cost × (1 + VAT). For example, qty 10, rate 100, VAT 0.13 and other 20 give
+                ' unit cost 113 and total 1152.6.
                 If datagrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn9" Then
                     Try
 
@@ -326,6 +331,7 @@ Public Class receivedetails
 
                         Try
                             otherexp = Convert.ToDouble(ItemReceivedDetailsDataGridView(11, r).Value)
+                            otherexp = otherexp + (vatrate * otherexp)
                         Catch ex As Exception
 
                         End Try
