@@ -236,8 +236,10 @@ Public Class synchronize
                 End While
             Catch sqlexpe As SqlException
                 isSuscess = False
+                MessageBox.Show(sqlexpe.Message.ToString())
             Catch ex As Exception
                 isSuscess = False
+                MessageBox.Show(ex.Message.ToString())
             End Try
         End If
 
@@ -664,6 +666,7 @@ Public Class synchronize
         Else
             insertTansx.Rollback()
         End If
+        NewConnection.Close()
 
     End Sub
 
