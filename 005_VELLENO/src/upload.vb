@@ -25,7 +25,7 @@ Public Class upload
         ' second. Each call passes the opening-balance date, which is day 32 of the month before
         ' (or "0400" for month 4), followed by day 01 and day 32 of the month itself. For example,
         ' with month 5 in "75/76" the call is ("20750432", "20750501", "20750532").
-        Select Case DateAndTime.Month(GetNepaliDate()) - 1
+        Select Case (DateAndTime.Month(GetNepaliDate()) + 10) Mod 12 + 1
             Case 4
                 Call monthreport(currentfyear1 & "0400", currentfyear1 & "0401", currentfyear1 & "0432")
             Case 5
@@ -58,7 +58,7 @@ Public Class upload
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If MsgBox("Are you sure to upload the data in web based system?", vbYesNo, "Web Based LMIS") = MsgBoxResult.Yes Then
             ' The upload always covers the month before the current local-calendar month.
-            Dim entrymonth As Integer = DateAndTime.Month(GetNepaliDate()) - 1
+            Dim entrymonth As Integer = (DateAndTime.Month(GetNepaliDate()) + 10) Mod 12 + 1
             Dim myConnectionString As String = "Data Source=" & My.Settings.lmisServer & ";Initial Catalog=<database>;User ID=<user>;Password=<password>"
             Dim myconnection2 As New SqlConnection
             myconnection2.ConnectionString = myConnectionString
@@ -69,16 +69,18 @@ Public Class upload
 
             ' If even one row exists for this month, region and year, the whole upload is refused.
             Dim cmd32 As New SqlCommand("select id from tbl_itemusedetails where entrymonth=@entrymonth and dataplace=@dataplace and year(entrydate)=@entryyear", myconnection2)
-            cmd32.Parameters.AddWithValue("@entrymonth", DateAndTime.Month(GetNepaliDate()) - 1)
+            cmd32.Parameters.AddWithValue("@entrymonth", entrymonth)
             cmd32.Parameters.AddWithValue("@dataplace", "" & user_regionName)
             cmd32.Parameters.AddWithValue("@entryyear", DateAndTime.Year(GetNepaliDate()))
             Dim sql1 As String = ""
 
+            Dim myConnection4 As SqlConnection = Nothing
             myconnection2.Open()
             Try
                 Dim myReader32 As SqlDataReader = cmd32.ExecuteReader
                 If myReader32.HasRows = True Then
                     MsgBox("Data already uploaded", MsgBoxStyle.Information, "Web Based LMIS")
+                    myReader32.Close()
                     Exit Sub
                 Else
                     myReader32.Close()
@@ -88,7 +90,7 @@ Public Class upload
                 Dim myTrans As SqlTransaction
                 myTrans = myConnection.BeginTransaction
                 Dim myConnectionString4 As String = "Data Source=.\SQLEXPRESS;Initial Catalog=hs;Integrated Security=True"
-                Dim myConnection4 As New SqlConnection(myConnectionString4)
+                myConnection4 = New SqlConnection(myConnectionString4)
                 myConnection4.Open()
 
 
@@ -126,7 +128,7 @@ Public Class upload
                                 command.Parameters.AddWithValue("@entrydate", "" & GetNepaliDate())
                                 command.Parameters.AddWithValue("@dataplace", "" & user_regionName)
                                 command.Parameters.AddWithValue("@categoryname", "" & myReader4.GetValue(5))
-                                command.Parameters.AddWithValue("@entrymonth", "" & (DateAndTime.Month(GetNepaliDate()) - 1))
+                                command.Parameters.AddWithValue("@entrymonth", "" & entrymonth)
                                 command.ExecuteNonQuery()
                             End If
                             ' The lookup reader must be closed before the next iteration runs
@@ -153,6 +155,10 @@ Public Class upload
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString())
+            Finally
+                If myConnection4 IsNot Nothing Then myConnection4.Close()
+                myConnection.Close()
+                myconnection2.Close()
             End Try
 
         End If
