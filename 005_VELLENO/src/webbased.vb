@@ -29,7 +29,7 @@ Module webbased
         ' "-1" is returned when no month range contains the offset.
         i = "-1"
 
-        Dim startOfEnglishDate As Date = "4/13/1944"
+        Dim startOfEnglishDate As Date = #4/13/1944#
 
         ' Dates before the start return Nothing, not "-1".
         If dateIs < startOfEnglishDate Then Exit Function
