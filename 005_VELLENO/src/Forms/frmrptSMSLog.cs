@@ -46,7 +46,7 @@ namespace VELLENO.Forms
             this.ds = this.GetData.getInfo("SELECT SmsId,StudID,ContactNo,Sms,SmsdateTime,SmsType, SmsMode FROM SmsLog WHERE DateValue(SmsDateTime) between #" + Class.getSettings.get_set_Date_MMddyyyy(dtEnquiryFrom.Value.Date) + "# AND #" + Class.getSettings.get_set_Date_MMddyyyy(dtEnquiryTo.Value.Date) + "# ORDER BY SmsdateTime DESC", "SmsLog");
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
-                this.studIds = this.studIds + ds.Tables[0].Rows[i]["StudID"].ToString() + ",";
+                this.studIds = this.studIds + "," + ds.Tables[0].Rows[i]["StudID"].ToString();
             }
 
             
