@@ -163,9 +163,8 @@ namespace VELLENO.Forms
                 studentoutstanding.Columns.Add("Course", System.Type.GetType("System.String"));
 
                 DataRow row;
-                // The list starts with "0" and course IDs are appended directly after it, so it
-                // begins with the digit 0 joined to the first ID. It always ends with a trailing
-                // comma inside the IN clause.
+                // The list starts with "0" and each course ID is appended after a comma, so the
+                // IN clause never ends with a trailing comma.
                 String courseString = "0";
                 DataSet course = new DataSet();
                 String subject = "";
@@ -183,7 +182,7 @@ namespace VELLENO.Forms
                         // Only payment rows whose Active column reads "1" add their CourseID to
                         // the list.
                         if (courseIDs.Tables[0].Rows[k][3].ToString() == "1")
-                            courseString = courseString + courseIDs.Tables[0].Rows[k][1].ToString() + ",";
+                            courseString = courseString + "," + courseIDs.Tables[0].Rows[k][1].ToString();
                     }
 
                     course = GetData.getInfo("select sc.Name,c.CourseID, c.name  from SubjectCourse sc inner join Course c on sc.Course = c.CourseID where sc.CourseID in (" + courseString + ")", "SubjectCourse");
