@@ -134,6 +134,7 @@ namespace VELLENO.Forms
             else if (!smsfound)
             {
                 Class.getSettings.Message_Warning("No Sms details found for given criteria.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
@@ -150,6 +151,7 @@ namespace VELLENO.Forms
             else if (!bEnquirySource)
             {
                 Class.getSettings.Message_Warning("No Enquiry Source found for given criteria.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
