@@ -293,6 +293,7 @@ namespace VELLENO.Forms
             else if (!outstandingfound)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected student.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
