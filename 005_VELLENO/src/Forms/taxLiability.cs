@@ -262,6 +262,7 @@ namespace VELLENO.Forms
             else if (!recordfound)
             {
                 getSettings.Message_Warning("No Payment done in selected date range.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
