@@ -394,5 +394,27 @@ namespace Institute.Tests
             Assert.Equal(95.5, Convert.ToDouble(saved["HourlyPayment"]));
             Assert.Equal(1194, Convert.ToInt32(saved["NetSalary"]));   // 12.5 hours at 95.5 is 1193.75
         }
+
+        /// <summary>A day's staff attendance saved again after another staff member has joined (so he has no row of that day) is saved with him absent.</summary>
+        [Fact]
+        public void Staff_AttendanceSavedAgainWithAStaffMemberWhoHadNoRowOfTheDayIsSaved()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 1, "Meena", "Iyer", new DateTime(2020, 1, 6), false }, 4));
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                Click(frm, "btnAttSave");
+            }
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "L_Name", "DOJ", "Teaching" }, new object[] { 2, "Ravi", "Das", new DateTime(2020, 1, 6), false }, 4));
+            Messages.Clear();
+            using (frmTrainerAttendance frm = new frmTrainerAttendance())
+            {
+                frm.Show();
+                Click(frm, "btnAttSave");
+            }
+            Assert.Contains("Staff attendance saved successfully.", Messages);
+            Assert.Equal(new[] { "1 True", "2 False" }, Query("SELECT TrainerID, Present FROM TrainerAttendanceTransaction ORDER BY TrainerID").Rows.Cast<DataRow>()
+                .Select(r => r[0] + " " + Convert.ToBoolean(r[1])).ToArray());
+        }
     }
 }
