@@ -76,13 +76,19 @@ namespace VELLENO
         public void insertLanImage(Int32 StudID, string imgPath)
         {
             OleDbConnection myConnection = getNetConn(strLanDataSource);
-            string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            paramData.Size = ImageToStream(imgPath).Length;
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                paramData.Size = ImageToStream(imgPath).Length;
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         Bitmap image;
@@ -135,12 +141,18 @@ namespace VELLENO
         {
             string sqlStr = "";
             OleDbConnection myConnection = getConn();
-            sqlStr = "update TrainerDetails set TrainerPic = @Picture where TrainerID=" + trainerID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                sqlStr = "update TrainerDetails set TrainerPic = @Picture where TrainerID=" + trainerID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         /// <summary>
