@@ -100,7 +100,15 @@ namespace VELLENO
         {
             if (imgPath != "")
             {
-                image = new Bitmap(imgPath);
+                // A copy is kept and the file's Bitmap disposed at once, so the file is not left
+                // locked; the copy of the previous call is disposed once the new one is loaded.
+                Bitmap previous = image;
+                using (Bitmap file = new Bitmap(imgPath))
+                {
+                    image = new Bitmap(file);
+                }
+                if (previous != null)
+                    previous.Dispose();
             }
             // The stream is shared across calls. Truncating it stops bytes from a longer earlier
             // image from trailing this one.
