@@ -1154,8 +1154,15 @@ namespace VELLENO.Forms
                     else
                         cmd.Parameters.Add("@Category", OleDbType.VarChar, 50).Value = "";
                     cmd.Parameters.Add("@Remarks", OleDbType.VarChar, 250).Value = txtRemarks.Text.Trim();
-                    rowaffected = cmd.ExecuteNonQuery();
-                    DataManager.conn.Close();
+                    try
+                    {
+                        rowaffected = cmd.ExecuteNonQuery();
+                    }
+                    finally
+                    {
+                        DataManager.conn.Close();
+                        cmd.Dispose();
+                    }
                     // Subject links are written only once the staff row has been inserted, one
                     // CourseTrainer row for each checked item.
                     if (rowaffected == 1)
