@@ -234,5 +234,26 @@ namespace Institute.Tests
                 Assert.True(picture.GetPixel(15, 18).R > 200 && picture.GetPixel(15, 18).G < 60);
             }
         }
+
+        [Fact]
+        public void Fees_ABankNameIsTypedWithItsAmpersandAndBrackets()
+        {
+            using (frmPayment frm = new frmPayment())
+            {
+                frm.Show();
+                Control bank = (Control)Field(frm, "txtBankName");
+                bank.Focus();
+                // Each character typed on a US keyboard: the key goes down, then the character it makes comes
+                foreach (char c in "A&B Bank (Pune)")
+                {
+                    Keys key = char.IsLetter(c) ? (Keys)char.ToUpper(c) : c == ' ' ? Keys.Space : c == '&' ? Keys.D7 : c == '(' ? Keys.D9 : Keys.D0;
+                    Message down = Message.Create(bank.Handle, 0x0100, (IntPtr)key, IntPtr.Zero);
+                    Call(bank, "WndProc", down);
+                    Message typed = Message.Create(bank.Handle, 0x0102, (IntPtr)c, IntPtr.Zero);
+                    Call(bank, "WndProc", typed);
+                }
+                Assert.Equal("A&B Bank (Pune)", bank.Text);
+            }
+        }
     }
 }
