@@ -307,7 +307,6 @@ namespace VELLENO.Forms
             txtPaybleAmount.Clear();
             txtTotalNetFees.Clear();
             
-            designGrid();
             // deleteTypeWiseSalary is a static flag. It marks type-wise rows that were written by
             // a calculate dialog but not yet linked by a save. Those rows have to be saved or
             // removed before the grid is rebuilt for another staff member.
@@ -331,6 +330,7 @@ namespace VELLENO.Forms
                     deleteTypeWiseSalary = false;
                 }
             }
+            designGrid();
             btnSave.Enabled = true;
             dgvSalaryDetails.DataSource = null;
             DataTable SalaryTypeDetails = new DataTable("SalaryTypeDetails");
@@ -779,6 +779,7 @@ namespace VELLENO.Forms
             totalAmount = 0;
             TDS = 0;
             totalNetPayment = 0;
+            txtPaybleAmount.Clear();
             CalculateGrid();
             // CalculateGrid has just refreshed the total. It stays empty only when the grid has no
             // NetFees1 column or no rows, as with a fixed-salary staff member before the dialog.
@@ -899,6 +900,8 @@ namespace VELLENO.Forms
                 // Recalculates before saving, so the stored TDS and payable amount match the
                 // current grid and TDS inputs.
                 btnCalculate_Click(null, null);
+                if (txtPaybleAmount.Text == "")
+                    return;
                 Object[] paySear = new object[12];
                 Object[] payObj = new object[12];
                 paySear[0] = "PayID";
@@ -1002,6 +1005,8 @@ namespace VELLENO.Forms
                     btnPrint.Enabled = true;
                     setFixedSalary = false;
                 }
+                else
+                    return;
 
                 Object[] PBWSearch = new object[8];
                 Object[] PBWObj = new object[8];
@@ -1042,24 +1047,24 @@ namespace VELLENO.Forms
                             if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Fixed Salary")
                             {
                                 PBWObj[4] = 1;
-                                // Links this staff member's type-wise rows to the batch-wise row
-                                // through PayBatchWiseID.
-                                result = dbSync.Myquery("Update PaymentTypeWise_Fixed Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue);
+                                // Links this staff member's not yet linked type-wise rows to the
+                                // batch-wise row through PayBatchWiseID.
+                                result = dbSync.Myquery("Update PaymentTypeWise_Fixed Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue + " and PayBatchWiseID=0");
                             }
                             else if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Hourly")
                             {
                                 PBWObj[4] = 2;
-                                result = dbSync.Myquery("Update PaymentTypeWise_Hourly Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue);
+                                result = dbSync.Myquery("Update PaymentTypeWise_Hourly Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue + " and PayBatchWiseID=0");
                             }
                             else if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Per Student Per Month")
                             {
                                 PBWObj[4] = 3;
-                                result = dbSync.Myquery("Update PaymentTypeWise_PerStudPerMonth Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue);
+                                result = dbSync.Myquery("Update PaymentTypeWise_PerStudPerMonth Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue + " and PayBatchWiseID=0");
                             }
                             else if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Fixed Salary Plus Commission")
                             {
                                 PBWObj[4] = 4;
-                                result = dbSync.Myquery("Update PaymentTypeWise_FixedPlusComm Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue);
+                                result = dbSync.Myquery("Update PaymentTypeWise_FixedPlusComm Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue + " and PayBatchWiseID=0");
                             }
                             else if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Course Fees")
                             {
@@ -1072,7 +1077,7 @@ namespace VELLENO.Forms
                             else if (Convert.ToString(dgvSalaryDetails.Rows[i].Cells["SalaryType1"].Value) == "Salary On No Of Students")
                             {
                                 PBWObj[4] = 6;
-                                result = dbSync.Myquery("Update PaymentTypeWise_SalarySlab Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue);
+                                result = dbSync.Myquery("Update PaymentTypeWise_SalarySlab Set PayBatchWiseID=" + MaxID + " where TrainerID=" + ddlTrainerName.SelectedValue + " and PayBatchWiseID=0");
                             }
                             PBWObj[5] = dgvSalaryDetails.Rows[i].Cells["NetFees1"].Value;
                             PBWObj[6] = dtpPaymentMonth.Value.Month;
@@ -1087,7 +1092,7 @@ namespace VELLENO.Forms
                 else
                     result = dbSync.Myquery("UPDATE PaymentTypeWise_Fixed SET PayID=" + MaxPayID + " WHERE TrainerSalId=" + iTrainerSalId);
 
-                // The fields are cleared whether or not the save succeeded.
+                // The fields are cleared once the payment row is saved.
                 funTrainerSalary_Clear();
                 if (isupdate == true)
                 {
@@ -1103,7 +1108,7 @@ namespace VELLENO.Forms
             // An update does not create type-wise rows, so closing needs no cleanup.
             if (isupdate)
                 this.Close();
-            else
+            else if (deleteTypeWiseSalary)
             {
                 // Removes the type-wise row written by each row's calculate dialog. The row
                 // deleted is the one whose ID is one below the value MaxID returns.
@@ -1438,31 +1443,34 @@ namespace VELLENO.Forms
                     ds = GetData.getInfo("Select PaymentType,ID from PaymentBatchWise where PayID=" + payID, "PaymentBatchWise");
                     if (ds.Tables[0].Rows.Count > 0)
                     {
-                        // The type-wise table to clear is chosen from the first batch-wise row's
-                        // PaymentType and ID only.
-                        if (ds.Tables[0].Rows[0][0].ToString() == "1")
+                        // The type-wise table to clear is chosen from each batch-wise row's
+                        // PaymentType and ID.
+                        for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                         {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Fixed where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
-                        }
-                        else if (ds.Tables[0].Rows[0][0].ToString() == "2")
-                        {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Hourly where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
-                        }
-                        else if (ds.Tables[0].Rows[0][0].ToString() == "3")
-                        {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_PerStudPerMonth where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
-                        }
-                        else if (ds.Tables[0].Rows[0][0].ToString() == "4")
-                        {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_FixedPlusComm where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
-                        }
-                        else if (ds.Tables[0].Rows[0][0].ToString() == "5")
-                        {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Course where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
-                        }
-                        else if (ds.Tables[0].Rows[0][0].ToString() == "6")
-                        {
-                            result = dbSync.deleteQuery("Delete * from PaymentTypeWise_SalarySlab where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[0][1].ToString()));
+                            if (ds.Tables[0].Rows[i][0].ToString() == "1")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Fixed where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
+                            else if (ds.Tables[0].Rows[i][0].ToString() == "2")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Hourly where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
+                            else if (ds.Tables[0].Rows[i][0].ToString() == "3")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_PerStudPerMonth where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
+                            else if (ds.Tables[0].Rows[i][0].ToString() == "4")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_FixedPlusComm where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
+                            else if (ds.Tables[0].Rows[i][0].ToString() == "5")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_Course where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
+                            else if (ds.Tables[0].Rows[i][0].ToString() == "6")
+                            {
+                                result = dbSync.deleteQuery("Delete * from PaymentTypeWise_SalarySlab where PayBatchWiseID=" + Convert.ToInt32(ds.Tables[0].Rows[i][1].ToString()));
+                            }
                         }
                         // Deletes every batch-wise row of the payment, whatever its type.
                         result = dbSync.deleteQuery("Delete * from PaymentBatchWise where PayID=" + payID);
@@ -1627,7 +1635,7 @@ namespace VELLENO.Forms
             strPaymentType = "";
             ds = GetData.GetDataAsOut("Configuration");
             repds.Tables.Add(ds.Tables[0].Copy());
-            if (PayIDForReceipt > 0 & payID == 0)
+            if (PayIDForReceipt > 0)
                 payID = PayIDForReceipt;
             string SalaryType = "";
             string paymentType = "Fixed";
