@@ -416,5 +416,43 @@ namespace Institute.Tests
             Assert.Equal(new[] { "1 True", "2 False" }, Query("SELECT TrainerID, Present FROM TrainerAttendanceTransaction ORDER BY TrainerID").Rows.Cast<DataRow>()
                 .Select(r => r[0] + " " + Convert.ToBoolean(r[1])).ToArray());
         }
+
+        /// <summary>A month's salary saved for a staff member paid by the hour links only that month's hours: an earlier
+        /// month's, already paid, stay with their payment; Cancel without a calculation deletes no stored hours.</summary>
+        [Fact]
+        public void Staff_PaySalaryLinksOnlyTheMonthsOwnHoursAndCancelKeepsThePaidOnes()
+        {
+            Assert.Equal(1, Sync.SaveData("TrainerDetails", new object[] { "TrainerID", "F_Name", "M_Name", "L_Name", "DOJ", "Teaching", "SalaryType" },
+                new object[] { 1, "Meena", "", "Iyer", new DateTime(2020, 1, 6), true, "Other" }, 6));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID", "nInstructorID" }, new object[] { 3, "Morning", 10, 1 }, 3));
+            Assert.Equal(1, Sync.SaveData("SalaryType", new object[] { "TrainerID", "SalaryTypeID", "BatchID" }, new object[] { 1, 2, 3 }, 2));
+            object[] hourly = { "ID", "TrainerID", "PayBatchWiseID", "Months", "Years", "TotalDuration", "HourlyPayment", "NetSalary" };
+            Assert.Equal(1, Sync.SaveData("PaymentTypeWise_Hourly", hourly, new object[] { 1, 1, 1, 1, 2024, 10, 100, 1000 }, 7));   // paid with payment 1
+            Assert.Equal(1, Sync.SaveData("PaymentBatchWise", new object[] { "ID", "PayID", "TrainerID", "BatchID", "PaymentType", "Amount", "Months", "Years" },
+                new object[] { 1, 1, 1, 3, 2, 1000, 1, 2024 }, 7));
+            Assert.Equal(1, Sync.SaveData("StaffPaymentTable", new object[] { "PayID", "TrainerID", "PaymentDate", "TotalAmount", "TDS", "NetPayment", "Cheque" },
+                new object[] { 1, 1, new DateTime(2024, 2, 1), 1000, 0, 1000, false }, 6));
+            frmTrainerSalary.deleteTypeWiseSalary = false;
+            using (frmTrainerSalary frm = new frmTrainerSalary())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlTrainerName")).SelectedIndex = 1;
+                Click(frm, "btnCancel");
+            }
+            Assert.Equal(1, Convert.ToInt32(Query("SELECT COUNT(*) FROM PaymentTypeWise_Hourly").Rows[0][0]));
+            // This month's hours, calculated and not yet linked, then the salary saved.
+            Assert.Equal(1, Sync.SaveData("PaymentTypeWise_Hourly", hourly, new object[] { 2, 1, 0, 2, 2024, 5, 100, 500 }, 7));
+            using (frmTrainerSalary frm = new frmTrainerSalary())
+            {
+                frm.Show();
+                ((ComboBox)Field(frm, "ddlTrainerName")).SelectedIndex = 1;
+                ((DataGridView)Field(frm, "dgvSalaryDetails")).Rows[0].Cells["NetFees1"].Value = 500;
+                Click(frm, "btnCalculate");
+                Click(frm, "btnSave");
+            }
+            Assert.Contains("Payment Saved successfully.", Messages);
+            DataTable linked = Query("SELECT h.ID, h.PayBatchWiseID, b.PayID FROM PaymentTypeWise_Hourly AS h INNER JOIN PaymentBatchWise AS b ON h.PayBatchWiseID = b.ID ORDER BY h.ID");
+            Assert.Equal(new[] { 1, 2 }, linked.Rows.Cast<DataRow>().Select(r => Convert.ToInt32(r["PayID"])));
+        }
     }
 }
