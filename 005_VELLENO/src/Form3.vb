@@ -1,10 +1,11 @@
 Namespace VELLENO
 Public Class Form3
+    Dim disabledform As healthfacility
 
     Private Sub Form3_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' Re-enables the controls that Load disabled. This assumes the calling healthfacility
-        ' window is MdiChildren(1); if another form sits at that index, the CType cast throws.
-        With CType(LIMS.MdiChildren(1), healthfacility)
+        ' Re-enables the controls that Load disabled on the calling healthfacility window.
+        If disabledform Is Nothing Then Exit Sub
+        With disabledform
             For i As Integer = 0 To .Controls.Count - 1
                 .Controls(i).Enabled = True
             Next i
@@ -27,7 +28,8 @@ Public Class Form3
         End Try
         ' The active MDI child must be the healthfacility window when this form opens. Its
         ' controls stay locked until FormClosed.
-        With CType(LIMS.ActiveMdiChild, healthfacility)
+        disabledform = CType(LIMS.ActiveMdiChild, healthfacility)
+        With disabledform
             For i As Integer = 0 To .Controls.Count - 1
                 .Controls(i).Enabled = False
             Next i
