@@ -6,6 +6,7 @@ Namespace VELLENO
 ''' receipt through the form4_ values.
 ''' </summary>
 Public Class Form4
+    Dim disabledform As Form
 
     Private Sub ItemReceivedBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemReceivedBindingNavigatorSaveItem.Click
         ' Validate commits the open cell edit and runs CellValidating before the binding source
@@ -18,9 +19,8 @@ Public Class Form4
 
     Private Sub Form4_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
-            ' Takes the first MDI child to unlock, which must be the same HS form that Load
-            ' disabled.
-            Dim mdi As Form = CType(LIMS.MdiChildren(0), HS)
+            ' Unlocks the HS form that Load disabled.
+            Dim mdi As Form = disabledform
 
 
             'ENABLE CONTROLS WHEN CLOSED
@@ -75,6 +75,7 @@ Public Class Form4
             ' Only the active MDI child of type HS is locked. If the cast fails, nothing is
             ' disabled and the error is swallowed.
             mdi = CType(LIMS.ActiveMdiChild, HS)
+            disabledform = mdi
             For i = 0 To mdi.Controls.Count() - 1
                 mdi.Controls.Item(i).Enabled = False
             Next
