@@ -1,5 +1,6 @@
 Namespace VELLENO
 Public Class donors
+    Dim disabledform As Form
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Me.Close()
@@ -7,9 +8,9 @@ Public Class donors
 
     Private Sub donors_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim da As Form
-        ' Re-enables the controls disabled in Load; needs an MDI child of type HS or the cast
-        ' fails.
-        da = CType(LIMS.MdiChildren(0), HS)
+        ' Re-enables the controls of the HS form that Load disabled.
+        da = disabledform
+        If da Is Nothing Then Exit Sub
 
         For i = 0 To da.Controls.Count - 1
             da.Controls(i).Enabled = True
@@ -25,6 +26,7 @@ Public Class donors
 
         Dim fy As Form
         fy = CType(LIMS.ActiveMdiChild, HS)
+        disabledform = fy
 
         For i = 0 To fy.Controls.Count - 1
             fy.Controls(i).Enabled = False
