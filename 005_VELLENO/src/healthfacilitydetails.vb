@@ -1,11 +1,13 @@
 Namespace VELLENO
 Public Class healthfacilitydetails
+    Dim disabledform As Form
 
     Private Sub healthfacilitydetails_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim frm As Form
         Dim i As Integer
         ' Re-enables every top-level control of the HS menu that opened this form.
-        frm = CType(LIMS.MdiChildren(0), HS)
+        frm = disabledform
+        If frm Is Nothing Then Exit Sub
         For i = 0 To frm.Controls.Count - 1
             frm.Controls(i).Enabled = True
         Next
@@ -27,6 +29,7 @@ Public Class healthfacilitydetails
         ' The active MDI child is the HS menu that opened this form. Its controls stay disabled
         ' until FormClosed runs.
         frm = CType(LIMS.ActiveMdiChild, HS)
+        disabledform = frm
         For i = 0 To frm.Controls.Count - 1
             frm.Controls(i).Enabled = False
         Next
