@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 
 Namespace VELLENO
 Public Class purchase
+    Dim disabledform As Form
 
     Private Sub ItemPurchaseBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemPurchaseBindingNavigatorSaveItem.Click
         ' Validate commits the open cell edit and runs CellValidating before the binding source
@@ -14,9 +15,8 @@ Public Class purchase
 
     Private Sub purchase_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
-            ' Takes the first MDI child to unlock, which must be the same HS form that Load
-            ' disabled.
-            Dim mdi As Form = CType(LIMS.MdiChildren(0), HS)
+            ' Unlocks the HS form that Load disabled.
+            Dim mdi As Form = disabledform
 
 
             'ENABLE CONTROLS WHEN CLOSED
@@ -71,6 +71,7 @@ Public Class purchase
             ' Only the active MDI child of type HS is locked. If the cast fails, nothing is
             ' disabled and the error is swallowed.
             mdi = CType(LIMS.ActiveMdiChild, HS)
+            disabledform = mdi
             For i = 0 To mdi.Controls.Count() - 1
                 mdi.Controls.Item(i).Enabled = False
             Next
