@@ -32,4 +32,28 @@ Public Class ScreenCloseTests
             Assert.True(menu.Button10.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Closing_the_issues_enables_the_menu_that_opened_them_when_a_report_was_opened_before_that_menu()
+        Using lims As LIMS = db.StartLims()
+            ' A report left open, then the office screen, whose closing puts a new menu after the report.
+            Dim menu As HS = lims.MdiChildren.OfType(Of HS)().Single()
+            menu.Button20.PerformClick()
+            Application.DoEvents()
+            menu.Activate()
+            Application.DoEvents()
+            menu.Button1.PerformClick()
+            Application.DoEvents()
+            lims.MdiChildren.OfType(Of officename)().Single().Close()
+            Application.DoEvents()
+            menu = lims.MdiChildren.OfType(Of HS)().Single()
+
+            menu.Button12.PerformClick()
+            Application.DoEvents()
+            Assert.False(menu.Button12.Enabled)
+            lims.MdiChildren.OfType(Of Form5)().Single().Button1.PerformClick()
+            Application.DoEvents()
+            Assert.True(menu.Button12.Enabled)
+        End Using
+    End Sub
 End Class
