@@ -94,4 +94,18 @@ Public Class YearTests
         Assert.Matches("^\d{4}/\d{2}/\d{2}$", bs)
         Assert.InRange(CInt(bs.Substring(0, 4)), Now.Year + 56, Now.Year + 57)
     End Sub
+
+    <Fact>
+    Public Sub The_menu_hands_the_period_to_the_facility_report_from_the_first_day_of_its_first_month()
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button25.PerformClick()
+
+            Dim report As Report13 = lims.MdiChildren.OfType(Of Report13)().Single()
+            Dim document As ReportDocument = report.CrystalReportViewer1.ReportSource
+            Dim value = Function(name As String) CType(document.DataDefinition.ParameterFields(name).CurrentValues(0), ParameterDiscreteValue).Value
+            Assert.Equal("2083/04/00", value("fyear"))
+            Assert.Equal("2084/03/32", value("syear"))
+            report.Close()
+        End Using
+    End Sub
 End Class
