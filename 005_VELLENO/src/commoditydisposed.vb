@@ -126,9 +126,11 @@ Public Class commoditydisposed
                     ItemDisposed1BindingSource.EndEdit()
 
                     TableAdapterManager.UpdateAll(HsDataSet)
-                Catch ex As Exception
-                    ' Every failure from UpdateAll is reported as a duplicate disposal number.
+                Catch ex As SqlException When ex.Number = 2627
                     MsgBox("Duplicate Disposal Number", vbCritical, "ERROR")
+                Catch ex As Exception
+                    ' Any other failure from UpdateAll is reported with its own message.
+                    MsgBox(ex.Message, vbCritical, "ERROR")
 
                 End Try
             End If
