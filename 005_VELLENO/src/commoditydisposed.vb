@@ -2,13 +2,15 @@ Imports System.Data.SqlClient
 
 Namespace VELLENO
 Public Class commoditydisposed
+    Private disabledHS As HS
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
     End Sub
 
     Private Sub commoditydisposed_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'This code block will enable all the form after closing this form
-        Dim d As HS = LIMS.MdiChildren(0)
+        Dim d As HS = disabledHS
+        If d Is Nothing Then Return
         For i As Integer = 0 To (d.Controls.Count - 1)
             d.Controls(i).Enabled = True
         Next
@@ -49,6 +51,7 @@ Public Class commoditydisposed
             ' Load disables the active MDI child's controls; if that child is not an HS the cast
             ' fails and nothing is disabled.
             Dim x As HS = LIMS.ActiveMdiChild
+            disabledHS = x
             For i As Integer = 0 To (x.Controls.Count - 1)
                 x.Controls(i).Enabled = False
             Next
