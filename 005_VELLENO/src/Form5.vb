@@ -193,9 +193,11 @@ Public Class Form5
                     Me.ItemIssuedBindingSource.EndEdit()
                     Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
 
-                Catch ex As Exception
+                Catch ex As SqlClient.SqlException When ex.Number = 2627
 
                     MsgBox("Duplicate HAFA Number", MsgBoxStyle.Critical, "ERROR")
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR")
 
                 End Try
             End If
