@@ -417,4 +417,20 @@ Public Class EntryGridTests
             Assert.Equal({"83/84"}, Rows("SELECT year FROM fiscalYear"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub A_month_chosen_for_an_expiry_before_its_year_is_taken_and_the_app_goes_on()
+        Using lims As LIMS = db.StartLims()
+            Menu(lims).Button15.PerformClick()
+            Dim grid As DataGridView = lims.MdiChildren.OfType(Of ItemExpire)().Single().ItemExpireDataGridView
+            Dim shown = LmisUploadTests.AnsweringYes(Sub()
+                                                         Type(grid, 0, "DataGridViewTextBoxColumn1", "1")
+                                                         Type(grid, 0, "DataGridViewTextBoxColumn3", "05")
+                                                         Go(grid, 0, "DataGridViewTextBoxColumn4")
+                                                     End Sub)
+
+            Assert.Empty(shown)
+            Assert.Equal("05", Convert.ToString(grid.Rows(0).Cells("DataGridViewTextBoxColumn3").Value))
+        End Using
+    End Sub
 End Class
