@@ -178,6 +178,7 @@ Public Class purchaseDetails
     End Sub
 
     Private Sub ItemPurchaseDetailsDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ItemPurchaseDetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
         Me.i = Me.ItemPurchaseDetailsDataGridView.CurrentRow.Index
         If (Me.ItemPurchaseDetailsDataGridView.CurrentCell.ColumnIndex = 2) Then 'Desired Column
@@ -187,6 +188,8 @@ Public Class purchaseDetails
                 ' control.
                 RemoveHandler cb.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
                 AddHandler cb.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+                RemoveHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler cb.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler cb.GotFocus, AddressOf ComboBox_GotFocus
             End If
