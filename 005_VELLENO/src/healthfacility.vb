@@ -30,9 +30,11 @@ Public Class healthfacility
         fyr = fy.NewfiscalYear3Row
         fy = ofy.currentfiscalyear
         Dim ff As String
-        ' Needs at least one current fiscal year row; CStr throws if "year" is DBNull.
-        ff = CStr(fy.Rows(0).Item("year"))
-        Label4.Text = ff.ToString
+        ' Shows the current fiscal year when one exists; CStr throws if "year" is DBNull.
+        If fy.Rows.Count > 0 Then
+            ff = CStr(fy.Rows(0).Item("year"))
+            Label4.Text = ff.ToString
+        End If
         Dim h As Integer
         Dim mdi As System.Windows.Forms.Form
         ' Every control on the active HS child stays disabled until this dialog's FormClosed
