@@ -9,6 +9,10 @@ Public Class issueddetails
     ''' This is set to the current row index each time an editing control is shown.
     ''' </summary>
     Public i As Integer
+    ''' <summary>
+    ''' The child form whose controls Load disabled, re-enabled when this form closes.
+    ''' </summary>
+    Private disabledChild As Form = Nothing
 
     ''' <summary>
     ''' These signatures let Mymethod and Mymethod1 be posted with BeginInvoke.
@@ -29,9 +33,9 @@ Public Class issueddetails
         End Try
 
         Try
-            ' This re-enables the controls disabled in Load. A failed cast or missing child is
-            ' ignored.
-            Dim mychildform As Form = CType(LIMS.MdiChildren(1), Form5)
+            ' This re-enables the controls disabled in Load. If Load disabled none, nothing is
+            ' re-enabled.
+            Dim mychildform As Form = disabledChild
             For j As Integer = 0 To mychildform.Controls.Count - 1
                 mychildform.Controls(j).Enabled = True
             Next
@@ -137,8 +141,9 @@ Public Class issueddetails
         'disable parentform button
         Try
             ' This disables the MDI child that is active during Load. FormClosed re-enables
-            ' MdiChildren(1), so the two match only when that child is the second one.
+            ' the same child.
             Dim myactivechildform As Form = LIMS.ActiveMdiChild
+            disabledChild = myactivechildform
             For j As Integer = 0 To myactivechildform.Controls.Count - 1
                 myactivechildform.Controls(j).Enabled = False
             Next
