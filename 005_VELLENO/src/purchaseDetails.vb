@@ -2,6 +2,8 @@ Namespace VELLENO
 Public Class purchaseDetails
     Private cellEndEdit As DataGridViewCell
     Public i As Integer
+    ' The purchase form whose controls Load disabled, re-enabled when this form closes.
+    Private lockedForm As Form
 
     Private Sub ItemPurchaseDetailsBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemPurchaseDetailsBindingNavigatorSaveItem.Click
         Me.Validate()
@@ -14,9 +16,8 @@ Public Class purchaseDetails
 
     Private Sub purchaseDetails_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            ' Expects the purchase form at MDI child index 1. If that cast fails, the exception is
-            ' swallowed and its controls stay disabled.
-            Dim frm As Form = CType(LIMS.MdiChildren(1), purchase)
+            ' Re-enables the purchase form that Load disabled, if any.
+            Dim frm As Form = lockedForm
             For i As Integer = 0 To frm.Controls.Count - 1
                 frm.Controls(i).Enabled = True
             Next
@@ -71,6 +72,7 @@ Public Class purchaseDetails
         Try
             ' The purchase form that opened this one is locked until FormClosed re-enables it.
             Dim frm As Form = CType(LIMS.ActiveMdiChild(), purchase)
+            lockedForm = frm
             For i As Integer = 0 To frm.Controls.Count - 1
                 frm.Controls(i).Enabled = False
             Next
