@@ -37,7 +37,7 @@ Public Class LmisUploadTests
     <Fact>
     Public Sub The_monthly_upload_sends_last_months_figures_of_an_LMIS_item_to_the_central_server()
         ' The upload covers the month before today's (Bikram Sambat) month of the current fiscal year.
-        Dim month As Integer = DateAndTime.Month(GetNepaliDate()) - 1
+        Dim month As Integer = (DateAndTime.Month(GetNepaliDate()) + 10) Mod 12 + 1
         Dim year As String = "20" & If(month >= 4, HsServer.Year.Substring(0, 2), HsServer.Year.Substring(3, 2))
         Dim condom As Integer = CInt(db.Scalar("SELECT id FROM groupDetails WHERE itemId = 'FP001' AND lmisItem = 1"))
         Dim ob As Integer = db.Insert("INSERT INTO openingBalance (fiscalYear, itemId, openingBal, rate, stockBookNo, code, unit, itemname) VALUES (@p0, @p1, 100, 5, 'SB-1', 'FP001', 'Pcs', 'Male Condom')", HsServer.Year, condom)
@@ -72,6 +72,36 @@ Public Class LmisUploadTests
         Using central As New SqlConnection("Data Source=127.0.0.1," & db.Port & ";Initial Catalog=ns3cpaccess1_june132011LMIS;User ID=lmis;Password=x")
             central.Open()
             Assert.Equal(1, CInt(New SqlCommand("SELECT COUNT(*) FROM itemIssuedDetails WHERE district_id = 27", central).ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub In_the_first_month_of_the_year_the_upload_sends_the_last_months_figures_as_month_12()
+        ' The calendar is set so that today is the 6th of month 1 (Baishakh): the month before is month 12.
+        Dim days As Integer = CInt(DateDiff("d", #4/13/1944#, Today)) + 1
+        Dim bsYear As Integer = CInt(db.Scalar("SELECT BSYear FROM defNepaliCalendar WHERE PTotal <= @p0 AND CTotal >= @p0", days))
+        db.Scalar("UPDATE defNepaliCalendar SET PTotal = @p0 WHERE BSYear = @p1", days - 5, bsYear)
+        Assert.Equal(bsYear & "/01/06", GetNepaliDate())
+        Dim condom As Integer = CInt(db.Scalar("SELECT id FROM groupDetails WHERE itemId = 'FP001' AND lmisItem = 1"))
+        Dim ob As Integer = db.Insert("INSERT INTO openingBalance (fiscalYear, itemId, openingBal, rate, stockBookNo, code, unit, itemname) VALUES (@p0, @p1, 100, 5, 'SB-1', 'FP001', 'Pcs', 'Male Condom')", HsServer.Year, condom)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNFPA', '1')")
+        Dim receipt As Integer = db.Insert("INSERT INTO itemReceived (daNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('D-1', '2083', '12', '05', @p0, 'P-1', @p1)", donor, HsServer.Year)
+        db.Scalar("INSERT INTO itemReceivedDetails (itemReceivedId, itemName, receivedQty, unitRate) VALUES (@p0, @p1, 50, 5)", receipt, ob)
+        Global.My.MySettings.Default.Item("lmisServer") = "127.0.0.1," & db.Port
+
+        Using lims As LIMS = db.StartLims()
+            lims.MdiChildren.OfType(Of HS)().Single().Button19.PerformClick()
+            AnsweringYes(Sub() lims.MdiChildren.OfType(Of upload)().Single().Button1.PerformClick())
+        End Using
+
+        Using central As New SqlConnection("Data Source=127.0.0.1," & db.Port & ";Initial Catalog=<database>;User ID=lmis;Password=x")
+            central.Open()
+            Dim rows As New DataTable()
+            Call New SqlDataAdapter("SELECT codenumber, pastmedicine, currentMedicine, entrymonth FROM tbl_itemusedetails", central).Fill(rows)
+            Dim row As DataRow = rows.Rows.Cast(Of DataRow)().Single()
+            Assert.Equal("FP001", row("codenumber"))
+            Assert.Equal({100D, 50D}, {CDec(row("pastmedicine")), CDec(row("currentMedicine"))})
+            Assert.Equal(12, CInt(row("entrymonth")))
         End Using
     End Sub
 End Class
