@@ -29,7 +29,10 @@ Public Class addissueddetailsitem
 
         dt = fiscalyear.currentfiscalyear
 
-        ' Needs at least one current fiscal year row.
+        ' Nothing is loaded if no current fiscal year row exists.
+        If dt.Rows.Count = 0 Then
+            Return
+        End If
         Dim currentyear As String = dt.Rows(0).Item("year")
         Me.DataTable1TableAdapter.Fill(Me.HsDataSet.DataTable1, currentyear)
 
