@@ -1147,6 +1147,8 @@ namespace VELLENO.Forms
                         result = dbSync.deleteQuery("delete * from PaymentTypeWise_SalarySlab where ID=" + (maxId - 1));
                     }
                 }
+                deleteTypeWiseSalary = false;
+                setFixedSalary = false;
             }
             this.Close();
         }
