@@ -31,7 +31,7 @@ namespace VELLENO.Forms
            
             // The combo lists every student where Reg = 1, shows "FName MName LName" and uses
             // StudID as the value, sorted by FName.
-            GetData.Fillcombo(clsComboBox1, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", val, con, op, 0, true, "FName");
+            GetData.Fillcombo(clsComboBox1, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", val, con, op, 0, true, "FName");
             //To add items in listview
             lstbatch.View = View.Details;
             lstbatch.HeaderStyle = ColumnHeaderStyle.None;
