@@ -31,7 +31,7 @@ namespace VELLENO.Forms
         {
             // Lists only unpaid instalments (StudPay=0) with a positive amount due on exactly the
             // chosen day. The three name parts are joined by spaces.
-            string Qcond = "SELECT sr.FName +\" \"+sr.MName +\" \"+ sr.LName, sr.Contact, id.InstallmentAmount FROM InstallmentDetails id inner join StudentReg sr on sr.StudID=id.StudID WHERE InstallmentDate= #" + getSettings.get_set_Date_MMddyyyy(dtpDate.Value.Date) + "#  AND StudPay=0 and InstallmentAmount>0";
+            string Qcond = "SELECT sr.FName &\" \"&sr.MName &\" \"& sr.LName, sr.Contact, id.InstallmentAmount FROM InstallmentDetails id inner join StudentReg sr on sr.StudID=id.StudID WHERE InstallmentDate= #" + getSettings.get_set_Date_MMddyyyy(dtpDate.Value.Date) + "#  AND StudPay=0 and InstallmentAmount>0";
             DataSet ds2 = new DataSet();
             ds2 = GetData.getInfo(Qcond, "PaymentReminder");
             grdPaymentReminder.DataSource = ds2.Tables[0];
