@@ -322,7 +322,7 @@ namespace VELLENO.Forms
                         edCnd1[1] = "IN";
                         // The student list is limited to students in the batch whose status is in
                         // the ticked set. The display text joins first, middle and last name.
-                        GetData.Fillcombo(this.cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", edPrm1, edFltr1, edCnd1, 1, true, "FName");
+                        GetData.Fillcombo(this.cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", edPrm1, edFltr1, edCnd1, 1, true, "FName");
                     }
                 }
             }
