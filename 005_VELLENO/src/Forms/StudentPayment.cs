@@ -634,7 +634,7 @@ namespace VELLENO.Forms
                 object[] oColumns = { "Reg","StudStatus" };
                 object[] oValues = {1, strStatus };
                 object[] oOperator = { "=","IN" };
-                GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", oColumns, oValues, oOperator, 1, true, "FName");
+                GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", oColumns, oValues, oOperator, 1, true, "FName");
             }
         }
 
