@@ -296,7 +296,7 @@ namespace VELLENO.Forms
                     sd = sd.Remove(ssd, 1);
                     object[] outco = new object[1], chfild = new object[1], chcon = new object[1];
                     outco[0] = "StudID"; chfild[0] = sd; chcon[0] = "IN";
-                    GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", outco, chfild, chcon, 0, true, "FName");
+                    GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", outco, chfild, chcon, 0, true, "FName");
 
                 }
             }
@@ -306,7 +306,7 @@ namespace VELLENO.Forms
                 // With "All Batches" selected, the list shows students whose Reg equals 1,
                 // ignoring the status boxes.
                 outco[0] = "Reg"; chfild[0] = 1; chcon[0] = "=";
-                GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", outco, chfild, chcon, 0, true, "FName");
+                GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", outco, chfild, chcon, 0, true, "FName");
             }
         }
 
@@ -411,10 +411,10 @@ namespace VELLENO.Forms
                     // A status list ending in a comma, such as "1,2,", is trimmed to "1,2".
                     chfild[0] = sd; chfild[1] = strStatus.TrimEnd(',');
                     chcon[0] = "IN"; chcon[1] = "IN";
-                    GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", outco, chfild, chcon, 1, true, "FName");
+                    GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", outco, chfild, chcon, 1, true, "FName");
                 }
             }
-            else GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", true, "FName");
+            else GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", true, "FName");
         }
     }
 }
