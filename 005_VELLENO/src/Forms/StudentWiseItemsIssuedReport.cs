@@ -48,7 +48,7 @@ namespace VELLENO.Forms
 			object[] cNo={1};
 			object[] operators={"="};
 			
-			GetData.Fillcombo(this.cmbStudentName ,"StudentReg","FName +\" \"+ MName+\" \"+ LName","StudID",table,cNo,operators,0,true,"FName");
+			GetData.Fillcombo(this.cmbStudentName ,"StudentReg","FName &\" \"& MName&\" \"& LName","StudID",table,cNo,operators,0,true,"FName");
 		}
 		private void cmdShow_Click(object sender, System.EventArgs e)
 		{
