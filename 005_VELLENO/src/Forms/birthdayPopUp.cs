@@ -87,7 +87,7 @@ namespace VELLENO.Forms
         {
             // Only the month and day are matched, so a birthday is found whatever the birth year.
             // Rows whose DOB equals '1-1-1953' are left out.
-            string str = "SELECT sr.StudID, (sr.FName +' '+sr.MName +' '+sr.LName) AS Student, sr.Contact ,sc.Name AS Subject" +
+            string str = "SELECT sr.StudID, (sr.FName &' '&sr.MName &' '&sr.LName) AS Student, sr.Contact ,sc.Name AS Subject" +
                                 " FROM StudentReg sr INNER JOIN (StudentSubject ss INNER JOIN SubjectCourse sc " +
                                 "ON ss.CourseID = sc.CourseID) ON ss.StudID = sr.StudID WHERE ((DatePart('m',sr.DOB)=" + dtpDate.Value.Month + " AND DatePart('d',sr.DOB)=" + dtpDate.Value.Day + ")) AND sr.Reg=1 AND StudStatus=1 AND DateValue(DOB) NOT IN('1-1-1953')";
             DataSet ds1 = new DataSet();
