@@ -236,7 +236,7 @@ namespace VELLENO.Forms
             // the list stays empty.
             if (strStatus != "")
             {
-                ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and StudID in (select nStudentID from StudentBatch)and StudStatus IN (" + strStatus.TrimEnd(',') + ")", "StudentReg");
+                ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, StudID from StudentReg where Reg = 1 and StudID in (select nStudentID from StudentBatch)and StudStatus IN (" + strStatus.TrimEnd(',') + ")", "StudentReg");
                 fillstudentList(ds1);
             }
         }
@@ -274,7 +274,7 @@ namespace VELLENO.Forms
                     }
 
 
-                    ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where StudID IN (" + studIDs.TrimEnd(',') + ")and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
+                    ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, StudID from StudentReg where StudID IN (" + studIDs.TrimEnd(',') + ")and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
                     fillstudentList(ds1);
                 }
             }
@@ -473,7 +473,7 @@ namespace VELLENO.Forms
             }
             // Single quotes are doubled so a name like O'Neil stays inside the string literal. The
             // trailing % makes both fields prefix matches, and an empty field matches every name.
-            ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where FName LIKE ('" + txtFName.Text.Trim().Replace("'", "''") + "%') and LName LIKE('" + txtLName.Text.Trim().Replace("'", "''") + "%') and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
+            ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, StudID from StudentReg where FName LIKE ('" + txtFName.Text.Trim().Replace("'", "''") + "%') and LName LIKE('" + txtLName.Text.Trim().Replace("'", "''") + "%') and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
             fillstudentList(ds1);            
         }
 
@@ -559,7 +559,7 @@ namespace VELLENO.Forms
             lstStudents.Items.Clear();           
             // The # delimiters take the month-first date text from get_set_Date_MMddyyyy. BETWEEN
             // includes both end dates.
-            ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, s.StudID from StudentReg s "
+            ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, s.StudID from StudentReg s "
             +" inner join StudentEnquirySubject c on s.StudID = c.StudID"
             +" where c.CourseID = " + ddlcourse.SelectedValue + " and JoinDate between #" + getSettings.get_set_Date_MMddyyyy(dtfromdate.Value.Date)
             +"# and #" + getSettings.get_set_Date_MMddyyyy(dttodate.Value.Date) + "#", "StudentReg");
@@ -644,7 +644,7 @@ namespace VELLENO.Forms
                 getSettings.Message_Warning("Please select at least one 'Status' option.");
                 return;
             }
-            ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and JoinDate between #" 
+            ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, StudID from StudentReg where Reg = 1 and JoinDate between #" 
                 + getSettings.get_set_Date_MMddyyyy(dtFromAllReg.Value.Date) + "# and #" 
                 + getSettings.get_set_Date_MMddyyyy(dtToAllReg.Value.Date) + "# and StudStatus IN ("+strStatus.TrimEnd(',')+")", "StudentReg");
             if (ds1.Tables[0].Rows.Count > 0)
@@ -672,7 +672,7 @@ namespace VELLENO.Forms
             {
                 // DISTINCT is needed because the join yields one row per enquired subject, so a
                 // student with several enquiries would otherwise be listed repeatedly.
-                ds1 = GetData.getInfo("select DISTINCT FName +\" \"+MName +\" \"+ LName, s.StudID from StudentReg s "
+                ds1 = GetData.getInfo("select DISTINCT FName &\" \"&MName &\" \"& LName, s.StudID from StudentReg s "
                  + " inner join StudentEnquirySubject c on s.StudID = c.StudID" 
                  + " WHERE JoinDate between #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(dtFromEnquiry.Value.Date) 
                  + "# and #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(dtToEnquiry.Value.Date) + "#", "StudentReg");
@@ -705,7 +705,7 @@ namespace VELLENO.Forms
                 // two bounds are joined with "or". For example, 20 Dec to 10 Jan gives key >= 1220
                 // or key <= 110. Otherwise "and" keeps keys between the bounds, inclusive.
                 string dobRange = "(" + dobKey + ">=" + fromDayKey + (fromDayKey <= toDayKey ? " and " : " or ") + dobKey + "<=" + toDayKey + ")";
-                ds1 = GetData.getInfo("select FName +\" \"+MName +\" \"+ LName, StudID from StudentReg where Reg = 1 and  " + dobRange
+                ds1 = GetData.getInfo("select FName &\" \"&MName &\" \"& LName, StudID from StudentReg where Reg = 1 and  " + dobRange
                  + " and StudStatus IN(" + strStatus.TrimEnd(',') + ")", "StudentReg");
                 if (ds1.Tables[0].Rows.Count == 0)
                 {
