@@ -60,7 +60,7 @@ namespace VELLENO.Forms
             object[] objCond2 = new object[2];
             objCond2[0] = "=";
             objCond2[1] = "=";
-            GetData.Fillcombo(ddlStudName, "StudentReg", "FName +\" \"+MName +\" \"+ LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
+            GetData.Fillcombo(ddlStudName, "StudentReg", "FName &\" \"&MName &\" \"& LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
         }
         /// <summary>
         /// Same student filter and display as setStudName, bound to the monthly-pay combo instead.
@@ -76,7 +76,7 @@ namespace VELLENO.Forms
             object[] objCond2 = new object[2];
             objCond2[0] = "=";
             objCond2[1] = "=";
-            GetData.Fillcombo(cmbStudNameMonthlyPay, "StudentReg", "FName +\" \"+MName +\" \"+ LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
+            GetData.Fillcombo(cmbStudNameMonthlyPay, "StudentReg", "FName &\" \"&MName &\" \"& LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
         }
         /// <summary>
         /// Same student filter and display as setStudName, bound to the other-fees combo instead.
@@ -92,7 +92,7 @@ namespace VELLENO.Forms
             object[] objCond2 = new object[2];
             objCond2[0] = "=";
             objCond2[1] = "=";
-            GetData.Fillcombo(ddlOthFStudName, "StudentReg", "FName +\" \"+MName +\" \"+ LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
+            GetData.Fillcombo(ddlOthFStudName, "StudentReg", "FName &\" \"&MName &\" \"& LName", "StudID", objCond, objCondV, objCond2, 1, true, "FName");
         }
 
         /// <summary>
