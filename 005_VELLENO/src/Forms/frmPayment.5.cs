@@ -425,7 +425,7 @@ namespace VELLENO.Forms
 
                 dsStudentRegNo.Tables.Add(dtSt);
 
-                DataSet dsst = GetData.getInfo("select StudID, FName +\" \"+MName +\" \"+ LName as name from StudentReg where StudID in (select StudID from PaymentDetails) order by FName, LName", "StudentReg");
+                DataSet dsst = GetData.getInfo("select StudID, FName &\" \"&MName &\" \"& LName as name from StudentReg where StudID in (select StudID from PaymentDetails) order by FName, LName", "StudentReg");
                 if (dsst.Tables[0].Rows.Count > 0)
                 {
 
@@ -467,7 +467,7 @@ namespace VELLENO.Forms
 
                 dsStudentRegNo.Tables.Add(dtSt);
 
-                DataSet dsst = GetData.getInfo("select StudID, FName +\" \"+MName +\" \"+ LName as name from StudentReg where StudID in (select StudID from PaymentDetails) order by FName, LName", "StudentReg");
+                DataSet dsst = GetData.getInfo("select StudID, FName &\" \"&MName &\" \"& LName as name from StudentReg where StudID in (select StudID from PaymentDetails) order by FName, LName", "StudentReg");
                 if (dsst.Tables[0].Rows.Count > 0)
                 {
 
@@ -642,7 +642,7 @@ namespace VELLENO.Forms
             // argument.
             string strDateFormat = getSettings.s_sDateFormat.Replace("'","");
 
-            pt = "SELECT id.StudId,(sr.FName+\" \"+sr.LName) AS Name,id.InstID,id.PayId,id.StudPay,id.InstallmentAmount,FORMAT([id.PayDate],'" + strDateFormat + "') AS PayDate,(SELECT pd.PaymentMode FROM PaymentDetails pd WHERE pd.PayId=id.PayId) AS PaymentMode, IIF(PaymentMODE=0,'Installment',IIF(PaymentMode=2,'Monthly',IIF(PaymentMode=3,'Monthly_OtherFee',IIF(PaymentMode IS NULL AND id.PayId=0,'OtherFee')))) AS PaymentType,IIF(id.ReceiptNo IS NULL,id.ProvReceipt,id.ReceiptNo) AS ReceiptNo FROM InstallmentDetails id INNER JOIN StudentReg sr ON sr.studid=id.studid WHERE id.StudPay>0 ";
+            pt = "SELECT id.StudId,(sr.FName&\" \"&sr.LName) AS Name,id.InstID,id.PayId,id.StudPay,id.InstallmentAmount,FORMAT([id.PayDate],'" + strDateFormat + "') AS PayDate,(SELECT pd.PaymentMode FROM PaymentDetails pd WHERE pd.PayId=id.PayId) AS PaymentMode, IIF(PaymentMODE=0,'Installment',IIF(PaymentMode=2,'Monthly',IIF(PaymentMode=3,'Monthly_OtherFee',IIF(PaymentMode IS NULL AND id.PayId=0,'OtherFee')))) AS PaymentType,IIF(id.ReceiptNo IS NULL,id.ProvReceipt,id.ReceiptNo) AS ReceiptNo FROM InstallmentDetails id INNER JOIN StudentReg sr ON sr.studid=id.studid WHERE id.StudPay>0 ";
             // Numeric registration numbers are padded to seven digits to match the stored form.
             // For example, "42" becomes "0000042".
             if (GetData.IsNumeric(this.txtRegNo.Text.Trim()))
