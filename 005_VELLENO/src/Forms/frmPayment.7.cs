@@ -784,7 +784,7 @@ namespace VELLENO.Forms
             if (txt.Text.Trim() != "")
             {
                 // Single quotes are doubled so the contact can sit inside the SQL string literal.
-                string sqlString = "select StudID,(FName+' '+MName+' '+LName) AS StudName,RegistrationNumber from StudentReg where Contact ='" + txt.Text.Trim().Replace("'", "''") + "'";
+                string sqlString = "select StudID,(FName&' '&MName&' '&LName) AS StudName,RegistrationNumber from StudentReg where Contact ='" + txt.Text.Trim().Replace("'", "''") + "'";
                 DataSet dsDetail = GetData.getInfo(sqlString, "InstallmentDetails");
                 if (dsDetail.Tables[0].Rows.Count == 1)
                 {
