@@ -173,7 +173,7 @@ namespace VELLENO.Forms
             object[] fields = { "Reg" };
             object[] values = { 1 };
             object[] operators = { "=" };
-            GetData.Fillcombo(cmb, "StudentReg", "FName +\" \"+MName +\" \"+ LName", "StudID", fields, values, operators, 0, true, "FName");
+            GetData.Fillcombo(cmb, "StudentReg", "FName &\" \"&MName &\" \"& LName", "StudID", fields, values, operators, 0, true, "FName");
         }
 
         /// <summary>
