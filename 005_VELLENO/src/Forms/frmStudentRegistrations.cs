@@ -588,7 +588,7 @@ namespace VELLENO.Forms
             val1[0] = "Reg";
             val2[0] = 0;
             val3[0] = "=";
-            GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+MName +\" \"+ LName", "StudID", val1, val2, val3, 0, true, "FName");
+            GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"&MName &\" \"& LName", "StudID", val1, val2, val3, 0, true, "FName");
            
         }
 
