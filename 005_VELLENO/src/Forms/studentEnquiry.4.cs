@@ -356,7 +356,7 @@ namespace VELLENO.Forms
 
             var NewSrcVal = new object[4];
             NewSrcVal[0] = "StudID";
-            NewSrcVal[1] = "FName +\" \"+ LName";
+            NewSrcVal[1] = "FName &\" \"& LName";
             NewSrcVal[2] = "Contact";
 
             var NewFildVal = new object[3];
