@@ -82,7 +82,7 @@ namespace VELLENO.Forms
 
                     // Only the first matching row is used. Single quotes are doubled so a quote in
                     // the input stays inside the SQL string literal.
-                    ds = GetData.getInfo("select StudID, FName +\" \"+ LName from StudentReg where RegistrationNumber='" + regno.Replace("'", "''") + "'", "StudentReg");
+                    ds = GetData.getInfo("select StudID, FName &\" \"& LName from StudentReg where RegistrationNumber='" + regno.Replace("'", "''") + "'", "StudentReg");
 
                     if (ds.Tables[0].Rows.Count > 0)
                     {
@@ -321,7 +321,7 @@ namespace VELLENO.Forms
                     // Removes the trailing comma so the ID list can be used as an IN operand.
                     int n = sStudentIDs.LastIndexOf(",");
                     sStudentIDs = sStudentIDs.Remove(n, 1);
-                    GetData.Fillcombo(cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", new object[] { "StudID" }, new object[] { sStudentIDs }, new object[] { "IN" }, 0, true, "FName");
+                    GetData.Fillcombo(cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", new object[] { "StudID" }, new object[] { sStudentIDs }, new object[] { "IN" }, 0, true, "FName");
                 }
             }
         }
@@ -453,7 +453,7 @@ namespace VELLENO.Forms
 
                 // Lists only students with Reg = 1 whose StudStatus is in the chosen codes, sorted
                 // by first name.
-                GetData.Fillcombo(cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", new object[] { "Reg", "StudStatus" }, new object[] { 1, strStatus }, new object[] { "=", "IN" }, 1, true, "FName");                
+                GetData.Fillcombo(cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", new object[] { "Reg", "StudStatus" }, new object[] { 1, strStatus }, new object[] { "=", "IN" }, 1, true, "FName");                
             }
         }
 
