@@ -191,11 +191,13 @@ namespace VELLENO.Forms
             if (!testtaken)
             {
                 getSettings.Message_Warning("No Test Taken For the Selected Batch.");
+                obj.studReceipt.Dispose();
                 return;
             }
             if (noStudent)
             {
                 getSettings.Message_Warning("No Student Found For Selected Status For The Selected Batch.");
+                obj.studReceipt.Dispose();
                 return;
             }
             obj.studReceipt.Show();
