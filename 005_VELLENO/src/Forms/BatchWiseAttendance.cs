@@ -265,12 +265,14 @@ namespace VELLENO.Forms
                 if (!attendancetaken)
                 {
                     VELLENO.Class.getSettings.Message_Warning("No Attendance Taken For the Selected Batch on the Date Entered");
+                    obj.studReceipt.Dispose();
                     return;
                 }
 
                 if (noStudent)
                 {
                     VELLENO.Class.getSettings.Message_Warning("There are no students found matching the specified criteria.");
+                    obj.studReceipt.Dispose();
                     return;
                 }
             }
