@@ -106,6 +106,7 @@ namespace VELLENO.Forms
                 if (ds.Tables[0].Rows.Count == 0)//records based on dates are empty
                 {
                     getSettings.Message_Warning("No followup details found for given criteria.");
+                    obj.studReceipt.Dispose();
                     dtfrom.Focus();
                 }
                 else
