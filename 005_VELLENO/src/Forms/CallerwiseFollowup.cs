@@ -144,7 +144,10 @@ namespace VELLENO.Forms
             if (e.Error != null)
                 VELLENO.Class.getSettings.Message_Warning("Unable to load followup details: " + e.Error.Message);
             else if (!followupfound)
+            {
                 VELLENO.Class.getSettings.Message_Warning("No followup details found for given criteria.");
+                obj.studReceipt.Dispose();
+            }
             else
                 obj.studReceipt.Show();
         }
