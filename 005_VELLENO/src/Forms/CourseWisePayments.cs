@@ -382,10 +382,12 @@ namespace VELLENO.Forms
             else if (!paymentfound)
             {
                 getSettings.Message_Warning("No payments found for selected course.");
+                obj.studReceipt.Dispose();
             }
             else if (noStudent)
             {
                 getSettings.Message_Warning("There are no students found matching the specified criteria.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
