@@ -379,10 +379,12 @@ namespace VELLENO.Forms
             else if (!this.paymentfound)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected course.");
+                this.obj.studReceipt.Dispose();
             }
             else if (noStudent)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected student status.");
+                this.obj.studReceipt.Dispose();
             }
             else this.obj.studReceipt.Show();
         }
