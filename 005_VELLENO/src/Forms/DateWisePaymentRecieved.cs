@@ -333,11 +333,13 @@ namespace VELLENO.Forms
             else if (!paymentfound)
             {
                 getSettings.Message_Warning("No payments received in selected date range.");
+                obj.studReceipt.Dispose();
 
             }
             else if (noStudent == true)
             {
                 getSettings.Message_Warning("There are no students found matching the specified criteria.");
+                obj.studReceipt.Dispose();
 
             }
             else
