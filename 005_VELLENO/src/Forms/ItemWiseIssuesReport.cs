@@ -143,6 +143,7 @@ namespace VELLENO.Forms
             else if (!studentfound)
             {
                 getSettings.Message_Warning("No issues found for selected item within selected date range.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
