@@ -257,6 +257,7 @@ namespace VELLENO.Forms
             else if (Expensefound == false)
             {
                 VELLENO.Class.getSettings.Message_Warning("No expenses found within seleceted date range.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
