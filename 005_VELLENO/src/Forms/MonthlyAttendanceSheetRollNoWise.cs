@@ -226,6 +226,7 @@ namespace VELLENO.Forms
             else if (!studentfound)
             {
                 VELLENO.Class.getSettings.Message_Warning("No student in selected batch.");
+                obj.studReceipt.Dispose();
             }
             else obj.studReceipt.Show();
             
