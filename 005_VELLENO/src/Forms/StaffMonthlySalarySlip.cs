@@ -166,6 +166,7 @@ namespace VELLENO.Forms
             if (!attendancetaken)
             {
                 getSettings.Message_Warning("No Attendance Taken For the Selected Batch on the Date Range Entered");
+                obj.studReceipt.Dispose();
             }
 
             else
