@@ -181,7 +181,7 @@ namespace VELLENO.Forms
             process.Close();
 
             if (e.Error != null) { VELLENO.Class.getSettings.Message_Warning(e.Error.Message); return; }
-            if (!salaryPaid) { VELLENO.Class.getSettings.Message_Warning("No salary paid in selected date range."); return; }
+            if (!salaryPaid) { VELLENO.Class.getSettings.Message_Warning("No salary paid in selected date range."); obj.studReceipt.Dispose(); return; }
             else obj.studReceipt.Show();
 
         }
