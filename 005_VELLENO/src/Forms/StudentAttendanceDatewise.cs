@@ -218,6 +218,7 @@ namespace VELLENO.Forms
             else if (!attendancetaken)
             {
                 VELLENO.Class.getSettings.Message_Warning("No attendance taken for the selected Student on the date range entered.");
+                obj.studReceipt.Dispose();
             }
             else
             obj.studReceipt.Show();
