@@ -535,6 +535,7 @@ namespace VELLENO.Forms
             if (!paymentfound)
             {
                 getSettings.Message_Warning("Selected student has not given any installment.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
