@@ -234,6 +234,7 @@ namespace VELLENO.Forms
             else if (!testtaken)
             {
                 Class.getSettings.Message_Warning("No Test Taken For the Selected Batch and Student.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
