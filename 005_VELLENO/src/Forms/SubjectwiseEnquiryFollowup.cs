@@ -222,6 +222,7 @@ namespace VELLENO.Forms
             if (!followingfound)
             {
                 getSettings.Message_Warning("No followup details found for given criteria.");
+                obj.studReceipt.Dispose();
                 return;
             }
             obj.studReceipt.Show();
