@@ -748,7 +748,10 @@ namespace VELLENO.Forms
             // MIN over an empty BatchDays table gives a null value, whose string form is empty.
             // That case is reported as a warning and no report is built.
             if (batchDays.Tables[0].Rows[0][0].ToString() == "")
+            {
                 VELLENO.Class.getSettings.Message_Warning("Batch days not set for any batch.");
+                obj.studReceipt.Dispose();
+            }
             else
             {
                 DateTime StartTimeTemp = Convert.ToDateTime(batchDays.Tables[0].Rows[0][0].ToString());
