@@ -153,10 +153,11 @@ Public Class purchase
                     Me.Validate()
                     Me.ItemPurchaseBindingSource.EndEdit()
                     Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
-                Catch ex As Exception
-                    ' Any failure in the save is reported as a duplicate number, whatever its
-                    ' cause.
+                Catch ex As SqlException When ex.Number = 2627
                     MsgBox("Duplicate Sale Number", vbCritical, "ERROR")
+                Catch ex As Exception
+                    ' Any other failure from UpdateAll is reported with its own message.
+                    MsgBox(ex.Message, vbCritical, "ERROR")
 
                 End Try
 
