@@ -161,10 +161,10 @@ Public Class purchaseDetails
     End Sub
 
     Private Sub ItemPurchaseDetailsDataGridView_DataError(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles ItemPurchaseDetailsDataGridView.DataError
-        ' Handling this event suppresses the grid's default error dialog. Errors carrying an
-        ' exception are dropped silently.
-        If e.Exception Is Nothing AndAlso e.Context = DataGridViewDataErrorContexts.Commit Then
-            MessageBox.Show("Error:")
+        ' Handling this event suppresses the grid's default error dialog.
+        ' Errors that carry an exception are reported when a value is parsed or committed.
+        If e.Exception IsNot Nothing AndAlso (e.Context And (DataGridViewDataErrorContexts.Commit Or DataGridViewDataErrorContexts.Parsing)) <> 0 Then
+            MessageBox.Show("Error: " & e.Exception.Message)
         End If
     End Sub
 
