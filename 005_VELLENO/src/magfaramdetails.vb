@@ -507,9 +507,10 @@ Public Class magfaramdetails
     End Sub
 
     Private Sub MagfaramdetailsDataGridView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles MagfaramdetailsDataGridView.DataError
-        ' Handling this event at all stops the grid's default error dialog, so bad values are
-        ' dropped silently.
-        If (e.Exception Is Nothing) AndAlso (e.Context = DataGridViewDataErrorContexts.Commit) Then
+        ' Handling this event at all stops the grid's default error dialog.
+        ' Errors that carry an exception are reported when a value is parsed or committed.
+        If (e.Exception IsNot Nothing) AndAlso ((e.Context And (DataGridViewDataErrorContexts.Commit Or DataGridViewDataErrorContexts.Parsing)) <> 0) Then
+            MessageBox.Show("Error: " & e.Exception.Message)
         End If
     End Sub
 
