@@ -39,10 +39,12 @@ Public Class donors
         Dim row As hsDataSet.fiscalYear3Row = year.NewfiscalYear3Row
 
         year = yearbll.currentfiscalyear
-        ' Only the first row is read; an empty result throws here.
-        Dim currentfiscalyear As String = year.Rows(0).Item("year")
+        ' Only the first row is read, when one exists.
+        If year.Rows.Count > 0 Then
+            Dim currentfiscalyear As String = year.Rows(0).Item("year")
 
-        Label4.Text = currentfiscalyear.ToString
+            Label4.Text = currentfiscalyear.ToString
+        End If
 
     End Sub
 
