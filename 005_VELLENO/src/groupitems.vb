@@ -36,9 +36,11 @@ Public Class groupitems
         Dim fyra As hsDataSet.fiscalYear3Row
         fyra = fy.NewfiscalYear3Row
         fy = currentfy.currentfiscalyear
-        ' Only the first row's year is shown.
-        Dim b As String = fy.Rows(0)("year")
-        Label4.Text = b.ToString
+        ' Only the first row's year is shown, when one exists.
+        If fy.Rows.Count > 0 Then
+            Dim b As String = fy.Rows(0)("year")
+            Label4.Text = b.ToString
+        End If
         Dim f As Form
         f = CType(LIMS.ActiveMdiChild, HS)
         lockedForm = f
