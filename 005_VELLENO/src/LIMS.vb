@@ -82,7 +82,10 @@ Public Class LIMS
 
     Dim fisyear As String
 
-    ' Requires currentfiscalyear to return at least one row.
+    ' With no current fiscal year there are no balances to check.
+    If ac.Rows.Count = 0 Then
+      Return
+    End If
     fisyear = ac.Rows(0).Item("year")
 
     Dim c As New openingbalanceBLL
