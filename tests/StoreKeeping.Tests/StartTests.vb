@@ -112,4 +112,27 @@ Public Class StartTests
                          opened)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub With_no_current_fiscal_year_the_app_starts_and_the_screens_that_only_show_the_year_open()
+        db.Scalar("INSERT INTO backupstatus (id, backupdate, status) VALUES (1, @p0, 1)", Now)
+        db.Item("Paracetamol", 10)
+        ' A year whose Current box is cleared in New Fiscal Year leaves no current year.
+        db.Scalar("UPDATE fiscalYear SET currentfy = 0")
+        Using lims As LIMS = Global.My.MyProject.Forms.LIMS
+            Assert.Empty(Start(lims))
+            Dim menu = Function() lims.MdiChildren.OfType(Of HS)().Single()
+            Dim entry = Function(i As Integer) menu().Controls.OfType(Of GroupBox)().SelectMany(Function(g) g.Controls.OfType(Of Button)()).ElementAt(i)
+            Dim opened As New List(Of String)
+            ' groupitems, listhealthcommodities, healthfacility, donors.
+            For Each i As Integer In {1, 2, 3, 5}
+                Assert.Empty(Answering(Sub() entry(i).PerformClick()))
+                Dim screen As Form = lims.MdiChildren.Single(Function(f) Not TypeOf f Is HS)
+                opened.Add(screen.GetType().Name)
+                screen.Close()
+                Assert.True(entry(i).Enabled, entry(i).Text & " left the menu disabled")
+            Next
+            Assert.Equal({"groupitems", "listhealthcommodities", "healthfacility", "donors"}, opened)
+        End Using
+    End Sub
 End Class
