@@ -55,13 +55,19 @@ namespace VELLENO
         public void insertImage(Int32 StudID, string imgPath)
         {
             OleDbConnection myConnection = getConn();
-            string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            paramData.Size = ImageToStream(imgPath).Length;
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                paramData.Size = ImageToStream(imgPath).Length;
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         /// <summary>
@@ -70,13 +76,19 @@ namespace VELLENO
         public void insertLanImage(Int32 StudID, string imgPath)
         {
             OleDbConnection myConnection = getNetConn(strLanDataSource);
-            string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            paramData.Size = ImageToStream(imgPath).Length;
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                string sqlStr = "update StudentReg set Picture = @Picture where StudID=" + StudID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                paramData.Size = ImageToStream(imgPath).Length;
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         Bitmap image;
@@ -88,7 +100,15 @@ namespace VELLENO
         {
             if (imgPath != "")
             {
-                image = new Bitmap(imgPath);
+                // A copy is kept and the file's Bitmap disposed at once, so the file is not left
+                // locked; the copy of the previous call is disposed once the new one is loaded.
+                Bitmap previous = image;
+                using (Bitmap file = new Bitmap(imgPath))
+                {
+                    image = new Bitmap(file);
+                }
+                if (previous != null)
+                    previous.Dispose();
             }
             // The stream is shared across calls. Truncating it stops bytes from a longer earlier
             // image from trailing this one.
@@ -104,7 +124,8 @@ namespace VELLENO
         public byte[] retriveImage(int studID)
         {
             String sqlStr = "select Picture from StudentReg where StudID=" + studID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, getConn());
+            OleDbConnection myConnection = getConn();
+            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
             OleDbDataReader sdrReader = sqlCmd.ExecuteReader();
             Byte[] data = null;
             while (sdrReader.Read())
@@ -119,6 +140,8 @@ namespace VELLENO
                     Image img = Image.FromStream(ms);
                 }
             }
+            sdrReader.Close();
+            myConnection.Close();
             return data;
         }
 
@@ -126,12 +149,18 @@ namespace VELLENO
         {
             string sqlStr = "";
             OleDbConnection myConnection = getConn();
-            sqlStr = "update TrainerDetails set TrainerPic = @Picture where TrainerID=" + trainerID;
-            OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
-            OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
-            paramData.Value = ImageToStream(imgPath);
-            sqlCmd.ExecuteNonQuery();
-            myConnection.Close();
+            try
+            {
+                sqlStr = "update TrainerDetails set TrainerPic = @Picture where TrainerID=" + trainerID;
+                OleDbCommand sqlCmd = new OleDbCommand(sqlStr, myConnection);
+                OleDbParameter paramData = sqlCmd.Parameters.Add("@Picture", SqlDbType.Image);
+                paramData.Value = ImageToStream(imgPath);
+                sqlCmd.ExecuteNonQuery();
+            }
+            finally
+            {
+                myConnection.Close();
+            }
         }
 
         /// <summary>

@@ -2,13 +2,15 @@ Imports System.Data.SqlClient
 
 Namespace VELLENO
 Public Class commoditydisposed
+    Private disabledHS As HS
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
     End Sub
 
     Private Sub commoditydisposed_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'This code block will enable all the form after closing this form
-        Dim d As HS = LIMS.MdiChildren(0)
+        Dim d As HS = disabledHS
+        If d Is Nothing Then Return
         For i As Integer = 0 To (d.Controls.Count - 1)
             d.Controls(i).Enabled = True
         Next
@@ -49,6 +51,7 @@ Public Class commoditydisposed
             ' Load disables the active MDI child's controls; if that child is not an HS the cast
             ' fails and nothing is disabled.
             Dim x As HS = LIMS.ActiveMdiChild
+            disabledHS = x
             For i As Integer = 0 To (x.Controls.Count - 1)
                 x.Controls(i).Enabled = False
             Next
@@ -59,6 +62,9 @@ Public Class commoditydisposed
     End Sub
 
     Private Sub ItemDisposed1DataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemDisposed1DataGridView.CellClick
+        If e.RowIndex < 0 Then
+            Return
+        End If
         ' Cells 2, 3 and 4 are the year, month and day columns in the grid's column order.
         form6_year = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
         form6_month = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(3).Value.ToString
@@ -88,6 +94,9 @@ Public Class commoditydisposed
 
     End Sub
     Private Sub ItemDisposed1DataGridView_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemDisposed1DataGridView.CellContentClick
+        If e.RowIndex < 0 OrElse ItemDisposed1DataGridView.Rows(e.RowIndex).IsNewRow Then
+            Return
+        End If
         form6_id = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(0).Value.ToString
         form6_disposeno = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(1).Value.ToString
         form6_year = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
@@ -120,9 +129,11 @@ Public Class commoditydisposed
                     ItemDisposed1BindingSource.EndEdit()
 
                     TableAdapterManager.UpdateAll(HsDataSet)
-                Catch ex As Exception
-                    ' Every failure from UpdateAll is reported as a duplicate disposal number.
+                Catch ex As SqlException When ex.Number = 2627
                     MsgBox("Duplicate Disposal Number", vbCritical, "ERROR")
+                Catch ex As Exception
+                    ' Any other failure from UpdateAll is reported with its own message.
+                    MsgBox(ex.Message, vbCritical, "ERROR")
 
                 End Try
             End If
@@ -220,21 +231,28 @@ Public Class commoditydisposed
     End Sub
 
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
-        Me.Validate()
-        Me.ItemDisposed1BindingSource.EndEdit()
-        Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+        Try
+            Me.Validate()
+            Me.ItemDisposed1BindingSource.EndEdit()
+            Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
 
     End Sub
 
     Private Sub ItemDisposed1DataGridView_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles ItemDisposed1DataGridView.RowsRemoved
         Try
-            ' Removing a row writes the delete to the database at once; a failure is reported as
-            ' dependent detail rows still existing.
+            ' Removing a row writes the delete to the database at once; on failure the deleted
+            ' rows are restored and the error is reported.
             Me.Validate()
             Me.ItemDisposed1BindingSource.EndEdit()
             Me.TableAdapterManager.UpdateAll(Me.HsDataSet)
         Catch ex As Exception
-            MessageBox.Show("Please Delete all the items from Dispose personal details")
+            For Each r As DataRow In Me.HsDataSet.itemDisposed1.Select("", "", DataViewRowState.Deleted)
+                r.RejectChanges()
+            Next
+            MessageBox.Show("Please Delete all the items from Dispose personal details" & vbCrLf & ex.Message)
         End Try
     End Sub
 

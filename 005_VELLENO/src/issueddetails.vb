@@ -9,6 +9,10 @@ Public Class issueddetails
     ''' This is set to the current row index each time an editing control is shown.
     ''' </summary>
     Public i As Integer
+    ''' <summary>
+    ''' The child form whose controls Load disabled, re-enabled when this form closes.
+    ''' </summary>
+    Private disabledChild As Form = Nothing
 
     ''' <summary>
     ''' These signatures let Mymethod and Mymethod1 be posted with BeginInvoke.
@@ -29,9 +33,9 @@ Public Class issueddetails
         End Try
 
         Try
-            ' This re-enables the controls disabled in Load. A failed cast or missing child is
-            ' ignored.
-            Dim mychildform As Form = CType(LIMS.MdiChildren(1), Form5)
+            ' This re-enables the controls disabled in Load. If Load disabled none, nothing is
+            ' re-enabled.
+            Dim mychildform As Form = disabledChild
             For j As Integer = 0 To mychildform.Controls.Count - 1
                 mychildform.Controls(j).Enabled = True
             Next
@@ -137,8 +141,9 @@ Public Class issueddetails
         'disable parentform button
         Try
             ' This disables the MDI child that is active during Load. FormClosed re-enables
-            ' MdiChildren(1), so the two match only when that child is the second one.
+            ' the same child.
             Dim myactivechildform As Form = LIMS.ActiveMdiChild
+            disabledChild = myactivechildform
             For j As Integer = 0 To myactivechildform.Controls.Count - 1
                 myactivechildform.Controls(j).Enabled = False
             Next
@@ -384,6 +389,7 @@ Public Class issueddetails
     End Sub
 
     Private Sub ItemIssuedDetailsDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ItemIssuedDetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
 
         i = ItemIssuedDetailsDataGridView.CurrentRow.Index
@@ -397,7 +403,9 @@ Public Class issueddetails
                 RemoveHandler cell.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
                 AddHandler cell.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
 
+                RemoveHandler cell.DropDownClosed, AddressOf ComboBox_DropDownClosed
                 AddHandler cell.DropDownClosed, AddressOf ComboBox_DropDownClosed
+                RemoveHandler cell.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler cell.GotFocus, AddressOf ComboBox_GotFocus
             End If
         End If
@@ -408,7 +416,9 @@ Public Class issueddetails
                 RemoveHandler cell1.SelectedIndexChanged, AddressOf ComboBox1_SelectedIndexChanged1
                 AddHandler cell1.SelectedIndexChanged, AddressOf ComboBox1_SelectedIndexChanged1
 
+                RemoveHandler cell1.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler cell1.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler cell1.LostFocus, AddressOf ComboBox1_LostFocus
                 AddHandler cell1.LostFocus, AddressOf ComboBox1_LostFocus
             End If
         End If

@@ -2,6 +2,8 @@ Namespace VELLENO
 Public Class purchaseDetails
     Private cellEndEdit As DataGridViewCell
     Public i As Integer
+    ' The purchase form whose controls Load disabled, re-enabled when this form closes.
+    Private lockedForm As Form
 
     Private Sub ItemPurchaseDetailsBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ItemPurchaseDetailsBindingNavigatorSaveItem.Click
         Me.Validate()
@@ -14,9 +16,8 @@ Public Class purchaseDetails
 
     Private Sub purchaseDetails_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
-            ' Expects the purchase form at MDI child index 1. If that cast fails, the exception is
-            ' swallowed and its controls stay disabled.
-            Dim frm As Form = CType(LIMS.MdiChildren(1), purchase)
+            ' Re-enables the purchase form that Load disabled, if any.
+            Dim frm As Form = lockedForm
             For i As Integer = 0 To frm.Controls.Count - 1
                 frm.Controls(i).Enabled = True
             Next
@@ -71,6 +72,7 @@ Public Class purchaseDetails
         Try
             ' The purchase form that opened this one is locked until FormClosed re-enables it.
             Dim frm As Form = CType(LIMS.ActiveMdiChild(), purchase)
+            lockedForm = frm
             For i As Integer = 0 To frm.Controls.Count - 1
                 frm.Controls(i).Enabled = False
             Next
@@ -159,10 +161,10 @@ Public Class purchaseDetails
     End Sub
 
     Private Sub ItemPurchaseDetailsDataGridView_DataError(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles ItemPurchaseDetailsDataGridView.DataError
-        ' Handling this event suppresses the grid's default error dialog. Errors carrying an
-        ' exception are dropped silently.
-        If e.Exception Is Nothing AndAlso e.Context = DataGridViewDataErrorContexts.Commit Then
-            MessageBox.Show("Error:")
+        ' Handling this event suppresses the grid's default error dialog.
+        ' Errors that carry an exception are reported when a value is parsed or committed.
+        If e.Exception IsNot Nothing AndAlso (e.Context And (DataGridViewDataErrorContexts.Commit Or DataGridViewDataErrorContexts.Parsing)) <> 0 Then
+            MessageBox.Show("Error: " & e.Exception.Message)
         End If
     End Sub
 
@@ -178,6 +180,7 @@ Public Class purchaseDetails
     End Sub
 
     Private Sub ItemPurchaseDetailsDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles ItemPurchaseDetailsDataGridView.EditingControlShowing
+        RemoveHandler e.Control.KeyDown, AddressOf Control_KeyDown
         AddHandler e.Control.KeyDown, AddressOf Control_KeyDown
         Me.i = Me.ItemPurchaseDetailsDataGridView.CurrentRow.Index
         If (Me.ItemPurchaseDetailsDataGridView.CurrentCell.ColumnIndex = 2) Then 'Desired Column
@@ -187,6 +190,8 @@ Public Class purchaseDetails
                 ' control.
                 RemoveHandler cb.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
                 AddHandler cb.SelectedIndexChanged, AddressOf ComboBox_SelectedIndexChanged
+                RemoveHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
+                RemoveHandler cb.GotFocus, AddressOf ComboBox_GotFocus
                 AddHandler cb.DropDownClosed, AddressOf ComboBox1_DropDownClosed
                 AddHandler cb.GotFocus, AddressOf ComboBox_GotFocus
             End If

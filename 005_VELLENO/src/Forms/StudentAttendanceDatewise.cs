@@ -218,6 +218,7 @@ namespace VELLENO.Forms
             else if (!attendancetaken)
             {
                 VELLENO.Class.getSettings.Message_Warning("No attendance taken for the selected Student on the date range entered.");
+                obj.studReceipt.Dispose();
             }
             else
             obj.studReceipt.Show();
@@ -322,7 +323,7 @@ namespace VELLENO.Forms
                         edCnd1[1] = "IN";
                         // The student list is limited to students in the batch whose status is in
                         // the ticked set. The display text joins first, middle and last name.
-                        GetData.Fillcombo(this.cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", edPrm1, edFltr1, edCnd1, 1, true, "FName");
+                        GetData.Fillcombo(this.cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", edPrm1, edFltr1, edCnd1, 1, true, "FName");
                     }
                 }
             }

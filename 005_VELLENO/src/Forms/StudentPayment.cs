@@ -535,6 +535,7 @@ namespace VELLENO.Forms
             if (!paymentfound)
             {
                 getSettings.Message_Warning("Selected student has not given any installment.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
@@ -634,7 +635,7 @@ namespace VELLENO.Forms
                 object[] oColumns = { "Reg","StudStatus" };
                 object[] oValues = {1, strStatus };
                 object[] oOperator = { "=","IN" };
-                GetData.Fillcombo(ddlStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", oColumns, oValues, oOperator, 1, true, "FName");
+                GetData.Fillcombo(ddlStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", oColumns, oValues, oOperator, 1, true, "FName");
             }
         }
 

@@ -46,7 +46,7 @@ namespace VELLENO.Forms
             this.ds = this.GetData.getInfo("SELECT SmsId,StudID,ContactNo,Sms,SmsdateTime,SmsType, SmsMode FROM SmsLog WHERE DateValue(SmsDateTime) between #" + Class.getSettings.get_set_Date_MMddyyyy(dtEnquiryFrom.Value.Date) + "# AND #" + Class.getSettings.get_set_Date_MMddyyyy(dtEnquiryTo.Value.Date) + "# ORDER BY SmsdateTime DESC", "SmsLog");
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
-                this.studIds = this.studIds + ds.Tables[0].Rows[i]["StudID"].ToString() + ",";
+                this.studIds = this.studIds + "," + ds.Tables[0].Rows[i]["StudID"].ToString();
             }
 
             
@@ -134,6 +134,7 @@ namespace VELLENO.Forms
             else if (!smsfound)
             {
                 Class.getSettings.Message_Warning("No Sms details found for given criteria.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
@@ -150,6 +151,7 @@ namespace VELLENO.Forms
             else if (!bEnquirySource)
             {
                 Class.getSettings.Message_Warning("No Enquiry Source found for given criteria.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();

@@ -82,7 +82,7 @@ namespace VELLENO.Forms
 
                     // Only the first matching row is used. Single quotes are doubled so a quote in
                     // the input stays inside the SQL string literal.
-                    ds = GetData.getInfo("select StudID, FName +\" \"+ LName from StudentReg where RegistrationNumber='" + regno.Replace("'", "''") + "'", "StudentReg");
+                    ds = GetData.getInfo("select StudID, FName &\" \"& LName from StudentReg where RegistrationNumber='" + regno.Replace("'", "''") + "'", "StudentReg");
 
                     if (ds.Tables[0].Rows.Count > 0)
                     {
@@ -163,9 +163,8 @@ namespace VELLENO.Forms
                 studentoutstanding.Columns.Add("Course", System.Type.GetType("System.String"));
 
                 DataRow row;
-                // The list starts with "0" and course IDs are appended directly after it, so it
-                // begins with the digit 0 joined to the first ID. It always ends with a trailing
-                // comma inside the IN clause.
+                // The list starts with "0" and each course ID is appended after a comma, so the
+                // IN clause never ends with a trailing comma.
                 String courseString = "0";
                 DataSet course = new DataSet();
                 String subject = "";
@@ -183,7 +182,7 @@ namespace VELLENO.Forms
                         // Only payment rows whose Active column reads "1" add their CourseID to
                         // the list.
                         if (courseIDs.Tables[0].Rows[k][3].ToString() == "1")
-                            courseString = courseString + courseIDs.Tables[0].Rows[k][1].ToString() + ",";
+                            courseString = courseString + "," + courseIDs.Tables[0].Rows[k][1].ToString();
                     }
 
                     course = GetData.getInfo("select sc.Name,c.CourseID, c.name  from SubjectCourse sc inner join Course c on sc.Course = c.CourseID where sc.CourseID in (" + courseString + ")", "SubjectCourse");
@@ -294,6 +293,7 @@ namespace VELLENO.Forms
             else if (!outstandingfound)
             {
                 getSettings.Message_Warning("No outstanding payments found for selected student.");
+                obj.studReceipt.Dispose();
             }
             else
                 obj.studReceipt.Show();
@@ -321,7 +321,7 @@ namespace VELLENO.Forms
                     // Removes the trailing comma so the ID list can be used as an IN operand.
                     int n = sStudentIDs.LastIndexOf(",");
                     sStudentIDs = sStudentIDs.Remove(n, 1);
-                    GetData.Fillcombo(cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", new object[] { "StudID" }, new object[] { sStudentIDs }, new object[] { "IN" }, 0, true, "FName");
+                    GetData.Fillcombo(cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", new object[] { "StudID" }, new object[] { sStudentIDs }, new object[] { "IN" }, 0, true, "FName");
                 }
             }
         }
@@ -453,7 +453,7 @@ namespace VELLENO.Forms
 
                 // Lists only students with Reg = 1 whose StudStatus is in the chosen codes, sorted
                 // by first name.
-                GetData.Fillcombo(cmbStudent, "StudentReg", "FName +\" \"+ MName+\" \"+ LName", "StudID", new object[] { "Reg", "StudStatus" }, new object[] { 1, strStatus }, new object[] { "=", "IN" }, 1, true, "FName");                
+                GetData.Fillcombo(cmbStudent, "StudentReg", "FName &\" \"& MName&\" \"& LName", "StudID", new object[] { "Reg", "StudStatus" }, new object[] { 1, strStatus }, new object[] { "=", "IN" }, 1, true, "FName");                
             }
         }
 
