@@ -10,10 +10,18 @@ namespace WebPlatform.Tests
     /// </summary>
     public class RestoreTests
     {
-        /// <summary>The site in an AppDomain of its own (its own Site folder), as the host runs it: the restart unloads it.</summary>
+        /// <summary>The site in an AppDomain of its own (its own Site folder), as the host runs it: the restart asks to unload it.</summary>
         public class Restoring : MarshalByRefObject
         {
             public string Root => Site.Root;
+
+            /// <summary>Tells unloading, in the test's domain, when the application's restart unloads this domain, and keeps
+            /// the domain: Mono's unload of a domain can crash the whole process (its GC clearing the domain), and it lets a
+            /// DomainUnload handler's exception refuse the unload.</summary>
+            public void Watch(Unloading unloading)
+            {
+                AppDomain.CurrentDomain.DomainUnload += (s, e) => { unloading.Start(); throw new CannotUnloadAppDomainException("kept by the test"); };
+            }
 
             /// <summary>The user's backup of the site (Web.config, bin and App_Data's files, not its subfolders) in Temp,
             /// a file made after it, and the restore of the backup: SysRestore's answer.</summary>
@@ -35,20 +43,24 @@ namespace WebPlatform.Tests
             }
         }
 
+        /// <summary>Set from the site's domain as its restart starts to unload it.</summary>
+        public class Unloading : MarshalByRefObject
+        {
+            public readonly System.Threading.ManualResetEvent Started = new System.Threading.ManualResetEvent(false);
+            public void Start() { Started.Set(); }
+        }
+
         [Fact]
         public void TheRestoreKeepsAppDatasSubfoldersWhichTheBackupLeavesOut()
         {
             AppDomainSetup setup = AppDomain.CurrentDomain.SetupInformation;
             AppDomain domain = AppDomain.CreateDomain("site", null, new AppDomainSetup { ApplicationBase = setup.ApplicationBase, ConfigurationFile = setup.ConfigurationFile });
             var site = (Restoring)domain.CreateInstanceAndUnwrap(typeof(Restoring).Assembly.FullName, typeof(Restoring).FullName);
+            var unloading = new Unloading();
+            site.Watch(unloading);
             string appData = Path.Combine(site.Root, "App_Data"), answer = site.Restore();
-            // the application restarts after its answer: its domain unloads
-            bool unloaded = false;
-            for (int i = 0; i < 100 && !unloaded; i++)
-            {
-                System.Threading.Thread.Sleep(100);
-                try { domain.GetData("x"); } catch (AppDomainUnloadedException) { unloaded = true; }
-            }
+            // the application restarts after its answer: it unloads its domain
+            bool unloaded = unloading.Started.WaitOne(10000);
             Assert.True(unloaded, answer);
             Assert.StartsWith("{complete:true", answer);
             Assert.False(File.Exists(Path.Combine(appData, "made-after-the-backup.txt")));
