@@ -802,7 +802,11 @@ namespace velleno
                 foreach (Carryover c in t.Carryovers)
                 {
                     if (c.Enabled && c.AutoRun && c.CarryMoment.Enabled && !c.CarryMoment.OnChange && CarryoverDue(c.CarryMoment, c.LastRun, now))
+                    {
+                        // marked at once: a tick while it still runs in the background does not run it again
+                        c.LastRun = now;
                         due[c.UniqueKey(t.ID)] = new KeyValuePair<Templet, Carryover>(t, c);
+                    }
                 }
             }
             if (due.Count == 0) return;

@@ -73,6 +73,21 @@ namespace WebPlatform.Tests
             Assert.Equal(3, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, sum)));
         }
 
+        [Fact]
+        public void ATickWhileTheCarryoverStillRunsLeavesIt()
+        {
+            TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to);
+            SaveBox(source.ID, target.ID, "每分钟", true, "[[\",,sum\"],[\"" + from.FieldName + "," + to.FieldName + "\"]]");
+
+            // the timer's next tick comes while the first one's carry-over runs in the background
+            Data.AutoCarryover(null, null);
+            Data.AutoCarryover(null, null);
+            string count = "select count(*) from [" + target.TableName + "]";
+            for (int i = 0; i < 100 && Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)) < 2; i++) System.Threading.Thread.Sleep(100);
+            System.Threading.Thread.Sleep(1000);
+            Assert.Equal(2, Convert.ToInt32(Sys.db.ExecuteScalar(CommandType.Text, count)));
+        }
+
         /// <summary>A form with two records (数量 1 and 2) and a form to carry them into, each with a numeric field 数量.</summary>
         static void TwoFormsToCarry(out Templet source, out Templet target, out Field from, out Field to)
         {
