@@ -220,7 +220,7 @@ namespace Institute.Tests
                 ((RadioButton)Field(frm, "rdbBatchTimeTable")).Checked = true;
                 Click(frm, "btnGo");
                 Stopwatch wait = Stopwatch.StartNew();
-                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing) || ((System.ComponentModel.BackgroundWorker)Field(frm, "worker")).IsBusy) && wait.ElapsedMilliseconds < 30000)
                 {
                     Application.DoEvents();
                     System.Threading.Thread.Sleep(50);
@@ -317,7 +317,7 @@ namespace Institute.Tests
                 ((ComboBox)Field(frm, "ddlRoomNo")).SelectedIndex = 1;
                 Click(frm, "btnGo");
                 Stopwatch wait = Stopwatch.StartNew();
-                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing) || ((System.ComponentModel.BackgroundWorker)Field(frm, "worker")).IsBusy) && wait.ElapsedMilliseconds < 30000)
                 {
                     Application.DoEvents();
                     System.Threading.Thread.Sleep(50);
@@ -362,7 +362,7 @@ namespace Institute.Tests
                 search.Show();
                 Click(search, "btnShowBtchTimeTbl");
                 Stopwatch wait = Stopwatch.StartNew();
-                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing)) && wait.ElapsedMilliseconds < 30000)
+                while ((GlobalClass.showProcess || OpenForms().Any(f => f is processing) || ((System.ComponentModel.BackgroundWorker)Field(search, "worker")).IsBusy) && wait.ElapsedMilliseconds < 30000)
                 {
                     Application.DoEvents();
                     System.Threading.Thread.Sleep(50);
