@@ -1020,7 +1020,7 @@ namespace VELLENO.Forms
             showTip();
             dgvCheckList.ColumnHeadersDefaultCellStyle.Font = new System.Drawing.Font("Microsoft Sans Serif", 10f, System.Drawing.FontStyle.Bold);
             dgvPopupReminder.ColumnHeadersDefaultCellStyle.Font = new System.Drawing.Font("Microsoft Sans Serif", 10f, System.Drawing.FontStyle.Bold);
-            VELLENO.Class.getSettings.UserPermission(25);
+            VELLENO.Class.getSettings.UserPermission((int)VELLENO.Class.FormID.UserManagement);
         }
         private void fillusersgrid()
         {

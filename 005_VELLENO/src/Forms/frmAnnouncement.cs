@@ -96,7 +96,7 @@ namespace VELLENO.Forms
             rdbAllCurrentBatches.CheckedChanged += new EventHandler(rdbRecipients_CheckedChanged);
             rdbBirthday.CheckedChanged += new EventHandler(rdbRecipients_CheckedChanged);
             // The argument 7 is passed through unchanged to UserPermission.
-            getSettings.UserPermission(7);
+            getSettings.UserPermission((int)FormID.Announcement);
         }
 
         /// <summary>

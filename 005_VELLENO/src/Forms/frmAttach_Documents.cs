@@ -27,7 +27,7 @@ namespace VELLENO.Forms
             GetData.Fillcombo(cboDocumentType, "Document_Type", "Doc_Type", "Doc_Id", true, "Doc_Type");
             dtpSubmission.Format = DateTimePickerFormat.Custom;
             dtpSubmission.CustomFormat = getSettings.s_sDateFormat;
-            getSettings.UserPermission(3);
+            getSettings.UserPermission((int)FormID.Registration);
         }
 
         private void cboStudent_SelectedIndexChanged(object sender, EventArgs e)

@@ -40,7 +40,7 @@ namespace VELLENO.Forms
                 cmbInstructor.SelectedValue = iTrainerId.ToString();
             if (IsUpdate)
                 SetFields();
-            getSettings.UserPermission(16);
+            getSettings.UserPermission((int)FormID.BatchSearch);
         }
 
         private void SetFields()

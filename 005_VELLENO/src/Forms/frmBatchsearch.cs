@@ -319,7 +319,7 @@ namespace VELLENO.Forms
             groupBox3.Text = "Student List"; 
             
             //User Level Settings
-            VELLENO.Class.getSettings.UserPermission(16);
+            VELLENO.Class.getSettings.UserPermission((int)VELLENO.Class.FormID.BatchSearch);
 
         }
 

@@ -34,7 +34,7 @@ namespace VELLENO.Forms
             clearexpenses();
             fillExpensesGrid();
             popMonthlyPayLst = false;
-            Class.getSettings.UserPermission(18);
+            Class.getSettings.UserPermission((int)Class.FormID.Expenses);
         }
 
         private void clearexpenses()

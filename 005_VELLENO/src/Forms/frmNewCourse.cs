@@ -100,7 +100,7 @@ namespace VELLENO.Forms
             if (!c_Isupdate) ddlDuration.SelectedIndex = 0;
             // This loads the permission flags (bIsAdd_UP, bIsEdit_UP, bIsDelete_UP) that the save
             // and delete handlers check.
-            getSettings.UserPermission(9);
+            getSettings.UserPermission((int)FormID.Course);
         }
 
         private void comButton1_Click(object sender, System.EventArgs e)

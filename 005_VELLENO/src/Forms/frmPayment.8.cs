@@ -20,7 +20,7 @@ namespace VELLENO.Forms
     {
         private void frmPayment_Load(object sender, EventArgs e)
         {
-            getSettings.UserPermission(3);
+            getSettings.UserPermission((int)FormID.Registration);
             txtInstTax.Text = getSettings.stax;
             dtfrom.Format = dtto.Format = DateTimePickerFormat.Custom;
             dtfrom.CustomFormat = dtto.CustomFormat = getSettings.s_sDateFormat;

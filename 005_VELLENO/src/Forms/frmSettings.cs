@@ -366,7 +366,7 @@ namespace VELLENO.Forms
 
             // Applies the permission flags for form 23. The bIsAdd_UP and bIsEdit_UP values tested
             // by the save buttons come from this call.
-            getSettings.UserPermission(23); //configuratin Form User permission
+            getSettings.UserPermission((int)FormID.Settings); //configuratin Form User permission
         }
         #endregion
 

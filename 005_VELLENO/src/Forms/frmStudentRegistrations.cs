@@ -614,7 +614,7 @@ namespace VELLENO.Forms
             dgSubject.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 8, FontStyle.Bold);
             gdvCourse.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 8, FontStyle.Bold);
             // Permission set 3 loads the bIsAdd_UP and bIsEdit_UP flags that btnSave_Click checks.
-            VELLENO.Class.getSettings.UserPermission(3);
+            VELLENO.Class.getSettings.UserPermission((int)FormID.Registration);
             cmbBatch.Hide();
             label20.Hide();
 

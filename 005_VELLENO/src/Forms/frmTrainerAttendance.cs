@@ -433,7 +433,7 @@ namespace VELLENO.Forms
             dtTrainerAttendance.CustomFormat = VELLENO.Class.getSettings.s_sDateFormat;
             dgvBatchWiseDur.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 10,FontStyle.Bold);
             gdvTrainerAttendance.ColumnHeadersDefaultCellStyle.Font = new Font("Microsoft Sans Serif", 10, FontStyle.Bold);
-            VELLENO.Class.getSettings.UserPermission(15);
+            VELLENO.Class.getSettings.UserPermission((int)FormID.TrainerAttendance);
           
         }
 

@@ -820,7 +820,7 @@ namespace VELLENO.Forms
             DateTime now = DateTime.Parse("1-1-1953");
             dtpDOB.Value = now;
             lblShowMsg.ForeColor = Color.FromArgb(0, 70, 213);
-            getSettings.UserPermission(11);
+            getSettings.UserPermission((int)FormID.TrainerRegistration);
         }
 
         /// <summary>

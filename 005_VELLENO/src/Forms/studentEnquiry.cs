@@ -332,7 +332,7 @@ namespace VELLENO.Forms
 				btnClear.Enabled=false;
 			}
 			
-			getSettings.UserPermission(2);
+			getSettings.UserPermission((int)FormID.Enquiry);
 		}
 		int saveStudent()
 		{
