@@ -55,8 +55,8 @@ namespace VELLENO.Forms
             {
                 // The test row is removed first, then its rows in testResults, using the TestID of
                 // the last grid row clicked.
-                num = this.dbsync.Delete("Tests", "TestID", (long) this.m_tid);
-                this.dbsync.Delete("testResults", "TestID", (long) this.m_tid);
+                num = this.dbsync.Delete("Tests", "TestID", this.m_tid);
+                this.dbsync.Delete("testResults", "TestID", this.m_tid);
                 if (num == 1)
                 {
                     getSettings.Message_Success_Info("Test Information Deleted Successfully.");

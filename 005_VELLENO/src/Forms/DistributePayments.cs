@@ -165,7 +165,7 @@ namespace VELLENO.Forms
                         long paidamt = 0;
                         if (!string.IsNullOrEmpty(ds.Tables[0].Rows[i][2].ToString()))
                             fees = Convert.ToInt64(ds.Tables[0].Rows[i][2]);
-                        if (!string.IsNullOrEmpty(ds.Tables[0].Rows[i][0].ToString().ToString()))
+                        if (!string.IsNullOrEmpty(ds.Tables[0].Rows[i][0].ToString()))
                             paidamt = Convert.ToInt64(this.htSubWisePaid[ds.Tables[0].Rows[i][0].ToString()]);
                         dr[2] = fees + paidamt;
                         long tmpdt = 0;

@@ -151,7 +151,7 @@ namespace VELLENO.Forms
 
         private void DisposeReportWindow()
         {
-            IDisposable rpt = (object)obj.studReceipt.crystalReport as IDisposable;
+            IDisposable rpt = obj.studReceipt.crystalReport as IDisposable;
             if (rpt != null) rpt.Dispose();
             obj.studReceipt.Dispose();
         }

@@ -793,7 +793,7 @@ namespace VELLENO.Forms
             repds.Tables.Add(ds.Tables[0].Copy());
             // ds still holds the TrainerSalary rows here. Column 7 of its first row supplies the
             // ptID for the tax lookup, so that table needs at least one row for this trainer.
-            ds = GetData.getInfo("Select PTPerMonth from ProfessionalTax where ptID=" + Convert.ToString(ds.Tables[0].Rows[0][7].ToString()) + "", "ProfessionalTax");
+            ds = GetData.getInfo("Select PTPerMonth from ProfessionalTax where ptID=" + ds.Tables[0].Rows[0][7].ToString() + "", "ProfessionalTax");
             repds.Tables.Add(ds.Tables[0].Copy());
             TrainerSalarySlip ts = new TrainerSalarySlip();
             ts.Database.Tables["Images"].SetDataSource(GetLogo.ImageTable());

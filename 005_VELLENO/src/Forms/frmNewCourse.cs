@@ -659,7 +659,7 @@ namespace VELLENO.Forms
             if (dlgret == DialogResult.Yes)
             {
                 // Uses the CourseID property, which is the same field as m_courseid.
-                ret = dbsync.Delete("Course", "CourseID", (long)CourseID);
+                ret = dbsync.Delete("Course", "CourseID", CourseID);
                 if (ret == 1)
                 {
                     getSettings.Message_Success_Info("Course Information Deleted Successfully.");

@@ -644,7 +644,7 @@ namespace VELLENO.Forms
                 for (int ix1 = 0; ix1 < ds.Tables[0].Rows.Count; ix1++)
                 {
                     DataRow reds = dt.NewRow();
-                    reds[0] = Convert.ToString(ds.Tables[0].Rows[ix1][0].ToString());
+                    reds[0] = ds.Tables[0].Rows[ix1][0].ToString();
 
                     DataSet Course = new DataSet();
                     // One query runs per subject to add the course name to the label. If the
