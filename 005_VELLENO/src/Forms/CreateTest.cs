@@ -50,14 +50,14 @@ namespace VELLENO.Forms
 
         private void btndel_Click(object sender, EventArgs e)
         {
-            int num = 0;
+            int deleted = 0;
             if (getSettings.Message_Confirmation("Are you sure you want to delete this Test?") == DialogResult.Yes)
             {
                 // The test row is removed first, then its rows in testResults, using the TestID of
                 // the last grid row clicked.
-                num = this.dbsync.Delete("Tests", "TestID", this.m_tid);
+                deleted = this.dbsync.Delete("Tests", "TestID", this.m_tid);
                 this.dbsync.Delete("testResults", "TestID", this.m_tid);
-                if (num == 1)
+                if (deleted == 1)
                 {
                     getSettings.Message_Success_Info("Test Information Deleted Successfully.");
                     this.Clear();
@@ -405,7 +405,7 @@ namespace VELLENO.Forms
         {
             object[] fields = new object[4];
             object[] vals = new object[4];
-            int num = 0;
+            int updated = 0;
             fields[0] = "TestID";
             fields[1] = "TestName";
             fields[2] = "MaximumMarks";
@@ -416,10 +416,10 @@ namespace VELLENO.Forms
             vals[1] = this.txtName.Text.Trim();
             vals[2] = this.txtMaxMarks.Text.Trim();
             vals[3] = this.ddlBatch.SelectedValue;
-            num = this.dbsync.UpdateTable("Tests", fields, vals, 3);
+            updated = this.dbsync.UpdateTable("Tests", fields, vals, 3);
             // The form is cleared and the grid reloaded only after exactly one row is updated. On
             // any other result the fields stay in edit mode.
-            if (num == 1)
+            if (updated == 1)
             {
                 getSettings.Message_Success_Info("Test Information Updated Successfully.");
                 this.Clear();

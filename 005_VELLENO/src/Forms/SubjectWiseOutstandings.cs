@@ -132,21 +132,21 @@ namespace VELLENO.Forms
 		{
 			DataSet dataSet = new DataSet();
 
-			DataSet info3 = GetData.GetDataAsOut("Configuration");			
-            dataSet.Tables.Add(info3.Tables[0].Copy());
+			DataSet configuration = GetData.GetDataAsOut("Configuration");			
+            dataSet.Tables.Add(configuration.Tables[0].Copy());
 
             string reportInfo = "";
 
 			// dateTimePicker2 is the From date and dateTimePicker1 the To date, so the range reads
 			// From..To. Dates go in as MM/dd/yyyy between '#' marks, as Access date literals need.
-			string text = " AND id.InstallmentDate BETWEEN #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker2.Value.Date)
+			string filter = " AND id.InstallmentDate BETWEEN #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker2.Value.Date)
 				+ "# AND #"	+ VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker1.Value.Date) + "#";
 
 			// Both filters are appended to the WHERE clause in the query below, so each must begin
 			// with AND.
 			if (this.iSubjectId > 0)
 			{
-				text = text + " AND sc.CourseId=" + iSubjectId;
+				filter = filter + " AND sc.CourseId=" + iSubjectId;
 				reportInfo = "Subject Name: " + this.subjectname;
 			}
 
@@ -154,7 +154,7 @@ namespace VELLENO.Forms
             // line in the report header text.
             if (this.iCourseId > 0)
             {
-                text = text + " AND sc.Course=" + this.iCourseId;
+                filter = filter + " AND sc.Course=" + this.iCourseId;
                 reportInfo = "Course Name: " + this.coursename + "\n" + reportInfo;
             }
 
@@ -162,18 +162,18 @@ namespace VELLENO.Forms
             // a student paying for several subjects at once. For such a student the instalment
             // shown is the remaining balance split evenly over unpaid instalments, e.g. 9000
             // remaining over 3 unpaid gives 3000.
-            string text2 = "SELECT sr.RegistrationNumber AS RegNo, iif(pd.MultipleCourseIds=-1, '*' &sr.FName, sr.FName) &' '& sr.LName AS StudentName, sr.Contact,IIF(pd.MultipleCourseIds=false, id.InstallmentAmount,pd.RemainingAmount/RemainInst) AS InstAmount,id.InstallmentDate AS InstDate, (sc.Name +' ('+ (SELECT c.Name FROM Course c WHERE c.CourseId=sc.Course)+')')AS Subject  ,(SELECT Count(id.Studpay) FROM InstallmentDetails id1 WHERE id1.StudPay=0 AND id1.StudId=pd.StudId) AS RemainInst,pd.RemainingAmount AS Outstanding FROM StudentReg sr INNER JOIN ((PaymentDetails pd INNER JOIN InstallmentDetails id ON pd.StudID = id.StudId) INNER JOIN SubjectCourse sc ON pd.CourseID = sc.CourseID) ON sr.StudID = pd.StudID WHERE id.StudPay=0 " + text + " GROUP BY sr.RegistrationNumber, sr.FName, sr.MName, sr.LName, sr.Contact, id.InstallmentAmount, id.InstallmentDate,sc.Name,pd.MultipleCourseIds ,pd.RemainingAmount,id.StudPay,id.StudId,pd.StudId,sc.Course ORDER BY sr.RegistrationNumber,sr.FName,sr.MName,sr.LName ";
-			DataSet info2 = new DataSet();
-			info2 = this.GetData.getInfo(text2, "NewSubjectWiseOutstanding");
+            string query = "SELECT sr.RegistrationNumber AS RegNo, iif(pd.MultipleCourseIds=-1, '*' &sr.FName, sr.FName) &' '& sr.LName AS StudentName, sr.Contact,IIF(pd.MultipleCourseIds=false, id.InstallmentAmount,pd.RemainingAmount/RemainInst) AS InstAmount,id.InstallmentDate AS InstDate, (sc.Name +' ('+ (SELECT c.Name FROM Course c WHERE c.CourseId=sc.Course)+')')AS Subject  ,(SELECT Count(id.Studpay) FROM InstallmentDetails id1 WHERE id1.StudPay=0 AND id1.StudId=pd.StudId) AS RemainInst,pd.RemainingAmount AS Outstanding FROM StudentReg sr INNER JOIN ((PaymentDetails pd INNER JOIN InstallmentDetails id ON pd.StudID = id.StudId) INNER JOIN SubjectCourse sc ON pd.CourseID = sc.CourseID) ON sr.StudID = pd.StudID WHERE id.StudPay=0 " + filter + " GROUP BY sr.RegistrationNumber, sr.FName, sr.MName, sr.LName, sr.Contact, id.InstallmentAmount, id.InstallmentDate,sc.Name,pd.MultipleCourseIds ,pd.RemainingAmount,id.StudPay,id.StudId,pd.StudId,sc.Course ORDER BY sr.RegistrationNumber,sr.FName,sr.MName,sr.LName ";
+			DataSet outstanding = new DataSet();
+			outstanding = this.GetData.getInfo(query, "NewSubjectWiseOutstanding");
 
             // The result table is copied because a DataTable can belong to only one DataSet.
-            dataSet.Tables.Add(info2.Tables[0].Copy());
+            dataSet.Tables.Add(outstanding.Tables[0].Copy());
 
             // outstandingfound stays false when no rows match, which makes the completed handler
             // show a warning instead of the report.
-            if (info2.Tables.Count > 0)
+            if (outstanding.Tables.Count > 0)
             {
-                if (info2.Tables["NewSubjectWiseOutstanding"].Rows.Count > 0)
+                if (outstanding.Tables["NewSubjectWiseOutstanding"].Rows.Count > 0)
                 {
                     this.outstandingfound = true;
                     this.noStudent = false;
@@ -190,8 +190,8 @@ namespace VELLENO.Forms
             this.obj.studReceipt.paramValues[1] = "From :" + this.dateTimePicker2.Value.ToString("dd-MMM-yyyy") + " To :" + this.dateTimePicker1.Value.ToString("dd-MMM-yyyy");
             VELLENO.Reports.RptReports.SubjectWiseOutstanding_New subjectWiseOutstanding_New = new VELLENO.Reports.RptReports.SubjectWiseOutstanding_New();
             subjectWiseOutstanding_New.Database.Tables["Images"].SetDataSource(VELLENO.Class.GetLogo.ImageTable());
-            subjectWiseOutstanding_New.Database.Tables["NewSubjectWiseOutstanding"].SetDataSource(info2);
-            subjectWiseOutstanding_New.Database.Tables["Configuration"].SetDataSource(info3);
+            subjectWiseOutstanding_New.Database.Tables["NewSubjectWiseOutstanding"].SetDataSource(outstanding);
+            subjectWiseOutstanding_New.Database.Tables["Configuration"].SetDataSource(configuration);
 
             this.obj.studReceipt.crystalReport = subjectWiseOutstanding_New;
 		}
@@ -205,45 +205,45 @@ namespace VELLENO.Forms
 			DataSet dataSet = new DataSet();
 			this.outstandingfound = true;
 			DataSet info = new DataSet();
-			DataSet dataSet2 = new DataSet();
-			string text3 = "0";
-			string text4 = "0";
-			string text5 = "0";
+			DataSet reportData = new DataSet();
+			string studentIds = "0";
+			string payIds = "0";
+			string multiPayStudIds = "0";
 			info = this.GetData.getInfo("select * from StudentSubject where CourseID=" + this.subjectid, "StudentCourse");
 
             for (int i = 0; i < info.Tables[0].Rows.Count; i++)
 			{
-				text3 = text3 + info.Tables[0].Rows[i][0].ToString() + ",";
+				studentIds = studentIds + info.Tables[0].Rows[i][0].ToString() + ",";
 			}
 			info = this.GetData.getInfo("select PayID from PaymentDetails where MultipleCourseIds=false and CourseID=" + this.subjectid, "PaymentDetails");
 
             for (int i = 0; i < info.Tables[0].Rows.Count; i++)
 			{
-				text4 = text4 + info.Tables[0].Rows[i][0].ToString() + ",";
+				payIds = payIds + info.Tables[0].Rows[i][0].ToString() + ",";
 			}
-			info = this.GetData.getInfo("select StudID from PaymentDetails where MultipleCourseIds=true and StudID in(" + text3 + ") and CourseID=" + this.subjectid, "PaymentDetails");
+			info = this.GetData.getInfo("select StudID from PaymentDetails where MultipleCourseIds=true and StudID in(" + studentIds + ") and CourseID=" + this.subjectid, "PaymentDetails");
 
             for (int i = 0; i < info.Tables[0].Rows.Count; i++)
 			{
-				text5 = text5 + info.Tables[0].Rows[i][0].ToString() + ",";
+				multiPayStudIds = multiPayStudIds + info.Tables[0].Rows[i][0].ToString() + ",";
 			}
 
             info = this.GetData.getInfo("select InstituteName,Phone,logo,address,logoimg,Tax from Configuration", "Configuration");
 
-            dataSet2.Tables.Add(info.Tables[0].Copy());
+            reportData.Tables.Add(info.Tables[0].Copy());
 
 			// The trailing comma is removed here. Lists passed without TrimEnd keep it.
-			string text7 = "select StudID,PayID, InstallmentAmount, InstallmentDate from InstallmentDetails where PayID in(" + text4.TrimEnd(new char[] {
+			string instalmentQuery = "select StudID,PayID, InstallmentAmount, InstallmentDate from InstallmentDetails where PayID in(" + payIds.TrimEnd(new char[] {
 				','
 			}) + ") and InstallmentDate between #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker2.Value.Date) +
 						"# AND #" + VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker1.Value.Date) + "# and StudPay=0 and InstallmentAmount>0";
 
-			DataSet dataSet4 = new DataSet();
-			dataSet4 = this.GetData.getInfo(text7, "InstallmentDetails");
+			DataSet instalments = new DataSet();
+			instalments = this.GetData.getInfo(instalmentQuery, "InstallmentDetails");
 			info = this.GetData.getInfo(string.Concat(new string[]
 			{
 				"Select StudID From InstallmentDetails where StudID IN  (",
-				text5,
+				multiPayStudIds,
 				") and InstallmentDate between #",
 				VELLENO.Class.getSettings.get_set_Date_MMddyyyy(this.dateTimePicker2.Value.Date),
 				"# AND #",
@@ -252,14 +252,14 @@ namespace VELLENO.Forms
 				"#"
 			}), "InstallmentDetails");
 
-			text5 = "0";
+			multiPayStudIds = "0";
 
             for (int i = 0; i < info.Tables[0].Rows.Count; i++)
 			{
-				text5 = text5 + info.Tables[0].Rows[i][0].ToString() + ",";
+				multiPayStudIds = multiPayStudIds + info.Tables[0].Rows[i][0].ToString() + ",";
 			}
 
-			info = this.GetData.getInfo("Select StudID,PayID,RemainingAmount From PaymentDetails where StudID IN  (" + text5 + ") and CourseID = " + this.subjectid, "PaymentDetails");
+			info = this.GetData.getInfo("Select StudID,PayID,RemainingAmount From PaymentDetails where StudID IN  (" + multiPayStudIds + ") and CourseID = " + this.subjectid, "PaymentDetails");
 
             // Instalment rows fill columns 2 and 3 and balance rows fill column 4, so each row
             // carries only one of the two amounts and blank cells are skipped when summing.
@@ -270,15 +270,15 @@ namespace VELLENO.Forms
 			dataTable.Columns.Add("InstallmentDate", Type.GetType("System.DateTime"));
 			dataTable.Columns.Add("TotalOutstanding");
 
-			if (dataSet4.Tables[0].Rows.Count > 0)
+			if (instalments.Tables[0].Rows.Count > 0)
 			{
-				for (int i = 0; i < dataSet4.Tables[0].Rows.Count; i++)
+				for (int i = 0; i < instalments.Tables[0].Rows.Count; i++)
 				{
 					DataRow dataRow = dataTable.NewRow();
-					dataRow[0] = dataSet4.Tables[0].Rows[i][0].ToString();
-					dataRow[1] = dataSet4.Tables[0].Rows[i][1].ToString();
-					dataRow[2] = dataSet4.Tables[0].Rows[i][2].ToString();
-					dataRow[3] = dataSet4.Tables[0].Rows[i][3].ToString();
+					dataRow[0] = instalments.Tables[0].Rows[i][0].ToString();
+					dataRow[1] = instalments.Tables[0].Rows[i][1].ToString();
+					dataRow[2] = instalments.Tables[0].Rows[i][2].ToString();
+					dataRow[3] = instalments.Tables[0].Rows[i][3].ToString();
 				    dataTable.Rows.Add(dataRow);
 				}
 			}
@@ -301,23 +301,23 @@ namespace VELLENO.Forms
 			dataSet.Tables.Add(dataTable);
 			if (dataSet.Tables[0].Rows.Count > 0)
 			{
-				int num = 0;
-				int num2 = 0;
-				int num3 = 0;
+				int instalmentTotal = 0;
+				int balanceTotal = 0;
+				int totalOutstanding = 0;
 				for (int i = 0; i < dataSet.Tables[0].Rows.Count; i++)
 				{
 					if (dataSet.Tables[0].Rows[i][2].ToString() != "")
 					{
-						num += Convert.ToInt32(dataSet.Tables[0].Rows[i][2]);
+						instalmentTotal += Convert.ToInt32(dataSet.Tables[0].Rows[i][2]);
 					}
 					if (dataSet.Tables[0].Rows[i][4].ToString() != "")
 					{
-						num2 += Convert.ToInt32(dataSet.Tables[0].Rows[i][4]);
+						balanceTotal += Convert.ToInt32(dataSet.Tables[0].Rows[i][4]);
 					}
 				}
 				// Report total: e.g. instalments 1500 + 2000 plus a balance of 4000 gives 7500.
-				num3 = num2 + num;
-				dataSet2.Tables.Add(dataSet.Tables[0].Copy());
+				totalOutstanding = balanceTotal + instalmentTotal;
+				reportData.Tables.Add(dataSet.Tables[0].Copy());
 				this.strStatus = "";
 				// Status codes 1, 2 and 3 stand for Active, Inactive and Archive in the query
 				// below. With no box ticked the IN list is empty.
@@ -344,7 +344,7 @@ namespace VELLENO.Forms
 					this.strStatus += "3";
 				}
 
-				info = this.GetData.getInfo("Select StudID as StudID,FName as FName,LName as LName,Contact as Contact,RegistrationNumber as RegistrationNumber,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus From StudentReg where StudID IN (" + text3.TrimEnd(new char[]
+				info = this.GetData.getInfo("Select StudID as StudID,FName as FName,LName as LName,Contact as Contact,RegistrationNumber as RegistrationNumber,iif(StudStatus=1,'Active',iif(StudStatus=2,'Inactive','Archive')) as StudStatus From StudentReg where StudID IN (" + studentIds.TrimEnd(new char[]
 				{
 					','
 				}) + ") AND StudStatus IN (" + this.strStatus + ")", "StudentReg");
@@ -358,13 +358,13 @@ namespace VELLENO.Forms
 					this.noStudent = false;
 				}
 
-				ArrayList arrayList = new ArrayList();
-				DataSet info2 = new DataSet();
-				info2 = this.GetData.getInfo(
+				ArrayList multiPayStudents = new ArrayList();
+				DataSet multiPayRows = new DataSet();
+				multiPayRows = this.GetData.getInfo(
                     "select StudID from PaymentDetails where StudID in (" + 
-                    text3.TrimEnd(new char[]{','}) + ") and MultipleCourseIds=true", "IsMultiSubjectPay");
+                    studentIds.TrimEnd(new char[]{','}) + ") and MultipleCourseIds=true", "IsMultiSubjectPay");
 
-				if (info2.Tables[0].Rows.Count < 1)
+				if (multiPayRows.Tables[0].Rows.Count < 1)
 				{
 					this.noStudent = true;
 				}
@@ -374,29 +374,29 @@ namespace VELLENO.Forms
 				}
 				// This check replaces the noStudent values set by the two checks above, so only it
 				// decides the outcome.
-				if (info.Tables[0].Rows.Count < 1 & info2.Tables[0].Rows.Count < 1)
+				if (info.Tables[0].Rows.Count < 1 & multiPayRows.Tables[0].Rows.Count < 1)
 				{
 					this.noStudent = true;
 				}
 				else
 				{
 					this.noStudent = false;
-					for (int i = 0; i < info2.Tables[0].Rows.Count; i++)
+					for (int i = 0; i < multiPayRows.Tables[0].Rows.Count; i++)
 					{
-						arrayList.Add(info2.Tables[0].Rows[i][0].ToString());
+						multiPayStudents.Add(multiPayRows.Tables[0].Rows[i][0].ToString());
 					}
 
                     // Students who also pay across several subjects get a '*' before their first
                     // name, as in the newer query.
                     for (int i = 0; i < info.Tables[0].Rows.Count; i++)
                     {
-                        if (arrayList.Contains(info.Tables[0].Rows[i][0].ToString()))
+                        if (multiPayStudents.Contains(info.Tables[0].Rows[i][0].ToString()))
                         {
                             info.Tables[0].Rows[i][1] = "*" + info.Tables[0].Rows[i][1].ToString();
                         }
                     }
 
-                    dataSet2.Tables.Add(info.Tables[0].Copy());
+                    reportData.Tables.Add(info.Tables[0].Copy());
 					this.obj.studReceipt.paramNames = new object[5];
 					this.obj.studReceipt.paramValues = new object[5];
 					this.obj.studReceipt.paramNames[0] = "cname";
@@ -408,11 +408,11 @@ namespace VELLENO.Forms
 					this.obj.studReceipt.paramValues[0] = this.coursename;
 					this.obj.studReceipt.paramValues[1] = this.dateTimePicker2.Value;
 					this.obj.studReceipt.paramValues[2] = this.dateTimePicker1.Value;
-					this.obj.studReceipt.paramValues[3] = num3;
+					this.obj.studReceipt.paramValues[3] = totalOutstanding;
 					this.obj.studReceipt.paramValues[4] = this.subjectname;
 					VELLENO.Reports.RptReports.SubjectWiseOutstandings subjectWiseOutstandings = new VELLENO.Reports.RptReports.SubjectWiseOutstandings();
 					subjectWiseOutstandings.Database.Tables["Images"].SetDataSource(VELLENO.Class.GetLogo.ImageTable());
-					subjectWiseOutstandings.SetDataSource(dataSet2);
+					subjectWiseOutstandings.SetDataSource(reportData);
 					this.obj.studReceipt.crystalReport = subjectWiseOutstandings;
 				}
 			}

@@ -97,7 +97,7 @@ namespace VELLENO.Forms
             searchValues[0] = (this.txtCourseName.Text.Trim().Length >= 1) ? this.txtCourseName.Text.Trim() : "";
             searchValues[1] = (this.txtFees.Text.Trim().Length >= 1) ? this.txtFees.Text.Trim() : "";
             searchValues[2] = (this.txtDuration.Text.Trim().Length >= 1) ? this.txtDuration.Text.Trim() : "";
-            string str = "0";
+            string trainerCourseIds = "0";
             trainerParams = new object[] { "TrainerID", (this.cmbTrainerList.SelectedIndex > 0) ? this.cmbTrainerList.SelectedValue : 0, "CourseID" };
             if (this.cmbTrainerList.SelectedIndex > 0)
             {
@@ -106,16 +106,16 @@ namespace VELLENO.Forms
                 {
                     for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
                     {
-                        str = str + ds.Tables[0].Rows[i].ItemArray[0].ToString() + ",";
+                        trainerCourseIds = trainerCourseIds + ds.Tables[0].Rows[i].ItemArray[0].ToString() + ",";
                     }
-                    str = this.val.RemoveLastComa(str);
+                    trainerCourseIds = this.val.RemoveLastComa(trainerCourseIds);
                 }
                 else
                 {
-                    str = "0";
+                    trainerCourseIds = "0";
                 }
             }
-            searchValues[3] = str;
+            searchValues[3] = trainerCourseIds;
             conditions = new object[] { "LIKE", "LIKE", "LIKE", "NOT IN" };
             if (Convert.ToString(searchValues[3]) != "0")
             {
@@ -141,46 +141,46 @@ namespace VELLENO.Forms
         private DataSet Search_Subject()
         {
             string str2;
-            string str = "";
-            string str3 = "SELECT DISTINCT a.CourseId AS Course_Id,a.Name AS CourseName,";
-            str3 = ((str3 + "a.Fees AS CourseFees,a.Duration AS CourseDuration,a.Course," + "a.MonthlyFees,a.DurationType FROM SubjectCourse a LEFT JOIN ") + " Batch b ON a.CourseId=b.nCourseId WHERE  a.CourseId >0 ");
+            string filter = "";
+            string query = "SELECT DISTINCT a.CourseId AS Course_Id,a.Name AS CourseName,";
+            query = ((query + "a.Fees AS CourseFees,a.Duration AS CourseDuration,a.Course," + "a.MonthlyFees,a.DurationType FROM SubjectCourse a LEFT JOIN ") + " Batch b ON a.CourseId=b.nCourseId WHERE  a.CourseId >0 ");
             if (!string.IsNullOrEmpty(this.txtCourseName.Text.Trim()))
             {
-                str = " AND a.Name LIKE '%" + this.txtCourseName.Text.Trim().Replace("'", "''") + "%'";
+                filter = " AND a.Name LIKE '%" + this.txtCourseName.Text.Trim().Replace("'", "''") + "%'";
             }
             if (!string.IsNullOrEmpty(this.txtFees.Text.Trim()))
             {
-                str = str + " AND a.Fees LIKE '%" + this.txtFees.Text.Trim().Replace("'", "''") + "%'";
+                filter = filter + " AND a.Fees LIKE '%" + this.txtFees.Text.Trim().Replace("'", "''") + "%'";
             }
             if (!string.IsNullOrEmpty(this.txtDuration.Text.Trim()))
             {
-                str = str + " AND a.Duration LIKE '%" + this.txtDuration.Text.Trim().Replace("'", "''") + "%'";
+                filter = filter + " AND a.Duration LIKE '%" + this.txtDuration.Text.Trim().Replace("'", "''") + "%'";
             }
             if (!string.IsNullOrEmpty(this.cmbTrainerList.SelectedValue.ToString()) && (Convert.ToInt32(this.cmbTrainerList.SelectedValue) > 0))
             {
-                str2 = str;
-                str = str2 + " AND b.nInstructorId=" + Convert.ToInt32(this.cmbTrainerList.SelectedValue).ToString();
+                str2 = filter;
+                filter = str2 + " AND b.nInstructorId=" + Convert.ToInt32(this.cmbTrainerList.SelectedValue).ToString();
             }
-            str3 = str3 + str;
-            return this.GetData.getInfo(str3, "SubjectCourse");
+            query = query + filter;
+            return this.GetData.getInfo(query, "SubjectCourse");
         }
 
         private DataTable SetNewDt(string TableName, DataSet ds)
         {
-            object[] objArray = new object[] { "CourseID", "Course", "Fees", "MonthlyFees", "Duration" };
-            object[] objArray2 = new object[] { "int", "str", "str", "str", "str" };
-            DataTable table = this.GetData.MakeNewDataTble(TableName, objArray, objArray2, 5);
-            object[] objArray3 = new object[3];
+            object[] columnNames = new object[] { "CourseID", "Course", "Fees", "MonthlyFees", "Duration" };
+            object[] columnTypes = new object[] { "int", "str", "str", "str", "str" };
+            DataTable table = this.GetData.MakeNewDataTble(TableName, columnNames, columnTypes, 5);
+            object[] courseFields = new object[3];
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
                 DataRow row = table.NewRow();
-                objArray3[0] = "CourseID";
-                objArray3[1] = ds.Tables[0].Rows[i].ItemArray[0];
-                objArray3[2] = "Name";
-                DataSet set = this.GetData.GetDataAsOut1("Course", objArray3, 2);
-                DataSet set2 = this.GetData.getInfo("Select Name from Course where CourseID=" + ds.Tables[0].Rows[i].ItemArray[4], "Course");
+                courseFields[0] = "CourseID";
+                courseFields[1] = ds.Tables[0].Rows[i].ItemArray[0];
+                courseFields[2] = "Name";
+                DataSet set = this.GetData.GetDataAsOut1("Course", courseFields, 2);
+                DataSet courseName = this.GetData.getInfo("Select Name from Course where CourseID=" + ds.Tables[0].Rows[i].ItemArray[4], "Course");
                 row[0] = ds.Tables[0].Rows[i].ItemArray[0];
-                row[1] = ds.Tables[0].Rows[i].ItemArray[1] + " (" + set2.Tables[0].Rows[0].ItemArray[0] + " )";
+                row[1] = ds.Tables[0].Rows[i].ItemArray[1] + " (" + courseName.Tables[0].Rows[0].ItemArray[0] + " )";
                 row[2] = ds.Tables[0].Rows[i].ItemArray[2];
                 row[3] = ds.Tables[0].Rows[i].ItemArray[5];
                 row[4] = ds.Tables[0].Rows[i].ItemArray[3];
