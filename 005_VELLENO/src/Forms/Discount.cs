@@ -237,8 +237,8 @@ namespace VELLENO.Forms
             // loop reads them by position.
             ds = GetData.GetDataAsOutByCondition("InstallmentDetails", obj, obj2, 4, 0, value, value1, opt);
             DataSet dsCnt = new DataSet();
-            int CurrPayId = 0;
-            bool flag = true;
+            int unpaidTotal = 0;
+            bool unpaidTotalToRead = true;
             for (int i = 0; i < ds.Tables[0].Rows.Count; i++)
             {
                 // When currInstalment is empty, no installment is changed.
@@ -247,13 +247,13 @@ namespace VELLENO.Forms
                     {
                         // The unpaid total is read only once, for the PayId of the first matching
                         // row.
-                        if (flag)
+                        if (unpaidTotalToRead)
                         {
                             // IIF/ISNULL returns 0 instead of null when nothing is unpaid, so the
                             // conversion below does not fail.
                             dsCnt = GetData.getInfo("SELECT IIF(ISNULL(SUM(InstallmentAmount)),0,SUM(InstallmentAmount)) FROM InstallmentDetails WHERE StudPay=0 AND PayId=" + Convert.ToInt32(ds.Tables[0].Rows[i]["PayId"]), "Temp");
-                            CurrPayId = Convert.ToInt32(dsCnt.Tables[0].Rows[0][0]);
-                            flag = false;
+                            unpaidTotal = Convert.ToInt32(dsCnt.Tables[0].Rows[0][0]);
+                            unpaidTotalToRead = false;
                         }
                         d = Convert.ToDouble(ds.Tables[0].Rows[i][2]);
                         // When the discount covers this whole installment, the installment is
@@ -275,7 +275,7 @@ namespace VELLENO.Forms
                             obj6[2] = 0;
                             // The covered amount is recorded as discount only when the unpaid
                             // total equals the whole discount. Otherwise 0 is added.
-                            if (CurrPayId == org)
+                            if (unpaidTotal == org)
                                 obj6[3] = d;
                             else
                                 obj6[3] = 0;

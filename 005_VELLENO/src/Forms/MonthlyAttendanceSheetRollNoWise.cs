@@ -130,8 +130,8 @@ namespace VELLENO.Forms
                 ///////GET BATCH TIME
                 object[] objBatchColname = { "nBatchID", "nInstructorID", "sBatchTime", "BatchName" };
                 object[] objBatchValue = { "nBatchID", "nInstructorID", "sBatchTime", "BatchName" };
-                object[] objColValue6 = { "nBatchID" }; object[] objColName6 = { batchid }; object[] objOpr6 = { "=" };
-                ds = GetData.GetDataAsOutByCondition("Batch", objBatchColname, objBatchValue, 4, 0, objColValue6, objColName6, objOpr6);
+                object[] objColName6 = { "nBatchID" }; object[] objColValue6 = { batchid }; object[] objOpr6 = { "=" };
+                ds = GetData.GetDataAsOutByCondition("Batch", objBatchColname, objBatchValue, 4, 0, objColName6, objColValue6, objOpr6);
                 repds.Tables.Add(ds.Tables[0].Copy());
                 ///////GET TRAINER ID
                 string TrainerID = "";
@@ -144,8 +144,8 @@ namespace VELLENO.Forms
                 ///////GET INSTRUCTOR NAME
                 object[] objinstColname = { "TrainerID", "F_Name", "L_Name" };
                 object[] objinstValue = { "TrainerID", "F_Name", "L_Name" };
-                object[] objColValue7 = { "TrainerID" }; object[] objColName7 = { TrainerID }; object[] objOpr7 = { "=" };
-                ds = GetData.GetDataAsOutByCondition("TrainerDetails", objinstColname, objinstValue, 3, 0, objColValue7, objColName7, objOpr7);
+                object[] objColName7 = { "TrainerID" }; object[] objColValue7 = { TrainerID }; object[] objOpr7 = { "=" };
+                ds = GetData.GetDataAsOutByCondition("TrainerDetails", objinstColname, objinstValue, 3, 0, objColName7, objColValue7, objOpr7);
                 repds.Tables.Add(ds.Tables[0].Copy());
                 int monthNumber = 0;
                 // Turns the month name into its number, which must match ddlMonth's items exactly.
