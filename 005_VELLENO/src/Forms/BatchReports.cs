@@ -573,8 +573,7 @@ namespace VELLENO.Forms
             {
                 // The reminder form is given a null data set; how it gets its outstanding payments
                 // is up to PaymentReminder.
-                DataSet __OutstandingPayments = null;
-                VELLENO.Forms.PaymentReminder frmPaymentReminder = new PaymentReminder(__OutstandingPayments);
+                VELLENO.Forms.PaymentReminder frmPaymentReminder = new PaymentReminder(null);
                 // Unlike the other reports, this one opens modally and without an MDI parent, so
                 // this form waits until the reminder window is closed.
                 frmPaymentReminder.ShowDialog();

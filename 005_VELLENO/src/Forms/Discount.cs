@@ -338,8 +338,7 @@ namespace VELLENO.Forms
         }
         private bool DiscountOnAllInstallmentF()
         {
-            bool flag = false;
-            return flag;
+            return false;
         }
     }
 }

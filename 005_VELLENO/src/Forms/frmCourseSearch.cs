@@ -140,7 +140,6 @@ namespace VELLENO.Forms
 
         private DataSet Search_Subject()
         {
-            string str2;
             string filter = "";
             string query = "SELECT DISTINCT a.CourseId AS Course_Id,a.Name AS CourseName,";
             query = ((query + "a.Fees AS CourseFees,a.Duration AS CourseDuration,a.Course," + "a.MonthlyFees,a.DurationType FROM SubjectCourse a LEFT JOIN ") + " Batch b ON a.CourseId=b.nCourseId WHERE  a.CourseId >0 ");
@@ -158,8 +157,7 @@ namespace VELLENO.Forms
             }
             if (!string.IsNullOrEmpty(this.cmbTrainerList.SelectedValue.ToString()) && (Convert.ToInt32(this.cmbTrainerList.SelectedValue) > 0))
             {
-                str2 = filter;
-                filter = str2 + " AND b.nInstructorId=" + Convert.ToInt32(this.cmbTrainerList.SelectedValue).ToString();
+                filter = filter + " AND b.nInstructorId=" + Convert.ToInt32(this.cmbTrainerList.SelectedValue).ToString();
             }
             query = query + filter;
             return this.GetData.getInfo(query, "SubjectCourse");
