@@ -140,7 +140,7 @@ namespace VELLENO.Forms
                 objRow1[0] = trainerID;
                 objRow1[1] = studCount;
                 objRow1[2] = dsPerStudentAmount.Tables[0].Rows[0][2].ToString();
-                objRow1[3] = Convert.ToInt32(perStudPerMonthAmt);
+                objRow1[3] = perStudPerMonthAmt;
                 dtTrainerSal.Rows.Add(objRow1);
 
                 dgvPerStudPerMonthSal.DataSource = dtTrainerSal;

@@ -94,7 +94,7 @@ namespace VELLENO.Forms
 
             if (ismultiSubject == true)
             {                
-                    if ((bIsLastInstallment) && (Convert.ToInt32(txtinstallmentamount.Text) > Convert.ToInt32(paymentbeforeupdate)))
+                    if ((bIsLastInstallment) && (Convert.ToInt32(txtinstallmentamount.Text) > paymentbeforeupdate))
                     {
                         VELLENO.Class.getSettings.Message_Warning("Installment Amount Not More Than " + paymentbeforeupdate + " In Last Installment,\nPlease Adjust Pay Amount.");
                         txtpayamount.Focus();

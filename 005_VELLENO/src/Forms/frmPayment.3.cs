@@ -617,7 +617,7 @@ namespace VELLENO.Forms
                 }
             }
             txtCourseFee.Text = fees.ToString();
-            totamt = Convert.ToInt32(fees);
+            totamt = fees;
             txtRegNo1.Text = totamt.ToString();
         }
 
@@ -641,7 +641,7 @@ namespace VELLENO.Forms
 
 
                 txtCourseFee.Text = total.ToString();
-                totamt = Convert.ToInt32(total);
+                totamt = total;
                 remainingAmount += fees;
                 txtRegNo1.Text = totamt.ToString();
                 lblRemainingAmount.Text = remainingAmount.ToString();

@@ -127,8 +127,8 @@ namespace VELLENO.Forms
                 }
             }
             
-            value1[0] = Convert.ToInt32(StdFeesID);
-            value1[1] = Convert.ToInt32(ID);
+            value1[0] = StdFeesID;
+            value1[1] = ID;
             // The saved amounts are parsed back from label text, so they match what is on screen.
             value1[2] = Convert.ToInt32(lblFees.Text.Trim());
             value1[3] = Convert.ToSingle(txtTaxAmount.Text.Trim());

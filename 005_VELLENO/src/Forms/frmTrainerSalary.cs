@@ -1025,7 +1025,7 @@ namespace VELLENO.Forms
                     int MaxID = 0;
                     for (int i = 0; i < dgvSalaryDetails.Rows.Count; i++)
                     {
-                        string amount = Convert.ToString(dgvSalaryDetails.Rows[i].Cells["NetFees1"].Value.ToString().Trim());
+                        string amount = dgvSalaryDetails.Rows[i].Cells["NetFees1"].Value.ToString().Trim();
                         if (amount != "")
                         {
                             if (isupdate)
