@@ -161,7 +161,7 @@ namespace VELLENO
             groups = names.ToArray();
             navigationPane.MainMenu = groups.Length;
             navigationPane.MainMenuName = groups;
-            navigationPane.abc();
+            navigationPane.ShowMainButtons();
             foreach (Button b in navigationPane.GetMainbtnArray)
                 b.Click += new EventHandler(MainButton_Click);
             ShowGroup(groups[0]);

@@ -125,7 +125,7 @@ namespace VELLENO.Forms
         {
             DataSet stu = new DataSet();
             DataSet payids = new DataSet();
-            DataSet dihv = new DataSet();
+            DataSet multipleCourseIds = new DataSet();
             DataSet records = new DataSet();
             DataSet config = new DataSet();
             DataSet reportData = new DataSet();
@@ -187,10 +187,10 @@ namespace VELLENO.Forms
                 {
                     // Only the first PaymentDetails row of the student decides whether the payment
                     // is treated as multi-course.
-                    dihv = this.GetData.getInfo(("select MultipleCourseIds from PaymentDetails where StudID=" + pay[1]), "PaymentDetails");
-                    if (dihv.Tables[0].Rows.Count > 0)
+                    multipleCourseIds = this.GetData.getInfo(("select MultipleCourseIds from PaymentDetails where StudID=" + pay[1]), "PaymentDetails");
+                    if (multipleCourseIds.Tables[0].Rows.Count > 0)
                     {
-                        isMultiSubjectPay =Convert.ToBoolean( dihv.Tables[0].Rows[0][0]);
+                        isMultiSubjectPay =Convert.ToBoolean( multipleCourseIds.Tables[0].Rows[0][0]);
                     }
                     if (isMultiSubjectPay)
                     {

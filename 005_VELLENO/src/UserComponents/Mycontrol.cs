@@ -13,7 +13,7 @@ namespace VELLENO.UserComponents
     {
         /// <summary>
         /// panel1 holds the sub-menu buttons (button1_Click) and panel2 holds the main-menu buttons
-        /// (abc).
+        /// (ShowMainButtons).
         /// </summary>
         public Panel panel1;
         public Panel panel2;
@@ -97,7 +97,7 @@ namespace VELLENO.UserComponents
         /// <summary>
         /// Showing Buttons on control
         /// </summary>
-        public void abc()
+        public void ShowMainButtons()
         {
             frmMainMDI m = new frmMainMDI();
             // MainMenu and MainMenuName must be set before this call. ShowButton gets the current
