@@ -100,7 +100,7 @@ namespace VELLENO.Forms
             if (!c_Isupdate) ddlDuration.SelectedIndex = 0;
             // This loads the permission flags (bIsAdd_UP, bIsEdit_UP, bIsDelete_UP) that the save
             // and delete handlers check.
-            getSettings.UserPermission(9);
+            getSettings.UserPermission((int)FormID.Course);
         }
 
         private void comButton1_Click(object sender, System.EventArgs e)
@@ -659,7 +659,7 @@ namespace VELLENO.Forms
             if (dlgret == DialogResult.Yes)
             {
                 // Uses the CourseID property, which is the same field as m_courseid.
-                ret = dbsync.Delete("Course", "CourseID", (long)CourseID);
+                ret = dbsync.Delete("Course", "CourseID", CourseID);
                 if (ret == 1)
                 {
                     getSettings.Message_Success_Info("Course Information Deleted Successfully.");
