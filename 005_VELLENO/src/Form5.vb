@@ -274,7 +274,7 @@ Public Class Form5
         ' BeginInvoke defers the move to column 10, the Save button column, until the dropdown
         ' event has finished. Changing CurrentCell from inside the editing control's own event
         ' would happen while that edit is still in progress.
-        Me.ItemIssuedDataGridView.BeginInvoke(New SetColumnIndex(AddressOf Mymethod), ColumnIndex)
+        Me.ItemIssuedDataGridView.BeginInvoke(New SetColumnIndex(AddressOf EditColumn), ColumnIndex)
     End Sub
     Private Sub ComboBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The full facility list is restored on leaving the name combo. The name column shares
@@ -392,7 +392,7 @@ Public Class Form5
     Private Sub ItemIssuedDataGridView_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemIssuedDataGridView.CellEndEdit
     End Sub
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ItemIssuedDataGridView.CurrentCell = ItemIssuedDataGridView.CurrentRow.Cells(columnIndex)
         ItemIssuedDataGridView.BeginEdit(True)
     End Sub

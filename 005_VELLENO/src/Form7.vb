@@ -62,7 +62,7 @@ Public Class Form7
             ' Column 5 is the opening balance column, which skips the read-only code and unit
             ' columns. BeginInvoke delays the move until the current event has finished, because
             ' setting CurrentCell inside grid events is not allowed.
-            Dim method As SetColumnIndex = AddressOf Mymethod
+            Dim method As SetColumnIndex = AddressOf EditColumn
             OpeningBalance1DataGridView.BeginInvoke(method, columnIndex)
         Catch ex As Exception
 
@@ -175,7 +175,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Try
             Dim columnIndex As Integer = 5
-            Dim method As SetColumnIndex = AddressOf Mymethod
+            Dim method As SetColumnIndex = AddressOf EditColumn
             OpeningBalance1DataGridView.BeginInvoke(method, columnIndex)
         Catch ex As Exception
 
@@ -470,7 +470,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
     End Function
 
     Delegate Sub SetColumnIndex(ByVal i As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         Me.OpeningBalance1DataGridView.CurrentCell = Me.OpeningBalance1DataGridView.CurrentRow.Cells(columnIndex)
         ' True selects the whole cell text, so typing replaces it.
         Me.OpeningBalance1DataGridView.BeginEdit(True)

@@ -5,7 +5,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Namespace VELLENO
 Public Class magfaram
     ''' <summary>
-    ''' Lets Mymethod be posted through BeginInvoke with a column index.
+    ''' Lets EditColumn be posted through BeginInvoke with a column index.
     ''' </summary>
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Private itemreceivedid As Integer
@@ -287,7 +287,7 @@ Public Class magfaram
         ' The value 10 is used as a column index and points at the Save column.
         Dim rowIndex As Integer = 10
 
-        Dim setColumn As SetColumnIndex = AddressOf Mymethod
+        Dim setColumn As SetColumnIndex = AddressOf EditColumn
 
         ' BeginInvoke defers the move until the drop-down event has finished, rather than changing
         ' the current cell from inside it.
@@ -390,7 +390,7 @@ Public Class magfaram
         End Try
 
     End Sub
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
 
         Me.MagfaramDataGridView.CurrentCell = Me.MagfaramDataGridView.CurrentRow.Cells(columnIndex)
 

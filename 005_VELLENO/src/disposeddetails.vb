@@ -47,7 +47,7 @@ Public Class disposeddetails
         Try
             Dim columnIndex As Integer = 3
             Dim rowindex As Integer = 0
-            Dim s As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim s As New SetColumnIndex1(AddressOf EditCell)
 
             ' Deferred until the grid is shown, so the first row's quantity cell (index 3) gets
             ' focus in edit mode. The new-row placeholder keeps row 0 valid even when no lines
@@ -304,13 +304,13 @@ Public Class disposeddetails
     Public i As Integer
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Public Delegate Sub SetColumnIndex1(ByVal i As Integer, ByVal j As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
 
         ItemDisposeDetailsDataGridView.CurrentCell = ItemDisposeDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemDisposeDetailsDataGridView.BeginEdit(True)
     End Sub
 
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
 
         ItemDisposeDetailsDataGridView.CurrentCell = ItemDisposeDetailsDataGridView(columnIndex, rowIndex)
         ItemDisposeDetailsDataGridView.BeginEdit(True)
@@ -357,7 +357,7 @@ Public Class disposeddetails
     Private Sub ComboBox1_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim columnIndex As Integer = 3
-            Dim s As New SetColumnIndex(AddressOf Mymethod)
+            Dim s As New SetColumnIndex(AddressOf EditColumn)
 
             ' Deferred so the combo edit finishes before focus moves to the quantity cell of the
             ' same row.

@@ -116,7 +116,7 @@ Public Class groupdetails
         End If
     End Sub
 
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ' CurrentRow must not be Nothing.
         GroupDetailsDataGridView.CurrentCell = GroupDetailsDataGridView.CurrentRow.Cells(columnIndex)
         GroupDetailsDataGridView.BeginEdit(True)

@@ -15,7 +15,7 @@ Public Class issueddetails
     Private disabledChild As Form = Nothing
 
     ''' <summary>
-    ''' These signatures let Mymethod and Mymethod1 be posted with BeginInvoke.
+    ''' These signatures let EditColumn and EditCell be posted with BeginInvoke.
     ''' </summary>
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Public Delegate Sub SetColumnIndex1(ByVal i As Integer, ByVal j As Integer)
@@ -128,11 +128,11 @@ Public Class issueddetails
         End Try
         'formatcells setting value
         Try
-            ' Cell (5,0) is specification in the first row. BeginInvoke runs Mymethod1 after Load,
+            ' Cell (5,0) is specification in the first row. BeginInvoke runs EditCell after Load,
             ' so errors raised there are not caught by this Try.
             Dim columnIndex As Integer = 5
             Dim rowIndex As Integer = 0
-            Dim MyDelegate1 As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim MyDelegate1 As New SetColumnIndex1(AddressOf EditCell)
             ItemIssuedDetailsDataGridView.BeginInvoke(MyDelegate1, New Object() {columnIndex, rowIndex})
         Catch ex As Exception
 
@@ -434,7 +434,7 @@ Public Class issueddetails
             ' The move to the quantity column (6) is posted through BeginInvoke. This lets it run
             ' after the combo event finishes, because the grid refuses CurrentCell changes while
             ' it is still inside editing.
-            Dim MyDelegate As New SetColumnIndex(AddressOf Mymethod)
+            Dim MyDelegate As New SetColumnIndex(AddressOf EditColumn)
             Dim columnIndex As Integer = 6
             ItemIssuedDetailsDataGridView.BeginInvoke(MyDelegate, New Object() {columnIndex})
         Catch ex As Exception
@@ -464,7 +464,7 @@ Public Class issueddetails
     Private Sub ComboBox1_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
 
-            Dim MyDelegate As New SetColumnIndex(AddressOf Mymethod)
+            Dim MyDelegate As New SetColumnIndex(AddressOf EditColumn)
             ' After a rate is chosen, focus moves to the received date (index 9).
             Dim columnIndex As Integer = 9
             ItemIssuedDetailsDataGridView.BeginInvoke(MyDelegate, New Object() {columnIndex})
@@ -586,12 +586,12 @@ Public Class issueddetails
     ''' <summary>
     ''' This uses the current row, so only the column changes.
     ''' </summary>
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
 
         Me.ItemIssuedDetailsDataGridView.CurrentCell = Me.ItemIssuedDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemIssuedDetailsDataGridView.BeginEdit(True)
     End Sub
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
 
         Me.ItemIssuedDetailsDataGridView.CurrentCell = Me.ItemIssuedDetailsDataGridView.Item(columnIndex, rowIndex)
         ItemIssuedDetailsDataGridView.BeginEdit(True)

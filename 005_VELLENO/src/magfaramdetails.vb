@@ -127,7 +127,7 @@ Public Class magfaramdetails
         Try
             Dim i As Integer = 4
             Dim j As Integer = 0
-            Dim setcolumn As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim setcolumn As New SetColumnIndex1(AddressOf EditCell)
             ' BeginInvoke queues this to run after Load returns, so it starts editing column 4
             ' (specification) of row 0. The Try only covers the posting. If the grid has no rows,
             ' the error is raised later, outside it.
@@ -338,7 +338,7 @@ Public Class magfaramdetails
 
         Try
             Dim i As Integer = 5
-            Dim setcolumn As New SetColumnIndex(AddressOf Mymethod)
+            Dim setcolumn As New SetColumnIndex(AddressOf EditColumn)
             ' After an item is picked, focus moves to column 5 (issue quantity) of the same row.
             MagfaramdetailsDataGridView.BeginInvoke(setcolumn, i)
         Catch ex As Exception
@@ -537,12 +537,12 @@ Public Class magfaramdetails
         End Try
     End Sub
 
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ' Throws if there is no current row.
         MagfaramdetailsDataGridView.CurrentCell = MagfaramdetailsDataGridView.CurrentRow.Cells(columnIndex)
         MagfaramdetailsDataGridView.BeginEdit(True)
     End Sub
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
         MagfaramdetailsDataGridView.CurrentCell = MagfaramdetailsDataGridView(columnIndex, rowIndex)
         MagfaramdetailsDataGridView.BeginEdit(True)
     End Sub

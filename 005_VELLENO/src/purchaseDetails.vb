@@ -61,10 +61,10 @@ Public Class purchaseDetails
 
         Try
             Dim columnIndex As Integer = 5
-            Dim myMethod As New setcolumnindex1(AddressOf Me.Mymethod1)
+            Dim edit As New setcolumnindex1(AddressOf Me.EditCell)
             ' Deferred until loading is done. It then opens the quantity cell of row 0 for
             ' editing.
-            Me.ItemPurchaseDetailsDataGridView.BeginInvoke(myMethod, New Object() {columnIndex, 0})
+            Me.ItemPurchaseDetailsDataGridView.BeginInvoke(edit, New Object() {columnIndex, 0})
         Catch ex As Exception
 
         End Try
@@ -223,10 +223,10 @@ Public Class purchaseDetails
     Private Sub ComboBox1_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim columnIndex As Integer = 5
-            Dim myMethod As New SetColumnIndex(AddressOf Me.Mymethod)
+            Dim edit As New SetColumnIndex(AddressOf Me.EditColumn)
             ' Deferred so the current-cell change runs after the combo's own event finishes. It
             ' then opens the quantity cell of the same row.
-            Me.ItemPurchaseDetailsDataGridView.BeginInvoke(myMethod, New Object() {columnIndex})
+            Me.ItemPurchaseDetailsDataGridView.BeginInvoke(edit, New Object() {columnIndex})
         Catch ex As Exception
 
         End Try
@@ -373,14 +373,14 @@ Public Class purchaseDetails
     ''' </summary>
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
 
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ItemPurchaseDetailsDataGridView.CurrentCell = ItemPurchaseDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemPurchaseDetailsDataGridView.BeginEdit(True)
     End Sub
 
     Public Delegate Sub setcolumnindex1(ByVal i As Integer, ByVal j As Integer)
 
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
         ItemPurchaseDetailsDataGridView.CurrentCell = ItemPurchaseDetailsDataGridView(columnIndex, rowIndex)
         ItemPurchaseDetailsDataGridView.BeginEdit(True)
     End Sub

@@ -142,7 +142,7 @@ Public Class receivedetails
             Dim rowIndex As Integer
             columnIndex = 5
             rowIndex = 0
-            Dim d As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim d As New SetColumnIndex1(AddressOf EditCell)
 
             ' Posted with BeginInvoke, so it runs after Load returns. It selects the specification
             ' cell (index 5) of row 0 and starts editing. Errors there surface later, not in this
@@ -620,7 +620,7 @@ Public Class receivedetails
         Try
             Dim columnIndex As Integer
             columnIndex = 7
-            Dim d As New SetColumnIndex(AddressOf Mymethod)
+            Dim d As New SetColumnIndex(AddressOf EditColumn)
 
             ' Posted rather than called so the combo's edit finishes first. DataGridView can throw
             ' when the current cell changes from inside its own editing events.
@@ -807,12 +807,12 @@ Public Class receivedetails
     ''' <summary>
     ''' Moves within CurrentRow, the row whose combo just closed.
     ''' </summary>
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ItemReceivedDetailsDataGridView.CurrentCell = ItemReceivedDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemReceivedDetailsDataGridView.BeginEdit(True)
 
     End Sub
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
         ItemReceivedDetailsDataGridView.CurrentCell = ItemReceivedDetailsDataGridView(columnIndex, rowIndex)
         ItemReceivedDetailsDataGridView.BeginEdit(True)
 
