@@ -309,7 +309,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
         cellEndEdit = Nothing
     End Sub
 
-    Private Sub DataGridView1_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles OpeningBalance1DataGridView.UserDeletingRow
+    Private Sub OpeningBalance1DataGridView_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles OpeningBalance1DataGridView.UserDeletingRow
         ' Give the user a chance to cancel the delete.
         If Not e.Row.IsNewRow Then
             Dim result As DialogResult = MessageBox.Show("Are you sure you want to delete this row?", _

@@ -5,10 +5,7 @@ Imports CrystalDecisions.Shared
 Namespace VELLENO
 Public Class Report
 
-    ''' <summary>
-    ''' The Handles clause, not the method name, ties this to the form's Load event.
-    ''' </summary>
-    Private Sub Report15_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Report_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim fiscalyear As fiscalyearBLL = New fiscalyearBLL()
         Dim currentyear As hsDataSet.fiscalYear3DataTable = New hsDataSet.fiscalYear3DataTable
         Dim currentyearrow As hsDataSet.fiscalYear3Row = currentyear.NewfiscalYear3Row()

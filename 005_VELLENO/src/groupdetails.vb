@@ -106,7 +106,7 @@ Public Class groupdetails
     ''' This handles deletes in the editable grid. The default button is No. The uncommitted new row
     ''' is removed without asking.
     ''' </summary>
-    Private Sub DataGridView1_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles GroupDetailsDataGridView.UserDeletingRow
+    Private Sub GroupDetailsDataGridView_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles GroupDetailsDataGridView.UserDeletingRow
         If Not e.Row.IsNewRow Then
             Dim result As DialogResult = MessageBox.Show("Are you sure you want to delete this row?",
                                                             "Delete row?", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
