@@ -502,8 +502,8 @@ Public Class issueddetails
     End Sub
 
     Private Sub ItemIssuedDetailsDataGridView_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ItemIssuedDetailsDataGridView.KeyDown
-        ' Key code 13 is Enter. It is turned into Tab so entry moves across cells.
-        If e.KeyCode = 13 Then
+        ' Enter is turned into Tab so entry moves across cells.
+        If e.KeyCode = Keys.Enter Then
             e.Handled = True
             SendKeys.Send("{TAB}")
         End If
