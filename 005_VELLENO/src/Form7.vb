@@ -199,19 +199,19 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
                 Dim x As Integer = OpeningBalance1DataGridView.Item(2, e.RowIndex).Value.ToString
                 Dim rownum As Integer = OpeningBalance1DataGridView.CurrentCell.RowIndex ''rownum from the gridview'
 
-                Dim yr As String
+                Dim itemcode As String
 
                 Dim gbll As New groupdetailsBLL
                 Dim gdt1 As hsDataSet.groupDetails1DataTable = New hsDataSet.groupDetails1DataTable
                 Dim grow1 As hsDataSet.groupDetails1Row = gdt1.NewgroupDetails1Row
                 gdt1 = gbll.findbyid(x)
-                yr = gdt1.Rows(0).Item("itemId")
+                itemcode = gdt1.Rows(0).Item("itemId")
                 Dim unit As String = gdt1.Rows(0).Item("unit")
                 Dim itemNameText As String = gdt1.Rows(0).Item("itemName")
                 ' Values are written to the current row, not to e.RowIndex. Column 3 (code) takes
                 ' the itemId field, column 4 the unit, and hidden column 8 the itemname used by
                 ' the filter and by Find.
-                OpeningBalance1DataGridView.Item(3, rownum).Value = yr
+                OpeningBalance1DataGridView.Item(3, rownum).Value = itemcode
                 OpeningBalance1DataGridView.Item(4, rownum).Value = unit
                 OpeningBalance1DataGridView.Item(8, rownum).Value = itemNameText
             Catch ex As System.NullReferenceException

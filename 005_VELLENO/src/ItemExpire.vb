@@ -31,11 +31,11 @@ Public Class ItemExpire
         Dim fyrow = fydtable.NewfiscalYear3Row
         fydtable = bllfy.currentfiscalyear()
         ' Only the first row returned by currentfiscalyear is used.
-        Dim allifc As String = fydtable.Rows(0).Item("year")
-        Label4.Text = (allifc.ToString)
+        Dim fiscal As String = fydtable.Rows(0).Item("year")
+        Label4.Text = (fiscal.ToString)
 
         Try
-            Me.ItemExpireTableAdapter.Fill(Me.HsDataSet.itemExpire, allifc)
+            Me.ItemExpireTableAdapter.Fill(Me.HsDataSet.itemExpire, fiscal)
 
 
         Catch ex As Exception
@@ -43,12 +43,12 @@ Public Class ItemExpire
         End Try
         ' The fiscal year text is split by position, so it must hold at least five characters with
         ' the second pair starting at index 3. For example, "74/75" gives "2074" and "2075".
-        Dim majorifc As String = "20" + allifc.Substring(0, 2)
-        Dim minorifc As String = "20" + allifc.Substring(3, 2)
+        Dim firstfy As String = "20" + fiscal.Substring(0, 2)
+        Dim lastfy As String = "20" + fiscal.Substring(3, 2)
 
         ' The year combo only offers the two calendar years that make up the current fiscal year.
-        DataGridViewTextBoxColumn2.Items.Add(majorifc)
-        DataGridViewTextBoxColumn2.Items.Add(minorifc)
+        DataGridViewTextBoxColumn2.Items.Add(firstfy)
+        DataGridViewTextBoxColumn2.Items.Add(lastfy)
 
         Try
             Dim f As HS = LIMS.ActiveMdiChild
@@ -85,9 +85,9 @@ Public Class ItemExpire
             ElseIf form4_day = "" Then
                 MessageBox.Show("Please select the day")
             Else
-                Dim disposedetails As New ItemExpireDetails
-                disposedetails.MdiParent = LIMS
-                disposedetails.Show()
+                Dim expiredetails As New ItemExpireDetails
+                expiredetails.MdiParent = LIMS
+                expiredetails.Show()
             End If
         End If
 
@@ -126,17 +126,17 @@ Public Class ItemExpire
             Dim fydtable As New hsDataSet.fiscalYear3DataTable
             Dim fyrow = fydtable.NewfiscalYear3Row
             fydtable = bllfy.currentfiscalyear()
-            Dim allifc As String = fydtable.Rows(0).Item("year")
-            Dim majorifc As String = "20" + allifc.Substring(0, 2)
-            Dim minorifc As String = "20" + allifc.Substring(3, 2)
-            Dim m As String
-            Dim monthvalue As Integer
-            m = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value)
-            Integer.TryParse(m, monthvalue)
+            Dim fiscal As String = fydtable.Rows(0).Item("year")
+            Dim firstfy As String = "20" + fiscal.Substring(0, 2)
+            Dim lastfy As String = "20" + fiscal.Substring(3, 2)
+            Dim yeartext As String
+            Dim yearvalue As Integer
+            yeartext = Convert.ToString(ItemExpireDataGridView.Rows(e.RowIndex).Cells(1).Value)
+            Integer.TryParse(yeartext, yearvalue)
             ' The first calendar year of the fiscal year only accepts months 04 to 12. The year
             ' cell text and the month text are compared as numbers through Visual Basic's implicit
             ' conversion.
-            If majorifc = monthvalue Then
+            If firstfy = yearvalue Then
 
                 If ItemExpireDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
                     If e.FormattedValue.ToString < 4 Then
@@ -147,7 +147,7 @@ Public Class ItemExpire
             End If
             ' The second calendar year only accepts months 01 to 03. Setting e.Cancel keeps focus
             ' in the month cell until the value fits.
-            If minorifc = monthvalue Then
+            If lastfy = yearvalue Then
                 If ItemExpireDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
                     If e.FormattedValue.ToString > 3 Then
                         MessageBox.Show("The month must be less then 04 (Shrawan)")
@@ -176,9 +176,9 @@ Public Class ItemExpire
         Dim fydtable As New hsDataSet.fiscalYear3DataTable
         Dim fyrow = fydtable.NewfiscalYear3Row
         fydtable = bllfy.currentfiscalyear()
-        Dim allifc As String = fydtable.Rows(0).Item("year")
+        Dim fiscal As String = fydtable.Rows(0).Item("year")
         ' New rows get the same fiscal year value that Load passes to Fill.
-        e.Row.Cells("DataGridViewTextBoxColumn5").Value = allifc
+        e.Row.Cells("DataGridViewTextBoxColumn5").Value = fiscal
 
 
     End Sub

@@ -285,13 +285,13 @@ Public Class magfaram
     Private Sub ComboBox1_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         ' The value 10 is used as a column index and points at the Save column.
-        Dim rowIndex As Integer = 10
+        Dim columnIndex As Integer = 10
 
         Dim setColumn As SetColumnIndex = AddressOf EditColumn
 
         ' BeginInvoke defers the move until the drop-down event has finished, rather than changing
         ' the current cell from inside it.
-        MagfaramDataGridView.BeginInvoke(setColumn, rowIndex)
+        MagfaramDataGridView.BeginInvoke(setColumn, columnIndex)
 
 
 

@@ -4,10 +4,10 @@ Public Class closefiscalyear
     Private Sub closefiscalyear_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.CenterToScreen()
         Me.FiscalYearTableAdapter.Fill(Me.HsDataSet.fiscalYear)
-        Dim currentmonth As String
+        Dim nepalidate As String
         Dim mon As Integer
         Dim currentyear As String
-        Dim fyear As String
+        Dim monthtext As String
         Dim newfyear As String
         Dim fyoperation As fiscalyearBLL = New fiscalyearBLL()
         Dim fiscalyearTable As hsDataSet.fiscalYear3DataTable = New hsDataSet.fiscalYear3DataTable()
@@ -28,11 +28,11 @@ Public Class closefiscalyear
         newfyear = yearend & "/" & (yearend + 1)
         TextBox1.Text = newfyear
 
-        currentmonth = webbased.GetNepaliDate()
+        nepalidate = webbased.GetNepaliDate()
         ' Characters 5-6 of the date string are read as the month, and non-digits make the Integer
         ' assignment throw.
-        fyear = currentmonth.Substring(5, 2)
-        mon = fyear
+        monthtext = nepalidate.Substring(5, 2)
+        mon = monthtext
         If mon - 1 = 3 Then
             Button1.Enabled = True
         Else

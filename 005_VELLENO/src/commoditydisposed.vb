@@ -172,9 +172,9 @@ Public Class commoditydisposed
                 Dim rowfiscalyear As hsDataSet.fiscalYear3Row = dtfiscalyear.NewfiscalYear3Row
 
                 dtfiscalyear = fiscalyear.currentfiscalyear()
-                Dim fylength As String = (dtfiscalyear.Rows(0).Item("year"))
-                Dim firstmonth As String = "20" & fylength.Substring(0, 2)
-                Dim lastmonth As String = "20" & fylength.Substring(3, 2)
+                Dim fiscal As String = (dtfiscalyear.Rows(0).Item("year"))
+                Dim firstfy As String = "20" & fiscal.Substring(0, 2)
+                Dim lastfy As String = "20" & fiscal.Substring(3, 2)
 
                 Dim year As String = ItemDisposed1DataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
                 Dim coveredyear As Integer = CInt(year)
@@ -182,7 +182,7 @@ Public Class commoditydisposed
 
                 ' In the first calendar year of the fiscal year only months 04 to 12 are accepted;
                 ' months 01 to 03 belong to the second year.
-                If firstmonth = coveredyear Then
+                If firstfy = coveredyear Then
                     If ItemDisposed1DataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
                         ' FormattedValue is the month being entered, not yet committed; cancelling
                         ' keeps the cell in edit mode until a valid month is chosen.
@@ -195,7 +195,7 @@ Public Class commoditydisposed
                     End If
                 End If
 
-                If lastmonth = coveredyear Then
+                If lastfy = coveredyear Then
                     If ItemDisposed1DataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
                         If e.FormattedValue.ToString > (3) Then
                             MessageBox.Show("The month must be less then 04 (Shrawan)")

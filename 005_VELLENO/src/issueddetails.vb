@@ -220,16 +220,16 @@ Public Class issueddetails
         ' An item was picked in the combo (index 2). Its stock book number, reference number, unit
         ' and hidden item name are copied into the row.
         If dgv.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn3" Then
-            Dim x As Integer
+            Dim itemid As Integer
             Dim rownum As Integer
             Try
-                x = ItemIssuedDetailsDataGridView.Item(2, e.RowIndex).Value.ToString
+                itemid = ItemIssuedDetailsDataGridView.Item(2, e.RowIndex).Value.ToString
                 ' These writes target the current cell's row, not e.RowIndex.
                 rownum = Me.ItemIssuedDetailsDataGridView.CurrentCell.RowIndex
                 Dim openingbalancems As New openingbalanceBLL
                 Dim openingbaldt As New hsDataSet.openingBalance1DataTable
                 Dim openingbalrow As hsDataSet.openingBalance1Row = openingbaldt.NewopeningBalance1Row
-                openingbaldt = openingbalancems.findbyId(x)
+                openingbaldt = openingbalancems.findbyId(itemid)
                 Dim groupdetailsms As New groupdetailsBLL
                 Dim groupdetailsdt As New hsDataSet.groupDetails1DataTable
                 Dim groupdetailsrow As hsDataSet.groupDetails1Row = groupdetailsdt.NewgroupDetails1Row
@@ -239,14 +239,14 @@ Public Class issueddetails
                 groupdetailsdt = groupdetailsms.findbyid(itemcodeid)
                 Dim itemcodeno As String = groupdetailsdt.Rows(0)("refNo")
                 Dim strbkno As String = openingbaldt.Rows(0)("stockBookNo")
-                Dim strrefno As String = openingbaldt.Rows(0)("unit")
+                Dim unit As String = openingbaldt.Rows(0)("unit")
                 Dim itemname As String = openingbaldt.Rows(0)("itemname")
                 ItemIssuedDetailsDataGridView.Item(3, rownum).Value = strbkno
                 ' Setting column 4 re-enters this handler through the DataGridViewTextBoxColumn5
                 ' branch, which saves the row. Columns 3, 7 and 11 are written to the database
                 ' only with a later save.
                 ItemIssuedDetailsDataGridView.Item(4, rownum).Value = itemcodeno
-                ItemIssuedDetailsDataGridView.Item(7, rownum).Value = strrefno
+                ItemIssuedDetailsDataGridView.Item(7, rownum).Value = unit
                 ItemIssuedDetailsDataGridView.Item(11, rownum).Value = itemname
             Catch ex As Exception
 
@@ -281,23 +281,23 @@ Public Class issueddetails
                 Dim a As Integer = 1
                 ' Validate issue quantity with balance
                 If a = 1 Then
-                    Dim x As String = ItemIssuedDetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
+                    Dim itemid As String = ItemIssuedDetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
                     Try
                         Dim openingbalancems As New openingbalanceBLL
                         Dim openingbaldt As New hsDataSet.openingBalance1DataTable
                         Dim openingbalrow As hsDataSet.openingBalance1Row = openingbaldt.NewopeningBalance1Row
-                        openingbaldt = openingbalancems.findbyId(x)
+                        openingbaldt = openingbalancems.findbyId(itemid)
                         ' Each figure comes back as text and goes through CInt. If any text cannot
                         ' convert, the inner Catch swallows it and no warning appears.
                         Dim openingbal As String = openingbaldt.Rows(0)("openingBal")
                         Dim itemreceivedms As New itemreceiveddetailsBLL
-                        Dim itemreceivedQty As String = itemreceivedms.sumbyid(x)
+                        Dim itemreceivedQty As String = itemreceivedms.sumbyid(itemid)
                         Dim itemdisposemsforcountQty As New itemdisposeddetailsBLL
-                        Dim itemdisposeQty As String = itemdisposemsforcountQty.sumbyid(x)
+                        Dim itemdisposeQty As String = itemdisposemsforcountQty.sumbyid(itemid)
                         Dim itemissuedqtyms As New itemissueddetailsBLL
-                        Dim itemissuedQty As String = itemissuedqtyms.sumbyid(x)
+                        Dim itemissuedQty As String = itemissuedqtyms.sumbyid(itemid)
                         Dim magfaramms As New magfaramBLL
-                        Dim itemmagfaramQty As String = magfaramms.sumbyid(x)
+                        Dim itemmagfaramQty As String = magfaramms.sumbyid(itemid)
                         ' Worked example: opening 100 plus received 50 gives 150. Disposed 10,
                         ' issued 120 and magfaram 30 give 160. The balance is 150 - 160 = -10, so
                         ' the warning shows.

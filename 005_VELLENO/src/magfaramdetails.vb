@@ -231,8 +231,8 @@ Public Class magfaramdetails
                         Dim oldissuedsum As String
                         Dim openingBalance As String
 
-                        Dim issuequantityid As String
-                        issuequantityid = MagfaramdetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
+                        Dim itemid As String
+                        itemid = MagfaramdetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
 
                         Dim openingbalBLL As New openingbalanceBLL
                         Dim openingbaltable As New hsDataSet.openingBalance1DataTable
@@ -241,20 +241,20 @@ Public Class magfaramdetails
                         ' Every source is keyed on the item id in column 2. A missing opening
                         ' balance row, or a sum that CInt cannot convert, throws into the empty
                         ' Catch below, and then no warning is shown.
-                        openingbaltable = openingbalBLL.findbyId(issuequantityid)
+                        openingbaltable = openingbalBLL.findbyId(itemid)
                         openingBalance = openingbaltable.Rows(0).Item("openingBal")
 
                         Dim itemreceiveddetailsBLL As New itemreceiveddetailsBLL
-                        rcievedsum = itemreceiveddetailsBLL.sumbyid(issuequantityid)
+                        rcievedsum = itemreceiveddetailsBLL.sumbyid(itemid)
 
                         Dim itemdisposeddetailsBLL As New itemdisposeddetailsBLL
-                        disposedsum = itemdisposeddetailsBLL.sumbyid(issuequantityid)
+                        disposedsum = itemdisposeddetailsBLL.sumbyid(itemid)
 
                         Dim itemissueddetailsBLL As New itemissueddetailsBLL
-                        issuedsum = itemissueddetailsBLL.sumbyid(issuequantityid)
+                        issuedsum = itemissueddetailsBLL.sumbyid(itemid)
 
                         Dim magfaramBLL As New magfaramBLL
-                        oldissuedsum = magfaramBLL.sumbyid(issuequantityid)
+                        oldissuedsum = magfaramBLL.sumbyid(itemid)
 
                         ' Worked example: opening 100 plus received 50 gives 150; disposed 10,
                         ' issued 80 and magfaram 70 give 160; the remainder is -10, so the warning

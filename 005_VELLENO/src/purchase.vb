@@ -194,7 +194,7 @@ Public Class purchase
             'Validating the date
             Dim senderGrid As DataGridView = DirectCast(sender, DataGridView)
             If senderGrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
-                Dim bll, nowfy As String
+                Dim firstfy, nowfy As String
 
                 Dim x As New fiscalyearBLL
                 Dim dt As New hsDataSet.fiscalYear3DataTable
@@ -202,7 +202,7 @@ Public Class purchase
 
                 dt = x.currentfiscalyear()
                 nowfy = CType(dt.Rows(0)("year"), String)
-                bll = "20" & nowfy.Substring(0, 2)
+                firstfy = "20" & nowfy.Substring(0, 2)
                 Dim lastfy As String = "20" & nowfy.Substring(3, 2)
 
                 Dim year As String = ItemPurchaseDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString()
@@ -210,7 +210,7 @@ Public Class purchase
                 ' Months 04 to 12 belong to the first year of the fiscal year and 01 to 03 to the
                 ' second. With "75/76", year 2075 with month 02 is rejected, and so is 2076 with
                 ' month 05.
-                If CDbl(bll) = fyear Then
+                If CDbl(firstfy) = fyear Then
                     If ItemPurchaseDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
 
                         If CDbl(e.FormattedValue.ToString()) < 4 Then
