@@ -1,8 +1,8 @@
 Namespace VELLENO
 Public Class Form5
 
-    Dim itemreceivedid As Integer
-    Dim dakhilaNo As String
+    Dim copiedid As Integer
+    Dim copiedhfno As String
     Dim disabledform As Form
     Private Sub Form5_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim currentform As Form
@@ -332,8 +332,8 @@ Public Class Form5
         ' wins.
         For Each dgv1 As DataGridViewRow In ItemIssuedDataGridView.SelectedRows
 
-            itemreceivedid = dgv1.Cells(0).Value
-            dakhilaNo = dgv1.Cells(1).Value
+            copiedid = dgv1.Cells(0).Value
+            copiedhfno = dgv1.Cells(1).Value
 
         Next
 
@@ -351,7 +351,7 @@ Public Class Form5
                 itemissuedid = dgv2.Cells(0).Value.ToString
 
             Next
-            If itemissuedid = 0 OrElse itemreceivedid = 0 Then
+            If itemissuedid = 0 OrElse copiedid = 0 Then
                 MessageBox.Show("Please copy a row and select the row to paste into")
                 Exit Sub
             End If
@@ -363,7 +363,7 @@ Public Class Form5
             sql = "insert into itemIssuedDetails (itemIssuedId,itemId,stockBookNo,stockRefNo,specification,issueQuantity,unit,unitRate,receivedDate,remark,itemname)(select @itemIssuedId as itemIssuedId,itemId,stockBookNo,stockRefNo,specification,issueQuantity,unit,unitRate,receivedDate,remark,itemname from itemIssuedDetails  where itemIssuedId =@itemReceivedId)"
             cmd = New SqlClient.SqlCommand(sql, con1)
             cmd.Parameters.AddWithValue("@itemIssuedId", itemissuedid)
-            cmd.Parameters.AddWithValue("@itemReceivedId", itemreceivedid)
+            cmd.Parameters.AddWithValue("@itemReceivedId", copiedid)
             Try
                 con1.Open()
                 cmd.ExecuteNonQuery()

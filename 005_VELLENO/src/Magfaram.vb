@@ -8,8 +8,8 @@ Public Class magfaram
     ''' Lets EditColumn be posted through BeginInvoke with a column index.
     ''' </summary>
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
-    Private itemreceivedid As Integer
-    Private dakhilaNo As String
+    Private copiedid As Integer
+    Private copiedhfno As String
     Private disabledForm As HS
     Private Sub MagfaramBindingNavigatorSaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MagfaramBindingNavigatorSaveItem.Click
         ' Validate commits the cell being edited and EndEdit pushes it into the table. Only then
@@ -352,8 +352,8 @@ Public Class magfaram
         ' With several rows selected, the last one wins. Only its id is later used as the paste
         ' source.
         For Each row As DataGridViewRow In MagfaramDataGridView.SelectedRows
-            itemreceivedid = row.Cells(0).Value
-            dakhilaNo = row.Cells(1).Value
+            copiedid = row.Cells(0).Value
+            copiedhfno = row.Cells(1).Value
 
         Next
 
@@ -374,7 +374,7 @@ Public Class magfaram
 
             Dim selectCmd As New SqlCommand(selectSql, CN)
             selectCmd.Parameters.Add("@targetId", SqlDbType.Int).Value = itemIssuedid
-            selectCmd.Parameters.Add("@sourceId", SqlDbType.Int).Value = itemreceivedid
+            selectCmd.Parameters.Add("@sourceId", SqlDbType.Int).Value = copiedid
             Try
                 CN.Open()
                 selectCmd.ExecuteNonQuery()

@@ -52,11 +52,11 @@ Public Class ReportQuery10
             ' controls before the report is shown.
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery1
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery1
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
 
         End If
         If (ListBox1.SelectedIndex = 1) Then
@@ -64,11 +64,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery2
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery2
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 2) Then
@@ -76,11 +76,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery3
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery3
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 3) Then
@@ -88,11 +88,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery4
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery4
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 4) Then
@@ -100,11 +100,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery5
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery5
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 5) Then
@@ -112,11 +112,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery6
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery6
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 6) Then
@@ -127,11 +127,11 @@ Public Class ReportQuery10
             VELLENO.balance.bal_del(year1)
             myfiscalyear = year1
             Me.Close()
-            Dim balanceForm = New ReportQuery7
-            balanceForm.MaximizeBox = False
-            balanceForm.MinimizeBox = False
-            balanceForm.MdiParent = LIMS
-            balanceForm.Show()
+            Dim report = New ReportQuery7
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
 
@@ -140,11 +140,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery9
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery9
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 8) Then
@@ -152,11 +152,11 @@ Public Class ReportQuery10
             year1 = ComboBox1.SelectedValue.ToString
             myfiscalyear = year1
             Me.Close()
-            Dim balance = New ReportQuery8
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery8
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
     End Sub

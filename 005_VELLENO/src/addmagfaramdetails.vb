@@ -42,12 +42,12 @@ Public Class addmagfaramdetails
             For Each idx As Integer In ListBox1.SelectedIndices
                 ' Column 1 of the bound row is the key passed to findbyId.
                 Dim item As String = DirectCast(ListBox1.Items(idx), DataRowView)(1).ToString()
-                Dim itemtypeobj As openingbalanceBLL = New openingbalanceBLL
-                Dim itemtypetable = New hsDataSet.openingBalance1DataTable
-                Dim itemtyperow = itemtypetable.NewopeningBalance1Row
-                itemtypetable = itemtypeobj.findbyId(item)
-                Dim unit As String = itemtypetable.Rows(0).Item("unit")
-                Dim stockbookno As String = itemtypetable.Rows(0).Item("stockBookNo")
+                Dim openingbalanceobj As openingbalanceBLL = New openingbalanceBLL
+                Dim openingbalancetable = New hsDataSet.openingBalance1DataTable
+                Dim openingbalancerow = openingbalancetable.NewopeningBalance1Row
+                openingbalancetable = openingbalanceobj.findbyId(item)
+                Dim unit As String = openingbalancetable.Rows(0).Item("unit")
+                Dim stockbookno As String = openingbalancetable.Rows(0).Item("stockBookNo")
                 Dim issueditemobj As New magfaramBLL()
                 issueditemobj.insertissued(id, item, stockbookno, unit)
             Next

@@ -39,14 +39,14 @@ Public Class addpurchasedetailsitem
             For Each idx As Integer In ListBox1.SelectedIndices
                 ' Column 1 of the bound row is the key passed to findbyId.
                 Dim item As String = DirectCast(ListBox1.Items(idx), DataRowView)(1).ToString()
-                Dim itemtypeobj As openingbalanceBLL = New openingbalanceBLL
-                Dim itemtypetable = New hsDataSet.openingBalance1DataTable
-                Dim itemtyperow = itemtypetable.NewopeningBalance1Row
-                itemtypetable = itemtypeobj.findbyId(item)
-                Dim unit As String = itemtypetable.Rows(0).Item("unit")
-                Dim stockbookno As String = itemtypetable.Rows(0).Item("stockBookNo")
-                Dim issueditemobj As New itempurchaseBLL()
-                issueditemobj.inserpurchase(id, item, unit)
+                Dim openingbalanceobj As openingbalanceBLL = New openingbalanceBLL
+                Dim openingbalancetable = New hsDataSet.openingBalance1DataTable
+                Dim openingbalancerow = openingbalancetable.NewopeningBalance1Row
+                openingbalancetable = openingbalanceobj.findbyId(item)
+                Dim unit As String = openingbalancetable.Rows(0).Item("unit")
+                Dim stockbookno As String = openingbalancetable.Rows(0).Item("stockBookNo")
+                Dim purchaseitemobj As New itempurchaseBLL()
+                purchaseitemobj.inserpurchase(id, item, unit)
             Next
         Catch ex As Exception
             ' A failure stops the loop; earlier inserts stay and the form still closes.

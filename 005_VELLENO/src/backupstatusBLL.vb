@@ -23,18 +23,15 @@ Public Class backupstatusBLL
         Return adapter.GetData()
     End Function
 
-    ''' <summary>
-    ''' bankname carries the date stored in backupdate.
-    ''' </summary>
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
-    Public Function insertbackupstatus(ByVal bankname As Date, ByVal status As Integer) As Boolean
+    Public Function insertbackupstatus(ByVal backupdate As Date, ByVal status As Integer) As Boolean
 
         Dim backupTable As hsDataSet.backupstatusDataTable = New hsDataSet.backupstatusDataTable
         Dim backupRow As hsDataSet.backupstatusRow = backupTable.NewbackupstatusRow()
 
         ' Every row inserted here gets id 1.
         backupRow.id = 1
-        backupRow.backupdate = bankname
+        backupRow.backupdate = backupdate
         backupRow.status = status
         backupTable.AddbackupstatusRow(backupRow)
         Dim check As Integer = adapter.Update(backupTable)
@@ -43,7 +40,7 @@ Public Class backupstatusBLL
     End Function
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Update, True)> _
-    Public Function updatebackupstatus(ByVal bankname As Date, ByVal status As Integer) As Boolean
+    Public Function updatebackupstatus(ByVal backupdate As Date, ByVal status As Integer) As Boolean
 
         Dim backupRow As hsDataSet.backupstatusRow
         Dim backupTable As hsDataSet.backupstatusDataTable = New hsDataSet.backupstatusDataTable()
@@ -54,7 +51,7 @@ Public Class backupstatusBLL
             Return False
         Else
             backupRow = backupTable.Item(0)
-            backupRow.backupdate = bankname
+            backupRow.backupdate = backupdate
             backupRow.status = status
             Dim result As Integer = adapter.Update(backupRow)
             ' The affected count converts to Boolean: 0 gives False, any other count True.

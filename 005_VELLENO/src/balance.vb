@@ -8,12 +8,12 @@ Module balance
     ''' magfaram rows. Each row fills one quantity column and sets the others to 0.
     ''' </summary>
     Public Sub bal_del(ByVal currentfy As String)
-        Dim conn_str As New SqlConnection("Data Source=.\sqlexpress;Initial Catalog=hs;Integrated Security=True")
+        Dim conn As New SqlConnection("Data Source=.\sqlexpress;Initial Catalog=hs;Integrated Security=True")
         Dim deleteD As String
         ' This deletes every fiscal year, not only currentfy, so balance holds only the last
         ' rebuilt year.
         deleteD = "delete from balance"
-        Dim deleteCommand As New SqlCommand(deleteD, conn_str)
+        Dim deleteCommand As New SqlCommand(deleteD, conn)
 
         'commands for inserting in table Balance
         Dim query_str_1 As String
@@ -38,11 +38,11 @@ Module balance
 
 
         'declaring 5 insert commands
-        Dim insertCommand1 As New SqlCommand(query_str_1, conn_str)
-        Dim insertCommand2 As New SqlCommand(query_str_2, conn_str)
-        Dim insertCommand3 As New SqlCommand(query_str_3, conn_str)
-        Dim insertCommand4 As New SqlCommand(query_str_4, conn_str)
-        Dim insertCommand5 As New SqlCommand(query_str_5, conn_str)
+        Dim insertCommand1 As New SqlCommand(query_str_1, conn)
+        Dim insertCommand2 As New SqlCommand(query_str_2, conn)
+        Dim insertCommand3 As New SqlCommand(query_str_3, conn)
+        Dim insertCommand4 As New SqlCommand(query_str_4, conn)
+        Dim insertCommand5 As New SqlCommand(query_str_5, conn)
         ' A Nothing fiscal year is sent as an empty string, so the commands still run.
         insertCommand1.Parameters.AddWithValue("@fy", If(currentfy, String.Empty))
         insertCommand2.Parameters.AddWithValue("@fy", If(currentfy, String.Empty))
@@ -53,10 +53,10 @@ Module balance
 
         Dim trans As SqlTransaction = Nothing
         Try
-            conn_str.Open()
+            conn.Open()
             ' All steps run in one transaction. If a step fails after the delete, the previous
             ' balance rows are restored.
-            trans = conn_str.BeginTransaction()
+            trans = conn.BeginTransaction()
             deleteCommand.Transaction = trans
             insertCommand1.Transaction = trans
             insertCommand2.Transaction = trans
@@ -77,11 +77,11 @@ Module balance
             If trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then trans.Rollback()
             Throw
         Finally
-            conn_str.Close()
+            conn.Close()
         End Try
     End Sub
     Public Sub new_bal_del(ByVal currentfy As String)
-        Dim conn_str As New SqlConnection("Data Source=.\sqlexpress;Initial Catalog=hs;Integrated Security=True")
+        Dim conn As New SqlConnection("Data Source=.\sqlexpress;Initial Catalog=hs;Integrated Security=True")
         Dim deleteD As String
         ' Throws if currentfy is Nothing or shorter than two characters. This runs outside the
         ' Try, so the exception reaches the caller.
@@ -92,7 +92,7 @@ Module balance
         Dim OpningDate As String = OpnYear & "0400"
         ' This deletes every fiscal year, so newbalance holds only the year from the last rebuild.
         deleteD = "delete from newbalance"
-        Dim deleteCommand As New SqlCommand(deleteD, conn_str)
+        Dim deleteCommand As New SqlCommand(deleteD, conn)
 
         'commands for inserting in table newbalance
         Dim query_str_1 As String
@@ -128,11 +128,11 @@ Module balance
 
 
         'declaring 5 insert commands
-        Dim insertCommand1 As New SqlCommand(query_str_1, conn_str)
-        Dim insertCommand2 As New SqlCommand(query_str_2, conn_str)
-        Dim insertCommand3 As New SqlCommand(query_str_3, conn_str)
-        Dim insertCommand4 As New SqlCommand(query_str_4, conn_str)
-        Dim insertCommand5 As New SqlCommand(query_str_5, conn_str)
+        Dim insertCommand1 As New SqlCommand(query_str_1, conn)
+        Dim insertCommand2 As New SqlCommand(query_str_2, conn)
+        Dim insertCommand3 As New SqlCommand(query_str_3, conn)
+        Dim insertCommand4 As New SqlCommand(query_str_4, conn)
+        Dim insertCommand5 As New SqlCommand(query_str_5, conn)
         insertCommand1.Parameters.AddWithValue("@opnDate", OpningDate)
         insertCommand1.Parameters.AddWithValue("@fy", currentfy)
         insertCommand2.Parameters.AddWithValue("@fy", currentfy)
@@ -143,10 +143,10 @@ Module balance
 
         Dim trans As SqlTransaction = Nothing
         Try
-            conn_str.Open()
+            conn.Open()
             ' All steps run in one transaction. If a step fails after the delete, the previous
             ' newbalance rows are restored and the error is passed on to the caller.
-            trans = conn_str.BeginTransaction()
+            trans = conn.BeginTransaction()
             deleteCommand.Transaction = trans
             insertCommand1.Transaction = trans
             insertCommand2.Transaction = trans
@@ -165,7 +165,7 @@ Module balance
             If trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then trans.Rollback()
             Throw
         Finally
-            conn_str.Close()
+            conn.Close()
         End Try
     End Sub
     Public Function monthreport(ByVal firstdate As String, ByVal seconddate As String, ByVal thirddate As String) As Boolean

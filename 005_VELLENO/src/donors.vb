@@ -7,13 +7,13 @@ Public Class donors
     End Sub
 
     Private Sub donors_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim da As Form
+        Dim frm As Form
         ' Re-enables the controls of the HS form that Load disabled.
-        da = disabledform
-        If da Is Nothing Then Exit Sub
+        frm = disabledform
+        If frm Is Nothing Then Exit Sub
 
-        For i = 0 To da.Controls.Count - 1
-            da.Controls(i).Enabled = True
+        For i = 0 To frm.Controls.Count - 1
+            frm.Controls(i).Enabled = True
         Next
 
     End Sub
@@ -24,12 +24,12 @@ Public Class donors
 
         Me.OfficeNameTableAdapter.Fill(Me.HsDataSet.officeName)
 
-        Dim fy As Form
-        fy = CType(LIMS.ActiveMdiChild, HS)
-        disabledform = fy
+        Dim frm As Form
+        frm = CType(LIMS.ActiveMdiChild, HS)
+        disabledform = frm
 
-        For i = 0 To fy.Controls.Count - 1
-            fy.Controls(i).Enabled = False
+        For i = 0 To frm.Controls.Count - 1
+            frm.Controls(i).Enabled = False
         Next
 
         'fiscal year
