@@ -20,13 +20,13 @@ Public Class ItemExpireDetails
         fi = table.Rows(0).Item("year")
         ' Fill the item combo's choices first; the grid stores each item's id, not its name.
         Me.DataTable1TableAdapter.Fill(Me.HsDataSet.DataTable1, fi)
-        Dim inte As String
-        inte = form4_id
+        Dim expireid As String
+        expireid = form4_id
         Try
 
             ' A non-numeric entry id makes CInt throw; the message is shown and the grid stays
             ' empty.
-            Me.ItemExpireDetailsTableAdapter.Fill(Me.HsDataSet.itemExpireDetails, CInt(inte))
+            Me.ItemExpireDetailsTableAdapter.Fill(Me.HsDataSet.itemExpireDetails, CInt(expireid))
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try

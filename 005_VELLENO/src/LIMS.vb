@@ -25,7 +25,7 @@ Public Class LIMS
     Dim date1 As String = ""
     Dim compare As Integer
     Dim days As Integer
-    Dim b As TimeSpan
+    Dim age As TimeSpan
 
     Try
       con.Open()
@@ -45,12 +45,12 @@ Public Class LIMS
       ' date1 stays empty when there are no rows, so the age check is skipped.
       If date1 <> "" Then
 
-        b = Now.Subtract(date1)
+        age = Now.Subtract(date1)
 
 
         ' Whole days only: a backup 7 days 23 hours old gives 7 and no warning, while 8 days
         ' warns.
-        days = b.Days
+        days = age.Days
 
         If days > 7 Then
 
@@ -72,26 +72,26 @@ Public Class LIMS
 
 
 
-    Dim ab As New fiscalyearBLL
-    Dim ac As New hsDataSet.fiscalYear3DataTable
-    Dim ad As hsDataSet.fiscalYear3Row
+    Dim fybll As New fiscalyearBLL
+    Dim fytable As New hsDataSet.fiscalYear3DataTable
+    Dim fyrow As hsDataSet.fiscalYear3Row
 
-    ad = ac.NewfiscalYear3Row
+    fyrow = fytable.NewfiscalYear3Row
 
-    ac = ab.currentfiscalyear()
+    fytable = fybll.currentfiscalyear()
 
     Dim fisyear As String
 
     ' With no current fiscal year there are no balances to check.
-    If ac.Rows.Count = 0 Then
+    If fytable.Rows.Count = 0 Then
       Return
     End If
-    fisyear = ac.Rows(0).Item("year")
+    fisyear = fytable.Rows(0).Item("year")
 
-    Dim c As New openingbalanceBLL
-    Dim d As New hsDataSet.openingBalance1DataTable
+    Dim obbll As New openingbalanceBLL
+    Dim obtable As New hsDataSet.openingBalance1DataTable
     Dim obrow As hsDataSet.openingBalance1Row
-    obrow = d.NewopeningBalance1Row
+    obrow = obtable.NewopeningBalance1Row
 
 
     Dim totalavailable As Integer
@@ -100,38 +100,38 @@ Public Class LIMS
 
     Dim stockout As Integer
 
-    d = c.findall(fisyear)
+    obtable = obbll.findall(fisyear)
 
 
-    Dim p As Integer
+    Dim obid As Integer
 
     ' Any exception here ends the check with no message; an empty sum counts as zero.
     Try
-      For Each i In d.Rows
+      For Each i In obtable.Rows
 
-        p = i("id")
+        obid = i("id")
 
-        d = c.findbyId(p)
+        obtable = obbll.findbyId(obid)
 
-        Dim openingbal As String = d.Rows(0).Item("openingBal")
+        Dim openingbal As String = obtable.Rows(0).Item("openingBal")
 
         Dim receivedobj As New itemreceiveddetailsBLL
 
-        Dim itemreceived As String = receivedobj.sumbyid(p)
+        Dim itemreceived As String = receivedobj.sumbyid(obid)
 
         Dim disposedobj As New itemdisposeddetailsBLL
 
-        Dim itemdisposed As String = disposedobj.sumbyid(p)
+        Dim itemdisposed As String = disposedobj.sumbyid(obid)
 
 
         Dim issuedobj As New itemissueddetailsBLL
 
-        Dim itemissued As String = issuedobj.sumbyid(p)
+        Dim itemissued As String = issuedobj.sumbyid(obid)
 
 
         Dim magfaramobj As New magfaramBLL
 
-        Dim magfaram As String = magfaramobj.sumbyid(p)
+        Dim magfaram As String = magfaramobj.sumbyid(obid)
 
 
         totalavailable = CInt(openingbal) + If(itemreceived = "", 0, CInt(itemreceived))

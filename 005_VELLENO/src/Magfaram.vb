@@ -56,12 +56,12 @@ Public Class magfaram
 
         ' The fiscal year string is read as two-digit halves at positions 0-1 and 3-4, so "75/76"
         ' gives "2075" and "2076". The year must be at least five characters long.
-        Dim y As String = "20" & curentyearfy3.Substring(0, 2)
-        Dim y1 As String = "20" & curentyearfy3.Substring(3, 2)
+        Dim firstfy As String = "20" & curentyearfy3.Substring(0, 2)
+        Dim lastfy As String = "20" & curentyearfy3.Substring(3, 2)
 
         ' The year drop-down offers only the two calendar years of the current fiscal year.
-        Me.DataGridViewTextBoxColumn3.Items.Add(y)
-        Me.DataGridViewTextBoxColumn3.Items.Add(y1)
+        Me.DataGridViewTextBoxColumn3.Items.Add(firstfy)
+        Me.DataGridViewTextBoxColumn3.Items.Add(lastfy)
         Me.Label4.Text = curentyearfy3
 
         ' Disables the calling MDI child while this form is open. FormClosed enables it again.
@@ -176,8 +176,8 @@ Public Class magfaram
         Try
 
             If Me.MagfaramDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn10" Then
-                Dim s7 As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(7).Value.ToString()
-                Dim s8 As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(8).Value.ToString()
+                Dim selecteddistrict As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(7).Value.ToString()
+                Dim selectedhfType As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(8).Value.ToString()
 
             End If
 
@@ -195,18 +195,18 @@ Public Class magfaram
                 Dim fyRow As hsDataSet.fiscalYear3Row = fy3.NewfiscalYear3Row
                 fy3 = fyData.currentfiscalyear
                 Dim curentyearfy3 As String = fy3.Rows(0)("year")
-                Dim y As String = "20" & curentyearfy3.Substring(0, 2)
-                Dim y1 As String = "20" & curentyearfy3.Substring(3, 2)
+                Dim firstfy As String = "20" & curentyearfy3.Substring(0, 2)
+                Dim lastfy As String = "20" & curentyearfy3.Substring(3, 2)
 
-                Dim s As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString()
+                Dim selectedyear As String = MagfaramDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString()
 
 
                 ' With no year chosen yet, the month is not checked at all.
-                If s = "" Then
+                If selectedyear = "" Then
                     Exit Sub
                 Else
-                    Dim i1 As Integer = s
-                    If y = i1 Then
+                    Dim year As Integer = selectedyear
+                    If firstfy = year Then
                         If Me.MagfaramDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
 
                             ' In the first calendar year of the fiscal year only months 04 and
@@ -221,7 +221,7 @@ Public Class magfaram
 
 
                     End If
-                    If y1 = i1 Then
+                    If lastfy = year Then
                         If Me.MagfaramDataGridView.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn4" Then
 
                             ' In the second calendar year only months 03 and earlier are accepted.
@@ -307,14 +307,14 @@ Public Class magfaram
     Private Sub ComboBox1_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Dim currentRowIndex As Integer = MagfaramDataGridView.CurrentCell.RowIndex
-        Dim s7 As String = MagfaramDataGridView.Rows(currentRowIndex).Cells(7).Value.ToString()
-        Dim s8 As String = MagfaramDataGridView.Rows(currentRowIndex).Cells(8).Value.ToString()
+        Dim selecteddistrict As String = MagfaramDataGridView.Rows(currentRowIndex).Cells(7).Value.ToString()
+        Dim selectedhfType As String = MagfaramDataGridView.Rows(currentRowIndex).Cells(8).Value.ToString()
 
         Try
 
             ' Limits the facility list to the row's district (cell 7) and facility type (cell 8).
             ' If either is empty, the conversion fails and a message is shown instead.
-            Me.HealthFacilityDetails3TableAdapter.FillBy(Me.HsDataSet.healthFacilityDetails3, CType(s7, Integer?), CType(s8, Integer?))
+            Me.HealthFacilityDetails3TableAdapter.FillBy(Me.HsDataSet.healthFacilityDetails3, CType(selecteddistrict, Integer?), CType(selectedhfType, Integer?))
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)

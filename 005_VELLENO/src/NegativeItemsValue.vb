@@ -7,9 +7,9 @@ Namespace VELLENO
 Public Class NegativeItemsValue
 
     Private Sub NegativeItemsValue_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim ab As New fiscalyearBLL
-        Dim ac As hsDataSet.fiscalYear3DataTable = ab.currentfiscalyear()
-        Dim fisyear As String = ac.Rows(0).Item("year")
+        Dim fybll As New fiscalyearBLL
+        Dim fytable As hsDataSet.fiscalYear3DataTable = fybll.currentfiscalyear()
+        Dim fisyear As String = fytable.Rows(0).Item("year")
 
         Dim items As New DataTable
         items.Columns.Add("Item Name")
@@ -20,15 +20,15 @@ Public Class NegativeItemsValue
         items.Columns.Add("Mag Faram", GetType(Integer))
         items.Columns.Add("Stock", GetType(Integer))
 
-        Dim c As New openingbalanceBLL
-        Dim d As hsDataSet.openingBalance1DataTable = c.findall(fisyear)
-        For Each i As hsDataSet.openingBalance1Row In d.Rows
-            Dim p As Integer = i.id
+        Dim obbll As New openingbalanceBLL
+        Dim obtable As hsDataSet.openingBalance1DataTable = obbll.findall(fisyear)
+        For Each i As hsDataSet.openingBalance1Row In obtable.Rows
+            Dim obid As Integer = i.id
             Dim openingbal As Integer = If(i.IsopeningBalNull, 0, CInt(i.openingBal))
-            Dim itemreceived As Integer = CInt(New itemreceiveddetailsBLL().sumbyid(p))
-            Dim itemdisposed As Integer = CInt(New itemdisposeddetailsBLL().sumbyid(p))
-            Dim itemissued As Integer = CInt(New itemissueddetailsBLL().sumbyid(p))
-            Dim magfaram As Integer = CInt(New magfaramBLL().sumbyid(p))
+            Dim itemreceived As Integer = CInt(New itemreceiveddetailsBLL().sumbyid(obid))
+            Dim itemdisposed As Integer = CInt(New itemdisposeddetailsBLL().sumbyid(obid))
+            Dim itemissued As Integer = CInt(New itemissueddetailsBLL().sumbyid(obid))
+            Dim magfaram As Integer = CInt(New magfaramBLL().sumbyid(obid))
             Dim stock As Integer = openingbal + itemreceived - itemdisposed - itemissued - magfaram
             If stock < 0 Then
                 items.Rows.Add(If(i.IsitemnameNull, "", i.itemname), openingbal, itemreceived, itemdisposed, itemissued, magfaram, stock)

@@ -32,19 +32,19 @@ Public Class Report9
         crParameterFieldDefinition.ApplyCurrentValues(crParameterValues)
 
         'Second parameter: fiscal year
-        Dim nespararee As New ParameterValues
-        Dim disculty As ParameterDiscreteValue
+        Dim fyValues As New ParameterValues
+        Dim fyValue As ParameterDiscreteValue
 
-        disculty = New ParameterDiscreteValue
-        disculty.Value = fisy
+        fyValue = New ParameterDiscreteValue
+        fyValue.Value = fisy
 
         crParameterFieldDefinitions = newreport.DataDefinition.ParameterFields
         crParameterFieldDefinition = crParameterFieldDefinitions("fy")
 
-        nespararee = crParameterFieldDefinition.CurrentValues
-        nespararee.Clear()
-        nespararee.Add(disculty)
-        crParameterFieldDefinition.ApplyCurrentValues(nespararee)
+        fyValues = crParameterFieldDefinition.CurrentValues
+        fyValues.Clear()
+        fyValues.Add(fyValue)
+        crParameterFieldDefinition.ApplyCurrentValues(fyValues)
 
         ' Both parameters are applied before the viewer receives the report.
         CrystalReportViewer1.ReportSource = newreport

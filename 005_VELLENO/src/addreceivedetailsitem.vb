@@ -13,9 +13,9 @@ Public Class addreceivedetailsitem
     ''' </summary>
     Private Sub addreceivedetailsitem_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try 
-            Dim fmc As New receivedetails
-            fmc.MdiParent = My.Forms.LIMS
-            fmc.Show()
+            Dim frm As New receivedetails
+            frm.MdiParent = My.Forms.LIMS
+            frm.Show()
         Catch ex As Exception
 
         End Try
@@ -29,15 +29,15 @@ Public Class addreceivedetailsitem
         Dim parent As receivedetails = My.Forms.LIMS.ActiveMdiChild
         parent.Close()
 
-        Dim afy As New fiscalyearBLL
-        Dim cfy As New hsDataSet.fiscalYear3DataTable
-        Dim afyrow As hsDataSet.fiscalYear3Row = cfy.NewfiscalYear3Row
-        cfy = afy.currentfiscalyear()
+        Dim fiscalyearobj As New fiscalyearBLL
+        Dim fiscalyeartable As New hsDataSet.fiscalYear3DataTable
+        Dim fiscalyearrow As hsDataSet.fiscalYear3Row = fiscalyeartable.NewfiscalYear3Row
+        fiscalyeartable = fiscalyearobj.currentfiscalyear()
 
         Dim fy As String
 
         ' Only the first current fiscal year row is used, so an empty result throws here.
-        fy = cfy.Rows(0)("year")
+        fy = fiscalyeartable.Rows(0)("year")
 
         Me.DataTable1TableAdapter.Fill(Me.HsDataSet.DataTable1, fy)
         ' Clears the default first-item selection so nothing is added unless picked.
@@ -53,23 +53,23 @@ Public Class addreceivedetailsitem
                 ' Column 1 of the bound row holds the name used for lookup and insert.
                 Dim itemName As String = Me.ListBox1.Items(selection)(1).ToString
 
-                Dim obs As New openingbalanceBLL
-                Dim obt As New hsDataSet.openingBalance1DataTable
-                Dim obr As hsDataSet.openingBalance1Row = obt.NewopeningBalance1Row()
-                obt = obs.findbyId(itemName)
+                Dim openingbalanceobj As New openingbalanceBLL
+                Dim openingbalancetable As New hsDataSet.openingBalance1DataTable
+                Dim openingbalancerow As hsDataSet.openingBalance1Row = openingbalancetable.NewopeningBalance1Row()
+                openingbalancetable = openingbalanceobj.findbyId(itemName)
 
-                Dim ros As New groupdetailsBLL
-                Dim rot As New hsDataSet.groupDetails1DataTable
-                Dim ror As hsDataSet.groupDetails1Row = rot.NewgroupDetails1Row()
+                Dim groupdetailsobj As New groupdetailsBLL
+                Dim groupdetailstable As New hsDataSet.groupDetails1DataTable
+                Dim groupdetailsrow As hsDataSet.groupDetails1Row = groupdetailstable.NewgroupDetails1Row()
 
-                Dim r As Integer = obt.Rows(0)("itemId")
+                Dim itemid As Integer = openingbalancetable.Rows(0)("itemId")
 
-                rot = ros.findbyid(r)
-                Dim refNo As String = rot.Rows(0)("refNo")
-                Dim unit As String = obt.Rows(0)("unit")
-                Dim stockbookNo As String = obt.Rows(0)("stockBookNo")
-                Dim ss As New itemreceiveddetails1BLL
-                ss.insertreceived(id, itemName, stockbookNo, unit, refNo)
+                groupdetailstable = groupdetailsobj.findbyid(itemid)
+                Dim refNo As String = groupdetailstable.Rows(0)("refNo")
+                Dim unit As String = openingbalancetable.Rows(0)("unit")
+                Dim stockbookNo As String = openingbalancetable.Rows(0)("stockBookNo")
+                Dim receiveddetailsobj As New itemreceiveddetails1BLL
+                receiveddetailsobj.insertreceived(id, itemName, stockbookNo, unit, refNo)
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message)

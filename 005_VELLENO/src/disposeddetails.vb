@@ -66,11 +66,11 @@ Public Class disposeddetails
 
         Try
             ' At load time the active child is still the form that opened this one.
-            Dim F1 As Form = CType(LIMS.ActiveMdiChild, commoditydisposed)
-            disabledForm = F1
-            Dim L3 As Integer = 0
-            For L3 = 0 To F1.Controls.Count - 1
-                F1.Controls(L3).Enabled = False
+            Dim opener As Form = CType(LIMS.ActiveMdiChild, commoditydisposed)
+            disabledForm = opener
+            Dim index As Integer = 0
+            For index = 0 To opener.Controls.Count - 1
+                opener.Controls(index).Enabled = False
             Next
         Catch ex As Exception
 

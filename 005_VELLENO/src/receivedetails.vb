@@ -216,7 +216,7 @@ Public Class receivedetails
                 Dim itemId As Integer
                 Dim rowId As Integer
                 Dim refNo As String
-                Dim ittemId As Integer
+                Dim groupitemid As Integer
                 Dim itemNames As String
                 Dim stkPgNo As String
                 Dim unit As String
@@ -238,8 +238,8 @@ Public Class receivedetails
 
                 ' Group details are looked up by the itemId stored on the opening balance row, not
                 ' by the selected id.
-                ittemId = openingbalancedatatable.Rows(0).Item("itemId")
-                groupdetailsdatatable = groupdetailsobject.findbyid(ittemId)
+                groupitemid = openingbalancedatatable.Rows(0).Item("itemId")
+                groupdetailsdatatable = groupdetailsobject.findbyid(groupitemid)
                 refNo = groupdetailsdatatable.Rows(0).Item("refNo")
                 stkPgNo = openingbalancedatatable.Rows(0).Item("stockBookNo")
                 unit = openingbalancedatatable.Rows(0).Item("unit")
