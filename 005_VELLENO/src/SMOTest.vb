@@ -26,7 +26,7 @@ Module SMOTest
         MessageBox.Show(myServer.Name & " " & myServer.Information.VersionString)
 End Sub
 
-    Public Sub nonpulled()
+    Public Sub nonpooled()
         Dim myServer As Server
         myServer = New Server
         ' The connection bypasses the pool, so Disconnect really closes it.

@@ -46,7 +46,7 @@ Public Class addpurchasedetailsitem
                 Dim unit As String = openingbalancetable.Rows(0).Item("unit")
                 Dim stockbookno As String = openingbalancetable.Rows(0).Item("stockBookNo")
                 Dim purchaseitemobj As New itempurchaseBLL()
-                purchaseitemobj.inserpurchase(id, item, unit)
+                purchaseitemobj.insertpurchase(id, item, unit)
             Next
         Catch ex As Exception
             ' A failure stops the loop; earlier inserts stay and the form still closes.

@@ -6,14 +6,14 @@ Namespace VELLENO
 Public Class districtBLL
 
 
-    Private _distircttableadapter As hsDataSetTableAdapters.districtTableAdapter = Nothing
+    Private _districttableadapter As hsDataSetTableAdapters.districtTableAdapter = Nothing
     Protected ReadOnly Property adapter() As hsDataSetTableAdapters.districtTableAdapter
         Get
             ' One adapter is created on first use and reused.
-            If _distircttableadapter Is Nothing Then
-                _distircttableadapter = New hsDataSetTableAdapters.districtTableAdapter()
+            If _districttableadapter Is Nothing Then
+                _districttableadapter = New hsDataSetTableAdapters.districtTableAdapter()
             End If
-            Return _distircttableadapter
+            Return _districttableadapter
         End Get
 
     End Property

@@ -10,14 +10,14 @@ Namespace VELLENO
   <System.ComponentModel.DataObject()> _
   Public Class itemissueddetails
     
-    Private _itemdissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
+    Private _itemissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
     Protected ReadOnly Property adapter() As itemIssuedDetailsTableAdapter
       Get
         ' The adapter is created on first use and then reused by this instance.
-        If (_itemdissueddetailstableadapter Is Nothing) Then
-          _itemdissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
+        If (_itemissueddetailstableadapter Is Nothing) Then
+          _itemissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
         End If
-        Return _itemdissueddetailstableadapter
+        Return _itemissueddetailstableadapter
       End Get
     End Property
 

@@ -6,14 +6,14 @@ Namespace VELLENO
   <System.ComponentModel.DataObject()> _
   Public Class itemissueddetailsBLL
     
-    Private _itemdissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
+    Private _itemissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
     Protected ReadOnly Property adapter() As itemIssuedDetailsTableAdapter
       Get
         ' The adapter is created on first use and reused for the life of this instance.
-        If (_itemdissueddetailstableadapter Is Nothing) Then
-          _itemdissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
+        If (_itemissueddetailstableadapter Is Nothing) Then
+          _itemissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
         End If
-        Return _itemdissueddetailstableadapter
+        Return _itemissueddetailstableadapter
       End Get
     End Property
 

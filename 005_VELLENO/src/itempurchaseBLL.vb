@@ -21,7 +21,7 @@ Namespace VELLENO
     End Property
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
-    Public Function inserpurchase(ByVal itempurchaseid As Int32, ByVal itemname As Int32, ByVal unit As String) As Object
+    Public Function insertpurchase(ByVal itempurchaseid As Int32, ByVal itemname As Int32, ByVal unit As String) As Object
 
       Dim i As Object
       ' Returns the InsertQuery result as Object without checking it.
