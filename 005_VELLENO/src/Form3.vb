@@ -16,8 +16,8 @@ Public Class Form3
         Dim districtid, healthfacility_type As Integer
         districtid = healthfacility_districtid
         healthfacility_type = healthfacility_hft
-        TextBox1.Text = healthfacility_a
-        TextBox2.Text = healthfacility_b
+        TextBox1.Text = healthfacility_districtname
+        TextBox2.Text = healthfacility_typename
         Try
             ' Loads only rows for this district and facility type. A load error is shown, but the
             ' form still opens.

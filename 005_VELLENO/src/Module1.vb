@@ -62,11 +62,11 @@ Module Module1
     Public issueddetails_hfno As String
 
     'health facility and group chosen for Form3 and groupdetails
-    Public healthfacility_a As String
-    Public healthfacility_b As String
+    Public healthfacility_districtname As String
+    Public healthfacility_typename As String
     Public healthfacility_districtid As String
     Public healthfacility_hft As String
-    Public groupitems_a As String
+    Public groupitems_name As String
     Public groupitems_id As String
 
     ''' <summary>

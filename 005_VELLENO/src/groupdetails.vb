@@ -21,7 +21,7 @@ Public Class groupdetails
         Dim childForm As Form
         Dim currentgroupitemsid As Integer
         currentgroupitemsid = groupitems_id
-        TextBox1.Text = groupitems_a
+        TextBox1.Text = groupitems_name
         Try
             ' A load error is shown and loading goes on, so either grid may stay empty.
             Me.GroupDetailsTableAdapter.FillBy1(Me.HsDataSet.groupDetails, currentgroupitemsid)

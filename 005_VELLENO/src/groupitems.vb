@@ -55,7 +55,7 @@ Public Class groupitems
         ' SelectedValue is the row's id and Text its groupName; both are set before the details
         ' form is created.
         groupitems_id = ComboBox1.SelectedValue
-        groupitems_a = ComboBox1.Text
+        groupitems_name = ComboBox1.Text
         Try
 
             Dim Form As New groupdetails

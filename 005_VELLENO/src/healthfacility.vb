@@ -48,8 +48,8 @@ Public Class healthfacility
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        healthfacility_a = ComboBox1.Text()
-        healthfacility_b = ComboBox2.Text()
+        healthfacility_districtname = ComboBox1.Text()
+        healthfacility_typename = ComboBox2.Text()
         ' With an empty list, SelectedValue is Nothing and CInt gives 0.
         healthfacility_districtid = CInt(ComboBox1.SelectedValue)
         healthfacility_hft = CInt(ComboBox2.SelectedValue)
