@@ -50,8 +50,7 @@ Public Class healthBLL
     Public Function selecthealthfacilitydetails(ByVal district As Double, ByVal types As Double) As hsDataSet.healthFacilityDetails1DataTable
         ' CInt rounds half to even, so 2.5 becomes 2 and 3.5 becomes 4; values outside Integer
         ' range throw OverflowException.
-        Dim details As hsDataSet.healthFacilityDetails1DataTable = adapter.GetData(CInt(district), CInt(types))
-        Return details
+        Return adapter.GetData(CInt(district), CInt(types))
     End Function
 
 End Class

@@ -17,8 +17,7 @@ Public Class itemdisposeddetailsBLL
    
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Select, False)> _
     Public Function sumbyid(ByVal id As Integer)
-        Dim sum = adapter.sums(id)
-        Return sum
+        Return adapter.sums(id)
     End Function
 
     ''' <summary>
@@ -26,8 +25,7 @@ Public Class itemdisposeddetailsBLL
     ''' </summary>
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
     Public Function insertdisposed(ByVal itemreceivedid As Integer, ByVal itemname As Integer)
-        Dim il = adapter.InsertQuery(itemreceivedid, itemname)
-        Return il
+        Return adapter.InsertQuery(itemreceivedid, itemname)
     End Function
 
 End Class

@@ -23,10 +23,8 @@ Namespace VELLENO
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-      Dim s As Object
       ' Returns whatever the sums query yields for id, unconverted, as Object.
-      s = adapter.sums(id)
-      Return s
+      Return adapter.sums(id)
     End Function
 
   End Class

@@ -19,20 +19,16 @@ Namespace VELLENO
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-      Dim s As Object
       ' The result stays Object; LIMS_Load turns it into a String and then CInt, so an empty sum
       ' fails there and ends its stock check.
-      s = adapter.sums(id)
-      Return s
+      Return adapter.sums(id)
     End Function
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
     Public Function insertissued(ByVal itemreceivedid As Int32, ByVal itemname As Int32, ByVal stock As String, ByVal unit As String, ByVal stockrefno As String) As Object
-      Dim i As Object
       ' Arguments are passed straight through; itemname goes as an Int32 while stock goes as a
       ' String.
-      i = adapter.InsertQuery(itemreceivedid, itemname, stock, unit, stockrefno)
-      Return i
+      Return adapter.InsertQuery(itemreceivedid, itemname, stock, unit, stockrefno)
     End Function
 
   End Class

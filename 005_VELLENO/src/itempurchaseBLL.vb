@@ -23,10 +23,8 @@ Namespace VELLENO
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
     Public Function insertpurchase(ByVal itempurchaseid As Int32, ByVal itemname As Int32, ByVal unit As String) As Object
 
-      Dim i As Object
       ' Returns the InsertQuery result as Object without checking it.
-      i = adapter.InsertQuery(itempurchaseid, itemname, unit)
-      Return i
+      Return adapter.InsertQuery(itempurchaseid, itemname, unit)
     End Function
 
   End Class

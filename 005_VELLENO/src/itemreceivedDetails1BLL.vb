@@ -24,11 +24,9 @@ Namespace VELLENO
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
     Public Function insertreceived(ByVal itemreceivedid As Int32, ByVal itemname As Int32, ByVal stock As String, ByVal unit As String, ByVal stockrefno As String) As Object
 
-      Dim i As Object
       ' Same argument order as insertissued in itemissueddetailsBLL; the result is returned
       ' unchecked.
-      i = adapter.InsertQuery(itemreceivedid, itemname, stock, unit, stockrefno)
-      Return i
+      Return adapter.InsertQuery(itemreceivedid, itemname, stock, unit, stockrefno)
     End Function
   End Class
 End Namespace

@@ -19,10 +19,8 @@ Namespace VELLENO
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-      Dim s As Object
       ' LIMS_Load adds this sum to the opening balance as the received total.
-      s = adapter.sums(id)
-      Return s
+      Return adapter.sums(id)
     End Function
 
     ''' <summary>

@@ -19,11 +19,8 @@ Namespace VELLENO
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], True)> _
     Public Function findpersondetailsbyid(ByVal id As Integer) As Object
-      Dim rd As Object
       ' The table from GetData is typed only as Object, so callers must cast it.
-      rd = adapter.GetData(id)
-
-      Return rd
+      Return adapter.GetData(id)
     End Function
 
 

@@ -22,16 +22,12 @@ Public Class magfaramBLL
     ''' </summary>
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
     Public Function insertissued(ByVal itemreceivedid As Integer, ByVal itemname As Integer, ByVal stock As String, ByVal unit As String) As Object
-        Dim ReturnValue As Object
-        ReturnValue = adapter.InsertQuery(itemreceivedid, itemname, stock, unit)
-        Return ReturnValue
+        Return adapter.InsertQuery(itemreceivedid, itemname, stock, unit)
     End Function
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-        Dim ReturnValue As Object
         ' Returned as Object unchanged; callers convert it themselves.
-        ReturnValue = adapter.sums(id)
-        Return ReturnValue
+        Return adapter.sums(id)
     End Function
 End Class
 End Namespace
