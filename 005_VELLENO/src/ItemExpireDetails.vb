@@ -33,11 +33,9 @@ Public Class ItemExpireDetails
     End Sub
 
     Private Sub ItemExpireDetailsDataGridView_DefaultValuesNeeded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemExpireDetailsDataGridView.DefaultValuesNeeded
-        Dim expireId As String
-        expireId = form4_id
         ' New rows take the open entry's id in the itemExpireId column, so they save under that
         ' entry.
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = expireId
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form4_id
 
     End Sub
 

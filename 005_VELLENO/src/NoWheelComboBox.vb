@@ -9,8 +9,7 @@ Public Class NoWheelComboBox
         Me._selectedIndex = Me.SelectedIndex
 
         ' MouseWheel handlers receive a zero delta.
-        Dim meaHand = New MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0)
-        MyBase.OnMouseWheel(meaHand)
+        MyBase.OnMouseWheel(New MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0))
         Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() Me._onMouseWheel = False))
     End Sub
 

@@ -55,13 +55,10 @@ Public Class Report11
         parameterValues7.Add(parameterDiscreteValue7)
         parameterFieldDefinition7.ApplyCurrentValues(parameterValues7)
 
-        Dim myfy As String
-        myfy = myfiscalyear
-
         'Sets the values to be passed for parameters
         Dim parameterValues15 As ParameterValues = New ParameterValues()
         Dim parameterDiscreteValue15 As ParameterDiscreteValue = New ParameterDiscreteValue()
-        parameterDiscreteValue15.Value = myfy
+        parameterDiscreteValue15.Value = myfiscalyear
         Dim parameterFieldDefinitions15 = reportDocument1.DataDefinition.ParameterFields
         Dim parameterFieldDefinition15 = parameterFieldDefinitions15("fy")
         parameterValues15 = parameterFieldDefinition15.CurrentValues

@@ -69,13 +69,10 @@ Public Class Report12
         parameterValues4a.Add(parameterDiscreteValue4a)
         parameterFieldDefinition4a.ApplyCurrentValues(parameterValues4a)
 
-        Dim myfy As String
-        myfy = myfiscalyear
-
         'Sets the values to be passed for parameters
         Dim parameterValues15 As ParameterValues = New ParameterValues()
         Dim parameterDiscreteValue15 As ParameterDiscreteValue = New ParameterDiscreteValue()
-        parameterDiscreteValue15.Value = myfy
+        parameterDiscreteValue15.Value = myfiscalyear
         Dim parameterFieldDefinitions15 = reportDocument1.DataDefinition.ParameterFields
         Dim parameterFieldDefinition15 = parameterFieldDefinitions15("fy")
         parameterValues15 = parameterFieldDefinition15.CurrentValues

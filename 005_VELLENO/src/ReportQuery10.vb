@@ -44,13 +44,10 @@ Public Class ReportQuery10
     ''' </summary>
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         If (ListBox1.SelectedIndex = 0) Then
-            Dim year1 As String
             ' SelectedValue is Nothing when the fiscal year list is empty, so ToString throws
-            ' here.
-            year1 = ComboBox1.SelectedValue.ToString
-            ' The year is stored before Me.Close, whose FormClosed handler re-enables the child's
-            ' controls before the report is shown.
-            myfiscalyear = year1
+            ' here. The year is stored before Me.Close, whose FormClosed handler re-enables the
+            ' child's controls before the report is shown.
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery1
             report.MaximizeBox = False
@@ -60,9 +57,7 @@ Public Class ReportQuery10
 
         End If
         If (ListBox1.SelectedIndex = 1) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery2
             report.MaximizeBox = False
@@ -72,9 +67,7 @@ Public Class ReportQuery10
         End If
 
         If (ListBox1.SelectedIndex = 2) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery3
             report.MaximizeBox = False
@@ -84,9 +77,7 @@ Public Class ReportQuery10
         End If
 
         If (ListBox1.SelectedIndex = 3) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery4
             report.MaximizeBox = False
@@ -96,9 +87,7 @@ Public Class ReportQuery10
         End If
 
         If (ListBox1.SelectedIndex = 4) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery5
             report.MaximizeBox = False
@@ -108,9 +97,7 @@ Public Class ReportQuery10
         End If
 
         If (ListBox1.SelectedIndex = 5) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery6
             report.MaximizeBox = False
@@ -136,9 +123,7 @@ Public Class ReportQuery10
 
 
         If (ListBox1.SelectedIndex = 7) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery9
             report.MaximizeBox = False
@@ -148,9 +133,7 @@ Public Class ReportQuery10
         End If
 
         If (ListBox1.SelectedIndex = 8) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
             Dim report = New ReportQuery8
             report.MaximizeBox = False

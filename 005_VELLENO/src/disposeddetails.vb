@@ -37,9 +37,8 @@ Public Class disposeddetails
         Label11.Text = form6_day
         ' form6_id selects the disposal record whose lines are listed. DefaultValuesNeeded stamps
         ' the same id on new rows.
-        Dim value As String = form6_id
         Try
-            Me.ItemDisposeDetailsTableAdapter.Fill(Me.HsDataSet.itemDisposeDetails, value)
+            Me.ItemDisposeDetailsTableAdapter.Fill(Me.HsDataSet.itemDisposeDetails, form6_id)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -160,9 +159,8 @@ Public Class disposeddetails
 
     Private Sub ItemDisposeDetailsDataGridView_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles ItemDisposeDetailsDataGridView.DefaultValuesNeeded
 
-        Dim val As String = form6_id
         ' Ties every new row to the open disposal record.
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = val
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form6_id
     End Sub
 
     Private Sub Button6_Click(sender As System.Object, e As System.EventArgs) Handles Button6.Click

@@ -51,10 +51,9 @@ Public Class purchaseDetails
         Me.TextBox3.Text = form4_month
         Me.TextBox4.Text = form4_day
         Me.TextBox6.Text = form4_purchaseno
-        Dim id As String = form4_id
 
         Try
-            Me.ItemPurchaseDetailsTableAdapter.Fill(Me.HsDataSet.itemPurchaseDetails, id)
+            Me.ItemPurchaseDetailsTableAdapter.Fill(Me.HsDataSet.itemPurchaseDetails, form4_id)
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -169,9 +168,8 @@ Public Class purchaseDetails
     End Sub
 
     Private Sub ItemPurchaseDetailsDataGridView_DefaultValuesNeeded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemPurchaseDetailsDataGridView.DefaultValuesNeeded
-        Dim id As String = form4_id
         ' Ties each new row to the open purchase order through itemPurchaseId.
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = id
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form4_id
 
     End Sub
 

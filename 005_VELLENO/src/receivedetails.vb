@@ -503,9 +503,7 @@ Public Class receivedetails
     ''' New rows are tied to the current receipt through itemReceivedId.
     ''' </summary>
     Private Sub ItemReceivedDetailsDataGridView_DefaultValuesNeeded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemReceivedDetailsDataGridView.DefaultValuesNeeded
-        Dim recid As String
-        recid = form4_id
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = recid
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form4_id
 
     End Sub
 
