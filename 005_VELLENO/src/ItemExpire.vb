@@ -32,7 +32,7 @@ Public Class ItemExpire
         fydtable = bllfy.currentfiscalyear()
         ' Only the first row returned by currentfiscalyear is used.
         Dim fiscal As String = fydtable.Rows(0).Item("year")
-        Label4.Text = (fiscal.ToString)
+        Label4.Text = fiscal
 
         Try
             Me.ItemExpireTableAdapter.Fill(Me.HsDataSet.itemExpire, fiscal)

@@ -43,7 +43,7 @@ Public Class donors
         If year.Rows.Count > 0 Then
             Dim currentfiscalyear As String = year.Rows(0).Item("year")
 
-            Label4.Text = currentfiscalyear.ToString
+            Label4.Text = currentfiscalyear
         End If
 
     End Sub

@@ -39,7 +39,7 @@ Public Class groupitems
         ' Only the first row's year is shown, when one exists.
         If fy.Rows.Count > 0 Then
             Dim b As String = fy.Rows(0)("year")
-            Label4.Text = b.ToString
+            Label4.Text = b
         End If
         Dim f As Form
         f = CType(LIMS.ActiveMdiChild, HS)

@@ -33,7 +33,7 @@ Public Class healthfacility
         ' Shows the current fiscal year when one exists; CStr throws if "year" is DBNull.
         If fy.Rows.Count > 0 Then
             ff = CStr(fy.Rows(0).Item("year"))
-            Label4.Text = ff.ToString
+            Label4.Text = ff
         End If
         Dim h As Integer
         Dim mdi As System.Windows.Forms.Form

@@ -15,7 +15,7 @@ Public Class listhealthcommodities
         ' Reads only the first row, when one exists.
         If fsdt.Rows.Count > 0 Then
             Dim d As String = CStr(fsdt.Rows(0).Item("year"))
-            Label4.Text = d.ToString()
+            Label4.Text = d
         End If
     End Sub
 End Class
