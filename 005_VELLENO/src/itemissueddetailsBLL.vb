@@ -19,8 +19,7 @@ Namespace VELLENO
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-      ' The result stays Object; LIMS_Load turns it into a String and then CInt, so an empty sum
-      ' fails there and ends its stock check.
+      ' The result stays Object; LIMS_Load turns it into a String and counts an empty sum as 0.
       Return adapter.sums(id)
     End Function
 
