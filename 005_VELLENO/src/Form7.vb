@@ -71,10 +71,10 @@ Public Class Form7
 
         ' The controls disabled here are turned back on in FormClosed through the HS form kept
         ' in disabledHS.
-        Dim FORMS As Form = CType(LIMS.ActiveMdiChild, HS)
-        disabledHS = FORMS
-        For i1 As Integer = 0 To FORMS.Controls.Count - 1
-            FORMS.Controls(i1).Enabled = False
+        Dim hsmenu As Form = CType(LIMS.ActiveMdiChild, HS)
+        disabledHS = hsmenu
+        For i1 As Integer = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(i1).Enabled = False
         Next
 
     End Sub

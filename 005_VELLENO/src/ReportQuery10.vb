@@ -6,13 +6,13 @@ Public Class ReportQuery10
     ''' stores that child, so both act on the same HS form.
     ''' </summary>
     Private Sub ReportQuery10_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim FScontrols As Windows.Forms.Form
+        Dim hsmenu As Windows.Forms.Form
         Dim x As Integer
 
-        FScontrols = disabledForm
-        If FScontrols Is Nothing Then Exit Sub
-        For x = 0 To FScontrols.Controls.Count - 1
-            FScontrols.Controls(x).Enabled = True
+        hsmenu = disabledForm
+        If hsmenu Is Nothing Then Exit Sub
+        For x = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(x).Enabled = True
         Next
 
     End Sub
@@ -22,14 +22,14 @@ Public Class ReportQuery10
         ' this window opens.
         Me.FiscalYearTableAdapter.Fill(Me.HsDataSet.fiscalYear)
 
-        Dim FScontrols As Windows.Forms.Form
+        Dim hsmenu As Windows.Forms.Form
         Dim x As Integer
         ' The active MDI child must be an HS form; with none active CType yields Nothing and the
         ' loop throws.
-        FScontrols = CType(LIMS.ActiveMdiChild, HS)
-        disabledForm = FScontrols
-        For x = 0 To FScontrols.Controls.Count - 1
-            FScontrols.Controls(x).Enabled = False
+        hsmenu = CType(LIMS.ActiveMdiChild, HS)
+        disabledForm = hsmenu
+        For x = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(x).Enabled = False
         Next
 
     End Sub

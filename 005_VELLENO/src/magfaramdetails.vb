@@ -429,11 +429,11 @@ Public Class magfaramdetails
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
-            Dim openbalancedentry As New addmagfaramdetails
-            openbalancedentry.MaximizeBox = False
-            openbalancedentry.MinimizeBox = False
-            openbalancedentry.MdiParent = My.Forms.LIMS
-            openbalancedentry.Show()
+            Dim addform As New addmagfaramdetails
+            addform.MaximizeBox = False
+            addform.MinimizeBox = False
+            addform.MdiParent = My.Forms.LIMS
+            addform.Show()
         Catch ex As Exception
         End Try
     End Sub

@@ -25,9 +25,9 @@ Module webbased
         'code which will calculate the days elapsed in english date
         Dim dateIs As Date = FormatDateTime(Now, DateFormat.ShortDate)
 
-        Dim i As String
+        Dim nepalidate As String
         ' "-1" is returned when no month range contains the offset.
-        i = "-1"
+        nepalidate = "-1"
 
         Dim startOfEnglishDate As Date = #4/13/1944#
 
@@ -66,14 +66,14 @@ Module webbased
                 If daysElapsed2 >= daystillYearEnd And daysElapsed2 < (daystillYearEnd + row(j)) Then
                     Dim day As Integer
                     day = daysElapsed2 - daystillYearEnd + 1
-                    i = dtYr.Rows(0).Item("BSYear") & "/" & Right("0" & j, 2) & "/" & Right("0" & day, 2)
+                    nepalidate = dtYr.Rows(0).Item("BSYear") & "/" & Right("0" & j, 2) & "/" & Right("0" & day, 2)
                     Exit For
                 End If
                 daystillYearEnd = daystillYearEnd + row(j)
             Next
         Next
 
-        Return i
+        Return nepalidate
     End Function
 
     Public Function getMonthName(ByVal d As Integer, ByVal y As Integer)
