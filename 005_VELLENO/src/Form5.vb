@@ -1,8 +1,8 @@
 Namespace VELLENO
 Public Class Form5
 
-    Dim itemreceivedid As Integer
-    Dim dakhilaNo As String
+    Dim copiedid As Integer
+    Dim copiedhfno As String
     Dim disabledform As Form
     Private Sub Form5_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim currentform As Form
@@ -274,7 +274,7 @@ Public Class Form5
         ' BeginInvoke defers the move to column 10, the Save button column, until the dropdown
         ' event has finished. Changing CurrentCell from inside the editing control's own event
         ' would happen while that edit is still in progress.
-        Me.ItemIssuedDataGridView.BeginInvoke(New SetColumnIndex(AddressOf Mymethod), ColumnIndex)
+        Me.ItemIssuedDataGridView.BeginInvoke(New SetColumnIndex(AddressOf EditColumn), ColumnIndex)
     End Sub
     Private Sub ComboBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The full facility list is restored on leaving the name combo. The name column shares
@@ -332,8 +332,8 @@ Public Class Form5
         ' wins.
         For Each dgv1 As DataGridViewRow In ItemIssuedDataGridView.SelectedRows
 
-            itemreceivedid = dgv1.Cells(0).Value
-            dakhilaNo = dgv1.Cells(1).Value
+            copiedid = dgv1.Cells(0).Value
+            copiedhfno = dgv1.Cells(1).Value
 
         Next
 
@@ -351,7 +351,7 @@ Public Class Form5
                 itemissuedid = dgv2.Cells(0).Value.ToString
 
             Next
-            If itemissuedid = 0 OrElse itemreceivedid = 0 Then
+            If itemissuedid = 0 OrElse copiedid = 0 Then
                 MessageBox.Show("Please copy a row and select the row to paste into")
                 Exit Sub
             End If
@@ -363,7 +363,7 @@ Public Class Form5
             sql = "insert into itemIssuedDetails (itemIssuedId,itemId,stockBookNo,stockRefNo,specification,issueQuantity,unit,unitRate,receivedDate,remark,itemname)(select @itemIssuedId as itemIssuedId,itemId,stockBookNo,stockRefNo,specification,issueQuantity,unit,unitRate,receivedDate,remark,itemname from itemIssuedDetails  where itemIssuedId =@itemReceivedId)"
             cmd = New SqlClient.SqlCommand(sql, con1)
             cmd.Parameters.AddWithValue("@itemIssuedId", itemissuedid)
-            cmd.Parameters.AddWithValue("@itemReceivedId", itemreceivedid)
+            cmd.Parameters.AddWithValue("@itemReceivedId", copiedid)
             Try
                 con1.Open()
                 cmd.ExecuteNonQuery()
@@ -392,7 +392,7 @@ Public Class Form5
     Private Sub ItemIssuedDataGridView_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles ItemIssuedDataGridView.CellEndEdit
     End Sub
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ItemIssuedDataGridView.CurrentCell = ItemIssuedDataGridView.CurrentRow.Cells(columnIndex)
         ItemIssuedDataGridView.BeginEdit(True)
     End Sub

@@ -62,7 +62,7 @@ Public Class Form7
             ' Column 5 is the opening balance column, which skips the read-only code and unit
             ' columns. BeginInvoke delays the move until the current event has finished, because
             ' setting CurrentCell inside grid events is not allowed.
-            Dim method As SetColumnIndex = AddressOf Mymethod
+            Dim method As SetColumnIndex = AddressOf EditColumn
             OpeningBalance1DataGridView.BeginInvoke(method, columnIndex)
         Catch ex As Exception
 
@@ -71,10 +71,10 @@ Public Class Form7
 
         ' The controls disabled here are turned back on in FormClosed through the HS form kept
         ' in disabledHS.
-        Dim FORMS As Form = CType(LIMS.ActiveMdiChild, HS)
-        disabledHS = FORMS
-        For i1 As Integer = 0 To FORMS.Controls.Count - 1
-            FORMS.Controls(i1).Enabled = False
+        Dim hsmenu As Form = CType(LIMS.ActiveMdiChild, HS)
+        disabledHS = hsmenu
+        For i1 As Integer = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(i1).Enabled = False
         Next
 
     End Sub
@@ -175,7 +175,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
 
         Try
             Dim columnIndex As Integer = 5
-            Dim method As SetColumnIndex = AddressOf Mymethod
+            Dim method As SetColumnIndex = AddressOf EditColumn
             OpeningBalance1DataGridView.BeginInvoke(method, columnIndex)
         Catch ex As Exception
 
@@ -199,19 +199,19 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
                 Dim x As Integer = OpeningBalance1DataGridView.Item(2, e.RowIndex).Value.ToString
                 Dim rownum As Integer = OpeningBalance1DataGridView.CurrentCell.RowIndex ''rownum from the gridview'
 
-                Dim yr As String
+                Dim itemcode As String
 
                 Dim gbll As New groupdetailsBLL
                 Dim gdt1 As hsDataSet.groupDetails1DataTable = New hsDataSet.groupDetails1DataTable
                 Dim grow1 As hsDataSet.groupDetails1Row = gdt1.NewgroupDetails1Row
                 gdt1 = gbll.findbyid(x)
-                yr = gdt1.Rows(0).Item("itemId")
+                itemcode = gdt1.Rows(0).Item("itemId")
                 Dim unit As String = gdt1.Rows(0).Item("unit")
                 Dim itemNameText As String = gdt1.Rows(0).Item("itemName")
                 ' Values are written to the current row, not to e.RowIndex. Column 3 (code) takes
                 ' the itemId field, column 4 the unit, and hidden column 8 the itemname used by
                 ' the filter and by Find.
-                OpeningBalance1DataGridView.Item(3, rownum).Value = yr
+                OpeningBalance1DataGridView.Item(3, rownum).Value = itemcode
                 OpeningBalance1DataGridView.Item(4, rownum).Value = unit
                 OpeningBalance1DataGridView.Item(8, rownum).Value = itemNameText
             Catch ex As System.NullReferenceException
@@ -309,7 +309,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
         cellEndEdit = Nothing
     End Sub
 
-    Private Sub DataGridView1_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles OpeningBalance1DataGridView.UserDeletingRow
+    Private Sub OpeningBalance1DataGridView_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles OpeningBalance1DataGridView.UserDeletingRow
         ' Give the user a chance to cancel the delete.
         If Not e.Row.IsNewRow Then
             Dim result As DialogResult = MessageBox.Show("Are you sure you want to delete this row?", _
@@ -470,7 +470,7 @@ ByVal e As System.Windows.Forms.KeyEventArgs)
     End Function
 
     Delegate Sub SetColumnIndex(ByVal i As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         Me.OpeningBalance1DataGridView.CurrentCell = Me.OpeningBalance1DataGridView.CurrentRow.Cells(columnIndex)
         ' True selects the whole cell text, so typing replaces it.
         Me.OpeningBalance1DataGridView.BeginEdit(True)

@@ -20,24 +20,22 @@ Public Class ItemExpireDetails
         fi = table.Rows(0).Item("year")
         ' Fill the item combo's choices first; the grid stores each item's id, not its name.
         Me.DataTable1TableAdapter.Fill(Me.HsDataSet.DataTable1, fi)
-        Dim inte As String
-        inte = form4_id
+        Dim expireid As String
+        expireid = form4_id
         Try
 
             ' A non-numeric entry id makes CInt throw; the message is shown and the grid stays
             ' empty.
-            Me.ItemExpireDetailsTableAdapter.Fill(Me.HsDataSet.itemExpireDetails, CInt(inte))
+            Me.ItemExpireDetailsTableAdapter.Fill(Me.HsDataSet.itemExpireDetails, CInt(expireid))
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
     End Sub
 
     Private Sub ItemExpireDetailsDataGridView_DefaultValuesNeeded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemExpireDetailsDataGridView.DefaultValuesNeeded
-        Dim expireId As String
-        expireId = form4_id
         ' New rows take the open entry's id in the itemExpireId column, so they save under that
         ' entry.
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = expireId
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form4_id
 
     End Sub
 

@@ -6,13 +6,13 @@ Public Class ReportQuery10
     ''' stores that child, so both act on the same HS form.
     ''' </summary>
     Private Sub ReportQuery10_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Dim FScontrols As Windows.Forms.Form
+        Dim hsmenu As Windows.Forms.Form
         Dim x As Integer
 
-        FScontrols = disabledForm
-        If FScontrols Is Nothing Then Exit Sub
-        For x = 0 To FScontrols.Controls.Count - 1
-            FScontrols.Controls(x).Enabled = True
+        hsmenu = disabledForm
+        If hsmenu Is Nothing Then Exit Sub
+        For x = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(x).Enabled = True
         Next
 
     End Sub
@@ -22,14 +22,14 @@ Public Class ReportQuery10
         ' this window opens.
         Me.FiscalYearTableAdapter.Fill(Me.HsDataSet.fiscalYear)
 
-        Dim FScontrols As Windows.Forms.Form
+        Dim hsmenu As Windows.Forms.Form
         Dim x As Integer
         ' The active MDI child must be an HS form; with none active CType yields Nothing and the
         ' loop throws.
-        FScontrols = CType(LIMS.ActiveMdiChild, HS)
-        disabledForm = FScontrols
-        For x = 0 To FScontrols.Controls.Count - 1
-            FScontrols.Controls(x).Enabled = False
+        hsmenu = CType(LIMS.ActiveMdiChild, HS)
+        disabledForm = hsmenu
+        For x = 0 To hsmenu.Controls.Count - 1
+            hsmenu.Controls(x).Enabled = False
         Next
 
     End Sub
@@ -44,79 +44,66 @@ Public Class ReportQuery10
     ''' </summary>
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         If (ListBox1.SelectedIndex = 0) Then
-            Dim year1 As String
             ' SelectedValue is Nothing when the fiscal year list is empty, so ToString throws
-            ' here.
-            year1 = ComboBox1.SelectedValue.ToString
-            ' The year is stored before Me.Close, whose FormClosed handler re-enables the child's
-            ' controls before the report is shown.
-            myfiscalyear = year1
+            ' here. The year is stored before Me.Close, whose FormClosed handler re-enables the
+            ' child's controls before the report is shown.
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery1
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery1
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
 
         End If
         If (ListBox1.SelectedIndex = 1) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery2
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery2
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 2) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery3
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery3
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 3) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery4
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery4
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 4) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery5
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery5
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 5) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery6
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery6
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 6) Then
@@ -127,36 +114,32 @@ Public Class ReportQuery10
             VELLENO.balance.bal_del(year1)
             myfiscalyear = year1
             Me.Close()
-            Dim balanceForm = New ReportQuery7
-            balanceForm.MaximizeBox = False
-            balanceForm.MinimizeBox = False
-            balanceForm.MdiParent = LIMS
-            balanceForm.Show()
+            Dim report = New ReportQuery7
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
 
         If (ListBox1.SelectedIndex = 7) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery9
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery9
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
         If (ListBox1.SelectedIndex = 8) Then
-            Dim year1 As String
-            year1 = ComboBox1.SelectedValue.ToString
-            myfiscalyear = year1
+            myfiscalyear = ComboBox1.SelectedValue.ToString
             Me.Close()
-            Dim balance = New ReportQuery8
-            balance.MaximizeBox = False
-            balance.MinimizeBox = False
-            balance.MdiParent = LIMS
-            balance.Show()
+            Dim report = New ReportQuery8
+            report.MaximizeBox = False
+            report.MinimizeBox = False
+            report.MdiParent = LIMS
+            report.Show()
         End If
 
     End Sub

@@ -37,9 +37,8 @@ Public Class disposeddetails
         Label11.Text = form6_day
         ' form6_id selects the disposal record whose lines are listed. DefaultValuesNeeded stamps
         ' the same id on new rows.
-        Dim value As String = form6_id
         Try
-            Me.ItemDisposeDetailsTableAdapter.Fill(Me.HsDataSet.itemDisposeDetails, value)
+            Me.ItemDisposeDetailsTableAdapter.Fill(Me.HsDataSet.itemDisposeDetails, form6_id)
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -47,7 +46,7 @@ Public Class disposeddetails
         Try
             Dim columnIndex As Integer = 3
             Dim rowindex As Integer = 0
-            Dim s As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim s As New SetColumnIndex1(AddressOf EditCell)
 
             ' Deferred until the grid is shown, so the first row's quantity cell (index 3) gets
             ' focus in edit mode. The new-row placeholder keeps row 0 valid even when no lines
@@ -66,11 +65,11 @@ Public Class disposeddetails
 
         Try
             ' At load time the active child is still the form that opened this one.
-            Dim F1 As Form = CType(LIMS.ActiveMdiChild, commoditydisposed)
-            disabledForm = F1
-            Dim L3 As Integer = 0
-            For L3 = 0 To F1.Controls.Count - 1
-                F1.Controls(L3).Enabled = False
+            Dim opener As Form = CType(LIMS.ActiveMdiChild, commoditydisposed)
+            disabledForm = opener
+            Dim index As Integer = 0
+            For index = 0 To opener.Controls.Count - 1
+                opener.Controls(index).Enabled = False
             Next
         Catch ex As Exception
 
@@ -160,9 +159,8 @@ Public Class disposeddetails
 
     Private Sub ItemDisposeDetailsDataGridView_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles ItemDisposeDetailsDataGridView.DefaultValuesNeeded
 
-        Dim val As String = form6_id
         ' Ties every new row to the open disposal record.
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = val
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form6_id
     End Sub
 
     Private Sub Button6_Click(sender As System.Object, e As System.EventArgs) Handles Button6.Click
@@ -304,13 +302,13 @@ Public Class disposeddetails
     Public i As Integer
     Public Delegate Sub SetColumnIndex(ByVal i As Integer)
     Public Delegate Sub SetColumnIndex1(ByVal i As Integer, ByVal j As Integer)
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
 
         ItemDisposeDetailsDataGridView.CurrentCell = ItemDisposeDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemDisposeDetailsDataGridView.BeginEdit(True)
     End Sub
 
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
 
         ItemDisposeDetailsDataGridView.CurrentCell = ItemDisposeDetailsDataGridView(columnIndex, rowIndex)
         ItemDisposeDetailsDataGridView.BeginEdit(True)
@@ -357,7 +355,7 @@ Public Class disposeddetails
     Private Sub ComboBox1_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim columnIndex As Integer = 3
-            Dim s As New SetColumnIndex(AddressOf Mymethod)
+            Dim s As New SetColumnIndex(AddressOf EditColumn)
 
             ' Deferred so the combo edit finishes before focus moves to the quantity cell of the
             ' same row.

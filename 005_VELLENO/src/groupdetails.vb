@@ -21,7 +21,7 @@ Public Class groupdetails
         Dim childForm As Form
         Dim currentgroupitemsid As Integer
         currentgroupitemsid = groupitems_id
-        TextBox1.Text = groupitems_a
+        TextBox1.Text = groupitems_name
         Try
             ' A load error is shown and loading goes on, so either grid may stay empty.
             Me.GroupDetailsTableAdapter.FillBy1(Me.HsDataSet.groupDetails, currentgroupitemsid)
@@ -106,7 +106,7 @@ Public Class groupdetails
     ''' This handles deletes in the editable grid. The default button is No. The uncommitted new row
     ''' is removed without asking.
     ''' </summary>
-    Private Sub DataGridView1_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles GroupDetailsDataGridView.UserDeletingRow
+    Private Sub GroupDetailsDataGridView_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles GroupDetailsDataGridView.UserDeletingRow
         If Not e.Row.IsNewRow Then
             Dim result As DialogResult = MessageBox.Show("Are you sure you want to delete this row?",
                                                             "Delete row?", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -116,7 +116,7 @@ Public Class groupdetails
         End If
     End Sub
 
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ' CurrentRow must not be Nothing.
         GroupDetailsDataGridView.CurrentCell = GroupDetailsDataGridView.CurrentRow.Cells(columnIndex)
         GroupDetailsDataGridView.BeginEdit(True)

@@ -39,7 +39,7 @@ Public Class groupitems
         ' Only the first row's year is shown, when one exists.
         If fy.Rows.Count > 0 Then
             Dim b As String = fy.Rows(0)("year")
-            Label4.Text = b.ToString
+            Label4.Text = b
         End If
         Dim f As Form
         f = CType(LIMS.ActiveMdiChild, HS)
@@ -55,7 +55,7 @@ Public Class groupitems
         ' SelectedValue is the row's id and Text its groupName; both are set before the details
         ' form is created.
         groupitems_id = ComboBox1.SelectedValue
-        groupitems_a = ComboBox1.Text
+        groupitems_name = ComboBox1.Text
         Try
 
             Dim Form As New groupdetails

@@ -10,23 +10,21 @@ Namespace VELLENO
   <System.ComponentModel.DataObject()> _
   Public Class itemissueddetails
     
-    Private _itemdissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
+    Private _itemissueddetailstableadapter As itemIssuedDetailsTableAdapter = Nothing
     Protected ReadOnly Property adapter() As itemIssuedDetailsTableAdapter
       Get
         ' The adapter is created on first use and then reused by this instance.
-        If (_itemdissueddetailstableadapter Is Nothing) Then
-          _itemdissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
+        If (_itemissueddetailstableadapter Is Nothing) Then
+          _itemissueddetailstableadapter = New itemIssuedDetailsTableAdapter()
         End If
-        Return _itemdissueddetailstableadapter
+        Return _itemissueddetailstableadapter
       End Get
     End Property
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.[Select], False)> _
     Public Function sumbyid(ByVal id As Integer) As Object
-      Dim s As Object
       ' Returns whatever the sums query yields for id, unconverted, as Object.
-      s = adapter.sums(id)
-      Return s
+      Return adapter.sums(id)
     End Function
 
   End Class

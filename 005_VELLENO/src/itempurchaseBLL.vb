@@ -21,12 +21,10 @@ Namespace VELLENO
     End Property
 
     <System.ComponentModel.DataObjectMethodAttribute(System.ComponentModel.DataObjectMethodType.Insert, True)> _
-    Public Function inserpurchase(ByVal itempurchaseid As Int32, ByVal itemname As Int32, ByVal unit As String) As Object
+    Public Function insertpurchase(ByVal itempurchaseid As Int32, ByVal itemname As Int32, ByVal unit As String) As Object
 
-      Dim i As Object
       ' Returns the InsertQuery result as Object without checking it.
-      i = adapter.InsertQuery(itempurchaseid, itemname, unit)
-      Return i
+      Return adapter.InsertQuery(itempurchaseid, itemname, unit)
     End Function
 
   End Class

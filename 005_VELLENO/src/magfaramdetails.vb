@@ -127,7 +127,7 @@ Public Class magfaramdetails
         Try
             Dim i As Integer = 4
             Dim j As Integer = 0
-            Dim setcolumn As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim setcolumn As New SetColumnIndex1(AddressOf EditCell)
             ' BeginInvoke queues this to run after Load returns, so it starts editing column 4
             ' (specification) of row 0. The Try only covers the posting. If the grid has no rows,
             ' the error is raised later, outside it.
@@ -231,8 +231,8 @@ Public Class magfaramdetails
                         Dim oldissuedsum As String
                         Dim openingBalance As String
 
-                        Dim issuequantityid As String
-                        issuequantityid = MagfaramdetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
+                        Dim itemid As String
+                        itemid = MagfaramdetailsDataGridView.Rows(e.RowIndex).Cells(2).Value.ToString
 
                         Dim openingbalBLL As New openingbalanceBLL
                         Dim openingbaltable As New hsDataSet.openingBalance1DataTable
@@ -241,20 +241,20 @@ Public Class magfaramdetails
                         ' Every source is keyed on the item id in column 2. A missing opening
                         ' balance row, or a sum that CInt cannot convert, throws into the empty
                         ' Catch below, and then no warning is shown.
-                        openingbaltable = openingbalBLL.findbyId(issuequantityid)
+                        openingbaltable = openingbalBLL.findbyId(itemid)
                         openingBalance = openingbaltable.Rows(0).Item("openingBal")
 
                         Dim itemreceiveddetailsBLL As New itemreceiveddetailsBLL
-                        rcievedsum = itemreceiveddetailsBLL.sumbyid(issuequantityid)
+                        rcievedsum = itemreceiveddetailsBLL.sumbyid(itemid)
 
                         Dim itemdisposeddetailsBLL As New itemdisposeddetailsBLL
-                        disposedsum = itemdisposeddetailsBLL.sumbyid(issuequantityid)
+                        disposedsum = itemdisposeddetailsBLL.sumbyid(itemid)
 
                         Dim itemissueddetailsBLL As New itemissueddetailsBLL
-                        issuedsum = itemissueddetailsBLL.sumbyid(issuequantityid)
+                        issuedsum = itemissueddetailsBLL.sumbyid(itemid)
 
                         Dim magfaramBLL As New magfaramBLL
-                        oldissuedsum = magfaramBLL.sumbyid(issuequantityid)
+                        oldissuedsum = magfaramBLL.sumbyid(itemid)
 
                         ' Worked example: opening 100 plus received 50 gives 150; disposed 10,
                         ' issued 80 and magfaram 70 give 160; the remainder is -10, so the warning
@@ -338,7 +338,7 @@ Public Class magfaramdetails
 
         Try
             Dim i As Integer = 5
-            Dim setcolumn As New SetColumnIndex(AddressOf Mymethod)
+            Dim setcolumn As New SetColumnIndex(AddressOf EditColumn)
             ' After an item is picked, focus moves to column 5 (issue quantity) of the same row.
             MagfaramdetailsDataGridView.BeginInvoke(setcolumn, i)
         Catch ex As Exception
@@ -429,11 +429,11 @@ Public Class magfaramdetails
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
-            Dim openbalancedentry As New addmagfaramdetails
-            openbalancedentry.MaximizeBox = False
-            openbalancedentry.MinimizeBox = False
-            openbalancedentry.MdiParent = My.Forms.LIMS
-            openbalancedentry.Show()
+            Dim addform As New addmagfaramdetails
+            addform.MaximizeBox = False
+            addform.MinimizeBox = False
+            addform.MdiParent = My.Forms.LIMS
+            addform.Show()
         Catch ex As Exception
         End Try
     End Sub
@@ -537,12 +537,12 @@ Public Class magfaramdetails
         End Try
     End Sub
 
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ' Throws if there is no current row.
         MagfaramdetailsDataGridView.CurrentCell = MagfaramdetailsDataGridView.CurrentRow.Cells(columnIndex)
         MagfaramdetailsDataGridView.BeginEdit(True)
     End Sub
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
         MagfaramdetailsDataGridView.CurrentCell = MagfaramdetailsDataGridView(columnIndex, rowIndex)
         MagfaramdetailsDataGridView.BeginEdit(True)
     End Sub

@@ -142,7 +142,7 @@ Public Class receivedetails
             Dim rowIndex As Integer
             columnIndex = 5
             rowIndex = 0
-            Dim d As New SetColumnIndex1(AddressOf Mymethod1)
+            Dim d As New SetColumnIndex1(AddressOf EditCell)
 
             ' Posted with BeginInvoke, so it runs after Load returns. It selects the specification
             ' cell (index 5) of row 0 and starts editing. Errors there surface later, not in this
@@ -216,7 +216,7 @@ Public Class receivedetails
                 Dim itemId As Integer
                 Dim rowId As Integer
                 Dim refNo As String
-                Dim ittemId As Integer
+                Dim groupitemid As Integer
                 Dim itemNames As String
                 Dim stkPgNo As String
                 Dim unit As String
@@ -238,8 +238,8 @@ Public Class receivedetails
 
                 ' Group details are looked up by the itemId stored on the opening balance row, not
                 ' by the selected id.
-                ittemId = openingbalancedatatable.Rows(0).Item("itemId")
-                groupdetailsdatatable = groupdetailsobject.findbyid(ittemId)
+                groupitemid = openingbalancedatatable.Rows(0).Item("itemId")
+                groupdetailsdatatable = groupdetailsobject.findbyid(groupitemid)
                 refNo = groupdetailsdatatable.Rows(0).Item("refNo")
                 stkPgNo = openingbalancedatatable.Rows(0).Item("stockBookNo")
                 unit = openingbalancedatatable.Rows(0).Item("unit")
@@ -503,9 +503,7 @@ Public Class receivedetails
     ''' New rows are tied to the current receipt through itemReceivedId.
     ''' </summary>
     Private Sub ItemReceivedDetailsDataGridView_DefaultValuesNeeded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles ItemReceivedDetailsDataGridView.DefaultValuesNeeded
-        Dim recid As String
-        recid = form4_id
-        e.Row.Cells("DataGridViewTextBoxColumn2").Value = recid
+        e.Row.Cells("DataGridViewTextBoxColumn2").Value = form4_id
 
     End Sub
 
@@ -620,7 +618,7 @@ Public Class receivedetails
         Try
             Dim columnIndex As Integer
             columnIndex = 7
-            Dim d As New SetColumnIndex(AddressOf Mymethod)
+            Dim d As New SetColumnIndex(AddressOf EditColumn)
 
             ' Posted rather than called so the combo's edit finishes first. DataGridView can throw
             ' when the current cell changes from inside its own editing events.
@@ -807,12 +805,12 @@ Public Class receivedetails
     ''' <summary>
     ''' Moves within CurrentRow, the row whose combo just closed.
     ''' </summary>
-    Private Sub Mymethod(ByVal columnIndex As Integer)
+    Private Sub EditColumn(ByVal columnIndex As Integer)
         ItemReceivedDetailsDataGridView.CurrentCell = ItemReceivedDetailsDataGridView.CurrentRow.Cells(columnIndex)
         ItemReceivedDetailsDataGridView.BeginEdit(True)
 
     End Sub
-    Private Sub Mymethod1(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
+    Private Sub EditCell(ByVal columnIndex As Integer, ByVal rowIndex As Integer)
         ItemReceivedDetailsDataGridView.CurrentCell = ItemReceivedDetailsDataGridView(columnIndex, rowIndex)
         ItemReceivedDetailsDataGridView.BeginEdit(True)
 
