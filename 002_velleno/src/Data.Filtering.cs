@@ -15,7 +15,7 @@ namespace velleno
     /// </summary>
     public static partial class Data
     {
-#if false // an older copy of Data.Update (Data.5.cs), which is the one built
+#if false // an older copy of Data.Update (Data.FieldUpdate.cs), which is the one built
         /// <summary>
         /// 仅仅将数据更新到数据库，与特定业务无关
         /// </summary>

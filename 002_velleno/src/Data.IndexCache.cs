@@ -296,7 +296,7 @@ namespace velleno
             }
         }
 
-#if false // an older copy of Data.AddObjIndex (Data.3.cs), which is the one built
+#if false // an older copy of Data.AddObjIndex (Data.Fetch.cs), which is the one built
         //新建记录后由过程更新
         public static void AddObjIndex(int tid, int rid, int pageIndex, int pageSize)
         {

@@ -659,7 +659,7 @@ namespace velleno
             this.divOpr.Update();
         }
 
-        // The custom operations' box (自定义操作), taken over from the older copy (web/templets.5.aspx.cs and .6): 添加自定义操作
+        // The custom operations' box (自定义操作), taken over from the older copy (web/templets.ListAndDesign.aspx.cs and web/templets.PowersAndFilters.aspx.cs): 添加自定义操作
         // opens it empty, btnOpr takes "Edit|name" and "Del|name" (Base64 names), its OK saves the operation.
         protected void ShowOpr(object sender, EventArgs e)
         {

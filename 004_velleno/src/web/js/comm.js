@@ -505,8 +505,8 @@ function AfterReged() {
     setTimeout(function () { getTop().location.href = 'default.aspx'; }, 3500);
 }
 
-// MakeEditor's callers: templets.aspx's 数据管理 更新 of a field with the editor (templets.8.aspx.cs, templets.aspx.cs),
-// table.aspx's batch box (table.aspx.cs, table.2.aspx.cs) and the InitEditor of detailLayout.aspx, mail.aspx and
+// MakeEditor's callers: templets.aspx's 数据管理 更新 of a field with the editor (templets.Helpers.aspx.cs, templets.aspx.cs),
+// table.aspx's batch box (table.aspx.cs, table.Grid.aspx.cs) and the InitEditor of detailLayout.aspx, mail.aspx and
 // summary.aspx, which their servers call, over their box.
 /** Makes the rich-text editor (CKEditor, when loaded) over the text boxes of the selector, made anew where a partial
     update has drawn a new box (a box that has its editor keeps it); height in pixels (none: the editor's own), 'Min': a
