@@ -32,7 +32,7 @@ namespace velleno
         /// <summary>
         /// AI文章的来源标识格式
         /// </summary>
-        internal static readonly string Hq0qg46vs9 = "<span class='gray'>{0}</span>";
+        internal static readonly string SourceMarkFormat = "<span class='gray'>{0}</span>";
 
         #endregion
 

@@ -707,7 +707,7 @@ namespace velleno
 				}
 
 				// 来源标识
-				var mark = string.Format(Ais.Hq0qg46vs9, identify);
+				var mark = string.Format(Ais.SourceMarkFormat, identify);
 
 				if (atTop)
 				{
