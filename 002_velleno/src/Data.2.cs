@@ -538,7 +538,7 @@ namespace velleno
         public static void CarryoverUpdated(int tid, Carryover c)
         {
             // Dropping the key lets the next change to this carry-over start a new collection run.
-            GxUHjIl6t8.TryRemove(c.UniqueKey(tid), out _);
+            CollectingCarryovers.TryRemove(c.UniqueKey(tid), out _);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -572,7 +572,7 @@ namespace velleno
                                 return;
                             // TryAdd succeeds for only one run per carry-over key at a time, and
                             // the key stays until CarryoverUpdated removes it.
-                            if (GxUHjIl6t8.TryAdd(c.UniqueKey(t.ID), now))
+                            if (CollectingCarryovers.TryAdd(c.UniqueKey(t.ID), now))
                             {
                                 if (AutoCollectData(t, c, LimitChanged))
                                     addClctLog(t.Name);

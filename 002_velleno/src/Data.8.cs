@@ -1013,7 +1013,7 @@ namespace velleno
         /// <summary>
         /// 正在自动收集（结转）的结转项，键为结转的 UniqueKey，值为开始的时间
         /// </summary>
-        private static readonly ConcurrentDictionary<string, DateTime> GxUHjIl6t8 = new ConcurrentDictionary<string, DateTime>();
+        private static readonly ConcurrentDictionary<string, DateTime> CollectingCarryovers = new ConcurrentDictionary<string, DateTime>();
 
         /// <summary>
         /// 自动收集只结转上次结转之后修改过的记录
