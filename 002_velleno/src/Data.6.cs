@@ -18,14 +18,14 @@ namespace velleno
         /// carries the same attribute for the same reason.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool sV2BeD5lMCfhJIgMiG6(object a, object b)
+        internal static bool RegexIsMatch(object a, object b)
         {
             // Uses the static Regex cache, so repeated patterns are not recompiled on every call.
             // A null input or pattern throws ArgumentNullException.
             return Regex.IsMatch((string)a, (string)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object KFftiM5iWdOSovMrdba(object a, object b, object c, object d)
+        internal static object ConcatFour(object a, object b, object c, object d)
         {
             // A null part concatenates as an empty string, so the result is never null.
             return (string)a + (string)b + (string)c + (string)d;
@@ -40,7 +40,7 @@ namespace velleno
         /// current length inclusive. For example, inserting "x" at 2 into "abcd" gives "abxcd".
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object N9rQO05o2Po5xPpm5Tr(object a, int b, object c)
+        internal static object InsertText(object a, int b, object c)
         {
             return ((StringBuilder)a).Insert(b, (string)c);
         }
@@ -50,7 +50,7 @@ namespace velleno
             return Util.RanCode(length);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool UHkOq15GIIKV5ubyTq6(object a, object b)
+        internal static bool StringsEqual(object a, object b)
         {
             // This is ordinal string equality. It is case-sensitive, and two nulls compare as
             // equal.
@@ -60,7 +60,7 @@ namespace velleno
         /// ToLower uses the current culture, so the result can differ between server locales.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object OkjfUn5zI4GdkTfCPJ8(object a)
+        internal static object ToLowerText(object a)
         {
             return ((string)a).ToLower();
         }
@@ -83,7 +83,7 @@ namespace velleno
         /// transaction's connection must be the one the Database would use.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int aQVIDjIC4Jhxd8ByXMn(object a, object b, CommandType c, object d)
+        internal static int ExecuteNonQueryTextInTransaction(object a, object b, CommandType c, object d)
         {
             return ((Database)a).ExecuteNonQuery((DbTransaction)b, (CommandType)c, (string)d);
         }
@@ -92,7 +92,7 @@ namespace velleno
         /// Skipping it leaves them to roll back when the transaction is disposed.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void clW6EUI6cXsGraN7UVQ(object a)
+        internal static void CallCommit(object a)
         {
             ((DbTransaction)a).Commit();
         }
@@ -101,12 +101,12 @@ namespace velleno
         /// overloads the operator.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool qka8ySIHmLY7oDD3A8F(object a, object b)
+        internal static bool FieldNotEquals(object a, object b)
         {
             return (Field)a != (Field)b;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object bPIPWOIsTD8s1jXUWSH(object a, System.Web.UI.WebControls.SortDirection b, object c)
+        internal static object CallMakeSortSQL(object a, System.Web.UI.WebControls.SortDirection b, object c)
         {
             return MakeSortSQL((Field)a, b, (string)c);
         }
@@ -115,12 +115,12 @@ namespace velleno
         /// pattern "abc".
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool L2geqbIaWDkiL3swSVR(object a, object b, System.Text.RegularExpressions.RegexOptions c)
+        internal static bool RegexIsMatchWithOptions(object a, object b, System.Text.RegularExpressions.RegexOptions c)
         {
             return Regex.IsMatch((string)a, (string)b, c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object D2MRNXIRhdEGVIOhXuW(object a)
+        internal static object StringToCharArray(object a)
         {
             return ((string)a).ToCharArray();
         }
@@ -129,22 +129,22 @@ namespace velleno
         /// whitespace instead.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object hwoYwwImJAXKb8t9ivK(object a, object b)
+        internal static object TrimChars(object a, object b)
         {
             return ((string)a).Trim((char[])b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DbType CbkscsIFYyIBwD6RqQU(object a)
+        internal static DbType GetFieldDbType(object a)
         {
             return Fields.getDbtype((Field)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DateTimeType iX49QyI7vPoZwMEPek7(object a)
+        internal static DateTimeType CallGetDateTimeType(object a)
         {
             return Fields.getDateTimeType((Field)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object VhrEMWIjnwPUIwF1G3Y(object a, DateTimeType timeType)
+        internal static object TimeAsValue(object a, DateTimeType timeType)
         {
             return Time.AsValue((string)a, (DateTimeType)timeType);
         }
@@ -153,17 +153,17 @@ namespace velleno
         /// dates and numbers are typed correctly.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void DYiIikI2gCT8paB3IHi(object a, object b, object c, DbType d, object e)
+        internal static void AddDbInParameter(object a, object b, object c, DbType d, object e)
         {
             ((Database)a).AddInParameter((DbCommand)b, (string)c, (DbType)d, (object)e);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object NC2OiiIXSKwbJ1fxpRf(object a)
+        internal static object CallFilterForLikeSQL(object a)
         {
             return Util.filterForLikeSQL((string)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DataType a72oEXI411QZqPomjMK(object a)
+        internal static DataType CallGetDataType(object a)
         {
             return Fields.getDataType((Field)a);
         }
@@ -172,12 +172,12 @@ namespace velleno
         /// the end, is undefined or throws.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object lqYbj5IUP7SZDnHpsNl(object a)
+        internal static object EnumeratorCurrent(object a)
         {
             return ((System.Collections.IEnumerator)a).Current;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object MerXNCI5LhvQcPpjWkL(object a)
+        internal static object GetCaptureValue(object a)
         {
             return ((Capture)a).Value;
         }
@@ -185,7 +185,7 @@ namespace velleno
         /// Returns false once the sequence is exhausted, and the caller's loop ends on that.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool f0OCLKII8wOTr5SfTsv(object a)
+        internal static bool EnumeratorMoveNext(object a)
         {
             return ((System.Collections.IEnumerator)a).MoveNext();
         }
@@ -194,7 +194,7 @@ namespace velleno
         /// DBNull.Value when that cell is SQL NULL, so callers must handle both cases.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object ft9jseIDYTaAhhNTggg(object a, object b)
+        internal static object ExecuteScalarWithoutTransaction(object a, object b)
         {
             return ((Database)a).ExecuteScalar((DbCommand)b);
         }
@@ -204,12 +204,12 @@ namespace velleno
         /// the collection is enumerated.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object eFKlJjIbY6nJFZ6iAKd(object a, object b, int c)
+        internal static object GetRegexMatchesFrom(object a, object b, int c)
         {
             return ((Regex)a).Matches((string)b, (int)c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool qRQDjwI3Inb8p8bPTsl(object a)
+        internal static bool IsGroupSuccess(object a)
         {
             return ((Group)a).Success;
         }
@@ -218,7 +218,7 @@ namespace velleno
         /// not throw, so check Success before reading Value or Index.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object U3qmCAIVRkXymdmfT1e(object a, object b)
+        internal static object GetGroupByName(object a, object b)
         {
             return ((GroupCollection)a)[(string)b];
         }
@@ -228,17 +228,17 @@ namespace velleno
         /// in with Insert.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int EqbeGoIKWTu8w9Bit8A(object a)
+        internal static int GetCaptureIndex(object a)
         {
             return ((Capture)a).Index;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int BYbNGeI1i6KX5L7VhmE(object a)
+        internal static int GetCaptureLength(object a)
         {
             return ((Capture)a).Length;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int ybPnjcIhRYs0e81aH3u(object a)
+        internal static int GetParameterCount(object a)
         {
             return ((DbParameterCollection)a).Count;
         }
@@ -257,27 +257,27 @@ namespace velleno
             return Power.getTempletPower((Int32)tid);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static velleno.Model.OperatePower VAUrK6IOiuS46yAQ5LL(object a)
+        internal static velleno.Model.OperatePower GetMainPower(object a)
         {
             return ((velleno.Model.TempletPower)a).MainPower;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object RhD2ThIwFLj3Nv5yZFw(object a)
+        internal static object GetViewSetting(object a)
         {
             return ((velleno.Model.Templet)a).ViewSetting;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool luWR9AIg9hsqqrhcG47(object a)
+        internal static bool CollectionHasItems(object a)
         {
             return Util.Have((System.Collections.ICollection)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int DbI1X1IN8ALW2eMsioa(object a)
+        internal static int GetCondFormatListCount(object a)
         {
             return ((List<velleno.Model.CondFormat>)a).Count;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int f3xnCKILDhrilitN724(object a)
+        internal static int GetFieldListCount(object a)
         {
             return ((List<Field>)a).Count;
         }
@@ -286,7 +286,7 @@ namespace velleno
         /// literal '$' in it must be written as "$$".
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object Mt9opxIyiILSMpTbyZT(object a, object b, object c)
+        internal static object RegexReplaceText(object a, object b, object c)
         {
             return Regex.Replace((string)a, (string)b, (string)c);
         }
@@ -295,7 +295,7 @@ namespace velleno
         /// splits into ["a","b"].
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object CJbcPDIES312vKFn6YK(object a, object b, StringSplitOptions c)
+        internal static object SplitWithOptions(object a, object b, StringSplitOptions c)
         {
             return ((string)a).Split((char[])b, (StringSplitOptions)c);
         }
@@ -304,7 +304,7 @@ namespace velleno
         /// on most providers.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object NK73JIIttdw2UJsDpw6(object a)
+        internal static object BeginDbTransaction(object a)
         {
             return ((DbConnection)a).BeginTransaction();
         }
@@ -313,12 +313,12 @@ namespace velleno
         /// transaction for every statement that must succeed or fail together.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int iXBTCYIdNaKJGxNQILJ(object a, object b, object c)
+        internal static int ExecuteNonQueryInTransaction(object a, object b, object c)
         {
             return ((Database)a).ExecuteNonQuery((DbCommand)b, (DbTransaction)c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int ND9hDeI8Vqjjc7EppEO(object a, object b)
+        internal static int FindSqlKeywordIndex(object a, object b)
         {
             return DbHelper.getSqlKeywordIndex((string)a, (string)b);
         }
@@ -327,12 +327,12 @@ namespace velleno
         /// new text uses different names.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void dMhVI1Irdb4gfyv92Ay(object a, object b)
+        internal static void SetCommandText(object a, object b)
         {
             ((DbCommand)a).CommandText = (string)b;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int j160KJIYRJajUyIEquK(object a, int b)
+        internal static int GetRecordInt32(object a, int b)
         {
             return ((System.Data.IDataRecord)a).GetInt32(b);
         }
@@ -341,7 +341,7 @@ namespace velleno
         /// ending the transaction if the connection is still needed.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object wNWiFJI9rhYj6JBt05T(object a)
+        internal static object GetTransactionConnection(object a)
         {
             return ((DbTransaction)a).Connection;
         }
@@ -349,7 +349,7 @@ namespace velleno
         /// Message alone loses the stack trace and any inner exceptions.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object DsJqS4IMugZe0M7Tf4q(object a)
+        internal static object GetExceptionMessage(object a)
         {
             return ((Exception)a).Message;
         }
@@ -358,22 +358,22 @@ namespace velleno
         /// reader and must close it.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object YgrLjDIeP3N4sgCIGvJ(object a, object b)
+        internal static object ExecuteCommandReader(object a, object b)
         {
             return ((Database)a).ExecuteReader((DbCommand)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool iRGP7vInQyvPQqsxPEg(object a)
+        internal static bool GetFieldIsAutoFill(object a)
         {
             return ((Field)a).IsAutoFill;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object yr2vYaIZTgWqR4HSajL(object a)
+        internal static object CallGetDefaultValue(object a)
         {
             return getDefaultValue((Field)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void dWLylxIBwO2xKMRSKaJ(object a, velleno.Model.DataType b)
+        internal static void SetFieldDataType(object a, velleno.Model.DataType b)
         {
             ((Field)a).DataType = b;
         }
@@ -387,7 +387,7 @@ namespace velleno
         /// IndexOutOfRangeException.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static char JZ6CxUIfiTXHRoULs3G(object a, int b)
+        internal static char CharAt(object a, int b)
         {
             return (char)((string)a)[(Int32)b];
         }
@@ -396,17 +396,17 @@ namespace velleno
         /// found. An empty search string returns 0.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int aWGcHoIqOlLqPsf6npE(object a, object b)
+        internal static int IndexOfText(object a, object b)
         {
             return ((string)a).IndexOf((string)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool eqnhktIuFNG1GPqenmE(Util.ValidateType a, object b, object c, bool d)
+        internal static bool ValidateByRegex(Util.ValidateType a, object b, object c, bool d)
         {
             return Util.RegexValidate((Util.ValidateType)a, (string)b, (string)c, (bool)d);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool trQdYFI0ElW0pGbQTDZ(object a)
+        internal static bool CallCheckUserName(object a)
         {
             return Users.CheckUserName((string)a);
         }
@@ -414,42 +414,42 @@ namespace velleno
         /// Parsing uses the current culture and throws FormatException on text it cannot read.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DateTime ctE820IT7Wu746FRorM(object a)
+        internal static DateTime ParseDateTime(object a)
         {
             return DateTime.Parse((string)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object zIW0QBIJs8Ui0ivTuND(object a, object b)
+        internal static object CallGetFieldValue(object a, object b)
         {
             return getFieldValue((ObjItem)a, (Field)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool ItygHPIlmQgv9fKB90r(object a)
+        internal static bool GetFieldIsDynamicType(object a)
         {
             return ((Field)a).IsDynamicType;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int nkRj3AIi6V0rpvDOh8m(object a)
+        internal static int GetFieldTempletId(object a)
         {
             return ((Field)a).TempletId;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool jnmmgFIvNwHxGUoH8Z7(object a)
+        internal static bool GetCarryoverEnabled(object a)
         {
             return ((Carryover)a).Enabled;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static CarryMoment pIh9QHIPlBFpwcUh5dB(object a)
+        internal static CarryMoment GetCarryMoment(object a)
         {
             return ((Carryover)a).CarryMoment;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DetailMap U5tPiaIoufxfk3sp4nZ(object a)
+        internal static DetailMap GetDetailMap(object a)
         {
             return ((Carryover)a).DetailMap;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object uTgyT8IphAg2DpcQdv2(object a)
+        internal static object RunTask(object a)
         {
             // Starts the delegate on the thread pool and returns the Task without awaiting it.
             // Exceptions thrown inside the action stay on the returned Task and reach no caller
@@ -458,7 +458,7 @@ namespace velleno
             return System.Threading.Tasks.Task.Run((System.Action)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool qPXqRZIGhFXCBE5xSG1(object a)
+        internal static bool GetCarryoverAutoRun(object a)
         {
             return ((Carryover)a).AutoRun;
         }
@@ -471,12 +471,12 @@ namespace velleno
             return (DateTime)first > (DateTime)second;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int F1JcMlDQq40QlRySpcN(object a)
+        internal static int GetCarryoverDictionaryCount(object a)
         {
             return ((Dictionary<string, KeyValuePair<Templet, Carryover>>)a).Count;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object TPew5JDWeV3TA56nBsZ(object a, int b)
+        internal static object GetCarryoverUniqueKey(object a, int b)
         {
             return ((Carryover)a).UniqueKey((int)b);
         }
@@ -485,17 +485,17 @@ namespace velleno
         /// check against a filter.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool OaBOYrDCahguBVdbn6l(object a, object b)
+        internal static bool FilterNotEquals(object a, object b)
         {
             return (Filter)a != (Filter)b;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object Del030D6jWMTHocjBqb(object a)
+        internal static object GetCarryoverCondition(object a)
         {
             return ((velleno.Model.Carryover)a).Condition;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void nQKtMlDHRnLdpMGaBgc(object a)
+        internal static void CallSystemLog(object a)
         {
             Users.SystemLog((string)a);
         }
@@ -504,7 +504,7 @@ namespace velleno
         /// extended settings are written back.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void NnoGKiDsP0pQ37dBFkH(object a, DateTime b)
+        internal static void SetCarryoverLastRun(object a, DateTime b)
         {
             ((Carryover)a).LastRun = (DateTime)b;
         }
@@ -513,12 +513,12 @@ namespace velleno
         /// LastRun are changed.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void xIfvNxDabq6Zlsy1jib(object a)
+        internal static void CallUpdateExtSetting(object a)
         {
             Templets.UpdateExtSetting((Templet)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object zVuXskDRoFka9xFLq4J(object a)
+        internal static object GetWorkFlowOfTemplet(object a)
         {
             return ((Templet)a).WorkFlow;
         }
@@ -527,7 +527,7 @@ namespace velleno
         /// splicing them into the text.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object h9AdyKDmtZKibBl0Hhs(object a, object b)
+        internal static object CreateSqlStringCommand(object a, object b)
         {
             return ((Database)a).GetSqlStringCommand((string)b);
         }
@@ -537,17 +537,17 @@ namespace velleno
             return Util.getUserName();
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool UloEVhD7BrsNBQZ5MYO(object a, object b)
+        internal static bool FilterEquals(object a, object b)
         {
             return (Filter)a == (Filter)b;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object cLgJOMDj9uEpntwZuM3(object a)
+        internal static object GetFilterName(object a)
         {
             return ((Filter)a).Name;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DateTimeType RlHRiKD2McMAYHJiAij(object a)
+        internal static DateTimeType GetFieldDateTimeType(object a)
         {
             return ((Field)a).DateTimeType;
         }
@@ -556,37 +556,37 @@ namespace velleno
         /// true.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool JL3nMhDXyuFa8qBsK29(object a, object b)
+        internal static bool StringStartsWith(object a, object b)
         {
             return ((string)a).StartsWith((string)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object UDKomxD4TMQPLnEN7G6(object a, object b)
+        internal static object TrimStartChars(object a, object b)
         {
             return ((string)a).TrimStart((char[])b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object tGPCWsDUSaVSAtERvsF(object a, DateTimeType timeType)
+        internal static object TimeAsText(object a, DateTimeType timeType)
         {
             return Time.AsText((string)a, (DateTimeType)timeType);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object WMXcb2D51JLlDB0NorK(object a)
+        internal static object GetFieldName(object a)
         {
             return ((velleno.Model.Field)a).Name;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object qZpLsdDIlkQ9oPCmMgG(object a, object b, object c)
+        internal static object ReplaceText(object a, object b, object c)
         {
             return ((string)a).Replace((string)b, (string)c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool cbxeUjDDT2GcVMRRJFG(object a)
+        internal static bool CallIsNumeric(object a)
         {
             return Util.IsNumeric((string)a);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static DateTime B1eKLtDbKcW1b8O22Mq(object a, bool atEnd)
+        internal static DateTime CallGetTimePoint(object a, bool atEnd)
         {
             return Time.getTimePoint((string)a, (bool)atEnd);
         }
@@ -600,7 +600,7 @@ namespace velleno
         /// be null, or Equals throws.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static bool YTiG2mDVePVFXnsmNxH(object a, object b, StringComparison c)
+        internal static bool StringInstanceEquals(object a, object b, StringComparison c)
         {
             return ((string)a).Equals((string)b, (StringComparison)c);
         }
@@ -609,27 +609,27 @@ namespace velleno
         /// count of 1 on "a,b,c" with the pattern "," and replacement ";" gives "a;b,c".
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object dxHKGXDK0B074M4cXvp(object a, object b, object c, int d)
+        internal static object RegexReplaceCount(object a, object b, object c, int d)
         {
             return ((Regex)a).Replace((string)b, (string)c, (int)d);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object FkRvOfD1cpSjQ7X8QsY(object a)
+        internal static object GetCommandParameters(object a)
         {
             return ((DbCommand)a).Parameters;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object ABcfNpDht4rpscm1sdS(object a)
+        internal static object TrimText(object a)
         {
             return ((string)a).Trim();
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object bu16UJDcfuhdrp08SFA(object a, object b)
+        internal static object TrimEndText(object a, object b)
         {
             return Util.TrimEnd((string)a, (string)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object xK0wZXDAhIjyVWgTlcL(object a, object b)
+        internal static object TrimEndChars(object a, object b)
         {
             return ((string)a).TrimEnd((char[])b);
         }
@@ -637,17 +637,17 @@ namespace velleno
         /// Returns the index at which the string was added. Duplicates are kept.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int p4MqlWDOpft6X9U2P2D(object a, object b)
+        internal static int StringCollectionAdd(object a, object b)
         {
             return ((System.Collections.Specialized.StringCollection)a).Add((string)b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int uOfyebDw9CwQlHGMWK9(object a)
+        internal static int GetStringCollectionCount(object a)
         {
             return ((System.Collections.Specialized.StringCollection)a).Count;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object OulWO0DgqvLqPDnx7FA(object a, object b)
+        internal static object CallNoneAs(object a, object b)
         {
             return Util.NoneAs((string)a, (string)b);
         }
@@ -656,12 +656,12 @@ namespace velleno
         /// Literal braces must be doubled.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object SiIyKHDNT6c6bSBiONg(object a, object b)
+        internal static object FormatString(object a, object b)
         {
             return string.Format((string)a, (object[])b);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object mB1Vs2DLNQrrmff0los(object a)
+        internal static object GetDefaultSort(object a)
         {
             return ((velleno.Model.ViewSetting)a).DefaultSort;
         }
@@ -670,7 +670,7 @@ namespace velleno
         /// not require it.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object J07BbVDyBsRtvi2rWBI(object a)
+        internal static object GetSession(object a)
         {
             return ((System.Web.HttpContext)a).Session;
         }
@@ -679,7 +679,7 @@ namespace velleno
         /// to handle a missing entry.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object BfxZQvDEG0tfmmFHTRw(object a, object b)
+        internal static object GetSessionValue(object a, object b)
         {
             return ((System.Web.SessionState.HttpSessionState)a)[(string)b];
         }
@@ -688,7 +688,7 @@ namespace velleno
         /// call therefore commits on its own.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static int Toq14vDtssaTvWg6vgq(object a, CommandType b, object c)
+        internal static int ExecuteNonQueryText(object a, CommandType b, object c)
         {
             return ((Database)a).ExecuteNonQuery((CommandType)b, (string)c);
         }
@@ -714,7 +714,7 @@ namespace velleno
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static object H9rANn5J5Tld55alpEx(int tid, object a)
+        internal static object GetTempletField(int tid, object a)
         {
             return Fields.getField((Int32)tid, (string)a);
         }
@@ -726,7 +726,7 @@ namespace velleno
         /// passing null throws NullReferenceException.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void vY1PJ75u7sHeJncQhSm(object a)
+        internal static void DisposeObject(object a)
         {
             ((IDisposable)a).Dispose();
         }
@@ -735,12 +735,12 @@ namespace velleno
         /// Without this, a repeated name would be added a second time.
         /// </summary>
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void oEFCKX50IAY5sb66PhU(object a)
+        internal static void ClearParameters(object a)
         {
             ((System.Data.Common.DbParameterCollection)a).Clear();
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
-        internal static void BnT8ei5Tw8JfqvvriTe(object a, System.RuntimeFieldHandle b)
+        internal static void InitializeArrayData(object a, System.RuntimeFieldHandle b)
         {
             // Fills the array in place from a static data block identified by the field handle.
             // The array's element type and length must match the data block, or the runtime
