@@ -85,7 +85,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int ExecuteNonQueryTextInTransaction(object a, object b, CommandType c, object d)
         {
-            return ((Database)a).ExecuteNonQuery((DbTransaction)b, (CommandType)c, (string)d);
+            return ((Database)a).ExecuteNonQuery((DbTransaction)b, c, (string)d);
         }
         /// <summary>
         /// Only after this call do the statements run through the transaction become durable.
@@ -146,7 +146,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TimeAsValue(object a, DateTimeType timeType)
         {
-            return Time.AsValue((string)a, (DateTimeType)timeType);
+            return Time.AsValue((string)a, timeType);
         }
         /// <summary>
         /// Adds a named input parameter. The DbType should come from the field's metadata so that
@@ -155,7 +155,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void AddDbInParameter(object a, object b, object c, DbType d, object e)
         {
-            ((Database)a).AddInParameter((DbCommand)b, (string)c, (DbType)d, (object)e);
+            ((Database)a).AddInParameter((DbCommand)b, (string)c, d, e);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallFilterForLikeSQL(object a)
@@ -206,7 +206,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetRegexMatchesFrom(object a, object b, int c)
         {
-            return ((Regex)a).Matches((string)b, (int)c);
+            return ((Regex)a).Matches((string)b, c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsGroupSuccess(object a)
@@ -254,7 +254,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TempletPowerOf(int tid)
         {
-            return Power.getTempletPower((Int32)tid);
+            return Power.getTempletPower(tid);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static velleno.Model.OperatePower GetMainPower(object a)
@@ -297,7 +297,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object SplitWithOptions(object a, object b, StringSplitOptions c)
         {
-            return ((string)a).Split((char[])b, (StringSplitOptions)c);
+            return ((string)a).Split((char[])b, c);
         }
         /// <summary>
         /// The connection must already be open. Only one transaction can be active per connection
@@ -389,7 +389,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static char CharAt(object a, int b)
         {
-            return (char)((string)a)[(Int32)b];
+            return ((string)a)[b];
         }
         /// <summary>
         /// IndexOf with a string argument is culture-sensitive and returns -1 when the text is not
@@ -403,7 +403,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool ValidateByRegex(Util.ValidateType a, object b, object c, bool d)
         {
-            return Util.RegexValidate((Util.ValidateType)a, (string)b, (string)c, (bool)d);
+            return Util.RegexValidate(a, (string)b, (string)c, d);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool CallCheckUserName(object a)
@@ -468,7 +468,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsLater(DateTime first, DateTime second)
         {
-            return (DateTime)first > (DateTime)second;
+            return first > second;
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetCarryoverDictionaryCount(object a)
@@ -478,7 +478,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCarryoverUniqueKey(object a, int b)
         {
-            return ((Carryover)a).UniqueKey((int)b);
+            return ((Carryover)a).UniqueKey(b);
         }
         /// <summary>
         /// Uses the same operator rule as the Field comparison. It is typically used as a null
@@ -506,7 +506,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void SetCarryoverLastRun(object a, DateTime b)
         {
-            ((Carryover)a).LastRun = (DateTime)b;
+            ((Carryover)a).LastRun = b;
         }
         /// <summary>
         /// Persists the template's extended settings. It is called after carry-over fields such as
@@ -568,7 +568,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TimeAsText(object a, DateTimeType timeType)
         {
-            return Time.AsText((string)a, (DateTimeType)timeType);
+            return Time.AsText((string)a, timeType);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetFieldName(object a)
@@ -588,12 +588,12 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTime CallGetTimePoint(object a, bool atEnd)
         {
-            return Time.getTimePoint((string)a, (bool)atEnd);
+            return Time.getTimePoint((string)a, atEnd);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object OperatorText(CondOperator op)
         {
-            return operationToString((velleno.Model.CondOperator)op);
+            return operationToString(op);
         }
         /// <summary>
         /// The comparison is decided by the StringComparison argument. The source string must not
@@ -602,7 +602,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool StringInstanceEquals(object a, object b, StringComparison c)
         {
-            return ((string)a).Equals((string)b, (StringComparison)c);
+            return ((string)a).Equals((string)b, c);
         }
         /// <summary>
         /// Performs at most d replacements; a count of -1 replaces every match. For example, a
@@ -611,7 +611,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RegexReplaceCount(object a, object b, object c, int d)
         {
-            return ((Regex)a).Replace((string)b, (string)c, (int)d);
+            return ((Regex)a).Replace((string)b, (string)c, d);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCommandParameters(object a)
@@ -690,7 +690,7 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int ExecuteNonQueryText(object a, CommandType b, object c)
         {
-            return ((Database)a).ExecuteNonQuery((CommandType)b, (string)c);
+            return ((Database)a).ExecuteNonQuery(b, (string)c);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void MarkUpdated()
@@ -705,18 +705,18 @@ namespace velleno
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object DirById(int dirid)
         {
-            return Dirs.getDirById((Int32)dirid);
+            return Dirs.getDirById(dirid);
         }
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool HasDirPower(int dirid, velleno.Model.OperatePower op)
         {
-            return Power.chkDirPower((Int32)dirid, (OperatePower)op);
+            return Power.chkDirPower(dirid, op);
         }
 
         [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetTempletField(int tid, object a)
         {
-            return Fields.getField((Int32)tid, (string)a);
+            return Fields.getField(tid, (string)a);
         }
 
 
