@@ -12,25 +12,17 @@ namespace velleno
 {
     public static partial class Data
     {
-        /// <summary>
-        /// NoInlining keeps this helper as its own stack frame, so it stays visible as a separate
-        /// method in stack traces and is never folded into callers. Every helper in this class
-        /// carries the same attribute for the same reason.
-        /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool RegexIsMatch(object a, object b)
         {
             // Uses the static Regex cache, so repeated patterns are not recompiled on every call.
             // A null input or pattern throws ArgumentNullException.
             return Regex.IsMatch((string)a, (string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ConcatFour(object a, object b, object c, object d)
         {
             // A null part concatenates as an empty string, so the result is never null.
             return (string)a + (string)b + (string)c + (string)d;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object LogicText(velleno.Model.LogicOperator logic)
         {
             return logicToString(logic);
@@ -39,17 +31,14 @@ namespace velleno
         /// Inserts text in place and returns the same builder. The index must be between 0 and the
         /// current length inclusive. For example, inserting "x" at 2 into "abcd" gives "abxcd".
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object InsertText(object a, int b, object c)
         {
             return ((StringBuilder)a).Insert(b, (string)c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RandomCode(int length)
         {
             return Util.RanCode(length);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool StringsEqual(object a, object b)
         {
             // This is ordinal string equality. It is case-sensitive, and two nulls compare as
@@ -59,7 +48,6 @@ namespace velleno
         /// <summary>
         /// ToLower uses the current culture, so the result can differ between server locales.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ToLowerText(object a)
         {
             return ((string)a).ToLower();
@@ -68,12 +56,10 @@ namespace velleno
         /// This is local server time, not UTC, so stored timestamps depend on the server's time
         /// zone.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTime CurrentTime()
         {
             return DateTime.Now;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object SqlTime(DateTime dateTime)
         {
             return Time.getSqlTime(dateTime);
@@ -82,7 +68,6 @@ namespace velleno
         /// Runs the text inside the given transaction, so the caller must commit or roll back. The
         /// transaction's connection must be the one the Database would use.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int ExecuteNonQueryTextInTransaction(object a, object b, CommandType c, object d)
         {
             return ((Database)a).ExecuteNonQuery((DbTransaction)b, c, (string)d);
@@ -91,7 +76,6 @@ namespace velleno
         /// Only after this call do the statements run through the transaction become durable.
         /// Skipping it leaves them to roll back when the transaction is disposed.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void CallCommit(object a)
         {
             ((DbTransaction)a).Commit();
@@ -100,12 +84,10 @@ namespace velleno
         /// This is an operator comparison on Field, which is reference inequality unless Field
         /// overloads the operator.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool FieldNotEquals(object a, object b)
         {
             return (Field)a != (Field)b;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallMakeSortSQL(object a, System.Web.UI.WebControls.SortDirection b, object c)
         {
             return MakeSortSQL((Field)a, b, (string)c);
@@ -114,12 +96,10 @@ namespace velleno
         /// The options apply only to this match. For example, IgnoreCase makes "ABC" match the
         /// pattern "abc".
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool RegexIsMatchWithOptions(object a, object b, System.Text.RegularExpressions.RegexOptions c)
         {
             return Regex.IsMatch((string)a, (string)b, c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object StringToCharArray(object a)
         {
             return ((string)a).ToCharArray();
@@ -128,22 +108,18 @@ namespace velleno
         /// Removes any of the given characters from both ends. A null or empty array trims
         /// whitespace instead.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimChars(object a, object b)
         {
             return ((string)a).Trim((char[])b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DbType GetFieldDbType(object a)
         {
             return Fields.getDbtype((Field)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTimeType CallGetDateTimeType(object a)
         {
             return Fields.getDateTimeType((Field)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TimeAsValue(object a, DateTimeType timeType)
         {
             return Time.AsValue((string)a, timeType);
@@ -152,17 +128,14 @@ namespace velleno
         /// Adds a named input parameter. The DbType should come from the field's metadata so that
         /// dates and numbers are typed correctly.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void AddDbInParameter(object a, object b, object c, DbType d, object e)
         {
             ((Database)a).AddInParameter((DbCommand)b, (string)c, d, e);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallFilterForLikeSQL(object a)
         {
             return Util.filterForLikeSQL((string)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DataType CallGetDataType(object a)
         {
             return Fields.getDataType((Field)a);
@@ -171,12 +144,10 @@ namespace velleno
         /// Valid only after MoveNext has returned true. Reading it before the first call, or after
         /// the end, is undefined or throws.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object EnumeratorCurrent(object a)
         {
             return ((System.Collections.IEnumerator)a).Current;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCaptureValue(object a)
         {
             return ((Capture)a).Value;
@@ -184,7 +155,6 @@ namespace velleno
         /// <summary>
         /// Returns false once the sequence is exhausted, and the caller's loop ends on that.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool EnumeratorMoveNext(object a)
         {
             return ((System.Collections.IEnumerator)a).MoveNext();
@@ -193,7 +163,6 @@ namespace velleno
         /// Returns the first column of the first row. The result is null when there are no rows and
         /// DBNull.Value when that cell is SQL NULL, so callers must handle both cases.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ExecuteScalarWithoutTransaction(object a, object b)
         {
             return ((Database)a).ExecuteScalar((DbCommand)b);
@@ -203,12 +172,10 @@ namespace velleno
         /// inclusive, or the call throws ArgumentOutOfRangeException. Matches are found lazily as
         /// the collection is enumerated.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetRegexMatchesFrom(object a, object b, int c)
         {
             return ((Regex)a).Matches((string)b, c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsGroupSuccess(object a)
         {
             return ((Group)a).Success;
@@ -217,7 +184,6 @@ namespace velleno
         /// A group name that is not in the pattern returns a group whose Success is false. It does
         /// not throw, so check Success before reading Value or Index.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetGroupByName(object a, object b)
         {
             return ((GroupCollection)a)[(string)b];
@@ -227,17 +193,14 @@ namespace velleno
         /// Index 4 with Length 3 covers characters 4 through 6. They are used to splice text back
         /// in with Insert.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetCaptureIndex(object a)
         {
             return ((Capture)a).Index;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetCaptureLength(object a)
         {
             return ((Capture)a).Length;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetParameterCount(object a)
         {
             return ((DbParameterCollection)a).Count;
@@ -246,37 +209,30 @@ namespace velleno
         /// Returns null outside an ASP.NET request, for example on a background task. Callers must
         /// check for null before reading Session.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CurrentContext()
         {
             return System.Web.HttpContext.Current;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TempletPowerOf(int tid)
         {
             return Power.getTempletPower(tid);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static velleno.Model.OperatePower GetMainPower(object a)
         {
             return ((velleno.Model.TempletPower)a).MainPower;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetViewSetting(object a)
         {
             return ((velleno.Model.Templet)a).ViewSetting;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool CollectionHasItems(object a)
         {
             return Util.Have((System.Collections.ICollection)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetCondFormatListCount(object a)
         {
             return ((List<velleno.Model.CondFormat>)a).Count;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetFieldListCount(object a)
         {
             return ((List<Field>)a).Count;
@@ -285,7 +241,6 @@ namespace velleno
         /// Replaces every match. The replacement string can use $1-style group references, so a
         /// literal '$' in it must be written as "$$".
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RegexReplaceText(object a, object b, object c)
         {
             return Regex.Replace((string)a, (string)b, (string)c);
@@ -294,7 +249,6 @@ namespace velleno
         /// With RemoveEmptyEntries, runs of separators produce no empty items. For example, "a,,b"
         /// splits into ["a","b"].
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object SplitWithOptions(object a, object b, StringSplitOptions c)
         {
             return ((string)a).Split((char[])b, c);
@@ -303,7 +257,6 @@ namespace velleno
         /// The connection must already be open. Only one transaction can be active per connection
         /// on most providers.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object BeginDbTransaction(object a)
         {
             return ((DbConnection)a).BeginTransaction();
@@ -312,12 +265,10 @@ namespace velleno
         /// Binds the command to the transaction's connection for this call. Use the same
         /// transaction for every statement that must succeed or fail together.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int ExecuteNonQueryInTransaction(object a, object b, object c)
         {
             return ((Database)a).ExecuteNonQuery((DbCommand)b, (DbTransaction)c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int FindSqlKeywordIndex(object a, object b)
         {
             return DbHelper.getSqlKeywordIndex((string)a, (string)b);
@@ -326,12 +277,10 @@ namespace velleno
         /// Replaces the SQL text and keeps any parameters already added. Clear them first if the
         /// new text uses different names.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void SetCommandText(object a, object b)
         {
             ((DbCommand)a).CommandText = (string)b;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetRecordInt32(object a, int b)
         {
             return ((System.Data.IDataRecord)a).GetInt32(b);
@@ -340,7 +289,6 @@ namespace velleno
         /// Becomes null once the transaction has been committed or rolled back, so read it before
         /// ending the transaction if the connection is still needed.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetTransactionConnection(object a)
         {
             return ((DbTransaction)a).Connection;
@@ -348,7 +296,6 @@ namespace velleno
         /// <summary>
         /// Message alone loses the stack trace and any inner exceptions.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetExceptionMessage(object a)
         {
             return ((Exception)a).Message;
@@ -357,27 +304,22 @@ namespace velleno
         /// The reader keeps its connection open until the reader is disposed. The caller owns the
         /// reader and must close it.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ExecuteCommandReader(object a, object b)
         {
             return ((Database)a).ExecuteReader((DbCommand)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool GetFieldIsAutoFill(object a)
         {
             return ((Field)a).IsAutoFill;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallGetDefaultValue(object a)
         {
             return getDefaultValue((Field)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void SetFieldDataType(object a, velleno.Model.DataType b)
         {
             ((Field)a).DataType = b;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object NotNull(object value, object fallback)
         {
             return Util.ToNotNull(value, fallback);
@@ -386,7 +328,6 @@ namespace velleno
         /// The index must satisfy 0 &lt;= b &lt; Length, or the call throws
         /// IndexOutOfRangeException.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static char CharAt(object a, int b)
         {
             return ((string)a)[b];
@@ -395,17 +336,14 @@ namespace velleno
         /// IndexOf with a string argument is culture-sensitive and returns -1 when the text is not
         /// found. An empty search string returns 0.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int IndexOfText(object a, object b)
         {
             return ((string)a).IndexOf((string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool ValidateByRegex(Util.ValidateType a, object b, object c, bool d)
         {
             return Util.RegexValidate(a, (string)b, (string)c, d);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool CallCheckUserName(object a)
         {
             return Users.CheckUserName((string)a);
@@ -413,42 +351,34 @@ namespace velleno
         /// <summary>
         /// Parsing uses the current culture and throws FormatException on text it cannot read.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTime ParseDateTime(object a)
         {
             return DateTime.Parse((string)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallGetFieldValue(object a, object b)
         {
             return getFieldValue((ObjItem)a, (Field)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool GetFieldIsDynamicType(object a)
         {
             return ((Field)a).IsDynamicType;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetFieldTempletId(object a)
         {
             return ((Field)a).TempletId;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool GetCarryoverEnabled(object a)
         {
             return ((Carryover)a).Enabled;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static CarryMoment GetCarryMoment(object a)
         {
             return ((Carryover)a).CarryMoment;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DetailMap GetDetailMap(object a)
         {
             return ((Carryover)a).DetailMap;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RunTask(object a)
         {
             // Starts the delegate on the thread pool and returns the Task without awaiting it.
@@ -457,7 +387,6 @@ namespace velleno
             // thread, so the action should not rely on the web session.
             return System.Threading.Tasks.Task.Run((System.Action)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool GetCarryoverAutoRun(object a)
         {
             return ((Carryover)a).AutoRun;
@@ -465,17 +394,14 @@ namespace velleno
         /// <summary>
         /// Compares ticks only and ignores DateTimeKind. Equal times return false.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsLater(DateTime first, DateTime second)
         {
             return first > second;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetCarryoverDictionaryCount(object a)
         {
             return ((Dictionary<string, KeyValuePair<Templet, Carryover>>)a).Count;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCarryoverUniqueKey(object a, int b)
         {
             return ((Carryover)a).UniqueKey(b);
@@ -484,17 +410,14 @@ namespace velleno
         /// Uses the same operator rule as the Field comparison. It is typically used as a null
         /// check against a filter.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool FilterNotEquals(object a, object b)
         {
             return (Filter)a != (Filter)b;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCarryoverCondition(object a)
         {
             return ((velleno.Model.Carryover)a).Condition;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void CallSystemLog(object a)
         {
             Users.SystemLog((string)a);
@@ -503,7 +426,6 @@ namespace velleno
         /// This changes only the object in memory. The change persists only after the template's
         /// extended settings are written back.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void SetCarryoverLastRun(object a, DateTime b)
         {
             ((Carryover)a).LastRun = b;
@@ -512,12 +434,10 @@ namespace velleno
         /// Persists the template's extended settings. It is called after carry-over fields such as
         /// LastRun are changed.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void CallUpdateExtSetting(object a)
         {
             Templets.UpdateExtSetting((Templet)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetWorkFlowOfTemplet(object a)
         {
             return ((Templet)a).WorkFlow;
@@ -526,27 +446,22 @@ namespace velleno
         /// The command is created without parameters. Add values through AddInParameter rather than
         /// splicing them into the text.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CreateSqlStringCommand(object a, object b)
         {
             return ((Database)a).GetSqlStringCommand((string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CurrentUserName()
         {
             return Util.getUserName();
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool FilterEquals(object a, object b)
         {
             return (Filter)a == (Filter)b;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetFilterName(object a)
         {
             return ((Filter)a).Name;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTimeType GetFieldDateTimeType(object a)
         {
             return ((Field)a).DateTimeType;
@@ -555,42 +470,34 @@ namespace velleno
         /// StartsWith with a string argument is culture-sensitive. An empty prefix always returns
         /// true.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool StringStartsWith(object a, object b)
         {
             return ((string)a).StartsWith((string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimStartChars(object a, object b)
         {
             return ((string)a).TrimStart((char[])b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TimeAsText(object a, DateTimeType timeType)
         {
             return Time.AsText((string)a, timeType);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetFieldName(object a)
         {
             return ((velleno.Model.Field)a).Name;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ReplaceText(object a, object b, object c)
         {
             return ((string)a).Replace((string)b, (string)c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool CallIsNumeric(object a)
         {
             return Util.IsNumeric((string)a);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DateTime CallGetTimePoint(object a, bool atEnd)
         {
             return Time.getTimePoint((string)a, atEnd);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object OperatorText(CondOperator op)
         {
             return operationToString(op);
@@ -599,7 +506,6 @@ namespace velleno
         /// The comparison is decided by the StringComparison argument. The source string must not
         /// be null, or Equals throws.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool StringInstanceEquals(object a, object b, StringComparison c)
         {
             return ((string)a).Equals((string)b, c);
@@ -608,27 +514,22 @@ namespace velleno
         /// Performs at most d replacements; a count of -1 replaces every match. For example, a
         /// count of 1 on "a,b,c" with the pattern "," and replacement ";" gives "a;b,c".
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RegexReplaceCount(object a, object b, object c, int d)
         {
             return ((Regex)a).Replace((string)b, (string)c, d);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCommandParameters(object a)
         {
             return ((DbCommand)a).Parameters;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimText(object a)
         {
             return ((string)a).Trim();
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimEndText(object a, object b)
         {
             return Util.TrimEnd((string)a, (string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimEndChars(object a, object b)
         {
             return ((string)a).TrimEnd((char[])b);
@@ -636,17 +537,14 @@ namespace velleno
         /// <summary>
         /// Returns the index at which the string was added. Duplicates are kept.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int StringCollectionAdd(object a, object b)
         {
             return ((System.Collections.Specialized.StringCollection)a).Add((string)b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int GetStringCollectionCount(object a)
         {
             return ((System.Collections.Specialized.StringCollection)a).Count;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object CallNoneAs(object a, object b)
         {
             return Util.NoneAs((string)a, (string)b);
@@ -655,12 +553,10 @@ namespace velleno
         /// Throws FormatException when a placeholder's index is at or beyond the array length.
         /// Literal braces must be doubled.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object FormatString(object a, object b)
         {
             return string.Format((string)a, (object[])b);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetDefaultSort(object a)
         {
             return ((velleno.Model.ViewSetting)a).DefaultSort;
@@ -669,7 +565,6 @@ namespace velleno
         /// Session is null when session state is disabled for the handler, or when the handler does
         /// not require it.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetSession(object a)
         {
             return ((System.Web.HttpContext)a).Session;
@@ -678,7 +573,6 @@ namespace velleno
         /// The indexer returns null for a key that was never set; it does not throw. Callers need
         /// to handle a missing entry.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetSessionValue(object a, object b)
         {
             return ((System.Web.SessionState.HttpSessionState)a)[(string)b];
@@ -687,33 +581,27 @@ namespace velleno
         /// Runs outside any transaction on a connection the Database opens and closes itself. Each
         /// call therefore commits on its own.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int ExecuteNonQueryText(object a, CommandType b, object c)
         {
             return ((Database)a).ExecuteNonQuery(b, (string)c);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void MarkUpdated()
         {
             Time.SetLastUpdatedTime();
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool OperationLogEnabled()
         {
             return Sys.EnOperaLog;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object DirById(int dirid)
         {
             return Dirs.getDirById(dirid);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool HasDirPower(int dirid, velleno.Model.OperatePower op)
         {
             return Power.chkDirPower(dirid, op);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetTempletField(int tid, object a)
         {
             return Fields.getField(tid, (string)a);
@@ -725,7 +613,6 @@ namespace velleno
         /// Passing an object that does not implement IDisposable throws InvalidCastException, and
         /// passing null throws NullReferenceException.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void DisposeObject(object a)
         {
             ((IDisposable)a).Dispose();
@@ -734,12 +621,10 @@ namespace velleno
         /// Empties the collection so the same command can be reused with a fresh set of parameters.
         /// Without this, a repeated name would be added a second time.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void ClearParameters(object a)
         {
             ((System.Data.Common.DbParameterCollection)a).Clear();
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void InitializeArrayData(object a, System.RuntimeFieldHandle b)
         {
             // Fills the array in place from a static data block identified by the field handle.

@@ -7,7 +7,6 @@ using System.Configuration;
 using System.Data;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading;
@@ -21,10 +20,8 @@ namespace velleno
     {
         /// <summary>
         /// Compares the two values as getData_setting, so both arguments must hold that type or the
-        /// cast throws InvalidCastException. The NoInlining attribute on every helper here keeps
-        /// each call a real method call rather than being folded into its caller by the JIT.
+        /// cast throws InvalidCastException.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool SettingEquals(object left, object right)
         => ((Model.getData_setting)left) == ((Model.getData_setting)right);
 
@@ -33,7 +30,6 @@ internal static bool SettingEquals(object left, object right)
 /// Negation of SettingEquals under the same cast rule; whichever == or != getData_setting defines
 /// decides the result.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool SettingNotEquals(object left, object right)
         => ((Model.getData_setting)left) != ((Model.getData_setting)right);
 
@@ -42,12 +38,10 @@ internal static bool SettingNotEquals(object left, object right)
 /// The item must be an ObjItem; tarDirID is passed through unchanged to CloneObjItem as the target
 /// directory.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallCloneObjItem(object item, int tarDirID)
         => CloneObjItem((Model.ObjItem)item, tarDirID);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallChkPower(int dirid, int tid)
         => Power.chkPower(dirid, tid);
 
@@ -56,22 +50,18 @@ internal static bool CallChkPower(int dirid, int tid)
 /// The templet argument must be a Templet; the result is whatever Power.Protected reports for the
 /// given protect mode.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallProtected(object templet, Operate protectMode)
         => Power.Protected((Model.Templet)templet, protectMode);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool GetFieldAllowNull(object field)
         => ((Model.Field)field).AllowNull;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetObjItemDirId(object item, int value)
         => ((Model.ObjItem)item).DirId = value;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetObjItemId(object item, int value)
         => ((Model.ObjItem)item).ID = value;
 
@@ -80,7 +70,6 @@ internal static void SetObjItemId(object item, int value)
 /// Casts each argument to its model type before calling Power.AllowOperate, so passing a different
 /// type fails at the cast, not inside the permission check.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallAllowOperate(object item, velleno.Model.Operate om, object tarPower, object templet)
         => Power.AllowOperate((Model.ObjItem)item, om, ((Model.TempletPower)tarPower), (Model.Templet)templet);
 
@@ -89,12 +78,10 @@ internal static bool CallAllowOperate(object item, velleno.Model.Operate om, obj
 /// Both flags are forwarded in order; swapping emptyAsTempletName and clearTagIfEnEditor compiles
 /// but changes behaviour, since both are bool.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetIdenString(object templet, object item, bool emptyAsTempletName, bool clearTagIfEnEditor)
         => getIdenString((Model.Templet)templet, (Model.ObjItem)item, emptyAsTempletName, clearTagIfEnEditor);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetThumbSetting(object viewSetting)
         => ((Model.ViewSetting)viewSetting).ThumbSetting;
 
@@ -103,22 +90,18 @@ internal static object GetThumbSetting(object viewSetting)
 /// A null collection fails with NullReferenceException; a string that is not in it simply returns
 /// false.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool StringCollectionContains(object collection, object a)
         => ((StringCollection)collection).Contains((string)a);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallFieldReadable(object field, object power)
         => Power.FieldReadable((Model.Field)field, (Model.TempletPower)power);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetQuerySrcField(Model.Query q)
         => Fields.getQuerySrcField(q);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool GetFieldEnEditor(object field)
         => ((Model.Field)field).EnEditor;
 
@@ -127,12 +110,10 @@ internal static bool GetFieldEnEditor(object field)
 /// Unlike StringCollectionContains, this accepts any ICollection and leaves the membership test to
 /// Util.ContainsItem.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallContainsItem(object collection, object item)
         => Util.ContainsItem((System.Collections.ICollection)collection, (string)item);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int CallCountCharsAsCHS(object text)
         => Util.CountCharsAsCHS((string)text);
 
@@ -140,27 +121,22 @@ internal static int CallCountCharsAsCHS(object text)
 /// <summary>
 /// Plain Math.Min; for 3 and 7 it returns 3.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int MinInt(int a, int b)
         => Math.Min(a, b);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool GetFieldIsFilePhoto(object field)
         => ((Model.Field)field).IsFilePhoto;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetFieldId(object field)
         => ((Model.Field)field).ID;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallFormatSize(long a)
         => Util.FormatSize(a);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetStringListCount(object list)
         => ((List<string>)list).Count;
 
@@ -168,12 +144,10 @@ internal static int GetStringListCount(object list)
 /// <summary>
 /// Plain Math.Max; for 3 and 7 it returns 7.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int MaxInt(int a, int b)
         => Math.Max(a, b);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallClearObjIndexCache()
         => ClearObjIndexCache();
 
@@ -182,42 +156,34 @@ internal static void CallClearObjIndexCache()
 /// Writes through the SettingsBase indexer, so the name must match a property the settings object
 /// knows.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetSettingsValue(object settings, object name, object value)
         => ((SettingsBase)settings)[(string)name] = value;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetObjIndexListCount(object list)
         => ((List<ObjIndex>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetFilterTempletId(object filter, int value)
         => ((Model.Filter)filter).TempletID = value;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetDirName(object dir)
         => ((Model.Dir)dir).DirName;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetFilterName(object filter, object value)
         => ((Model.Filter)filter).Name = (string)value;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool GetAdminMadeByOther(object power)
         => ((Model.TempletPower)power).AdminMadeByOther;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetTempletSecOptions(object templet)
         => ((Model.Templet)templet).SecOptions;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetExceptiveRoles(object secOptions)
         => ((Model.SecOptions)secOptions).ExceptiveRoles;
 
@@ -226,32 +192,26 @@ internal static object GetExceptiveRoles(object secOptions)
 /// Passes the roles straight to Users.InRoles; the current user is not an argument here, so the
 /// check depends on whatever that method reads.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallInRoles(object roles)
         => Users.InRoles((StringCollection)roles);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetFilterListCount(object list)
         => ((List<Model.Filter>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetSqlInCommand(Model.TempletRelationKey trk)
         => getSqlInCommand(trk);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallSetLastTaskChanged()
         => Time.SetLastTaskChanged();
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallDataDeleted(object templet)
         => DataDeleted((Model.Templet)templet);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallOperaLog(object message)
         => Users.OperaLog((string)message);
 
@@ -260,7 +220,6 @@ internal static void CallOperaLog(object message)
 /// The ids go through as a single string, so their format is whatever delObjItems parses; the
 /// return value is that method's count.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int CallDelObjItems(int tid, object ids)
         => delObjItems(tid, (string)ids);
 
@@ -268,7 +227,6 @@ internal static int CallDelObjItems(int tid, object ids)
 /// <summary>
 /// Uses the == or != defined on Templet, which may be reference equality if the type defines none.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool TempletNotEquals(object left, object b)
         => ((Model.Templet)left) != ((Model.Templet)b);
 
@@ -277,7 +235,6 @@ internal static bool TempletNotEquals(object left, object b)
 /// Setting RowFilter re-filters the view at once; a filter expression that does not parse throws at
 /// this point.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetRowFilter(object view, object filter)
         => ((DataView)view).RowFilter = (string)filter;
 
@@ -285,17 +242,14 @@ internal static void SetRowFilter(object view, object filter)
 /// <summary>
 /// Counts the rows left after RowFilter, not the rows in the underlying table.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetDataViewCount(object view)
         => ((DataView)view).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetRowViewValue(object rowView, object column)
         => ((DataRowView)rowView)[(string)column];
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetSerialInitValue(object rule)
         => ((Model.AutoNumberRule)rule).SerialInitValue;
 
@@ -304,7 +258,6 @@ internal static int GetSerialInitValue(object rule)
 /// After AcceptChanges every row is Unchanged and deleted rows are gone, so any later update sees
 /// no pending changes.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallAcceptChanges(object table)
         => ((DataTable)table).AcceptChanges();
 
@@ -313,12 +266,10 @@ internal static void CallAcceptChanges(object table)
 /// Monitor.Exit throws SynchronizationLockException unless the calling thread holds the lock on
 /// this same object, so it must pair with an earlier Monitor.Enter on that thread.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallMonitorExit(object lockObject)
         => Monitor.Exit(lockObject);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetAppSettings()
         => ConfigurationManager.AppSettings;
 
@@ -327,7 +278,6 @@ internal static object GetAppSettings()
 /// Returns null when the name is absent; several values under one name come back as a comma-joined
 /// string.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetNameValue(object collection, object name)
         => ((NameValueCollection)collection)[(string)name];
 
@@ -336,17 +286,14 @@ internal static object GetNameValue(object collection, object name)
 /// Two null strings compare equal and one null compares unequal; the comparison mode decides case
 /// and culture.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool StringEquals(object a, object b, StringComparison c)
         => string.Equals((string)a, (string)b, c);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallIsMatchRule(object content, object ruleContent, DataType dataType)
         => Comm.IsMatchRule((string)content, (string)ruleContent, dataType);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetMatchEnumerator(object matches)
         => ((MatchCollection)matches).GetEnumerator();
 
@@ -354,17 +301,14 @@ internal static object GetMatchEnumerator(object matches)
 /// <summary>
 /// The evaluator runs once per match, and its return value replaces that match in the result.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object RegexReplaceWithEvaluator(object regex, object input, object eval)
         => ((Regex)regex).Replace((string)input, (MatchEvaluator)eval);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallNoCond(object s)
         => DbHelper.NoCond((string)s);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetSecCondition(object secOptions)
         => ((Model.SecOptions)secOptions).Condition;
 
@@ -372,12 +316,10 @@ internal static object GetSecCondition(object secOptions)
 /// <summary>
 /// In the replacement text, $ sequences such as $1 are substitution tokens, not literal characters.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object RegexReplace(object regex, object input, object sec)
         => ((Regex)regex).Replace((string)input, (string)sec);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallClearSql(object s)
         => ClearSql((string)s);
 
@@ -386,7 +328,6 @@ internal static object CallClearSql(object s)
 /// Compiles or reuses the pattern on every call, so patterns that are not valid regular expressions
 /// throw ArgumentException.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object RegexReplacePattern(object s, object pt, object eval)
         => Regex.Replace((string)s, (string)pt, (MatchEvaluator)eval);
 
@@ -394,32 +335,26 @@ internal static object RegexReplacePattern(object s, object pt, object eval)
 /// <summary>
 /// CommandTimeout is in seconds, and 0 means no limit; a negative value throws ArgumentException.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void SetCommandTimeout(object command, int value)
         => ((DbCommand)command).CommandTimeout = value;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetUnionKeysCountCmd(object templet)
         => getUnionKeysCountCmd((Model.Templet)templet);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetOperationCondition(object operation)
         => ((Operation)operation).Condition;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetActionListCount(object list)
         => ((List<Model.Action>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetIntListCount(object list)
         => ((List<int>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetValidatorMsg(object templet)
         => ((Model.Templet)templet).ValidatorMsg;
 
@@ -427,32 +362,26 @@ internal static object GetValidatorMsg(object templet)
 /// <summary>
 /// Rollback throws if the transaction has already been committed or rolled back.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void CallRollback(object transaction)
         => ((DbTransaction)transaction).Rollback();
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetUnionKeys(object templet)
         => ((Model.Templet)templet).UnionKeys;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetNumberFormat(object field)
         => ((Model.Field)field).NumberFormat;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallSelectFromQuery(object expr)
         => DbHelper.SelectFromQuery((string)expr);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetSqlCond(object where)
         => DbHelper.getSqlCond((string)where);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallProtectedConditionally(object templet, Operate protectMode)
         => Power.ProtectedConditionally((Model.Templet)templet, protectMode);
 
@@ -461,12 +390,10 @@ internal static bool CallProtectedConditionally(object templet, Operate protectM
 /// The returned connection is closed; call OpenConnection before use, and the caller must dispose
 /// it.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallCreateConnection(object database)
         => ((Database)database).CreateConnection();
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallTrimStr(object text, int maxChars)
         => Util.TrimStr((string)text, maxChars);
 
@@ -475,7 +402,6 @@ internal static object CallTrimStr(object text, int maxChars)
 /// Runs the command inside the given transaction, so the command's connection must be the
 /// transaction's connection.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object ExecuteScalarCommand(object database, object command, object transaction)
         => ((Database)database).ExecuteScalar((DbCommand)command, (DbTransaction)transaction);
 
@@ -483,17 +409,14 @@ internal static object ExecuteScalarCommand(object database, object command, obj
 /// <summary>
 /// Returns the first column of the first row, or null when the query gives no rows.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object ExecuteScalarText(object database, object transaction, CommandType commandType, object commandText)
         => ((Database)database).ExecuteScalar((DbTransaction)transaction, commandType, (string)commandText);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetAutoNumberRule(object field)
         => ((Model.Field)field).AutoNumberRule;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool GetRandomString(object rule)
         => ((Model.AutoNumberRule)rule).RandomString;
 
@@ -501,17 +424,14 @@ internal static bool GetRandomString(object rule)
 /// <summary>
 /// The value is a byte, so the digit count it gives can only be 0 to 255.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static byte GetSerialDigit(object rule)
         => ((Model.AutoNumberRule)rule).SerialDigit;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetTimeFormat(object rule)
         => ((Model.AutoNumberRule)rule).TimeFormat;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void OpenConnection(object connection)
         => ((DbConnection)connection).Open();
 
@@ -520,12 +440,10 @@ internal static void OpenConnection(object connection)
 /// The caller owns the returned reader and must dispose it before running another command on the
 /// same transaction's connection.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object ExecuteReaderText(object database, object transaction, CommandType commandType, object commandText)
         => ((Database)database).ExecuteReader((DbTransaction)transaction, commandType, (string)commandText);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetSuffix(object rule)
         => ((Model.AutoNumberRule)rule).Suffix;
 
@@ -533,7 +451,6 @@ internal static object GetSuffix(object rule)
 /// <summary>
 /// The return value is the number of rows the provider reports as affected.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int ExecuteNonQueryCommand(object database, object command)
         => ((Database)database).ExecuteNonQuery((DbCommand)command);
 
@@ -541,7 +458,6 @@ internal static int ExecuteNonQueryCommand(object database, object command)
 /// <summary>
 /// Takes any Component, so a DbCommand or DbConnection can be disposed through it.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static void DisposeComponent(object component)
         => ((System.ComponentModel.Component)component).Dispose();
 
@@ -549,77 +465,62 @@ internal static void DisposeComponent(object component)
 /// <summary>
 /// Valid only after MoveNext has returned true on the enumerator.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetEnumeratorCurrent(object enumerator)
         => ((StringEnumerator)enumerator).Current;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetStringCollectionEnumerator(object collection)
         => ((StringCollection)collection).GetEnumerator();
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallMayasUnionKey(object field)
         => Fields.MayasUnionKey((Model.Field)field);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetCondValue(object field, object s)
         => getCondValue((Model.Field)field, s);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallCheckAcLimit(object field, AutoComplete ac, object pot)
         => CheckAcLimit((Model.Field)field, ac, pot);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetValidator(object templet)
         => ((Model.Templet)templet).Validator;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetRelationListCount(object list)
         => ((List<Model.Relation>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetInvalidMsg(object cur)
         => getInvalidMsg((Model.Templet)cur);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static Model.UserAttrs GetUserAttrs()
         => Sys.UserAttrs;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetDefaultVal(object field)
         => ((Model.Field)field).DefaultVal;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool StringContains(object text, object value)
         => ((string)text).Contains((string)value);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static byte GetSecLevel(object item)
         => ((Model.ObjItem)item).SecLevel;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int GetFilterConditionListCount(object list)
         => ((List<Model.FilterCondition>)list).Count;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallIsDbNullOrNull(object value)
         => Util.IsDbNullOrNull(value);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetCharArray(object text)
         => ((string)text).ToCharArray();
 
@@ -627,7 +528,6 @@ internal static object GetCharArray(object text)
 /// <summary>
 /// Decimal equality ignores trailing zeros, so 1.0 and 1.00 are equal.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool DecimalEquals(decimal a, decimal b)
         => a == b;
 
@@ -635,12 +535,10 @@ internal static bool DecimalEquals(decimal a, decimal b)
 /// <summary>
 /// Throws OverflowException rather than wrapping when the product exceeds the decimal range.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static decimal DecimalMultiply(decimal a, decimal b)
         => a * b;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool DecimalLessOrEqual(decimal a, decimal b)
         => a <= b;
 
@@ -649,7 +547,6 @@ internal static bool DecimalLessOrEqual(decimal a, decimal b)
 /// Culture-sensitive comparison that sorts null before any string; the result is negative, zero or
 /// positive.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static int StringCompare(object strA, object strB)
         => string.Compare((string)strA, (string)strB);
 
@@ -657,17 +554,14 @@ internal static int StringCompare(object strA, object strB)
 /// <summary>
 /// Compares Ticks only, so two times of different DateTimeKind are not converted before comparison.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool DateLessOrEqual(DateTime a, DateTime b)
         => a <= b;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool DateGreaterOrEqual(DateTime a, DateTime b)
         => a >= b;
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool CallIsHtmlValue(object field)
         => Fields.IsHtmlValue((Model.Field)field);
 
@@ -675,7 +569,6 @@ internal static bool CallIsHtmlValue(object field)
 /// <summary>
 /// With an empty b the result is always true; a null a throws NullReferenceException.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static bool StringEndsWith(object a, object b, StringComparison c)
         => ((string)a).EndsWith((string)b, c);
 
@@ -685,12 +578,10 @@ internal static bool StringEndsWith(object a, object b, StringComparison c)
 /// <summary>
 /// The caller must dispose the returned hash object.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CreateMd5()
         => System.Security.Cryptography.MD5.Create();
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetUtf8Encoding()
         => Encoding.UTF8;
 
@@ -699,7 +590,6 @@ internal static object GetUtf8Encoding()
 /// For MD5 the result is always 16 bytes whatever the input length; a null data array throws
 /// ArgumentNullException.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object ComputeHash(object algorithm, object data)
         => ((System.Security.Cryptography.HashAlgorithm)algorithm).ComputeHash((byte[])data);
 
@@ -707,27 +597,22 @@ internal static object ComputeHash(object algorithm, object data)
 /// <summary>
 /// Throws if the column is DBNull or is not a string, so check CallIsDbNullOrNull first.
 /// </summary>
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object GetRecordString(object record, int index)
         => ((IDataRecord)record).GetString(index);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallDecodeBase64(object text)
         => Util.DecodeBase64((string)text);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallGetValue(int tid, object field, int rid)
         => getValue(tid, (string)field, rid);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static object CallSqlLogicExp(LogicOperator logic, object sql, object s)
         => sqlLogicExp(logic, (string)sql, (string)s);
 
 
-[MethodImpl(MethodImplOptions.NoInlining)]
 internal static DataOpera GetDataOpera(object workFlow)
         => ((Model.WorkFlow)workFlow).DataOpera;
     }
