@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using velleno.Model;
@@ -10,7 +9,6 @@ namespace velleno
 {
     public static partial class Ais
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static byte[] BuildImagePdf(string source)
         {
             // The PDF is built by hand as a single page: objects 1 to 5, then the xref table, the
@@ -64,7 +62,6 @@ namespace velleno
                 return memoryStream.ToArray();
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static byte[] CombineBytes(params byte[][] chunks)
         {
             // The total length is summed over every chunk before the null check below, so a null
@@ -82,13 +79,11 @@ namespace velleno
             }
             return result;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void WriteAscii(Stream stream, string text)
         {
             byte[] array = Encoding.ASCII.GetBytes(text);
             stream.Write(array, 0, array.Length);
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string SummarizeFileInputError(string text)
         {
             if (string.IsNullOrWhiteSpace(text))
@@ -125,7 +120,6 @@ namespace velleno
             }
             return text.Substring(0, 160) + "…";
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string DescribeCapabilities(AiDocumentCapabilities probe)
         {
             if (probe == null)
@@ -157,7 +151,6 @@ namespace velleno
             }
             return stringBuilder.ToString();
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddCapability(List<string> enabled, List<string> unsupported, string name, CapabilityStatus status, FileInputMode mode)
         {
             if (status == CapabilityStatus.Supported)
@@ -170,7 +163,6 @@ namespace velleno
             // Every status other than Enabled is listed as unsupported.
             unsupported.Add(name);
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string DescribeMissingCapabilities(AiApp app, AiDocumentCapabilities probe)
         {
             List<string> parts = new List<string>
@@ -184,7 +176,6 @@ namespace velleno
             }
             return string.Join(" ", parts.ToArray());
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static double[] ParseEmbedding(string responseText)
         {
             if (string.IsNullOrWhiteSpace(responseText))
@@ -225,7 +216,6 @@ namespace velleno
             }
             return vector;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ResolveProviderEndpoint(string endpoint, string provider)
         {
             if (string.IsNullOrWhiteSpace(endpoint))
@@ -319,7 +309,6 @@ namespace velleno
             }
             return text;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ResolvePaddleOcrEndpoint(string endpoint)
         {
             if (string.IsNullOrWhiteSpace(endpoint))
@@ -343,7 +332,6 @@ namespace velleno
             }
             return text;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ResolveMistralOcrEndpoint(string endpoint)
         {
             if (string.IsNullOrWhiteSpace(endpoint))
@@ -365,7 +353,6 @@ namespace velleno
             }
             return text;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string BuildGeminiGenerateUrl(string url, string model, string apiKey)
         {
             // When no URL is given, the model name is inserted into the path unescaped.
@@ -384,7 +371,6 @@ namespace velleno
             }
             return AppendKeyParam(text, apiKey);
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string BuildGeminiUploadUrl(string url, string apiKey)
         {
             // The upload URL always uses the public upload host. Only the API version is taken

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Threading.Tasks;
-using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
 using Newtonsoft.Json.Linq;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -20,7 +19,6 @@ namespace velleno
 	public static partial class Ais
 	{
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AiArticle WriteArticle(string appid, string userPrompt, out string json)
 		{
 			var app = Sys.Ai.getApp(appid) ?? throw new Exception("未找到指定的 AI 应用！");
@@ -78,7 +76,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string MakeLayout(string appid, string userPrompt)
 		{
 			var app = Sys.Ai.getApp(appid) ?? throw new Exception("未找到指定的 AI 应用！");
@@ -88,19 +85,16 @@ namespace velleno
 			return text;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AiChatResponse Chat(AiApp app, string userName, List<int> tids, string userPrompt, string activeUrl, string activeContent, string selection, out string json)
 		{
 			return Chat(app, userName, tids, userPrompt, activeUrl, activeContent, selection, null, out json);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AiChatResponse Chat(AiApp app, string userName, List<int> tids, string userPrompt, string activeUrl, string activeContent, string selection, object analysisData, out string json)
 		{
 			return Chat(app, userName, tids, userPrompt, activeUrl, activeContent, selection, analysisData, null, out json);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AiChatResponse Chat(AiApp app, string userName, List<int> tids, string userPrompt, string activeUrl, string activeContent, string selection, object analysisData, object helpData, out string json)
 		{
 			#region 根据上下文查询 table
@@ -272,7 +266,6 @@ namespace velleno
             #endregion
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object BuildHelpAssistContext(string activeUrl, string userPrompt, bool hasHelpData)
         {
             if (hasHelpData == false)
@@ -316,7 +309,6 @@ namespace velleno
             };
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool TryGetTempletIdFromUrl(string activeUrl, out int tid)
         {
             tid = 0;
@@ -332,7 +324,6 @@ namespace velleno
             return m.Success && int.TryParse(m.Groups[1].Value, out tid) && tid > 0;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetFieldHelp(Field field)
         {
             var dataType = field.DataType.Name();
@@ -353,7 +344,6 @@ namespace velleno
             };
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetCalculateQueryHelp(Field field)
         {
             var query = field.Query.Value;
@@ -372,7 +362,6 @@ namespace velleno
             };
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetQuerySourceFieldHelp(Templet templet, string sourceField)
         {
             if (string.IsNullOrEmpty(sourceField))
@@ -391,7 +380,6 @@ namespace velleno
             };
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool LooksLikeHtmlContent(string text)
         {
             if (string.IsNullOrWhiteSpace(text))

@@ -33,7 +33,6 @@ namespace velleno
         /// Saves one question and answer pair and returns the ID of the assistant row, which later
         /// calls pass as msgid.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static int SaveTalk(string appid, string input, string json,
                                    string intent, string userName, DateTime askTime,
                                    bool spendTryTimes = true)
@@ -101,7 +100,6 @@ namespace velleno
             return msgid;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void UpdateAiResponse(int msgid, string json, string intent, string userName)
         {
             if (msgid <= 0) throw new ArgumentOutOfRangeException("msgid");
@@ -124,7 +122,6 @@ namespace velleno
         /// </summary>
         /// <param name="count"></param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<AiMsgRecord> GetLastMsgs(string userName, int count)
         {
             return GetLastMsgs(userName, count, null);
@@ -136,7 +133,6 @@ namespace velleno
         /// <param name="userName"></param>
         /// <param name="count"></param>
         /// <param name="appid">当非空时, 只返回该 appid 的记录; 为空时保持原逻辑, 排除 kb:* 前缀</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<AiMsgRecord> GetLastMsgs(string userName, int count, string appid)
         {
             var db = Sys.db;
@@ -185,7 +181,6 @@ namespace velleno
         /// </summary>
         /// <param name="msgid"></param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static AiChatResponse GetAiResponse(int msgid)
         {
             var json = Sys.db.ExecuteScalar(CommandType.Text, "select Content from AI_Message where ID = " + msgid) as string;
@@ -200,20 +195,17 @@ namespace velleno
         /// </summary>
         /// <param name="msgid"></param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string GetAiAppId(int msgid)
         {
             // Returns null when no row has this ID.
             return Sys.db.ExecuteScalar(CommandType.Text, "select AppId from AI_Message where ID = " + msgid) as string;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void ClearMessages(string userName)
         {
             ClearMessages(userName, null);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void ClearMessages(string userName, string appid)
         {
             // Refusing an empty user name stops the delete from matching rows without a user.
@@ -245,7 +237,6 @@ namespace velleno
         /// format == Html 时把 Markdown 渲染为 HTML 并包裹在 <div class="htmlBox"> 中以便前端保留 HTML 渲染；
         /// 其他格式把原始换行符（\r\n / \n / \r）替换为 <br />，不带包裹。
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string RenderReply(string reply, ReplyFormat format = ReplyFormat.text)
         {
             // Null, empty and whitespace replies are returned unchanged.

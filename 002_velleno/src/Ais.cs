@@ -9,7 +9,6 @@ using System.IO.Compression;
 using System.Linq;
 using System.Net.Http;
 using System.Net.Http.Headers;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading.Tasks;
@@ -39,7 +38,6 @@ namespace velleno {
 
         private static readonly string workKey;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static velleno.Model.Prompts InitPrompts() {
             string css = File.ReadAllText(Sys.AppPath + "App_Data\\AI\\" + "basic.css");
             string rule = File.ReadAllText(Sys.AppPath + "App_Data\\AI\\" + "artJson.ai");
@@ -56,7 +54,6 @@ namespace velleno {
         }
 
         // 收集文件监控信息
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Dictionary<string, DateTime> GetWrites() {
             // The last-write map is persisted as JSON in the Vars row whose key is LastWrite.
             // Unreadable JSON is treated like a missing value.
@@ -80,7 +77,6 @@ namespace velleno {
         }
 
         // 请求大模型
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static async Task<string> CallAsync(velleno.Model.AiApp app, velleno.Model.AiContext context, string format = null) {
             // 取接口对象
             if (app == null) {
@@ -102,7 +98,6 @@ namespace velleno {
         }
 
         // 请求向量化接口
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static async Task<double[]> CallEmbeddingAsync(velleno.Model.AiApp app, string input) {
             // 取接口对象
             if (app == null) {
@@ -143,14 +138,12 @@ namespace velleno {
         }
 
         // 请求向量化接口（同步版本）
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static double[] CallEmbedding(velleno.Model.AiApp app, string input) {
             // Task.Run moves the async work off the caller's synchronization context before
             // blocking, which avoids a deadlock under ASP.NET.
             return Task.Run(() => CallEmbeddingAsync(app, input)).GetAwaiter().GetResult();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         // 探测文档转换是否可用，比如大模型是否支持PDF
         public static velleno.Model.AiDocumentCapabilities ProbeDocumentConversionCapability(velleno.Model.AiApp app, out string message) {
             // The summary is built from the result whether the probe succeeded or not, since
@@ -160,7 +153,6 @@ namespace velleno {
             return re;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         // 探测文档转换能力
         public async static Task<velleno.Model.AiDocumentCapabilities> ProbeDocumentConversionCapabilityAsync(velleno.Model.AiApp app) {
             if (app == null) {
@@ -234,12 +226,10 @@ namespace velleno {
             return capabilities;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string ConvertDocumentToMarkdown(velleno.Model.AiApp app, string inputPath) {
             return Task.Run(() => ConvertDocumentToMarkdownAsync(app, inputPath)).GetAwaiter().GetResult();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         // 把 PDF/Word 等文档交给大模型接口，得到 Markdown 文本
         public async static Task<string> ConvertDocumentToMarkdownAsync(velleno.Model.AiApp app, string inputPath) {
             if (app == null) {
@@ -275,12 +265,10 @@ namespace velleno {
         }
 
         // 百度 PaddleOCR 可直接识别 PDF 和图片
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsBaiduOcrInput(velleno.Model.AiApp app, string mime) {
             return GetProtocol(app) == velleno.Model.AiApiProtocol.BaiduPaddleOcr && (string.Equals(mime, "application/pdf", StringComparison.OrdinalIgnoreCase) || IsImageMimeType(mime));
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<velleno.Model.FileInputMode> GetDocumentConversionInputModeCandidates(velleno.Model.AiApp app) {
             var candidates = new List<velleno.Model.FileInputMode>();
             switch (GetProtocol(app)) {
@@ -313,7 +301,6 @@ namespace velleno {
             return candidates.Distinct().ToList();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private async static Task<DocumentModeResult> FindWorkingDocumentInputModeAsync(velleno.Model.AiApp app, string inputPath, string marker, IEnumerable<velleno.Model.FileInputMode> candidateModes) {
             var mime = GetMimeTypeForDocumentConversion(inputPath);
             if (!IsDocumentConversionMimeType(mime) && !IsBaiduOcrInput(app, mime)) {
@@ -346,7 +333,6 @@ namespace velleno {
             return new DocumentModeResult { Success = true, Mode = velleno.Model.FileInputMode.InlineBase64, Error = "" };
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddDocumentInputMode(velleno.Model.AiDocumentCapabilities capabilities, velleno.Model.FileInputMode mode) {
             if (mode == velleno.Model.FileInputMode.None) {
                 return;
@@ -364,7 +350,6 @@ namespace velleno {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string GetDocumentInputModeName(velleno.Model.FileInputMode mode) {
             switch (mode) {
                 case velleno.Model.FileInputMode.InlineBase64: return "InlineBase64";
@@ -377,7 +362,6 @@ namespace velleno {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static velleno.Model.AiApiProtocol GetProtocol(velleno.Model.AiApp app) {
             var endpoint = (app.Endpoint ?? string.Empty).Trim().TrimEnd('/');
             // An endpoint ending in "/responses" takes precedence over ModelType. Trailing slashes
@@ -407,18 +391,15 @@ namespace velleno {
         }
 
         // 探测用的提示词
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string GetProbePrompt(string marker) {
             return "请读取这个测试文件，只返回其中出现的标记字符串。如果没有识别到，请返回空字符串。";
         }
 
         // 文档转 Markdown 的提示词
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string GetConversionPrompt(string fileName) {
             return "请将附件文档转换为完整、干净的 Markdown。要求：保留标题层级、段落、列表和表格；图片或图表请用简短文字说明；不要输出解释、寒暄或代码块围栏。文件名：" + fileName;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private async static Task<string> CallProtocolAsync(velleno.Model.AiApp app, string inputPath, string prompt, velleno.Model.FileInputMode mode) {
             var mime = GetMimeTypeForDocumentConversion(inputPath);
             switch (GetProtocol(app)) {
@@ -432,7 +413,6 @@ namespace velleno {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private async static Task<string> CallGeminiDocumentAsync(velleno.Model.AiApp app, string inputPath, string prompt, string mime) {
             if (app == null) {
                 throw new Exception("没有启用AI应用");
@@ -496,7 +476,6 @@ namespace velleno {
         }
 
         // 组装 Responses 协议的文档输入
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<object> GetResponsesDocumentInput(string prompt, string mime, string data, string fileName) {
             var input = new List<object> {
                 new {
@@ -523,7 +502,6 @@ namespace velleno {
         }
 
         // 组装对话协议的文档消息
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<object> GetSseSsrDocumentMessages(string prompt, string mime, string data, string fileName) {
             var content = new List<object> {
                 new {
@@ -552,7 +530,6 @@ namespace velleno {
             return content;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ExtractBaiduOcrText(string json) {
             if (string.IsNullOrWhiteSpace(json)) {
                 return string.Empty;
@@ -590,7 +567,6 @@ namespace velleno {
             return string.Join("\n\n", results.ToArray());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddText(List<string> results, JToken item) {
             var value = item?.ToString();
             // Blank values are dropped and the rest trimmed, so the join never produces empty
@@ -600,7 +576,6 @@ namespace velleno {
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private async static Task<string> CallBaiduOcrAsync(velleno.Model.AiApp app, string inputPath, string inputUrl, string mime) {
             if (app == null) {
                 throw new Exception("没有启用AI应用");

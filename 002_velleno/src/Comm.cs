@@ -14,7 +14,6 @@ using System.Web.UI;
 using velleno.Model;
 using System.Data.Common;
 using System.Web.UI.WebControls;
-using System.Runtime.CompilerServices;
 using System.Management;
 using System.Net.NetworkInformation;
 using System.Diagnostics.CodeAnalysis;
@@ -218,7 +217,6 @@ namespace velleno
             Time.SetLastUpdatedTime();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Comm()
         {
             // Created before the try block so the clean timer at the end of the constructor can
@@ -391,7 +389,6 @@ namespace velleno
         /// <param name="isPhoto">限制图片</param>
         /// <param name="forClient">用于客户端的正则</param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getUploadAllowedExts(bool isPhoto, bool forClient)
         {
             // forClient adds an extra leading backslash so the pattern still reads as \.(…)$ after
@@ -412,7 +409,6 @@ namespace velleno
         /// </summary>
         /// <param name="content"></param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string CssInline(string content)
         {
             // The theme stylesheet is put in front of the content so the inliner applies its rules
@@ -441,7 +437,6 @@ namespace velleno
         /// <param name="format">数值格式</param>
         /// <param name="withFix">是否带货币符号及单位</param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getDoubleTxt(decimal d, NumberFormat format, bool withFix)
         {
             string fmt, prefix, suffix;
@@ -513,7 +508,6 @@ namespace velleno
         /// 下载指定文件
         /// </summary>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool AllowDownload(FileInfo fi)
         {
             // Every check below compares the lowercased folder path by suffix. Only the listed
@@ -548,7 +542,6 @@ namespace velleno
         /// 记录命令
         /// </summary>
         /// <param name="cmd"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void LogCommand(DbCommand cmd)
         {
             // Writes the SQL text and then one line per parameter in the form name:DbType:value.
@@ -564,7 +557,6 @@ namespace velleno
         /// 从工作数据表中取出记录总数
         /// </summary>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int getRecordCount()
         {
             // Totals records across every table named by a template.
@@ -608,7 +600,6 @@ namespace velleno
         /// <param name="strRegex"></param>
         /// <param name="dataType"></param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsMatchRule(string input, string strRegex, DataType dataType)
         {
             string[] mines = null;
@@ -654,7 +645,6 @@ namespace velleno
         /// </summary>
         /// <param name="url"></param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void SendHttpRequest(string url)
         {
             // Relative paths are made absolute against the current site, then the request is sent
@@ -666,7 +656,6 @@ namespace velleno
             WebRequest.Create(url).GetResponse().Close();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getFullUrl(string relPath, bool useOutLink = false)
         {
             // Null, empty, already absolute and base64 data URLs are returned unchanged.
@@ -736,7 +725,6 @@ namespace velleno
         /// <param name="dbType"></param>
         /// <param name="objValue"></param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static bool TryParseValue(string tempValue, DbType dbType, out object objValue)
         {
             // Every failure returns false with a null value. This includes the exception thrown
@@ -778,7 +766,6 @@ namespace velleno
         /// 删除重复文件
         /// </summary>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int delRepetFiles()
         {
             // Merges byte-identical uploads. Every database reference to a duplicate is rewritten
@@ -847,7 +834,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// Returns a map from the kept file name to the names of its byte-identical duplicates in
         /// the same folder. Subfolders are not scanned.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Dictionary<string, List<string>> getRepeatFiles(string dirPath)
         {
             string sizeKey;
@@ -920,7 +906,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// <summary>
         /// 整理数据库
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int CleanUploadedFiles()
         {
             // Deletes every file in the two upload folders whose name is not referenced by any
@@ -1014,7 +999,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// Reloads the named cached tables in place. Each table keeps its object identity, so
         /// existing references stay valid. An unknown name throws from the sqls lookup.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void RefreshGlobalDs(params string[] tableNames)
         {
             Database db = Sys.db;
@@ -1075,7 +1059,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// 更新公共静态DataSet
         /// </summary>
         /// <param name="tableName"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void UpdateGlobalDs(string tableName)
         {
             // Writes pending row changes in a cached table back to the database in one
@@ -1221,7 +1204,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// <summary>
         /// 获取侧边栏布局状态
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Sidebars getSidebars()
         {
             // If no stored layout exists, or it cannot be deserialized into a value, a default
@@ -1231,7 +1213,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// <summary>
         /// 获取首页布局状态
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Homes getHomes()
         {
             return Util.BinDeserialize<Homes>(Sys.db.ExecuteScalar(CommandType.Text, "select BinValue from Vars where [Key] = 'Homes'")) ?? new Homes();
@@ -1241,7 +1222,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// 保存左侧栏状态
         /// </summary>
         /// <param name="bars"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void setSidebars(Sidebars bars)
         {
             byte[] bytes = Util.BinSerialiaze(bars);
@@ -1268,7 +1248,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         /// 保存首页布局状态
         /// </summary>
         /// <param name="homeLayouts"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void setHomes(Homes homeLayouts)
         {
             byte[] bytes = Util.BinSerialiaze(homeLayouts);
@@ -1292,7 +1271,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void SaveViewState(string key, ViewStatePack pack)
         {
             Database db = Sys.db;
@@ -1321,7 +1299,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
                     cmd.Dispose();
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Pair GetViewState(string key)
         {
             Database db = Sys.db;
@@ -1342,7 +1319,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
         {
             public static readonly LicenseTask Instance = new LicenseTask();
 
-            [MethodImpl(MethodImplOptions.NoInlining)]
             internal void Run()
             {
                 try
@@ -1382,7 +1358,6 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
             /// </summary>
             public DateTime NextClean;
 
-            [MethodImpl(MethodImplOptions.NoInlining)]
             internal void Clean(object sender, System.Timers.ElapsedEventArgs e)
             {
                 DateTime dt1;

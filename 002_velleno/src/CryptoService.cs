@@ -12,7 +12,6 @@ namespace velleno
         static SymmetricAlgorithm mCSP = new RijndaelManaged();
         static string strKey = "CRYPTO_KEY_PLACEHOLDER";
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static byte[] getKey()
         {
             string sTemp = strKey;
@@ -32,7 +31,6 @@ namespace velleno
             return System.Text.Encoding.ASCII.GetBytes(sTemp);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static byte[] getIV()
         {
             string sTemp = "CRYPTO_IV_PLACEHOLDER";
@@ -53,7 +51,7 @@ namespace velleno
             return System.Text.Encoding.ASCII.GetBytes(sTemp);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static string Encrypto(string Source)
         {
             Byte[] bIn = System.Text.Encoding.UTF8.GetBytes(Source);
@@ -73,7 +71,7 @@ namespace velleno
             return Convert.ToBase64String(ms.ToArray());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static string Decrypto(string Source)
         {
             // nothing decrypts to nothing, as on .NET (Mono's decryptor refuses an empty final block)
@@ -92,13 +90,11 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string TimedEncrypto(string text)
         {
             return Encrypto(text + "," + Time.getTimestamp().ToString());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool TimedDecrypto(string code, out string src, double indate = 12 * 3600)
         {
             src = null;

@@ -6,7 +6,6 @@ using System.Collections.Specialized;
 using System.Data;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading;
@@ -21,7 +20,6 @@ namespace velleno
         /// Builds the search command for a templet from folder, field, keyword and sort settings,
         /// and returns the fields whose dynamic type still needs processing.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Command getCommand(SearchSetting ss, Templet t, SortSetting st, List<Filter> fcs)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
@@ -442,7 +440,6 @@ namespace velleno
         /// Builds, per templet that relates to the source, a count of its rows that are linked to
         /// rows written by wbName at fetchTime.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Dictionary<string, DbCommand> getCountCmds(Templet source, string wbName, DateTime fetchTime)
         {
             Templet tTarget = source;
@@ -494,7 +491,6 @@ namespace velleno
         /// A filter on the Builder and LastModified fields, joined by AND, picks out one imported
         /// batch.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Filter newFilter(int tid, string wbName, DateTime fetchTime)
         {
             Filter f = new Filter(tid);
@@ -515,7 +511,6 @@ namespace velleno
             return f;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void DataDeleted(Templet t)
         {
             if (t.Carryovers != null)
@@ -534,14 +529,12 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void CarryoverUpdated(int tid, Carryover c)
         {
             // Dropping the key lets the next change to this carry-over start a new collection run.
             GxUHjIl6t8.TryRemove(c.UniqueKey(tid), out _);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void sData(Templet t, Carryover c)
         {
             if (c != null && t != null)

@@ -8,7 +8,6 @@ using System.Data;
 using System.Data.Common;
 using System.IO;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Web;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -22,7 +21,6 @@ namespace velleno
         /// <summary>
         /// 获取对象的内容描述
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getDescription(ObjItem objItem, int count, bool allowHTML, params string[] excludeFields)
         {
             StringBuilder needStrB = new StringBuilder(); StringBuilder firstField = new StringBuilder();
@@ -191,7 +189,6 @@ namespace velleno
         /// <param name="maxRecords">最大记录数</param>
         /// <param name="fields">要读取的字段集合</param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjItem> getEditableObjItems(Templet t, Field keyField, string keyValue, TempletPower tp, int maxRecords, List<Field> fields, out int total)
         {
             int tid = t.ID;
@@ -277,7 +274,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static DbCommand getSqlInCommand(TempletRelationKey trk)
         {
             Filter new_filter = Util.FullClone(trk.Relation.ProtectCondition);
@@ -291,7 +287,6 @@ namespace velleno
 
         #region [Data.cs] GetObjItems 得到数据集limit and count by indexes
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjItem> getObjItems(Templet t, getData_setting setting, List<Field> fields
             , bool? cacheIdxes, bool needOrder, out int total, bool ignorePower = false)
         {
@@ -347,7 +342,6 @@ namespace velleno
             return getObjItemsByIndexes(t, objIndexes, fields, needOrder);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static List<ObjIndex> GetObjIndexesTrunk(List<ObjIndex> li, int pIndex, int pSize)
         {
             int total = li.Count;
@@ -364,7 +358,6 @@ namespace velleno
         /// <summary>
         /// 跳过求objIndexes，直接读出所需收据对象集合
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjItem> SelectObjItems(Templet t, Filter filter, Filter dynFilter, Filter manualFilter, LogicOperator logicOperator, SortSetting sort, List<Field> fields, int count)
         {
             string filterLogic = "";
@@ -454,7 +447,6 @@ namespace velleno
 
         #region [Data.cs] 缓存存储实现，换页时候不需要再次查询全部数据
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void RemoveObjIndex(int tid, List<ObjIndex> delList)
         {
             DataIndexCache cache = HttpContext.Current.Session["CurObjIndexes"] as DataIndexCache;
@@ -468,7 +460,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void AddObjIndex(int tid, int rid, int pageIndex, int pageSize)
         {
             DataIndexCache cache = HttpContext.Current.Session["CurObjIndexes"] as DataIndexCache;
@@ -498,7 +489,6 @@ namespace velleno
         /// <summary>
         /// 得到对象的数量
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int getCount(int tid, getData_setting setting)
         {
             if (setting == null) return 0;
@@ -512,7 +502,6 @@ namespace velleno
         /// 得到对象的索引值列表
         /// </summary>
         /// <returns>索引值列表</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjIndex> getCurrentObjIndexes(int? intSerial, out getData_setting setting)
         {
             DataIndexCache cache = HttpContext.Current.Session["CurObjIndexes"] as DataIndexCache;

@@ -5,7 +5,6 @@ using System.Data;
 using System.Data.Common;
 using System.Data.OleDb;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Web;
 using System.Xml;
 
@@ -17,7 +16,6 @@ namespace velleno
 {
     public static partial class DbHelper
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void V_2_0_5_4(Database db)
         {
             //V1的部分信息已经通过系统升级时自动保存在了新版的Templets表 ViewSetting字段里,这里要做一个转存的工作
@@ -153,7 +151,6 @@ namespace velleno
             TryExecute(db, "ALTER TABLE [Fields] DROP COLUMN [RowIndex_MultiColEdit]");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddUserWeixin(Database db)
         {
             if (Sys.IsAccess)
@@ -179,7 +176,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddAppSendColumns(Database db)
         {
             if (Sys.IsAccess)
@@ -206,7 +202,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void V_2_0_5_5(Database db)
         {
             if (Sys.IsAccess)
@@ -221,7 +216,6 @@ namespace velleno
             db.ExecuteNonQuery(CommandType.Text, "update [Remind] set [CheckMoment] = 1 where [CheckMoment] is null and LoopCycle is not null and LoopCycle not like ''");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddRoleUserAdmin(Database db)
         {
             if (Sys.IsAccess)
@@ -243,7 +237,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void Upgrade17(Database db)
         {
             TryExecute(db, "create index SX_Time on Info ([Time] desc)");

@@ -3,7 +3,6 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Data.Common;
 using System.Collections.Generic;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Model;
 
@@ -11,7 +10,6 @@ namespace velleno
 {
 	public static partial class DbHelper
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void AddTempletValidator(Database db)
 		{
 			#region 5.0改造
@@ -50,7 +48,6 @@ namespace velleno
 		#region 下一个可用版本号 21
 
 		/// <summary>升级到V20</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpVers20(Database db)
 		{
 			#region 改造插入与修改表单
@@ -136,7 +133,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V19</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpVers19(Database db)
 		{
 			#region 添加令牌表
@@ -152,7 +148,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V18</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void AddInfoAudited(Database db)
 		{
 			#region 改造 Info，InfoComment 表
@@ -176,7 +171,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V17</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpVers17(Database db)
 		{
 			#region 3.0 插入 [Plans] 表
@@ -203,7 +197,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V16</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpVers16(Database db)
 		{
 			#region 插入[AppBinds] 表
@@ -223,7 +216,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V15</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void AddUserMore(Database db)
 		{
 			// 增加一个　More 字段
@@ -235,7 +227,6 @@ namespace velleno
 		}
 
 		/// <summary>升级到V14</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpgradeUserShAddress(Database db)
 		{
 			// 删除一些账户字段
@@ -252,7 +243,6 @@ namespace velleno
 		#endregion 升级到V14 结束
 
 		/// <summary>升级到V13</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void UpVers13(Database db)
 		{
 			# region 插入 VsTemp 表
@@ -271,7 +261,6 @@ namespace velleno
 		}
 
 		/// <summary> 升级到V12</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void AddUpgradeMark(Database db)
 		{
 			#region 迁移 VDR 绑定信息

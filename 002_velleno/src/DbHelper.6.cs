@@ -6,7 +6,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Runtime.ConstrainedExecution;
 using System.Text.RegularExpressions;
 
@@ -21,7 +20,6 @@ namespace velleno
         /// 将数值字段转换为Decimal类型
         /// </summary>
         /// <param name="db">数据库对象</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase(Database db)
         {
             bool optimize = false;
@@ -119,7 +117,6 @@ namespace velleno
         /// 更新系统
         /// </summary>
         /// <param name="db">数据库</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase4(Database db)
         {
             if (Sys.IsAccess)
@@ -141,7 +138,6 @@ namespace velleno
         /// v4.4.4
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase5(Database db)
         {
             DbCommand cmd;
@@ -205,7 +201,6 @@ namespace velleno
         /// 版本升级v4.5.0
         /// </summary>
         /// <param name="db">数据库</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase6(Database db)
         {
             TryExecute(db, "create index SX_NodeID on [Tasks] (NodeID)");
@@ -232,7 +227,6 @@ namespace velleno
         /// v5.1.0
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase7(Database db)
         {
             if (Sys.IsAccess)
@@ -248,7 +242,6 @@ namespace velleno
         /// v5.6.20
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase8(Database db)
         {
             if (Sys.IsAccess == false)
@@ -262,7 +255,6 @@ namespace velleno
         /// v6.22.0
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddReadLogUid(Database db)
         {
             if (Sys.IsAccess)
@@ -281,7 +273,6 @@ namespace velleno
         /// V7.0.39
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddInfoExt(Database db)
         {
             if (Sys.IsAccess)
@@ -295,7 +286,6 @@ namespace velleno
         /// v7.1.0
         /// </summary>
         /// <param name="db"></param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void InitDatabase11(Database db)
         {
             DbCommand cmd = db.GetSqlStringCommand("update Templets set ViewSetting = @ViewSetting where ID = @ID");
@@ -325,7 +315,6 @@ namespace velleno
         /// <summary>
         /// 检查并优化数据库索引
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void CheckSystemTask()
         {
             // Optimisation runs only when the OptimizeDB flag is '1'; the flag is reset to '0'
@@ -340,7 +329,6 @@ namespace velleno
         /// <summary>
         /// 添加优化数据库计划
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void AddOptimizePlan()
         {
             // The optimisation is deferred by 30 minutes from Sys.Now instead of running at once.
@@ -353,7 +341,6 @@ namespace velleno
         /// <param name="fields">条件字段</param>
         /// <param name="t1">被检查条件的表</param>
         /// <param name="t2">检查条件的表</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddFieldToDic(Dictionary<string, HashSet<string>> dic, List<DynCondition> fields, string t1, string t2)
         {
             if (fields != null)
@@ -371,7 +358,6 @@ namespace velleno
         /// <param name="dic">已存在的字典表</param>
         /// <param name="tid">被检查条件的模板ID</param>
         /// <param name="fid">被检查条件的视图ID</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddFilterFieldToDic(Dictionary<string, HashSet<string>> dic, string tid, string fid)
         {
             Templet t = Templets.getTemplet(tid);
@@ -398,7 +384,6 @@ namespace velleno
         /// <param name="dic"></param>
         /// <param name="t1">被检查条件的表</param>
         /// <param name="fid">被检查条件的字段</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddFieldToDic(Dictionary<string, HashSet<string>> dic, string t1, string fid)
         {
             // Null or empty field names are ignored, so no empty entries reach the per-table sets.
@@ -419,7 +404,6 @@ namespace velleno
         /// </summary>
         /// <param name="db"></param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static DataTable getIndexTable(Database db)
         {
             if (Sys.IsAccess)
@@ -449,7 +433,6 @@ namespace velleno
         /// <param name="db">数据库</param>
         /// <param name="tableName">索引所属的表名</param>
         /// <returns>数据库里所存在的索引集合</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<string> getIndex(Database db, string tableName)
         {
             List<string> fields = new List<string>();

@@ -7,7 +7,6 @@ using System.Data.SqlClient;
 using System.Data.Common;
 using System.Text.RegularExpressions;
 using System.Web;
-using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using velleno.Model;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -16,7 +15,6 @@ namespace velleno
 {
     public static partial class DbHelper
     {
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         static int getNodeLevel(DataTable table, DataRow row)
         {
             int level = 1;
@@ -34,7 +32,6 @@ namespace velleno
             return level;
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static void CompactDatabase(bool rebuildIndex = true)
         {
             try
@@ -133,7 +130,6 @@ namespace velleno
         /// <summary>
         /// 返回指定关键字的第一个索引位置
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static int getSqlKeywordIndex(string sql, string key)
         {
             // The second alternative matches a whole balanced parenthesis group, using a .NET
@@ -152,7 +148,6 @@ namespace velleno
         /// <summary>
         /// 返回SQL语句的查询条件（不含排序条件）
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static string getSqlCond(string sql)
         {
             int i = getSqlKeywordIndex(sql, "where");
@@ -167,7 +162,6 @@ namespace velleno
                 return sql.Substring(i).Trim();
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static bool NoCond(string sql)
         {
             string cond = getSqlCond(sql);
@@ -175,7 +169,6 @@ namespace velleno
             return string.IsNullOrEmpty(cond) || cond == "1 = 1";
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static bool MultipleCond(string sql)
         {
             if (string.IsNullOrEmpty(sql)) return false;
@@ -192,7 +185,6 @@ namespace velleno
         /// <summary>
         /// 无查询条件查询
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static bool queryNoCondition(string sql, string tableName, string fieldName)
         {
             // True only for the bare form "select field from table", optionally with "with
@@ -203,7 +195,6 @@ namespace velleno
                                                                         + @"(\s+where\s+1\s*=\s*1)?$", RegexOptions.IgnoreCase);
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static bool SelectFromQuery(string sql)
         {
             int fromIndex = getSqlKeywordIndex(sql, "from");
@@ -216,7 +207,6 @@ namespace velleno
         /// <summary>
         /// 利用正则表达式提取表名
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static string GetTableNameFromSQL(string sql)
         {
             int fromIndex = getSqlKeywordIndex(sql, "from");
@@ -243,7 +233,6 @@ namespace velleno
         /// <summary>
         /// 获取存储过程的第一个参数
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static string getSqlFirstParam(string sql)
         {
             foreach (Match m in Regs.SqlParam.Matches(sql))
@@ -260,7 +249,6 @@ namespace velleno
         /// <summary>
         /// 克隆
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         public static DbCommand CloneCommand(this Database db, DbCommand cmd)
         {
             DbCommand newCmd = db.GetSqlStringCommand(cmd.CommandText);
@@ -276,7 +264,6 @@ namespace velleno
         /// 根据指定的条件分页，返回当前页数据，可以指定一个或两个排序字段，尤其适用于复杂的多表联合查询
         /// </summary>
         /// <param name="distinctField">保证排序字段相等时，返回的结果不会因次序不同而不同</param>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static string getCurPageSql(string sql, int recCount, int pageSize, int pageIndex, string sortField,
                                             string distinctField, System.Web.UI.WebControls.SortDirection direction, out int pageCount)
         {
@@ -349,7 +336,6 @@ namespace velleno
         /// <summary>
         /// 返回总页数，并输出截至当前页的记录数和当前页的记录数
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static int getPageData(int recCount, int pageSize, int pageIndex, out int top, out int curPagesize)
         {
             // Example: 25 records with a page size of 10 give 3 pages. A pageIndex past the end is
@@ -378,7 +364,6 @@ namespace velleno
         /// <summary>
         /// 返回id列表
         /// </summary>
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static string AsIds(ICollection<int> ids)
         {
             // "-1" keeps an "in (...)" list syntactically valid when there are no ids, and it
@@ -393,7 +378,6 @@ namespace velleno
             return sb.ToString().TrimEnd(',');
         }
 
-        [MethodImplAttribute(MethodImplOptions.NoInlining)]
         internal static string AsIds(List<ObjIndex> idxes)
         {
             if (idxes == null || idxes.Count == 0) return "-1";

@@ -3,7 +3,6 @@ using System.Data;
 using System.Data.Common;
 using System.Xml;
 using System.Collections;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Model;
 using System.Collections.Specialized;
@@ -12,7 +11,6 @@ namespace velleno
 {
  public static partial class DbHelper
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static DatabaseType getMssqlVerFromBak(string path, DatabaseType defaultVer = DatabaseType.SQLServer2008)
         {
             // The catch returns defaultVer for every failure: a missing or unreadable file, a file
@@ -87,79 +85,58 @@ namespace velleno
         /// <summary>
         /// The helpers below are small typed wrappers that take object arguments and cast them. A
         /// wrong runtime type throws InvalidCastException at the cast, not in the wrapped call.
-        /// NoInlining keeps each one as its own call frame.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object CreateDbConnection(object db) => ((Database)db).CreateConnection();
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Type TypeFromHandle(RuntimeTypeHandle handle) => Type.GetTypeFromHandle(handle);
 
         /// <summary>
         /// Compares Type references. The runtime keeps one Type object per loaded type, so this is
         /// a type-identity test.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool TypesEqual(Type a, Type b) => a == b;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object RowAt(object rows, int index) => ((DataRowCollection)rows)[index];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object CellOf(object row, object name) => ((DataRow)row)[(string)name];
 
         /// <summary>
         /// String equality here is ordinal and case-sensitive. Two null references compare equal,
         /// and null against any string is false.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool EqualsOrdinal(object a, object b) => (string)a == (string)b;
 
         /// <summary>
         /// Throws NullReferenceException when s is null.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int LengthOf(object s) => ((string)s).Length;
 
         /// <summary>
         /// Throws IndexOutOfRangeException when index is outside 0..Length-1.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static char CharAt(object s, int index) => ((string)s)[index];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool TrueConst() => true;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool FalseConst() => false;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DataType FieldDataType(object f) => ((Field)f).DataType;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object FieldArgument(object f) => ((Field)f).Argument;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbType DbTypeOf(object f) => Fields.getVariableDbType(f);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object FieldName(object f) => ((Field)f).FieldName;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object RandomCodeOf(int n) => Util.RanCode(n);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Concat(object a, object b) => string.Concat((string)a, (string)b);
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool CallCheckDb(object db) => CanUpgrade((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void CallInitDb(object db) => FinishUpgrade((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool CallNeedUpgrade17(object db) => NeedUpgrade17((Database)db);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void CallUpgrade17(object db) => Upgrade17((Database)db);
 
 
@@ -181,236 +158,178 @@ namespace velleno
         /// <summary>
         /// Passes the SQL on to TryExecute, which returns a bool instead of throwing.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool CallTryExecute(object db, object sql) => TryExecute((Database)db, (string)sql);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ExecuteScalarAdmin(object db, CommandType ct, object commandText) => ((Database)db).ExecuteScalar(ct, (string)commandText);
 
         /// <summary>
         /// Util.IsDbNullOrNull is called here, while IsDbNullObj below uses Convert.IsDBNull, which
         /// is true only for DBNull.Value and false for a plain null.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsDbNullOrNull(object value) => Util.IsDbNullOrNull(value);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ExecuteReaderAdmin(object db, CommandType ct, object commandText) => ((Database)db).ExecuteReader(ct, (string)commandText);
 
         /// <summary>
         /// Reads a column of the current record by name. The reader must already be on a row
         /// through Read(), or the access throws.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetField(object rec, object name) => ((IDataRecord)rec)[(string)name];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsDbNullObj(object value) => Convert.IsDBNull(value);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetDefaultView(object setting, DataViews v) => ((ViewSetting)setting).DefaultView = v;
 
         /// <summary>
         /// True for both null and "", so callers cannot tell the two apart.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsNullOrEmpty(object s) => string.IsNullOrEmpty((string)s);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetDetailSetting(object viewSetting) => ((ViewSetting)viewSetting).DetailSetting;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetDefaultLayout(object detailSetting, object layout) => ((DetailSetting)detailSetting).DefaultLayout = (string)layout;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddInParameter(object db, object cmd, object name, DbType dbType, object val) => ((Database)db).AddInParameter((DbCommand)cmd, (string)name, dbType, val);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int ExecuteNonQueryDb(object db, object cmd) => ((Database)db).ExecuteNonQuery((DbCommand)cmd);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool ReaderRead(object rdr) => ((IDataReader)rdr).Read();
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int ExecuteNonQueryDbSimple(object db, CommandType ct, object commandText) => ((Database)db).ExecuteNonQuery(ct, (string)commandText);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object TablesOf(object ds) => ((DataSet)ds).Tables;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Current(object enumerator) => ((IEnumerator)enumerator).Current;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object SelectSingleNode(object node, object xpath) => ((XmlNode)node).SelectSingleNode((string)xpath);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object CreateElement(object doc, object name) => ((XmlDocument)doc).CreateElement((string)name);
 
         /// <summary>
         /// Unlike EqualsOrdinal, this uses the given comparison, and it throws
         /// NullReferenceException when a is null.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool EqualsWith(object a, object b, StringComparison comparison) => ((string)a).Equals((string)b, comparison);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int GetAttributesCount(object node) => ((XmlNamedNodeMap)node).Count;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object RemoveAt(object attrs, int i) => ((XmlAttributeCollection)attrs).RemoveAt(i);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool HasChildNodes(object node) => ((XmlNode)node).HasChildNodes;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object InnerXml(object node) => ((XmlNode)node).InnerXml;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Concat(object a, object b, object c) => string.Concat((string)a, (string)b, (string)c);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetInnerXml(object node, object xml) => ((XmlNode)node).InnerXml = (string)xml;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ParameterCollection(object cmd) => ((DbCommand)cmd).Parameters;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetParam(object pc, int i) => ((DbParameterCollection)pc)[i];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetValue(object p, object v) => ((DbParameter)p).Value = v;
 
         /// <summary>
         /// Callers must not use the object after this. A second Dispose on ADO.NET objects is
         /// normally harmless.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void DisposeObj(object d) => ((IDisposable)d).Dispose();
 
         /// <summary>
         /// Joins the array with no separator. Null elements are treated as empty strings.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Join(object arr) => string.Concat((string[])arr);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object EnumeratorOf(object collection) => ((InternalDataCollectionBase)collection).GetEnumerator();
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetCellObj(object row, object name, object obj) => ((DataRow)row)[(string)name] = obj;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool MoveNext(object e) => ((IEnumerator)e).MoveNext();
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int UpdateDataSet(object db, object ds, object tableName, object insertCmd, object updateCmd, object deleteCmd, UpdateBehavior behavior) => ((Database)db).UpdateDataSet((DataSet)ds, (string)tableName, (DbCommand)insertCmd, (DbCommand)updateCmd, (DbCommand)deleteCmd, behavior);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetSqlStringCommand(object db, object sql) => ((Database)db).GetSqlStringCommand((string)sql);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetCellByIndex(object row, int i) => ((DataRow)row)[i];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void LoadXmlIntoDoc(object doc, object xml) => ((XmlDocument)doc).LoadXml((string)xml);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object InnerText(object node) => ((XmlNode)node).InnerText;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int Add(object sc, object s) => ((StringCollection)sc).Add((string)s);
 
         /// <summary>
         /// Throws ArgumentException when s is not a name or numeric value of enum t. Matching is
         /// case-sensitive.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ParseEnum(Type t, object s) => Enum.Parse(t, (string)s);
 
         /// <summary>
         /// Throws FormatException on text that is not a number, and OverflowException outside the
         /// Int32 range.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int ParseInt(object s) => int.Parse((string)s);
 
         /// <summary>
         /// Enum.IsDefined needs s to be either the enum's underlying type or a string. Any other
         /// type throws instead of returning false.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsDefinedEnum(Type t, object s) => Enum.IsDefined(t, s);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetTableDefaultLayout(object setting, object layout) => ((TableSetting)setting).DefaultLayout = (string)layout;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ExecuteDataSetSimple(object db, CommandType ct, object commandText) => ((Database)db).ExecuteDataSet(ct, (string)commandText);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Rows(object table) => ((DataTable)table).Rows;
 
         /// <summary>
         /// Replaces every occurrence, matched ordinally. oldV must not be null or empty, or an
         /// exception is thrown.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ReplaceText(object s, object oldV, object newV) => ((string)s).Replace((string)oldV, (string)newV);
 
         /// <summary>
         /// The caller owns the returned transaction and must commit or roll it back. The connection
         /// has to be open already.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object BeginTransaction(object conn) => ((DbConnection)conn).BeginTransaction();
 
         /// <summary>
         /// Runs the command inside the given transaction, so its effect becomes permanent only
         /// after CommitTran.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int ExecuteNonQueryDbTran(object db, object tran, CommandType ct, object commandText) => ((Database)db).ExecuteNonQuery((DbTransaction)tran, ct, (string)commandText);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetTable(object ds, int i) => ((DataTableCollection)ds)[i];
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object AsText(object o) => Util.AsText(o);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void SetValidator(object ext, object v) => ((TempletExtSetting)ext).Validator = (Filter)v;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object Serialize(object setting) => Util.XmlSerialiaze(setting);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RollbackTran(object tran) => ((DbTransaction)tran).Rollback();
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ExecuteDataSetDb(object db, object cmd) => ((Database)db).ExecuteDataSet((DbCommand)cmd);
 
         /// <summary>
         /// The filter uses DataTable.Select expression syntax, not SQL, and an empty string returns
         /// every row.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object SelectRows(object rows, object where) => ((DataTable)rows).Select((string)where);
 
         /// <summary>
         /// The reader holds the transaction's connection. It must be closed before more commands
         /// run on that connection or before commit.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object ExecuteReaderDbTran(object db, object tran, CommandType ct, object commandText) => ((Database)db).ExecuteReader((DbTransaction)tran, ct, (string)commandText);
 
         /// <summary>
         /// Same as ExecuteNonQueryDb, but the command runs inside tran and is undone by
         /// RollbackTran.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int ExecuteNonQueryDbCmdTran(object db, object cmd, object tran) => ((Database)db).ExecuteNonQuery((DbCommand)cmd, (DbTransaction)tran);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void CommitTran(object tran) => ((DbTransaction)tran).Commit();
     }
 }

@@ -14,33 +14,28 @@ namespace velleno
 {
     public static partial class DbHelper
     {
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static System.DateTime GetNow()
         {
             // This returns local server time, not UTC.
             return DateTime.Now;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void CloseConnection(object a)
         {
             ((System.Data.Common.DbConnection)a).Close();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetConnectionString(object a)
         {
             return ((System.Data.Common.DbConnection)a).ConnectionString;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object MapServerPath(object a, object b)
         {
             // MapPath throws for paths that resolve outside the application root.
             return ((System.Web.HttpServerUtility)a).MapPath((string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void ExitMonitor(object a)
         {
             // The calling thread must already hold the lock on this same object. Otherwise Exit
@@ -48,7 +43,6 @@ namespace velleno
             System.Threading.Monitor.Exit(a);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RegexReplace(object a, object b, object c)
         {
             // b is the input and c is the replacement. Substitutions such as "$1" in c are
@@ -56,7 +50,6 @@ namespace velleno
             return ((System.Text.RegularExpressions.Regex)a).Replace((string)b, (string)c);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void MoveFile(object a, object b)
         {
             // On this framework File.Move never overwrites. It throws IOException if the
@@ -64,32 +57,27 @@ namespace velleno
             File.Move((string)a, (string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object ConcatFour(object a, object b, object c, object d)
         {
             // Null arguments are treated as empty strings.
             return string.Concat((string)a, (string)b, (string)c, (string)d);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetExceptionMessage(object a)
         {
             return ((Exception)a).Message;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static int FindSqlKeywordIndex(object a, object b)
         {
             return getSqlKeywordIndex((string)a, (string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetMatchGroups(object a)
         {
             return ((System.Text.RegularExpressions.Match)a).Groups;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetGroupByName(object a, object b)
         {
             // A group name that the pattern does not define does not throw. It returns a group
@@ -98,19 +86,16 @@ namespace velleno
             return ((System.Text.RegularExpressions.GroupCollection)a)[(string)b];
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsGroupSuccess(object a)
         {
             return ((System.Text.RegularExpressions.Group)a).Success;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool IsRegexMatch(object a, object b, System.Text.RegularExpressions.RegexOptions c)
         {
             return System.Text.RegularExpressions.Regex.IsMatch((string)a, (string)b, c);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object SubstringFrom(object a, int b)
         {
             // An index equal to the string length returns an empty string. A larger index throws
@@ -118,7 +103,6 @@ namespace velleno
             return ((string)a).Substring(b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool StartsWithText(object a, object b)
         {
             // This overload compares using the current culture, not ordinally, so the result can
@@ -126,50 +110,42 @@ namespace velleno
             return ((string)a).StartsWith((string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetRegexMatches(object a, object b)
         {
             return ((System.Text.RegularExpressions.Regex)a).Matches((string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetMatchAt(object a, int b)
         {
             return ((System.Text.RegularExpressions.MatchCollection)a)[b];
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetRegexMatch(object a, object b)
         {
             return ((System.Text.RegularExpressions.Regex)a).Match((string)b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetCaptureValue(object a)
         {
             return ((System.Text.RegularExpressions.Capture)a).Value;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object StringToCharArray(object a)
         {
             return ((string)a).ToCharArray();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object TrimChars(object a, object b)
         {
             // A null or empty char array trims whitespace instead.
             return ((string)a).Trim((char[])b);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object GetParameterName(object a)
         {
             return ((System.Data.Common.DbParameter)a).ParameterName;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static DbType GetParameterDbType(object a)
         {
             return ((System.Data.Common.DbParameter)a).DbType;
@@ -178,13 +154,11 @@ namespace velleno
         /// <summary>
         /// The value is in seconds. Zero waits without limit, and a negative value throws.
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static void SetCommandTimeout(object a, int b)
         {
             ((System.Data.Common.DbCommand)a).CommandTimeout = b;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object SubstringRange(object a, int b, int c)
         {
             // The second number is a length, not an end index. For example, ("records", 2, 3)
@@ -192,20 +166,17 @@ namespace velleno
             return ((string)a).Substring(b, c);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RegexReplaceString(object a, object b, object c)
         {
             return ((System.Text.RegularExpressions.Regex)a).Replace((string)b, (string)c);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static double GetCeiling(double a)
         {
             // This rounds toward positive infinity. For example, 2.1 gives 3 and -2.1 gives -2.
             return System.Math.Ceiling(a);
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static object RunDataSetQuery(object a, object b, object c)
         {
             // This Enterprise Library overload takes a stored procedure name, not SQL text. The
@@ -218,12 +189,10 @@ namespace velleno
         {
             public System.Text.StringBuilder Builder;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public RecordIdWriter()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal void AppendRecordId(velleno.Model.ObjIndex idx)
             {
                 // Every id is followed by a comma, so the result always ends with one. For
@@ -232,7 +201,6 @@ namespace velleno
                 AppendText(Builder, idx.RecordID.ToString() + ",");
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object AppendText(object a, object b)
             {
                 return ((System.Text.StringBuilder)a).Append((string)b);
@@ -247,18 +215,15 @@ namespace velleno
             /// </summary>
             public string filterName;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FilterNameMatcher()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesFilter(velleno.Model.Filter item)
             {
                 return NamesEqual(item.Name, filterName);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool NamesEqual(object a, object b)
             {
                 // String equality here is ordinal and case-sensitive, so "Open" does not match

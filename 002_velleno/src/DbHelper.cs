@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using Microsoft.Practices.EnterpriseLibrary.Data.Sql;
 using velleno.Model;
@@ -18,7 +17,6 @@ namespace velleno
 		/// 检查版本
 		/// </summary>
 		/// <param name="db"></param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static DatabaseType getDatabaseType(Database db)
 		{
 			using (var cnn = (DbConnection)db.CreateConnection())
@@ -75,7 +73,6 @@ namespace velleno
 		/// <param name="field">要修改的字段</param>
 		/// <param name="action">要执行的操作类型</param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static string getModifySql(string tableName, Field field, Operate action)
 		{
 			string text = "";
@@ -237,7 +234,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="db"></param>
 		/// <param name="cmds"></param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static void ExeTransaction(Database db, IEnumerable<DbCommand> cmds)
 		{
 			using (DbConnection dbConnection = db.CreateConnection())
@@ -262,7 +258,6 @@ namespace velleno
 		/// 创建临时表
 		/// </summary>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static string MakeTempTable()
 		{
 			// On SQL Server, "##" makes a global temporary table that any connection can see, so
@@ -274,7 +269,6 @@ namespace velleno
 		/// <summary>
 		/// 升级数据库
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static void UpgradeDataBase(Database db)
 		{
 			// The checks below run in a fixed order and each one probes the live schema. A later
@@ -389,7 +383,6 @@ namespace velleno
 		/// The upgrade is skipped when the database was already upgraded by this version, and
 		/// refused when a newer version of the program wrote it.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool CanUpgrade(Database db)
 		{
 			int stored;
@@ -400,7 +393,6 @@ namespace velleno
 		/// <summary>
 		/// Records the version that upgraded the database, with the current settings.
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void FinishUpgrade(Database db)
 		{
 			Sys.Save();
@@ -528,7 +520,6 @@ namespace velleno
 		/// 优化索引：为表单的唯一键、关联键、自动完成与查询所用字段建立 X_ 索引，删去不再需要的 X_ 索引。
 		/// templets 为 null 时处理全部表单。
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void OptimizeIndex(List<Templet> templets)
 		{
 			Database db = Sys.db;
@@ -584,7 +575,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddInfoClickTimes(Database a)
 		{
 			// "ID < 0" probes the same way as "1 <> 1", on the assumption that no row has a
@@ -592,25 +582,21 @@ namespace velleno
 			return !TryExecute(a, "update [Info] set ClickTimes = ClickTimes where ID < 0");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddFolderLastMender(Database a)
 		{
 			return !TryExecute(a, "update [TempletFolders] set LastMender = LastMender where ID < 0");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddRoleSmsAllowSend(Database a)
 		{
 			return !TryExecute(a, "update [RolePower] set Sms_AllowSend = Sms_AllowSend where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletPowerAllowAdd(Database a)
 		{
 			return !TryExecute(a, "update [TempletPower] set AllowAdd = AllowAdd where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedWidenAutoComplete(Database a)
 		{
 			if (Sys.IsAccess)
@@ -625,13 +611,11 @@ namespace velleno
 			return Convert.ToInt32(a.ExecuteScalar(CommandType.Text, commandText)) < 8000;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletRelations(Database a)
 		{
 			return !TryExecute(a, "update [Templets] set Relations = Relations where ID < 0");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool HasHtmlTemplets(Database a)
 		{
 			bool result;
@@ -649,7 +633,6 @@ namespace velleno
 			return result;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletPowerReadComment(Database a)
 		{
 			// Each "set X = X where 1 <> 1" probe matches no row and so changes no data. It
@@ -658,122 +641,102 @@ namespace velleno
 			return !TryExecute(a, "update [TempletPower] set ReadComment = ReadComment where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddWorkFlowOptions(Database a)
 		{
 			return !TryExecute(a, "update [WorkFlow] set [Options] = [Options] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletPowerVisible(Database a)
 		{
 			return !TryExecute(a, "update [TempletPower] set [Visible] = [Visible] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletGenerators(Database a)
 		{
 			return !TryExecute(a, "update [Templets] set [Generators] = [Generators] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddHistoryMent(Database a)
 		{
 			return !TryExecute(a, "update [History] set [Ment] = [Ment] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletOperations(Database a)
 		{
 			return !TryExecute(a, "update [Templets] set [Operations] = [Operations] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddUserWeixin(Database a)
 		{
 			return !TryExecute(a, "update [UserExInfo] set [Weixin] = [Weixin] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddRemindCheckMoment(Database a)
 		{
 			return !TryExecute(a, "update [Remind] set [CheckMoment] = [CheckMoment] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddRoleUserAdmin(Database a)
 		{
 			return !TryExecute(a, "update [RolePower] set [UserAdmin] = [UserAdmin] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool NeedUpgrade17(Database db)
 		{
 			// A missing OptimizeDB row in Vars means this upgrade has not run yet.
 			return (int)db.ExecuteScalar(CommandType.Text, "select count(*) from Vars where [Key] = 'OptimizeDB'") == 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletValidator(Database a)
 		{
 			return !TryExecute(a, "update [Templets] set [Validator] = [Validator] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddTempletExtSetting(Database a)
 		{
 			return !TryExecute(a, "update [Templets] set [ExtSetting] = [ExtSetting] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedCreateTokens(Database a)
 		{
 			return !TryExecute(a, "update [Tokens] set [ID] = [ID] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddInfoAudited(Database a)
 		{
 			return !TryExecute(a, "update [Info] set [Audited] = [Audited] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddRemindOptions(Database a)
 		{
 			return !TryExecute(a, "update [Remind] set [Options] = [Options] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddReadLogUid(Database a)
 		{
 			return !TryExecute(a, "update ReadLog set [uid] = [uid] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddInfoExt(Database a)
 		{
 			return !TryExecute(a, "update [Info] set [Ext] = [Ext] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddUpgradeMark(Database a)
 		{
 			return (int)a.ExecuteScalar(CommandType.Text, "select count(*) from Vars where [Key] = 'UpgradeMark'") == 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddAppBindProfile(Database a)
 		{
 			return !TryExecute(a, "update [AppBinds] set [Profile] = [Profile] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddUserMore(Database a)
 		{
 			return !TryExecute(a, "update [UserExInfo] set [More] = [More] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool HasUserShAddress(Database a)
 		{
 			// Reversed sense from the Need* probes: true means the legacy Sh_Address column is
@@ -781,13 +744,11 @@ namespace velleno
 			return TryExecute(a, "update [UserExInfo] set [Sh_Address] = [Sh_Address] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool NeedAddVsTempTime(Database a)
 		{
 			return !TryExecute(a, "update [VsTemp] set [Time] = [Time] where 1 <> 1");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static bool IsUpgradeMarkUnset(Database a)
 		{
 			// A missing row gives null, not DBNull. Then "obj as string" yields null, TryParse

@@ -2,7 +2,6 @@ using MiniExcelLibs;
 using System;
 using System.Collections.Generic;
 using System.Data.OleDb;
-using System.Runtime.CompilerServices;
 using System.Xml;
 using System.Linq;
 using System.IO;
@@ -26,7 +25,6 @@ namespace velleno
         /// <param name="oi">某个项目/文件夹等下的元素集合</param>
         /// <param name="tpl">模板</param>
         /// <param name="debugMode">调试模式</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<Dictionary<string, object>> getRelatedSubList(RelatedQuery rq, Dictionary<string, string> colSelected, ObjItem oi, Templet tpl,bool debugMode)
         {
             List<Field> fields = new List<Field>();
@@ -97,7 +95,6 @@ namespace velleno
         /// <param name="files">文件集合。键-表格中的文件名称，值-上传的文件名</param>
         /// <param name="picts">图片集合。键-表格中的文件名称，值-上传的文件名</param>
         /// <returns></returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static FileInfo CreateZipPackage(string xlsPath, Dictionary<string, string> files, Dictionary<string, string> picts)
         {
             // 压缩
@@ -210,7 +207,6 @@ namespace velleno
         /// 生成Excel格式的模板
         /// </summary>
         /// <param name="tid">模板Id</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static FileInfo MakeExcelTemplet(int tid)
         {
             // A template is an export with no data source, one empty row, and debug-mode values.
@@ -236,7 +232,6 @@ namespace velleno
             return string.Equals(f.FieldName, col, StringComparison.OrdinalIgnoreCase) || string.Equals(f.Name, col, StringComparison.OrdinalIgnoreCase);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<ObjItem> MapRecords(Templet t, string xlsPath, int count,
             string curUser, out int total, out int ignored)
         {

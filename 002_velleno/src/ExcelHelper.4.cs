@@ -7,7 +7,6 @@ using System.Data.OleDb;
 using System.Collections.Generic;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using MiniExcelLibs;
@@ -18,7 +17,6 @@ namespace velleno
 {
     public static partial class ExcelHelper
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void ImportExcel(int tid, string xlsPath, bool updateMode, ExcelImportDetail progress)
         {
             // Holds the mode, permissions and field list shared with the per-format import

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.Data.Common;
-using System.Runtime.CompilerServices;
 using velleno.Model;
 using velleno.Utility;
 
@@ -12,13 +11,11 @@ namespace velleno
 	{
 		private sealed partial class FieldHelpers
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static DataType GetDataType(object field)
 			{
 				return ((Field)field).DataType;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool IsFilePhoto(object field)
 			{
 				return ((Field)field).IsFilePhoto;
@@ -27,12 +24,10 @@ namespace velleno
 
 		private sealed class ColumnNameMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnNameMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool ColumnMissing(string col)
 			{
 				ExcelHelper.ColumnMatcher matcher = new ExcelHelper.ColumnMatcher();
@@ -42,7 +37,6 @@ namespace velleno
 				return !this.fields.Exists(new Predicate<Field>(matcher.MatchesTargetColumn));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesColumnName(Field item)
 			{
 				// The field name is lowered but colName is not, and the comparison is ordinal, so
@@ -50,19 +44,16 @@ namespace velleno
 				return ExcelHelper.ColumnNameMatcher.StringsEqual(item.Name.ToLower(), this.colName);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool EqualsColumnName(Field item)
 			{
 				return string.Equals((string)ExcelHelper.ColumnNameMatcher.GetFieldName(item), this.colName, StringComparison.OrdinalIgnoreCase);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool StringsEqual(object left, object right)
 			{
 				return (string)left == (string)right;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -79,12 +70,10 @@ namespace velleno
 
 		private sealed class ColumnFinder
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnFinder()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesName(Field f)
 			{
 				return string.Equals(f.Name, this.col, StringComparison.OrdinalIgnoreCase);
@@ -95,24 +84,20 @@ namespace velleno
 
 		private sealed class ColumnMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesTargetColumn(Field f)
 			{
 				return ExcelHelper.ColumnMatcher.CompareNames(ExcelHelper.ColumnMatcher.GetFieldName(f), this.col, StringComparison.OrdinalIgnoreCase);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool CompareNames(object left, object right, StringComparison comparison)
 			{
 				// The static string.Equals accepts nulls, so a null name matches only a null col.
@@ -124,18 +109,15 @@ namespace velleno
 
 		private sealed class TempColumnMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public TempColumnMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesTargetName(Field f)
 			{
 				return string.Equals((string)ExcelHelper.TempColumnMatcher.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -146,12 +128,10 @@ namespace velleno
 
 		private sealed class ColAttrMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColAttrMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool NameContains(string key)
 			{
 				// Ordinal, case-sensitive substring test on the attribute name. A null Name
@@ -166,12 +146,10 @@ namespace velleno
 
 		private sealed class ImportContext
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ImportContext()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsSkippedField(Field f)
 			{
 				// Dynamic fields and secretText fields always pass. Any other field passes only in
@@ -192,7 +170,6 @@ namespace velleno
 				return false;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesAcFilter(Filter ft)
 			{
 				// Filter names are compared ordinally and case-sensitively with the auto-complete
@@ -200,25 +177,21 @@ namespace velleno
 				return ExcelHelper.ImportContext.StringsEqual(ExcelHelper.ImportContext.GetFilterName(ft), this.ac.Filter);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesAcFilterXls(Filter ft)
 			{
 				return ExcelHelper.ImportContext.StringsEqual(ft.Name, this.ac.Filter);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesAcFilterXml(Filter ft)
 			{
 				return (string)ExcelHelper.ImportContext.GetFilterName(ft) == this.ac.Filter;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFilterName(object filter)
 			{
 				return ((Filter)filter).Name;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool StringsEqual(object left, object right)
 			{
 				return (string)left == (string)right;
@@ -241,12 +214,10 @@ namespace velleno
 
 		private sealed class XlsxImport
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public XlsxImport()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsUniqueKeyField(Field f)
 			{
 				// A column counts only when the field allows neither repeats nor nulls and its
@@ -254,13 +225,11 @@ namespace velleno
 				return !ExcelHelper.XlsxImport.GetAllowRepeat(f) && !f.AllowNull && this.cols.Contains(f.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsKeyField(Field f)
 			{
 				return !f.AllowRepeat && this.cols.Contains(f.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal int CompareKeyFields(Field x, Field y)
 			{
 				// IndexOf returns -1 for a name not in cols, so such a field sorts ahead of every
@@ -268,7 +237,6 @@ namespace velleno
 				return this.cols.IndexOf((string)ExcelHelper.XlsxImport.GetFieldName(x)).CompareTo(this.cols.IndexOf((string)ExcelHelper.XlsxImport.GetFieldName(y)));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsTargetField(string fn)
 			{
 				// The search runs over the permission filter's field list, with this object's cols
@@ -279,19 +247,16 @@ namespace velleno
 				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				return !this.cols.Contains(kvp.Key.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool GetAllowRepeat(object field)
 			{
 				return ((Field)field).AllowRepeat;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -306,12 +271,10 @@ namespace velleno
 
 		private sealed class ColumnReferenceFilter
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnReferenceFilter()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesReference(Field f1)
 			{
 				// Both conditions must hold: the field's FieldName equals the reference, and its
@@ -326,12 +289,10 @@ namespace velleno
 
 		private sealed class XlsImport
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public XlsImport()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsUniqueKeyField(Field f)
 			{
 				// The field name is lowered before the lookup, so only lowercase entries in cols
@@ -339,19 +300,16 @@ namespace velleno
 				return !f.AllowRepeat && !f.AllowNull && this.cols.Contains(((string)ExcelHelper.XlsImport.GetFieldName(f)).ToLower());
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsKeyField(Field f)
 			{
 				return !ExcelHelper.XlsImport.GetAllowRepeat(f) && this.cols.Contains((string)ExcelHelper.XlsImport.ToLowerString(ExcelHelper.XlsImport.GetFieldName(f)));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal int CompareKeyFields(Field x, Field y)
 			{
 				return this.cols.IndexOf(((string)ExcelHelper.XlsImport.GetFieldName(x)).ToLower()).CompareTo(this.cols.IndexOf((string)ExcelHelper.XlsImport.ToLowerString(y.Name)));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsTargetField(string fn)
 			{
 				ExcelHelper.FieldReferenceFilter reference = new ExcelHelper.FieldReferenceFilter();
@@ -360,26 +318,22 @@ namespace velleno
 				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				// The key's name is lowered before the lookup, like the other checks in this class.
 				return !this.cols.Contains(kvp.Key.Name.ToLower());
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool GetAllowRepeat(object field)
 			{
 				return ((Field)field).AllowRepeat;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object ToLowerString(object value)
 			{
 				return ((string)value).ToLower();
@@ -394,18 +348,15 @@ namespace velleno
 
 		private sealed class ColumnAlias
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnAlias()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesField(Field f)
 			{
 				return string.Equals((string)ExcelHelper.ColumnAlias.GetFieldName(f), this.temp, StringComparison.OrdinalIgnoreCase);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -416,12 +367,10 @@ namespace velleno
 
 		private sealed class FieldReferenceFilter
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public FieldReferenceFilter()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesReference(Field f1)
 			{
 				// Same rule as the column-list version, except the Name is lowered before checking
@@ -429,7 +378,6 @@ namespace velleno
 				return f1.FieldName == this.ReferenceName && this.Parent.cols.Contains(((string)ExcelHelper.FieldReferenceFilter.GetFieldName(f1)).ToLower());
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -442,12 +390,10 @@ namespace velleno
 
 		private sealed class XmlImport
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public XmlImport()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsUniqueKeyField(Field f)
 			{
 				// A field qualifies only when it allows neither repeats nor nulls and has an entry
@@ -455,13 +401,11 @@ namespace velleno
 				return !f.AllowRepeat && !f.AllowNull && this.colIndexes.ContainsKey((string)ExcelHelper.XmlImport.GetFieldName(f));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsKeyField(Field f)
 			{
 				return !f.AllowRepeat && this.colIndexes.ContainsKey(f.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal int CompareKeyFields(Field x, Field y)
 			{
 				// Both names must be keys of colIndexes, or the indexer throws
@@ -471,7 +415,6 @@ namespace velleno
 				return this.colIndexes[(string)ExcelHelper.XmlImport.GetFieldName(x)].CompareTo(this.colIndexes[y.Name]);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsTargetField(string fn)
 			{
 				ExcelHelper.ColumnIndexReferenceFilter reference = new ExcelHelper.ColumnIndexReferenceFilter();
@@ -480,13 +423,11 @@ namespace velleno
 				return this.context.fields.Exists(new Predicate<Field>(reference.MatchesReference));
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsRelationUnused(KeyValuePair<Field, DbCommand> kvp)
 			{
 				return !this.colIndexes.ContainsKey(kvp.Key.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetFieldName(object field)
 			{
 				return ((Field)field).Name;
@@ -501,19 +442,16 @@ namespace velleno
 
 		private sealed class ColumnIndexReferenceFilter
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public ColumnIndexReferenceFilter()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesReference(Field f1)
 			{
 				// Key lookup in colIndexes uses whatever comparer that dictionary was built with.
 				return ExcelHelper.ColumnIndexReferenceFilter.StringsEqual(f1.FieldName, this.ReferenceName) && this.Parent.colIndexes.ContainsKey(f1.Name);
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static bool StringsEqual(object left, object right)
 			{
 				return (string)left == (string)right;
@@ -526,12 +464,10 @@ namespace velleno
 
 		private sealed class FileMoveMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public FileMoveMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsMoveOfFile(FileOperation fo)
 			{
 				// Action must be exactly "M", compared case-sensitively. Every move whose original
@@ -546,12 +482,10 @@ namespace velleno
 
 		private sealed class HiddenColumnFilter
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public HiddenColumnFilter()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool IsHiddenColumn(Field f)
 			{
 				// Hidden columns are matched by FieldName, not Name. StringCollection.Contains
@@ -564,19 +498,16 @@ namespace velleno
 
 		private sealed class RelatedQueryMatcher
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			public RelatedQueryMatcher()
 			{
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal bool MatchesRefName(RelatedQuery x)
 			{
 				// Ordinal, case-sensitive comparison. Two null names count as equal.
 				return (string)ExcelHelper.RelatedQueryMatcher.GetRefName(x) == this.QueryName;
 			}
 
-			[MethodImpl(MethodImplOptions.NoInlining)]
 			internal static object GetRefName(object query)
 			{
 				return ((RelatedQuery)query).RefName;

@@ -10,7 +10,6 @@ using System.Text.RegularExpressions;
 using System.Globalization;
 using MiniExcelLibs;
 using MiniExcelLibs.Picture;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
@@ -24,7 +23,6 @@ namespace velleno
         /// </summary>
         static readonly Regex _tokenRegex = new Regex(@"^__IMG:(\d+)__$", RegexOptions.Compiled);
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void InsertPicturesByToken(string xlsxPath, Dictionary<int, string> dictImages)
         {
             if (string.IsNullOrEmpty(xlsxPath)) throw new ArgumentNullException(nameof(xlsxPath));
@@ -189,7 +187,6 @@ namespace velleno
         /// <summary>
         /// 清除单元格中的占位符文本
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static bool ClearTokenCell(XmlElement c, XmlNamespaceManager ns)
         {
             // 1. 优先处理 x:v 节点
@@ -216,7 +213,6 @@ namespace velleno
         /// <summary>
         /// 转换列宽为 像素
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static int WidthUnitsToPx(double wchars)
         {
             // Column width in characters is converted with a 7 px digit width plus floor(18.29) =
@@ -228,7 +224,6 @@ namespace velleno
         /// <summary>
         /// 从 XML 中计算出某一列的像素宽度（sheetFormatPr 兜底）
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static int GetColWidthPx(XmlDocument xml, XmlNamespaceManager ns, int colIdx)
         {
             // 8.43 also serves as the "no col width found" marker. A col that explicitly has width
@@ -268,7 +263,6 @@ namespace velleno
         /// <summary>
         /// 从 XML 中计算出某一行的像素高度（sheetFormatPr 兜底）
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static int GetRowHeightPx(XmlDocument xml, XmlNamespaceManager ns, int rowRefIdx)
         {
             // 1. 首先尝试获取行节点的行高
@@ -296,7 +290,6 @@ namespace velleno
         /// <summary>
         /// 将指定行设置为给定像素高度
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static bool SetRowHeightPx(XmlDocument xml, XmlNamespaceManager ns, int rowRefIdx, int heightPx)
         {
             var rowNode = xml.SelectSingleNode($"/x:worksheet/x:sheetData/x:row[@r='{rowRefIdx}']", ns) as XmlElement;
@@ -312,7 +305,6 @@ namespace velleno
         /// <summary>
         /// 查找包含指定单元格的合并区域
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static bool TryResolveStructureMergeRegion(List<RegionMergeDescriptor> regions, int colIdx, int rowIdx, out RegionMergeDescriptor region)
         {
             region = null;
@@ -332,7 +324,6 @@ namespace velleno
         /// <summary>
         /// 计算合并区域的像素宽度
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static int CalcWidthPxFromRegion(XmlDocument xml, XmlNamespaceManager ns, int startCol, int endCol)
         {
             int width = 0;
@@ -344,7 +335,6 @@ namespace velleno
         /// <summary>
         /// 计算合并区域的像素高度
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static int CalcHeightPxFromRegion(XmlDocument xml, XmlNamespaceManager ns, int startRow, int endRow)
         {
             int height = 0;
@@ -355,7 +345,6 @@ namespace velleno
         /// <summary>
         /// 点转换为像素
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static double PtToPx(double pt)
         {
             return pt * 96 / 72;
@@ -364,7 +353,6 @@ namespace velleno
         /// <summary>
         /// 像素转换为点
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static double PxToPt(double px)
         {
             return px * 72 / 96;
@@ -373,7 +361,6 @@ namespace velleno
         /// <summary>
         /// 读取图片的像素宽高
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void GetImageSize(string imgPath, out int width, out int height)
         {
             using (Image img = Image.FromFile(imgPath))
@@ -389,7 +376,6 @@ namespace velleno
         // 原有的 compose 函数集
         // =========================================================================
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void LoadXml(ZipArchiveEntry entry, out XmlDocument xml, out XmlNamespaceManager ns)
         {
             using (var stream = entry.Open())
@@ -401,7 +387,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Dictionary<int, string> LoadSharedStrings(ZipArchive zip)
         {
             var map = new Dictionary<int, string>();
@@ -433,7 +418,6 @@ namespace velleno
             return map;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Dictionary<string, string> GetWorkbookSheetMap(ZipArchive zip)
         {
             var map = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
@@ -474,7 +458,6 @@ namespace velleno
             return map;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static List<RegionMergeDescriptor> GetMergedCellRegions(XmlDocument xml, XmlNamespaceManager ns)
         {
             var list = new List<RegionMergeDescriptor>();
@@ -500,7 +483,6 @@ namespace velleno
             return list;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string NormalizeCellRefToMergeOrigin(string cellRef, List<RegionMergeDescriptor> regions)
         {
             ParseCellRef(cellRef, out int col, out int row);
@@ -513,7 +495,6 @@ namespace velleno
             return cellRef;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void ParseCellRef(string cellRef, out int colIdx, out int rowIdx)
         {
             // Column letters are read as base 26 with A=1. Worked example: "AB12" gives column 28
@@ -529,7 +510,6 @@ namespace velleno
             rowIdx = int.TryParse(rowStr, out int r) ? r : 1;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string GetCellValue(XmlElement cell, XmlNamespaceManager ns, Dictionary<int, string> sst)
         {
             string type = cell.GetAttribute("t");

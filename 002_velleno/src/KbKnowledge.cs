@@ -7,7 +7,6 @@ using System.Data.Common;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Threading.Tasks;
@@ -56,7 +55,6 @@ namespace velleno
         /// <summary>
         /// 获取知识库固定模板。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Templet GetTemplet()
         {
             return Templets.getTemplet(TableName);
@@ -65,7 +63,6 @@ namespace velleno
         /// <summary>
         /// 根据知识库服务标识在设置中查找知识库服务。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static AiKnowledgeService GetService(string serviceId)
         {
             if (string.IsNullOrWhiteSpace(serviceId)) return null;
@@ -77,7 +74,6 @@ namespace velleno
         /// 获取知识库记录中仅供 AI 引用的原始文档。
         /// 第一个参数是服务 JSON 中的 serviceId；原始文档来自“参考文档”附件字段 ref_files。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool TryGetReferenceFile(string serviceId, int rid, int index, out FileItem file)
         {
             return TryGetKnowledgeFile(serviceId, "ref", rid, index, out file);
@@ -86,7 +82,6 @@ namespace velleno
         /// <summary>
         /// 获取知识库记录指定附件字段中的原始文档。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool TryGetKnowledgeFile(string serviceId, string kind, int rid, int index, out FileItem file)
         {
             file = default(FileItem);
@@ -127,7 +122,6 @@ namespace velleno
         /// 按原始文档文件名获取知识库记录指定附件字段中的原始文档。
         /// 文件名只按文件名部分匹配，目录段会被忽略。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool TryGetKnowledgeFile(string serviceId, string kind, int rid, string fileName, out FileItem file)
         {
             file = default(FileItem);
@@ -178,7 +172,6 @@ namespace velleno
         /// <summary>
         /// 将受信任的知识库文档引用类型映射到附件字段名。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ReferenceFieldName(string kind)
         {
             if (string.Equals(kind, "ref", StringComparison.OrdinalIgnoreCase))
@@ -195,7 +188,6 @@ namespace velleno
         /// <summary>
         /// 定时查找并执行知识库任务。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static async void AutoRun(object sender, System.Timers.ElapsedEventArgs e)
         {
             // isRunning is a plain static bool and is set only after this check, so ticks that
@@ -239,7 +231,6 @@ namespace velleno
         /// <summary>
         /// 根据指定知识库服务回答用户问题。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static AiChatResponse Ask(string serviceId, string question, string userName, bool isAdmin, out string raw)
         {
             raw = null;
@@ -333,7 +324,6 @@ namespace velleno
         /// 只返回用于向量化检索的应用，不提供兼容模式。
         /// 没有“向量化”用途的模型不会参与检索。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static AiApp GetEmbeddingApp()
         {
             string embeddingAppId = Sys.Ai.Options.DefaultEmbeddingApp;
@@ -348,7 +338,6 @@ namespace velleno
         /// <summary>
         /// 只返回用于文档转换的应用，不提供兼容模式。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static AiApp GetDocumentConversionApp()
         {
             string appId = Sys.Ai.Options.DefaultMarkdownConvertApp;
@@ -370,7 +359,6 @@ namespace velleno
         /// 按 ID 顺序返回前十条待处理的知识库任务。数据库读取异常不在此处吞掉，
         /// 以便调度器区分“没有任务”和“任务数据访问失败”。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<KbTask> GetPendingTasks()
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database DB = Sys.db;
@@ -391,7 +379,6 @@ namespace velleno
         /// <summary>
         /// 执行一条知识库任务。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RunTask(Templet templet, KbTask task)
         {
             try
@@ -424,7 +411,6 @@ namespace velleno
         /// <summary>
         /// 将源文档（src_files）转换为 Markdown，并写入内容字段。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void ConvertSourceDocuments(Templet templet, int rid)
         {
             List<FileItem> files = ParseAttachments(Util.AsText(GetFieldValue(rid, "src_files")));
@@ -465,7 +451,6 @@ namespace velleno
         /// 转换源文档并写入内容字段，随后重建本地向量缓存。
         /// 转换结果为空时不更新内容和索引；索引失败时内容仍然保存。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void ConvertAndRebuildIndex(Templet templet, int rid)
         {
             List<FileItem> files = ParseAttachments(Util.AsText(GetFieldValue(rid, "src_files")));
@@ -582,7 +567,6 @@ namespace velleno
         /// <summary>
         /// 根据知识库内容重建本地向量缓存。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void RebuildKnowledgeIndex(Templet templet, int rid)
         {
             string content = Util.AsText(GetFieldValue(rid, "content"));
@@ -654,7 +638,6 @@ namespace velleno
         /// 根据指定知识库服务的固定过滤器获取知识记录。
         /// 过滤器为空时仅获取已启用记录。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<int> GetFilteredIds(Templet templet, string filterName)
         {
             Filter filter = null;
@@ -682,7 +665,6 @@ namespace velleno
         /// 检查记录是否已启用且在指定过滤器范围内。
         /// 过滤器为空时仅判断记录是否存在且已启用。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsKnowledgeRecord(Templet templet, string filterName, int rid)
         {
             Filter filter = null;
@@ -710,7 +692,6 @@ namespace velleno
         /// 限制条件为当前模板、允许的记录以及当前向量化模型，维度不一致的片段被跳过。
         /// 即使余弦相似度为 0 或为负数，片段也会参与排序；最多扫描 20000 个片段，返回前 8 个。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<ChunkResult> GetTopChunks(int Tid, List<int> allowedIds, AiApp app, double[] questionVector, double questionNorm)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database DB = Sys.db;
@@ -784,7 +765,6 @@ namespace velleno
         /// 3. 同时与当前向量化模型和当前问题向量维度匹配的片段数。
         /// 该方法不参与正常回答，只用于给管理员提供更精确的提示。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Exception DiagnoseEmptyResult(int Tid, List<int> allowedIds, AiApp app, int questionDimension)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database DB = Sys.db;
@@ -849,7 +829,6 @@ namespace velleno
         /// <summary>
         /// 生成发给模型的提示词：用户问题以及按序编号的知识库片段和相似度。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string BuildPrompt(string question, List<ChunkResult> results)
         {
             StringBuilder promptBuilder = new StringBuilder();
@@ -873,7 +852,6 @@ namespace velleno
         /// 将片段正文中的 {{ref:文件名}}、{{src:文件名}} 占位符补上知识库记录 ID，
         /// 改写为 {{类型:记录ID.文件名}}；文件名为空的占位符被删除。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string QualifyReferencePlaceholders(string content, int rid)
         {
             if (string.IsNullOrEmpty(content)) return "";
@@ -894,7 +872,6 @@ namespace velleno
         /// <summary>
         /// 从本轮实际传给 AI 的参考片段中收集合法参考文档键（类型:知识库记录ID.原始文件名）。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static HashSet<string> CollectReferenceKeys(List<ChunkResult> results)
         {
             HashSet<string> keys = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
@@ -918,7 +895,6 @@ namespace velleno
         /// 只保留本轮实际传给 AI 的片段中出现过的引用，并规范化为 {{类型:记录ID.原始文件名}}。
         /// 格式不对、不属于本轮检索结果或重复出现的引用都被删除。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string NormalizeReferenceCitations(string text, HashSet<string> validReferenceKeys)
         {
             if (string.IsNullOrEmpty(text)) return text;
@@ -949,7 +925,6 @@ namespace velleno
             return cleaned;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ReferenceKey(string kind, string rid, string fileName)
         {
             // Keys are case-insensitive through the HashSet comparer. kind is lowercased here as
@@ -962,7 +937,6 @@ namespace velleno
         /// <summary>
         /// 获取知识库问答最近 6 条历史。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<AiMsgRecord> GetRecentHistory(string userName, string serviceId)
         {
             if (string.IsNullOrWhiteSpace(userName) || string.IsNullOrWhiteSpace(serviceId))
@@ -974,7 +948,6 @@ namespace velleno
         /// <summary>
         /// 向量化检索所用的问题文本：附带最近最多 3 个用户问题。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string BuildEmbeddingQuestion(string question, List<AiMsgRecord> recentHistory)
         {
             string currentQuestion = question.Trim();
@@ -1002,7 +975,6 @@ namespace velleno
             return builder.ToString();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<AiMessage> BuildHistoryMessages(List<AiMsgRecord> recentHistory)
         {
             List<AiMessage> messages = new List<AiMessage>();
@@ -1021,7 +993,6 @@ namespace velleno
             return messages;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string NormalizeAiHistoryRole(string role)
         {
             if (string.Equals(role, "user", StringComparison.OrdinalIgnoreCase)) return "user";
@@ -1029,7 +1000,6 @@ namespace velleno
             return null;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ExtractContentForHistory(AiMsgRecord old)
         {
             string content = old.Content ?? "";
@@ -1042,7 +1012,6 @@ namespace velleno
             return content;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string LimitLength(string text)
         {
             // History entries longer than 2000 characters are cut to 2000 with "……" appended,
@@ -1053,7 +1022,6 @@ namespace velleno
 
         // ==================== 文档读取与转换 ====================
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ReadAttachmentContent(string path)
         {
             return ReadDocument(path).Markdown;
@@ -1062,7 +1030,6 @@ namespace velleno
         /// <summary>
         /// 纯文本格式直接在本机读取，其他文档按转换策略转换为 Markdown。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static ConvertResult ReadDocument(string path)
         {
             if (IsPlainTextKnowledgeFile(path))
@@ -1075,7 +1042,6 @@ namespace velleno
         /// <summary>
         /// 按设置中的文档转换策略转换指定源文档。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static ConvertResult ConvertDocumentByStrategy(string path)
         {
             // When Options is null or the strategy is unset, MarkItDown is tried first with the AI
@@ -1100,7 +1066,6 @@ namespace velleno
         /// <summary>
         /// 先用首选方式转换，失败后改用另一种方式；两者都失败时报告两个错误。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static ConvertResult ConvertDocumentWithFallback(string path, bool markItDownFirst)
         {
             Exception firstException;
@@ -1127,7 +1092,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static ConvertResult ConvertDocumentByMarkItDown(string path)
         {
             ConvertResult result = new ConvertResult();
@@ -1136,7 +1100,6 @@ namespace velleno
             return result;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static ConvertResult ConvertDocumentByAiModel(string path)
         {
             AiApp app = GetDocumentConversionApp();
@@ -1156,7 +1119,6 @@ namespace velleno
         /// <summary>
         /// 按转换方式汇总本次任务中转换成功的文档数。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string DescribeConvertResults(IEnumerable<ConvertResult> results)
         {
             List<string> messages = new List<string>();
@@ -1173,7 +1135,6 @@ namespace velleno
             return messages.Count == 0 ? "文档转换完成。" : string.Join("", messages.ToArray());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool IsPlainTextKnowledgeFile(string path)
         {
             string extension = Path.GetExtension(path);
@@ -1202,7 +1163,6 @@ namespace velleno
         /// <summary>
         /// 以 UTF-8 读取文本文件，无法按 UTF-8 解码时改用系统默认编码。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ReadTextFile(string path)
         {
             string text;
@@ -1227,7 +1187,6 @@ namespace velleno
         /// <summary>
         /// 通过 Python 运行 MarkItDown 转换脚本，返回转换得到的 Markdown。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string RunMarkItDown(string file)
         {
             string scriptPath = Path.Combine(Sys.AppPath, "App_Data", "AI", "markitdown_convert.py");
@@ -1365,7 +1324,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string DescribeProcessFailure(string stderr, string stdout, int exitCode, PythonCommand python, string scriptPath, Exception parseException)
         {
             string output = string.IsNullOrWhiteSpace(stderr) ? stdout : stderr;
@@ -1383,7 +1341,6 @@ namespace velleno
         /// <summary>
         /// 查找 Python：依次为环境变量 VALBEREX_PYTHON_EXE、PATH 中的 python.exe、py.exe 启动器、常见安装位置。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static PythonCommand FindPythonInterpreter()
         {
             string configured = GetEnvironmentVariable("VALBEREX_PYTHON_EXE");
@@ -1428,7 +1385,6 @@ namespace velleno
         /// 环境变量依次从机器、当前进程、用户三个级别读取。
         /// 服务端已经运行时，安装程序新写入的机器级变量不一定会刷新到当前进程。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string GetEnvironmentVariable(string name)
         {
             // Machine level is read first so a variable written by an installer is seen even
@@ -1451,7 +1407,6 @@ namespace velleno
         /// <summary>
         /// 在进程、机器、用户三级 PATH 中查找指定可执行文件，返回其完整路径。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string FindInPath(string fileName)
         {
             List<string> directories = new List<string>();
@@ -1486,7 +1441,6 @@ namespace velleno
             return null;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddPathEntries(List<string> directories, string pathValue)
         {
             if (string.IsNullOrWhiteSpace(pathValue))
@@ -1506,7 +1460,6 @@ namespace velleno
         /// <summary>
         /// 在 Python 安装器常见的安装位置中查找 python.exe，版本目录按名称倒序检查。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string FindInstalledPython()
         {
             List<string> roots = new List<string>();
@@ -1559,7 +1512,6 @@ namespace velleno
         /// <summary>
         /// 截取进程输出用于错误提示：较长的输出只保留首尾各两行。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string SummarizeOutput(string text)
         {
             if (string.IsNullOrWhiteSpace(text))
@@ -1580,7 +1532,6 @@ namespace velleno
             return string.Join(Environment.NewLine, lines);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string QuoteArgument(string value)
         {
             // Embedded quotes are backslash-escaped. Trailing backslashes are not doubled, so a
@@ -1589,7 +1540,6 @@ namespace velleno
             return "\"" + (value ?? "").Replace("\"", "\\\"") + "\"";
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void DeleteTempFile(string path)
         {
             try
@@ -1611,7 +1561,6 @@ namespace velleno
         /// 将数据库中保存的附件列表解析为文件对象。
         /// 各项以“|”分隔，每一项为“显示名#文件名”。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<FileItem> ParseAttachments(string content)
         {
             List<FileItem> files = new List<FileItem>();
@@ -1637,7 +1586,6 @@ namespace velleno
             return files;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string ToUploadFilePath(string fileName)
         {
             if (string.IsNullOrWhiteSpace(fileName))
@@ -1651,7 +1599,6 @@ namespace velleno
 
         // ==================== 切片 ====================
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<string> ChunkText(string content)
         {
             List<string> chunks = new List<string>();
@@ -1687,7 +1634,6 @@ namespace velleno
             return chunks.Select(x => x.Trim()).Where(x => x.Length > 0).ToList();
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddParagraph(List<string> chunks, StringBuilder buffer, string paragraph)
         {
             if (WouldExceed(buffer, paragraph))
@@ -1705,7 +1651,6 @@ namespace velleno
             buffer.Append(paragraph);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool WouldExceed(StringBuilder builder, string paragraph)
         {
             int separatorLength = builder.Length > 0 ? 2 : 0;
@@ -1714,7 +1659,6 @@ namespace velleno
             return builder.Length + separatorLength + paragraph.Length > ChunkMaxLength;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddLongParagraph(List<string> chunks, string paragraph)
         {
             // Long paragraphs are cut into windows of 1200 chars advancing 1040 (1200−160), so
@@ -1734,7 +1678,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void FlushChunk(List<string> chunks, StringBuilder buffer, bool keepOverlap)
         {
             if (buffer.Length == 0) return;
@@ -1751,7 +1694,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string NormalizeText(string text)
         {
             return (text ?? "").Replace("\r\n", "\n").Replace("\r", "\n").Trim();
@@ -1759,7 +1701,6 @@ namespace velleno
 
         // ==================== 向量编码 ====================
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static byte[] ToBytes(double[] vector)
         {
             // Each double is narrowed to float32, 4 bytes per element in machine byte order. A
@@ -1773,7 +1714,6 @@ namespace velleno
             return bytes;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static double[] FromBytes(byte[] bytes)
         {
             // A blob whose length is not a multiple of 4 is rejected as a whole, and null is
@@ -1789,7 +1729,6 @@ namespace velleno
 
         // ==================== 数学运算 ====================
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static double Norm(double[] vector)
         {
             if (vector == null || vector.Length == 0) return 0;
@@ -1803,7 +1742,6 @@ namespace velleno
             return Math.Sqrt(sum2);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static double Dot(double[] a, double[] b)
         {
             double sum = 0;
@@ -1813,7 +1751,6 @@ namespace velleno
             return sum;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static double ToDouble(object value)
         {
             // null, DBNull and any value that cannot be converted all give 0. This lets a missing
@@ -1836,7 +1773,6 @@ namespace velleno
         /// <summary>
         /// 结束任务：清空任务字段并写入消息。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void FinishTask(Templet templet, int rid, string message)
         {
             Dictionary<string, object> values = new Dictionary<string, object>();
@@ -1848,7 +1784,6 @@ namespace velleno
         /// <summary>
         /// 更新知识库记录中的任务结果字段，模板中不存在的字段被忽略。
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void UpdateTaskValues(Templet templet, int rid, Dictionary<string, object> values)
         {
             Dictionary<string, Field> fields = Fields.getStaticFields(templet.ID).ToDictionary(
@@ -1893,7 +1828,6 @@ namespace velleno
             DB.ExecuteNonQuery(command);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object FormatFieldValue(Field field, object value)
         {
             string text = value as string;
@@ -1906,7 +1840,6 @@ namespace velleno
             return value;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static void AddParameter(Microsoft.Practices.EnterpriseLibrary.Data.Database DB, DbCommand command, string name, object value)
         {
             if (value is DateTime)
@@ -1926,7 +1859,6 @@ namespace velleno
             DB.AddInParameter(command, name, System.Data.DbType.String, value ?? DBNull.Value);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static object GetFieldValue(int id, string field)
         {
             // The field name is concatenated into the SQL inside brackets. In this class it only
@@ -1935,7 +1867,6 @@ namespace velleno
                 "select [" + field + "] from [" + TableName + "] where [ID] = " + id.ToString());
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static Field GetRequiredField(Templet templet, string fieldName, bool required)
         {
             Field field = Fields.getField(templet.ID, fieldName);
@@ -1944,7 +1875,6 @@ namespace velleno
             return field;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string GetStringValue(Dictionary<string, object> values, string name)
         {
             object value;
@@ -1954,7 +1884,6 @@ namespace velleno
 
         private class PythonCommand
         {
-            [MethodImpl(MethodImplOptions.NoInlining)]
             public PythonCommand(string fileName, string arguments)
             {
                 FileName = fileName;

@@ -3,14 +3,12 @@ using System;
 using System.Data;
 using velleno.Model;
 using System.Linq;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
 	public static partial class Power
 	{
 		//更新表单权限时,将权限数据放入特定的表中.
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		static void SetDataRow(DataTable t, int tid, string role, TempletPower tp)
 		{
 			var dr = t.NewRow();
@@ -50,14 +48,12 @@ namespace velleno
 		/// <param name="tid">表单ID</param>
 		/// <param name="ignoreProtect">是否忽略新增选项卡主动阻止</param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Addable(int tid, bool ignoreProtect)
 		{
 			TempletPower tp = getTempletPower(tid);
 			return Addable(tid, tp, ignoreProtect);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Addable(int tid, TempletPower tp, bool ignoreProtect)
 		{
 			return Addable(tid, tp, ignoreProtect, wf.getTempletWorkFlow(tid));
@@ -70,7 +66,6 @@ namespace velleno
 		/// <param name="ignoreProtect">是否忽略对表单新增时的阻止</param>
 		/// <param name="workFlow">表单的工作流[如果有可能是引用的表单的]</param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Addable(int tid, TempletPower tp, bool ignoreProtect, WorkFlow workFlow)
 		{
 			// A workflow that does not process one record by add or update blocks adding at once.
@@ -110,7 +105,6 @@ namespace velleno
 		/// <param name="curNode">当前节点信息</param>
 		/// <param name="curTid">当前节点下挂接子表单的主表单</param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Addable(Templet subTemplet, TempletPower tp, FlowNode curNode, int curTid)
 		{
 			int? refFrom = tp.RefFrom;
@@ -152,7 +146,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="dirid"></param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Dictionary<string, velleno.Model.OperatePower> getDirPowerById(int dirid)
 		{
 			Dictionary<string, velleno.Model.OperatePower> ret = new Dictionary<string, velleno.Model.OperatePower>();
@@ -174,7 +167,6 @@ namespace velleno
 		/// <param name="dirid"></param>
 		/// <param name="rps">角色权限</param>
 		/// <param name="OverWriteChildren">是否同时覆盖子目录的权限</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void saveDirPower(int dirid, Dictionary<string, OperatePower> rps, bool OverWriteChildren)
 		{
 			lock (Comm.objLock)
@@ -188,7 +180,6 @@ namespace velleno
 
 
 		//根据指定的目录ID 以及 角色权限,一次性保存所有
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		static void saveDirPower_1(int dirid, Dictionary<string, OperatePower> rps, bool overWriteChildren)
 		{
 			// Children are handled before this directory, and each level applies the same role
@@ -223,7 +214,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="dirid"></param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static OperatePower getDirPower(int dirid)
 		{
 			UserPowerContext ctx = getUserPowerContext();
@@ -239,7 +229,6 @@ namespace velleno
 			return op;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static OperatePower getFreshDirPower(int dirid)
 		{
 			// Negative directory ids always give full rights, without any role or user check.
@@ -255,7 +244,6 @@ namespace velleno
 			return getDirPowerForUser(dirid, userName);
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool chkDirPower(int dirid, OperatePower op)
 		{
 			var dp = getDirPower(dirid);
@@ -265,7 +253,6 @@ namespace velleno
 		}
 
 		//在获得角色权限的基础之上，再获取该角色权限底下的用户权限
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static OperatePower getDirPowerForUser(int dirid, string userName)
 		{
 			if (getRolePowerForUser(userName).SysAdmin)
@@ -321,7 +308,6 @@ namespace velleno
 		}
 
 		//在给定的目录权限中返回符合当前角色的权限
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static OperatePower getDirPowerForRole(int dirid, string role)
 		{
 			// Anonymous users get no directory rights while directory rights are switched off.
@@ -352,7 +338,6 @@ namespace velleno
 
 		#endregion
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool AllowOperate(ObjItem objItem, Operate om, TempletPower tp, Templet t)
 		{
 			if (!Data.Operatable(t, objItem, om))

@@ -11,7 +11,6 @@ namespace velleno
         /// <summary>
         /// 记录是否满足一个数据项的操作权限
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool AllowOperate(Model.Templet t, Model.ObjItem objItem, Model.Operate om, Model.TempletPower tp, Model.FlowContext flowContext)
         {
             // Without a flow context, only the form's own rights and the record's operability
@@ -139,7 +138,6 @@ namespace velleno
         /// <summary>
         /// 记录数据表单的数据项实际操作权限
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private static Model.OperatePower getActualMDPower(Model.ObjItem objItem, Model.TempletPower tp)
         {
             Model.OperatePower p;
@@ -201,7 +199,6 @@ namespace velleno
         /// <param name="dirid">目录ID，若小于0则不对目录权限进行检查</param>
         /// <param name="tid">模板ID</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool chkPower(int dirid, int tid)
         {
             if (!HasTempletPower(tid, false))
@@ -222,7 +219,6 @@ namespace velleno
         /// <param name="flowContext"></param>
         /// <param name="om">作为权限控制的操作</param>
         /// <returns>返回检查结果，若为true则表示该模板应被隐藏或禁止使用</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool RefedSourceDisabled(Model.Templet t, Model.TempletPower tp, Model.FlowContext flowContext, Model.Operate om)
         {
             //列表模式主模板
@@ -282,7 +278,6 @@ namespace velleno
         /// <summary>
         /// 返回字段是否允许编辑
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldEditable(Model.Field f, Model.TempletPower tp, Model.FlowContext flowContext)
         {
             if (!Fields.Editable(f))
@@ -331,13 +326,11 @@ namespace velleno
         /// <param name="tid">模板ID</param>
         /// <param name="fieldName">字段名</param>
         /// <returns>是否允许访问，false表示禁止访问</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldReadable(int tid, string fieldName)
         {
             return FieldReadable(Fields.getField(tid, fieldName));
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldReadable(Model.Field f)
         {
             return f != null && FieldReadable(f, getTempletPower(f.TempletId));
@@ -350,7 +343,6 @@ namespace velleno
         /// <param name="field"></param>
         /// <param name="tp"></param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldReadable(Model.Field field, Model.TempletPower tp)
         {
             if (field == null)
@@ -409,7 +401,6 @@ namespace velleno
         /// <param name="tp">指定用于访问该字段对象的权限授权模式</param>
         /// <param name="flowContext">指定表示业务运行时环境的访问上下文对象，若为NULL，则不考虑流程环境权限判断该字段定义是否允许被访问</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool FieldReadable(Model.Field @field, Model.TempletPower tp, Model.FlowContext flowContext)
         {
             if (flowContext == null)

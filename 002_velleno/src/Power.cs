@@ -2,7 +2,6 @@ using velleno.Model;
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Runtime.CompilerServices;
 using System.Web.Security;
 
 namespace velleno
@@ -11,7 +10,6 @@ namespace velleno
     {
         private static readonly DataTable powerTb;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Power()
         {
             // The table is taken once when the class is first used, so it has to exist in GlobalDs
@@ -21,7 +19,6 @@ namespace velleno
 
         #region Role Power
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static RolePower getRolePower(string roleName)
         {
             RolePower rp = new RolePower();
@@ -108,14 +105,12 @@ namespace velleno
             return rp;
         }
         // Obtain power of current user.
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static RolePower getRolePower()
         {
             return getUserPowerContext().RolePower;
         }
 
         // 获取最新的组权限。
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static RolePower getFreshRolePower()
         {
             string name = Util.getUserName();
@@ -124,7 +119,6 @@ namespace velleno
                 return getRolePower("匿名用户");
             return getRolePowerForUser(name);
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void setRolePower(string roleName, RolePower rp, RolePower myrp)
         {
             //只有系统管理员可以改变角色的系统管理权限
@@ -167,7 +161,6 @@ namespace velleno
                 setPower(roleName, rp);
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool HasAnyTemplet(string user, string[] roles)
         {
             // A user with no roles never sees a form through role rights and gets false here
@@ -181,7 +174,6 @@ namespace velleno
             //可以看到一些公开的表单， 或者曾经由自已创建的表单。
             return (int)Templets.Table.Compute("count(ID)", "PowerAs is null and LastMender = '" + escapeFilterValue(user) + "'") > 0;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void setPower(string roleName, RolePower rp)
         {
             DataTable RoleTb = (DataTable)Comm.GlobalDs.Tables["RolePower"];
@@ -231,7 +223,6 @@ namespace velleno
             // Saving happens after the lock is released and writes the whole RolePower table.
             refreshPowers("RolePower");
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static RolePower getRolePowerForUser(string userName)
         {
             // The configured identity user gets every right without any role lookup, so removing
@@ -301,7 +292,6 @@ namespace velleno
 
         #region Templet Power
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Dictionary<string, TempletPower> getTempletPowers(int tid)
         {
             Dictionary<string, TempletPower> rt = new Dictionary<string, TempletPower>();
@@ -315,7 +305,6 @@ namespace velleno
             return rt;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Dictionary<int, TempletPower> getTempletPowers(string role)
         {
             Dictionary<int, TempletPower> rt = new Dictionary<int, TempletPower>();
@@ -329,7 +318,6 @@ namespace velleno
             return rt;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static TempletPower getTempletPower(DataRow dr)
         {
             TempletPower tp = new TempletPower();

@@ -9,8 +9,6 @@ namespace velleno
         /// <summary>
         /// 解析富文本 img src URL 到照片文件
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(
-            System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string GetPhotoFileByUrl(string url, out bool isBase64Img)
         {
             isBase64Img = Util.IsBase64Url(url);

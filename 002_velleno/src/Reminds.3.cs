@@ -5,7 +5,6 @@ using System.Collections.Specialized;
 using System.Data;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using static velleno.Comm;
@@ -18,7 +17,6 @@ namespace velleno
     /// Kept out of inlining so this handler stays its own stack frame; the timer calls it directly
     /// on each tick.
     /// </summary>
-    [MethodImpl(MethodImplOptions.NoInlining)]
     public static void TimerElapsed(object sender, System.Timers.ElapsedEventArgs e)
     {
       // Re-entry guard: a tick that fires while an earlier run is still working returns at once,

@@ -18,12 +18,9 @@ namespace velleno
         private sealed partial class Helpers
         {
             /// <summary>
-            /// NoInlining keeps each helper as its own stack frame, so stack traces and profilers
-            /// show the helper rather than its caller. The same attribute is used on every method
-            /// below. The object parameters are cast back to their real types, so passing the wrong
+            /// The object parameters of the methods below are cast back to their real types, so passing the wrong
             /// type throws InvalidCastException at the call, not later.
             /// </summary>
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static void Sleep(int milliseconds)
             {
                 // Blocks the current thread. Zero only gives up the rest of the time slice, and -1
@@ -31,7 +28,6 @@ namespace velleno
                 System.Threading.Thread.Sleep(milliseconds);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static DateTime Now()
             {
                 // Local time, not UTC. Values can jump or repeat around daylight saving changes,
@@ -39,7 +35,6 @@ namespace velleno
                 return DateTime.Now;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Concat(object first, object second, object third, object fourth)
             {
                 // string.Concat treats a null part as empty. For example, "a", null, "b", "c"
@@ -47,14 +42,12 @@ namespace velleno
                 return string.Concat((string)first, (string)second, (string)third, (string)fourth);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object GetString(object record, int index)
             {
                 // Throws if the column holds DBNull. Check IsDBNull first for nullable columns.
                 return ((IDataRecord)record).GetString(index);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int IndexOf(object text, object value)
             {
                 // Culture-sensitive search on .NET Framework. Returns -1 when not found and 0 when
@@ -62,7 +55,6 @@ namespace velleno
                 return ((string)text).IndexOf((string)value);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object CloneCommand(object database, object command)
             {
                 // Copies the command for reuse against the same database, so changes to the copy
@@ -70,13 +62,11 @@ namespace velleno
                 return DbHelper.CloneCommand((Database)database, (DbCommand)command);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int CountFields(object fields)
             {
                 return ((List<Field>)fields).Count;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object RegexReplace(object regex, object input, object replacement)
             {
                 // Replaces every match. In the replacement, "$1" and similar tokens are expanded,
@@ -84,7 +74,6 @@ namespace velleno
                 return ((Regex)regex).Replace((string)input, (string)replacement);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool Read(object reader)
             {
                 // Returns false once the rows are used up. It must return true before any
@@ -92,7 +81,6 @@ namespace velleno
                 return ((IDataReader)reader).Read();
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsDBNull(object record, int index)
             {
                 // Column index is zero-based. An index outside the field count throws
@@ -100,19 +88,16 @@ namespace velleno
                 return ((IDataRecord)record).IsDBNull(index);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int GetTempletId(object templet)
             {
                 return ((Templet)templet).ID;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object GetField(int templetId, object fieldName)
             {
                 return Fields.getField(templetId, (string)fieldName);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool AreSameField(object left, object right)
             {
                 // Uses the == operator of Field. Unless Field overloads it, this is reference
@@ -120,19 +105,16 @@ namespace velleno
                 return (Field)left == (Field)right;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static DataType GetDataType(object field)
             {
                 return ((Field)field).DataType;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsUnitField(object field)
             {
                 return Fields.IsUnitField((Field)field);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsEnumDefined(Type enumType, object value)
             {
                 // The value must be the enum type itself or its exact underlying type. For
@@ -141,58 +123,49 @@ namespace velleno
                 return Enum.IsDefined(enumType, value);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static Type GetTypeFromHandle(RuntimeTypeHandle handle)
             {
                 return Type.GetTypeFromHandle(handle);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Concat(object first, object second, object third)
             {
                 // A null part is treated as empty, as in the four-part overload.
                 return string.Concat((string)first, (string)second, (string)third);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsUserField(object field)
             {
                 return Fields.IsUserField((Field)field);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Append(object builder, object text)
             {
                 // Returns the same builder so calls can be chained. A null text appends nothing.
                 return ((StringBuilder)builder).Append((string)text);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static void Dispose(object disposable)
             {
                 ((IDisposable)disposable).Dispose();
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int GetBuilderLength(object builder)
             {
                 return ((StringBuilder)builder).Length;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static void SetCommandText(object command, object text)
             {
                 ((DbCommand)command).CommandText = (string)text;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Concat(object first, object second)
             {
                 // Both parts null gives an empty string, not null.
                 return string.Concat((string)first, (string)second);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object ExecuteReader(object database, object command)
             {
                 // The reader keeps its connection open until it is disposed. Pass it to Dispose
@@ -200,14 +173,12 @@ namespace velleno
                 return ((Database)database).ExecuteReader((DbCommand)command);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object GetValue(object record, int index)
             {
                 // Returns DBNull.Value, not null, for a database null.
                 return ((IDataRecord)record)[index];
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Split(object text, object separators, StringSplitOptions options)
             {
                 // A null or empty separator array splits on white space. RemoveEmptyEntries drops
@@ -215,44 +186,37 @@ namespace velleno
                 return ((string)text).Split((char[])separators, options);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object TrimEnd(object text, object suffix)
             {
                 return Util.TrimEnd((string)text, (string)suffix);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object AsText(object value)
             {
                 return Util.AsText(value);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object ToCharArray(object text)
             {
                 // Returns a new array, so changes to it do not affect the string.
                 return ((string)text).ToCharArray();
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int CountSpecialTexts(object specialTexts)
             {
                 return ((Dictionary<Field, SpecialText>)specialTexts).Count;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static void AddRange(object collection, object values)
             {
                 ((StringCollection)collection).AddRange((string[])values);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int CountStrings(object set)
             {
                 return ((HashSet<string>)set).Count;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object UrlEncode(object text)
             {
                 // Spaces become "+" and other reserved characters become %XX escapes in UTF-8. For
@@ -260,14 +224,12 @@ namespace velleno
                 return System.Web.HttpUtility.UrlEncode((string)text);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static byte GetByte(object record, int index)
             {
                 // Throws on DBNull and when the column is not a byte column.
                 return ((IDataRecord)record).GetByte(index);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object ExecuteDataSet(object database, object command)
             {
                 // Loads all result rows into memory before returning, so large result sets cost
@@ -275,7 +237,6 @@ namespace velleno
                 return ((Database)database).ExecuteDataSet((DbCommand)command);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object GetRows(object table)
             {
                 // The live row collection of the table, not a copy. Adding or removing rows while
@@ -283,14 +244,12 @@ namespace velleno
                 return ((DataTable)table).Rows;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsNullOrEmpty(object text)
             {
                 // True for both null and "". White space alone counts as not empty.
                 return string.IsNullOrEmpty((string)text);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object ConcatAll(object parts)
             {
                 // Null entries in the array are skipped as empty. A null array throws
@@ -298,13 +257,11 @@ namespace velleno
                 return string.Concat((string[])parts);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object GetSnapshot(object templet, object filter, Incident incident, object table)
             {
                 return Data.getSnapshot((Templet)templet, (Filter)filter, incident, (string)table);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static object Insert(object text, int index, object value)
             {
                 // The index must lie between 0 and the length of text. For example, inserting "X"
@@ -312,7 +269,6 @@ namespace velleno
                 return ((string)text).Insert(index, (string)value);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static RemindContent CreateRemindInfo(object incidentId, object templateId, object currentStatus,
                 object templateType, object userId)
             {
@@ -322,7 +278,6 @@ namespace velleno
                     (string)templateType, (string)userId);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int ExecuteNonQuery(object database, CommandType commandType, object commandText)
             {
                 // Returns the number of rows affected. For statements that report no count, this
@@ -330,14 +285,12 @@ namespace velleno
                 return ((Database)database).ExecuteNonQuery(commandType, (string)commandText);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool AlwaysTrue()
             {
                 // Fixed results that let a caller branch on a method call instead of a literal.
                 return true;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool AlwaysFalse()
             {
                 return false;

@@ -30,7 +30,6 @@ namespace velleno
         /// <param name="content">通知内容</param>
         /// <param name="result">各发送方式的发送结果</param>
         /// <returns>是否发送成功</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool Send(NotifyWay way, Executor exer, StringCollection mails, StringCollection mobiles, string subject, string content, out string result)
         {
             // Empty content is rejected before any receiver lookup or channel runs.
@@ -333,7 +332,6 @@ namespace velleno
         /// <param name="sender">发送人</param>
         /// <param name="way">发送方式</param>
         /// <param name="toField">发送目标字段</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void Send(Templet t, getData_setting reader, string msg, string subject, string replyMail, UserInfo sender, NotifyWay way, Field toField)
         {
             fa args = new fa();
@@ -425,7 +423,6 @@ namespace velleno
         /// <param name="srcUrl">图文消息的数据来源</param>
         /// <param name="msgType">消息类型</param>
         /// <returns>消息或实体</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static object ProcessWeixinContent(string accessToken, string content, string subject, QyApp app, string sender = null, string srcUrl = null, Senparc.NeuChar.ResponseMsgType? msgType = null)
         {
             ff args = new ff();

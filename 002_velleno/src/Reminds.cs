@@ -5,7 +5,6 @@ using System.Data;
 using System.Data.Common;
 using System.Linq;
 using System.Net.Http;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Timers;
 using System.Xml.Serialization;
@@ -39,7 +38,6 @@ namespace velleno
         /// 添加一条工作流提醒规则。
         /// </summary>
         /// <param name="reminder">一条工作流提醒规则。</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Security", "CA3001:ReviewCodeForSqlInjectionVulnerabilities", Justification = "<挂起>")]
         public static void AddRemind(Reminder reminder)
         {
@@ -83,7 +81,6 @@ namespace velleno
         /// Stores a one-off timed notice for a task. Its name comes from RenderName, its executor
         /// lists are kept as joined text, and its creation time is the current time.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void AddTimedNotify(Notifier notifier)
         {
             if (notifier.RemindWay == NotifyWay.None)
@@ -109,7 +106,6 @@ namespace velleno
         /// </summary>
         /// <param name="tid">填单模板的ID。</param>
         /// <returns>工作流提醒规则列表。如果没有任何规则，将返回一个空的列表，不会返回空引用。</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Security", "CA3001:ReviewCodeForSqlInjectionVulnerabilities", Justification = "<挂起>")]
         public static List<Reminder> getReminds(int tid)
         {
@@ -143,7 +139,6 @@ namespace velleno
         /// Reads one rule with the same column mapping as getReminds, and returns null when no row
         /// has this ID.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Reminder getRemind(int remindId)
         {
             using (IDataReader rdr = Sys.db.ExecuteReader(CommandType.Text, "select TempletID, [Name], Condition, StartTime, LoopCycle, Receiver, Enabled, Way, LastCheck, CheckMoment, Options from Remind where ID = " + remindId))
@@ -170,7 +165,6 @@ namespace velleno
             return null;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Security", "CA3001:ReviewCodeForSqlInjectionVulnerabilities", Justification = "<挂起>")]
         public static void delRemind(int intRemindId)
         {
@@ -178,7 +172,6 @@ namespace velleno
             Sys.db.ExecuteNonQuery(CommandType.Text, sql);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Security", "CA3001:ReviewCodeForSqlInjectionVulnerabilities", Justification = "<挂起>")]
         public static void switchRemind(int intRemindId)
         {
@@ -194,7 +187,6 @@ namespace velleno
         /// way, its content is empty, or it is not configured. WeChat and Feishu failures are
         /// written to the system log instead of being thrown.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Notify(NotifyWay way, RemindTo target, string subject, RemindContent con, int? remindId, string sender)
         {
             if (target.IsEmpty)
@@ -377,7 +369,6 @@ namespace velleno
 
         
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void ErrorNotify(string msg)
         {
             Executor target = new Executor()
@@ -396,7 +387,6 @@ namespace velleno
             Send(way, target, null, null, Sys.FullName + "错误通知", msg, out _);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Security", "CA3001:ReviewCodeForSqlInjectionVulnerabilities", Justification = "<挂起>")]
         public static void ManuanRemind(int idTask,NotifyWay way,string content, bool remindAll)
         {

@@ -5,7 +5,6 @@ using System.Data;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Model;
 using System.Collections.Concurrent;
-using System.Runtime.CompilerServices;
 using System.Collections.Specialized;
 
 
@@ -13,7 +12,6 @@ namespace velleno
 {
     public static partial class Templets
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int AddTempletSchema(Templet t, List<Field> fields, int folderid, bool forRestore)
         {
             RolePower power = Power.getRolePower();
@@ -304,7 +302,6 @@ namespace velleno
             return newTid;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string getNoDupName(string name)
         {
             int i = 1;
@@ -323,7 +320,6 @@ namespace velleno
         }
 
         #region TempletOrders
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static SortSetting getTempletSort(int folderid, TempletOrders templetOrders, bool isAdmin)
         {
             // Admins, and folders that have no own order, fall back to the system order. The
@@ -333,7 +329,6 @@ namespace velleno
         #endregion
 
         #region 缓存
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Templet getTempletById(int tid)
         {
             // Cache miss falls back to the loaded table and stores the built templet; an unknown
@@ -352,7 +347,6 @@ namespace velleno
             return t;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Templet getTempletFromCache(int tid)
         {
             if (dic.TryGetValue(tid, out var t))
@@ -361,7 +355,6 @@ namespace velleno
             }
             return null;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static Templet getTempletByTableName(string tableName)
         {
             // Linear scan over cached templets only; a templet that has never been loaded is not
@@ -375,14 +368,12 @@ namespace velleno
             }
             return null;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void SetCache(Templet t)
         {
             // Replaces any existing entry for the same ID with the given instance.
             dic.AddOrUpdate(t.ID, t, (tid, t1) => t);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void RemoveFromCache(int tid)
         {
             dic.TryRemove(tid, out _);
@@ -390,14 +381,12 @@ namespace velleno
         #endregion
 
         #region 根据Tid得到某一属性的值
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getTableName(int tid)
         {
             // Null when the ID is unknown.
             return getTempletById(tid)?.TableName;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static object getAttribute(int tid, string attributeName)
         {
             Templet t = getTempletById(tid);
@@ -458,7 +447,6 @@ namespace velleno
             }
         }
         #endregion
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static Templet Init(DataRow dr)
         {
             ViewSetting viewSetting;
@@ -569,7 +557,6 @@ namespace velleno
         /// <summary>
         /// 获取权限等同的源模板ID（模板指定了同构模板且无工作流，而同构模板自身未再指定同构模板时）
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int? PowerAs(Templet t)
         {
             //ref:2012-08-02 v5.6 代替权限等同于源模板权限，忽略模板自身的权限设置

@@ -5,13 +5,11 @@ using System.Data.Common;
 using System.IO;
 using System.Web;
 using velleno.Model;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
     public static partial class Templets
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int addTemplet(string name, string tableName, int folderid)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db;
@@ -87,7 +85,6 @@ namespace velleno
             return true;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static List<DbCommand> GetInitCmds(string tableName)
         {
             List<DbCommand> cmds = new List<DbCommand>();
@@ -123,7 +120,6 @@ namespace velleno
 
         #region 模板概要
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<Templet> getTemplets()
         {
             object cached = HttpRuntime.Cache["AllTemplets"];
@@ -154,7 +150,6 @@ namespace velleno
             return new List<Templet>(ts);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static HashSet<string> getSubTemplets()
         {
             object cached = HttpRuntime.Cache["SubTemplets"];
@@ -190,14 +185,12 @@ namespace velleno
         /// <summary>
         /// 总记录数
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int Count(string tableName)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
             return (int)db.ExecuteScalar(CommandType.Text, "select count(*) from [" + tableName + "]" + Comm.Nolock);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void delTemplet(int tid)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db;
@@ -246,7 +239,6 @@ namespace velleno
             Users.OperaLog("删除模板《" + t.Name + "》");
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void UpdateExtSetting(Templet t)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
@@ -281,7 +273,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Update(Templet t)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
@@ -328,7 +319,6 @@ namespace velleno
         /// <summary>
         /// 判断模版是否存在
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool ExistTempletName(string name)
         {
             // Single quotes are doubled so the name cannot break the DataTable filter expression.
@@ -338,7 +328,6 @@ namespace velleno
         /// <summary>
         /// 未设置权限的，属于指定用户的模板
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<Templet> getNewTemplets(string user)
         {
             List<Templet> ts = new List<Templet>();
@@ -363,7 +352,6 @@ namespace velleno
         #endregion
         #region 根据表名取得
         
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Templet getTemplet(string templetTable)
         {
             Templet t = getTempletByTableName(templetTable);
@@ -388,7 +376,6 @@ namespace velleno
 
         #region 批量模板导出
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<KeyValuePair<string, long>> SaveAsDataFiles(int tid, string baseDir)
         {
             List<KeyValuePair<string, Int64>> files = new List<KeyValuePair<string, long>>();

@@ -17,7 +17,6 @@ namespace velleno
 {
     public static partial class Templets
     {
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void RestoreData(DataBackup bak, int restoredTid, string unzipPath)
         {
             DataTable dataTable = bak.DataTable;
@@ -103,7 +102,6 @@ namespace velleno
             Time.SetLastUpdatedTime();
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void UpdateData(DataTable dataTable, int tid, List<Field> fields)
         {
             Database db = Sys.db;
@@ -170,7 +168,6 @@ namespace velleno
             }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void getFileNames(List<int> tids, out HashSet<string> files, out HashSet<string> photos, out HashSet<string> ckFiles, out HashSet<string> ckImages, out HashSet<string> ckFlashes)
         {
             files = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
@@ -241,7 +238,6 @@ namespace velleno
             }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static int addFolder(string name, int folderid)
         {
             if (string.IsNullOrEmpty(name)) throw new Exception("必须输入文件夹名称！");
@@ -290,7 +286,6 @@ namespace velleno
             return newId;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private static Dictionary<int, List<TempletFolder>> BeginCacheFolder()
         {
             Dictionary<int, List<TempletFolder>> folders = HttpRuntime.Cache["TempletFolders"] as Dictionary<int, List<TempletFolder>>;
@@ -313,7 +308,6 @@ namespace velleno
               return folders;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<TempletFolder> getSubFolders(int folderId, SortSetting sort)
         {
             List<TempletFolder> folders;
@@ -353,7 +347,6 @@ namespace velleno
             return folders;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void delTempletFolder(int folderid)
         {
             if (!Power.getRolePower().SysAdmin) throw new Exception("没有权限！");
@@ -362,7 +355,6 @@ namespace velleno
             HttpRuntime.Cache.Remove("TempletFolders");
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static TempletFolder getFolder(int folderid)
         {
             using (IDataReader rdr = Sys.db.ExecuteReader(CommandType.Text, "select ParentID,FolderName from TempletFolders where ID = " + folderid))
@@ -373,7 +365,6 @@ namespace velleno
             }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void RenameFolder(int folderid, string name)
         {
             if (!Power.getRolePower().SysAdmin) throw new Exception("没有权限！");
@@ -406,7 +397,6 @@ namespace velleno
             HttpRuntime.Cache.Remove("TempletFolders");
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void moveTemplets(string tids, int folderid)
         {
             if (string.IsNullOrEmpty(tids)) return;

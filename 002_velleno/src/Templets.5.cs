@@ -13,32 +13,27 @@ namespace velleno
 
         private sealed partial class LambdaHelpers
         {
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int GetTempletId(object a)
             {
                 return ((velleno.Model.Templet)a).ID;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsAddable(int tid, bool ignoreProtect)
             {
                 // ignoreProtect is passed straight on to Power.Addable.
                 return Power.Addable(tid, ignoreProtect);
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static int GetFolderId(object a)
             {
                 return ((velleno.Model.TempletFolder)a).ID;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool IsCarryoverEnabled(object a)
             {
                 return ((velleno.Model.Carryover)a).Enabled;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal static bool FiltersEqual(object a, object b)
             {
                 // Compares with the == operator of Filter, which is reference equality unless
@@ -57,12 +52,10 @@ namespace velleno
             public List<int> folderIds;
             public int intDirect;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public TempletComparer()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByFolderThenId(Model.Templet x, Model.Templet y)
             {
                 // Folder position is the index in folderIds; a folder not in the list gets -1 and
@@ -78,7 +71,6 @@ namespace velleno
                 return this.result;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByFolderThenName(Model.Templet x, Model.Templet y)
             {
                 this.result = this.folderIds.IndexOf(x.FolderID).CompareTo(this.folderIds.IndexOf(y.FolderID));
@@ -91,7 +83,6 @@ namespace velleno
                 return this.result;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByFolderThenIdAscending(Model.Templet x, Model.Templet y)
             {
                 this.result = this.folderIds.IndexOf(x.FolderID).CompareTo(this.folderIds.IndexOf(y.FolderID));
@@ -113,7 +104,6 @@ namespace velleno
             public int yIndex;
             public Templets.TempletComparer outer;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public TempletOrderComparer()
             {
             }
@@ -122,7 +112,6 @@ namespace velleno
             /// Folder position always comes first; the saved order only ranks templets that share a
             /// folder, reusing the folder list and result field of outer.
             /// </summary>
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByOrder(Model.Templet x, Model.Templet y)
             {
                 this.outer.result = this.outer.folderIds.IndexOf(x.FolderID).CompareTo(this.outer.folderIds.IndexOf(y.FolderID));
@@ -160,19 +149,16 @@ namespace velleno
             public Model.Filter filter;
             public string oldName;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FilterMatcher()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesFilterName(Model.Filter item)
             {
                 // Filters are matched by Name with an ordinal, case-sensitive compare.
                 return item.Name == this.filter.Name;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesOldName(Model.Filter item)
             {
                 return item.Name == this.oldName;
@@ -189,12 +175,10 @@ namespace velleno
             public string strOldFid;
             public MatchEvaluator evaluator;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FolderIdReplacer()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal string ReplaceFolderId(Match m)
             {
                 this.strOldFid = m.Groups["fid"].Value;
@@ -215,12 +199,10 @@ namespace velleno
         {
             public Model.Templet t;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public TempletHolder()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal Model.Templet GetTemplet(int key, Model.Templet value)
             {
                 return this.t;
@@ -234,12 +216,10 @@ namespace velleno
             public int xIndex;
             public int yIndex;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FolderOrderComparer()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByOrder(Model.TempletFolder x, Model.TempletFolder y)
             {
                 // Same rule as for templets: orders must be wrapped in commas, e.g. ",5,2," gives
@@ -266,12 +246,10 @@ namespace velleno
         {
             public int xs;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FolderComparer()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareById(Model.TempletFolder x, Model.TempletFolder y)
             {
                 // xs is expected to be 1 for ascending or -1 for descending; 0 would make every
@@ -279,7 +257,6 @@ namespace velleno
                 return x.ID.CompareTo(y.ID) * this.xs;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal int CompareByName(Model.TempletFolder x, Model.TempletFolder y)
             {
                 return x.Name.CompareTo(y.Name) * this.xs;
@@ -290,12 +267,10 @@ namespace velleno
         {
             public int folderid;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public FolderFilter()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool IsInFolder(Model.Templet item)
             {
                 return item.FolderID == this.folderid;
@@ -307,12 +282,10 @@ namespace velleno
             public Model.Templet main;
             public Model.Templet item;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public RelationMatcher()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesMainTable(Model.Relation r)
             {
                 // A relation is picked when its TempletTable equals the templet's TableName,
@@ -320,7 +293,6 @@ namespace velleno
                 return r.TempletTable == this.main.TableName;
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesItemTable(Model.Relation r)
             {
                 return r.TempletTable == this.item.TableName;
@@ -331,12 +303,10 @@ namespace velleno
         {
             public int intPowerAs;
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             public PowerAsFilter()
             {
             }
 
-            [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
             internal bool MatchesPowerAs(Model.Templet item)
             {
                 // Picks the templet whose ID equals intPowerAs.

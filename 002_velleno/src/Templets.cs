@@ -22,17 +22,17 @@ namespace velleno
         internal static readonly DataTable Table;//这两个成员跨命名空间，不能用这mod修饰。
         static readonly ConcurrentDictionary<int, Templet> dic;
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] static Templets()
+        static Templets()
         { tsLock = new object(); Table = Comm.GlobalDs.Tables["Templets"]; dic = new ConcurrentDictionary<int, Templet>(); }
 
         #region 模板操作
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static int addTemplet(string name, int folderid)
+        public static int addTemplet(string name, int folderid)
         {//创建业务类型；作为公共方法，会附带权限检查
             RolePower rp = Power.getRolePower(); if (!rp.SysAdmin) { if (!rp.TempletCreate) throw new Exception("没有权限！"); }
             name = ValidTempletName(name);
             return addTemplet(name, null, folderid);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] static string ValidTempletName(string a)
+        static string ValidTempletName(string a)
         {
             a = Util.SpecificCharsProcess(a, Util.SpecificChars.Control);
             if (string.IsNullOrEmpty(a)) throw new Exception("模板名不能为空！");
@@ -40,7 +40,7 @@ namespace velleno
             if (ExistTempletName(a)) throw new Exception("已存在名为“" + a + "”的模板！");
             return a;
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static void renameTemplet(int tid, string newName)
+        public static void renameTemplet(int tid, string newName)
         {
             if (Power.getTempletPower(tid).MainPower < OperatePower.All) throw new Exception("没有权限！");
             var t = getTempletById(tid);
@@ -49,7 +49,7 @@ namespace velleno
         }
         #endregion
         #region 查
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static List<Templet> getTemplets(string role, OperatePower op)
+        public static List<Templet> getTemplets(string role, OperatePower op)
         {
             if (Power.getRolePower(role).SysAdmin) return getTemplets();
             DataTable TempletPower = Comm.GlobalDs.Tables["TempletPower"];//请注意，返回结果是动态列表，不要改成静态。
@@ -82,7 +82,7 @@ namespace velleno
         /// <param name="op">权限</param>        
         /// <param name="sortByPosition">是否按业务类型位置排序</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static List<Templet> getTemplets(OperatePower op, bool sortByPosition)
+        public static List<Templet> getTemplets(OperatePower op, bool sortByPosition)
         {
             var user = Util.getUserName();
             var key = "Templets_" + op.ToString() + "_" + sortByPosition.ToString();
@@ -121,7 +121,7 @@ namespace velleno
             #endregion
             return new List<Templet>(rtn);
         }
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static List<Templet> getTempletsIgnoreSecOptions(OperatePower op, int? flowTempletId)
+        public static List<Templet> getTempletsIgnoreSecOptions(OperatePower op, int? flowTempletId)
         {//忽略保密选项
             var user = Util.getUserName();
             string[] roles = Users.IsAnonymous(user) ? new string[] { "匿名用户" } : Roles.GetRolesForUser(user);
@@ -152,11 +152,11 @@ namespace velleno
         }
 
         //有输出的功能主要指：打印、创建图表、导出Word和Excel文件。
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static bool ReadableOutFlow(int tid) { return ReadableOutFlow(getTempletById(tid), -1); }
+        public static bool ReadableOutFlow(int tid) { return ReadableOutFlow(getTempletById(tid), -1); }
         /// <param name="t">要判断的模板</param>
         /// <param name="curTid">当前业务类型的ID，为-1指权限是所有模板，若流程不可见则返回false。</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)] public static bool ReadableOutFlow(Templet t, int curTid)
+        public static bool ReadableOutFlow(Templet t, int curTid)
         {
             if (t.WorkFlow == null) return true; //非流程无权限控制
             if (Power.getTempletPower(t.ID).MainPower >= OperatePower.All) return false;//流程下管理员一定不能看输出

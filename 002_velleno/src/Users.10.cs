@@ -13,7 +13,6 @@ using System.Web.SessionState;
 using System.Collections.Generic;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using velleno.Model;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
@@ -25,10 +24,8 @@ namespace velleno
 	public static partial class Users
 	{
         #region 角色
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static int GetValue(Dictionary<string, int> d, string value) => d.TryGetValue(value, out var x) ? x : -1;
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool InRoles(string[] roles, string[] userRoles)
         {
             if (roles == null)
@@ -52,7 +49,6 @@ namespace velleno
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool InRoles(StringCollection roles)
         {
             // Inside a web request the role provider checks the current request's user, so no user
@@ -96,7 +92,6 @@ namespace velleno
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool InRoles(StringCollection roles, string[] userRoles)
         {
             if (roles == null)
@@ -120,7 +115,6 @@ namespace velleno
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static StringCollection getAdminRoles()
         {
             StringCollection adminRoles = new StringCollection();
@@ -140,10 +134,8 @@ namespace velleno
         /// <summary>
         /// A null or empty name counts as anonymous, as do the two fixed anonymous display names.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsAnonymous(string userName) => string.IsNullOrEmpty(userName) || (userName == "匿名") || (userName == "匿名用户");
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool Is(string userName, UserInfo userInfo)
         {
             // Anonymous names never match any user, even one whose login or real name is empty.
@@ -156,7 +148,6 @@ namespace velleno
             return userName.Equals(userInfo.UserName, StringComparison.OrdinalIgnoreCase) || userName.Equals(userInfo.RealName, StringComparison.OrdinalIgnoreCase);
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool Is(string userName, Identity userInfo)
         {
             if (IsAnonymous(userName))

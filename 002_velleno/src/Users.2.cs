@@ -4,14 +4,12 @@ using System.Data.Common;
 using System.Web;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using System.Web.Security;
-using System.Runtime.CompilerServices;
 using velleno.Model;
 
 namespace velleno
 {
 	public static partial class Users
 	{
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public static void DelUser(string userName)
 		{
 			// The signed-in account can never delete itself.
@@ -68,7 +66,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public static void AddSmsVerifyLog(string userName, string phone)
 		{
 			// um stays null only when the account has no extended info, in which case nothing is
@@ -95,7 +92,6 @@ namespace velleno
 		}
 
 
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public static void AddRole(string roleName)
 		{
 			if (Roles.RoleExists(roleName))
@@ -107,7 +103,6 @@ namespace velleno
 			Roles.CreateRole(roleName);
 		}
 
-		[MethodImplAttribute(MethodImplOptions.NoInlining)]
 		public static void ClonePower(string roleName, string srcRole)
 		{
 			RolePower srcrp = Power.getRolePower(srcRole);

@@ -8,7 +8,6 @@ using System.Data.OleDb;
 using System.IO;
 using System.Linq;
 using System.Management;
-using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
 using System.Security.Principal;
 using System.Web;
@@ -20,7 +19,6 @@ namespace velleno
 {
 	public static partial class Users
 	{
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void RenameRole(string oldName, string newName)
 		{
 			Database db;
@@ -308,7 +306,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getUserByID(int uid)
 		{
 			// Returns null when no cached user row has this id.
@@ -320,7 +317,6 @@ namespace velleno
 			return drs[0]["UserName"] as string;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void DelRole(string roleName)
 		{
             // Only empty roles are deleted, so no user is silently left without a role.
@@ -350,7 +346,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		//对用户重新赋予角色
 		public static void setRolesForUser(string user, List<string> selectedRoles, velleno.Model.RolePower myPower)
 		{
@@ -391,7 +386,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void UpdateUserInfo(bool Sex, string Email, string Address, string Zip, string Phone, string Question, string Answer, string RealName, velleno.Model.RolePower rp)
 		{
 			string userName = HttpContext.Current.User.Identity.Name;

@@ -6,7 +6,6 @@ using System.Collections.Specialized;
 using System.Text;
 using System.Data.Common;
 using velleno.Model;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
@@ -19,7 +18,6 @@ namespace velleno
 		/// <param name="exer"></param>
 		/// <param name="invalidNames"></param>
 		/// <returns>null：names为空；否则将返回有效名称列表，invalidNames返回无效名称。</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string FindValidUserNames(string names, Executor exer, out string invalidNames)
 		{
 			// 可以查找的办理人是自己所在部门及下属部门的人员
@@ -85,7 +83,6 @@ namespace velleno
 			return vNames.Trim('，');
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool CheckUserName(string names)
 		{
 			// An empty list counts as valid. Names are checked in order and the first unknown one
@@ -107,7 +104,6 @@ namespace velleno
 		/// <param name="names"></param>
 		/// <param name="invalidNames"></param>
 		/// <returns>null：names为空</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string FindValidUnitNames(string names, out string invalidNames)
 		{
 			invalidNames = "";
@@ -140,7 +136,6 @@ namespace velleno
 			return vNames.Trim('，');
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool CheckUnitName(string names)
 		{
 			if (string.IsNullOrEmpty(names))
@@ -155,7 +150,6 @@ namespace velleno
 			return true;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static int SaveUserExInfo(string UserName, int unitid, bool Sex, string Phone, string Address, string Zip, string RealName)
 		{
 			Database db = Sys.db;
@@ -177,7 +171,6 @@ namespace velleno
 			return val;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistName(string name, string excludeUserName)
 		{
 			// Single quotes are doubled so the value stays inside the DataTable.Select string
@@ -191,14 +184,12 @@ namespace velleno
 			return value == null ? null : value.Replace("'", "''");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistName(string name)
 		{
 			string n = EscapeFilterLiteral(name);
 			return UsersTable.Select("UserName = '" + n + "' or RealName = '" + n + "'").Length != 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistUnitName(string name)
 		{
 			// The root unit is matched by its name alone, because it has no row in UnitsTable.
@@ -208,7 +199,6 @@ namespace velleno
 		/// <summary>
 		/// 用于更新用户信息
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static int UpdateUserExInfo(string userName, bool sex, string phone, string address, string zip, string realName, bool realnameChangable)
 		{
 			Database db = Sys.db;
@@ -254,7 +244,6 @@ namespace velleno
 		/// <summary>
 		/// 用于更新用户信息
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static void UpdateUserExInfo(string userName, string realName, bool sex, string phone, string address, string zip, bool isRector, StringCollection sc,
 			List<string> rectedUnits, UserMore more)
 		{
@@ -301,7 +290,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void SetUserAutoUnlockTime(string userName, DateTime time)
 		{
 			Database db = Sys.db;
@@ -328,7 +316,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static DateTime getUserUnlockTime(string userName)
 		{
 			Database db = Sys.db;
@@ -346,7 +333,6 @@ namespace velleno
 		/// <summary>
 		/// 删除角色相关数据
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static void delRoleRelatedData(string roleName)
 		{
 			// RolePower
@@ -380,7 +366,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static UserExtInfo? getUserExtInfo(string userName)
 		{
 			Database db = Sys.db;
@@ -420,7 +405,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="list">要判断的单位id，若包含 0 则表示是根单位名称</param>
 		/// <returns>单位名称文本</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string MakeUnitNames(List<int> list)
 		{
 			if (list != null && list.Count > 0)

@@ -4,7 +4,6 @@ using System.Collections.Specialized;
 using System.Data;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Web;
 using System.Web.Security;
 
@@ -21,7 +20,6 @@ namespace velleno
         /// </summary>
         /// <param name="curUnit">机构ID</param>
         /// <param name="strOrder">排序：ID,ID,ID,......</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static void UpdateUnitsOrder(int curUnit, string strOrder)
         {
             string[] sIDs = strOrder.Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
@@ -51,7 +49,6 @@ namespace velleno
         /// 返回用户所在机构的名称
         /// </summary>
         /// <param name="userName">用户名</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static string getUserUnitName(string userName)
         {
             string sUnitName = null;
@@ -84,7 +81,6 @@ namespace velleno
         /// 返回指定机构中的用户名
         /// </summary>
         /// <param name="unitid">机构ID</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static string[] getUsers(int unitid)
         {
             // If a user has no UserName value, the cast to string returns null rather than
@@ -102,7 +98,6 @@ namespace velleno
         /// <param name="count">条数</param>
         /// <param name="key">用于查询</param>
         /// <param name="inputExclude">排除已有用户</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static string[] getUserNames(int count, string key, string inputExclude)
         {
             HashSet<string> hsExcept;
@@ -152,7 +147,6 @@ namespace velleno
             return s1;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static string[] getUserNames(Dictionary<string, int> dictUsers, string key, string inputExclude, int count)
         {
             // Unlike the other overloads, this one returns null rather than an empty array when
@@ -237,7 +231,6 @@ namespace velleno
         /// <param name="key">用于查询</param>
         /// <param name="onlyRealName">始终使用真是姓名</param>
         /// <param name="inputExclude">排除已有用户</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static string[] getRealNames(int count, string key, bool onlyRealName, string inputExclude)
         {
             HashSet<string> hsExclude;
@@ -335,7 +328,6 @@ namespace velleno
         /// </summary>
         /// <param name="count">最大人数</param>
         /// <returns>2个值都是真实姓名（没有真实姓名的，则使用用户名）</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
         public static Dictionary<string, string> getUserNames(int count)
         {
             var list = new Dictionary<string, string>();
@@ -357,7 +349,6 @@ namespace velleno
             return list;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsValidName(string name)
         {
             // This is the rule CreateUnit checks. The name must be non-empty, at most 200
@@ -366,7 +357,6 @@ namespace velleno
             // the limit the code applies.
             return !string.IsNullOrEmpty(name) && name.Length <= 200 && name.IndexOfAny("'\"<>,，;&|；、".ToCharArray()) < 0;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static int CreateUnit(string unitName, int unitid)
         {
             Database db = Sys.db;
@@ -405,7 +395,6 @@ namespace velleno
                 return ret;
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Dictionary<int, string> getSubUnits(int unitid)
         {
             Dictionary<int, string> result = new Dictionary<int, string>();
@@ -419,7 +408,6 @@ namespace velleno
         /// </summary>
         /// <param name="unitid"></param>
  ///<exception cref="当该机构非空时，抛出异常"/>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void DelUnit(int unitid)
         {
             // Deletes only when the unit has no child units and no users in UserExInfo, all
@@ -439,7 +427,6 @@ namespace velleno
         /// <param name="srcUnitId">源机构ID</param>
         /// <param name="tarUnitId">目标机构ID</param>
  ///<exception cref="当目标机构下机构与移动机构相同时，抛出异常"/>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void MoveUnit(int srcUnitId, int tarUnitId)
         {
             // The new depth is one more than the target's level, e.g. a target at level 2 gives

@@ -7,7 +7,6 @@ using System.Linq;
 using System.Text;
 using System.Collections;
 using System.Collections.Generic;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 namespace velleno
 {
@@ -18,7 +17,6 @@ namespace velleno
 		/// <summary>
 		/// 记录用户操作日志
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void OperaLog(string userName, string log)
 		{
 			const int B = 512 * 1000; // 超过500KB且创建已满一年则替换旧文件
@@ -48,7 +46,6 @@ namespace velleno
 		/// <param name="prefixText">关键字，为null则正常取</param>
 		/// <param name="withId">单位名后是否带上单位ID</param>
 		/// <param name="inputExclude">逗号分隔的要过滤掉不取的条目</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string[] getUnitNames(int count, string prefixText, bool withId, string inputExclude)
 		{
 			HashSet<string> set = null;
@@ -115,7 +112,6 @@ namespace velleno
 		/// <summary>取指定数量的角色名</summary>
 		/// <param name="count">需要获取的条数，小于等于0则表示无数量限制</param>
 		/// <param name="inputExclude">逗号分隔的要过滤掉不取的条目</param>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string[] getRoleNames(int count, string prefixText, string inputExclude)
 		{
 			var roles = new List<string>(Roles.GetAllRoles());
@@ -147,7 +143,6 @@ namespace velleno
 			return roles.ToArray();
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getDisplayName(velleno.Model.Identity identity)
 		{
 			if (Sys.EnRealName)
@@ -158,7 +153,6 @@ namespace velleno
 			return identity.UserName;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getDisplayName(velleno.Model.UserInfo user)
 		{
 			if (Sys.EnRealName)
@@ -169,7 +163,6 @@ namespace velleno
 			return user.UserName;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getDisplayName(string userName)
 		{
 			// Anonymous users get a fixed label and skip the lookup entirely.
@@ -197,7 +190,6 @@ namespace velleno
 		/// 根据用户名或用户的真实姓名获取系统用户名，匹配大小写，优先返回用户名。
 		/// 含单引号的名称视为无效，返回值可以直接拼到SQL里使用
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getUserName(string name)
 		{
 			// Rejecting quotes keeps the name safe to splice into the Select filter below and into
@@ -213,7 +205,6 @@ namespace velleno
 		/// <summary>
 		/// 输入的是真实姓名/系统用户名的列表，返回逗号','分隔的SQL数组（用于IN关键字），如'张三','李四','王五'
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string MakeNamesInSql(string[] users)
 		{
 			string text = "'";
@@ -239,7 +230,6 @@ namespace velleno
 		#region 内部方法
 
 		/// <summary>返回-1表示无效（不存在的）用户名</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static int getUserID(string name)
 		{
 			if (!string.IsNullOrEmpty(name))
@@ -253,7 +243,6 @@ namespace velleno
 		}
 
 		/// <summary>获取指定单位机构ID的层级号</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static int getUnitLevel(int unitid)
 		{
 			// IDs below 1 mean the root, which is level 0.
@@ -268,7 +257,6 @@ namespace velleno
 		}
 
 		/// <summary>根据机构ID获取该机构所属的业务层级，基于0起算，null表示无差别</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getLevelName(int unitid)
 		{
 			var list = Sys.WorkFlow.UnitLevels;
@@ -282,7 +270,6 @@ namespace velleno
 		/// <summary>
 		/// 获取能直接关联的某一级别的机构，包括向上和向下关联
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static List<int> getDirectLevelUnits(Model.Identity uid, int level)
 		{
 			// Level 0 is the root, represented by ID 0.
@@ -349,7 +336,6 @@ namespace velleno
 		}
 
 		/// <summary>获取根单位机构名</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getRootName()
 		{
 			string name = Sys.CompanyName;
@@ -362,7 +348,6 @@ namespace velleno
 		#region 邮箱等信息
 
 		/// <summary>根据用户名获取邮箱，与当前所属系统Sys.IsAccess相关</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static ICollection<string> getMailAddrs(ICollection<string> userColl)
 		{
 			var hashSet = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
@@ -386,7 +371,6 @@ namespace velleno
 			return hashSet;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static string getMobPhones(ICollection<int> userIds)
 		{
 			// An empty ID set returns null rather than an empty string.
@@ -403,7 +387,6 @@ namespace velleno
 		/// <summary>
 		/// 获取指定人员的微信账户openid（只有登录过微信公众号一次的用户才有）
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		internal static string getWeixinUsers(string appid, ICollection<int> userIds)
 		{
 			if (userIds.Count == 0) return null;
@@ -419,7 +402,6 @@ namespace velleno
         /// <summary>
         /// 获取指定人员的飞书账户openid（只有登录过飞书并绑定且没有被解绑的用户才有）
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static List<string> getFeishuUsers(string appid, ICollection<int> userIds)
         {
             var list = new List<string>();
@@ -432,7 +414,6 @@ namespace velleno
         }
 
         /// <summary>获取指定人员的微信账户openid（只有登录过微信公众号一次的用户才有），与当前所属系统Sys.IsAccess不相关，直接用ims数据库</summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
 		internal static string[] getWeixinOpenIds(string account, ICollection<int> userIds)
 		{
 			if (userIds.Count == 0) return null;
@@ -446,7 +427,6 @@ namespace velleno
 		}
 
 		/// <summary>根据字典Value中的用户ID获取对应的名称（无真实姓名则用用户名）：在工作流或公告中出现的人名专用</summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static List<string> getRealNames(Dictionary<string, int> dict)
 		{
 			var names = new List<string>();
@@ -469,7 +449,6 @@ namespace velleno
 
 		#region 其他方法
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool IsAdministrator(string[] roles)
 		{
 			// Role names are joined without quote escaping.

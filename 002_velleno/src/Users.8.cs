@@ -8,7 +8,6 @@ using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.IO;
-using System.Runtime.CompilerServices;
 using System.Web;
 using System.Web.Security;
 
@@ -22,7 +21,6 @@ namespace velleno
         /// <summary>
         /// 将用户导出到Excel表格
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static FileInfo ToExcel(bool withData)
         {
             // The GUID keeps file names unique when several exports run on the same date, so one
@@ -155,7 +153,6 @@ namespace velleno
         /// <summary>
         /// 获取用户表的表头
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static StringCollection GetHeader()
         {
             Dictionary<UserFields, bool> enabledFields = Sys.EnabledUserFields;

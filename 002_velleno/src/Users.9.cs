@@ -12,7 +12,6 @@ using System.Data;
 using System.Data.OleDb;
 using System.Text;
 using velleno.Model;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
@@ -20,7 +19,6 @@ namespace velleno
     {
         ///<summary>从Excel表批量导入用户</summary>
         ///<returns>返回值为null表示没有问题，否则表示有问题，返回值为报告文件的路径</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string ImportFromExcel(string uploadedFile, out string msg)
         {
             // Handles three upload formats: .xlsx by extension, a legacy workbook detected by its

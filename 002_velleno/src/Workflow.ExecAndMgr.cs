@@ -5,14 +5,12 @@ using System.Collections.Generic;
 using System.Collections.Specialized;
 using System.Data;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text;
 
 namespace velleno
 {
     public static partial class wf
     {
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static StringCollection getCurrentNodeIds(int flowid)
 		{
 			StringCollection currentNodes;
@@ -39,7 +37,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="flowid"></param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Dictionary<string, NodeState> getTaskStatus(int flowid)
 		{
 			Dictionary<string, NodeState> taskStatus;
@@ -66,7 +63,6 @@ namespace velleno
 		/// <param name="id">流程或任务ID</param>
 		/// <param name="forFlow">第一个参数的含义</param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static List<TaskOverView> getExecDetails(int id, bool forFlow)
 		{
 			List<TaskOverView> nodeExecs = new List<TaskOverView>();
@@ -210,7 +206,6 @@ namespace velleno
 			return nodeExecs;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static TaskDetail getTaskDetails(int taskid)
 		{
 			string strSql = "select b.ID,b.NodeID,b.NodeName,b.State,b.ExersCount,b.StartTime,b.EndTime,b.FinishTime,b.Handover,b.Exers,b.Executor,"
@@ -321,7 +316,6 @@ namespace velleno
 		/// <param name="taskid"></param>
 		/// <param name="keyWord"></param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static object findExecDetails(int taskid, string keyWord)
 		{
 			// An empty keyword returns the full task detail instead of a list, which is why the
@@ -416,7 +410,6 @@ namespace velleno
 		/// <param name="curTask"></param>
 		/// <param name="userBase"></param>
 		/// <returns></returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static UserExecStatus getUserExecStatus(Task curTask, UserInfo userBase)
 		{
 			// A task with no deadline is compared against Time.MaxTime, so IsExceed stays false.
@@ -464,7 +457,6 @@ namespace velleno
 		}
 
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void ReportProgress(int flowid, int taskId, int intPercent, Identity uid)
         {
             Database db = Sys.db;

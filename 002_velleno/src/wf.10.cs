@@ -15,7 +15,6 @@ namespace velleno
             return value == null ? null : value.Replace("'", "''");
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<Task> getTasks(int flowid, string nodeId)
         {
             var tasks = new List<Task>();
@@ -54,7 +53,6 @@ namespace velleno
             return tasks;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool IsParticipant(FlowInstance flow, UserInfo user)
         {
             if (flow.Creator.UserName == user.UserName)
@@ -69,7 +67,6 @@ namespace velleno
             return Util.NotNull(Sys.db.ExecuteScalar(CommandType.Text, sql));
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<int> Participanted(UserInfo user)
         {
             var sql = "select distinct TempletID from WorkFlows a" + Comm.Nolock + @" where a.Builder = '" + EscapeSql(user.UserName) + "'"
@@ -86,7 +83,6 @@ namespace velleno
             return list;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Dictionary<int, string> getPartin(UserInfo user)
         {
             var session = HttpContext.Current.Session;
@@ -124,7 +120,6 @@ namespace velleno
             return dict;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Dictionary<int, string> getPartin(TransType transType, UserInfo user)
         {
             var session = HttpContext.Current.Session;
@@ -178,7 +173,6 @@ namespace velleno
             return dict;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static StringCollection getParticipantNodeIds(UserInfo user, FlowInstance flow)
         {
             var ids = new StringCollection();
@@ -196,7 +190,6 @@ namespace velleno
             return ids;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         internal static bool InEditableNodes(int flowid, UserInfo user)
         {
             var sql = "select top 1 1 from Tasks where FlowID = " + flowid + " and State in (" + IngStates + @") and Exers like '%|" + user.ID + "|%'";
@@ -204,7 +197,6 @@ namespace velleno
         }
 
         //flow
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool TaskProcessable(int taskid, FlowState flowState, UserInfo userBase)
         {
             if (flowState != FlowState.Running && flowState != FlowState.Backup)
@@ -222,7 +214,6 @@ namespace velleno
         }
 
         //transition
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<Identity> getTaskIdentites(int taskId, FlowNode node, object record, UserInfo userInfo)
         {
             var handovers = userInfo.Identities;
@@ -269,7 +260,6 @@ namespace velleno
         }
 
         //Workspace
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static TransSort getViewDefaultSort(TransType viewType)
         {
             switch (viewType)
@@ -286,7 +276,6 @@ namespace velleno
         }
 
         //trans
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static List<FlowNode> getNextSteps(FlowInstance flow, FlowNode curNode, ObjItem objItem, int taskId, Identity handover, ProcessAction action)
         {
             var nextList = new List<FlowNode>();
@@ -318,13 +307,11 @@ namespace velleno
             return nextList;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool Startable(int flowid, FlowNode node, FlowNode curNode)
         {
             return true;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool Transferable(FlowNode node, FlowCondition fc, ObjItem objItem, int taskId, string userName, ProcessAction action)
         {
             if (fc == null)
@@ -367,7 +354,6 @@ namespace velleno
         /// <summary>
         /// 同一个节点是否通过
         /// </summary>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool TaskPassable(int taskId, FlowNode node, FlowInstance instance, string userName, bool? isPassed, DbTransaction trans = null)
         {
             //流程起草者直接发布的情况（草稿由起草者从开始步骤提交）
@@ -446,7 +432,6 @@ namespace velleno
             return false;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static NodeState getProcessedState(DbTransaction trans, int taskId, FlowNode node, string userName, ProcessAction action)
         {
             string s;
@@ -511,7 +496,6 @@ namespace velleno
             }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static NodeState getProcessedState(ProcessAction action, TaskType taskType)
         {
             // Serial tasks always move on as Sended. For parallel tasks the action decides the

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Net;
-using System.Runtime.CompilerServices;
 
 using velleno.Model;
 using Util = velleno.Utility.Util;
@@ -12,7 +11,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void BackFlow(FlowInstance flow, int snapshotId, string curNodeId, velleno.Model.BackMode mode, string backMent, UserInfo userInfo)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;

@@ -4,7 +4,6 @@ using System.Data;
 using System.Data.Common;
 using System.Linq;
 using System.Net;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -18,7 +17,6 @@ namespace velleno
 		/// <summary>
 		/// 返回是否能够撤回
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getWithdrawable(FlowInstance flow, Templet t, string userName)
 		{
 			// Withdrawal needs all of these: the newest task of the flow is still unhandled, it
@@ -47,7 +45,6 @@ namespace velleno
 		/// <param name="content">撤回原因</param>
 		/// <param name="way">消息发送方式</param>
 		/// <returns>撤回到的节点</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string Withdraw(FlowInstance flow, Templet t, string userName, string content, NotifyWay way)
 		{
 			if (flow.State != FlowState.Running)
@@ -256,7 +253,6 @@ namespace velleno
 		/// <summary>
 		/// 返回回退历史
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static List<BackRecord> getBackRecord(int flowid, int? taskId)
 		{
 			// ToNode is empty when BackTo does not match any task, for example BackTo 0 after a
@@ -286,7 +282,6 @@ namespace velleno
 		/// <summary>
 		/// 获取节点名称
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string getNodeName(WorkFlow workFlow, string nodeId)
 		{
 			var node = workFlow.FindNode(nodeId);
@@ -296,7 +291,6 @@ namespace velleno
 		/// <summary>
 		/// 获取所有之后节点
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		private static void collectNextNodes(WorkFlow workFlow, FlowNode node, HashSet<string> merge)
 		{
 			foreach (Next next in node.Nexts)
@@ -314,7 +308,6 @@ namespace velleno
 		/// <summary>
 		/// 返回我是否应该跳过该节点
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool ShouldSkip(Identity me, Identity creator, FlowNode node)
 		{
 			if (!node.AutoSkip)
@@ -358,7 +351,6 @@ namespace velleno
 		/// 更新字段映射表
 		/// Maps字典映射表的键是字段ID，值是字段名Name
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void UpdateFieldMaps(WorkFlow workFlow)
 		{
 			SerializableDictionary<int, string> maps = new SerializableDictionary<int, string>();
@@ -398,7 +390,6 @@ namespace velleno
 		/// <summary>
 		/// 返回是否可以调整
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool Planable(string userName)
 		{
 			// Vars has to contain at least one row for this query to return anything.

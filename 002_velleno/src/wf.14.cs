@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using System.Collections.Specialized;
-using System.Runtime.CompilerServices;
 using System.Data;
 using System.Data.Common;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -15,7 +14,6 @@ namespace velleno
     public static partial class wf
     {
         #region "定时任务"
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void SavePlan(Model.Plan p)
         {
             string sql;
@@ -88,7 +86,6 @@ namespace velleno
                 throw new Exception("操作失败！");
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void DelPlan(int planid, string curUser, bool sysAdmin)
         {
             string sql = "delete from Plans where ID = " + planid;
@@ -108,7 +105,6 @@ namespace velleno
                 throw new Exception("删除失败！");
             }
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<Plan> getPlans(string userName, bool sysAdmin)
         {
             // Only plans with runs left are listed, newest first.
@@ -143,7 +139,6 @@ namespace velleno
             }
             return result;
         }
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Model.Plan getPlan(int planid, string userName, bool sysAdmin)
         {
             // Unlike the list, this returns a plan even when it has no runs left; null means not
@@ -180,7 +175,6 @@ namespace velleno
         }
         #endregion
         #region "自动处理器、工作流自动化"
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void AutoFlow()
         {
             // Re-entrancy guard: if a previous pass is still running, this call returns at once;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Net;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -13,7 +12,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string SubmitFlow(Identity uid, WorkFlow flow, int rid, string subject, DateTime? planEndTime, List<FlowNode> nextSteps, Dictionary<string, Executor> dictExer, Dictionary<string, DateTime> dictTime)
         {
             FlowNode startNode = flow.StartNode;
@@ -494,7 +492,6 @@ namespace velleno
             return sExtraTip;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool InputHasExName(DbParameterCollection plist)
         {
             foreach (DbParameter para in plist)
@@ -507,7 +504,6 @@ namespace velleno
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string MakeFlowSubject(FlowOptions options, ObjItem objItem, string inputSubject, string templetName)
         {
             string val;
@@ -626,7 +622,6 @@ namespace velleno
         /// 其他文本替换其中的系统变量后写入。参数名为字段名，调用者据此记录步骤历史。
         /// </summary>
         /// <param name="unpassed">步骤未向后流转（开始、回退、转交）：不写处理意见</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbCommand makeAction(Templet templet, FlowNode node, ObjItem objItem, bool unpassed, Task? task, DateTime now, string opinion, Identity uid)
         {
             if (node == null || node.FieldMaps == null || node.FieldMaps.Count == 0) return null;

@@ -10,7 +10,6 @@ using System.Xml.Serialization;
 using System.Linq;
 using System.Linq.Expressions;
 using System.Net;
-using System.Runtime.CompilerServices;
 using velleno.Model;
 using velleno.Utility;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -21,7 +20,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static ProcessResult ProcessTask(int taskId, FlowNode curNode, ObjItem objItem, List<FlowNode> nextSteps,
             Dictionary<string, Executor> dictExer, Dictionary<string, DateTime> dictTime, Identity uid,
             ProcessAction action, string opinion, DateTime openTime, bool autoTransfer = false)

@@ -6,7 +6,6 @@ using Microsoft.Practices.EnterpriseLibrary.Data;
 using System.Data;
 using velleno.Model;
 using Newtonsoft.Json;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
@@ -30,7 +29,6 @@ namespace velleno
         /// <param name="oper">操作者</param>
         /// <param name="taskid">如果操作针对的是某个任务，则传入任务ID，仅转办该任务</param>
         /// <exception cref="System.Exception">任何错误都会抛出异常</exception>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void Transfer(FlowInstance instance, string nodeid, string users, string toUsers, UserInfo oper, int?taskid = null)
         {
             if (instance.State != FlowState.Running)
@@ -316,7 +314,6 @@ namespace velleno
         /// <param name="tlogs">转办日志集合</param>
         /// <param name="taskid">任务ID</param>
         /// <returns>转办记录文本，以<br />分行</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getTransferLog(List<TransferLog> tlogs, int taskid)
         {
             string logs = "";
@@ -340,7 +337,6 @@ namespace velleno
         /// <param name="taskid">任务ID</param>
         /// <param name="identity">当前用户信息</param>
         /// <returns>合并的签批领导文本</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string GetExersText(int taskid, Identity identity)
         {
             StringBuilder exers = new StringBuilder(Users.getDisplayName(identity) + "、");
@@ -370,7 +366,6 @@ namespace velleno
         /// <param name="identity">当前用户信息对象</param>
         /// <param name="now">当前时间</param>
         /// <returns>最终可插入文本框的内容</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string ComposeValue(FieldMap member, Identity identity, DateTime now)
         {
             string unitname;
@@ -412,7 +407,6 @@ namespace velleno
         /// <param name="record">流程表单记录项对象</param>
         /// <returns>截至时间</returns>
         /// <exception cref="Exception">步骤按表单字段的时限，但record不是允许的类型时抛出异常</exception>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static DateTime GetEndTime(FlowNode node, Dictionary<string, DateTime> recTimes,
             DateTime? startTime, DateTime receiveTime, object record)
         {
@@ -489,7 +483,6 @@ namespace velleno
         /// <param name="user">用户信息</param>
         /// <param name="nodes">步骤对象</param>
         /// <returns>是否执行过该步骤</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsRealExecutor(FlowInstance flow, UserInfo user, List<FlowNode> nodes)
         {
             if (nodes == null || nodes.Count == 0)
@@ -539,7 +532,6 @@ namespace velleno
         /// <param name="executor">执行者对象</param>
         /// <param name="context">步骤上下文</param>
         /// <returns>是否包含当前用户的身份</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsExecutor(UserInfo user, Executor executor, NodeContext context)
         {
             return user.Identities.Exists(identity => IsExecutor(identity, executor, context));
@@ -552,7 +544,6 @@ namespace velleno
         /// <param name="executor">执行者对象</param>
         /// <param name="context">步骤上下文</param>
         /// <returns>是否可以执行</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static bool IsExecutor(Identity identity, Executor executor, NodeContext context)
         {
             if (!MatchExecutor(identity, executor, context))
@@ -601,7 +592,6 @@ namespace velleno
         /// <param name="athment">附件或记录项对象</param>
         /// <param name="fieldName">字段内部名</param>
         /// <returns>分割后的数组值</returns>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static string[] GetUserValues(object athment, string fieldName)
         {
             if (string.IsNullOrEmpty(fieldName))
@@ -641,7 +631,6 @@ namespace velleno
         /// <summary>
         /// 身份是否在执行者定义的人员范围内（不计排除项）
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static bool MatchExecutor(Identity identity, Executor executor, NodeContext context)
         {
             return getExerUsers(executor, context).ContainsKey(identity.UserName);

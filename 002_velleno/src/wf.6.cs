@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Web.Security;
 using velleno.Model;
 
@@ -12,7 +11,6 @@ namespace velleno
     {
         #region 相关用户列表
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static Dictionary<string, int> getExerUsers(this Executor exer, NodeContext context)
         {
             // Keyed by user name ignoring case, so a user reached by several rules is kept once; a
@@ -229,7 +227,6 @@ namespace velleno
         /// Adds users related to one identity according to the RelatedColleague flags; each flag
         /// adds independently and results accumulate into result.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddResults(Identity? idt, Executor exer, Dictionary<string, int> result, bool subRerDirectly)
         {
             if (idt.HasValue && exer.RelatedColleague != Colleague.None)
@@ -402,7 +399,6 @@ namespace velleno
         /// containsRectors true takes everyone whose unit is unitID plus anyone whose RectedUnits
         /// lists it; false takes only non-rector members of that unit.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddUserInUnit(int unitID, Dictionary<string, int> list, bool containsRectors)
         {
             DataRow[] rows;
@@ -420,7 +416,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddMgrInUnit(int unitID, Dictionary<string, int> list)
         {
             // Managers of a unit are its own rectors plus anyone listing the unit in RectedUnits,
@@ -436,7 +431,6 @@ namespace velleno
         /// Despite the name, this adds each unit's managers (same filter as AddMgrInUnit), not all
         /// of its members.
         /// </summary>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         static void AddUserInUnits(ICollection<int> unitIDs, Dictionary<string, int> list)
         {
             foreach (int unitID in unitIDs)

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data.Common;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using velleno.Model;
@@ -10,7 +9,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbCommand getTaskCommand(UserInfo user, bool bOA, string sExer, TaskFinder filter, TransType transType, string column)
         {
             string sRtVals = "";

@@ -5,7 +5,6 @@ using System.Collections.Specialized;
 using System.Collections.Generic;
 using System.Text.RegularExpressions;
 using System.Text;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 
 using velleno.Model;
@@ -14,7 +13,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<TaskInstance> getTasks(UserInfo user, bool isAdmin, string userNames, TaskFinder finder,
             TransType transType, int pageSize, int pageIndex, TransSort sort, out int pageCount, out int recCount)
         {
@@ -273,7 +271,6 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DateTime? toDateTime(object obj)
         {
             // DBNull and any other non-DateTime value give null.
@@ -285,7 +282,6 @@ namespace velleno
             return null;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool isFlowExceed(FlowState flowState, DateTime? flowEndTime, DateTime? flowFinishTime)
         {
             // A running flow, or one with no deadline, is never counted as overdue.
@@ -302,7 +298,6 @@ namespace velleno
             return DateTime.Now >= flowEndTime.Value;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool hasAuthorizedTask(UserInfo user, bool isAdmin, string userNames, FlowFinder finder, int templetId, int formId)
         {
             DbCommand cmd = buildGetUserFlowsCommand(user, isAdmin, userNames, finder);
@@ -330,7 +325,6 @@ namespace velleno
             return Util.NotNull(Sys.db.ExecuteScalar(cmd));
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbCommand buildGetUserFlowsCommand(UserInfo user, bool isAdmin, string userNames, FlowFinder finder)
         {
             string sql;
@@ -539,7 +533,6 @@ namespace velleno
             return cmd;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string builderParams(List<string> values, System.Collections.IEnumerable names)
         {
             StringBuilder sb = new StringBuilder();
@@ -561,7 +554,6 @@ namespace velleno
             return sb.Length > 0 ? sb.ToString() : "''";
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<FlowInstance> getUserFlows(UserInfo user, bool isAdmin, string users, FlowFinder finder,
             int pageSize, int pageIndex, TransSort sort, out int pageCount, out int recCount)
         {
@@ -667,7 +659,6 @@ namespace velleno
             return flows;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getCurrentNodeNames(int flowid)
         {
             StringBuilder flowname = new StringBuilder();

@@ -19,7 +19,6 @@ namespace velleno
         /// </summary>
         /// <param name="taskid">工作任务记录编号</param>
         /// <returns>工作任务的概览信息</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.TaskOverView getTaskDetail(int taskid)
         {
             List<Model.TaskOverView> l = getExecDetails(taskid, false);
@@ -32,7 +31,6 @@ namespace velleno
         /// </summary>
         /// <param name="strIdentity">用户名|单位编号|是否为负责人</param>
         /// <returns>具体身份信息</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.Identity getIdentity(string strIdentity)
         {
             string userName;
@@ -59,7 +57,6 @@ namespace velleno
         /// <param name="taskid">任务记录编号</param>
         /// <param name="key">查找过滤条件</param>
         /// <returns>用户真实姓名|用户名字符串数组</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static string[] getExers(int taskid, string key)
         {
             Database db = Sys.db;
@@ -103,7 +100,6 @@ namespace velleno
         /// </summary>
         /// <param name="flowid">流程记录编号</param>
         /// <returns>流程状态</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.FlowState getFlowState(int flowid)
         {
             Model.FlowState workState;
@@ -122,7 +118,6 @@ namespace velleno
         /// </summary>
         /// <param name="flowid">流程记录编号</param>
         /// <returns>表单模板的记录编号和表单记录编号</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.ObjIndex getFormIndex(int flowid)
         {
             using (IDataReader reader = Sys.db.ExecuteReader(CommandType.Text, "select TempletID,FormID from WorkFlows where ID = " + flowid.ToString()))
@@ -140,7 +135,6 @@ namespace velleno
         /// <param name="action">操作枚举</param>
         /// <param name="userBase">登陆用户信息</param>
         /// <param name="sysAdmin">是否为系统管理员</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static void OperaFlow(int flowid, Model.FlowOperate action, Model.UserInfo userBase, bool sysAdmin)
         {
             Model.FlowInstance flow = getFlowInstance(flowid);
@@ -200,7 +194,6 @@ namespace velleno
         /// <param name="tid">表单模板编号</param>
         /// <param name="rid">表单编号</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static int getFlowID(int tid, int rid)
         {
             object fid = Sys.db.ExecuteScalar(CommandType.Text, "select ID from WorkFlows where TempletID = " + tid.ToString() + " and FormID = " + rid.ToString());
@@ -211,7 +204,6 @@ namespace velleno
             return -1;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         private static Model.FlowInstance getFlowInstance(string condition)
         {
             if (string.IsNullOrEmpty(condition)) throw new Exception("参数 condition 不能为空！");
@@ -258,7 +250,6 @@ namespace velleno
         /// <param name="tid">表单模板编号</param>
         /// <param name="rid">请求表单编号</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.FlowInstance getFlowInstance(int tid, int rid)
         {
             return getFlowInstance("TempletID = " + tid.ToString() + " and FormID = " + rid.ToString());
@@ -269,7 +260,6 @@ namespace velleno
         /// </summary>
         /// <param name="flowid">工作流编号</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.FlowInstance getFlowInstance(int flowid)
         {
             return getFlowInstance("ID = " + flowid.ToString());
@@ -280,7 +270,6 @@ namespace velleno
         /// </summary>
         /// <param name="subject">标题</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.FlowInstance getFlowBySubject(string subject, string curUser)
         {
             string sqlWhere;
@@ -301,7 +290,6 @@ namespace velleno
         /// <param name="taskId">工作记录编号</param>
         /// <param name="node">工作所在的流程环节</param>
         /// <returns></returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Model.FlowInstance getFlowInstance(int taskId, out Model.FlowNode node)
         {
             node = null;

@@ -21,7 +21,6 @@ namespace velleno
         /// 查询任务的摘要
         /// </summary>
         /// <param name="taskid">任务ID</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static Task? getTask(int taskid)
         {
             Database db = Sys.db;
@@ -78,7 +77,6 @@ namespace velleno
         }
         #endregion
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static int? getUnprocessedTask(int tid, int rid, UserInfo userInfo)
         {
             // The executor list is matched as a bar-delimited string, so "|5|" will not match user
@@ -93,7 +91,6 @@ namespace velleno
         /// </summary>
         /// <param name="userInfo">用户</param>
         /// <param name="count">数量</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static TodoList getTodoList(UserInfo userInfo, int count)
         {
             // The shared FROM/WHERE text is used by both the count query and the page query, so
@@ -134,7 +131,6 @@ namespace velleno
         /// 把工作任务的数据记录转换为TaskInstance类型
         /// </summary>
         /// <param name="taskid">任务的ID号</param>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static TaskInstance getTaskInstance(int taskid)
         {
             string sql = "select b.ID,b.FlowID,a.TempletID,a.FormID,a.Subject,b.NodeID,a.Flow,b.StartTime,b.EndTime,b.Handover,a.Builder,b.ExersCount,b.State,b.FinishTime" +
@@ -216,7 +212,6 @@ namespace velleno
             return null;
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static bool InTransList(TransViewState ps, int tid, int rid, UserInfo me, bool isAdmin)
         {
             // A TaskFinder is checked against the task list and a FlowFinder against the flow
@@ -233,7 +228,6 @@ namespace velleno
             }
         }
 
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static bool inTaskTransList(UserInfo userinfo, bool isadmin, string whose, TaskFinder tf, TransType tt, int tid, int rid)
         {
             System.Data.Common.DbCommand cmd = getTaskCommand(userinfo, isadmin, whose, tf, tt, "top 1 1");
@@ -264,7 +258,6 @@ namespace velleno
         /// <param name="ps">历史状态</param>
         /// <param name="taskId">任务ID</param>
         /// <returns>索引记录</returns>
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         public static KeyValuePair<TaskIndex?, TaskIndex?> getNearTasks(UserInfo user, bool isAdmin, TransViewState ps, int taskId)
         {
             DbCommand cmd;
@@ -357,7 +350,6 @@ namespace velleno
             return new KeyValuePair<TaskIndex?, TaskIndex?>(preTask, nextTask);
         }
     
-        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
         static bool inFlowTransList(UserInfo userinfo, bool isadmin, string whose, FlowFinder ff, int tid, int rid)
         {
             // The flow list's count query, narrowed to the one record's flow.
