@@ -81,8 +81,8 @@ namespace velleno
         }
         private static void WriteAscii(Stream stream, string text)
         {
-            byte[] array = Encoding.ASCII.GetBytes(text);
-            stream.Write(array, 0, array.Length);
+            byte[] bytes = Encoding.ASCII.GetBytes(text);
+            stream.Write(bytes, 0, bytes.Length);
         }
         private static string SummarizeFileInputError(string text)
         {

@@ -421,7 +421,7 @@ namespace velleno {
             // Images are inlined as Base64; other documents are uploaded first and referenced by
             // the returned URI.
             var fileUri = IsImageMimeType(mime) ? Convert2Base64(inputPath, mime) : await UploadProviderFileAsync(app, inputPath);
-            var obj = new {
+            var body = new {
                 systemInstruction = (app.Other as JObject)?.ContainsKey("attach") == true ? new {
                     role = "system",
                     parts = new[]{new {
@@ -437,7 +437,7 @@ namespace velleno {
                 }}
             };
 
-            var str1 = JsonConvert.SerializeObject(obj, new JsonSerializerSettings {
+            var content = JsonConvert.SerializeObject(body, new JsonSerializerSettings {
                 NullValueHandling = NullValueHandling.Ignore
             });
             // The reply is streamed as newline-separated JSON objects; each line is parsed on its
@@ -445,7 +445,7 @@ namespace velleno {
             HttpResponseMessage response;
             string json;
             using (var http = new HttpClient()) {
-                response = await http.PostAsync(GetRequestUri(app, "streamGenerateContent"), new StringContent(str1, Encoding.UTF8, "application/x-www-form-urlencoded"));
+                response = await http.PostAsync(GetRequestUri(app, "streamGenerateContent"), new StringContent(content, Encoding.UTF8, "application/x-www-form-urlencoded"));
                 json = await Respond(response);
             }
 
@@ -453,16 +453,16 @@ namespace velleno {
             var msg = "";
             string re = "";
             foreach (var line in json.Replace("\0", "").Split(new[] { "\r\n", "\r", "\n" }, System.StringSplitOptions.RemoveEmptyEntries)) {
-                var obj1 = JObject.Parse(line);
+                var reply = JObject.Parse(line);
                 // An error object on any line aborts the whole result, even if text arrived
                 // earlier.
-                if (obj1["error"] != null) {
-                    throw new Exception(obj1["error"]["message"] + "");
+                if (reply["error"] != null) {
+                    throw new Exception(reply["error"]["message"] + "");
                 }
 
-                foreach (var obj2 in obj1["candidates"] as JArray ?? new JArray()) {
-                    foreach (var obj3 in obj2["content"]["parts"] as JArray ?? new JArray()) {
-                        var jt = obj3["text"] as JValue;
+                foreach (var candidate in reply["candidates"] as JArray ?? new JArray()) {
+                    foreach (var part in candidate["content"]["parts"] as JArray ?? new JArray()) {
+                        var jt = part["text"] as JValue;
                         if (jt != null) {
                             // Text parts are concatenated in stream order, for example "Hel" then
                             // "lo" gives "Hello".

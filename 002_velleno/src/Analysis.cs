@@ -1754,8 +1754,8 @@ namespace velleno
             }
             else if (start is decimal)
             {
-                decimal num = (decimal)start;
-                if (num == MaxNumber)
+                decimal number = (decimal)start;
+                if (number == MaxNumber)
                 {
                     key.StartValue = null;
                     key.EndValue = null;
@@ -1768,8 +1768,8 @@ namespace velleno
             }
             else if (start is double)
             {
-                double num2 = (double)start;
-                if (num2 == (double)MaxNumber)
+                double number = (double)start;
+                if (number == (double)MaxNumber)
                 {
                     key.StartValue = null;
                     key.EndValue = null;

@@ -464,10 +464,10 @@ namespace velleno
                     // duplicate combination.
                     if (unionCmd != null)
                     {
-                        int num = (int)db.ExecuteScalar(unionCmd, trans);
+                        int keyCountBefore = (int)db.ExecuteScalar(unionCmd, trans);
                         rows = db.ExecuteNonQuery(cmdInsert, trans);
                         //统计操作后的数据总数，如果此数大于操作前的数加上影响数，则存在重复数据，应回滚
-                        if ((int)db.ExecuteScalar(unionCmd, trans) < num + rows)
+                        if ((int)db.ExecuteScalar(unionCmd, trans) < keyCountBefore + rows)
                             throw new Exception("操作失败：该操作将导致\"" + target.Name + "\"产生重复数据！");
                     }
                     else rows = db.ExecuteNonQuery(cmdInsert, trans);
@@ -488,12 +488,12 @@ namespace velleno
                         {
                             // The newest rows-count IDs are taken as this insert's rows. This
                             // assumes IDs grow with each insert.
-                            int num1 = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from [" + target.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '' and ID in (select top " + rows.ToString() + " ID from " + target.TableName + " order by ID desc)");
-                            int num2 = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair.Key.FieldName + " from [" + target.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '') as x");
+                            int newValueCount = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from [" + target.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '' and ID in (select top " + rows.ToString() + " ID from " + target.TableName + " order by ID desc)");
+                            int distinctCount = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair.Key.FieldName + " from [" + target.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '') as x");
                             // The distinct count must rise by the number of new non-empty values.
                             // If it rises by less, a new value matches an existing one or another
                             // new row, and the exception rolls back the whole operation.
-                            if (num2 < pair.Value + num1)
+                            if (distinctCount < pair.Value + newValueCount)
                                 throw new Exception("操作失败：该操作将导致\"" + pair.Key.Name + "\"出现重复值！");
                         }
                         // getOrderStatement gives the new IDs in the order used for numbering and
@@ -535,9 +535,9 @@ namespace velleno
                             int c = db.ExecuteNonQuery(item.Command, trans);
                             foreach (KeyValuePair<Field, int> pair in item.DisRepeated)
                             {
-                                int num1 = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from [" + templetS.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '' and ID in (select top " + c.ToString() + " ID from " + templetS.TableName + " order by ID desc)");
-                                int num2 = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair.Key.FieldName + " from [" + templetS.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '') as x");
-                                if (num2 < pair.Value + num1)
+                                int newValueCount = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from [" + templetS.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '' and ID in (select top " + c.ToString() + " ID from " + templetS.TableName + " order by ID desc)");
+                                int distinctCount = (int)db.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair.Key.FieldName + " from [" + templetS.TableName + "] where " + pair.Key.FieldName + " is not null and " + pair.Key.FieldName + " not like '') as x");
+                                if (distinctCount < pair.Value + newValueCount)
                                     throw new Exception("操作失败：生成《" + templetS.Name + "》时，\"" + pair.Key.Name + "\"将出现重复值！");
                             }
                             if (item.CmdAutoNumber != null)

@@ -364,7 +364,7 @@ namespace velleno
             try
             {
             List<string> listAttrs = new List<string>(dicAttrs.Keys);
-            int num = 0, dlen = fList.Count;
+            int rowCount = 0, dlen = fList.Count;
             using(IDataReader reader = Sys.db.ExecuteReader(cmd))
                 while(reader.Read())
                 {
@@ -409,15 +409,15 @@ namespace velleno
                     {
                         MiniSoftware.MiniWord.SaveAsByTemplate(fl, tplFile, data);
                     }
-                    num++;
+                    rowCount++;
                 }
 
             // No rows is an error, not an empty archive.
-            if(num == 0) throw new Exception("导出失败：未读取到任何记录！");
+            if(rowCount == 0) throw new Exception("导出失败：未读取到任何记录！");
             string[] fs = Directory.GetFiles(tmpPath);
             if(fs.Length == 0) throw new Exception("未能导出任何文件！");
 
-            Users.OperaLog(string.Format("用模板文件 {0} 导出\"{1}\"共 {2} 个文件", docTemplate.Name + Path.GetExtension(docTemplate.FileName), t.Name, num));
+            Users.OperaLog(string.Format("用模板文件 {0} 导出\"{1}\"共 {2} 个文件", docTemplate.Name + Path.GetExtension(docTemplate.FileName), t.Name, rowCount));
             string fp;
             // A single file is handed back unpacked. Several files go into a rar archive when
             // WinRAR is present, and a zip archive otherwise.

@@ -1924,8 +1924,8 @@ namespace velleno
                         string[] values = strValue.Split("|、".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);
                         for (int i = 0; i < values.Length; i++)
                         {
-                            string str2 = values[i];
-                            if (!f.Options.Contains(str2))
+                            string option = values[i];
+                            if (!f.Options.Contains(option))
                             {
                                 return false;
                             }

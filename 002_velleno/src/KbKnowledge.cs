@@ -837,10 +837,10 @@ namespace velleno
             promptBuilder.AppendLine();
             promptBuilder.AppendLine("知识库片段：");
 
-            for (int num = 0; num < results.Count; num++)
+            for (int i = 0; i < results.Count; i++)
             {
-                ChunkResult result = results[num];
-                promptBuilder.AppendLine("【片段" + (num + 1).ToString() + "，相似度：" + result.Score.ToString("0.000") + "】");
+                ChunkResult result = results[i];
+                promptBuilder.AppendLine("【片段" + (i + 1).ToString() + "，相似度：" + result.Score.ToString("0.000") + "】");
                 promptBuilder.AppendLine(QualifyReferencePlaceholders(result.Content, result.Rid));
                 promptBuilder.AppendLine();
             }
@@ -1797,7 +1797,7 @@ namespace velleno
             // being built. CommandText is assigned only after every parameter name is known.
             DbCommand command = DB.GetSqlStringCommand("null");
 
-            int num = 0;
+            int paramIndex = 0;
             foreach (KeyValuePair<string, object> item in values)
             {
                 Field field;
@@ -1809,7 +1809,7 @@ namespace velleno
                 // Parameter names p0, p1, ... follow dictionary enumeration order. The same
                 // counter is used for the SET item and for its parameter, so each column name
                 // stays paired with its own value.
-                string parameterName = "p" + (num++).ToString();
+                string parameterName = "p" + (paramIndex++).ToString();
                 setItems.Add("[" + item.Key + "] = @" + parameterName);
                 AddParameter(DB, command, parameterName, FormatFieldValue(field, item.Value));
             }

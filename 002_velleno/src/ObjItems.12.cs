@@ -21,7 +21,7 @@ namespace velleno
         {
             int sourceID = context.SourceTempletID;
             int templetId = context.TargetTempletID;
-            int num;
+            int rows;
             string keyFieldValue = context.KeyFieldValue;
             object data = context.SourceData;
             Templet templet = Templets.getTempletById(sourceID);
@@ -115,10 +115,10 @@ namespace velleno
                     values.Append("@" + relationField.FieldName + ",");
                     database.AddInParameter(dbComInsert, relationField.FieldName, Fields.getDbtype(relationField), keyFieldValue);
                 }
-                List<Field> list = new List<Field>();
-                List<Field> list2 = new List<Field>();
+                List<Field> dynamicSources = new List<Field>();
+                List<Field> mappedFields = new List<Field>();
                 List<Field> fields4 = Fields.getFields(templetId, false, false);
-                List<Field> list4 = new List<Field>();
+                List<Field> autoNumberFields = new List<Field>();
                 Dictionary<Field, int> dictionary = new Dictionary<Field, int>();
                 DbCommand cmdUnionFieldCnt = null;
                 if ((templet2.UnionKeys != null) && (templet2.UnionKeys.Count > 1))
@@ -141,10 +141,10 @@ namespace velleno
                             {
                                 throw new Exception("对《" + templet2.Name + "》的字段\"" + field6.Name + "\"没有编辑权限！");
                             }
-                            list2.Add(field6);
+                            mappedFields.Add(field6);
                             if (field5.IsDynamicType)
                             {
-                                list.Add(field5);
+                                dynamicSources.Add(field5);
                                 // Dynamic-type target columns are collected separately and
                                 // appended after the static ones. ProcessDynamicField adds the
                                 // matching select expressions, so both lists must stay in the same
@@ -162,13 +162,13 @@ namespace velleno
                         }
                     }
                 }
-                if (list2.Count == 0)
+                if (mappedFields.Count == 0)
                 {
                     throw new Exception("《" + templet2.Name + "》中，该生成规则已失效！");
                 }
                 if (relationField != null)
                 {
-                    list2.Add(relationField);
+                    mappedFields.Add(relationField);
                 }
                 foreach (Field fld in fields4)
                 {
@@ -177,7 +177,7 @@ namespace velleno
                         // Only non-repeatable fields that will actually receive a value are
                         // checked for uniqueness: those with a default, 变量 fields, and mapped or
                         // relation fields.
-                        if (!string.IsNullOrEmpty(fld.DefaultVal) || (fld.DataType == DataType.Variable) || list2.Contains(fld))
+                        if (!string.IsNullOrEmpty(fld.DefaultVal) || (fld.DataType == DataType.Variable) || mappedFields.Contains(fld))
                         {
                             dictionary.Add(fld, 0);
                         }
@@ -186,11 +186,11 @@ namespace velleno
                     // to the update pass, 变量 fields get a value computed from now, and other
                     // fields get their parsed default. Fields with none of these are left to the
                     // database.
-                    if ((!fld.IsDynamicType && !list2.Contains(fld)))
+                    if ((!fld.IsDynamicType && !mappedFields.Contains(fld)))
                     {
                         if (fld.DataType == DataType.AutoNumber)
                         {
-                            list4.Add(fld);
+                            autoNumberFields.Add(fld);
                         }
                         else if (fld.DataType == DataType.Variable)
                         {
@@ -213,12 +213,12 @@ namespace velleno
                 fieldList = fieldList.TrimEnd(',');
                 string valueList = values.ToString();
                 valueList = valueList.TrimEnd(',');
-                if (list.Count > 0)
+                if (dynamicSources.Count > 0)
                 {
                     if (data is string)
                     {
                         dbComInsert.CommandText = "select " + valueList + " from [" + templet.TableName + "] where ID in (" + JoinIdList((string)data) + ")";
-                        ProcessDynamicField(dbComInsert, list, false);
+                        ProcessDynamicField(dbComInsert, dynamicSources, false);
                         dbComInsert.CommandText = exp + fieldList + ") " + dbComInsert.CommandText;
                     }
                     else
@@ -227,7 +227,7 @@ namespace velleno
                         KeyValuePair<string, DbParameterCollection> cmdByDataReader = getCmdByDataReader(sourceID, "ID", _setting, true);
                         dbComInsert.CommandText = "select " + valueList + " from [" + templet.TableName + "] where ID in (" + cmdByDataReader.Key + ")";
                         appendParams(dbComInsert, cmdByDataReader.Value);
-                        ProcessDynamicField(dbComInsert, list, false);
+                        ProcessDynamicField(dbComInsert, dynamicSources, false);
                         dbComInsert.CommandText = exp + fieldList + ") " + dbComInsert.CommandText;
                     }
                 }
@@ -242,12 +242,12 @@ namespace velleno
                     dbComInsert.CommandText = exp + fieldList + ") select " + valueList + " from [" + templet.TableName + "] where ID in (" + pair2.Key + ")";
                     appendParams(dbComInsert, pair2.Value);
                 }
-                if (list4.Count > 0)
+                if (autoNumberFields.Count > 0)
                 {
                     updateParams = new Dictionary<Field, DbParameter>();
                     exp = "update [" + templet2.TableName + "] set ";
                     dbComUpdate = database.GetSqlStringCommand(exp);
-                    foreach (Field fld2 in list4)
+                    foreach (Field fld2 in autoNumberFields)
                     {
                         exp = exp + "[" + fld2.FieldName + "] = @" + fld2.FieldName + ",";
                         // The parameter value is a placeholder. It is set per row in the update
@@ -293,27 +293,27 @@ namespace velleno
                                 // and after the insert. Each new row must add one combination, so
                                 // if 10 existed and 3 rows go in, fewer than 13 afterwards means a
                                 // new row matched an existing row or another new row.
-                                int num5 = (int)database.ExecuteScalar(cmdUnionFieldCnt, trans);
-                                num = database.ExecuteNonQuery(dbComInsert, trans);
-                                if (((int)database.ExecuteScalar(cmdUnionFieldCnt, trans)) < (num5 + num))
+                                int keyCountBefore = (int)database.ExecuteScalar(cmdUnionFieldCnt, trans);
+                                rows = database.ExecuteNonQuery(dbComInsert, trans);
+                                if (((int)database.ExecuteScalar(cmdUnionFieldCnt, trans)) < (keyCountBefore + rows))
                                 {
                                     throw new Exception("操作失败：该操作将导致\"" + templet2.Name + "\"的联合主键出现重复！");
                                 }
                             }
                             else
                             {
-                                num = database.ExecuteNonQuery(dbComInsert, trans);
+                                rows = database.ExecuteNonQuery(dbComInsert, trans);
                             }
                             if (dictionary.Count > 0)
                             {
                                 foreach (KeyValuePair<Field, int> pair3 in dictionary)
                                 {
-                                    int num6 = (int)database.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair3.Key.FieldName + " from [" + templet2.TableName + "] where " + pair3.Key.FieldName + " is not null and " + pair3.Key.FieldName + " not like '') as x");
+                                    int distinctCount = (int)database.ExecuteScalar(trans, CommandType.Text, "select count(*) from (select distinct " + pair3.Key.FieldName + " from [" + templet2.TableName + "] where " + pair3.Key.FieldName + " is not null and " + pair3.Key.FieldName + " not like '') as x");
                                     // Every inserted row must add a distinct value. With 20
-                                    // distinct values before and num = 5, fewer than 25 afterwards
+                                    // distinct values before and rows = 5, fewer than 25 afterwards
                                     // means a duplicate, and throwing here rolls the whole batch
                                     // back.
-                                    if (num6 < (pair3.Value + num))
+                                    if (distinctCount < (pair3.Value + rows))
                                     {
                                         throw new Exception("操作失败：该操作将导致\"" + pair3.Key.Name + "\"出现重复值！");
                                     }
@@ -321,7 +321,7 @@ namespace velleno
                             }
                             if (dbComUpdate != null)
                             {
-                                List<int> list5 = new List<int>();
+                                List<int> newIds = new List<int>();
                                 // Ordering by ID hands out auto-numbers in insertion order. The
                                 // IDs are read into a list first so the reader is closed before
                                 // the updates run on the same transaction.
@@ -329,10 +329,10 @@ namespace velleno
                                 {
                                     while (reader.Read())
                                     {
-                                        list5.Add(reader.GetInt32(0));
+                                        newIds.Add(reader.GetInt32(0));
                                     }
                                 }
-                                foreach (int num7 in list5)
+                                foreach (int newId in newIds)
                                 {
                                     foreach (KeyValuePair<Field, DbParameter> pair4 in updateParams)
                                     {
@@ -342,7 +342,7 @@ namespace velleno
                                         // transaction commits or not.
                                         pair4.Value.Value = AutoNumber(database, trans, pair4.Key, templet2.TableName, locked, now);
                                     }
-                                    paramValue1.Value = num7;
+                                    paramValue1.Value = newId;
                                     database.ExecuteNonQuery(dbComUpdate, trans);
                                 }
                                 // The last serial values used are stored inside the transaction
@@ -407,14 +407,14 @@ namespace velleno
                     database.AddInParameter(dbComInsert, field8.FieldName, Fields.getDbtype(field8), keyFieldValue);
                 }
                 List<Field> fields5 = Fields.getFields(sourceID, false, false);
-                List<Field> list6 = new List<Field>();
+                List<Field> autoNumberFields = new List<Field>();
                 foreach (Field field11 in fields5)
                 {
                     if (!field11.IsDynamicType && ((field8 == null) || (field11.ID != field8.ID)))
                     {
                          if (field11.DataType == DataType.AutoNumber)
                         {
-                            list6.Add(field11);
+                            autoNumberFields.Add(field11);
                         }
                         else
                         {
@@ -426,11 +426,11 @@ namespace velleno
                         }
                     }
                 }
-                string text3 = builder4.ToString().TrimEnd(',');
-                string text4 = builder5.ToString().TrimEnd(',');
+                string columnList = builder4.ToString().TrimEnd(',');
+                string selectList = builder5.ToString().TrimEnd(',');
                 if (data is string)
                 {
-                    dbComInsert.CommandText = exp + text3 + ") select " + text4 + " from [" + insertName + "] where ID in (" + JoinIdList((string)data) + ")";
+                    dbComInsert.CommandText = exp + columnList + ") select " + selectList + " from [" + insertName + "] where ID in (" + JoinIdList((string)data) + ")";
                 }
                 else
                 {
@@ -439,15 +439,15 @@ namespace velleno
                     // The filter query built by getCmdByDataReader starts with "select ID". Only
                     // its first occurrence is replaced by the column list, so the same filter now
                     // yields full copies of the selected rows as the insert source.
-                    dbComInsert.CommandText = exp + text3 + ") " + new Regex(@"select\s+ID\s+").Replace(pair5.Key, "select " + text4 + " ", 1);
+                    dbComInsert.CommandText = exp + columnList + ") " + new Regex(@"select\s+ID\s+").Replace(pair5.Key, "select " + selectList + " ", 1);
                     appendParams(dbComInsert, pair5.Value);
                 }
-                if (list6.Count > 0)
+                if (autoNumberFields.Count > 0)
                 {
                     updateParams = new Dictionary<Field, DbParameter>();
                     exp = "update [" + templet2.TableName + "] set ";
                     dbComUpdate = database.GetSqlStringCommand(exp);
-                    foreach (Field fld3 in list6)
+                    foreach (Field fld3 in autoNumberFields)
                     {
                         exp = exp + "[" + fld3.FieldName + "] = @" + fld3.FieldName + ",";
                         database.AddInParameter(dbComUpdate, fld3.FieldName, DbType.String, null);
@@ -464,26 +464,26 @@ namespace velleno
                     {
                         try
                         {
-                            object obj3 = database.ExecuteScalar(trans2, CommandType.Text, "select max(ID) from [" + insertName + "]");
-                            int num8 = Util.IsDbNullOrNull(obj3) ? 0 : ((int)obj3);
-                            num = database.ExecuteNonQuery(dbComInsert, trans2);
+                            object oMax = database.ExecuteScalar(trans2, CommandType.Text, "select max(ID) from [" + insertName + "]");
+                            int orgMaxID = Util.IsDbNullOrNull(oMax) ? 0 : ((int)oMax);
+                            rows = database.ExecuteNonQuery(dbComInsert, trans2);
                             if (dbComUpdate != null)
                             {
-                                List<int> list7 = new List<int>();
-                                using (IDataReader reader2 = database.ExecuteReader(trans2, CommandType.Text, "select ID from [" + insertName + "] where ID > " + num8.ToString() + " order by ID"))
+                                List<int> newIds = new List<int>();
+                                using (IDataReader reader2 = database.ExecuteReader(trans2, CommandType.Text, "select ID from [" + insertName + "] where ID > " + orgMaxID.ToString() + " order by ID"))
                                 {
                                     while (reader2.Read())
                                     {
-                                        list7.Add(reader2.GetInt32(0));
+                                        newIds.Add(reader2.GetInt32(0));
                                     }
                                 }
-                                foreach (int num9 in list7)
+                                foreach (int newId in newIds)
                                 {
                                     foreach (KeyValuePair<Field, DbParameter> pair6 in updateParams)
                                     {
                                         pair6.Value.Value = AutoNumber(database, trans2, pair6.Key, insertName, locked, now);
                                     }
-                                    paramValue1.Value = num9;
+                                    paramValue1.Value = newId;
                                     database.ExecuteNonQuery(dbComUpdate, trans2);
                                 }
                                 setLastSerialValue(database, trans2, locked, now);
@@ -507,7 +507,7 @@ namespace velleno
             // Related-record sync runs only after the data has been committed and only if rows
             // were inserted. A failure here is reported as a completed operation that still needs
             // manual sync.
-            if (num > 0 && templet2.Relations != null)
+            if (rows > 0 && templet2.Relations != null)
             {
                 foreach (Relation r in templet2.Relations)
                 {
@@ -526,7 +526,7 @@ namespace velleno
             }
             Time.SetLastUpdatedTime();
             // The log records the row count the insert statement reported.
-            Users.OperaLog("批量生成" + num.ToString() + "条《" + templet2.Name + "》记录");
+            Users.OperaLog("批量生成" + rows.ToString() + "条《" + templet2.Name + "》记录");
         }
 
         /// <summary>
@@ -537,10 +537,10 @@ namespace velleno
         {
             string templetAttribute = (string)Templets.getAttribute(f.TempletId, "TableName");
             AutoNumberRule rule = f.AutoNumberRule;
-            bool flag = !rule.RandomString;
+            bool useSerial = !rule.RandomString;
             // A rule with no serial digits and no random string cannot produce distinct values, so
             // rebuilding is refused.
-            if (rule.SerialDigit < 1 && flag)
+            if (rule.SerialDigit < 1 && useSerial)
             {
                 throw new Exception("字段“" + f.Name + "”的自动编号规则未使用顺序号或随机字符串，无法重建编号序列！");
             }
@@ -548,14 +548,14 @@ namespace velleno
             #region 初始化
             DateTime now = DateTime.Now;
             Database database = DatabaseFactory.CreateDatabase();
-            string text = rule.Prefix;
+            string prefix = rule.Prefix;
             // The time part is added only to serial numbers, and it is fixed at the moment the
             // rebuild starts.
-            if (!string.IsNullOrEmpty(rule.TimeFormat) && flag)
+            if (!string.IsNullOrEmpty(rule.TimeFormat) && useSerial)
             {
-                text = text + now.ToString(rule.TimeFormat);
+                prefix = prefix + now.ToString(rule.TimeFormat);
             }
-            int num = rule.SerialInitValue;
+            int serial = rule.SerialInitValue;
             DbCommand command = database.GetSqlStringCommand("update [" + templetAttribute + "] set [" + f.FieldName + "] = @AutoNumber where ID = @ID");
             database.AddInParameter(command, "AutoNumber", DbType.String, null);
             database.AddInParameter(command, "ID", DbType.Int32, 0);
@@ -570,7 +570,7 @@ namespace velleno
                 {
                     try
                     {
-                        if (flag)
+                        if (useSerial)
                         {
                             // The serial lock is taken only for sequence numbering. It is released
                             // in finally.
@@ -587,31 +587,31 @@ namespace velleno
                         foreach (object id in ids)
                         {
                             {
-                                if (flag)
+                                if (useSerial)
                                 {
                                     // For example, prefix "A", SerialInitValue 7, SerialDigit 4
                                     // and an empty suffix give "A0007". Values wider than
                                     // SerialDigit are not truncated.
-                                    parameter.Value = text + num.ToString().PadLeft((int)rule.SerialDigit, '0').ToString() + rule.Suffix;
-                                    num += rule.StepValue;
+                                    parameter.Value = prefix + serial.ToString().PadLeft((int)rule.SerialDigit, '0').ToString() + rule.Suffix;
+                                    serial += rule.StepValue;
                                 }
                                 else
                                 {
                                     // Random mode appends 8 random characters between prefix and
                                     // suffix. Uniqueness is not checked.
-                                    parameter.Value = text + Util.RanCode(8) + rule.Suffix;
+                                    parameter.Value = prefix + Util.RanCode(8) + rule.Suffix;
                                 }
                                 parameter2.Value = id;
                                 database.ExecuteNonQuery(command, transaction);
                             }
                         }
-                        // Zero rows leave num at its initial value, so nothing is stored.
-                        if (flag && (num > rule.SerialInitValue))
+                        // Zero rows leave serial at its initial value, so nothing is stored.
+                        if (useSerial && (serial > rule.SerialInitValue))
                         {
                             Dictionary<int, int> dictionary = new Dictionary<int, int>(1);
-                            // num has already advanced one step past the last value written. With
-                            // init 1, step 1 and 5 rows, num is 6 and 5 is stored.
-                            dictionary.Add(f.ID, num - rule.StepValue);
+                            // serial has already advanced one step past the last value written. With
+                            // init 1, step 1 and 5 rows, serial is 6 and 5 is stored.
+                            dictionary.Add(f.ID, serial - rule.StepValue);
                             setLastSerialValue(database, transaction, dictionary, now);
                         }
                         transaction.Commit();
@@ -625,7 +625,7 @@ namespace velleno
                     {
                         connection.Dispose();
                         command.Dispose();
-                        if (flag)
+                        if (useSerial)
                         {
                             UnlockAutoNumber(new List<int> { f.ID });
                         }

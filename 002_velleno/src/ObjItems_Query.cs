@@ -68,9 +68,9 @@ namespace velleno
             #endregion
 
             string keyWord = setting.KeyWord;
-            bool flag = !string.IsNullOrEmpty(keyWord);
+            bool hasKeyWord = !string.IsNullOrEmpty(keyWord);
             string[] keyWordList = null;
-            if (flag)
+            if (hasKeyWord)
             {
                 keyWord = keyWord.Trim(' ', '　');
                 keyWordList = keyWord.Split(new char[] { ' ', '　' }, StringSplitOptions.RemoveEmptyEntries);
@@ -104,7 +104,7 @@ namespace velleno
                 // With no keyword, only "equal" and "not equal" add a condition, meaning empty or
                 // not empty. For string fields an empty string counts as empty. Other operators
                 // leave the field unfiltered.
-                if (flag == false)
+                if (hasKeyWord == false)
                 {
                     #region 指定字段未输入关键字
                     if (cond == CondOperator.等于)
@@ -179,15 +179,15 @@ namespace velleno
                     else
                     {
                         Field realField = Fields.getRealField(field);
-                        bool flag1 = false;
+                        bool rangeAllowed = false;
                         // A range on text is allowed only for plain single-line text without an
                         // editor, or for date, time, publish-time, enum and character types.
                         // Selector and user data-source types, and any type not listed, are
                         // rejected.
-                        if (realField.DataType == DataType.Text || realField.DataType == DataType.MultipleList) flag1 = realField.DataType == DataType.Text && !realField.EnEditor;
-                        else if (realField.DataType == DataType.DateTime || realField.DataType == DataType.SpecialText || realField.DataType == DataType.Variable || realField.DataType == DataType.SingleList || realField.DataType == DataType.HyperLink) flag1 = true;
-                        else if (realField.DataType == DataType.Photo || realField.DataType == DataType.File || realField.DataType == DataType.Signature) flag1 = false;
-                        if (!flag1) throw new Exception("不符合逻辑的搜索条件！");
+                        if (realField.DataType == DataType.Text || realField.DataType == DataType.MultipleList) rangeAllowed = realField.DataType == DataType.Text && !realField.EnEditor;
+                        else if (realField.DataType == DataType.DateTime || realField.DataType == DataType.SpecialText || realField.DataType == DataType.Variable || realField.DataType == DataType.SingleList || realField.DataType == DataType.HyperLink) rangeAllowed = true;
+                        else if (realField.DataType == DataType.Photo || realField.DataType == DataType.File || realField.DataType == DataType.Signature) rangeAllowed = false;
+                        if (!rangeAllowed) throw new Exception("不符合逻辑的搜索条件！");
                         
                         cmd.CommandText += " and [" + field.FieldName + "] between @p1 and @p2";
                         db.AddInParameter(cmd, "p1", DbType.String, keyWordList[0]);
@@ -200,25 +200,25 @@ namespace velleno
                     #region 其他条件
                     if (dbType == DbType.Boolean)
                     {
-                        bool flag1;
+                        bool boolValue;
                         CondOperator cond1 = cond;
                         if (cond1 == CondOperator.大于 || cond1 == CondOperator.小于 || cond1 == CondOperator.大于等于 || cond1 == CondOperator.小于等于)
                             throw new Exception("不符合逻辑的搜索条件！");
-                        if (!Util.TryParseBool(keyWord, out flag1)) throw new Exception("不符合逻辑的搜索条件！");
+                        if (!Util.TryParseBool(keyWord, out boolValue)) throw new Exception("不符合逻辑的搜索条件！");
                         // On SQL Server the boolean is written into the text as a literal. Other
                         // databases get it as a parameter.
                         if (Comm.Vars.DatabaseType == DatabaseType.SQLServer)
                         {
                             if (cond == CondOperator.不等于 || cond== CondOperator.不包含)
-                                cmd.CommandText += " and (" + field.FieldName + " <> " + flag1.ToString().ToLower() + " or " + field.FieldName + " is null)";
-                            else cmd.CommandText += " and [" + field.FieldName + "] = " + flag1.ToString().ToLower();
+                                cmd.CommandText += " and (" + field.FieldName + " <> " + boolValue.ToString().ToLower() + " or " + field.FieldName + " is null)";
+                            else cmd.CommandText += " and [" + field.FieldName + "] = " + boolValue.ToString().ToLower();
                         }
                         else
                         {
                             if (cond == CondOperator.不等于 || cond == CondOperator.不包含)
                                 cmd.CommandText += " and (" + field.FieldName + " <> @p or " + field.FieldName + " is null)";
                             else cmd.CommandText += " and [" + field.FieldName + "] = @p";
-                            db.AddInParameter(cmd, "p", DbType.Boolean, flag1);
+                            db.AddInParameter(cmd, "p", DbType.Boolean, boolValue);
                         }
                     }
                     else
@@ -451,7 +451,7 @@ namespace velleno
             #endregion
             #region 关键字搜索
             #region 指定字段未搜索，进行全字段搜索
-            else if (flag)
+            else if (hasKeyWord)
             {
                 List<Field> fields = Fields.getFields(setting.TempletId, true, true);
                 fields.RemoveAll(f => f.DataType == DataType.Numeric || f.DataType == DataType.Photo || f.DataType == DataType.File);

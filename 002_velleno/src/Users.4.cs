@@ -202,7 +202,7 @@ namespace velleno
   public static int UpdateUserExInfo(string userName, bool sex, string phone, string address, string zip, string realName, bool realnameChangable)
 		{
 			Database db = Sys.db;
-			int num;
+			int rows;
 			string str;
 			// RealName is in the SET clause and gets a parameter only when realnameChangable is
 			// true, so the placeholder and the parameter always match.
@@ -215,7 +215,7 @@ namespace velleno
 				if (realnameChangable)
 					db.AddInParameter(dbCommand, "RealName", DbType.String, realName);
 				db.AddInParameter(dbCommand, "UserName", DbType.String, userName);
-				num = db.ExecuteNonQuery(dbCommand);
+				rows = db.ExecuteNonQuery(dbCommand);
 			}
 
 			// The cache is compared with the realName argument only when realnameChangable is
@@ -238,7 +238,7 @@ namespace velleno
 				}
 			}
 
-			return num;
+			return rows;
 		}
 
 		/// <summary>

@@ -310,9 +310,9 @@ namespace velleno
         private void InitFilter(Filter filter)
         {
             List<Field> fields = Fields.getFields(filter.TempletID, false, false);
-            int num = filter.Filters.Count;
+            int condCount = filter.Filters.Count;
             FilterCondition cond;
-            for (int i = 1; i <= num; i++)
+            for (int i = 1; i <= condCount; i++)
             {
                 cond = filter.Filters[i - 1];
                 CheckBox cb = (CheckBox)FindControl("cb" + i); cb.Checked = true; // 设置CheckBox为Checked
@@ -360,9 +360,9 @@ namespace velleno
                     rbl_i.SelectedValue = filter.LogicOperators[i - 2].ToString().ToLower();
                 }
             }
-            if (num == 0)
+            if (condCount == 0)
                 cb1.Checked = false;
-            if (num > 7) addCond.Style["display"] = "none";
+            if (condCount > 7) addCond.Style["display"] = "none";
 
             tbFilterName.Text = filter.Name;
             cbFilterHide.Checked = !filter.Visible;

@@ -443,22 +443,22 @@ namespace velleno
             setting.LimitPublishTime = rbLimit.Checked;
             if (setting.LimitPublishTime)
             {
-                string str = tbTime1.Text.Trim();
-                string str2 = tbTime2.Text.Trim();
-                if (str != "")
+                string startText = tbTime1.Text.Trim();
+                string endText = tbTime2.Text.Trim();
+                if (startText != "")
                 {
                     DateTime dt;
-                    if (DateTime.TryParse(str, out dt))
+                    if (DateTime.TryParse(startText, out dt))
                         setting.StartTime = dt;
                     else
                         throw new Exception("要限定的发布时间输入错误！");
                 }
                 else
                     setting.StartTime = null;
-                if (str2 != "")
+                if (endText != "")
                 {
                     DateTime dt;
-                    if (DateTime.TryParse(str2, out dt))
+                    if (DateTime.TryParse(endText, out dt))
                         setting.EndTime = dt;
                     else
                         throw new Exception("要限定的发布时间输入错误！");

@@ -399,36 +399,36 @@ namespace velleno
 			//其他
 			td = new HtmlTableCell();
 			td.Attributes["class"] = "hide2";
-			string str2 = "";
+			string restrictions = "";
 			SecOptions so = t.SecOptions;
 			if (so != null && (so.ExceptiveRoles == null || !so.ExceptiveRoles.Contains(strRole)))
 			{
 				if (so.DisRead)
-					str2 += "禁止浏览";
+					restrictions += "禁止浏览";
 				if (so.DisEdit)
-					str2 += str2 == "" ? "禁止编辑" : "、编辑";
+					restrictions += restrictions == "" ? "禁止编辑" : "、编辑";
 				if (so.DisDel)
-					str2 += str2 == "" ? "禁止删除" : "、删除";
-				if (str2.Length > 0 && so.Condition != null)
+					restrictions += restrictions == "" ? "禁止删除" : "、删除";
+				if (restrictions.Length > 0 && so.Condition != null)
 				{
 					var sessName = "C_" + Util.RanCode(5);
 					Session[sessName] = so.Condition;
-					str2 = "<a title='查看禁止操作的条件' onclick=\"return ShowFilter(" + t.ID + ",'" + sessName + "');\" href=\"#\" class=\"u\">" + str2 + "</a>";
+					restrictions = "<a title='查看禁止操作的条件' onclick=\"return ShowFilter(" + t.ID + ",'" + sessName + "');\" href=\"#\" class=\"u\">" + restrictions + "</a>";
 				}
 				if (so.DisAdd)
-					str2 += (str2 == "" ? "禁止" : "、") + "添加/导入";
+					restrictions += (restrictions == "" ? "禁止" : "、") + "添加/导入";
 				if (so.DisExport)
-					str2 += (str2 == "" ? "禁止" : "、") + "导出/备份";
+					restrictions += (restrictions == "" ? "禁止" : "、") + "导出/备份";
                 if (so.DisPrint)
-                    str2 += (str2 == "" ? "禁止" : "、") + "打印";
-                if (str2.Length > 0)
-					str2 = "数据保护：" + str2;
+                    restrictions += (restrictions == "" ? "禁止" : "、") + "打印";
+                if (restrictions.Length > 0)
+					restrictions = "数据保护：" + restrictions;
 			}
 			if (t.WorkFlow != null && t.WorkFlow.DataOpera != DataOpera.Enable)
-				str2 += (str2 == "" ? "" : "<br />") + "流程外操作：" + (t.WorkFlow.DataOpera == DataOpera.Disable ? "不允许" : "只读");
-			if (str2 == "")
-				str2 = "&nbsp;";
-			td.InnerHtml = str2;
+				restrictions += (restrictions == "" ? "" : "<br />") + "流程外操作：" + (t.WorkFlow.DataOpera == DataOpera.Disable ? "不允许" : "只读");
+			if (restrictions == "")
+				restrictions = "&nbsp;";
+			td.InnerHtml = restrictions;
 			tr.Cells.Add(td);
 			return tr;
 		}
@@ -483,7 +483,7 @@ namespace velleno
 				Users.OperaLog("角色“" + oldName + "”重命名为“" + newName + "”");
 				try
 				{
-					bool flag = false;
+					bool changed = false;
 					if (ui.Sidebars.DefaultLayoutRules != null)
 					{
 						foreach (DefaultLayoutRule rule in ui.Sidebars.DefaultLayoutRules)
@@ -496,14 +496,14 @@ namespace velleno
 								{
 									l[idx] = newName;
 									rule.Roles = l.ToArray();
-									flag = true;
+									changed = true;
 								}
 							}
 						}
 					}
-					if (flag)
+					if (changed)
 						Comm.setSidebars(ui.Sidebars);
-					flag = false;
+					changed = false;
 					if (ui.Homes.DefaultLayoutRules != null)
 					{
 						foreach (DefaultLayoutRule rule in ui.Homes.DefaultLayoutRules)
@@ -516,12 +516,12 @@ namespace velleno
 								{
 									l[idx] = newName;
 									rule.Roles = l.ToArray();
-									flag = true;
+									changed = true;
 								}
 							}
 						}
 					}
-					if (flag)
+					if (changed)
 						Comm.setHomes(ui.Homes);
 					if (Sys.DefaultRole == oldName)
 					{

@@ -85,17 +85,17 @@ namespace velleno
                             // value.
                             long contentLength = httpWebResponse.ContentLength;
                             status.TotalSize = contentLength;
-                            int num = 0;
-                            long num2 = 0L;
-                            byte[] array = new byte[1024];
+                            int bytesRead = 0;
+                            long downloaded = 0L;
+                            byte[] buffer = new byte[1024];
                             // Copies the body in 1 KB chunks. DownloadedSize is updated after each
                             // write so that another thread polling the status sees progress. For
                             // example, a 2500-byte body is read as 1024 + 1024 + 452.
-                            while ((num = responseStream.Read(array, 0, array.Length)) > 0)
+                            while ((bytesRead = responseStream.Read(buffer, 0, buffer.Length)) > 0)
                             {
-                                num2 += num;
-                                fileStream.Write(array, 0, num);
-                                status.DownloadedSize = num2;
+                                downloaded += bytesRead;
+                                fileStream.Write(buffer, 0, bytesRead);
+                                status.DownloadedSize = downloaded;
                             }
                         }
                     }

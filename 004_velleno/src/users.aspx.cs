@@ -517,8 +517,8 @@ namespace velleno
                 return Util.ToJson(new { msg = "你没有权限执行该操作！" }, false);
 
             string[] ss = ids.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
-            List<string> list = new List<string>();
-            List<string> list2 = new List<string>();
+            List<string> deletedIds = new List<string>();
+            List<string> messages = new List<string>();
             string users = "";
             string user;
             foreach (string s in ss)
@@ -526,25 +526,25 @@ namespace velleno
                 user = Util.DecodeBase64(s);
                 if (!my.SysAdmin && Power.getRolePowerForUser(user).SysAdmin)
                 {
-                    list2.Add(user + "：你不能删除有系统管理权限的用户！");
+                    messages.Add(user + "：你不能删除有系统管理权限的用户！");
                     continue;
                 }
                 try
                 {
                     Users.DelUser(user);
-                    list.Add(s);
+                    deletedIds.Add(s);
                     users += user + "、";
                 }
-                catch (Exception ex) { list2.Add(user + "：" + ex.Message); }
+                catch (Exception ex) { messages.Add(user + "：" + ex.Message); }
             }
 
             if (!string.IsNullOrEmpty(users))
                 Users.OperaLog("删除用户：" + users.TrimEnd(new char[] { '、' }));
 
-            if (list.Count > 0)
-                list2.Insert(0, "已删除 " + list.Count + " 个用户！");
+            if (deletedIds.Count > 0)
+                messages.Insert(0, "已删除 " + deletedIds.Count + " 个用户！");
 
-            var d = new { ids = list, msg = Util.ListToString(list2, "<br />", false) };
+            var d = new { ids = deletedIds, msg = Util.ListToString(messages, "<br />", false) };
             return Util.ToJson(d, false);
         }
 

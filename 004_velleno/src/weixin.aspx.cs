@@ -206,10 +206,10 @@ namespace velleno
         private QyApp GetWeixinApp()
         {
             QyApp app = null;
-            string flag = Request["app"];
-            if (!string.IsNullOrEmpty(flag))
+            string appId = Request["app"];
+            if (!string.IsNullOrEmpty(appId))
             {
-                Sys.Weixin.QyApps.TryGetValue(flag, out app);
+                Sys.Weixin.QyApps.TryGetValue(appId, out app);
             }
             // Only POST callbacks carry an XML body. A GET verification without a usable "app"
             // value falls straight through to the default app.

@@ -296,11 +296,11 @@ namespace VELLENO.Web
 
                 DataSet ds = new DataSet();
                 sqlDa.Fill(ds);
-                string str1 = null;
+                string file = null;
                 bool bNotExists = true;
                 foreach (System.Data.DataRow dr in ds.Tables[0].Rows)
                 {
-                    str1 = dr[0].ToString();
+                    file = dr[0].ToString();
                     bNotExists = false;
                 }
 
@@ -311,14 +311,14 @@ namespace VELLENO.Web
                         String.Format("WHERE p.IDBron = {0} and w.ParentInstance = p.WorkflowInstance and i.WorkflowInstance = w.id and iz.Parent = i.id and f.id = iz.Child and d.id = f.id and d.CurrentVersion = dv.Id", SqlNumber(id)), sqlConnection1);
                     DataSet ds1 = new DataSet();
                     sqlDa.Fill(ds1);
-                    str1 = null;
+                    file = null;
                     foreach (System.Data.DataRow dr in ds1.Tables[0].Rows)
                     {
-                        str1 = dr[0].ToString();
+                        file = dr[0].ToString();
                     }
                 }
                 sqlConnection1.Close();
-                return str1;
+                return file;
             }
             catch (Exception)
             {
