@@ -237,8 +237,7 @@ namespace velleno
         /// </summary>
         internal static object GetCollectionEnumerator(object collection)
         {
-        var re= ((InternalDataCollectionBase)collection).GetEnumerator();
-            return re;
+            return ((InternalDataCollectionBase)collection).GetEnumerator();
         }
 
         internal static bool EnumeratorMoveNext(object enumerator)

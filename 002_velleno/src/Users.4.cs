@@ -203,10 +203,9 @@ namespace velleno
 		{
 			Database db = Sys.db;
 			int rows;
-			string str;
 			// RealName is in the SET clause and gets a parameter only when realnameChangable is
 			// true, so the placeholder and the parameter always match.
-			using (System.Data.Common.DbCommand dbCommand = db.GetSqlStringCommand(str = "update UserExInfo set Sex = @Sex,Phone = @Phone,[Address] = @Address,Zip = @Zip" + (realnameChangable ? ", RealName = @RealName" : "") + " where [UserName] = @UserName"))
+			using (System.Data.Common.DbCommand dbCommand = db.GetSqlStringCommand("update UserExInfo set Sex = @Sex,Phone = @Phone,[Address] = @Address,Zip = @Zip" + (realnameChangable ? ", RealName = @RealName" : "") + " where [UserName] = @UserName"))
 			{
 				db.AddInParameter(dbCommand, "Sex", DbType.Boolean, sex);
 				db.AddInParameter(dbCommand, "Phone", DbType.String, phone);

@@ -210,10 +210,9 @@ namespace velleno
 			string text = "'";
 			if (users != null && users.Length != 0)
 			{
-				string[] array = users;
-				for (int i = 0; i < array.Length; i++)
+				for (int i = 0; i < users.Length; i++)
 				{
-					string name = array[i];
+					string name = users[i];
 					// An unresolved name yields null, which concatenates as an empty string, so it
 					// becomes '' in the list; e.g. two unknown names give '',''.
 					text = text + getUserName(name) + "','";

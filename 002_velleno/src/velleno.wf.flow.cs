@@ -246,8 +246,7 @@ namespace velleno
 				object taskidObj = db.ExecuteScalar(trans, CommandType.Text, "select max(ID) from Tasks where ID > " + taskid + " and NodeID like '[_]" + taskid + "[_]%'");
 				if (taskidObj is int)
 				{
-					int commId = (int)taskidObj;
-					taskid = commId;
+					taskid = (int)taskidObj;
 				}
 
 				db.ExecuteNonQuery(trans, CommandType.Text, "update Tasks set State = " + (byte)NodeState.Passed + ", FinishTime = " + nowSql + " where ID = " + taskid);

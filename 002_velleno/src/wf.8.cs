@@ -276,8 +276,7 @@ namespace velleno
             // DBNull and any other non-DateTime value give null.
             if (obj is DateTime)
             {
-                DateTime time = (DateTime)obj;
-                return time;
+                return (DateTime)obj;
             }
             return null;
         }
@@ -627,16 +626,14 @@ namespace velleno
                         object obj = reader[5];
                         if (obj is DateTime)
                         {
-                            DateTime time = (DateTime)obj;
-                            flow.StartTime = time;
+                            flow.StartTime = (DateTime)obj;
                         }
                     }
 
                     object obj1 = reader[6];
                     if (obj1 is DateTime)
                     {
-                        DateTime time = (DateTime)obj1;
-                        flow.EndTime = time;
+                        flow.EndTime = (DateTime)obj1;
                         // Time.MaxTime stands for no deadline and becomes null.
                         if (flow.EndTime == Time.MaxTime)
                         {
@@ -647,8 +644,7 @@ namespace velleno
                     object obj2 = reader[7];
                     if (obj2 is DateTime)
                     {
-                        DateTime time = (DateTime)obj2;
-                        flow.FinishTime = time;
+                        flow.FinishTime = (DateTime)obj2;
                     }
 
                     flows.Add(flow);

@@ -230,8 +230,7 @@ namespace velleno
                     object finish = reader[7];
                     if (finish is DateTime)
                     {
-                        DateTime d = (DateTime)finish;
-                        flow.FinishTime = d;
+                        flow.FinishTime = (DateTime)finish;
                     }
                     else flow.FinishTime = null;
                     flow.BuildTime = reader.GetDateTime(8);
@@ -311,8 +310,7 @@ namespace velleno
                     object sp = reader[5];
                     if (sp is DateTime)
                     {
-                        DateTime d = (DateTime)sp;
-                        flow.FinishTime = d;
+                        flow.FinishTime = (DateTime)sp;
                     }
                     else flow.FinishTime = null;
                     flow.BuildTime = reader.GetDateTime(6);

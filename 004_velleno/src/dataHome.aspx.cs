@@ -526,8 +526,7 @@ namespace velleno
                         // markup holds only digits there.
                         li.Text = "<a href='detail.aspx?tid=" + v.Key.TempletID + "&rid=" + v.Key.RecordID + "'>" + HttpUtility.HtmlEncode(v.Value) + "</a>";
                         li.Value = v.Key.TempletID + "|" + v.Key.RecordID;
-                        var lix = li;
-                        favObj.Items.Add(lix);
+                        favObj.Items.Add(li);
 
                     }
                     else
@@ -537,8 +536,7 @@ namespace velleno
                         // alike.
                         li.Text = "<a href='info.aspx?id=" + v.Key.RecordID + "'>" + HttpUtility.HtmlEncode(v.Value) + "</a>";
                         li.Value = v.Key.TempletID + "|" + v.Key.RecordID;
-                        var lix = li;
-                        favInfo.Items.Add(lix);
+                        favInfo.Items.Add(li);
                     }
 
             ui.SetVisible(favObj.Items.Count > 0, favObj, btnOpen);

@@ -528,8 +528,7 @@ namespace velleno
         /// </summary>
         public bool NeedWrap(string str)
         {
-            bool ret = Util.CountCharsAsCHS(str) > 4;
-            return ret;
+            return Util.CountCharsAsCHS(str) > 4;
         }
 
         public void sendErr(string msg)
