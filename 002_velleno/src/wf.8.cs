@@ -623,17 +623,17 @@ namespace velleno
                     // StartTime is only filled for flows not in the Running state.
                     if (flow.State != FlowState.Running)
                     {
-                        object obj = reader[5];
-                        if (obj is DateTime)
+                        object start = reader[5];
+                        if (start is DateTime)
                         {
-                            flow.StartTime = (DateTime)obj;
+                            flow.StartTime = (DateTime)start;
                         }
                     }
 
-                    object obj1 = reader[6];
-                    if (obj1 is DateTime)
+                    object end = reader[6];
+                    if (end is DateTime)
                     {
-                        flow.EndTime = (DateTime)obj1;
+                        flow.EndTime = (DateTime)end;
                         // Time.MaxTime stands for no deadline and becomes null.
                         if (flow.EndTime == Time.MaxTime)
                         {
@@ -641,10 +641,10 @@ namespace velleno
                         }
                     }
 
-                    object obj2 = reader[7];
-                    if (obj2 is DateTime)
+                    object finish = reader[7];
+                    if (finish is DateTime)
                     {
-                        flow.FinishTime = (DateTime)obj2;
+                        flow.FinishTime = (DateTime)finish;
                     }
 
                     flows.Add(flow);
