@@ -64,12 +64,12 @@ namespace velleno
             }
 
             int msgid = 0;
-            using (var connection = (DbConnection)db.CreateConnection())
+            using (var connection = db.CreateConnection())
             {
                 connection.Open();
                 // Both rows are written in one transaction so a question is never stored without
                 // its answer.
-                var trans = (DbTransaction)connection.BeginTransaction();
+                var trans = connection.BeginTransaction();
                 if (Sys.IsAccess)
                 {
                     db.ExecuteNonQuery(cmd_user, trans);

@@ -616,7 +616,7 @@ namespace velleno {
             if (!string.IsNullOrWhiteSpace(inputPath)) {
                 // The whole file is read into memory and Base64-encoded, which makes the request
                 // about a third larger than the file.
-                payload["content"] = (string)Convert.ToBase64String(File.ReadAllBytes(inputPath));
+                payload["content"] = Convert.ToBase64String(File.ReadAllBytes(inputPath));
                 // An explicit fileType from ApiType wins over the one derived from the MIME type.
                 // If no type can be derived, the field is omitted.
                 if (!payload.ContainsKey("fileType")) {

@@ -1092,10 +1092,10 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
 
                 // Dirs has only update and delete commands and no insert command.
                 case "Dirs":
-                    delCmd = (DbCommand)db.GetSqlStringCommand("delete from Dirs where ID = @ID");
+                    delCmd = db.GetSqlStringCommand("delete from Dirs where ID = @ID");
                     db.AddInParameter(delCmd, "ID", DbType.Int32, "ID", DataRowVersion.Original);
 
-                    updCmd = (DbCommand)db.GetSqlStringCommand("update Dirs set DirName = @DirName , ParentID = @ParentID , LastMender = @LastMender where ID = @ID");
+                    updCmd = db.GetSqlStringCommand("update Dirs set DirName = @DirName , ParentID = @ParentID , LastMender = @LastMender where ID = @ID");
                     db.AddInParameter(updCmd, "DirName", DbType.String, "DirName", DataRowVersion.Current);
                     db.AddInParameter(updCmd, "ParentID", DbType.Int32, "ParentID", DataRowVersion.Current);
                     db.AddInParameter(updCmd, "LastMender", DbType.String, "LastMender", DataRowVersion.Current);
@@ -1141,7 +1141,7 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
                     break;
 
                 case "RolePower":
-                    delCmd = (DbCommand)db.GetSqlStringCommand("delete from RolePower where Role = @Role");
+                    delCmd = db.GetSqlStringCommand("delete from RolePower where Role = @Role");
                     db.AddInParameter(delCmd, "Role", DbType.String, "Role", DataRowVersion.Original);
 
                     insCmd = db.GetSqlStringCommand("insert into RolePower (Role,SysAdmin,EnCreatTemplet,UserAdmin,OrderAdmin,Info_AllowPublish,Info_AllowRead,Info_ReadLevel,Info_AllowComment,Info_AllowAdmin,Sms_AllowSend,Sms_AllowBatchSend,Sms_AllowReceive,Msg_AllowSend,Msg_AllowBatchSend,Mail_AllowSend,Mail_AllowBatchSend,Wx_AllowSend,Wx_AllowBatchSend,Fs_AllowSend,Fs_AllowBatchSend) values (@Role,@SysAdmin,@EnCreatTemplet,@UserAdmin,@OrderAdmin,@Info_AllowPublish,@Info_AllowRead,@Info_ReadLevel,@Info_AllowComment,@Info_AllowAdmin,@Sms_AllowSend,@Sms_AllowBatchSend,@Sms_AllowReceive,@Msg_AllowSend,@Msg_AllowBatchSend,@Mail_AllowSend,@Mail_AllowBatchSend,@Wx_AllowSend,@Wx_AllowBatchSend,@Fs_AllowSend,@Fs_AllowBatchSend)");
@@ -1167,7 +1167,7 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
                     db.AddInParameter(insCmd, "Fs_AllowSend", DbType.Boolean, "Fs_AllowSend", DataRowVersion.Current);
                     db.AddInParameter(insCmd, "Fs_AllowBatchSend", DbType.Boolean, "Fs_AllowBatchSend", DataRowVersion.Current);
 
-                    updCmd = (DbCommand)db.GetSqlStringCommand("update RolePower set SysAdmin=@SysAdmin,EnCreatTemplet=@EnCreatTemplet,UserAdmin=@UserAdmin,OrderAdmin=@OrderAdmin,Info_AllowPublish=@Info_AllowPublish,Info_AllowRead=@Info_AllowRead,Info_ReadLevel=@Info_ReadLevel,Info_AllowComment=@Info_AllowComment,Info_AllowAdmin=@Info_AllowAdmin,Sms_AllowSend=@Sms_AllowSend,Sms_AllowBatchSend=@Sms_AllowBatchSend,Sms_AllowReceive=@Sms_AllowReceive,Msg_AllowSend=@Msg_AllowSend,Msg_AllowBatchSend=@Msg_AllowBatchSend,Mail_AllowSend=@Mail_AllowSend,Mail_AllowBatchSend=@Mail_AllowBatchSend,Wx_AllowSend=@Wx_AllowSend,Wx_AllowBatchSend=@Wx_AllowBatchSend,Fs_AllowSend=@Fs_AllowSend,Fs_AllowBatchSend=@Fs_AllowBatchSend where Role = @Role");
+                    updCmd = db.GetSqlStringCommand("update RolePower set SysAdmin=@SysAdmin,EnCreatTemplet=@EnCreatTemplet,UserAdmin=@UserAdmin,OrderAdmin=@OrderAdmin,Info_AllowPublish=@Info_AllowPublish,Info_AllowRead=@Info_AllowRead,Info_ReadLevel=@Info_ReadLevel,Info_AllowComment=@Info_AllowComment,Info_AllowAdmin=@Info_AllowAdmin,Sms_AllowSend=@Sms_AllowSend,Sms_AllowBatchSend=@Sms_AllowBatchSend,Sms_AllowReceive=@Sms_AllowReceive,Msg_AllowSend=@Msg_AllowSend,Msg_AllowBatchSend=@Msg_AllowBatchSend,Mail_AllowSend=@Mail_AllowSend,Mail_AllowBatchSend=@Mail_AllowBatchSend,Wx_AllowSend=@Wx_AllowSend,Wx_AllowBatchSend=@Wx_AllowBatchSend,Fs_AllowSend=@Fs_AllowSend,Fs_AllowBatchSend=@Fs_AllowBatchSend where Role = @Role");
                     db.AddInParameter(updCmd, "SysAdmin", DbType.Boolean, "SysAdmin", DataRowVersion.Current);
                     db.AddInParameter(updCmd, "EnCreatTemplet", DbType.Boolean, "EnCreatTemplet", DataRowVersion.Current);
                     db.AddInParameter(updCmd, "UserAdmin", DbType.Boolean, "UserAdmin", DataRowVersion.Current);
@@ -1228,7 +1228,7 @@ cmdCols + " = replace(" + cmdCols + ", '#" + value + "', '#" + key + "') where "
             Database db = Sys.db;
             // This is an upsert. The row is updated first, and if no row matched, the same command
             // and its BinValue parameter are reused for an insert.
-            DbCommand cmd = (DbCommand)db.GetSqlStringCommand("update Vars set BinValue = @BinValue where [Key] = 'Sidebars'");
+            DbCommand cmd = db.GetSqlStringCommand("update Vars set BinValue = @BinValue where [Key] = 'Sidebars'");
             try
             {
                 db.AddInParameter(cmd, "BinValue", DbType.Binary, bytes);

@@ -495,7 +495,7 @@ namespace velleno
 
             var command = getCommand(tid, "count(*)", setting);
             // The scalar is unboxed through object, so the database must return a 32-bit integer.
-            return (int)(object)Sys.db.ExecuteScalar(command);
+            return (int)Sys.db.ExecuteScalar(command);
         }
 
         /// <summary>

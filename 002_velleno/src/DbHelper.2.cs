@@ -81,7 +81,7 @@ namespace velleno
                 // value, a missing column on a second run, or a cast failure, ends the loop
                 // silently. Rows already rewritten stay rewritten, and the column drops below
                 // still run.
-                using (IDataReader dr = (IDataReader)db.ExecuteReader(CommandType.Text, "select * from Templets"))
+                using (IDataReader dr = db.ExecuteReader(CommandType.Text, "select * from Templets"))
                     while (dr.Read())
                     {
                         ViewSetting vs;

@@ -19,7 +19,7 @@ namespace velleno
 		/// <param name="db"></param>
 		public static DatabaseType getDatabaseType(Database db)
 		{
-			using (var cnn = (DbConnection)db.CreateConnection())
+			using (var cnn = db.CreateConnection())
 			{
 				cnn.Open();
 				DataTable schema = cnn.GetSchema("DataSourceInformation");

@@ -387,7 +387,7 @@ namespace velleno
             Database db = Sys.db;
             // Only the name and the last editor are written; the parent is changed only in
             // MoveDir.
-            DbCommand dbcmd = (DbCommand)db.GetSqlStringCommand("update Dirs set DirName = @DirName , LastMender = @LastMender where ID = " + dir.ID);
+            DbCommand dbcmd = db.GetSqlStringCommand("update Dirs set DirName = @DirName , LastMender = @LastMender where ID = " + dir.ID);
             try
             {
                 db.AddInParameter(dbcmd, "DirName", DbType.String, dir.DirName);
@@ -493,7 +493,7 @@ namespace velleno
                 {
                     while (rdr.Read())
                     {
-                        string fileName = (string)rdr.GetString(0);
+                        string fileName = rdr.GetString(0);
                         string file = sDir + fileName;
                         // Each copy gets "F", five random lower-case characters and the stored
                         // file's extension. Copying with overwrite off throws if that name already

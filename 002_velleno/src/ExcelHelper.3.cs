@@ -59,7 +59,7 @@ namespace velleno
                     {
                         for (int i = 0; i < dr.FieldCount; i++)
                         {
-                            colName = (string)dr.GetName(i);
+                            colName = dr.GetName(i);
                             // With HDR=YES a blank header comes back from the provider as an empty
                             // or generated name. Blank names are replaced here with a positional
                             // one, e.g. the third column becomes "字段3".
@@ -120,7 +120,7 @@ namespace velleno
                                 // DBNull concatenates to "", so an empty cell and a
                                 // whitespace-only cell are both treated as blank and mark the
                                 // column as nullable.
-                                string valueStr = ((string)(value + "")).Trim();
+                                string valueStr = (value + "").Trim();
                                 if (valueStr == "")
                                 {
                                     colAttr.Nullable = true;

@@ -378,7 +378,7 @@ namespace velleno
 				}
 				var resultStr = await response.Content.ReadAsStringAsync();
 
-				var result = (JObject)JObject.Parse(resultStr);
+				var result = JObject.Parse(resultStr);
 				if (result["code"].ToString() != "0")
 				{
 					throw new Exception($"图片上传失败：{result["msg"].ToString()}");

@@ -230,7 +230,7 @@ namespace velleno
                     throw new Exception("当前已有" + innerTempletCount + "个字段，不能添加更多字段！");
                 }
             }
-            var tmp = (Templet)Templets.getTempletById(templetId);
+            var tmp = Templets.getTempletById(templetId);
             // Without keepAttrs, or when no column name is given, a new column name is made from
             // "F" plus a random 6-character code.
             if (!keepAttrs || string.IsNullOrEmpty(f.FieldName))
@@ -955,7 +955,7 @@ namespace velleno
         /// <param name="f"></param>
         public static void Update(Field f)
         {
-            Templet srct = (Templet)Templets.getTempletById(f.TempletId);
+            Templet srct = Templets.getTempletById(f.TempletId);
             string tableName = srct.TableName;
             Database db = Sys.db;
             var cmds = new List<DbCommand>();

@@ -672,7 +672,7 @@ namespace velleno
             {
                 // A missing named filter throws. TryGetKnowledgeFile catches this and returns
                 // false.
-                filter = templet.FindFilter(filterName) as Filter ?? throw new Exception("知识库服务指定的过滤器不存在：" + filterName);
+                filter = templet.FindFilter(filterName) ?? throw new Exception("知识库服务指定的过滤器不存在：" + filterName);
             }
 
             filter = Util.FullClone<Filter>(filter ?? new Filter(templet.ID));

@@ -85,7 +85,7 @@ namespace velleno
                                 // Clone the template's filter, because the link's conditions are
                                 // added to its Filters below and must not change the template's
                                 // own filter.
-                                ftr = (Filter)ftr.FullClone();
+                                ftr = ftr.FullClone();
                             }
                             if (condTartget)//若此时设有动态条件，那么这些条件已经不是流动条件了，修改SQL进行实例化
                             {
@@ -632,7 +632,7 @@ namespace velleno
             }
             else
             {
-                DataIndexCache data = (DataIndexCache)dataIndex;
+                DataIndexCache data = dataIndex;
                 // A null index list, or more than 200 of them, is deleted through a subquery built
                 // from the reader instead of a literal id list.
                 if (data.ObjIndexes == null || data.ObjIndexes.Count > 200)

@@ -37,7 +37,7 @@ namespace velleno
                 {
                     acFilter = acTemplet.Filters.Find(item => item.Name == ac.Filter);
                     if (acFilter != null)
-                        acFilter = (Filter)Util.FullClone(acFilter);
+                        acFilter = Util.FullClone(acFilter);
                 }
                 if (acFilter == null)
                     acFilter = new Filter();

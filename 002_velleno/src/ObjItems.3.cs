@@ -476,7 +476,7 @@ namespace velleno
                 if (filter == null) return null;
                 // The named filter is cloned, because conditions are added to it below and the
                 // template's own filter must not change.
-                filter = (Filter)Util.FullClone(filter);
+                filter = Util.FullClone(filter);
             }
 
             filter.LogicOperators.AddRange(ac.LogicOperators);

@@ -601,7 +601,7 @@ namespace velleno
             {
                 // Dynamic fields have no column, so their value is read from the loaded record.
                 ObjItem oi = getObjItem(f.TempletId, rid, true);
-                return ((Dictionary<Field, object>)(oi.Data))[f];
+                return oi.Data[f];
             }
             else
             {
@@ -661,7 +661,7 @@ namespace velleno
                 // column, the value is looked up in the loaded record. Null means no field of that
                 // name exists.
                 ObjItem oi = getObjItem(tid, rid, true);
-                foreach (KeyValuePair<Field, object> kp in (Dictionary<Field, object>)oi.Data)
+                foreach (KeyValuePair<Field, object> kp in oi.Data)
                 {
                     if (kp.Key.FieldName == fieldName) return kp.Value;
                 }

@@ -114,7 +114,7 @@ namespace velleno
                     if (filter == null)
                         return new KeyValuePair<string, DbParameterCollection>(sql, null);
 
-                    setting = (getData_setting)Util.FullClone(setting);
+                    setting = Util.FullClone(setting);
                     setting.Way = GettingDataWay.Filter;
                     setting.Argument = filter;
 
@@ -136,7 +136,7 @@ namespace velleno
                                 filter = templet.Filters.Find((Filter item) => item.Name == innerLink.Filter);
                                 if (filter == null)
                                     throw new Exception("链接已失效：指定的过滤器已被删除！");
-                                filter = (Filter)Util.FullClone(filter);
+                                filter = Util.FullClone(filter);
                             }
                             else
                             {
@@ -185,15 +185,15 @@ namespace velleno
                                 filter.LogicOperators.AddRange(innerLink.LogicOperators);
                             }
 
-                            setting = (getData_setting)Util.FullClone(setting);
+                            setting = Util.FullClone(setting);
                             setting.Way = GettingDataWay.Filter;
                             setting.Argument = filter;
 
                             return getCmdByDataReader(tid, strFields, setting, protectProcess);
                         case InnerLinkTarget.Directory:
-                            setting = (getData_setting)Util.FullClone(setting);
+                            setting = Util.FullClone(setting);
                             setting.Way = GettingDataWay.Directory;
-                            setting.Argument = (int)innerLink.TargetDirID;
+                            setting.Argument = innerLink.TargetDirID;
 
                             return getCmdByDataReader(tid, strFields, setting, protectProcess);
                     }

@@ -96,7 +96,7 @@ namespace velleno
 
         private static TempletPower getRefTempletPower(int tid, int refTid, string userName)
         {
-            TempletPower t = (TempletPower)getFreshTempletPower(refTid, userName);
+            TempletPower t = getFreshTempletPower(refTid, userName);
             if (t.MainPower == OperatePower.Write)
             {
                 t.WritableAllFields = true;
@@ -278,7 +278,7 @@ namespace velleno
             {
                 bool isOwner = string.IsNullOrEmpty(userName)
                     ? Users.IsAnonymous(templet.LastMender)
-                    : userName == (string)templet.CreatedBy;
+                    : userName == templet.CreatedBy;
                 if (isOwner)
                     return getMaxTempletPower();
             }

@@ -100,7 +100,7 @@ namespace velleno
                             StringCollection participants = wf.getParticipantNodeIds(user, flowContext.FlowInstance);
                             foreach (string nodeId in participants) //遍历当前用户参与的本业务节点
                             {
-                                Model.FlowNode fn = ((Model.WorkFlow)flowContext.FlowInstance.FlowDefine).FindNode(nodeId);
+                                Model.FlowNode fn = flowContext.FlowInstance.FlowDefine.FindNode(nodeId);
                                 if (fn != null && fn.Power.SubTempletReadable(t.TableName))
                                     return true;
                             }
@@ -238,7 +238,7 @@ namespace velleno
                 {
                     if (om == Model.Operate.Read)
                     {
-                        List<Model.FlowNode> nodes = ((Model.WorkFlow)flowContext.FlowInstance.FlowDefine).FlowNodes.FindAll(delegate (Model.FlowNode fn) { return fn.Power.SubTempletReadable(t.TableName); });
+                        List<Model.FlowNode> nodes = flowContext.FlowInstance.FlowDefine.FlowNodes.FindAll(delegate (Model.FlowNode fn) { return fn.Power.SubTempletReadable(t.TableName); });
                         return !wf.IsRealExecutor(flowContext.FlowInstance, Users.getCurrentUser(), nodes); //判断是否可在该处理单执行
                     }
                     else
@@ -427,7 +427,7 @@ namespace velleno
                 bool hasvisible = false;
                 foreach (string nodeId in participants)
                 {
-                    Model.FlowNode fn = ((Model.WorkFlow)curTempletInst.FlowDefine).FindNode(nodeId);
+                    Model.FlowNode fn = curTempletInst.FlowDefine.FindNode(nodeId);
 
                     if (fn != null)
                     {

@@ -14,7 +14,7 @@ namespace velleno
         {
             // The table is taken once when the class is first used, so it has to exist in GlobalDs
             // by then.
-            powerTb = (DataTable)Comm.GlobalDs.Tables["TempletPower"];
+            powerTb = Comm.GlobalDs.Tables["TempletPower"];
         }
 
         #region Role Power
@@ -32,7 +32,7 @@ namespace velleno
             }
             // Rows.Find needs the RolePower table to have Role as its primary key. A role with no
             // row gets an all-false RolePower.
-            DataRow dr = ((DataTable)Comm.GlobalDs.Tables["RolePower"]).Rows.Find(roleName);
+            DataRow dr = Comm.GlobalDs.Tables["RolePower"].Rows.Find(roleName);
             if (dr != null)
             {
                 rp.SysAdmin = (bool)dr["SysAdmin"];
@@ -176,7 +176,7 @@ namespace velleno
         }
         public static void setPower(string roleName, RolePower rp)
         {
-            DataTable RoleTb = (DataTable)Comm.GlobalDs.Tables["RolePower"];
+            DataTable RoleTb = Comm.GlobalDs.Tables["RolePower"];
             // Find runs under the lock, so the row lookup and the insert are one atomic step.
             // Rows are changed under the shared lock, so concurrent writers do not interleave
             // fields of the same row.

@@ -65,9 +65,9 @@ namespace velleno
             if (app != null)
             {
                 if (app.Type == WeixinAppType.Work)
-                    accessToken = Senparc.Weixin.Work.AdvancedAPIs.Qy_AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
+                    accessToken = Senparc.Weixin.Work.AdvancedAPIs.Qy_AccessTokenContainer.TryGetAccessToken(app.CorpID, app.ID);
                 else
-                    accessToken = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, (string)app.ID);
+                    accessToken = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, app.ID);
             }
             // These locals are shared by every match, so values carry over from one tag to the
             // next.
@@ -146,7 +146,7 @@ namespace velleno
                     {
                         // Wraps work-app links in a login redirect, so opening the link passes
                         // through sign-in first.
-                        urlNew = Senparc.Weixin.Work.AdvancedAPIs.OAuth2Api.GetCode(app.CorpID, urlNew, (string)app.ID, app.AgentID.ToString());
+                        urlNew = Senparc.Weixin.Work.AdvancedAPIs.OAuth2Api.GetCode(app.CorpID, urlNew, app.ID, app.AgentID.ToString());
                     }
                 }
                 return m.Value.Replace(oriUrl, urlNew);

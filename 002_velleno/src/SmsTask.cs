@@ -239,7 +239,7 @@ namespace velleno
             this.Numbers = Nums;
             this.content = Content.Trim();
             this.sender = Sender;
-            this.smsSetting = Sys.SmsSetting as Model.SmsSetting;
+            this.smsSetting = Sys.SmsSetting;
             if (this.smsSetting == null)
                 throw new System.Exception("系统中尚未设置短信账号，无法发送短信！");
             if (string.IsNullOrEmpty(this.smsSetting.UserID))

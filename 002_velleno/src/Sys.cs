@@ -468,7 +468,7 @@ namespace velleno
             // The statement only updates and never inserts, so it has no effect unless the 'Vars'
             // row already exists. ExecuteNonQuery returns the affected row count, which is not
             // checked.
-            var cmd = (DbCommand)db.GetSqlStringCommand("update Vars set BinValue = @BinValue where [Key] = 'Vars'");
+            var cmd = db.GetSqlStringCommand("update Vars set BinValue = @BinValue where [Key] = 'Vars'");
             
             try
             {

@@ -98,7 +98,7 @@ namespace velleno
                         g.SourceTemplet = newTemplet.TableName;
                         if (g.Condition is Filter)
                         {
-                            ((Filter)g.Condition).TempletID = newTid;
+                            g.Condition.TempletID = newTid;
                         }
                     }
                 }
@@ -122,7 +122,7 @@ namespace velleno
                     {
                         if (c.Condition is Filter)
                         {
-                            ((Filter)c.Condition).TempletID = newTid;
+                            c.Condition.TempletID = newTid;
                         }
                     }
 
@@ -159,7 +159,7 @@ namespace velleno
                         foreach (DefaultLayoutRule d in t.ViewSetting.DetailSetting.DefaultLayoutRules)
                         {
                             if (d.Condition is Filter)
-                                ((Filter)d.Condition).TempletID = newTid;
+                                d.Condition.TempletID = newTid;
                         }
                 }
                 #endregion
@@ -204,7 +204,7 @@ namespace velleno
                 foreach (Carryover c in t.Carryovers)
                 {
                     if (c.Condition is Filter)
-                        ((Filter)c.Condition).TempletID = newTid;
+                        c.Condition.TempletID = newTid;
                 }
             #endregion
 
@@ -216,7 +216,7 @@ namespace velleno
 
             #region Validator
             if (t.Validator is Filter)
-                ((Filter)t.Validator).TempletID = newTid;
+                t.Validator.TempletID = newTid;
             #endregion
 
             #region 固定操作

@@ -68,7 +68,7 @@ namespace velleno
             {
                 cmdInsert.Connection = conn;
 
-                DbDataAdapter da = (DbDataAdapter)db.GetDataAdapter();
+                DbDataAdapter da = db.GetDataAdapter();
                 da.InsertCommand = cmdInsert;
 
                 // 从数据文件读入模版数据

@@ -377,7 +377,7 @@ namespace velleno
 					{
 						// A null IsRector reads as false, and a rector's ManagedUnits is returned
 						// as null to match how it is stored.
-						bool isRector = (bool)Util.ToNotNull(reader["IsRector"], false);
+						bool isRector = Util.ToNotNull(reader["IsRector"], false);
 						return new UserExtInfo()
 						{
 							Sex = (bool)reader["Sex"],
@@ -386,7 +386,7 @@ namespace velleno
 							UserName = reader["UserName"] as string,
 							RealName = reader["RealName"] as string,
 							Zip = reader["Zip"] as string,
-							UnitID = (int)Util.ToNotNull(reader["UnitID"], 0),
+							UnitID = Util.ToNotNull(reader["UnitID"], 0),
 							IsRector = isRector,
 							ManagedUnits = isRector ? null : Util.getInts(reader["ManagedUnits"], '|'),
 							RectedUnits = Util.getInts(reader["RectedUnits"], '|'),

@@ -109,7 +109,7 @@ namespace velleno
             // Convert.FromBase64String throws on null.
             string encodedPassword = EncodePassword(newPassword, salt, Membership.HashAlgorithmType);
 
-            DbCommand dbc = (DbCommand)db.GetSqlStringCommand("UPDATE aspnet_Membership SET [Password] = @NewPassword, PasswordFormat = @PasswordFormat, PasswordSalt = @PasswordSalt, " +
+            DbCommand dbc = db.GetSqlStringCommand("UPDATE aspnet_Membership SET [Password] = @NewPassword, PasswordFormat = @PasswordFormat, PasswordSalt = @PasswordSalt, " +
                     "LastPasswordChangedDate = @CurrentTimeUtc WHERE @UserId = UserId");
             db.AddInParameter(dbc, "NewPassword", DbType.String, encodedPassword);
             // Writes the integer value of PasswordFormat.Hashed.
@@ -292,7 +292,7 @@ namespace velleno
                 // Falls back to the queried name when RealName is null.
                 string name = Util.ToNotNull(r["RealName"] as string, userName);
                 UserInfo u = new UserInfo((int)r["ID"], (int)r["UnitID"], r["UserName"] as string, name);
-                u.IsRector = (bool)Util.ToNotNull(r["IsRector"], false);
+                u.IsRector = Util.ToNotNull(r["IsRector"], false);
                 // A rector's cached ManagedUnits are not read, and a non-rector's RectedUnits are
                 // not read.
                 if (u.IsRector)
@@ -320,7 +320,7 @@ namespace velleno
             }
             if (!string.IsNullOrEmpty(name))
             {
-                DataRow r = UsersTable.Rows.Find(name) as DataRow;
+                DataRow r = UsersTable.Rows.Find(name);
                 if (r != null) return (int)r["ID"];
             }
             return -1;
@@ -350,7 +350,7 @@ namespace velleno
         public static int getParentUnit(int unitid)
         {
             // Returns -1 for an unknown unit.
-            DataRow r = UnitsTable.Rows.Find(unitid) as DataRow;
+            DataRow r = UnitsTable.Rows.Find(unitid);
             if (r != null)
             {
                 return (int)r["ParentID"];
@@ -374,7 +374,7 @@ namespace velleno
             DataRowCollection units = UnitsTable.Rows;
             while (true)
             {
-                DataRow p = units.Find(unitid) as DataRow;
+                DataRow p = units.Find(unitid);
                 if (p == null) return false;
                 unitid = (int)p["ParentID"];
                 if (unitid == target) return true;

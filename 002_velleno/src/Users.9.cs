@@ -486,7 +486,7 @@ namespace velleno
 
                             // The user-name column was checked to exist above, so i_usr is a valid
                             // field index here.
-                            usr = (string)(dr[i_usr].ToString().Trim());
+                            usr = dr[i_usr].ToString().Trim();
                             if (!string.IsNullOrEmpty(usr))
                             {
                                 if (!Users.IsValidName(usr))
@@ -718,7 +718,7 @@ namespace velleno
                     // rows is the header.
                     nodes = ((XmlElement)doc.GetElementsByTagName("Worksheet")[0]).GetElementsByTagName("Row");
                     int curRowIndex = -1;
-                    celss = (XmlNodeList)((XmlElement)nodes[0]).GetElementsByTagName("Cell");
+                    celss = ((XmlElement)nodes[0]).GetElementsByTagName("Cell");
                     cols = new Dictionary<string, int>(celss.Count, StringComparer.OrdinalIgnoreCase);
                     int newIndex;
                     foreach (XmlNode cell in celss)
@@ -727,7 +727,7 @@ namespace velleno
                         // attribute jumps to that 1-based position minus 1; otherwise the position
                         // moves on by one. For example, cells A, then Index="4", then B give
                         // positions 0, 3 and 4.
-                        XmlAttribute indexAttr = (XmlAttribute)cell.Attributes["ss:Index"];
+                        XmlAttribute indexAttr = cell.Attributes["ss:Index"];
                         if (indexAttr != null && int.TryParse(indexAttr.Value, out newIndex))
                         {
                             curRowIndex = newIndex - 1;
@@ -784,7 +784,7 @@ namespace velleno
                 for (int i = 1; i < nodes.Count; i++)
                 {
                     username = null;
-                    celss = (XmlNodeList)((XmlElement)nodes[i]).GetElementsByTagName("Cell");
+                    celss = ((XmlElement)nodes[i]).GetElementsByTagName("Cell");
                     usr = ExcelHelper.getCellText(celss, i_username);
                     // A blank user name skips the row with no report line, the same as in the
                     // other branches.
@@ -851,13 +851,13 @@ namespace velleno
                     unitId = 0;
                     if (i_unit >= 0)
                     {
-                        eml = (string)ExcelHelper.getCellText(celss, i_unit);
+                        eml = ExcelHelper.getCellText(celss, i_unit);
                         int.TryParse(getUnitId(eml), out unitId);
                     }
                     isrector = false;
                     if (i_rector >= 0)
                     {
-                        eml = (string)ExcelHelper.getCellText(celss, i_rector);
+                        eml = ExcelHelper.getCellText(celss, i_rector);
                         if (!Util.TryParseBool(eml, out isrector))
                         {
                             isrector = false;
@@ -877,7 +877,7 @@ namespace velleno
 
                     if (i_email >= 0)
                     {
-                        email = (string)ExcelHelper.getCellText(celss, i_email);
+                        email = ExcelHelper.getCellText(celss, i_email);
                         if (string.IsNullOrEmpty(email))
                         {
                             email = defaultEmail;
@@ -897,7 +897,7 @@ namespace velleno
                     if (hasPwda)
                     {
                         pwdq = ExcelHelper.getCellText(celss, i_pwdq);
-                        pwda = (string)ExcelHelper.getCellText(celss, i_pwda);
+                        pwda = ExcelHelper.getCellText(celss, i_pwda);
                         // In this branch an empty question or answer falls back to both defaults,
                         // as in the other branches.
                         if (string.IsNullOrEmpty(pwdq) || string.IsNullOrEmpty(pwda))
@@ -933,7 +933,7 @@ namespace velleno
                             um = new UserMore();
                             if (i_attr1 > -1)
                             {
-                                um.Attr1 = (string)ExcelHelper.getCellText(celss, i_attr1);
+                                um.Attr1 = ExcelHelper.getCellText(celss, i_attr1);
                             }
                             if (i_attr2 > -1)
                             {
@@ -941,7 +941,7 @@ namespace velleno
                             }
                             if (i_attr3 > -1)
                             {
-                                um.Attr3 = (string)ExcelHelper.getCellText(celss, i_attr3);
+                                um.Attr3 = ExcelHelper.getCellText(celss, i_attr3);
                             }
                             parm_more.Value = Util.XmlSerialiaze(um);
                             if (db.ExecuteNonQuery(cmd) < 1)

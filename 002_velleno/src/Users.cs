@@ -39,8 +39,8 @@ namespace velleno
 		#region 构造函数
 		static Users()
 		{
-			UsersTable = (DataTable)Comm.GlobalDs.Tables["Users"];
-			UnitsTable = (DataTable)Comm.GlobalDs.Tables["Units"];
+			UsersTable = Comm.GlobalDs.Tables["Users"];
+			UnitsTable = Comm.GlobalDs.Tables["Units"];
 		}
 		#endregion
 

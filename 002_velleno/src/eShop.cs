@@ -113,8 +113,8 @@ namespace velleno
                     rule.CondOperator = (CondOperator)(byte)reader["CondOperator"];
                     rule.OperaChar = (string)reader["OperaChar"];
                     rule.OperaNum = Convert.ToDouble(reader["OperaNum"]);
-                    rule.Value1 = (string)Util.ToNotNull(reader["Value1"], "");
-                    rule.Value2 = (string)Util.ToNotNull(reader["Value2"], "");
+                    rule.Value1 = Util.ToNotNull(reader["Value1"], "");
+                    rule.Value2 = Util.ToNotNull(reader["Value2"], "");
 
                     rules.Add(rule);
                 }
@@ -166,7 +166,7 @@ namespace velleno
             {
                 while (reader.Read())
                 {
-                    payway = new KeyValuePair<string, string>((string)Util.ToNotNull(reader["ItemName"], ""), (string)Util.ToNotNull(reader["Comment"], ""));
+                    payway = new KeyValuePair<string, string>(Util.ToNotNull(reader["ItemName"], ""), Util.ToNotNull(reader["Comment"], ""));
                     payways.Add(payway);
                 }
             }
@@ -208,7 +208,7 @@ namespace velleno
             {
                 while (reader.Read())
                 {
-                    sendways.Add((string)Util.ToNotNull(reader["ItemName"], ""));
+                    sendways.Add(Util.ToNotNull(reader["ItemName"], ""));
                 }
             }
             return sendways;
@@ -474,12 +474,12 @@ namespace velleno
                         {
                             OrderItem item = new OrderItem();
                             item.Amount = (int)orderitemReader["Amount"];
-                            item.GoodsName = (string)Util.ToNotNull(orderitemReader["GoodsName"], "");
+                            item.GoodsName = Util.ToNotNull(orderitemReader["GoodsName"], "");
                             item.OrderID = order.ID;
                             item.Price = (double)orderitemReader["Price"];
                             item.Rid = (int)orderitemReader["Rid"];
                             item.Tid = (int)orderitemReader["Tid"];
-                            item.Remark = (string)Util.ToNotNull(orderitemReader["Remark"], "");
+                            item.Remark = Util.ToNotNull(orderitemReader["Remark"], "");
                             order.OrderItems.Add(item);
                         }
                     }
@@ -509,7 +509,7 @@ namespace velleno
                     {
                         OrderItem item = new OrderItem();
                         item.Amount = (int)itemReader["Amount"];
-                        item.GoodsName = (string)Util.ToNotNull(itemReader["GoodsName"], "");
+                        item.GoodsName = Util.ToNotNull(itemReader["GoodsName"], "");
                         item.OrderID = order.ID;
                         item.Price = (double)itemReader["Price"];
                         item.Rid = (int)itemReader["Rid"];

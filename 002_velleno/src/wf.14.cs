@@ -231,7 +231,7 @@ namespace velleno
                         }
                         // Form data stored with the plan wins; the template's current record is
                         // only a fallback when nothing was stored.
-                        objItem = (ObjItem)Util.BinDeserialize<ObjItem>(r["FormData"]) ?? Data.getObjItem(templetid, formid, true);
+                        objItem = Util.BinDeserialize<ObjItem>(r["FormData"]) ?? Data.getObjItem(templetid, formid, true);
                         if (objItem == null)
                         {
                             continue;

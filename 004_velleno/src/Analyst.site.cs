@@ -106,7 +106,7 @@ namespace velleno
             Templet source = Templets.getTemplet(rq.TempletTable);
             if (source == null) return null;
             Filter named = string.IsNullOrEmpty(rq.Filter) || source.Filters == null ? null : source.Filters.Find(f => f.Name == rq.Filter);
-            Filter ftr = named == null ? new Filter(source.ID) : (Filter)named.FullClone();
+            Filter ftr = named == null ? new Filter(source.ID) : named.FullClone();
             if (rq.DynConditions != null && rq.DynConditions.Count > 0)
             {
                 int own = ftr.Filters.Count;

@@ -159,7 +159,7 @@ namespace velleno
             {
                 OrderItem itm = (OrderItem)e.Item.DataItem;
                 var tr = (System.Web.UI.HtmlControls.HtmlTableRow)e.Item.FindControl("ItemTr");
-                tr.Cells[0].Controls.Add(new LiteralControl(((int)(e.Item.ItemIndex + 1)).ToString()));
+                tr.Cells[0].Controls.Add(new LiteralControl((e.Item.ItemIndex + 1).ToString()));
                 HyperLink h = new HyperLink();
                 h.Text = itm.GoodsName; 
                 h.NavigateUrl = "detail.aspx?tid=" + itm.Tid + "&rid=" + itm.Rid;

@@ -491,7 +491,7 @@ namespace velleno
             if (res.intent == "function_call")
             {
                 var call = res.function_call;
-                var args = call?.arguments as JObject;
+                var args = call?.arguments;
                 if (args == null) throw new Exception("AI 返回的数据不符合规范。");
                 JObject arg = args;
                 var needsAction = false;
@@ -992,7 +992,7 @@ namespace velleno
         bool ExistsIllegalField(AiChatResponse res, out int tid)
         {
             tid = 0;
-            var args = res?.function_call?.arguments as JObject;
+            var args = res?.function_call?.arguments;
             if (args == null) return false;
             var funcName = res.function_call.name;
             if (Util.LaxEquals(funcName, "getmetric"))

@@ -1884,7 +1884,7 @@ namespace velleno
                     break;
                 case DataType.SpecialText:
                     text = _tb.Text.Trim();
-                    ui.ValidateSpecialText(text, (SpecialTexts)(object)f.Argument, f.Name, f.AllowNull);
+                    ui.ValidateSpecialText(text, (SpecialTexts)f.Argument, f.Name, f.AllowNull);
                     val = text;
                     break;
                 case DataType.Signature:
@@ -1963,7 +1963,7 @@ namespace velleno
                     {
                         if (sf.DataType == DataType.Variable)
                         {
-                            if (((VarSetting)(object)sf.Argument).UpdateOnEdit)
+                            if (((VarSetting)sf.Argument).UpdateOnEdit)
                                 return true;
                             else
                                 continue;

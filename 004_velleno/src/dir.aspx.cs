@@ -519,7 +519,7 @@ namespace velleno
                 if (at.PreViewField != null)
                 {
                     List<string> srcs = Util.SplitToList(
-                        Util.AsText(((Dictionary<Field, object>)item.Data)[at.PreViewField]), new char[] { '|' }, false);
+                        Util.AsText(item.Data[at.PreViewField]), new char[] { '|' }, false);
                     string src = "";
                     if (srcs.Count > 0)
                     {

@@ -397,7 +397,7 @@ namespace velleno
         {
             Infos.Audit(((infoid).ToString()));
             aAudit.Visible = false;
-            System.Web.UI.ScriptManager.RegisterStartupScript((System.Web.UI.Page)this, this.GetType(), "Audited", "$('#pageTitle').removeClass('unaudit');ShowMsgPop('本文已通过审核！');", true);
+            System.Web.UI.ScriptManager.RegisterStartupScript(this, this.GetType(), "Audited", "$('#pageTitle').removeClass('unaudit');ShowMsgPop('本文已通过审核！');", true);
         }
         [WebMethod]
         public static string AuditCmnt(string cmntid)

@@ -87,7 +87,7 @@ namespace velleno
 							var user = new GenericPrincipal(new GenericIdentity(Sys.Identity.UserName), null);
 							Thread.CurrentPrincipal = user;
 							HttpContext.Current.User = user;
-							(main as HtmlGenericControl).InnerHtml = ui.getDetailHtml(t, item, layout, Power.getMaxTempletPower());
+							main.InnerHtml = ui.getDetailHtml(t, item, layout, Power.getMaxTempletPower());
 						}
 						else throw new Exception("参数错误：" + view);
 					}

@@ -15,7 +15,7 @@ namespace velleno
     {
         private Templet t;
 
-        new protected ProfileCommon Profile => (ProfileCommon)(Context.Profile as ProfileCommon); 
+        new protected ProfileCommon Profile => Context.Profile as ProfileCommon; 
 
         protected new ASP.global_asax ApplicationInstance { 
             get { 

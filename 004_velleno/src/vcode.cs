@@ -77,7 +77,7 @@ namespace velleno
 
       // Each character takes a 12px slot, so four characters give an image 50px wide and 20px
       // high.
-      using (Bitmap bitMap = new Bitmap((strCode.Length * 12) + 2, (int)20))
+      using (Bitmap bitMap = new Bitmap((strCode.Length * 12) + 2, 20))
       {
         using (Graphics graph = Graphics.FromImage(bitMap))
         {
