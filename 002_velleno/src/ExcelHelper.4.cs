@@ -54,7 +54,7 @@ namespace velleno
                     TempletPower subPower = Power.getFreshTempletPower(subTemplet.ID, userName);
                     // Adding to a child table needs at least the power level checked here. Update
                     // sync has no such check.
-                    if (relation.SynAdd && (int)subPower.MainPower < 2)
+                    if (relation.SynAdd && subPower.MainPower < OperatePower.Write)
                         throw new Exception("对子模板《" + subTemplet.Name + "》没有权限，无法执行数据同步处理！");
 
                     Field keyField = Fields.getField(_templet.ID, relation.KeyField);

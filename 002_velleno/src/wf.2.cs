@@ -331,9 +331,10 @@ namespace velleno
             string fullFormUrl = Comm.getFullUrl(shortFormUrl, true);
             if (fn.NotifyWays != NotifyWay.None && (NTarget = fn.OnComplete) != NotifyTarget.None)
             {
-                // NotifyTarget is read as bit flags: 1 and 2 the starter, 4 this step's handlers,
-                // 8 all participants, which overrides the others here.
-                if ((8 & (int)NTarget) > 0)
+                // NotifyTarget is read as bit flags: FlowCreator and Handover the starter,
+                // TaskExecutor this step's handlers, FlowParticipant all participants, which
+                // overrides the others here.
+                if ((NotifyTarget.FlowParticipant & NTarget) > 0)
                 {//流程参与者
                     // The participant list is kept in dictNotify so later steps and reminders
                     // reuse it instead of building it again.
@@ -342,7 +343,7 @@ namespace velleno
                 else
                 {
                     dictMailTo = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                    if ((1 & (int)NTarget) > 0 || (2 & (int)NTarget) > 0)
+                    if ((NotifyTarget.FlowCreator & NTarget) > 0 || (NotifyTarget.Handover & NTarget) > 0)
                     {//发起者
                         dictMailTo[uid.UserName] = uid.ID;
                     }
@@ -368,7 +369,7 @@ namespace velleno
                 NTarget = fn.OnStart;
                 if (NTarget != NotifyTarget.None)
                 {
-                    if ((8 & (int)NTarget) > 0)
+                    if ((NotifyTarget.FlowParticipant & NTarget) > 0)
                     {   //流程参与者
                         if (dictNotify == null)
                         {
@@ -380,11 +381,11 @@ namespace velleno
                     }
                     else
                     {
-                        if ((4 & (int)NTarget) > 0)//本步骤执行者/本步骤执行人
+                        if ((NotifyTarget.TaskExecutor & NTarget) > 0)//本步骤执行者/本步骤执行人
                             dictMailTo = new Dictionary<string, int>(attrs.DictExers, StringComparer.OrdinalIgnoreCase);
                         else
                             dictMailTo = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                        if ((1 & (int)NTarget) > 0 || (2 & (int)NTarget) > 0)
+                        if ((NotifyTarget.FlowCreator & NTarget) > 0 || (NotifyTarget.Handover & NTarget) > 0)
                         {//发起者/创建者
                             dictMailTo[uid.UserName] = uid.ID;
                         }

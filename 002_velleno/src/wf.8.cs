@@ -342,9 +342,9 @@ namespace velleno
                 // "All" is matched without regard to case.
                 if (userNames.Equals("All", StringComparison.OrdinalIgnoreCase))
                 {
-                    // Admins, or setups with bit 64 of AllowEmptyUser set, see every flow that has
-                    // a builder.
-                    if (isAdmin || ((int)Sys.WorkFlow.AllowEmptyUser & 64) > 0)
+                    // Admins, or setups with the Unit bit (64) of AllowEmptyUser set, see every flow
+                    // that has a builder.
+                    if (isAdmin || (Colleague.Unit & Sys.WorkFlow.AllowEmptyUser) > 0)
                     {
                         sql = "Builder is not null";
                     }

@@ -383,7 +383,7 @@ namespace velleno
             Templet t = Templets.getTempletById(tid);
             if (t == null) { error = "无效的模板 ID。"; return null; }
             TempletPower tp = Power.getTempletPower(tid);
-            if (!tp.Visible || tp.MainPower == 0) { error = "没有该模板的浏览权限！"; return null; }
+            if (!tp.Visible || tp.MainPower == OperatePower.None) { error = "没有该模板的浏览权限！"; return null; }
             return t;
         }
 

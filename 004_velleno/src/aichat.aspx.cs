@@ -194,7 +194,7 @@ namespace velleno
             if (Sys.Ai.Options.KnowledgeBase && Sys.Ai.KnowledgeServices != null)
             {
                 var kbTemplet = KbKnowledge.GetTemplet();
-                if (kbTemplet != null && Power.getTempletPower(kbTemplet.ID).MainPower > 0)
+                if (kbTemplet != null && Power.getTempletPower(kbTemplet.ID).MainPower > OperatePower.None)
                 {
                     foreach (var item in Sys.Ai.KnowledgeServices.Where(x => x.Enabled))
                         if (IsValidChatApp(item.ChatAppID))

@@ -877,12 +877,12 @@ namespace velleno
             OperatePower op = (OperatePower)Enum.Parse(typeof(OperatePower), rblPowers.SelectedValue);
             if (powers.ContainsKey(role))
             {
-                if ((int)op < 1) { powers.Remove(role); }
+                if (op < OperatePower.Read) { powers.Remove(role); }
                 else { powers[role] = op; }
             }
             else
             {
-                if ((int)op > 0) powers.Add(role, op);
+                if (op > OperatePower.None) powers.Add(role, op);
             }
         }
 

@@ -93,7 +93,7 @@ namespace velleno
                     foreach (Generator gen in t.Generators)
                     {
                         var targetTemplet = Templets.getTemplet(gen.SourceTemplet);
-                        if (targetTemplet != null && Power.getTempletPower(targetTemplet.ID).MainPower > 0)
+                        if (targetTemplet != null && Power.getTempletPower(targetTemplet.ID).MainPower > OperatePower.None)
                         {
                             var a = new HtmlAnchor();
 
@@ -665,7 +665,7 @@ namespace velleno
         private void BuildForm()
         {
             bool subFromFlow = EditSubFromFlow();
-            if (!IsPostBack && (int)tp.MainPower < 2 && !subFromFlow)
+            if (!IsPostBack && tp.MainPower < OperatePower.Write && !subFromFlow)
                 ToShowMsg(ui.getNoRightMsg(), PromptType.Alert);
 
             var fields = getFields();

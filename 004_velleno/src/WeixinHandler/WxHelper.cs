@@ -120,7 +120,7 @@ namespace velleno.WeixinHandler
           return Util.NoneAs(getFuzzyMatched(input), "找不到指定的查询目标！");
         
         var tp = Power.getFreshTempletPower(tid, userName);
-        if (tp.MainPower == 0)
+        if (tp.MainPower == OperatePower.None)
           return "无效的查询指令！";
         
         var tcode = input.ToUpper();
@@ -396,7 +396,7 @@ namespace velleno.WeixinHandler
         if (string.IsNullOrEmpty(userName))
           return "您未绑定系统账户！ <a href=\"" + getBindUrl(req) + "\">立即绑定</a>";
         string token, url;
-        if (app.Type == 0)
+        if (app.Type == WeixinAppType.Work)
         {
           token = Senparc.Weixin.Work.Containers.AccessTokenContainer.TryGetToken(app.CorpID, app.Secret);
           url = string.Format("https://qyapi.weixin.qq.com/cgi-bin/media/get?access_token={0}&media_id={1}", HttpUtility.UrlEncode(token), HttpUtility.UrlEncode(mediaid));

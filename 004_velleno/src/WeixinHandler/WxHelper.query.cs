@@ -25,7 +25,7 @@ namespace velleno.WeixinHandler
       {
         return ex.Message;
       }
-      if (Power.getTempletPower(templet.ID).MainPower == 0)
+      if (Power.getTempletPower(templet.ID).MainPower == OperatePower.None)
         return "无效的查询指令！";
 
       var indexes = Data.GetObjIndexes(setting, false);

@@ -19,7 +19,7 @@ namespace velleno.api
             if (res != null) return res;
             var f = Fields.getFieldById(fid);
             if (f == null || f.TempletId != tid || f.AutoComplete == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
-            if (Power.getTempletPower(tid).MainPower <= 0) return Helper.getResponse(this, ErrCode.没有权限);
+            if (Power.getTempletPower(tid).MainPower <= OperatePower.None) return Helper.getResponse(this, ErrCode.没有权限);
             return Helper.getResponse(this, Data.GetCompletionList(key, Helper.fixPagesize(count), fid.ToString(), context) ?? new string[0]);
         }
 

@@ -19,7 +19,7 @@ namespace velleno.api {
             Templet tmp = Templets.getTempletById(tid);
             if (tmp == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
             TempletPower tp = Power.getTempletPower(tid);
-            if (tp.MainPower <= 0) return Helper.getResponse(this, ErrCode.没有权限);
+            if (tp.MainPower <= OperatePower.None) return Helper.getResponse(this, ErrCode.没有权限);
 
             getData_setting gds = null;
             if (string.IsNullOrEmpty(filter))

@@ -27,7 +27,7 @@ namespace velleno.api
             var t = Templets.getTempletById(tid);
             if (t == null) return Helper.getResponse(this, HttpStatusCode.NotFound);
             var tp = Power.getTempletPower(tid);
-            if (tp.MainPower <= 0) return Helper.getResponse(this, ErrCode.没有权限);
+            if (tp.MainPower <= OperatePower.None) return Helper.getResponse(this, ErrCode.没有权限);
 
             if (rid > 0)
             {

@@ -29,7 +29,7 @@ namespace velleno.api
             var source = Templets.getTemplet(rq.TempletTable);
             if (source == null) return Helper.getResponse(this, ErrCode.指定的模板不存在);
             var tp = Power.getTempletPower(source.ID);
-            if (tp.MainPower <= 0) return Helper.getResponse(this, ErrCode.没有权限);
+            if (tp.MainPower <= OperatePower.None) return Helper.getResponse(this, ErrCode.没有权限);
 
             var items = Data.Query(rq, o, null, null);
             return Helper.getResponse(this, items.ConvertAll(item => DataController.ToRecord(item, tp)));

@@ -42,7 +42,7 @@ namespace velleno.api
 
 
                 var tfp = Power.getTempletPower(tid);
-                if (tfp.MainPower == 0)
+                if (tfp.MainPower == OperatePower.None)
                 {
                     return Helper.getResponse(this, ErrCode.没有权限);
                 }
