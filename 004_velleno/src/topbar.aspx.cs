@@ -175,22 +175,22 @@ namespace velleno
       ListItem sf = new ListItem("◉ 共享文件", SearchTarget.File.ToString());
       ddlts.Items.Add(sf);
 
-      TopbarSearch ticket = Profile.CommProfile.TopbarSearch;
+      TopbarSearch search = Profile.CommProfile.TopbarSearch;
       // A saved data search restores its templet, otherwise the first templet is chosen; the
       // target enum value is used for any other saved target.
-      if (ticket.Target == SearchTarget.Data)
+      if (search.Target == SearchTarget.Data)
       {
-        if (ticket.TempletID > 0)
-          Util.TrySetListValue(ddlts, ticket.TempletID.ToString());
+        if (search.TempletID > 0)
+          Util.TrySetListValue(ddlts, search.TempletID.ToString());
         else if (templets.Count > 0)
           Util.TrySetListValue(ddlts, templets[0].ID.ToString());
       }
       else
-        Util.TrySetListValue(ddlts, ticket.Target.ToString());
+        Util.TrySetListValue(ddlts, search.Target.ToString());
       // The field list is rebuilt for the restored selection before the saved field name is
       // applied, because that name only exists in the new list.
       TempletsChanged(null, null);
-      Util.TrySetListValue(ddlfs, ticket.FieldName);
+      Util.TrySetListValue(ddlfs, search.FieldName);
     }
 
     /// <summary>
@@ -266,9 +266,9 @@ namespace velleno
       string kw = this.kw.Text.Trim();
       string svalue = ddlts.SelectedValue;
 
-      TopbarSearch ticket = new TopbarSearch();
-      ticket.CondOperator = CondOperator.始于;
-      ticket.KeyWord = kw;
+      TopbarSearch search = new TopbarSearch();
+      search.CondOperator = CondOperator.始于;
+      search.KeyWord = kw;
 
       bool isAll = svalue == SearchTarget.Data.ToString();
       string url;
@@ -277,7 +277,7 @@ namespace velleno
       if (Enum.IsDefined(typeof(SearchTarget), svalue) && !isAll)
       {
         SearchTarget st = (SearchTarget)Enum.Parse(typeof(SearchTarget), svalue);
-        ticket.Target = st;
+        search.Target = st;
         switch (st)
         {
           case SearchTarget.Info:
@@ -298,12 +298,12 @@ namespace velleno
       }
       else
       {
-        ticket.Target = SearchTarget.Data;
+        search.Target = SearchTarget.Data;
         url = "view.aspx?by=search&value=" + HttpUtility.UrlEncode(kw);
         if (!isAll)
         {
           int tid = int.Parse(svalue);
-          ticket.TempletID = tid;
+          search.TempletID = tid;
           url += "&tid=" + svalue;
           string field = ddlfs.SelectedValue;
           if (!string.IsNullOrEmpty(field))
@@ -315,8 +315,8 @@ namespace velleno
             // Date fields are searched with Contains, all other fields with StartWith.
             if (Fields.getDbtype(f) == System.Data.DbType.DateTime)
               c = CondOperator.包含;
-            ticket.FieldName = f.FieldName;
-            ticket.CondOperator = c;
+            search.FieldName = f.FieldName;
+            search.CondOperator = c;
             // QuoteAttr fields are passed by field name, other fields by numeric ID.
             url += "&fid=" + (f.DataType == DataType.Attribute ? f.FieldName : f.ID.ToString())
               + "&symbol=" + HttpUtility.UrlEncode(c.ToString())
@@ -325,8 +325,8 @@ namespace velleno
         }
       }
 
-      // The ticket is saved before the redirect because Response.Redirect ends the request.
-      Profile.CommProfile.TopbarSearch = ticket;
+      // The search is saved before the redirect because Response.Redirect ends the request.
+      Profile.CommProfile.TopbarSearch = search;
       Profile.Save();
 
       Response.Redirect(url);
