@@ -65,7 +65,7 @@ namespace velleno
             if (app != null)
             {
                 if (app.Type == WeixinAppType.Work)
-                    accessToken = Senparc.Weixin.Work.AdvancedAPIs.Qy_AccessTokenContainer.TryGetAccessToken(app.CorpID, app.ID);
+                    accessToken = Senparc.Weixin.Work.Containers.AccessTokenContainer.TryGetToken(app.CorpID, app.ID);
                 else
                     accessToken = Senparc.Weixin.MP.Containers.AccessTokenContainer.TryGetAccessToken(app.CorpID, app.ID);
             }

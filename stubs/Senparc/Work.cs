@@ -120,13 +120,6 @@ namespace Senparc.Weixin.Work.AdvancedAPIs
         public static GetUserInfoResult GetUserId(string accessToken, string code)
             => RequestUtility.GetJson<GetUserInfoResult>(MediaApi.Url("/cgi-bin/user/getuserinfo", accessToken) + "&code=" + Uri.EscapeDataString(code ?? ""));
     }
-
-    /// <summary>The WeCom token container under the name that older platform code uses.</summary>
-    public static class Qy_AccessTokenContainer
-    {
-        public static string TryGetAccessToken(string corpId, string corpSecret, bool getNewToken = false)
-            => AccessTokenContainer.TryGetToken(corpId, corpSecret, getNewToken);
-    }
 }
 
 namespace Senparc.Weixin.Work.Entities
