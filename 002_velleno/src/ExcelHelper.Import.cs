@@ -7,7 +7,6 @@ using System.Data.OleDb;
 using System.Collections.Generic;
 using System.Data.Common;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 using MiniExcelLibs;
@@ -18,7 +17,6 @@ namespace velleno
 {
     public static partial class ExcelHelper
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static void ImportExcel(int tid, string xlsPath, bool updateMode, ExcelImportDetail progress)
         {
             // Holds the mode, permissions and field list shared with the per-format import
@@ -56,7 +54,7 @@ namespace velleno
                     TempletPower subPower = Power.getFreshTempletPower(subTemplet.ID, userName);
                     // Adding to a child table needs at least the power level checked here. Update
                     // sync has no such check.
-                    if (relation.SynAdd && (int)subPower.MainPower < 2)
+                    if (relation.SynAdd && subPower.MainPower < OperatePower.Write)
                         throw new Exception("对子模板《" + subTemplet.Name + "》没有权限，无法执行数据同步处理！");
 
                     Field keyField = Fields.getField(_templet.ID, relation.KeyField);

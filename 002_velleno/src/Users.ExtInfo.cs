@@ -6,7 +6,6 @@ using System.Collections.Specialized;
 using System.Text;
 using System.Data.Common;
 using velleno.Model;
-using System.Runtime.CompilerServices;
 
 namespace velleno
 {
@@ -19,7 +18,6 @@ namespace velleno
 		/// <param name="exer"></param>
 		/// <param name="invalidNames"></param>
 		/// <returns>null：names为空；否则将返回有效名称列表，invalidNames返回无效名称。</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string FindValidUserNames(string names, Executor exer, out string invalidNames)
 		{
 			// 可以查找的办理人是自己所在部门及下属部门的人员
@@ -85,7 +83,6 @@ namespace velleno
 			return vNames.Trim('，');
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool CheckUserName(string names)
 		{
 			// An empty list counts as valid. Names are checked in order and the first unknown one
@@ -107,7 +104,6 @@ namespace velleno
 		/// <param name="names"></param>
 		/// <param name="invalidNames"></param>
 		/// <returns>null：names为空</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string FindValidUnitNames(string names, out string invalidNames)
 		{
 			invalidNames = "";
@@ -140,7 +136,6 @@ namespace velleno
 			return vNames.Trim('，');
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static bool CheckUnitName(string names)
 		{
 			if (string.IsNullOrEmpty(names))
@@ -155,7 +150,6 @@ namespace velleno
 			return true;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static int SaveUserExInfo(string UserName, int unitid, bool Sex, string Phone, string Address, string Zip, string RealName)
 		{
 			Database db = Sys.db;
@@ -177,7 +171,6 @@ namespace velleno
 			return val;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistName(string name, string excludeUserName)
 		{
 			// Single quotes are doubled so the value stays inside the DataTable.Select string
@@ -191,14 +184,12 @@ namespace velleno
 			return value == null ? null : value.Replace("'", "''");
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistName(string name)
 		{
 			string n = EscapeFilterLiteral(name);
 			return UsersTable.Select("UserName = '" + n + "' or RealName = '" + n + "'").Length != 0;
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static bool ExistUnitName(string name)
 		{
 			// The root unit is matched by its name alone, because it has no row in UnitsTable.
@@ -208,15 +199,13 @@ namespace velleno
 		/// <summary>
 		/// 用于更新用户信息
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static int UpdateUserExInfo(string userName, bool sex, string phone, string address, string zip, string realName, bool realnameChangable)
 		{
 			Database db = Sys.db;
-			int num;
-			string str;
+			int rows;
 			// RealName is in the SET clause and gets a parameter only when realnameChangable is
 			// true, so the placeholder and the parameter always match.
-			using (System.Data.Common.DbCommand dbCommand = db.GetSqlStringCommand(str = "update UserExInfo set Sex = @Sex,Phone = @Phone,[Address] = @Address,Zip = @Zip" + (realnameChangable ? ", RealName = @RealName" : "") + " where [UserName] = @UserName"))
+			using (System.Data.Common.DbCommand dbCommand = db.GetSqlStringCommand("update UserExInfo set Sex = @Sex,Phone = @Phone,[Address] = @Address,Zip = @Zip" + (realnameChangable ? ", RealName = @RealName" : "") + " where [UserName] = @UserName"))
 			{
 				db.AddInParameter(dbCommand, "Sex", DbType.Boolean, sex);
 				db.AddInParameter(dbCommand, "Phone", DbType.String, phone);
@@ -225,7 +214,7 @@ namespace velleno
 				if (realnameChangable)
 					db.AddInParameter(dbCommand, "RealName", DbType.String, realName);
 				db.AddInParameter(dbCommand, "UserName", DbType.String, userName);
-				num = db.ExecuteNonQuery(dbCommand);
+				rows = db.ExecuteNonQuery(dbCommand);
 			}
 
 			// The cache is compared with the realName argument only when realnameChangable is
@@ -248,13 +237,12 @@ namespace velleno
 				}
 			}
 
-			return num;
+			return rows;
 		}
 
 		/// <summary>
 		/// 用于更新用户信息
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static void UpdateUserExInfo(string userName, string realName, bool sex, string phone, string address, string zip, bool isRector, StringCollection sc,
 			List<string> rectedUnits, UserMore more)
 		{
@@ -301,7 +289,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static void SetUserAutoUnlockTime(string userName, DateTime time)
 		{
 			Database db = Sys.db;
@@ -328,7 +315,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static DateTime getUserUnlockTime(string userName)
 		{
 			Database db = Sys.db;
@@ -346,7 +332,6 @@ namespace velleno
 		/// <summary>
 		/// 删除角色相关数据
 		/// </summary>
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static void delRoleRelatedData(string roleName)
 		{
 			// RolePower
@@ -380,7 +365,6 @@ namespace velleno
 			}
 		}
 
-		[MethodImpl(MethodImplOptions.NoInlining)]
   public static UserExtInfo? getUserExtInfo(string userName)
 		{
 			Database db = Sys.db;
@@ -393,7 +377,7 @@ namespace velleno
 					{
 						// A null IsRector reads as false, and a rector's ManagedUnits is returned
 						// as null to match how it is stored.
-						bool isRector = (bool)Util.ToNotNull(reader["IsRector"], false);
+						bool isRector = Util.ToNotNull(reader["IsRector"], false);
 						return new UserExtInfo()
 						{
 							Sex = (bool)reader["Sex"],
@@ -402,7 +386,7 @@ namespace velleno
 							UserName = reader["UserName"] as string,
 							RealName = reader["RealName"] as string,
 							Zip = reader["Zip"] as string,
-							UnitID = (int)Util.ToNotNull(reader["UnitID"], 0),
+							UnitID = Util.ToNotNull(reader["UnitID"], 0),
 							IsRector = isRector,
 							ManagedUnits = isRector ? null : Util.getInts(reader["ManagedUnits"], '|'),
 							RectedUnits = Util.getInts(reader["RectedUnits"], '|'),
@@ -420,7 +404,6 @@ namespace velleno
 		/// </summary>
 		/// <param name="list">要判断的单位id，若包含 0 则表示是根单位名称</param>
 		/// <returns>单位名称文本</returns>
-		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string MakeUnitNames(List<int> list)
 		{
 			if (list != null && list.Count > 0)

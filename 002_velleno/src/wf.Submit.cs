@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
 using System.Net;
-using System.Runtime.CompilerServices;
 using System.Text;
 using System.Text.RegularExpressions;
 using Microsoft.Practices.EnterpriseLibrary.Data;
@@ -13,7 +12,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string SubmitFlow(Identity uid, WorkFlow flow, int rid, string subject, DateTime? planEndTime, List<FlowNode> nextSteps, Dictionary<string, Executor> dictExer, Dictionary<string, DateTime> dictTime)
         {
             FlowNode startNode = flow.StartNode;
@@ -333,9 +331,10 @@ namespace velleno
             string fullFormUrl = Comm.getFullUrl(shortFormUrl, true);
             if (fn.NotifyWays != NotifyWay.None && (NTarget = fn.OnComplete) != NotifyTarget.None)
             {
-                // NotifyTarget is read as bit flags: 1 and 2 the starter, 4 this step's handlers,
-                // 8 all participants, which overrides the others here.
-                if ((8 & (int)NTarget) > 0)
+                // NotifyTarget is read as bit flags: FlowCreator and Handover the starter,
+                // TaskExecutor this step's handlers, FlowParticipant all participants, which
+                // overrides the others here.
+                if ((NotifyTarget.FlowParticipant & NTarget) > 0)
                 {//流程参与者
                     // The participant list is kept in dictNotify so later steps and reminders
                     // reuse it instead of building it again.
@@ -344,7 +343,7 @@ namespace velleno
                 else
                 {
                     dictMailTo = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                    if ((1 & (int)NTarget) > 0 || (2 & (int)NTarget) > 0)
+                    if ((NotifyTarget.FlowCreator & NTarget) > 0 || (NotifyTarget.Handover & NTarget) > 0)
                     {//发起者
                         dictMailTo[uid.UserName] = uid.ID;
                     }
@@ -370,7 +369,7 @@ namespace velleno
                 NTarget = fn.OnStart;
                 if (NTarget != NotifyTarget.None)
                 {
-                    if ((8 & (int)NTarget) > 0)
+                    if ((NotifyTarget.FlowParticipant & NTarget) > 0)
                     {   //流程参与者
                         if (dictNotify == null)
                         {
@@ -382,11 +381,11 @@ namespace velleno
                     }
                     else
                     {
-                        if ((4 & (int)NTarget) > 0)//本步骤执行者/本步骤执行人
+                        if ((NotifyTarget.TaskExecutor & NTarget) > 0)//本步骤执行者/本步骤执行人
                             dictMailTo = new Dictionary<string, int>(attrs.DictExers, StringComparer.OrdinalIgnoreCase);
                         else
                             dictMailTo = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
-                        if ((1 & (int)NTarget) > 0 || (2 & (int)NTarget) > 0)
+                        if ((NotifyTarget.FlowCreator & NTarget) > 0 || (NotifyTarget.Handover & NTarget) > 0)
                         {//发起者/创建者
                             dictMailTo[uid.UserName] = uid.ID;
                         }
@@ -494,7 +493,6 @@ namespace velleno
             return sExtraTip;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool InputHasExName(DbParameterCollection plist)
         {
             foreach (DbParameter para in plist)
@@ -507,7 +505,6 @@ namespace velleno
             return false;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string MakeFlowSubject(FlowOptions options, ObjItem objItem, string inputSubject, string templetName)
         {
             string val;
@@ -626,7 +623,6 @@ namespace velleno
         /// 其他文本替换其中的系统变量后写入。参数名为字段名，调用者据此记录步骤历史。
         /// </summary>
         /// <param name="unpassed">步骤未向后流转（开始、回退、转交）：不写处理意见</param>
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbCommand makeAction(Templet templet, FlowNode node, ObjItem objItem, bool unpassed, Task? task, DateTime now, string opinion, Identity uid)
         {
             if (node == null || node.FieldMaps == null || node.FieldMaps.Count == 0) return null;

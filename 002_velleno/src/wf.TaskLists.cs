@@ -5,7 +5,6 @@ using System.Collections.Specialized;
 using System.Collections.Generic;
 using System.Text.RegularExpressions;
 using System.Text;
-using System.Runtime.CompilerServices;
 using Microsoft.Practices.EnterpriseLibrary.Data;
 
 using velleno.Model;
@@ -14,7 +13,6 @@ namespace velleno
 {
     public static partial class wf
     {
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<TaskInstance> getTasks(UserInfo user, bool isAdmin, string userNames, TaskFinder finder,
             TransType transType, int pageSize, int pageIndex, TransSort sort, out int pageCount, out int recCount)
         {
@@ -273,19 +271,16 @@ namespace velleno
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DateTime? toDateTime(object obj)
         {
             // DBNull and any other non-DateTime value give null.
             if (obj is DateTime)
             {
-                DateTime time = (DateTime)obj;
-                return time;
+                return (DateTime)obj;
             }
             return null;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool isFlowExceed(FlowState flowState, DateTime? flowEndTime, DateTime? flowFinishTime)
         {
             // A running flow, or one with no deadline, is never counted as overdue.
@@ -302,7 +297,6 @@ namespace velleno
             return DateTime.Now >= flowEndTime.Value;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static bool hasAuthorizedTask(UserInfo user, bool isAdmin, string userNames, FlowFinder finder, int templetId, int formId)
         {
             DbCommand cmd = buildGetUserFlowsCommand(user, isAdmin, userNames, finder);
@@ -330,7 +324,6 @@ namespace velleno
             return Util.NotNull(Sys.db.ExecuteScalar(cmd));
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static DbCommand buildGetUserFlowsCommand(UserInfo user, bool isAdmin, string userNames, FlowFinder finder)
         {
             string sql;
@@ -349,9 +342,9 @@ namespace velleno
                 // "All" is matched without regard to case.
                 if (userNames.Equals("All", StringComparison.OrdinalIgnoreCase))
                 {
-                    // Admins, or setups with bit 64 of AllowEmptyUser set, see every flow that has
-                    // a builder.
-                    if (isAdmin || ((int)Sys.WorkFlow.AllowEmptyUser & 64) > 0)
+                    // Admins, or setups with the Unit bit (64) of AllowEmptyUser set, see every flow
+                    // that has a builder.
+                    if (isAdmin || (Colleague.Unit & Sys.WorkFlow.AllowEmptyUser) > 0)
                     {
                         sql = "Builder is not null";
                     }
@@ -539,7 +532,6 @@ namespace velleno
             return cmd;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         private static string builderParams(List<string> values, System.Collections.IEnumerable names)
         {
             StringBuilder sb = new StringBuilder();
@@ -561,7 +553,6 @@ namespace velleno
             return sb.Length > 0 ? sb.ToString() : "''";
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static List<FlowInstance> getUserFlows(UserInfo user, bool isAdmin, string users, FlowFinder finder,
             int pageSize, int pageIndex, TransSort sort, out int pageCount, out int recCount)
         {
@@ -632,19 +623,17 @@ namespace velleno
                     // StartTime is only filled for flows not in the Running state.
                     if (flow.State != FlowState.Running)
                     {
-                        object obj = reader[5];
-                        if (obj is DateTime)
+                        object start = reader[5];
+                        if (start is DateTime)
                         {
-                            DateTime time = (DateTime)obj;
-                            flow.StartTime = time;
+                            flow.StartTime = (DateTime)start;
                         }
                     }
 
-                    object obj1 = reader[6];
-                    if (obj1 is DateTime)
+                    object end = reader[6];
+                    if (end is DateTime)
                     {
-                        DateTime time = (DateTime)obj1;
-                        flow.EndTime = time;
+                        flow.EndTime = (DateTime)end;
                         // Time.MaxTime stands for no deadline and becomes null.
                         if (flow.EndTime == Time.MaxTime)
                         {
@@ -652,11 +641,10 @@ namespace velleno
                         }
                     }
 
-                    object obj2 = reader[7];
-                    if (obj2 is DateTime)
+                    object finish = reader[7];
+                    if (finish is DateTime)
                     {
-                        DateTime time = (DateTime)obj2;
-                        flow.FinishTime = time;
+                        flow.FinishTime = (DateTime)finish;
                     }
 
                     flows.Add(flow);
@@ -667,7 +655,6 @@ namespace velleno
             return flows;
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining)]
         public static string getCurrentNodeNames(int flowid)
         {
             StringBuilder flowname = new StringBuilder();
