@@ -1023,7 +1023,7 @@ namespace velleno
         /// <summary>
         /// 结转项的设置
         /// </summary>
-        private static Carryover cls(Carryover c)
+        private static Carryover CarryoverSettings(Carryover c)
         {
             return c;
         }

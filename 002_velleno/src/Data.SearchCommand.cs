@@ -518,12 +518,12 @@ namespace velleno
                 foreach (Carryover c in t.Carryovers)
                 {
                     // Runs only for carry-overs that are enabled and set to fire on change.
-                    if (cls(c).Enabled && c.CarryMoment.OnChange)
+                    if (CarryoverSettings(c).Enabled && c.CarryMoment.OnChange)
                     {
                         if (c.StatMap.Enabled)
-                            sData(t, c);
-                        else if (cls(c).Enabled)
-                            sData(t, c);
+                            QueueCollection(t, c);
+                        else if (CarryoverSettings(c).Enabled)
+                            QueueCollection(t, c);
                     }
                 }
             }
@@ -535,13 +535,13 @@ namespace velleno
             CollectingCarryovers.TryRemove(c.UniqueKey(tid), out _);
         }
 
-        private static void sData(Templet t, Carryover c)
+        private static void QueueCollection(Templet t, Carryover c)
         {
             if (c != null && t != null)
             {
                 // The work runs on the thread pool, so the delete call returns without waiting for
                 // collection.
-                void a()
+                void Collect()
                 {
                     DateTime now = DateTime.Now;
                     ProcessInfo pi = Sys.Procedurator.Seek(t.ID);
@@ -576,7 +576,7 @@ namespace velleno
 
                 ThreadPool.QueueUserWorkItem(delegate
                 {
-                    a();
+                    Collect();
                 });
             }
         }
