@@ -61,6 +61,20 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Users_TheAdministratorPasswordLetsAnotherUserPastTheAdministratorDialog()
+        {
+            foreach (string typed in new[] { "wrong", "admin" })
+                using (Administrator frm = new Administrator())
+                {
+                    frm.Show();
+                    Set(frm, "txtAdminPass", typed);
+                    Click(frm, "btnGO");
+                    Assert.Equal(typed == "admin", frm.DialogResult == DialogResult.OK);
+                }
+            Assert.Equal(new[] { "Incorrect administrator password." }, Messages);
+        }
+
+        [Fact]
         public void Enquiries_AnEnquiryIsFoundByTheFollowUpSearchAndDeleted()
         {
             int id = NewStudent("Asha", "Rao", 0);

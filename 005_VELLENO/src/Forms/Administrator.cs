@@ -17,7 +17,7 @@ namespace VELLENO.Forms
         {
             string pass = txtAdminPass.Text.Trim();
             DataSet ds = new DataSet();
-            ds = GetData.getInfo("select * from Users where UserID=1 and Password1='" + pass.Replace("'", "''") + "'", "Users");
+            ds = GetData.getInfo("select * from Users where UserID=1 and Password1='" + new Class.PasswordEncrypt().encrypt(pass).Replace("'", "''") + "'", "Users");
             if (ds.Tables[0].Rows.Count > 0)
             {
                 this.DialogResult = DialogResult.OK;
