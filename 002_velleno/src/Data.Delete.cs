@@ -99,12 +99,12 @@ namespace velleno
                                         // outside this catch and rolls everything back.
                                         try
                                         {
-                                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + ")");
                                             db.ExecuteNonQuery(
                                                 trans, CommandType.Text,
                                                 "delete from Comment where Tid = " + tRelated.ID
                                                 + " and Rid in (select ID from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + "))"
                                             );
+                                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + ")");
                                         }
                                         catch
                                         {

@@ -688,12 +688,12 @@ namespace velleno
                                     if (!ignorePower && powerOfForTemplet.MainPower < OperatePower.Write)//非超级权限必须有修改权限
                                         throw new Exception("操作失败：同步删除“" + forTemplet.Name + "”中关联记录时出错：没有权限！");
 
-                                    //删除关联的记录
-                                    cmd.CommandText = "delete from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + ")";
-                                    db.ExecuteNonQuery(cmd, trans);
-
                                     //删除关联记录的评论
                                     cmd.CommandText = "delete from Comment where Tid = " + forTemplet.ID + " and Rid in (select ID from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + "))";
+                                    db.ExecuteNonQuery(cmd, trans);
+
+                                    //删除关联的记录
+                                    cmd.CommandText = "delete from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + ")";
                                     db.ExecuteNonQuery(cmd, trans);
                                 }
                             }

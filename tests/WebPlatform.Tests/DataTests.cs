@@ -64,6 +64,31 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void DeletingRecordsDeletesTheCommentsOfTheirRelatedRecords()
+        {
+            // A form whose 名称 relates to a sub form's 名称 with 同步删除关联记录; each sub record has a comment.
+            Field title, qty, title2, qty2;
+            Templet t = NewForm("主表", out title, out qty), sub = NewForm("子表", out title2, out qty2);
+            t.Relations = new List<Relation> { new Relation { TempletTable = sub.TableName, TargetTempletId = sub.ID, KeyField = title.FieldName, ForeignKeyField = title2.FieldName, SynDelete = true } };
+            Templets.Update(t);
+            int id1 = Save(t, title, "甲", qty, 1);
+            Save(t, title, "乙", qty, 2);
+            int s1 = Save(sub, title2, "甲", qty2, 1), s2 = Save(sub, title2, "乙", qty2, 2);
+            Comments.AddComment(sub.ID, s1, "甲的评论", "admin");
+            Comments.AddComment(sub.ID, s2, "乙的评论", "admin");
+
+            // table.aspx's 批量操作 > 删除 on the ticked record, then on 当前所有记录
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "curObjItemId", id1.ToString(), "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
+            int pages, total;
+            Assert.Null(Data.getObjItem(sub.ID, s1, true));
+            Assert.Empty(Comments.getComments(sub.ID, s1, 1, 10, out pages, out total));
+            Site.Run(url, Site.Form(Site.Run(url), "batch$range", "rbAll", "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
+            Assert.Null(Data.getObjItem(sub.ID, s2, true));
+            Assert.Empty(Comments.getComments(sub.ID, s2, 1, 10, out pages, out total));
+        }
+
+        [Fact]
         public void ASearchListsTheRecordsItFinds()
         {
             Field title, qty;
