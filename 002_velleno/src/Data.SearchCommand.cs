@@ -23,9 +23,10 @@ namespace velleno
         private static Command getCommand(SearchSetting ss, Templet t, SortSetting st, List<Filter> fcs)
         {
             Microsoft.Practices.EnterpriseLibrary.Data.Database db = Sys.db;
-            // A read-only workflow with a folder restriction yields a query that never matches any
-            // row.
-            if (t == null || t.WorkFlow != null && t.WorkFlow.DataOpera == velleno.Model.DataOpera.Readonly && ss.RestrictDir)
+            // No templet gives no command, as getSearchCmd gives none. A read-only workflow with a
+            // folder restriction yields a query that never matches any row.
+            if (t == null) return null;
+            if (t.WorkFlow != null && t.WorkFlow.DataOpera == velleno.Model.DataOpera.Readonly && ss.RestrictDir)
                 return new Command(db.GetSqlStringCommand("select * from [" + t.TableName + "] where 1 <> 1"), new List<Field>());
 
             Command cmd = getCommand(t, null, fcs, false, false, null, null);
