@@ -271,6 +271,7 @@ namespace velleno
                     mail.SubjectEncoding = Gb2312Encoding;//如果不设置这个则网易的邮箱显示的主题为乱码
                     if (!string.IsNullOrEmpty(ReplyTo)) mail.ReplyToList.Add(new MimeMailAddress(ReplyTo));
 
+                    string original = Content;
                     Content = Regs.linkInHtml.Replace(Content, (Match m) => {
                         string index = m.Index.ToString();
                         string temp = m.Groups["url"].Value;
@@ -346,7 +347,7 @@ namespace velleno
 
                     Content = Comm.CssInline(Content);
                     mail.Body = Content;
-                    int addrCount = Addrs.Count;
+                    int addrCount = Addrs.Count, sent = 0;
 
                     try
                     {
@@ -373,6 +374,7 @@ namespace velleno
                                 }
 
                                 Mailer.SendMail(mail);
+                                sent = Math.Min((i + 1) * itemCount, addrCount);
 
                                 //一次群发最大数1000，一小时最大数1万
                                 if (i < maxI - 1)
@@ -389,6 +391,9 @@ namespace velleno
                         {
                             Smtp = DeveloperSmtp;
                             SetMail(DeveloperSmtp);
+                            //已发出的地址不再重发；内容用改写前的，内嵌图片才会重新附上
+                            for (; sent > 0; sent--) Addrs.RemoveAt(0);
+                            Content = original;
                             return SendMail(out success);
                         }
 
