@@ -58,11 +58,17 @@ namespace velleno
 
             // The same qWhereIds drives every related, comment and workflow delete, so all of them
             // touch exactly the rows this command deletes; in the owner-only branch that is only
-            // rows whose Builder is the current user.
+            // rows whose Builder is the current user. After the delete protection qWhereIds is the
+            // command's own condition and each statement runs through the command, with the
+            // protection's parameters, so a record the protection keeps keeps its related rows,
+            // comments and workflow too.
             using (DbCommand cmd = db.GetSqlStringCommand("delete from [" + t.TableName + "] where " + qWhereIds))
             {
                 #region 防止误删
                 ProcessDelProtect(t, cmd);
+                string sql = cmd.CommandText;
+                qWhereIds = DbHelper.getSqlCond(sql);
+                qDelComments = "delete from Comment where Tid = " + tid + " and Rid in (select ID from [" + t.TableName + "] where " + qWhereIds + ")";
                 #endregion
 
                 int nDeleted;
@@ -70,6 +76,7 @@ namespace velleno
                 {
                     conn.Open();
                     DbTransaction trans = conn.BeginTransaction();
+                    Func<string, int> exec = text => { cmd.CommandText = text; return db.ExecuteNonQuery(cmd, trans); };
                     try
                     {
                         //先删关联表
@@ -99,12 +106,11 @@ namespace velleno
                                         // outside this catch and rolls everything back.
                                         try
                                         {
-                                            db.ExecuteNonQuery(
-                                                trans, CommandType.Text,
+                                            exec(
                                                 "delete from Comment where Tid = " + tRelated.ID
                                                 + " and Rid in (select ID from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + "))"
                                             );
-                                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + ")");
+                                            exec("delete from [" + r.TempletTable + "] where [" + r.ForeignKeyField + "] in (select [" + r.KeyField + "] from [" + t.TableName + "] where " + qWhereIds + ")");
                                         }
                                         catch
                                         {
@@ -116,22 +122,22 @@ namespace velleno
                         }
 
                         //删评论
-                        db.ExecuteNonQuery(trans, CommandType.Text, qDelComments);
+                        exec(qDelComments);
 
                         //如果是启用了工作流的表单，还需要清理一定的数据
                         if (t.WorkFlow != null)
                         {
                             string qSelectFlowID = "select ID from WorkFlows where TempletID = " + tid + " and FormID in (select ID from [" + t.TableName + "] where " + qWhereIds + ")";
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from History where FlowID in (" + qSelectFlowID + ")");
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from Tasks where FlowID in (" + qSelectFlowID + ")");
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from Snapshot where FlowID in (" + qSelectFlowID + ")");
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from BackRequest where FlowID in (" + qSelectFlowID + ")");
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from BackHistory where FlowID in (" + qSelectFlowID + ")");
+                            exec("delete from History where FlowID in (" + qSelectFlowID + ")");
+                            exec("delete from Tasks where FlowID in (" + qSelectFlowID + ")");
+                            exec("delete from Snapshot where FlowID in (" + qSelectFlowID + ")");
+                            exec("delete from BackRequest where FlowID in (" + qSelectFlowID + ")");
+                            exec("delete from BackHistory where FlowID in (" + qSelectFlowID + ")");
 
                             // WorkFlows is cleared after History, Tasks, Snapshot, BackRequest and
                             // BackHistory, since those statements find their rows through the
                             // WorkFlows IDs.
-                            db.ExecuteNonQuery(trans, CommandType.Text, "delete from WorkFlows where TempletID = " + tid + " and FormID in (select ID from [" + t.TableName + "] where " + qWhereIds + ")");
+                            exec("delete from WorkFlows where TempletID = " + tid + " and FormID in (select ID from [" + t.TableName + "] where " + qWhereIds + ")");
 
                             // Workflow rows changed, so this marks task data as stale.
                             Time.LastTaskChanged = DateTime.Now;
@@ -140,6 +146,7 @@ namespace velleno
                         // The main rows are deleted last because every earlier statement selects
                         // from this table through qWhereIds; deleting them first would make those
                         // subqueries match nothing and leave orphaned data.
+                        cmd.CommandText = sql;
                         nDeleted = db.ExecuteNonQuery(cmd, trans);
                         trans.Commit();
                     }

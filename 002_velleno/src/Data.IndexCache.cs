@@ -655,10 +655,14 @@ namespace velleno
                     cmd = db.GetSqlStringCommand("delete from [" + templet.TableName + "] where ID in (" + sql_rids + ")");
                     where = "ID in (" + sql_rids + ")";
                 }
-                // ProcessDelProtect may change cmd. sql is read from it only afterwards, so the
-                // final delete uses the changed text. Delete-all skips this step.
+                // ProcessDelProtect may change cmd. sql and where are read from it only afterwards,
+                // so the final delete and the related, comment and workflow deletes skip the
+                // records the protection keeps. Delete-all skips this step.
                 if (!ignoreProtect)
+                {
                     ProcessDelProtect(templet, cmd);//可能修改cmd，除非dataIndex为null，否则之后修改
+                    where = DbHelper.getSqlCond(cmd.CommandText);
+                }
             }
             string sql = cmd.CommandText;
             int count;

@@ -89,6 +89,35 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ARecordThatDeleteProtectionKeepsKeepsItsCommentsAndRelatedRecords()
+        {
+            // 数据保护: 禁止删除 the records whose 名称 is 甲; the form relates to a sub form with 同步删除关联记录.
+            Field title, qty, title2, qty2;
+            Templet t = NewForm("保护", out title, out qty), sub = NewForm("保护子表", out title2, out qty2);
+            var cond = new Filter(t.ID);
+            cond.Filters.Add(new FilterCondition { FieldName = title.FieldName, Operator = CondOperator.等于, Value1 = "甲", DataType = DataType.Text, CondIndex = 1 });
+            t.SecOptions = new SecOptions { DisDel = true, Condition = cond };
+            t.Relations = new List<Relation> { new Relation { TempletTable = sub.TableName, TargetTempletId = sub.ID, KeyField = title.FieldName, ForeignKeyField = title2.FieldName, SynDelete = true } };
+            Templets.Update(t);
+            int kept = Save(t, title, "甲", qty, 1), gone = Save(t, title, "乙", qty, 2);
+            int s1 = Save(sub, title2, "甲", qty2, 1), s2 = Save(sub, title2, "乙", qty2, 2);
+            Comments.AddComment(t.ID, kept, "甲的评论", "admin");
+            Comments.AddComment(t.ID, gone, "乙的评论", "admin");
+
+            // table.aspx's 批量操作 > 删除 on the ticked protected record, then on 当前所有记录
+            string url = "table.aspx?tid=" + t.ID, page = Site.Run(url);
+            Site.Run(url, Site.Form(page, "curObjItemId", kept.ToString(), "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
+            Site.Run(url, Site.Form(Site.Run(url), "batch$range", "rbAll", "s1", "batch$batchBtns|batch$btnDel", "batch$btnDel", "删除"));
+            int pages, total;
+            Assert.NotNull(Data.getObjItem(t.ID, kept, true));
+            Assert.Single(Comments.getComments(t.ID, kept, 1, 10, out pages, out total));
+            Assert.NotNull(Data.getObjItem(sub.ID, s1, true));
+            Assert.Null(Data.getObjItem(t.ID, gone, true));
+            Assert.Empty(Comments.getComments(t.ID, gone, 1, 10, out pages, out total));
+            Assert.Null(Data.getObjItem(sub.ID, s2, true));
+        }
+
+        [Fact]
         public void ASearchListsTheRecordsItFinds()
         {
             Field title, qty;
