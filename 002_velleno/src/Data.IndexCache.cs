@@ -655,10 +655,14 @@ namespace velleno
                     cmd = db.GetSqlStringCommand("delete from [" + templet.TableName + "] where ID in (" + sql_rids + ")");
                     where = "ID in (" + sql_rids + ")";
                 }
-                // ProcessDelProtect may change cmd. sql is read from it only afterwards, so the
-                // final delete uses the changed text. Delete-all skips this step.
+                // ProcessDelProtect may change cmd. sql and where are read from it only afterwards,
+                // so the final delete and the related, comment and workflow deletes skip the
+                // records the protection keeps. Delete-all skips this step.
                 if (!ignoreProtect)
+                {
                     ProcessDelProtect(templet, cmd);//可能修改cmd，除非dataIndex为null，否则之后修改
+                    where = DbHelper.getSqlCond(cmd.CommandText);
+                }
             }
             string sql = cmd.CommandText;
             int count;
@@ -688,12 +692,12 @@ namespace velleno
                                     if (!ignorePower && powerOfForTemplet.MainPower < OperatePower.Write)//非超级权限必须有修改权限
                                         throw new Exception("操作失败：同步删除“" + forTemplet.Name + "”中关联记录时出错：没有权限！");
 
-                                    //删除关联的记录
-                                    cmd.CommandText = "delete from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + ")";
-                                    db.ExecuteNonQuery(cmd, trans);
-
                                     //删除关联记录的评论
                                     cmd.CommandText = "delete from Comment where Tid = " + forTemplet.ID + " and Rid in (select ID from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + "))";
+                                    db.ExecuteNonQuery(cmd, trans);
+
+                                    //删除关联的记录
+                                    cmd.CommandText = "delete from [" + relation.TempletTable + "] where [" + relation.ForeignKeyField + "] in (select [" + relation.KeyField + "] from [" + templet.TableName + "] where " + where + ")";
                                     db.ExecuteNonQuery(cmd, trans);
                                 }
                             }
