@@ -174,6 +174,25 @@ namespace WebPlatform.Tests
             Assert.Contains(title, Site.Run("infoList.aspx?v=abc&category="));
         }
 
+        [Fact]
+        public void ABulletinsCommentIsGivenUnderItsOwnBulletinOnly()
+        {
+            // two bulletins, each with a comment (POST api/infos, api/infos/{id}/comments)
+            var infos = new List<int>();
+            var comments = new List<int>();
+            foreach (string t in new[] { "甲", "乙" })
+            {
+                int id = ((ae<int, string>)Result(Controller<InfosController>("http://127.0.0.1/api/infos").Post(new NewInfo { title = "评论" + t, content = t, commentable = true }), HttpStatusCode.Created).data).id;
+                object c = Result(Controller<InfoCommentController>("http://127.0.0.1/api/infos/" + id + "/comments").Post(id, new NewComment { content = "评" + t }), HttpStatusCode.Created).data;
+                infos.Add(id);
+                comments.Add((int)c.GetType().GetProperty("cid").GetValue(c));
+            }
+
+            // GET api/infos/{id}/comments/{cid}: the bulletin's own comment; the other bulletin's is not found under it
+            Assert.Equal("评甲", ((CommentInfo)Result(Controller<InfoCommentController>("http://127.0.0.1/api/infos/" + infos[0] + "/comments/" + comments[0]).Get(infos[0], comments[0])).data).content);
+            Assert.Equal(HttpStatusCode.NotFound, Controller<InfoCommentController>("http://127.0.0.1/api/infos/" + infos[0] + "/comments/" + comments[1]).Get(infos[0], comments[1]).StatusCode);
+        }
+
         // POST api/retoken with the token in the request's Authorization header
         static ApiResult ReToken(string token)
         {

@@ -32,7 +32,7 @@ namespace velleno.api
             if (cid > 0)
             {
                 var cmt = Infos.getComment(cid);
-                if (!cmt.HasValue)
+                if (!cmt.HasValue || cmt.Value.InfoID != infoid)
                     return Helper.getResponse(this, HttpStatusCode.NotFound);
 
                 return Helper.getResponse(this, new CommentInfo(cmt.Value));
