@@ -193,6 +193,26 @@ namespace WebPlatform.Tests
             Assert.Equal(HttpStatusCode.NotFound, Controller<InfoCommentController>("http://127.0.0.1/api/infos/" + infos[0] + "/comments/" + comments[1]).Get(infos[0], comments[1]).StatusCode);
         }
 
+        [Fact]
+        public void ASignedRequestOlderThanTheTokensLifetimeIsRefused()
+        {
+            // A request without the sign-in cookie, signed at a time (Unix seconds) with a new nonce, as the replay guard
+            // sees it before the controller: its answer, none where it passes.
+            System.Func<long, HttpStatusCode?> send = ts =>
+            {
+                Controller<InfosController>("http://127.0.0.1/api/infos");
+                Util.SetPrincipal(null);
+                string stamp = ts.ToString(), nonce = System.Guid.NewGuid().ToString("N");
+                Site.Set(HttpContext.Current.Request, "headers", new System.Collections.Specialized.NameValueCollection { { "timestamp", stamp }, { "nonce", nonce }, { "sign", Util.MD5(stamp + nonce + Sys.Api.Key) } });
+                var action = new System.Web.Http.Controllers.HttpActionContext();
+                new PreventReplay().OnActionExecuting(action);
+                return action.Response?.StatusCode;
+            };
+            long now = (long)(System.DateTime.UtcNow - Jwt.baseTime).TotalSeconds;
+            Assert.Null(send(now));
+            Assert.Equal(HttpStatusCode.Forbidden, send(now - 2 * 86400));
+        }
+
         // POST api/retoken with the token in the request's Authorization header
         static ApiResult ReToken(string token)
         {

@@ -10,8 +10,9 @@ using velleno.Utility;
 namespace velleno.api
 {
     /// <summary>
-    /// Blocks replay for non-cookie callers: each request must carry timestamp, a nonce of at least
-    /// 8 characters and sign = MD5 of timestamp+nonce+Api.Key, compared uppercase.
+    /// Blocks replay for non-cookie callers: each request must carry timestamp (Unix seconds, no older than
+    /// the token lifetime, for which seen nonces are kept), a nonce of at least 8 characters and
+    /// sign = MD5 of timestamp+nonce+Api.Key, compared uppercase.
     /// </summary>
     public class PreventReplay : ActionFilterAttribute
     {
@@ -24,9 +25,11 @@ namespace velleno.api
             var nonce = headers["nonce"];
             var sign = headers["sign"];
             var valid = false;
+            double ts;
 
             if (!string.IsNullOrWhiteSpace(tsStr) && !string.IsNullOrWhiteSpace(nonce) && !string.IsNullOrWhiteSpace(sign) && nonce.Length >= 8
-                && Util.MD5(tsStr + nonce + Sys.Api.Key, false) == sign.ToUpper())
+                && Util.MD5(tsStr + nonce + Sys.Api.Key, false) == sign.ToUpper()
+                && double.TryParse(tsStr, out ts) && (DateTime.UtcNow - Jwt.baseTime).TotalSeconds - ts <= Jwt.expireMinutes * 60)
             {
                 // Seen nonces live in one app-wide cache entry, created on first use.
                 ConcurrentDictionary<string, DateTime> nonceCache = (ConcurrentDictionary<string, DateTime>)HttpRuntime.Cache["nonce"];
@@ -47,8 +50,8 @@ namespace velleno.api
                     }
                 }
 
-                // A nonce already present is rejected; the timestamp itself is only part of the
-                // signature, not checked for age.
+                // A nonce already present is rejected; one purged above was first seen more than the
+                // lifetime ago, so its request's timestamp is past the age allowed above.
                 if (nonceCache.TryAdd(nonce, DateTime.Now))
                 {
                     valid = true;
