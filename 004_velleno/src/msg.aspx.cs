@@ -174,6 +174,8 @@ namespace velleno
             }
             else
             {
+                if (!ui.My.RolePower.SysAdmin && !ui.My.RolePower.MsgPower.AllowBatchSend)
+                    throw new Exception("您没有群发权限，不能同时给多人发送消息！");
                 actors.ExecutorMode = rbAll.Checked ? ExecutorMode.AllButAssigned : ExecutorMode.Assigned;
                 if (cbUser.Checked)
                 {

@@ -221,6 +221,33 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AUserWhoMaySendButNotInBatchesSendsNoMessageToARole()
+        {
+            // a role whose users may send messages, not in batches: fm_bob and fm_carl in it
+            As("admin");
+            string role = "消息" + Guid.NewGuid().ToString("N").Substring(0, 6), subject = "通知" + role;
+            Users.AddRole(role);
+            velleno.Power.setPower(role, new RolePower { MsgPower = new MsgPower { AllowSend = true } });
+            System.Web.Security.Roles.AddUsersToRole(new[] { "fm_bob", "fm_carl" }, role);
+            try
+            {
+                // fm_bob's msg.aspx 发送 with the several-receivers mode (its flag first in the event argument) to the role
+                As("fm_bob");
+                string page = Site.Run("msg.aspx");
+                Assert.Equal("您没有群发权限，不能同时给多人发送消息！", Assert.ThrowsAny<Exception>(() => Site.Run("msg.aspx", Site.Form(page, "tbSubject", subject,
+                    "ckContent", "<p>周五开会</p>", "cbRole", "on", "tbRoles", role, "sm", "up|btnSend", "btnSend", "发送", "__EVENTARGUMENT", "true:"))).GetBaseException().Message);
+                As("fm_carl");
+                Assert.DoesNotContain(subject, Site.Run("msgs.aspx"));
+            }
+            finally
+            {
+                As("admin");
+                System.Web.Security.Roles.RemoveUsersFromRole(new[] { "fm_bob", "fm_carl" }, role);
+                Users.DelRole(role);
+            }
+        }
+
+        [Fact]
         public void AReminderOnAddFiresWhenARecordIsAdded()
         {
             As("admin");
