@@ -9,7 +9,7 @@ namespace WebPlatform.Tests
     /// <summary>
     /// Signing in and the setup page through the pages' own server code: where signing in goes on to (the
     /// address that returnTo gets), and setup.aspx's refusal of an empty server name, whose error its error handler
-    /// leaves for the answer to the browser.
+    /// leaves for the answer to the browser; the entries that ajaxSession.aspx keeps in the session.
     /// </summary>
     public class ConsolePagesTests
     {
@@ -32,6 +32,21 @@ namespace WebPlatform.Tests
             var refusal = Assert.ThrowsAny<Exception>(() => Site.Run("setup.aspx", "__VIEWSTATE", Site.ViewState(page), "dbs", "rbSqlServer", "tbServer", "  ",
                 "s1", "up|btnOk", "btnOk", "确 定"));
             Assert.Equal("请输入SQL Server服务器名称或地址！", refusal.GetBaseException().Message);
+        }
+
+        [Fact]
+        public void TheSessionPageKeepsThePasteSourceAndNoOtherEntry()
+        {
+            // ajaxSession.aspx as templets.js asks it to keep a copied form, with the signed-in user's entry in the query too
+            Site.Session = Site.NewSession();
+            try
+            {
+                Site.Run("ajaxSession.aspx?SourceTemplet=" + HttpUtility.UrlEncode("copy|7") + "&user=guest");
+                var session = (System.Web.SessionState.IHttpSessionState)Site.Session;
+                Assert.Equal("copy|7", session["SourceTemplet"]);
+                Assert.Null(session["user"]);
+            }
+            finally { Site.Session = null; }
         }
     }
 }

@@ -35,9 +35,11 @@ namespace velleno.web
             }
 
 
+            // only the paste sources that the pages' scripts keep here (users.js, templets.js, dir.js)
             foreach (string key in Request.QueryString.Keys)
             {
-                Session[key] = Request[key];
+                if (key == "ToCut" || key == "SourceTemplet" || key == "PasteSource")
+                    Session[key] = Request[key];
             }
         }
     }
