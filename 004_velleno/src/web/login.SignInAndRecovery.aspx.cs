@@ -102,7 +102,7 @@ namespace velleno.web
                             if (memberService.GetCurrentMemberEmail() != "")
                             {
                                 //使用该重定向地址直接修改地址栏的用户信息。
-                                Response.Redirect("~/login.aspx?U=anonymous&PW=" + Request.Cookies["PW"].Value + "&hideVcode=1", true);
+                                Response.Redirect("~/login.aspx?U=anonymous&PW=" + Server.UrlEncode(Request.Cookies["PW"].Value) + "&hideVcode=1", true);
                             }
                         }
                     }
