@@ -357,7 +357,8 @@ namespace velleno
             {
                 MembershipUser user = Membership.GetUser(u);
                 bool isInitPwd = p == Users.getInitData(UserFields.Password);
-                bool isRandomPwd = p == user.Comment;
+                // 管理员重置的随机密码：备注中为其摘要（早先重置的为密码本身）
+                bool isRandomPwd = p == user.Comment || Util.MD5(user.UserName + p) == user.Comment;
                 bool isExpired = ui.PwdExpireDays < int.MaxValue && System.DateTime.Now.Subtract(user.LastPasswordChangedDate).Days >= ui.PwdExpireDays;
                 if (!Sys.IsDemo && !Sys.IsDeveloping && (isInitPwd || isRandomPwd || isExpired) && !Roles.IsUserInRole(u, ui.PublicAccountRoleName))
                 {

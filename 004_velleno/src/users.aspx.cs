@@ -1000,10 +1000,10 @@ namespace velleno
             MembershipUser mu = Membership.GetUser(userName);
             if (Users.SetPassword(mu, pass))
             {
-                //保存密码
+                //保存密码的摘要（登录时据此要求修改随机密码）
                 if (mu != null)
                 {
-                    mu.Comment = pass;
+                    mu.Comment = Util.MD5(mu.UserName + pass);
                     Membership.UpdateUser(mu);
 
                     //若提供了电子邮件，则通知新密码

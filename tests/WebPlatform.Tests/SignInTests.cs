@@ -8,7 +8,7 @@ namespace WebPlatform.Tests
     /// <summary>
     /// Signing in through the sign-in page (login.aspx's 登录 box) and the Access providers that Web.config names, over
     /// App_Data/ASPNetDB.mdb made from its schema: a wrong password is refused; a password put in App_Data/Reset_&lt;user&gt;.txt
-    /// is the user's from the next sign-in on.
+    /// is the user's from the next sign-in on; one reset in users.aspx is to be changed at the next sign-in.
     /// </summary>
     public class SignInTests
     {
@@ -49,6 +49,27 @@ namespace WebPlatform.Tests
                 File.WriteAllText(reset, "velleno123");
                 Assert.Contains("returnTo('default.aspx'", SignIn("login.aspx", "admin", "velleno123"));
             }
+        }
+
+        [Fact]
+        public void APasswordResetByTheAdministratorIsNotKeptReadableAndIsToBeChangedAtSignIn()
+        {
+            // users.aspx's 重置密码 in a user's 属性 box, as the administrator: the page shows the new password
+            string user = "reset" + System.Guid.NewGuid().ToString("N").Substring(0, 6);
+            Util.SetPrincipal("admin");
+            Users.CreateUser(user, "", 0, user + "#2026", false, "", "", "", "q", "a", user + "@velleno.test", false, null);
+            try
+            {
+                string page = Site.Run("users.aspx");
+                page = Site.Run("users.aspx", Site.Form(page, "curUserName", user, "attr$btnResetPwd", "重置密码"));
+                string password = System.Text.RegularExpressions.Regex.Match(page, "已将 " + user + " 的密码重置为：(\\d+)").Groups[1].Value;
+                Assert.NotEqual("", password);
+
+                // the membership user's comment does not hold it; signing in with it asks for a new one
+                Assert.NotEqual(password, System.Web.Security.Membership.GetUser(user).Comment);
+                Assert.Contains("您的密码是随机密码，请修改…", SignIn("login.aspx", user, password));
+            }
+            finally { RegisterTests.Delete(user); }
         }
 
         [Fact]
