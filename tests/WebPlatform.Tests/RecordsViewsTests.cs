@@ -200,6 +200,40 @@ namespace WebPlatform.Tests
             Assert.DoesNotContain("|updatePanel|p_upPop|", delta);
         }
 
+        [Fact]
+        public void AReportLeavesOutAFieldItsReaderMayNotRead()
+        {
+            // The admin's report (名称 as the group, 数量 ticked, 计数; no details), opened by a user whose role reads the form
+            // at 零级 while 数量 is 三级: his report counts each 名称 without 数量's column or its totals.
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Save(t, name, amount, "甲公司", "12", "乙公司", "30");
+            amount.SecLevel = 3;
+            Fields.Update(amount);
+            var report = new Report { TempletID = t.ID, Name = "按名称", ShowCount = true };
+            report.Groups.Add(new ReportGroup { GroupBy = name.FieldName, OrderBy = name.FieldName, GroupMode = GroupMode.All });
+            report.ViewFields.Add(amount.FieldName);
+            report.ViewFields.Add("ID");
+            t = Templets.getTempletById(t.ID);
+            t.ViewSetting.ReportSetting.Reports = new List<Report> { report };
+            t.ViewSetting.ReportSetting.DefaultReport = report.Name;
+            Templets.Update(t);
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), role = "读者" + tag, user = "r" + tag;
+            Users.AddRole(role);
+            velleno.Power.saveTempletPowers(t.ID, new Dictionary<string, TempletPower> { { role, new TempletPower { MainPower = OperatePower.Read, ReadPower = 0, Visible = true } } });
+            System.Web.Security.Membership.CreateUser(user, "pass1234", user + "@example.com");
+            System.Web.Security.Roles.AddUserToRole(user, role);
+
+            Util.SetPrincipal(user);
+            string page;
+            try { page = Site.Run("report.aspx?tid=" + t.ID); }
+            finally { Util.SetPrincipal("admin"); }
+            string table = Regex.Match(page, "<table[^>]*id=\"rt\".*?</table>", RegexOptions.Singleline).Value;
+            Assert.Contains("甲公司", table);
+            Assert.DoesNotContain("f=\"" + amount.FieldName + "\"", table);
+            Assert.DoesNotContain(">42<", table);
+        }
+
         /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller.</summary>
         static ApiResult Count(int tid, string filter)
         {

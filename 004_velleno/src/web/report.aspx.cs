@@ -61,7 +61,7 @@ namespace velleno.web
 				{
 					try
 					{
-						if(tp.MainPower != OperatePower.All && sender == null)
+						if(tp.MainPower != OperatePower.All)
 						{
 							rs.Groups.RemoveAll(g=>(!Power.FieldReadable(Fields.getField(tid, g.GroupBy))));
 
@@ -97,10 +97,11 @@ namespace velleno.web
 								if(g.OrderBy != "Count")
 									sortFields.Add(g.OrderBy);
 							}
-							sortFields.Add(rs.DetailSortField);
+							if(rs.ShowDetail)
+								sortFields.Add(rs.DetailSortField);
 							foreach(string item in sortFields)
 							{
-								if(removeItems.Contains(item))
+								if(removeItems.Contains(item) || rs.ViewFields.Contains(item))
 									continue;
 								throw new Exception();
 							}
