@@ -234,6 +234,24 @@ namespace WebPlatform.Tests
             Assert.DoesNotContain(">42<", table);
         }
 
+        [Fact]
+        public void AReportGroupedByAListShowsItsValuesAsText()
+        {
+            // 报表设置: 类别 (a 单选列表) as the group, 数量 ticked (as drawn): the group's cell shows the stored value as typed.
+            Field name, amount;
+            Templet t = NewForm(out name, out amount);
+            Fields.addField(new Field { Name = "类别", DataType = DataType.SingleList, Options = new List<string> { "<i>甲</i>", "乙" }, AllowNull = true, AllowRepeat = true, Visible = true }, t.ID, false);
+            Field kind = Fields.getFields(t.ID, false, false).First(f => f.Name == "类别");
+            var o = new ObjItem(t.ID, 0, t.DefaultDir, 0, "admin", "admin", DateTime.Now, 2);
+            o.Data[kind] = "<i>甲</i>";
+            o.Data[amount] = 12m;
+            Data.saveObjItem(o, null, null, DateTime.Now, null, null);
+
+            string url = "report.aspx?tid=" + t.ID, first = Site.Run(url);
+            string delta = Site.Run(url, Site.Form(first, "p$ddlG1", kind.FieldName, "s1", "up|p$btnOK", "p$btnOK", "生成报表"));
+            Assert.Contains("<td>&lt;i&gt;甲&lt;/i&gt;</td>", delta);
+        }
+
         /// <summary>GET api/{tid}/count?filter=, as Web API hands it to the controller.</summary>
         static ApiResult Count(int tid, string filter)
         {

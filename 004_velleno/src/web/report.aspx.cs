@@ -722,7 +722,7 @@ namespace velleno.web
 					break;
 				case DbType.String:
 					if(f.DataType == DataType.SingleList)
-						td.InnerHtml = ((string)value).Trim('|').Replace('|','、');
+						td.InnerText = ((string)value).Trim('|').Replace('|','、');
 					else
 						td.InnerText = (string)value;
 					break;
