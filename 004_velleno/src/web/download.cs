@@ -21,11 +21,12 @@ namespace velleno.web
 
 			// 只允许互联网站点的访问者，或者查看时允许从设计器访问（这样设计时总能成功）
 			var hostUrl = Request.UrlReferrer;
-			if (
+			if ((
 				Session["Downloading"] as string == Request["file"]		// 正在从图像编辑器里面查看图像（可能多个），判定为有效访问
 				|| (hostUrl != null && (hostUrl.Host == Request.Url.Host	// 从自身网页进来的，认为是合法
 				|| Sys.PublicUrls.ContainsValue((hostUrl.GetLeftPart(UriPartial.Authority) + Request.ApplicationPath.TrimEnd('/') + "/").ToLower()))	// 公开文档库的链接，主机名不一定要求是自身，认为合法
 				&& hostUrl.LocalPath.EndsWith(".aspx"))	// 页面调用，防止自己写程序进行下载
+				) && (Request.IsAuthenticated || !Sys.DenyAnonymous || Request["file"] == "shortcut.url")	// 登录后（或允许匿名访问时）才能下载
 			)
 			{
 				Session["Downloading"] = Request["file"];	// 标记该文件正在下载，也不完全准确
@@ -45,7 +46,7 @@ namespace velleno.web
 						baseDir = Server.MapPath(".") + @"\UploadFiles\" + Sys.DatabaseType + @"\";
 					string filepath = baseDir + Request["file"];
 
-					if (IsUnderFolder(baseDir, filepath) && File.Exists(filepath))
+					if (IsUnderFolder(baseDir, filepath) && File.Exists(filepath) && Comm.AllowDownload(new FileInfo(filepath)))
 					{
 						string filename;
 						if (Request["name"] != null)	// 自定义下载文件名，后缀不能改变
