@@ -123,5 +123,24 @@ namespace WebPlatform.Tests
                 Assert.NotNull(z.GetEntry("App_Data/ASPNetDB.mdb"));
             }
         }
+
+        // backup.aspx's 开始清理 (清除用户操作日志 ticked), posted by a user who is no system admin: refused (没有权限), the logs kept.
+        [Fact]
+        public void TheBackupPagesPostbackIsForSystemAdminsOnly()
+        {
+            Directory.CreateDirectory(Path.Combine(Site.Root, "Logs"));
+            string page = Site.Run("backup.aspx"), kept = Path.Combine(Site.Root, "Logs", "kept.txt");
+            File.WriteAllText(kept, "kept");
+            string plain = "u" + Guid.NewGuid().ToString("N").Substring(0, 6);
+            System.Web.Security.Membership.CreateUser(plain, "pass1234", plain + "@example.com");
+            Util.SetPrincipal(plain);
+            try
+            {
+                var refusal = Assert.ThrowsAny<Exception>(() => Site.Run("backup.aspx", Site.Form(page, "cbCleanFiles", null, "cbDelInactiveAnonys", null, "cbLog", "on", "btnExe", "开始清理")));
+                Assert.Contains("没有权限", refusal.GetBaseException().Message);
+            }
+            finally { Util.SetPrincipal("admin"); }
+            Assert.True(File.Exists(kept));
+        }
     }
 }

@@ -37,6 +37,8 @@ namespace velleno.web
             aspnetDbName = sqlCon.InitialCatalog;
             sqlCon.ConnectionString = rootWebConfig.ConnectionStrings.ConnectionStrings["SqlDB"].ConnectionString;
             vellenoDbName = sqlCon.InitialCatalog;
+            if (IsPostBack && !ui.My.RolePower.SysAdmin)
+                throw new Exception(ui.getNoRightMsg());
             if (!IsPostBack)
             {
                 if (!ui.My.RolePower.SysAdmin)
