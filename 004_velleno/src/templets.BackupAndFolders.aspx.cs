@@ -190,7 +190,7 @@ namespace velleno
 					if( restoreType == "templet" ) //开始模板导入处理
 					{
 						object t = null;
-						BinaryFormatter bf = new BinaryFormatter();
+						BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认导出文件中的类型
 						using( FileStream fs = f.OpenRead() )
 						{
 							try

@@ -53,6 +53,27 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AFormFileHoldingATypeThatNoExportWritesIsRefused()
+        {
+            // A form exported by 导出选中的模板, a Hashtable then put in its field's Argument (the export writes only the
+            // model's types there), imported: refused as invalid, no form made.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("外来 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 }, tid, false);
+            string page = Site.Run("templets.aspx");
+            string file = Site.Downloaded(Site.Run("templets.aspx", Site.Form(page, "selectedTids", tid.ToString(), "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected")));
+            TempletPack pack;
+            using (FileStream fs = File.OpenRead(file)) pack = (TempletPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
+            pack.Templets.Values.First()[0].Argument = new System.Collections.Hashtable { { "a", 1 } };
+            Util.BinSerialiaze(pack, file);
+            int before = Templets.getTempletCount();
+            string imported = null;
+            Site.Request("templets.aspx/CheckFile", () => imported = templets.CheckFile(0, Site.Uploaded(file), "templet"));
+            Assert.Contains("complete:0", imported);
+            Assert.Equal(before, Templets.getTempletCount());
+        }
+
+        [Fact]
         public void AFieldKeepsTheRemarkItIsAddedWith()
         {
             // A field added with a 备忘 (Remark) reads it back.
