@@ -109,6 +109,48 @@ namespace WebPlatform.Tests
             Assert.Contains("类别是甲，金额是12.00", Site.Run("summary.aspx?tid=" + t.ID));
         }
 
+        // templets.aspx?mode=data's 备份选中的数据 (the form's schema and records zipped, for download), restored by 从备份中恢复
+        // (CheckFile of the uploaded zip, then RestoreBackup when the form is still there: 取消, as a new form).
+        static string BackUp(Templet t)
+        {
+            string page = Site.Run("templets.aspx?mode=data");
+            return Site.Downloaded(Site.Run("templets.aspx?mode=data", Site.Form(page, "selectedTids", t.ID.ToString(), "s1", "s1|backupSelected", "__EVENTTARGET", "backupSelected")));
+        }
+
+        [Fact]
+        public void AFormsBackupRestoresItsRecordsAsANewForm()
+        {
+            Templet t = NewForm(out _, out _, out _);
+            string zip = BackUp(t), answer = null;
+            Site.Request("templets.aspx/CheckFile", () => answer = templets.CheckFile(0, Site.Uploaded(zip), "data"));
+            Assert.Contains("complete:2", answer);
+            Site.Request("templets.aspx/RestoreBackup", () => answer = templets.RestoreBackup(0, false));
+            Assert.Contains("complete:1", answer);
+            Templet restored = Templets.getTemplets().Find(x => x.Name.StartsWith(t.Name) && x.ID != t.ID);
+            Assert.Equal(3, Templets.Count(restored.TableName));
+        }
+
+        // The same backup with a Hashtable put in a field's Argument in its schema (a backup writes only the model's types
+        // there): refused as invalid, nothing restored.
+        [Fact]
+        public void ABackupWhoseSchemaHoldsATypeThatNoBackupWritesIsRefused()
+        {
+            Templet t = NewForm(out _, out _, out _);
+            string zip = BackUp(t), dir = zip + "_", answer = null;
+            ZipClass.UnZip(zip, dir);
+            string schema = Path.Combine(dir, "backup.schema");
+            BackupPack pack;
+            using (FileStream fs = File.OpenRead(schema)) pack = (BackupPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
+            pack.Backups[0].Fields[0].Argument = new System.Collections.Hashtable { { "a", 1 } };
+            Util.BinSerialiaze(pack, schema);
+            File.Delete(zip);
+            ZipClass.ZipFileDictory(dir, zip, 1);
+            int before = Templets.getTempletCount();
+            Site.Request("templets.aspx/CheckFile", () => answer = templets.CheckFile(0, Site.Uploaded(zip), "data"));
+            Assert.Contains("complete:0", answer);
+            Assert.Equal(before, Templets.getTempletCount());
+        }
+
         // backup.aspx's 系统备份 (备份, posted asynchronously) zips the site for download: its files, and App_Data's databases.
         [Fact]
         public void AWholeBackupZipsTheSiteWithItsDatabases()
