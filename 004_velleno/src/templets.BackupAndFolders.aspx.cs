@@ -371,7 +371,7 @@ namespace velleno
 				List<DataBackup> backups;
 				using( FileStream fs = new FileStream( fileMatching, FileMode.Open ) )
 				{
-					BinaryFormatter bf = new BinaryFormatter();
+					BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认备份文件中的类型
 					try
 					{
 						object t = bf.Deserialize( fs );

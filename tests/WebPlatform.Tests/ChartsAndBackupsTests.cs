@@ -131,7 +131,7 @@ namespace WebPlatform.Tests
         }
 
         // The same backup with a Hashtable put in a field's Argument in its schema (a backup writes only the model's types
-        // there): refused as invalid, nothing restored.
+        // there): refused as invalid, nothing restored, also by the page method RestoreBackup called after it.
         [Fact]
         public void ABackupWhoseSchemaHoldsATypeThatNoBackupWritesIsRefused()
         {
@@ -147,6 +147,8 @@ namespace WebPlatform.Tests
             ZipClass.ZipFileDictory(dir, zip, 1);
             int before = Templets.getTempletCount();
             Site.Request("templets.aspx/CheckFile", () => answer = templets.CheckFile(0, Site.Uploaded(zip), "data"));
+            Assert.Contains("complete:0", answer);
+            Site.Request("templets.aspx/RestoreBackup", () => answer = templets.RestoreBackup(0, false));
             Assert.Contains("complete:0", answer);
             Assert.Equal(before, Templets.getTempletCount());
         }
