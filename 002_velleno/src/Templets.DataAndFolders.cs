@@ -62,7 +62,7 @@ namespace velleno
 
             cmdInsert.CommandText = sqlInsertInto + fields.TrimEnd(',') + ") values (" + fieldValues.TrimEnd(',') + ")";
 
-            BinaryFormatter bf = new BinaryFormatter();
+            BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; // 只认备份文件中的类型
             DbConnection conn = db.CreateConnection();
             try
             {
