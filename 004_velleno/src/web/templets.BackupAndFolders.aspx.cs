@@ -166,7 +166,7 @@ namespace velleno.web
                     if (restoreType == "templet")
                     {
                         Object obj = null;
-                        BinaryFormatter bf = new BinaryFormatter();
+                        BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认导出文件中的类型
                         using (Stream ms = fi.OpenRead())
                         {
                             try
