@@ -313,7 +313,7 @@ namespace velleno.web
                 List<DataBackup> dbs = null;
                 using (FileStream fsRead = new FileStream(sFile, FileMode.Open))
                 {
-                    BinaryFormatter bf = new BinaryFormatter();
+                    BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认备份文件中的类型
                     try
                     {
                         Object obj = bf.Deserialize(fsRead);
