@@ -91,7 +91,7 @@ namespace velleno
             if (!file.StartsWith(baseDir, StringComparison.OrdinalIgnoreCase) || !File.Exists(file)) throw new Exception("指定的应用方案文件不存在！");
             using (FileStream stream = new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read))
             {
-                BinaryFormatter bf = new BinaryFormatter();
+                BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; // only the types an exported template file holds
                 Object entity = null;
                 try
                 {

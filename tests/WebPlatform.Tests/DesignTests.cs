@@ -74,6 +74,28 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AnApplicationTemplateHoldingATypeThatNoExportWritesIsRefused()
+        {
+            // The same kind of file in the site's Templets folder, chosen in guide.aspx's list of application templates:
+            // refused as invalid (the page's error), no form made.
+            Util.SetPrincipal("admin");
+            int tid = Templets.addTemplet("方案 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
+            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 }, tid, false);
+            string page = Site.Run("templets.aspx");
+            string file = Site.Downloaded(Site.Run("templets.aspx", Site.Form(page, "selectedTids", tid.ToString(), "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected")));
+            TempletPack pack;
+            using (FileStream fs = File.OpenRead(file)) pack = (TempletPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
+            pack.Templets.Values.First()[0].Argument = new System.Collections.Hashtable { { "a", 1 } };
+            Directory.CreateDirectory(Path.Combine(Site.Root, "Templets"));
+            Util.BinSerialiaze(pack, Path.Combine(Site.Root, "Templets", "方案.templet"));
+            int before = Templets.getTempletCount();
+            page = Site.Run("guide.aspx");
+            try { Assert.Contains("指定的应用方案文件无效！", Assert.ThrowsAny<Exception>(() => Site.Run("guide.aspx", Site.Form(page, "ddlTemplets", "方案.templet", "__EVENTTARGET", "ddlTemplets"))).ToString()); }
+            finally { File.Delete(Path.Combine(Site.Root, "Templets", "方案.templet")); }
+            Assert.Equal(before, Templets.getTempletCount());
+        }
+
+        [Fact]
         public void AFieldKeepsTheRemarkItIsAddedWith()
         {
             // A field added with a 备忘 (Remark) reads it back.
