@@ -190,7 +190,7 @@ namespace velleno
 					if( restoreType == "templet" ) //开始模板导入处理
 					{
 						object t = null;
-						BinaryFormatter bf = new BinaryFormatter();
+						BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认导出文件中的类型
 						using( FileStream fs = f.OpenRead() )
 						{
 							try
@@ -249,7 +249,7 @@ namespace velleno
 						List<DataBackup> backups = null;
 						using( FileStream fs = new FileStream( fileMatching, FileMode.Open ) )
 						{
-							BinaryFormatter bf = new BinaryFormatter();
+							BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认备份文件中的类型
 							try
 							{
 								object t = bf.Deserialize( fs );
@@ -371,7 +371,7 @@ namespace velleno
 				List<DataBackup> backups;
 				using( FileStream fs = new FileStream( fileMatching, FileMode.Open ) )
 				{
-					BinaryFormatter bf = new BinaryFormatter();
+					BinaryFormatter bf = new BinaryFormatter { Binder = new TempletFileBinder() }; //只认备份文件中的类型
 					try
 					{
 						object t = bf.Deserialize( fs );
