@@ -52,20 +52,27 @@ namespace WebPlatform.Tests
             Assert.Equal(newMaster.TableName, newCustomer.Query.Value.TempletTable);
         }
 
-        [Fact]
-        public void AFormFileHoldingATypeThatNoExportWritesIsRefused()
+        // A form exported by 导出选中的模板, a Hashtable then put in its field's Argument (the export writes only the model's
+        // types there), written to the given file.
+        static void ExportWithAHashtable(string file)
         {
-            // A form exported by 导出选中的模板, a Hashtable then put in its field's Argument (the export writes only the
-            // model's types there), imported: refused as invalid, no form made.
             Util.SetPrincipal("admin");
             int tid = Templets.addTemplet("外来 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
             Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 }, tid, false);
             string page = Site.Run("templets.aspx");
-            string file = Site.Downloaded(Site.Run("templets.aspx", Site.Form(page, "selectedTids", tid.ToString(), "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected")));
+            string exported = Site.Downloaded(Site.Run("templets.aspx", Site.Form(page, "selectedTids", tid.ToString(), "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected")));
             TempletPack pack;
-            using (FileStream fs = File.OpenRead(file)) pack = (TempletPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
+            using (FileStream fs = File.OpenRead(exported)) pack = (TempletPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
             pack.Templets.Values.First()[0].Argument = new System.Collections.Hashtable { { "a", 1 } };
             Util.BinSerialiaze(pack, file);
+        }
+
+        [Fact]
+        public void AFormFileHoldingATypeThatNoExportWritesIsRefused()
+        {
+            // Such a form file imported: refused as invalid, no form made.
+            string file = Path.Combine(Site.Root, "外来.templet");
+            ExportWithAHashtable(file);
             int before = Templets.getTempletCount();
             string imported = null;
             Site.Request("templets.aspx/CheckFile", () => imported = templets.CheckFile(0, Site.Uploaded(file), "templet"));
@@ -78,18 +85,10 @@ namespace WebPlatform.Tests
         {
             // The same kind of file in the site's Templets folder, chosen in guide.aspx's list of application templates:
             // refused as invalid (the page's error), no form made.
-            Util.SetPrincipal("admin");
-            int tid = Templets.addTemplet("方案 " + Guid.NewGuid().ToString("N").Substring(0, 6), 0);
-            Fields.addField(new Field { Name = "名称", DataType = DataType.Text, ContentLen = 50 }, tid, false);
-            string page = Site.Run("templets.aspx");
-            string file = Site.Downloaded(Site.Run("templets.aspx", Site.Form(page, "selectedTids", tid.ToString(), "s1", "s1|exportSelected", "__EVENTTARGET", "exportSelected")));
-            TempletPack pack;
-            using (FileStream fs = File.OpenRead(file)) pack = (TempletPack)new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs);
-            pack.Templets.Values.First()[0].Argument = new System.Collections.Hashtable { { "a", 1 } };
             Directory.CreateDirectory(Path.Combine(Site.Root, "Templets"));
-            Util.BinSerialiaze(pack, Path.Combine(Site.Root, "Templets", "方案.templet"));
+            ExportWithAHashtable(Path.Combine(Site.Root, "Templets", "方案.templet"));
             int before = Templets.getTempletCount();
-            page = Site.Run("guide.aspx");
+            string page = Site.Run("guide.aspx");
             try { Assert.Contains("指定的应用方案文件无效！", Assert.ThrowsAny<Exception>(() => Site.Run("guide.aspx", Site.Form(page, "ddlTemplets", "方案.templet", "__EVENTTARGET", "ddlTemplets"))).ToString()); }
             finally { File.Delete(Path.Combine(Site.Root, "Templets", "方案.templet")); }
             Assert.Equal(before, Templets.getTempletCount());
