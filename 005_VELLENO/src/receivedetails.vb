@@ -280,8 +280,7 @@ Public Class receivedetails
                     End Try
 
                 End If
-                ' Quantity edits only save. The total is recomputed when rate, VAT or other cost
-                ' changes.
+                ' Quantity edits save, then the total is recomputed below as for a rate edit.
                 If datagrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn8" Then
                     Try
                         Me.Validate()
@@ -292,10 +291,10 @@ Public Class receivedetails
                     End Try
                 End If
 
-                ' For a rate edit, unit cost = rate × (1 + VAT) and total = quantity × unit cost +
+                ' For a quantity or rate edit, unit cost = rate × (1 + VAT) and total = quantity × unit cost +
                 ' other cost × (1 + VAT). For example, qty 10, rate 100, VAT 0.13 and other 20 give
                 ' unit cost 113 and total 1152.6.
-                If datagrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn9" Then
+                If datagrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn8" Or datagrid.Columns(e.ColumnIndex).Name = "DataGridViewTextBoxColumn9" Then
                     Try
 
                         Dim received As Double

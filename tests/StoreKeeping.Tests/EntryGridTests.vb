@@ -296,6 +296,21 @@ Public Class EntryGridTests
     End Sub
 
     <Fact>
+    Public Sub A_receipts_quantity_changed_after_its_rate_saves_the_total_of_the_new_quantity()
+        Dim ob As Integer = db.Item("Gloves", 0)
+        Dim donor As Integer = db.Insert("INSERT INTO donors (name, pan) VALUES ('UNICEF', '301')")
+        Dim receipt As Integer = db.Insert("INSERT INTO itemReceived (daNo, year, month, day, donor, purchaseNo, fiscalyear) VALUES ('DA-1', '2083', '05', '12', @p0, 'P-7', @p1)", donor, HsServer.Year)
+        db.Scalar("INSERT INTO itemReceivedDetails (itemReceivedId, itemName, unit, receivedQty, unitRate, vat, unitCost, otherExp, total) VALUES (@p0, @p1, 'Tab', 10, 100, 0, 100, 0, 1000)", receipt, ob)
+        Using lims As LIMS = db.StartLims()
+            Dim grid As DataGridView = Details(Of Form4, receivedetails)(lims, Menu(lims).Button11, Function(f) f.ItemReceivedDataGridView).ItemReceivedDetailsDataGridView
+            Type(grid, 0, "DataGridViewTextBoxColumn8", "20")
+            Go(grid, 0, "DataGridViewTextBoxColumn14")
+
+            Assert.Equal({"20|2000.00"}, Rows("SELECT receivedQty, total FROM itemReceivedDetails"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub An_expired_item_typed_with_its_id_is_saved_from_the_tool_bar()
         Dim condom As Integer = db.Item("Condom", 100)
         db.Scalar("INSERT INTO itemExpire (id, year, month, day, fiscalyear) VALUES (1, '2083', '08', '03', @p0)", HsServer.Year)
