@@ -25,10 +25,9 @@ namespace velleno
         /// <returns></returns>
         public static string RemoveTags(this string html)
         {
-            // Matches an opening tag through its closing tag, a self-closing tag, or a bare tag.
-            // The lazy body match means nested elements of the same kind end at the first closing
-            // tag.
-            return Regex.Replace(html, "<[^<>]+?(>[\\s\\S]*?<\\/.+?>|\\/>|>)", delegate (Match m)
+            // Matches one tag at a time, self-closing or not, so the text between tags is never
+            // part of a match.
+            return Regex.Replace(html, "<[^<>]+?(\\/>|>)", delegate (Match m)
             {
                 // Strips angle brackets and spaces from both ends, so "<br />" becomes "br /" and
                 // "</p>" becomes "/p" for the checks below.
@@ -41,7 +40,7 @@ namespace velleno
                 else if (Util.Is<string>(tagCode.ToLower(), new string[] { "br /", "hr /", "/p", "/div" }))
                     return "\n";
 
-                // Any tag not handled above is dropped, including everything its match spans.
+                // Any tag not handled above is dropped; the text around it stays.
                 return "";
             });
 

@@ -82,5 +82,13 @@ namespace WebPlatform.Tests
             }
             finally { Sys.LicenseType = edition; }
         }
+
+        [Fact]
+        public void AMessagesTextKeepsItsWordsAndLinksWhenItsFormattingGoes()
+        {
+            // paragraphs and divisions end in a line break; links stay, without their target
+            Assert.Equal("第一段\n第二段 <a href=\"view.aspx?id=1\">详情</a>\n",
+                "<p>第一段</p><div>第二段 <a href=\"view.aspx?id=1\" target=\"_blank\">详情</a></div>".RemoveTags());
+        }
     }
 }
