@@ -56,7 +56,7 @@ namespace velleno
         /// </param>
         /// <param name="tagCode">如果为 img开头，则图片标签必须有值</param>
         /// <returns></returns>
-        public static string FixImgLocalUrl(this string html, QyApp app, string tagCode = null)
+        public static string FixImgLocalUrl(this string html, QyApp app, string tagCode = "")
         {
             // Stays null when app is null, so the upload calls below receive no token in that
             // case.
@@ -77,7 +77,8 @@ namespace velleno
             string mediaid = null;
             string imgPath = null;
             bool isBase64Img = false;
-            return Regex.Replace(html, "<[^<>]+?(>[\\s\\S]*?<\\/.+?>|\\/>|>)", delegate (Match m)
+            // Only tags with an href or src match, and url is that attribute's value.
+            return Regex.Replace(html, "<[^<>]+?\\s(href|src)=[\"']?(?<url>[^\"'\\s<>]+)[^<>]*?(\\/>|>)", delegate (Match m)
             {
                 oriUrl = m.Groups["url"].Value;
                 // Decided by the tagCode argument, not by the matched tag, so it is the same for

@@ -90,5 +90,40 @@ namespace WebPlatform.Tests
             Assert.Equal("第一段\n第二段 <a href=\"view.aspx?id=1\">详情</a>\n",
                 "<p>第一段</p><div>第二段 <a href=\"view.aspx?id=1\" target=\"_blank\">详情</a></div>".RemoveTags());
         }
+
+        [Fact]
+        public void AMessagesLinksAndPicturesOnTheSiteGetTheSystemsInternetAddress()
+        {
+            Sys.InternetUrl = "http://velleno.example/";
+            string tag = Util.RanCode(6);
+            Sys.Weixin.AddQyApp(-1, "gh_" + tag, "服务号 " + tag, "wx" + tag, "secret", "tok" + tag, "abcdefghijklmnopqrstuvwxyz0123456789ABCDEFG", WeixinAppType.Service);
+            QyApp app = Sys.Weixin.QyApps.Values.Single(a => a.Account == "gh_" + tag);
+            // the official accounts' token API, on this machine, answers the app's token
+            var free = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            free.Start(); int port = ((System.Net.IPEndPoint)free.LocalEndpoint).Port; free.Stop();
+            var listener = new System.Net.HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            listener.Start();
+            listener.GetContextAsync().ContinueWith(t =>
+            {
+                byte[] b = Encoding.UTF8.GetBytes("{\"access_token\":\"token" + tag + "\",\"expires_in\":7200}");
+                t.Result.Response.ContentType = "application/json";
+                t.Result.Response.OutputStream.Write(b, 0, b.Length);
+                t.Result.Response.Close();
+            });
+            var setting = Senparc.Weixin.Config.SenparcWeixinSetting;
+            Senparc.Weixin.Config.SenparcWeixinSetting = new Senparc.Weixin.Entities.SenparcWeixinSetting { ApiMpHost = "http://127.0.0.1:" + port };
+            try
+            {
+                Assert.Equal("<p>见<a href=\"http://velleno.example/view.aspx?id=1\">详情</a></p>", "<p>见<a href=\"view.aspx?id=1\">详情</a></p>".FixImgLocalUrl(app));
+                // a picture that is not in the site's folders keeps its place at the full address
+                Assert.Equal("<p><img src=\"http://velleno.example/UploadPicts/none.png\" /></p>", "<p><img src=\"UploadPicts/none.png\" /></p>".FixImgLocalUrl(app, "img"));
+            }
+            finally
+            {
+                Senparc.Weixin.Config.SenparcWeixinSetting = setting;
+                listener.Stop();
+            }
+        }
     }
 }
