@@ -78,9 +78,9 @@ namespace velleno
             try
             {
                 // Each template row gets one combined ViewSetting. Any error, whether a bad XML
-                // value, a missing column on a second run, or a cast failure, ends the loop
-                // silently. Rows already rewritten stay rewritten, and the column drops below
-                // still run.
+                // value, a missing column on a second run, or a cast failure, ends the loop and
+                // is passed on, so the column drops below do not run. Rows already rewritten stay
+                // rewritten.
                 using (IDataReader dr = db.ExecuteReader(CommandType.Text, "select * from Templets"))
                     while (dr.Read())
                     {
@@ -117,9 +117,7 @@ namespace velleno
                         db.ExecuteNonQuery(comm);
                     }
             }
-            catch
-            {
-            }
+            catch { throw; }
             // These columns are dropped only after their values have been folded into ViewSetting
             // above. Moving the drops earlier would lose the old settings.
             string[] columnsRemove = new string[]{"DisAdd", "DisEdit", "DisDel", "DisRead", "DisExport", "DefaultView", "DefaultSort", "TempletFiles", "HtmlTemplet", "UseHtmlTemplet", "AllowComment"};
