@@ -105,6 +105,28 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void PaymentReports_TheDateWisePaymentsListOnlyTheStudentsOfTheTickedStatuses()
+        {
+            for (int id = 1; id <= 2; id++)
+            {
+                // student 1 active, student 2 inactive, each paid today
+                Assert.Equal(1, Sync.SaveData("StudentReg", new object[] { "StudID", "FName", "LName", "Reg", "StudStatus", "RegistrationNumber" }, new object[] { id, "Student", id.ToString(), 1, id, "000100" + id }, 5));
+                Assert.Equal(1, Sync.SaveData("InstallmentDetails", new object[] { "InstID", "PayID", "StudID", "StudPay", "InstallmentAmount", "InstalmentNo", "PayDate" },
+                    new object[] { id, id, id, 1000, 6000, 1, DateTime.Now.Date }, 6));
+            }
+            using (DateWisePaymentRecieved frm = new DateWisePaymentRecieved())
+            {
+                frm.Show();
+                ((CheckBox)Field(frm, "chkInactive")).Checked = false;
+                Click(frm, "btnPaymentReceicedView");
+                ObjectClass obj = (ObjectClass)Field(frm, "obj");
+                DataTable paid = Shown((Control)Field(obj.studReceipt, "crystalReportViewer1"), "DatewiseStudentPayment");
+                obj.studReceipt.Dispose();
+                Assert.Equal("0001001", paid.Rows.Cast<DataRow>().Single()["RegNo"]);
+            }
+        }
+
+        [Fact]
         public void Students_APhotoAddedFromAFileIsSavedWithTheStudentAndOnItsIdentityCard()
         {
             string photo = Path.Combine(Folder, "anita.png");

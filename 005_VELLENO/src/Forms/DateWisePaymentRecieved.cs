@@ -290,6 +290,16 @@ namespace VELLENO.Forms
             // 05/03 covers five days of PayDate values stored at midnight.
             strQuery += " WHERE b.PayDate BETWEEN #" + getSettings.get_set_Date_MMddyyyy(dtFromDate1.Value.Date) + "# AND #"
                 + getSettings.get_set_Date_MMddyyyy(dtToDate1.Value.Date) + "#";
+            // Only students of the ticked statuses: 1 Active, 2 Inactive, 3 Archive. The click
+            // handler makes sure at least one box is ticked, so the IN list is never empty.
+            strStatus = "";
+            if (chkActive.Checked)
+                strStatus = "1,";
+            if (chkInactive.Checked)
+                strStatus = strStatus + "2,";
+            if (chkArchive.Checked)
+                strStatus = strStatus + "3";
+            strQuery += " AND a.StudStatus IN (" + strStatus.TrimEnd(',') + ")";
             strQuery += " ORDER BY b.PayDate,a.FName";
 
             DataSet ds = new DataSet();
