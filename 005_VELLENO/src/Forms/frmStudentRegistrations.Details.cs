@@ -108,7 +108,7 @@ namespace VELLENO.Forms
 
                     for (int i = 0; i < inf.Tables[0].Rows.Count; i++)
                     {
-                        strBatchID += inf.Tables[0].Rows[i][0].ToString() + ",";
+                        strBatchID += "," + inf.Tables[0].Rows[i][0].ToString();
                     }
                     string strCourseID = "";
 
@@ -188,7 +188,7 @@ namespace VELLENO.Forms
                     strBatchID = "0";
                     for (int i = 0; i < inf.Tables[0].Rows.Count; i++)
                     {
-                        strBatchID += inf.Tables[0].Rows[i][0].ToString() + ",";
+                        strBatchID += "," + inf.Tables[0].Rows[i][0].ToString();
                     }
                     inf = GetData.getInfo("select * from AttendanceTransaction where AttendanceID in (" + strBatchID + ") and StudentID =" + ID, "AttendanceTransaction");
                     inf1.Tables.Add(inf.Tables[0].Copy());
