@@ -124,6 +124,60 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Students_TheDetailsOfAStudentOpenedFromBatchSearchHoldHerAttendance()
+        {
+            Assert.True(SignIn("admin", "admin"));
+            NewCourse(1, 10, 5000);
+            int id = NewStudent("Om", "Pal", 1);
+            Assert.Equal(1, Sync.UpdateTable("StudentReg", new object[] { "StudID", "Gender", "CollegeID" }, new object[] { id, 0, 0 }, 2));   // as the form saves them
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 3, "Morning", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("Batch", new object[] { "nBatchID", "BatchName", "nCourseID" }, new object[] { 7, "Evening", 10 }, 2));
+            Assert.Equal(1, Sync.SaveData("StudentBatch", new object[] { "nBatchID", "nStudentID", "nStatus" }, new object[] { 3, id, 0 }, 2));
+            // her batch's two sessions, which she attended, and a session of another batch, which another student attended
+            foreach (int[] session in new[] { new[] { 1, 3 }, new[] { 2, 3 }, new[] { 3, 7 } })
+                Assert.Equal(1, Sync.SaveData("AttendanceMaster", new object[] { "AttendanceID", "BatchId", "AttendanceDate" }, new object[] { session[0], session[1], DateTime.Now.Date.AddDays(-session[0]) }, 2));
+            foreach (int[] present in new[] { new[] { 1, id }, new[] { 2, id }, new[] { 3, id + 1 } })
+                Assert.Equal(1, Sync.SaveData("AttendanceTransaction", new object[] { "AttendanceID", "StudentID" }, new object[] { present[0], present[1] }, 1));
+            string photo = System.IO.Path.Combine(Application.StartupPath, "DefaultPhoto.jpg");
+            bool copied = !System.IO.File.Exists(photo);
+            if (copied)
+                System.IO.File.Copy("DefaultPhoto.jpg", photo);
+            try
+            {
+                // Batch Search: the batch clicked, then its student double-clicked, opens her registration
+                using (frmBatchsearch search = new frmBatchsearch())
+                {
+                    search.Show();
+                    Raise(Field(search, "grdbatch"), "OnCellClick", new DataGridViewCellEventArgs(1, 0));
+                    Raise(Field(search, "grdStudent"), "OnCellDoubleClick", new DataGridViewCellEventArgs(1, 0));
+                }
+                using (frmStudentRegistrations frm = Application.OpenForms.OfType<frmStudentRegistrations>().Single())
+                {
+                    Click(frm, "btnDetails");
+                    System.Diagnostics.Stopwatch wait = System.Diagnostics.Stopwatch.StartNew();
+                    Form details = null;
+                    // the report's worker opens the viewer while the list of open forms is read
+                    while (details == null && wait.ElapsedMilliseconds < 30000)
+                    {
+                        Application.DoEvents();
+                        try { details = Application.OpenForms.Cast<Form>().SingleOrDefault(f => f is VELLENO.Reports.ReportsForm.frmStdRecipt); }
+                        catch (InvalidOperationException) { }
+                    }
+                    Assert.NotNull(details);
+                    DataTable attended = Shown(details, "AttendanceTransaction");
+                    details.Dispose();
+                    Assert.Equal(new[] { 1, 2 }, attended.Rows.Cast<DataRow>().Select(r => Convert.ToInt32(r["AttendanceID"])).OrderBy(a => a));
+                }
+            }
+            finally
+            {
+                frmStudentRegistrations.isreg = false;   // Batch Search set it for the form it opened
+                if (copied)
+                    System.IO.File.Delete(photo);
+            }
+        }
+
+        [Fact]
         public void Courses_DeletingACourseTakesItsSubjectsBatchesAndPayments()
         {
             NewCourse(1, 10, 5000);

@@ -185,10 +185,11 @@ namespace VELLENO.Forms
 
                     inf1.Tables.Add(dtAttend);
 
+                    // The AttendanceIDs of the student's batches, from the AttendanceMaster table above.
                     strBatchID = "0";
-                    for (int i = 0; i < inf.Tables[0].Rows.Count; i++)
+                    for (int i = 0; i < inf1.Tables["AttendanceMaster"].Rows.Count; i++)
                     {
-                        strBatchID += "," + inf.Tables[0].Rows[i][0].ToString();
+                        strBatchID += "," + inf1.Tables["AttendanceMaster"].Rows[i]["AttendanceID"].ToString();
                     }
                     inf = GetData.getInfo("select * from AttendanceTransaction where AttendanceID in (" + strBatchID + ") and StudentID =" + ID, "AttendanceTransaction");
                     inf1.Tables.Add(inf.Tables[0].Copy());
