@@ -792,6 +792,8 @@ namespace VELLENO.Forms
             openStudPhoto.Filter = "Image Files(*.BMP;*.JPG;*.JPEG;*.GIF;*.PNG)|*.BMP;*.JPG;*.JPEG;*.GIF;*.PNG";
 
             dtpDOJ.Value = DateTime.Now.Date;
+            DateTime now = DateTime.Parse("1-1-1953");
+            dtpDOB.Value = now;
 
             fldSaveCourse[0] = "TrainerID";
             fldSaveCourse[1] = "CourseID";
@@ -817,8 +819,6 @@ namespace VELLENO.Forms
             dtpDOJ.CustomFormat = getSettings.s_sDateFormat;
             dtpDOB.Format = DateTimePickerFormat.Custom;
             dtpDOB.CustomFormat = getSettings.s_sDateFormat;
-            DateTime now = DateTime.Parse("1-1-1953");
-            dtpDOB.Value = now;
             lblShowMsg.ForeColor = Color.FromArgb(0, 70, 213);
             getSettings.UserPermission((int)FormID.TrainerRegistration);
         }
