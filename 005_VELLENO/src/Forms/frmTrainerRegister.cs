@@ -1449,6 +1449,8 @@ namespace VELLENO.Forms
                 Image oldImage = pb_snap.Image;
                 pb_snap.Image = Image.FromFile(openStudPhoto.FileName);
                 if (oldImage != null) oldImage.Dispose();
+                imgSource = "Browse";
+                tDefaultPhoto = false;
             }
         }
 
