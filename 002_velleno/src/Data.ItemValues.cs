@@ -322,11 +322,11 @@ namespace velleno
                     default:
                         throw new Exception("当前的标识字段类型不接受此操作！");
                 }
-                // The duplicate check runs on the converted value without excluding this record,
-                // so keeping its current value unchanged is also reported as a repeat.
+                // The duplicate check runs on the converted value and leaves this record out,
+                // so keeping its current value unchanged is not reported as a repeat.
                 if (!f.AllowRepeat)
                 {
-                    if (IsRepeated(f, Util.ObjectToString(value), null))
+                    if (IsRepeated(f, Util.ObjectToString(value), objItem.ID))
                     {
                         throw new Exception("字段\"" + f.Name + "\"被设置为不允许重复值，而当前已存在值\"" + newIden + "\"！");
                     }

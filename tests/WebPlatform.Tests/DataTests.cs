@@ -64,6 +64,25 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void ARecordRenamedToTheNameItHasKeepsIt()
+        {
+            // thumb.aspx's 重命名 (its page method reIdenObjItem) on a form whose identifying field 名称 allows no repeats:
+            // the record's own name typed again is taken, another record's name is refused.
+            Field title, qty;
+            Templet t = NewForm("改名", out title, out qty);
+            t.FirstIdenField = title.FieldName;
+            Templets.Update(t);
+            int apple = Save(t, title, "苹果", qty, 3);
+            Save(t, title, "梨", qty, 5);
+            string answer = null;
+            Site.Request("thumb.aspx/reIdenObjItem", () => answer = thumb.reIdenObjItem(t.ID, apple, "苹果"));
+            Assert.Equal("", answer);
+            Site.Request("thumb.aspx/reIdenObjItem", () => answer = thumb.reIdenObjItem(t.ID, apple, "梨"));
+            Assert.Contains("不允许重复值", answer);
+            Assert.Equal("苹果", Data.getObjItem(t.ID, apple, true).Data[title]);
+        }
+
+        [Fact]
         public void DeletingRecordsDeletesTheCommentsOfTheirRelatedRecords()
         {
             // A form whose 名称 relates to a sub form's 名称 with 同步删除关联记录; each sub record has a comment.
