@@ -293,8 +293,8 @@ namespace velleno
 					+ (Membership.MinRequiredNonAlphanumericCharacters > 0 ? "，并至少包含" + Membership.MinRequiredNonAlphanumericCharacters.ToString() + "个非字母和数字的字符！" : "。"));
 
 			// An empty question or answer keeps the previously saved value instead of clearing it.
-			if (string.IsNullOrEmpty(Question)) Question = Sys.InitUserData[Model.UserFields.PasswordQuestion];
-			if (string.IsNullOrEmpty(Answer)) Answer = Sys.InitUserData[Model.UserFields.PasswordAnswer];
+			if (string.IsNullOrEmpty(Question)) Question = getInitData(Model.UserFields.PasswordQuestion);
+			if (string.IsNullOrEmpty(Answer)) Answer = getInitData(Model.UserFields.PasswordAnswer);
 
 			// The whole default set is replaced, not merged, so any field left out of this
 			// dictionary is dropped from the saved defaults.

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
@@ -60,6 +61,34 @@ namespace WebPlatform.Tests
             Assert.Contains("returnTo('default.aspx'", SignInTests.SignIn("login.aspx", "alice", "alice#2026"));
             Assert.Contains("|error|500|系统中已存在用户名\"alice\"！|", Register("alice", "other#2026"));
             Delete("alice");
+        }
+
+        [Fact]
+        public void TheDefaultUserInformationIsSavedWithThePasswordQuestionTurnedOff()
+        {
+            // admin.aspx: 密码问题 and 密码答案 off, no defaults saved yet; then users.aspx's 设置默认用户信息 (reg.aspx?mode=init),
+            // its boxes filled and 保存
+            var fields = new Dictionary<UserFields, bool>(Sys.EnabledUserFields);
+            var defaults = Sys.InitUserData;
+            Sys.EnabledUserFields.Remove(UserFields.PasswordQuestion);
+            Sys.EnabledUserFields.Remove(UserFields.PasswordAnswer);
+            Sys.InitUserData = new Dictionary<UserFields, string>();
+            Util.SetPrincipal("admin");
+            try
+            {
+                string page = Site.Run("reg.aspx?mode=init");
+                string answer = Site.Run("reg.aspx?mode=init", Site.Form(page, "passWord", "init#2026", "phone", "13800138000", "address", "一号路",
+                    "zip", "100000", "email", "init@velleno.cn", "s1", "footup|btnSubmit", "btnSubmit", "保存"));
+                Assert.Contains("默认用户信息保存成功", answer);
+                Assert.Equal("init#2026", Users.getInitData(UserFields.Password));
+                Assert.Equal("", Users.getInitData(UserFields.PasswordQuestion));
+            }
+            finally
+            {
+                Sys.EnabledUserFields = fields;
+                Sys.InitUserData = defaults;
+                Sys.Save();
+            }
         }
 
         [Fact]
