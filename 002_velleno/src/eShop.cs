@@ -95,8 +95,8 @@ namespace velleno
         }
 
         /// <summary>
-        /// Loads every discount rule. CondOperator is stored as a byte and cast straight to the
-        /// enum, and a NULL Value1 or Value2 becomes "".
+        /// Loads every discount rule. CondOperator is stored as text, as addBusinessRule writes it,
+        /// and parsed back to the enum, and a NULL Value1 or Value2 becomes "".
         /// </summary>
         public static List<BusinessRule> getBusinessRules()
         {
@@ -110,7 +110,7 @@ namespace velleno
                     rule = new BusinessRule();
                     rule.RuleName = (string)reader["RuleName"];
                     rule.Basis = (string)reader["Basis"];
-                    rule.CondOperator = (CondOperator)(byte)reader["CondOperator"];
+                    rule.CondOperator = (CondOperator)Enum.Parse(typeof(CondOperator), (string)reader["CondOperator"]);
                     rule.OperaChar = (string)reader["OperaChar"];
                     rule.OperaNum = Convert.ToDouble(reader["OperaNum"]);
                     rule.Value1 = Util.ToNotNull(reader["Value1"], "");

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Text.RegularExpressions;
 using velleno;
 using velleno.Model;
@@ -95,6 +96,22 @@ namespace WebPlatform.Tests
                 Assert.Contains("当日九折：<span class='red'>10.00×0.9=9.00元</span>", page);
             }
             finally { Sys.EShopSetting.BusinessRules = rules; }
+        }
+
+        [Fact]
+        public void ABusinessRuleAddedIsReadBack()
+        {
+            // eShop's table of rules: a rule 金额 大于 100, ×0.8, added and the rules read back
+            string name = "满百八折 " + Guid.NewGuid().ToString("N").Substring(0, 6);
+            eShop.addBusinessRule(new BusinessRule { RuleName = name, Basis = "金额", CondOperator = CondOperator.大于, Value1 = "100", OperaChar = "×", OperaNum = 0.8 });
+            try
+            {
+                BusinessRule rule = eShop.getBusinessRules().Single(r => r.RuleName == name);
+                Assert.Equal(CondOperator.大于, rule.CondOperator);
+                Assert.Equal("100", rule.Value1);
+                Assert.Equal(0.8, rule.OperaNum);
+            }
+            finally { eShop.delBusinessRule(name); }
         }
     }
 }
