@@ -659,11 +659,11 @@ namespace velleno
                         // Every emitted column starts with a comma, so the caller's select list
                         // must come before this fragment.
                         sb.Append(",(" + formula + ") as " + f.FieldName);
+                        processed.Add(f.ID);
                         KeyValuePair<String, List<DbParameter>> subList = getDynamicFieldPart(subFields, mainTabAlias, processed);
                         sb.Append(subList.Key);
                         foreach (DbParameter p in subList.Value)
                             ps.Add(p);
-                        processed.Add(f.ID);
                         #endregion
                     }
                 }

@@ -83,6 +83,28 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void TwoFormulasThatReferToEachOtherAreListed()
+        {
+            // A form whose formulas 甲 ([乙]*2) and 乙 ([甲]/2) refer to each other, as an AI design may make them (the
+            // designer refuses it when a formula is changed): table.aspx lists its records
+            Field title, qty;
+            Templet t = NewForm("公式", out title, out qty);
+            foreach (string name in new[] { "甲", "乙" })
+                Fields.addField(new Field { Name = name, DataType = DataType.Formula, Formula = "[" + qty.FieldName + "]", Argument = System.Data.DbType.Decimal,
+                    AllowNull = true, AllowRepeat = true, Visible = true, NumberFormat = new NumberFormat() }, t.ID, false);
+            List<Field> fs = Fields.getFields(t.ID, false, false);
+            Field a = fs.First(f => f.Name == "甲"), b = fs.First(f => f.Name == "乙");
+            a.Formula = "[" + b.FieldName + "]*2";
+            Fields.Update(a);
+            b.Formula = "[" + a.FieldName + "]/2";
+            Fields.Update(b);
+            Save(t, title, "苹果", qty, 3);
+            string page = Site.Run("table.aspx?tid=" + t.ID);
+            Assert.Contains("苹果", page);
+            Assert.DoesNotContain("prompt.aspx?type=Error", page);
+        }
+
+        [Fact]
         public void DeletingRecordsDeletesTheCommentsOfTheirRelatedRecords()
         {
             // A form whose 名称 relates to a sub form's 名称 with 同步删除关联记录; each sub record has a comment.
