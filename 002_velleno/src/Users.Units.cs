@@ -429,16 +429,22 @@ namespace velleno
  ///<exception cref="当目标机构下机构与移动机构相同时，抛出异常"/>
         public static void MoveUnit(int srcUnitId, int tarUnitId)
         {
+            // Under itself or under one of its own descendants the unit would make a cycle and
+            // drop out of the tree.
+            if (InUnit(tarUnitId, srcUnitId))
+                throw new Exception("不能将机构移动到其自身或其下级机构中！");
             // The new depth is one more than the target's level, e.g. a target at level 2 gives
-            // the moved unit Deep 3.
-            int deep = getUnitLevel(tarUnitId) + 1;
+            // the moved unit Deep 3; its descendants move by the same number of levels.
+            int deep = getUnitLevel(tarUnitId) + 1, shift = deep - getUnitLevel(srcUnitId);
             // The move and the same-name check run as one statement, so nothing can slip in
             // between them: the update matches zero rows when the target already has a child with
-            // the source's name, and also when the source ID does not exist. Only the moved unit's
-            // Deep is reset; the Deep of its descendants is left as it was.
+            // the source's name, and also when the source ID does not exist.
             string sql = "update Units set ParentID = " + tarUnitId + ", Deep = " + deep + " where ID = " + srcUnitId + " and not exists (select ID from Units where ParentID = " + tarUnitId + " and UnitName in (select UnitName from Units where ID = " + srcUnitId + "))";
             if (Sys.db.ExecuteNonQuery(CommandType.Text, sql) > 0)
             {
+                List<int> subs = getUnderlingUnits(srcUnitId);
+                if (subs.Count > 0)
+                    Sys.db.ExecuteNonQuery(CommandType.Text, "update Units set Deep = Deep + " + shift + " where ID in (" + string.Join(",", subs) + ")");
                 Comm.RefreshGlobalDs("Units");
                 return;
             }

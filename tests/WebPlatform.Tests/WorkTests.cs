@@ -178,6 +178,37 @@ namespace WebPlatform.Tests
         }
 
         [Fact]
+        public void AUnitPastedUnderAnotherTakesItsSubUnitsAlongAndNotUnderItsOwnSubUnit()
+        {
+            // users.aspx: units 甲 (with 乙 under it) and 丙 added (添加机构); 甲's 剪切 (ajaxSession.aspx keeps it), 丙 opened and
+            // 粘贴; then 甲 cut again and pasted into its own 乙
+            Util.SetPrincipal("admin");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6), a = null, b = null, c = null;
+            Site.Request("users.aspx/addUnit", () => { a = users.addUnit("甲" + tag, 0).Substring(1); c = users.addUnit("丙" + tag, 0).Substring(1); });
+            Site.Request("users.aspx/addUnit", () => b = users.addUnit("乙" + tag, int.Parse(a)).Substring(1));
+            Func<string, string> paste = target =>
+            {
+                Site.Run("ajaxSession.aspx?ToCut=Unit_" + a);
+                string url = "users.aspx?unitid=" + target;
+                return Site.Run(url, Site.Form(Site.Run(url), "__EVENTTARGET", "paste"));
+            };
+            Site.Session = Site.NewSession();
+            try
+            {
+                paste(c);
+                Assert.Equal(int.Parse(c), Users.getParentUnit(int.Parse(a)));
+                Assert.Equal(2, Users.getUnitLevel(int.Parse(a)));
+                Assert.Equal(3, Users.getUnitLevel(int.Parse(b)));
+
+                // the page's error (the site shows it on prompt.aspx)
+                var refused = Assert.Throws<System.Web.HttpUnhandledException>(() => paste(b));
+                Assert.Equal("不能将机构移动到其自身或其下级机构中！", refused.InnerException.Message);
+                Assert.Equal(int.Parse(c), Users.getParentUnit(int.Parse(a)));
+            }
+            finally { Site.Session = null; }
+        }
+
+        [Fact]
         public void AFlowStartsItsTaskIsTransferredAndPassedAndItEnds()
         {
             // trans.aspx and the detail page's flow actions: a form with a flow start -> 审批 (admin) -> end.
