@@ -224,7 +224,6 @@ namespace velleno.web
                 else
                 {
                     bulkImport( Session[ "table" ] as string , linkfld , rid );
-                    Session["table"] = "基本信息_文件树";
                 }
             }
         }
