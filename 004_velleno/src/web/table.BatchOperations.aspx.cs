@@ -316,8 +316,8 @@ namespace velleno.web {
             }
             else {
                 // An id of 0 or less denotes the security-level entry, which is tied to the
-                // table's 生成名称 base attribute field.
-                f = Fields.getField(t.ID, BaseAttribute.生成名称.ToString());
+                // table's SecLevel base attribute field.
+                f = Fields.getField(t.ID, BaseAttribute.SecLevel.ToString());
             }
             object start;
 
