@@ -666,7 +666,7 @@ namespace velleno
                     {
                         string catValue = Time.getTimeText(minDate, timeType);
 
-                        addGroupValue(dtOri, dtChart, minDate, catValue, yFields, fieldX + " = #" + minDate + "#");
+                        addGroupValue(dtOri, dtChart, minDate, catValue, yFields, fieldX + " = #" + minDate.ToString(Time.Default + ".fffffff") + "#");
 
                         if (hasLink)
                         {
