@@ -617,7 +617,7 @@ namespace velleno
                                 else loc = isLast ? ItemLocation.Last : ItemLocation.Betwixt;
 
                                 //分组的真实条件
-                                string cond = fieldX + " >= #" + splitValues[i] + "# and " + fieldX + (isLast ? " <= #" : " < #") + splitValues[i + 1] + "#";
+                                string cond = fieldX + " >= #" + splitValues[i].ToString(Time.Default + ".fffffff") + "# and " + fieldX + (isLast ? " <= #" : " < #") + splitValues[i + 1].ToString(Time.Default + ".fffffff") + "#";
                                 //获取中间日期值的字符串作为分组标签
                                 string catValue = Analysis.getTimeGroupText(splitValues[i], splitValues[i + 1], loc, autoSpanUnit);
                                 addGroupValue(dtOri, dtChart, splitValues[i], catValue, yFields, cond);
