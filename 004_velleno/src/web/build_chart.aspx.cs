@@ -477,7 +477,7 @@ namespace velleno.web
                         DataRow r = dt.NewRow();
                         r["catValue"] = minDate;
                         r["cat"] = Time.getTimeText(minDate, atType2);
-                        r["val"] = oriDt.Compute(comput, xField + " = #" + minDate.ToString() + "#");
+                        r["val"] = oriDt.Compute(comput, xField + " = #" + minDate.ToString(Time.Default + ".fffffff") + "#");
                         dt.Rows.Add(r);
                     }
                     break;

@@ -599,7 +599,7 @@ namespace velleno.web
                         DataRow row = dt.NewRow();
                         row["catValue"] = minDate;
                         row["cat"] = Time.getTimeText(minDate, dtt);
-                        row["val"] = this.processValue(dataTable.Compute(dataPointFilter, xFieldName + " = #" + minDate.ToString() + "#"));
+                        row["val"] = this.processValue(dataTable.Compute(dataPointFilter, xFieldName + " = #" + minDate.ToString(Time.Default + ".fffffff") + "#"));
                         dt.Rows.Add(row);
                     }
                     #endregion
