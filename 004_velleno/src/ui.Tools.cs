@@ -316,12 +316,12 @@ namespace velleno
                     Relation r = hostTemplet.Relations[idx];
                     // When the template is shown as a sub-table of hostTemplet, SubDisplayColumns,
                     // if present, is a whitelist of field IDs. Otherwise GuestFields lists fields
-                    // to drop. GuestFields is matched with a substring test, so ID "1" also
-                    // matches inside "12".
+                    // to drop. Both are comma-separated lists matched by whole IDs, so ID "1" does
+                    // not match "12".
                     if (!string.IsNullOrEmpty(r.SubDisplayColumns))
                         fs.RemoveAll(delegate (Field f) { return Array.IndexOf(r.SubDisplayColumns.Split(','), f.ID.ToString()) < 0; }); //删除不在被关联字段集合中的字段，主表不需要
                     else if (!string.IsNullOrEmpty(r.GuestFields))
-                        fs.RemoveAll(delegate (Field f) { return r.GuestFields.Contains(f.ID.ToString()); });//自动创建关联目标时的附加条件
+                        fs.RemoveAll(delegate (Field f) { return Array.IndexOf(r.GuestFields.Split(','), f.ID.ToString()) > -1; });//自动创建关联目标时的附加条件
                 }
             }
             SerializableDictionary<int, ColPosition> tcm = tl.Fields;
