@@ -171,6 +171,14 @@ namespace velleno.web
                 }
                 else
                 {
+                    // rb1 (the range) and rb2 (a date part with its section) share a group, so
+                    // getFilterCondition reads the one chosen; the range is chosen at first.
+                    RadioButton rb1 = new RadioButton();
+                    rb1.ID = "rb1_" + field.ID;
+                    rb1.GroupName = "rb_" + field.ID;
+                    rb1.Checked = true;
+                    li.Controls.Add(rb1);
+
                     TextBox tbStart = new TextBox();
                     tbStart.ID = "tb1_" + field.ID;
                     // Date boxes are read-only, so values come only from the WdatePicker popup.
@@ -184,6 +192,11 @@ namespace velleno.web
                     tbEnd.Attributes["onclick"] = "WdatePicker({_ID:this});";
                     li.Controls.Add(tbEnd);
                     this.ulFilter.Controls.Add(li);
+
+                    RadioButton rb2 = new RadioButton();
+                    rb2.ID = "rb2_" + field.ID;
+                    rb2.GroupName = "rb_" + field.ID;
+                    li.Controls.Add(rb2);
 
                     DropDownList ddlValue = new DropDownList();
                     ddlValue.ID = "ddl1_" + field.ID;
