@@ -212,11 +212,14 @@ namespace velleno.web
                                     datapath = svr.MasterDBPath;
                                 if (string.IsNullOrEmpty(logpath))
                                     logpath = svr.MasterDBLogPath;
-                                string filePath = datapath + "\\" + kv.Value + ".mdf";
-                                string logFilePath = logpath + "\\" + kv.Value + "_log.ldf";
+                                // A user instance names its database by the file's full path: its files
+                                // are named by the file's own name.
+                                string name = newsc.UserInstance ? kv.Key : kv.Value;
+                                string filePath = datapath + "\\" + name + ".mdf";
+                                string logFilePath = logpath + "\\" + name + "_log.ldf";
 
-                                rest.RelocateFiles.Add(new Microsoft.SqlServer.Management.Smo.RelocateFile(kv.Value, filePath));
-                                rest.RelocateFiles.Add(new Microsoft.SqlServer.Management.Smo.RelocateFile(kv.Value + "_log", logFilePath));
+                                rest.RelocateFiles.Add(new Microsoft.SqlServer.Management.Smo.RelocateFile(name, filePath));
+                                rest.RelocateFiles.Add(new Microsoft.SqlServer.Management.Smo.RelocateFile(name + "_log", logFilePath));
 
                                 rest.Database = kv.Value;
 
