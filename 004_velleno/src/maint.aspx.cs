@@ -552,16 +552,19 @@ namespace velleno
                                 if (string.IsNullOrEmpty(defaultLogFolder))
                                     defaultLogFolder = svr.MasterDBLogPath;
 
-                                string datafilename = defaultDataFolder + "\\" + item.Value + ".mdf";
-                                string logfilename = defaultLogFolder + "\\" + item.Value + "_log.ldf";
+                                // A user instance names its database by the file's full path: its files
+                                // are named by the file's own name.
+                                string name = connObject.UserInstance ? item.Key : item.Value;
+                                string datafilename = defaultDataFolder + "\\" + name + ".mdf";
+                                string logfilename = defaultLogFolder + "\\" + name + "_log.ldf";
 
                                 DataTable dt = sqlRestore.ReadFileList(svr);
                                 string oriDataName = getRealLogicalName(dt, false);
                                 string oriLogName = getRealLogicalName(dt, true);
                                 if (string.IsNullOrEmpty(oriDataName) || string.IsNullOrEmpty(oriLogName))
                                 {
-                                    oriDataName = item.Value;
-                                    oriLogName = item.Value + "_log";
+                                    oriDataName = name;
+                                    oriLogName = name + "_log";
                                 }
 
                                 sqlRestore.RelocateFiles.Add(new RelocateFile(oriDataName, datafilename));

@@ -263,11 +263,13 @@ namespace velleno.web
 						        if(string.IsNullOrEmpty(logPath)){
 						        	logPath=server.MasterDBLogPath;
 						        }
-						        string dataFileName=dataPath+@"\"+kv.Value+".mdf";
-						        string logFileName=logPath+@"\"+kv.Value+"_log.ldf";
+						        //用户实例的数据库以文件的完整路径命名，其文件以文件名命名
+						        string name=scsb.UserInstance?kv.Key:kv.Value;
+						        string dataFileName=dataPath+@"\"+name+".mdf";
+						        string logFileName=logPath+@"\"+name+"_log.ldf";
 
-						        restore.RelocateFiles.Add(new RelocateFile(kv.Value, dataFileName));
-						        restore.RelocateFiles.Add(new RelocateFile(kv.Value+"_log", logFileName));
+						        restore.RelocateFiles.Add(new RelocateFile(name, dataFileName));
+						        restore.RelocateFiles.Add(new RelocateFile(name+"_log", logFileName));
 						        restore.Database = kv.Value;//将备份文件还原到的数据库名称
 						        restore.ContinueAfterError=true;
 
