@@ -124,6 +124,15 @@ namespace Institute.Tests
         }
 
         [Fact]
+        public void Students_AStudentIsFoundByHerRegistrationNumberWithItsLeadingZeros()
+        {
+            int id = NewStudent("Om", "Pal", 1);
+            object[] studID = { "StudID" };
+            Assert.Equal(id, Convert.ToInt32(GetData.GetDataAsOutByCondition("StudentReg", studID, studID, 1, 0, new object[] { "RegistrationNumber" }, new object[] { "000000" + id }, new object[] { "=" }).Tables[0].Rows[0][0]));
+            Assert.Single(GetData.GetDataAsOutByCondition("StudentReg", studID, studID, 1, 0, studID, new object[] { id.ToString() }, new object[] { "=" }).Tables[0].Rows);
+        }
+
+        [Fact]
         public void Students_TheDetailsOfAStudentOpenedFromBatchSearchHoldHerAttendance()
         {
             Assert.True(SignIn("admin", "admin"));

@@ -104,7 +104,8 @@ namespace VELLENO.Class
                     }
                     else
                     {
-                        SqlStatement = SqlStatement + " " + AndValue[i];
+                        SqlStatement = SqlStatement + " ?";
+                        paramValues.Add(AndValue[i]);
                     }
                 }
                 else
@@ -345,7 +346,8 @@ namespace VELLENO.Class
                         }
                         else
                         {
-                            sql = sql + " " + AndValue[i] ;
+                            sql = sql + " ?";
+                            paramValues.Add(AndValue[i]);
                         }
                     }
                     else
@@ -442,7 +444,8 @@ namespace VELLENO.Class
                             }
                             else
                             {
-                                sCondition = sCondition + " " + AndValue[i];
+                                sCondition = sCondition + " ?";
+                                paramValues.Add(AndValue[i]);
                             }
                         }
                         else
@@ -540,7 +543,8 @@ namespace VELLENO.Class
                         }
                         else
                         {
-                            sql = sql + " " + AndValue[i];
+                            sql = sql + " ?";
+                            paramValues.Add(AndValue[i]);
                         }
                     }
                     else
@@ -731,7 +735,8 @@ namespace VELLENO.Class
                     }
                     else
                     {
-                        sql = sql + " " + AndValue[i];
+                        sql = sql + " ?";
+                        paramValues.Add(AndValue[i]);
                     }
                 }
                 else
