@@ -810,6 +810,7 @@ namespace VELLENO.Forms
                     System.Drawing.Image stud_img_in_stream = System.Drawing.Image.FromStream(stud_Image_stream);
                 }
             }
+            sqldr.Close();
             // The result is null when there is no row or the picture is empty.
             return stud_Image;
         }
