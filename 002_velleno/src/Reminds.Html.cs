@@ -58,8 +58,8 @@ namespace velleno
         /// <returns></returns>
         public static string FixImgLocalUrl(this string html, QyApp app, string tagCode = "")
         {
-            // Stays null when app is null, so the upload calls below receive no token in that
-            // case.
+            // Stays null when app is null; the uploads below and the work-app link wrapping are
+            // then skipped.
             string accessToken = null;
             if (app != null)
             {
@@ -84,7 +84,7 @@ namespace velleno
                 // Decided by the tagCode argument, not by the matched tag, so it is the same for
                 // every match.
                 isImg = Regex.IsMatch(tagCode, "^img\\b", RegexOptions.IgnoreCase);
-                if (isImg)
+                if (isImg && app != null)
                 {
                     asNews = true;
                     //图片，上传到微信服务器
@@ -142,7 +142,7 @@ namespace velleno
                 urlNew = Comm.getFullUrl(oriUrl, true);
                 if (!isImg)
                 {
-                    if (app.Type == WeixinAppType.Work)
+                    if (app != null && app.Type == WeixinAppType.Work)
                     {
                         // Wraps work-app links in a login redirect, so opening the link passes
                         // through sign-in first.

@@ -125,5 +125,14 @@ namespace WebPlatform.Tests
                 listener.Stop();
             }
         }
+
+        [Fact]
+        public void WithoutAnAppAMessagesLinksAndPicturesStillGetTheSystemsInternetAddress()
+        {
+            // no app: nothing is checked or uploaded
+            Sys.InternetUrl = "http://velleno.example/";
+            Assert.Equal("<p>见<a href=\"http://velleno.example/view.aspx?id=1\">详情</a></p>", "<p>见<a href=\"view.aspx?id=1\">详情</a></p>".FixImgLocalUrl(null));
+            Assert.Equal("<p><img src=\"http://velleno.example/UploadPicts/none.png\" /></p>", "<p><img src=\"UploadPicts/none.png\" /></p>".FixImgLocalUrl(null, "img"));
+        }
     }
 }
