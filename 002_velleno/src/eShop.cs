@@ -44,9 +44,8 @@ namespace velleno
             // written in lower case is never replaced.
             if (text.IndexOf("$PayComment$") > -1)
             {
-                // The dictionary indexer throws if the order's pay way is no longer among the
-                // configured pay ways.
-                string comment = Sys.EShopSetting.PayWays[order.PayWay];
+                // A pay way no longer among the configured pay ways gives an empty comment.
+                Sys.EShopSetting.PayWays.TryGetValue(order.PayWay, out string comment);
                 comment = "<div style='border:1px #ddd solid;background:#f5f5f5;padding:2px'>" + comment + "</div>";
 
                 text = Regex.Replace(text, @"\$PayComment\$", comment, RegexOptions.IgnoreCase);

@@ -113,5 +113,13 @@ namespace WebPlatform.Tests
             }
             finally { eShop.delBusinessRule(name); }
         }
+
+        [Fact]
+        public void AnOrdersMailWhosePayWayWasSinceDeletedIsBuiltWithAnEmptyPayComment()
+        {
+            // the order's pay way 银行转账 is no longer among eShopSetting's pay ways
+            var order = new Order { ID = "D000001", PayWay = "银行转账", InvoiceTitle = "", Address = "北京", Zip = "", Contact = "", Phone = "", Submiter = "admin", SendWay = "快递", CustomComment = "", Email = "" };
+            Assert.Equal("银行转账<div style='border:1px #ddd solid;background:#f5f5f5;padding:2px'></div>北京", eShop.processOrderEmailVars("$PayWay$$PayComment$$Address$", order));
+        }
     }
 }
