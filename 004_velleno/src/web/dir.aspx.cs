@@ -372,7 +372,8 @@ namespace velleno.web
         /// </summary>
         protected void DelDir(object sender, EventArgs e)
         {
-            TreeNode tn = tree.Nodes[0];
+            TreeNode tn = (CTN.LeftPane.FindControl("tree") as TreeView).SelectedNode;
+            Dirs.delDir(int.Parse(tn.Value));
             delTree(ref tn);
         }
 
