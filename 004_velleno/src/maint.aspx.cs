@@ -163,6 +163,7 @@ namespace velleno
                     keepRollback = true;
                 else
                     keepRollback = ui.Backup(ref zipFileName, false);
+                if (!keepRollback) File.SetLastWriteTime(zipFileName, DateTime.Now.AddMinutes(-1)); // a package without the database is not reused by a click within the minute
                 
                 string js = "setUpg(false,'loading2','upBackup');";
                 if (!keepRollback)

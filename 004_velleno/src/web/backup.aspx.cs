@@ -75,6 +75,7 @@ namespace velleno.web
                 }
                 else
                     hasDB = ui.Backup(ref tempPath, false);
+                if (!hasDB) File.SetLastWriteTime(tempPath, DateTime.Now.AddMinutes(-1)); // a package without the database is not reused by a click within the minute
 
                 string upgue = "setUpg(false,'loading2',backupArea);";
                 if (!hasDB)

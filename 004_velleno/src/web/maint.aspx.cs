@@ -121,6 +121,7 @@ namespace velleno.web
 				}else{
 					dbBak=ui.Backup(ref zipFilePath);
 				}
+				if(!dbBak) File.SetLastWriteTime(zipFilePath, DateTime.Now.AddMinutes(-1));//a package without the database is not reused by a click within the minute
 				
 				string js="setUpg(false,'loading2','upBackup');";
 				if (!dbBak)
